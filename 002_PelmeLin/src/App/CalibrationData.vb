@@ -1,0 +1,546 @@
+Option Strict Off
+Option Explicit On
+
+Imports MathLibX
+Namespace App
+Module CalibrationData
+	'Модуль 29 - Открытие ICS
+
+	Dim icsFileName As String
+	Dim sourceFileName As String
+	Public _dataFilePath As String
+	Dim frameBuffer() As Short
+	Public _channelCount As Short
+	Public _frameStride As Short
+	Dim samplesPerTrace As Short
+	Dim tmpFileNumber As Integer
+	Dim outputStream As System.IO.FileStream
+	Dim byteIndex As Long
+	Dim sampleBytes() As Byte
+	Dim rangeEnd As Single = 0
+	Dim timeStep As Single = 0 ' dT
+	Dim rangeStart As Single = 0
+	Dim eventsFilePath As String = Nothing
+
+	Public Sub Initialize() ' Открытие ICS
+		Dim parentPath As String
+		Dim fileNumber As Integer = FreeFile()
+		Dim culture As System.Globalization.CultureInfo = New System.Globalization.CultureInfo(StringTable.DecodeString(7128))
+		System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
+
+		AppSettings3.Gain = 0
+		' Long06 receives the length of the source file in bytes.
+		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
+		EncoderState.Long06 = LOF(fileNumber)
+		FileClose(fileNumber)
+
+		parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+		sourceFileName = LCase(My.Computer.FileSystem.GetName(EncoderState.Text22))
+		' The events file and the header file both sit in the source file's folder. Their names
+		' come from the lowercased source name.
+		eventsFilePath = parentPath & StringTable.DecodeString(11907) & sourceFileName.Replace(StringTable.DecodeString(67029), StringTable.DecodeString(67036))
+		icsFileName = sourceFileName.Replace(StringTable.DecodeString(67029), StringTable.DecodeString(67043))
+		BinaryConverter.DerivedFilePath = LCase(parentPath & StringTable.DecodeString(11907) & icsFileName) ' Полный путь к ICS файлу
+
+		_dataFilePath = BinaryConverter.DerivedFilePath
+		Globals.IsLoaded = False 'выключение видимости сигнала перед загрузкой файла
+		' Without the header file nothing is loaded and Flag19 stays False.
+		If System.IO.File.Exists(_dataFilePath) Then
+			EncoderState.Short05 = 16
+			ReadIcsFile()
+		Else
+			Dim result As MsgBoxResult = MsgBox(StringTable.DecodeString(67050) & _dataFilePath, MsgBoxStyle.Critical)
+			EncoderState.Flag19 = False
+		End If
+	End Sub
+
+
+	Private Sub ReadIcsFile() ' Чтение файла ICS
+		' Any failure while reading or converting a header value ends here. Flag19 and Text12 are
+		' then cleared, and the message is shown only if Flag05 is False.
+		On Error GoTo L0
+		Dim scaleValue As Single
+		Dim line As String
+		Dim separatorIndex As Short
+		Dim charIndex As Short
+		Dim currentChar As Char = Nothing
+		Dim token As String = Nothing
+		EncoderState.ByteCode01 = 11
+		Dim reader As New System.IO.StreamReader(_dataFilePath)
+		Dim replacedText As String
+		' Each header key gets its own full pass over the file. The value is the text after the
+		' first separator, and spaces are removed from the key before it is matched.
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67117)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+
+					samplesPerTrace = CShort(token)
+
+					' The buffer holds exactly one trace, so each FileGet below reads one whole
+					' trace. CShort above limits the count to 32767.
+					ReDim frameBuffer(samplesPerTrace - 1)
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67132)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					' When Flag03 is False, one separator string is swapped for another before
+					' CSng parses the value. The same swap is repeated in every numeric pass
+					' below.
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					EncoderState.Factor05 = CSng(token)
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67153)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					scaleValue = CSng(token)
+					If EncoderState.Factor05 = 0 Then
+						' Used only when the earlier key left Factor05 at zero, so that pass must
+						' run first. With 512 samples and a value of 5 this gives 512 / 5 * 1000 =
+						' 102400.
+						EncoderState.Factor05 = CSng(samplesPerTrace / scaleValue * 1000.0) 'пересчет из мВ в В
+					End If
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67172)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					rangeEnd = CSng(token)
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67197)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					rangeStart = CSng(token)
+				End If
+			End If
+		Loop
+		reader.Close()
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67224)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					EncoderState.Int07 = CInt(token)
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		reader = New System.IO.StreamReader(_dataFilePath)
+		Do While reader.Peek <> -1
+			line = reader.ReadLine
+			If line <> Nothing Then
+				token = Nothing
+				separatorIndex = line.IndexOf(StringTable.DecodeString(16000))
+				For charIndex = 0 To separatorIndex - 1
+					currentChar = line.Substring(charIndex, 1)
+					token = token & currentChar
+				Next charIndex
+				token = Replace(token, StringTable.DecodeString(3773), Nothing)
+				If UCase(token).Contains(StringTable.DecodeString(67243)) Then
+					token = Nothing
+					For charIndex = separatorIndex + 1 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						token = token & currentChar
+					Next charIndex
+					If EncoderState.Flag03 = False Then
+						If token.Contains(StringTable.DecodeString(4852)) Then
+							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
+							token = replacedText
+						End If
+					End If
+
+					timeStep = CSng(token)
+					If timeStep <> 0 Then
+						EncoderState.Factor09 = 1 / timeStep
+					Else
+						' rangeStart and rangeEnd are compared here, so their passes must come
+						' before this one.
+						If rangeStart > rangeEnd Then ' значения амплитуды
+							MsgBox(StringTable.DecodeString(67276), MsgBoxStyle.Critical)
+						End If
+					End If
+				End If
+			End If
+		Loop
+		reader.Close()
+
+		' Factor05 is taken in nanoseconds. With 512 samples over 100 this gives 512 / 100e-9 =
+		' 5.12e9.
+		EncoderState.Precision01 = samplesPerTrace / (EncoderState.Factor05 * 0.000000001) 'частота дискретизации
+		' These are the limits of a signed 16-bit sample.
+		EncoderState.Factor06 = 32767
+		EncoderState.Factor07 = 32768
+		'вычисление длины спектра
+		ComputeSpectrumLength()
+
+		' Must run before CompressData, which reads StartTicks and ItemIds to mark events.
+		ReadEventPositions()
+
+		CompressData()
+
+		EncoderState.Factor08 = 6 + 0 'смещение от начала  файла до формы сигнала в столбиках
+		EncoderState.Short04 = 1 'номер канала открываемого файла
+
+		Exit Sub
+L0:
+		If EncoderState.Flag05 = False Then
+			MsgBox(StringTable.DecodeString(22145), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+		End If
+		EncoderState.Flag19 = False
+		EncoderState.Text12 = ""
+		Exit Sub
+	End Sub
+
+	Private Sub CreateEmptyTmpFile() ' Создание пустого tmp файла
+		Dim fillByte As Byte = 255
+
+		Try
+			tmpFileNumber = FreeFile() + 10
+
+			FileOpen(tmpFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+
+			' Writes a single 255 byte at position 1, which leaves a one-byte file. Errors close
+			' the file and are not reported.
+			FilePut(tmpFileNumber, fillByte, 1)
+
+			FileClose(tmpFileNumber)
+
+		Catch ex As Exception
+			FileClose(tmpFileNumber)
+
+			Return
+		End Try
+	End Sub
+
+	Private Sub ReadEventPositions() ' Ввод позиций событий
+		Dim line As String
+		Dim charIndex As Short
+		Dim token As String
+		Dim currentChar As String
+		Dim lineIndex As Short
+
+		If System.IO.File.Exists(eventsFilePath) Then
+
+			Dim reader As New System.IO.StreamReader(eventsFilePath)
+
+			line = ""
+			lineIndex = 0
+			EncoderState.Int10 = 0
+			PlotSettings.LastDrawTicks = 0
+			PlotSettings.StartTicks = 0
+			Dim eventCounter As Integer = -1 ' счетчик событий
+			ReDim BinaryDataLoader.ItemIds(0)
+
+			Do While reader.Peek <> -1
+
+				line = reader.ReadLine
+
+				' The first line of the events file is skipped. On later lines only the text
+				' before the first separator character is used.
+				If lineIndex > 0 Then
+
+					token = Nothing
+					For charIndex = 0 To line.Length - 1
+						currentChar = line.Substring(charIndex, 1)
+						If currentChar = StringTable.DecodeString(67546) Then Exit For
+						If currentChar <> StringTable.DecodeString(67546) Then token = token & currentChar
+					Next charIndex
+					'если строка не пустая
+					If token <> Nothing Then
+						' Only positions strictly between 0 and the trace count are kept, so trace
+						' 0 and out-of-range values are never marked. The first kept event
+						' overwrites slot 0 that ReDim created.
+						If CDbl(token) < EncoderState.Int07 And CDbl(token) > 0 Then
+							eventCounter = eventCounter + 1
+							ReDim Preserve BinaryDataLoader.ItemIds(eventCounter)
+							BinaryDataLoader.ItemIds(eventCounter) = CLng(token)
+							PlotSettings.StartTicks = PlotSettings.StartTicks + 1
+						End If
+					End If
+				End If
+
+				lineIndex = lineIndex + 1
+
+			Loop
+
+			reader.Close()
+
+		End If
+
+	End Sub
+
+	Private Sub CompressData() ' Сжатие
+		Dim readPosition As Long
+		Dim frameIndex As Long
+		Dim sampleValue As Single
+		Dim sampleIndex As Long
+		Dim padIndex As Long
+		Dim writePosition As Long = 0
+		Dim fileNumber As Integer
+		Dim recordNumber As Long
+		On Error GoTo L0
+		' A missing step is derived from the range and the trace count. With a range of 0 to 100
+		' and 1000 traces the step is 0.1 and Factor09 is 10.
+		If timeStep = 0 Then timeStep = (rangeEnd - rangeStart) / EncoderState.Int07
+		EncoderState.Factor09 = 1 / timeStep
+
+		My.Forms.MainWindow.PrBar.Minimum = 0
+		' Value runs from 1 to Int07, so the maximum needs one extra step.
+		My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
+		My.Forms.MainWindow.PrBar.Value = 1
+		My.Forms.MainWindow.PrBar.Visible = True
+		StatusMessages.StatusText = StringTable.DecodeString(16123)
+		StatusMessages.Show2()
+		My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
+
+		StatusMessages.StatusText = StringTable.DecodeString(22062)
+		StatusMessages.Show2()
+		My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+
+		My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+
+		fileNumber = FreeFile()
+		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read) 'открытие ICS файла для чтения
+
+		recordNumber = 1
+		outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+
+		For frameIndex = 0 To EncoderState.Int07 - 1
+			' DoEvents lets a Stop click set Flag05. The flag is checked once per trace.
+			System.Windows.Forms.Application.DoEvents()
+
+			If EncoderState.Flag05 = True Then
+				EncoderState.Text12 = ""
+				FileClose(fileNumber)
+				outputStream.Close()
+				outputStream.Dispose()
+
+				EncoderState.Flag19 = False
+				My.Forms.MainWindow.PrBar.Visible = False
+				My.Forms.MainWindow.Cursor = Cursors.Default
+				Exit For
+			End If
+
+			My.Forms.MainWindow.PrBar.Value = frameIndex + 1
+			' Each trace is samplesPerTrace 16-bit samples (2 bytes each), and FileGet positions
+			' start at 1. With 512 samples, trace 3 starts at byte 3073.
+			readPosition = samplesPerTrace * 2 * frameIndex + 1
+			FileGet(fileNumber, frameBuffer, readPosition)
+
+			' Only the first Long08 samples are written, a multiple of 4. Any remainder of the
+			' trace is dropped, so the record length here must match the stride used when events
+			' are marked.
+			For sampleIndex = 0 To EncoderState.Long08 - 1
+				sampleValue = frameBuffer(sampleIndex)
+				sampleBytes = System.BitConverter.GetBytes(sampleValue)
+
+				For byteIndex = 0 To 3
+					outputStream.WriteByte(sampleBytes(byteIndex))
+				Next byteIndex
+
+			Next sampleIndex
+
+			' Four zero floats pad every trace. The marking step below counts these same 4 extra
+			' floats per record.
+			For padIndex = 0 To 3
+				sampleValue = 0
+				sampleBytes = System.BitConverter.GetBytes(sampleValue)
+
+				For byteIndex = 0 To 3
+					outputStream.WriteByte(sampleBytes(byteIndex))
+				Next byteIndex
+
+			Next padIndex
+
+		Next frameIndex
+
+		My.Forms.MainWindow.PrBar.Visible = False
+		FileClose(fileNumber)
+		outputStream.Close()
+
+		' Event marks are written only when the conversion finished without Stop.
+		If EncoderState.Flag05 = False Then
+			'При нажатии кнопки Stop сжатие прерывается, но тогда применяется ranee файл
+			EncoderState.Flag19 = True
+			EncoderState.Int10 = CInt(PlotSettings.StartTicks)
+
+			fileNumber = FreeFile()
+
+			FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary) ' открытие tmp файла для записи уровня события
+
+			sampleValue = 0.0#
+			sampleValue = EncoderState.Factor06 * (-1)
+			If PlotSettings.StartTicks <> 0 Then
+
+				For frameIndex = 0 To PlotSettings.StartTicks - 1
+					' Each output record holds Long08 + 4 floats of 4 bytes. With Long08 = 512 and
+					' an event at trace 10 this gives 10 * 516 * 4 + 1 = 20641, the first sample
+					' of that trace, which is overwritten with -32767.
+					writePosition = BinaryDataLoader.ItemIds(frameIndex) * (EncoderState.Long08 + 4) * 4 + 1
+					FilePut(fileNumber, sampleValue, writePosition)
+
+				Next frameIndex
+
+			End If
+
+			FileClose(fileNumber)
+		End If
+
+		Exit Sub
+L0:
+		MsgBox(StringTable.DecodeString(22145), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+		EncoderState.Flag19 = False
+		EncoderState.Text12 = ""
+		FileClose(fileNumber)
+		Exit Sub
+	End Sub
+
+	Private Sub ComputeSpectrumLength() ' Вычисление длины спектра
+
+		' Rounds the sample count down to a multiple of 4, e.g. 514 becomes 512. Int29 keeps the
+		' unrounded count.
+		If samplesPerTrace / 4 = Fix(samplesPerTrace / 4) Then
+			EncoderState.Long08 = samplesPerTrace
+		End If
+
+		If samplesPerTrace / 4 <> Fix(samplesPerTrace / 4) Then
+			Dim quarterCount As Short
+			quarterCount = CShort(Fix(samplesPerTrace / 4))
+			EncoderState.Long08 = quarterCount * 4
+
+		End If
+		EncoderState.Int29 = samplesPerTrace
+	End Sub
+
+End Module
+End Namespace

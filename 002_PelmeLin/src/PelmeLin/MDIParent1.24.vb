@@ -1,0 +1,140 @@
+Namespace PelmeLin
+Partial Public Class MDIParent1
+    Inherits System.Windows.Forms.Form
+
+    Private Sub ShowWaterfallZoom(sender As System.Object, e As System.EventArgs) Handles ZoomToolStripMenuItem.Click
+
+        ' Each handler records the active child in Form03 first; the rest runs only when a
+        ' MainForm is active, so with no child open nothing changes.
+        App.EncoderState.Form03 = Me.ActiveMdiChild
+        If TypeOf App.EncoderState.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+
+            ' The image is copied only while the waterfall is visible; otherwise the zoom view
+            ' keeps whatever image it last had.
+            If child.picWattefall.Visible = True Then
+                child.picBscan_Zoom.Image = child.picWattefall.Image
+
+            End If
+            App.SignalBuffers.LeftChannel = 0
+            App.SignalBuffers.RightChannel = 0
+            ' The zoom view takes the waterfall's exact bounds so it sits over it when the
+            ' waterfall is hidden.
+            child.picBscan_Zoom.Top = child.picWattefall.Top
+            child.picBscan_Zoom.Left = child.picWattefall.Left
+
+            child.picBscan_Zoom.Width = child.picWattefall.Width
+            child.picBscan_Zoom.Height = child.picWattefall.Height
+
+            child.picBscan_Zoom.Visible = True
+            child.lblZoom.Text = "Z"
+
+            child.picWattefall.Visible = False
+
+            Dim dir As String = child.lblOpenFile.Text
+            ' GetName keeps only the last path segment, so "C:\scans\a.dat" gives the title "a.dat
+            ' - Zoom".
+            child.Text = My.Computer.FileSystem.GetName(dir) & " - Zoom"
+
+        End If
+
+    End Sub
+
+    Private Sub RestoreWaterfallView(sender As System.Object, e As System.EventArgs)
+        App.EncoderState.Form03 = Me.ActiveMdiChild
+        If TypeOf App.EncoderState.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+            If child.picBscan_Zoom.Visible = True Then
+                child.picWattefall.Visible = True
+                child.picBscan_Zoom.Visible = False
+                tsHyperbola.Enabled = True
+            End If
+
+        End If
+        ' This toggle runs even when no scan view is active, and it keeps btnPointInfo.Checked
+        ' equal to UseDecibels.
+        If App.SignalBuffers.UseDecibels = False Then
+            btnPointInfo.Checked = True
+            App.SignalBuffers.UseDecibels = True
+        Else
+            If App.SignalBuffers.UseDecibels = True Then
+                btnPointInfo.Checked = False
+                App.SignalBuffers.UseDecibels = False
+            End If
+        End If
+    End Sub
+
+    Private Sub RunFftDialog(sender As System.Object, e As System.EventArgs) Handles FullToolStripMenuItem.Click
+        App.EncoderState.Form03 = Me.ActiveMdiChild
+        If TypeOf App.EncoderState.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+            App.EncoderState.Text12 = child.lblTempF.Text
+            App.SignalBuffers.StartSample = 1
+            App.SignalBuffers.EndSample = App.EncoderState.Int07
+            App.SignalBuffers.LowCutIndex = 1
+            ' CShort throws OverflowException when Long08 is above 32767.
+            App.SignalBuffers.HighCutIndex = CShort(App.EncoderState.Long08)
+            child.GetFFT_Data()
+            Dim res As DialogResult = FftDialog.ShowDialog()
+        End If
+    End Sub
+
+    Private Sub MarkChildActivated(sender As System.Object, e As System.EventArgs) Handles PartialToolStripMenuItem.Click
+        App.EncoderState.Form03 = Me.ActiveMdiChild
+        ' The flag is set even when the active child is not a MainForm.
+        App.SignalBuffers.IsNormalized = True
+        If TypeOf App.EncoderState.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+
+        End If
+    End Sub
+
+    Private Sub ShowOptionsDialog2(sender As System.Object, e As System.EventArgs) Handles AboutToolStripMenuItem.Click
+        Dim res As DialogResult = OptionsDialog2.ShowDialog()
+    End Sub
+
+    Private Sub ResetState(sender As System.Object, e As System.EventArgs) Handles StackToolStripMenuItem.Click
+        ShowInfoDialog()
+    End Sub
+
+    Private Sub ShowHelpFile(sender As System.Object, e As System.EventArgs) Handles HelpToolStripMenuItem.Click
+
+        Help.ShowHelp(Me, Application.StartupPath & "\Helps\GPR.chm")
+
+    End Sub
+
+    Private Sub ShowHelpIndex(sender As System.Object, e As System.EventArgs) Handles HelpToolStripButton.Click
+
+        Help.ShowHelp(Me, Application.StartupPath & "\Helps\GPR.chm")
+
+    End Sub
+
+    Private Sub OnPlaceholderClick2(sender As System.Object, e As System.EventArgs)
+
+    End Sub
+
+    Private Sub ClearToolFlag(sender As System.Object, e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip.ItemClicked
+        App.EncoderState.Flag31 = False
+    End Sub
+
+    Private Sub OpenSettingsDialog2(sender As System.Object, e As System.EventArgs) Handles tsCoordinats.Click
+        App.EncoderState.Form03 = Me.ActiveMdiChild
+        If TypeOf App.EncoderState.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+            child.GetGlobalSettings()
+            ' CShort throws if the label text is not a number or is outside the Short range.
+            App.AppSettings3.Range = CShort(child.lblUpD.Text)
+            ' The timer is turned off before the modal dialog and is not turned back on here.
+            child.tmrString.Enabled = False
+            child.lblDistCalc.Text = "Z"
+
+            App.AppSettings3.Description = child.lblOpenFile.Text
+            Dim res As DialogResult = ResultsPanel.ShowDialog()
+        End If
+    End Sub
+
+    Private Sub OnUnusedClick(sender As System.Object, e As System.EventArgs) Handles FileMenu.Click
+
+    End Sub
+End Class
+End Namespace

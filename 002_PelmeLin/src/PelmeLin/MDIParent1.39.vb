@@ -1,0 +1,369 @@
+Imports System.IO
+Imports App
+
+Namespace PelmeLin
+Partial Public Class MDIParent1
+    Inherits System.Windows.Forms.Form
+
+    Private Sub OpenFileAndRefreshMenu()
+
+        ' Any failing statement is skipped and execution continues with the next one, so the
+        ' toolbars and cursor are still restored at the end even if a loader throws.
+        On Error Resume Next
+        CleaseStatusBar()
+        ' Reset the state left by the previous file before any loader runs; the loaders below read
+        ' these fields.
+        AppState.IsLoaded = False
+        BinaryDataLoader.Depth = 0
+        ' ReDim to 0 drops every previous block flag and leaves a single element.
+        ReDim BinaryDataLoader.BlockFlags(0)
+        TextBox1.Text = ""
+        SampleFileConverter.TextFlag = 0
+        AppSettings3.IsReady = False
+        EncoderState.Flag05 = False
+        ' Flag19 starts True and stays True unless a loader clears it; it decides at the end
+        ' whether a child window is opened.
+        EncoderState.Flag19 = True
+        ' Flag47 stays True for the whole load and is cleared only at the end of this method.
+        EncoderState.Flag47 = True
+        EncoderState.Text21 = ""
+        EncoderState.Text12 = ""
+        ' Clearing Text21 here means the later Kill only deletes a file named during this load.
+        EncoderState.Text23 = ""
+        EncoderState.Long06 = 0
+        EncoderState.Long08 = 0
+        EncoderState.Short05 = 0
+        EncoderState.Int07 = 0
+        EncoderState.Factor06 = 0.0
+        EncoderState.Factor07 = 0.0
+        EncoderState.Factor05 = 0.0
+        tbStop.Visible = True
+        ' Lets the stop button paint before the long, blocking load starts.
+        Application.DoEvents()
+
+        Dim ndValue As Integer
+
+        Cursor = Cursors.WaitCursor
+        ' Menus and toolbars stay disabled during the load; both the Flag19 and the Not Flag19
+        ' branch enable them again.
+        MenuStrip.Enabled = False
+        ToolStrip.Enabled = False
+        ToolStrip2.Enabled = False
+        '获取文件类型
+        EncoderState.Flag20 = False
+        ' Text12 gets a new temporary file name on every open.
+        EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
+        Dim strFilePath As String
+        ' The path is three settings joined by the same decoded separator.
+        strFilePath = TextSettings.DisplayAuthor & _
+                      StringTable.DecodeString(11907) & StatusMessages.DataFolder & _
+                      StringTable.DecodeString(11907) & TextSettings.DisplayUnits
+        Dim extName As String '扩展名
+        extName = System.IO.Path.GetExtension(strFilePath)
+        EncoderState.Text23 = strFilePath
+        EncoderState.Text22 = EncoderState.Text23
+
+
+        EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+
+        Dim myFI As FileInfo
+
+        myFI = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
+
+
+        ' The extension is lowercased before comparing, so a decoded string with capitals would
+        ' never match. The checks are separate Ifs, so each must decode to a distinct extension.
+        If LCase(extName) = StringTable.DecodeString(11735) Then
+
+            ' Each branch sets exactly one of Flag07 to Flag16 and gives Int05 its own value, so
+            ' later code can tell which loader ran.
+            EncoderState.Flag07 = True
+            EncoderState.Flag08 = False
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 0
+            BinaryDataLoader.LoadSampleFile()
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11744) Then
+
+            ' When Int01 is 1 or 32, this extension is refused with a message and nothing is
+            ' loaded.
+            If EncoderState.Int01 = 1 Or EncoderState.Int01 = 32 Then
+
+                MsgBox(StringTable.DecodeString(47606), MsgBoxStyle.OkOnly, Nothing)
+                Cursor = Cursors.Default
+                Exit Sub
+
+            End If
+
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = True
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 0
+            DataConverter.LoadHeader()
+            DataConverter._isBusy = True
+
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11753) Then
+
+
+            EncoderState.Flag09 = True
+            EncoderState.Flag10 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 1
+            SampleFileConverter.RunConversion()
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11762) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = True
+            EncoderState.Flag08 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 2
+            CalibrationData.Initialize()
+
+        End If
+
+        ' Two extensions share this loader and Int05 value 3.
+        If LCase(extName) = StringTable.DecodeString(11771) Or LCase(extName) = StringTable.DecodeString(11780) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = True
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Int05 = 3
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            SpectrumFileReader.Initialize()
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11791) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = True
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 4
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11800) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = True
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 5
+            BinaryConverter.Convert()
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11809) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = True
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = False
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 6
+            DataLoader.LoadDataFile()
+
+        End If
+
+        If LCase(extName) = StringTable.DecodeString(11816) Then
+
+
+            EncoderState.Flag09 = False
+            EncoderState.Flag10 = False
+            EncoderState.Flag11 = False
+            EncoderState.Flag12 = False
+            EncoderState.Flag13 = False
+            EncoderState.Flag14 = False
+            EncoderState.Flag07 = False
+            EncoderState.Flag08 = False
+            EncoderState.Flag15 = True
+            EncoderState.Flag16 = False
+            EncoderState.Int05 = 12
+            TrackFileProcessor.Execute()
+
+        End If
+
+        If EncoderState.Flag19 Then
+
+            EncoderState.Form01 = New MainForm
+            EncoderState.Form01.MdiParent = Me
+            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.Form01.Show()
+            ' A loader may put an intermediate file path in Text21; it is removed once the window
+            ' is shown.
+            If EncoderState.Text21 <> "" Then
+                Kill(EncoderState.Text21)
+            End If
+
+            MenuStrip.Enabled = True
+            ToolStrip.Enabled = True
+            ToolStrip2.Enabled = True
+
+            ' This block must come before the Int27 <= 3 block. Otherwise a fourth file would move
+            ' Int27 from 3 to 4 and be added a second time in the same call.
+            If EncoderState.Int27 > 3 Then
+
+                ' Shift the four slots left, dropping the oldest. For example, [a,b,c,d] becomes
+                ' [b,c,d,new].
+                Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
+                EncoderState.Strings02(3) = EncoderState.Text23
+                Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
+                ' Strings02 holds full paths, and Strings01 holds the menu captions taken from
+                ' Text43.
+                EncoderState.Strings01(3) = EncoderState.Text43
+                If ndValue = 1 Then
+
+                    EncoderState.Shorts02(3) = 1
+
+                Else
+
+                    EncoderState.Shorts02(3) = 0
+
+                End If
+                Me.mnuFile1.Text = EncoderState.Strings01(0)
+                Me.mnuFile2.Text = EncoderState.Strings01(1)
+                Me.mnuFile3.Text = EncoderState.Strings01(2)
+                Me.mnuFile4.Text = EncoderState.Strings01(3)
+                ' Int27 keeps counting past 4, so this shifting branch runs for every later file.
+                EncoderState.Int27 = EncoderState.Int27 + 1
+                txtM.Focus()
+
+            End If
+
+            If EncoderState.Int27 <= 3 Then
+
+                ' While fewer than four files are listed, Int27 is the next free slot (0 to 3),
+                ' and only that slot's menu item is shown.
+                EncoderState.Strings02(EncoderState.Int27) = EncoderState.Text23
+                EncoderState.Strings01(EncoderState.Int27) = EncoderState.Text43
+                If ndValue = 1 Then
+
+                    EncoderState.Shorts02(EncoderState.Int27) = 1
+
+                Else
+
+                    EncoderState.Shorts02(EncoderState.Int27) = 0
+
+                End If
+                If EncoderState.Int27 = 0 Then
+
+                    Me.mnuFile1.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile1.Visible = True
+
+                End If
+                If EncoderState.Int27 = 1 Then
+
+                    Me.mnuFile2.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile2.Visible = True
+
+                End If
+                If EncoderState.Int27 = 2 Then
+
+                    Me.mnuFile3.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile3.Visible = True
+
+                End If
+                If EncoderState.Int27 = 3 Then
+
+                    Me.mnuFile4.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile4.Visible = True
+
+                End If
+                EncoderState.Int27 = EncoderState.Int27 + 1
+                SaveResentlyINI()
+
+            End If
+
+        End If
+
+        If Not EncoderState.Flag19 Then
+
+            ' Flag20 is set only when no child window was opened.
+            EncoderState.Flag20 = True
+            MenuStrip.Enabled = True
+            ToolStrip.Enabled = True
+            ToolStrip2.Enabled = True
+            CleaseStatusBar()
+            Application.DoEvents()
+
+        End If
+
+        tbFileInfo.Enabled = True
+        btRulerSettings.Enabled = True
+        btnPalette.Enabled = True
+        EncoderState.Flag47 = False
+        Cursor = Cursors.Default
+
+    End Sub
+
+
+End Class
+End Namespace

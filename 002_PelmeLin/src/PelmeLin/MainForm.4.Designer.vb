@@ -1,0 +1,73 @@
+Namespace PelmeLin
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblDoLayers As System.Windows.Forms.Label
+    Friend WithEvents lblLSamN As System.Windows.Forms.Label
+    Friend WithEvents lblLTrNr As System.Windows.Forms.Label
+    Friend WithEvents lblS_do As System.Windows.Forms.Label
+    Friend WithEvents lblTr_do As System.Windows.Forms.Label
+    Friend WithEvents chLayers As System.Windows.Forms.CheckBox
+    Friend WithEvents lblStartEditLayer As System.Windows.Forms.Label
+    Friend WithEvents lblCleanLayer As System.Windows.Forms.Label
+    Friend WithEvents lblInterp As System.Windows.Forms.Label
+    Friend WithEvents lblSBrD As System.Windows.Forms.Label
+    Friend WithEvents lblProz As System.Windows.Forms.Label
+    Friend WithEvents lblTracesComp As System.Windows.Forms.Label
+    Friend WithEvents lblSelectedSamp As System.Windows.Forms.Label
+    Friend WithEvents lblLayerLastTrace As System.Windows.Forms.Label
+    Friend WithEvents lblAmpVal As System.Windows.Forms.Label
+    Friend WithEvents lblLayerG_color As System.Windows.Forms.Label
+    Friend WithEvents lblLayerB_color As System.Windows.Forms.Label
+    Friend WithEvents lblWidth As System.Windows.Forms.Label
+    Friend WithEvents FftProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents lblLayersPoints As System.Windows.Forms.Label
+    Friend WithEvents lblGStart As System.Windows.Forms.Label
+    Friend WithEvents lblGEnd As System.Windows.Forms.Label
+    Friend WithEvents lblUSEGPS As System.Windows.Forms.Label
+    Friend WithEvents lblSystemU As System.Windows.Forms.Label
+    Friend WithEvents lblScansBscan As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lblTrN As System.Windows.Forms.Label
+    Friend WithEvents lblPathLon As System.Windows.Forms.Label
+    Friend WithEvents lblPathLat As System.Windows.Forms.Label
+    Friend WithEvents lblPathE As System.Windows.Forms.Label
+    Friend WithEvents lblPathN As System.Windows.Forms.Label
+    Friend WithEvents lblGPSN As System.Windows.Forms.Label
+    Friend WithEvents lblMarkV As System.Windows.Forms.Label
+    Friend WithEvents lblDMo As System.Windows.Forms.Label
+    Friend WithEvents lblNgr As System.Windows.Forms.Label
+    Friend WithEvents lblAmWig As System.Windows.Forms.Label
+    Friend WithEvents lblDrawGPS_Markers As System.Windows.Forms.Label
+    Friend WithEvents lbluseRed_MGP As System.Windows.Forms.Label
+    Friend WithEvents lbluseBlue_MGP As System.Windows.Forms.Label
+    Friend WithEvents lbluseGreen_MGP As System.Windows.Forms.Label
+    Friend WithEvents lblUpD As System.Windows.Forms.Label
+    Friend WithEvents lblShowFed As System.Windows.Forms.Label
+    Friend WithEvents lblSma As System.Windows.Forms.Label
+    Friend WithEvents lblUn_dp As System.Windows.Forms.Label
+    Friend WithEvents HypLabel As System.Windows.Forms.Label
+    Friend WithEvents SampleIntervalLabel As System.Windows.Forms.Label
+    Friend WithEvents lblGPSAm As System.Windows.Forms.Label
+    Friend WithEvents lblMetrMark As System.Windows.Forms.Label
+    Friend WithEvents lblUgps As System.Windows.Forms.Label
+    Friend WithEvents lstMarkers As System.Windows.Forms.ListBox
+    Friend WithEvents lblFirstM As System.Windows.Forms.Label
+    Friend WithEvents lblLastM As System.Windows.Forms.Label
+    Friend WithEvents lblEndLon As System.Windows.Forms.Label
+    Friend WithEvents lblEndLat As System.Windows.Forms.Label
+    Friend WithEvents lblStLon As System.Windows.Forms.Label
+    Friend WithEvents lblStLat As System.Windows.Forms.Label
+    Friend WithEvents lblPathName As System.Windows.Forms.Label
+    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents lblSt As System.Windows.Forms.Label
+    Friend WithEvents lblMinVal As System.Windows.Forms.Label
+    Friend WithEvents lblEnd As System.Windows.Forms.Label
+    Friend WithEvents lblStart As System.Windows.Forms.Label
+    Friend WithEvents lblRange_start As System.Windows.Forms.Label
+    Friend WithEvents lblRange_end As System.Windows.Forms.Label
+    Friend WithEvents lblShowGrid As System.Windows.Forms.Label
+    Friend WithEvents lblRev As System.Windows.Forms.Label
+    Friend WithEvents SpectraList As System.Windows.Forms.ListBox
+End Class
+End Namespace

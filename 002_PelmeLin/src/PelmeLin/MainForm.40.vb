@@ -1,0 +1,335 @@
+Imports System.Math
+Imports System.IO
+Imports QlmLicenseLib
+Imports MathematicsControl
+Imports System.Drawing.Drawing2D
+Imports App
+
+
+Namespace PelmeLin
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+#Region "Form variable"
+
+#End Region
+
+    ''' <summary>
+    ''' Looks for a marker value (Factor06 or its negative) in the records next to StartSample and
+    ''' deletes markers on the first match. Records are tried in this order: StartSample - 1, - 2, -
+    ''' 3, then StartSample and StartSample + 1. If none match, nothing is deleted.
+    ''' </summary>
+    Private Sub ScanTempFileForMarkers(sender As Object, e As EventArgs) Handles DeleteMarkerToolStripMenuItem.Click
+
+        EncoderState.Text12 = lblTempF.Text
+        ' Any run-time error jumps to label 1 at the end of the sub, so a failed open or read ends
+        ' the action with no message.
+        On Error GoTo 1
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
+
+        Dim Temp2 As Single
+        Dim fileNo As Integer = FreeFile()
+        FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+        ' Each record is (Long08 + 4) four-byte Singles, and FileGet positions start at 1. With
+        ' Long08 = 512 a record is 516 * 4 = 2064 bytes, so record 10 starts at byte 10 * 2064 + 1
+        ' = 20641. Only the first Single of the record is read and compared.
+        Dim iPos As Long = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+        FileGet(fileNo, Temp2, (iPos))
+        FileClose(fileNo)
+
+
+        If Temp2 = EncoderState.Factor06 Then
+            My.Forms.MarkerManager.DeleteMarkers()
+            Exit Sub
+        End If
+
+        If Temp2 = EncoderState.Factor06 * -1 Then
+            My.Forms.MarkerManager.DeleteMarkers()
+            Exit Sub
+        End If
+
+        ' Only these lower offsets are guarded with > 0, so record 0 is never read for them. The
+        ' first check above has no such guard.
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 2
+        If PlotSettings.ElapsedTicks > 0 Then
+
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 3
+        If PlotSettings.ElapsedTicks > 0 Then
+
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+        End If
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample
+        ' Forward reads stop below Int07, so no record at or past that index is read.
+        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample + 1
+
+        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                My.Forms.MarkerManager.DeleteMarkers()
+                Me.Cursor = Cursors.Default
+
+                Exit Sub
+            End If
+        End If
+1:
+    End Sub
+
+    ''' <summary>
+    ''' Reads the same records in the same order as ScanTempFileForMarkers. There is no On Error
+    ''' here, so a file error propagates to the caller.
+    ''' </summary>
+    Private Sub ProcessTempFileValues(sender As Object, e As EventArgs) Handles ChangeTypeToolStripMenuItem.Click
+
+        EncoderState.Text12 = lblTempF.Text
+
+
+        Dim iPos As Long
+        Dim Temp2 As Single
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
+        Dim fileNo As Integer = FreeFile()
+        FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+        iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+
+        FileGet(fileNo, Temp2, (iPos))
+        FileClose(fileNo)
+
+        If Temp2 = EncoderState.Factor06 Then
+            ' ZoomFactor gets the sign opposite to the stored value, and it is set before
+            ' ChangeType runs. A record holding Factor06 gives -Factor06, and a record holding
+            ' -Factor06 gives Factor06.
+            PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            My.Forms.MarkerManager.ChangeType()
+
+            Exit Sub
+        End If
+
+        If Temp2 = EncoderState.Factor06 * -1 Then
+            PlotSettings.ZoomFactor = EncoderState.Factor06
+            My.Forms.MarkerManager.ChangeType()
+            Exit Sub
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 2
+        If PlotSettings.ElapsedTicks > 0 Then
+
+
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 3
+        If PlotSettings.ElapsedTicks > 0 Then
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample
+        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+        End If
+
+        PlotSettings.ElapsedTicks = SignalBuffers.StartSample + 1
+
+        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+            fileNo = FreeFile()
+            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            FileGet(fileNo, Temp2, (iPos))
+            FileClose(fileNo)
+            If Temp2 = EncoderState.Factor06 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+            If Temp2 = EncoderState.Factor06 * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.Factor06
+                My.Forms.MarkerManager.ChangeType()
+                Exit Sub
+            End If
+        End If
+
+    End Sub
+
+    Private Sub ResetWaterfallDisplay(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
+
+        lblInMarker.Text = StringTable.DecodeString(12172)
+        ' Removing the context menu stops the marker menu from opening on the waterfall picture.
+        ' The refresh then repaints it out of marker mode.
+        picWattefall.ContextMenuStrip = Nothing
+        picWattefall.Refresh()
+
+    End Sub
+
+    Private Sub NoOpHandlerOne(sender As Object, e As EventArgs) Handles lblSma.Click
+
+
+    End Sub
+
+    Private Sub NoOpHandlerTwo(sender As Object, e As EventArgs) Handles lblSma.TextChanged
+
+
+    End Sub
+
+    Private Sub NoOpHandlerThree(sender As Object, e As EventArgs) Handles lblTempF.TextChanged
+
+
+    End Sub
+
+    Public Sub ChangeLanguage()
+
+        ' Only DataLanguage values 0 to 8 pick a file. Any other value leaves LanguageFile as it
+        ' was, and that path still goes through the existence check below.
+        If StatusMessages.DataLanguage = 0 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+        If StatusMessages.DataLanguage = 1 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
+        If StatusMessages.DataLanguage = 2 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
+        If StatusMessages.DataLanguage = 3 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
+        If StatusMessages.DataLanguage = 4 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
+        If StatusMessages.DataLanguage = 5 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
+        If StatusMessages.DataLanguage = 6 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
+        If StatusMessages.DataLanguage = 7 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
+        If StatusMessages.DataLanguage = 8 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
+        ' A missing language file is reported, then the path falls back to the file used for
+        ' DataLanguage 0.
+        If Not File.Exists(StatusMessages.LanguageFile) Then
+            Dim r As MsgBoxResult = MsgBox(StringTable.DecodeString(78363))
+            StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+        End If
+        ' Captions are read from the chosen file before ApplyLanguage runs.
+        GetCaptions()
+        StatusMessages.ApplyLanguage()
+    End Sub
+    Public Sub GetCaptions()
+        ' LoadLanguage reads the value for the current key into iniValue. The key must be set
+        ' first, and iniValue must be copied before the next load overwrites it.
+        StatusMessages.key = StringTable.DecodeString(36322)
+        StatusMessages.LoadLanguage()
+        _captionFirst = StatusMessages.iniValue
+
+
+        StatusMessages.key = StringTable.DecodeString(10091)
+        StatusMessages.LoadLanguage()
+        _captionSecond = StatusMessages.iniValue
+        StatusMessages.ApplyLanguage()
+
+
+        StatusMessages.key = StringTable.DecodeString(65488)
+        StatusMessages.LoadLanguage()
+        _axisLabel = StatusMessages.iniValue
+
+        ' Repaints the form and split container so they show the newly loaded captions.
+        Me.Refresh()
+        SplitContainer1.Refresh()
+
+    End Sub
+
+End Class
+End Namespace

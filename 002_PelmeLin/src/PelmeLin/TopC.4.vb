@@ -1,0 +1,332 @@
+Imports System.IO
+Imports MathLibX
+Imports App
+
+Namespace PelmeLin
+Partial Public Class TopC
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Viewer state is restored only when the active MDI child is a MainForm; the dialog always
+    ''' closes with Cancel.
+    ''' </summary>
+    Private Sub OnMdiChildActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        If (TypeOf EncoderState.Form03 Is MainForm) Then
+            Dim m_mainForm As MainForm = DirectCast(EncoderState.Form03, MainForm)
+            SignalBuffers.IsLooped = False
+            m_mainForm.Ruler_Left.Invalidate()
+            m_mainForm.picWattefall.Invalidate()
+            OK_Button.Enabled = True
+            Button1.Enabled = True
+            SignalBuffers.IsPaused = False
+
+            My.Forms.MainWindow.tbSurface.Checked = False
+        End If
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub ExportSpectrumFile()
+        SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
+        Dim idx As Integer
+        Dim c_fname As String = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
+        Dim i, offset, k As Long
+        Dim MaxScanRange As Integer = CInt(EncoderState.Long08)
+        Dim j As Long = EncoderState.Long08 - 1
+        ' The buffer holds Long08 + 4 values (indices 0 to Long08 + 3), so one FileGet reads one
+        ' whole trace record: the samples plus four trailer values.
+        Dim ns_c As Short = EncoderState.Long08 + 4 - 1
+        Dim rfft() As Single
+        ReDim rfft(ns_c)
+        _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
+        EncoderState.Text59 = SignalBuffers.FileTitle
+        Dim m_chan As Integer = FreeFile()
+        FileOpen(m_chan, EncoderState.Text12, OpenMode.Binary)
+        Dim rfft_l As Long = LOF(m_chan)
+        ' Trace count is file length divided by the record size. For example, with Long08 = 512 a
+        ' record is 516 singles (2064 bytes), so a 20640-byte file gives 10 traces.
+        EncoderState.Int07 = rfft_l / 4 / (EncoderState.Long08 + 4)
+        If (Not RunFlags.IsInteractive And Not RunFlags.IsCancelled) Then
+            PrBar.Minimum = 0
+            PrBar.Maximum = EncoderState.Int07
+            PrBar.Value = 0
+
+        End If
+        Dim x, t2, nsr As Long
+        Dim temp_int As Single
+        _sampleCount = EncoderState.Long08 * _channelCount
+        ' Pads the sample count up to the next multiple of 4, for example 510 becomes 512, and
+        ' recomputes the channel count from the padded length.
+        If _sampleCount / 4 <> Fix(_sampleCount / 4) Then
+            For k = 0 To 4
+                _sampleCount = _sampleCount + 1
+                If _sampleCount / 4 = Fix(_sampleCount / 4) Then
+                    _channelCount = _sampleCount / EncoderState.Long08
+                    Exit For
+                End If
+            Next
+        End If
+
+        j = _sampleCount + 1
+        Dim ftr(j) As Single
+        CalculateDisplayScale()
+        _fftDirection = SignalBuffers.WindowType
+        PrBar.Maximum = 11
+        PrBar.Minimum = 0
+        PrBar.Value = 0
+        Dim xtr As Single
+        Dim alpha As Long
+        Dim tonum As Double
+        Dim maxs0 As Long = 0
+        Dim maxs1 As Long = 0
+        Dim ib As Short = 1
+        ReDim _bandScales(0)
+        Dim MaxSample As Short
+        If EncoderState.Int07 > 11 Then
+            MaxSample = 11
+        Else
+            MaxSample = EncoderState.Int07
+        End If
+        ' The first pass reads at most 12 traces (indices 0 to 11) and only measures the gain;
+        ' nothing is written to the output.
+        For i = 0 To MaxSample
+            System.Windows.Forms.Application.DoEvents()
+            maxs0 = 0
+            maxs1 = 0
+            PrBar.Value = i
+            offset = i * (EncoderState.Long08 + 4) * 4 + 1
+            ' Stops early when the record would extend past the end of the file. FileGet offsets
+            ' are 1-based, hence the + 1.
+            If offset + (EncoderState.Long08 + 4) * 4 > LOF(m_chan) Then Exit For
+
+            FileGet(m_chan, rfft, offset)
+
+            '----------------------------------------
+            'scan for maximum amplitude
+            '----------------------------------------
+            idx = 0
+            For k = 0 To EncoderState.Long08 - 3
+                ftr(idx) = rfft(k)
+                idx = idx + _channelCount
+                ' Samples near either end are left out of the peak search. Magnitudes above 32768
+                ' are never taken as the peak.
+                If (k > 4 And k < EncoderState.Long08 - 5) Then
+                    If (Math.Abs(rfft(k))) > maxs0 Then
+                        If (Math.Abs(rfft(k)) <= 32768) Then
+                            maxs0 = Math.Abs(rfft(k))
+                        End If
+                    End If
+                End If
+            Next
+            '----------------------------------------
+            ReDim _phases(SignalBuffers.WindowType)
+            ReDim _imagPart(SignalBuffers.WindowType)
+            For k = 2 To _sampleCount - 2
+                _phases(k - 2) = ftr(k)
+                _imagPart(k) = 0
+            Next
+            x = _fftEngine.CFFT(_phases, _imagPart, SignalBuffers.WindowType)
+
+            For k = 0 To SignalBuffers.WindowType - 1
+                xtr = k * SignalBuffers.NoiseFloor
+                ' Bin frequency is k * NoiseFloor. Bins at or below the low cutoff, or above YMax,
+                ' are zeroed, so only the band between them survives.
+                If xtr <= _lowFrequencyCutoff Then
+                    _phases(k) = 0
+                    _imagPart(k) = 0
+                End If
+                If xtr > SignalBuffers.YMax Then
+                    _phases(k) = 0
+                    _imagPart(k) = 0
+                End If
+            Next
+            alpha = 0
+            ' The low edge is multiplied by sin(180 - FirstIndex * alpha) in degrees, rising from
+            ' 0. With FirstIndex = 10 the factors run 0, 0.17, 0.34 and reach 1 at alpha = 9.
+            For k = SignalBuffers.CursorSample To SignalBuffers.ZoomFactor
+                tonum = (180 - SignalBuffers.FirstIndex * alpha) * (Math.PI / 180)
+                _phases(k) = Math.Sin(tonum) * _phases(k)
+                _imagPart(k) = Math.Sin(tonum) * _imagPart(k)
+                alpha = alpha + 1
+            Next
+            alpha = 0
+            ' The high edge is multiplied by sin(90 - LastIndex * alpha), falling from 1 and
+            ' reaching 0 when alpha = 90 / LastIndex.
+            For k = SignalBuffers.PanOffset To SignalBuffers.MarkerSample
+                tonum = (90 - SignalBuffers.LastIndex * alpha) * (Math.PI / 180)
+                _phases(k) = Math.Sin(tonum) * _phases(k)
+
+                _imagPart(k) = _imagPart(k) * Math.Sin(tonum)
+                alpha = alpha + 1
+
+            Next
+            x = _fftEngine.ICFFT(_phases, _imagPart, _fftDirection)
+            For x = 2 To _sampleCount - 1
+                ' Filtered samples are clipped to plus or minus Factor06.
+                If (_phases(x) > EncoderState.Factor06) Then
+                    _phases(x) = EncoderState.Factor06
+                End If
+                If (_phases(x) < -EncoderState.Factor06) Then
+                    _phases(x) = -EncoderState.Factor06
+                End If
+                ftr(x - 1) = _phases(x)
+                '----------------------------------------
+                'scan for maximum amplitude
+                '----------------------------------------
+                If (x > 4 And x < _sampleCount - 1) Then
+                    If Math.Abs(ftr(x - 1)) > maxs1 Then
+                        maxs1 = Math.Abs(ftr(x - 1))
+                    End If
+                End If
+            Next
+            ' The first sample is always taken unfiltered from the raw trace.
+            ftr(0) = rfft(0)
+            ' Keeps the ratio finite when the filtered trace is all zero.
+            If (maxs1 = 0) Then maxs1 = 1
+            ' ib is a Short, so the ratio of the raw peak to the filtered peak is rounded to a
+            ' whole number.
+            ib = maxs0 / maxs1
+            ReDim Preserve _bandScales(i)
+            _bandScales(i) = ib
+
+        Next
+        Dim sumgain As Long = 0
+        ' Averages entries 0 to UBound - 1; the last stored ratio is not included.
+        For k = 0 To UBound(_bandScales) - 1
+            sumgain = sumgain + _bandScales(k)
+        Next
+        ib = sumgain / UBound(_bandScales)
+        PrBar.Maximum = EncoderState.Int07
+        PrBar.Minimum = 0
+        PrBar.Value = 0
+        ' Offsets use i - 1, so this pass reads traces 0 to Int07 - 2.
+        For i = 1 To EncoderState.Int07 - 1
+            System.Windows.Forms.Application.DoEvents()
+            maxs0 = 0
+            maxs1 = 0
+            PrBar.Value = i
+            offset = (i - 1) * (EncoderState.Long08 + 4) * 4 + 1
+            If offset + (EncoderState.Long08 + 4) * 4 > LOF(m_chan) Then Exit For
+
+            FileGet(m_chan, rfft, offset)
+
+            idx = 0
+            For k = 0 To EncoderState.Long08 - 3
+                ftr(idx) = rfft(k)
+                idx = idx + _channelCount
+
+            Next
+            '----------------------------------------
+            ReDim _phases(SignalBuffers.WindowType)
+            ReDim _imagPart(SignalBuffers.WindowType)
+            For k = 1 To _sampleCount
+                _phases(k) = ftr(k)
+                _imagPart(k) = 0
+            Next
+            x = _fftEngine.CFFT(_phases, _imagPart, SignalBuffers.WindowType)
+            For k = 0 To SignalBuffers.WindowType - 1
+                xtr = k * SignalBuffers.NoiseFloor
+                If xtr <= _lowFrequencyCutoff Then
+                    _phases(k) = 0
+                    _imagPart(k) = 0
+                End If
+                If xtr > SignalBuffers.YMax Then
+                    _phases(k) = 0
+                    _imagPart(k) = 0
+                End If
+            Next
+            alpha = 0
+            For k = SignalBuffers.CursorSample To SignalBuffers.ZoomFactor
+                tonum = (180 - SignalBuffers.FirstIndex * alpha) * (Math.PI / 180)
+                _phases(k) = Math.Sin(tonum) * _phases(k)
+                _imagPart(k) = Math.Sin(tonum) * _imagPart(k)
+                alpha = alpha + 1
+            Next
+            alpha = 0
+            For k = SignalBuffers.PanOffset To SignalBuffers.MarkerSample
+                tonum = (90 - SignalBuffers.LastIndex * alpha) * (Math.PI / 180)
+                _phases(k) = Math.Sin(tonum) * _phases(k)
+                _imagPart(k) = _imagPart(k) * Math.Sin(tonum)
+                alpha = alpha + 1
+
+            Next
+            x = _fftEngine.ICFFT(_phases, _imagPart, _fftDirection)
+
+            For k = 1 To _sampleCount - 1
+                If _phases(k) > EncoderState.Factor06 Then
+                    _phases(k) = EncoderState.Factor06
+                End If
+                If (_phases(k) < -EncoderState.Factor06) Then
+                    _phases(k) = -EncoderState.Factor06
+                End If
+
+                ftr(k - 1) = _phases(k)
+
+
+            Next
+            ftr(0) = rfft(0)
+            ' Sample 0 is written unscaled. Every other sample is multiplied by the average gain
+            ' ib and clipped to plus or minus Factor06.
+            For t2 = 0 To _sampleCount - 1
+                If t2 = 0 Then
+                    temp_int = ftr(t2)
+                End If
+                If t2 > 0 Then
+                    temp_int = ftr(t2) * ib
+                End If
+                If temp_int > EncoderState.Factor06 Then
+                    temp_int = EncoderState.Factor06
+                End If
+                If temp_int < -EncoderState.Factor06 Then
+                    temp_int = -EncoderState.Factor06
+                End If
+
+
+                ' Each Single is written as 4 bytes in machine byte order, matching the layout
+                ' FileGet reads.
+                _byteBuffer = System.BitConverter.GetBytes(temp_int)
+                For _byteIndex = 0 To 3
+                    _outputStream.WriteByte(_byteBuffer(_byteIndex))
+                Next
+            Next
+            ' Three raw trailer values and a zero follow the samples, so each output record is
+            ' _sampleCount + 4 values long, the same shape as the input.
+            temp_int = rfft(EncoderState.Long08)
+            _byteBuffer = System.BitConverter.GetBytes(temp_int)
+            For _byteIndex = 0 To 3
+                _outputStream.WriteByte(_byteBuffer(_byteIndex))
+            Next
+            nsr = EncoderState.Long08 + 1
+            temp_int = rfft(nsr)
+            _byteBuffer = System.BitConverter.GetBytes(temp_int)
+            For _byteIndex = 0 To 3
+                _outputStream.WriteByte(_byteBuffer(_byteIndex))
+            Next
+            nsr = EncoderState.Long08 + 2
+            temp_int = rfft(nsr)
+            _byteBuffer = System.BitConverter.GetBytes(temp_int)
+            For _byteIndex = 0 To 3
+                _outputStream.WriteByte(_byteBuffer(_byteIndex))
+            Next
+
+            temp_int = 0
+            _byteBuffer = System.BitConverter.GetBytes(temp_int)
+            For _byteIndex = 0 To 3
+                _outputStream.WriteByte(_byteBuffer(_byteIndex))
+            Next
+
+        Next
+        _outputStream.Close()
+
+        FileClose(m_chan)
+        ' Later reads must use the padded record length and the temporary file, so both are
+        ' updated only after the output is closed.
+        EncoderState.Long08 = _sampleCount
+
+
+        EncoderState.Text12 = SignalBuffers.FileTitle
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,50 @@
+Imports App
+
+Namespace PelmeLin
+Public Class dlgAddMarker
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Dim trace As String = txtTrace.Text
+        ' IsNumeric follows the current culture, but Val always reads only a period as decimal
+        ' separator.
+        If Not IsNumeric(trace) Then
+            txtTrace.Text = ""
+            StatusMessages.StatusText = "Invalid value of the trace !"
+            StatusMessages.Show2()
+            Call MsgBox(StatusMessages.Value2)
+            Exit Sub
+        Else
+            ' Values below 1 become 0; values above Int07 become Int07 - 1, while Int07 itself
+            ' passes unchanged.
+            If Val(txtTrace.Text) < 1 Then txtTrace.Text = "0"
+            If Val(txtTrace.Text) > EncoderState.Int07 Then txtTrace.Text = EncoderState.Int07 - 1
+            PlotSettings.ElapsedTicks = Val(txtTrace.Text)
+            ' Stored negated, so a Factor06 of 2.5 gives a ZoomFactor of -2.5.
+            PlotSettings.ZoomFactor = EncoderState.Factor06 * (-1.0F)
+            My.Forms.MarkerManager.AddMarker()
+            StatusMessages.StatusText = "begin add new marker ..."
+            StatusMessages.Show2()
+            info.Text = StatusMessages.Value2
+            DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub dlgAddMarker_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        StatusMessages.StatusText = "Adding marker ..."
+        StatusMessages.Show2()
+        Me.Text = StatusMessages.Value2
+        StatusMessages.StatusText = "Prî dodawaniu markera ..."
+        StatusMessages.Show2()
+        Label1.Text = StatusMessages.Value2
+        txtTrace.Text = "0"
+        Dim ci As New Globalization.CultureInfo("fr-FR")
+        ' This sets the default culture for the whole app domain, not only for this dialog.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = ci
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,156 @@
+Imports App
+
+Namespace PelmeLin
+Partial Public Class dlgBath
+	Inherits System.Windows.Forms.Form
+
+#Region "Variables"
+#End Region
+
+#Region "Private Methods"
+
+	''' <summary>
+	''' Runs each code in RunFlags.StepCodes in array order. Codes other than 1 to 9 and 66 only
+	''' save and restore the label text.
+	''' </summary>
+	Private Sub RunSteps()
+		RunFlags.Aborted = False
+		RunFlags.CancelRequested = False
+		RunFlags.SuppressResult = False
+		OK_Button.Enabled = False
+		RunFlags.IsInteractive = False
+		RunFlags.IsCancelled = True
+
+		Dim i As Short, k As Short
+
+		' CShort throws OverflowException if the upper bound exceeds 32767.
+		For i = 0 To CShort(UBound(RunFlags.StepCodes, 1))
+			' This is checked before every step, so no step runs at all when markers are already
+			' set.
+			If AppState.HasMarkers Then Exit For
+
+			' Int07 is reread on every pass, so the new maximum stored by step 7 sizes the bar for
+			' later steps.
+			pbFunction.Maximum = EncoderState.Int07
+			pbFunction.Minimum = 0
+			pbFunction.Value = 0
+
+			k = RunFlags.StepCodes(i)
+			' Label1.Text goes through Text12 and is written back after the step, so a step can
+			' change the label.
+			EncoderState.Text12 = Label1.Text
+			If k = 1 Then
+				StatusMessages.StatusText = StringTable.DecodeString(17913)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.MacroModule.FMacro()
+			End If
+
+			If k = 2 Then
+				StatusMessages.StatusText = StringTable.DecodeString(17691)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.BackgroundMacros.MBackG()
+			End If
+
+			If k = 3 Then
+				StatusMessages.StatusText = StringTable.DecodeString(17928)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.GainModule.MGain()
+			End If
+
+			If k = 4 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18122)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.DewowModule.MDewow()
+			End If
+
+			If k = 5 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18378)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.DcModule.MDC()
+			End If
+
+			If k = 6 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18393)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.StatModule.MAstat()
+				' CInt throws OverflowException if Long08 is outside the Integer range.
+				_counters(_currentIndex) = CInt(EncoderState.Long08)
+			End If
+
+			If k = 66 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18343)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.Sender.MSm()
+				_counters(_currentIndex) = CInt(EncoderState.Long08)
+			End If
+
+			If k = 7 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18164)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.StackModule.MStack()
+				_maximums(_currentIndex) = EncoderState.Int07
+			End If
+
+			If k = 8 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18194)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.[Loop].MLoP()
+			End If
+
+			If k = 9 Then
+				StatusMessages.StatusText = StringTable.DecodeString(18306)
+				StatusMessages.Show2()
+				StatusMessages.PreviousMessage = StatusMessages.Value2
+				FunctionLabel.Text = StatusMessages.PreviousMessage
+				My.Forms.Macro.MMM()
+			End If
+
+			Label1.Text = EncoderState.Text12
+			' DoEvents lets a cancel request set Aborted. Abort is only checked between steps, so
+			' the current step always finishes.
+			Application.DoEvents()
+			If RunFlags.Aborted Then Exit For
+		Next
+	End Sub
+
+	''' <summary>
+	''' Every per-file array must have an element at _currentIndex.
+	''' </summary>
+	Public Sub GetGlobalSettings()
+
+		EncoderState.Text12 = Label1.Text
+		EncoderState.Long06 = _fileTicks(_currentIndex)
+		EncoderState.Long08 = _counters(_currentIndex)
+		EncoderState.Short05 = _byteBuffer(_currentIndex)
+		EncoderState.Int07 = CInt(_maximums(_currentIndex))
+		' Factor07 is the negative of Factor06. For example, index 5 gives Factor06 = 5 and
+		' Factor07 = -5.
+		EncoderState.Factor07 = _indexList(_currentIndex) * -1
+		EncoderState.Factor06 = _indexList(_currentIndex)
+		EncoderState.Factor05 = _levels(_currentIndex)
+		EncoderState.Factor09 = _counts(_currentIndex)
+		SampleFileConverter.TraceCount = _codes(_currentIndex)
+	End Sub
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,260 @@
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports MathLibX
+Imports System.Math
+Imports App
+
+Namespace PelmeLin
+Partial Public Class dlgCreatePalette
+    Inherits System.Windows.Forms.Form
+
+    Private Sub OnTransformChanged(
+                                      ByVal Sender As System.Object,
+                                      ByVal e As System.EventArgs) _
+         Handles cmbTransform.SelectedIndexChanged
+        ' Each transform name must match the combo item text exactly and maps to a code from 0 to
+        ' 7; text matching none of them leaves Short31 at its previous value.
+        If cmbTransform.Text = "Качество" Then EncoderState.Short31 = 0
+        If cmbTransform.Text = "Яркость" Then EncoderState.Short31 = 1
+        If cmbTransform.Text = "Насыщенность" Then EncoderState.Short31 = 2
+        If cmbTransform.Text = "Тон" Then EncoderState.Short31 = 3
+        If cmbTransform.Text = "Интенс. красного" Then EncoderState.Short31 = 4
+        If cmbTransform.Text = "Интенс. зеленого" Then EncoderState.Short31 = 5
+        If cmbTransform.Text = "Интенс. синего" Then EncoderState.Short31 = 6
+        If cmbTransform.Text = "Определение границ" Then EncoderState.Short31 = 7
+    End Sub
+
+    Private Sub OnEmptyEventA(
+                                      ByVal Sender As System.Object,
+                                      ByVal e As System.EventArgs) _
+        Handles Me.MenuStart
+    End Sub
+
+    ''' <summary>
+    ''' Mouse moves over the pal boxes go to those controls, not the form, so the hand cursor stays
+    ''' over a box and returns to default once the pointer reaches the bare form.
+    ''' </summary>
+    Private Sub OnMouseLeaveResetCursor( _
+                                        ByVal Sender As System.Object, _
+                                        ByVal e As System.Windows.Forms.MouseEventArgs) _
+                                        Handles Me.MouseMove
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub OnColorCountChanged(
+                                            ByVal Sender As System.Object,
+                                            ByVal e As System.EventArgs) _
+            Handles cmbColorsAm.SelectedIndexChanged
+        ' Until _anyChecked is True, picking a count neither sets Short32 nor reprocesses the
+        ' channels.
+        If _anyChecked = False Then Exit Sub
+        ' Any text other than "16 цветов" is treated as 256 colours.
+        If cmbColorsAm.Text = "16 цветов" Then
+            EncoderState.Short32 = 16
+            ProcessSelectedChannels()
+        Else
+            EncoderState.Short32 = 256
+            ProcessChannelsWithPrompt()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Each of pal1 to pal16 shows a hand cursor while the pointer is over it.
+    ''' </summary>
+    Private Sub OnMouseEnterHandCursor01(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal1.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor02(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal2.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor03(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal3.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor04(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal5.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor05(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal4.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor06(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal6.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor07(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal7.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor08(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal8.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor09(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal9.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor10(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal10.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor11(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal11.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor12(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal12.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor13(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal13.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor14(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal14.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor15(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal15.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnMouseEnterHandCursor16(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal16.MouseMove
+        Me.Cursor = Cursors.Hand
+    End Sub
+
+    Private Sub OnEmptyEventB(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    ''' <summary>
+    ''' Runs in a fixed order: build the row tables, process channels, refresh the parent windows,
+    ''' then write the header block and the channel data.
+    ''' </summary>
+    Private Sub OnOkClicked(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        PaletteCodec.BuildRowTables()
+        ' LoadedFilePath is reset to ReservedText before processing, so a path left from an
+        ' earlier load is not used here.
+        PaletteCodec.LoadedFilePath = PaletteCodec.ReservedText
+        ' The 16-colour choice runs ProcessSelectedChannels; anything else runs
+        ' ProcessChannelsWithPrompt.
+        If cmbColorsAm.Text = "16 цветов" Then
+            ProcessSelectedChannels()
+        Else
+            ProcessChannelsWithPrompt()
+        End If
+        RefreshParentForms()
+        CurveWriter.WriteHeaderBlock()
+        PaletteCodec.WriteChannelsToFile()
+        ' The label shows the numeric transform code, for example "Трансформировать =3" for "Тон",
+        ' not the transform name.
+        My.Forms.BmpPaletteDrawer.Ls.Text = "Трансформировать =" & CInt(EncoderState.Short31)
+        DialogResult = DialogResult.OK
+        Close()
+    End Sub
+
+    ''' <summary>
+    ''' Slots 1 to 8 map to Text26 through Text33; any other Short30 leaves Text20 unchanged.
+    ''' </summary>
+    Private Sub SelectPaletteByIndex()
+        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.Text26
+        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.Text27
+        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.Text28
+        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.Text29
+        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.Text30
+        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.Text31
+        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.Text32
+        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.Text33
+    End Sub
+
+    Private Sub LoadPaletteState()
+        PaletteCodec.SelectFilePath()
+        ' Text25 and Text36 both take the new output path before the drawer and the parent windows
+        ' are redrawn.
+        EncoderState.Text25 = PaletteCodec.OutputFilePath
+        EncoderState.Text36 = PaletteCodec.OutputFilePath
+        My.Forms.BmpPaletteDrawer.GorBMPNew()
+        RefreshParentForms()
+    End Sub
+
+    Public Sub SaveNewPalette()
+        ' File.Copy without overwrite fails on an existing target, so the seed copy is made only
+        ' when Text34 is absent; FileCopy below then overwrites it with the loaded palette.
+        If Not File.Exists(EncoderState.Text34) Then File.Copy(PaletteCodec.ReservedText, EncoderState.Text34)
+        EncoderState.Text25 = EncoderState.Text34
+        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.Text34)
+        ' For slots 1 to 8, the slot name becomes Text35 and Text18 mirrors it; outside that range
+        ' no slot changes and Text25 stays Text34.
+        If EncoderState.Short30 = 1 Then EncoderState.Text26 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text26
+        If EncoderState.Short30 = 2 Then EncoderState.Text27 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text27
+        If EncoderState.Short30 = 3 Then EncoderState.Text28 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text28
+        If EncoderState.Short30 = 4 Then EncoderState.Text29 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text29
+        If EncoderState.Short30 = 5 Then EncoderState.Text30 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text30
+        If EncoderState.Short30 = 6 Then EncoderState.Text31 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text31
+        If EncoderState.Short30 = 7 Then EncoderState.Text32 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text32
+        If EncoderState.Short30 = 8 Then EncoderState.Text33 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text33
+    End Sub
+
+    Public Sub SaveEditPalette()
+        If Not File.Exists(EncoderState.Text34) Then File.Copy(PaletteCodec.ReservedText, EncoderState.Text34)
+        EncoderState.Text25 = EncoderState.Text34
+        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.Text34)
+        ' Text36 is set before GorBMPNew so the drawer works from the saved copy.
+        EncoderState.Text36 = EncoderState.Text34
+        My.Forms.BmpPaletteDrawer.GorBMPNew()
+        ' After the redraw, Text25 becomes TempFileName plus the slot name, for example
+        ' TempFileName + Text28 for slot 3, and RefreshParentForms shows that text in lblPalette.
+        If EncoderState.Short30 = 1 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text26
+        If EncoderState.Short30 = 2 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text27
+        If EncoderState.Short30 = 3 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text28
+        If EncoderState.Short30 = 4 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text29
+        If EncoderState.Short30 = 5 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text30
+        If EncoderState.Short30 = 6 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text31
+        If EncoderState.Short30 = 7 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text32
+        If EncoderState.Short30 = 8 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text33
+        RefreshParentForms()
+        DialogResult = DialogResult.OK
+        Close()
+    End Sub
+
+    ''' <summary>
+    ''' The type of Form03 picks the window to update; if it is neither MainForm nor RealMulti, only
+    ''' the cursor is reset.
+    ''' </summary>
+    Private Sub RefreshParentForms()
+        If TypeOf EncoderState.Form03 Is MainForm Then
+            Dim f = CType(EncoderState.Form03, MainForm)
+            f.lblPalette.Text = EncoderState.Text25
+            ' The main window redraws its palette bitmap and B view before rebuilding and
+            ' repainting the palette picture.
+            f.RedrawPalBMP()
+            f.REDRAW_B()
+            f.GorBMP()
+            f.DrawBMP_Paletter()
+            f.picPalette.Refresh()
+        End If
+
+        If TypeOf EncoderState.Form03 Is RealMulti Then
+            ' This branch updates the default RealMultiView instance, not Form03 itself, and skips
+            ' GorBMP and DrawBMP_Paletter.
+            My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
+            My.Forms.RealMultiView.RedrawPalBMP()
+            My.Forms.RealMultiView.REDRAW_B()
+
+        End If
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub OnPaintEmpty(
+                                   ByVal sender As System.Object,
+                                   ByVal e As System.Windows.Forms.PaintEventArgs) _
+             Handles Panel3.Paint
+
+    End Sub
+
+End Class
+End Namespace

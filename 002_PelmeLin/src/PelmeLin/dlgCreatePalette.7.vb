@@ -1,0 +1,58 @@
+Imports System.IO
+
+Namespace PelmeLin
+Partial Public Class dlgCreatePalette
+    Inherits Form
+
+    Private Sub ApplyPaletteClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        App.PaletteCodec.BuildRowTables()
+        ' Both copies below read from LoadedFilePath as it stands after processing.
+        App.PaletteCodec.LoadedFilePath = App.PaletteCodec.ReservedText
+        ' "32" uses the selected channels; any other text, even empty, takes the prompting path.
+        Select Case cmbColorsAm.Text
+            Case "32"
+                ProcessSelectedChannels()
+            Case Else
+                ProcessChannelsWithPrompt()
+        End Select
+
+        ' File.Copy without overwrite fails on an existing target, so the old file is deleted
+        ' first.
+        Kill(App.EncoderState.Text25)
+        System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.EncoderState.Text25)
+        RefreshParentForms()
+
+        ' Only schemes 1 to 8 redraw the palette view; any other value skips it.
+        If App.EncoderState.Short30 = 1 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_1()
+        If App.EncoderState.Short30 = 2 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_2()
+        If App.EncoderState.Short30 = 3 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_3()
+        If App.EncoderState.Short30 = 4 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_4()
+        If App.EncoderState.Short30 = 5 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_5()
+        If App.EncoderState.Short30 = 6 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_6()
+        If App.EncoderState.Short30 = 7 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_7()
+        If App.EncoderState.Short30 = 8 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_8()
+
+        CreateGradientBitmap()
+        DrawBMP_Paletter()
+
+        Me.picTransform.Invalidate()
+
+        ' Zero means no numbered slot, so no copy is stored.
+        If App.EncoderState.Short31 <> 0 Then
+
+            Dim tmpFileName As String = App.EncoderState.Text44 & App.StringTable.DecodeString(12877) & CInt(App.EncoderState.Short31) & App.EncoderState.Text18
+
+            If System.IO.File.Exists(tmpFileName) Then Kill(tmpFileName)
+            System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, tmpFileName)
+
+        End If
+
+        Button1.Enabled = True
+
+    End Sub
+
+    Private Sub OnUnusedEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles picPalette.Click
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,35 @@
+Imports App
+
+Namespace PelmeLin
+Public Class dlgImportFile
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+
+        Flag05 = True
+        ' Cancel re-enables the main window's menu and toolbar.
+        MainWindow.MenuStrip.Enabled = True
+        MainWindow.ToolStrip.Enabled = True
+        Flag19 = False
+
+    End Sub
+
+    Private Sub dlgImportFile_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+        Text43 = My.Computer.FileSystem.GetName(Text23)
+
+        StatusMessages.StatusText = "VAR_dlgImportFile"
+        StatusMessages.Show2()
+
+        ' Tag holds the lookup key, so replacing Button1.Text below leaves the key intact.
+        StatusMessages.StatusText = CStr(Button1.Tag)
+        StatusMessages.Show2()
+        Button1.Text = StatusMessages.Value2
+
+        Me.Text = StatusMessages.Value2 & ": " & Text43
+
+        Me.WindowState = FormWindowState.Normal
+
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,73 @@
+Imports Infragistics.Win.UltraWinTree
+Imports Infragistics.Win.UltraWinEditors
+Imports Infragistics.Win
+Imports App
+
+Namespace PelmeLin
+Public Class dlgPointInfo
+    Private Sub dlgPointInfo_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Flags are reset only when the active MDI child is a MainForm; otherwise closing leaves
+        ' them set.
+        Form03 = My.Forms.MainWindow.ActiveMdiChild
+        If TypeOf Form03 Is MainForm Then
+            Dim aradar As MainForm = Form03
+            UseDecibels = False
+            ShowPeaks = False
+            UseLogScale = False
+            My.Forms.MainWindow.btnPointInfo.Checked = False
+            ' Redraw the waterfall so the cleared flags take effect.
+            aradar.picWattefall.Invalidate()
+        End If
+
+    End Sub
+    'групповой перевод текста элементов формы
+    Private Sub grouptranslator()
+        Dim txt As String
+        ' The On Error Resume Next below keeps a failing control from stopping the loop.
+        For Each ctrl As Control In Me.Controls
+            ' включить перехват ошибок
+            On Error Resume Next  ' обработку вызываемой процедуры и управление возобновляется в инструкции, следующей вслед за строкой, в которой произошла ошибка.
+
+            ' получим текст из контрола в переменную
+            txt = ctrl.Tag
+
+            If txt = or_vbnullstring Then Continue For
+            ' Controls whose Tag lacks lng_tag_parse_pref keep their designer text.
+            If txt = or_vbnullstring Or txt = lbl_empty Or Not txt.Contains(lng_tag_parse_pref) Then Continue For
+            If txt.Contains(lng_tag_parse_pref) Then
+                ' присвоим значение для перевода из Tag переводчику
+                ' 1 - obr - назначаем переводчику
+                tr_toTranslate = ctrl.Tag
+                ' 2 - переведём строку
+                tr_Translate()
+                ' 3 - получаем результат перевода
+                ' и назначим форме
+                ctrl.Text = tr_Translated
+
+            End If
+        Next
+
+    End Sub
+    'Перевод текста на форме
+    Private Sub dlgPointInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Turned back off in FormClosed.
+        ShowPeaks = True
+        grouptranslator()
+        ' 1 - obr
+        tr_toTranslate = My.Resources.msg.str_dlg_PointInfo
+        ' 2 - tr
+        tr_Translate()
+        ' 3 - получили перевод
+        ' назначим форме
+        Me.Text = tr_Translated
+
+        ' This changes the process-wide default culture, not just this dialog's.
+        Dim cultureInfo As New System.Globalization.CultureInfo(or_ru)
+        System.Globalization.CultureInfo.DefaultThreadCurrentCulture = cultureInfo
+
+    End Sub
+    Private Sub dlgPointInfo_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    End Sub
+End Class
+
+End Namespace

@@ -1,0 +1,291 @@
+Option Explicit On
+
+Imports System.IO
+Imports System.io.File
+Imports App
+
+Namespace PelmeLin
+Public Class dlgSkip
+    Private Sk As Int16
+    Private TmpVT1() As Single
+    Private Data1() As Single
+    Private TempF1 As String
+    Private loop1 As Boolean
+    Private fs As FileStream
+    Private loop2 As Long
+    Private BTs() As Byte
+
+    ''' <summary>
+    ''' Each text is looked up by setting StatusText, calling Show2 and reading Value2. Control tags
+    ''' hold the keys. The "qb" text is kept in PreviousMessage as the input error message.
+    ''' </summary>
+    Private Sub LoadDialogDanguageStrings()
+        StatusMessages.StatusText = "FileSkip"
+        StatusMessages.Show2()
+        Text = StatusMessages.Value2
+        StatusMessages.StatusText = "qb"
+        StatusMessages.Show2()
+        StatusMessages.PreviousMessage = StatusMessages.Value2
+        StatusMessages.StatusText = CStr(Label1.Tag)
+        StatusMessages.Show2()
+        Label1.Text = StatusMessages.Value2
+        StatusMessages.StatusText = CStr(Button1.Tag)
+        StatusMessages.Show2()
+        Button1.Text = StatusMessages.Value2
+        StatusMessages.StatusText = CStr(OK_Button.Tag)
+        StatusMessages.Show2()
+        OK_Button.Text = StatusMessages.Value2
+        StatusMessages.StatusText = CStr(Cancel_Button.Tag)
+        StatusMessages.Show2()
+        Cancel_Button.Text = StatusMessages.Value2
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' Only a number above zero and below the trace count Int07 gets through.
+        If txtSkip.Text = "" Then
+            Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
+            Exit Sub
+        ElseIf Not IsNumeric(txtSkip.Text) Then
+            Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
+            Exit Sub
+        ElseIf txtSkip.Text <= 0 Or Val(txtSkip.Text) >= EncoderState.Int07 Then
+            Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
+            Exit Sub
+        End If
+        Sk = Fix(txtSkip.Text)
+
+        OK_Button.Enabled = False
+
+        Button1_Click1()
+    End Sub
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+    ''' <summary>
+    ''' Copies every Sk-th trace of Text12 to a new temp file, then loads that file into the main
+    ''' form.
+    ''' </summary>
+    Private Sub Button1_Click1()
+        Dim vt1, TFSize, FPos_f1, i, TrPos, CoordJ, jj As Long
+        Dim TraceNo As Long = 0
+        Dim tdata1 As Single
+        Dim J As Int16
+        Dim Mdiform1 As MainForm
+        Dim TempFF12 As Integer
+        ' Closed or deleted on both the stop and finish paths.
+        TempF1 = My.Computer.FileSystem.GetTempFileName
+
+        Dim TempFF11 As Integer
+        TempFF11 = FreeFile()
+
+
+        FileOpen(TempFF11, EncoderState.Text12, OpenMode.Binary)
+
+        fs = System.IO.File.OpenWrite(TempF1)
+        ' Number of traces kept and the progress maximum. For example, Int07 = 1000 with Sk = 16
+        ' gives 62.
+        vt1 = EncoderState.Int07 \ Sk
+        TFSize = vt1 * EncoderState.Long08
+        EncoderState.Long16 = EncoderState.Long16 * Sk
+        ReDim TmpVT1(TFSize)
+        FPos_f1 = EncoderState.Long08 + 4
+        ReDim Data1(FPos_f1)
+
+        PrBar.Minimum = 0
+        PrBar.Maximum = vt1
+        PrBar.Value = 1
+
+        ' Runs Int07 \ Sk times, so TraceNo stays below vt1 and PrBar.Value stays in range.
+        For TrPos = 0 To EncoderState.Int07 - Sk Step Sk
+            Dim loopf As Boolean = False
+            Dim loopb As Boolean = False
+            ' Lets the Button1 click run during the copy and set loop1. Without it, stop requests
+            ' are never seen.
+            System.Windows.Forms.Application.DoEvents()
+            PrBar.Value = TraceNo
+            ' Stop path: closes both files and deletes the partial temp file. It points the main
+            ' view back at Text12 and closes without DialogResult.OK.
+            If loop1 Then
+                StatusMessages.StatusText = "fSaveInter"
+                StatusMessages.Show2()
+                Dim Q As MsgBoxResult = MsgBox(StatusMessages.Value2, vbOKOnly, Nothing)
+                FileClose(TempFF11)
+                fs.Close()
+                Kill(TempF1)
+
+                ReDim Data1(0)
+                ReDim TmpVT1(0)
+                If TypeOf EncoderState.Form03 Is MainForm Then
+                    Mdiform1 = CType(EncoderState.Form03, MainForm)
+                    Mdiform1.lblTempF.Text = EncoderState.Text12
+                    Mdiform1.Cursor = Cursors.Default
+                    Mdiform1.GetValue()
+                    EncoderState.Text12 = Mdiform1.lblTempF.Text
+                    EncoderState.Text12 = EncoderState.Text12
+                    EncoderState.Text25 = Mdiform1.lblPalette.Text
+                    Mdiform1.RedrawPalBMP()
+                    Mdiform1.REDRAW_B()
+                    StatusMessages.StatusText = "Traces"
+                    StatusMessages.Show2()
+                    My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+                End If
+                OK_Button.Enabled = True
+                PrBar.Minimum = 0
+                PrBar.Maximum = EncoderState.Int07 + 1
+                PrBar.Value = 0
+                loop1 = False
+                Me.Close()
+                Exit Sub
+            End If
+
+            ' 1-based byte offset of the kept trace for FileGet. Each record is Long08 + 4 singles
+            ' of 4 bytes. For example, Long08 = 512, Sk = 16 and TraceNo = 2 give 2*16*516*4+1 =
+            ' 66049.
+            i = TraceNo * Sk * (EncoderState.Long08 + 4) * 4 + 1
+            TraceNo = TraceNo + 1
+            If i + (EncoderState.Long08 + 4) * 4 > LOF(TempFF11) Then
+                Exit For
+            End If
+
+            FileGet(TempFF11, Data1, i, False, False)
+
+            If Data1(0) = EncoderState.Factor06 Then
+                loopf = True
+            End If
+            If Data1(0) = EncoderState.Factor06 * -1 Then
+                loopb = True
+            End If
+
+            For jj = 0 To Sk - 1
+                If loopf Then Data1(0) = EncoderState.Factor06
+                If loopb Then Data1(0) = EncoderState.Factor06 * -1
+            Next jj
+            ' J is Int16, so Long08 must not exceed 32768.
+            For J = 0 To EncoderState.Long08 - 1
+                tdata1 = Data1(J)
+                BTs = BitConverter.GetBytes(tdata1)
+                For loop2 = 0 To 3
+                    fs.WriteByte(BTs(loop2))
+                Next
+            Next J
+            ' --------------------------------------- +  the coordinates - into the end
+            CoordJ = EncoderState.Long08
+            tdata1 = Data1(CoordJ)
+            BTs = BitConverter.GetBytes(tdata1)
+            For loop2 = 0 To 3
+                fs.WriteByte(BTs(loop2))
+            Next
+            CoordJ = EncoderState.Long08 + 1
+            tdata1 = Data1(CoordJ)
+            BTs = BitConverter.GetBytes(tdata1)
+            For loop2 = 0 To 3
+                fs.WriteByte(BTs(loop2))
+            Next
+            CoordJ = EncoderState.Long08 + 2
+            tdata1 = Data1(CoordJ)
+            BTs = BitConverter.GetBytes(tdata1)
+            For loop2 = 0 To 3
+                fs.WriteByte(BTs(loop2))
+            Next
+            ' --------------------------------------
+
+            tdata1 = 0
+            BTs = BitConverter.GetBytes(tdata1)
+            For loop2 = 0 To 3
+                fs.WriteByte(BTs(loop2))
+            Next
+
+        Next TrPos
+
+        Cursor = Cursors.WaitCursor
+        ReDim TmpVT1(0)
+
+
+        FileClose(TempFF11)
+        fs.Close()
+
+        ' Replaced by the size-based count below when Form03 is a MainForm.
+        EncoderState.Int07 = EncoderState.Int07 \ Sk
+
+        ReDim Data1(0)
+        If TypeOf EncoderState.Form03 Is MainForm Then
+            Mdiform1 = CType(EncoderState.Form03, MainForm)
+            EncoderState.Text59 = TempF1
+            RuntimeState.CurrentSampleName = ""
+
+            TempFF12 = FreeFile()
+            FileOpen(TempFF12, EncoderState.Text59, OpenMode.Binary)
+
+            EncoderState.Long19 = LOF(TempFF12)
+
+            FileClose(TempFF12)
+
+            Mdiform1.lblTsize.Text = EncoderState.Long19
+            EncoderState.Long06 = EncoderState.Long19
+
+            ' Trace count comes back from the temp file's size. For example, 62 records of 512
+            ' samples give 62*516*4 = 127968 bytes, and 127968/4/516 = 62.
+            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+
+            EncoderState.Int04 = CInt(Mdiform1.lblEnd.Text)
+
+            ScanListUpdater.UpdateScanLists()
+
+            Mdiform1.lblSampl.Text = EncoderState.Long08
+            Mdiform1.lblRange.Text = Format(EncoderState.Factor05, "")
+            Mdiform1.lblScansBscanGSkip.Text = EncoderState.Long16
+            Mdiform1.lblAmScans.Text = EncoderState.Int07
+
+            ' From here, Text12 reads back from lblTempF, so later loads use the thinned file.
+            Mdiform1.lblTempF.Text = TempF1
+            StatusMessages.StatusText = "Traces"
+            StatusMessages.Show2()
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+            My.Forms.MDIParent1.UpdateStatusBar()
+
+            Mdiform1.GetValue()
+
+            EncoderState.Text12 = Mdiform1.lblTempF.Text
+
+            System.Windows.Forms.Application.DoEvents()
+
+            EncoderState.Text12 = EncoderState.Text12
+            EncoderState.Text25 = Mdiform1.lblPalette.Text
+            Mdiform1.RedrawPalBMP()
+            Mdiform1.UppdateGPS_positions()
+
+            Mdiform1.REDRAW_B()
+
+            Mdiform1.RedrawAscan_Processing()
+
+        End If
+        Me.Cursor = Cursors.Default
+        OK_Button.Enabled = True
+        DialogResult = DialogResult.OK
+        Me.Close()
+
+    End Sub
+
+    Private Sub dlgSkip_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Label2.Text = ""
+        LoadDialogDanguageStrings()
+        PrBar.Minimum = 0
+        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Value = 0
+        Dim c As New System.Globalization.CultureInfo("en-US")
+        System.Globalization.CultureInfo.DefaultThreadCurrentCulture = c
+        loop1 = False
+    End Sub
+
+    ''' <summary>
+    ''' Only raises a flag. The copy loop checks it before the next trace.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        loop1 = True
+
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,382 @@
+Imports System.IO
+Imports System.Globalization
+Imports App
+
+Namespace PelmeLin
+''' <summary>
+''' Dialog that removes the early samples of every trace in the active radargram's temporary file
+''' and writes what remains to a new temporary file.
+''' </summary>
+Public Class dlgSurfMan
+
+    Dim b As FileStream
+    Dim filenbr As Integer
+    Dim cc As Long
+    Dim buf() As Byte
+
+    ''' <summary>
+    ''' Entry point that takes the shift from RunFlags.dWideScan instead of the text box and
+    ''' processes the file named in Text12.
+    ''' </summary>
+    Public Sub RefreshSample()
+        Dim prevs As Single = RunFlags.dWideScan
+        ' When not cancelled, IsInteractive makes calc_nieww skip the progress bar and, unless
+        ' SuppressResult is set, close right after updating the sample count and range.
+        If Not RunFlags.IsCancelled Then
+            RunFlags.IsInteractive = True
+            EncoderState.Flag34 = False
+        End If
+        TextBox1.Text = RunFlags.dWideScan
+        SignalBuffers.RepeatCount = prevs * EncoderState.Long08 / EncoderState.Factor05
+        If SignalBuffers.RepeatCount <= 0 Then
+            SignalBuffers.RepeatCount = 0
+        End If
+        ' A shift that covers the whole trace falls back to skipping one sample.
+        If SignalBuffers.RepeatCount >= EncoderState.Long08 Then
+            SignalBuffers.RepeatCount = 1
+        End If
+        filenbr = FreeFile()
+        FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
+        calc_nieww()
+
+    End Sub
+
+    Private Sub ApplySurfaceShift()
+        StatusMessages.StatusText = "idMsgNumberOnly"
+        StatusMessages.Show2()
+        Dim prevs As Single
+        Dim varLocalText As String = TextBox1.Text
+        Dim IsLocalTextNumber As Boolean = IsNumeric(varLocalText)
+
+        If Not IsLocalTextNumber Then
+            MsgBox(StatusMessages.Value2)
+            Exit Sub
+        End If
+        If TextBox1.Text = "" Then
+            MsgBox(StatusMessages.Value2)
+            Exit Sub
+        End If
+        prevs = TextBox1.Text
+        ' Keeps the skip below the full time range, so part of each trace always remains.
+        If prevs >= EncoderState.Factor05 Or prevs < 0 Then
+            MsgBox(StatusMessages.Value2)
+            Exit Sub
+        End If
+        ' Converts nanoseconds to samples; e.g. 5 ns on a 50 ns range of 512 samples gives 51.2.
+        SignalBuffers.RepeatCount = prevs * EncoderState.Long08 / EncoderState.Factor05
+        If SignalBuffers.RepeatCount <= 0 Then
+            SignalBuffers.RepeatCount = 0
+        End If
+        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        If Not RunFlags.IsCancelled Then
+            If TypeOf (EncoderState.Form03) Is MainForm Then
+                With DirectCast(EncoderState.Form03, MainForm)
+                    EncoderState.Text12 = .lblTempF.Text
+                    filenbr = FreeFile()
+                    FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
+                    My.Forms.MainWindow.tbSurface.Checked = False
+                    ' calc_nieww calls DoEvents on every trace, so OK stays disabled to keep a
+                    ' second click from starting another pass over the same files.
+                    OK_Button.Enabled = False
+                    calc_nieww()
+                End With
+            End If
+        End If
+
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ApplySurfaceShift()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+
+        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        If TypeOf (EncoderState.Form03) Is MainForm Then
+            With DirectCast(EncoderState.Form03, MainForm)
+                ' The cancel path only resets flags and repaints the ruler and waterfall; no file
+                ' is touched.
+                SignalBuffers.IsLooped = False
+                .Ruler_Left.Invalidate()
+
+                .picWattefall.Invalidate()
+                OK_Button.Enabled = True
+                SignalBuffers.IsPaused = False
+                My.Forms.MainWindow.tbSurface.Checked = False
+
+            End With
+        End If
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+
+        Me.Close()
+
+    End Sub
+
+    Private Sub dlgSurfMan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Me.lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        StatusMessages.StatusText = "idMainTitShortc5"
+        StatusMessages.Show2()
+        Me.Text = StatusMessages.Value2
+        Translation()
+        OK_Button.Enabled = True
+        PrBar.Minimum = 0
+        PrBar.Maximum = EncoderState.Int07
+        PrBar.Value = 0
+        Dim ci As CultureInfo = New CultureInfo("en-US")
+        CultureInfo.DefaultThreadCurrentCulture = ci
+
+    End Sub
+
+    Private Sub Translation()
+        Dim itm As Control
+        Dim StrCapControl As String
+        For Each itm In Me.Controls
+            On Error Resume Next
+            StrCapControl = itm.Tag
+            If StrCapControl = Nothing Then Continue For
+            ' Only tags containing "id" are looked up as message keys; untagged controls are
+            ' skipped.
+            If StrCapControl.Contains("id") Then
+                StatusMessages.StatusText = itm.Tag
+                StatusMessages.Show2()
+                itm.Text = StatusMessages.Value2
+            End If
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Rewrites every trace to a new temporary file without its first RepeatCount samples, then
+    ''' updates the sample count, the range and the views.
+    ''' </summary>
+    Private Sub calc_nieww()
+        ' calculate the trace depth for given range by skipping the necessary number of samples
+        SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
+        Dim I, index, Sa As Long
+        ' Captured before Long08 is overwritten, because the range rescale below needs the old
+        ' sample count.
+        Dim NumSOut As Integer = EncoderState.Long08
+        Dim NumSOutBytIn1Ascan As Integer = EncoderState.Long08 - 1
+        Dim az1(NumSOutBytIn1Ascan) As Single
+        Dim NumSBytIn1Ascan As Short = EncoderState.Long08 + 4 - 1
+        ' Sized to Long08 + 4 elements so that one FileGet reads exactly one trace record, trailer
+        ' included.
+        Dim traceData(NumSBytIn1Ascan) As Single
+        ' assign temporary file used to store trace data without early trace time samples
+        b = File.OpenWrite(SignalBuffers.FileTitle)
+        EncoderState.Text59 = SignalBuffers.FileTitle
+        ' how many traces are in the file?
+        Dim LengthFile As Long = LOF(filenbr)
+        ' The trace count comes from the file size; e.g. 20640 bytes with 512 samples give 20640 /
+        ' 4 / 516 = 10 traces.
+        EncoderState.Int07 = CInt(LengthFile / 4 / (EncoderState.Long08 + 4))
+        If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
+            PrBar.Minimum = 0
+            PrBar.Maximum = EncoderState.Int07
+            PrBar.Value = 0
+        End If
+        Dim addS, R, J As Integer
+        Dim y As Single
+        Dim NumSNew As Long = EncoderState.Long08 - SignalBuffers.RepeatCount
+
+        ' The new sample count is rounded up to a multiple of 4, and the skip shrinks to match;
+        ' e.g. 512 samples with a 51-sample skip give 461, raised to 464, so only 48 samples are
+        ' skipped.
+        If Not ((NumSNew / 4) = Fix(NumSNew / 4)) Then
+            Sa = 0
+            Do
+                NumSNew = NumSNew + 1
+                If (NumSNew / 4) = Fix(NumSNew / 4) Then
+                    SignalBuffers.RepeatCount = EncoderState.Long08 - NumSNew
+                    Exit Do
+                End If
+                Sa = Sa + 1
+            Loop Until Sa > 20
+        End If
+
+        For I = 0 To EncoderState.Int07
+
+            Application.DoEvents()
+
+            If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
+                PrBar.Value = I
+            End If
+
+            ' take next trace
+            ReDim az1(NumSNew)
+            ' Each trace record is Long08 + 4 Singles of 4 bytes each; FileGet positions are
+            ' 1-based, hence the + 1.
+            index = I * (EncoderState.Long08 + 4) * 4 + 1
+            If index + ((EncoderState.Long08 + 4) * 4) > LOF(filenbr) Then Exit For
+            FileGet(filenbr, traceData, index)
+
+            ' The first three values of the trace are copied onto the first kept positions, so
+            ' each output trace still starts with them.
+            traceData(SignalBuffers.RepeatCount) = traceData(0)
+            For addS = 0 To 2
+                J = SignalBuffers.RepeatCount + addS
+                traceData(J) = traceData(addS)
+            Next addS
+
+            ' store the data back to the temporary file
+            For addS = SignalBuffers.RepeatCount To EncoderState.Long08 - 1
+                y = traceData(addS)
+                buf = BitConverter.GetBytes(y)
+                For cc = 0 To 3
+                    b.WriteByte(buf(cc))
+                Next cc
+            Next addS
+
+            ' After the NumSNew kept samples come the three trailer values, and the fourth trailer
+            ' slot is written as zero, keeping each record at NumSNew + 4 Singles.
+            y = traceData(EncoderState.Long08)
+            buf = BitConverter.GetBytes(y)
+            For cc = 0 To 3
+                b.WriteByte(buf(cc))
+            Next cc
+            R = EncoderState.Long08 + 1
+            y = traceData(R)
+            buf = BitConverter.GetBytes(y)
+            For cc = 0 To 3
+                b.WriteByte(buf(cc))
+            Next cc
+            R = EncoderState.Long08 + 2
+            y = traceData(R)
+            buf = BitConverter.GetBytes(y)
+            For cc = 0 To 3
+                b.WriteByte(buf(cc))
+            Next cc
+            y = 0
+            buf = BitConverter.GetBytes(y)
+            For cc = 0 To 3
+                b.WriteByte(buf(cc))
+            Next cc
+
+        Next I
+
+        b.Close()
+        SignalBuffers.IsPaused = False
+        ' Closes the file the caller opened under filenbr; both callers open it just before the
+        ' call.
+        FileClose(filenbr)
+        ReDim traceData(0)
+        ReDim az1(0)
+        EncoderState.Long08 = NumSNew
+        ' adjust time scale for the range obtained by skipping the early time samples
+        Dim SampOk As Integer = 0
+        Dim HB As Integer = EncoderState.Long08
+        Dim LB As Integer = HB - SampOk
+
+        If Not ((LB / 4) = Fix(LB / 4)) Then
+            Sa = 0
+            Do
+                HB = HB + 1
+                If HB > EncoderState.Long08 Then
+                    HB = EncoderState.Long08
+                    SampOk = SampOk - 1
+                End If
+                LB = HB - SampOk
+                If (LB / 4) = Fix(LB / 4) Then
+                    Exit Do
+                End If
+                Sa = Sa + 1
+            Loop Until Sa > 10
+
+        End If
+
+        If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
+            If TypeOf (EncoderState.Form03) Is MainForm Then
+
+                Dim mdichild As MainForm = EncoderState.Form03
+                If Not RunFlags.SuppressResult Then
+                    EncoderState.Text12 = SignalBuffers.FileTitle
+                    EncoderState.Long08 = HB
+                    mdichild.lblSampl.Text = (EncoderState.Long08)
+                    ' The range scales with the sample count; e.g. keeping 464 of 512 samples on a
+                    ' 50 ns range gives about 45.3 ns.
+                    EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+                    mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
+                    Me.Cursor = Cursors.Default
+                    Me.Close()
+                End If
+                Exit Sub
+
+            End If
+        End If
+
+        If Not RunFlags.IsCancelled Then
+            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            If TypeOf (EncoderState.Form03) Is MainForm Then
+                Dim mdichild As MainForm = EncoderState.Form03
+                SignalBuffers.IsValid = False
+                mdichild.Cursor = Cursors.Default
+                EncoderState.Long08 = HB
+                mdichild.lblStart.Text = CStr(0)
+                mdichild.lblEnd.Text = CStr(HB)
+                mdichild.lblSampl.Text = (EncoderState.Long08)
+                EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+                mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
+                EncoderState.Text59 = SignalBuffers.FileTitle
+                RuntimeState.CurrentSampleName = "Surface"
+                Dim fnum As Integer = FreeFile()
+                FileOpen(fnum, EncoderState.Text59, OpenMode.Binary)
+                EncoderState.Long19 = LOF(fnum)
+                FileClose(fnum)
+                ' The trace count is recomputed from the new file using the reduced sample count.
+                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                EncoderState.Int04 = mdichild.lblEnd.Text
+                ScanListUpdater.UpdateScanLists()
+                mdichild.lblEnd.Text = CStr(NumSNew)
+                mdichild.lblRange_end.Text = CStr(EncoderState.Factor05)
+                mdichild.lblTempF.Text = SignalBuffers.FileTitle
+                mdichild.GetValue()
+                EncoderState.Text12 = mdichild.lblTempF.Text
+                EncoderState.Text12 = EncoderState.Text12
+                EncoderState.Text25 = mdichild.lblPalette.Text
+
+                mdichild.RedrawPalBMP()
+                mdichild.lblSurf.Text = "Yes"
+                mdichild.REDRAW_B()
+                mdichild.RedrawAscan_Processing()
+                mdichild.CalculateTimeRange()
+                mdichild.CalculateDapthValue()
+                mdichild.RecalculateDepth()
+                mdichild.CalluppdateRuller()
+                SignalBuffers.IsLooped = False
+                mdichild.Ruler_Left.Invalidate()
+                SignalBuffers.IsPaused = False
+            End If
+        End If
+
+        If RunFlags.IsCancelled Then
+            EncoderState.Text12 = SignalBuffers.FileTitle
+            EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            RunFlags.IsCancelled = False
+        End If
+
+        SignalBuffers.IsLooped = False
+        If RunFlags.IsRecordingMacro Then
+            Dim varLocalText As String = ""
+            Dim varLocalText2 As String = ""
+            Dim varLocalText3 As String = ""
+            If TextBox1.Text = "" Then
+            Else
+                varLocalText2 = TextBox1.Text
+                varLocalText3 = varLocalText2
+                ' The recorded macro value always uses a dot as the decimal separator.
+                If varLocalText2.Contains(",") Then
+                    varLocalText3 = varLocalText2.Replace(",", ".")
+                End If
+                varLocalText = varLocalText3
+            End If
+            Dim ind5 As Integer = My.Forms.MainWindow.lstMacro.Items.Add("Wide Scan Time Adjust: " & varLocalText & " ns")
+        End If
+        Me.Cursor = Cursors.Default
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Close()
+    End Sub
+
+End Class
+End Namespace
