@@ -37,5 +37,6 @@ Module AppSettings2
     Public IsDirty As Boolean
     Public IsActive As Boolean
     Public Separator As String
+    Public TrackName As String
 End Module
 End Namespace

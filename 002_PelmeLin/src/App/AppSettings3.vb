@@ -68,5 +68,6 @@ Friend Module AppSettings3
     Public Description As String
     Public DefaultLabel As String = StringTable.DecodeString(11825)
     Public DefaultTitle As String = StringTable.DecodeString(11825)
+    Public HasExtendedFields As Boolean
 End Module
 End Namespace

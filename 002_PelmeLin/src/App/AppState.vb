@@ -15,5 +15,7 @@ Module AppState
     Public IsBusy As Boolean = False
     Public IsLocked As Boolean = False
     Public IsReady As Boolean = False
+    Public RangeStart As Long
+    Public RangeEnd As Long
 End Module
 End Namespace

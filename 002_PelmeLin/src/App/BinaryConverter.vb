@@ -82,7 +82,7 @@ Module BinaryConverter
             EncoderState.Flag19 = False
             EncoderState.Text12 = ""
         Else
-            Globals.IsLoaded = False
+            AppState.IsLoaded = False
             EncoderState.Factor08 = 6
             EncoderState.Short04 = 1
             ConvertTraces()
@@ -188,19 +188,19 @@ Module BinaryConverter
         ' Any failure shows the message unless the user cancelled. It then clears Text12, so
         ' callers see no output file.
         On Error GoTo ErrHand
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = "Applying"
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int07)
         StatusMessages.StatusText = "Detected"
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int10)
 
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         Dim infile As Integer
         infile = FreeFile()
@@ -223,12 +223,12 @@ Module BinaryConverter
                 outputStream.Close()
                 outputStream.Dispose()
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             End If
 
-            My.Forms.MainWindow.PrBar.Value = n + 1
+            My.Forms.MDIParent1.PrBar.Value = n + 1
             ' This is the 1-based position of profile n's first sample, just past its 128-byte
             ' header. With 1152-byte records, profile 2 starts at 129 + 2304 = 2433.
             c21 = headerOffset + recordLength * n
@@ -262,7 +262,7 @@ Module BinaryConverter
             Next c2
         Next n
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
 
         FileClose(infile)
         outputStream.Close()
@@ -296,9 +296,9 @@ ErrHand:
         Dim ltag As Single
         Dim ls As Single
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
         On Error GoTo ErrHand
 
         Dim infile As Integer
@@ -313,7 +313,7 @@ ErrHand:
         Dim c21 As Long
         For n = 0 To (EncoderState.Int07 - 2)
             Application.DoEvents()
-            My.Forms.MainWindow.PrBar.Value = n + 1
+            My.Forms.MDIParent1.PrBar.Value = n + 1
             ' This is byte 97 of profile n's 128-byte header, which holds the tag as a Single.
             c21 = c22 * n + 97
             ' The scan stops once a full 4-byte tag no longer fits before the end of the file.
@@ -332,13 +332,13 @@ ErrHand:
         Next n
 
         EncoderState.Int10 = PlotSettings.LastDrawTicks
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(infile)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int10
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         outfile = FreeFile()
         FileOpen(outfile, EncoderState.Text12, OpenMode.Binary)
@@ -349,7 +349,7 @@ ErrHand:
         If EncoderState.Int10 <> 0 Then
             For n = 0 To (EncoderState.Int10 - 1)
                 Application.DoEvents()
-                My.Forms.MainWindow.PrBar.Value = n + 1
+                My.Forms.MDIParent1.PrBar.Value = n + 1
                 ' This is the 1-based output position of record number BlockFlags(n). With Long08
                 ' = 512, each record is 2064 bytes, so flag 3 lands at 6193.
                 c24 = BinaryDataLoader.BlockFlags(n) * (EncoderState.Long08 + 4) * 4 + 1
@@ -357,7 +357,7 @@ ErrHand:
             Next
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(outfile)
         Exit Sub
 

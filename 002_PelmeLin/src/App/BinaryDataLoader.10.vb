@@ -21,20 +21,20 @@ Partial Module BinaryDataLoader
         Dim eski_sinyal As Single
         Dim tek_kanal_data_sayisi As Integer
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
 
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
 
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         file_num_main = FreeFile()
         FileOpen(file_num_main, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
@@ -71,12 +71,12 @@ Partial Module BinaryDataLoader
                         FileClose(file_num_main)
                         _dataStream.Close()
                         _dataStream.Dispose()
-                        My.Forms.MainWindow.PrBar.Visible = False
+                        My.Forms.MDIParent1.PrBar.Visible = False
                         EncoderState.Flag19 = False
-                        My.Forms.MainWindow.Cursor = System.Windows.Forms.Cursors.Default
+                        My.Forms.MDIParent1.Cursor = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     Else
-                        My.Forms.MainWindow.PrBar.Value = ic0 + 1
+                        My.Forms.MDIParent1.PrBar.Value = ic0 + 1
                     End If
 
                     line = ""
@@ -216,7 +216,7 @@ Partial Module BinaryDataLoader
                 Next
                 FileClose(file_num_main)
                 _dataStream.Close()
-                Globals.IsLoaded = False
+                AppState.IsLoaded = False
 
                 Dim file_num As Integer = FreeFile()
                 ' The output is reopened only after the stream is closed, so that marks can be
@@ -245,9 +245,9 @@ Partial Module BinaryDataLoader
                     Next ii
                 End If
 
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
                 FileClose(file_num)
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
 
                 If Not (EncoderState.Flag05) Then
                     EncoderState.Flag19 = True
@@ -276,16 +276,16 @@ Partial Module BinaryDataLoader
                 RawLines(index) = StringTable.DecodeString(29280)
             Else
                 If fields(3) = StringTable.DecodeString(24669) Then
-                    firstCoord = -1 * Convert.ToDouble(fields(2))
+                    firstCoord = -1 * System.Convert.ToDouble(fields(2))
                 Else
-                    firstCoord = Convert.ToDouble(fields(2))
+                    firstCoord = System.Convert.ToDouble(fields(2))
                 End If
                 If fields(5) = StringTable.DecodeString(24672) Then
-                    secondCoord = -1 * Convert.ToDouble(fields(4))
+                    secondCoord = -1 * System.Convert.ToDouble(fields(4))
                 Else
-                    secondCoord = Convert.ToDouble(fields(4))
+                    secondCoord = System.Convert.ToDouble(fields(4))
                 End If
-                altitude = Convert.ToDouble(fields(9))
+                altitude = System.Convert.ToDouble(fields(9))
 
                 ' These arrays keep the raw ddmm.mmmm values. The decimal-degree versions go into
                 ' the AppSettings3 arrays.

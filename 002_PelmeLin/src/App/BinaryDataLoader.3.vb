@@ -20,11 +20,11 @@ Partial Module BinaryDataLoader
         Dim folderIndex As Long = 1
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         'abre o arquivo
         FN = FreeFile()
         FileOpen(FN, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
@@ -39,7 +39,7 @@ Partial Module BinaryDataLoader
         lastChannel = ChannelCount - 1
         Dim fileLength As Long = LOF(FN)
         If RecordCount = 0 Then
-            RecordCount = CLng((fileLength - EncoderState.Long04) / (ChannelCount + headerBytes))
+            RecordCount = CLng((fileLength - EncoderState.Long04) / (ChannelCount * 4 + headerBytes))
         End If
         If RecordCount <= 0 Then
             MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
@@ -53,20 +53,20 @@ Partial Module BinaryDataLoader
                 Exit Sub
             End If
         End If
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = CInt(CDbl(RecordCount) / CDbl(EncoderState.Short04))
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = CInt(CDbl(RecordCount) / CDbl(EncoderState.Short04))
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         ' The read loop takes trace data from byte offset 1360 onward.
         EncoderState.Long04 = 1360
         Dim fileSize As Integer = CInt(LOF(FN))
         EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
         _dataStream = System.IO.File.OpenWrite(EncoderState.Text12)
         startLine = 1
-        My.Forms.MainWindow.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Minimum = 0
         ' The maximum is RecordCount + 1, so the value n + 1 set in the loop never exceeds it.
-        My.Forms.MainWindow.PrBar.Maximum = CInt(RecordCount + 1)
-        My.Forms.MainWindow.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Maximum = CInt(RecordCount + 1)
+        My.Forms.MDIParent1.PrBar.Value = 1
         Bank = PeakLevels(levelIndex)
         Call ComputeBlockSize()
         PeakLevels(levelIndex) = CShort(EncoderState.Long08)
@@ -85,7 +85,7 @@ Partial Module BinaryDataLoader
             ' DoEvents lets a cancel click set Flag05 and lets the progress bar repaint during the
             ' loop.
             Application.DoEvents()
-            My.Forms.MainWindow.PrBar.Value = n + 1
+            My.Forms.MDIParent1.PrBar.Value = n + 1
             'posição da leitura
             readPos = EncoderState.Long04 + ((ChannelCount * 4) + headerBytes) * n
             ' On cancel, both files are closed and Text12 is cleared, so the partial temp file is
@@ -95,9 +95,9 @@ Partial Module BinaryDataLoader
                 FileClose(FN)
                 _dataStream.Close()
                 _dataStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
             syncOffset = CInt(headerBytes - 2)
@@ -179,7 +179,7 @@ Partial Module BinaryDataLoader
         EncoderState.Long06 = LOF(tmpFile)
         EncoderState.Long19 = EncoderState.Long06
         FileClose(tmpFile)
-        Globals.IsLoaded = False
+        AppState.IsLoaded = False
 
         outFile = FreeFile()
         EncoderState.Int07 = CInt(traceCount)
@@ -213,7 +213,7 @@ Partial Module BinaryDataLoader
         If EncoderState.Flag40 Then
             EncoderState.Flag41 = True
             EncoderState.Form01 = New PelmeLin.MainForm()
-            EncoderState.Form01.MdiParent = My.Forms.MainWindow
+            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
             EncoderState.Form01.Tag = EncoderState.Int33
             EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
             EncoderState.Form01.Show()
@@ -221,7 +221,7 @@ Partial Module BinaryDataLoader
             EncoderState.Flag40 = False
         End If
         FileClose(FN)
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
     End Sub
 End Module
 End Namespace

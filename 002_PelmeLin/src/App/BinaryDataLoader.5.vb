@@ -121,7 +121,7 @@ Partial Module BinaryDataLoader
             commentText = Space(byteValue)
             FileGet(fileNum, commentText, 91)
         End If
-        My.Forms.MainWindow.TextBox1.Text = commentText
+        My.Forms.MDIParent1.TextBox1.Text = commentText
         FileGet(fileNum, shortValue, 353)
         EncoderState.Long04 = shortValue
         channelBase = 362
@@ -207,10 +207,10 @@ Partial Module BinaryDataLoader
         Dim record, position As Long
         Dim marker As Short
         Dim counter As Long = 0
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         Dim fileNum As Integer = FreeFile()
         FileOpen(fileNum, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
         ReDim BlockFlags(0)
@@ -219,7 +219,7 @@ Partial Module BinaryDataLoader
         PlotSettings.StartTicks = 0
         For record = 0 To EncoderState.Int07 - 2
             Application.DoEvents()
-            My.Forms.MainWindow.PrBar.Value = CInt(record + 1)
+            My.Forms.MDIParent1.PrBar.Value = CInt(record + 1)
             position = 1460 + (EncoderState.Long08 * 2 + 40) * record
             FileGet(fileNum, marker, position)
             If marker = MarkerCodeA Then
@@ -234,12 +234,12 @@ Partial Module BinaryDataLoader
             End If
         Next
         EncoderState.Int10 = CInt(PlotSettings.StartTicks + PlotSettings.LastDrawTicks)
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(fileNum)
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int10
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
     End Sub
 
 End Module

@@ -19,7 +19,7 @@ Partial Module BinaryDataLoader
         Dim fileLength As Integer
         On Error Resume Next
         For i = 0 To 14 : counters(i) = 0 : Next
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         ' The peak starts at 32768 and only rises when a sample is larger.
         EncoderState.Factor06 = 2 ^ 15
         EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
@@ -39,9 +39,9 @@ Partial Module BinaryDataLoader
                 FileClose(fileNumber)
                 _dataStream.Close()
                 _dataStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Do
             End If
             'GPR .DZT
@@ -82,7 +82,7 @@ Partial Module BinaryDataLoader
         _dataStream.Close()
         FileClose(fileNumber)
         EncoderState.Flag19 = True
-        Globals.IsLoaded = False
+        AppState.IsLoaded = False
 
         Dim tempFileNumber As Integer
         tempFileNumber = FreeFile()

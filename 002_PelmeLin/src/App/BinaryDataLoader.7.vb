@@ -41,11 +41,11 @@ Partial Module BinaryDataLoader
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         Call StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         Call StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         j = FreeFile()
         FileOpen(j, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
         k = 1
@@ -64,7 +64,7 @@ Partial Module BinaryDataLoader
 
         If RecordCount = 0 Then
 
-            RecordCount = (FILE_LEN - EncoderState.Long04) / (ChannelCount + b_X)
+            RecordCount = (FILE_LEN - EncoderState.Long04) / (ChannelCount * 4 + b_X)
 
 
         End If
@@ -93,10 +93,10 @@ Partial Module BinaryDataLoader
             ReDim AppSettings3.ScratchValues(RecordCount)
         End If
         PlotSettings.LastDrawTicks = 0 : PlotSettings.StartTicks = 0
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = RecordCount / EncoderState.Short04
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = RecordCount / EncoderState.Short04
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         ' The record offset is fixed from here on, whatever value the estimate above used.
         EncoderState.Long04 = 1360
@@ -110,9 +110,9 @@ Partial Module BinaryDataLoader
                 FileClose(j)
                 _dataStream.Close()
                 _dataStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             End If
             EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
@@ -121,9 +121,9 @@ Partial Module BinaryDataLoader
 
             Str_len = 1
 
-            My.Forms.MainWindow.PrBar.Minimum = 0
-            My.Forms.MainWindow.PrBar.Maximum = RecordCount + 1
-            My.Forms.MainWindow.PrBar.Value = 1
+            My.Forms.MDIParent1.PrBar.Minimum = 0
+            My.Forms.MDIParent1.PrBar.Maximum = RecordCount + 1
+            My.Forms.MDIParent1.PrBar.Value = 1
 
             ' Bank passes the stored sample count in. The count after ComputeBlockSize is read
             ' back from Long08.
@@ -137,7 +137,7 @@ Partial Module BinaryDataLoader
 
             For i = 0 To RecordCount - 1
                 Application.DoEvents()
-                My.Forms.MainWindow.PrBar.Value = i + 1
+                My.Forms.MDIParent1.PrBar.Value = i + 1
 
                 ' Each record is ChannelCount * 4 + b_X bytes, and L is the 1-based position of
                 ' its last trailer byte. With Long04 = 1360 and b_X = 128, record 0 has its
@@ -150,9 +150,9 @@ Partial Module BinaryDataLoader
                     FileClose(j)
                     _dataStream.Close()
                     _dataStream.Dispose()
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
 
@@ -340,7 +340,7 @@ next_itr:
             End If
 
 
-            Globals.IsLoaded = False
+            AppState.IsLoaded = False
 
 
             Dim iFP As Int32 = FreeFile()
@@ -394,7 +394,7 @@ next_itr:
             ' 1-based channel number.
             If EncoderState.Short04 > 1 Then
                 EncoderState.Form01 = New PelmeLin.MainForm
-                EncoderState.Form01.MdiParent = My.Forms.MainWindow
+                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
 
                 EncoderState.Form01.Tag = EncoderState.Int33
                 EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(iFRQ + 1) & StringTable.DecodeString(66762)
@@ -411,12 +411,12 @@ next_itr:
         If EncoderState.Short04 > 1 Then
 
             EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
-            My.Forms.MainWindow.AddToRecentFiles()
+            My.Forms.MDIParent1.AddToRecentFiles()
 
         End If
 
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
 
     End Sub
 

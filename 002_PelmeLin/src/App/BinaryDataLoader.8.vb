@@ -34,7 +34,7 @@ Partial Module BinaryDataLoader
         Dim LF As Long = FileSystem.LOF(Fh)
         ' This only runs when no count was set earlier. "/" yields a Double, which is rounded to
         ' the nearest Long here, not truncated.
-        If RecordCount = 0 Then RecordCount = (FileSystem.LOF(Fh) - EncoderState.Long04) / (ChannelCount + 40)
+        If RecordCount = 0 Then RecordCount = (FileSystem.LOF(Fh) - EncoderState.Long04) / (ChannelCount * 2 + 40)
         ' An empty file, or one shorter than its header, gives a count of zero or less and is
         ' reported instead of read.
         If RecordCount <= 0 Then
@@ -45,10 +45,10 @@ Partial Module BinaryDataLoader
             ReDim Latitudes(RecordCount)
             ReDim Longitudes(RecordCount)
             ReDim NoiseFloor(RecordCount)
-            My.Forms.MainWindow.PrBar.Minimum = 0
-            My.Forms.MainWindow.PrBar.Maximum = RecordCount
-            My.Forms.MainWindow.PrBar.Value = 1
-            My.Forms.MainWindow.PrBar.Visible = True
+            My.Forms.MDIParent1.PrBar.Minimum = 0
+            My.Forms.MDIParent1.PrBar.Maximum = RecordCount
+            My.Forms.MDIParent1.PrBar.Value = 1
+            My.Forms.MDIParent1.PrBar.Visible = True
 
             p_ampl = 0
             startampl = 1
@@ -61,7 +61,7 @@ Partial Module BinaryDataLoader
                 ' DoEvents lets a cancel click set Flag05 and lets the progress bar repaint before
                 ' the check below.
                 Application.DoEvents()
-                My.Forms.MainWindow.PrBar.Value = n + 1
+                My.Forms.MDIParent1.PrBar.Value = n + 1
                 ' Each record is ChannelCount*2+40 bytes after a header of EncoderState.Long04
                 ' bytes. For example, with 4 channels and a 100-byte header, record 2 starts at
                 ' 100+48*2=196.
@@ -72,9 +72,9 @@ Partial Module BinaryDataLoader
                     FileSystem.FileClose(Fh)
                     _dataStream.Close()
                     _dataStream.Dispose()
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
                 ' A partial record at the end of the file stops the loop instead of being read.
@@ -113,8 +113,7 @@ Partial Module BinaryDataLoader
                 End If
 
             Next n
-            _dataStream.Close()
-            My.Forms.MainWindow.PrBar.Visible = False
+            My.Forms.MDIParent1.PrBar.Visible = False
             FileSystem.FileClose(Fh)
         End If
 

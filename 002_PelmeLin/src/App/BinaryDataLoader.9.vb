@@ -20,11 +20,11 @@ Partial Module BinaryDataLoader
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
 
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         Dim inputFile As Integer = FreeFile()
         FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
@@ -46,7 +46,7 @@ Partial Module BinaryDataLoader
         ' Calculate the number of scans if it is not known yet.
         Dim fileLength As Long = LOF(inputFile)
         If RecordCount = 0 Then
-            RecordCount = CLng((LOF(inputFile) - EncoderState.Long04) / (ChannelCount + 40))
+            RecordCount = CLng((LOF(inputFile) - EncoderState.Long04) / (ChannelCount * 2 + 40))
         End If
         ' A non-positive count shows an error, clears Flag19 and writes nothing.
         If RecordCount <= 0 Then
@@ -59,10 +59,10 @@ Partial Module BinaryDataLoader
             ReDim AppSettings3.PowerValues(RecordCount)
             ReDim AppSettings3.ScratchValues(RecordCount)
 
-            My.Forms.MainWindow.PrBar.Minimum = 0
-            My.Forms.MainWindow.PrBar.Maximum = CInt(RecordCount / EncoderState.Short04)
-            My.Forms.MainWindow.PrBar.Value = 1
-            My.Forms.MainWindow.PrBar.Visible = True
+            My.Forms.MDIParent1.PrBar.Minimum = 0
+            My.Forms.MDIParent1.PrBar.Maximum = CInt(RecordCount / EncoderState.Short04)
+            My.Forms.MDIParent1.PrBar.Value = 1
+            My.Forms.MDIParent1.PrBar.Visible = True
 
             For channelIndex = 0 To EncoderState.Short04 - 1
                 Application.DoEvents()
@@ -73,9 +73,9 @@ Partial Module BinaryDataLoader
                     FileClose(inputFile)
                     _dataStream.Close()
                     _dataStream.Dispose()
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
 
@@ -85,11 +85,11 @@ Partial Module BinaryDataLoader
                 _dataStream = System.IO.File.OpenWrite(EncoderState.Text12)
                 blockIndex = 1
 
-                My.Forms.MainWindow.PrBar.Minimum = 0
+                My.Forms.MDIParent1.PrBar.Minimum = 0
                 ' Each channel pass walks every record, so the bar is reset to the full record
                 ' count.
-                My.Forms.MainWindow.PrBar.Maximum = RecordCount + 1
-                My.Forms.MainWindow.PrBar.Value = 1
+                My.Forms.MDIParent1.PrBar.Maximum = RecordCount + 1
+                My.Forms.MDIParent1.PrBar.Value = 1
                 Bank = PeakLevels(channelIndex)
                 ComputeBlockSize()
 
@@ -100,7 +100,7 @@ Partial Module BinaryDataLoader
                 trackIndex = 0
                 For scanIndex = 0 To RecordCount - 1
                     Application.DoEvents()
-                    My.Forms.MainWindow.PrBar.Value = scanIndex + 1
+                    My.Forms.MDIParent1.PrBar.Value = scanIndex + 1
                     ' Each scan record is ChannelCount two-byte samples plus a 40-byte header,
                     ' starting after a file header of Long04 bytes. For example, with ChannelCount
                     ' 512, Long04 1024 and scanIndex 3, the position is 1024 + 1064 * 3 = 4216.
@@ -111,9 +111,9 @@ Partial Module BinaryDataLoader
                         FileClose(inputFile)
                         _dataStream.Close()
                         _dataStream.Dispose()
-                        My.Forms.MainWindow.PrBar.Visible = False
+                        My.Forms.MDIParent1.PrBar.Visible = False
                         EncoderState.Flag19 = False
-                        My.Forms.MainWindow.Cursor = Cursors.Default
+                        My.Forms.MDIParent1.Cursor = Cursors.Default
                         Exit For
                     End If
                     ' A final scan that would run past the end of the file is not read.
@@ -172,7 +172,7 @@ Partial Module BinaryDataLoader
 ConvertLatitude:
                         ' Convert a ddmm.mmmm latitude to decimal degrees.
                         If FileVersion2 >= 5.9F And FileVersion2 < 7 Then
-                            rawValue = Convert.ToDouble(fieldValue)
+                            rawValue = System.Convert.ToDouble(fieldValue)
                             ' For example, ddmm.mmmm 4530.6 gives degrees 45 and minutes 30.6, so
                             ' 45 + 30.6 / 60 = 45.51.
                             degrees = Math.Floor(rawValue / 100)
@@ -209,7 +209,7 @@ ConvertLongitude:
                         ' For version 7 and later, the next block overwrites this result with the
                         ' raw value, as for latitude.
                         If FileVersion2 >= 5.9F Then
-                            rawValue = Convert.ToDouble(fieldValue)
+                            rawValue = System.Convert.ToDouble(fieldValue)
                             degrees = Math.Floor(rawValue / 100)
                             decimalDegrees = degrees + (rawValue - degrees * 100) / 60
                             AppSettings3.PowerSamples(trackIndex) = Format(decimalDegrees, StringTable.DecodeString(22077))
@@ -288,7 +288,7 @@ ReadSamples:
                 _dataStream.Close()
 
                 Dim writePosition As Long
-                Globals.IsLoaded = False
+                AppState.IsLoaded = False
 
                 outputFile = FreeFile()
                 FileOpen(outputFile, EncoderState.Text12, OpenMode.Binary)
@@ -297,7 +297,7 @@ ReadSamples:
                 ' record, and the position data is appended there.
                 writePosition = EncoderState.Long06 + 1
                 Dim latIndex As Integer
-                For latIndex = 0 To latIndex = AppSettings3.PowerValues.Length
+                For latIndex = 0 To AppSettings3.PowerValues.Length - 1
                     FilePut(outputFile, AppSettings3.PowerValues(latIndex), writePosition)
                     writePosition = writePosition + 9
                 Next
@@ -366,14 +366,14 @@ ReadSamples:
                     If AppState.IsDirty = False Then
                         If AppState.ProjectFiles.Contains(channelText) Then
                             AppState.LastMessage = AppState.ExportFiles(channelIndex) & StringTable.DecodeString(11907) & baseName & StringTable.DecodeString(66800) & StringTable.DecodeString(66809) & channelText & StringTable.DecodeString(11735)
-                            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
-                            My.Forms.ScanViewHost.CreateFileGSF()
+                            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+                            My.Forms.dlgBath.CreateFileGSF()
                         End If
                     End If
                     If AppState.IsDirty = True Then
                         AppState.LastMessage = AppState.ExportFiles(channelIndex) & StringTable.DecodeString(11907) & baseName & StringTable.DecodeString(66800) & StringTable.DecodeString(66809) & channelText & StringTable.DecodeString(11735)
-                        My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
-                        My.Forms.ScanViewHost.CreateFileGSF()
+                        My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+                        My.Forms.dlgBath.CreateFileGSF()
                     End If
                 End If
 
@@ -383,7 +383,7 @@ ReadSamples:
                     If EncoderState.Short04 > 1 Then
                         ' create a new window for this channel
                         EncoderState.Form01 = New PelmeLin.MainForm
-                        EncoderState.Form01.MdiParent = My.Forms.MainWindow
+                        EncoderState.Form01.MdiParent = My.Forms.MDIParent1
                         EncoderState.Form01.Tag = EncoderState.Int33
                         EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(channelIndex + 1) & StringTable.DecodeString(66762)
                         EncoderState.Form01.Show()
@@ -397,11 +397,11 @@ ReadSamples:
             If AppState.IsReady = False Then
                 If EncoderState.Short04 > 1 Then
                     EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
-                    My.Forms.MainWindow.AddToRecentFiles()
+                    My.Forms.MDIParent1.AddToRecentFiles()
                 End If
             End If
-            My.Forms.MainWindow.PrBar.Visible = False
-            My.Forms.MainWindow.PrBar.Visible = False
+            My.Forms.MDIParent1.PrBar.Visible = False
+            My.Forms.MDIParent1.PrBar.Visible = False
         End If
 
     End Sub

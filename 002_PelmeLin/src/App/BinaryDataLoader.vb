@@ -366,7 +366,7 @@ Partial Module BinaryDataLoader
                     notes = Space(byteValue)
                     FileSystem.FileGet(fileNumber, notes, 101)
                 End If
-                My.Forms.MainWindow.TextBox1.Text = notes
+                My.Forms.MDIParent1.TextBox1.Text = notes
                 Dim lastIndex As Integer
                 ' With Long08 = 0, ReDim gets -1 and gives an empty array.
                 lastIndex = (EncoderState.Long08 - 1)

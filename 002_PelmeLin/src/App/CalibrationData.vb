@@ -43,7 +43,7 @@ Module CalibrationData
 		BinaryConverter.DerivedFilePath = LCase(parentPath & StringTable.DecodeString(11907) & icsFileName) ' Полный путь к ICS файлу
 
 		_dataFilePath = BinaryConverter.DerivedFilePath
-		Globals.IsLoaded = False 'выключение видимости сигнала перед загрузкой файла
+		AppState.IsLoaded = False 'выключение видимости сигнала перед загрузкой файла
 		' Without the header file nothing is loaded and Flag19 stays False.
 		If System.IO.File.Exists(_dataFilePath) Then
 			EncoderState.Short05 = 16
@@ -414,20 +414,20 @@ L0:
 		If timeStep = 0 Then timeStep = (rangeEnd - rangeStart) / EncoderState.Int07
 		EncoderState.Factor09 = 1 / timeStep
 
-		My.Forms.MainWindow.PrBar.Minimum = 0
+		My.Forms.MDIParent1.PrBar.Minimum = 0
 		' Value runs from 1 to Int07, so the maximum needs one extra step.
-		My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-		My.Forms.MainWindow.PrBar.Value = 1
-		My.Forms.MainWindow.PrBar.Visible = True
+		My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+		My.Forms.MDIParent1.PrBar.Value = 1
+		My.Forms.MDIParent1.PrBar.Visible = True
 		StatusMessages.StatusText = StringTable.DecodeString(16123)
 		StatusMessages.Show2()
-		My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
+		My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
 
 		StatusMessages.StatusText = StringTable.DecodeString(22062)
 		StatusMessages.Show2()
-		My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+		My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
 
-		My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+		My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
 		fileNumber = FreeFile()
 		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read) 'открытие ICS файла для чтения
@@ -446,12 +446,12 @@ L0:
 				outputStream.Dispose()
 
 				EncoderState.Flag19 = False
-				My.Forms.MainWindow.PrBar.Visible = False
-				My.Forms.MainWindow.Cursor = Cursors.Default
+				My.Forms.MDIParent1.PrBar.Visible = False
+				My.Forms.MDIParent1.Cursor = Cursors.Default
 				Exit For
 			End If
 
-			My.Forms.MainWindow.PrBar.Value = frameIndex + 1
+			My.Forms.MDIParent1.PrBar.Value = frameIndex + 1
 			' Each trace is samplesPerTrace 16-bit samples (2 bytes each), and FileGet positions
 			' start at 1. With 512 samples, trace 3 starts at byte 3073.
 			readPosition = samplesPerTrace * 2 * frameIndex + 1
@@ -484,7 +484,7 @@ L0:
 
 		Next frameIndex
 
-		My.Forms.MainWindow.PrBar.Visible = False
+		My.Forms.MDIParent1.PrBar.Visible = False
 		FileClose(fileNumber)
 		outputStream.Close()
 

@@ -156,7 +156,7 @@ Module DataConverter
             commentText = Space(byteValue)
             FileGet(fileNumber, commentText, 101)
         End If
-        My.Forms.MainWindow.TextBox1.Text = commentText
+        My.Forms.MDIParent1.TextBox1.Text = commentText
 
         Dim sampleUpper As Integer = EncoderState.Long08 - 5
 
@@ -186,10 +186,10 @@ Module DataConverter
         On Error Resume Next
         Dim i, position As Long, marker As Short
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         Dim chan3 As Integer
         chan3 = FreeFile()
@@ -203,7 +203,7 @@ Module DataConverter
         For i = 0 To EncoderState.Int07 - 2
 
             System.Windows.Forms.Application.DoEvents()
-            My.Forms.MainWindow.PrBar.Value = i + 1
+            My.Forms.MDIParent1.PrBar.Value = i + 1
             position = 1500 + (EncoderState.Long08 * 2 + 40) * i
             FileGet(chan3, marker, position)
             If marker = BinaryDataLoader.MarkerCodeA Then
@@ -221,13 +221,13 @@ Module DataConverter
 
         EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(chan3)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int10
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
     End Sub
 
@@ -256,18 +256,18 @@ Module DataConverter
         Dim secondPosition, thirdPosition As Long
 
         On Error Resume Next
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int07, String)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int07, String)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int10, String)
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int10, String)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         _sourceFileNumber = FreeFile()
         FileOpen(_sourceFileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
@@ -289,13 +289,13 @@ Module DataConverter
                 FileClose(_sourceFileNumber)
                 _outputStream.Close()
                 _outputStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
+                My.Forms.MDIParent1.PrBar.Visible = False
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
 
-            My.Forms.MainWindow.PrBar.Value = i + 1
+            My.Forms.MDIParent1.PrBar.Value = i + 1
             position = 1500 + (EncoderState.Long08 * 2 + 40) * i
             If AppSettings3.IsReady Then
                 coun2 = coun2 + 1
@@ -434,7 +434,7 @@ Module DataConverter
             End If
 
         End If
-        Globals.IsLoaded = True
+        AppState.IsLoaded = True
         FileClose(_sourceFileNumber)
         _outputStream.Close()
 
@@ -462,7 +462,7 @@ Module DataConverter
         End If
         FileClose(chan4)
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
         Exit Sub
 

@@ -192,10 +192,10 @@ Module DataLoader
         MaxPP = BlockSize * 2
 
         ReDim aSignal(BlockSize)
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         Dim File1Num As Integer
         File1Num = FreeFile()
         FileOpen(File1Num, EncoderState.Text22, OpenMode.Binary)
@@ -214,12 +214,12 @@ Module DataLoader
                 FileClose(File2Num)
                 Kill(EncoderState.Text12)
                 EncoderState.Text12 = ""
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             End If
 
-            My.Forms.MainWindow.PrBar.Value = k + 1
+            My.Forms.MDIParent1.PrBar.Value = k + 1
             PP1 = PrefixLen + (MaxPP + 4) * k
 
             FileGet(File1Num, aSignal, PP1)
@@ -236,10 +236,10 @@ Module DataLoader
             ' Output records are spaced (Long08 + 4) * 4 bytes apart, e.g. 48 bytes for Long08 =
             ' 8.
             PP = (EncoderState.Long08 + 4) * 4 + PP
-            My.Forms.MainWindow.PrBar.Value = k
+            My.Forms.MDIParent1.PrBar.Value = k
         Next
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(File1Num)
         FileClose(File2Num)
 

@@ -18,6 +18,9 @@ Module IniFile
     Function WriteIniString(ByRef Section As String, ByRef KeyName As String, ByRef Value As String, ByRef FileName As String) As Boolean
 
         Dim size As Int32
+        ' Mono cannot marshal Nothing into the Declare's string; an unset value is written empty,
+        ' which ReadIniString gives back as "" just as it would a missing key.
+        If Value Is Nothing Then Value = ""
         size = WritePrivateProfileString(Section, KeyName, Value, FileName)
         ' The API returns zero on failure.
         WriteIniString = Not (size = 0)

@@ -27,6 +27,7 @@ Module PaletteAssets
         index = 0
         Dim entry As Integer
         Dim red, green, blue As Short
+        Dim reds(255), greens(255), blues(255) As Byte
         Dim fileNumber As Integer = FreeFile()
         ' Errors from here on are skipped and execution resumes at the next statement, so a
         ' missing or short file raises nothing.
@@ -39,19 +40,19 @@ Module PaletteAssets
             ' green, blue, unread byte), so entry 255 ends at byte 1047.
             For offset = startOffset To LOF(fileNumber) Step 4
                 FileGet(fileNumber, value, offset)
-                PaletteCodec.PrimaryValues(index) = value
+                reds(index) = value
                 index += 1
             Next
             index = 0
             For offset = startOffset + 1 To LOF(fileNumber) Step 4
                 FileGet(fileNumber, value, offset)
-                PaletteCodec.SecondaryValues(index) = value
+                greens(index) = value
                 index += 1
             Next
             index = 0
             For offset = startOffset + 2 To LOF(fileNumber) Step 4
                 FileGet(fileNumber, value, offset)
-                PaletteCodec.TertiaryValues(index) = value
+                blues(index) = value
                 index += 1
             Next
             FileClose(fileNumber)
@@ -61,9 +62,9 @@ Module PaletteAssets
             palette = bmp.Palette
             bmp.Dispose()
             For entry = 0 To 255
-                red = PaletteCodec.PrimaryValues(entry)
-                green = PaletteCodec.SecondaryValues(entry)
-                blue = PaletteCodec.TertiaryValues(entry)
+                red = reds(entry)
+                green = greens(entry)
+                blue = blues(entry)
                 palette.Entries(entry) = Color.FromArgb(255, red, green, blue)
             Next
             GrayPalette = palette

@@ -48,24 +48,29 @@ Module PaletteCodec
     ''' </summary>
     Public ActiveFlags() As Short
     Public PaletteText As String
+    ''' <summary>
+    ''' The file number the ramp writers put their bytes to: the file WriteChannelsToFile opened,
+    ''' or the one a dialog opened before calling WriteRemainingChannels.
+    ''' </summary>
+    Public OutputFileNumber As Integer = 1
 
     Public Sub WriteRemainingChannels()
 
         Dim position As Short
 
-        ' All writes in this module go to file number 1, so the target file must be open under
+        ' All writes in this module go to OutputFileNumber, so the target file must be open under
         ' that number.
         For position = CShort(BaseOffset) To 1049 Step 4
             Dim value As Byte = PrimaryTarget
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
         For position = CShort(BaseOffset) + 1 To 1049 Step 4
             Dim value As Byte = SecondaryTarget
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
         For position = CShort(BaseOffset) + 2 To 1049 Step 4
             Dim value As Byte = TertiaryTarget
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
     End Sub
 
@@ -91,7 +96,7 @@ Module PaletteCodec
             level = PrimaryLevel
             For position = CShort(BaseOffset) To 1052 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 ' The ramp keeps going past the target, so without this clamp CByte would throw
                 ' once the level went below 0. If StepCount is 0, stepSize is infinite and every
                 ' entry after the first clamps to 0.
@@ -105,7 +110,7 @@ Module PaletteCodec
             level = PrimaryLevel
             For position = CShort(BaseOffset) To 1052 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 ' Same clamp toward 255. With StepCount 0, every entry after the first becomes
                 ' 255.
                 If level + stepSize > 255 Then level = 255 Else level = level + stepSize
@@ -115,7 +120,7 @@ Module PaletteCodec
         If PrimaryLevel = PrimaryTarget Then
             For position = CShort(BaseOffset) To 1052 Step 4
                 value = PrimaryLevel
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
             Next
         End If
 
@@ -127,7 +132,7 @@ Module PaletteCodec
             ' entry.
             For position = CShort(BaseOffset) + 1 To 1046 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 If level - stepSize < 0 Then
                     level = 0
                 Else
@@ -142,7 +147,7 @@ Module PaletteCodec
             level = SecondaryLevel
             For position = CShort(BaseOffset) + 1 To 1046 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 If level + stepSize > 255 Then
                     level = 255
                 Else
@@ -154,7 +159,7 @@ Module PaletteCodec
         If SecondaryLevel = SecondaryTarget Then
             For position = CShort(BaseOffset) + 1 To 1046 Step 4
                 value = SecondaryLevel
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
             Next
         End If
 
@@ -164,7 +169,7 @@ Module PaletteCodec
             level = TertiaryLevel
             For position = CShort(BaseOffset) + 2 To 1047 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 If level - stepSize < 0 Then
                     level = 0
                 Else
@@ -179,7 +184,7 @@ Module PaletteCodec
             level = TertiaryLevel
             For position = CShort(BaseOffset) + 2 To 1047 Step 4
                 value = CByte(level)
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
                 If level + stepSize > 255 Then
                     level = 255
                 Else
@@ -191,7 +196,7 @@ Module PaletteCodec
         If TertiaryLevel = TertiaryTarget Then
             For position = CShort(BaseOffset) + 2 To 1047 Step 4
                 value = TertiaryLevel
-                FilePut(1, value, CLng(position))
+                FilePut(OutputFileNumber, value, CLng(position))
             Next
         End If
 
@@ -443,17 +448,17 @@ Module PaletteCodec
 
         For position = 25 To 1052 Step 4
             value = PrimaryValues(0)
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
 
         For position = 26 To 1052 Step 4
             value = SecondaryValues(0)
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
 
         For position = 27 To 1052 Step 4
             value = TertiaryValues(0)
-            FilePut(1, value, CLng(position))
+            FilePut(OutputFileNumber, value, CLng(position))
         Next
 
     End Sub
@@ -501,9 +506,8 @@ Module PaletteCodec
 
         If EncoderState.Short32 = 256 Then
 
-            ' The ramp writes go to file number 1, so they land in this file only if it was opened
-            ' as number 1.
             FileOpen(fileNumber, SourcePath, OpenMode.Binary)
+            OutputFileNumber = fileNumber
 
             PrimaryLevel = PrimaryValues(0)
             SecondaryLevel = SecondaryValues(0)
@@ -658,9 +662,7 @@ Module PaletteCodec
 
         FileOpen(fileNumber, OutputFilePath, OpenMode.Binary)
         FilePut(fileNumber, HeaderBytes, 1)
-        ' FileClose with no arguments closes every file opened through FileOpen, not only this
-        ' one.
-        FileClose()
+        FileClose(fileNumber)
 
     End Sub
 
@@ -740,9 +742,8 @@ Module PaletteCodec
         On Error GoTo ErrorHandler
 
         Dim fileNumber As Long = FreeFile()
-        ' FreeFile returns 1 only when no other FileOpen file is open. Only then do the ramp
-        ' writes, which use file number 1, reach this handle.
         FileOpen(fileNumber, LoadedFilePath, OpenMode.Binary)
+        OutputFileNumber = CInt(fileNumber)
 
         PrimaryLevel = PrimaryValues(0)
         SecondaryLevel = SecondaryValues(0)

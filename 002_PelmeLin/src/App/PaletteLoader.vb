@@ -3,7 +3,7 @@ Imports System.Globalization
 
 Imports PelmeLin
 Imports App.PaletteAssets
-Imports App.EncoderState
+Imports App.Globals
 Imports App.StringTable
 
 Namespace App

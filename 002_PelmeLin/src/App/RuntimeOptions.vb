@@ -104,5 +104,13 @@ Module RuntimeOptions
     Public Codes() As Short
     Public Priority As Short
     Public Rank As Short
+    Public LayerValues(,) As Single
+    Public LayerCounts(,) As Int32
+    Public LayerNames() As String
+    Public LayerVelocities() As Single
+    Public PreviousLayerMode As Short
+    Public CurrentLayerMode As Short
+    Public LastLayerValue As Single
+    Public MinimumSpanDivisor As Single
 End Module
 End Namespace

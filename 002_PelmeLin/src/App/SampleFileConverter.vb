@@ -125,7 +125,7 @@ Partial Module SampleFileConverter
 
         If headerCode = &H7FF Then EncoderState.Flag29 = True
 
-        Globals.IsLoaded = False
+        AppState.IsLoaded = False
         '-------------------clear existing temp file------------------------------------------------------
         If EncoderState.Short04 <> 1 Then
             If System.IO.File.Exists(EncoderState.Text12) = True Then Kill(EncoderState.Text12)
@@ -138,7 +138,7 @@ Partial Module SampleFileConverter
         If EncoderState.Short04 > 1 Then
 
             EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
-            My.Forms.MainWindow.AddToRecentFiles()
+            My.Forms.MDIParent1.AddToRecentFiles()
             Dim channel As Short
             For channel = 0 To EncoderState.Short04 - 1
 
@@ -152,7 +152,7 @@ Partial Module SampleFileConverter
                 ' opened for it.
                 If EncoderState.Flag19 = True Then
                     EncoderState.Form01 = New PelmeLin.MainForm
-                    EncoderState.Form01.MdiParent = My.Forms.MainWindow
+                    EncoderState.Form01.MdiParent = My.Forms.MDIParent1
                     EncoderState.Form01.Tag = EncoderState.Int33
                     EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & channel + 1 & StringTable.DecodeString(66762)
                     EncoderState.Form01.Show()
@@ -175,18 +175,18 @@ Partial Module SampleFileConverter
         On Error Resume Next
         wordIndex = 0
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         ' Factor06 sets the marker height and matches the largest magnitude of the centred samples
         ' for the width.
@@ -251,12 +251,12 @@ Partial Module SampleFileConverter
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
-                My.Forms.MainWindow.PrBar.Value = sampleIndex + 1
+                My.Forms.MDIParent1.PrBar.Value = sampleIndex + 1
 
                 ' FileGet positions are 1-based. Trace n of this channel begins at Long05 + n *
                 ' blockSize.
@@ -321,12 +321,12 @@ Partial Module SampleFileConverter
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
-                My.Forms.MainWindow.PrBar.Value = sampleIndex + 1
+                My.Forms.MDIParent1.PrBar.Value = sampleIndex + 1
 
                 EncoderState.Long04 = EncoderState.Long05 + (blockSize * sampleIndex)
 
@@ -445,7 +445,7 @@ Partial Module SampleFileConverter
             Next
 
         End If
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(outFileNumber)
         ' Flag19 stays False after a cancel, which keeps RunConversion from opening a window.
         If EncoderState.Flag05 <> True Then EncoderState.Flag19 = True
@@ -594,7 +594,7 @@ L0:
     ''' The index start is the Short at 41 and the spacing the Short at 43. A start of 0 means no
     ''' index, because the count at start + 1 is read only when that exceeds 1.
     ''' </summary>
-    Private Sub ReadIndexHeader()
+    Private Sub ReadLegacyHeader()
         Dim fileNumber As Integer
         Dim shortValue As Short, countOffset As Long
         fileNumber = FreeFile()
@@ -618,6 +618,7 @@ L0:
             ReDim TraceValues(TraceCount)
             ReadIndexValues()
         End If
+        EncoderState.Int08 = TraceCount
     End Sub
     ''' <summary>
     ''' Values follow the count from start + 3, four bytes each, and fill TraceValues(1 to
@@ -667,18 +668,18 @@ L0:
         On Error Resume Next
         wordIndex = 0
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         If EncoderState.Short05 = 16 Then
             EncoderState.Factor06 = 32767
@@ -723,12 +724,12 @@ L0:
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
-                My.Forms.MainWindow.PrBar.Value = sampleIndex + 1
+                My.Forms.MDIParent1.PrBar.Value = sampleIndex + 1
 
                 EncoderState.Long04 = EncoderState.Long05 + (blockSize * sampleIndex)
 
@@ -778,12 +779,12 @@ L0:
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
-                    My.Forms.MainWindow.PrBar.Visible = False
+                    My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.Cursor = Cursors.Default
+                    My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
-                My.Forms.MainWindow.PrBar.Value = sampleIndex + 1
+                My.Forms.MDIParent1.PrBar.Value = sampleIndex + 1
 
                 EncoderState.Long04 = EncoderState.Long05 + (blockSize * sampleIndex)
 
@@ -884,7 +885,7 @@ L0:
             Next
 
         End If
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(outFileNumber)
         If EncoderState.Flag05 <> True Then EncoderState.Flag19 = True
         Exit Sub
@@ -1260,7 +1261,7 @@ L0:
             FileClose(fileNumber)
             For index = 0 To TextLength - 1
                 ' Chr maps bytes above 127 through the current ANSI code page.
-                My.Forms.MainWindow.TextBox1.Text = My.Forms.MainWindow.TextBox1.Text & Chr(EncoderState.Bytes01(index))
+                My.Forms.MDIParent1.TextBox1.Text = My.Forms.MDIParent1.TextBox1.Text & Chr(EncoderState.Bytes01(index))
 
             Next index
         End If
@@ -1276,7 +1277,7 @@ L0:
             Next
             FileClose(fileNumber)
 
-            My.Forms.MainWindow.TextBox1.Text = noteText
+            My.Forms.MDIParent1.TextBox1.Text = noteText
         End If
 
     End Sub

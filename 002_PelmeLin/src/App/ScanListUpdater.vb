@@ -115,6 +115,7 @@ Module ScanListUpdater
 
                     mdimain.lstPath.Items.Add(EncoderState.Text59)
                     mdimain.lstSampl.Items.Add(EncoderState.Long08)
+                    mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
                     mdimain.lstRange.Items.Add(EncoderState.Factor05)
                     mdimain.lstScansB.Items.Add(EncoderState.Long16)
                     mdimain.SpectraList.Items.Add(EncoderState.Int07)

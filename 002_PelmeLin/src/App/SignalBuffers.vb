@@ -104,5 +104,12 @@ Module SignalBuffers
     Public PlotColor As Color
     Public PlotStyle As Short
 
+    Public RealParts() As Single
+    Public FftLength As Int32
+    Public FrequencyResolution As Single
+    Public HalfLength As Int32
+    Public SampleRate2 As Single
+    Public TempPath As String
+
 End Module
 End Namespace

@@ -206,7 +206,7 @@ Module SpectrumFileReader
             ' Example: timeWindow 100 gives Precision01 = 1 / 1e-10 = 1e10.
             EncoderState.Precision01 = 1 / (timeWindow * 0.000000000001)
             Dim rangeValue As Single
-            rangeValue = samplesPerTrace * (fileNumber / EncoderState.Precision01) * 1000000000
+            rangeValue = samplesPerTrace * (1 / EncoderState.Precision01) * 1000000000
             EncoderState.Factor05 = Format(rangeValue, StringTable.DecodeString(20620))
             FileClose(fileNumber)
 
@@ -574,10 +574,10 @@ Module SpectrumFileReader
 
         ReDim shortSamples(samplesPerTrace)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         Dim inputFile As Integer
         inputFile = FreeFile()
@@ -592,8 +592,8 @@ Module SpectrumFileReader
 
         EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.Long08 + 240)
 
-        My.Forms.ProgressWindow.PB.Maximum = EncoderState.Int07
-        My.Forms.ProgressWindow.PB.Value = 0
+        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
+        My.Forms.dlgImportFile.ImportProgressBar.Value = 0
 
         EncoderState.Factor09 = 0
 
@@ -611,14 +611,14 @@ Module SpectrumFileReader
                 EncoderState.Text12 = ""
                 FileClose(inputFile)
                 FileClose(outputFile)
-                My.Forms.ProgressWindow.Close()
+                My.Forms.dlgImportFile.Close()
                 outputStream.Dispose()
 
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.ProgressWindow.PB.Value = traceIndex + 1
+                My.Forms.dlgImportFile.ImportProgressBar.Value = traceIndex + 1
             End If
             ' This is the position of the trace's first sample. 3841 is the 3600-byte file header
             ' plus the 240-byte trace header plus 1 for 1-based positions. Each trace then takes
@@ -661,7 +661,7 @@ Module SpectrumFileReader
             ' 2016 = 6049.
             writePosition = (EncoderState.Long08 + 4) * 4 + writePosition
 
-            My.Forms.MainWindow.PrBar.Value = traceIndex
+            My.Forms.MDIParent1.PrBar.Value = traceIndex
 
             ' Steps back over the 240-byte trace header before this trace's samples and reads the
             ' 4-byte Integer at header offset 72, in machine byte order. Only the value from the
@@ -705,7 +705,7 @@ Module SpectrumFileReader
             EncoderState.Factor09 = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         FileClose(outputFile)
 
@@ -742,10 +742,10 @@ Module SpectrumFileReader
 
         ReDim intSamples(samplesPerTrace)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
 
         Dim inputFile As Integer
         inputFile = FreeFile()
@@ -762,8 +762,8 @@ Module SpectrumFileReader
         EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.Long08 + 240)
 
 
-        My.Forms.ProgressWindow.PB.Maximum = EncoderState.Int07
-        My.Forms.ProgressWindow.PB.Value = 0
+        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
+        My.Forms.dlgImportFile.ImportProgressBar.Value = 0
 
         EncoderState.Factor09 = 0
 
@@ -775,14 +775,14 @@ Module SpectrumFileReader
                 EncoderState.Text12 = ""
                 FileClose(inputFile)
                 FileClose(outputFile)
-                My.Forms.ProgressWindow.Close()
+                My.Forms.dlgImportFile.Close()
                 outputStream.Dispose()
 
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.ProgressWindow.PB.Value = traceIndex + 1
+                My.Forms.dlgImportFile.ImportProgressBar.Value = traceIndex + 1
             End If
 
 
@@ -811,7 +811,7 @@ Module SpectrumFileReader
             FilePut(outputFile, EncoderState.Factors01, writePosition)
             writePosition = (EncoderState.Long08 + 4) * 4 + writePosition
 
-            My.Forms.MainWindow.PrBar.Value = traceIndex
+            My.Forms.MDIParent1.PrBar.Value = traceIndex
 
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex - 240 + 72
 
@@ -847,7 +847,7 @@ Module SpectrumFileReader
             EncoderState.Factor09 = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
 
         FileClose(outputFile)
@@ -908,10 +908,10 @@ Module SpectrumFileReader
         ' can lower it.
         EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
         maxValue = -32000
         minValue = 32000
@@ -939,7 +939,7 @@ Module SpectrumFileReader
 
         For traceIndex = 0 To EncoderState.Int07 - 1
 
-            My.Forms.MainWindow.PrBar.Value = traceIndex
+            My.Forms.MDIParent1.PrBar.Value = traceIndex
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
 
             writeIndex = 0
@@ -973,7 +973,7 @@ Module SpectrumFileReader
             scaleFactor = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Value = 0
+        My.Forms.MDIParent1.PrBar.Value = 0
 
         For traceIndex = 0 To EncoderState.Int07 - 1
 
@@ -988,11 +988,11 @@ Module SpectrumFileReader
 
                 outputStream.Close()
                 outputStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.MainWindow.PrBar.Value = traceIndex
+                My.Forms.MDIParent1.PrBar.Value = traceIndex
             End If
 
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
@@ -1108,7 +1108,7 @@ Module SpectrumFileReader
             EncoderState.Factor09 = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         outputStream.Close()
 
@@ -1161,10 +1161,10 @@ Module SpectrumFileReader
 
         EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
         maxValue = -32000
         minValue = 32000
@@ -1195,11 +1195,11 @@ Module SpectrumFileReader
 
                 outputStream.Close()
                 outputStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.MainWindow.PrBar.Value = traceIndex
+                My.Forms.MDIParent1.PrBar.Value = traceIndex
             End If
 
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
@@ -1280,7 +1280,7 @@ Module SpectrumFileReader
             EncoderState.Factor09 = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         outputStream.Close()
 
@@ -1326,10 +1326,10 @@ Module SpectrumFileReader
 
         EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
 
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
         maxValue = -32000
         minValue = 32000
@@ -1363,11 +1363,11 @@ Module SpectrumFileReader
 
                 outputStream.Close()
                 outputStream.Dispose()
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.MainWindow.PrBar.Value = traceIndex
+                My.Forms.MDIParent1.PrBar.Value = traceIndex
             End If
 
 
@@ -1461,7 +1461,7 @@ Module SpectrumFileReader
             EncoderState.Factor09 = 1
         End If
 
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         outputStream.Close()
 
@@ -1511,10 +1511,10 @@ Module SpectrumFileReader
 
         ' Sized to exactly one trace of Shorts, so each FileGet reads samplesPerTrace values.
         ReDim shortSamples(lastSampleIndex)
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         Dim inputFile As Integer
         inputFile = FreeFile()
         FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
@@ -1539,11 +1539,11 @@ Module SpectrumFileReader
                 outputStream.Dispose()
 
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
-                My.Forms.MainWindow.PrBar.Value = traceIndex
+                My.Forms.MDIParent1.PrBar.Value = traceIndex
             End If
 
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
@@ -1631,7 +1631,7 @@ Module SpectrumFileReader
         Else
             EncoderState.Factor09 = 1
         End If
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         outputStream.Close()
 

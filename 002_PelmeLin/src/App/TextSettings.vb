@@ -24,5 +24,8 @@ Module TextSettings
     Public TextMarginTop As Long
     Public TextFontSize As Short
 
+    Public BaseDirectory As String
+    Public ShowTree As Boolean
+
 End Module
 End Namespace

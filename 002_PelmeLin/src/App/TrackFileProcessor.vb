@@ -96,7 +96,7 @@ Module TrackFileProcessor
                 Dim answer = MsgBox("LQG file contained no suitable information! please make sure the LQG file specified was involved in this acquisition and if so, it must contain the metadata information CHANNPROP")
                 EncoderState.Flag19 = False
             Else
-                Globals.IsLoaded = False
+                AppState.IsLoaded = False
                 ProcessTrackData()
             End If
         End If
@@ -292,7 +292,7 @@ Module TrackFileProcessor
             positionIndex = positionIndex + 1
 
             ' Converts ddmm.mmmm to decimal degrees: 4807.038 gives 48 + 7.038 / 60 = 48.1173.
-            Dim rawValue As Double = Convert.ToDouble(fieldText)
+            Dim rawValue As Double = System.Convert.ToDouble(fieldText)
             Dim degrees As Double = Math.Floor(rawValue / 100)
             Dim decimalDegrees As Double = degrees + (rawValue - (degrees * 100)) / 60
 
@@ -322,7 +322,7 @@ Module TrackFileProcessor
         If fieldText <> "" Then
             Dim longitudeText As String = fieldText
 
-            Dim rawValue As Double = Convert.ToDouble(fieldText)
+            Dim rawValue As Double = System.Convert.ToDouble(fieldText)
             Dim degrees As Double = Math.Floor(rawValue / 100)
             Dim decimalDegrees As Double = degrees + (rawValue - (degrees * 100)) / 60
 
@@ -347,7 +347,7 @@ Module TrackFileProcessor
             End If
         Next
         If fieldText <> "" Then
-            Dim rawValue As Double = Convert.ToDouble(fieldText)
+            Dim rawValue As Double = System.Convert.ToDouble(fieldText)
             Dim degrees As Double = Math.Floor(rawValue / 100)
             Dim decimalDegrees As Double = degrees + (rawValue - (degrees * 100)) / 60
 
@@ -366,17 +366,17 @@ Module TrackFileProcessor
         Dim samplesPerTrace As Integer
 
         On Error Resume Next
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         StatusMessages.StatusText = ("Scan10")
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         Dim dataFileNumber As Integer = FreeFile()
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
@@ -404,12 +404,12 @@ Module TrackFileProcessor
                 outputStream.Close()
                 outputStream.Dispose()
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
 
-            My.Forms.MainWindow.PrBar.Value = traceIndex + 1
+            My.Forms.MDIParent1.PrBar.Value = traceIndex + 1
             If traceIndex = 0 Then
                 readPosition = 1
             Else
@@ -458,7 +458,7 @@ Module TrackFileProcessor
                 Next
             End If
         Next
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(dataFileNumber)
         outputStream.Close()
         ' Flag19 = True marks a finished conversion, and Int10 takes the number of markers read.
@@ -495,18 +495,18 @@ Module TrackFileProcessor
         Dim samplesPerTrace As Integer
 
         On Error Resume Next
-        My.Forms.MainWindow.PrBar.Minimum = 0
-        My.Forms.MainWindow.PrBar.Maximum = EncoderState.Int07 + 1
-        My.Forms.MainWindow.PrBar.Value = 1
-        My.Forms.MainWindow.PrBar.Visible = True
+        My.Forms.MDIParent1.PrBar.Minimum = 0
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Value = 1
+        My.Forms.MDIParent1.PrBar.Visible = True
         StatusMessages.StatusText = ("Scan10")
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
-        My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
 
-        My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         Dim dataFileNumber As Integer = FreeFile()
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
@@ -527,12 +527,12 @@ Module TrackFileProcessor
                 outputStream.Close()
                 outputStream.Dispose()
                 EncoderState.Flag19 = False
-                My.Forms.MainWindow.PrBar.Visible = False
-                My.Forms.MainWindow.Cursor = Cursors.Default
+                My.Forms.MDIParent1.PrBar.Visible = False
+                My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
 
-            My.Forms.MainWindow.PrBar.Value = traceIndex + 1
+            My.Forms.MDIParent1.PrBar.Value = traceIndex + 1
             If traceIndex = 0 Then
                 readPosition = 1
             Else
@@ -577,7 +577,7 @@ Module TrackFileProcessor
                 Next
             End If
         Next
-        My.Forms.MainWindow.PrBar.Visible = False
+        My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(dataFileNumber)
         outputStream.Close()
         If EncoderState.Flag05 = False Then

@@ -49,8 +49,8 @@ Public Class BAS1907_dlg
                 If Text88 <> "" And Text88.Contains(EncID) Then
 
 
-                    If rbBack.Checked = True Then DirectionIndex = 0
-                    If rbForw.Checked = True Then DirectionIndex = 1
+                    If rbBack.Checked = True Then Flag42 = False
+                    If rbForw.Checked = True Then Flag42 = True
 
                     Call Me.Close()
 
@@ -69,7 +69,7 @@ Public Class BAS1907_dlg
                     Flag16 = False
                     Int05 = 0
 
-                    Globals.IsLoaded = False
+                    AppState.IsLoaded = False
                     Flag40 = True
 
                     BinaryDataLoader.LoadSampleFile()

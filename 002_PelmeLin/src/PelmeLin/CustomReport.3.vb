@@ -14,7 +14,7 @@ Partial Public Class CustomReport
         ' steps may run on whatever state the failed step left behind.
         On Error Resume Next
         App.RuntimeOptions.Gamma = 1
-        App.EncoderState.Flag38 = False
+        App.Globals.Flag38 = False
         Dim lggs As New System.Globalization.CultureInfo(App.StringTable.DecodeString(7128))
         ' DefaultThreadCurrentCulture applies only to threads started after this point, not to the
         ' thread running this handler.
@@ -26,7 +26,7 @@ Partial Public Class CustomReport
         SfasCombo.Items.Add(App.StringTable.DecodeString(15173))
         SfasCombo.Items.Add(App.StringTable.DecodeString(15182))
 
-        If App.EncoderState.Int30 = 0 Then
+        If App.Globals.Int30 = 0 Then
 
             SfasCombo.Text = App.StringTable.DecodeString(15173)
 
@@ -36,75 +36,76 @@ Partial Public Class CustomReport
         End If
 
         Button5.Enabled = True
-        If App.EncoderState.Short82 = 1 Then
+        If App.Globals.Short82 = 1 Then
             VelocityCheck.Checked = True
         Else
             VelocityCheck.Checked = False
         End If
-        If App.EncoderState.Short83 = 1 Then
+        If App.Globals.Short83 = 1 Then
             AmplitudeCheck.Checked = True
         Else
             AmplitudeCheck.Checked = False
         End If
-        If App.EncoderState.Short84 = 1 Then
+        If App.Globals.Short84 = 1 Then
             TwtCheck.Checked = True
         Else
             TwtCheck.Checked = False
         End If
-        If App.EncoderState.Short85 = 1 Then
+        If App.Globals.Short85 = 1 Then
             chDepth.Checked = True
         Else
             chDepth.Checked = False
         End If
-        If App.EncoderState.Short86 = 1 Then
+        If App.Globals.Short86 = 1 Then
             chThick.Checked = True
         Else
             chThick.Checked = False
         End If
-        If App.EncoderState.Short88 = 1 Then
+        If App.Globals.Short88 = 1 Then
             chTdif.Checked = True
         Else
             chTdif.Checked = False
         End If
 
-        If App.EncoderState.Short89 = 1 Then
+        If App.Globals.Short89 = 1 Then
             chMax.Checked = True
         Else
             chMax.Checked = False
         End If
 
 
-        If App.EncoderState.Short90 = 1 Then
+        If App.Globals.Short90 = 1 Then
             LatLonCheck.Checked = True
         Else
             LatLonCheck.Checked = False
         End If
 
-        If App.EncoderState.Short91 = 1 Then
+        If App.Globals.Short91 = 1 Then
             XYCheck.Checked = True
         Else
             XYCheck.Checked = False
         End If
-        If App.EncoderState.Short92 = 1 Then
+        If App.Globals.Short92 = 1 Then
             TransCheck.Checked = True
         Else
             TransCheck.Checked = False
         End If
+        chDist.Checked = (App.Globals.Short93 = 1)
         ' The GPS-dependent controls, folder and range boxes are set only when Form03 is a
         ' MainForm; otherwise they keep their designer state.
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim frm As MainForm
-            frm = App.EncoderState.Form03
+            frm = App.Globals.Form03
             lstColor.Items.Clear()
-            TextBox4.Text = App.EncoderState.Factor08
+            TextBox4.Text = App.Globals.Factor08
             txtF.Text = 1
-            txtTo.Text = App.EncoderState.Int07 - 1
+            txtTo.Text = App.Globals.Int07 - 1
 
             If App.TextSettings.ShowGrid = True Then
                 TargetDirectory.Text = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.ReportsFolder & App.StringTable.DecodeString(11907)
 
             Else
-                TargetDirectory.Text = App.EncoderState.Text02
+                TargetDirectory.Text = App.Globals.Text02
             End If
 
             ' If the label matches neither of the two strings, IsReady and these controls keep
@@ -128,25 +129,25 @@ Partial Public Class CustomReport
 
 
 
-        If App.EncoderState.Short79 = 0 Then
+        If App.Globals.Short79 = 0 Then
 
             rbGall.Checked = True
 
         Else
             rbGcstep.Checked = True
         End If
-        TextBox2.Text = App.EncoderState.Factor27
+        TextBox2.Text = App.Globals.Factor27
 
-        If App.EncoderState.Short80 = 0 Then
+        If App.Globals.Short80 = 0 Then
             FirstOptionRadio.Checked = True
 
         Else
             Option2Radio.Checked = True
         End If
-        TextBox1.Text = App.EncoderState.Factor28
+        TextBox1.Text = App.Globals.Factor28
 
         ' This is the same path LoadPaletteFromFile builds and opens.
-        App.EncoderState.Text71 = App.EncoderState.Text44 & App.StringTable.DecodeString(15191) & App.EncoderState.Text72
+        App.Globals.Text71 = App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72
 
         cmbBoxLL.Items.Clear()
         cmbBoxLL.Items.Add(App.StringTable.DecodeString(15234))
@@ -218,7 +219,7 @@ Partial Public Class CustomReport
         Dim value As Byte
         Dim j As Short
         On Error Resume Next
-        Dim rgbcolor As String = App.EncoderState.Text44 & App.StringTable.DecodeString(15191) & App.EncoderState.Text72
+        Dim rgbcolor As String = App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72
         ' FileGet positions in binary mode are 1-based, so starting at 25 skips the first 24
         ' bytes.
         Dim i As Integer = FreeFile()
@@ -272,15 +273,15 @@ Partial Public Class CustomReport
         For intmp = 0 To 255
 
             rgtmp = _byteBuffer1(intmp)
-            App.EncoderState.Bytes03(intmp) = _byteBuffer1(intmp)
+            App.Globals.Bytes03(intmp) = _byteBuffer1(intmp)
             grtmp = _byteBuffer2(intmp)
-            App.EncoderState.Bytes04(intmp) = _byteBuffer2(intmp)
+            App.Globals.Bytes04(intmp) = _byteBuffer2(intmp)
             bltmp = _blueChannel(intmp)
-            App.EncoderState.Bytes05(intmp) = _blueChannel(intmp)
+            App.Globals.Bytes05(intmp) = _blueChannel(intmp)
             ' Alpha is always 255, so every palette colour is opaque.
             pal.Entries(intmp) = (Color.FromArgb(255, rgtmp, grtmp, bltmp))
         Next intmp
-        App.EncoderState.Palette02 = pal
+        App.Globals.Palette02 = pal
         App.PaletteAssets.BaseBitmap.Palette = pal
         ' Bitmap.Palette returns a copy, so the filled palette must be assigned back for the image
         ' to change.

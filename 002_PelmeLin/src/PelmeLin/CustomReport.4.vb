@@ -154,7 +154,7 @@ Pointer_Dans_le_vide7:
         Dim DLG As DialogResult
         ' ShowDialog blocks until ReportForm closes. My.Forms returns the default instance, so its
         ' state carries over between openings.
-        DLG = My.Forms.ReportForm.ShowDialog()
+        DLG = My.Forms.GoogPalette_dl.ShowDialog()
     End Sub
 
     Private Sub OnTabOneEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -163,7 +163,7 @@ Pointer_Dans_le_vide7:
 
     Private Sub OnOpenDialogAltClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim DLG As DialogResult
-        DLG = My.Forms.ReportForm.ShowDialog()
+        DLG = My.Forms.GoogPalette_dl.ShowDialog()
     End Sub
 
     Private Sub OnTabReportEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -87,7 +87,7 @@ Partial Public Class CustomReport
 
     Private Sub OnSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim di As DialogResult
-        di = My.Forms.ReportForm.ShowDialog
+        di = My.Forms.GoogPalette_dl.ShowDialog
     End Sub
 
     Private Sub OnWidthChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbWidth.SelectedIndexChanged
@@ -105,7 +105,7 @@ Partial Public Class CustomReport
         Dim h As String 'Colorname
 
         ListBox2.Items.Clear()
-        My.Forms.MainWindow.DonTDraw()
+        My.Forms.MDIParent1.DonTDraw()
         For L = 0 To lstColor.SelectedItems.Count - 1
             h = lstColor.SelectedItems(L).ToString
             ListBox2.Items.Add(h)
@@ -139,7 +139,7 @@ Partial Public Class CustomReport
 
         End If
         Dim dummy As Boolean
-        dummy = My.Forms.MainWindow.txtM.Focus()
+        dummy = My.Forms.MDIParent1.txtM.Focus()
 
     End Sub
 
@@ -163,7 +163,7 @@ Partial Public Class CustomReport
 
             Dim p1 As Long
             Dim Frm1 As MainForm = CType(EncoderState.Form03, MainForm)
-            My.Forms.MainWindow.DonTDraw()
+            My.Forms.MDIParent1.DonTDraw()
             ProgressBar.Value = 1
 
             ' When XY output is requested before the data is ready, the user is told and the
@@ -325,7 +325,7 @@ Partial Public Class CustomReport
                     System.Windows.Forms.Application.DoEvents()
                     ProgressBar.Value = ProgressBar.Value + 1
                     EncoderState.Short77 = icol
-                    My.Forms.MainWindow.Createreport()
+                    My.Forms.MDIParent1.Createreport()
 
                     ' Only indexes 0 to Int07 - 1 are copied.
                     For I = 0 To EncoderState.Int07 - 1
@@ -333,9 +333,9 @@ Partial Public Class CustomReport
                         RuntimeOptions.Curve(I) = RuntimeOptions.Volumes(I)
                     Next I
 
-                    My.Forms.MainWindow.CallNodes()
+                    My.Forms.MDIParent1.CallNodes()
 
-                    My.Forms.MainWindow.treeFiles.Refresh()
+                    My.Forms.MDIParent1.treeFiles.Refresh()
                     RuntimeOptions.Gain += 1
                 End If
             Next
@@ -343,7 +343,7 @@ Partial Public Class CustomReport
 
         End If
 
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
 

@@ -63,7 +63,7 @@ Partial Public Class CustomReport
             Dim form As MainForm = CType(EncoderState.Form03, MainForm)
 
 
-            My.Forms.MainWindow.DonTDraw()
+            My.Forms.MDIParent1.DonTDraw()
             ReDim RuntimeOptions.Ramp(EncoderState.Int07)
             ReDim RuntimeOptions.Curve(EncoderState.Int07)
             iTempLayer = LengthCombo.Items.Count - 1
@@ -177,7 +177,7 @@ Partial Public Class CustomReport
                 Application.DoEvents()
                 ProgressBar.Value = ProgressBar.Value + 1
                 EncoderState.Short77 = CShort(k1)
-                My.Forms.MainWindow.CreatereportNoText()
+                My.Forms.MDIParent1.CreatereportNoText()
                 ' Only indices 0 to Int07 - 1 are copied, so the last element of Ramp and Curve is
                 ' left as is.
                 For n = 0 To EncoderState.Int07 - 1 Step 1
@@ -185,8 +185,8 @@ Partial Public Class CustomReport
                     RuntimeOptions.Curve(n) = RuntimeOptions.Volumes(n)
 
                 Next
-                My.Forms.MainWindow.CallNodes()
-                My.Forms.MainWindow.treeFiles.Refresh()
+                My.Forms.MDIParent1.CallNodes()
+                My.Forms.MDIParent1.treeFiles.Refresh()
                 RuntimeOptions.Gain += 1S
 
             Next
@@ -200,7 +200,7 @@ Partial Public Class CustomReport
                 End If
             End If
         End If
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
 #End Region
@@ -225,7 +225,7 @@ Partial Public Class CustomReport
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
             End If
         End If
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
 
@@ -244,7 +244,7 @@ Partial Public Class CustomReport
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
             End If
         End If
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
 
@@ -321,7 +321,7 @@ er:
         Dim kk As Integer
         Dim strTempLayer As String
         ListBox2.Items.Clear()
-        My.Forms.MainWindow.DonTDraw()
+        My.Forms.MDIParent1.DonTDraw()
         LengthCombo.Items.Clear()
         For i = 0 To lstColor.SelectedItems.Count - 1
             strTempLayer = lstColor.SelectedItems(CInt(i)).ToString
@@ -353,7 +353,7 @@ er:
     Private Sub ShowHelpDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim result As DialogResult
 
-        result = My.Forms.ReportForm.ShowDialog
+        result = My.Forms.GoogPalette_dl.ShowDialog
 
     End Sub
 

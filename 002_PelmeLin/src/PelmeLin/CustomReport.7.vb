@@ -5,7 +5,7 @@ Partial Public Class CustomReport
     Private Sub PopulateColorMapping(ByVal sender As Object, ByVal e As EventArgs)
 
         ListBox2.Items.Clear()
-        My.Forms.MainWindow.DonTDraw()
+        My.Forms.MDIParent1.DonTDraw()
         LengthCombo.Items.Clear()
         Dim i, j, k, buz As Short
         Dim TempList As String
@@ -16,14 +16,14 @@ Partial Public Class CustomReport
         Next
         j = lstColor.SelectedItems.Count - 1
         ' Sized to the selection count. With nothing selected, j is -1 and the array is empty.
-        ReDim App.EncoderState.Shorts01(j)
+        ReDim App.Globals.Shorts01(j)
         For i = 0 To ListBox2.Items.Count - 1 Step 1
             ' Names must hold at least 100 entries. If a name appears more than once, the last
             ' matching index wins, and LengthCombo gets one entry per match.
             For k = 0 To 99
 
                 If (App.RuntimeOptions.Names(k) = ListBox2.Items.Item(i)) Then
-                    App.EncoderState.Shorts01(i) = k
+                    App.Globals.Shorts01(i) = k
                     buz = LengthCombo.Items.Add(App.RuntimeOptions.Names(k))
                     LengthCombo.Text = App.RuntimeOptions.Names(k)
                 End If
@@ -37,19 +37,19 @@ Partial Public Class CustomReport
                 GroupBox4.Enabled = True
             End If
         End If
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
     Private Sub ResetColorSelection()
         lstColor.Items.Clear()
 
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            My.Forms.MainWindow.DonTDraw()
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            My.Forms.MDIParent1.DonTDraw()
             Dim vf As MainForm
-            vf = App.EncoderState.Form03
+            vf = App.Globals.Form03
             ' The scan-count label text converts to a number here and later bounds the To value.
             ' Non-numeric text raises.
-            App.EncoderState.Int07 = vf.lblAmScans.Text
+            App.Globals.Int07 = vf.lblAmScans.Text
             lstColor.Items.Clear()
         End If
         ReDim App.RuntimeOptions.Gains(0)
@@ -76,7 +76,7 @@ Partial Public Class CustomReport
         ReportLevelComboBox.Items.Clear()
         ' Positions 0 to UBound(Shorts01) are read from Names, so Names must have at least that
         ' many entries.
-        For lv = 0 To UBound(App.EncoderState.Shorts01)
+        For lv = 0 To UBound(App.Globals.Shorts01)
 
             LengthCombo.Items.Add(App.RuntimeOptions.Names(lv))
 
@@ -88,7 +88,7 @@ Partial Public Class CustomReport
         If txtGoogDesc.Text = "" Then
             txtGoogDesc.Text = LengthCombo.Text
         End If
-        My.Forms.MainWindow.Focus()
+        My.Forms.MDIParent1.Focus()
     End Sub
     Private Sub ValidateAndApplyRange(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
 
@@ -97,14 +97,14 @@ Partial Public Class CustomReport
 
         ' When Form03 is not a MainForm, nothing is validated or stored, and the colour list is
         ' left cleared.
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
 
-            My.Forms.MainWindow.DonTDraw()
+            My.Forms.MDIParent1.DonTDraw()
             Dim vf As MainForm
             Dim i As Long
             Dim lv, tindex As Long
-            vf = App.EncoderState.Form03
-            App.EncoderState.Int07 = vf.lblAmScans.Text
+            vf = App.Globals.Form03
+            App.Globals.Int07 = vf.lblAmScans.Text
             lstColor.Items.Clear()
 
             Dim f, t As String
@@ -143,8 +143,8 @@ Partial Public Class CustomReport
                     Else
                         ' To is capped at the scan count: From 10, To 500 with 300 scans stores 10
                         ' and 300.
-                        If Val(txtTo.Text) > App.EncoderState.Int07 Then
-                            txtTo.Text = App.EncoderState.Int07
+                        If Val(txtTo.Text) > App.Globals.Int07 Then
+                            txtTo.Text = App.Globals.Int07
                         End If
                         App.TextSettings.TextMarginLeft = Val(txtF.Text)
                         App.TextSettings.TextMarginTop = Val(txtTo.Text)
@@ -171,7 +171,7 @@ Partial Public Class CustomReport
                         LengthCombo.Items.Clear()
 
 
-                        For lv = 0 To UBound(App.EncoderState.Shorts01)
+                        For lv = 0 To UBound(App.Globals.Shorts01)
 
                             LengthCombo.Items.Add(App.RuntimeOptions.Names(lv))
                         Next
@@ -186,10 +186,10 @@ Partial Public Class CustomReport
         If txtGoogDesc.Text = "" Then
             txtGoogDesc.Text = LengthCombo.Text
         End If
-        My.Forms.MainWindow.Focus()
+        My.Forms.MDIParent1.Focus()
 
     End Sub
-    Private Sub ReservedHandlerA(ByVal sender As Object, ByVal e As EventArgs) Handles chTWT.CheckedChanged
+    Private Sub ReservedHandlerA(ByVal sender As Object, ByVal e As EventArgs) Handles TwtCheck.CheckedChanged
 
     End Sub
     Private Sub OnDataSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbData.SelectedIndexChanged
@@ -230,13 +230,22 @@ err_:
         lstGridName.Text = lstGridName.Items.Item(0)
 
     End Sub
+    Private Sub OnDecimalsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbDec.SelectedIndexChanged
+        App.AppSettings3.Channel = cmbDec.SelectedIndex
+    End Sub
+    Private Sub OnGridNameSelected(ByVal sender As Object, ByVal e As EventArgs) Handles lstGridName.SelectedIndexChanged
+        If lstGridName.SelectedIndex < 0 Or lstGridName.SelectedIndex >= lstGridIndex.Items.Count Then Exit Sub
+        App.AppSettings3.SelectedGridNameIndex = lstGridName.SelectedIndex
+        Label4.Text = lstGridIndex.Items.Item(lstGridName.SelectedIndex)
+        App.AppSettings3.SampleCount = Val(Label4.Text)
+    End Sub
     Private Sub ReservedHandlerC(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox4.TextChanged
 
     End Sub
-    Private Sub ReservedHandlerB(ByVal sender As Object, ByVal e As EventArgs) Handles chNgr.CheckedChanged
+    Private Sub ReservedHandlerB(ByVal sender As Object, ByVal e As EventArgs) Handles NgrCheck.CheckedChanged
 
     End Sub
-    Private Sub ReservedHandlerD(ByVal sender As Object, ByVal e As EventArgs) Handles r2.CheckedChanged
+    Private Sub ReservedHandlerD(ByVal sender As Object, ByVal e As EventArgs) Handles Option2Radio.CheckedChanged
 
     End Sub
     Private Sub ReservedHandlerE(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButton2.CheckedChanged

@@ -16,7 +16,7 @@ Public Class Envelope
     Private BufferX() As Byte
     Private UserCancel As Boolean = False
     Private x() As Double, IndEx() As Double, OutY() As Double
-    Private myFFTX As New MathLibX.FastFourierTransform
+    Private myFFTX As New MathLibX.FFTX
     Public Sub HideAndProcess()
         Me.Visible = False
         EnvelopeMemCon()
@@ -29,7 +29,7 @@ Public Class Envelope
         DoEnvelope()
         AbortEnvelope = True
         If Not UserCancel Then DoEnvelope()
-        If RunFlags.bCOMAND Then My.Forms.MainWindow.lstMacro.Items.Add("Env")
+        If RunFlags.Macro_Params Then My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & StringTable.DecodeString(17654) & ");")
         If Not UserCancel Then
             If TypeOf EncoderState.Form03 Is MainForm Then
                 With CType(EncoderState.Form03, MainForm)
@@ -196,8 +196,8 @@ Public Class Envelope
                 For iX = 3 To EncoderState.Long08 - 1
                     SignalBuffers.InputSamples(iX) = InputfX(iX)
                 Next
-                IndexP = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FftIn, FftOut, FftFlags)
-                i = EoFFTNative.ComputeBins(IndexP, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+                IndexP = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FftIn, FftOut, FftFlags)
+                i = EoFFTNative.EoFFT(IndexP, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
                 For iX = 1 To CLng(SignalBuffers.WindowType / 2)
                     ' A bin's magnitude is twice the root of the summed squares of the matching
                     ' InputSamples and OutputReal elements.

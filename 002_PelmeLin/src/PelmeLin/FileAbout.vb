@@ -256,7 +256,7 @@ skip:
             Call ShowGprFile1()
             TextBox1.Text = TempNewCom
         End If
-        If EncoderState.Flag08 = True Then Call ShowGprFile7()
+        If EncoderState.Flag08 = True Then Call ShowGprFile()
         If EncoderState.Flag14 = True Then Call ShowGprFile3()
         If EncoderState.Flag15 = True Then Call ShowREVFile()
         If EncoderState.Flag16 = True Then Call ShowGprFile()
@@ -1009,7 +1009,7 @@ skip:
 
         If TypeOf EncoderState.Form03 Is MainForm Then
             frm = CType(EncoderState.Form03, MainForm)
-            My.Forms.MainWindow.TextBox1.Text = TextBox1.Text
+            My.Forms.MDIParent1.TextBox1.Text = TextBox1.Text
             frm.SaveGlobalToMe()
         End If
 
@@ -1033,7 +1033,7 @@ skip:
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim frm As MainForm
             frm = CType(EncoderState.Form03, MainForm)
-            My.Forms.MainWindow.TextBox1.Text = TextBox1.Text
+            My.Forms.MDIParent1.TextBox1.Text = TextBox1.Text
             frm.SaveGlobalToMe()
         End If
 

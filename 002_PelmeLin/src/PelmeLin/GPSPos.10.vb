@@ -54,7 +54,7 @@ Partial Public Class GPSPos
         Me.Close()
     End Sub
 
-    Private Sub OnPlaceholder1(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles pb.Click
+    Private Sub OnPlaceholder1(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ProgressBar.Click
 
     End Sub
 
@@ -337,7 +337,7 @@ L1:
 
     End Sub
 
-    Private Sub OnPlaceholder7(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chSgps.CheckedChanged
+    Private Sub OnPlaceholder7(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles UseGpsCheckBox.CheckedChanged
 
     End Sub
 
@@ -396,9 +396,9 @@ L1:
         EncoderState.Form02 = EncoderState.Form03
 
 
-        PelmeLin.Panel2.txtScSek.Text = Label11.Text
+        My.Forms.ImportGPS.txtScSek.Text = Label11.Text
         Dim Result2 As DialogResult
-        Result2 = PelmeLin.Panel2.ShowDialog()
+        Result2 = My.Forms.ImportGPS.ShowDialog()
 
     End Sub
 

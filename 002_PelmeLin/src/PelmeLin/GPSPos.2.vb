@@ -363,7 +363,7 @@ Partial Public Class GPSPos
     End Sub
 
 
-    Private Sub OnGridNameSelected(sender As Object, e As EventArgs)
+    Private Sub OnGridNameSelected(sender As Object, e As EventArgs) Handles lstGridName.SelectedIndexChanged
         ' If nothing is selected (-1) or no index exists at that position, control jumps to the
         ' end and Label4 keeps its text.
         On Error GoTo SELEndd
@@ -371,7 +371,13 @@ Partial Public Class GPSPos
 
         iSIndex = lstGridName.SelectedIndex
         Label4.Text = lstGridIndex.Items(iSIndex)
+        AppSettings3.SelectedGridNameIndex = iSIndex
+        AppSettings3.SampleCount = Val(Label4.Text)
 SELEndd:
+    End Sub
+
+    Private Sub OnDecimalsChanged(sender As Object, e As EventArgs) Handles cmbDec.SelectedIndexChanged
+        AppSettings3.Channel = cmbDec.SelectedIndex
     End Sub
 
     Private Sub SplitLineAtDelimiter()

@@ -34,7 +34,7 @@ Partial Public Class GPSPos
                             ' The report methods take no arguments, so the path and Int30 are
                             ' assigned just before each call. Only format 0 sets Int30 to 0.
                             _outputPath = SaveDialog.FileName
-                            App.EncoderState.Int30 = 1
+                            App.Globals.Int30 = 1
                             CreateReport_txt()
                         End If
                     End If
@@ -61,7 +61,7 @@ Partial Public Class GPSPos
                                         End If
                                     End If
                                     _outputPath = SaveDialog.FileName
-                                    App.EncoderState.Int30 = 1
+                                    App.Globals.Int30 = 1
                                     CreateReport_csv()
                                 End If
                             End If
@@ -72,23 +72,23 @@ Partial Public Class GPSPos
         Else
             ProgressBar.Minimum = 0
             ' The upper bound matches the last loop index, so ProgressBar.Value stays in range.
-            ProgressBar.Maximum = App.EncoderState.Int07 - 1
+            ProgressBar.Maximum = App.Globals.Int07 - 1
             ProgressBar.Visible = True
             Dim f = FreeFile()
-            FileOpen(f, App.EncoderState.Text12, OpenMode.Binary)
+            FileOpen(f, App.Globals.Text12, OpenMode.Binary)
 
 
             ' VB array bounds are inclusive, so these hold Int07 + 1 entries (0 to Int07). The
             ' loop fills only 1 to Int07 - 1, so entries 0 and Int07 stay 0.
-            App.AppSettings3.GridXValues = New Double(App.EncoderState.Int07) {}
-            App.AppSettings3.GridYValues = New Double(App.EncoderState.Int07) {}
-            App.SignalBuffers.SegmentStarts = New Long(App.EncoderState.Int07) {}
-            App.AppSettings3.TimeValues = New Double(App.EncoderState.Int07) {}
+            App.AppSettings3.GridXValues = New Double(App.Globals.Int07) {}
+            App.AppSettings3.GridYValues = New Double(App.Globals.Int07) {}
+            App.SignalBuffers.SegmentStarts = New Long(App.Globals.Int07) {}
+            App.AppSettings3.TimeValues = New Double(App.Globals.Int07) {}
 
             Dim x As Single
 
             ' The loop starts at 1, so trace 0 is never read.
-            For i As Long = 1 To App.EncoderState.Int07 - 1
+            For i As Long = 1 To App.Globals.Int07 - 1
                 ' DoEvents lets the progress bar repaint during the read loop.
                 Application.DoEvents()
                 ' Each trace record is (Long08 + 4) * 4 bytes: Long08 four-byte fields, then four
@@ -96,21 +96,21 @@ Partial Public Class GPSPos
                 ' in the one after. FileGet positions are 1-based, hence the + 1. For example,
                 ' Long08 = 512 and i = 3 give a record of 2064 bytes and X at 3 * 2064 + 1 + 2048
                 ' = 8241, with Y at 8245 and time at 8249.
-                Dim loc = i * ((App.EncoderState.Long08 + 4) * 4) + 1 + App.EncoderState.Long08 * 4
+                Dim loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + App.Globals.Long08 * 4
                 ProgressBar.Value = i
                 ' Traces whose fields would run past the end of the file are skipped. Their X, Y
                 ' and time stay 0 and SegmentStarts stays 0 from the array initialisation.
-                If (loc + 1 + App.EncoderState.Long08 * 4) < LOF(f) Then
+                If (loc + 1 + App.Globals.Long08 * 4) < LOF(f) Then
                     ' x is a Single, so each read takes four bytes, which are then widened to
                     ' Double when stored.
                     FileGet(f, x, loc)
                     App.AppSettings3.GridXValues(i) = x
 
-                    loc = i * ((App.EncoderState.Long08 + 4) * 4) + 1 + (App.EncoderState.Long08 + 1) * 4
+                    loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + (App.Globals.Long08 + 1) * 4
                     FileGet(f, x, loc)
                     App.AppSettings3.GridYValues(i) = x
 
-                    loc = i * ((App.EncoderState.Long08 + 4) * 4) + 1 + (App.EncoderState.Long08 + 2) * 4
+                    loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + (App.Globals.Long08 + 2) * 4
                     FileGet(f, x, loc)
                     App.AppSettings3.TimeValues(i) = x
 
@@ -142,7 +142,7 @@ Partial Public Class GPSPos
                             End If
                         End If
                         _outputPath = SaveDialog.FileName
-                        App.EncoderState.Int30 = 0
+                        App.Globals.Int30 = 0
                         CreateReport_txt()
                     End If
                 End If
@@ -164,7 +164,7 @@ Partial Public Class GPSPos
                             End If
                         End If
                         _outputPath = SaveDialog.FileName
-                        App.EncoderState.Int30 = 1
+                        App.Globals.Int30 = 1
                         CreateReport_csv()
                     End If
                 End If

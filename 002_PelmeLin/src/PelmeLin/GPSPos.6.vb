@@ -14,7 +14,7 @@ Namespace PelmeLin
             Dim CalcGPS As GpsToolkit.GpsUtilities
             CalcGPS = CreateObject("GPSTOOLKIT.GPSUtilities")
             CalcGPS.RegistrationCode = "YOUR-REGISTRATION-CODE"
-            If AppSettings3.PrimaryGridId = 4326 And AppSettings3.SecondaryGridId = 3031 Then
+            If AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
                 _projection = New GpsToolkit.GpsProjection
                 _datumParameters = New GpsToolkit.GpsDatumParameters
                 _datumParameters.LoadFromId(4326)
@@ -22,8 +22,8 @@ Namespace PelmeLin
                 _projection = New GpsToolkit.GpsProjection
                 _gridParameters = New GpsToolkit.GpsGridParameters
                 _secondGridParameters = New GpsToolkit.GpsGridParameters
-                _gridParameters.LoadFromId(AppSettings3.PrimaryGridId)
-                _secondGridParameters.LoadFromId(AppSettings3.SecondaryGridId)
+                _gridParameters.LoadFromId(AppSettings3.DataIndexValue)
+                _secondGridParameters.LoadFromId(AppSettings3.SampleCount)
             End If
 
             ' From here on, any runtime error is skipped and the next statement runs, so a failed
@@ -57,31 +57,31 @@ Namespace PelmeLin
             ProgressBar.Value = 0
 
             Dim i As Long
-            If AppSettings3.SecondaryGridId <> 0 And AppSettings3.PrimaryGridId <> 0 Then
+            If AppSettings3.SampleCount <> 0 And AppSettings3.DataIndexValue <> 0 Then
                 ' Indexes 0 and the last two records are never exported; with RecordCount 10,
                 ' records 1 to 8 are written.
                 For i = 1 To EncoderState.RecordCount - 2
                     ProgressBar.Value = i
                     ' A latitude of exactly 0 counts as "no position" and the row is skipped,
                     ' leaving a gap in the well numbers.
-                    If AppSettings3.LatitudeValues(i) <> 0.0# Then
+                    If AppSettings3.PowerValues(i) <> 0.0# Then
                         ln = i.ToString + """"
                         ln = ln.PadRight(6)
-                        If AppSettings3.PrimaryGridId = 4326 And AppSettings3.SecondaryGridId = 3031 Then
-                            _projection.Latitude = AppSettings3.LatitudeValues(i)
-                            _projection.Longitude = AppSettings3.LongitudeValues(i)
+                        If AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
+                            _projection.Latitude = AppSettings3.PowerValues(i)
+                            _projection.Longitude = AppSettings3.PowerSamples(i)
                             _projection.ToUTM(_datumParameters)
                             _northing = _projection.Northing
                             _easting = _projection.Easting
-                        ElseIf AppSettings3.PrimaryGridId = 4121 And AppSettings3.SecondaryGridId = 3021 Then
-                            _latitude = AppSettings3.LatitudeValues(i)
-                            _longitude = AppSettings3.LongitudeValues(i)
+                        ElseIf AppSettings3.DataIndexValue = 4121 And AppSettings3.SampleCount = 3021 Then
+                            _latitude = AppSettings3.PowerValues(i)
+                            _longitude = AppSettings3.PowerSamples(i)
                             ' This branch passes the position through _latitude and _longitude
                             ' rather than _projection.
                             ComputeGridCoordinates()
                         Else
-                            _projection.Latitude = AppSettings3.LatitudeValues(i)
-                            _projection.Longitude = AppSettings3.LongitudeValues(i)
+                            _projection.Latitude = AppSettings3.PowerValues(i)
+                            _projection.Longitude = AppSettings3.PowerSamples(i)
                             _projection.TransformGrid(_gridParameters, _secondGridParameters)
                             _northing = _projection.Northing
                             _easting = _projection.Easting
@@ -107,7 +107,7 @@ Namespace PelmeLin
                     " " & """" & CStr(PrintDate.ToShortTimeString)
             rwFile.WriteLine(strData)
 
-            If AppSettings3.SecondaryGridId <> 0 And AppSettings3.PrimaryGridId <> 0 Then
+            If AppSettings3.SampleCount <> 0 And AppSettings3.DataIndexValue <> 0 Then
                 strData = "COORD. TYPE:,,,,," & """" & AppSettings3.FilePath
             Else
                 strData = "COORD. TYPE:,,,,," & """" & """"

@@ -537,7 +537,7 @@ Public Class GoogPalette_dl
 
     Private Sub btnOK_Click(ByVal FSender As System.Object, ByVal ee As System.EventArgs) Handles btnOK.Click
         ' Text72 already holds the choice when this runs.
-        My.Forms.ButtonPanel.ChangePalette()
+        My.Forms.CustomReport.ChangePalette()
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

@@ -59,7 +59,7 @@ Public Class ImportGPS
             End If
             calculate_dMatr()
         End If
-        My.Forms.ResultsPanel.lblMinV.Text = AppSettings3.Threshold
+        My.Forms.GPSPos.lblMinV.Text = AppSettings3.Threshold
         Me.DialogResult = DialogResult.OK
         Me.Close()
 
@@ -499,7 +499,7 @@ Public Class ImportGPS
 
                 ReDim Preserve tempd_m(d_m_c_s)
 
-                tempd_m(d_m_c_s) = Microsoft.VisualBasic.Format(itemPos, "#.00###" & V)
+                tempd_m(d_m_c_s) = Microsoft.VisualBasic.Format(itemPos, "#.00###")
                 d_m_c_s += 1
                 MinAlt = tmp_s
             End If
@@ -514,7 +514,7 @@ Public Class ImportGPS
             ' Field 2 with its N/S letter in field 3 goes into tempGPSPos_Laenge, and field 4 with
             ' its E/W letter in field 5 goes into tempGPSPos_Breite. South and west become
             ' negative.
-            TL = Convert.ToDouble(ScrLine(2))
+            TL = Global.System.Convert.ToDouble(ScrLine(2))
             TL1 = Math.Floor(TL / 100)
 
             ' GGA stores degrees and minutes as dddmm.mmmm, so the whole degrees are split off and
@@ -528,7 +528,7 @@ Public Class ImportGPS
                 tempGPSPos_Laenge(templ_gps) = TL2
             End If
 
-            TB = Convert.ToDouble(ScrLine(4))
+            TB = Global.System.Convert.ToDouble(ScrLine(4))
             TB1 = Math.Floor(TB / 100)
 
 
@@ -544,7 +544,7 @@ Public Class ImportGPS
 
             ' In a GGA sentence, field 9 is the antenna altitude and field 7 is the satellite
             ' count.
-            TM = Convert.ToDouble(ScrLine(9))
+            TM = Global.System.Convert.ToDouble(ScrLine(9))
             ReDim Preserve tempGPSPos_meter(templ_gps)
             tempGPSPos_meter(templ_gps) = TM
 
@@ -696,8 +696,8 @@ Public Class ImportGPS
 
         FileClose(FP)
         AppSettings3.IsReady = True
-        My.Forms.ResultsPanel.lblGPS.Text = StringTable.DecodeString(9950)
-        My.Forms.ResultsPanel.Label12.Visible = False
+        My.Forms.GPSPos.lblGPS.Text = StringTable.DecodeString(9950)
+        My.Forms.GPSPos.Label12.Visible = False
 
     End Sub
 

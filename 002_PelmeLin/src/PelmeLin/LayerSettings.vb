@@ -8,6 +8,7 @@ Namespace PelmeLin
 Public Class LayerSettings
 
     Private c_SetColour As Color
+    Private ReadOnly LanguageErrorTitle As String = StringTable.DecodeString(18968)
 
     ''' <summary>
     ''' Replaces the Text of every control whose Tag contains "Dlg" with the lookup for that Tag.
@@ -60,15 +61,15 @@ NextObj:
 
             RuntimeOptions.Names(RuntimeOptions.Height) = txtName.Text
             ' Set new Layer Name in cmbLayersN
-            My.Forms.MainWindow.cmbLayersN.Items.Clear()
+            My.Forms.MDIParent1.cmbLayersN.Items.Clear()
             ' Rebuilds the list from all 100 slots, listing only slots with Matrix(l, 0) >= 0, so
             ' combo positions need not match slot numbers.
             For l As Int16 = 0 To 99
                 If RuntimeOptions.Matrix(l, 0) >= 0.0 Then
-                    My.Forms.MainWindow.cmbLayersN.Items.Add(RuntimeOptions.Names(l))
+                    My.Forms.MDIParent1.cmbLayersN.Items.Add(RuntimeOptions.Names(l))
                 End If
             Next
-            My.Forms.MainWindow.cmbLayersN.Text = RuntimeOptions.Names(RuntimeOptions.Height)
+            My.Forms.MDIParent1.cmbLayersN.Text = RuntimeOptions.Names(RuntimeOptions.Height)
             ' Set new Velocity
             Dim myVelNew As String = txtVel.Text
             Dim myVelNewS As String = myVelNew
@@ -85,11 +86,11 @@ NextObj:
             ' into the button image.
             Dim myBitmap As New Bitmap(14, 14)
             picColor.DrawToBitmap(myBitmap, New Drawing.Rectangle(0, 0, myBitmap.Width, myBitmap.Height))
-            My.Forms.MainWindow.btnLayerColor.Image = myBitmap
+            My.Forms.MDIParent1.btnLayerColor.Image = myBitmap
             ' Update velocity label
             StatusMessages.StatusText = "DlgLayerSettingsBtnvel"
             StatusMessages.Show2()
-            My.Forms.MainWindow.lblVel.Text = StatusMessages.Value2 & " : " & RuntimeOptions.Levels(RuntimeOptions.Height)
+            My.Forms.MDIParent1.VelocityLabel.Text = StatusMessages.Value2 & " : " & RuntimeOptions.Levels(RuntimeOptions.Height)
             If TypeOf (EncoderState.Form03) Is MainForm Then
                 Dim formMain As MainForm = CType(EncoderState.Form03, MainForm)
                 formMain.picWattefall.Refresh()

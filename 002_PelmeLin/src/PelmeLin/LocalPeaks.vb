@@ -91,7 +91,7 @@ Public Class LocalPeaks
             ' the loop runs.
             Application.DoEvents()
             If RunFlags.IsInteractive Then
-                My.Forms.ProgressHost.pbFunction.Value = CInt(traceLen)
+                My.Forms.dlgOpenMacro.pbFunction.Value = CInt(traceLen)
                 If RunFlags.CancelRequested Then
                     FileClose(Ifc)
                     FSN.Close()
@@ -226,7 +226,7 @@ Public Class LocalPeaks
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = FileTemp
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
 
         If Not RunFlags.IsCancelled Then
@@ -268,7 +268,7 @@ Public Class LocalPeaks
 
                 ' The chop codes 0, 1 and 2 must match the mapping LoadSettings uses when the
                 ' macro is replayed.
-                If RunFlags.cancelM Then
+                If RunFlags.Macro_Params Then
                     If cmbChop.Text = StrChopNg Then RunFlags.iChopLocalMinMax = 0
                     If cmbChop.Text = StrChopBig Then RunFlags.iChopLocalMinMax = 1
                     If cmbChop.Text = StrAmpl Then RunFlags.iChopLocalMinMax = 2
@@ -286,9 +286,9 @@ Public Class LocalPeaks
                     RunFlags.TraceNumber = CByte(Val(txtInt.Text))
                     RunFlags.TraceLength = CByte(Val(txtW.Text))
                     RunFlags.RangeLocalMinMax = CByte(Val(cmbTr.Text))
-                    ' Macro line layout: LPK, window flag, window start, window end, peak count,
+                    ' Macro line layout: wait, window flag, window start, window end, peak count,
                     ' width, percent, chop code.
-                    My.Forms.MainWindow.lstMacro.Items.Add("LPK " & CStr(RunFlags.bAmplLocalMinMax) & " " & CStr(RunFlags.AmplMinLocalMinMax) & " " & CStr(RunFlags.AmplMaxLocalMinMax) & " " & CStr(RunFlags.TraceNumber) & " " & CStr(RunFlags.TraceLength) & " " & CStr(RunFlags.RangeLocalMinMax) & " " & CStr(RunFlags.iChopLocalMinMax) & "")
+                    My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "wait)" & CStr(RunFlags.bAmplLocalMinMax) & "," & CStr(RunFlags.AmplMinLocalMinMax) & "," & CStr(RunFlags.AmplMaxLocalMinMax) & "," & CStr(RunFlags.TraceNumber) & "," & CStr(RunFlags.TraceLength) & "," & CStr(RunFlags.RangeLocalMinMax) & "," & CStr(RunFlags.iChopLocalMinMax) & ");")
                 End If
 
             End If

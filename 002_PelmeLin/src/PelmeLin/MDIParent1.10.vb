@@ -163,7 +163,7 @@ Namespace PelmeLin
                 ' The same text becomes both the column name and its tooltip, and a copy is kept
                 ' in a field.
                 .Columns(0).Name = _textN
-                .Columns(0).Width = 0
+                .Columns(0).Width = .Columns(0).MinimumWidth
                 .Columns(0).ToolTipText = _textN
                 .Columns(0).Visible = False
 
@@ -172,7 +172,7 @@ Namespace PelmeLin
                 DcColumn = StatusMessages.Value2
                 .Columns(1).Name = DcColumn
                 ' Each of the five shown columns gets W/5. Example: W=500 gives 100 each, and
-                ' column 0 is hidden with width 0.
+                ' column 0 is hidden at its minimum width.
                 .Columns(1).Width = W / 5
                 .Columns(1).ToolTipText = DcColumn
 

@@ -693,8 +693,8 @@ Partial Public Class MDIParent1
         If EncoderState.Text02 = StringTable.DecodeString(21039) Then EncoderState.Text02 = _documentsPath & StringTable.DecodeString(48989)
 
         sz3 = StringTable.DecodeString(52589)
-        RunFlags.WorkFolder = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If RunFlags.WorkFolder = StringTable.DecodeString(21039) Then RunFlags.WorkFolder = _documentsPath & StringTable.DecodeString(48728)
+        RunFlags.MacroPath = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If RunFlags.MacroPath = StringTable.DecodeString(21039) Then RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
 
         sz3 = StringTable.DecodeString(52612)
         EncoderState.Text61 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))

@@ -11,7 +11,7 @@ Namespace PelmeLin
         Public Sub SaveToINI()
             ' The target file path comes from EncoderState.Text01, and every write in this method
             ' goes to that same file.
-            Dim strINIfile As String = App.EncoderState.Text01
+            Dim strINIfile As String = App.Globals.Text01
             ' Every key in this method is written under this one section. A key name only has to
             ' be unique within this section.
             Dim strSection As String = App.StringTable.DecodeString(50190)
@@ -27,209 +27,207 @@ Namespace PelmeLin
             ' The EncoderState numbers below are converted with CStr and written one key each. The
             ' file holds their text form, not a binary value.
             iniDatakey = App.StringTable.DecodeString(50210)
-            iniDatadata = CStr(App.EncoderState.Int03)
+            iniDatadata = CStr(App.Globals.Int03)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50259)
-            iniDatadata = CStr(App.EncoderState.Short12)
+            iniDatadata = CStr(App.Globals.Short12)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50270)
-            iniDatadata = CStr(App.EncoderState.Int12)
+            iniDatadata = CStr(App.Globals.Int12)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50283)
-            iniDatadata = CStr(App.EncoderState.Int13)
+            iniDatadata = CStr(App.Globals.Int13)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50300)
-            iniDatadata = CStr(App.EncoderState.Int14)
+            iniDatadata = CStr(App.Globals.Int14)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50315)
-            iniDatadata = CStr(App.EncoderState.Short13)
+            iniDatadata = CStr(App.Globals.Short13)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50324)
-            iniDatadata = CStr(App.EncoderState.Short14)
+            iniDatadata = CStr(App.Globals.Short14)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50333)
-            iniDatadata = CStr(App.EncoderState.Short15)
+            iniDatadata = CStr(App.Globals.Short15)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50342)
-            iniDatadata = CStr(App.EncoderState.Short16)
+            iniDatadata = CStr(App.Globals.Short16)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50353)
-            iniDatadata = CStr(App.EncoderState.Short17)
+            iniDatadata = CStr(App.Globals.Short17)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50364)
-            iniDatadata = CStr(App.EncoderState.Short18)
+            iniDatadata = CStr(App.Globals.Short18)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50375)
-            iniDatadata = CStr(App.EncoderState.Short19)
+            iniDatadata = CStr(App.Globals.Short19)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' The Text fields from here to Text33 are written as they stand. Unlike the slot texts
             ' further down, an empty one is not replaced before writing.
             iniDatakey = App.StringTable.DecodeString(50391)
-            iniDatadata = App.EncoderState.Text18
+            iniDatadata = App.Globals.Text18
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50415)
-            iniDatadata = App.EncoderState.Text26
+            iniDatadata = App.Globals.Text26
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50426)
-            iniDatadata = App.EncoderState.Text27
+            iniDatadata = App.Globals.Text27
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50454)
-            iniDatadata = App.EncoderState.Text28
+            iniDatadata = App.Globals.Text28
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50482)
-            iniDatadata = App.EncoderState.Text29
+            iniDatadata = App.Globals.Text29
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50510)
-            iniDatadata = App.EncoderState.Text30
+            iniDatadata = App.Globals.Text30
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50538)
-            iniDatadata = App.EncoderState.Text31
+            iniDatadata = App.Globals.Text31
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50566)
-            iniDatadata = App.EncoderState.Text32
+            iniDatadata = App.Globals.Text32
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50594)
-            iniDatadata = App.EncoderState.Text33
+            iniDatadata = App.Globals.Text33
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Short22 through Short29 use ids that step by 11, as the earlier Short block does.
             iniDatakey = App.StringTable.DecodeString(50622)
-            iniDatadata = CStr(App.EncoderState.Short22)
+            iniDatadata = CStr(App.Globals.Short22)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50633)
-            iniDatadata = CStr(App.EncoderState.Short23)
+            iniDatadata = CStr(App.Globals.Short23)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50644)
-            iniDatadata = CStr(App.EncoderState.Short24)
+            iniDatadata = CStr(App.Globals.Short24)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50655)
-            iniDatadata = CStr(App.EncoderState.Short25)
+            iniDatadata = CStr(App.Globals.Short25)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50666)
-            iniDatadata = CStr(App.EncoderState.Short26)
+            iniDatadata = CStr(App.Globals.Short26)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50677)
-            iniDatadata = CStr(App.EncoderState.Short27)
+            iniDatadata = CStr(App.Globals.Short27)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50688)
-            iniDatadata = CStr(App.EncoderState.Short28)
+            iniDatadata = CStr(App.Globals.Short28)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50699)
-            iniDatadata = CStr(App.EncoderState.Short29)
+            iniDatadata = CStr(App.Globals.Short29)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' From here the ids no longer rise with the write order, as with 50384, 50993 and
             ' 50240. Only the id paired with each value matters; nothing here depends on the order
             ' of the ids.
             iniDatakey = App.StringTable.DecodeString(50384)
-            iniDatadata = CStr(App.EncoderState.Short31)
+            iniDatadata = CStr(App.Globals.Short31)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50710)
-            iniDatadata = CStr(App.EncoderState.Short32)
+            iniDatadata = CStr(App.Globals.Short32)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50717)
-            iniDatadata = CStr(App.EncoderState.Int15)
+            iniDatadata = CStr(App.Globals.Int15)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50738)
-            iniDatadata = CStr(App.EncoderState.Int16)
+            iniDatadata = CStr(App.Globals.Int16)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50763)
-            iniDatadata = CStr(App.EncoderState.Int17)
+            iniDatadata = CStr(App.Globals.Int17)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50786)
-            iniDatadata = CStr(App.EncoderState.Int18)
+            iniDatadata = CStr(App.Globals.Int18)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50807)
-            iniDatadata = CStr(App.EncoderState.Int19)
+            iniDatadata = CStr(App.Globals.Int19)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50832)
-            iniDatadata = CStr(App.EncoderState.Int20)
+            iniDatadata = CStr(App.Globals.Int20)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Short33 sits between Int20 and Int21. Its key id is taken out of sequence, so moving
             ' this block does not change the key it writes.
             iniDatakey = App.StringTable.DecodeString(50993)
-            iniDatadata = CStr(App.EncoderState.Short33)
+            iniDatadata = CStr(App.Globals.Short33)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50855)
-            iniDatadata = CStr(App.EncoderState.Int21)
+            iniDatadata = CStr(App.Globals.Int21)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50876)
-            iniDatadata = CStr(App.EncoderState.Int22)
+            iniDatadata = CStr(App.Globals.Int22)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50901)
-            iniDatadata = CStr(App.EncoderState.Int23)
+            iniDatadata = CStr(App.Globals.Int23)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50924)
-            iniDatadata = CStr(App.EncoderState.Int24)
+            iniDatadata = CStr(App.Globals.Int24)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50945)
-            iniDatadata = CStr(App.EncoderState.Int25)
+            iniDatadata = CStr(App.Globals.Int25)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50970)
-            iniDatadata = CStr(App.EncoderState.Int26)
+            iniDatadata = CStr(App.Globals.Int26)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50998)
-            iniDatadata = CStr(App.EncoderState.Short11)
+            iniDatadata = CStr(App.Globals.Short11)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50240)
-            iniDatadata = CStr(App.EncoderState.Short09)
+            iniDatadata = CStr(App.Globals.Short09)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51013)
-            iniDatadata = CStr(App.EncoderState.Short35)
+            iniDatadata = CStr(App.Globals.Short35)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51020)
-            iniDatadata = CStr(App.EncoderState.Short36)
+            iniDatadata = CStr(App.Globals.Short36)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short37 uses an id far outside this range. It is still an ordinary key in the same
-            ' section.
-            iniDatakey = App.StringTable.DecodeString(52817)
-            iniDatadata = CStr(App.EncoderState.Short37)
+            iniDatakey = App.StringTable.DecodeString(51031)
+            iniDatadata = CStr(App.Globals.Short37)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Slot block: the count Int27 decides how many of slots 0 to 3 are written. Each slot
@@ -240,9 +238,9 @@ Namespace PelmeLin
             Dim strText As String
             ' Only read if Int27 >= 1, so Strings02, Strings01 and Shorts02 need an element 0 only
             ' in that case.
-            If App.EncoderState.Int27 >= 1 Then
+            If App.Globals.Int27 >= 1 Then
                 iniDatakey = App.StringTable.DecodeString(51063)
-                strText = App.EncoderState.Strings02(0)
+                strText = App.Globals.Strings02(0)
                 ' An empty slot text is swapped for string table entry 11825 before writing. Slot
                 ' keys therefore never go out empty; the same swap repeats for every slot text
                 ' below.
@@ -255,7 +253,7 @@ Namespace PelmeLin
                 iniDatakey = App.StringTable.DecodeString(51070)
                 ' Same slot index as Strings02(0) above; the two texts and the Shorts02 value at
                 ' one index belong to one slot.
-                strText = App.EncoderState.Strings01(0)
+                strText = App.Globals.Strings01(0)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -265,13 +263,13 @@ Namespace PelmeLin
                 iniDatakey = App.StringTable.DecodeString(51077)
                 ' The slot's number is written as CStr text with no empty check, since it is not a
                 ' string.
-                iniDatadata = CStr(App.EncoderState.Shorts02(0))
+                iniDatadata = CStr(App.Globals.Shorts02(0))
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 1 needs index 1 in all three arrays; its keys use the ids right after slot 0's.
-            If App.EncoderState.Int27 >= 2 Then
+            If App.Globals.Int27 >= 2 Then
                 iniDatakey = App.StringTable.DecodeString(51084)
-                strText = App.EncoderState.Strings02(1)
+                strText = App.Globals.Strings02(1)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -279,7 +277,7 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51091)
-                strText = App.EncoderState.Strings01(1)
+                strText = App.Globals.Strings01(1)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -287,13 +285,13 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51098)
-                iniDatadata = CStr(App.EncoderState.Shorts02(1))
+                iniDatadata = CStr(App.Globals.Shorts02(1))
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 2 needs index 2 in all three arrays.
-            If App.EncoderState.Int27 >= 3 Then
+            If App.Globals.Int27 >= 3 Then
                 iniDatakey = App.StringTable.DecodeString(51105)
-                strText = App.EncoderState.Strings02(2)
+                strText = App.Globals.Strings02(2)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -301,7 +299,7 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51112)
-                strText = App.EncoderState.Strings01(2)
+                strText = App.Globals.Strings01(2)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -309,18 +307,18 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51119)
-                iniDatadata = CStr(App.EncoderState.Shorts02(2))
+                iniDatadata = CStr(App.Globals.Shorts02(2))
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 3 is the last slot this method writes, whatever the count.
-            If App.EncoderState.Int27 >= 4 Then
+            If App.Globals.Int27 >= 4 Then
                 ' The count is capped at 4 in memory as well as for the file. For example, Int27 =
                 ' 7 writes slots 0 to 3, then saves 4 below, and Int27 stays 4 after the method
                 ' returns. The cap has to run before Int27 is written at the count key further
                 ' down, or the saved count could name slots that were never written.
-                App.EncoderState.Int27 = 4
+                App.Globals.Int27 = 4
                 iniDatakey = App.StringTable.DecodeString(51126)
-                strText = App.EncoderState.Strings02(3)
+                strText = App.Globals.Strings02(3)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -328,7 +326,7 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51133)
-                strText = App.EncoderState.Strings01(3)
+                strText = App.Globals.Strings01(3)
                 If strText = "" Then
                     iniDatadata = App.StringTable.DecodeString(11825)
                 Else
@@ -336,20 +334,20 @@ Namespace PelmeLin
                 End If
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
                 iniDatakey = App.StringTable.DecodeString(51140)
-                iniDatadata = CStr(App.EncoderState.Shorts02(3))
+                iniDatadata = CStr(App.Globals.Shorts02(3))
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
 
             ' Short43 is rebuilt from IsInverted on every save, so any value set elsewhere is
             ' overwritten here. Inverted gives 0 and not inverted gives 1; the two Ifs are
             ' mutually exclusive, so exactly one of them applies.
-            If App.SignalBuffers.IsInverted Then App.EncoderState.Short43 = 0
-            If Not App.SignalBuffers.IsInverted Then App.EncoderState.Short43 = 1
+            If App.SignalBuffers.IsInverted Then App.Globals.Short43 = 0
+            If Not App.SignalBuffers.IsInverted Then App.Globals.Short43 = 1
 
             ' Written after the recompute above, so the file holds the value derived from
             ' IsInverted and not an older one.
             iniDatakey = App.StringTable.DecodeString(51147)
-            iniDatadata = CStr(App.EncoderState.Short43)
+            iniDatadata = CStr(App.Globals.Short43)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' SignalBuffers values start here and are interleaved with EncoderState and
@@ -359,7 +357,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50219)
-            iniDatadata = CStr(App.EncoderState.Long15)
+            iniDatadata = CStr(App.Globals.Long15)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51169)
@@ -370,7 +368,7 @@ Namespace PelmeLin
             ' reader can rely on the saved count never being above 4, while values of 0 or below
             ' are saved unchanged.
             iniDatakey = App.StringTable.DecodeString(51040)
-            iniDatadata = CStr(App.EncoderState.Int27)
+            iniDatadata = CStr(App.Globals.Int27)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Folder and file name are plain strings written as they stand, with no empty check;
@@ -437,7 +435,7 @@ Namespace PelmeLin
             ' Short44 uses a low id outside the 5xxxx range; it is still a key in the same
             ' section.
             iniDatakey = App.StringTable.DecodeString(8786)
-            iniDatadata = CStr(App.EncoderState.Short44)
+            iniDatadata = CStr(App.Globals.Short44)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' The count read from SerialShieldNative is only copied into the file here; this
@@ -447,7 +445,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51373)
-            iniDatadata = CStr(App.EncoderState.Short45)
+            iniDatadata = CStr(App.Globals.Short45)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Plot size and grid count; PlotWidth is written before PlotHeight even though its id
@@ -508,31 +506,31 @@ Namespace PelmeLin
 
             ' HyperbolaState Param1 to Param6 are saved in order, one key each.
             iniDatakey = App.StringTable.DecodeString(51603)
-            iniDatadata = CStr(App.HyperbolaState.Param1)
+            iniDatadata = CStr(App.HyperbolaState.ColorR1)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51610)
-            iniDatadata = CStr(App.HyperbolaState.Param2)
+            iniDatadata = CStr(App.HyperbolaState.ColorG1)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51617)
-            iniDatadata = CStr(App.HyperbolaState.Param3)
+            iniDatadata = CStr(App.HyperbolaState.ColorB1)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51624)
-            iniDatadata = CStr(App.HyperbolaState.Param4)
+            iniDatadata = CStr(App.HyperbolaState.ColorR2)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51633)
-            iniDatadata = CStr(App.HyperbolaState.Param5)
+            iniDatadata = CStr(App.HyperbolaState.ColorG2)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51642)
-            iniDatadata = CStr(App.HyperbolaState.Param6)
+            iniDatadata = CStr(App.HyperbolaState.ColorB2)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51651)
-            iniDatadata = CStr(App.EncoderState.Short51)
+            iniDatadata = CStr(App.Globals.Short51)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Pitch is written as CStr text like the other numbers.
@@ -573,8 +571,8 @@ Namespace PelmeLin
             iniDatadata = CStr(App.RuntimeOptions.Scratch(1))
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            iniDatakey = App.StringTable.DecodeString(51717)
-            iniDatadata = CStr(App.RuntimeOptions.Lookup(1))
+            iniDatakey = App.StringTable.DecodeString(51738)
+            iniDatadata = CStr(App.RuntimeOptions.Lookup(2))
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51745)
@@ -677,65 +675,65 @@ Namespace PelmeLin
             ' Short70 to Short75 are saved as separate keys; Short72 and Short73 are 9 ids apart
             ' rather than 7, which makes no difference to the write.
             iniDatakey = App.StringTable.DecodeString(51919)
-            iniDatadata = CStr(App.EncoderState.Short70)
+            iniDatadata = CStr(App.Globals.Short70)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51926)
-            iniDatadata = CStr(App.EncoderState.Short71)
+            iniDatadata = CStr(App.Globals.Short71)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51933)
-            iniDatadata = CStr(App.EncoderState.Short72)
+            iniDatadata = CStr(App.Globals.Short72)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51942)
-            iniDatadata = CStr(App.EncoderState.Short73)
+            iniDatadata = CStr(App.Globals.Short73)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51949)
-            iniDatadata = CStr(App.EncoderState.Short74)
+            iniDatadata = CStr(App.Globals.Short74)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51968)
-            iniDatadata = CStr(App.EncoderState.Short75)
+            iniDatadata = CStr(App.Globals.Short75)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' DrawState Setting01 to Setting09 come next. Setting08 uses low id 1424, and
             ' Setting10 is saved further down, after the plot range values.
             iniDatakey = App.StringTable.DecodeString(51975)
-            iniDatadata = CStr(App.DrawState.Setting01)
+            iniDatadata = CStr(App.DrawState.ObjectRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51984)
-            iniDatadata = CStr(App.DrawState.Setting02)
+            iniDatadata = CStr(App.DrawState.ObjectGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51993)
-            iniDatadata = CStr(App.DrawState.Setting03)
+            iniDatadata = CStr(App.DrawState.ObjectBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52002)
-            iniDatadata = CStr(App.DrawState.Setting04)
+            iniDatadata = CStr(App.DrawState.DrawOption1)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52011)
-            iniDatadata = CStr(App.DrawState.Setting05)
+            iniDatadata = CStr(App.DrawState.DrawOption2)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52018)
-            iniDatadata = CStr(App.DrawState.Setting06)
+            iniDatadata = CStr(App.DrawState.DrawOption3)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52031)
-            iniDatadata = CStr(App.DrawState.Setting07)
+            iniDatadata = CStr(App.DrawState.DrawOption4)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(1424)
-            iniDatadata = CStr(App.DrawState.Setting08)
+            iniDatadata = CStr(App.DrawState.DrawOption5)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52046)
-            iniDatadata = CStr(App.DrawState.Setting09)
+            iniDatadata = CStr(App.DrawState.DrawSize)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' The plot range and marker values from PlotSettings are written between DrawState
@@ -763,50 +761,50 @@ Namespace PelmeLin
             ' Setting10 belongs with the DrawState group above but is written here; only its id
             ' ties it to the file.
             iniDatakey = App.StringTable.DecodeString(52061)
-            iniDatadata = CStr(App.DrawState.Setting10)
+            iniDatadata = CStr(App.DrawState.BorderMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Text03 and Text04 are written as they stand, with no empty check.
             iniDatakey = App.StringTable.DecodeString(52200)
-            iniDatadata = App.EncoderState.Text03
+            iniDatadata = App.Globals.Text03
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52205)
-            iniDatadata = App.EncoderState.Text04
+            iniDatadata = App.Globals.Text04
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' AppSettings Option01 to Option08 are written here; Option09 and Option10 follow
             ' later, after ByteCode03.
             iniDatakey = App.StringTable.DecodeString(52227)
-            iniDatadata = CStr(App.AppSettings.Option01)
+            iniDatadata = CStr(App.AppSettings.BackgroundRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52242)
-            iniDatadata = CStr(App.AppSettings.Option02)
+            iniDatadata = CStr(App.AppSettings.BackgroundGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52261)
-            iniDatadata = CStr(App.AppSettings.Option03)
+            iniDatadata = CStr(App.AppSettings.BackgroundBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52278)
-            iniDatadata = CStr(App.AppSettings.Option04)
+            iniDatadata = CStr(App.AppSettings.ViewOption1)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52291)
-            iniDatadata = CStr(App.AppSettings.Option05)
+            iniDatadata = CStr(App.AppSettings.ViewOption2)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52304)
-            iniDatadata = CStr(App.AppSettings.Option06)
+            iniDatadata = CStr(App.AppSettings.ViewOption3)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52317)
-            iniDatadata = CStr(App.AppSettings.Option07)
+            iniDatadata = CStr(App.AppSettings.ViewOption4)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52330)
-            iniDatadata = CStr(App.AppSettings.Option08)
+            iniDatadata = CStr(App.AppSettings.ViewOption5)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Retry count, timeout and maximum are saved as CStr text; the footer and theme
@@ -834,46 +832,46 @@ Namespace PelmeLin
             ' Text72 and Text74 to Text79 are written with no empty check, so empty strings are
             ' saved as empty values.
             iniDatakey = App.StringTable.DecodeString(52429)
-            iniDatadata = App.EncoderState.Text72
+            iniDatadata = App.Globals.Text72
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52440)
-            iniDatadata = App.EncoderState.Text74
+            iniDatadata = App.Globals.Text74
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52451)
-            iniDatadata = App.EncoderState.Text75
+            iniDatadata = App.Globals.Text75
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52462)
-            iniDatadata = App.EncoderState.Text76
+            iniDatadata = App.Globals.Text76
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52473)
-            iniDatadata = App.EncoderState.Text77
+            iniDatadata = App.Globals.Text77
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52484)
-            iniDatadata = App.EncoderState.Text78
+            iniDatadata = App.Globals.Text78
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52495)
-            iniDatadata = App.EncoderState.Text79
+            iniDatadata = App.Globals.Text79
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' ByteCode03 is written as CStr text of its numeric value.
             iniDatakey = App.StringTable.DecodeString(52506)
-            iniDatadata = CStr(App.EncoderState.ByteCode03)
+            iniDatadata = CStr(App.Globals.ByteCode03)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' The last two AppSettings options and Priority are saved here, apart from the first
             ' eight.
             iniDatakey = App.StringTable.DecodeString(52513)
-            iniDatadata = CStr(App.AppSettings.Option09)
+            iniDatadata = CStr(App.AppSettings.ViewOption6)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52522)
-            iniDatadata = CStr(App.AppSettings.Option10)
+            iniDatadata = CStr(App.AppSettings.ViewFlag)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52529)
@@ -883,101 +881,101 @@ Namespace PelmeLin
             ' These strings from EncoderState and RunFlags are written as they stand and may be
             ' saved empty.
             iniDatakey = App.StringTable.DecodeString(52536)
-            iniDatadata = App.EncoderState.Text62
+            iniDatadata = App.Globals.Text62
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52555)
-            iniDatadata = App.EncoderState.Text56
+            iniDatadata = App.Globals.Text56
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52570)
-            iniDatadata = App.EncoderState.Text02
+            iniDatadata = App.Globals.Text02
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52589)
-            iniDatadata = App.RunFlags.StatusText
+            iniDatadata = App.RunFlags.MacroPath
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52612)
-            iniDatadata = App.EncoderState.Text61
+            iniDatadata = App.Globals.Text61
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Int30 and Short81 to Short93 are saved one key each, with ids mostly 11 apart.
             iniDatakey = App.StringTable.DecodeString(52625)
-            iniDatadata = CStr(App.EncoderState.Int30)
+            iniDatadata = CStr(App.Globals.Int30)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52634)
-            iniDatadata = CStr(App.EncoderState.Short81)
+            iniDatadata = CStr(App.Globals.Short81)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52645)
-            iniDatadata = CStr(App.EncoderState.Short82)
+            iniDatadata = CStr(App.Globals.Short82)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52656)
-            iniDatadata = CStr(App.EncoderState.Short83)
+            iniDatadata = CStr(App.Globals.Short83)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52667)
-            iniDatadata = CStr(App.EncoderState.Short84)
+            iniDatadata = CStr(App.Globals.Short84)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52678)
-            iniDatadata = CStr(App.EncoderState.Short85)
+            iniDatadata = CStr(App.Globals.Short85)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52689)
-            iniDatadata = CStr(App.EncoderState.Short86)
+            iniDatadata = CStr(App.Globals.Short86)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52704)
-            iniDatadata = CStr(App.EncoderState.Short87)
+            iniDatadata = CStr(App.Globals.Short87)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52717)
-            iniDatadata = CStr(App.EncoderState.Short88)
+            iniDatadata = CStr(App.Globals.Short88)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52730)
-            iniDatadata = CStr(App.EncoderState.Short89)
+            iniDatadata = CStr(App.Globals.Short89)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52741)
-            iniDatadata = CStr(App.EncoderState.Short90)
+            iniDatadata = CStr(App.Globals.Short90)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52750)
-            iniDatadata = CStr(App.EncoderState.Short91)
+            iniDatadata = CStr(App.Globals.Short91)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52759)
-            iniDatadata = CStr(App.EncoderState.Short92)
+            iniDatadata = CStr(App.Globals.Short92)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52770)
-            iniDatadata = CStr(App.EncoderState.Short93)
+            iniDatadata = CStr(App.Globals.Short93)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' These two values are turned into text with ToString() instead of CStr, so the saved
             ' form is whatever ToString gives for their type.
             iniDatakey = App.StringTable.DecodeString(52783)
-            Dim strValue As String = App.EncoderState.Factor27.ToString()
+            Dim strValue As String = App.Globals.Factor27.ToString()
             iniDatadata = strValue
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52794)
-            strValue = App.EncoderState.Factor28.ToString()
+            strValue = App.Globals.Factor28.ToString()
             iniDatadata = strValue
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Short79 and Short80 are the last keys written; their ids come just before Short37's.
             iniDatakey = App.StringTable.DecodeString(52803)
-            iniDatadata = CStr(App.EncoderState.Short79)
+            iniDatadata = CStr(App.Globals.Short79)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52810)
-            iniDatadata = CStr(App.EncoderState.Short80)
+            iniDatadata = CStr(App.Globals.Short80)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
         End Sub
 

@@ -15,113 +15,113 @@ Partial Public Class MDIParent1
     ''' a short) for at most four entries.
     ''' </summary>
     Public Sub SaveResentlyINI()
-        Dim upfile As String = App.EncoderState.Text01
+        Dim upfile As String = App.Globals.Text01
         Dim sSectionName As String = App.StringTable.DecodeString(50190)
         Dim sKeyName As String = App.StringTable.DecodeString(51040)
-        Dim sVariable As String = CStr(App.EncoderState.Int27)
+        Dim sVariable As String = CStr(App.Globals.Int27)
         ' The count is written before the cap at four below, so a count above four is stored as it
         ' stands while only four entries are saved.
         Dim sResult As String = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         Dim tempFileName As String
-        If App.EncoderState.Int27 >= 1 Then
+        If App.Globals.Int27 >= 1 Then
             sKeyName = App.StringTable.DecodeString(51063)
-            tempFileName = App.EncoderState.Strings02(0)
+            tempFileName = App.Globals.Strings02(0)
             ' An empty name is replaced by a table string, so no name key is ever written empty.
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51070)
-            tempFileName = App.EncoderState.Strings01(0)
+            tempFileName = App.Globals.Strings01(0)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51077)
             ' The short is written as it is, with no substitution for zero.
-            sVariable = CStr(App.EncoderState.Shorts02(0))
+            sVariable = CStr(App.Globals.Shorts02(0))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.EncoderState.Int27 >= 2 Then
+        If App.Globals.Int27 >= 2 Then
             sKeyName = App.StringTable.DecodeString(51084)
-            tempFileName = App.EncoderState.Strings02(1)
+            tempFileName = App.Globals.Strings02(1)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51091)
-            tempFileName = App.EncoderState.Strings01(1)
+            tempFileName = App.Globals.Strings01(1)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51098)
-            sVariable = CStr(App.EncoderState.Shorts02(1))
+            sVariable = CStr(App.Globals.Shorts02(1))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.EncoderState.Int27 >= 3 Then
+        If App.Globals.Int27 >= 3 Then
             sKeyName = App.StringTable.DecodeString(51105)
-            tempFileName = App.EncoderState.Strings02(2)
+            tempFileName = App.Globals.Strings02(2)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51112)
-            tempFileName = App.EncoderState.Strings01(2)
+            tempFileName = App.Globals.Strings01(2)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51119)
-            sVariable = CStr(App.EncoderState.Shorts02(2))
+            sVariable = CStr(App.Globals.Shorts02(2))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.EncoderState.Int27 >= 4 Then
+        If App.Globals.Int27 >= 4 Then
             ' Caps the in-memory count at four; entries beyond the fourth are never saved.
-            App.EncoderState.Int27 = 4
+            App.Globals.Int27 = 4
             sKeyName = App.StringTable.DecodeString(51126)
-            tempFileName = App.EncoderState.Strings02(3)
+            tempFileName = App.Globals.Strings02(3)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51133)
-            tempFileName = App.EncoderState.Strings01(3)
+            tempFileName = App.Globals.Strings01(3)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
             sKeyName = App.StringTable.DecodeString(51140)
-            sVariable = CStr(App.EncoderState.Shorts02(3))
+            sVariable = CStr(App.Globals.Shorts02(3))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
     End Sub
 
-    Private Sub ShowCalcSettingsDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbFileInfo.Click
+    Private Sub ShowCalcSettingsDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbFileInfo.Click, HeaderToolStripMenuItem.Click
         ' Any error skips to the label and the handler simply ends, with no message.
         On Error GoTo ErrorHandler
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
         ' Only single-channel windows have file information; for any other active child, or none,
         ' nothing happens.
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim child As MainForm
-            child = CType(App.EncoderState.Form03, MainForm)
+            child = CType(App.Globals.Form03, MainForm)
             ' Settings are refreshed before the modal dialog opens.
             child.GetGlobalSettings()
             child.lblDistCalc.Text = App.StringTable.DecodeString(12172)
-            My.Forms.FileInfo.ShowDialog()
+            My.Forms.FileAbout.ShowDialog()
         End If
 ErrorHandler:
     End Sub
 
     Private Sub StartScanPlayback(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbFramG.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim child As MainForm
-            child = CType(App.EncoderState.Form03, MainForm)
+            child = CType(App.Globals.Form03, MainForm)
             ' Forward play takes its step value from Short98, while single step and continuous
             ' play take it from Short97.
-            App.EncoderState.Short10 = App.EncoderState.Short98
+            App.Globals.Short10 = App.Globals.Short98
             ' CInt throws if the label is not numeric, and this handler has no error handling.
-            App.EncoderState.Int07 = CInt(child.lblAmScans.Text)
+            App.Globals.Int07 = CInt(child.lblAmScans.Text)
             ' Remaining scans from the current position, for example 500 total minus Long15 of 120
             ' gives Long18 = 380.
-            App.EncoderState.Long18 = App.EncoderState.Int07 - App.EncoderState.Long15
+            App.Globals.Long18 = App.Globals.Int07 - App.Globals.Long15
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             PlayForward()
         End If
-        If TypeOf App.EncoderState.Form03 Is RealMulti Then
-            App.EncoderState.Short10 = App.EncoderState.Short98
+        If TypeOf App.Globals.Form03 Is RealMulti Then
+            App.Globals.Short10 = App.Globals.Short98
             ' Multi-channel windows take the total from the application settings instead of a
             ' label.
-            App.EncoderState.Int07 = CInt(App.AppSettings.ScanTotal)
-            App.EncoderState.Long18 = App.EncoderState.Int07 - App.EncoderState.Long15
+            App.Globals.Int07 = CInt(App.AppSettings.ScanTotal)
+            App.Globals.Long18 = App.Globals.Int07 - App.Globals.Long15
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -134,18 +134,18 @@ ErrorHandler:
     ''' they already hold.
     ''' </summary>
     Private Sub StartAutoPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbBackG.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim child As MainForm
-            child = CType(App.EncoderState.Form03, MainForm)
-            App.EncoderState.Short10 = App.EncoderState.Short98
+            child = CType(App.Globals.Form03, MainForm)
+            App.Globals.Short10 = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
-        If TypeOf App.EncoderState.Form03 Is RealMulti Then
-            App.EncoderState.Short10 = App.EncoderState.Short98
+        If TypeOf App.Globals.Form03 Is RealMulti Then
+            App.Globals.Short10 = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -156,38 +156,38 @@ ErrorHandler:
     Private Sub ResetPlaybackControls(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbStopG.Click
         ' Stop does not check which child is active, so the buttons come back even if the window
         ' has closed. tbStopG is left enabled.
-        App.EncoderState.Flag27 = False : App.EncoderState.Flag21 = True
+        App.Globals.Flag27 = False : App.Globals.Flag21 = True
         tbBackG.Enabled = True : btnFastBackG.Enabled = True : btnFastEndG.Enabled = True
         tbFramG.Enabled = True : btnFirstG.Enabled = True : btnLastG.Enabled = True
-        App.EncoderState.Flag18 = False
+        App.Globals.Flag18 = False
     End Sub
 
     ''' <summary>
     ''' Flag27 is true only while PlayForward runs, and is cleared as soon as it returns.
     ''' </summary>
     Private Sub RunSingleStep(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFastEndG.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim child As MainForm
-            child = CType(App.EncoderState.Form03, MainForm)
-            App.EncoderState.Flag27 = True
-            App.EncoderState.Short10 = App.EncoderState.Short97
+            child = CType(App.Globals.Form03, MainForm)
+            App.Globals.Flag27 = True
+            App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             ' The transport buttons stay disabled after this returns unless PlayForward re-enables
             ' them, because only the stop handler does so here.
             PlayForward()
-            App.EncoderState.Flag27 = False
+            App.Globals.Flag27 = False
         End If
-        If TypeOf App.EncoderState.Form03 Is RealMulti Then
-            App.EncoderState.Flag27 = True
-            App.EncoderState.Short10 = App.EncoderState.Short97
+        If TypeOf App.Globals.Form03 Is RealMulti Then
+            App.Globals.Flag27 = True
+            App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             PlayForward()
-            App.EncoderState.Flag27 = False
+            App.Globals.Flag27 = False
         End If
     End Sub
 
@@ -195,18 +195,18 @@ ErrorHandler:
     ''' Matches StartAutoPlay except that the step value comes from Short97 instead of Short98.
     ''' </summary>
     Private Sub ResumeContinuousPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFastBackG.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim child As MainForm
-            child = CType(App.EncoderState.Form03, MainForm)
-            App.EncoderState.Short10 = App.EncoderState.Short97
+            child = CType(App.Globals.Form03, MainForm)
+            App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
-        If TypeOf App.EncoderState.Form03 Is RealMulti Then
-            App.EncoderState.Short10 = App.EncoderState.Short97
+        If TypeOf App.Globals.Form03 Is RealMulti Then
+            App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True

@@ -356,7 +356,7 @@ Partial Public Class MDIParent1
     End Sub
 
 
-    Private Sub ShowBScanHandler(sender As Object, e As EventArgs)
+    Private Sub ShowBScanHandler(sender As Object, e As EventArgs) Handles LineTraceToolStripMenuItem.Click, tbShowAscan2.Click
         ShowB_AScans()
     End Sub
 

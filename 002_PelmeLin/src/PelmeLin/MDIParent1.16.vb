@@ -203,7 +203,7 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OnScaleMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionsToolStripMenuItem.Click
+    Private Sub OnScaleMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionsToolStripMenuItem.Click, bnSettings.Click
 
         EncoderState.Form03 = ActiveMdiChild
         If TypeOf EncoderState.Form03 Is MainForm Then
@@ -231,7 +231,7 @@ Partial Public Class MDIParent1
         End If
 
         ' The dialog opens even when the active child is not a MainForm.
-        GAIN_DB_Form.ShowDialog()
+        ViewSettings.ShowDialog()
 
     End Sub
 
@@ -251,7 +251,7 @@ Partial Public Class MDIParent1
             EncoderState.Text12 = Ac.lblTempF.Text
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
             Ac.GetFFT_Data()
-            FftDialog.ShowDialog()
+            dlgFFT.ShowDialog()
         End If
 
     End Sub
@@ -287,7 +287,7 @@ Partial Public Class MDIParent1
             ProgressBar.Minimum = 0
             ProgressBar.Visible = False
             Ac.GetFFT_Data()
-            MacroModule.ShowDialog()
+            dlgFilters.ShowDialog()
 
         End If
     End Sub

@@ -22,7 +22,7 @@ If TypeOf (EncoderState.Form03) Is MainForm Then
     frm.lblDistCalc.Text = StringTable.DecodeString(12172)
     frm.lblShowGain.Text = StringTable.DecodeString(9950)
 
-    My.Forms.GainModule.Show(Me)
+    My.Forms.dlgGain.Show(Me)
 End If
     End Sub
     ''' <summary>
@@ -136,9 +136,9 @@ End If
                 ' The path goes to Text09, and AmScanForm does the saving from its own dialog.
                 If LCase(newStr) = StringTable.DecodeString(15991) Then
                     EncoderState.Text09 = saveF.FileName
-                    My.Forms.AmScanForm.lblSpAm.Text = frm.lblAmScans.Text
-                    My.Forms.AmScanForm.txtAmTr.Text = frm.lblAmScans.Text
-                    My.Forms.AmScanForm.ShowDialog(Me)
+                    My.Forms.SaveAsDat.lblSpAm.Text = frm.lblAmScans.Text
+                    My.Forms.SaveAsDat.txtAmTr.Text = frm.lblAmScans.Text
+                    My.Forms.SaveAsDat.ShowDialog(Me)
                 End If
             End If
         End If

@@ -14,9 +14,9 @@ Partial Public Class MDIParent1
 
         Dim mform As MainForm
 
-        App.EncoderState.Form03 = ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            mform = App.EncoderState.Form03
+        App.Globals.Form03 = ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            mform = App.Globals.Form03
 
             Dim sbFileH
             Dim bnrH
@@ -54,7 +54,7 @@ Partial Public Class MDIParent1
                     bnrH.Write(rate)
                     sbFileH.Seek(8, SeekOrigin.Begin)
                     bnrH.Write(recl)
-                    txt = App.EncoderState.Text87
+                    txt = App.Globals.Text87
                     sbFileH.Seek(14, SeekOrigin.Begin)
                     bnrH.Write(txt)
                     datatype = 1    'шаги по длине
@@ -74,7 +74,7 @@ Partial Public Class MDIParent1
                     sbFileH.Seek(27, SeekOrigin.Begin)
                     bnrH.Write(datatimestart)
                     sbFileH.Seek(62, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Factor08)
+                    bnrH.Write(App.Globals.Factor08)
                     txt = "GPR   "
                     sbFileH.Seek(120, SeekOrigin.Begin)
                     bnrH.Write(txt)
@@ -90,20 +90,20 @@ Partial Public Class MDIParent1
                     bnrH.Write(Value8)
                     pos% = posto + 1
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Factor05)
+                    bnrH.Write(App.Globals.Factor05)
                     pos% = posto + 5
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Long08)
+                    bnrH.Write(App.Globals.Long08)
                     pos% = posto + 7
                     pos% = posto + 11
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Factor14)
+                    bnrH.Write(App.Globals.Factor14)
                     pos% = posto + 15
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Long11)
+                    bnrH.Write(App.Globals.Long11)
                     pos% = posto + 17
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.EncoderState.Long10)
+                    bnrH.Write(App.Globals.Long10)
                     pos% = posto + 19
                     pos% = posto + 21
                     pos% = posto + 23
@@ -132,34 +132,34 @@ Partial Public Class MDIParent1
 
             ' The array bound is inclusive, so this gives Long08 + 4 floats, one full trace. For
             ' example, Long08 = 512 gives 516 floats, or 2064 bytes.
-            iSTep = CType(App.EncoderState.Long08 + 2 * 2 - 1, Short)
+            iSTep = CType(App.Globals.Long08 + 2 * 2 - 1, Short)
 
             ReDim _floatsC(iSTep)
 
             Dim Fl As Integer
             Fl = FreeFile()
-            FileOpen(Fl, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+            FileOpen(Fl, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
             Dim loc As Long
             loc = LOF(Fl)
 
             ' The trace count is the file length over the trace size. For example, 20640 / 2064 =
             ' 10. CInt rounds, so a partial last trace can be counted.
-            App.EncoderState.Int07 = CInt(loc / ((App.EncoderState.Long08 + 4) * 4))
+            App.Globals.Int07 = CInt(loc / ((App.Globals.Long08 + 4) * 4))
 
             Dim fl2 As Integer
             fl2 = FreeFile()
             FileOpen(fl2, _textS, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
             ' There is one flag per trace, at index ir - 1.
-            ReDim App.SignalBuffers.SegmentStarts(App.EncoderState.Int07)
+            ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
 
-            pbSave.Maximum = App.EncoderState.Int07 + 1
+            pbSave.Maximum = App.Globals.Int07 + 1
             pbSave.Minimum = 0
             pbSave.Value = 0
             pbSave.Visible = True
 
-            iLengthS = CInt(App.EncoderState.Long08 + 4)
+            iLengthS = CInt(App.Globals.Long08 + 4)
             Dim GeoZeroAdj(0) As Int16
             ReDim GeoZeroAdj(iLengthS)
 
@@ -172,29 +172,29 @@ Partial Public Class MDIParent1
             Dim K%
 
             ' FileGet and FilePut positions are 1-based.
-            For ir = 1 To App.EncoderState.Int07
+            For ir = 1 To App.Globals.Int07
                 Application.DoEvents()
                 pbSave.Value = CInt(ir - 1)
                 UltraLabel8.Text = CStr(ir)
-                posTrace = (ir - 1) * ((App.EncoderState.Long08 + 4) * 4) + 1
+                posTrace = (ir - 1) * ((App.Globals.Long08 + 4) * 4) + 1
                 ' For a short last trace, the buffer shrinks so FileGet reads only the floats that
                 ' remain.
-                If posTrace + (App.EncoderState.Long08 + 4) * 4 > LOF(Fl) Then
+                If posTrace + (App.Globals.Long08 + 4) * 4 > LOF(Fl) Then
                     posl_dat = CLng((LOF(Fl) - posTrace) / 4 - 1)
                     ReDim _floatsC(CInt(posl_dat))
                 End If
                 FileGet(Fl, _floatsC, posTrace, False, False)
                 ' A trace is marked only when its first float exactly equals Factor06 (flag 1) or
                 ' its negative (flag 2).
-                If App.EncoderState.Int10 > 0 Then
-                    If _floatsC(0) = App.EncoderState.Factor06 Then
+                If App.Globals.Int10 > 0 Then
+                    If _floatsC(0) = App.Globals.Factor06 Then
                         App.SignalBuffers.SegmentStarts(ir - 1) = 1
                     End If
-                    If _floatsC(0) = App.EncoderState.Factor06 * -1 Then
+                    If _floatsC(0) = App.Globals.Factor06 * -1 Then
                         App.SignalBuffers.SegmentStarts(ir - 1) = 2
                     End If
                 End If
-                For K = 0 To CInt(App.EncoderState.Long08 - 1)
+                For K = 0 To CInt(App.Globals.Long08 - 1)
                     sampleVal = CLng(_floatsC(K))
                     ' Samples are clamped to ±32767 so CShort cannot overflow. -32768 is never
                     ' written.
@@ -214,7 +214,7 @@ Partial Public Class MDIParent1
             Next
 
             ' The trace count is written as a 4-byte Integer at position 1049.
-            FilePut(fl2, App.EncoderState.Int07, 1049)
+            FilePut(fl2, App.Globals.Int07, 1049)
 
             pbSave.Visible = False
             lblPS.Visible = False

@@ -5,7 +5,7 @@ Namespace PelmeLin
     Partial Public Class MDIParent1
         Inherits System.Windows.Forms.Form
 
-        Private Sub OnSaveAsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+        Private Sub OnSaveAsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click, SaveToolStripMenuItem.Click
             SaveAs()
         End Sub
 

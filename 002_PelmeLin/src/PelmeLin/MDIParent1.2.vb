@@ -255,7 +255,7 @@ Partial Public Class MDIParent1
         ' This must stay after the layout load. LoadFromXML restores the saved pane states, and
         ' closing the pane afterwards stops the saved layout from reopening a pane the user turned
         ' off. Moved above the load, the saved layout would win.
-        If Not HyperbolaState.PaneVisible Then
+        If Not HyperbolaState.bInHyperbolaMode Then
             ' Only the first pane of dock area 0 is closed. The CType cast throws if that pane is
             ' not a DockableControlPane.
             firstPane = CType(ToolB.DockAreas(0).Panes(0), DockableControlPane)

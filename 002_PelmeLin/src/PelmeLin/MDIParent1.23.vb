@@ -402,7 +402,7 @@ Partial Class MDIParent1
             child.GetGlobalSettings()
             EncoderState.Text12 = child.lblTempF.Text
             child.lblDistCalc.Text = StringTable.DecodeString(12172)
-            Dim result As DialogResult = My.Forms.SettingsForm.ShowDialog()
+            Dim result As DialogResult = My.Forms.dlgSkip.ShowDialog()
         End If
     End Sub
 
@@ -416,7 +416,7 @@ Partial Class MDIParent1
             Dim child As MainForm = EncoderState.Form03
             child.GetGlobalSettings()
             EncoderState.Text12 = child.lblTempF.Text
-            Dim result As DialogResult = My.Forms.AnalysisForm.ShowDialog()
+            Dim result As DialogResult = My.Forms.dlgSurface.ShowDialog()
         End If
     End Sub
 

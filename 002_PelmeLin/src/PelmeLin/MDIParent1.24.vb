@@ -2,13 +2,13 @@ Namespace PelmeLin
 Partial Public Class MDIParent1
     Inherits System.Windows.Forms.Form
 
-    Private Sub ShowWaterfallZoom(sender As System.Object, e As System.EventArgs) Handles ZoomToolStripMenuItem.Click
+    Private Sub ShowWaterfallZoom(sender As System.Object, e As System.EventArgs) Handles ZoomToolStripMenuItem.Click, btZoom.Click
 
         ' Each handler records the active child in Form03 first; the rest runs only when a
         ' MainForm is active, so with no child open nothing changes.
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
 
             ' The image is copied only while the waterfall is visible; otherwise the zoom view
             ' keeps whatever image it last had.
@@ -40,10 +40,10 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub RestoreWaterfallView(sender As System.Object, e As System.EventArgs)
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+    Private Sub RestoreWaterfallView(sender As System.Object, e As System.EventArgs) Handles btnPointInfo.Click, PointInfoToolStripMenuItem1.Click
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
             If child.picBscan_Zoom.Visible = True Then
                 child.picWattefall.Visible = True
                 child.picBscan_Zoom.Visible = False
@@ -65,32 +65,32 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub RunFftDialog(sender As System.Object, e As System.EventArgs) Handles FullToolStripMenuItem.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
-            App.EncoderState.Text12 = child.lblTempF.Text
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+            App.Globals.Text12 = child.lblTempF.Text
             App.SignalBuffers.StartSample = 1
-            App.SignalBuffers.EndSample = App.EncoderState.Int07
+            App.SignalBuffers.EndSample = App.Globals.Int07
             App.SignalBuffers.LowCutIndex = 1
             ' CShort throws OverflowException when Long08 is above 32767.
-            App.SignalBuffers.HighCutIndex = CShort(App.EncoderState.Long08)
+            App.SignalBuffers.HighCutIndex = CShort(App.Globals.Long08)
             child.GetFFT_Data()
-            Dim res As DialogResult = FftDialog.ShowDialog()
+            Dim res As DialogResult = dlgFFT.ShowDialog()
         End If
     End Sub
 
     Private Sub MarkChildActivated(sender As System.Object, e As System.EventArgs) Handles PartialToolStripMenuItem.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
         ' The flag is set even when the active child is not a MainForm.
         App.SignalBuffers.IsNormalized = True
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
 
         End If
     End Sub
 
     Private Sub ShowOptionsDialog2(sender As System.Object, e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        Dim res As DialogResult = OptionsDialog2.ShowDialog()
+        Dim res As DialogResult = TopFormat.ShowDialog()
     End Sub
 
     Private Sub ResetState(sender As System.Object, e As System.EventArgs) Handles StackToolStripMenuItem.Click
@@ -114,13 +114,13 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ClearToolFlag(sender As System.Object, e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip.ItemClicked
-        App.EncoderState.Flag31 = False
+        App.Globals.Flag31 = False
     End Sub
 
     Private Sub OpenSettingsDialog2(sender As System.Object, e As System.EventArgs) Handles tsCoordinats.Click
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
             child.GetGlobalSettings()
             ' CShort throws if the label text is not a number or is outside the Short range.
             App.AppSettings3.Range = CShort(child.lblUpD.Text)
@@ -129,7 +129,7 @@ Partial Public Class MDIParent1
             child.lblDistCalc.Text = "Z"
 
             App.AppSettings3.Description = child.lblOpenFile.Text
-            Dim res As DialogResult = ResultsPanel.ShowDialog()
+            Dim res As DialogResult = GPSPos.ShowDialog()
         End If
     End Sub
 

@@ -25,7 +25,7 @@ Partial Public Class MDIParent1
 
         Dim fs As FileStream = Nothing
         Dim DockingFile As String
-        DockingFile = EncoderState.Text44 & Resource.DOCKING_GEOMETRY_FILE_NAME
+        DockingFile = EncoderState.Text44 & StringTable.DecodeString(47451)
 
         EncoderState.Form03 = ActiveMdiChild
         _selectedGroupText = Nothing
@@ -60,10 +60,10 @@ Partial Public Class MDIParent1
 
                     ' The arrays are reset to one element, not zero. LineIndex = -1 is what marks
                     ' that no line is picked.
-                    HyperbolaState.velX1 = New Single(0) {}
-                    HyperbolaState.velX2 = New Single(0) {}
-                    HyperbolaState.velY1 = New Single(0) {}
-                    HyperbolaState.velY2 = New Single(0) {}
+                    HyperbolaState.pline_x1 = New Single(0) {}
+                    HyperbolaState.pline_x2 = New Single(0) {}
+                    HyperbolaState.pline_y1 = New Single(0) {}
+                    HyperbolaState.pline_y2 = New Single(0) {}
 
                     LeftDataGrid.Rows.Clear()
                     DataGrid.Rows.Clear()
@@ -84,8 +84,8 @@ Partial Public Class MDIParent1
                     End If
                     Call NoLayersNoHypView()
 
-                    My.Forms.ToolPanel.cmbUnits.Enabled = True
-                    My.Forms.ToolPanel.cmbMetrik.Enabled = True
+                    My.Forms.RulersSettings.cmbUnits.Enabled = True
+                    My.Forms.RulersSettings.cmbMetrik.Enabled = True
 
                     Exit Sub
                 ElseIf MyActiveForm.HypLabel.Text = String.Empty Then
@@ -151,10 +151,10 @@ Partial Public Class MDIParent1
             lstY1.Items.Clear()
             lstY2.Items.Clear()
 
-            HyperbolaState.velX1 = New Single(0) {}
-            HyperbolaState.velX2 = New Single(0) {}
-            HyperbolaState.velY1 = New Single(0) {}
-            HyperbolaState.velY2 = New Single(0) {}
+            HyperbolaState.pline_x1 = New Single(0) {}
+            HyperbolaState.pline_x2 = New Single(0) {}
+            HyperbolaState.pline_y1 = New Single(0) {}
+            HyperbolaState.pline_y2 = New Single(0) {}
 
             HyperbolaState.LineIndex = -1
 
@@ -359,19 +359,19 @@ Partial Public Class MDIParent1
             ' must already hold the new line's endpoints, one item per index from 0 to LineIndex.
             HyperbolaState.LineIndex = HyperbolaState.LineIndex + 1
             HyperbolaState.NextLineIndex = HyperbolaState.LineIndex
-            HyperbolaState.velX1 = New Single(HyperbolaState.LineIndex) {}
-            HyperbolaState.velX2 = New Single(HyperbolaState.LineIndex) {}
-            HyperbolaState.velY1 = New Single(HyperbolaState.LineIndex) {}
-            HyperbolaState.velY2 = New Single(HyperbolaState.LineIndex) {}
+            HyperbolaState.pline_x1 = New Single(HyperbolaState.LineIndex) {}
+            HyperbolaState.pline_x2 = New Single(HyperbolaState.LineIndex) {}
+            HyperbolaState.pline_y1 = New Single(HyperbolaState.LineIndex) {}
+            HyperbolaState.pline_y2 = New Single(HyperbolaState.LineIndex) {}
 
             For i = 0 To HyperbolaState.LineIndex
-                HyperbolaState.velX1(i) = CSng(X1ListBox.Items(i))
+                HyperbolaState.pline_x1(i) = CSng(X1ListBox.Items(i))
 
-                HyperbolaState.velY1(i) = CSng(lstY1.Items(i))
+                HyperbolaState.pline_y1(i) = CSng(lstY1.Items(i))
 
-                HyperbolaState.velX2(i) = CSng(lstX2.Items(i))
+                HyperbolaState.pline_x2(i) = CSng(lstX2.Items(i))
 
-                HyperbolaState.velY2(i) = CSng(lstY2.Items(i))
+                HyperbolaState.pline_y2(i) = CSng(lstY2.Items(i))
             Next i
 
             Dim dc As Double

@@ -12,8 +12,8 @@ Partial Public Class MDIParent1
         ' speeds and lists as they were before.
         If TypeOf (ActiveChild) Is MainForm Then
             Dim ActiveChild As MainForm = CType(EncoderState.ActiveChild, MainForm)
-            Y1 = ra_hep_Z(NextLineIndex)
-            Y2 = ra_hep_Y(NextLineIndex)
+            Y1 = HyperbolaState.pline_y1(NextLineIndex)
+            Y2 = HyperbolaState.pline_y2(NextLineIndex)
             Dim d_range, d_speedZ, d_speedY As Single
             d_speedZ = Y1 * ActiveChild.lblRange.Text / (ActiveChild.lblEnd.Text - ActiveChild.lblStart.Text)
             d_speedY = Y2 * ActiveChild.lblRange.Text / (ActiveChild.lblEnd.Text - ActiveChild.lblStart.Text)
@@ -30,8 +30,8 @@ Partial Public Class MDIParent1
                 v_hepY = d_speedZ / 2
             End If
 
-            X1 = ras_hep_Z(NextLineIndex)
-            X2 = ras_hep_Y(NextLineIndex)
+            X1 = HyperbolaState.pline_x1(NextLineIndex)
+            X2 = HyperbolaState.pline_x2(NextLineIndex)
             Dim temp_rdy As Single, tempR_rdyn As Double
             Dim DR As Single
             ' When t2 is not zero, this is X1 divided by the lblScMet scale.
@@ -65,13 +65,13 @@ Partial Public Class MDIParent1
             DcLimitList.Items(NextLineIndex) = Te
             ' ReDim drops the old arrays, and they are rebuilt from the lists. The lists must
             ' therefore hold at least LineIndex + 1 items.
-            ReDim n_speedL(LineIndex)
-            ReDim n_Dc(LineIndex)
+            ReDim HyperbolaState.LineSpeeds(LineIndex)
+            ReDim HyperbolaState.LineDc(LineIndex)
             For L As Short = 0 To LineIndex
-                n_speedL(L) = CSng(lstSpeedL.Items(L))
+                HyperbolaState.LineSpeeds(L) = CSng(lstSpeedL.Items(L))
             Next
             For K As Short = 0 To LineIndex
-                n_Dc(K) = CSng(DcLimitList.Items(K))
+                HyperbolaState.LineDc(K) = CSng(DcLimitList.Items(K))
             Next
             ActiveChild.PutLabel_Line()
             updateBoundaryback()
@@ -94,7 +94,7 @@ Partial Public Class MDIParent1
         PyList.Items(ActiveIndex) = PValue
 
 
-        hyp_trace(ActiveIndex) = CLng(lstHypTrace.Items(ActiveIndex))
+        HyperbolaState.HypTrace(ActiveIndex) = CLng(lstHypTrace.Items(ActiveIndex))
 
         hepval_A(ActiveIndex) = CSng(lsthepval_A.Items(ActiveIndex))
 
@@ -131,8 +131,8 @@ Partial Public Class MDIParent1
         DcList.Items(ActiveIndex) = Temp
 
 
-        speed_hep(ActiveIndex) = CSng(lstSpeed.Items(ActiveIndex))
-        dc_hep(ActiveIndex) = CSng(DcList.Items(ActiveIndex))
+        HyperbolaState.HypSpeeds(ActiveIndex) = CSng(lstSpeed.Items(ActiveIndex))
+        HyperbolaState.HypDc(ActiveIndex) = CSng(DcList.Items(ActiveIndex))
     End Sub
 
 
@@ -154,28 +154,28 @@ Partial Public Class MDIParent1
             PyList.Items(ActiveIndex) = PValue
 
             ' Short loop counters limit LastIndex to 32767.
-            ReDim hyp_trace(LastIndex)
-            For P As Short = 0 To LastIndex
-                hyp_trace(P) = CLng(lstHypTrace.Items(P))
+            ReDim HyperbolaState.HypTrace(HyperbolaState.LastIndex)
+            For P As Short = 0 To HyperbolaState.LastIndex
+                HyperbolaState.HypTrace(P) = CLng(lstHypTrace.Items(P))
             Next
-            ReDim hepval_A(LastIndex)
-            For S As Short = 0 To LastIndex
+            ReDim hepval_A(HyperbolaState.LastIndex)
+            For S As Short = 0 To HyperbolaState.LastIndex
                 hepval_A(S) = CSng(lsthepval_A.Items(S))
             Next
-            ReDim hepval_B(LastIndex)
-            For T As Short = 0 To LastIndex
+            ReDim hepval_B(HyperbolaState.LastIndex)
+            For T As Short = 0 To HyperbolaState.LastIndex
                 hepval_B(T) = CSng(lsthepval_B.Items(T))
             Next
-            ReDim a_hep(LastIndex)
-            For Z As Short = 0 To LastIndex
+            ReDim a_hep(HyperbolaState.LastIndex)
+            For Z As Short = 0 To HyperbolaState.LastIndex
                 a_hep(Z) = CSng(lsta_hep.Items(Z))
             Next
-            ReDim b_hep(LastIndex)
-            For Z As Short = 0 To LastIndex
+            ReDim b_hep(HyperbolaState.LastIndex)
+            For Z As Short = 0 To HyperbolaState.LastIndex
                 b_hep(Z) = CSng(BHepList.Items(Z))
             Next
-            ReDim P_y(LastIndex)
-            For Z As Short = 0 To LastIndex
+            ReDim P_y(HyperbolaState.LastIndex)
+            For Z As Short = 0 To HyperbolaState.LastIndex
                 P_y(Z) = CSng(PyList.Items(Z))
             Next
 
@@ -188,8 +188,8 @@ Partial Public Class MDIParent1
 
             ' T0List must be written before T0_hep is rebuilt from it.
             T0List.Items(ActiveIndex) = t0
-            ReDim T0_hep(LastIndex)
-            For Z As Short = 0 To LastIndex
+            ReDim T0_hep(HyperbolaState.LastIndex)
+            For Z As Short = 0 To HyperbolaState.LastIndex
                 T0_hep(Z) = CSng(T0List.Items(Z))
             Next
             Dim Temp As Single
@@ -204,13 +204,13 @@ Partial Public Class MDIParent1
             DcList.Items(ActiveIndex) = Temp
 
 
-            ReDim speed_hep(LastIndex)
-            ReDim dc_hep(LastIndex)
-            For Z As Short = 0 To LastIndex
-                speed_hep(Z) = CSng(lstSpeed.Items(Z))
+            ReDim HyperbolaState.HypSpeeds(HyperbolaState.LastIndex)
+            ReDim HyperbolaState.HypDc(HyperbolaState.LastIndex)
+            For Z As Short = 0 To HyperbolaState.LastIndex
+                HyperbolaState.HypSpeeds(Z) = CSng(lstSpeed.Items(Z))
             Next
-            For a As Short = 0 To LastIndex
-                dc_hep(a) = CSng(DcList.Items(a))
+            For a As Short = 0 To HyperbolaState.LastIndex
+                HyperbolaState.HypDc(a) = CSng(DcList.Items(a))
             Next
             ActiveChild.PutLabel()
         End If
@@ -239,7 +239,7 @@ FillCoff_arrayErr:
 
         ' 3.2808399 feet per metre, so 0.1 becomes about 0.328. The dielectric constant has no
         ' unit and is left alone.
-        If Mode = 2 Then Slope_Y = CSng(Slope_Y * 3.2808399)  'Converting to ft/ns
+        If Globals.Mode = 2 Then Slope_Y = CSng(Slope_Y * 3.2808399)  'Converting to ft/ns
 
         ddY = CSng(Format(Slope_Y, StringTable.DecodeString(54205)))
         r_dyn = CSng(Format(temp_cit, StringTable.DecodeString(18673)))
@@ -249,7 +249,7 @@ FillCoff_arrayErr:
         V_y = temp_cit * V_x
 
         CX = V_y
-        If Mode = 2 Then CX = CSng(V_y * 3.2808399)   'Converting to ft/ns
+        If Globals.Mode = 2 Then CX = CSng(V_y * 3.2808399)   'Converting to ft/ns
         CY = CSng(Format(CX, StringTable.DecodeString(18673)))
 
         DataGrid.Rows(ActiveIndex).Cells(DcColumn).Value = ddX

@@ -13,9 +13,9 @@ Partial Public Class MDIParent1
         If TypeOf Form03 Is MainForm Then
             With CType(Form03, MainForm)
                 Call .GetGlobalSettings()
-                .lblDistCalc.Text = gess(57) ' "0" 
+                .lblDistCalc.Text = StringTable.GetString2(57) ' "0" 
                 Text12 = .lblTempF.Text
-                SendForm.lblMinV.Text = .lblMinVal.Text
+                Normal.lblMinV.Text = .lblMinVal.Text
                 ' The label texts must parse as numbers, because CType throws here and this sub
                 ' has no error handler.
                 If CType(.lblMarkerAm.Text, Double) > 0 Then WasMarkerMade = True
@@ -23,7 +23,7 @@ Partial Public Class MDIParent1
                 ' The sub stops unless lblRecMarker or lblGPSAm is at least 2. This test reads
                 ' lblRecMarker, while the branches below read lblMarkerAm.
                 If CType(.lblRecMarker.Text, Double) < 2 And CType(.lblGPSAm.Text, Double) < 2 Then
-                    StatusText = gess(113) ' "Отсутствует ось АД"
+                    StatusMessages.StatusText = StringTable.GetString2(113) ' "Отсутствует ось АД"
                     Show2()
                     SelectedFolderDescription = Value2
                     MsgBox(SelectedFolderDescription)
@@ -33,83 +33,83 @@ Partial Public Class MDIParent1
                     ' The first and last marker values are set here. If the user later chooses
                     ' GPS, they are overwritten with the child's lblFirstM and lblLastM.
                     .GETFirstMarker_LastMarker()
-                    SendForm.lblLastM.Text = SampleEndTicks
-                    SendForm.lblFirstM.Text = SampleStartTicks
+                    Normal.lblLastM.Text = SampleEndTicks
+                    Normal.lblFirstM.Text = SampleStartTicks
                 End If
                 If WasGPSmake And WasMarkerMade Then
-                    StatusText = gess(114) ' "Имеются и GPS и профильные отметки"
+                    StatusMessages.StatusText = StringTable.GetString2(114) ' "Имеются и GPS и профильные отметки"
                     Show2()
                     PreviousMessage = Value2
-                    StatusText = gess(115)
+                    StatusMessages.StatusText = StringTable.GetString2(115)
                     Show2()
-                    LastMessage = Value2
+                    StatusMessages.LastMessage = Value2
                     ' Yes picks GPS markers and No picks profile markers. Each choice needs at
                     ' least 2 marks before SendForm opens.
-                    If MsgBox(PreviousMessage & "GPS " & LastMessage, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                    If MsgBox(PreviousMessage & "GPS " & StatusMessages.LastMessage, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         If CType(.lblGPSAm.Text, Double) < 2 Then
-                            StatusText = gess(116) ' "Слишком мало отметок"
+                            StatusMessages.StatusText = StringTable.GetString2(116) ' "Слишком мало отметок"
                             Show2()
                             SelectedFolderDescription = Value2
                             MsgBox(SelectedFolderDescription)
                             Exit Sub
                         End If
-                        StatusText = gess(19) ' "Вы выбрали"
+                        StatusMessages.StatusText = StringTable.GetString2(19) ' "Вы выбрали"
                         Show2()
                         SelectedFolderDescription = Value2
-                        SendForm.Label3.Text = SelectedFolderDescription
-                        SendForm.lblMarkAm.Text = .lblGPSAm.Text
-                        SendForm.lblLastM.Text = .lblLastM.Text
-                        SendForm.lblFirstM.Text = .lblFirstM.Text
+                        Normal.Label3.Text = SelectedFolderDescription
+                        Normal.lblMarkAm.Text = .lblGPSAm.Text
+                        Normal.lblLastM.Text = .lblLastM.Text
+                        Normal.lblFirstM.Text = .lblFirstM.Text
                     Else
                         If CType(.lblMarkerAm.Text, Double) < 2 Then
-                            StatusText = gess(116) ' "Слишком мало отметок"
+                            StatusMessages.StatusText = StringTable.GetString2(116) ' "Слишком мало отметок"
                             Show2()
                             SelectedFolderDescription = Value2
                             MsgBox(SelectedFolderDescription)
                             Exit Sub
                         Else
-                            StatusText = gess(117) ' "Вы выбрали повторяющиеся реперы"
+                            StatusMessages.StatusText = StringTable.GetString2(117) ' "Вы выбрали повторяющиеся реперы"
                             Show2()
                             SelectedFolderDescription = Value2
-                            SendForm.Label3.Text = SelectedFolderDescription
-                            SendForm.lblMarkAm.Text = .lblMarkerAm.Text
+                            Normal.Label3.Text = SelectedFolderDescription
+                            Normal.lblMarkAm.Text = .lblMarkerAm.Text
                         End If
                     End If
-                    Dim dialogResponse As DialogResult = SendForm.ShowDialog()
+                    Dim dialogResponse As DialogResult = Normal.ShowDialog()
                 ElseIf (WasGPSmake = True And WasMarkerMade = False) Then
                     If CType(.lblGPSAm.Text, Double) < 2 Then
-                        StatusText = gess(116) ' "Слишком мало отметок"
+                        StatusMessages.StatusText = StringTable.GetString2(116) ' "Слишком мало отметок"
                         Show2()
                         SelectedFolderDescription = Value2
                         MsgBox(SelectedFolderDescription)
                         Exit Sub
                     Else
-                        StatusText = gess(19) ' "Вы выбрали"
+                        StatusMessages.StatusText = StringTable.GetString2(19) ' "Вы выбрали"
                         Show2()
                         SelectedFolderDescription = Value2
-                        SendForm.Label3.Text = SelectedFolderDescription
-                        SendForm.lblMarkAm.Text = .lblGPSAm.Text
+                        Normal.Label3.Text = SelectedFolderDescription
+                        Normal.lblMarkAm.Text = .lblGPSAm.Text
                         ' Only the GPS-only path calls PutMarkersNorm.
                         Call .PutMarkersNorm()
 
                     End If
-                    SendForm.ShowDialog()
+                    Normal.ShowDialog()
 
                 ElseIf (WasGPSmake = False And WasMarkerMade = True) Then
                     If CType(.lblMarkerAm.Text, Double) < 2 Then
-                        StatusText = gess(116) ' "Слишком мало отметок"
+                        StatusMessages.StatusText = StringTable.GetString2(116) ' "Слишком мало отметок"
                         Show2()
                         SelectedFolderDescription = Value2
                         MsgBox(SelectedFolderDescription)
                         Exit Sub
                     Else
-                        StatusText = gess(117) ' "Вы выбрали повторяющиеся реперы"
+                        StatusMessages.StatusText = StringTable.GetString2(117) ' "Вы выбрали повторяющиеся реперы"
                         Show2()
                         SelectedFolderDescription = Value2
-                        SendForm.Label3.Text = SelectedFolderDescription
-                        SendForm.lblMarkAm.Text = .lblMarkerAm.Text
+                        Normal.Label3.Text = SelectedFolderDescription
+                        Normal.lblMarkAm.Text = .lblMarkerAm.Text
                     End If
-                    Dim dialogResponse As DialogResult = SendForm.ShowDialog()
+                    Dim dialogResponse As DialogResult = Normal.ShowDialog()
                 End If
             End With
         End If
@@ -127,9 +127,9 @@ Partial Public Class MDIParent1
                     Me.LeftDataGrid.Rows.Clear()
                     Me.DataGrid.Rows.Clear()
                     .DeleteLabels()
-                    .HypLabel.Text = gess(57)
-                    Member_F = False
-                    LastIndex = 0
+                    .HypLabel.Text = StringTable.GetString2(57)
+                    HyperbolaState.ShowHyperbolas = False
+                    HyperbolaState.LastIndex = 0
                     .picWattefall.Refresh()
                     ' The wiggle and zoom controls are turned on again on close.
                     Me.tbShowWiggle.Enabled = True
@@ -173,7 +173,7 @@ Partial Public Class MDIParent1
 
     Private Sub UpdateLinePoints()
         If Not EndsAreSelected Then Exit Sub
-        If RegimeAdjusted Then Exit Sub
+        If HyperbolaState.SettingAngle Then Exit Sub
 
         ' Any runtime error, such as label text that is not a number, jumps to err_ and leaves the
         ' sub with the arrays possibly half updated.
@@ -189,16 +189,16 @@ Partial Public Class MDIParent1
                 Dim zzz1 As Single = .lblEnd.Text
                 ' Point 2 is the pivot and keeps its place; only point 1 is moved below. The x of
                 ' point 2 is read from cyy1.
-                Dim xxx1_old As Single = (cxx1(NextLineIndex) - LPU) * .picWattefall.Width / .lblScansBscan.Text
-                Dim xxx2_old As Single = (cyy1(NextLineIndex) - LPU) * .picWattefall.Width / .lblScansBscan.Text
+                Dim xxx1_old As Single = (HyperbolaState.pline_x1(NextLineIndex) - LPU) * .picWattefall.Width / .lblScansBscan.Text
+                Dim xxx2_old As Single = (HyperbolaState.pline_x2(NextLineIndex) - LPU) * .picWattefall.Width / .lblScansBscan.Text
                 ' Time to pixel is time * picture height / (lblEnd - lblStart), e.g. 20 * 600 / 60
                 ' = 200 px.
-                Dim yyy1_old As Single = cTimeP1(NextLineIndex) * .picWattefall.Height / (zzz1 - zzz0)
-                Dim yyy2_old As Single = cTimeP2(NextLineIndex) * .picWattefall.Height / (zzz1 - zzz0)
+                Dim yyy1_old As Single = HyperbolaState.pline_y1(NextLineIndex) * .picWattefall.Height / (zzz1 - zzz0)
+                Dim yyy2_old As Single = HyperbolaState.pline_y2(NextLineIndex) * .picWattefall.Height / (zzz1 - zzz0)
                 ' Begin: Only Deltaangle
                 angle = 180 - utAngle.Value
-                yyy1_old = yyy2_old - Hyp * Math.Sin(angle * Pok)
-                xxx1_old = Hyp * Math.Cos(angle * Pok) + xxx2_old
+                yyy1_old = yyy2_old - HyperbolaState.ZoomX1Label * Math.Sin(angle * (Math.PI / 180))
+                xxx1_old = HyperbolaState.ZoomX1Label * Math.Cos(angle * (Math.PI / 180)) + xxx2_old
 
                 ' These clamps keep x between 1 and Width - 2 and y at least 1. There is no upper
                 ' limit on y.
@@ -207,17 +207,17 @@ Partial Public Class MDIParent1
                 If yyy1_old <= 0 Then yyy1_old = 1
                 ' This converts back to scan and time units, so the arrays always hold data units
                 ' and never pixels.
-                cxx1(NextLineIndex) = CType(xxx1_old * .lblScansBscan.Text / .picWattefall.Width + LPU, Single)
-                cTimeP1(NextLineIndex) = yyy1_old * (zzz1 - zzz0) / .picWattefall.Height
+                HyperbolaState.pline_x1(NextLineIndex) = CType(xxx1_old * .lblScansBscan.Text / .picWattefall.Width + LPU, Single)
+                HyperbolaState.pline_y1(NextLineIndex) = yyy1_old * (zzz1 - zzz0) / .picWattefall.Height
                 ' End: Only DeltaAngle
                 .picWattefall.Refresh()
                 ' Assigning through Items.Item replaces an entry, so each list must already hold
                 ' NextLineIndex + 1 items.
                 For i As Short = 0 To NextLineIndex
-                    X1ListBox.Items.Item(i) = cxx1(CType(i, Int16))
-                    lstY1.Items.Item(i) = cTimeP1(CType(i, Int16))
-                    lstX2.Items.Item(i) = cyy1(CType(i, Int16))
-                    lstY2.Items.Item(i) = cTimeP2(CType(i, Int16))
+                    X1ListBox.Items.Item(i) = HyperbolaState.pline_x1(CType(i, Int16))
+                    lstY1.Items.Item(i) = HyperbolaState.pline_y1(CType(i, Int16))
+                    lstX2.Items.Item(i) = HyperbolaState.pline_x2(CType(i, Int16))
+                    lstY2.Items.Item(i) = HyperbolaState.pline_y2(CType(i, Int16))
                 Next
                 ' This runs only after the arrays and the list boxes agree.
                 RecalculateLine()
@@ -236,20 +236,20 @@ err_:
 
     Private Sub OnVelocityGroupChanging(ByVal sender As System.Object, ByVal e As UltraWinExplorerBar.CancelableGroupEventArgs)
         Dim fs As System.IO.FileStream
-        Dim strDtFileName As String = Text44 & gess(239)  ' "\intpdata.int"
+        Dim strDtFileName As String = Text44 & StringTable.GetString2(239)  ' "\intpdata.int"
 
         Form03 = ActiveMdiChild
         If TypeOf Form03 Is MainForm Then
             With CType(Form03, MainForm)
-                If Member_F Then
+                If HyperbolaState.ShowHyperbolas Then
                     ' Member_F is turned off for the first refresh, so the labels are cleared. It
                     ' is turned back on for the second refresh.
-                    Member_F = False
-                    .HypLabel.Text = gess(57)
+                    HyperbolaState.ShowHyperbolas = False
+                    .HypLabel.Text = StringTable.GetString2(57)
                     .picWattefall.Refresh()
                     .DeleteLabels()
-                    Member_F = True
-                    .HypLabel.Text = gess(58)
+                    HyperbolaState.ShowHyperbolas = True
+                    .HypLabel.Text = StringTable.GetString2(58)
                     .picWattefall.Refresh()
                     Dim rid As Integer = 0
                     For rid = 0 To Velocity.Groups.Count - 1
@@ -264,8 +264,8 @@ err_:
                         HyperbolaCount = lsthepval_A.Items.Count
                         ' LastIndex becomes -1 when the list is empty, and then no label is
                         ' placed.
-                        LastIndex = HyperbolaCount - 1
-                        If LastIndex + 1 > 0 Then .PutLabel()
+                        HyperbolaState.LastIndex = HyperbolaCount - 1
+                        If HyperbolaState.LastIndex + 1 > 0 Then .PutLabel()
                     End If
                     If CurrentMode = 1 Then
                         ' LineIndex becomes -1 when the list is empty, and then no line label is
@@ -290,7 +290,7 @@ err_:
                 .GetGlobalSettings()
                 .lblDistCalc.Text = "0"
                 ' Loop is a keyword, so the form name is bracketed.
-                Dim res As DialogResult = [Loop].ShowDialog()
+                Dim res As DialogResult = LocalPeaks.ShowDialog()
             End With
         End If
 
@@ -307,7 +307,7 @@ err_:
                 Factor08 = CType(.lblDconst.Text, Single)
                 .lblDistCalc.Text = "0"
                 Text12 = .lblTempF.Text
-                Dim res As DialogResult = Macro.ShowDialog()
+                Dim res As DialogResult = Migration.ShowDialog()
                 ' This copy lets closing the tool pane in mode 2 restore lblTempF.
                 Label1.Text = .lblTempF.Text
             End With
@@ -322,11 +322,11 @@ err_:
         ShowAnalysisDialog()
     End Sub
 
-    Private Sub OnThirdMenuClick(sender As Object, e As EventArgs) Handles JoinToolStripMenuItem.Click
-        ShowSettingsDialog()
+    Private Sub OnThirdMenuClick(sender As Object, e As EventArgs) Handles JoinToolStripMenuItem.Click, btnStitch.Click
+        ShowSettingsDialog(sender, e)
     End Sub
 
-    Private Sub OnFourthMenuClick(sender As Object, e As EventArgs) Handles CutToolStripMenuItem.Click
+    Private Sub OnFourthMenuClick(sender As Object, e As EventArgs) Handles CutToolStripMenuItem.Click, btnCut.Click
         ActivateCutMode()
     End Sub
 

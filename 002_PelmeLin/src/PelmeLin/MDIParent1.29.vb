@@ -14,7 +14,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnSecondToolClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReverseToolStripMenuItem.Click
+    Private Sub OnSecondToolClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReverseToolStripMenuItem.Click, btnReverseFile.Click
 
         ShowLoadingDialog()
 
@@ -137,12 +137,13 @@ Partial Public Class MDIParent1
 
 
         tmRec.Enabled = False
+        RunFlags.Macro_Params = False
 
         lblRec.Visible = False
         tbStopMacro.Visible = False
 
         ' The recording indicators are hidden before the modal macro dialog opens.
-        Dim result As DialogResult = My.Forms.Macro_F.ShowDialog()
+        Dim result As DialogResult = My.Forms.dlgSaveMacro.ShowDialog()
 
     End Sub
 
@@ -169,7 +170,7 @@ Partial Public Class MDIParent1
         End If
 
         ' The dialog opens even when the active child is not a MainForm.
-        Dim result As DialogResult = My.Forms.ProgressHost.ShowDialog()
+        Dim result As DialogResult = My.Forms.dlgOpenMacro.ShowDialog()
 
     End Sub
 

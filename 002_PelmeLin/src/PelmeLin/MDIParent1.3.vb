@@ -12,13 +12,13 @@ Partial Public Class MDIParent1
     Private Sub OpenSelectedFile()
         TextBox1.Text = ""
         App.SampleFileConverter.TextFlag = 0
-        App.EncoderState.Text21 = ""
-        App.EncoderState.Text12 = ""
-        App.EncoderState.Text23 = ""
-        App.EncoderState.Flag05 = False
-        App.EncoderState.Flag19 = True
-        App.EncoderState.Text43 = My.Computer.FileSystem.GetName(App.EncoderState.Text54)
-        Dim extF As String = System.IO.Path.GetExtension(App.EncoderState.Text54)
+        App.Globals.Text21 = ""
+        App.Globals.Text12 = ""
+        App.Globals.Text23 = ""
+        App.Globals.Flag05 = False
+        App.Globals.Flag19 = True
+        App.Globals.Text43 = My.Computer.FileSystem.GetName(App.Globals.Text54)
+        Dim extF As String = System.IO.Path.GetExtension(App.Globals.Text54)
         ' Pending messages run before the long load, so the cleared text box repaints.
         Application.DoEvents()
         Cursor = Cursors.WaitCursor
@@ -26,50 +26,50 @@ Partial Public Class MDIParent1
         MenuStrip.Enabled = False
         ToolStrip.Enabled = False
         ToolStrip2.Enabled = False
-        App.EncoderState.Flag20 = False
-        App.EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
-        App.EncoderState.Text23 = App.EncoderState.Text54
-        App.EncoderState.Text22 = App.EncoderState.Text23
+        App.Globals.Flag20 = False
+        App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
+        App.Globals.Text23 = App.Globals.Text54
+        App.Globals.Text22 = App.Globals.Text23
         App.BinaryDataLoader.Depth = 0
-        Dim fi As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.EncoderState.Text23)
+        Dim fi As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.Text23)
         ' A read-only file is copied so the readers work on a writable copy. Text22 is the path
         ' they use: the original (set above) or the copy.
         If fi.IsReadOnly = True Then
             ' Overwrite is True, so a copy left from an earlier open is replaced.
-            App.EncoderState.Text21 = App.EncoderState.Text45 & App.StringTable.DecodeString(47591)
+            App.Globals.Text21 = App.Globals.Text45 & App.StringTable.DecodeString(47591)
             Try
-                IO.File.Copy(App.EncoderState.Text23, App.EncoderState.Text21, True)
+                IO.File.Copy(App.Globals.Text23, App.Globals.Text21, True)
             Catch ex As Exception
             End Try
-            Dim fit As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.EncoderState.Text21)
+            Dim fit As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.Text21)
             ' File.Copy carries the source's read-only attribute over to the copy, so it is
             ' cleared here.
             fit.IsReadOnly = False
-            App.EncoderState.Text22 = App.EncoderState.Text21
+            App.Globals.Text22 = App.Globals.Text21
         End If
         App.DataConverter._isBusy = False
         ' The extension is compared in lower case, so its case in the file name does not matter.
         ' GetExtension includes the leading dot. Each branch raises one format flag, clears the
         ' others and sets Int05 to that format's number.
         If LCase(extF) = App.StringTable.DecodeString(11735) Then
-            App.EncoderState.Flag07 = True
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 0
+            App.Globals.Flag07 = True
+            App.Globals.Flag08 = False
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 0
             App.BinaryDataLoader.LoadSampleFile()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11744) Then
             ' This format is refused when Int01 is 1 or 32, or when the app is read-only. The
             ' cursor and controls are restored before Exit Sub because the normal restore only
             ' runs at the end.
-            If App.EncoderState.Int01 = 1 Or App.EncoderState.Int01 = 32 Then
+            If App.Globals.Int01 = 1 Or App.Globals.Int01 = 32 Then
                 MsgBox(App.StringTable.DecodeString(47606))
                 Cursor = Cursors.Default
                 MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
@@ -81,155 +81,155 @@ Partial Public Class MDIParent1
                 MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
                 Exit Sub
             End If
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = True
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 0
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = True
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 0
             App.DataConverter.LoadHeader()
             ' _isBusy is True only after this format's header is loaded. It was reset to False
             ' above for every other format.
             App.DataConverter._isBusy = True
         End If
         If LCase(extF) = App.StringTable.DecodeString(11753) Then
-            App.EncoderState.Flag09 = True
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 1
+            App.Globals.Flag09 = True
+            App.Globals.Flag10 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 1
             App.SampleFileConverter.RunConversion()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11762) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = True
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 2
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = True
+            App.Globals.Flag08 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 2
             App.CalibrationData.Initialize()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11771) Or LCase(extF) = App.StringTable.DecodeString(11780) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = True
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 3
-            App.EncoderState.Flag15 = False
+            App.Globals.Flag09 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = True
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 3
+            App.Globals.Flag15 = False
             App.SpectrumFileReader.Initialize()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11791) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = True
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 4
+            App.Globals.Flag09 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = True
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 4
         End If
         If LCase(extF) = App.StringTable.DecodeString(11800) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = True
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 5
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = True
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 5
             App.BinaryConverter.Convert()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11809) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = True
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 6
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = True
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 6
             App.DataLoader.LoadDataFile()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11816) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = True
-            App.EncoderState.Flag16 = False
-            App.EncoderState.Int05 = 12
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = True
+            App.Globals.Flag16 = False
+            App.Globals.Int05 = 12
             App.TrackFileProcessor.Execute()
         End If
         If LCase(extF) = App.StringTable.DecodeString(15991) Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag16 = True
-            App.EncoderState.Int05 = 13
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag16 = True
+            App.Globals.Int05 = 13
             App.ReportDataLoader.LoadReportData()
         End If
         ' The child window opens only if Flag19 is still True and Short04 is 1. The temporary copy
         ' is deleted only on this path. Text21 is empty when no copy was made, so Kill is skipped.
-        If App.EncoderState.Flag19 = True Then
-            If App.EncoderState.Short04 = 1 Then
-                App.EncoderState.Form01 = New MainForm
-                App.EncoderState.Form01.MdiParent = Me
-                App.EncoderState.Form01.Text = My.Computer.FileSystem.GetName(App.EncoderState.Text23)
-                App.EncoderState.Form01.Show()
-                If App.EncoderState.Text21 <> "" Then
-                    Kill(App.EncoderState.Text21)
+        If App.Globals.Flag19 = True Then
+            If App.Globals.Short04 = 1 Then
+                App.Globals.Form01 = New MainForm
+                App.Globals.Form01.MdiParent = Me
+                App.Globals.Form01.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
+                App.Globals.Form01.Show()
+                If App.Globals.Text21 <> "" Then
+                    Kill(App.Globals.Text21)
                 End If
                 MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
             End If
         End If
         ' Flag19 was set True at the start, so it is False here only if the reader cleared it.
         ' Flag20 then records that.
-        If Not App.EncoderState.Flag19 = True Then
-            App.EncoderState.Flag20 = True
+        If Not App.Globals.Flag19 = True Then
+            App.Globals.Flag20 = True
             MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
         End If
         ' Every path that reaches the end restores the menus, toolbars and cursor.
@@ -243,10 +243,10 @@ Partial Public Class MDIParent1
     ''' </summary>
     Public Sub FileAssociation()
         On Error GoTo L0
-        App.EncoderState.Text07 = Replace(Command(), App.StringTable.DecodeString(47766), Nothing)
-        If App.EncoderState.Text07 <> Nothing Then
+        App.Globals.Text07 = Replace(Command(), App.StringTable.DecodeString(47766), Nothing)
+        If App.Globals.Text07 <> Nothing Then
             ' Dir returns nothing for a missing file, so only an existing path is opened.
-            If Dir(App.EncoderState.Text07, vbNormal) <> Nothing Then
+            If Dir(App.Globals.Text07, vbNormal) <> Nothing Then
                 OpenfileNow()
                 Me.WindowState = FormWindowState.Maximized
             End If

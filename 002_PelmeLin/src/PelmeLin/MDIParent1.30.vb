@@ -117,11 +117,11 @@ Partial Public Class MDIParent1
 
     Private Sub ReloadDataClick(ByVal eventSender As System.Object,
                                 ByVal eventArgs As System.EventArgs) _
-        Handles PDFToolStripMenuItem.Click
+        Handles PDFToolStripMenuItem.Click, ToolStripButton4.Click
         PrepareReport()
     End Sub
 
-    Private Sub OpenToolbarClick(sender As Object, e As EventArgs) Handles tbScD.Click
+    Private Sub OpenToolbarClick(sender As Object, e As EventArgs) Handles ScanDisplayButton.Click
         OpenDataFile()
     End Sub
 

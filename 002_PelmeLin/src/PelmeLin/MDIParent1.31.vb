@@ -373,6 +373,7 @@ error_Renamed:
             utAngle.Value = HyperbolaState.Angle
 
             frm.SelectLabelsLine()
+            EndsAreSelected = True
 
             HyperbolaState.SettingAngle = False
             txtM.Focus()

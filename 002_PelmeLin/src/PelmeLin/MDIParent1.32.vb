@@ -23,7 +23,7 @@ Partial Public Class MDIParent1
         If TypeOf (ActiveChild) Is MainForm Then
             Dim ActiveChildX As MainForm = ActiveChild
             ActiveChildX.lblTempF.Text = Label1.Text
-            DataFilePath = ActiveChildX.lblTempF.Text
+            Globals.DataFilePath = ActiveChildX.lblTempF.Text
             CurrentMode = 2
             SpeedTrackBar.MinValue = 1
             SpeedTrackBar.MaxValue = 3000
@@ -67,28 +67,28 @@ Partial Public Class MDIParent1
         Dim StringX1 As String = txtSpeed.Text
         Dim StrA1, SVT1 As String
         If (IsNumeric(StringX1) = False) Then
-            StatusText = My.Resources.str0756
+            StatusMessages.StatusText = My.Resources.str0756
             Call Show2()
             MsgBox(Value2, MsgBoxStyle.Critical, My.Resources.str0754)
             txtSpeed.Text = ""
             txtSpeed.Focus()
             Exit Sub
         ElseIf txtSpeed.Text = "" Or Val(txtSpeed.Text) < 0 Then
-            StatusText = My.Resources.str0756
+            StatusMessages.StatusText = My.Resources.str0756
             Call Show2()
             txtSpeed.Focus()
             MsgBox(Value2, MsgBoxStyle.Critical, My.Resources.str0754)
             Exit Sub
             ' #################################################################################################
         ElseIf (IsNumeric(txtGain.Text) = False) Then
-            StatusText = My.Resources.str0756
+            StatusMessages.StatusText = My.Resources.str0756
             Call Show2()
             MsgBox(Value2, MsgBoxStyle.Critical, My.Resources.str0754)
             txtGain.Text = ""
             txtGain.Focus()
             Exit Sub
         ElseIf txtGain.Text = "" Then
-            StatusText = My.Resources.str0756
+            StatusMessages.StatusText = My.Resources.str0756
             Call Show2()
             txtGain.Focus()
             MsgBox(Value2, MsgBoxStyle.Critical, My.Resources.str0754)
@@ -170,7 +170,7 @@ Partial Public Class MDIParent1
         If (Velocity.ActiveGroup.Key = 2) Then
             ' This inverts the scale formula used at Button5 with TraceCount as the scale. For
             ' example, Wavelength 100 and TraceCount 4 give 100 / 2 * 1e-9 = 5E-8.
-            Dim SN As Double = Wavelength / (TraceCount ^ 0.5) * 0.000000001
+            Dim SN As Double = Wavelength / (Globals.TraceCount ^ 0.5) * 0.000000001
             txtSpeed.Text = Format(SN, "0.0000000E+0")
             Dim StrFl As String
             Dim StrFl1 As String
@@ -216,7 +216,7 @@ Partial Public Class MDIParent1
 
         If TypeOf (ActiveChild) Is MainForm Then
             Dim ActiveChildX As MainForm = ActiveChild
-            bMovel = False
+            HyperbolaState.ShowHyperbolas = False
             ' bMovel is false for the first repaint and true for the second. The label deletions
             ' run between the two repaints.
             ActiveChildX.HypLabel.Text = Chr(2) & Chr(4) & Chr(6) & Chr(8) & Chr(10)
@@ -224,7 +224,7 @@ Partial Public Class MDIParent1
 
             ActiveChildX.DeleteLabels()
             ActiveChildX.DeleteLabelsLine()
-            bMovel = True
+            HyperbolaState.ShowHyperbolas = True
             ActiveChildX.HypLabel.Text = Chr(2) & Chr(4) & Chr(6) & Chr(8) & Chr(10)
             ActiveChildX.picWattefall.Refresh()
 
@@ -245,9 +245,9 @@ Partial Public Class MDIParent1
                 ' LastIndex is the count minus one, so an empty list gives -1 and no label is
                 ' placed.
                 HyperbolaCount = lsthepval_A.Items.Count
-                LastIndex = HyperbolaCount - 1
+                HyperbolaState.LastIndex = HyperbolaCount - 1
 
-                If LastIndex + 1 > 0 Then
+                If HyperbolaState.LastIndex + 1 > 0 Then
                     ActiveChildX.PutLabel()
                 End If
 
@@ -289,8 +289,8 @@ Partial Public Class MDIParent1
                 DataGrid.Rows.Clear()
                 ActiveChildX.DeleteLabels()
                 ActiveChildX.HypLabel.Text = Chr(2) & Chr(4) & Chr(6) & Chr(8) & Chr(10)
-                bMovel = False
-                LastIndex = 0
+                HyperbolaState.ShowHyperbolas = False
+                HyperbolaState.LastIndex = 0
                 ActiveChildX.picWattefall.Refresh()
                 tbShowWiggle.Enabled = True
                 WiggleTraceToolStripMenuItem.Enabled = True
@@ -317,13 +317,13 @@ Partial Public Class MDIParent1
     Private Sub ConfirmOrShowDialog()
 
         ' While bMovel is true, only the status message is shown and the dialog is not opened.
-        If bMovel = True Then
-            StatusText = 50001
+        If HyperbolaState.ShowHyperbolas = True Then
+            StatusMessages.StatusText = 50001
             Call Show2()
             SelectedFolderDescription = Value2
             MsgBox(SelectedFolderDescription)
         Else
-            My.Forms.ScanViewHost.ShowDialog()
+            My.Forms.dlgBath.ShowDialog()
         End If
     End Sub
     '#################################################################

@@ -55,31 +55,31 @@ Partial Public Class MDIParent1
     ''' On Close with a MainForm active, this either resets the layer data (Short52 = 0) or closes a
     ''' pane (Short52 = 2), and then re-enables the processing tools.
     ''' </summary>
-    Private Sub OnToolPaneButtonClicked2(ByVal eventSender As System.Object, ByVal eventArgs As Infragistics.Win.UltraWinDock.PaneButtonEventArgs)
+    Private Sub OnToolPaneButtonClicked2(ByVal eventSender As System.Object, ByVal eventArgs As Infragistics.Win.UltraWinDock.PaneButtonEventArgs) Handles ToolB.AfterPaneButtonClick
         Dim IniFile As System.IO.FileStream = Nothing
         Dim sIniFile As String
-        sIniFile = App.EncoderState.Text44 & App.StringTable.DecodeString(47451)
+        sIniFile = App.Globals.Text44 & App.StringTable.DecodeString(47451)
 
         ' Only the pane's Close button is handled; every other pane button leaves the window
         ' unchanged.
         If eventArgs.Button = Infragistics.Win.UltraWinDock.PaneButton.Close Then
             Me.ToolB.Visible = False
 
-            If TypeOf (App.EncoderState.Form03) Is MainForm Then
+            If TypeOf (App.Globals.Form03) Is MainForm Then
                 Dim I As Short
                 Dim ACT1 As MainForm
 
-                ACT1 = CType(App.EncoderState.Form03, MainForm)
+                ACT1 = CType(App.Globals.Form03, MainForm)
 
                 ' With Short52 = 0 this branch ends in Exit Sub, so the shared re-enable block
                 ' after End If runs only for other values of Short52, including 2.
-                If App.EncoderState.Short52 = 0 Then
+                If App.Globals.Short52 = 0 Then
                     Me.LeftDataGrid.Rows.Clear()
                     Me.DataGrid.Rows.Clear()
                     ACT1.DeleteLabels()
                     ACT1.HypLabel.Text = App.StringTable.DecodeString(12172)
 
-                    App.HyperbolaState.bVelocity = False
+                    App.HyperbolaState.bInHyperbolaMode = False
                     App.HyperbolaState.LastIndex = 0
                     ACT1.picWattefall.Refresh()
 
@@ -116,9 +116,9 @@ Partial Public Class MDIParent1
                     FormatToolStripMenuItem.Enabled = True
                     ZoomToolStripMenuItem.Enabled = True
                     EditMenu.Enabled = True
-                    My.Forms.ToolPanel.cmbUnits.Enabled = True
-                    My.Forms.ToolPanel.cmbMetrik.Enabled = True
-                    App.EncoderState.Flag33 = True
+                    My.Forms.RulersSettings.cmbUnits.Enabled = True
+                    My.Forms.RulersSettings.cmbMetrik.Enabled = True
+                    App.Globals.Flag33 = True
                     ACT1.picWattefall.Refresh()
 
                     If App.TextSettings.ShowGrid = True Then
@@ -135,7 +135,7 @@ Partial Public Class MDIParent1
                             ' layout.
                             Me.ToolB.ControlPanes(TreeView).Text = App.StatusMessages.Value2
                             Dim PN As New Infragistics.Win.UltraWinDock.DockableControlPane
-                            If App.HyperbolaState.bVelocity = False Then
+                            If App.HyperbolaState.bInHyperbolaMode = False Then
                                 ' With no velocity data, the first pane of the first dock area is
                                 ' closed. The cast and indexes assume the loaded layout has at
                                 ' least one dock area with a control pane in it.
@@ -154,7 +154,7 @@ Partial Public Class MDIParent1
                     txtM.Focus()
                     Exit Sub
 
-                ElseIf App.EncoderState.Short52 = 2 Then
+                ElseIf App.Globals.Short52 = 2 Then
                     App.TextSettings.ShowGrid = False
                     Dim PN As New Infragistics.Win.UltraWinDock.DockableControlPane
                     ' Short52 = 2 closes the first pane of the second dock area and turns ShowGrid
@@ -183,9 +183,9 @@ Partial Public Class MDIParent1
                 FormatToolStripMenuItem.Enabled = True
                 ZoomToolStripMenuItem.Enabled = True
                 EditMenu.Enabled = True
-                My.Forms.ToolPanel.cmbUnits.Enabled = True
-                My.Forms.ToolPanel.cmbMetrik.Enabled = True
-                App.EncoderState.Flag33 = True
+                My.Forms.RulersSettings.cmbUnits.Enabled = True
+                My.Forms.RulersSettings.cmbMetrik.Enabled = True
+                App.Globals.Flag33 = True
                 txtM.Focus()
             End If
         End If
@@ -194,14 +194,14 @@ Partial Public Class MDIParent1
     Private Sub OnShowSettingsDialog(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         ' Form03 is overwritten with the active MDI child on every call. With no child, or a child
         ' of another type, TypeOf is False and nothing else happens.
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
 
-        If TypeOf (App.EncoderState.Form03) Is MainForm Then
+        If TypeOf (App.Globals.Form03) Is MainForm Then
             ' DonTDraw runs before the modal dialog opens.
             DonTDraw()
             Dim acTive1 As MainForm
-            acTive1 = CType(App.EncoderState.Form03, MainForm)
-            Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.SettingsDialog.ShowDialog()
+            acTive1 = CType(App.Globals.Form03, MainForm)
+            Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.LayerSettings.ShowDialog()
             txtM.Focus()
 
         End If
@@ -209,10 +209,10 @@ Partial Public Class MDIParent1
 
     Private Sub OnPickColor(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHColor.Click
 
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
 
-        If TypeOf (App.EncoderState.Form03) Is MainForm Then
-            Dim ACT1 As MainForm = CType(App.EncoderState.Form03, MainForm)
+        If TypeOf (App.Globals.Form03) Is MainForm Then
+            Dim ACT1 As MainForm = CType(App.Globals.Form03, MainForm)
             DonTDraw()
 
             ' Cancelling the dialog leaves the stored colour, the button and the profile
@@ -306,13 +306,13 @@ Partial Public Class MDIParent1
 
     Private Sub OnShowProfileSelected(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
 
-        If TypeOf (App.EncoderState.Form03) Is MainForm Then
+        If TypeOf (App.Globals.Form03) Is MainForm Then
             Dim ACT1 As MainForm
-            ACT1 = CType(App.EncoderState.Form03, MainForm)
+            ACT1 = CType(App.Globals.Form03, MainForm)
 
-            App.EncoderState.Flag33 = True
+            App.Globals.Flag33 = True
             ShowProfileT.Checked = True
             OnlyLayersT.Checked = False
             SplitWindowT.Checked = False
@@ -349,14 +349,14 @@ Partial Public Class MDIParent1
 
     Private Sub OnOnlyLayersSelected(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        App.EncoderState.Form03 = Me.ActiveMdiChild
+        App.Globals.Form03 = Me.ActiveMdiChild
 
-        If TypeOf (App.EncoderState.Form03) Is MainForm Then
+        If TypeOf (App.Globals.Form03) Is MainForm Then
             Dim ACT1 As MainForm
 
-            ACT1 = CType(App.EncoderState.Form03, MainForm)
+            ACT1 = CType(App.Globals.Form03, MainForm)
             ' Unlike the profile and split views, layer-only clears Flag33.
-            App.EncoderState.Flag33 = False
+            App.Globals.Flag33 = False
             ShowProfileT.Checked = False
             OnlyLayersT.Checked = True
             SplitWindowT.Checked = False
@@ -405,12 +405,12 @@ Partial Public Class MDIParent1
         SplitWindowT.Checked = True
         ' Runs before the active child is checked, so it also happens when no MainForm is active.
         ShowOnlyBscan()
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        App.EncoderState.Flag33 = True
+        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.Flag33 = True
 
-        If TypeOf (App.EncoderState.Form03) Is MainForm Then
+        If TypeOf (App.Globals.Form03) Is MainForm Then
             Dim ACT1 As MainForm
-            ACT1 = CType(App.EncoderState.Form03, MainForm)
+            ACT1 = CType(App.Globals.Form03, MainForm)
             ACT1.ResizeMe()
             ACT1.SplitContainer1.Refresh()
             ACT1.Pal_Ruller.Visible = False
@@ -441,8 +441,8 @@ Partial Public Class MDIParent1
 
     Private Sub OnShowMainDialog(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MacroToolStripMenuItem.Click
 
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.ProgressHost.ShowDialog()
+        App.Globals.Form03 = Me.ActiveMdiChild
+        Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.dlgOpenMacro.ShowDialog()
 
     End Sub
 
@@ -454,7 +454,7 @@ Partial Public Class MDIParent1
         sI = App.StringTable.DecodeString(54626)
         Dim IniFile As System.IO.FileStream = Nothing
         Dim sIniFile As String
-        sIniFile = App.EncoderState.Text44 & App.StringTable.DecodeString(47451)
+        sIniFile = App.Globals.Text44 & App.StringTable.DecodeString(47451)
         OFiles.InitialDirectory = App.TextSettings.DisplayTitle
 
         OFiles.Filter = App.StringTable.DecodeString(54643)
@@ -483,7 +483,7 @@ Partial Public Class MDIParent1
                 ToolB.ControlPanes(TreeView).Text = App.StatusMessages.Value2
                 Dim PN As New Infragistics.Win.UltraWinDock.DockableControlPane
 
-                If App.HyperbolaState.bVelocity = False Then
+                If App.HyperbolaState.bInHyperbolaMode = False Then
                     PN = CType(ToolB.DockAreas(0).Panes(0), Infragistics.Win.UltraWinDock.DockableControlPane)
                     PN.Closed = True
                 Else

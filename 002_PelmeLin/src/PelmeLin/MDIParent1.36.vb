@@ -355,9 +355,9 @@ Partial Public Class MDIParent1
             Dim node As New DockableControlPane
 
 
-            ' Unless HyperbolaState.Encrypted is True, the first pane of the first dock area is
+            ' Unless HyperbolaState.bInHyperbolaMode is True, the first pane of the first dock area is
             ' closed after loading.
-            If HyperbolaState.Encrypted <> True Then
+            If HyperbolaState.bInHyperbolaMode <> True Then
                 node = ToolB.DockAreas(0).Panes(0)
                 node.Closed = True
 

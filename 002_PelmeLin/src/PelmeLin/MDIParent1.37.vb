@@ -57,7 +57,7 @@ Partial Public Class MDIParent1
             ' anything.
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(SaveDialog.FileName)
+                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -117,7 +117,7 @@ err:
             ' directory rather than the data folder.
             If System.IO.File.Exists(_selectedFileName) = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(SaveDialog.FileName)
+                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DataFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -196,7 +196,7 @@ err:
             treeFiles.Refresh()
 
             ' This importer records the name in EncoderState.Text64 and opens no viewer.
-            App.EncoderState.Text64 = _selectedFileName
+            App.Globals.Text64 = _selectedFileName
         End If
     End Sub
 
@@ -222,7 +222,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(SaveDialog.FileName)
+                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -279,7 +279,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(SaveDialog.FileName)
+                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.SubFolder + "\" + _selectedFileName)
                 Else
 
                     Me.Cursor = Cursors.Default
@@ -331,7 +331,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(SaveDialog.FileName)
+                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True

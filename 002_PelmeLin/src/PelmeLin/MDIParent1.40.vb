@@ -46,11 +46,11 @@ Partial Public Class MDIParent1
             OpenPdfDocument()
         End If
         If App.TextSettings.DisplayLabelX = App.StatusMessages.ProjectFolder Then
-            App.EncoderState.Text63 = App.TextSettings.DisplayLabelY
+            App.Globals.Text63 = App.TextSettings.DisplayLabelY
             LaunchProjectFile()
         End If
         If App.TextSettings.DisplayLabelX = App.StatusMessages.ExternalFolder Then
-            App.EncoderState.Text64 = App.TextSettings.DisplayLabelY
+            App.Globals.Text64 = App.TextSettings.DisplayLabelY
             ' The program is looked for under Program Files first. If it is not there, the same
             ' relative path is tried under a folder read from an environment variable.
             App.AppSettings2.DefaultPath = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
@@ -155,16 +155,16 @@ Partial Public Class MDIParent1
 
         If LCase(fexte) = App.StringTable.DecodeString(54449) Or LCase(fexte) = App.StringTable.DecodeString(54476) Or LCase(fexte) = App.StringTable.DecodeString(54485) Or LCase(fexte) = App.StringTable.DecodeString(54467) Or LCase(fexte) = App.StringTable.DecodeString(54458) Then
             ' This value reaches the image window only through its Tag.
-            App.EncoderState.Int33 = 1
+            App.Globals.Int33 = 1
 
             ' Form01 is overwritten on each open, so it refers only to the most recently opened
             ' image window.
-            App.EncoderState.Form01 = New ShowImage
-            App.EncoderState.Form01.MdiParent = Me
-            App.EncoderState.Form01.Tag = App.EncoderState.Int33
-            App.EncoderState.Form01.Text = App.TextSettings.DisplayFontName
+            App.Globals.Form01 = New ShowImage
+            App.Globals.Form01.MdiParent = Me
+            App.Globals.Form01.Tag = App.Globals.Int33
+            App.Globals.Form01.Text = App.TextSettings.DisplayFontName
 
-            App.EncoderState.Form01.Show()
+            App.Globals.Form01.Show()
         End If
 
     End Sub

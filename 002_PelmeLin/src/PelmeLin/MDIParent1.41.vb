@@ -39,7 +39,7 @@ Partial Public Class MDIParent1
         Dim sag As Single = 0.0#
         Dim sah, sai, SAMC As Single
 
-        SAMC = App.EncoderState.Factor05 / App.EncoderState.Long08
+        SAMC = App.Globals.Factor05 / App.Globals.Long08
 
         Dim mSW As StreamWriter
         ' AppendText creates the file if it is missing and otherwise adds after its current
@@ -69,12 +69,12 @@ Partial Public Class MDIParent1
         thks2 = App.StatusMessages.Value2
         ' Short12 values 0 and 1 pick one unit suffix, and 2 and 3 pick the other. Any other value
         ' leaves the suffix empty in every header.
-        If App.EncoderState.Short12 = 0 Or App.EncoderState.Short12 = 1 Then Ftxtout = App.StringTable.DecodeString(55207)
-        If App.EncoderState.Short12 = 2 Or App.EncoderState.Short12 = 3 Then Ftxtout = App.StringTable.DecodeString(55210)
+        If App.Globals.Short12 = 0 Or App.Globals.Short12 = 1 Then Ftxtout = App.StringTable.DecodeString(55207)
+        If App.Globals.Short12 = 2 Or App.Globals.Short12 = 3 Then Ftxtout = App.StringTable.DecodeString(55210)
 
 
-        ss2 = App.RuntimeOptions.Levels(App.EncoderState.Short77)
-        If App.EncoderState.Flag03 = False Then
+        ss2 = App.RuntimeOptions.Levels(App.Globals.Short77)
+        If App.Globals.Flag03 = False Then
             If ss2.Contains(App.StringTable.DecodeString(4852)) Then
                 ss1 = ss2.Replace(App.StringTable.DecodeString(4852), App.StringTable.DecodeString(6080))
                 ss2 = ss1
@@ -82,13 +82,13 @@ Partial Public Class MDIParent1
         End If
         ' Levels is stored back as a number. The separator replacement above is done on the text
         ' first, so that CSng can parse it under the current culture when Flag03 is False.
-        App.RuntimeOptions.Levels(App.EncoderState.Short77) = CSng(ss2)
+        App.RuntimeOptions.Levels(App.Globals.Short77) = CSng(ss2)
 
-        If App.EncoderState.Short76 = App.EncoderState.Short77 Then
-            If Not App.EncoderState.Short77 = -1 Then
-                ttext = App.RuntimeOptions.Names(App.EncoderState.Short77)
+        If App.Globals.Short76 = App.Globals.Short77 Then
+            If Not App.Globals.Short77 = -1 Then
+                ttext = App.RuntimeOptions.Names(App.Globals.Short77)
                 mSW.WriteLine(ttext)
-                ttext = App.StringTable.DecodeString(3010) & App.RuntimeOptions.Levels(App.EncoderState.Short77) & Ftxtout & App.StringTable.DecodeString(55223)
+                ttext = App.StringTable.DecodeString(3010) & App.RuntimeOptions.Levels(App.Globals.Short77) & Ftxtout & App.StringTable.DecodeString(55223)
                 mSW.WriteLine(ttext)
             Else
                 ttext = App.StringTable.DecodeString(55230)
@@ -105,125 +105,125 @@ Partial Public Class MDIParent1
             ' 90 (three), 91 (two). With Int30 = 0 each column is 3 spaces plus 15 padded
             ' characters. With Int30 = 1 columns are joined by the delimiter with none in front of
             ' the first. Any other Int30 value omits the column.
-            If App.EncoderState.Short92 = 1 Then
+            If App.Globals.Short92 = 1 Then
                 V = App.StringTable.DecodeString(55283)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     ' In VB, Nothing compares equal to "", so the first column starts the line
                     ' without a leading delimiter.
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.EncoderState.Short93 = 1 Then
+            If App.Globals.Short93 = 1 Then
                 V = App.StringTable.DecodeString(55300) & Ftxtout
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.EncoderState.Short83 = 1 Then
+            If App.Globals.Short83 = 1 Then
                 V = App.StringTable.DecodeString(55319)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short84 = 1 Then
+            If App.Globals.Short84 = 1 Then
                 V = App.StringTable.DecodeString(55340)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short85 = 1 Then
+            If App.Globals.Short85 = 1 Then
                 V = thks & App.StringTable.DecodeString(3773) & Ftxtout
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short86 = 1 Then
+            If App.Globals.Short86 = 1 Then
                 V = thks2 & App.StringTable.DecodeString(3773) & Ftxtout
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short88 = 1 Then
+            If App.Globals.Short88 = 1 Then
                 V = App.StringTable.DecodeString(55361)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short90 = 1 Then
+            If App.Globals.Short90 = 1 Then
                 V = App.StringTable.DecodeString(55390)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55407)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55426)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
-            If App.EncoderState.Short91 = 1 Then
+            If App.Globals.Short91 = 1 Then
                 V = App.StringTable.DecodeString(55443)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55456)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -232,35 +232,35 @@ Partial Public Class MDIParent1
 
         ' Factor09 is the divisor for trace depth below. It is refreshed only when the active MDI
         ' child is a MainForm and otherwise keeps its previous value.
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim nf As MainForm
-            nf = DirectCast(App.EncoderState.Form03, MainForm)
-            App.EncoderState.Factor09 = nf.lblScMet.Text
+            nf = DirectCast(App.Globals.Form03, MainForm)
+            App.Globals.Factor09 = nf.lblScMet.Text
         End If
 
         Dim sw, f, do1, dd, V0, dg As Single
-        sw = ((App.HyperbolaState.Wavelength * 1.0E-9) / App.RuntimeOptions.Levels(App.EncoderState.Short77)) ^ 2
+        sw = ((App.HyperbolaState.Wavelength * 1.0E-9) / App.RuntimeOptions.Levels(App.Globals.Short77)) ^ 2
         ' The squared term goes through a square root, so f = 0.15 * |Level| / (Wavelength * 1e-9)
         ' and is never negative. For example, Wavelength 2 and Level 1 give sw = 4e-18 and f = 0.3
         ' / (2 * 2e-9) = 7.5e7.
         f = 0.3 / (2 * sw ^ 0.5)
         'For Test Only:
-        V0 = ((App.HyperbolaState.Wavelength * 1.0E-9) / App.RuntimeOptions.Levels(App.EncoderState.Short77)) ^ 2
+        V0 = ((App.HyperbolaState.Wavelength * 1.0E-9) / App.RuntimeOptions.Levels(App.Globals.Short77)) ^ 2
         dd = 0.3 / (2 * (V0) ^ 0.5)
-        My.Forms.ButtonPanel.pb.Maximum = App.EncoderState.Int07
-        My.Forms.ButtonPanel.pb.Minimum = 0
-        My.Forms.ButtonPanel.pb.Value = 0
+        My.Forms.CustomReport.ProgressBar.Maximum = App.Globals.Int07
+        My.Forms.CustomReport.ProgressBar.Minimum = 0
+        My.Forms.CustomReport.ProgressBar.Value = 0
         ' VWD_1 and Rates are indexed by trace number i, not by row counter, so every i visited by
         ' the loop must lie in 0 to Int07. The ReDim also clears any rates left from an earlier
         ' report.
-        ReDim VWD_1(App.EncoderState.Int07)
-        ReDim App.RuntimeOptions.Rates(App.EncoderState.Int07)
+        ReDim VWD_1(App.Globals.Int07)
+        ReDim App.RuntimeOptions.Rates(App.Globals.Int07)
 
         ' Decay is the step between traces. A zero step never ends the loop, and a step with the
         ' wrong sign for the two margins runs no iterations.
         For i = App.TextSettings.TextMarginLeft To App.TextSettings.TextMarginTop Step App.RuntimeOptions.Decay
-            My.Forms.ButtonPanel.pb.Value = i
+            My.Forms.CustomReport.ProgressBar.Value = i
             S = Nothing
             ttext = Nothing
             ctr = ctr + 1
@@ -274,40 +274,40 @@ Partial Public Class MDIParent1
             ReDim Preserve DP(ctr)
             ReDim Preserve VPGF(ctr)
             RTM(ctr) = i
-            If App.EncoderState.Short92 = 1 Then
+            If App.Globals.Short92 = 1 Then
                 V = CStr(i)
-                If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             ' Depth is the trace index divided by the scale read from the MainForm label.
-            do1 = i / App.EncoderState.Factor09
+            do1 = i / App.Globals.Factor09
             V = Format(do1, App.StringTable.DecodeString(55272))
             ' Storing the parsed formatted text keeps the saved depth equal to the printed one,
             ' rounding included. Rates, VWD_1, MUU, MUW and MU follow the same rule.
             DP(ctr) = CSng(V)
-            If App.EncoderState.Short93 = 1 Then
-                If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short93 = 1 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.EncoderState.Short83 = 1 Then
-                If Not App.EncoderState.Short77 = -1 Then
-                    V = App.RuntimeOptions.Grid(App.EncoderState.Short77, i)
-                    If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short83 = 1 Then
+                If Not App.Globals.Short77 = -1 Then
+                    V = App.RuntimeOptions.Grid(App.Globals.Short77, i)
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -316,24 +316,24 @@ Partial Public Class MDIParent1
             V = App.StringTable.DecodeString(29280)
             ' Volumes(i) keeps the scaled value for the summary pass, whether or not the row is
             ' written.
-            do1 = App.RuntimeOptions.Matrix(App.EncoderState.Short77, i) * SAMC
+            do1 = App.RuntimeOptions.Matrix(App.Globals.Short77, i) * SAMC
             App.RuntimeOptions.Volumes(i) = do1
             V = Format(do1, App.StringTable.DecodeString(55469))
 
             ' Both the placeholder string and an exact zero flag this trace so that its row is
             ' skipped. The flag is reset after each trace.
             If V = App.StringTable.DecodeString(29280) Or do1 = 0.0 Then DISCHARGE_his = True
-            If App.EncoderState.Short84 = 1 Then
-                If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short84 = 1 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
             V = App.StringTable.DecodeString(29280)
-            do1 = f * (App.RuntimeOptions.Matrix(App.EncoderState.Short77, i) * SAMC)
+            do1 = f * (App.RuntimeOptions.Matrix(App.Globals.Short77, i) * SAMC)
             ' Only a positive rate is formatted and stored. Otherwise V keeps the placeholder
             ' string, which sets DISCHARGE, and Rates(i) stays 0 from the ReDim at the top.
             If do1 > 0.0 Then
@@ -341,12 +341,12 @@ Partial Public Class MDIParent1
                 App.RuntimeOptions.Rates(i) = CSng(V)
             End If
             If V = App.StringTable.DecodeString(29280) Then DISCHARGE = True
-            If App.EncoderState.Short85 = 1 Then
-                If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short85 = 1 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -366,28 +366,28 @@ Partial Public Class MDIParent1
                 V = Format(dg, App.StringTable.DecodeString(55272))
                 VWD_1(i) = CSng(V)
             End If
-            If App.EncoderState.Short86 = 1 Then
-                If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short86 = 1 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
             If Not App.RuntimeOptions.Gain < 0 Then
                 do1 = App.RuntimeOptions.Volumes(i) - App.RuntimeOptions.Curve(i)
             Else
-                do1 = App.RuntimeOptions.Volumes(App.EncoderState.Short77)
+                do1 = App.RuntimeOptions.Volumes(App.Globals.Short77)
             End If
             V = Format(do1, App.StringTable.DecodeString(55469))
 
-            If App.EncoderState.Short88 = 1 Then
-                If App.EncoderState.Int30 = 0 Then
+            If App.Globals.Short88 = 1 Then
+                If App.Globals.Int30 = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.EncoderState.Int30 = 1 Then
+                If App.Globals.Int30 = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -399,12 +399,12 @@ Partial Public Class MDIParent1
                 Dim do2 As Double = App.RuntimeOptions.Xs(i)
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUU(ctr) = CDbl(V)
-                If App.EncoderState.Short90 = 1 Then
-                    If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Short90 = 1 Then
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -412,12 +412,12 @@ Partial Public Class MDIParent1
                 do2 = App.RuntimeOptions.Ys(i)
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUW(ctr) = CDbl(V)
-                If App.EncoderState.Short90 = 1 Then
-                    If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Short90 = 1 Then
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -425,39 +425,39 @@ Partial Public Class MDIParent1
                 do2 = App.RuntimeOptions.Zs(i)
                 V = Format(do2, App.StringTable.DecodeString(55507))
                 MU(ctr) = CDbl(V)
-                If App.EncoderState.Short90 = 1 Then
-                    If App.EncoderState.Int30 = 0 Then
+                If App.Globals.Short90 = 1 Then
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(17908) & V
                     End If
                 End If
             End If
-            If App.EncoderState.Short91 = 1 Then
+            If App.Globals.Short91 = 1 Then
                 If App.AppSettings3.IsReady = True Then
                     V = App.StringTable.DecodeString(29280)
                     Dim do2D As Double = App.AppSettings3.BaseValues(i)
                     VWD(ctr) = do2D
 
                     V = do2D.ToString
-                    If App.EncoderState.Int30 = 0 Then
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                     V = App.StringTable.DecodeString(29280)
                     Dim DFD As Double = App.AppSettings3.OffsetValues(i)
                     VPGF(ctr) = DFD
                     V = DFD.ToString
-                    If App.EncoderState.Int30 = 0 Then
+                    If App.Globals.Int30 = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.EncoderState.Int30 = 1 Then
+                    If App.Globals.Int30 = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -469,7 +469,7 @@ Partial Public Class MDIParent1
             ' advances for them.
             If DISCHARGE Or DISCHARGE_his Then
             Else
-                If App.EncoderState.Short76 = App.EncoderState.Short77 Then
+                If App.Globals.Short76 = App.Globals.Short77 Then
                     ttext = S & App.StringTable.DecodeString(6616)
                     mSW.WriteLine(ttext)
                 End If
@@ -480,7 +480,7 @@ Partial Public Class MDIParent1
 
         ' act, acv and acg collect the sums of the positive values. K, mist, annu, stsl, kgam and
         ' mgam record the trace index of each extreme.
-        If App.EncoderState.Short89 = 1 Then
+        If App.Globals.Short89 = 1 Then
             sao = 0.0
             sap = 3200.0
             saf = 0.0
@@ -534,9 +534,9 @@ Partial Public Class MDIParent1
 
         ' Summary blocks appear in the order volume (84), difference (86), rate (85), each needing
         ' both Short89 and its own column flag.
-        If App.EncoderState.Short76 = App.EncoderState.Short77 Then
-            If App.EncoderState.Short89 = 1 Then
-                If App.EncoderState.Short84 = 1 Then
+        If App.Globals.Short76 = App.Globals.Short77 Then
+            If App.Globals.Short89 = 1 Then
+                If App.Globals.Short84 = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(55530)
                     ttext = V & App.StringTable.DecodeString(6616)
@@ -567,7 +567,7 @@ Partial Public Class MDIParent1
                     ttext = S & App.StringTable.DecodeString(6616)
                     mSW.WriteLine(ttext)
                 End If
-                If App.EncoderState.Short86 = 1 Then
+                If App.Globals.Short86 = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(55584)
                     ttext = V & App.StringTable.DecodeString(6616)
@@ -595,7 +595,7 @@ Partial Public Class MDIParent1
                     ttext = S & App.StringTable.DecodeString(6616)
                     mSW.WriteLine(ttext)
                 End If
-                If App.EncoderState.Short85 = 1 Then
+                If App.Globals.Short85 = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(13446)
                     ttext = V & App.StringTable.DecodeString(6616)
@@ -629,8 +629,8 @@ Partial Public Class MDIParent1
         Dim xi As Boolean = False
         ' xi is True only when the selected level is listed in Shorts01, and that decides between
         ' showing the report and deleting it.
-        For i = 0 To UBound(App.EncoderState.Shorts01)
-            If App.EncoderState.Short77 = App.EncoderState.Shorts01(i) Then
+        For i = 0 To UBound(App.Globals.Shorts01)
+            If App.Globals.Short77 = App.Globals.Shorts01(i) Then
                 xi = True
                 Exit For
             End If
@@ -641,7 +641,7 @@ Partial Public Class MDIParent1
         mSW.Close()
 
 
-        If App.EncoderState.Short76 = App.EncoderState.Short77 Then
+        If App.Globals.Short76 = App.Globals.Short77 Then
             If xi = True Then
                 ' Shell returns without waiting for the viewer. When Short76 differs from Short77,
                 ' the file is neither shown nor deleted.
@@ -650,7 +650,7 @@ Partial Public Class MDIParent1
                 Kill(App.RuntimeOptions.Header)
             End If
         End If
-        My.Forms.ButtonPanel.pb.Visible = False
+        My.Forms.CustomReport.ProgressBar.Visible = False
     End Sub
 
 End Class

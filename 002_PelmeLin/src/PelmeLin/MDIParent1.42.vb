@@ -83,9 +83,9 @@ Partial Public Class MDIParent1
 
         ' pb.Value is set to each sample index, so the indices are expected to lie within
         ' 0..Int07.
-        My.Forms.ButtonPanel.pb.Maximum = EncoderState.Int07
-        My.Forms.ButtonPanel.pb.Minimum = 0
-        My.Forms.ButtonPanel.pb.Value = 0
+        My.Forms.CustomReport.ProgressBar.Maximum = EncoderState.Int07
+        My.Forms.CustomReport.ProgressBar.Minimum = 0
+        My.Forms.CustomReport.ProgressBar.Value = 0
 
         ' Prov and Rates are indexed by the sample index i. The ReDim Preserve arrays are indexed
         ' by NumTau, the position counted from the first sample.
@@ -94,7 +94,7 @@ Partial Public Class MDIParent1
         Dim bbVR As Boolean
 
         For i = TextSettings.TextMarginLeft To TextSettings.TextMarginTop - 1
-            My.Forms.ButtonPanel.pb.Value = i
+            My.Forms.CustomReport.ProgressBar.Value = i
             ' Lets the progress bar repaint while the loop runs.
             System.Windows.Forms.Application.DoEvents()
             ' NumTau starts at -1, so the first sample lands at position 0.

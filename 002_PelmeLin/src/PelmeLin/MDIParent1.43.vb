@@ -9,18 +9,18 @@ Namespace PelmeLin
             ' leaves the arrays partly rewritten.
             On Error Resume Next
             Dim StreamRead1 As Integer = FreeFile()
-            FileOpen(StreamRead1, App.EncoderState.Text12, OpenMode.Binary)
+            FileOpen(StreamRead1, App.Globals.Text12, OpenMode.Binary)
             ' ReDim without Preserve clears the contents. All four arrays get Int07 + 1 zeroed
             ' entries, so they share one upper bound.
-            ReDim App.AppSettings2.Weights(App.EncoderState.Int07)
-            ReDim App.AppSettings2.Prices(App.EncoderState.Int07)
-            ReDim App.AppSettings2.Thresholds(App.EncoderState.Int07)
-            ReDim App.AppSettings2.Ratios(App.EncoderState.Int07)
+            ReDim App.AppSettings2.Weights(App.Globals.Int07)
+            ReDim App.AppSettings2.Prices(App.Globals.Int07)
+            ReDim App.AppSettings2.Thresholds(App.Globals.Int07)
+            ReDim App.AppSettings2.Ratios(App.Globals.Int07)
             Dim j, Cpt2 As Long
             Dim Cmp2 As Double
             Dim EndValue2 As Double = 0
             Dim EndValue3 As Double = 0
-            Dim NbrPixels As Short = CShort(App.EncoderState.Long08 + 4)
+            Dim NbrPixels As Short = CShort(App.Globals.Long08 + 4)
             Dim Data(NbrPixels) As Single
             Dim CmptV1 As Long = 0
             Dim CmptV2 As Long = 0
@@ -289,21 +289,21 @@ Namespace PelmeLin
                 ' Any error, including a slider value outside 1 to 3000, ends the handler
                 ' silently.
                 On Error GoTo L0
-                App.EncoderState.Form03 = Me.ActiveMdiChild
-                If TypeOf App.EncoderState.Form03 Is MainForm Then
+                App.Globals.Form03 = Me.ActiveMdiChild
+                If TypeOf App.Globals.Form03 Is MainForm Then
                     Dim c As MainForm
                     Dim s As String
                     Dim x As String
-                    c = CType(App.EncoderState.Form03, MainForm)
+                    c = CType(App.Globals.Form03, MainForm)
                     c.lblTempF.Text = Label1.Text
-                    App.EncoderState.Text12 = c.lblTempF.Text
+                    App.Globals.Text12 = c.lblTempF.Text
                     App.HyperbolaState.CurrentMode = 2
                     SpeedTrackBar.MinValue = 1
                     ' A speed of x maps to slider position x × 10000. For example, 0.29 maps to
                     ' 2900, and anything above 0.3 is held at 3000.
                     SpeedTrackBar.MaxValue = 3000
                     Dim s1 As Single
-                    If App.EncoderState.Flag03 = False Then
+                    If App.Globals.Flag03 = False Then
                         s = txtSpeed.Text
                         If s.Contains(App.StringTable.DecodeString(4852)) Then
                             x = s.Replace(App.StringTable.DecodeString(4852), App.StringTable.DecodeString(6080))
@@ -312,7 +312,7 @@ Namespace PelmeLin
                             SpeedTrackBar.Value = s1
                         End If
                     End If
-                    If App.EncoderState.Flag03 = True Then
+                    If App.Globals.Flag03 = True Then
                         s1 = CDbl(txtSpeed.Text) * 10000
                         If s1 > SpeedTrackBar.MaxValue Then s1 = SpeedTrackBar.MaxValue
                         SpeedTrackBar.Value = s1
@@ -347,11 +347,11 @@ L0:
         End Sub
 
         Private Sub PickLineColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLineColor.Click
-            App.EncoderState.Form03 = Me.ActiveMdiChild
+            App.Globals.Form03 = Me.ActiveMdiChild
             ' Acts only when the active MDI child is a MainForm.
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
+            If TypeOf App.Globals.Form03 Is MainForm Then
                 Dim c As MainForm
-                c = CType(App.EncoderState.Form03, MainForm)
+                c = CType(App.Globals.Form03, MainForm)
                 DonTDraw()
                 If ColorSelector.ShowDialog() = DialogResult.OK Then
                     App.HyperbolaState.LineRed = ColorSelector.Color.R
@@ -373,7 +373,7 @@ L0:
             Dim c As DialogResult
             ' Modal on the My.Forms default instance. Closing a dialog shown this way does not
             ' dispose it, so its field values persist between openings.
-            c = My.Forms.Create3DProjectDialog.ShowDialog()
+            c = My.Forms.For3DDir.ShowDialog()
         End Sub
     End Class
 End Namespace

@@ -45,7 +45,7 @@ Partial Public Class MDIParent1
             Doc = New FileStream(s, FileMode.Open, FileAccess.Read)
             Me.ToolB.LoadFromXML(DirectCast(Doc, Stream))
 
-            StatusText = DecodeString(43160)
+            StatusMessages.StatusText = DecodeString(43160)
             Show2()
             Me.ToolB.ControlPanes.Item(Me.TreeView).Text = Value2
             If EnvePage Then
@@ -66,11 +66,11 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnFirstCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnFirstCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FiltersToolStripMenuItem.Click
         ShowProgressDialog()
     End Sub
 
-    Private Sub OnActiveChildCheck(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBGR.Click
+    Private Sub OnActiveChildCheck(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BgrButton.Click, BackgroundToolStripMenuItem.Click
         Form03 = Me.ActiveMdiChild
         If TypeOf Form03 Is MainForm Then
             Dim Frm As MainForm = DirectCast(Form03, MainForm)
@@ -78,19 +78,19 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OnCommandTwoClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGain.Click
+    Private Sub OnCommandTwoClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGain.Click, GaineToolStripMenuItem.Click
         RefreshChildStatus()
     End Sub
 
-    Private Sub OnCommandThreeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSM.Click
+    Private Sub OnCommandThreeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSM.Click, DewowToolStripMenuItem.Click
         RunFastFftDialog()
     End Sub
 
-    Private Sub OnCommandFourClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnsubDC.Click
+    Private Sub OnCommandFourClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubDcButton.Click, DCToolStripMenuItem.Click
         ShowReportDialog()
     End Sub
 
-    Private Sub OnChildSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbSurface.Click
+    Private Sub OnChildSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbSurface.Click, SurfaceToolStripMenuItem.Click
         Form03 = Me.ActiveMdiChild
         GetSurface()
     End Sub
@@ -129,7 +129,7 @@ Partial Public Class MDIParent1
     Private Sub OnShowDialogClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbMacro.Click
         Form03 = Me.ActiveMdiChild
         Dim ival As DialogResult
-        ival = ProgressHost.ShowDialog()
+        ival = dlgOpenMacro.ShowDialog()
     End Sub
 
     Private Sub OnCommandElevenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbStopMacro.Click
@@ -148,7 +148,7 @@ Partial Public Class MDIParent1
             Long08 = CLng(Frm.lblSampl.Text)
             Text12 = Frm.lblTempF.Text
             Factor05 = CSng(Frm.lblRange.Text)
-            Form01 = frmParReadSpl
+            Form01 = New TestCh
             Form01.MdiParent = Me
             Form01.Show()
         End If
@@ -259,11 +259,11 @@ EndIt:
             Dim Frm As MainForm = DirectCast(Form03, MainForm)
             Frm.GetGlobalSettings()
             Dim ival As DialogResult
-            ival = ExitController.ShowDialog()
+            ival = Envelope.ShowDialog()
         End If
     End Sub
 
-    Private Sub OnSettingsMenuClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsEnvelope.Click
+    Private Sub OnSettingsMenuClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsEnvelope.Click, EnvelopeToolStripMenuItem.Click
         OnSettingsDialogClick()
     End Sub
     ''' <summary>

@@ -165,8 +165,8 @@ Partial Public Class MDIParent1
                 For i = 3 To EncoderState.Long08 - 1
                     SignalBuffers.InputSamples(i) = bufy(i)
                 Next
-                MyFFT = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FFTMag, ImagData, ArrayPtr)
-                Call EoFFTNative.ComputeBins(MyFFT, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+                MyFFT = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FFTMag, ImagData, ArrayPtr)
+                Call EoFFTNative.EoFFT(MyFFT, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
                 'Now Start Averaging all the MaxFFT len's for each cntr value
                 For i = 1 To SignalBuffers.WindowType / 2
                     ' Each bin's magnitude is the length of the pair (InputSamples, OutputReal),

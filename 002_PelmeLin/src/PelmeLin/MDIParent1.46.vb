@@ -97,7 +97,7 @@ Partial Public Class MDIParent1
         ' Nothing also compares equal to "" here. The report opens only when there is comment
         ' text.
         If App.TextSettings.DisplayComment <> "" Then
-            Dim MyResult As DialogResult = My.Forms.ReportForm2.ShowDialog()
+            Dim MyResult As DialogResult = My.Forms.CustomReport.ShowDialog()
         End If
 
     End Sub
@@ -106,25 +106,25 @@ Partial Public Class MDIParent1
         ' after GetGlobalSettings or a label read has failed.
         On Error Resume Next
 
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         ' With no active child, Form03 is Nothing and fails this test. The dialog opens only when
         ' the active child is a MainForm.
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            With CType(App.EncoderState.Form03, MainForm)
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            With CType(App.Globals.Form03, MainForm)
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)
-                App.EncoderState.Text12 = .lblTempF.Text
+                App.Globals.Text12 = .lblTempF.Text
                 .GetGlobalSettings()
                 ' IsReady changes only when the label matches one of these two strings. Any other
                 ' text leaves its previous value in place.
                 If .lblUSEGPS.Text = App.StringTable.DecodeString(12172) Then App.AppSettings3.IsReady = False
                 If .lblUSEGPS.Text = App.StringTable.DecodeString(9950) Then App.AppSettings3.IsReady = True
-                My.Forms.SettingsForm.ShowDialog()
+                My.Forms.TopC.ShowDialog()
             End With
         End If
     End Sub
 
     Private Sub SettingsMenu_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tbTopogCorr.Click
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         ShowChildSettingsDialog()
     End Sub
 
@@ -133,25 +133,25 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub FftToolbar_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ResamplingToolStripMenuItem.Click
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         RunFftAndShowSamples()
     End Sub
 
     Private Sub RunFftAndShowSamples()
-        App.EncoderState.Form03 = ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            With CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            With CType(App.Globals.Form03, MainForm)
                 ' The child is prepared with the same three steps, in the same order, as in
                 ' ShowChildSettingsDialog.
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)
-                App.EncoderState.Text12 = .lblTempF.Text
+                App.Globals.Text12 = .lblTempF.Text
                 .GetGlobalSettings()
                 .DoFastFFT()
                 ' This path has no error handler. A PFrLabel text that isn't a number throws out
                 ' of the click handler, and Reporter never opens.
-                App.EncoderState.Factor03 = CSng(.PFrLabel.Text)
-                My.Forms.Reporter.lblSp_Samples.Text = CStr(App.EncoderState.Long08)
-                My.Forms.Reporter.ShowDialog()
+                App.Globals.Factor03 = CSng(.PFrLabel.Text)
+                My.Forms.Resampling.lblSp_Samples.Text = CStr(App.Globals.Long08)
+                My.Forms.Resampling.ShowDialog()
             End With
         End If
     End Sub
@@ -164,7 +164,7 @@ Partial Public Class MDIParent1
     Private Sub DockPaneButtonClicking(ByVal eventSender As System.Object, ByVal eventArgs As Infragistics.Win.UltraWinDock.CancelablePaneButtonEventArgs)
         ' With no active pane, reading .Key fails on Nothing. A key that isn't a whole number
         ' within Short range makes CShort throw.
-        App.EncoderState.Short52 = CShort(CType(ToolB.ActivePane, KeyedSubObjectBase).Key)
+        App.Globals.Short52 = CShort(CType(ToolB.ActivePane, KeyedSubObjectBase).Key)
     End Sub
 
     Private Sub PlaceholderClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

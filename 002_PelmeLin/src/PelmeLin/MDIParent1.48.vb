@@ -26,7 +26,7 @@ Partial Public Class MDIParent1
             ' opens.
             PlotSettings.LastDrawTicks = CLng(frm.lblRecMarker.Text)
             PlotSettings.StartTicks = CLng(frm.lblRecMarkerUser.Text)
-            Dim result As DialogResult = My.Forms.MarkerManager.ShowDialog()
+            Dim result As DialogResult = My.Forms.MarkersTools.ShowDialog()
         End If
     End Sub
 

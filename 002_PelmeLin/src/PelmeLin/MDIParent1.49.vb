@@ -28,13 +28,13 @@ Partial Public Class MDIParent1
         End If
         ' Only the active MDI child is affected. When there is none, or it is not a MainForm,
         ' nothing below runs, but DisactLayers and DoneHyperbola above have already taken effect.
-        App.EncoderState.Form03 = ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
             ' With ToolMode 7 and TabStop -1 the handler stops before the width is touched, so the
             ' width, menu and button keep their old state. DisactLayers and DoneHyperbola have
             ' already run by then. And does not short-circuit, so both sides are always evaluated.
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -85,16 +85,16 @@ L0:
         On Error GoTo L0
         ' Here Form03 is taken before DisactLayers and DoneHyperbola run; the width 4, 9 and 10
         ' handlers take it after them.
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -130,16 +130,16 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth6Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem7.Click
         On Error GoTo L0
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -175,16 +175,16 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth7Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem8.Click
         On Error GoTo L0
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -220,16 +220,16 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth8Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem9.Click
         On Error GoTo L0
-        App.EncoderState.Form03 = ActiveMdiChild
+        App.Globals.Form03 = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -271,10 +271,10 @@ L0:
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        App.EncoderState.Form03 = ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
-            If App.DrawState.ToolMode = 7 And App.Globals.TabStop = -1 Then
+        App.Globals.Form03 = ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
@@ -317,9 +317,9 @@ L0:
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        App.EncoderState.Form03 = ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
             App.DrawState.LineWidth = 10
             btnLineW.Text = CStr(App.DrawState.LineWidth) & App.StringTable.DecodeString(50151)
             ToolStripMenuItem2.Checked = False

@@ -6,16 +6,16 @@ Partial Public Class MDIParent1
     Private Sub OnRenderButtonClick(sender As System.Object, e As System.EventArgs) Handles tsRender.Click
         ' Every action needs a MainForm as active child. With no child, or another form, the click
         ' does nothing.
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim f As MainForm = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim f As MainForm = CType(App.Globals.Form03, MainForm)
             ' Object 7 with TabStop -1 gets a message and no changes, since TabStop is used as the
             ' grid row further down.
-            If App.DrawState.ActiveObjNumber = 7 And App.Globals.TabStop = -1 Then
+            If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), , vbNullString)
                 Exit Sub
             End If
-            If Not App.Globals.IsPrinting And App.DrawState.ActiveObjNumber = 4 Then
+            If Not App.Globals.IsPrinting And App.DrawState.DrawMode = 4 Then
                 ' Any runtime error in this block jumps to errorL. Execution then carries on with
                 ' the plain toggle below, as it does when the header check fails.
                 On Error GoTo errorL
@@ -77,7 +77,7 @@ errorL:
                 End If
             End If
             ' Runs before the fill flag is reloaded from the grid below.
-            If App.Globals.IsPrinting And App.DrawState.ActiveObjNumber = 4 Then
+            If App.Globals.IsPrinting And App.DrawState.DrawMode = 4 Then
                 ApplyFontChanges()
             End If
 
@@ -218,7 +218,7 @@ errorL:
         If App.HyperbolaState.HyperbolaActive = True Then Call DoneHyperbola()
         Dim F As MainForm
         ' Same guard as the fill button: object 7 needs a selected grid row.
-        If App.DrawState.ActiveObjNumber = 7 And App.Globals.TabStop = -1 Then
+        If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
             Dim retval As MsgBoxResult
             retval = MsgBox(App.StringTable.DecodeString(56604), , vbNullString)
             Exit Sub
@@ -237,9 +237,9 @@ errorL:
         ' The level is stored in DrawState even when no mark is being edited and nothing is saved
         ' below.
         App.DrawState.varTranspProz = 10
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            F = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            F = CType(App.Globals.Form03, MainForm)
             If App.Globals.IsPrinting Then
                 ' Column 4 of the edited row holds the transparency percentage, here 10.
                 App.Globals.Grid(App.Globals.TabStop, 4) = App.DrawState.varTranspProz
@@ -258,7 +258,7 @@ errorL:
         If App.RuntimeOptions.Dirty = True Then Call DisactLayers()
         If App.HyperbolaState.HyperbolaActive = True Then Call DoneHyperbola()
         Dim F As MainForm
-        If App.DrawState.ActiveObjNumber = 7 And App.Globals.TabStop = -1 Then
+        If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
             Dim retval As MsgBoxResult
             retval = MsgBox(App.StringTable.DecodeString(56604), , vbNullString)
             Exit Sub
@@ -274,9 +274,9 @@ errorL:
         Transparency80MenuItem.Checked = False
         Transparency90MenuItem.Checked = False
         App.DrawState.varTranspProz = 20
-        App.EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            F = CType(App.EncoderState.Form03, MainForm)
+        App.Globals.Form03 = Me.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            F = CType(App.Globals.Form03, MainForm)
             If App.Globals.IsPrinting Then
                 ' Column 4 holds the transparency percentage, here 20. The save and reset then
                 ' follow as in the 10 percent handler.

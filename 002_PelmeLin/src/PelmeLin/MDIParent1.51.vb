@@ -10,12 +10,12 @@ Partial Public Class MDIParent1
     ''' </summary>
     Private Sub OnZoom30Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency30MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         ' This check runs after DisactLayers and DoneHyperbola, so those still happen when the
         ' message box cancels the change. The checkmarks, the button text and WorkProcTransp stay
         ' as they were. Both operands of And are always evaluated.
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -35,7 +35,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 30
+        DrawState.varTranspProz = 30
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -48,14 +48,14 @@ Partial Public Class MDIParent1
 
                 ' Column 4 of the selected object's row holds its transparency percent. It is
                 ' written before SaveObjChanges so that the save picks up the new value.
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 ' Once IsPrinting is cleared, further transparency clicks only change
                 ' WorkProcTransp and the toolbar until IsPrinting is set again.
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -67,9 +67,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom40Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency40MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -86,7 +86,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 40
+        DrawState.varTranspProz = 40
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -98,12 +98,12 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -115,9 +115,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom50Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency50MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -134,7 +134,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 50
+        DrawState.varTranspProz = 50
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -145,12 +145,12 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -162,9 +162,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom60Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency60MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -181,7 +181,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 60
+        DrawState.varTranspProz = 60
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -192,12 +192,12 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -209,9 +209,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom70Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency70MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -228,7 +228,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 70
+        DrawState.varTranspProz = 70
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -239,12 +239,12 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -256,9 +256,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom80Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency80MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -275,7 +275,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = False
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 80
+        DrawState.varTranspProz = 80
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -285,12 +285,12 @@ Partial Public Class MDIParent1
             Fcv = Form03
 
             If IsPrinting Then
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -302,9 +302,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnZoom90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency90MenuItem.Click
         If Dirty Then DisactLayers()
-        If HyperbolaMode Then DoneHyperbola()
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If HyperbolaState.HyperbolaActive Then DoneHyperbola()
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -321,7 +321,7 @@ Partial Public Class MDIParent1
         Transparency90MenuItem.Checked = True
 
         ' установка прозрачности обьекта
-        WorkProcTransp = 90
+        DrawState.varTranspProz = 90
 
         Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
@@ -332,12 +332,12 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Grid(TabStop, 4) = WorkProcTransp ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
-                RecordCount = -1 ' сохраняем в БД
+                Globals.RecordCount = -1 ' сохраняем в БД
                 IsPrinting = False
-                FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
+                Globals.FontSize = -1 ' переоткрываем, если открыт профиль для редактирования
                 LineSpacing = -1
                 Fcv.picWattefall.Refresh()
 
@@ -363,8 +363,8 @@ Partial Public Class MDIParent1
 
         End If
 
-        If WorkMode = 7 And TabStop = -1 Then
-            Dim ret As MsgBoxResult : ret = MsgBox(smax_count_profiles)
+        If DrawState.DrawMode = 7 And TabStop = -1 Then
+            Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
 
@@ -392,10 +392,10 @@ Partial Public Class MDIParent1
                 Dim Fcv As MainForm
                 Fcv = Form03
 
-                If Not IsPrinting And WorkMode = 4 Then
+                If Not IsPrinting And DrawState.DrawMode = 4 Then
                     ' Updatetext runs only in WorkMode 4 while HeaderLabels(17) holds
                     ' smChangeText.
-                    If HeaderLabels(17) = smChangeText Then Fcv.Updatetext()
+                    If HeaderLabels(17) = StringTable.DecodeString(11732) Then Fcv.Updatetext()
                 End If
 
             End If
@@ -426,11 +426,11 @@ lEx:
             Dim Fcv As MainForm
             Fcv = Form03
 
-            WorkProFont = cboFont.SelectedIndex
+            DrawState.cboFontNr = cboFont.SelectedIndex
 
             If Dirty Then DisactLayers()
 
-            If HyperbolaMode Then DoneHyperbola()
+            If HyperbolaState.HyperbolaActive Then DoneHyperbola()
             ' FontFamily throws for a name that is not installed, and On Error then jumps to lEx.
             ' WorkProFont is already changed by then, but the buttons, the text and the saved font
             ' keep their old state.
@@ -460,7 +460,7 @@ lEx:
             ' and only while HeaderLabels(17) holds smChangeText. Unlike the bold handler, this
             ' path does not check WorkMode.
             If Not IsPrinting Then
-                If HeaderLabels(17) = smChangeText Then Fcv.Updatetext()
+                If HeaderLabels(17) = StringTable.DecodeString(11732) Then Fcv.Updatetext()
             End If
 
             If IsPrinting Then

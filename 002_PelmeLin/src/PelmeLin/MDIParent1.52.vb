@@ -147,8 +147,8 @@ Partial Public Class MDIParent1
         ToolStripSeparator2.Visible = False
     End Sub
 
-    Private Sub ShowOptionsDialog(sender As Object, e As EventArgs) Handles tbBatchSaving.Click
-        My.Forms.OptionsDialog.ShowDialog()
+    Private Sub ShowOptionsDialog(sender As Object, e As EventArgs) Handles tbBatchSaving.Click, SaveBatchToolStripMenuItem.Click
+        My.Forms.SaveBatch.ShowDialog()
     End Sub
     Private Sub ApplySettingsToActiveChild(sender As Object, e As EventArgs) Handles tstMultiview.Click
         EncoderState.Form03 = ActiveMdiChild

@@ -21,7 +21,7 @@ Partial Public Class MDIParent1
             End If
             ' In mouse mode 7 with TabStop at -1, this shows a message and returns before any font
             ' change is applied.
-            If DrawState.MouseMode = 7 And App.Globals.TabStop = -1 Then
+            If DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(StringTable.DecodeString(56604))
                 Exit Sub
             End If
@@ -31,7 +31,7 @@ Partial Public Class MDIParent1
                 ApplyFontChanges()
                 Exit Sub
             End If
-            If App.Globals.IsPrinting = False And DrawState.MouseMode = 4 Then
+            If App.Globals.IsPrinting = False And DrawState.DrawMode = 4 Then
                 If App.Globals.HeaderLabels(17) = StringTable.DecodeString(11732) Then W.Updatetext()
 
             End If
@@ -66,7 +66,7 @@ errhand:
                 W.lblShowGoogl.Text = StringTable.DecodeString(9950)
                 W.GetStringToGoogleEarth()
 
-                ProgressControls.Show(Me)
+                UserGoogle.Show(Me)
             End If
 
         End If
@@ -93,7 +93,7 @@ errhand:
                 W.lblDistCalc.Text = StringTable.DecodeString(12172)
                 MsgBox(StatusMessages.PreviousMessage & StringTable.DecodeString(11990) & StatusMessages.LastMessage)
             Else
-                Dim S2 As DialogResult = Form46.ShowDialog
+                Dim S2 As DialogResult = dlgTimeDist.ShowDialog
             End If
         End If
     End Sub
@@ -113,7 +113,7 @@ errhand:
                 StatusMessages.LastMessage = StatusMessages.Value2
                 Dim X2 As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & StringTable.DecodeString(11990) & StatusMessages.LastMessage)
             Else
-                Dim S2 As DialogResult = Form46.ShowDialog
+                Dim S2 As DialogResult = dlgTimeDist.ShowDialog
 
             End If
 
@@ -126,7 +126,7 @@ errhand:
             Dim W As MainForm
             W = EncoderState.Form03
             W.lblShowGoogl.Text = StringTable.DecodeString(9950)
-            ProgressControls.Show(Me)
+            UserGoogle.Show(Me)
 
         End If
     End Sub
@@ -137,7 +137,7 @@ errhand:
             Dim W As MainForm
             W = EncoderState.Form03
             W.lblShowGoogl.Text = StringTable.DecodeString(9950)
-            ProgressControls.Show(Me)
+            UserGoogle.Show(Me)
 
         End If
     End Sub
@@ -324,7 +324,7 @@ errorhandler:
             ' The timer is stopped before the modal dialog and is not restarted in this routine.
             W.tmrString.Enabled = False
             AppSettings3.Description = W.lblOpenFile.Text
-            ResultsPanel.ShowDialog()
+            GPSPos.ShowDialog()
         End If
     End Sub
 

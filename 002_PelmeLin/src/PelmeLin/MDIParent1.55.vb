@@ -54,7 +54,7 @@ Partial Public Class MDIParent1
         ' Row 0 holds names, row 1 holds levels and data starts at row 2, so three or fewer split
         ' entries leave no data.
         If TotalLines <= 2 Then
-            StatusText = DecodeString(22868)
+            StatusMessages.StatusText = DecodeString(22868)
             Show2()
             MsgBox(Value2, MsgBoxStyle.OkOnly)
             Exit Sub
@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
         ' Each layer takes four columns starting at column 1, so the first row needs at least five
         ' fields.
         If xDim < 4 Then
-            StatusText = DecodeString(22868)
+            StatusMessages.StatusText = DecodeString(22868)
             Show2()
             MsgBox(Value2, MsgBoxStyle.OkOnly)
             Exit Sub
@@ -96,7 +96,7 @@ Partial Public Class MDIParent1
             Matrix(Pos1, 0) = -100
         Next
 
-        ReDim Grid(99, UBound(allDatastring))
+        ReDim RuntimeOptions.Grid(99, UBound(allDatastring))
 
         Dim cPos As Int32 = 0
 
@@ -139,7 +139,7 @@ Partial Public Class MDIParent1
                 Pos2 = k - 1
                 tmp = DUMPARRAY(k1, k)
 
-                Grid(cPos, CInt(Pos1)) = CLng(tmp)
+                RuntimeOptions.Grid(cPos, CInt(Pos1)) = CLng(tmp)
 
                 cPos = cPos + 1
             Next
@@ -150,9 +150,9 @@ Partial Public Class MDIParent1
 
         ' The / operator divides as floating point. With xDim = 8 it gives 7 / 4 = 1.75, which is
         ' then converted to the type of Offset.
-        Offset = (xDim - 1) / 4
+        RuntimeOptions.Offset = (xDim - 1) / 4
 
-        txtAmL.Text = CStr(Offset)
+        txtAmL.Text = CStr(RuntimeOptions.Offset)
 
         ' Names has 100 slots, matching the first dimension of Matrix and Grid.
         ReDim Names(99)
@@ -167,7 +167,7 @@ Partial Public Class MDIParent1
         ' load combo here 
         cmbLayersN.Items.Clear()
 
-        For Pos1 = 0 To Offset - 1
+        For Pos1 = 0 To RuntimeOptions.Offset - 1
 
             cmbLayersN.Items.Add(Names(Pos1))
 
@@ -263,7 +263,7 @@ Partial Public Class MDIParent1
             Matrix(RuntimeOptions.Height, j) = -100
         Next
 
-        Offset = Offset - 1
+        RuntimeOptions.Offset = RuntimeOptions.Offset - 1
 
         cmbLayersN.Items.RemoveAt(Rank)
 

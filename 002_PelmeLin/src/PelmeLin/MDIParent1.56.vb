@@ -484,7 +484,7 @@ Partial Public Class MDIParent1
             DonTDraw()
             RF = CType(EncoderState.Form03, MainForm)
             Dim DR As DialogResult
-            DR = My.Forms.SettingsDialog.ShowDialog()
+            DR = My.Forms.LayerSettings.ShowDialog()
 
             Me.txtM.Focus()
 

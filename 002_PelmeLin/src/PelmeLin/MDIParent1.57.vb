@@ -37,7 +37,7 @@ Partial Public Class MDIParent1
         EncoderState.Form03 = ActiveMdiChild
 
         Dim drs As System.Windows.Forms.DialogResult
-        drs = My.Forms.ButtonPanel.ShowDialog
+        drs = My.Forms.CustomReport.ShowDialog
     End Sub
 
     Private Sub BeginTraceDrag(sender As Object, e As System.EventArgs) Handles RemoveSection_b.Click
@@ -267,9 +267,9 @@ Partial Public Class MDIParent1
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim ChildMN As MainForm = EncoderState.Form03
             ' Both dialog fields start from the child's lblAmScans text.
-            My.Forms.AmScanForm.lblSpAm.Text = ChildMN.lblAmScans.Text
-            My.Forms.AmScanForm.txtAmTr.Text = ChildMN.lblAmScans.Text
-            Dim aa = My.Forms.AmScanForm.ShowDialog(Me)
+            My.Forms.SaveAsDat.lblSpAm.Text = ChildMN.lblAmScans.Text
+            My.Forms.SaveAsDat.txtAmTr.Text = ChildMN.lblAmScans.Text
+            Dim aa = My.Forms.SaveAsDat.ShowDialog(Me)
         End If
 
     End Sub

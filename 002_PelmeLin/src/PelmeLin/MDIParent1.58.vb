@@ -114,8 +114,8 @@ Partial Public Class MDIParent1
         ZoomToolStripMenuItem.Enabled = False
         EditMenu.Enabled = False
         ' These two ToolPanel combos are not re-enabled by NoLayersNoHypView.
-        My.Forms.ToolPanel.cmbUnits.Enabled = False
-        My.Forms.ToolPanel.cmbMetrik.Enabled = False
+        My.Forms.RulersSettings.cmbUnits.Enabled = False
+        My.Forms.RulersSettings.cmbMetrik.Enabled = False
         Dim acControlPane As DockableControlPane
         Dim acStream As FileStream = Nothing
         Dim toolsFile As String = EncoderState.Text44 + "\Tools.xml"
@@ -279,8 +279,8 @@ Partial Public Class MDIParent1
             Frm.lblDistCalc.Text = "OFF"
             ' The scan count must be copied before ShowDialog, because the modal call blocks until
             ' the dialog closes.
-            My.Forms.TraceDialogHost.lblTr.Text = Frm.lblScansBscan.Text
-            Dim result As DialogResult = My.Forms.TraceDialogHost.ShowDialog()
+            My.Forms.ViewNew.lblTr.Text = Frm.lblScansBscan.Text
+            Dim result As DialogResult = My.Forms.ViewNew.ShowDialog()
 
 
         End If
@@ -325,7 +325,7 @@ Partial Public Class MDIParent1
                 If SignalBuffers.UseDecibels Then
                     btnPointInfo.Checked = False
                     SignalBuffers.UseDecibels = False
-                    My.Forms.PointInfoForm.Close()
+                    My.Forms.dlgPointInfo.Close()
                 End If
             End If
         End If
@@ -351,7 +351,7 @@ Partial Public Class MDIParent1
                 If SignalBuffers.UseDecibels Then
                     btnPointInfo.Checked = False
                     SignalBuffers.UseDecibels = False
-                    My.Forms.PointInfoForm.Close()
+                    My.Forms.dlgPointInfo.Close()
                 End If
             End If
         End If
@@ -374,8 +374,8 @@ Partial Public Class MDIParent1
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
             acChildForm.lblDistCalc.Text = "OFF"
-            My.Forms.TraceDialogHost.lblTr.Text = acChildForm.lblScansBscan.Text
-            My.Forms.TraceDialogHost.ShowDialog()
+            My.Forms.ViewNew.lblTr.Text = acChildForm.lblScansBscan.Text
+            My.Forms.ViewNew.ShowDialog()
 
         End If
     End Sub
@@ -404,7 +404,7 @@ Partial Public Class MDIParent1
                 If SignalBuffers.UseDecibels Then
                     btnPointInfo.Checked = False
                     SignalBuffers.UseDecibels = False
-                    My.Forms.PointInfoForm.Close()
+                    My.Forms.dlgPointInfo.Close()
                 End If
             End If
         End If
@@ -412,7 +412,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAS1907.Click
-        Dim result As DialogResult = My.Forms.SettingsDialog2.ShowDialog()
+        Dim result As DialogResult = My.Forms.BAS1907_dlg.ShowDialog()
 
     End Sub
 

@@ -156,7 +156,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
                     EncoderState.Int05 = 0
-                    Globals.IsLoaded = False
+                    AppState.IsLoaded = False
 
                     BinaryDataLoader.LoadSampleFile()
 
@@ -185,9 +185,9 @@ Partial Public Class MDIParent1
                     EncoderState.Flag14 = False
                     EncoderState.Flag16 = False
                     EncoderState.Int05 = 0
-                    ' Only this branch sets Globals.IsLoaded True. The branch at 121 sets it
+                    ' Only this branch sets AppState.IsLoaded True. The branch at 121 sets it
                     ' False, and the other branches leave it as it was.
-                    Globals.IsLoaded = True
+                    AppState.IsLoaded = True
 
                     DataConverter.LoadHeader()
                     DataConverter._isBusy = True

@@ -120,7 +120,7 @@ Partial Public Class MDIParent1
         Me.LayoutMdi(System.Windows.Forms.MdiLayout.ArrangeIcons)
     End Sub
 
-    Private Sub OnCloseAllChildrenClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub OnCloseAllChildrenClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CloseAllToolStripMenuItem.Click
         ' Close all child forms of the parent.
         Dim ChildForm As System.Windows.Forms.Form
         ' MdiChildren returns an array copy, so closing children inside the loop does not disturb

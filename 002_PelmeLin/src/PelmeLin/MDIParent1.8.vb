@@ -92,10 +92,10 @@ Namespace PelmeLin
                 EnsureDataDirectory()
                 TextSettings.DisplayTitle = _currentPath
 
-                RunFlags.PathOrar500 = _documentsPath & StringTable.DecodeString(48728)
-                _currentPath = RunFlags.PathOrar500
+                RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
+                _currentPath = RunFlags.MacroPath
                 EnsureDataDirectory()
-                RunFlags.PathOrar500 = _currentPath
+                RunFlags.MacroPath = _currentPath
 
                 EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
                 _currentPath = EncoderState.Text62
@@ -139,11 +139,11 @@ Namespace PelmeLin
                     EnsureDataDirectory()
                 End If
 
-                RunFlags.PathOrar500 = _documentsPath & StringTable.DecodeString(48728)
-                If Not Directory.Exists(RunFlags.PathOrar500) Then
-                    _currentPath = RunFlags.PathOrar500
+                RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
+                If Not Directory.Exists(RunFlags.MacroPath) Then
+                    _currentPath = RunFlags.MacroPath
                     EnsureDataDirectory()
-                    RunFlags.PathOrar500 = _currentPath
+                    RunFlags.MacroPath = _currentPath
                 End If
 
                 _currentPath = _documentsPath & StringTable.DecodeString(48781)
@@ -174,6 +174,8 @@ Namespace PelmeLin
             ' only shows a message, and Text44 keeps its earlier value, so every path below built
             ' from Text44 is based on that value.
             Dim rkey_read As Microsoft.Win32.RegistryKey = Registry.CurrentUser.CreateSubKey(StringTable.DecodeString(23309))
+            ' The installer registers the program's folder; a copy that was not installed registers it here.
+            If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then rkey_read.SetValue(StringTable.DecodeString(23350), Application.StartupPath)
             If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then
                 MessageBox.Show(StringTable.DecodeString(23365), StringTable.DecodeString(5326), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
@@ -204,7 +206,7 @@ Namespace PelmeLin
             ' These reset the folder fields to their Documents defaults before ReadINI can
             ' override them.
             _currentPath = _documentsPath & StringTable.DecodeString(48781)
-            RunFlags.PathOrar500 = _documentsPath & StringTable.DecodeString(48728)
+            RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
             TextSettings.DisplayTitle = _documentsPath & StringTable.DecodeString(48539)
             EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
 
@@ -266,8 +268,8 @@ Namespace PelmeLin
                 EncoderState.Text02 = _documentsPath & StringTable.DecodeString(48989)
             End If
 
-            If Not Directory.Exists(RunFlags.PathOrar500) Then
-                RunFlags.PathOrar500 = _documentsPath & StringTable.DecodeString(48728)
+            If Not Directory.Exists(RunFlags.MacroPath) Then
+                RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
             End If
 
             If Not Directory.Exists(EncoderState.Text61) Then

@@ -18,13 +18,13 @@ Partial Public Class MDIParent1
         j = 0
         Dim hndle As Integer = FreeFile()
         ' An empty path skips reading and leaves the three tables unchanged.
-        If App.EncoderState.Text71 <> "" Then
-            FileOpen(hndle, App.EncoderState.Text71, OpenMode.Binary)
+        If App.Globals.Text71 <> "" Then
+            FileOpen(hndle, App.Globals.Text71, OpenMode.Binary)
 
             ' Binary positions are 1-based, so this reads bytes 25, 29, 33 and so on.
             For i = celllen To LOF(hndle) Step 4
                 FileGet(hndle, tbyte, i)
-                App.EncoderState.Bytes03(j) = tbyte
+                App.Globals.Bytes03(j) = tbyte
                 j = j + 1
             Next
 
@@ -33,14 +33,14 @@ Partial Public Class MDIParent1
             ' Starting one byte later (26, 30, ...) takes the next byte of each 4-byte record.
             For i = celllen + 1 To LOF(hndle) Step 4
                 FileGet(hndle, tbyte, i)
-                App.EncoderState.Bytes04(j) = tbyte
+                App.Globals.Bytes04(j) = tbyte
                 j = j + 1
             Next
 
             j = 0
             For i = celllen + 2 To LOF(hndle) Step 4
                 FileGet(hndle, tbyte, i)
-                App.EncoderState.Bytes05(j) = tbyte
+                App.Globals.Bytes05(j) = tbyte
                 j = j + 1
             Next
             FileClose(hndle)

@@ -28,7 +28,7 @@ Partial Public Class MDIParent1
     ''' does not mean that nothing is selected.
     ''' </summary>
     Private _currentIndex As Integer
-    Private _signalProcessor As MathLibX.SigProcX
+    Private _signalProcessor As New MathLibX.SigProcX
     Private _fft As MathLibX.FFTX
 
     ''' <summary>
@@ -120,6 +120,23 @@ Partial Public Class MDIParent1
     Private _halfWidth As Double
     Private _isDrawReady As Boolean
     Private _textU As String
+
+    ' Velocity-line and drawing-tool state used only by this window.
+    Private EndsAreSelected As Boolean
+    Private t0 As Single
+    Private t2 As Single = 1
+    Private T0_hep() As Single
+    Private v_hepZ As Single
+    Private v_hepY As Single
+    Private r_dyn As Double
+    Private DT_O As Boolean
+    Private TransByHandOff As Boolean
+    Private bNONE As Boolean
+    Private DT_Selected_Index As Integer
+    Private ParLayer As String = "Layer "
+    Private ParFramat As String = "0.0000"
+    Private ProjectName As String
+    Private EnvePage As Boolean
 
 End Class
 End Namespace

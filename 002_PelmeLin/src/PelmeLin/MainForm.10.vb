@@ -27,8 +27,8 @@ Partial Public Class MainForm
 
         ' The bitmap reads its pixels straight from this unmanaged block, so the block is freed
         ' only after the image has been drawn into BtmX.
-        Dim ptr As IntPtr = Marshal.AllocHGlobal(vbyte * App.EncoderState.Bytes02.Length)
-        Marshal.Copy(App.EncoderState.Bytes02, 0, ptr, App.EncoderState.Bytes02.Length)
+        Dim ptr As IntPtr = Marshal.AllocHGlobal(vbyte * App.Globals.Bytes02.Length)
+        Marshal.Copy(App.Globals.Bytes02, 0, ptr, App.Globals.Bytes02.Length)
         _overlayBitmap = New Bitmap(_bitmapWidth, _rowCount, _bitmapWidth, _pixelFormat, ptr)
         _overlayBitmap.Palette = _palette
         ' Rotate90FlipX turns each stored row into a column, so the finished image is _rowCount
@@ -82,7 +82,7 @@ Partial Public Class MainForm
                 ' Pixel x maps linearly to a sample index, e.g. x = 150 on a 300-pixel box with
                 ' 1024 samples gives 512.
                 _selectedIndex = (iXpos * _sampleCount) / picAscan.Width
-                fSoilPos = (iXpos * App.EncoderState.Factor05) / picAscan.Width
+                fSoilPos = (iXpos * App.Globals.Factor05) / picAscan.Width
                 labCur1.Left = iXpos + picAscan.Left
                 If fSoilPos <> 0 Then
                     labCur1.Text = App.StatusMessages.Cursor1Prefix & App.StringTable.DecodeString(77902) & Format(fSoilPos, App.StringTable.DecodeString(24662)) & App.StringTable.DecodeString(77913) & _depth1
@@ -110,7 +110,7 @@ Partial Public Class MainForm
             End If
             If e.Button = MouseButtons.Right Then
                 _cursor2Index = (iXpos * _sampleCount) / picAscan.Width
-                fSoilPos = (iXpos * App.EncoderState.Factor05) / picAscan.Width
+                fSoilPos = (iXpos * App.Globals.Factor05) / picAscan.Width
                 _depth2 = _altitudeMeters
                 If fSoilPos <> 0 Then
                     labCur2.Text = App.StatusMessages.Cursor2Prefix & App.StringTable.DecodeString(77902) & Format(fSoilPos, App.StringTable.DecodeString(24662)) & App.StringTable.DecodeString(77913) & _depth2
@@ -152,17 +152,17 @@ Partial Public Class MainForm
 
         iXpos = e.X
         If _displayMode <> 2 Then
-            App.EncoderState.Flag04 = False
+            App.Globals.Flag04 = False
         End If
         If _displayMode = 2 Then
             Dim i As Single
 
-            App.EncoderState.Flag04 = True
+            App.Globals.Flag04 = True
             ' The loop runs upward and each match overwrites the last, so _markerY2 ends on the
             ' topmost non-background pixel; row 0 and the bottom row are never checked.
             For i = picAscan.Height - 2 To 1 Step -1
                 _firstColor = _ascanBitmap.GetPixel(iXpos, i)
-                If _firstColor <> App.EncoderState.Color02 Then
+                If _firstColor <> App.Globals.Color02 Then
                     _markerX = iXpos
                     _markerY2 = i
                 End If
@@ -172,13 +172,13 @@ Partial Public Class MainForm
             ' is skipped by the check below.
             _channelSpare = Fix(_markerX * _sampleCount / picAscan.Width)
             If _channelSpare > 0 Then
-                fReal = (_markerX * App.EncoderState.Factor05) / picAscan.Width
+                fReal = (_markerX * App.Globals.Factor05) / picAscan.Width
                 fDisp = Format(fReal, App.StringTable.DecodeString(24662))
-                My.Forms.MainWindow.lbTraceInf.Text = _captionFirst & App.StringTable.DecodeString(3773) & fDisp & App.StringTable.DecodeString(77971) & _channelValues(_channelSpare)
+                My.Forms.MDIParent1.lbTraceInf.Text = _captionFirst & App.StringTable.DecodeString(3773) & fDisp & App.StringTable.DecodeString(77971) & _channelValues(_channelSpare)
                 ' The depth of the last hovered trace is what the next click stores in _depth1 or
                 ' _depth2.
                 _altitudeMeters = _channelValues(_channelSpare)
-                My.Forms.MainWindow.lbTraceInf.Visible = True
+                My.Forms.MDIParent1.lbTraceInf.Visible = True
             End If
             picAscan.Refresh()
 

@@ -20,7 +20,7 @@ Partial Public Class MainForm
         Dim y0 As Integer = 0
         Dim gfx As Graphics = e.Graphics
         Dim lngLevel As Long
-        Dim penTrace As Pen = New Pen(App.EncoderState.Color03, 1)
+        Dim penTrace As Pen = New Pen(App.Globals.Color03, 1)
 
         ' Any runtime error below, such as an index past a buffer's end, moves on to the next
         ' statement instead of leaving the paint handler.
@@ -38,7 +38,7 @@ Partial Public Class MainForm
         pen2 = New Pen(_gridColor2, 1)
         pen2.DashStyle = DashStyle.DashDotDot
 
-        My.Forms.MainWindow.UpdateStatusBar()
+        My.Forms.MDIParent1.UpdateStatusBar()
 
         ' The mode comes from the label text; 2 selects the horizontal trace layout.
         _displayMode = CByte(Me.lblWigg.Text)
@@ -53,7 +53,7 @@ Partial Public Class MainForm
             End If
         End If
 
-        picAscan.BackColor = App.EncoderState.Color02
+        picAscan.BackColor = App.Globals.Color02
 
         _ascanWidth = picAscan.Width
 
@@ -75,7 +75,7 @@ Partial Public Class MainForm
             y0 = CInt(_halfHeight)
 
             _curvePoints2.Clear()
-            If App.EncoderState.ByteCode03 = 1 Then
+            If App.Globals.ByteCode03 = 1 Then
 
                 x0 = 0
                 y0 = CInt(_halfHeight)
@@ -101,8 +101,8 @@ Partial Public Class MainForm
 
                     ' Each segment takes the palette colour of its end sample, built from the
                     ' three byte tables indexed by level.
-                    App.EncoderState.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
-                    penTrace = New Pen(App.EncoderState.Color04, 2)
+                    App.Globals.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
+                    penTrace = New Pen(App.Globals.Color04, 2)
                     gfx.DrawLine(penTrace, x, y, x0, y0)
 
                     x0 = x
@@ -111,7 +111,7 @@ Partial Public Class MainForm
                 Next
 
             Else
-                penTrace = New Pen(App.EncoderState.Color03, 1)
+                penTrace = New Pen(App.Globals.Color03, 1)
 
                 x0 = 0
                 y0 = CInt(_halfHeight)
@@ -158,9 +158,9 @@ Partial Public Class MainForm
 
         Else
 
-            If App.EncoderState.Flag30 Then
+            If App.Globals.Flag30 Then
                 ' Grid GuideLine
-                gfx.DrawLine(pen2, 1, App.EncoderState.Short49, _ascanWidth, App.EncoderState.Short49)
+                gfx.DrawLine(pen2, 1, App.Globals.Short49, _ascanWidth, App.Globals.Short49)
             End If
 
             If _displayMode = 2 Then Exit Sub
@@ -176,7 +176,7 @@ Partial Public Class MainForm
                 _longitudeDegrees = _halfHeight / 127
 
                 _curvePoints2.Clear()
-                If App.EncoderState.ByteCode03 = 1 Then
+                If App.Globals.ByteCode03 = 1 Then
 
                     For lngX = MinIndex + 1 To MaxIndex
                         ' Each trace occupies _sampleCount + 4 values in _channelValues, and the
@@ -194,8 +194,8 @@ Partial Public Class MainForm
 
                         intRow += 1
 
-                        App.EncoderState.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
-                        penTrace = New Pen(App.EncoderState.Color04, 1)
+                        App.Globals.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
+                        penTrace = New Pen(App.Globals.Color04, 1)
                         gfx.DrawLine(penTrace, x, y, x0, y0)
                         x0 = x
                         y0 = y
@@ -203,7 +203,7 @@ Partial Public Class MainForm
                     Next
 
                 Else
-                    penTrace = New Pen(App.EncoderState.Color03, 1)
+                    penTrace = New Pen(App.Globals.Color03, 1)
 
                     _curvePoints2.Clear()
 
@@ -239,7 +239,7 @@ Partial Public Class MainForm
                 _longitudeDegrees = _halfHeight / _amplitudeScale
 
                 _curvePoints2.Clear()
-                If App.EncoderState.ByteCode03 = 1 Then
+                If App.Globals.ByteCode03 = 1 Then
 
                     intRow = 0
                     For lngX = _ruleIndexA To _endIndex
@@ -248,11 +248,11 @@ Partial Public Class MainForm
 
                         ' This clamps the stored sample to ±Factor06 in place, so later draws and
                         ' other readers of _channelValues see the clipped value.
-                        If _channelValues(lngI) > App.EncoderState.Factor06 Then
-                            _channelValues(lngI) = App.EncoderState.Factor06
+                        If _channelValues(lngI) > App.Globals.Factor06 Then
+                            _channelValues(lngI) = App.Globals.Factor06
                         End If
-                        If _channelValues(lngI) < -App.EncoderState.Factor06 Then
-                            _channelValues(lngI) = -App.EncoderState.Factor06
+                        If _channelValues(lngI) < -App.Globals.Factor06 Then
+                            _channelValues(lngI) = -App.Globals.Factor06
                         End If
 
                         lngLevel = CLng((_channelValues(lngI) + _amplitudeScale) / _amplitudeScale * 127)
@@ -263,8 +263,8 @@ Partial Public Class MainForm
                         y = CInt(_offsetLatitude * intRow)
                         intRow = intRow + 1
 
-                        App.EncoderState.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
-                        penTrace = New Pen(App.EncoderState.Color04, 1)
+                        App.Globals.Color04 = Color.FromArgb(_bufferA(lngLevel), _bufferB(lngLevel), _blueValues(lngLevel))
+                        penTrace = New Pen(App.Globals.Color04, 1)
                         gfx.DrawLine(penTrace, x, y, x0, y0)
                         x0 = x
                         y0 = y
@@ -275,11 +275,11 @@ Partial Public Class MainForm
                     For lngX = _ruleIndexA To _endIndex
                         lngI = Fix(_ascanDirty - lngStartL) * (_sampleCount + 4) + lngX - 1
 
-                        If _channelValues(lngI) > App.EncoderState.Factor06 Then
-                            _channelValues(lngI) = App.EncoderState.Factor06
+                        If _channelValues(lngI) > App.Globals.Factor06 Then
+                            _channelValues(lngI) = App.Globals.Factor06
                         End If
-                        If _channelValues(lngI) < -App.EncoderState.Factor06 Then
-                            _channelValues(lngI) = -App.EncoderState.Factor06
+                        If _channelValues(lngI) < -App.Globals.Factor06 Then
+                            _channelValues(lngI) = -App.Globals.Factor06
                         End If
 
                         x = CInt(_channelValues(lngI) * _longitudeDegrees + _halfHeight)
@@ -311,7 +311,7 @@ Partial Public Class MainForm
             _longitudeDegrees = _halfHeight / _amplitudeScale
 
             ' The vertical scale spreads Long08 rows over the panel height.
-            _offsetLatitude = _ascanHeight / App.EncoderState.Long08
+            _offsetLatitude = _ascanHeight / App.Globals.Long08
 
             picAscan.Invalidate()
             picPalette.Width = picAscan.Width
@@ -326,7 +326,7 @@ Partial Public Class MainForm
             picPalVert.Height = picAscan.Height
 
             ' The vertical palette is shown only in colour-coded mode.
-            If App.EncoderState.ByteCode03 = 1 Then
+            If App.Globals.ByteCode03 = 1 Then
                 picPalVert.Visible = True
             Else
                 picPalVert.Visible = False
@@ -384,9 +384,9 @@ Partial Public Class MainForm
 
         ' Advances by a quarter window and caps at Maximum so the Value assignment stays in range.
         ' For example, a window of 400 at Value 1000 gives 1100.
-        App.EncoderState.Long17 = CLng(_windowSize / 4 + HorizontalScroll.Value)
-        If App.EncoderState.Long17 > HorizontalScroll.Maximum Then App.EncoderState.Long17 = HorizontalScroll.Maximum
-        HorizontalScroll.Value = CInt(App.EncoderState.Long17)
+        App.Globals.Long17 = CLng(_windowSize / 4 + HorizontalScroll.Value)
+        If App.Globals.Long17 > HorizontalScroll.Maximum Then App.Globals.Long17 = HorizontalScroll.Maximum
+        HorizontalScroll.Value = CInt(App.Globals.Long17)
         _scrollMaximum = HorizontalScroll.Maximum
         HS_Change()
 
@@ -404,8 +404,8 @@ Partial Public Class MainForm
         _tempFilePath = lblTempF.Text
         ' New Single(n) {} has n + 1 zeroed elements. For example, 512 samples × 100 gives 51201
         ' elements, rebuilt from scratch on every change.
-        Dim LSZ As Long = _sampleCount * App.EncoderState.Long15
-        App.EncoderState.Factors03 = New Single(CInt(LSZ)) {}
+        Dim LSZ As Long = _sampleCount * App.Globals.Long15
+        App.Globals.Factors03 = New Single(CInt(LSZ)) {}
         LSZ = 0
         CreatBscan_Array()
 
@@ -414,7 +414,7 @@ Partial Public Class MainForm
         ' Reaching the end of the scroll range ends the file and sets Flag21.
         If HorizontalScroll.Value = HorizontalScroll.Maximum Then
             EndFile()
-            App.EncoderState.Flag21 = True
+            App.Globals.Flag21 = True
         End If
 
         If App.RuntimeOptions.Closed Then picLayers.Refresh()
@@ -439,12 +439,12 @@ Partial Public Class MainForm
 
     Public Sub ScrollJHS()
 
-        App.EncoderState.Flag22 = False
+        App.Globals.Flag22 = False
         _tempFilePath = lblTempF.Text
-        Dim LSZ As Long = _sampleCount * App.EncoderState.Long15
+        Dim LSZ As Long = _sampleCount * App.Globals.Long15
         ' Unlike UpdateScrollPosition, this jumps a full window past the scroll value.
-        App.EncoderState.Long17 = _windowSize + HorizontalScroll.Value
-        App.EncoderState.Factors03 = New Single(CInt(LSZ)) {}
+        App.Globals.Long17 = _windowSize + HorizontalScroll.Value
+        App.Globals.Factors03 = New Single(CInt(LSZ)) {}
         ' Both draw positions restart at 0 before the scan array is rebuilt.
         App.DrawState.LastAScanPosition = 0
         App.DrawState.LastBScanPosition = 0
@@ -476,11 +476,11 @@ Partial Public Class MainForm
                 End If
             End If
         End If
-        App.EncoderState.Flag22 = False
+        App.Globals.Flag22 = False
         _tempFilePath = lblTempF.Text
-        LSZ = _sampleCount * App.EncoderState.Long15
-        App.EncoderState.Long17 = _windowSize + HorizontalScroll.Value
-        App.EncoderState.Factors03 = New Single(CInt(LSZ)) {}
+        LSZ = _sampleCount * App.Globals.Long15
+        App.Globals.Long17 = _windowSize + HorizontalScroll.Value
+        App.Globals.Factors03 = New Single(CInt(LSZ)) {}
 
         App.DrawState.LastAScanPosition = 0
         App.DrawState.LastBScanPosition = 0
@@ -494,7 +494,7 @@ Partial Public Class MainForm
         If App.RuntimeOptions.Closed Then picLayers.Refresh()
 
         ' Keyboard focus returns to txtM instead of staying on the scroll bar.
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
 
     End Sub
 

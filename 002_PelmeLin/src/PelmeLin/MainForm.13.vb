@@ -32,14 +32,14 @@ Partial Public Class MainForm
 
         Dim hBuffer As IntPtr
 
-        hBuffer = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(Byte)) * App.EncoderState.Bytes02.Length)
-        Marshal.Copy(App.EncoderState.Bytes02, 0, hBuffer, App.EncoderState.Bytes02.Length)
+        hBuffer = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(Byte)) * App.Globals.Bytes02.Length)
+        Marshal.Copy(App.Globals.Bytes02, 0, hBuffer, App.Globals.Bytes02.Length)
 
         ' Each row of Bytes02 is _bitmapWidth bytes, because the stride equals _bitmapWidth, and
         ' there are Short10 rows. GDI+ requires the stride to be a multiple of four. The bitmap
         ' reads hBuffer directly, so the buffer must stay allocated until both DrawImage calls
         ' finish.
-        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.EncoderState.Short10), _bitmapWidth, _pixelFormat, hBuffer)
+        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.Short10), _bitmapWidth, _pixelFormat, hBuffer)
         _overlayBitmap.Palette = _palette
 
         ' Rotating turns each buffered row into a column, so the Short10 new traces become
@@ -50,7 +50,7 @@ Partial Public Class MainForm
         _previousImage = picWattefall.Image
 
         ' The old image shifts right by Short10 pixels, freeing the left edge for the new strip.
-        g.DrawImage(_previousImage, CInt(App.EncoderState.Short10), 0)
+        g.DrawImage(_previousImage, CInt(App.Globals.Short10), 0)
         g.DrawImage(_previewImage, 0, -1)
 
         picWattefall.Image = bm
@@ -73,10 +73,10 @@ Partial Public Class MainForm
         Dim bm As New Bitmap(_imageWidth, _imageHeight)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim hBuffer As IntPtr
-        hBuffer = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(Byte)) * App.EncoderState.Bytes02.Length)
-        Marshal.Copy(App.EncoderState.Bytes02, 0, hBuffer, App.EncoderState.Bytes02.Length)
+        hBuffer = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(Byte)) * App.Globals.Bytes02.Length)
+        Marshal.Copy(App.Globals.Bytes02, 0, hBuffer, App.Globals.Bytes02.Length)
 
-        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.EncoderState.Short10), _bitmapWidth, _pixelFormat, hBuffer)
+        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.Short10), _bitmapWidth, _pixelFormat, hBuffer)
         _overlayBitmap.Palette = _palette
 
 
@@ -87,8 +87,8 @@ Partial Public Class MainForm
 
         ' The old image shifts left by Short10 pixels. The new strip is drawn flush against the
         ' right edge at _imageWidth - Short10.
-        g.DrawImage(_previousImage, CInt(-App.EncoderState.Short10), 0)
-        g.DrawImage(_previewImage, _imageWidth - App.EncoderState.Short10, 0)
+        g.DrawImage(_previousImage, CInt(-App.Globals.Short10), 0)
+        g.DrawImage(_previewImage, _imageWidth - App.Globals.Short10, 0)
 
         picWattefall.Image = bm
         picWattefall.Refresh()
@@ -204,11 +204,11 @@ Partial Public Class MainForm
         ' From here on, any runtime error is skipped and execution continues with the next
         ' statement.
         On Error Resume Next
-        MaxValue = -App.EncoderState.Factor06
-        MinValue = App.EncoderState.Factor06
+        MaxValue = -App.Globals.Factor06
+        MinValue = App.Globals.Factor06
 
         If App.SignalBuffers.StartSample <= 0 Then App.SignalBuffers.StartSample = 1
-        If App.SignalBuffers.EndSample <= 0 Then App.SignalBuffers.EndSample = App.EncoderState.Int07 - 2
+        If App.SignalBuffers.EndSample <= 0 Then App.SignalBuffers.EndSample = App.Globals.Int07 - 2
         App.SignalBuffers.BlockSize = App.SignalBuffers.EndSample - App.SignalBuffers.StartSample
         App.SignalBuffers.WindowType = 0
         i = 2
@@ -221,7 +221,7 @@ Partial Public Class MainForm
 
             'Criteria to select the number of FFT samples related to the number of sample per scan
             If TempNum = _sampleCount Then
-                App.SignalBuffers.WindowType = CInt(App.EncoderState.Long08)
+                App.SignalBuffers.WindowType = CInt(App.Globals.Long08)
                 Exit Do
             End If
             i += 1
@@ -283,8 +283,8 @@ Partial Public Class MainForm
 
             Next
 
-            FFTHandle = App.EoFFTNative.ProcessFrame(2, App.SignalBuffers.WindowType, 1, 0, 0, 1, 130, FFTRes, Freq, FFTExpon)
-            App.EoFFTNative.ComputeBins(FFTHandle, App.SignalBuffers.InputSamples(1), App.SignalBuffers.OutputReal(1))
+            FFTHandle = App.EoFFTNative.Initialize(2, App.SignalBuffers.WindowType, 1, 0, 0, 1, 130, FFTRes, Freq, FFTExpon)
+            App.EoFFTNative.EoFFT(FFTHandle, App.SignalBuffers.InputSamples(1), App.SignalBuffers.OutputReal(1))
 
             Smax = CLng(App.SignalBuffers.WindowType / 2)
 
@@ -296,8 +296,8 @@ Partial Public Class MainForm
                 App.SignalBuffers.DecibelValues(j - 1) = CSng((((App.SignalBuffers.InputSamples(j) ^ 2) + (App.SignalBuffers.OutputReal(j) ^ 2)) ^ 0.5) * 2)
             Next
 
+            App.EoFFTNative.EoFFTClose(FFTHandle)
         Next
-        App.EoFFTNative.EoFFTClose(FFTHandle)
         FFTHandle = 0
         FftProgressBar.Visible = False
 
@@ -310,7 +310,7 @@ Partial Public Class MainForm
 
         For i = 2 To CLng(App.SignalBuffers.WindowType / 2)
 
-            KTotal = App.SignalBuffers.DecibelValues(i - 1) / App.EncoderState.Factor06
+            KTotal = App.SignalBuffers.DecibelValues(i - 1) / App.Globals.Factor06
             ' This gives decibels relative to Factor06. A value of Factor06/10 gives -20, and a
             ' zero value gives negative infinity.
             App.SignalBuffers.SmoothedValues(i - 1) = CSng(20 * Math.Log10(KTotal))
@@ -335,17 +335,17 @@ Partial Public Class MainForm
                 ApexFFT = i
             End If
         Next
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.EncoderState.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
         App.SignalBuffers.GainDb = CSng(20 * Log10(KTotal))
         FileClose(TmpFileNum)
         FileClose(TmpFFTNum)
 
         'Apex Amplitude
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.EncoderState.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
         App.SignalBuffers.HighCutHz = CSng(20 * Log10(KTotal))
 
         'Lower Amplitude
-        KTotal = App.SignalBuffers.DecibelValues(ApexFFT) / App.EncoderState.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(ApexFFT) / App.Globals.Factor06
         App.SignalBuffers.LowCutHz = CSng(20 * Log10(KTotal))
 
         'Calculate Spectral separation
@@ -353,7 +353,7 @@ Partial Public Class MainForm
         App.SignalBuffers.FilterOrder = CInt((App.SignalBuffers.LowCutHz * -1) - (App.SignalBuffers.HighCutHz * -1) + 5)
         'Calculate Amplitude Ratio
 
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.EncoderState.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
         App.SignalBuffers.MaxValue = CSng(20 * Math.Log10(KTotal))
 
         ' With _depthScale 0.1, Offset = 1e10. MeanValue with 512 samples is then 256 * 1e10 *
@@ -364,7 +364,7 @@ Partial Public Class MainForm
         ' with OverlapCount 256 gives 32 * MeanValue / 255.
         App.SignalBuffers.RmsValue = App.SignalBuffers.SampleRate * App.SignalBuffers.MeanValue / (App.SignalBuffers.OverlapCount - 1)
 
-        FFTHandle2 = App.EoFFTNative.ProcessFrame(2, App.SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, FFTExpon2)
+        FFTHandle2 = App.EoFFTNative.Initialize(2, App.SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, FFTExpon2)
 
         App.SignalBuffers.IsInverted = True
         App.SignalBuffers.IsNormalized = False

@@ -258,9 +258,9 @@ Partial Public Class MainForm
                 k = k + 1
             Next d
             Dim iChekCalcuError As Integer
-            iChekCalcuError = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, result, result2, iReturn)
+            iChekCalcuError = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, result, result2, iReturn)
             Dim iBins As Integer
-            iBins = EoFFTNative.ComputeBins(iChekCalcuError, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+            iBins = EoFFTNative.EoFFT(iChekCalcuError, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
             Dim Deff2 As Long
             Deff2 = CType(SignalBuffers.WindowType / 2, Long)
             For y = 1 To Deff2
@@ -269,7 +269,6 @@ Partial Public Class MainForm
                 SignalBuffers.DecibelValues(y - 1) = CType((((SignalBuffers.InputSamples(y) ^ 2) + (SignalBuffers.OutputReal(y) ^ 2)) ^ 0.5) * 2, Single)
                 SignalBuffers.WindowCoefficients(y - 1) = (((SignalBuffers.InputSamples(y) ^ 2) + (SignalBuffers.OutputReal(y) ^ 2)) ^ 0.5) * 2
             Next y
-            iChekCalcuError = 0
             EoFFTNative.EoFFTClose(iChekCalcuError)
 
             If SignalBuffers.PeakIndex = 1 Then
@@ -377,7 +376,7 @@ Partial Public Class MainForm
         PFrLabel.Text = CType(SignalBuffers.RmsValue, String)
         EncoderState.Factor03 = SignalBuffers.RmsValue
         ' This only waits for queued finalizers and does not start a collection.
-        GC.WaitForPendingFinalizers()
+        System.GC.WaitForPendingFinalizers()
     End Sub
 
 #End Region

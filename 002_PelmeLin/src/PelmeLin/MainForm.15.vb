@@ -65,10 +65,10 @@ mHS:
 	End Sub
 
 
-	Private Sub OnWattefallMouseDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+	Private Sub OnWattefallMouseDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles picWattefall.MouseDown
 		' The click is recorded in picture coordinates for every button, not only the left one.
-		App.EncoderState.Short49 = eventArgs.Y
-		App.EncoderState.Factor20 = eventArgs.X
+		App.Globals.Short49 = eventArgs.Y
+		App.Globals.Factor20 = eventArgs.X
 
 		_lastMousePoint.X = 0
 		_lastMousePoint.Y = 0
@@ -122,6 +122,150 @@ mHS:
 			DrawReversibleLineAlt(_gpsPoints(_gpsPoints.Count - 1), _dragStartPoint)
 
 		End If
+
+		' What MouseMove (OnWaterfallMouse) and MouseUp (WaterfallMouseUp) carry on starts here: the
+		' start corner of a selection, the distance tool's start point, a new or moved drawing
+		' object, or the marker menu on a right click. DepOff is the first trace shown, as in
+		' OnWaterfallMouse.
+		Dim DepOff As Long
+		If Not _isDrawing Then
+			If HorizontalScroll.Value < 0 Then DepOff = 1 Else DepOff = HorizontalScroll.Value
+		Else
+			If HS_Wigg.Value < 0 Then DepOff = 0 Else DepOff = HS_Wigg.Value
+		End If
+		' The rubber band works in the form's client coordinates; _selectionX1/Y1 move a point of
+		' the picture there.
+		Dim origin As Point = Me.PointToClient(picWattefall.PointToScreen(Point.Empty))
+		_selectionX1 = origin.X
+		_selectionY1 = origin.Y
+
+		If eventArgs.Button = System.Windows.Forms.MouseButtons.Right Then
+			If lblDrawing.Text <> App.StringTable.DecodeString(9950) Then
+				' Marker mode: the menu's add, delete and change work on StartSample - 1, the trace
+				' under the cursor.
+				App.SignalBuffers.StartSample = CLng(Fix(eventArgs.X * _windowSize / PixelScale) + DepOff)
+				lblInMarker.Text = App.StringTable.DecodeString(9950)
+				picWattefall.ContextMenuStrip = MarkersStrip
+			End If
+			Exit Sub
+		End If
+		If eventArgs.Button <> System.Windows.Forms.MouseButtons.Left Then Exit Sub
+
+		If lblDistCalc.Text = 1 Then
+			' Start of the measured line, in pixels for the paint and in metres for MouseUp.
+			_smoothingFactor = eventArgs.X
+			_decayRate = eventArgs.Y
+			_troughValue = CSng((Math.Ceiling(eventArgs.X * App.Globals.Long16 / PixelScale) + CLng(DepOff * (App.Globals.Long16 / _windowSize))) / _frameWidth)
+			_thresholdLevel = CSng((eventArgs.Y * (_rangeEnd - _rangeStart) / (picWattefall.Height - 2) + _rangeStart) * 0.3 / (2 * _aspectRatio ^ 0.5))
+			Exit Sub
+		End If
+
+		If lblDrawing.Text = App.StringTable.DecodeString(9950) And App.DrawState.IsDrawingMode Then
+			StartDrawingObject(eventArgs.X, eventArgs.Y, DepOff)
+			Exit Sub
+		End If
+
+		_rubberBand.Finish()
+		If App.SignalBuffers.IsNormalized Then
+			' Spectrum selection: a box from the click to the cursor.
+			_cropLeft = eventArgs.X
+			_cropTop = eventArgs.Y
+			App.SignalBuffers.StartSample = CLng(eventArgs.X * _windowSize / PixelScale + DepOff)
+			App.SignalBuffers.LowCutIndex = CShort(eventArgs.Y * (MaxIndex - MinIndex) / _fontSizeIndex)
+			_rubberBand.Stretch(CInt(eventArgs.X + _selectionX1), CInt(eventArgs.Y + _selectionY1))
+		ElseIf _horizontalCrop Then
+			' Horizontal crop: a band over the full width from the clicked depth.
+			_cropLeft = 0
+			_cropTop = eventArgs.Y
+			App.Globals.Factor21 = App.Globals.Short49 * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
+			_rubberBand.Stretch(picWattefall.Left, CInt(eventArgs.Y + _selectionY1))
+		ElseIf App.SignalBuffers.IsSmoothed Or (_cropEnabled And App.Globals.Short75 = 1) Or (App.RuntimeOptions.Dirty And App.RuntimeOptions.Ready And LayerLabel.Text = App.StringTable.DecodeString(9950)) Then
+			' Cut, crop and a layer section: a band over the full height from the clicked trace;
+			' the dialogs read the first trace from Long02.
+			_cropLeft = eventArgs.X
+			_cropTop = 0
+			App.SignalBuffers.StartSample = CLng(eventArgs.X * _windowSize / PixelScale + DepOff - 1)
+			App.Globals.Long02 = CLng(Fix(eventArgs.X * _windowSize / PixelScale) + Math.Max(0, HorizontalScroll.Value) - 1)
+			_rubberBand.Stretch(CInt(eventArgs.X + _selectionX1), CInt(_selectionY1))
+		End If
+	End Sub
+
+	''' <summary>
+	''' Starts a drawing object at the click (x, y): the point MouseMove measures the drag from,
+	''' the pixel corners the paint and MouseUp use, and for a new shape the header row that
+	''' MouseUp writes to the object file (0 type, 1-3 colour, 4 line style or transparency, 5
+	''' width, 6-9 start and end, 11-14 border). Tool 7 moves the object found under the cursor
+	''' and tool 4 places a text.
+	''' </summary>
+	Private Sub StartDrawingObject(ByVal x As Integer, ByVal y As Integer, ByVal DepOff As Long)
+		Dim StartOffset As Long
+		If _sampleCount3 < _windowSize Then StartOffset = 1 Else StartOffset = HorizontalScroll.Value
+		App.DrawState.MouseIsDown = True
+		App.DrawState.StartX = x
+		App.DrawState.StartY = y
+		App.DrawState.OriginY = y
+		_topOffset = x
+		_shapeStartY = y
+		_rightOffset = x
+		_bottomOffset = y
+		App.DrawState.AnchorTrace = CLng(Math.Round(x * App.Globals.Long15 / PixelScale) + DepOff)
+		App.DrawState.AnchorDepth = CLng(y * (MaxIndex - MinIndex) / picWattefall.Height)
+		App.DrawState.EndPosition = App.DrawState.AnchorTrace
+		App.DrawState.EndAmplitude = App.DrawState.AnchorDepth
+		_curvePoints.Clear()
+		_curvePoints.Add(New Point(x, y))
+
+		If App.DrawState.DrawMode = 7 Then
+			' The object under the cursor (found by the hover in OnWaterfallMouse) in pixels.
+			If App.Globals.FontSize <> -1 And App.Globals.FieldNames IsNot Nothing Then
+				Dim f As String() = App.Globals.FieldNames
+				If App.Globals.PageIndex = 4 Then
+					App.Globals.Width = CSng((CDbl(f(7)) - StartOffset) * PixelScale / _windowSize)
+					App.Globals.Height = CSng((CDbl(f(15)) - StartOffset) * PixelScale / _windowSize)
+					App.Globals.MarginLeft = CSng(CDbl(f(8)) * picWattefall.Height / (MaxIndex - MinIndex))
+					App.Globals.MarginTop = App.Globals.MarginLeft
+				ElseIf App.Globals.PageIndex <> 2 Then
+					App.Globals.Width = CSng((CDbl(f(6)) - StartOffset) * PixelScale / _windowSize)
+					App.Globals.Height = CSng((CDbl(f(8)) - StartOffset) * PixelScale / _windowSize)
+					App.Globals.MarginLeft = CSng(CDbl(f(7)) * picWattefall.Height / (MaxIndex - MinIndex))
+					App.Globals.MarginTop = CSng(CDbl(f(9)) * picWattefall.Height / (MaxIndex - MinIndex))
+				End If
+				App.Globals.TabStop = CShort(App.Globals.RecordCount)
+			End If
+			Exit Sub
+		End If
+
+		App.Globals.IsPrinting = False
+		If App.DrawState.DrawMode = 4 Then
+			' A pending text is stored before the next one is placed at the click.
+			SaveLastText()
+			If App.Globals.HeaderLabels Is Nothing OrElse UBound(App.Globals.HeaderLabels) < 17 Then ReDim Preserve App.Globals.HeaderLabels(17)
+			App.Globals.HeaderLabels(7) = CStr(App.DrawState.AnchorTrace)
+			App.Globals.HeaderLabels(8) = CStr(App.DrawState.AnchorDepth)
+			Updatetext()
+			Exit Sub
+		End If
+
+		ReDim App.Globals.HeaderLabels(14)
+		App.Globals.HeaderLabels(0) = CStr(App.DrawState.DrawMode)
+		App.Globals.HeaderLabels(1) = CStr(App.DrawState.ObjR)
+		App.Globals.HeaderLabels(2) = CStr(App.DrawState.ObjG)
+		App.Globals.HeaderLabels(3) = CStr(App.DrawState.ObjB)
+		If App.DrawState.DrawMode < 9 Then
+			App.Globals.HeaderLabels(4) = CStr(App.DrawState.LineStyle)
+		Else
+			App.Globals.HeaderLabels(4) = CStr(App.DrawState.varTranspProz)
+		End If
+		App.Globals.HeaderLabels(5) = CStr(App.DrawState.LineWidth)
+		App.Globals.HeaderLabels(6) = CStr(App.DrawState.AnchorTrace)
+		App.Globals.HeaderLabels(7) = CStr(App.DrawState.AnchorDepth)
+		App.Globals.HeaderLabels(8) = CStr(App.DrawState.AnchorTrace)
+		App.Globals.HeaderLabels(9) = CStr(App.DrawState.AnchorDepth)
+		App.Globals.HeaderLabels(10) = CStr(App.Globals.ReadStatus)
+		App.Globals.HeaderLabels(11) = CStr(App.DrawState.objRenderint)
+		App.Globals.HeaderLabels(12) = CStr(App.DrawState.varR)
+		App.Globals.HeaderLabels(13) = CStr(App.DrawState.varG)
+		App.Globals.HeaderLabels(14) = CStr(App.DrawState.varB)
 	End Sub
 
 	''' <summary>
@@ -153,22 +297,22 @@ mHS:
 		' Option Strict Off converts the label text to a number; text that isn't numeric throws.
 		_latitudeDegrees = lblMaxAltitValue.Text
 
-		If App.EncoderState.Short13 = 2 Then
-			If _latitudeDegrees = 0 Then App.EncoderState.Short13 = 1
+		If App.Globals.Short13 = 2 Then
+			If _latitudeDegrees = 0 Then App.Globals.Short13 = 1
 		End If
 
-		If App.EncoderState.Short14 = 2 Then
-			If _latitudeDegrees = 0 Then App.EncoderState.Short14 = 1
+		If App.Globals.Short14 = 2 Then
+			If _latitudeDegrees = 0 Then App.Globals.Short14 = 1
 		End If
 
-		LstLabel.Text = App.EncoderState.Short13
-		RstLabel.Text = App.EncoderState.Short14
+		LstLabel.Text = App.Globals.Short13
+		RstLabel.Text = App.Globals.Short14
 		_labelFontStyle = System.Drawing.FontStyle.Regular
 
 		CalculateDapthValue()
 		RecalculateDepth()
 
-		DepthLabel.Text = App.EncoderState.Factor15
+		DepthLabel.Text = App.Globals.Factor15
 
 		_sliderLimit = GstLabel.Text
 		_displayMode2 = RstLabel.Text
@@ -216,8 +360,8 @@ mHS:
 
 		If _displayMode2 = 1 Then
 			' Flag17 matters only when Flag11 is set.
-			If App.EncoderState.Flag11 Then
-				If Not App.EncoderState.Flag17 Then
+			If App.Globals.Flag11 Then
+				If Not App.Globals.Flag17 Then
 					_footerText = App.StatusMessages.LastMessage
 				Else
 					_footerText = App.StatusMessages.PreviousMessage
@@ -227,8 +371,8 @@ mHS:
 			End If
 		End If
 
-		If App.EncoderState.Flag11 Then
-			If Not App.EncoderState.Flag17 Then
+		If App.Globals.Flag11 Then
+			If Not App.Globals.Flag17 Then
 				App.BinaryDataLoader.Comment2 = App.StatusMessages.LastMessage
 			Else
 				App.BinaryDataLoader.Comment2 = App.StatusMessages.PreviousMessage
@@ -249,8 +393,8 @@ mHS:
 			_headerText = App.StatusMessages.Value2 & App.StringTable.DecodeString(3773) & Temp_Str
 		End If
 		If _scaleMode = 1 Then
-			If App.EncoderState.Flag11 Then
-				If Not App.EncoderState.Flag17 Then
+			If App.Globals.Flag11 Then
+				If Not App.Globals.Flag17 Then
 					_headerText = App.StatusMessages.LastMessage
 				Else
 					_headerText = App.StatusMessages.PreviousMessage
@@ -313,19 +457,19 @@ mHS:
 		lblStrText_Right_Lng.Text = _footerText
 
 		' Values other than 0 and 1 leave visibility as it was.
-		If App.EncoderState.Short16 = 1 Then
+		If App.Globals.Short16 = 1 Then
 			Ruler_Left.Visible = False
 		End If
 
-		If App.EncoderState.Short17 = 1 Then
+		If App.Globals.Short17 = 1 Then
 			Ruler_Right.Visible = False
 		End If
 
-		If App.EncoderState.Short16 = 0 Then
+		If App.Globals.Short16 = 0 Then
 			Ruler_Left.Visible = True
 		End If
 
-		If App.EncoderState.Short17 = 0 Then
+		If App.Globals.Short17 = 0 Then
 			Ruler_Right.Visible = True
 		End If
 
@@ -334,7 +478,7 @@ mHS:
 		If _scaleMode = 0 Then
 			_cacheTicks = _bufferStart
 			_labelPaddingX = Format(_defaultStep, App.StringTable.DecodeString(18673))
-			_labelHeight = _labelPaddingX * (Ruler_Left.Height - 10) / App.EncoderState.Factor15
+			_labelHeight = _labelPaddingX * (Ruler_Left.Height - 10) / App.Globals.Factor15
 		End If
 		If _scaleMode = 1 Then
 			_cacheTicks = _altMaxSample
@@ -347,7 +491,7 @@ mHS:
 			_drawTicks = _bufferStart
 			_hintY = _defaultStep
 			' Unlike the left ruler, the full height is used, with no 10 px margin.
-			_hintX = _hintY * Ruler_Right.Height / App.EncoderState.Factor15
+			_hintX = _hintY * Ruler_Right.Height / App.Globals.Factor15
 		End If
 
 		If _displayMode2 = 1 Then

@@ -268,8 +268,8 @@ L0:
                 If e.Button = MouseButtons.Left Then
                     ' The dialog is prefilled with the current Gain and shown modally. It opens
                     ' only on a left press while looped mode and the lblSurf state both hold.
-                    My.Forms.Sender.TextBox1.Text = Format(SignalBuffers.Gain, StringTable.DecodeString(77996))
-                    res = My.Forms.Sender.ShowDialog()
+                    My.Forms.dlgSurfMan.TextBox1.Text = Format(SignalBuffers.Gain, StringTable.DecodeString(77996))
+                    res = My.Forms.dlgSurfMan.ShowDialog()
                 End If
             End If
         End If
@@ -306,8 +306,8 @@ L0:
         If lblDrawing.Text = StringTable.DecodeString(9950) Then
             If DrawState.IsCallActive Then
                 DrawState.IsCallActive = False
-                My.Forms.MainWindow.CallNone()
-                My.Forms.MainWindow.txtM.Focus()
+                My.Forms.MDIParent1.CallNone()
+                My.Forms.MDIParent1.txtM.Focus()
             End If
         End If
     End Sub
@@ -358,8 +358,27 @@ L0:
         End If
         ' Runs for every key, not only arrows, so focus returns to txtM unless a disabled
         ' scrollbar exited above.
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
 
+    End Sub
+
+    ''' <summary>
+    ''' One step of the wiggle playback loops in MDIParent1 (PlayForward / PlayBack): moves the
+    ''' wiggle view one screen of _gridMargin traces and sets Flag21, which ends the loop, at the
+    ''' last or first position.
+    ''' </summary>
+    Public Sub MoveWiggleFram()
+        Dim SL As Long = HS_Wigg.Value + _gridMargin
+        If Not (SL < HS_Wigg.Maximum) Then SL = HS_Wigg.Maximum : EncoderState.Flag21 = True
+        HS_Wigg.Value = CInt(SL)
+        UppdateWiggle()
+    End Sub
+
+    Public Sub MoveWiggleBack()
+        Dim SL As Long = HS_Wigg.Value - _gridMargin
+        If Not (SL > HS_Wigg.Minimum) Then SL = HS_Wigg.Minimum : EncoderState.Flag21 = True
+        HS_Wigg.Value = CInt(SL)
+        UppdateWiggle()
     End Sub
 
     Private Sub HandleKeyPressNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SplitContainer1.KeyPress

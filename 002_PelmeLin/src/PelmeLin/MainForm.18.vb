@@ -395,6 +395,32 @@ L0:
 		_isAmpLocked = False
 	End Sub
 
+	''' <summary>
+	''' Shows the wiggle traces that UppdateWiggle drew into Bytes02 (one row of MaxIndex - MinIndex
+	''' samples per line, _ruleEndTicks lines) in picWattefall, turned like the B-scan in BeginDraw.
+	''' </summary>
+	Public Sub BeginDrawWiggl()
+		Dim rowLength As Integer = CInt(MaxIndex - MinIndex)
+		If rowLength <= 0 Then Exit Sub
+		Dim rowCount As Integer = CInt(Math.Min(_ruleEndTicks, (Bytes02.Length - 1) \ rowLength))
+		If rowCount <= 0 Then Exit Sub
+		Dim wiggle As New Bitmap(rowLength, rowCount, Imaging.PixelFormat.Format8bppIndexed)
+		Dim bits As Imaging.BitmapData = wiggle.LockBits(New Rectangle(0, 0, rowLength, rowCount), Imaging.ImageLockMode.WriteOnly, Imaging.PixelFormat.Format8bppIndexed)
+		For row As Integer = 0 To rowCount - 1
+			Runtime.InteropServices.Marshal.Copy(Bytes02, row * rowLength, bits.Scan0 + row * bits.Stride, rowLength)
+		Next row
+		wiggle.UnlockBits(bits)
+		If _palette IsNot Nothing Then wiggle.Palette = _palette
+		wiggle.RotateFlip(RotateFlipType.Rotate90FlipX)
+		Dim Bmp As New Bitmap(Math.Max(1, picWattefall.Width), Math.Max(1, picWattefall.Height - 2))
+		Using g As Graphics = Graphics.FromImage(Bmp)
+			g.DrawImage(wiggle, 0, 0, Bmp.Width, Bmp.Height)
+		End Using
+		wiggle.Dispose()
+		picWattefall.Image = Bmp
+		picWattefall.Refresh()
+	End Sub
+
 	Public Sub BackOriginal()
 
 		lblZoom.Text = "0"
@@ -470,7 +496,7 @@ L0:
 		HyperbolaState.lenghtPicWave = ((HyperbolaState.CenterX - HyperbolaState.MidX) ^ 2 + (HyperbolaState.BottomY - HyperbolaState.TopY) ^ 2) ^ 0.5
 		
 		If HyperbolaState.IsVelocityEnabled = True Then
-			My.Forms.MainWindow.FillLineCoff()
+			My.Forms.MDIParent1.FillLineCoff()
 		End If
 
 		Dim zcos As Double
@@ -480,7 +506,7 @@ L0:
 		' The constant is 180/π, giving an angle from 0 to 180 degrees.
 		HyperbolaState.TriAngel = System.Math.Acos(zcos) * 57.295779513082323
 		
-		My.Forms.MainWindow.utAngle.Value = CInt(HyperbolaState.TriAngel)
+		My.Forms.MDIParent1.utAngle.Value = CInt(HyperbolaState.TriAngel)
 		
 		HyperbolaState.CenterX = -100
 		HyperbolaState.BottomY = -100

@@ -5,7 +5,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     Public Sub SetVelocityLine()
-        HyperbolaState.BaseOffset = Val(My.Forms.MainWindow.txtWidthL.Text)
+        HyperbolaState.BaseOffset = Val(My.Forms.MDIParent1.txtWidthL.Text)
         HyperbolaState.IsVelocityEnabled = True
 
         Dim Lowfrequency As Long
@@ -37,11 +37,11 @@ Partial Public Class MainForm
         HyperbolaState.Y2 = HyperbolaState.SampleNumber
 
         ' The four lists grow together, so one index holds one line's end points.
-        With My.Forms.MainWindow
+        With My.Forms.MDIParent1
             .lstX2.Items.Add(HyperbolaState.X2)
             .lstY2.Items.Add(HyperbolaState.Y2)
 
-            .lstX1.Items.Add(HyperbolaState.X1)
+            .X1ListBox.Items.Add(HyperbolaState.X1)
             .lstY1.Items.Add(HyperbolaState.Y1)
         End With
 

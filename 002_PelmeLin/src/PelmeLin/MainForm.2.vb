@@ -26,12 +26,6 @@ Partial Public Class MainForm
 
 #Region "Declaration"
 
-    ''' <summary>
-    ''' The standard GDI SRCCOPY raster operation, which copies source pixels to the destination
-    ''' unchanged.
-    ''' </summary>
-    Private Const SrcCopyRop As Int32 = &HCC0020
-
     Private _ascanVisible As Boolean = False
     Private _isDrawing As Boolean = False
     Private _cropEnabled As Boolean = False
@@ -48,7 +42,7 @@ Partial Public Class MainForm
 #End Region
 #Region "Refresh Reports"
 
-    Private _fftProcessor As FastFourierTransform = New FastFourierTransform
+    Private _fftProcessor As FFTX = New FFTX
     Private _sampleBuffer(0) As Int16
     Private _isRecording As Boolean = False
     Private _firstIndex As Int64 = 0
@@ -65,9 +59,9 @@ Partial Public Class MainForm
     Private _pixelFormat As System.Drawing.Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format8bppIndexed
 
 #Region "Nextels Vars"
-    Private _imageHeight As Int32 = CInt(App.EncoderState.Long08)
-    Private _channelCount As Int32 = App.EncoderState.Short97
-    Private _clientHeight As Int32 = App.EncoderState.Short97
+    Private _imageHeight As Int32 = CInt(App.Globals.Long08)
+    Private _channelCount As Int32 = App.Globals.Short97
+    Private _clientHeight As Int32 = App.Globals.Short97
     Private _offsetValue As Int64 = 0
 #End Region
 #Region "DepthChart"
@@ -109,35 +103,6 @@ Partial Public Class MainForm
     Private _curvePoints As List(Of Point) = New List(Of Point)
     Private _curveSmoothPoints As List(Of Point) = New List(Of Point)
     Private _curveSourcePoints As List(Of Point) = New List(Of Point)
-
-    Private Declare Auto Function BitBlt Lib "gdi32.dll" (ByVal hDestDC As IntPtr,
-       ByVal x As Integer, ByVal y As Integer, ByVal nWidth As Integer,
-       ByVal nHeight As Integer, ByVal hSrcDC As IntPtr, ByVal xSrc As Integer,
-       ByVal ySrc As Integer, ByVal dwRop As Int32) As Boolean
-    Private Declare Function CreateDC Lib "gdi32" Alias "CreateDCA" (ByVal szDriver As String,
-       ByVal szDevice As String, ByVal szPort As String,
-       ByVal szData As String) As Int32
-
-    Private Declare Function CreateCompatibleDC Lib "GDI32" (
-   ByVal hDC As Int32) As Int32
-
-    Private Declare Function CreateCompatibleBitmap Lib "GDI32" (
-   ByVal hDC As Int32, ByVal nWidth As Int32,
-   ByVal nHeight As Int32) As Int32
-
-    Private Declare Function SelectObject Lib "GDI32" (ByVal hDC As Int32,
-   ByVal hObject As Int32) As Int32
-
-    Private Declare Function BitBlt Lib "GDI32" (ByVal hDestDC As Int32,
-   ByVal x As Int32, ByVal y As Int32, ByVal nWidth As Int32,
-   ByVal nHeight As Int32, ByVal hSrcDC As Int32, ByVal xSrc As Int32,
-   ByVal ySrc As Int32, ByVal dwRop As Int32) As Int32
-
-    Private Declare Function DeleteObject Lib "GDI32" (
-   ByVal hObject As Int32) As Int32
-
-    Private Declare Function DeleteDC Lib "GDI32" (
-   ByVal hDC As Int32) As Int32
 
     Public Sub New()
         InitializeComponent()

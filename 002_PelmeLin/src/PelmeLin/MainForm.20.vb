@@ -121,16 +121,16 @@ Partial Public Class MainForm
         Dim newStyle As FontStyle
         On Error GoTo L0
         ' The four tests cover every combination of the two buttons, so newStyle is always set.
-        If Not My.Forms.MainWindow.btnBold.Checked And Not My.Forms.MainWindow.btnItalic.Checked Then
+        If Not My.Forms.MDIParent1.btnBold.Checked And Not My.Forms.MDIParent1.btnItalic.Checked Then
             newStyle = FontStyle.Regular
         End If
-        If My.Forms.MainWindow.btnBold.Checked And Not My.Forms.MainWindow.btnItalic.Checked Then
+        If My.Forms.MDIParent1.btnBold.Checked And Not My.Forms.MDIParent1.btnItalic.Checked Then
             newStyle = FontStyle.Bold
         End If
-        If Not My.Forms.MainWindow.btnBold.Checked And My.Forms.MainWindow.btnItalic.Checked Then
+        If Not My.Forms.MDIParent1.btnBold.Checked And My.Forms.MDIParent1.btnItalic.Checked Then
             newStyle = FontStyle.Italic
         End If
-        If My.Forms.MainWindow.btnBold.Checked And My.Forms.MainWindow.btnItalic.Checked Then
+        If My.Forms.MDIParent1.btnBold.Checked And My.Forms.MDIParent1.btnItalic.Checked Then
             newStyle = FontStyle.Bold Or FontStyle.Italic
         End If
         DrawState.LabelFont = New Font(DrawState.FontName, DrawState.FontSize, newStyle)
@@ -139,14 +139,14 @@ Partial Public Class MainForm
 ' and Bold falls back to Regular.
 L0:
         If newStyle = FontStyle.Regular Then
-            My.Forms.MainWindow.btnBold.Checked = True
-            My.Forms.MainWindow.btnItalic.Checked = False
+            My.Forms.MDIParent1.btnBold.Checked = True
+            My.Forms.MDIParent1.btnItalic.Checked = False
             DrawState.BoldFlag = 1
             DrawState.LabelFontStyle = FontStyle.Bold
         End If
         If newStyle = FontStyle.Bold Then
-            My.Forms.MainWindow.btnBold.Checked = False
-            My.Forms.MainWindow.btnItalic.Checked = False
+            My.Forms.MDIParent1.btnBold.Checked = False
+            My.Forms.MDIParent1.btnItalic.Checked = False
             DrawState.BoldFlag = 0
             DrawState.LabelFontStyle = FontStyle.Regular
         End If

@@ -21,7 +21,7 @@ Partial Public Class MainForm
         HyperbolaState.BottomY = EncoderState.Short49
         x1 = EncoderState.Factor20
         y1 = EncoderState.Short49
-        HyperbolaState.LineAngle = 180 - My.Forms.MainWindow.utAngle.Value
+        HyperbolaState.LineAngle = 180 - My.Forms.MDIParent1.utAngle.Value
         ' Screen Y grows downward, so the top end is found by subtracting. For example, LineLength
         ' 100 at 150 degrees gives sin 0.5, so TopY = y1 - 50 and MidX = x1 - 86.6.
         HyperbolaState.TopY = CSng(y1 - HyperbolaState.LineLength * Math.Sin(HyperbolaState.LineAngle * HyperbolaState.DegToRad))
@@ -45,10 +45,10 @@ Partial Public Class MainForm
         ' Assigning Items(i) needs an existing entry, so each list box must already hold LineIndex
         ' + 1 items.
         While ptrX <= HyperbolaState.LineIndex
-            My.Forms.MainWindow.lstX1.Items(ptrX) = HyperbolaState.LnPointY(ptrX)
-            My.Forms.MainWindow.lstY1.Items(ptrX) = HyperbolaState.LnPoint2Y(ptrX)
-            My.Forms.MainWindow.lstX2.Items(ptrX) = HyperbolaState.LnPointY2(ptrX)
-            My.Forms.MainWindow.lstY2.Items(ptrX) = HyperbolaState.LnPoint2Y2(ptrX)
+            My.Forms.MDIParent1.X1ListBox.Items(ptrX) = HyperbolaState.LnPointY(ptrX)
+            My.Forms.MDIParent1.lstY1.Items(ptrX) = HyperbolaState.LnPoint2Y(ptrX)
+            My.Forms.MDIParent1.lstX2.Items(ptrX) = HyperbolaState.LnPointY2(ptrX)
+            My.Forms.MDIParent1.lstY2.Items(ptrX) = HyperbolaState.LnPoint2Y2(ptrX)
             ptrX = CShort(ptrX + 1)
         End While
         Dim DCL_Shallow As Double
@@ -79,20 +79,20 @@ Partial Public Class MainForm
                 Exit Sub
             End If
             If ideep > 0 Then
-                My.Forms.MainWindow.lstSpeedL.Items(HyperbolaState.NextLineIndex) = ideep
-                My.Forms.MainWindow.lstDCL.Items(HyperbolaState.NextLineIndex) = iengin
+                My.Forms.MDIParent1.lstSpeedL.Items(HyperbolaState.NextLineIndex) = ideep
+                My.Forms.MDIParent1.DcLimitList.Items(HyperbolaState.NextLineIndex) = iengin
                 ' These arrays are rebuilt from the list boxes on each fit, so the list boxes hold
                 ' the stored lines. They must already contain LineIndex + 1 items.
                 HyperbolaState.LstLineDCl = New Single(HyperbolaState.LineIndex) {}
                 HyperbolaState.LstLineDL = New Single(HyperbolaState.LineIndex) {}
                 ptrX = 0
                 While ptrX <= HyperbolaState.LineIndex
-                    HyperbolaState.LstLineDCl(ptrX) = CSng(My.Forms.MainWindow.lstSpeedL.Items(ptrX))
+                    HyperbolaState.LstLineDCl(ptrX) = CSng(My.Forms.MDIParent1.lstSpeedL.Items(ptrX))
                     ptrX = CShort(ptrX + 1)
                 End While
                 ptrX = 0
                 While ptrX <= HyperbolaState.LineIndex
-                    HyperbolaState.LstLineDL(ptrX) = CSng(My.Forms.MainWindow.lstDCL.Items(ptrX))
+                    HyperbolaState.LstLineDL(ptrX) = CSng(My.Forms.MDIParent1.DcLimitList.Items(ptrX))
                     ptrX = CShort(ptrX + 1)
                 End While
                 PutLabel_Line()

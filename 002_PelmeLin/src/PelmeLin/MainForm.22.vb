@@ -167,12 +167,12 @@ Partial Public Class MainForm
                         End If
                     End If
                     ' Outside annotation mode the handler stops here after a layer pick.
-                    If DrawState.AnnotationMode = False Then Exit Sub
+                    If DrawState.IsDrawingMode = False Then Exit Sub
                 End If
             End If
         End If
 
-        If DrawState.AnnotationMode = True Then
+        If DrawState.IsDrawingMode = True Then
             If _sampleCount3 < _windowSize Then
                 min = CShort(_sampleCount3 - 1)
                 StartOffset = 1
@@ -180,10 +180,10 @@ Partial Public Class MainForm
                 min = CShort(_windowSize - 1)
                 StartOffset = HorizontalScroll.Value
             End If
-            If DrawState.IsEditing = True Then
+            If DrawState.MouseIsDown = True Then
                 Dim i As Integer
                 If e.Button = Windows.Forms.MouseButtons.Left Then
-                    If DrawState.ShapeType = 7 Then
+                    If DrawState.DrawMode = 7 Then
                         ' The hover hit-test below sets FontSize to the hit record's field 10 and
                         ' resets it to -1 when no button is down, so a drag moves only the shape
                         ' last found under the cursor.
@@ -254,14 +254,14 @@ Partial Public Class MainForm
                                 Globals.FieldNames(7) = CStr(Math.Round(FromX * EncoderState.Long15 / PixelScale) + DepOff)
                                 Globals.FieldNames(15) = CStr(Math.Round(ToX * EncoderState.Long15 / PixelScale) + DepOff)
                                 Globals.FieldNames(8) = CStr(Fix(FromY * (MaxIndex - MinIndex)) / picWattefall.Height)
-                                DrawState.IsEditing = True
+                                DrawState.MouseIsDown = True
                                 picWattefall.Refresh()
-                                ' This jumps past the second IsEditing/Refresh pair so the shape
+                                ' This jumps past the second MouseIsDown/Refresh pair so the shape
                                 ' is redrawn only once.
                                 GoTo multiline
                             End If
 
-                            DrawState.IsEditing = True
+                            DrawState.MouseIsDown = True
                             picWattefall.Refresh()
                         End If
 multiline:
@@ -277,13 +277,13 @@ multiline:
                         DrawState.EndAmplitude = DrawState.CursorY * (MaxIndex - MinIndex) / picWattefall.Height
                         DrawState.HeightDelta = CInt(DrawState.CursorY - DrawState.OriginY)
 
-                        If DrawState.ShapeType = 1 Or DrawState.ShapeType = 10 Or DrawState.ShapeType = 3 Or DrawState.ShapeType = 5 Or DrawState.ShapeType = 11 Or DrawState.ShapeType = 8 Then
+                        If DrawState.DrawMode = 1 Or DrawState.DrawMode = 10 Or DrawState.DrawMode = 3 Or DrawState.DrawMode = 5 Or DrawState.DrawMode = 11 Or DrawState.DrawMode = 8 Then
 
                             Globals.HeaderLabels(8) = CStr(DrawState.EndPosition)
                             Globals.HeaderLabels(9) = CStr(DrawState.EndAmplitude)
                         End If
 
-                        If DrawState.ShapeType = 2 Then
+                        If DrawState.DrawMode = 2 Then
                             ' While this shape type is drawn, a point is appended on every move
                             ' event and LineNumber tracks the count.
                             _curvePoints.Add(New Point(e.X, e.Y))
@@ -295,7 +295,7 @@ multiline:
                         picWattefall.Refresh()
                     End If
                 Else
-                    If DrawState.ShapeType = 7 Then
+                    If DrawState.DrawMode = 7 Then
                         Me.Cursor = Cursors.Default
                         ' FieldNames is emptied and FontSize set to -1, meaning no shape is under
                         ' the cursor until a hit below sets it.
@@ -568,7 +568,7 @@ next_shape:
 
             If e.Button = Windows.Forms.MouseButtons.Left Then
                 If Not SignalBuffers.UseDecibels Or Not RuntimeOptions.Dirty Then
-                    If Not DrawState.IsEditing And Not RuntimeOptions.Dirty And Not SignalBuffers.UseDecibels And lblShowGoogl.Text = StringTable.DecodeString(12172) Then
+                    If Not DrawState.MouseIsDown And Not RuntimeOptions.Dirty And Not SignalBuffers.UseDecibels And lblShowGoogl.Text = StringTable.DecodeString(12172) Then
                         _dragOffsetX = e.X
                         _dragOffsetY = e.Y
                     End If
@@ -652,7 +652,7 @@ next_shape:
                 _ascanDirty = SignalBuffers.ElapsedSamples
                 picAscan.Refresh()
             End If
-            My.Forms.MainWindow.UpdateStatusBar()
+            My.Forms.MDIParent1.UpdateStatusBar()
         End If
         ' This runs on every move and overwrites the 1 set above. Non-numeric label text leaves
         ' the previous value in place.

@@ -76,7 +76,7 @@ Partial Public Class MainForm
             _rubberBand.Finish()
             Me.Refresh()
             GetFFT_Data()
-            My.Forms.FftDialog.ShowDialog()
+            My.Forms.dlgFFT.ShowDialog()
         Else
             Dim d As Long
             If lblDistCalc.Text = 1 Then
@@ -172,7 +172,7 @@ Partial Public Class MainForm
                     EncoderState.Factor21 = temp
                     If EncoderState.Factor22 = EncoderState.Factor21 Then Exit Sub
                 End If
-                My.Forms.RangeView.ShowDialog()
+                My.Forms.dlgGorCrop.ShowDialog()
 
             Else
 
@@ -196,7 +196,7 @@ Partial Public Class MainForm
 
                     _rubberBand.Finish()
                     Me.Refresh()
-                    My.Forms.ProfileView.ShowDialog()
+                    My.Forms.dlgCrop.ShowDialog()
 
                 Else
 
@@ -217,7 +217,7 @@ Partial Public Class MainForm
                         _rubberBand.Finish()
                         Me.Refresh()
 
-                        My.Forms.TOFD_Rend.ShowDialog()
+                        My.Forms.dlgCut.ShowDialog()
 
                     Else
 
@@ -229,7 +229,7 @@ Partial Public Class MainForm
                                 _rubberBand.Finish()
                                 Me.Refresh()
                                 _selectionX2 = 0
-                                EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+                                EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
                                 My.Forms.Path_To_Pic.ShowDialog()
                                 Exit Sub
                             End If
@@ -272,7 +272,7 @@ Partial Public Class MainForm
                             End If
                         End If
 
-                        If DrawState.MarkerMode Then
+                        If DrawState.IsDrawingMode Then
 
                             If Not _isDrawing Then
                                 If Me.HorizontalScroll.Value < 0 Then
@@ -287,7 +287,7 @@ Partial Public Class MainForm
                             ' With the user grid on and cursor mode 7, pending values are saved
                             ' and the handler ends. If nothing is pending, it falls through to the
                             ' focus handling.
-                            If DrawState.UserDefGridFLG And DrawState.CursorMode = 7 Then
+                            If DrawState.MouseIsDown And DrawState.DrawMode = 7 Then
 
                                 If Globals.IsDirty Then
                                     SaveNewValues()
@@ -296,14 +296,14 @@ Partial Public Class MainForm
 
                             Else
 
-                                If DrawState.UserDefGridFLG Then
+                                If DrawState.MouseIsDown Then
 
                                     Globals.FontSize = -1
 
                                     Dim j, i As Long
 
-                                    If DrawState.CursorMode = 1 Or DrawState.CursorMode = 10 Or DrawState.CursorMode = 5 Or DrawState.CursorMode = 11 Then
-                                        DrawState.lblDelta_SD = CInt(Math.Abs(_bottomOffset - _startOffsetY))
+                                    If DrawState.DrawMode = 1 Or DrawState.DrawMode = 10 Or DrawState.DrawMode = 5 Or DrawState.DrawMode = 11 Then
+                                        DrawState.lblDelta_SD = CInt(Math.Abs(_bottomOffset - _shapeStartY))
                                         DrawState.lblDelta_PRT = CInt(Math.Abs(_rightOffset - _topOffset))
 
                                         ' A box with zero width or height records nothing.
@@ -311,7 +311,7 @@ Partial Public Class MainForm
                                             Exit Sub
                                         End If
 
-                                        Dim _tmpStartY As Single = _startOffsetY, _tmpStartX As Single = _topOffset
+                                        Dim _tmpStartY As Single = _shapeStartY, _tmpStartX As Single = _topOffset
 
                                         Dim _tmpTmpStart As Single = _rightOffset, _tmpTmpStartX As Single = _bottomOffset
 
@@ -322,9 +322,9 @@ Partial Public Class MainForm
                                             _tmpTmpStart = _topOffset
                                         End If
 
-                                        If _bottomOffset < _startOffsetY Then
+                                        If _bottomOffset < _shapeStartY Then
                                             _tmpStartY = _bottomOffset
-                                            _tmpTmpStartX = _startOffsetY
+                                            _tmpTmpStartX = _shapeStartY
                                         End If
 
                                         DrawState.StartPosition = Math.Round(_tmpStartX * EncoderState.Long15 / PixelScale) + dy
@@ -343,7 +343,7 @@ Partial Public Class MainForm
 
                                     End If
 
-                                    If DrawState.CursorMode = 2 Then
+                                    If DrawState.DrawMode = 2 Then
                                         i = 0
                                         Dim m As Int64 = 11
 
@@ -367,18 +367,18 @@ Partial Public Class MainForm
                                         End If
                                     End If
 
-                                    If Not (DrawState.CursorMode = 4) And Not (DrawState.CursorMode = 7) Then
+                                    If Not (DrawState.DrawMode = 4) And Not (DrawState.DrawMode = 7) Then
 
                                         picWattefall.Refresh()
 
                                         DrawState.MARKER_INSIDE_ZONEFlg = False
                                         Dim ERRORS_Flg As Boolean = False
 
-                                        If DrawState.CursorMode = 2 Then
+                                        If DrawState.DrawMode = 2 Then
                                             If (Globals.HeaderLabels(6) > 5) Then ERRORS_Flg = True
                                         End If
 
-                                        If DrawState.CursorMode = 1 Or DrawState.CursorMode = 10 Then
+                                        If DrawState.DrawMode = 1 Or DrawState.DrawMode = 10 Then
                                             ' Cursor modes 1 and 10 log only when start and finish
                                             ' differ by more than 2 on both axes. Modes 3 and 8
                                             ' need either axis, and modes 5 and 11 compare slots
@@ -392,7 +392,7 @@ Partial Public Class MainForm
                                             End If
                                         End If
 
-                                        If DrawState.CursorMode = 3 Or DrawState.CursorMode = 8 Then
+                                        If DrawState.DrawMode = 3 Or DrawState.DrawMode = 8 Then
                                             ' If either finish slot holds the placeholder, no row
                                             ' is logged for modes 3 and 8.
                                             If Globals.HeaderLabels(8) = StringTable.DecodeString(78112) Or Globals.HeaderLabels(9) = StringTable.DecodeString(78112) Then
@@ -405,7 +405,7 @@ Partial Public Class MainForm
                                             End If
                                         End If
 
-                                        If DrawState.CursorMode = 5 Or DrawState.CursorMode = 11 Then
+                                        If DrawState.DrawMode = 5 Or DrawState.DrawMode = 11 Then
                                             If (Math.Abs(Globals.HeaderLabels(7) - Globals.HeaderLabels(9)) > 2) Then
 
                                                 If (Math.Abs(Globals.HeaderLabels(8) - Globals.HeaderLabels(10)) > 2) Then
@@ -415,7 +415,7 @@ Partial Public Class MainForm
                                             End If
                                         End If
 
-                                        If ERRORS_Flg And Not (DrawState.CursorMode = 7) Then
+                                        If ERRORS_Flg And Not (DrawState.DrawMode = 7) Then
                                             Dim StrTmp As String = Nothing
 
                                             ' ColumnCount only ever grows, up to the current label
@@ -457,13 +457,13 @@ Partial Public Class MainForm
 
                                 ' Focus returns to txtM except in cursor mode 4, and in mode 7
                                 ' only when _sampleCount2 is -1.
-                                If Not (DrawState.CursorMode = 4) Then
-                                    If Not DrawState.CursorMode = 7 Then
-                                        My.Forms.MainWindow.txtM.Focus()
+                                If Not (DrawState.DrawMode = 4) Then
+                                    If Not DrawState.DrawMode = 7 Then
+                                        My.Forms.MDIParent1.txtM.Focus()
                                     End If
 
-                                    If DrawState.CursorMode = 7 And _sampleCount2 = -1 Then
-                                        My.Forms.MainWindow.txtM.Focus()
+                                    If DrawState.DrawMode = 7 And _sampleCount2 = -1 Then
+                                        My.Forms.MDIParent1.txtM.Focus()
                                     End If
                                 End If
 
@@ -471,15 +471,15 @@ Partial Public Class MainForm
 
                         End If
 
-                        If Not DrawState.UserDefGridFLG Then
-                            My.Forms.MainWindow.txtM.Focus()
+                        If Not DrawState.MouseIsDown Then
+                            My.Forms.MDIParent1.txtM.Focus()
                         End If
 
                         ' Flag30 is cleared again because dialogs or DoEvents above may have set
                         ' it. Both views are then invalidated to redraw with the new state.
                         EncoderState.Flag30 = False
 
-                        My.Forms.MainWindow.UpdateStatusBar()
+                        My.Forms.MDIParent1.UpdateStatusBar()
 
                         picWattefall.Invalidate()
                         picAscan.Invalidate()

@@ -10,9 +10,9 @@ Partial Public Class MainForm
 
             App.HyperbolaState.ActiveIndex = CShort(CType(sender, Label).Tag)
 
-            My.Forms.MainWindow.DG.FirstDisplayedScrollingRowIndex = App.HyperbolaState.ActiveIndex
-            My.Forms.MainWindow.DG.Rows.Item(App.HyperbolaState.ActiveIndex).Selected = True
-            My.Forms.MainWindow.toEditHyperbola()
+            My.Forms.MDIParent1.DataGrid.FirstDisplayedScrollingRowIndex = App.HyperbolaState.ActiveIndex
+            My.Forms.MDIParent1.DataGrid.Rows.Item(App.HyperbolaState.ActiveIndex).Selected = True
+            My.Forms.MDIParent1.toEditHyperbola()
             SelectLabels()
         End If
 
@@ -22,8 +22,8 @@ Partial Public Class MainForm
 
             App.HyperbolaState.NextLineIndex = CShort(CType(sender, Label).Tag)
 
-            My.Forms.MainWindow.DG1.FirstDisplayedScrollingRowIndex = App.HyperbolaState.NextLineIndex
-            My.Forms.MainWindow.DG1.Rows.Item(App.HyperbolaState.NextLineIndex).Selected = True
+            My.Forms.MDIParent1.LeftDataGrid.FirstDisplayedScrollingRowIndex = App.HyperbolaState.NextLineIndex
+            My.Forms.MDIParent1.LeftDataGrid.Rows.Item(App.HyperbolaState.NextLineIndex).Selected = True
             SelectLabelsLine()
         End If
 
@@ -38,8 +38,8 @@ Partial Public Class MainForm
         _horizontalCrop = True
         ' Sample positions are scaled to the picture height minus 2 pixels, e.g. Grad0 256, height
         ' 514, SampleCount 512 gives 256; CInt rounds to nearest.
-        Dim tCropRectTop As Integer = CInt(App.CropRange.Grad0 * (picWattefall.Height - 2) / App.EncoderState.SampleCount)
-        _cropTop = CSng(App.CropRange.LineRedGrad * (picWattefall.Height - 2) / App.EncoderState.SampleCount)
+        Dim tCropRectTop As Integer = CInt(App.CropRange.Grad0 * (picWattefall.Height - 2) / App.Globals.SampleCount)
+        _cropTop = CSng(App.CropRange.LineRedGrad * (picWattefall.Height - 2) / App.Globals.SampleCount)
         ' The span is negative when LineRedGrad exceeds Grad0.
         _cropSpan = tCropRectTop - _cropTop
 

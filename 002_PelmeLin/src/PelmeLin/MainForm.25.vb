@@ -172,22 +172,22 @@ Namespace PelmeLin
                 Dim UB As Short
                 Dim ct02 As Integer
 
-                If DrawState.DrawingEnabled Then
+                If DrawState.IsDrawingMode Then
                     If DrawState.MouseIsDown Then
                         ' A drag of 5 traces or less in both directions skips the preview of the
                         ' shape being drawn. The text tool is exempt because it is placed by a
                         ' click, not a drag.
-                        If Math.Abs(DrawState.AnchorTrace - DrawState.CurrentTrace) <= 5 And Math.Abs(DrawState.AnchorDepth - DrawState.CurrentDepth) <= 5 Then
-                            If DrawState.CurrentTool <> 4 Then GoTo L4
+                        If Math.Abs(DrawState.AnchorTrace - DrawState.EndPosition) <= 5 And Math.Abs(DrawState.AnchorDepth - DrawState.EndAmplitude) <= 5 Then
+                            If DrawState.DrawMode <> 4 Then GoTo L4
                         End If
 
 
-                        If DrawState.CurrentTool = 4 Then
+                        If DrawState.DrawMode = 4 Then
                         Else
                             CreateDashedPen()
                         End If
 
-                        If DrawState.CurrentTool = 1 Or DrawState.CurrentTool = 10 Or DrawState.CurrentTool = 3 Or DrawState.CurrentTool = 5 Or DrawState.CurrentTool = 8 Then
+                        If DrawState.DrawMode = 1 Or DrawState.DrawMode = 10 Or DrawState.DrawMode = 3 Or DrawState.DrawMode = 5 Or DrawState.DrawMode = 8 Then
 
                             ' Trace-to-pixel mapping: x = (trace - k) * width / _windowSize. Trace
                             ' 150 with k 100, width 800 and window 400 gives 100 px. y = sample *
@@ -211,10 +211,10 @@ Namespace PelmeLin
                         DrawState.RectHeight = Math.Abs(_bottomOffset - _shapeStartY)
                         DrawState.RectWidth = Math.Abs(_rightOffset - _topOffset)
 
-                        If DrawState.CurrentTool = 1 Or DrawState.CurrentTool = 10 Then
+                        If DrawState.DrawMode = 1 Or DrawState.DrawMode = 10 Then
                             '************************************************
 
-                            SeriesType = DrawState.CurrentTool ' Series Type
+                            SeriesType = DrawState.DrawMode ' Series Type
 
                             ' w1, h2 become the top-left corner (the smaller x and smaller y),
                             ' because GDI+ ellipses and rectangles take a top-left corner plus a
@@ -231,7 +231,7 @@ Namespace PelmeLin
                             End If
 
                             If SeriesType = 1 Then
-                                g.DrawEllipse(DrawState.CurrentPen, w1, h2, DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawEllipse(DrawState.DotPen, w1, h2, DrawState.RectWidth, DrawState.RectHeight)
 
                             End If
                             If SeriesType = 10 Then
@@ -241,10 +241,10 @@ Namespace PelmeLin
                                 Dim rec As New Rectangle((w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
 
                                 CreateShaprBrash()
-                                g.FillEllipse(DrawState.CurrentBrush, rec)
+                                g.FillEllipse(DrawState.SolidBrushRuleCollor, rec)
                                 CreatePenSelectedBlack_White()
-                                g.DrawRectangle(DrawState.SelectionBlackPen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
-                                g.DrawRectangle(DrawState.SelectionWhitePen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedBlack, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedWhite, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
 
                                 If Globals.HeaderLabels(11) = 1 Then
                                     DrawState.BorderR = Globals.HeaderLabels(12)
@@ -259,18 +259,18 @@ Namespace PelmeLin
                             CreatePenSelectedBlack_White()
                             ' The white pen is drawn after the black one so it lies on top of it
                             ' in the selection frame.
-                            g.DrawRectangle(DrawState.SelectionBlackPen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
-                            g.DrawRectangle(DrawState.SelectionWhitePen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
+                            g.DrawRectangle(DrawState.PenSelectedBlack, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
+                            g.DrawRectangle(DrawState.PenSelectedWhite, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
                             '*************************************************************************************
                         End If
-                        If DrawState.CurrentTool = 2 Then ' Freehand Drawing
+                        If DrawState.DrawMode = 2 Then ' Freehand Drawing
                             'Shapes Passed In Should Only Be Non-Freehand
                             'Therefore, No Select Rectangles Will Be Generated Here
                             On Error GoTo L0
                             ' DrawCurve needs at least two points; a single point throws.
                             If _curvePoints.Count > 1 Then
                                 ' Tension 0 joins the freehand points with straight segments.
-                                g.DrawCurve(DrawState.CurrentPen, _curvePoints.ToArray, 0)
+                                g.DrawCurve(DrawState.DotPen, _curvePoints.ToArray, 0)
                             End If
 L0:
                         End If
@@ -284,7 +284,7 @@ L0:
                             End If
                         End If
                         '**********************TEXT Drawing****************************************************
-                        If DrawState.CurrentTool = 4 Then
+                        If DrawState.DrawMode = 4 Then
                             ' From here on, a failure in the text step skips to L2, the rectangle
                             ' step.
                             On Error GoTo L2
@@ -294,11 +294,11 @@ L0:
                             DrawState.TextY = CDbl(Globals.HeaderLabels(8)) * picWattefall.Height / (MaxIndex - MinIndex)  ' start
                             RSize = Globals.HeaderLabels(6)
                             ' A stored size of 0 falls back to the font-size box.
-                            If RSize = 0 Then RSize = My.Forms.MainWindow.txtFSize.Text
+                            If RSize = 0 Then RSize = My.Forms.MDIParent1.txtFSize.Text
                             e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
                             e.Graphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
 
-                            Globals.HeaderLabels(16) = My.Forms.MainWindow.cboFont.Text
+                            Globals.HeaderLabels(16) = My.Forms.MDIParent1.cboFont.Text
 
                             Dim NewFont As System.Drawing.Font = Nothing
                             If DrawState.CurrentText <> Nothing Then
@@ -391,9 +391,9 @@ L1:
 L2:
 
                         '************************************************************************************************************************
-                        If DrawState.CurrentTool = 5 Or DrawState.CurrentTool = 11 Then ' rect & filled rect
+                        If DrawState.DrawMode = 5 Or DrawState.DrawMode = 11 Then ' rect & filled rect
 
-                            SeriesType = DrawState.CurrentTool ' Series Type
+                            SeriesType = DrawState.DrawMode ' Series Type
 
                             h2 = _shapeStartY
                             w1 = _topOffset
@@ -407,14 +407,14 @@ L2:
                             End If
 
                             ' Tool 5 draws an outline only; tool 11 fills and may add a border.
-                            If SeriesType = 5 Then g.DrawRectangle(DrawState.CurrentPen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
+                            If SeriesType = 5 Then g.DrawRectangle(DrawState.DotPen, (w1), (h2), DrawState.RectWidth, DrawState.RectHeight)
                             If SeriesType = 11 Then
 
                                 Dim rec As New Rectangle(w1, h2, DrawState.RectWidth, DrawState.RectHeight)
                                 CreateShaprBrash()
 
 
-                                g.FillRectangle(DrawState.CurrentBrush, rec)
+                                g.FillRectangle(DrawState.SolidBrushRuleCollor, rec)
                                 ' The border uses BorderColor as it was last set in this paint.
                                 If Globals.HeaderLabels(11) = 1 Then
                                     Pen1 = New Pen(DrawState.BorderColor, 2)
@@ -424,9 +424,9 @@ L2:
 
                         End If
                         '************************************************************************************************************************
-                        If DrawState.CurrentTool = 8 Or DrawState.CurrentTool = 3 Then ' line or LineArrow
+                        If DrawState.DrawMode = 8 Or DrawState.DrawMode = 3 Then ' line or LineArrow
 
-                            SeriesType = DrawState.CurrentTool ' Series Type
+                            SeriesType = DrawState.DrawMode ' Series Type
 
                             ' Lines recompute their ends instead of using the top-left corner,
                             ' because direction matters: the arrow head goes on the end point.
@@ -435,11 +435,11 @@ L2:
                             _rightOffset = (CDbl(Globals.HeaderLabels(8)) - k) * picWattefall.Width / _windowSize  ' end
                             _bottomOffset = CDbl(Globals.HeaderLabels(9)) * picWattefall.Height / (MaxIndex - MinIndex)  ' end
 
-                            If SeriesType = 8 Then g.DrawLine(DrawState.CurrentPen, _topOffset, _shapeStartY, _rightOffset, _bottomOffset)
+                            If SeriesType = 8 Then g.DrawLine(DrawState.DotPen, _topOffset, _shapeStartY, _rightOffset, _bottomOffset)
 
                             If SeriesType = 3 Then
                                 'LineArrow
-                                With DrawState.CurrentPen
+                                With DrawState.DotPen
                                     ' EndCap must be Custom for CustomEndCap to be used.
                                     .EndCap = Drawing2D.LineCap.Custom
                                     If .EndCap = Drawing2D.LineCap.Custom Then
@@ -450,7 +450,7 @@ L2:
                                         .CustomEndCap = New Drawing2D.AdjustableArrowCap(3, 3)
                                     End If
                                     .StartCap = Drawing2D.LineCap.Triangle
-                                    g.DrawLine(DrawState.CurrentPen, _topOffset, _shapeStartY, _rightOffset, _bottomOffset)
+                                    g.DrawLine(DrawState.DotPen, _topOffset, _shapeStartY, _rightOffset, _bottomOffset)
                                 End With
                             End If
 
@@ -497,16 +497,16 @@ L4:
 
                         ShapeType = CInt(NewStr(0))
 
-                        ' Columns 1 to 3 are the colour. Types below 9 also take the pen width
-                        ' from column 4 and the thickness from column 5.
+                        ' Columns 1 to 3 are the colour. Types below 9 also take the line style
+                        ' from column 4 and the pen width from column 5.
                         If Not ShapeType = 4 Then
                             DrawState.LineR = NewStr(1)
                             DrawState.LineG = NewStr(2)
                             DrawState.LineB = NewStr(3)
                             If ShapeType < 9 Then
-                                DrawState.PenWidth = NewStr(4)
-                                DrawState.LineColor = Color.FromArgb(DrawState.LineR, DrawState.LineG, DrawState.LineB)
-                                DrawState.LineThickness = NewStr(5)
+                                DrawState.Step_Line_Style = NewStr(4)
+                                DrawState.FG_COLOR = Color.FromArgb(DrawState.LineR, DrawState.LineG, DrawState.LineB)
+                                DrawState.Step_Pen_Width = NewStr(5)
 
                                 ConfigureDashedPen()
 
@@ -621,8 +621,8 @@ L5:
 
                                 DrawState.RectWidth = Math.Abs(DrawState.X2 - DrawState.X1)
 
-                                g.DrawRectangle(DrawState.SelectionBlackPen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
-                                g.DrawRectangle(DrawState.SelectionWhitePen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedBlack, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedWhite, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
 
                             End If
 
@@ -693,7 +693,7 @@ L7:
                                 ' curve drawn over it.
                                 CreatePenSelectedBlack()
 
-                                g.DrawCurve(DrawState.SelectionBlackPen, _curveSourcePoints.ToArray, 0)
+                                g.DrawCurve(DrawState.PenSelectedBlack, _curveSourcePoints.ToArray, 0)
                                 '***********************************************
                                 ' Shadow
                                 CreateWhiteDashedPen()
@@ -742,7 +742,7 @@ L9:
 
 
 
-                                DrawState.ShapeIndex = CShort(hlplon)
+                                DrawState.SelectedRow = CShort(hlplon)
                                 LoadFontSettings()
                                 ' The stored size in column 6 is rescaled from the width stored in
                                 ' column 14 to the current width. Size 12 saved at 600 px becomes
@@ -902,8 +902,8 @@ L11:
 
                                 DrawState.RectWidth = Math.Abs(DrawState.X2 - DrawState.X1)
 
-                                g.DrawRectangle(DrawState.SelectionBlackPen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
-                                g.DrawRectangle(DrawState.SelectionWhitePen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedBlack, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                                g.DrawRectangle(DrawState.PenSelectedWhite, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
 
                                 Globals.TabStop = CShort(hlplon)
                                 UB = UBound(Globals.FieldNames)
@@ -961,7 +961,7 @@ L13:
 
                                 ' The line selection is a black pen under a white dashed one.
                                 CreatePenSelectedBlack()
-                                g.DrawLine(DrawState.SelectionBlackPen, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
+                                g.DrawLine(DrawState.PenSelectedBlack, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
 
                                 CreateWhiteDashedPen()
                                 g.DrawLine(DrawState.DashedPen, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
@@ -1463,7 +1463,7 @@ L14:
 
                                                 ' The progress bar is hidden whenever GPS labels are
                                                 ' built.
-                                                My.Forms.MainWindow.PrBar.Visible = False
+                                                My.Forms.MDIParent1.PrBar.Visible = False
 
 
                                             End If

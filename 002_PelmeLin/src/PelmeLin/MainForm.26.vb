@@ -244,23 +244,23 @@ Partial Public Class MainForm
     Private Sub UpdateToolbarState(sender As Object, e As EventArgs) Handles HS_Wigg.EnabledChanged
         If _isDrawing Then
             If HS_Wigg.Enabled Then
-                My.Forms.MainWindow.tbBackG.Enabled = True
-                My.Forms.MainWindow.btnFastBackG.Enabled = True
-                My.Forms.MainWindow.btnFastEndG.Enabled = True
-                My.Forms.MainWindow.tbFramG.Enabled = True
-                My.Forms.MainWindow.btnFirstG.Enabled = True
-                My.Forms.MainWindow.btnLastG.Enabled = True
-                My.Forms.MainWindow.tbStopG.Enabled = True
-                My.Forms.MainWindow.ToolStrip1.Enabled = True
+                My.Forms.MDIParent1.tbBackG.Enabled = True
+                My.Forms.MDIParent1.btnFastBackG.Enabled = True
+                My.Forms.MDIParent1.btnFastEndG.Enabled = True
+                My.Forms.MDIParent1.tbFramG.Enabled = True
+                My.Forms.MDIParent1.btnFirstG.Enabled = True
+                My.Forms.MDIParent1.btnLastG.Enabled = True
+                My.Forms.MDIParent1.tbStopG.Enabled = True
+                My.Forms.MDIParent1.ToolStrip1.Enabled = True
             Else
-                My.Forms.MainWindow.tbBackG.Enabled = False
-                My.Forms.MainWindow.btnFastBackG.Enabled = False
-                My.Forms.MainWindow.btnFastEndG.Enabled = False
-                My.Forms.MainWindow.tbFramG.Enabled = False
-                My.Forms.MainWindow.btnFirstG.Enabled = False
-                My.Forms.MainWindow.btnLastG.Enabled = False
-                My.Forms.MainWindow.tbStopG.Enabled = False
-                My.Forms.MainWindow.ToolStrip1.Enabled = False
+                My.Forms.MDIParent1.tbBackG.Enabled = False
+                My.Forms.MDIParent1.btnFastBackG.Enabled = False
+                My.Forms.MDIParent1.btnFastEndG.Enabled = False
+                My.Forms.MDIParent1.tbFramG.Enabled = False
+                My.Forms.MDIParent1.btnFirstG.Enabled = False
+                My.Forms.MDIParent1.btnLastG.Enabled = False
+                My.Forms.MDIParent1.tbStopG.Enabled = False
+                My.Forms.MDIParent1.ToolStrip1.Enabled = False
             End If
         End If
     End Sub

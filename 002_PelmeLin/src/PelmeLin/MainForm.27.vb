@@ -77,7 +77,7 @@ Partial Public Class MainForm
             ' The hyperbola overlay is redrawn only while the label shows this text. Mode 0
             ' resizes it and mode 1 repositions the line label.
             If HypLabel.Text = "فرازمند شده" Then
-                If HyperbolaState.CurrentMode = 0 Then My.Forms.MainForm.ResizeHyp()
+                If HyperbolaState.CurrentMode = 0 Then PutLabel()
                 If HyperbolaState.CurrentMode = 1 Then PutLabel_Line()
 
 
@@ -128,7 +128,7 @@ Partial Public Class MainForm
             SplitContainer1.Refresh()
             RuntimeOptions.Anchor = -100
             If HypLabel.Text = "فرازمند شده" Then
-                If HyperbolaState.CurrentMode = 0 Then My.Forms.MainForm.ResizeHyp()
+                If HyperbolaState.CurrentMode = 0 Then PutLabel()
                 If HyperbolaState.CurrentMode = 1 Then PutLabel_Line()
             End If
 
@@ -193,7 +193,7 @@ Partial Public Class MainForm
         If _windowSize >= _sampleCount3 Then
             _ascanDirty = 1
             EncoderState.Long20 = 1
-            My.Forms.MainForm.UpdateStatusBar()
+            My.Forms.MDIParent1.UpdateStatusBar()
         End If
 
 

@@ -25,19 +25,19 @@ Partial Public Class MainForm
         ' In this zoom state the shown range is the span between _rangeStart and _rangeEnd.
         ' Otherwise it is read from RvLabel.
         If (lblDoZoom.Text = App.StringTable.DecodeString(12172)) Then
-            App.EncoderState.Factor17 = _rangeEnd - _rangeStart
+            App.Globals.Factor17 = _rangeEnd - _rangeStart
         Else
-            App.EncoderState.Factor17 = CSng(RvLabel.Text)
+            App.Globals.Factor17 = CSng(RvLabel.Text)
         End If
 
         If (_displayMode2 = 0) Then
 
             If (lblDoZoom.Text = App.StringTable.DecodeString(12172)) Then
-                App.EncoderState.Factor15 = CSng(DepthLabel.Text)
+                App.Globals.Factor15 = CSng(DepthLabel.Text)
             End If
 
             If (lblDoZoom.Text = App.StringTable.DecodeString(9950)) Then
-                App.EncoderState.Factor15 = CSng(lblDepZoom.Text)
+                App.Globals.Factor15 = CSng(lblDepZoom.Text)
             End If
 
             _drawTicks = _bufferStart
@@ -46,13 +46,13 @@ Partial Public Class MainForm
 
             ' Pixels per labelled step, from step * visible height / shown range. A step of 1 on a
             ' 400 px view showing 10 units gives 40 px, so _tickSpacing is 4 px.
-            _hintX = _hintY * picWattefall.Height / App.EncoderState.Factor15
+            _hintX = _hintY * picWattefall.Height / App.Globals.Factor15
 
-            App.TimingSettings.TimingDrift = App.EncoderState.Factor15
+            App.TimingSettings.TimingDrift = App.Globals.Factor15
 
             LenCof = CSng(Val(lblDepthCoff.Text))
 
-            App.EncoderState.Factor19 = App.EncoderState.Factor15
+            App.Globals.Factor19 = App.Globals.Factor15
 
             StartSample = _depthOffset2
 
@@ -62,11 +62,11 @@ Partial Public Class MainForm
             _drawTicks = _altMaxSample
             _hintY = _altStep
             ' Keeps the division below finite when the zoomed range collapses to zero.
-            If (App.EncoderState.Factor17 = 0) Then App.EncoderState.Factor17 = 0.001
-            _hintX = _hintY * picWattefall.Height / App.EncoderState.Factor17
-            App.TimingSettings.TimingDrift = App.EncoderState.Factor17
+            If (App.Globals.Factor17 = 0) Then App.Globals.Factor17 = 0.001
+            _hintX = _hintY * picWattefall.Height / App.Globals.Factor17
+            App.TimingSettings.TimingDrift = App.Globals.Factor17
             LenCof = 1.0
-            App.EncoderState.Factor19 = App.EncoderState.Factor17
+            App.Globals.Factor19 = App.Globals.Factor17
             StartSample = _rangeStart
         End If
 
@@ -74,24 +74,24 @@ Partial Public Class MainForm
         If (_displayMode2 = 2) Then
 
             If (lblDoZoom.Text = App.StringTable.DecodeString(12172)) Then
-                App.EncoderState.Factor15 = CSng(DepthLabel.Text)
+                App.Globals.Factor15 = CSng(DepthLabel.Text)
             End If
 
             If (lblDoZoom.Text = App.StringTable.DecodeString(9950)) Then
-                App.EncoderState.Factor15 = CSng(lblDepZoom.Text)
+                App.Globals.Factor15 = CSng(lblDepZoom.Text)
             End If
 
             _drawTicks = _bufferStart
 
             _hintY = _defaultStep
 
-            _hintX = _hintY * picWattefall.Height / App.EncoderState.Factor15
+            _hintX = _hintY * picWattefall.Height / App.Globals.Factor15
 
 
-            App.TimingSettings.TimingDrift = App.EncoderState.Factor15
+            App.TimingSettings.TimingDrift = App.Globals.Factor15
             LenCof = CSng(Val(lblDepthCoff.Text))
 
-            App.EncoderState.Factor19 = App.EncoderState.Factor15
+            App.Globals.Factor19 = App.Globals.Factor15
             StartSample = _depthOffset2
 
         End If
@@ -176,7 +176,7 @@ Partial Public Class MainForm
         LastAmplitudeLabel.Text = CStr(_drawTicks)
         App.TimingSettings.TimingStartMonth = CShort(_drawTicks)
 
-        App.EncoderState.Factor18 = _hintY
+        App.Globals.Factor18 = _hintY
 
         ' Sized to _drawTicks + 1 so every index the loop below visits, 0 to _drawTicks, has a
         ' slot.

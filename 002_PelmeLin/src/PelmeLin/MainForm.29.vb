@@ -37,17 +37,17 @@ Partial Public Class MainForm
             Call CalculateTimeRange()
             ' The label range is the width of the computed time window. Outside zoom it is taken
             ' from RvLabel.
-            App.EncoderState.Factor17 = _rangeEnd - _rangeStart
+            App.Globals.Factor17 = _rangeEnd - _rangeStart
         Else
-            App.EncoderState.Factor17 = RvLabel.Text
+            App.Globals.Factor17 = RvLabel.Text
         End If
 
         If _scaleMode = 0 Then
             If lblDoZoom.Text = App.StringTable.DecodeString(12172) Then
-                App.EncoderState.Factor15 = DepthLabel.Text
+                App.Globals.Factor15 = DepthLabel.Text
             End If
             If lblDoZoom.Text = App.StringTable.DecodeString(9950) Then
-                App.EncoderState.Factor15 = lblDepZoom.Text
+                App.Globals.Factor15 = lblDepZoom.Text
             End If
 
 
@@ -55,8 +55,8 @@ Partial Public Class MainForm
             _labelPaddingX = _defaultStep
             ' Pixel gap between labels is the step times the image height over the range. For
             ' example, a step of 0.5 over a range of 5 on a 400 px image gives 40 px.
-            _labelHeight = _labelPaddingX * picWattefall.Height / App.EncoderState.Factor15
-            App.TimingSettings.TimingJitter = App.EncoderState.Factor15
+            _labelHeight = _labelPaddingX * picWattefall.Height / App.Globals.Factor15
+            App.TimingSettings.TimingJitter = App.Globals.Factor15
             newC2 = Val(lblDepthCoff.Text)
             newCF = _depthOffset2
         End If
@@ -66,11 +66,11 @@ Partial Public Class MainForm
             _cacheTicks = _altMaxSample
             _labelPaddingX = _altStep
             ' A zero range becomes 0.001 so the division on the next line stays finite.
-            If App.EncoderState.Factor17 = 0 Then
-                App.EncoderState.Factor17 = 0.001
+            If App.Globals.Factor17 = 0 Then
+                App.Globals.Factor17 = 0.001
             End If
-            _labelHeight = _labelPaddingX * picWattefall.Height / App.EncoderState.Factor17
-            App.TimingSettings.TimingJitter = App.EncoderState.Factor17
+            _labelHeight = _labelPaddingX * picWattefall.Height / App.Globals.Factor17
+            App.TimingSettings.TimingJitter = App.Globals.Factor17
             newC2 = 1
             ' The time scale starts at _rangeStart with no depth factor.
             newCF = Format(_rangeStart, App.StringTable.DecodeString(46780))
@@ -79,17 +79,17 @@ Partial Public Class MainForm
 
         If _scaleMode = 2 Then
             If lblDoZoom.Text = App.StringTable.DecodeString(12172) Then
-                App.EncoderState.Factor15 = DepthLabel.Text
+                App.Globals.Factor15 = DepthLabel.Text
             End If
             If lblDoZoom.Text = App.StringTable.DecodeString(9950) Then
-                App.EncoderState.Factor15 = lblDepZoom.Text
+                App.Globals.Factor15 = lblDepZoom.Text
             End If
 
 
             _cacheTicks = _bufferStart
             _labelPaddingX = _defaultStep
-            _labelHeight = _labelPaddingX * picWattefall.Height / App.EncoderState.Factor15
-            App.TimingSettings.TimingJitter = App.EncoderState.Factor15
+            _labelHeight = _labelPaddingX * picWattefall.Height / App.Globals.Factor15
+            App.TimingSettings.TimingJitter = App.Globals.Factor15
             newC2 = Val(lblDepthCoff.Text)
             newCF = _depthOffset2
         End If

@@ -228,7 +228,7 @@ Partial Public Class MainForm
 
             ' This reads Factor09 before it is reloaded from lblScMet below, so the button state
             ' follows the value from before this activation.
-            If EncoderState.Factor09 = 0 Then My.Forms.MainWindow.ToolStripButton5.Enabled = False Else My.Forms.MainWindow.ToolStripButton5.Enabled = True
+            If EncoderState.Factor09 = 0 Then My.Forms.MDIParent1.ToolStripButton5.Enabled = False Else My.Forms.MDIParent1.ToolStripButton5.Enabled = True
 
             EncoderState.Long07 = lblScanSec.Text
             EncoderState.Factor09 = lblScMet.Text
@@ -335,32 +335,32 @@ Partial Public Class MainForm
             ' Flag07 is set true only in the Short08 = 0 branch above. Otherwise it keeps the
             ' value it had before.
             If EncoderState.Flag07 = False Then
-                My.Forms.MainWindow.SaveToolStripMenuItem.Enabled = False
+                My.Forms.MDIParent1.SaveToolStripMenuItem.Enabled = False
             Else
-                My.Forms.MainWindow.SaveToolStripMenuItem.Enabled = True
+                My.Forms.MDIParent1.SaveToolStripMenuItem.Enabled = True
             End If
             ' Each status label takes the Value2 left by the Show2 call just before it. The
             ' StatusText, Show2 and read steps must stay in this order for every label.
             StatusMessages.StatusText = StringTable.DecodeString(21616)
             StatusMessages.Show2()
-            My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(_sampleCount3)
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(_sampleCount3)
             StatusMessages.StatusText = StringTable.DecodeString(22062)
             StatusMessages.Show2()
-            My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+            My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
-            My.Forms.MainWindow.tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Factor05)
+            My.Forms.MDIParent1.tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Factor05)
             StatusMessages.StatusText = StringTable.DecodeString(77740)
             StatusMessages.Show2()
-            My.Forms.MainWindow.tstTotDepth.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & Format(EncoderState.Factor15, StringTable.DecodeString(77755)) & StringTable.DecodeString(3768) & tmpMsgW
+            My.Forms.MDIParent1.tstTotDepth.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & Format(EncoderState.Factor15, StringTable.DecodeString(77755)) & StringTable.DecodeString(3768) & tmpMsgW
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
-            My.Forms.MainWindow.tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Long08)
+            My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Long08)
 
             ' Only the file name is shown, without its folder.
-            My.Forms.MainWindow.FileNa.Text = My.Computer.FileSystem.GetName(_lastOpenedPath)
-            If _displayMode = 2 Then EncoderState.Flag04 = False : My.Forms.MainWindow.UpdateStatusBar()
+            My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(_lastOpenedPath)
+            If _displayMode = 2 Then EncoderState.Flag04 = False : My.Forms.MDIParent1.UpdateStatusBar()
 
             If _displayMode = 2 Then
 
@@ -386,45 +386,45 @@ Partial Public Class MainForm
                 ' samples on a 400-pixel-wide panel gives x = 100.
                 _markerX = ((_selectedIndex * picAscan.Width) / _sampleCount)
                 _cursor1Position = ((_cursor2Index * picAscan.Width) / _sampleCount)
-                My.Forms.MainWindow.UpdateStatusBar()
+                My.Forms.MDIParent1.UpdateStatusBar()
 
             End If
             If _displayMode = 0 Then
 
                 ' The tool strip is enabled only when the file holds more traces than fit in the
                 ' window.
-                If _windowSize < _sampleCount3 Then My.Forms.MainWindow.ToolStrip1.Enabled = True
-                If _windowSize >= _sampleCount3 Then My.Forms.MainWindow.ToolStrip1.Enabled = False
+                If _windowSize < _sampleCount3 Then My.Forms.MDIParent1.ToolStrip1.Enabled = True
+                If _windowSize >= _sampleCount3 Then My.Forms.MDIParent1.ToolStrip1.Enabled = False
 
 
-                My.Forms.MainWindow.BScanAScan_BScanView()
+                My.Forms.MDIParent1.BScanAScan_BScanView()
             End If
 
             ' All tools are shown and ToolStrip3 is hidden before the mode is chosen, so each mode
             ' call starts from the same toolbar state.
-            My.Forms.MainWindow.ShowAllTools()
-            My.Forms.MainWindow.ToolStrip3.Visible = False
+            My.Forms.MDIParent1.ShowAllTools()
+            My.Forms.MDIParent1.ToolStrip3.Visible = False
             DrawState.IsDrawingMode = False
             ' Modes are tested in a fixed order: wiggle, then layers, hyperbola, zoom and drawing.
             ' The first match is restored and the rest are ignored.
             If _displayMode = 1 Then
-                My.Forms.MainWindow.ToolView_Wiggl()
+                My.Forms.MDIParent1.ToolView_Wiggl()
 
             Else
 
                 If LayerLabel.Text = StringTable.DecodeString(9950) Then
 
-                    My.Forms.MainWindow.InLayersMode()
+                    My.Forms.MDIParent1.InLayersMode()
                 Else
 
                     If HypLabel.Text = StringTable.DecodeString(9950) Then
 
-                        My.Forms.MainWindow.InHyperbolaMode()
+                        My.Forms.MDIParent1.InHyperbolaMode()
                     Else
 
                         If lblZoom.Text = StringTable.DecodeString(9950) Then
 
-                            My.Forms.MainWindow.EnterZoom()
+                            My.Forms.MDIParent1.EnterZoom()
 
                         Else
 
@@ -435,14 +435,14 @@ Partial Public Class MainForm
                                 DrawState.IsDrawingMode = True
 
 
-                                My.Forms.MainWindow.ToolStrip3.Visible = False
-                                My.Forms.MainWindow.InObjectMode()
+                                My.Forms.MDIParent1.ToolStrip3.Visible = False
+                                My.Forms.MDIParent1.InObjectMode()
                                 DrawState.IsDrawingMode = True
                                 DrawState.UseDrawOnMainForm = True
-                                My.Forms.MainWindow.tsCallShaps.Visible = True
-                                My.Forms.MainWindow.tsCallOutLine.Visible = True
-                                My.Forms.MainWindow.tsCallText.Visible = True
-                                My.Forms.MainWindow.tbnNone.Visible = True
+                                My.Forms.MDIParent1.tsCallShaps.Visible = True
+                                My.Forms.MDIParent1.tsCallOutLine.Visible = True
+                                My.Forms.MDIParent1.tsCallText.Visible = True
+                                My.Forms.MDIParent1.tbnNone.Visible = True
 
 
 
@@ -451,61 +451,61 @@ Partial Public Class MainForm
                                 If lblShOut.Text = StringTable.DecodeString(12172) Then
 
                                     If lblOutInd.Text = StringTable.DecodeString(12172) Then
-                                        My.Forms.MainWindow.CallCurveOutLIne()
+                                        My.Forms.MDIParent1.CallCurveOutLIne()
                                     End If
 
 
                                     ' This always runs for outlines, after the curve check and
                                     ' before the line, ellipse, rectangle and array checks.
-                                    My.Forms.MainWindow.CallOutlines()
+                                    My.Forms.MDIParent1.CallOutlines()
 
 
                                     If lblOutInd.Text = StringTable.DecodeString(9950) Then
 
-                                        My.Forms.MainWindow.CallLineOutline()
+                                        My.Forms.MDIParent1.CallLineOutline()
                                     End If
 
 
                                     If lblOutInd.Text = StringTable.DecodeString(12175) Then
-                                        My.Forms.MainWindow.CallEllipseOutline()
+                                        My.Forms.MDIParent1.CallEllipseOutline()
                                     End If
 
 
                                     If lblOutInd.Text = StringTable.DecodeString(12181) Then
-                                        My.Forms.MainWindow.CallRectangelOutline()
+                                        My.Forms.MDIParent1.CallRectangelOutline()
                                     End If
 
 
                                     If lblOutInd.Text = StringTable.DecodeString(12184) Then
 
-                                        My.Forms.MainWindow.CallArrayObject()
+                                        My.Forms.MDIParent1.CallArrayObject()
                                     End If
                                 End If
 
 
                                 If lblShOut.Text = StringTable.DecodeString(9950) Then
-                                    My.Forms.MainWindow.CallShaps()
+                                    My.Forms.MDIParent1.CallShaps()
 
 
                                     If lblShapeInd.Text = StringTable.DecodeString(9950) Then
-                                        My.Forms.MainWindow.CallShapeEllipse()
+                                        My.Forms.MDIParent1.CallShapeEllipse()
                                     End If
 
 
                                     If lblShapeInd.Text = StringTable.DecodeString(12175) Then
-                                        My.Forms.MainWindow.CallShapeRec()
+                                        My.Forms.MDIParent1.CallShapeRec()
                                     End If
                                 End If
 
 
                                 If lblShOut.Text = StringTable.DecodeString(12175) Then
 
-                                    My.Forms.MainWindow.CallText()
+                                    My.Forms.MDIParent1.CallText()
                                 End If
 
 
                                 If lblShOut.Text = StringTable.DecodeString(12178) Then
-                                    My.Forms.MainWindow.CallNone()
+                                    My.Forms.MDIParent1.CallNone()
                                 End If
                             End If
                         End If

@@ -53,15 +53,15 @@ Partial Public Class MainForm
 			ReDim _channelBuffer(EncoderState.Int07)
 			ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
 
-			My.Forms.MainWindow.pbSave.Maximum = EncoderState.Int07
-			My.Forms.MainWindow.pbSave.Minimum = 0
-			My.Forms.MainWindow.pbSave.Value = 0
-			My.Forms.MainWindow.pbSave.Visible = True
-			My.Forms.MainWindow.ProgressLabel.Visible = True
+			My.Forms.MDIParent1.pbSave.Maximum = EncoderState.Int07
+			My.Forms.MDIParent1.pbSave.Minimum = 0
+			My.Forms.MDIParent1.pbSave.Value = 0
+			My.Forms.MDIParent1.pbSave.Visible = True
+			My.Forms.MDIParent1.lblPS.Visible = True
 
 			StatusMessages.StatusText = StringTable.DecodeString(78220)
 			StatusMessages.Show2()
-			My.Forms.MainWindow.ProgressLabel.Text = StatusMessages.Value2
+			My.Forms.MDIParent1.lblPS.Text = StatusMessages.Value2
 
 			' Lets the progress label repaint before the long read. Other UI events can also run
 			' here.
@@ -90,7 +90,7 @@ Partial Public Class MainForm
 				' 2 starts at byte 4129.
 				fred = ((I * (_sampleCount + 4) * 4) + 1)
 
-				My.Forms.MainWindow.pbSave.Value = I
+				My.Forms.MDIParent1.pbSave.Value = I
 				' Stops at the first record that would run past the end of the file. Later slots
 				' keep the zeros left by ReDim.
 				If fred + ((_sampleCount + 4) * 4) > LOF(fd) Then
@@ -118,17 +118,17 @@ Partial Public Class MainForm
 
 			If AppSettings3.SampleCount <> 0 And AppSettings3.DataIndexValue <> 0 Then
 
-				My.Forms.MainWindow.pbSave.Value = 0
+				My.Forms.MDIParent1.pbSave.Value = 0
 
 				StatusMessages.StatusText = StringTable.DecodeString(78235)
 				StatusMessages.Show2()
-				My.Forms.MainWindow.ProgressLabel.Text = StatusMessages.Value2
+				My.Forms.MDIParent1.lblPS.Text = StatusMessages.Value2
 				Application.DoEvents()
 
 				' The first and last records are never converted, so their northing and easting
 				' stay 0.
 				For I = 1 To EncoderState.Int07 - 2
-					My.Forms.MainWindow.pbSave.Value = I
+					My.Forms.MDIParent1.pbSave.Value = I
 					If AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
 						'Convert latlon84 to utm84
 						_projection.Latitude = _latitudes(I)

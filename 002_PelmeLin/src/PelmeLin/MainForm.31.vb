@@ -17,10 +17,10 @@ Partial Public Class MainForm
 
         Dim iGPSAm As Long = 0
 
-        My.Forms.MainWindow.pbSave.Value = 0
+        My.Forms.MDIParent1.pbSave.Value = 0
         StatusMessages.StatusText = StringTable.DecodeString(78250)
         StatusMessages.Show2()
-        My.Forms.MainWindow.ProgressLabel.Text = StatusMessages.Value2
+        My.Forms.MDIParent1.lblPS.Text = StatusMessages.Value2
         System.Windows.Forms.Application.DoEvents()
 
         _projection = New GpsToolkit.GpsProjection()
@@ -70,7 +70,7 @@ Partial Public Class MainForm
 
             If (Not _latitudes(F) = 0) And (Not _longitudes(F) = 0) Then
 
-                My.Forms.MainWindow.pbSave.Value = F
+                My.Forms.MDIParent1.pbSave.Value = F
 
                 Lat2 = _latitudes(F)
                 Lon2 = _longitudes(F)
@@ -81,7 +81,6 @@ Partial Public Class MainForm
                 ' not summed, and the reference moves to each new marker.
                 If DistanceInMeters >= AppSettings3.Offset1 Then
 
-                    DistanceInMeters = 0
                     Lat1 = _latitudes(F)
                     Lon1 = _longitudes(F)
 
@@ -116,8 +115,8 @@ Partial Public Class MainForm
 
         lblGPSAm.Text = CStr(iGPSAm)
 
-        My.Forms.MainWindow.ProgressLabel.Visible = False
-        My.Forms.MainWindow.pbSave.Visible = False
+        My.Forms.MDIParent1.lblPS.Visible = False
+        My.Forms.MDIParent1.pbSave.Visible = False
     End Sub
 
     Sub FindMin_stepDist()
@@ -159,11 +158,11 @@ Partial Public Class MainForm
         StepDistM = 1000
         StepDist = 2
 
-        My.Forms.MainWindow.pbSave.Maximum = EncoderState.Int07
-        My.Forms.MainWindow.pbSave.Minimum = 0
+        My.Forms.MDIParent1.pbSave.Maximum = EncoderState.Int07
+        My.Forms.MDIParent1.pbSave.Minimum = 0
 
-        My.Forms.MainWindow.pbSave.Value = 0
-        My.Forms.MainWindow.pbSave.Visible = True
+        My.Forms.MDIParent1.pbSave.Value = 0
+        My.Forms.MDIParent1.pbSave.Visible = True
 
 
         iStep = 4
@@ -185,7 +184,7 @@ Partial Public Class MainForm
             ' or 2064 bytes, so trace 2 starts at byte 4129.
             RecPosD = (F * (_sampleCount + iStep) * 4) + 1
 
-            My.Forms.MainWindow.pbSave.Value = F
+            My.Forms.MDIParent1.pbSave.Value = F
 
             'чтение из файла
             If (RecPosD + ((_sampleCount + iStep) * 4)) > LOF(FPos) Then
@@ -215,7 +214,7 @@ Partial Public Class MainForm
 
         iToMM = 0
 
-        My.Forms.MainWindow.pbSave.Value = 0
+        My.Forms.MDIParent1.pbSave.Value = 0
         System.Windows.Forms.Application.DoEvents()
 
         LSX = _latitudes(1)
@@ -238,7 +237,7 @@ Partial Public Class MainForm
 
                 If (Not _latitudes(F) = 0) And (Not _longitudes(F) = 0) Then
 
-                    My.Forms.MainWindow.pbSave.Value = F
+                    My.Forms.MDIParent1.pbSave.Value = F
 
                     ' If trace 1 had no position, the first trace with one becomes the reference,
                     ' and its own distance is zero.
@@ -283,12 +282,12 @@ Partial Public Class MainForm
 
         AppSettings3.Threshold = Format(CSng(lblMinVal.Text), StringTable.DecodeString(21229))
 
-        My.Forms.ResultsPanel.lblMinV.Text = AppSettings3.Threshold
+        My.Forms.GPSPos.lblMinV.Text = AppSettings3.Threshold
 
         lblDrawGPS_Markers.Text = 1
 
-        My.Forms.MainWindow.ProgressLabel.Visible = False
-        My.Forms.MainWindow.pbSave.Visible = False
+        My.Forms.MDIParent1.lblPS.Visible = False
+        My.Forms.MDIParent1.pbSave.Visible = False
 
         ' A zero result means no step ever reached StepDist, so recording is switched off and the
         ' marker flag cleared.

@@ -22,12 +22,12 @@ Partial Public Class MainForm
         On Error GoTo ISP
 
         _sliderLimit = CShort(GstLabel.Text)
-        App.EncoderState.Long16 = CLng(lblScansBscanGSkip.Text)
+        App.Globals.Long16 = CLng(lblScansBscanGSkip.Text)
 
         ' A zero _frameWidth forces the scan-count labels, so the division by _frameWidth below
         ' never runs.
         If _frameWidth = 0 Then _sliderLimit = 1
-        If CDbl(lblZoom.Text) = 0 Then _paletteStep = App.EncoderState.Long16 / 10
+        If CDbl(lblZoom.Text) = 0 Then _paletteStep = App.Globals.Long16 / 10
         If lblScan_Show.Text <> CStr("Ручной") Then _paletteStep = CDbl(Val(lblScan_Show.Text)) / 10
         G_Ruler.Width = picWattefall.Width + 30
         G_Ruler.Left = picWattefall.Left - 15
@@ -36,7 +36,7 @@ Partial Public Class MainForm
         ' width, ticks fall every 80 px and minor ticks every 8 px.
         _paletteStart = _palWidth / 10
         _minorTickSpacing = _paletteStart / 10
-        _sampleIndexA = _gridMargin * (App.EncoderState.Long16 / _windowSize) / 10
+        _sampleIndexA = _gridMargin * (App.Globals.Long16 / _windowSize) / 10
 
         grr = e.Graphics
         Dim y As Single = G_Ruler.Height - 1
@@ -44,7 +44,7 @@ Partial Public Class MainForm
         Dim zzz As Single = 0
         Dim wiggSkip As Long = HS_Wigg.Value
         Dim x_max As Single = picWattefall.Width + 30
-        App.EncoderState.Long16 = CLng(lblScansBscanGSkip.Text)
+        App.Globals.Long16 = CLng(lblScansBscanGSkip.Text)
         _displayMode = CByte(lblWigg.Text)
         _rulerColor = lblSelColor.BackColor
 
@@ -59,7 +59,7 @@ Partial Public Class MainForm
 
         ' Exits after the ruler has already been resized and repositioned, so the layout stays in
         ' step with the waterfall.
-        If App.EncoderState.Short18 = 1 Then Exit Sub
+        If App.Globals.Short18 = 1 Then Exit Sub
         _rulerFontStyle = FontStyle.Regular
 
         _labelFont = New Drawing.Font(App.StringTable.DecodeString(3078), 8, _rulerFontStyle)
@@ -107,21 +107,21 @@ Partial Public Class MainForm
         Dim zzz2 As Single
         Dim xrr As Single
         Dim str2 As String
-        Dim xx3 As Single = App.EncoderState.Long16 / _windowSize
+        Dim xx3 As Single = App.Globals.Long16 / _windowSize
         Dim size2 As SizeF
         Dim x_ruler_last As Single = 0
         Dim x_ruler_last2 As Single = 0
         _coefficientsE = New Single(10) {}
         ' The ratio cancels, so LastSaveTicks equals sShift0.
-        App.GeneralSettings.LastSaveTicks = CLng(sShift0 * (App.EncoderState.Long16 / _windowSize) / (App.EncoderState.Long16 / _windowSize))
-        App.GeneralSettings.LastOpenTicks = CLng(Fix(_paletteStep * 10 + sShift0 * (App.EncoderState.Long16 / _windowSize)) / (App.EncoderState.Long16 / _windowSize))
+        App.GeneralSettings.LastSaveTicks = CLng(sShift0 * (App.Globals.Long16 / _windowSize) / (App.Globals.Long16 / _windowSize))
+        App.GeneralSettings.LastOpenTicks = CLng(Fix(_paletteStep * 10 + sShift0 * (App.Globals.Long16 / _windowSize)) / (App.Globals.Long16 / _windowSize))
 
         If _isDrawing Then
             App.GeneralSettings.LastSaveTicks = sShift0
             App.GeneralSettings.LastOpenTicks = Fix(_sampleIndexA * 10 + sShift0)
             App.GeneralSettings.WindowWidth = _sampleIndexA
         End If
-        App.GeneralSettings.WindowHeight = CInt(App.EncoderState.Long16 / _windowSize)
+        App.GeneralSettings.WindowHeight = CInt(App.Globals.Long16 / _windowSize)
 
         For i = 0 To 10
 
@@ -129,10 +129,10 @@ Partial Public Class MainForm
 
             If Not _isDrawing Then
                 If CDbl(lblScan_Show.Text) = 0 Then
-                    zzz = Fix(_paletteStep * i + sShift0 * (App.EncoderState.Long16 / _windowSize)) / (App.EncoderState.Long16 / _windowSize)
+                    zzz = Fix(_paletteStep * i + sShift0 * (App.Globals.Long16 / _windowSize)) / (App.Globals.Long16 / _windowSize)
                 Else
                     sStart = Val(lblScanStart.Text)
-                    zzz = Fix(_paletteStep * i + sStart) / (App.EncoderState.Long16 / _windowSize)
+                    zzz = Fix(_paletteStep * i + sStart) / (App.Globals.Long16 / _windowSize)
                 End If
             End If
 
@@ -183,7 +183,7 @@ Partial Public Class MainForm
 
         zzz = Fix(_sampleIndexA * 10 + sShift0)
         xrr = zzz / (_frameWidth / xx3)
-        App.EncoderState.Factor23 = (App.GeneralSettings.LastOpenTicks - App.GeneralSettings.LastSaveTicks) / xrr
+        App.Globals.Factor23 = (App.GeneralSettings.LastOpenTicks - App.GeneralSettings.LastSaveTicks) / xrr
         If App.RuntimeOptions.Closed Then picLayerG.Refresh()
         e.Dispose()
 
@@ -201,11 +201,11 @@ ISP:
         yG = e.Graphics
         ' Draws the lines only while Flag31 is set. They span the full height and width of the
         ' waterfall.
-        If App.EncoderState.Flag31 Then
+        If App.Globals.Flag31 Then
             _frameStep = CShort(picWattefall.Height)
             _endFrame = CShort(picWattefall.Width)
-            yG.DrawLine(gZoom, App.EncoderState.Factor20, 0, App.EncoderState.Factor20, CSng(_frameStep))
-            yG.DrawLine(gZoom, 0, App.EncoderState.Short49, _endFrame, App.EncoderState.Short49)
+            yG.DrawLine(gZoom, App.Globals.Factor20, 0, App.Globals.Factor20, CSng(_frameStep))
+            yG.DrawLine(gZoom, 0, App.Globals.Short49, _endFrame, App.Globals.Short49)
         End If
 
     End Sub
@@ -223,7 +223,7 @@ ISP:
         ' With On Error Resume Next, a failed read leaves nFF unchanged and the loop continues.
         On Error Resume Next
 
-        If App.EncoderState.Int10 > 0 Then
+        If App.Globals.Int10 > 0 Then
 
             FNo = FreeFile()
 
@@ -240,7 +240,7 @@ ISP:
                 aPyann = s * (_sampleCount + 4) * 4 + 1
                 FileGet(FNo, nFF, aPyann)
 
-                If nFF = App.EncoderState.Factor06 Then _ruleMarks(s) = s
+                If nFF = App.Globals.Factor06 Then _ruleMarks(s) = s
 
             Next
 
@@ -284,7 +284,7 @@ ISP:
         _pageIndex = _chunkIndex * _bitmapWidth
         ' ReDim takes an upper bound, so the array holds _windowSize·(MaxIndex−MinIndex)+1
         ' elements. For example, 100 × 256 gives 25601.
-        ReDim App.EncoderState.Bytes02(_pageIndex)
+        ReDim App.Globals.Bytes02(_pageIndex)
 
     End Sub
 

@@ -66,7 +66,7 @@ Partial Public Class MainForm
 
         EncoderState.Text12 = lblTempF.Text
 
-        MDIParent1.pbSave.Minimum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.Int07
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
         MDIParent1.pbSave.Visible = True
@@ -88,7 +88,7 @@ Partial Public Class MainForm
         ReDim _auxValuesB(EncoderState.Int07)
         ReDim _auxValuesA(EncoderState.Int07)
 
-        MDIParent1.pbSave.Minimum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.Int07
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
         MDIParent1.pbSave.Visible = True
@@ -110,12 +110,12 @@ Partial Public Class MainForm
 
             GPSIndex = EncoderState.Long08 + 1
             _longitudes(k) = CDbl(StrSTb(GPSIndex))
-            GPSIndex = EncoderState.Long08 + 1
+            GPSIndex = EncoderState.Long08 + 2
             _elevations(k) = CDbl(StrSTb(GPSIndex))
         Next k
         FileClose(iFilee)
 
-        MDIParent1.pbSave.Minimum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.Int07
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
 
@@ -138,7 +138,7 @@ Partial Public Class MainForm
                 MDIParent1.pbSave.Value = k
                 If AppSettings3.DataIndexValue = 4121 And AppSettings3.SampleCount = 3021 Then
                     _lastLatitude = _latitudes(k)
-                    _lastLongitude = _latitudes(k)
+                    _lastLongitude = _longitudes(k)
                     ConvertToUtm()
                 ElseIf AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
                     _projection.Latitude = _latitudes(k)
@@ -194,7 +194,7 @@ Partial Public Class MainForm
         If AppSettings3.IsReady = True Then
             If AppSettings3.IsRecording = True Then
 
-                MDIParent1.pbSave.Minimum = EncoderState.Int07
+                MDIParent1.pbSave.Maximum = EncoderState.Int07
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
                 MDIParent1.pbSave.Visible = True

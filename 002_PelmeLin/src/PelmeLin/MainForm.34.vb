@@ -41,12 +41,12 @@ Partial Public Class MainForm
             ' With ShowGrid the file tree is refreshed and the viewer gets only the file name;
             ' otherwise the full path is passed through Text67.
             If TextSettings.ShowGrid = True Then
-                My.Forms.MainWindow.CallNodes()
-                My.Forms.MainWindow.treeFiles.Refresh()
+                My.Forms.MDIParent1.CallNodes()
+                My.Forms.MDIParent1.treeFiles.Refresh()
                 TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(FileNameStrBMP)
                 EncoderState.Int33 = 1
                 EncoderState.Form01 = New ShowImage
-                EncoderState.Form01.MdiParent = My.Forms.MainWindow
+                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
                 EncoderState.Form01.Tag = EncoderState.Int33
                 EncoderState.Form01.Text = TextSettings.DisplayFontName
                 EncoderState.Form01.Show()
@@ -54,7 +54,7 @@ Partial Public Class MainForm
                 EncoderState.Text67 = FileNameStrBMP
                 EncoderState.Int33 = 1
                 EncoderState.Form01 = New ShowImage
-                EncoderState.Form01.MdiParent = My.Forms.MainWindow
+                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
                 EncoderState.Form01.Tag = EncoderState.Int33
                 EncoderState.Form01.Text = My.Computer.FileSystem.GetName(FileNameStrBMP)
                 EncoderState.Form01.Show()
@@ -75,30 +75,30 @@ Partial Public Class MainForm
             picBscan_Zoom.DrawToBitmap(hImg2, New Rectangle(0, 0, hImg2.Width, hImg2.Height))
         End If
 
-        If EncoderState.Short50 = 0 Then hImg2.Save(EncoderState.Text62, ImageFormat.Bmp)
-        If EncoderState.Short50 = 1 Then hImg2.Save(EncoderState.Text62, ImageFormat.Gif)
-        If EncoderState.Short50 = 2 Then hImg2.Save(EncoderState.Text62, ImageFormat.Png)
-        If EncoderState.Short50 = 3 Then hImg2.Save(EncoderState.Text62, ImageFormat.Jpeg)
-        If EncoderState.Short50 = 4 Then hImg2.Save(EncoderState.Text62, ImageFormat.Tiff)
+        If EncoderState.Short50 = 0 Then hImg2.Save(EncoderState.Text10, ImageFormat.Bmp)
+        If EncoderState.Short50 = 1 Then hImg2.Save(EncoderState.Text10, ImageFormat.Gif)
+        If EncoderState.Short50 = 2 Then hImg2.Save(EncoderState.Text10, ImageFormat.Png)
+        If EncoderState.Short50 = 3 Then hImg2.Save(EncoderState.Text10, ImageFormat.Jpeg)
+        If EncoderState.Short50 = 4 Then hImg2.Save(EncoderState.Text10, ImageFormat.Tiff)
 
         Beep()
         If TextSettings.ShowGrid = True Then
-            My.Forms.MainWindow.CallNodes()
-            My.Forms.MainWindow.treeFiles.Refresh()
-            TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(EncoderState.Text62)
+            My.Forms.MDIParent1.CallNodes()
+            My.Forms.MDIParent1.treeFiles.Refresh()
+            TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(EncoderState.Text10)
             EncoderState.Int33 = 1
             EncoderState.Form01 = New ShowImage
-            EncoderState.Form01.MdiParent = My.Forms.MainWindow
+            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
             EncoderState.Form01.Tag = EncoderState.Int33
             EncoderState.Form01.Text = TextSettings.DisplayFontName
             EncoderState.Form01.Show()
         Else
-            EncoderState.Text67 = EncoderState.Text62
+            EncoderState.Text67 = EncoderState.Text10
             EncoderState.Int33 = 1
             EncoderState.Form01 = New ShowImage
-            EncoderState.Form01.MdiParent = My.Forms.MainWindow
+            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
             EncoderState.Form01.Tag = EncoderState.Int33
-            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text62)
+            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text10)
             EncoderState.Form01.Show()
         End If
     End Sub
@@ -116,7 +116,7 @@ Partial Public Class MainForm
         ' image.
         If Not _isDrawing Then HorizontalScroll.Visible = False
         If _isDrawing Then HS_Wigg.Visible = False
-        My.Forms.MainWindow.FileMenu.Visible = False
+        My.Forms.MDIParent1.FileMenu.Visible = False
         Dim hImg As New Bitmap(SplitContainer1.Panel1.Width, SplitContainer1.Panel1.Height, g)
         Dim gp As Graphics = Graphics.FromImage(hImg)
         Dim dc1 As IntPtr = gp.GetHdc
@@ -131,7 +131,7 @@ Partial Public Class MainForm
         ' Restored only when enabled, so a bar that was disabled before the capture stays hidden.
         If Not _isDrawing Then If HorizontalScroll.Enabled Then HorizontalScroll.Visible = True
         If _isDrawing Then If HS_Wigg.Enabled Then HS_Wigg.Visible = True
-        My.Forms.MainWindow.FileMenu.Visible = True
+        My.Forms.MDIParent1.FileMenu.Visible = True
         Return hImg
     End Function
 
@@ -184,7 +184,7 @@ Partial Public Class MainForm
 
         ' From here on, a failed statement, including a failed file read, is skipped silently.
         On Error Resume Next
-        My.Forms.MainWindow.GetSelectedLayer_Index()
+        My.Forms.MDIParent1.GetSelectedLayer_Index()
         _tempFilePath = lblTempF.Text
 
         EncoderState.Long12 = SignalBuffers.ElapsedSamples * lenPointSize + 1
@@ -222,10 +222,10 @@ Partial Public Class MainForm
         End If
 
         ' begin of reading all new Layers Informations
-        My.Forms.MainWindow.pbL.Visible = True
-        My.Forms.MainWindow.pbL.Maximum = EncoderState.Int07 + 2
-        My.Forms.MainWindow.pbL.Minimum = 0
-        My.Forms.MainWindow.pbL.Value = 0
+        My.Forms.MDIParent1.ProgressBar2.Visible = True
+        My.Forms.MDIParent1.ProgressBar2.Maximum = EncoderState.Int07 + 2
+        My.Forms.MDIParent1.ProgressBar2.Minimum = 0
+        My.Forms.MDIParent1.ProgressBar2.Value = 0
         fileNumber2 = FreeFile()
 
         FileOpen(fileNumber2, _tempFilePath, OpenMode.Binary)
@@ -238,7 +238,7 @@ Partial Public Class MainForm
             Application.DoEvents()
             RuntimeOptions.Hold = i
             If RuntimeOptions.Running Then Exit For
-            My.Forms.MainWindow.pbL.Value = My.Forms.MainWindow.pbL.Value + 1
+            My.Forms.MDIParent1.ProgressBar2.Value = My.Forms.MDIParent1.ProgressBar2.Value + 1
             ' FileGet positions are 1-based, hence the +1.
             posit2 = i * lenPointSize + 1
             FileGet(fileNumber2, EncoderState.Factors03, posit2, False, False)
@@ -323,10 +323,10 @@ Partial Public Class MainForm
                 End If
             End If
         End If
-        My.Forms.MainWindow.cmdFindL.Visible = True
-        My.Forms.MainWindow.btnStop.Visible = False
-        My.Forms.MainWindow.pbL.Visible = False
-        My.Forms.MainWindow.pbL.Value = 0
+        My.Forms.MDIParent1.cmdFindL.Visible = True
+        My.Forms.MDIParent1.btnStop.Visible = False
+        My.Forms.MDIParent1.ProgressBar2.Visible = False
+        My.Forms.MDIParent1.ProgressBar2.Value = 0
     End Sub
 
     Private Sub IgnoreClickEvent(ByVal sender As Object, ByVal e As EventArgs)

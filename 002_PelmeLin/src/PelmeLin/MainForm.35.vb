@@ -31,19 +31,19 @@ Partial Public Class MainForm
         ' Interval is 1 or less, that column was zeroed above.
         App.RuntimeOptions.Period = App.RuntimeOptions.Matrix(App.RuntimeOptions.Height, App.RuntimeOptions.Latency)
 
-        My.Forms.MainWindow.Enabled = True
+        My.Forms.MDIParent1.Enabled = True
 
         App.StatusMessages.StatusText = App.StringTable.DecodeString(61140)
         App.StatusMessages.Show2()
-        My.Forms.MainWindow.RemoveSection_b.Text = App.StatusMessages.Value2
+        My.Forms.MDIParent1.RemoveSection_b.Text = App.StatusMessages.Value2
         App.RuntimeOptions.Ready = False
-        My.Forms.MainWindow.btnDeletelayer.Enabled = True
+        My.Forms.MDIParent1.btnDeletelayer.Enabled = True
         App.RuntimeOptions.Connected = False
-        My.Forms.MainWindow.btnAddLayer.Enabled = True
-        My.Forms.MainWindow.cmbLayersN.Enabled = True
+        My.Forms.MDIParent1.btnAddLayer.Enabled = True
+        My.Forms.MDIParent1.cmbLayersN.Enabled = True
         ' Delay is reset only after the clear loop, which used the old value as its upper bound.
         App.RuntimeOptions.Delay = App.RuntimeOptions.Timestamp + App.RuntimeOptions.Interval
-        My.Forms.MainWindow.cmbPhaseD.Text = My.Forms.MainWindow.cmbPhaseD.Items(0)
+        My.Forms.MDIParent1.cmbPhaseD.Text = My.Forms.MDIParent1.cmbPhaseD.Items(0)
         App.RuntimeOptions.Mode = 1
         picWattefall.Refresh()
         ' Lets the waterfall repaint before control returns.
@@ -52,7 +52,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub HandleEmptyEvent3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblLay.Click
+    Private Sub HandleEmptyEvent3(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
     End Sub
 
@@ -102,20 +102,20 @@ Partial Public Class MainForm
         ' value typed in RvLabel; Option Strict Off converts that text implicitly.
         RecalculateDepth()
         If lblDoZoom.Text = App.StringTable.DecodeString(12172) Then
-            App.EncoderState.Factor17 = _rangeEnd - _rangeStart
+            App.Globals.Factor17 = _rangeEnd - _rangeStart
         Else
-            App.EncoderState.Factor17 = RvLabel.Text
+            App.Globals.Factor17 = RvLabel.Text
         End If
 
         _drawTicks = _bufferStart
         _hintY = _defaultStep
         Dim cram As Single
         cram = Val(lblDepthCoff.Text)
-        App.EncoderState.Factor19 = App.EncoderState.Factor15
+        App.Globals.Factor19 = App.Globals.Factor15
         Dim yc2 As Single = _depthOffset2
         ' Pixels per major division: step times view height over the depth span in Factor15. With
         ' a step of 0.5, height 400 and span 10, majors are 20 px apart and minor ticks 2 px.
-        Dim majorStep As Single = (_hintY * picLayers.Height) / App.EncoderState.Factor15
+        Dim majorStep As Single = (_hintY * picLayers.Height) / App.Globals.Factor15
         _tickSpacing = majorStep / 10
         _fontSizeIndex = picLayers.Height
         Dim pref As System.Drawing.Graphics = e.Graphics
@@ -147,7 +147,7 @@ Partial Public Class MainForm
 
         LastAmplitudeLabel.Text = _drawTicks
         App.TimingSettings.TimingStartMonth = CShort(_drawTicks)
-        App.EncoderState.Factor18 = _hintY
+        App.Globals.Factor18 = _hintY
 
 
         ' One depth per major index, including indices whose tick falls off the bottom and is not
@@ -220,15 +220,15 @@ Partial Public Class MainForm
         ' In zoom mode the span is read from DepthLabel first; _labelHeight below depends on it,
         ' so this must stay ahead of that line.
         If lblDoZoom.Text = App.StringTable.DecodeString(12172) Then
-            App.EncoderState.Factor15 = DepthLabel.Text
+            App.Globals.Factor15 = DepthLabel.Text
         End If
 
 
         _cacheTicks = _bufferStart
         _labelPaddingX = _defaultStep
         ' Same pixels-per-division rule as the scan ruler: step times height over span.
-        _labelHeight = (_labelPaddingX * picLayers.Height) / App.EncoderState.Factor15
-        App.TimingSettings.TimingJitter = App.EncoderState.Factor15
+        _labelHeight = (_labelPaddingX * picLayers.Height) / App.Globals.Factor15
+        App.TimingSettings.TimingJitter = App.Globals.Factor15
         Dim cram As Single
         cram = Val(lblDepthCoff.Text)
         Dim yc2 As Single = _depthOffset2
@@ -368,13 +368,13 @@ Partial Public Class MainForm
 
             ' Converts the pointer's pixel row to depth. With y 200, span 10 and _ampScale 400,
             ' the depth is 5.
-            Y2 = (_ampBias * App.EncoderState.Factor15) / _ampScale
+            Y2 = (_ampBias * App.Globals.Factor15) / _ampScale
 
-            App.EncoderState.Text60 = Format(Y2, App.StringTable.DecodeString(55469))
+            App.Globals.Text60 = Format(Y2, App.StringTable.DecodeString(55469))
 
 
 
-            My.Forms.MainWindow.UpdateStatusBar()
+            My.Forms.MDIParent1.UpdateStatusBar()
         Else
             App.RuntimeOptions.Dropped = False
         End If
@@ -392,11 +392,11 @@ Partial Public Class MainForm
             _ampBias = e.Y
 
             picLayers.Refresh()
-            Y2 = (_ampBias * App.EncoderState.Factor15) / _ampScale
+            Y2 = (_ampBias * App.Globals.Factor15) / _ampScale
 
-            App.EncoderState.Text60 = Format(Y2, App.StringTable.DecodeString(55469))
+            App.Globals.Text60 = Format(Y2, App.StringTable.DecodeString(55469))
 
-            My.Forms.MainWindow.UpdateStatusBar()
+            My.Forms.MDIParent1.UpdateStatusBar()
         Else
             App.RuntimeOptions.Dropped = False
         End If

@@ -19,7 +19,7 @@ Partial Public Class MainForm
         Dim g As System.Drawing.Graphics = e.Graphics
         Dim i, Y, x1 As Long
         Dim Lut As Color
-        Dim penz As New Pen(App.EncoderState.Color03, 1)
+        Dim penz As New Pen(App.Globals.Color03, 1)
         On Error GoTo MyFunctionError
 
         Dim Start As Long
@@ -78,7 +78,7 @@ Partial Public Class MainForm
                     penz = New Pen(Lut, 2)
                     If (x1 <> App.RuntimeOptions.Height) Then
                         For i = Start To Start + _windowSize
-                            If (i < App.EncoderState.Int07) Then
+                            If (i < App.Globals.Int07) Then
                                 If (App.RuntimeOptions.Matrix(x1, i) <> 0) Then
                                     ' The scan index maps linearly to pixels from
                                     ' HorizontalScroll.Value, e.g. width 800, window 400, scroll
@@ -96,7 +96,7 @@ Partial Public Class MainForm
                     ' own colour; every other layer is drawn as 2 px outline circles.
                     If (x1 = App.RuntimeOptions.Height) Then
                         For i = Start To Start + _windowSize
-                            If (i < App.EncoderState.Int07) Then
+                            If (i < App.Globals.Int07) Then
                                 If (App.RuntimeOptions.Matrix(x1, i) <> 0) Then
                                     x = (i - HorizontalScroll.Value) * picLayers.Width / _windowSize
                                     _activeTrackIndex = CInt(x)
@@ -123,23 +123,23 @@ MyFunctionError:
 
         If (_isDrawing = True) Then
             If (HS_Wigg.Enabled = True) Then
-                My.Forms.MainWindow.tbBackG.Enabled = True
-                My.Forms.MainWindow.btnFastBackG.Enabled = True
-                My.Forms.MainWindow.btnFastEndG.Enabled = True
-                My.Forms.MainWindow.tbFramG.Enabled = True
-                My.Forms.MainWindow.btnFirstG.Enabled = True
-                My.Forms.MainWindow.btnLastG.Enabled = True
-                My.Forms.MainWindow.tbStopG.Enabled = True
-                My.Forms.MainWindow.ToolStrip1.Enabled = True
+                My.Forms.MDIParent1.tbBackG.Enabled = True
+                My.Forms.MDIParent1.btnFastBackG.Enabled = True
+                My.Forms.MDIParent1.btnFastEndG.Enabled = True
+                My.Forms.MDIParent1.tbFramG.Enabled = True
+                My.Forms.MDIParent1.btnFirstG.Enabled = True
+                My.Forms.MDIParent1.btnLastG.Enabled = True
+                My.Forms.MDIParent1.tbStopG.Enabled = True
+                My.Forms.MDIParent1.ToolStrip1.Enabled = True
             Else
-                My.Forms.MainWindow.tbBackG.Enabled = False
-                My.Forms.MainWindow.btnFastBackG.Enabled = False
-                My.Forms.MainWindow.btnFastEndG.Enabled = False
-                My.Forms.MainWindow.tbFramG.Enabled = False
-                My.Forms.MainWindow.btnFirstG.Enabled = False
-                My.Forms.MainWindow.btnLastG.Enabled = False
-                My.Forms.MainWindow.tbStopG.Enabled = False
-                My.Forms.MainWindow.ToolStrip1.Enabled = False
+                My.Forms.MDIParent1.tbBackG.Enabled = False
+                My.Forms.MDIParent1.btnFastBackG.Enabled = False
+                My.Forms.MDIParent1.btnFastEndG.Enabled = False
+                My.Forms.MDIParent1.tbFramG.Enabled = False
+                My.Forms.MDIParent1.btnFirstG.Enabled = False
+                My.Forms.MDIParent1.btnLastG.Enabled = False
+                My.Forms.MDIParent1.tbStopG.Enabled = False
+                My.Forms.MDIParent1.ToolStrip1.Enabled = False
             End If
         End If
     End Sub
@@ -155,7 +155,7 @@ MyFunctionError:
         picLayerG.BringToFront()
 
         _sliderLimit = GstLabel.Text
-        App.EncoderState.Long16 = lblScansBscanGSkip.Text
+        App.Globals.Long16 = lblScansBscanGSkip.Text
 
         ' A zero _frameWidth forces _sliderLimit to 1, so the distance conversion that divides by
         ' _frameWidth is skipped.
@@ -164,7 +164,7 @@ MyFunctionError:
         End If
 
         If (CDbl(lblZoom.Text) = 0) Then
-            _paletteStep = App.EncoderState.Long16 / 10
+            _paletteStep = App.Globals.Long16 / 10
         End If
 
         ' This label value, when present, overrides the label step set from the zoom test above.
@@ -182,7 +182,7 @@ MyFunctionError:
         ' gives 60 px and 6 px.
         _paletteStart = _palWidth / 10
         _minorTickSpacing = _paletteStart / 10
-        _sampleIndexA = _gridMargin * (App.EncoderState.Long16 / _windowSize) / 10
+        _sampleIndexA = _gridMargin * (App.Globals.Long16 / _windowSize) / 10
 
         Dim j, Xpos As Int16
         Dim g As System.Drawing.Graphics = e.Graphics
@@ -221,7 +221,7 @@ MyFunctionError:
         Dim ScanTmp, ScanOut As Single
 
         ' When Short18 is 1 nothing is drawn and _coefficientsE keeps its previous positions.
-        If (App.EncoderState.Short18 = 1) Then
+        If (App.Globals.Short18 = 1) Then
             Exit Sub
         End If
 
@@ -274,7 +274,7 @@ MyFunctionError:
         Dim ret As String
         Dim stepDist As Single
 
-        stepDist = App.EncoderState.Long16 / _windowSize
+        stepDist = App.Globals.Long16 / _windowSize
 
         ' Holds each major tick's X without the 10 px inset, for the grid lines in DrawLayers.
         ReDim _coefficientsE(10)
@@ -287,11 +287,11 @@ MyFunctionError:
                     ' Truncates in display units and divides back by the scans-per-window ratio,
                     ' e.g. Long16 1000 and window 500 give ratio 2, so step 100, StartScan 50 and
                     ' i = 1 give Fix(200) / 2 = 100.
-                    ScanTmp = Fix(_paletteStep * i + StartScan * (App.EncoderState.Long16 / _windowSize)) / (App.EncoderState.Long16 / _windowSize)
+                    ScanTmp = Fix(_paletteStep * i + StartScan * (App.Globals.Long16 / _windowSize)) / (App.Globals.Long16 / _windowSize)
                 Else
                     ' CShort overflows for start values above 32767.
                     Xpos = CShort(Val(lblScanStart.Text))
-                    ScanTmp = Fix(_paletteStep * i + Xpos) / (App.EncoderState.Long16 / _windowSize)
+                    ScanTmp = Fix(_paletteStep * i + Xpos) / (App.Globals.Long16 / _windowSize)
                 End If
             End If
 

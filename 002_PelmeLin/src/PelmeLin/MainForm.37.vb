@@ -361,34 +361,34 @@ Namespace PelmeLin
                 ' Set before Refresh so the repaint already runs with the cleared value.
                 _sampleCount2 = -1
                 picWattefall.Refresh()
-                My.Forms.MainWindow.CallNone()
+                My.Forms.MDIParent1.CallNone()
             End If
         End Sub
 
         ''' <summary>
-        ''' Builds DrawState.DotPen from ShapeColor and DotWidth. ShapeIndex 0 gives a solid line, 1
+        ''' Builds DrawState.DotPen from ObjColor and LineWidth. LineStyle 0 gives a solid line, 1
         ''' a dotted line and 2 a dashed line; any other index leaves the pen solid. ShapeSelected
         ''' ends up True in every case.
         ''' </summary>
         Private Sub CreateDashedPen()
-            Dim SolidBr As New SolidBrush(DrawState.ShapeColor)
+            Dim SolidBr As New SolidBrush(DrawState.ObjColor)
             DrawState.DotPen = New Pen(SolidBr)
-            DrawState.DotPen.Width = DrawState.DotWidth
-            DrawState.DotPen.Color = DrawState.ShapeColor
-            If DrawState.ShapeIndex = 0 Then
+            DrawState.DotPen.Width = DrawState.LineWidth
+            DrawState.DotPen.Color = DrawState.ObjColor
+            If DrawState.LineStyle = 0 Then
                 DrawState.ShapeSelected = True
 
                 DrawState.DotPen.DashCap = DashCap.Round
                 DrawState.DotPen.DashStyle = DashStyle.Solid
 
             End If
-            If DrawState.ShapeIndex = 1 Then
+            If DrawState.LineStyle = 1 Then
                 DrawState.DotPen.DashCap = DashCap.Round
                 ' Dash pattern lengths are multiples of the pen width, and setting DashPattern
                 ' switches DashStyle to Custom. At width 2, {1, 1} gives 2 px on and 2 px off.
                 DrawState.DotPen.DashPattern = New [Single]() {1, 1, 1, 1}
             End If
-            If DrawState.ShapeIndex = 2 Then
+            If DrawState.LineStyle = 2 Then
                 DrawState.DotPen.DashCap = DashCap.Round
                 ' 5 on, 2 off: at width 2 this gives 10 px dashes with 4 px gaps.
                 DrawState.DotPen.DashPattern = New [Single]() {5, 2, 5, 2}

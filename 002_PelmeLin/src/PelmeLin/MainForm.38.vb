@@ -148,12 +148,12 @@ Partial Public Class MainForm
             Globals.Buffer(16) = StringTable.DecodeString(3078)
             Globals.Buffer(4) = Array.IndexOf(DrawState.FontNames, StringTable.DecodeString(3078))
             FName = Globals.Buffer(16)
-            My.Forms.MainWindow.cboFont.SelectedIndex = Globals.Buffer(4)
+            My.Forms.MDIParent1.cboFont.SelectedIndex = Globals.Buffer(4)
         End If
         If loc1 >= 0 Then
             Globals.Buffer(4) = Array.IndexOf(DrawState.FontNames, Globals.Buffer(16))
             FName = Globals.Buffer(16)
-            My.Forms.MainWindow.cboFont.SelectedIndex = Globals.Buffer(4)
+            My.Forms.MDIParent1.cboFont.SelectedIndex = Globals.Buffer(4)
         End If
         Dim TextFontSize As Single
         ' A non-positive divisor falls back to 1 so the size calculation never divides by zero.
@@ -171,7 +171,7 @@ Partial Public Class MainForm
         ' A stored size of zero or less is replaced with the text box value and written back, then
         ' the size is worked out again.
         If Globals.Buffer(6) <= 0 Then
-            Globals.Buffer(6) = My.Forms.MainWindow.txtFSize.Text
+            Globals.Buffer(6) = My.Forms.MDIParent1.txtFSize.Text
             FSize = Globals.Buffer(6) * picWattefall.Width / TextFontSize
         End If
 
@@ -200,7 +200,7 @@ Partial Public Class MainForm
         Dim FStyle As FontStyle
         Dim FName As String
         Dim Step_TextFontSelected As Short = Globals.Grid(DrawState.Step_Selected_Index, 4)
-        If Step_TextFontSelected > My.Forms.MainWindow.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
+        If Step_TextFontSelected > My.Forms.MDIParent1.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
             Step_TextFontSelected = DrawState.ToolsCategory_Selected_Index
             Globals.Grid(DrawState.Step_Selected_Index, 4) = Step_TextFontSelected
         End If
@@ -217,10 +217,10 @@ Partial Public Class MainForm
             Step_TextFontSelected = 0
             FName = Globals.Grid(DrawState.Step_Selected_Index, 19)
             Dim loc1 As Integer
-            Dim count1 As Integer = My.Forms.MainWindow.cboFont.Items.Count
+            Dim count1 As Integer = My.Forms.MDIParent1.cboFont.Items.Count
             ' Searches the combo for the stored name. The index stays 0 when no item matches.
             For loc1 = 0 To count1 - 1
-                If (My.Forms.MainWindow.cboFont.Items.Item(loc1) = FName) Then
+                If (My.Forms.MDIParent1.cboFont.Items.Item(loc1) = FName) Then
                     Step_TextFontSelected = loc1
                     Exit For
                 End If
@@ -235,7 +235,7 @@ Partial Public Class MainForm
         End If
 
         ' The final name is read from the combo item, not from the stored string.
-        FName = My.Forms.MainWindow.cboFont.Items.Item(Step_TextFontSelected)
+        FName = My.Forms.MDIParent1.cboFont.Items.Item(Step_TextFontSelected)
         Dim TextFontSize As Single = Globals.Grid(DrawState.Step_Selected_Index, 6)
         Select Case Globals.Grid(DrawState.Step_Selected_Index, 5)
             Case 0
@@ -260,12 +260,12 @@ Partial Public Class MainForm
         Dim FSize As Short
         Dim FName As String
         Dim Step_TextFontSelected As Short = Globals.Grid(DrawState.Step_Selected_Index, 4)
-        If Step_TextFontSelected > My.Forms.MainWindow.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
+        If Step_TextFontSelected > My.Forms.MDIParent1.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
             Step_TextFontSelected = DrawState.ToolsCategory_Selected_Index
             Globals.Grid(DrawState.Step_Selected_Index, 4) = Step_TextFontSelected
         End If
 
-        FName = My.Forms.MainWindow.cboFont.Items.Item(Step_TextFontSelected)
+        FName = My.Forms.MDIParent1.cboFont.Items.Item(Step_TextFontSelected)
 
         FStyle = FontStyle.Regular
         FSize = Globals.Grid(DrawState.Step_Selected_Index, 6)
@@ -277,7 +277,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Original Functions From PictureBox (picS_Paint)"
-    Private Sub picS_Paint(sender As Object, e As Windows.Forms.PaintEventArgs) Handles picS.Paint
+    Private Sub picS_Paint(sender As Object, e As Windows.Forms.PaintEventArgs)
 
     End Sub
 #End Region
@@ -307,7 +307,7 @@ Partial Public Class MainForm
         If EncoderState.ByteCode04 = 1 Then
             lblDistCalc.Text = 0
             picWattefall.Refresh()
-            My.Forms.MainWindow.ToolStripButton5.Checked = False
+            My.Forms.MDIParent1.ToolStripButton5.Checked = False
         End If
     End Sub
 #End Region

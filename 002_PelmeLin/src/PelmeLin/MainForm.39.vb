@@ -11,9 +11,9 @@ Partial Public Class MainForm
         DrawState.ColorG = CInt(Globals.Grid(DrawState.SelectedRow, 2))
         DrawState.ColorB = CInt(Globals.Grid(DrawState.SelectedRow, 3))
         Dim int_alpha As Short
-        ' Color.FromArgb throws if this lands outside 0 to 255, for example when AlphaPercent is
+        ' Color.FromArgb throws if this lands outside 0 to 255, for example when varTranspProz is
         ' above 100.
-        int_alpha = CShort(100 - DrawState.AlphaPercent)
+        int_alpha = CShort(100 - DrawState.varTranspProz)
         DrawState.Color_Ruler = Color.FromArgb(int_alpha, DrawState.ColorR, DrawState.ColorG, DrawState.ColorB)
 
         DrawState.StoredColorBrush = New SolidBrush(DrawState.Color_Ruler)
@@ -29,9 +29,9 @@ Partial Public Class MainForm
         DrawState.ColorG = CInt(Globals.HeaderLabels(2))
         DrawState.ColorB = CInt(Globals.HeaderLabels(3))
         Dim int_alpha As Short
-        ' AlphaPercent acts as transparency, so 0 is opaque. For example, 30 gives 255 - 76.5 =
+        ' varTranspProz acts as transparency, so 0 is opaque. For example, 30 gives 255 - 76.5 =
         ' 178.5, which CShort rounds to even, giving 178.
-        int_alpha = CShort(255 - (DrawState.AlphaPercent * 255) / 100)
+        int_alpha = CShort(255 - (DrawState.varTranspProz * 255) / 100)
         DrawState.Color_Ruler = Color.FromArgb(int_alpha, DrawState.ColorR, DrawState.ColorG, DrawState.ColorB)
 
         DrawState.SolidBrushRuleCollor = New SolidBrush(DrawState.Color_Ruler)
@@ -101,7 +101,7 @@ ShitStingLine:
 
     Private Sub ResetStringInput(sender As Object, e As EventArgs)
         DrawState.ManualIndexShort = CShort(DrawState.ManualIndex)
-        DrawState.InputMode = 4
+        DrawState.DrawMode = 4
         DrawState.strIndexBeep = Nothing
         ' Starting with _isPanning False makes the first tick show the plain text.
         _isPanning = False
@@ -283,7 +283,7 @@ ShitStingLine:
     Private Sub AddMarkerClick(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
         PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-        My.Forms.MarkerManager.AddMarker()
+        My.Forms.MarkersTools.AddMarker()
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub

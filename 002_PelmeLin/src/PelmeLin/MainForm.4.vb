@@ -13,27 +13,27 @@ Partial Public Class MainForm
     Private Sub RefreshToolVisibility(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         ' ################################################################
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
         If EncoderState.Flag48 = True Then
             If lblShowGain.Text = StringTable.DecodeString(9950) Then
-                My.Forms.GainModule.Visible = True
+                My.Forms.dlgGain.Visible = True
             Else
-                My.Forms.GainModule.Visible = False
+                My.Forms.dlgGain.Visible = False
             End If
 
         End If
 
         If AppSettings2.IsEnabled = True Then
             If lblShowGoogl.Text = StringTable.DecodeString(9950) Then
-                My.Forms.ProgressControls.Visible = True
+                My.Forms.UserGoogle.Visible = True
             Else
-                My.Forms.ProgressControls.Visible = False
+                My.Forms.UserGoogle.Visible = False
             End If
 
         End If
 
         If TextSettings.ShowGrid = False Then
-            My.Forms.MainWindow.DontShowTreeView()
+            My.Forms.MDIParent1.DontShowTreeView()
         End If
         AktivateMe()
 
@@ -56,48 +56,48 @@ Partial Public Class MainForm
         ' ################################################################
         On Error Resume Next
         ' ################################################################
-        If My.Forms.MainWindow.pbSave.Visible AndAlso MsgBox(StatusMessages.UnsavedChangesText, MsgBoxStyle.OkCancel, StringTable.DecodeString(3122)) = MsgBoxResult.Cancel Then
+        If My.Forms.MDIParent1.pbSave.Visible AndAlso MsgBox(StatusMessages.UnsavedChangesText, MsgBoxStyle.OkCancel, StringTable.DecodeString(3122)) = MsgBoxResult.Cancel Then
         Else
-            My.Forms.MainWindow.CleaseStatusBar()
+            My.Forms.MDIParent1.CleaseStatusBar()
 
             ' The label holds a flag. Its text is compared with StringTable entry 9950 rather than
             ' read as a number.
             If lblDrawing.Text = StringTable.DecodeString(9950) Then
                 Globals.IsReadOnly = False
-                My.Forms.MainWindow.CallObject()
+                My.Forms.MDIParent1.CallObject()
             End If
 
             ' EncoderState.Int33 counts the open views. The main window's tools are restored only
             ' when the last one closes.
             EncoderState.Int33 -= 1
             If EncoderState.Int33 = 0 Then
-                My.Forms.MainWindow.ShowAllTools()
-                My.Forms.MainWindow.tstTraceNr.Text = ""
-                My.Forms.MainWindow.SB.Update()
-                My.Forms.MainWindow.ShowAllTools()
+                My.Forms.MDIParent1.ShowAllTools()
+                My.Forms.MDIParent1.tstTraceNr.Text = ""
+                My.Forms.MDIParent1.StatusBar.Update()
+                My.Forms.MDIParent1.ShowAllTools()
             End If
 
             If CDbl(HypLabel.Text) = 1 Then
-                My.Forms.MainWindow.CallVelocityAnalysis()
+                My.Forms.MDIParent1.CallVelocityAnalysis()
                 HyperbolaState.IsActive = False
             End If
 
             If CDbl(LayerLabel.Text) = 1 Then
-                My.Forms.MainWindow.toolLayers.Visible = False
+                My.Forms.MDIParent1.toolLayers.Visible = False
                 RuntimeOptions.Dirty = False
             End If
 
             If TextSettings.ShowGrid Then
-                My.Forms.MainWindow.ShowTreeView()
+                My.Forms.MDIParent1.ShowTreeView()
             End If
 
             ' The temp scan file is removed here, after the main window has been tidied.
             Kill(_tempFilePath)
 
             If SignalBuffers.UseDecibels Then
-                My.Forms.PointInfoForm.Close()
+                My.Forms.dlgPointInfo.Close()
                 SignalBuffers.UseDecibels = False
-                My.Forms.MainWindow.btnPointInfo.Checked = False
+                My.Forms.MDIParent1.btnPointInfo.Checked = False
             End If
 
             Cursor = Cursors.Default
@@ -231,15 +231,15 @@ Partial Public Class MainForm
             labCur2.Visible = False
             picPalVert.Visible = False
             HSTrace.Visible = False
-            My.Forms.MainWindow.lbTraceInf.Visible = False
-            My.Forms.MainWindow.lblCurTrace.Visible = False
+            My.Forms.MDIParent1.lbTraceInf.Visible = False
+            My.Forms.MDIParent1.lblCurTrace.Visible = False
         End If
 
         If _displayMode = 0 Then
 
-            My.Forms.MainWindow.ToolStripButton5.Enabled = True
-            My.Forms.MainWindow.ToolStripButton3.Enabled = True
-            My.Forms.MainWindow.tspDepth.Enabled = True
+            My.Forms.MDIParent1.ToolStripButton5.Enabled = True
+            My.Forms.MDIParent1.ToolStripButton3.Enabled = True
+            My.Forms.MDIParent1.tspDepth.Enabled = True
 
             _isDrawing = False
 
@@ -260,7 +260,7 @@ Partial Public Class MainForm
             picPalVert.Visible = False
 
             If HypLabel.Text = StringTable.DecodeString(9950) Then
-                My.Forms.MainWindow.ResizeHyp()
+                My.Forms.MDIParent1.ResizeHyp()
             End If
 
             EncoderState.Long15 = lblScansBscan.Text
@@ -330,16 +330,16 @@ Partial Public Class MainForm
         ' #################################################
         If _displayMode = 1 Then      ' Wiggle
 
-            My.Forms.MainWindow.ToolStripButton5.Enabled = False
-            My.Forms.MainWindow.ToolStripButton3.Enabled = False
-            My.Forms.MainWindow.tspDepth.Enabled = False
-            My.Forms.MainWindow.lbTraceInf.Visible = False
+            My.Forms.MDIParent1.ToolStripButton5.Enabled = False
+            My.Forms.MDIParent1.ToolStripButton3.Enabled = False
+            My.Forms.MDIParent1.tspDepth.Enabled = False
+            My.Forms.MDIParent1.lbTraceInf.Visible = False
             _isDrawing = True
 
             s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77824)
             Me.Icon = New Drawing.Icon(s_TitlBar)
 
-            My.Forms.MainWindow.ToolStripButton4.Enabled = True
+            My.Forms.MDIParent1.ToolStripButton4.Enabled = True
 
             SplitContainer1.Panel2MinSize = 0            ' Damit der Limiter verschwindet
             SplitContainer1.Panel2Collapsed = True
@@ -360,8 +360,8 @@ Partial Public Class MainForm
             PalettePicture.Visible = False
             Pal_Ruller.Visible = False
 
-            My.Forms.MainWindow.tbLayers.Enabled = False
-            My.Forms.MainWindow.tsLayers.Enabled = False
+            My.Forms.MDIParent1.tbLayers.Enabled = False
+            My.Forms.MDIParent1.tsLayers.Enabled = False
 
 
         End If
@@ -369,9 +369,9 @@ Partial Public Class MainForm
         ' #################################################
         If _displayMode = 2 Then      ' Trace
 
-            My.Forms.MainWindow.ToolStripButton5.Enabled = False
-            My.Forms.MainWindow.ToolStripButton3.Enabled = False
-            My.Forms.MainWindow.tspDepth.Enabled = False
+            My.Forms.MDIParent1.ToolStripButton5.Enabled = False
+            My.Forms.MDIParent1.ToolStripButton3.Enabled = False
+            My.Forms.MDIParent1.tspDepth.Enabled = False
             picPalette.Visible = False
 
             s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77853)
@@ -427,11 +427,11 @@ Partial Public Class MainForm
             HSTrace.Visible = True
 
 
-            My.Forms.MainWindow.lblCurTrace.Text = _captionSecond & StringTable.DecodeString(3773) & _ascanDirty
-            My.Forms.MainWindow.lblCurTrace.Visible = True
-            My.Forms.MainWindow.lblCurTrace.Text = ""
+            My.Forms.MDIParent1.lblCurTrace.Text = _captionSecond & StringTable.DecodeString(3773) & _ascanDirty
+            My.Forms.MDIParent1.lblCurTrace.Visible = True
+            My.Forms.MDIParent1.lblCurTrace.Text = ""
 
-            My.Forms.MainWindow.UpdateStatusBar()
+            My.Forms.MDIParent1.UpdateStatusBar()
 
             ' ################################################################################
             ' Init
@@ -463,7 +463,7 @@ Partial Public Class MainForm
 
         End If
 
-        My.Forms.MainWindow.UpdateStatusBar()
+        My.Forms.MDIParent1.UpdateStatusBar()
         ResizeMe()
 
         ' The timer finishes opening the file after layout, and the wait cursor stays on until

@@ -41,12 +41,12 @@ Partial Public Class MainForm
 
 
         If Temp2 = EncoderState.Factor06 Then
-            My.Forms.MarkerManager.DeleteMarkers()
+            My.Forms.MarkersTools.DeleteMarkers()
             Exit Sub
         End If
 
         If Temp2 = EncoderState.Factor06 * -1 Then
-            My.Forms.MarkerManager.DeleteMarkers()
+            My.Forms.MarkersTools.DeleteMarkers()
             Exit Sub
         End If
 
@@ -62,12 +62,12 @@ Partial Public Class MainForm
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -82,12 +82,12 @@ Partial Public Class MainForm
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -102,12 +102,12 @@ Partial Public Class MainForm
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -123,12 +123,12 @@ Partial Public Class MainForm
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
-                My.Forms.MarkerManager.DeleteMarkers()
+                My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
 
                 Exit Sub
@@ -163,14 +163,14 @@ Partial Public Class MainForm
             ' ChangeType runs. A record holding Factor06 gives -Factor06, and a record holding
             ' -Factor06 gives Factor06.
             PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-            My.Forms.MarkerManager.ChangeType()
+            My.Forms.MarkersTools.ChangeType()
 
             Exit Sub
         End If
 
         If Temp2 = EncoderState.Factor06 * -1 Then
             PlotSettings.ZoomFactor = EncoderState.Factor06
-            My.Forms.MarkerManager.ChangeType()
+            My.Forms.MarkersTools.ChangeType()
             Exit Sub
         End If
 
@@ -186,12 +186,12 @@ Partial Public Class MainForm
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
         End If
@@ -206,12 +206,12 @@ Partial Public Class MainForm
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
         End If
@@ -226,12 +226,12 @@ Partial Public Class MainForm
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
         End If
@@ -247,12 +247,12 @@ Partial Public Class MainForm
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
             If Temp2 = EncoderState.Factor06 * -1 Then
                 PlotSettings.ZoomFactor = EncoderState.Factor06
-                My.Forms.MarkerManager.ChangeType()
+                My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
         End If
@@ -286,19 +286,19 @@ Partial Public Class MainForm
 
     Public Sub ChangeLanguage()
 
-        ' Only DataLanguage values 0 to 8 pick a file. Any other value leaves LanguageFile as it
+        ' Only LanguageIndex values 0 to 8 pick a file. Any other value leaves LanguageFile as it
         ' was, and that path still goes through the existence check below.
-        If StatusMessages.DataLanguage = 0 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
-        If StatusMessages.DataLanguage = 1 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
-        If StatusMessages.DataLanguage = 2 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
-        If StatusMessages.DataLanguage = 3 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
-        If StatusMessages.DataLanguage = 4 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
-        If StatusMessages.DataLanguage = 5 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
-        If StatusMessages.DataLanguage = 6 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
-        If StatusMessages.DataLanguage = 7 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
-        If StatusMessages.DataLanguage = 8 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
+        If StatusMessages.LanguageIndex = 0 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+        If StatusMessages.LanguageIndex = 1 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
+        If StatusMessages.LanguageIndex = 2 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
+        If StatusMessages.LanguageIndex = 3 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
+        If StatusMessages.LanguageIndex = 4 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
+        If StatusMessages.LanguageIndex = 5 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
+        If StatusMessages.LanguageIndex = 6 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
+        If StatusMessages.LanguageIndex = 7 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
+        If StatusMessages.LanguageIndex = 8 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
         ' A missing language file is reported, then the path falls back to the file used for
-        ' DataLanguage 0.
+        ' LanguageIndex 0.
         If Not File.Exists(StatusMessages.LanguageFile) Then
             Dim r As MsgBoxResult = MsgBox(StringTable.DecodeString(78363))
             StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)

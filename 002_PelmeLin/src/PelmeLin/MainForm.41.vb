@@ -7,13 +7,13 @@ Partial Public Class MainForm
     Private Sub PrepareProgressBar()
         Dim barValue As Long
         If lblDrawing.Text = CStr(langT(II_ENABLED_TO_DRAW)) Then
-            MainWindow.CallObject()
-            MainWindow.StartOutline()
-            MainWindow.PrBar.Maximum = MarkerCount
-            MainWindow.PrBar.Minimum = 0
-            MainWindow.PrBar.Value = 0
-            MainWindow.PrBar.Visible = True
-            MainWindow.PrBar.Value = CInt(barValue)
+            MDIParent1.CallObject()
+            MDIParent1.StartOutline()
+            MDIParent1.PrBar.Maximum = _markerCount
+            MDIParent1.PrBar.Minimum = 0
+            MDIParent1.PrBar.Value = 0
+            MDIParent1.PrBar.Visible = True
+            MDIParent1.PrBar.Value = CInt(barValue)
 
             lblDrawing.Text = CStr(langT(II_ENABLED_TO_DRAW))
             CBintGraph = True
@@ -22,10 +22,10 @@ Partial Public Class MainForm
         End If
     End Sub
     Public Sub ReopenObjects()
-        MainWindow.PrBar.Maximum = MarkerCount
-        MainWindow.PrBar.Minimum = 0
-        MainWindow.PrBar.Value = 0
-        MainWindow.PrBar.Visible = True
+        MDIParent1.PrBar.Maximum = _markerCount
+        MDIParent1.PrBar.Minimum = 0
+        MDIParent1.PrBar.Value = 0
+        MDIParent1.PrBar.Visible = True
 
         CBintGraph = True
         CBMessege = False
@@ -36,13 +36,13 @@ Partial Public Class MainForm
         ' The timer disables itself first so that it fires only once.
         GTimer.Enabled = False
         PrepareProgressBar()
-        MainWindow.PrBar.Visible = False
+        MDIParent1.PrBar.Visible = False
     End Sub
     Public Sub GetWidth()
         Const R As Integer = 5
 
-        ' Column 5 of row Num holds the width, rounded by CInt.
-        Grid(Num, R) = CStr(CInt(_Width))
+        ' Column 5 of the selected row TabStop holds the line width, rounded by CInt.
+        Globals.Grid(TabStop, R) = CStr(CInt(DrawState.LineWidth))
 
     End Sub
     ''' <summary>
@@ -113,10 +113,10 @@ Partial Public Class MainForm
 
         ' Value is set once per record below, so Int07 must be at least the record count minus
         ' one, or the progress bar rejects the value.
-        ProgressControls.Progress.Maximum = EncoderState.Int07
-        ProgressControls.Progress.Minimum = 0
-        ProgressControls.Progress.Value = 0
-        ProgressControls.Progress.Visible = True
+        UserGoogle.ProgressIndicator.Maximum = EncoderState.Int07
+        UserGoogle.ProgressIndicator.Minimum = 0
+        UserGoogle.ProgressIndicator.Value = 0
+        UserGoogle.ProgressIndicator.Visible = True
 
         Dim TN As Integer
         TN = FreeFile()
@@ -249,7 +249,7 @@ Partial Public Class MainForm
             ' All points are joined with tabs onto one line.
             nameplace = nameplace & vbTab & Alt & vbTab & Lat
 
-            ProgressControls.Progress.Value = CInt(Lg)
+            UserGoogle.ProgressIndicator.Value = CInt(Lg)
             Lg = Lg + 1
         Next inc
 

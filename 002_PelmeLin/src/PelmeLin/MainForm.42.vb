@@ -18,10 +18,10 @@ Partial Public Class MainForm
 
             ' Progress runs over the Prices indices. The newer branch resets Maximum to the bound
             ' of its own array.
-            ProgressControls.PRB.Maximum = UBound(AppSettings2.Prices, 1)
-            ProgressControls.PRB.Minimum = 0
-            ProgressControls.PRB.Value = 0
-            ProgressControls.PRB.Visible = True
+            UserGoogle.ProgressIndicator.Maximum = UBound(AppSettings2.Prices, 1)
+            UserGoogle.ProgressIndicator.Minimum = 0
+            UserGoogle.ProgressIndicator.Value = 0
+            UserGoogle.ProgressIndicator.Visible = True
 
             If EncoderState.Short94 = 1 Then
 
@@ -120,7 +120,7 @@ Partial Public Class MainForm
             If fSoftR >= 5.9 Then
                 'Neue software  schon ab R 5.9
 
-                ProgressControls.PRB.Maximum = UBound(_sampleBufferA, 1)
+                UserGoogle.ProgressIndicator.Maximum = UBound(_sampleBufferA, 1)
                 strTrackName = LocRM.GetString("tcPoi")
                 Print(chk, strTrackName & vbCrLf)
                 strTrackName = LocRM.GetString("tcFolder")
@@ -172,7 +172,7 @@ Partial Public Class MainForm
 
                 For k = iBeg To UBound(_sampleBufferA, 1)
 
-                    ProgressControls.PRB.Value = k
+                    UserGoogle.ProgressIndicator.Value = k
 
                     ' DoEvents lets the form repaint the progress bar while the loop runs.
                     Application.DoEvents()
@@ -221,7 +221,7 @@ Partial Public Class MainForm
                 If AppSettings2.IsReady Then
 
                     For i = iBeg To UBound(AppSettings2.Prices, 1)
-                        ProgressControls.PRB.Value = i
+                        UserGoogle.ProgressIndicator.Value = i
                         Application.DoEvents()
 
                         ' A point where both Prices and Weights are 0 is skipped without writing
@@ -336,10 +336,10 @@ Partial Public Class MainForm
                 End If
             End If
 
-            ProgressControls.PRB.Value = 0
+            UserGoogle.ProgressIndicator.Value = 0
 
 
-            ProgressControls.PRB.Value = 0
+            UserGoogle.ProgressIndicator.Value = 0
 
             ' Four styles follow in a fixed order. Each is opened by a label's text and closed by
             ' tcStylef and tcFolderEnd, and all of them reuse the text of lblhotSpot. The green P
@@ -587,7 +587,7 @@ Partial Public Class MainForm
             Dim DirInKmzZip As String = ""
             ' The archive path is AppSettings2.OverrideText, which is also the path shown to the
             ' user below.
-            Dim bRes As Boolean = objZipHelper.AddFilesToZip(AppSettings2.OverrideText, SourceFiles, LocRM.GetString("tcKmlf"), True, DirInKmzZip)
+            Dim bRes As Boolean = objZipHelper.AddFilesToZip(AppSettings2.OverrideText, SourceFiles, LocRM.GetString("tcKmlf"), True, "")
 
             StatusMessages.StatusText = LocRM.GetString("termMsg")
             StatusMessages.Show2()
@@ -595,9 +595,9 @@ Partial Public Class MainForm
             StatusMessages.Show2()
             MsgBox(StatusMessages.Value2 & vbCrLf & vbCrLf & AppSettings2.OverrideText)
 
-            ButtonPanel.Button5.Enabled = True
-            ButtonPanel.Button5.Refresh()
-            ButtonPanel.pb.Visible = False
+            CustomReport.Button5.Enabled = True
+            CustomReport.Button5.Refresh()
+            CustomReport.ProgressBar.Visible = False
 
             kmlDir = AppSettings3.Title
 
@@ -613,8 +613,8 @@ Partial Public Class MainForm
 
             ' The file tree is rebuilt only when ShowGrid is set.
             If TextSettings.ShowGrid Then
-                MainWindow.CallNodes()
-                MainWindow.treeFiles.Refresh()
+                MDIParent1.CallNodes()
+                MDIParent1.treeFiles.Refresh()
             End If
         End If
 

@@ -28,10 +28,10 @@ Partial Class MainForm
 			Exit Sub
 		End If
 		Dim Green As Boolean = False
-		My.Forms.ProgressControls.Progress.Maximum = UBound(_sampleBufferA)
-		My.Forms.ProgressControls.Progress.Minimum = 0
-		My.Forms.ProgressControls.Progress.Value = 0
-		My.Forms.ProgressControls.Progress.Visible = True
+		My.Forms.UserGoogle.ProgressIndicator.Maximum = UBound(_sampleBufferA)
+		My.Forms.UserGoogle.ProgressIndicator.Minimum = 0
+		My.Forms.UserGoogle.ProgressIndicator.Value = 0
+		My.Forms.UserGoogle.ProgressIndicator.Visible = True
 
 		' Factor25 and Factor26 are the top and bottom of the colour scale below: Factor26 maps to
 		' 0 and Factor25 to 255.
@@ -167,7 +167,7 @@ Partial Class MainForm
 			' Only samples above PrevDepth are handled. PrevDepth follows the last sample handled,
 			' or Spectrum(i) after a skipped sector.
 			If _sampleBufferA(i) > PrevDepth Then
-				My.Forms.ProgressControls.Progress.Value = i
+				My.Forms.UserGoogle.ProgressIndicator.Value = i
 				Application.DoEvents()
 				Green = False
 				' Turns a degrees-and-minutes value into decimal degrees, e.g. 4530.6 gives 45 +
@@ -406,9 +406,9 @@ Partial Class MainForm
 			Dim dr As MsgBoxResult
 			dr = MsgBox(StatusMessages.Value2 & StringTable.DecodeString(3768) & AppSettings2.OverrideText)
 		End With
-		My.Forms.ButtonPanel.Button5.Enabled = True
-		My.Forms.ButtonPanel.Button5.Refresh()
-		My.Forms.ButtonPanel.pb.Visible = False
+		My.Forms.CustomReport.Button5.Enabled = True
+		My.Forms.CustomReport.Button5.Refresh()
+		My.Forms.CustomReport.ProgressBar.Visible = False
 		' The work folder is removed once zipped, so only the archive remains.
 		FPath = AppSettings3.Title
 		If My.Computer.FileSystem.DirectoryExists(FPath) Then
@@ -420,8 +420,8 @@ Partial Class MainForm
 			End Try
 		End If
 		If TextSettings.ShowGrid Then
-			My.Forms.MainWindow.CallNodes()
-			My.Forms.MainWindow.treeFiles.Refresh()
+			My.Forms.MDIParent1.CallNodes()
+			My.Forms.MDIParent1.treeFiles.Refresh()
 		End If
 	End Sub
 

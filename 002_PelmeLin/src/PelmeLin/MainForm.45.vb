@@ -46,10 +46,10 @@ Partial Public Class MainForm
         Dim blnEofALL As Boolean
 
         ' The loop sets Value to I, which never exceeds UBound - 1, so it stays inside this range.
-        ProgressControls.Progress.Maximum = UBound(AppSettings2.Prices)
-        ProgressControls.Progress.Minimum = 0
-        ProgressControls.Progress.Value = 0
-        ProgressControls.Progress.Visible = True
+        UserGoogle.ProgressIndicator.Maximum = UBound(AppSettings2.Prices)
+        UserGoogle.ProgressIndicator.Minimum = 0
+        UserGoogle.ProgressIndicator.Value = 0
+        UserGoogle.ProgressIndicator.Visible = True
         ' When Short94 is 1, the alternate bounds replace the high and low limits (Factor25 and
         ' Factor26) that drive both the colour scale and the thinning test.
         If EncoderState.Short94 = 1 Then
@@ -180,7 +180,7 @@ Partial Public Class MainForm
         If AppSettings2.IsReady = True Then
             J = 0
             For I = SPoint To UBound(AppSettings2.Prices) - 1
-                ProgressControls.Progress.Value = I
+                UserGoogle.ProgressIndicator.Value = I
                 ' DoEvents lets the progress bar repaint during the long loop, and it also lets
                 ' the form handle other input while exporting.
                 System.Windows.Forms.Application.DoEvents()
@@ -363,7 +363,7 @@ nextNode:
             Next I
         End If
 
-        ProgressControls.Progress.Value = 0
+        UserGoogle.ProgressIndicator.Value = 0
         strRes = LoadResString(22088)
         Print(fNum, strRes & Chr(13) & Chr(10))
         strRes = LoadResString(22111)
@@ -422,9 +422,9 @@ nextNode:
         StatusMessages.StatusText = LoadResString(11024)
         StatusMessages.Show2()
         Dim MsrResu As MsgBoxResult = MsgBox(StatusMessages.Value2 & vbCrLf & AppSettings2.OverrideText)
-        ButtonPanel.Button5.Enabled = True
-        ButtonPanel.Button5.Refresh()
-        ButtonPanel.pb.Visible = False
+        CustomReport.Button5.Enabled = True
+        CustomReport.Button5.Refresh()
+        CustomReport.ProgressBar.Visible = False
         ' The working folder is deleted again so only the zip package remains. Delete errors are
         ' ignored.
         CreationPath = AppSettings3.Title
@@ -439,8 +439,8 @@ nextNode:
         ' The file tree is refreshed only when ShowGrid is set, so the new package appears in the
         ' list.
         If TextSettings.ShowGrid = True Then
-            MainWindow.CallNodes()
-            MainWindow.treeFiles.Refresh()
+            MDIParent1.CallNodes()
+            MDIParent1.treeFiles.Refresh()
         End If
     End Sub
 

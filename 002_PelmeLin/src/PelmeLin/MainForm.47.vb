@@ -32,10 +32,10 @@ Partial Public Class MainForm
 
         End If
 
-        My.Forms.ProgressControls.Progress.Maximum = UBound(_sampleBufferB)
-        My.Forms.ProgressControls.Progress.Minimum = 0
-        My.Forms.ProgressControls.Progress.Value = 0
-        My.Forms.ProgressControls.Progress.Visible = True
+        My.Forms.UserGoogle.ProgressIndicator.Maximum = UBound(_sampleBufferB)
+        My.Forms.UserGoogle.ProgressIndicator.Minimum = 0
+        My.Forms.UserGoogle.ProgressIndicator.Value = 0
+        My.Forms.UserGoogle.ProgressIndicator.Visible = True
         ' When Short94 is 1, Factor29 and Factor30 replace the colour bounds for this export and
         ' for later reads of Factor25 and Factor26.
         If EncoderState.Short94 = 1 Then
@@ -245,9 +245,9 @@ Partial Public Class MainForm
             m = Nothing
         Next i_loop
 
-        My.Forms.ProgressControls.Progress.Value = 0
+        My.Forms.UserGoogle.ProgressIndicator.Value = 0
         If EncoderState.Flag38 = True Then
-            My.Forms.ProgressControls.Progress.Value = 0
+            My.Forms.UserGoogle.ProgressIndicator.Value = 0
             m = StringTable.DecodeString(28216)
             Print(i, m & vbCrLf)
             m = StringTable.DecodeString(28245)
@@ -436,9 +436,9 @@ Partial Public Class MainForm
         StatusMessages.StatusText = StringTable.DecodeString(79027) : StatusMessages.Show2()
         MsgBox(StatusMessages.Value2 & ": " & AppSettings2.OverrideText)
 
-        My.Forms.ButtonPanel.Button5.Enabled = True
-        My.Forms.ButtonPanel.Button5.Refresh()
-        My.Forms.ButtonPanel.pb.Visible = False
+        My.Forms.CustomReport.Button5.Enabled = True
+        My.Forms.CustomReport.Button5.Refresh()
+        My.Forms.CustomReport.ProgressBar.Visible = False
 
         ' The working folder is removed after packing, leaving only the archive. Delete failures
         ' are ignored.
@@ -452,8 +452,8 @@ Partial Public Class MainForm
         If TextSettings.ShowGrid Then
 
             'then reload the original file
-            My.Forms.MainWindow.CallNodes()
-            My.Forms.MainWindow.treeFiles.Refresh()
+            My.Forms.MDIParent1.CallNodes()
+            My.Forms.MDIParent1.treeFiles.Refresh()
 
         End If
 

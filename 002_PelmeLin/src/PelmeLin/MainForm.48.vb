@@ -20,10 +20,10 @@ Partial Public Class MainForm
 
         ' The loop sets Value to j, and j never exceeds UBound minus Long23. That keeps Value
         ' within Maximum.
-        My.Forms.ProgressControls.Progress.Maximum = UBound(AppSettings2.Prices, 1)
-        My.Forms.ProgressControls.Progress.Minimum = 0
-        My.Forms.ProgressControls.Progress.Value = 0
-        My.Forms.ProgressControls.Progress.Visible = True
+        My.Forms.UserGoogle.ProgressIndicator.Maximum = UBound(AppSettings2.Prices, 1)
+        My.Forms.UserGoogle.ProgressIndicator.Minimum = 0
+        My.Forms.UserGoogle.ProgressIndicator.Value = 0
+        My.Forms.UserGoogle.ProgressIndicator.Visible = True
 
         ' When Short94 is 1, the colour range is taken from Factor29/Factor30. This has to happen
         ' before the loop reads Factor25/Factor26.
@@ -99,7 +99,7 @@ Partial Public Class MainForm
             ' next segment therefore starts on the last point of this one. Long23 must be at least
             ' 1 for the loop to advance.
             For j = iFirst To UBound(AppSettings2.Prices, 1) - EncoderState.Long23 Step EncoderState.Long23
-                My.Forms.ProgressControls.Progress.Value = j
+                My.Forms.UserGoogle.ProgressIndicator.Value = j
                 System.Windows.Forms.Application.DoEvents()
                 ' A point with both Prices and Weights zero counts as blank. It produces no
                 ' segment and is not filtered.
@@ -223,11 +223,11 @@ Partial Public Class MainForm
             Next j
         End If
 
-        My.Forms.ProgressControls.Progress.Value = 0
+        My.Forms.UserGoogle.ProgressIndicator.Value = 0
         ' Writes four marker blocks, one for each of lblpinkblank, lblBliuB, lblGreenStar and
         ' lblGreenP. Every block reuses the lblhotSpot text.
         If EncoderState.Flag38 Then
-            My.Forms.ProgressControls.Progress.Value = 0
+            My.Forms.UserGoogle.ProgressIndicator.Value = 0
             stringData = StringTable.DecodeString(28216)
             Print(iFileNo, stringData & StringTable.DecodeString(6616))
 
@@ -478,9 +478,9 @@ Partial Public Class MainForm
         MsgBox(StatusMessages.Value2 & StringTable.DecodeString(3768) & AppSettings2.OverrideText)
 
 
-        My.Forms.ButtonPanel.Button5.Enabled = True
-        My.Forms.ButtonPanel.Button5.Refresh()
-        My.Forms.ButtonPanel.pb.Visible = False
+        My.Forms.CustomReport.Button5.Enabled = True
+        My.Forms.CustomReport.Button5.Refresh()
+        My.Forms.CustomReport.ProgressBar.Visible = False
 
         ' The work folder is removed only after the zip has been written. A failed delete is
         ' ignored.
@@ -495,8 +495,8 @@ Partial Public Class MainForm
 
         ' The file tree is rebuilt only when ShowGrid is set.
         If TextSettings.ShowGrid Then
-            My.Forms.MainWindow.CallNodes()
-            My.Forms.MainWindow.treeFiles.Refresh()
+            My.Forms.MDIParent1.CallNodes()
+            My.Forms.MDIParent1.treeFiles.Refresh()
         End If
 
     End Sub

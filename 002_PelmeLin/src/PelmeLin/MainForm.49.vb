@@ -53,7 +53,7 @@ Partial Public Class MainForm
         Dim CashFilName As Long = _sampleCount
         EncoderState.Long17 = _windowSize + HSTrace.Value
         _ascanDirty = HSTrace.Value
-        My.Forms.MainWindow.lblCurTrace.Text = _captionSecond & StringTable.DecodeString(3773) & _ascanDirty
+        My.Forms.MDIParent1.lblCurTrace.Text = _captionSecond & StringTable.DecodeString(3773) & _ascanDirty
         ' ReDim gives Factors03 an upper bound of _sampleCount, which is _sampleCount + 1 entries.
         ReDim EncoderState.Factors03(CashFilName)
         ' The draw positions are reset so the B-scan is redrawn from the start.
@@ -65,7 +65,7 @@ Partial Public Class MainForm
 
         RuntimeOptions.Anchor = -100
         lblPlayBack.Text = CStr(0)
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 
     Private Sub ShowArrowCursor(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -147,14 +147,14 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub HandleWaterfallMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picWattefall.MouseDoubleClick
-        If DrawState.MntLoc Then
+        If DrawState.IsDrawingMode Then
             ' Button 4 stores the text being entered, and button 7 clears the selection only when
             ' there are no unsaved edits.
-            If DrawState.CurButtPressed = 4 Then
+            If DrawState.DrawMode = 4 Then
                 SaveLastText()
                 tmrString.Enabled = False
             End If
-            If DrawState.CurButtPressed = 7 Then
+            If DrawState.DrawMode = 7 Then
                 If Not Globals.IsDirty Then
                     Globals.RecordCount = -1
                     Globals.IsPrinting = False

@@ -452,7 +452,7 @@ Partial Public Class MainForm
 
                 picWattefall.Invalidate()
                 ' Every redraw clears the surface toggle.
-                My.Forms.MainWindow.tbSurface.Checked = False
+                My.Forms.MDIParent1.tbSurface.Checked = False
 
                 If RuntimeOptions.Closed Then
                     ResizeMe()
@@ -463,15 +463,23 @@ Partial Public Class MainForm
                 If Not _isDrawing Then
 
                     If _windowSize < _sampleCount3 Then
-                        My.Forms.MainWindow.ToolStrip1.Enabled = True
+                        My.Forms.MDIParent1.ToolStrip1.Enabled = True
                     End If
                     If _windowSize >= _sampleCount3 Then
-                        My.Forms.MainWindow.ToolStrip1.Enabled = False
+                        My.Forms.MDIParent1.ToolStrip1.Enabled = False
                     End If
                 End If
 
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Takes the palette file of this view as the one the redraw draws with, as REDRAW_B_Skip does
+    ''' before GorBMP.
+    ''' </summary>
+    Private Sub PrepareRedraw()
+        EncoderState.Text25 = lblPalette.Text
     End Sub
 
 

@@ -8,10 +8,10 @@ Partial Public Class MainForm
     Public Sub Updatetext()
 
         ' CShort throws if the size box is empty or not a number.
-        DrawState.CurrentFontSise = CShort(My.Forms.MainWindow.txtFSize.Text)
+        DrawState.CurrentFontSise = CShort(My.Forms.MDIParent1.txtFSize.Text)
         ' Slot 0 is always written as "4".
         Globals.HeaderLabels(0) = CStr(4)
-        Globals.HeaderLabels(4) = CStr(My.Forms.MainWindow.cboFont.SelectedIndex)
+        Globals.HeaderLabels(4) = CStr(My.Forms.MDIParent1.cboFont.SelectedIndex)
         DrawState.ForeOr = CInt(Me.OffsetRedLabel.Text)
         DrawState.ForeOg = CInt(Me.OffsetGreenLabel.Text)
         DrawState.ForeOb = CInt(Me.ObjectLabel.Text)
@@ -24,27 +24,27 @@ Partial Public Class MainForm
         Globals.HeaderLabels(6) = CStr(DrawState.CurrentFontSise)
         Globals.HeaderLabels(14) = CStr(Me.picWattefall.Width)   'Width
         Globals.HeaderLabels(9) = CStr(DrawState.BackLighting)
-        Globals.HeaderLabels(16) = My.Forms.MainWindow.cboFont.Text
-        DrawState.strSCRFontName = My.Forms.MainWindow.cboFont.Text
+        Globals.HeaderLabels(16) = My.Forms.MDIParent1.cboFont.Text
+        DrawState.strSCRFontName = My.Forms.MDIParent1.cboFont.Text
         ' Constructing the family throws ArgumentException when the combo text is not an installed
         ' font, so a bad name stops here before the font or brushes are replaced.
         Dim myF As New FontFamily(DrawState.strSCRFontName)
 
         ' The four branches cover every Bold/Italic combination, so exactly one sets the style
         ' code. For example, Bold and Italic both checked gives code 3 and Italic Or Bold.
-        If My.Forms.MainWindow.btnBold.Checked = False And My.Forms.MainWindow.btnItalic.Checked = False Then
+        If My.Forms.MDIParent1.btnBold.Checked = False And My.Forms.MDIParent1.btnItalic.Checked = False Then
             DrawState.FontStyleLine = 0
             DrawState.CurrentFontStyle = FontStyle.Regular
         End If
-        If My.Forms.MainWindow.btnBold.Checked = True And My.Forms.MainWindow.btnItalic.Checked = False Then
+        If My.Forms.MDIParent1.btnBold.Checked = True And My.Forms.MDIParent1.btnItalic.Checked = False Then
             DrawState.FontStyleLine = 1
             DrawState.CurrentFontStyle = FontStyle.Bold
         End If
-        If My.Forms.MainWindow.btnBold.Checked = False And My.Forms.MainWindow.btnItalic.Checked = True Then
+        If My.Forms.MDIParent1.btnBold.Checked = False And My.Forms.MDIParent1.btnItalic.Checked = True Then
             DrawState.FontStyleLine = 2
             DrawState.CurrentFontStyle = FontStyle.Italic
         End If
-        If My.Forms.MainWindow.btnBold.Checked = True And My.Forms.MainWindow.btnItalic.Checked = True Then
+        If My.Forms.MDIParent1.btnBold.Checked = True And My.Forms.MDIParent1.btnItalic.Checked = True Then
             DrawState.FontStyleLine = 3
             DrawState.CurrentFontStyle = FontStyle.Italic Or FontStyle.Bold
         End If
@@ -92,9 +92,9 @@ Partial Public Class MainForm
 
         Me.GOffsetTimer.Enabled = False
         Globals.FontSize = -1
-        My.Forms.MainWindow.InObjectMode()
-        My.Forms.MainWindow.ToolStrip3.Visible = True
-        DrawState.ObjectSel = True
+        My.Forms.MDIParent1.InObjectMode()
+        My.Forms.MDIParent1.ToolStrip3.Visible = True
+        DrawState.IsDrawingMode = True
         Me.lblDrawing.Text = StringTable.DecodeString(9950)
 
         DrawState.G_OF = True
@@ -105,21 +105,21 @@ Partial Public Class MainForm
         ' suffix.
         Globals.FileName = Z1 + StringTable.DecodeString(22125)
 
-        My.Forms.MainWindow.tsCallShaps.Visible = True
-        My.Forms.MainWindow.tsCallOutLine.Visible = True
-        My.Forms.MainWindow.tsCallText.Visible = True
-        My.Forms.MainWindow.tbnNone.Visible = True
-        My.Forms.MainWindow.CallOutlines()
+        My.Forms.MDIParent1.tsCallShaps.Visible = True
+        My.Forms.MDIParent1.tsCallOutLine.Visible = True
+        My.Forms.MDIParent1.tsCallText.Visible = True
+        My.Forms.MDIParent1.tbnNone.Visible = True
+        My.Forms.MDIParent1.CallOutlines()
         Globals.IsPrinting = False
         Me.picWattefall.Refresh()
 
-        My.Forms.MainWindow.tsCallOutLine.Checked = True
-        My.Forms.MainWindow.tsCallShaps.Checked = False
-        My.Forms.MainWindow.tsCallText.Checked = False
-        My.Forms.MainWindow.tbnNone.Checked = False
-        My.Forms.MainWindow.CallCurveOutLIne()
+        My.Forms.MDIParent1.tsCallOutLine.Checked = True
+        My.Forms.MDIParent1.tsCallShaps.Checked = False
+        My.Forms.MDIParent1.tsCallText.Checked = False
+        My.Forms.MDIParent1.tbnNone.Checked = False
+        My.Forms.MDIParent1.CallCurveOutLIne()
 
-        Dim Z2 As Boolean = My.Forms.MainWindow.txtM.Focus
+        Dim Z2 As Boolean = My.Forms.MDIParent1.txtM.Focus
         Globals.IsReadOnly = True
         ' The view is refreshed again after loading so the objects read from the file are drawn.
         ReadOjectsFromFile()
@@ -140,7 +140,7 @@ Partial Public Class MainForm
     Private Sub ClearDistanceToolButton(ByVal sender As System.Object, ByVal e_ As System.EventArgs) Handles lblDistCalc.TextChanged
 
         If Me.lblDistCalc.Text = StringTable.DecodeString(12172) Then
-            My.Forms.MainWindow.ToolStripButton5.Checked = False
+            My.Forms.MDIParent1.ToolStripButton5.Checked = False
         End If
 
     End Sub

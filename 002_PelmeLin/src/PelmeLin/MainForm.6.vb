@@ -12,7 +12,7 @@ Partial Public Class MainForm
         EncoderState.Flag43 = False
         _dragOffsetX = -1
         _dragOffsetY = -1
-        If Not Globals.IsLoaded Then
+        If Not AppState.IsLoaded Then
             lblOpenGof.Text = StringTable.DecodeString(12172)
         Else
             lblOpenGof.Text = StringTable.DecodeString(9950)
@@ -97,7 +97,7 @@ Partial Public Class MainForm
         _sampleCount3 = EncoderState.Int07
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 + StringTable.DecodeString(3773) + CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 + StringTable.DecodeString(3773) + CStr(EncoderState.Int07)
         lblRecMarker.Text = PlotSettings.LastDrawTicks
         lblRecMarkerUser.Text = PlotSettings.StartTicks
         If PlotSettings.LeftMargin = 0 Then
@@ -115,9 +115,9 @@ Partial Public Class MainForm
         If PlotSettings.MarkerSize = 1 Then
             lblUserMarker.Text = 1
         End If
-        OffsetRedLabel.Text = My.Forms.MainWindow.lblR_Ob.Text
-        OffsetGreenLabel.Text = My.Forms.MainWindow.lblG_Ob.Text
-        ObjectLabel.Text = My.Forms.MainWindow.lblB_Ob.Text
+        OffsetRedLabel.Text = My.Forms.MDIParent1.RedObjectLabel.Text
+        OffsetGreenLabel.Text = My.Forms.MDIParent1.GreenObjectLabel.Text
+        ObjectLabel.Text = My.Forms.MDIParent1.BlueObjectLabel.Text
         Save_Wiggle_Settings()
         ReDim _markerValues(CInt(_sampleCount3))
         EncoderState.Text43 = lblNoPath.Text
@@ -196,6 +196,9 @@ Partial Public Class MainForm
         EncoderState.Flag02 = True
         EncoderState.Int33 = EncoderState.Int33 + 1
         ChangeView()
+        ' picWattefall's resizes lay its scroll bar and rulers out again from here on; while
+        ' InitializeComponent sizes it, the labels this reads hold no numbers yet.
+        AddHandler picWattefall.Resize, AddressOf OnWattefallLayoutChanged
 
     End Sub
     Public Sub ActivateDraw()
@@ -207,37 +210,37 @@ Partial Public Class MainForm
     ''' Zoom enabled.
     ''' </summary>
     Public Sub DesactivateActivateDraw()
-        My.Forms.MainWindow.btZoom.Enabled = True
+        My.Forms.MDIParent1.btZoom.Enabled = True
         DrawState.Add3D = False
         DrawState.GoAddIDE = False
         lblDrawing.Text = StringTable.DecodeString(12172)
-        My.Forms.MainWindow.tsCallShaps.Visible = False
-        My.Forms.MainWindow.tsCallOutLine.Visible = False
-        My.Forms.MainWindow.tsCallText.Visible = False
-        My.Forms.MainWindow.tbnNone.Visible = False
+        My.Forms.MDIParent1.tsCallShaps.Visible = False
+        My.Forms.MDIParent1.tsCallOutLine.Visible = False
+        My.Forms.MDIParent1.tsCallText.Visible = False
+        My.Forms.MDIParent1.tbnNone.Visible = False
 
-        My.Forms.MainWindow.tsCallOutLine.Visible = False
-        My.Forms.MainWindow.tsCallShaps.Visible = False
-        My.Forms.MainWindow.tsCallText.Visible = False
-        My.Forms.MainWindow.tbnNone.Visible = False
+        My.Forms.MDIParent1.tsCallOutLine.Visible = False
+        My.Forms.MDIParent1.tsCallShaps.Visible = False
+        My.Forms.MDIParent1.tsCallText.Visible = False
+        My.Forms.MDIParent1.tbnNone.Visible = False
 
-        My.Forms.MainWindow.tsObjectsOutlineType.Visible = False
-        My.Forms.MainWindow.ToolStripSeparator15.Visible = False
-        My.Forms.MainWindow.btnObjColor.Visible = False
-        My.Forms.MainWindow.tsLineType.Visible = False
-        My.Forms.MainWindow.btnLineW.Visible = False
-        My.Forms.MainWindow.tbTrO.Visible = False
-        My.Forms.MainWindow.tsTanspProz.Visible = False
-        My.Forms.MainWindow.ToolStripLabel1.Visible = False
-        My.Forms.MainWindow.txtObLW.Visible = False
-        My.Forms.MainWindow.cboFont.Visible = False
-        My.Forms.MainWindow.objRender.Visible = False
-        My.Forms.MainWindow.ToolStripLabel2.Visible = False
-        My.Forms.MainWindow.tsRender.Visible = False
-        My.Forms.MainWindow.txtFSize.Visible = False
-        My.Forms.MainWindow.btnBold.Visible = False
-        My.Forms.MainWindow.btnItalic.Visible = False
-        My.Forms.MainWindow.ToolStrip3.Visible = False
+        My.Forms.MDIParent1.tsObjectsOutlineType.Visible = False
+        My.Forms.MDIParent1.ToolStripSeparator15.Visible = False
+        My.Forms.MDIParent1.btnObjColor.Visible = False
+        My.Forms.MDIParent1.tsLineType.Visible = False
+        My.Forms.MDIParent1.btnLineW.Visible = False
+        My.Forms.MDIParent1.TransparencyDropDownButton.Visible = False
+        My.Forms.MDIParent1.tsTanspProz.Visible = False
+        My.Forms.MDIParent1.ToolStripLabel1.Visible = False
+        My.Forms.MDIParent1.txtObLW.Visible = False
+        My.Forms.MDIParent1.cboFont.Visible = False
+        My.Forms.MDIParent1.objRender.Visible = False
+        My.Forms.MDIParent1.ToolStripLabel2.Visible = False
+        My.Forms.MDIParent1.tsRender.Visible = False
+        My.Forms.MDIParent1.txtFSize.Visible = False
+        My.Forms.MDIParent1.btnBold.Visible = False
+        My.Forms.MDIParent1.btnItalic.Visible = False
+        My.Forms.MDIParent1.ToolStrip3.Visible = False
     End Sub
     ''' <summary>
     ''' Copies the wiggle colour and size values from EncoderState into labels, where this form

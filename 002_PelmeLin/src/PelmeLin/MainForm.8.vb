@@ -216,7 +216,7 @@ Partial Public Class MainForm
         lblUserMarkers.Text = CStr(DataConverter._spareValueFive)
         lbldistans.Text = CStr(EncoderState.Factor10)
         MBiLabel.Text = CStr(EncoderState.Short07)
-        txtText.Text = My.Forms.MainWindow.TextBox1.Text
+        txtText.Text = My.Forms.MDIParent1.TextBox1.Text
         Call CalculateDapthValue()
         lblScansBscan.Text = CStr(EncoderState.Long15)
         Call CalculateDapthValue()

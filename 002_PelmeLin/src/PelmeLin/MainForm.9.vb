@@ -10,48 +10,48 @@ Namespace PelmeLin
         Public Sub GetStringFromGoogleEarth()
 
             ' GpsSettings ------------------------------------------
-            _sourceFolder = My.Forms.ProgressControls.txtD1.Text
-            _targetFolder = My.Forms.ProgressControls.txtD2.Text
-            _logFilePath = My.Forms.ProgressControls.txtD3.Text
-            _reportTitle = My.Forms.ProgressControls.txtD4.Text
-            _dateFormat = My.Forms.ProgressControls.txtD5.Text
+            _sourceFolder = My.Forms.UserGoogle.txtD1.Text
+            _targetFolder = My.Forms.UserGoogle.txtD2.Text
+            _logFilePath = My.Forms.UserGoogle.txtD3.Text
+            _reportTitle = My.Forms.UserGoogle.txtD4.Text
+            _dateFormat = My.Forms.UserGoogle.txtD5.Text
 
-            _timeFormat = My.Forms.ProgressControls.txtL1.Text
-            _vesselName = My.Forms.ProgressControls.txtL2.Text
-            _operatorName = My.Forms.ProgressControls.txtL3.Text
-            _deviceSerial = My.Forms.ProgressControls.txtL4.Text
-            _exportFileName = My.Forms.ProgressControls.txtL5.Text
+            _timeFormat = My.Forms.UserGoogle.txtL1.Text
+            _vesselName = My.Forms.UserGoogle.txtL2.Text
+            _operatorName = My.Forms.UserGoogle.txtL3.Text
+            _deviceSerial = My.Forms.UserGoogle.txtL4.Text
+            _exportFileName = My.Forms.UserGoogle.txtL5.Text
 
-            _tempFileName = My.Forms.ProgressControls.txtDc1.Text
-            _gpsSentence = My.Forms.ProgressControls.txtDc2.Text
-            _nmeaLine = My.Forms.ProgressControls.txtDc3.Text
-            _rawHeaderText = My.Forms.ProgressControls.txtDc4.Text
-            _recordLabelText = My.Forms.ProgressControls.txtDc5.Text
+            _tempFileName = My.Forms.UserGoogle.CorrectionBox1.Text
+            _gpsSentence = My.Forms.UserGoogle.CorrectionBox2.Text
+            _nmeaLine = My.Forms.UserGoogle.CorrectionBox3.Text
+            _rawHeaderText = My.Forms.UserGoogle.CorrectionBox4.Text
+            _recordLabelText = My.Forms.UserGoogle.CorrectionBox5.Text
 
-            If My.Forms.ProgressControls.ch1.Checked = True Then
+            If My.Forms.UserGoogle.ChannelCheck1.Checked = True Then
                 _isFilterOn = True
             Else
                 _isFilterOn = False
             End If
-            If My.Forms.ProgressControls.ch2.Checked = True Then
+            If My.Forms.UserGoogle.ChannelCheck2.Checked = True Then
                 _isGridVisible = True
             Else
                 _isGridVisible = False
             End If
-            If My.Forms.ProgressControls.ch3.Checked = True Then
+            If My.Forms.UserGoogle.ChannelCheck3.Checked = True Then
                 _isMarkerLocked = True
             Else
                 _isMarkerLocked = False
             End If
 
-            If My.Forms.ProgressControls.ch4.Checked = True Then
+            If My.Forms.UserGoogle.ChannelCheck4.Checked = True Then
                 _isTraceHidden = True
             Else
                 _isTraceHidden = False
             End If
 
 
-            If My.Forms.ProgressControls.ch5.Checked = True Then
+            If My.Forms.UserGoogle.ChannelCheck5.Checked = True Then
                 _isAutoScale = True
             Else
                 _isAutoScale = False
@@ -59,74 +59,74 @@ Namespace PelmeLin
 
 
             ' SelectedIndex is -1 when nothing is selected, and that value is stored as is.
-            _rulerLabelText = My.Forms.ProgressControls.cb1.SelectedIndex
-            _gridLabelText = My.Forms.ProgressControls.cb2.SelectedIndex
-            _pathLabelText = My.Forms.ProgressControls.cb3.SelectedIndex
-            _infoLabelText = My.Forms.ProgressControls.cb4.SelectedIndex
-            _markerLabelText = My.Forms.ProgressControls.cb5.SelectedIndex
+            _rulerLabelText = My.Forms.UserGoogle.cb1.SelectedIndex
+            _gridLabelText = My.Forms.UserGoogle.cb2.SelectedIndex
+            _pathLabelText = My.Forms.UserGoogle.cb3.SelectedIndex
+            _infoLabelText = My.Forms.UserGoogle.cb4.SelectedIndex
+            _markerLabelText = My.Forms.UserGoogle.cb5.SelectedIndex
 
         End Sub
         Public Sub GetStringToGoogleEarth()
 
 
             ' GpsSettings ------------------------------------------
-            My.Forms.ProgressControls.txtD1.Text = _sourceFolder
-            My.Forms.ProgressControls.txtD2.Text = _targetFolder
-            My.Forms.ProgressControls.txtD3.Text = _logFilePath
-            My.Forms.ProgressControls.txtD4.Text = _reportTitle
-            My.Forms.ProgressControls.txtD5.Text = _dateFormat
+            My.Forms.UserGoogle.txtD1.Text = _sourceFolder
+            My.Forms.UserGoogle.txtD2.Text = _targetFolder
+            My.Forms.UserGoogle.txtD3.Text = _logFilePath
+            My.Forms.UserGoogle.txtD4.Text = _reportTitle
+            My.Forms.UserGoogle.txtD5.Text = _dateFormat
 
-            My.Forms.ProgressControls.txtL1.Text = _timeFormat
-            My.Forms.ProgressControls.txtL2.Text = _vesselName
-            My.Forms.ProgressControls.txtL3.Text = _operatorName
-            My.Forms.ProgressControls.txtL4.Text = _deviceSerial
-            My.Forms.ProgressControls.txtL5.Text = _exportFileName
+            My.Forms.UserGoogle.txtL1.Text = _timeFormat
+            My.Forms.UserGoogle.txtL2.Text = _vesselName
+            My.Forms.UserGoogle.txtL3.Text = _operatorName
+            My.Forms.UserGoogle.txtL4.Text = _deviceSerial
+            My.Forms.UserGoogle.txtL5.Text = _exportFileName
 
-            My.Forms.ProgressControls.txtDc1.Text = _tempFileName
-            My.Forms.ProgressControls.txtDc2.Text = _gpsSentence
-            My.Forms.ProgressControls.txtDc3.Text = _nmeaLine
-            My.Forms.ProgressControls.txtDc4.Text = _rawHeaderText
-            My.Forms.ProgressControls.txtDc5.Text = _recordLabelText
+            My.Forms.UserGoogle.CorrectionBox1.Text = _tempFileName
+            My.Forms.UserGoogle.CorrectionBox2.Text = _gpsSentence
+            My.Forms.UserGoogle.CorrectionBox3.Text = _nmeaLine
+            My.Forms.UserGoogle.CorrectionBox4.Text = _rawHeaderText
+            My.Forms.UserGoogle.CorrectionBox5.Text = _recordLabelText
 
             If _isFilterOn = True Then
-                My.Forms.ProgressControls.ch1.Checked = True
+                My.Forms.UserGoogle.ChannelCheck1.Checked = True
             Else
-                My.Forms.ProgressControls.ch1.Checked = False
+                My.Forms.UserGoogle.ChannelCheck1.Checked = False
             End If
 
             If _isGridVisible = True Then
-                My.Forms.ProgressControls.ch2.Checked = True
+                My.Forms.UserGoogle.ChannelCheck2.Checked = True
             Else
-                My.Forms.ProgressControls.ch2.Checked = False
+                My.Forms.UserGoogle.ChannelCheck2.Checked = False
             End If
 
             If _isMarkerLocked = True Then
-                My.Forms.ProgressControls.ch3.Checked = True
+                My.Forms.UserGoogle.ChannelCheck3.Checked = True
             Else
-                My.Forms.ProgressControls.ch3.Checked = False
+                My.Forms.UserGoogle.ChannelCheck3.Checked = False
             End If
 
             If _isTraceHidden = True Then
-                My.Forms.ProgressControls.ch4.Checked = True
+                My.Forms.UserGoogle.ChannelCheck4.Checked = True
             Else
-                My.Forms.ProgressControls.ch4.Checked = False
+                My.Forms.UserGoogle.ChannelCheck4.Checked = False
             End If
 
             If _isAutoScale = True Then
-                My.Forms.ProgressControls.ch5.Checked = True
+                My.Forms.UserGoogle.ChannelCheck5.Checked = True
             Else
-                My.Forms.ProgressControls.ch5.Checked = False
+                My.Forms.UserGoogle.ChannelCheck5.Checked = False
             End If
 
-            My.Forms.ProgressControls.CreateImageList()
+            My.Forms.UserGoogle.CreateImageList()
 
             ' A stored index outside -1 to the item count minus one makes SelectedIndex throw.
-            My.Forms.ProgressControls.cb1.SelectedIndex = _rulerLabelText
-            My.Forms.ProgressControls.cb2.SelectedIndex = _gridLabelText
-            My.Forms.ProgressControls.cb3.SelectedIndex = _pathLabelText
-            My.Forms.ProgressControls.cb4.SelectedIndex = _infoLabelText
-            My.Forms.ProgressControls.cb5.SelectedIndex = _markerLabelText
-            My.Forms.ProgressControls.CreateImageL()
+            My.Forms.UserGoogle.cb1.SelectedIndex = _rulerLabelText
+            My.Forms.UserGoogle.cb2.SelectedIndex = _gridLabelText
+            My.Forms.UserGoogle.cb3.SelectedIndex = _pathLabelText
+            My.Forms.UserGoogle.cb4.SelectedIndex = _infoLabelText
+            My.Forms.UserGoogle.cb5.SelectedIndex = _markerLabelText
+            My.Forms.UserGoogle.CreateImageL()
         End Sub
 
         Public Sub UppdateMarkerInformation()

@@ -112,6 +112,8 @@ Partial Public Class MainForm
     Private _markerSize2 As Short
     Private _endIndex2 As Short
     Private _markerCount As Integer
+    ' Set when the drawn objects are (re)opened (MainForm.41); nothing reads them.
+    Private CBintGraph As Boolean, CBMessege As Boolean
     Private _layerCount As Integer
     Private _tracePointCount As Integer
     Private _backColor As Color
@@ -121,7 +123,7 @@ Partial Public Class MainForm
     Private _penWidth As Short
     Private _pendingState As Object
     Private _exportPath As String
-    Private _topOffset As Single
+    Private _topOffset As Single, _shapeStartY As Single
     Private _leftOffset As Single
     Private _rightOffset As Single
     Private _bottomOffset As Single

@@ -268,7 +268,7 @@ Public Class MarkersTools
 
         ' The other handlers act on Form03, so this refreshes it to the active MDI child. If the
         ' active child is not a MainForm, nothing is redrawn.
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim ParentForm As MainForm = EncoderState.Form03
 
@@ -443,17 +443,17 @@ Public Class MarkersTools
             StatusMessages.StatusText = "lng_Marker_manager"
             StatusMessages.Show2()
 
-            My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & " " & (PlotSettings.CursorTime + 1 + PlotSettings.NoSelection + 1)
+            My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " " & (PlotSettings.CursorTime + 1 + PlotSettings.NoSelection + 1)
         End If
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         ' MarkerView receives the marker count and the current search number.
-        My.Forms.MarkerView.Label4.Text = mark_ant
-        My.Forms.MarkerView.txtSearch.Text = txtSearch.Text
+        My.Forms.RemoveMarker.Label4.Text = mark_ant
+        My.Forms.RemoveMarker.txtSearch.Text = txtSearch.Text
 
         Dim amarr As DialogResult
-        amarr = My.Forms.MarkerView.ShowDialog()
+        amarr = My.Forms.RemoveMarker.ShowDialog()
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
@@ -465,11 +465,11 @@ Public Class MarkersTools
         StatusMessages.Show2()
         StatusMessages.LastMessage = StatusMessages.Value2
 
-        My.Forms.AddMarkerDialog.txtinfo.Text = mark_ant & " " & StatusMessages.Value2
-        My.Forms.AddMarkerDialog.Label3.Text = mark_ant
+        My.Forms.dlgAddMarker.txtinfo.Text = mark_ant & " " & StatusMessages.Value2
+        My.Forms.dlgAddMarker.Label3.Text = mark_ant
 
         Dim tips As DialogResult
-        tips = My.Forms.AddMarkerDialog.ShowDialog()
+        tips = My.Forms.dlgAddMarker.ShowDialog()
     End Sub
 
     Public Sub ChangeType()
@@ -606,7 +606,7 @@ Public Class MarkersTools
             StatusMessages.StatusText = "lng_Marker_manager"
             StatusMessages.Show2()
 
-            My.Forms.MainWindow.MaAm.Text = StatusMessages.Value2 & " " & (PlotSettings.CursorTime + 1 + PlotSettings.NoSelection + 1)
+            My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " " & (PlotSettings.CursorTime + 1 + PlotSettings.NoSelection + 1)
             Button5.Enabled = True
             rbsM.Enabled = True
         End If
@@ -635,7 +635,7 @@ Public Class MarkersTools
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' SetUp runs first so that SaveToINI stores the values just applied.
         SetUp()
-        My.Forms.MainWindow.SaveToINI()
+        My.Forms.MDIParent1.SaveToINI()
         Me.Close()
     End Sub
 
@@ -846,7 +846,7 @@ Public Class MarkersTools
         End If
 
         ShowOnBscan()
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
 
 ' Error exit target for F_Sk; nothing is cleaned up here.
 L1:

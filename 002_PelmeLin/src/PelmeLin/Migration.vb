@@ -311,13 +311,13 @@ Public Class Migration
                 PrBar.Value = n
             End If
             If RunFlags.IsCancelled Then
-                My.Forms.ScanViewHost.pbFunction.Value = n
+                My.Forms.dlgBath.pbFunction.Value = n
             End If
 
             System.Windows.Forms.Application.DoEvents()
             If RunFlags.IsInteractive Then
 
-                My.Forms.ProgressHost.pbFunction.Value = n
+                My.Forms.dlgOpenMacro.pbFunction.Value = n
                 ' In interactive runs, a cancel deletes the temp file and sets Aborted for the
                 ' caller instead of showing a message.
                 If RunFlags.CancelRequested Then
@@ -436,7 +436,7 @@ Public Class Migration
         Me.Cursor = Cursors.WaitCursor
         FileClose(iFile)
         fsOut.Close()
-        If RunFlags.MultipleData Then
+        If RunFlags.Macro_Params Then
             Dim StrtmpExprExpect As String
             Dim StrRes As String
             Dim StrfrmExprExpect As String = ""
@@ -479,7 +479,7 @@ Public Class Migration
 
             ' Commas become dots so that a decimal comma cannot be read as an argument separator
             ' in the macro line.
-            My.Forms.MainWindow.lstMacro.Items.Add(", " & StrfrmExprExpect & "," & StrApert & "," & strGain & ")")
+            My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "acquire)" & StrfrmExprExpect & "," & StrApert & "," & strGain & ");")
         End If
         ' Interactive runs only hand the new path back through Text12 and close. The main view is
         ' not redrawn here.
@@ -494,7 +494,7 @@ Public Class Migration
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = Fn
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.Form03 Is MainForm Then

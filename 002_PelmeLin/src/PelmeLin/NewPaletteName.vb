@@ -46,7 +46,7 @@ ENDN:
         ' Name only, e.g. C:\Pal\warm.pal gives warm.pal; Text34 keeps the full path.
         EncoderState.Text35 = My.Computer.FileSystem.GetName(FN)
         EncoderState.Text34 = FN
-        My.Forms.PaletteEditor.SaveNewPalette()
+        My.Forms.dlgCreatePalette.SaveNewPalette()
         Me.Close()
     End Sub
 

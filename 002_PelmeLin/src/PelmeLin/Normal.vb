@@ -44,6 +44,15 @@ Public Class Normal
     Private SkipTr As Integer
     Private FoundEnd As Boolean = False
     Private Normalization As Single
+    ''' <summary>
+    ''' Nothing sets it, so Load always fills the form from the open file.
+    ''' </summary>
+    Private Stopp_Load_DIAGRAM As Boolean
+    ''' <summary>
+    ''' The new and the old trace interval, read from their labels when the file is resampled.
+    ''' </summary>
+    Private OldTw As Single
+    Private OldTr As Single
 
     Private amountOfFiles As Long = 0
     ''' <summary>
@@ -153,10 +162,10 @@ Public Class Normal
     ''' single-marker rule applies here.
     ''' </summary>
     Private Sub NormTrSamp()
-        StatusText = "100"
+        StatusMessages.StatusText = "100"
         Show2()
 
-        If Label3.Text <> Value2 Then
+        If Label3.Text <> StatusMessages.Value2 Then
             Dim t As Long
             Dim Tottal As Long = 0
 
@@ -194,9 +203,9 @@ Public Class Normal
     ''' </summary>
     Private Sub Normal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
-        StatusText = "100"
+        StatusMessages.StatusText = "100"
         Show2()
-        Text = Value2
+        Text = StatusMessages.Value2
         TextLanguage_TAG()
 
         Dim ci As New CultureInfo("en-US")
@@ -229,7 +238,7 @@ Public Class Normal
                 txtMM.Text = participant2.SampleIntervalLabel.Text
                 Normalization = participant2.SampleIntervalLabel.Text
 
-                StatusText = "100"
+                StatusMessages.StatusText = "100"
                 Show2()
                 txtMM.Text = Fix(MedianValue / TracePerMeter)
 
@@ -238,7 +247,7 @@ Public Class Normal
 
                 ' In this mode the markers come from the scan window through Timer1, so the inputs
                 ' stay locked until that finishes.
-                If Label3.Text = Value2 Then
+                If Label3.Text = StatusMessages.Value2 Then
                     txtTr_u.Enabled = False
                     txtMM.Enabled = False
                     Label8.Visible = True
@@ -313,7 +322,7 @@ Public Class Normal
 
         Dim Counter_TR As Long = 0
 
-        StatusText = "100"
+        StatusMessages.StatusText = "100"
         Show2()
 
         Dim StartTrace As Long
@@ -321,7 +330,7 @@ Public Class Normal
 
         ' In the Label3 mode the whole file is processed. Otherwise only the traces strictly
         ' between Temp_TrStart and Temp_TrEnd are processed.
-        If Label3.Text = Value2 Then
+        If Label3.Text = StatusMessages.Value2 Then
             StartTrace = 0
             EndTrace = Int07
         Else
@@ -455,13 +464,13 @@ Public Class Normal
 
         Dim Counter_TR As Long = 0
 
-        StatusText = "100"
+        StatusMessages.StatusText = "100"
         Show2()
 
         Dim StartTrace As Long
         Dim EndTrace As Long
 
-        If Label3.Text = Value2 Then
+        If Label3.Text = StatusMessages.Value2 Then
             StartTrace = 0
             EndTrace = Int07
         Else
@@ -824,10 +833,10 @@ Public Class Normal
 
             participant2.lblTempF.Text = NewTempFile
 
-            StatusText = "100"
+            StatusMessages.StatusText = "100"
             Show2()
 
-            If Label3.Text <> Value2 Then
+            If Label3.Text <> StatusMessages.Value2 Then
 
                 ' Traces between markers equals distance times traces per unit. For example, 2.5 ×
                 ' 40 gives 100.
@@ -879,35 +888,35 @@ Public Class Normal
 
             End If
 
-            StatusText = "100"
+            StatusMessages.StatusText = "100"
             Show2()
 
             ' In this mode the copied marker words stay as they are, and only the window is
             ' refreshed.
-            If Label3.Text = Value2 Then
+            If Label3.Text = StatusMessages.Value2 Then
                 MDIParent1.pbSave.Maximum = Int07
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
 
                 MDIParent1.pbSave.Visible = True
-                MDIParent1.ProgressLabel.Visible = True
+                MDIParent1.lblPS.Visible = True
 
                 MDIParent1.pbSave.Visible = False
-                MDIParent1.ProgressLabel.Visible = False
+                MDIParent1.lblPS.Visible = False
                 participant2.picWattefall.Refresh()
 
             End If
 
-            StatusText = "/X"
+            StatusMessages.StatusText = "/X"
             Show2()
-            PreviousMessage = Value2
+            StatusMessages.PreviousMessage = StatusMessages.Value2
 
-            StatusText = "/XD"
+            StatusMessages.StatusText = "/XD"
             Show2()
-            LastMessage = Value2
+            StatusMessages.LastMessage = StatusMessages.Value2
 
             MDIParent1.SampleAmount.Text = PreviousMessage & " " & CStr(Int07)
-            MDIParent1.MaxAmount.Text = LastMessage & " " & CStr(TrOffset)
+            MDIParent1.MaxAmount.Text = StatusMessages.LastMessage & " " & CStr(TrOffset)
 
             Me.Close()
         End If
@@ -1006,9 +1015,9 @@ Public Class Normal
             If temp2 = Nothing Then Continue For
 
             If temp2.Contains("_") Then
-                StatusText = c.Tag
+                StatusMessages.StatusText = c.Tag
                 Show2()
-                c.Text = Value2
+                c.Text = StatusMessages.Value2
             End If
 
         Next c
@@ -1021,9 +1030,9 @@ Public Class Normal
             If temp2 = Nothing Then Continue For
 
             If temp2.Contains("_") Then
-                StatusText = c.Tag
+                StatusMessages.StatusText = c.Tag
                 Show2()
-                c.Text = Value2
+                c.Text = StatusMessages.Value2
             End If
 
         Next c
@@ -1035,16 +1044,16 @@ Public Class Normal
     ''' </summary>
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
-        StatusText = "100"
+        StatusMessages.StatusText = "100"
         Show2()
 
         Form03 = MDIParent1.ActiveMdiChild
 
-        StatusText = "138"
+        StatusMessages.StatusText = "138"
         Show2()
 
         If txtTr_u.Text = "" Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             Exit Sub
         End If
 
@@ -1054,24 +1063,24 @@ Public Class Normal
         dresult = IsNumeric(Value)
 
         If dresult = False Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             txtTr_u.Text = ""
             txtTr_u.Focus()
             Exit Sub
         End If
 
         If Val(txtTr_u.Text) <= 0 Then
-            StatusText = "138"
+            StatusMessages.StatusText = "138"
             Show2()
 
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             txtTr_u.Text = ""
             txtTr_u.Focus()
             Exit Sub
         End If
 
         If txtMM.Text = "" Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             Exit Sub
         End If
         Value = txtMM.Text
@@ -1079,7 +1088,7 @@ Public Class Normal
         dresult = IsNumeric(Value)
 
         If dresult = False Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             txtMM.Text = ""
             txtMM.Focus()
             Exit Sub
@@ -1095,7 +1104,7 @@ Public Class Normal
         If TypeOf Form03 Is MainForm Then
             Dim participant2 As MainForm = CType(Form03, MainForm)
 
-            If Label3.Text = Value2 Then
+            If Label3.Text = StatusMessages.Value2 Then
 
                 lblMarkAm.Text = UBound(SampleTimes)
                 ' old_Tr_u is an Integer, so a fractional entry is rounded before the multiply.

@@ -241,7 +241,7 @@ Namespace PelmeLin
 
             ' Form03 is re-read from the active MDI child so the reset applies to the window now
             ' in front.
-            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
             If TypeOf EncoderState.Form03 Is MainForm Then
                 Dim parentform As MainForm = CType(EncoderState.Form03, MainForm)
                 ' A lblZoom of "null" is the state MouseDown checks before it allows a new
@@ -266,7 +266,7 @@ Namespace PelmeLin
                 parentform.Text = My.Computer.FileSystem.GetName(ln)
             End If
 
-            My.Forms.MainWindow.BackFromZoom()
+            My.Forms.MDIParent1.BackFromZoom()
         End Sub
         Private Sub ApplySelectionToImage()
             If rb_FirstPoint.X = rb_SecondPoint.X Or rb_FirstPoint.Y = rb_SecondPoint.Y Then
@@ -297,7 +297,7 @@ Namespace PelmeLin
                 mFm.Ruler_Left.Invalidate()
                 mFm.Ruler_Right.Invalidate()
             End If
-            My.Forms.MainWindow.EnterZoom()
+            My.Forms.MDIParent1.EnterZoom()
             ' The capture reads SelectionRectangle, so it must run before the selection is cleared
             ' below. MyBase.Image is used so the stored original is kept.
             MyBase.Image = CaptureSelection()
@@ -322,7 +322,7 @@ Namespace PelmeLin
             SelectionRectangle = Nothing
 
 
-            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
             If TypeOf EncoderState.Form03 Is MainForm Then
 
 
@@ -339,35 +339,35 @@ Namespace PelmeLin
 
             ' These tools stay disabled while a zoomed capture is shown. mnuItem_Click_2 turns
             ' them back on.
-            My.Forms.MainWindow.tsHyperbola.Enabled = False
-            My.Forms.MainWindow.tbShowAscan1.Enabled = False
-            My.Forms.MainWindow.tbShowAscan2.Enabled = False
-            My.Forms.MainWindow.btnShowA.Enabled = False
-            My.Forms.MainWindow.tbShowWiggle.Enabled = False
-            My.Forms.MainWindow.undo.Enabled = False
-            My.Forms.MainWindow.redo.Enabled = False
-            My.Forms.MainWindow.btnBGR.Enabled = False
-            My.Forms.MainWindow.btnGain.Enabled = False
-            My.Forms.MainWindow.btnSM.Enabled = False
-            My.Forms.MainWindow.btnsubDC.Enabled = False
+            My.Forms.MDIParent1.tsHyperbola.Enabled = False
+            My.Forms.MDIParent1.tbShowAscan1.Enabled = False
+            My.Forms.MDIParent1.tbShowAscan2.Enabled = False
+            My.Forms.MDIParent1.btnShowA.Enabled = False
+            My.Forms.MDIParent1.tbShowWiggle.Enabled = False
+            My.Forms.MDIParent1.UndoButton.Enabled = False
+            My.Forms.MDIParent1.RedoButton.Enabled = False
+            My.Forms.MDIParent1.BgrButton.Enabled = False
+            My.Forms.MDIParent1.btnGain.Enabled = False
+            My.Forms.MDIParent1.btnSM.Enabled = False
+            My.Forms.MDIParent1.SubDcButton.Enabled = False
 
-            My.Forms.MainWindow.tbSurface.Enabled = False
-            My.Forms.MainWindow.tbSkip.Enabled = False
-            My.Forms.MainWindow.btnStitch.Enabled = False
-            My.Forms.MainWindow.btnCut.Enabled = False
-            My.Forms.MainWindow.btnCrop.Enabled = False
-            My.Forms.MainWindow.btnHCrop.Enabled = False
-            My.Forms.MainWindow.btnReverseFile.Enabled = False
-            My.Forms.MainWindow.btnPalette.Enabled = False
-            My.Forms.MainWindow.btnPointInfo.Enabled = False
-            My.Forms.MainWindow.btnFFT.Enabled = False
-            My.Forms.MainWindow.tsHyperbola.Enabled = False
-            My.Forms.MainWindow.ToolStripButton1.Enabled = False
-            My.Forms.MainWindow.btLockP.Enabled = False
-            My.Forms.MainWindow.tbMigr.Enabled = False
-            My.Forms.MainWindow.tbMacro.Enabled = False
-            My.Forms.MainWindow.tbGooglE.Enabled = False
-            My.Forms.MainWindow.tsTime2Dist.Enabled = False
+            My.Forms.MDIParent1.tbSurface.Enabled = False
+            My.Forms.MDIParent1.tbSkip.Enabled = False
+            My.Forms.MDIParent1.btnStitch.Enabled = False
+            My.Forms.MDIParent1.btnCut.Enabled = False
+            My.Forms.MDIParent1.btnCrop.Enabled = False
+            My.Forms.MDIParent1.HorizontalCropButton.Enabled = False
+            My.Forms.MDIParent1.btnReverseFile.Enabled = False
+            My.Forms.MDIParent1.btnPalette.Enabled = False
+            My.Forms.MDIParent1.btnPointInfo.Enabled = False
+            My.Forms.MDIParent1.btnFFT.Enabled = False
+            My.Forms.MDIParent1.tsHyperbola.Enabled = False
+            My.Forms.MDIParent1.ToolStripButton1.Enabled = False
+            My.Forms.MDIParent1.btLockP.Enabled = False
+            My.Forms.MDIParent1.tbMigr.Enabled = False
+            My.Forms.MDIParent1.tbMacro.Enabled = False
+            My.Forms.MDIParent1.tbGooglE.Enabled = False
+            My.Forms.MDIParent1.tsTime2Dist.Enabled = False
 
         End Sub
 
@@ -399,34 +399,34 @@ Namespace PelmeLin
                 parentform.picWattefall.Visible = True
             End If
 
-            My.Forms.MainWindow.tbShowAscan1.Enabled = True
-            My.Forms.MainWindow.tbShowAscan2.Enabled = True
-            My.Forms.MainWindow.btnShowA.Enabled = True
-            My.Forms.MainWindow.tbShowWiggle.Enabled = True
-            My.Forms.MainWindow.undo.Enabled = True
-            My.Forms.MainWindow.redo.Enabled = True
-            My.Forms.MainWindow.btnBGR.Enabled = True
-            My.Forms.MainWindow.btnGain.Enabled = True
-            My.Forms.MainWindow.btnSM.Enabled = True
-            My.Forms.MainWindow.btnsubDC.Enabled = True
+            My.Forms.MDIParent1.tbShowAscan1.Enabled = True
+            My.Forms.MDIParent1.tbShowAscan2.Enabled = True
+            My.Forms.MDIParent1.btnShowA.Enabled = True
+            My.Forms.MDIParent1.tbShowWiggle.Enabled = True
+            My.Forms.MDIParent1.UndoButton.Enabled = True
+            My.Forms.MDIParent1.RedoButton.Enabled = True
+            My.Forms.MDIParent1.BgrButton.Enabled = True
+            My.Forms.MDIParent1.btnGain.Enabled = True
+            My.Forms.MDIParent1.btnSM.Enabled = True
+            My.Forms.MDIParent1.SubDcButton.Enabled = True
 
-            My.Forms.MainWindow.tbSurface.Enabled = True
-            My.Forms.MainWindow.tbSkip.Enabled = True
-            My.Forms.MainWindow.btnStitch.Enabled = True
-            My.Forms.MainWindow.btnCut.Enabled = True
-            My.Forms.MainWindow.btnCrop.Enabled = True
-            My.Forms.MainWindow.btnHCrop.Enabled = True
-            My.Forms.MainWindow.btnReverseFile.Enabled = True
-            My.Forms.MainWindow.btnPalette.Enabled = True
-            My.Forms.MainWindow.btnPointInfo.Enabled = True
-            My.Forms.MainWindow.btnFFT.Enabled = True
-            My.Forms.MainWindow.ToolStripButton1.Enabled = True
-            My.Forms.MainWindow.tsHyperbola.Enabled = True
-            My.Forms.MainWindow.btLockP.Enabled = True
-            My.Forms.MainWindow.tbMigr.Enabled = True
-            My.Forms.MainWindow.tbMacro.Enabled = True
-            My.Forms.MainWindow.tbGooglE.Enabled = True
-            My.Forms.MainWindow.tsTime2Dist.Enabled = True
+            My.Forms.MDIParent1.tbSurface.Enabled = True
+            My.Forms.MDIParent1.tbSkip.Enabled = True
+            My.Forms.MDIParent1.btnStitch.Enabled = True
+            My.Forms.MDIParent1.btnCut.Enabled = True
+            My.Forms.MDIParent1.btnCrop.Enabled = True
+            My.Forms.MDIParent1.HorizontalCropButton.Enabled = True
+            My.Forms.MDIParent1.btnReverseFile.Enabled = True
+            My.Forms.MDIParent1.btnPalette.Enabled = True
+            My.Forms.MDIParent1.btnPointInfo.Enabled = True
+            My.Forms.MDIParent1.btnFFT.Enabled = True
+            My.Forms.MDIParent1.ToolStripButton1.Enabled = True
+            My.Forms.MDIParent1.tsHyperbola.Enabled = True
+            My.Forms.MDIParent1.btLockP.Enabled = True
+            My.Forms.MDIParent1.tbMigr.Enabled = True
+            My.Forms.MDIParent1.tbMacro.Enabled = True
+            My.Forms.MDIParent1.tbGooglE.Enabled = True
+            My.Forms.MDIParent1.tsTime2Dist.Enabled = True
         End Sub
         ''' <summary>
         ''' Returns the selected area, taken from the control as drawn, stretched to the control

@@ -178,7 +178,7 @@ Namespace PelmeLin
             TimingSettings.TimingTicks = 0
             totalRowCount = EncoderState.Int07
             bFound = False
-            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
             If TypeOf EncoderState.Form03 Is MainForm Then
                 Dim MF As MainForm = EncoderState.Form03
                 ' RowsPerPage is set only when the active MDI child is a MainForm; otherwise it

@@ -19,11 +19,11 @@ Public Class RemoveMarker
         End If
         Call FuncGoTo()
 
-        My.Forms.MarkerManager.DeleteMarkers()
+        My.Forms.MarkersTools.DeleteMarkers()
 
-        My.Forms.MarkerManager.ReadMarkers()
+        My.Forms.MarkersTools.ReadMarkers()
         ' ShowOnBscan draws what ReadMarkers loaded, so it must run after the reload.
-        My.Forms.MarkerManager.ShowOnBscan()
+        My.Forms.MarkersTools.ShowOnBscan()
 
 
         Me.DialogResult = DialogResult.OK
@@ -54,7 +54,7 @@ Public Class RemoveMarker
             txtSearch.Text = ""
         End If
 
-        Dim provider As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("en_US")
+        Dim provider As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = provider
 
 

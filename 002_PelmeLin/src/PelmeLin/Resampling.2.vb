@@ -12,8 +12,8 @@ Partial Public Class Resampling
         ' on so the user can correct the value.
         OK_Button.Enabled = False
 
-        App.EncoderState.SampleCount = Val(lblSp_Samples.Text)
-        App.EncoderState.DataFilePath = lblTepmF.Text
+        App.Globals.SampleCount = Val(lblSp_Samples.Text)
+        App.Globals.DataFilePath = lblTepmF.Text
         Dim Q3 As Integer
         If rbUp.Checked Then
             ' This code picks the routine at the end: 0 upsample, 1 downsample, 2 decimate, 3
@@ -22,7 +22,7 @@ Partial Public Class Resampling
             ' With Txy set, this pre-check is skipped, but the code stays 0, so the later checks
             ' and ResampleFile3 still run.
             If Not App.AppSettings.Txy Then
-                _outputIndex = App.EncoderState.SampleCount
+                _outputIndex = App.Globals.SampleCount
                 If rbF.Checked Then
                     _sampleIndex = _outputIndex * _stride
                     _resampleMode = 0
@@ -64,7 +64,7 @@ Partial Public Class Resampling
         Dim measure As Integer
         If rbDown.Checked Then
             _headerBitsPerSample = 1
-            _outputIndex = App.EncoderState.SampleCount
+            _outputIndex = App.Globals.SampleCount
             If rbF.Checked Then
                 _stride = Val(TextBox1.Text)
                 _sampleIndex = _outputIndex / _stride
@@ -128,7 +128,7 @@ Partial Public Class Resampling
         Dim decimFactor As Integer
         If rbDec.Checked Then
             _headerBitsPerSample = 2
-            _outputIndex = App.EncoderState.SampleCount
+            _outputIndex = App.Globals.SampleCount
             If rbF.Checked Then
                 _stride = Val(TextBox1.Text)
                 _sampleIndex = _outputIndex / _stride
@@ -185,7 +185,7 @@ Partial Public Class Resampling
 
         If rbLin.Checked Then
             _headerBitsPerSample = 3
-            _outputIndex = App.EncoderState.SampleCount
+            _outputIndex = App.Globals.SampleCount
             If rbF.Checked Then
                 _sampleIndex = _outputIndex * _stride
                 _resampleMode = 0
@@ -239,7 +239,7 @@ Partial Public Class Resampling
         If rbF.Checked Then
             _resampleMode = 0
             _stride = Val(TextBox1.Text)
-            If App.EncoderState.SampleCount * _stride > 8192 Then
+            If App.Globals.SampleCount * _stride > 8192 Then
                 App.StatusMessages.StatusText = App.StringTable.DecodeString(60259)
                 App.StatusMessages.Show2()
                 Dim ObjMsgBoxResult As MsgBoxResult = MsgBox(App.StatusMessages.Value2)
@@ -254,17 +254,17 @@ Partial Public Class Resampling
         If _headerBitsPerSample = 3 Or _headerBitsPerSample = 0 Then
             If rbT.Checked Then
                 _resampleMode = 1
-                If Val(TextBox1.Text) <= App.EncoderState.SampleCount Then
+                If Val(TextBox1.Text) <= App.Globals.SampleCount Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(60220)
                     App.StatusMessages.Show2()
-                    Dim ObjMsgBoxResult As MsgBoxResult = MsgBox(App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + CStr(App.EncoderState.SampleCount))
+                    Dim ObjMsgBoxResult As MsgBoxResult = MsgBox(App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + CStr(App.Globals.SampleCount))
                     OK_Button.Enabled = True
                     Exit Sub
                 End If
                 If Val(TextBox1.Text) > 8192 Then
                     TextBox1.Text = 8192
                 End If
-                _stride = Math.Ceiling(Val(TextBox1.Text) / App.EncoderState.SampleCount)
+                _stride = Math.Ceiling(Val(TextBox1.Text) / App.Globals.SampleCount)
 
             End If
         End If
@@ -275,17 +275,17 @@ Partial Public Class Resampling
         If _headerBitsPerSample = 2 Or _headerBitsPerSample = 1 Then
             If rbT.Checked Then
                 _resampleMode = 1
-                If Val(TextBox1.Text) >= App.EncoderState.SampleCount Then
+                If Val(TextBox1.Text) >= App.Globals.SampleCount Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(60205)
                     App.StatusMessages.Show2()
-                    Dim ObjMsgBoxResult As MsgBoxResult = MsgBox(App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + CStr(App.EncoderState.SampleCount))
+                    Dim ObjMsgBoxResult As MsgBoxResult = MsgBox(App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + CStr(App.Globals.SampleCount))
                     OK_Button.Enabled = True
                     Exit Sub
                 End If
                 If Val(TextBox1.Text) < 8 Then
                     TextBox1.Text = 8
                 End If
-                _stride = Math.Ceiling(App.EncoderState.SampleCount / Val(TextBox1.Text))
+                _stride = Math.Ceiling(App.Globals.SampleCount / Val(TextBox1.Text))
             End If
         End If
 
@@ -309,14 +309,14 @@ Partial Public Class Resampling
         ' Macro action codes differ from the routine codes: 0 upsample, 1 linear, 2 downsample, 3
         ' decimate. The type is 0 for factor and 1 for target. The value recorded is the final
         ' text after any rounding or clamping.
-        If App.RunFlags.RecWorc = True Then
+        If App.RunFlags.Macro_Params = True Then
             If rbUp.Checked Then m_action = 0
             If rbLin.Checked Then m_action = 1
             If rbDown.Checked Then m_action = 2
             If rbDec.Checked Then m_action = 3
             If rbF.Checked Then m_type = 0 Else m_type = 1
             Q0 = Val(TextBox1.Text)
-            My.Forms.MainWindow.lstMacro.Items.Add(App.StringTable.DecodeString(60276) & CStr(m_action) & App.StringTable.DecodeString(6080) & CStr(m_type) & App.StringTable.DecodeString(6080) & CStr(Q0) & App.StringTable.DecodeString(17291))
+            My.Forms.MDIParent1.lstMacro.Items.Add(App.StringTable.DecodeString(60276) & CStr(m_action) & App.StringTable.DecodeString(6080) & CStr(m_type) & App.StringTable.DecodeString(6080) & CStr(Q0) & App.StringTable.DecodeString(17291))
         End If
     End Sub
 

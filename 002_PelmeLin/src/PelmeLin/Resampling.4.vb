@@ -11,17 +11,17 @@ Partial Public Class Resampling
         System.IO.File.Move(App.SignalBuffers.TempPath, targetPath)
         App.SignalBuffers.TempPath = targetPath
         Dim traceIndex, filePos, i As Long
-        Dim sampleTotal As Integer = CInt(App.EncoderState.SampleCount)
-        Dim lastIndex As Long = App.EncoderState.SampleCount - 1
-        Dim traceUpper As Short = CShort(App.EncoderState.SampleCount + 4 - 1)
+        Dim sampleTotal As Integer = CInt(App.Globals.SampleCount)
+        Dim lastIndex As Long = App.Globals.SampleCount - 1
+        Dim traceUpper As Short = CShort(App.Globals.SampleCount + 4 - 1)
         Dim traceData(traceUpper) As Single
         _outputStream = System.IO.File.OpenWrite(App.SignalBuffers.TempPath)
-        App.EncoderState.ProcessedFile = App.SignalBuffers.TempPath
+        App.Globals.ProcessedFile = App.SignalBuffers.TempPath
         Dim fileNum As Integer = FreeFile()
-        FileOpen(fileNum, App.EncoderState.DataFilePath, OpenMode.Binary)
+        FileOpen(fileNum, App.Globals.DataFilePath, OpenMode.Binary)
         Dim fileLength As Long = LOF(fileNum)
         ' Each trace is SampleCount values plus 4 trailer values, 4 bytes each.
-        App.EncoderState.RecordCount = CInt(fileLength / 4 / (App.EncoderState.SampleCount + 4))
+        App.Globals.RecordCount = CInt(fileLength / 4 / (App.Globals.SampleCount + 4))
         Dim j, k As Long
         Dim sampleValue As Single
         Dim unusedCounter As Long = 0
@@ -37,7 +37,7 @@ Partial Public Class Resampling
         Dim flag As Short
 
         If _resampleMode = 0 Then
-            _sampleCount = CInt(App.EncoderState.SampleCount / _stride)
+            _sampleCount = CInt(App.Globals.SampleCount / _stride)
         End If
         If _resampleMode = 1 Then
             _sampleCount = CInt(Val(TextBox1.Text))
@@ -48,27 +48,27 @@ Partial Public Class Resampling
             For i = 0 To 4
                 _sampleCount += 1
                 If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                    _stride = CShort(App.EncoderState.SampleCount / _sampleCount)
+                    _stride = CShort(App.Globals.SampleCount / _sampleCount)
                     Exit For
                 End If
             Next
         End If
         If _resampleMode = 1 Then
-            _stride = CShort(Math.Floor(App.EncoderState.SampleCount / _sampleCount))
+            _stride = CShort(Math.Floor(App.Globals.SampleCount / _sampleCount))
         End If
 
         ReDim outTrace(_sampleCount)
-        lastIndex = App.EncoderState.SampleCount
+        lastIndex = App.Globals.SampleCount
         ReDim filtered(CInt(lastIndex))
-        bufferUpper = CShort(App.EncoderState.SampleCount * 2)
+        bufferUpper = CShort(App.Globals.SampleCount * 2)
         ' Static, so the array is allocated once per form instance, sized by the first call's
         ' SampleCount. Only indices 0 to taps are ever used.
-        Static _extraDoubles(CInt(App.EncoderState.SampleCount)) As Double
+        Static _extraDoubles(CInt(App.Globals.SampleCount)) As Double
         ReDim App.SignalBuffers.RealParts(bufferUpper)
-        lastSample = CInt(App.EncoderState.SampleCount - 1)
+        lastSample = CInt(App.Globals.SampleCount - 1)
         taps = 4
-        App.SignalBuffers.SampleRate2 = CSng(1 / (App.EncoderState.Range * 0.000000001))
-        App.SignalBuffers.FrequencyResolution = CSng(App.EncoderState.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001)
+        App.SignalBuffers.SampleRate2 = CSng(1 / (App.Globals.Range * 0.000000001))
+        App.SignalBuffers.FrequencyResolution = CSng(App.Globals.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001)
         ' This reduces to 0.5 / stride, for example 0.25 for stride 2.
         highCut = CSng(Val(App.SignalBuffers.FrequencyResolution / _stride) * 0.5 / App.SignalBuffers.FrequencyResolution)
         lowCut = CSng(0.5 / App.SignalBuffers.FrequencyResolution)
@@ -77,18 +77,18 @@ Partial Public Class Resampling
         countB = 0
         flag = 1
 
-        PrBar.Maximum = App.EncoderState.RecordCount
+        PrBar.Maximum = App.Globals.RecordCount
         PrBar.Minimum = 0
         PrBar.Value = 0
 
-        For traceIndex = 1 To App.EncoderState.RecordCount - 1
+        For traceIndex = 1 To App.Globals.RecordCount - 1
             Application.DoEvents()
             PrBar.Value = CInt(traceIndex)
             ' FileGet positions are 1-based. With 512 samples a trace is 516 Singles, or 2064
             ' bytes, so trace 2 starts at byte 2065.
-            filePos = (traceIndex - 1) * (App.EncoderState.SampleCount + 4) * 4 + 1
+            filePos = (traceIndex - 1) * (App.Globals.SampleCount + 4) * 4 + 1
             ' Stops before reading a partial trace at the end of the file.
-            If filePos + (App.EncoderState.SampleCount + 4) * 4 > LOF(fileNum) Then
+            If filePos + (App.Globals.SampleCount + 4) * 4 > LOF(fileNum) Then
                 Exit For
             End If
             FileGet(fileNum, traceData, filePos)
@@ -113,11 +113,11 @@ Partial Public Class Resampling
                 Else
                     k = CLng(_sigProc.FIR_Filter(False, App.SignalBuffers.RealParts(j), taps, _extraDoubles, filterOut))
                 End If
-                If filterOut > App.EncoderState.ClampLimit Then
-                    filterOut = App.EncoderState.ClampLimit
+                If filterOut > App.Globals.ClampLimit Then
+                    filterOut = App.Globals.ClampLimit
                 End If
-                If filterOut < -App.EncoderState.ClampLimit Then
-                    filterOut = -App.EncoderState.ClampLimit
+                If filterOut < -App.Globals.ClampLimit Then
+                    filterOut = -App.Globals.ClampLimit
                 End If
                 filtered(j) = CSng(filterOut)
             Next
@@ -127,21 +127,21 @@ Partial Public Class Resampling
 
             If _resampleMode = 0 Then
                 outIndex = 1
-                For i = 1 To App.EncoderState.SampleCount Step _stride
+                For i = 1 To App.Globals.SampleCount Step _stride
                     outTrace(outIndex) = filtered(i)
                     outIndex += 1
                 Next
             End If
             If _resampleMode = 1 Then
                 outIndex = 1
-                remaining = CInt(App.EncoderState.SampleCount)
+                remaining = CInt(App.Globals.SampleCount)
                 ' Ceiling keeps the number of picked values within _sampleCount. For example, 512
                 ' samples to 200 gives stride 3 and 170 values.
-                _stride = CShort(Math.Ceiling(App.EncoderState.SampleCount / _sampleCount))
-                For i = 0 To App.EncoderState.SampleCount - _stride Step _stride
+                _stride = CShort(Math.Ceiling(App.Globals.SampleCount / _sampleCount))
+                For i = 0 To App.Globals.SampleCount - _stride Step _stride
                     outTrace(outIndex) = filtered(i)
                     outIndex += 1
-                    remaining = CInt(App.EncoderState.SampleCount - i)
+                    remaining = CInt(App.Globals.SampleCount - i)
                     If remaining + outIndex <= _sampleCount - 1 Then
                         _stride = 1
                     End If
@@ -160,20 +160,20 @@ Partial Public Class Resampling
                 Next
             Next
 
-            sampleValue = traceData(CInt(App.EncoderState.SampleCount))
+            sampleValue = traceData(CInt(App.Globals.SampleCount))
             _valueBytes = BitConverter.GetBytes(sampleValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next
 
-            k = App.EncoderState.SampleCount + 1
+            k = App.Globals.SampleCount + 1
             sampleValue = traceData(k)
             _valueBytes = BitConverter.GetBytes(sampleValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next
 
-            k = App.EncoderState.SampleCount + 2
+            k = App.Globals.SampleCount + 2
             sampleValue = traceData(k)
             _valueBytes = BitConverter.GetBytes(sampleValue)
             For _byteIndex = 0 To 3

@@ -25,19 +25,19 @@ Partial Public Class Resampling
         App.SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
         Dim sFileName As String = My.Computer.FileSystem.GetName(App.SignalBuffers.FileTitle)
         Dim Ii, I_Tracep2, I As Long
-        Dim NSPU As Integer = CInt(App.EncoderState.Long08)
-        Dim ds2 As Long = App.EncoderState.Long08 - 1
-        Dim ALD As Short = CShort((App.EncoderState.Long08 + 4) - 1)
+        Dim NSPU As Integer = CInt(App.Globals.Long08)
+        Dim ds2 As Long = App.Globals.Long08 - 1
+        Dim ALD As Short = CShort((App.Globals.Long08 + 4) - 1)
         ReDim CData(ALD)
         _outputStream = File.OpenWrite(App.SignalBuffers.FileTitle)
-        App.EncoderState.Text59 = App.SignalBuffers.FileTitle
+        App.Globals.Text59 = App.SignalBuffers.FileTitle
         n_freep2 = FreeFile()
-        FileOpen(n_freep2, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(n_freep2, App.Globals.Text12, OpenMode.Binary)
         Dim nloft As Long = LOF(n_freep2)
         ' Each record holds Long08 samples plus 4 trailing values, all 4-byte singles, so a
         ' 2064-byte record means Long08 = 512.
-        App.EncoderState.Int07 = CInt(nloft / 4 / (App.EncoderState.Long08 + 4))
-        If _resampleMode = 0 Then _sampleCount = CInt(App.EncoderState.Long08 * _stride)
+        App.Globals.Int07 = CInt(nloft / 4 / (App.Globals.Long08 + 4))
+        If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.Long08 * _stride)
         If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
         ' Rounds the target count up to the next multiple of 4, e.g. 1001 becomes 1004, then
         ' re-derives the stride from it.
@@ -45,7 +45,7 @@ Partial Public Class Resampling
             For I = 0 To 4
                 _sampleCount = _sampleCount + 1
                 If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                    _stride = CShort(_sampleCount / App.EncoderState.Long08)
+                    _stride = CShort(_sampleCount / App.Globals.Long08)
                     Exit For
                 End If
             Next
@@ -63,7 +63,7 @@ Partial Public Class Resampling
         Dim Mbv As Long = 0
         Dim Mbm As Long = 0
         Dim IF2 As Short = 1
-        PrBar.Maximum = App.EncoderState.Int07
+        PrBar.Maximum = App.Globals.Int07
         PrBar.Minimum = 0
         PrBar.Value = 0
         'Tableau contenant les valeurs de suppression de spikes
@@ -74,7 +74,7 @@ Partial Public Class Resampling
         Dim NbTest As Short
         ' The gain is calibrated on at most the first 12 traces. The length check below ends the
         ' loop early on short files.
-        If App.EncoderState.Int07 > 11 Then NbTest = 11 Else NbTest = CShort(App.EncoderState.Int07)
+        If App.Globals.Int07 > 11 Then NbTest = 11 Else NbTest = CShort(App.Globals.Int07)
         For Ii = 0 To NbTest
             System.Windows.Forms.Application.DoEvents()
             Mbv = 0
@@ -82,34 +82,34 @@ Partial Public Class Resampling
             PrBar.Value = CInt(Ii)
             ' FileGet positions are 1-based. With Long08 = 512 a record is 2064 bytes, so trace 2
             ' starts at byte 4129.
-            I_Tracep2 = ((Ii * (App.EncoderState.Long08 + 4) * 4) + 1)
-            If I_Tracep2 + ((App.EncoderState.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
+            I_Tracep2 = ((Ii * (App.Globals.Long08 + 4) * 4) + 1)
+            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0
                 ' Stops at Long08-3 so that CData(u2+1), used in the main pass, stays inside the
                 ' sample block.
-                For u2 = 0 To App.EncoderState.Long08 - 3
+                For u2 = 0 To App.Globals.Long08 - 3
                     Tr2(M2) = CData(u2)
                     M2 = M2 + _stride
                     ' The peak skips samples near both trace ends, so only u2 from 5 to Long08-6
                     ' counts.
-                    If u2 > 4 And u2 < (App.EncoderState.Long08 - 5) Then If Math.Abs(CData(u2)) > Mbv Then Mbv = CLng(Math.Abs(CData(u2)))
+                    If u2 > 4 And u2 < (App.Globals.Long08 - 5) Then If Math.Abs(CData(u2)) > Mbv Then Mbv = CLng(Math.Abs(CData(u2)))
                 Next u2
             End If
             If _resampleMode = 1 Then
                 M2 = 0
-                Dim iTI As Integer = CInt(App.EncoderState.Long08)
-                For ui = 0 To App.EncoderState.Long08 - 3
+                Dim iTI As Integer = CInt(App.Globals.Long08)
+                For ui = 0 To App.Globals.Long08 - 3
                     Tr2(M2) = CData(ui)
-                    iTI = CInt(App.EncoderState.Long08 - ui)
+                    iTI = CInt(App.Globals.Long08 - ui)
                     ' While the remaining input still fits, each sample advances by the stride.
                     ' After that it advances one slot, so the trace stops within _sampleCount.
                     If (iTI + M2) < _sampleCount Then
                         M2 = M2 + _stride
                     Else : M2 = M2 + 1
                     End If
-                    If ui > 4 And ui < (App.EncoderState.Long08 - 5) Then If Math.Abs(CData(ui)) > Mbv Then Mbv = CLng(Math.Abs(CData(ui)))
+                    If ui > 4 And ui < (App.Globals.Long08 - 5) Then If Math.Abs(CData(ui)) > Mbv Then Mbv = CLng(Math.Abs(CData(ui)))
                 Next ui
             End If
             ' One extra slot lets index WindowType be addressed.
@@ -147,8 +147,8 @@ Partial Public Class Resampling
             Pcord = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
             ' Clipping to ±Factor06 happens before the shift down by one slot.
             For u3 = 2 To _sampleCount - 1
-                If _realPart2(u3) > App.EncoderState.Factor06 Then _realPart2(u3) = App.EncoderState.Factor06
-                If _realPart2(u3) < (-App.EncoderState.Factor06) Then _realPart2(u3) = (-App.EncoderState.Factor06)
+                If _realPart2(u3) > App.Globals.Factor06 Then _realPart2(u3) = App.Globals.Factor06
+                If _realPart2(u3) < (-App.Globals.Factor06) Then _realPart2(u3) = (-App.Globals.Factor06)
                 Tr2(u3 - 1) = CSng(_realPart2(u3))
                 If u3 > 4 And u3 < (_sampleCount - 1) Then If Math.Abs(Tr2(u3 - 1)) > Mbm Then Mbm = CLng(Math.Abs(Tr2(u3 - 1)))
             Next u3
@@ -170,19 +170,19 @@ Partial Public Class Resampling
         ' The average covers every entry but the last and divides by UBound. With only one
         ' calibration trace, UBound is 0 and the division cannot be converted to Short.
         IF2 = CShort(msv / UBound(_indexMap))
-        PrBar.Maximum = App.EncoderState.Int07
+        PrBar.Maximum = App.Globals.Int07
         PrBar.Minimum = 0
         PrBar.Value = 0
         ' Record Ii-1 is read, so output trace k comes from input record k-1.
-        For Ii = 1 To App.EncoderState.Int07 - 1
+        For Ii = 1 To App.Globals.Int07 - 1
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = CInt(Ii)
-            I_Tracep2 = ((Ii - 1) * (App.EncoderState.Long08 + 4) * 4) + 1
-            If I_Tracep2 + ((App.EncoderState.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
+            I_Tracep2 = ((Ii - 1) * (App.Globals.Long08 + 4) * 4) + 1
+            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0
-                For u2 = 0 To App.EncoderState.Long08 - 3
+                For u2 = 0 To App.Globals.Long08 - 3
                     Tr2(M2) = CData(u2)
                     M1 = Tr2(M2)
                     ' CInt rounds the step between neighbours to a whole number before it is
@@ -198,10 +198,10 @@ Partial Public Class Resampling
             End If
             If _resampleMode = 1 Then
                 M2 = 0
-                Dim iTI As Integer = CInt(App.EncoderState.Long08)
-                For ui = 0 To App.EncoderState.Long08 - 3
+                Dim iTI As Integer = CInt(App.Globals.Long08)
+                For ui = 0 To App.Globals.Long08 - 3
                     Tr2(M2) = CData(ui)
-                    iTI = CInt(App.EncoderState.Long08 - ui)
+                    iTI = CInt(App.Globals.Long08 - ui)
                     If (iTI + M2) < _sampleCount Then
                         IniT = CInt(CData(ui + 1) - CData(ui))
                         NST0 = CSng(IniT / _stride)
@@ -243,8 +243,8 @@ Partial Public Class Resampling
 
             Pcord = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
             For u3 = 1 To _sampleCount - 1
-                If _realPart2(u3) > App.EncoderState.Factor06 Then _realPart2(u3) = App.EncoderState.Factor06
-                If _realPart2(u3) < (-App.EncoderState.Factor06) Then _realPart2(u3) = (-App.EncoderState.Factor06)
+                If _realPart2(u3) > App.Globals.Factor06 Then _realPart2(u3) = App.Globals.Factor06
+                If _realPart2(u3) < (-App.Globals.Factor06) Then _realPart2(u3) = (-App.Globals.Factor06)
                 Tr2(u3 - 1) = CSng(_realPart2(u3))
             Next u3
             Tr2(0) = CData(0)
@@ -253,8 +253,8 @@ Partial Public Class Resampling
                 ' clipped again.
                 If u3 = 0 Then Scale = Tr2(u3)
                 If u3 > 0 Then Scale = Tr2(u3) * IF2
-                If Scale > App.EncoderState.Factor06 Then Scale = App.EncoderState.Factor06
-                If Scale < (-App.EncoderState.Factor06) Then Scale = (-App.EncoderState.Factor06)
+                If Scale > App.Globals.Factor06 Then Scale = App.Globals.Factor06
+                If Scale < (-App.Globals.Factor06) Then Scale = (-App.Globals.Factor06)
                 ' BitConverter writes in machine byte order, which matches how FileGet reads the
                 ' input.
                 _valueBytes = BitConverter.GetBytes(Scale)
@@ -266,14 +266,14 @@ Partial Public Class Resampling
             Next u3
             ' The first three trailer values are copied through. The fourth is written as 0, so
             ' every output record is _sampleCount + 4 singles.
-            Scale = CData(CInt(App.EncoderState.Long08))
+            Scale = CData(CInt(App.Globals.Long08))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
             Do
                 _outputStream.WriteByte(_valueBytes(CInt(_byteIndex)))
                 _byteIndex += 1
             Loop Until _byteIndex > 3
-            x0 = App.EncoderState.Long08 + 1
+            x0 = App.Globals.Long08 + 1
             Scale = CData(CInt(x0))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
@@ -281,7 +281,7 @@ Partial Public Class Resampling
                 _outputStream.WriteByte(_valueBytes(CInt(_byteIndex)))
                 _byteIndex += 1
             Loop Until _byteIndex > 3
-            x0 = App.EncoderState.Long08 + 2
+            x0 = App.Globals.Long08 + 2
             Scale = CData(CInt(x0))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
@@ -304,10 +304,10 @@ Partial Public Class Resampling
         'Writing INFO  File settings for output TEMP File 
         If App.RunFlags.IsCancelled Then
 
-            App.EncoderState.Text12 = App.SignalBuffers.FileTitle
+            App.Globals.Text12 = App.SignalBuffers.FileTitle
             ' Long08 must follow the file switch, since record size is derived from it.
-            App.EncoderState.Long08 = _sampleCount
-            My.Forms.ScanViewHost.Label1.Text = App.EncoderState.Text12
+            App.Globals.Long08 = _sampleCount
+            My.Forms.dlgBath.Label1.Text = App.Globals.Text12
 
         End If
 

@@ -11,23 +11,23 @@ Namespace PelmeLin
             App.SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
             Dim outIdx As Integer
             Dim trace, filePos, j As Long
-            Dim pointCount As Integer = CInt(App.EncoderState.Long08)
-            Dim lastPoint As Long = App.EncoderState.Long08 - 1
+            Dim pointCount As Integer = CInt(App.Globals.Long08)
+            Dim lastPoint As Long = App.Globals.Long08 - 1
             ' An upper bound of Long08 + 3 gives the Long08 + 4 elements of one record. CShort
             ' limits Long08 to 32764.
-            Dim traceLen As Short = CShort(App.EncoderState.Long08 + 4 - 1)
+            Dim traceLen As Short = CShort(App.Globals.Long08 + 4 - 1)
             Dim traceBuf(traceLen) As Single
             _outputStream = IO.File.OpenWrite(App.SignalBuffers.FileTitle)
-            App.EncoderState.Text59 = App.SignalBuffers.FileTitle
+            App.Globals.Text59 = App.SignalBuffers.FileTitle
             Dim fileNo As Integer = FreeFile()
-            FileOpen(fileNo, App.EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, App.Globals.Text12, OpenMode.Binary)
             Dim fileLen As Long = LOF(fileNo)
             ' This is the count of whole records. A file of 20640 bytes with Long08 512 holds 10
             ' traces.
-            App.EncoderState.Int07 = CInt(fileLen / 4 / (App.EncoderState.Long08 + 4))
+            App.Globals.Int07 = CInt(fileLen / 4 / (App.Globals.Long08 + 4))
             If Not App.RunFlags.IsInteractive And Not App.RunFlags.IsCancelled Then
                 PrBar.Minimum = 0
-                PrBar.Maximum = App.EncoderState.Int07
+                PrBar.Maximum = App.Globals.Int07
                 PrBar.Value = 0
             End If
             Dim pos, k, tailIdx As Long
@@ -35,7 +35,7 @@ Namespace PelmeLin
             Dim total As Long = 0
 
             'Новая длина трассы
-            If _resampleMode = 0 Then _sampleCount = CInt(App.EncoderState.Long08 * _stride)
+            If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.Long08 * _stride)
             If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
 
             'Длина должна быть кратна 4
@@ -43,7 +43,7 @@ Namespace PelmeLin
                 For j = 0 To 4
                     _sampleCount = _sampleCount + 1
                     If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                        _stride = CShort(_sampleCount / App.EncoderState.Long08)
+                        _stride = CShort(_sampleCount / App.Globals.Long08)
                         Exit For
                     End If
                 Next
@@ -67,10 +67,10 @@ Namespace PelmeLin
             Dim probeCount As Short
             ' Caps probing at 11, but the loop below runs to probeCount inclusive, so up to 12
             ' traces are probed.
-            If App.EncoderState.Int07 > 11 Then
+            If App.Globals.Int07 > 11 Then
                 probeCount = 11
             Else
-                probeCount = CShort(App.EncoderState.Int07)
+                probeCount = CShort(App.Globals.Int07)
             End If
             Dim gainSum As Long
 
@@ -82,24 +82,24 @@ Namespace PelmeLin
                 PrBar.Value = CInt(trace)
                 ' Each record is Long08 + 4 singles of 4 bytes, and FileGet positions are 1-based.
                 ' With Long08 512 a record is 2064 bytes and trace 2 starts at byte 4129.
-                filePos = trace * (App.EncoderState.Long08 + 4) * 4 + 1
+                filePos = trace * (App.Globals.Long08 + 4) * 4 + 1
                 ' Stops before a partial record at the end of the file instead of reading past it.
-                If filePos + (App.EncoderState.Long08 + 4) * 4 > LOF(fileNo) Then
+                If filePos + (App.Globals.Long08 + 4) * 4 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)
 
                 If _resampleMode = 0 Then
                     outIdx = 0
-                    For j = 0 To App.EncoderState.Long08 - 3
+                    For j = 0 To App.Globals.Long08 - 3
                         stretched(outIdx) = traceBuf(j)
                         outIdx = outIdx + _stride
                         ' Samples near both ends and samples above Factor06 are skipped when
                         ' finding the input peak, so edge values and already clipped values do not
                         ' set the gain.
-                        If j > 4 And j < App.EncoderState.Long08 - 5 Then
+                        If j > 4 And j < App.Globals.Long08 - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
-                                If Math.Abs(traceBuf(j)) <= App.EncoderState.Factor06 Then
+                                If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
                                 End If
                             End If
@@ -109,10 +109,10 @@ Namespace PelmeLin
 
                 If _resampleMode = 1 Then
                     outIdx = 0
-                    remaining = CInt(App.EncoderState.Long08)
-                    For j = 0 To App.EncoderState.Long08 - 3
+                    remaining = CInt(App.Globals.Long08)
+                    For j = 0 To App.Globals.Long08 - 3
                         stretched(outIdx) = traceBuf(j)
-                        remaining = CInt(App.EncoderState.Long08 - j)
+                        remaining = CInt(App.Globals.Long08 - j)
                         ' Once the input samples still to place plus the current output index
                         ' would reach _sampleCount, the step drops to 1 so the rest of the trace
                         ' still fits.
@@ -121,9 +121,9 @@ Namespace PelmeLin
                         Else
                             outIdx = outIdx + 1
                         End If
-                        If j > 4 And j < App.EncoderState.Long08 - 5 Then
+                        If j > 4 And j < App.Globals.Long08 - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
-                                If Math.Abs(traceBuf(j)) <= App.EncoderState.Factor06 Then
+                                If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
                                 End If
                             End If
@@ -182,8 +182,8 @@ Namespace PelmeLin
                 pos = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
 
                 For pos = 2 To _sampleCount - 1
-                    If _realPart2(pos) > App.EncoderState.Factor06 Then _realPart2(pos) = App.EncoderState.Factor06
-                    If _realPart2(pos) < -App.EncoderState.Factor06 Then _realPart2(pos) = -App.EncoderState.Factor06
+                    If _realPart2(pos) > App.Globals.Factor06 Then _realPart2(pos) = App.Globals.Factor06
+                    If _realPart2(pos) < -App.Globals.Factor06 Then _realPart2(pos) = -App.Globals.Factor06
                     stretched(pos - 1) = CSng(_realPart2(pos))
                     If pos > 4 And pos < _sampleCount - 1 Then
                         If Math.Abs(stretched(pos - 1)) > outMax Then outMax = CLng(Math.Abs(stretched(pos - 1)))
@@ -210,26 +210,26 @@ Namespace PelmeLin
             Next
             gain = CShort(gainSum / UBound(_indexMap))
 
-            PrBar.Maximum = App.EncoderState.Int07
+            PrBar.Maximum = App.Globals.Int07
             PrBar.Minimum = 0
             PrBar.Value = 0
 
             'Второй проход: обработка и запись всех трасс
-            For trace = 1 To App.EncoderState.Int07 - 1
+            For trace = 1 To App.Globals.Int07 - 1
                 Application.DoEvents()
                 inMax = 0
                 outMax = 0
                 PrBar.Value = CInt(trace)
                 ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 2.
-                filePos = (trace - 1) * (App.EncoderState.Long08 + 4) * 4 + 1
-                If filePos + (App.EncoderState.Long08 + 4) * 4 > LOF(fileNo) Then
+                filePos = (trace - 1) * (App.Globals.Long08 + 4) * 4 + 1
+                If filePos + (App.Globals.Long08 + 4) * 4 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)
 
                 If _resampleMode = 0 Then
                     outIdx = 0
-                    For j = 0 To App.EncoderState.Long08 - 3
+                    For j = 0 To App.Globals.Long08 - 3
                         stretched(outIdx) = traceBuf(j)
                         outIdx = outIdx + _stride
                     Next
@@ -237,10 +237,10 @@ Namespace PelmeLin
 
                 If _resampleMode = 1 Then
                     outIdx = 0
-                    remaining = CInt(App.EncoderState.Long08)
-                    For j = 0 To App.EncoderState.Long08 - 3
+                    remaining = CInt(App.Globals.Long08)
+                    For j = 0 To App.Globals.Long08 - 3
                         stretched(outIdx) = traceBuf(j)
-                        remaining = CInt(App.EncoderState.Long08 - j)
+                        remaining = CInt(App.Globals.Long08 - j)
                         If remaining + outIdx < _sampleCount Then
                             outIdx = outIdx + _stride
                         Else
@@ -289,8 +289,8 @@ Namespace PelmeLin
                 pos = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
 
                 For j = 1 To _sampleCount - 1
-                    If _realPart2(j) > App.EncoderState.Factor06 Then _realPart2(j) = App.EncoderState.Factor06
-                    If _realPart2(j) < -App.EncoderState.Factor06 Then _realPart2(j) = -App.EncoderState.Factor06
+                    If _realPart2(j) > App.Globals.Factor06 Then _realPart2(j) = App.Globals.Factor06
+                    If _realPart2(j) < -App.Globals.Factor06 Then _realPart2(j) = -App.Globals.Factor06
                     stretched(j - 1) = CSng(_realPart2(j))
                 Next
 
@@ -302,8 +302,8 @@ Namespace PelmeLin
                 For k = 0 To _sampleCount - 1
                     If k = 0 Then sample = stretched(k)
                     If k > 0 Then sample = stretched(k) * gain
-                    If sample > App.EncoderState.Factor06 Then sample = App.EncoderState.Factor06
-                    If sample < -App.EncoderState.Factor06 Then sample = -App.EncoderState.Factor06
+                    If sample > App.Globals.Factor06 Then sample = App.Globals.Factor06
+                    If sample < -App.Globals.Factor06 Then sample = -App.Globals.Factor06
                     ' BitConverter uses machine byte order, which is little-endian on Windows and
                     ' is the layout FileGet reads back.
                     _valueBytes = BitConverter.GetBytes(sample)
@@ -313,20 +313,20 @@ Namespace PelmeLin
                 Next
 
                 'Служебные точки в конце трассы
-                sample = traceBuf(CInt(App.EncoderState.Long08))
+                sample = traceBuf(CInt(App.Globals.Long08))
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_valueBytes(_byteIndex))
                 Next
 
-                tailIdx = App.EncoderState.Long08 + 1
+                tailIdx = App.Globals.Long08 + 1
                 sample = traceBuf(tailIdx)
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_valueBytes(_byteIndex))
                 Next
 
-                tailIdx = App.EncoderState.Long08 + 2
+                tailIdx = App.Globals.Long08 + 2
                 sample = traceBuf(tailIdx)
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
@@ -344,11 +344,11 @@ Namespace PelmeLin
             FileClose(fileNo)
 
             If App.RunFlags.IsCancelled Then
-                App.EncoderState.Text12 = App.SignalBuffers.FileTitle
+                App.Globals.Text12 = App.SignalBuffers.FileTitle
                 ' Later reads of the temp file must use the new record length, so Long08 takes the
                 ' resampled count.
-                App.EncoderState.Long08 = _sampleCount
-                My.Forms.ScanViewHost.Label1.Text = App.EncoderState.Text12
+                App.Globals.Long08 = _sampleCount
+                My.Forms.dlgBath.Label1.Text = App.Globals.Text12
             End If
             ' When IsCancelled is not set, the user picks where to save unless AutoSave is on.
             If Not App.RunFlags.IsCancelled And Not App.AppSettings.AutoSave Then SelectOutputFile()

@@ -26,7 +26,7 @@ Partial Public Class Resampling
 
         finished = False
 
-        PrBar.Maximum = AppState.AppSettings.RecordCount
+        PrBar.Maximum = App.Globals.RecordCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         i = 0
@@ -69,8 +69,8 @@ Partial Public Class Resampling
     End Function
 
     Private Sub ComputeSamplingParameters()
-        App.SignalBuffers.SampleRate2 = 1 / (AppState.AppSettings.Range * 0.000000001)
-        App.SignalBuffers.FrequencyResolution = AppState.AppSettings.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Range * 0.000000001)
+        App.SignalBuffers.FrequencyResolution = App.Globals.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001
 
         Dim scaleMHz As Single = 1
         Dim targetRes, lowFreq As Single
@@ -109,7 +109,7 @@ Partial Public Class Resampling
     End Sub
 
     Private Sub AllocateFftBuffers()
-        App.SignalBuffers.SampleRate2 = 1 / (AppState.AppSettings.Range * 0.000000001)
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Range * 0.000000001)
         App.SignalBuffers.FftLength = 0
 
         Dim scaleMHz, targetRes, lowFreq, highFreq As Single
@@ -121,8 +121,8 @@ Partial Public Class Resampling
         ' FftLength at 0.
         For exponent = 2 To 16
             power = CLng(2 ^ exponent)
-            If power = AppState.AppSettings.SampleCount Then
-                App.SignalBuffers.FftLength = CInt(AppState.AppSettings.SampleCount)
+            If power = App.Globals.SampleCount Then
+                App.SignalBuffers.FftLength = CInt(App.Globals.SampleCount)
                 Exit For
             End If
         Next exponent
@@ -131,7 +131,7 @@ Partial Public Class Resampling
             For exponent = 2 To 16
                 power = CLng(2 ^ exponent)
                 nextPower = CLng(2 ^ (exponent + 1))
-                If AppState.AppSettings.SampleCount > power And AppState.AppSettings.SampleCount < nextPower Then
+                If App.Globals.SampleCount > power And App.Globals.SampleCount < nextPower Then
                     App.SignalBuffers.FftLength = CInt(nextPower)
                     Exit For
                 End If
@@ -203,7 +203,7 @@ Partial Public Class Resampling
 
     Private Sub SelectOutputFile()
         SaveDialog.FileName = TextBox2.Text
-        SaveDialog.Filter = AppState.ResourceStrings.GetString2(10841)
+        SaveDialog.Filter = StringTable.GetString2(10841)
         If SaveDialog.ShowDialog = DialogResult.OK Then
             If SaveDialog.FileName <> "" Then
                 ResampleAndSave()
@@ -211,7 +211,7 @@ Partial Public Class Resampling
             End If
         End If
         ' Reached on cancel or an empty name: the progress bar is reset and OK is enabled again.
-        PrBar.Maximum = AppState.AppSettings.RecordCount
+        PrBar.Maximum = App.Globals.RecordCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         OK_Button.Enabled = True

@@ -59,8 +59,8 @@ Namespace PelmeLin
                 End If
             End If
 
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
-                Dim activeMain As MainForm = CType(App.EncoderState.Form03, MainForm)
+            If TypeOf App.Globals.Form03 Is MainForm Then
+                Dim activeMain As MainForm = CType(App.Globals.Form03, MainForm)
                 Space250 = activeMain.txtText.Text
 
                 ' The title is the current time in a fixed format. It goes into the header at byte
@@ -85,7 +85,7 @@ Namespace PelmeLin
 
                 ' This flag is written to the header at byte 78. The same IsReady test later
                 ' decides whether position fields are written.
-                If App.AppSettings3.IsReady = True Then App.EncoderState.ByteCode02 = 1 Else App.EncoderState.ByteCode02 = 0
+                If App.AppSettings3.IsReady = True Then App.Globals.ByteCode02 = 1 Else App.Globals.ByteCode02 = 0
 
                 App.BinaryDataLoader.Tolerance = 0.1
                 ' Header positions are 1-based byte offsets. For example, 5*1+4+1*23 puts the
@@ -96,18 +96,18 @@ Namespace PelmeLin
                 FilePut(headerFile, App.BinaryDataLoader.DataTitle, 5 * 1 + 4, False)
                 App.BinaryDataLoader.ChannelMode = _sampleCount
                 FilePut(headerFile, App.BinaryDataLoader.ChannelMode, 5 * 1 + 4 + 1 * 21)
-                tmp = CInt(App.EncoderState.Factor09)
+                tmp = CInt(App.Globals.Factor09)
                 FilePut(headerFile, tmp, 5 * 1 + 4 + 1 * 23)
-                App.BinaryDataLoader.FrameCount = App.EncoderState.Long07
+                App.BinaryDataLoader.FrameCount = App.Globals.Long07
                 FilePut(headerFile, App.BinaryDataLoader.FrameCount, 5 * 1 + 4 + 1 * 25)
-                App.BinaryDataLoader.GainLeft = App.EncoderState.Factor05
+                App.BinaryDataLoader.GainLeft = App.Globals.Factor05
                 FilePut(headerFile, App.BinaryDataLoader.GainLeft, 5 * 1 + 4 + 1 * 27)
                 FilePut(headerFile, App.BinaryDataLoader.GainRight, 5 * 1 + 4 + 1 * 31)
                 FilePut(headerFile, App.BinaryDataLoader.MinLevel, 5 * 1 + 4 + 1 * 35)
-                App.BinaryDataLoader.TimeOffset = App.EncoderState.Factor08
+                App.BinaryDataLoader.TimeOffset = App.Globals.Factor08
                 FilePut(headerFile, App.BinaryDataLoader.TimeOffset, 5 * 1 + 4 + 1 * 39)
                 FilePut(headerFile, App.BinaryDataLoader.MaxLevel, 5 * 1 + 4 + 1 * 43)
-                App.BinaryDataLoader.RecordType = CShort(App.EncoderState.Factor11)
+                App.BinaryDataLoader.RecordType = CShort(App.Globals.Factor11)
                 FilePut(headerFile, App.BinaryDataLoader.RecordType, 5 * 1 + 4 + 1 * 47)
 
                 ' JunkS is never assigned, so these header slots receive zero Singles. They are
@@ -129,16 +129,16 @@ Namespace PelmeLin
                 End If
 
                 FilePut(headerFile, App.BinaryDataLoader.Stride, 5 * 1 + 4 + 1 * 60)
-                FilePut(headerFile, App.EncoderState.Int10, 5 * 1 + 4 + 1 * 62)
+                FilePut(headerFile, App.Globals.Int10, 5 * 1 + 4 + 1 * 62)
 
-                If App.EncoderState.ByteCode01 = &HFFS Then
+                If App.Globals.ByteCode01 = &HFFS Then
                     App.BinaryDataLoader.WaveformName = 30
                     FilePut(headerFile, App.BinaryDataLoader.WaveformName, 5 * 1 + 4 + 1 * 67, False)
                 Else
-                    FilePut(headerFile, App.EncoderState.ByteCode01, 5 * 1 + 4 + 1 * 67)
+                    FilePut(headerFile, App.Globals.ByteCode01, 5 * 1 + 4 + 1 * 67)
                 End If
 
-                FilePut(headerFile, App.EncoderState.ByteCode02, 5 * 1 + 4 + 1 * 69)
+                FilePut(headerFile, App.Globals.ByteCode02, 5 * 1 + 4 + 1 * 69)
 
                 '13. User remark
                 If Space250 <> vbNullString Then
@@ -173,13 +173,13 @@ Namespace PelmeLin
 
                 ' The array holds Int07 + 1 entries, so the marker loop can read index times + 1
                 ' on its last pass.
-                ReDim App.SignalBuffers.SegmentStarts(App.EncoderState.Int07)
+                ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
                 ' The maximum is Int07 + 1, so the largest value set, Int07 - 1, stays in range.
-                PrBar.Maximum = App.EncoderState.Int07 + 1
+                PrBar.Maximum = App.Globals.Int07 + 1
                 PrBar.Minimum = 0
                 PrBar.Value = 0
                 PrBar.Visible = True
-                For times = 0 To App.EncoderState.Int07 - 1
+                For times = 0 To App.Globals.Int07 - 1
                     System.Windows.Forms.Application.DoEvents()
                     PrBar.Value = times
                     System.Windows.Forms.Application.DoEvents()
@@ -191,14 +191,14 @@ Namespace PelmeLin
                     ' are then left unwritten.
                     If l + (_sampleCount + 4) * 4 > LOF(sourceFile) Then Exit For
                     FileGet(sourceFile, Fbf, l, False)
-                    If App.EncoderState.Int10 > 0 Then
+                    If App.Globals.Int10 > 0 Then
                         ' The first sample equal to plus or minus Factor06 flags a segment start
                         ' of type 1 or type 2.
-                        If Fbf(0) = App.EncoderState.Factor06 Then App.SignalBuffers.SegmentStarts(times) = 1
-                        If Fbf(0) = App.EncoderState.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(times) = 2
+                        If Fbf(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(times) = 1
+                        If Fbf(0) = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(times) = 2
                     End If
                     '16bit PCM: -32k to 32k, that is 65k levels
-                    If App.EncoderState.Short05 = 16 Then
+                    If App.Globals.Short05 = 16 Then
                         For je = 0 To _sampleCount - 1
                             je2 = CLng(Fbf(je))
                             If je2 > 32767 Then je2 = 32767
@@ -206,12 +206,12 @@ Namespace PelmeLin
                             Sbf(je) = CShort(je2)
                         Next je
                     End If
-                    If App.EncoderState.Short05 = 32 Then
+                    If App.Globals.Short05 = 32 Then
                         Dim Factr As Single
 
                         ' Scales so that Factor06 maps to 32767. For example, with Factor06 = 1.0,
                         ' a sample of 0.5 becomes 16384.
-                        Factr = App.EncoderState.Factor06 / 32767
+                        Factr = App.Globals.Factor06 / 32767
 
                         For je = 0 To _sampleCount - 1
                             je2 = CLng(Fbf(je) / Factr)
@@ -220,7 +220,7 @@ Namespace PelmeLin
                             Sbf(je) = CShort(je2)
                         Next je
                     End If
-                    If App.EncoderState.Short05 = 8 Then
+                    If App.Globals.Short05 = 8 Then
                         For je = 0 To _sampleCount - 1
                             ' Maps the 8-bit range to 16 bits: 127 becomes 32767 and -127 becomes
                             ' -32767.
@@ -238,8 +238,8 @@ Namespace PelmeLin
                 Next times
                 tmp = -32767
                 val1 = 1500
-                If App.EncoderState.Int10 Then
-                    For times = 0 To App.EncoderState.Int07 - 1
+                If App.Globals.Int10 Then
+                    For times = 0 To App.Globals.Int07 - 1
                         nextTrace = times + 1
                         If App.SignalBuffers.SegmentStarts(nextTrace) = 1 Then
                             ' The marker goes 40 bytes before the computed trace start, in the
@@ -249,19 +249,19 @@ Namespace PelmeLin
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeA, l)
                         End If
                         If App.SignalBuffers.SegmentStarts(nextTrace) = 2 Then
-                            val1 = 1500 + (App.EncoderState.Long08 * 2 + 20 * 2) * times
+                            val1 = 1500 + (App.Globals.Long08 * 2 + 20 * 2) * times
                             l = val1 - 20 * 2
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeB, l)
                         End If
                     Next
                 End If
 
-                PrBar.Maximum = App.EncoderState.Int07 + 1
+                PrBar.Maximum = App.Globals.Int07 + 1
                 PrBar.Minimum = 0
                 PrBar.Value = 0
                 PrBar.Visible = True
                 If App.AppSettings3.IsReady Then
-                    For times = 0 To App.EncoderState.Int07 - 1
+                    For times = 0 To App.Globals.Int07 - 1
                         PrBar.Value = times
                         System.Windows.Forms.Application.DoEvents()
                         l = times * (_sampleCount + 4) * 4 + 1
@@ -290,9 +290,9 @@ Namespace PelmeLin
                 FileClose(targetFile)
                 FileClose(sourceFile)
 
-                App.EncoderState.Text07 = MyNewFilename
+                App.Globals.Text07 = MyNewFilename
                 ' Text07 must be set before OpenfileNow so the main window loads the new file.
-                My.Forms.MainWindow.OpenfileNow()
+                My.Forms.MDIParent1.OpenfileNow()
             End If
 
             Cursor = System.Windows.Forms.Cursors.Default

@@ -298,7 +298,7 @@ Partial Public Class Resampling
         ReDim avgSpec(0)
         ReDim trace(0)
         EncoderState.Factor03 = SignalBuffers.RmsValue
-        GC.WaitForPendingFinalizers()
+        Global.System.GC.WaitForPendingFinalizers()
     End Sub
 End Class
 End Namespace

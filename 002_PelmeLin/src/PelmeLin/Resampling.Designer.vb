@@ -35,7 +35,7 @@ Partial Public Class Resampling
     Dim _indexMap() As Integer
     Dim _targetLength As Integer
     Dim _lowCutoff As Single
-    Private _fft As New FastFourierTransform
+    Private _fft As New FFTX
     Dim _imagPart3() As Double
     Dim _realPart2() As Double
     Dim _imagPart() As Double
@@ -82,7 +82,7 @@ Partial Public Class Resampling
         Me.rbF = New System.Windows.Forms.RadioButton()
         Me.PrBar = New System.Windows.Forms.ProgressBar()
         Me.TextBox2 = New System.Windows.Forms.TextBox()
-        Me.SF = New System.Windows.Forms.SaveFileDialog()
+        Me.SaveDialog = New System.Windows.Forms.SaveFileDialog()
         Me.lblSp_Samples = New System.Windows.Forms.Label()
         Me.lblTepmF = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
@@ -195,7 +195,7 @@ Partial Public Class Resampling
         '
         'SF
         '
-        resources.ApplyResources(Me.SF, "SF")
+        resources.ApplyResources(Me.SaveDialog, "SF")
         '
         'lblSp_Samples
         '

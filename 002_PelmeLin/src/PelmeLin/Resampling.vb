@@ -18,7 +18,7 @@ Inherits System.Windows.Forms.Form
         ' runs.
         If Not App.RunFlags.IsCancelled Then
             App.RunFlags.IsInteractive = True
-            App.EncoderState.Flag34 = False
+            App.Globals.Flag34 = False
         End If
 
         ' Category values outside 0 to 3 leave the radio buttons as they were.
@@ -30,19 +30,19 @@ Inherits System.Windows.Forms.Form
         If App.RunFlags.Subtype = 0 Then rbF.Checked = True Else rbT.Checked = True
         TextBox1.Text = App.RunFlags.Extra
 
-        App.EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If App.RunFlags.IsInteractive Then
             ' If the active child is not a MainForm, nothing is computed here.
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
-                Dim MainForm As MainForm = CType(App.EncoderState.Form03, MainForm)
+            If TypeOf App.Globals.Form03 Is MainForm Then
+                Dim MainForm As MainForm = CType(App.Globals.Form03, MainForm)
 
-                App.EncoderState.Text12 = MainForm.lblTempF.Text
+                App.Globals.Text12 = MainForm.lblTempF.Text
                 MainForm.GetGlobalSettings()
                 MainForm.DoFastFFT()
                 ' This conversion throws if the label text is not numeric.
-                App.EncoderState.Factor03 = CType(MainForm.PFrLabel.Text, Single)
-                lblSp_Samples.Text = CType(App.EncoderState.Long08, String)
-                lblTepmF.Text = App.EncoderState.Text12
+                App.Globals.Factor03 = CType(MainForm.PFrLabel.Text, Single)
+                lblSp_Samples.Text = CType(App.Globals.Long08, String)
+                lblTepmF.Text = App.Globals.Text12
                 RunResampling()
             End If
         End If
@@ -50,21 +50,21 @@ Inherits System.Windows.Forms.Form
         ' In this path the form's own DoFastFFT is used, with the stored EncoderState values.
         If App.RunFlags.IsCancelled Then
             DoFastFFT()
-            lblSp_Samples.Text = CType(App.EncoderState.Long08, String)
-            lblTepmF.Text = App.EncoderState.Text12
+            lblSp_Samples.Text = CType(App.Globals.Long08, String)
+            lblTepmF.Text = App.Globals.Text12
             RunResampling()
         End If
     End Sub
 
     Public Sub CallFromMultyFiles()
         DoFastFFT()
-        lblSp_Samples.Text = CType(App.EncoderState.Long08, String)
-        lblTepmF.Text = App.EncoderState.Text12
+        lblSp_Samples.Text = CType(App.Globals.Long08, String)
+        lblTepmF.Text = App.Globals.Text12
         OK_Button.Enabled = False 'грем заблокируем кнопку чтобы не могли нажать сейчас
         ' Val reads the leading number of the label, so "1024" gives 1024 and non-numeric text
         ' gives 0.
-        App.EncoderState.Long08 = CType(Val(lblSp_Samples.Text), Long)
-        App.EncoderState.Text12 = CType(lblTepmF.Text, String)
+        App.Globals.Long08 = CType(Val(lblSp_Samples.Text), Long)
+        App.Globals.Text12 = CType(lblTepmF.Text, String)
         _headerBitsPerSample = 0
         ResampleRecording()
     End Sub

@@ -84,7 +84,7 @@ ExitFor:
         ' This sets the default for threads started later. Parsing on this thread still uses the
         ' thread's own current culture.
         CultureInfo.DefaultThreadCurrentCulture = cult
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         Call GetCaption()
         cmbL_mode.Items.Clear()
         ' Trailing "..." is stripped so the mode list shows bare captions. The item order (0, 1,
@@ -286,7 +286,7 @@ ExitFor:
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' Apply must run first so SaveToINI writes the new values, not the old ones.
         BtnApply()
-        My.Forms.MainWindow.SaveToINI()
+        My.Forms.MDIParent1.SaveToINI()
         Me.Close()
     End Sub
 
@@ -394,9 +394,9 @@ ExitFor:
                 StatusMessages.StatusText = "trdistance"
                 StatusMessages.Show2()
                 StatusMessages.LastMessage = StatusMessages.Value2
-                My.Forms.MainWindow.UltraLabel3.Text = StatusMessages.PreviousMessage
-                My.Forms.MainWindow.UltraLabel9.Text = StatusMessages.LastMessage
-                My.Forms.MainWindow.UltraLabel10.Text = StatusMessages.LastMessage
+                My.Forms.MDIParent1.UltraLabel3.Text = StatusMessages.PreviousMessage
+                My.Forms.MDIParent1.UltraLabel9.Text = StatusMessages.LastMessage
+                My.Forms.MDIParent1.UltraLabel10.Text = StatusMessages.LastMessage
             End If
             If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
                 StatusMessages.StatusText = "mess90"
@@ -405,9 +405,9 @@ ExitFor:
                 StatusMessages.StatusText = "trdistfeet"
                 StatusMessages.Show2()
                 StatusMessages.LastMessage = StatusMessages.Value2
-                My.Forms.MainWindow.UltraLabel3.Text = StatusMessages.PreviousMessage
-                My.Forms.MainWindow.UltraLabel9.Text = StatusMessages.LastMessage
-                My.Forms.MainWindow.UltraLabel10.Text = StatusMessages.LastMessage
+                My.Forms.MDIParent1.UltraLabel3.Text = StatusMessages.PreviousMessage
+                My.Forms.MDIParent1.UltraLabel9.Text = StatusMessages.LastMessage
+                My.Forms.MDIParent1.UltraLabel10.Text = StatusMessages.LastMessage
             End If
         End If
         Exit Sub

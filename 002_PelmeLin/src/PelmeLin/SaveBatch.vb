@@ -120,8 +120,8 @@ Public Class SaveBatch
             App.StatusMessages.StatusText = "60981"
             Call App.StatusMessages.Show2()
             Label2.Text = App.StatusMessages.Value2
-            App.EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
-            App.EncoderState.Text22 = NewGPRFileDim
+            App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
+            App.Globals.Text22 = NewGPRFileDim
 
             ' ConvertFile must run first: it fills the temp file and the EncoderState values the
             ' writers read.
@@ -143,7 +143,7 @@ Public Class SaveBatch
                 Call ConvertGSSI3200()
             End If
             ' The temp file is removed once the writer returns.
-            If IO.File.Exists(App.EncoderState.Text12) Then Kill(App.EncoderState.Text12)
+            If IO.File.Exists(App.Globals.Text12) Then Kill(App.Globals.Text12)
         Next
 
         ' Only an output on disk for every entry closes the dialog; otherwise it stays open after
@@ -181,127 +181,127 @@ Public Class SaveBatch
     Private Sub ConvertFile()
         ' A fresh temp name is taken on each call. The writers read the decoded traces back from
         ' this file, and the loop deletes it afterwards.
-        App.EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
+        App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
         If LCase(strExt) = ".sgy" Then
-            App.EncoderState.Flag07 = True
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 0
+            App.Globals.Flag07 = True
+            App.Globals.Flag08 = False
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 0
             Call App.BinaryDataLoader.LoadSampleFile()
         End If
         If LCase(strExt) = ".gpr" Then
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = True
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Int05 = 0
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = True
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag15 = False
+            App.Globals.Flag14 = False
+            App.Globals.Int05 = 0
             Call App.DataConverter.LoadHeader()
             App.DataConverter._isBusy = True
         End If
         If LCase(strExt) = ".dt1" Then
-            App.EncoderState.Flag09 = True
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 1
+            App.Globals.Flag09 = True
+            App.Globals.Flag10 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 1
             Call App.SampleFileConverter.RunConversion()
         End If
         If LCase(strExt) = ".asc" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = True
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 2
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = True
+            App.Globals.Flag08 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 2
             Call App.CalibrationData.Initialize()
         End If
         ' .cor and .al share one branch and code 3.
         If LCase(strExt) = ".cor" Or LCase(strExt) = ".al" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = True
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Int05 = 3
-            App.EncoderState.Flag15 = False
+            App.Globals.Flag09 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = True
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Int05 = 3
+            App.Globals.Flag15 = False
             Call App.SpectrumFileReader.Initialize()
         End If
         If LCase(strExt) = ".alf" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = True
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 4
+            App.Globals.Flag09 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = True
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 4
         End If
         If LCase(strExt) = ".dzt" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = True
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 5
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = True
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 5
             Call App.BinaryConverter.Convert()
         End If
         If LCase(strExt) = ".3ds" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = True
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = False
-            App.EncoderState.Int05 = 6
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = True
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = False
+            App.Globals.Int05 = 6
             Call App.DataLoader.LoadDataFile()
         End If
         If LCase(strExt) = ".bln" Then
-            App.EncoderState.Flag09 = False
-            App.EncoderState.Flag10 = False
-            App.EncoderState.Flag11 = False
-            App.EncoderState.Flag12 = False
-            App.EncoderState.Flag13 = False
-            App.EncoderState.Flag14 = False
-            App.EncoderState.Flag07 = False
-            App.EncoderState.Flag08 = False
-            App.EncoderState.Flag15 = True
-            App.EncoderState.Int05 = 12
+            App.Globals.Flag09 = False
+            App.Globals.Flag10 = False
+            App.Globals.Flag11 = False
+            App.Globals.Flag12 = False
+            App.Globals.Flag13 = False
+            App.Globals.Flag14 = False
+            App.Globals.Flag07 = False
+            App.Globals.Flag08 = False
+            App.Globals.Flag15 = True
+            App.Globals.Int05 = 12
             Call App.TrackFileProcessor.Execute()
         End If
     End Sub
@@ -449,10 +449,10 @@ Public Class SaveBatch
     ''' </summary>
     Private Sub ConvertSEGRAW()
         Dim rec3rec As Long
-        Dim bitsPerSample As Short = App.EncoderState.Short05
-        Dim sp As Short = App.EncoderState.Long08
-        Dim dx As Single = App.EncoderState.Factor05
-        Dim dt As Single = App.EncoderState.Factor08
+        Dim bitsPerSample As Short = App.Globals.Short05
+        Dim sp As Short = App.Globals.Long08
+        Dim dx As Single = App.Globals.Factor05
+        Dim dt As Single = App.Globals.Factor08
         Dim fixedval As Single
         Dim temp2, temp1 As Short
         Dim cnt As Long
@@ -467,8 +467,8 @@ Public Class SaveBatch
         ' nextmult becomes Long08 when Long08 is an exact power of two from 4 to 65536.
         For cnt = 2 To 16
             db = 2 ^ cnt
-            If db = App.EncoderState.Long08 Then
-                nextmult = App.EncoderState.Long08
+            If db = App.Globals.Long08 Then
+                nextmult = App.Globals.Long08
                 Exit For
             End If
         Next
@@ -479,7 +479,7 @@ Public Class SaveBatch
         If nextmult = 0 Then
             For cnt = 2 To 16
                 db = 2 ^ cnt
-                If db > App.EncoderState.Long08 Then
+                If db > App.Globals.Long08 Then
                     k = cnt
                     Exit For
                 End If
@@ -510,12 +510,12 @@ Public Class SaveBatch
             FilePut(op, sp, 5)
             FilePut(op, bitsPerSample, 7)
             ' Byte 11 is only written when Long07 is non-zero.
-            If App.EncoderState.Long07 <> 0 Then
-                fixedval = App.EncoderState.Long07
+            If App.Globals.Long07 <> 0 Then
+                fixedval = App.Globals.Long07
                 FilePut(op, fixedval, 11)
             End If
-            FilePut(op, App.EncoderState.Factor09, 15)
-            dx = App.EncoderState.Factor05
+            FilePut(op, App.Globals.Factor09, 15)
+            dx = App.Globals.Factor05
             FilePut(op, dx, 27)
             temp2 = 650
             ' The label text goes at byte 650. Its offset and length are stored as shorts at 45
@@ -578,7 +578,7 @@ Public Class SaveBatch
         FileClose(op)
 
         f1rec = FreeFile()
-        FileOpen(f1rec, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(f1rec, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         op = FreeFile()
         FileOpen(op, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
@@ -587,45 +587,45 @@ Public Class SaveBatch
 
         ' Each temp-file trace is Long08 + 4 Singles. Example: Long08 = 512 and a 206,400-byte
         ' file give 100 traces.
-        App.EncoderState.Int07 = N1Length / 4 / (App.EncoderState.Long08 + 4)
+        App.Globals.Int07 = N1Length / 4 / (App.Globals.Long08 + 4)
 
-        dzLength = App.EncoderState.Int07 * (App.EncoderState.Long08 + 4) - 1
-        N2Length = App.EncoderState.Long08 + 4 - 1
+        dzLength = App.Globals.Int07 * (App.Globals.Long08 + 4) - 1
+        N2Length = App.Globals.Long08 + 4 - 1
         ReDim indexrec(N2Length)
 
-        rec1rec = App.EncoderState.Long08 - 1
+        rec1rec = App.Globals.Long08 - 1
         Me.Cursor = Cursors.WaitCursor
         ' SegmentStarts has Int07 + 1 entries. Each is 0 for no marker, 1 when the trace's first
         ' sample equals Factor06, and 2 when it equals -Factor06. Unless Int10 > 0, every entry
         ' stays 0.
-        ReDim App.SignalBuffers.SegmentStarts(App.EncoderState.Int07)
-        If App.EncoderState.Int10 > 0 Then
-            For cnt = 0 To App.EncoderState.Int07 - 1
-                rec1rec = cnt * (App.EncoderState.Long08 + 4)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
+        If App.Globals.Int10 > 0 Then
+            For cnt = 0 To App.Globals.Int07 - 1
+                rec1rec = cnt * (App.Globals.Long08 + 4)
                 App.SignalBuffers.SegmentStarts(cnt) = 0
                 ' Record positions are 1-based, so trace cnt starts at cnt * (Long08 + 4) * 4 + 1,
                 ' and the Single read there is its first sample.
-                rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                 FileGet(f1rec, N1, rec3rec)
 
-                If N1 = App.EncoderState.Factor06 Then App.SignalBuffers.SegmentStarts(cnt) = 1
-                If N1 = App.EncoderState.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(cnt) = 2
+                If N1 = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(cnt) = 1
+                If N1 = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(cnt) = 2
             Next
         End If
 
-        If App.EncoderState.Short05 = 8 Then
+        If App.Globals.Short05 = 8 Then
             Label2.Text = SavingText
-            If App.EncoderState.Long08 = nextmult Then
+            If App.Globals.Long08 = nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
-                For cnt = 0 To App.EncoderState.Int07 - 1
+                For cnt = 0 To App.Globals.Int07 - 1
                     Application.DoEvents()
                     Application.DoEvents()
-                    rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                    rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                     FileGet(f1rec, indexrec, rec3rec)
                     NewLength = 0
 
-                    For j1 = 0 To App.EncoderState.Long08 - 1
+                    For j1 = 0 To App.Globals.Long08 - 1
                         ' 8-bit samples are shifted by 128 and clamped to 0..255. Example: -3.4
                         ' becomes 124.6, stored as 125.
                         temptb = indexrec(j1) + 128
@@ -655,11 +655,11 @@ Public Class SaveBatch
                     ' bites holds nextmult + 1 bytes, one more than the stride, so each write's
                     ' last byte lands on the next trace's first byte. Writing in ascending order
                     ' lets the next trace overwrite it.
-                    rec2rec = 1025 + cnt * App.EncoderState.Long08
+                    rec2rec = 1025 + cnt * App.Globals.Long08
                     FilePut(op, bites, rec2rec)
                 Next
             End If
-            If App.EncoderState.Long08 <> nextmult Then
+            If App.Globals.Long08 <> nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
                 ' Rounding up: the buffer is filled once with CByte(-Factor06) before the loop.
@@ -667,16 +667,16 @@ Public Class SaveBatch
                 ' keeps that fill.
                 If App.SignalBuffers.SegmentIndex = 0 Then
                     For cnt = 0 To nextmult - 1
-                        bites(cnt) = CByte(App.EncoderState.Factor06 * -1)
+                        bites(cnt) = CByte(App.Globals.Factor06 * -1)
                     Next
-                    For cnt = 0 To App.EncoderState.Int07 - 1
+                    For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
                         NewLength = 0
 
-                        For j1 = 0 To App.EncoderState.Long08 - 1
+                        For j1 = 0 To App.Globals.Long08 - 1
                             temptb = indexrec(j1) + 128
                             If temptb >= 255 Then temptb = 255
                             If temptb < 0 Then temptb = 0
@@ -707,16 +707,16 @@ Public Class SaveBatch
 
                     ' dx is scaled by nextmult / Long08 and rewritten at byte 27. Example:
                     ' Factor05 = 50, Long08 = 500 and nextmult = 512 give 51.2.
-                    dx = nextmult * App.EncoderState.Factor05 / App.EncoderState.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
                     FilePut(op, dx, 27)
                 End If
                 ' Rounding down: only the first nextmult samples of each trace are kept. Example:
                 ' 500 samples become 256.
                 If App.SignalBuffers.SegmentIndex = 1 Then
-                    For cnt = 0 To App.EncoderState.Int07 - 1
+                    For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
                         NewLength = 0
 
@@ -747,7 +747,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.EncoderState.Factor05 / App.EncoderState.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -756,7 +756,7 @@ Public Class SaveBatch
 
         ' The 4-byte prefixes carry the trace marker: bytek2 for state 0, bytek1 (last byte 100)
         ' for state 1 and bytek3 (last byte 104) for state 2.
-        If App.EncoderState.Short05 = 16 Then
+        If App.Globals.Short05 = 16 Then
             Dim val1 As Integer
             Dim inVal As UShort
             Dim By() As Byte
@@ -776,22 +776,22 @@ Public Class SaveBatch
             bytek3(2) = 0
             bytek3(3) = 104
 
-            If App.EncoderState.Long08 = nextmult Then
-                dzLength = (App.EncoderState.Long08 + 4) * 2
+            If App.Globals.Long08 = nextmult Then
+                dzLength = (App.Globals.Long08 + 4) * 2
                 ReDim bites(dzLength)
                 Label2.Text = SavingText
 
-                For cnt = 0 To App.EncoderState.Int07 - 1
+                For cnt = 0 To App.Globals.Int07 - 1
                     ' Samples start at byte 4 of the buffer, after the marker prefix, and the loop
                     ' writes Long08 - 3 of them. Example: Long08 = 512 fills buffer bytes 4 to
                     ' 1021.
                     NewLength = 4
                     Application.DoEvents()
                     Application.DoEvents()
-                    rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                    rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                     FileGet(f1rec, indexrec, rec3rec)
 
-                    For j1 = 0 To App.EncoderState.Long08 - 4
+                    For j1 = 0 To App.Globals.Long08 - 4
                         ' Samples are shifted by 32768 and stored as unsigned 16-bit values in
                         ' machine byte order. Only the top is clamped; a sum below 0 makes CUShort
                         ' raise OverflowException.
@@ -814,11 +814,11 @@ Public Class SaveBatch
                     ' The stride is Long08 * 2 bytes after the 1024-byte header, but bites holds
                     ' (Long08 + 4) * 2 + 1 bytes. Each write therefore runs into the next trace's
                     ' area and relies on ascending order to be overwritten.
-                    rec2rec = 1025 + cnt * (App.EncoderState.Long08 * 2)
+                    rec2rec = 1025 + cnt * (App.Globals.Long08 * 2)
                     FilePut(op, bites, rec2rec)
                 Next
             End If
-            If App.EncoderState.Long08 <> nextmult Then
+            If App.Globals.Long08 <> nextmult Then
                 ReDim indexrec(N2Length)
                 dzLength = (nextmult + 4) * 2
                 ReDim bites(dzLength)
@@ -837,11 +837,11 @@ Public Class SaveBatch
                     dzLength = (nextmult + 4) * 2
                     ReDim bites(dzLength)
                     inVal = 32766
-                    For cnt = 0 To App.EncoderState.Int07 - 1
+                    For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                         ReDim indexrec(N2Length)
                         FileGet(f1rec, indexrec, rec3rec)
 
@@ -849,7 +849,7 @@ Public Class SaveBatch
                         ' upward. Positions past the source's samples read as 0, which maps to
                         ' 32768. Example: Long08 = 500 and nextmult = 512 clear 496 to 511.
                         ReDim Preserve indexrec(nextmult)
-                        For j1 = App.EncoderState.Long08 - 4 To nextmult - 1
+                        For j1 = App.Globals.Long08 - 4 To nextmult - 1
                             indexrec(j1) = 0
                         Next
                         For j1 = 0 To nextmult - 4
@@ -873,7 +873,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.EncoderState.Factor05 / App.EncoderState.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
                     FilePut(op, dx, 27)
                 End If
                 If App.SignalBuffers.SegmentIndex = 1 Then
@@ -882,11 +882,11 @@ Public Class SaveBatch
                     App.StatusMessages.StatusText = "53156"
                     Call App.StatusMessages.Show2()
                     Label2.Text = App.StatusMessages.Value2
-                    For cnt = 0 To App.EncoderState.Int07 - 1
+                    For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.EncoderState.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
 
                         ' Rounding down: indexrec has Long08 + 4 entries, more than nextmult, so
@@ -912,7 +912,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.EncoderState.Factor05 / App.EncoderState.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -949,17 +949,17 @@ Public Class SaveBatch
         Dim op1 As Integer = FreeFile()
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
-        FileOpen(f2, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        Dim N3 As Short = App.EncoderState.Long08 + 4 - 1
+        FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        Dim N3 As Short = App.Globals.Long08 + 4 - 1
         ReDim indexrec(N3)
         recLength = App.BinaryDataLoader.ChannelMode + 20
         ReDim shortrec(recLength)
         ' ByteCode02 is written at byte 78. The same IsReady test decides below whether the extra
         ' per-trace values are written, so both follow one setting.
         If App.AppSettings3.IsReady Then
-            App.EncoderState.ByteCode02 = 1
+            App.Globals.ByteCode02 = 1
         Else
-            App.EncoderState.ByteCode02 = 0
+            App.Globals.ByteCode02 = 0
         End If
         App.BinaryDataLoader.DisplayMode = App.SampleFileConverter.TraceCount
         If App.BinaryDataLoader.DisplayMode > 0 Then
@@ -970,20 +970,20 @@ Public Class SaveBatch
         FilePut(op1, App.BinaryDataLoader.Signature, 1, False)
         FilePut(op1, App.BinaryDataLoader.Tolerance, 5)
         FilePut(op1, App.BinaryDataLoader.DataTitle, 9, False)
-        App.BinaryDataLoader.ChannelMode = App.EncoderState.Long08
+        App.BinaryDataLoader.ChannelMode = App.Globals.Long08
         FilePut(op1, App.BinaryDataLoader.ChannelMode, 30)
-        dxin = App.EncoderState.Factor09
+        dxin = App.Globals.Factor09
         FilePut(op1, dxin, 32)
-        App.BinaryDataLoader.FrameCount = App.EncoderState.Long07
+        App.BinaryDataLoader.FrameCount = App.Globals.Long07
         FilePut(op1, App.BinaryDataLoader.FrameCount, 34)
-        App.BinaryDataLoader.GainLeft = App.EncoderState.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
         FilePut(op1, App.BinaryDataLoader.GainLeft, 36)
         FilePut(op1, App.BinaryDataLoader.GainRight, 40)
         FilePut(op1, App.BinaryDataLoader.MinLevel, 44)
-        App.BinaryDataLoader.TimeOffset = App.EncoderState.Factor08
+        App.BinaryDataLoader.TimeOffset = App.Globals.Factor08
         FilePut(op1, App.BinaryDataLoader.TimeOffset, 48)
         FilePut(op1, App.BinaryDataLoader.MaxLevel, 52)
-        App.BinaryDataLoader.RecordType = App.EncoderState.Factor11
+        App.BinaryDataLoader.RecordType = App.Globals.Factor11
         FilePut(op1, App.BinaryDataLoader.RecordType, 56)
         If App.SampleFileConverter.TraceCount > 0 Then
             FilePut(op1, App.SampleFileConverter.TraceCount, 58)
@@ -991,9 +991,9 @@ Public Class SaveBatch
             FilePut(op1, App.BinaryDataLoader.DriftRate, 64)
         End If
         FilePut(op1, App.BinaryDataLoader.Stride, 69)
-        FilePut(op1, App.EncoderState.Int10, 71)
-        FilePut(op1, App.EncoderState.ByteCode01, 76)
-        FilePut(op1, App.EncoderState.ByteCode02, 78)
+        FilePut(op1, App.Globals.Int10, 71)
+        FilePut(op1, App.Globals.ByteCode01, 76)
+        FilePut(op1, App.Globals.ByteCode02, 78)
         ' strout is always 250 spaces, so bytes 100 through 349 are always filled with spaces.
         If strout <> "" Then
             FilePut(op1, strout, 100, False)
@@ -1002,43 +1002,43 @@ Public Class SaveBatch
         FileClose(f2)
         Me.Cursor = Cursors.WaitCursor
         Dim f1 As Integer = FreeFile()
-        FileOpen(f1, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(f1, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim N1Length As Long = LOF(f1)
         ' The trace count is the temp file length divided by (Long08 + 4) Singles of 4 bytes.
         ' Example: Long08 = 512 gives 2064 bytes per trace, so 206,400 bytes hold 100 traces.
-        App.EncoderState.Int07 = N1Length / ((App.EncoderState.Long08 + 4) * 4)
+        App.Globals.Int07 = N1Length / ((App.Globals.Long08 + 4) * 4)
         Dim op2 As Integer = FreeFile()
         FileOpen(op2, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         ' Each output trace is written as recLength + 1 shorts: Long08 samples, then zeros. The
         ' stride is only recLength shorts, so the last short of one trace lands on the first short
         ' of the next. It is overwritten only because traces go out in ascending order. Example:
         ' Long08 = 512 gives a stride of 1064 bytes.
-        recLength = App.EncoderState.Long08 + 20
+        recLength = App.Globals.Long08 + 20
         ReDim shortrec(recLength)
-        ReDim App.SignalBuffers.SegmentStarts(App.EncoderState.Int07)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
         Dim ExIndex As Long
         Dim ExValue As Short
         Dim ExPos As Integer
-        For cnt = 0 To App.EncoderState.Int07 - 1
+        For cnt = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
-            rec3rec = cnt * (App.EncoderState.Long08 + 4) * 4 + 1
-            If rec3rec + (App.EncoderState.Long08 + 4) * 4 > LOF(f1) Then
+            rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
+            If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f1) Then
                 Exit For
             End If
             FileGet(f1, indexrec, rec3rec)
-            If App.EncoderState.Int10 > 0 Then
-                If indexrec(0) = App.EncoderState.Factor06 Then
+            If App.Globals.Int10 > 0 Then
+                If indexrec(0) = App.Globals.Factor06 Then
                     App.SignalBuffers.SegmentStarts(cnt) = 1
                 End If
-                If indexrec(0) = App.EncoderState.Factor06 * -1 Then
+                If indexrec(0) = App.Globals.Factor06 * -1 Then
                     App.SignalBuffers.SegmentStarts(cnt) = 2
                 End If
             End If
-            If App.EncoderState.Short05 = 32 Then
+            If App.Globals.Short05 = 32 Then
                 ' A sample equal to Factor06 maps to 32767. Example: Factor06 = 1000 gives -32767
                 ' for a sample of -1000, and a sample of 2000 is clamped to 32767.
-                Dim fact As Single = App.EncoderState.Factor06 / 32767
-                For j1 = 0 To App.EncoderState.Long08 - 1
+                Dim fact As Single = App.Globals.Factor06 / 32767
+                For j1 = 0 To App.Globals.Long08 - 1
                     val1 = indexrec(j1) / fact
                     If val1 > 32767 Then
                         val1 = 32767
@@ -1049,8 +1049,8 @@ Public Class SaveBatch
                     shortrec(j1) = val1
                 Next
             End If
-            If App.EncoderState.Short05 = 16 Then
-                For j1 = 0 To App.EncoderState.Long08 - 1
+            If App.Globals.Short05 = 16 Then
+                For j1 = 0 To App.Globals.Long08 - 1
                     val1 = indexrec(j1)
                     If val1 > 32767 Then
                         val1 = 32767
@@ -1061,8 +1061,8 @@ Public Class SaveBatch
                     shortrec(j1) = val1
                 Next
             End If
-            If App.EncoderState.Short05 = 8 Then
-                For j1 = 0 To App.EncoderState.Long08 - 1
+            If App.Globals.Short05 = 8 Then
+                For j1 = 0 To App.Globals.Long08 - 1
                     ' 8-bit values are scaled by 32767 / 127, so ±127 becomes ±32767. All three
                     ' branches clamp to ±32767, so -32768 is never written.
                     val1 = indexrec(j1) * 32767 / 127
@@ -1081,19 +1081,19 @@ Public Class SaveBatch
         Next
         ExValue = -32767
         ExPos = 1500
-        If App.EncoderState.Int10 <> 0 Then
-            For cnt = 0 To App.EncoderState.Int07 - 1
+        If App.Globals.Int10 <> 0 Then
+            For cnt = 0 To App.Globals.Int07 - 1
                 ExIndex = cnt + 1
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 1 Then
                     ' The marker goes in the 40 bytes just before record cnt starts, using the
                     ' state stored at SegmentStarts(cnt + 1). Example: Long08 = 512 and cnt = 2
                     ' give ExPos 3628 and the marker at 3588.
-                    ExPos = 1500 + (App.EncoderState.Long08 * 2 + 40) * cnt
+                    ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
                     rec3rec = ExPos - 40
                     FilePut(op2, App.BinaryDataLoader.MarkerCodeA, rec3rec)
                 End If
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 2 Then
-                    ExPos = 1500 + (App.EncoderState.Long08 * 2 + 40) * cnt
+                    ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
                     rec3rec = ExPos - 40
                     FilePut(op2, App.BinaryDataLoader.MarkerCodeB, rec3rec)
                 End If
@@ -1102,24 +1102,24 @@ Public Class SaveBatch
         If App.AppSettings3.IsReady Then
             Dim extValue As Double
             Dim extIndex As Integer
-            For cnt = 0 To App.EncoderState.Int07 - 1
+            For cnt = 0 To App.Globals.Int07 - 1
                 Application.DoEvents()
-                rec3rec = cnt * (App.EncoderState.Long08 + 4) * 4 + 1
-                If rec3rec + (App.EncoderState.Long08 + 4) * 4 > LOF(f1) Then
+                rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
+                If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f1) Then
                     Exit For
                 End If
                 FileGet(f1, indexrec, rec3rec)
                 ' The first two of the four extra values after a trace's samples are stored as
                 ' 8-byte Doubles at ExPos - 38 and ExPos - 30, in the same 40-byte block as the
                 ' marker. Example: ExPos 3628 puts them at 3590 and 3598.
-                ExPos = 1500 + (App.EncoderState.Long08 * 2 + 40) * cnt
+                ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
                 rec3rec = ExPos - 38
-                extIndex = App.EncoderState.Long08
+                extIndex = App.Globals.Long08
                 extValue = indexrec(extIndex)
                 FilePut(op2, extValue, rec3rec)
-                ExPos = 1500 + (App.EncoderState.Long08 * 2 + 40) * cnt
+                ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
                 rec3rec = ExPos - 30
-                extIndex = App.EncoderState.Long08 + 1
+                extIndex = App.Globals.Long08 + 1
                 extValue = indexrec(extIndex)
                 FilePut(op2, extValue, rec3rec)
             Next
@@ -1147,10 +1147,10 @@ skiptofileDT1:
     Private Sub ConvertGSSI3200()
         Dim rec3rec As Long
         Dim indexrec() As Single
-        Dim bitsPerSample As Short = App.EncoderState.Short05
-        Dim sp As Short = App.EncoderState.Long08
-        Dim dx As Single = App.EncoderState.Factor05
-        Dim dt As Single = App.EncoderState.Factor08
+        Dim bitsPerSample As Short = App.Globals.Short05
+        Dim sp As Short = App.Globals.Long08
+        Dim dx As Single = App.Globals.Factor05
+        Dim dt As Single = App.Globals.Factor08
         Dim cnt As Long
         Dim trhead(239) As Byte
         Label2.Text = SavingText
@@ -1159,13 +1159,13 @@ skiptofileDT1:
         Dim shrtx As Short
         Dim pos, rect, j1, val1 As Long
         ' Example: Factor05 = 50 and sp = 512 give 97.66, stored as 98.
-        Dim sampleInt As Short = App.EncoderState.Factor05 * 1000 / sp
+        Dim sampleInt As Short = App.Globals.Factor05 * 1000 / sp
         Dim distVal As Integer
         Dim tempFile As String = My.Computer.FileSystem.GetTempFileName()
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
-        FileOpen(f2, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
-        Dim N2 As Short = App.EncoderState.Long08 + 4
+        FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        Dim N2 As Short = App.Globals.Long08 + 4
         ReDim indexrec(N2)
         Dim N3 As Short = sp - 1
         Dim ShortFend(N3) As Short
@@ -1179,14 +1179,14 @@ skiptofileDT1:
         FilePut(op1, shrtx, 3255)
         ' Forcing Factor09 to 1 avoids division by zero below, and the change stays in the shared
         ' EncoderState.
-        If App.EncoderState.Factor09 = 0 Then App.EncoderState.Factor09 = 1
+        If App.Globals.Factor09 = 0 Then App.Globals.Factor09 = 1
         Dim ExcludeValue As Short = -1000
         ' ThresholdIntCnt works out to about 1000 / Factor09. Example: Int07 = 200 and Factor09 =
         ' 4 give 50,000 and then 250.
-        Dim ThresholdInt As Long = App.EncoderState.Int07 / App.EncoderState.Factor09 * 1000
-        Dim ThresholdIntCnt As Integer = ThresholdInt / App.EncoderState.Int07
+        Dim ThresholdInt As Long = App.Globals.Int07 / App.Globals.Factor09 * 1000
+        Dim ThresholdIntCnt As Integer = ThresholdInt / App.Globals.Int07
         Dim bytesz As Integer = sp * 2
-        For cnt = 0 To App.EncoderState.Int07 - 10
+        For cnt = 0 To App.Globals.Int07 - 10
             ' Example with sp = 512: the stride is 1264 bytes, trace 0 has its header at 3601 and
             ' samples at 3841, and trace 1 has its header at 4865 and samples at 5105.
             rec3rec = 3841 + (bytesz + 240) * cnt - 240
@@ -1210,13 +1210,13 @@ skiptofileDT1:
             FilePut(op1, distVal, pos)
             ' rec3rec is reused here as the read position in the temp file, since the header
             ' position is no longer needed.
-            rec3rec = cnt * (App.EncoderState.Long08 + 4) * 4 + 1
-            If rec3rec + (App.EncoderState.Long08 + 4) * 4 > LOF(f2) Then
+            rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
+            If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f2) Then
                 Exit For
             End If
             FileGet(f2, indexrec, rec3rec)
-            If App.EncoderState.Short05 = 32 Then
-                Dim fact As Single = App.EncoderState.Factor06 / 32767
+            If App.Globals.Short05 = 32 Then
+                Dim fact As Single = App.Globals.Factor06 / 32767
                 For j1 = 0 To N3
                     val1 = indexrec(j1) / fact
                     If val1 > 32767 Then val1 = 32767
@@ -1225,7 +1225,7 @@ skiptofileDT1:
                 Next
             End If
 
-            If App.EncoderState.Short05 = 16 Then
+            If App.Globals.Short05 = 16 Then
                 For j1 = 0 To N3
                     val1 = indexrec(j1)
                     If val1 > 32767 Then val1 = 32767
@@ -1234,7 +1234,7 @@ skiptofileDT1:
                 Next
             End If
 
-            If App.EncoderState.Short05 = 8 Then
+            If App.Globals.Short05 = 8 Then
                 For j1 = 0 To N3
                     val1 = indexrec(j1) * 32767 / 127
                     If val1 > 32767 Then val1 = 32767

@@ -24,8 +24,8 @@ Public Class ShowImage
     ''' Процедура загрузки изображения по сохранённому пути.
     ''' </summary>
     Public Sub LoadConfiguredImage()
-        Me.Text = App.EncoderState.Text67
-        Dim imagePath As String = App.EncoderState.Text67
+        Me.Text = App.Globals.Text67
+        Dim imagePath As String = App.Globals.Text67
         Dim ii As Bitmap = New Bitmap(imagePath)
 
         Dim originX, originY As Single

@@ -26,16 +26,16 @@ Partial Public Class TopC
         End If
         ' Repeat count scales the ratio by samples per unit of range, and CInt rounds to the
         ' nearest integer. For example, 0.5 * 512 / 100 = 2.56 becomes 3.
-        App.SignalBuffers.RepeatCount = CInt(jRWR * App.EncoderState.SampleCount / App.EncoderState.Range)
+        App.SignalBuffers.RepeatCount = CInt(jRWR * App.Globals.SampleCount / App.Globals.Range)
         If App.SignalBuffers.RepeatCount <= 0 Then App.SignalBuffers.RepeatCount = 0
         ' A count that reaches or exceeds the sample count drops to 1 rather than being capped
         ' near the top, so it always stays below SampleCount.
-        If App.SignalBuffers.RepeatCount >= App.EncoderState.SampleCount Then App.SignalBuffers.RepeatCount = 1
+        If App.SignalBuffers.RepeatCount >= App.Globals.SampleCount Then App.SignalBuffers.RepeatCount = 1
 
         ' The file number is kept in _bufferCount so later reads and the close use the same
         ' handle.
         _bufferCount = FreeFile()
-        FileOpen(_bufferCount, App.EncoderState.DataFilePath, OpenMode.Binary)
+        FileOpen(_bufferCount, App.Globals.DataFilePath, OpenMode.Binary)
 
     End Sub
 

@@ -80,7 +80,7 @@ Partial Public Class TopC
                 Earlier = _levelValues(1)   'save the first elevation
 
                 If CheckBox1.Checked Then
-                    For J = 2 To App.EncoderState.Int07
+                    For J = 2 To App.Globals.Int07
                         ' A value equal to the last kept elevation is set to 0, and from here on 0
                         ' means "no node". Earlier keeps the same value, so a whole run of repeats
                         ' is dropped: 10, 10, 10, 12 at indexes 1 to 4 keeps only indexes 1 and 4.
@@ -107,7 +107,7 @@ skip:
 
                 ' Without deduplication every index becomes a node.
                 If Not CheckBox1.Checked Then
-                    For J = 2 To App.EncoderState.Int07
+                    For J = 2 To App.Globals.Int07
                         Earlier = _levelValues(J)
                         ReDim Preserve _sampleOffsets(0 To NewVal)
                         _sampleOffsets(NewVal) = J
@@ -118,14 +118,14 @@ skip:
 
                 ' The last trace index always closes the node list.
                 ReDim Preserve _sampleOffsets(0 To NewVal)
-                _sampleOffsets(NewVal) = App.EncoderState.Int07
+                _sampleOffsets(NewVal) = App.Globals.Int07
 
                 ' "None" mode draws a straight-line fill in _dataSeries between consecutive nodes.
                 ' A node whose value is 0 first takes the previous node's value. Example: nodes 1
                 ' and 5 holding 100 and 108 give Da1 = 4, Dx1 = 2 and fill 100, 102, 104, 106,
                 ' 108.
                 If IntervalCombo.Text = _inputFileName Then  'none
-                    App.EncoderState.Short74 = 0
+                    App.Globals.Short74 = 0
                     PrBar.Value = 0
                     Cut1 = 0
                     Cut2 = 0
@@ -155,13 +155,13 @@ skip:
 
                 Nor = 0
                 NodCount = 0
-                PrBar.Maximum = App.EncoderState.Int07 '1st node makes the rest
+                PrBar.Maximum = App.Globals.Int07 '1st node makes the rest
                 PrBar.Minimum = 0
                 PrBar.Value = 0
 
                 ' Collects the non-zero elevations as index and value pairs for the interpolators;
                 ' Xa ends at the last such index.
-                For J = 0 To App.EncoderState.Int07 - 1
+                For J = 0 To App.Globals.Int07 - 1
                     If _levelValues(J) = 0 Then GoTo skip1
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
@@ -177,11 +177,11 @@ skip1:
 
                 ' Adds an end point at the last trace so interpolation reaches the full length;
                 ' its value is Lines.
-                If Xa < App.EncoderState.Int07 Then
+                If Xa < App.Globals.Int07 Then
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
-                    _spectrumValues(Nor) = App.EncoderState.Int07
-                    Xa = App.EncoderState.Int07
+                    _spectrumValues(Nor) = App.Globals.Int07
+                    Xa = App.Globals.Int07
                     _powerValues(Nor) = Lines
                     Nor = Nor + 1
 
@@ -201,7 +201,7 @@ skip1:
 
                 ' Short74 records the chosen mode: 0 for none, 1 for spline, 2 for interpolate.
                 If IntervalCombo.Text = _optionTwo Then ' Smart Spline
-                    App.EncoderState.Short74 = 1
+                    App.Globals.Short74 = 1
                     For I = 1 To Xa - 1
                         Valu = _signalProcessor.Spline_interpolate(True, dum, _spectrumValues, _powerValues, I)
                         _imagSamples(I) = Valu
@@ -222,7 +222,7 @@ skip1:
                 End If
 
                 If IntervalCombo.Text = _optionThree Then 'Smart
-                    App.EncoderState.Short74 = 2
+                    App.Globals.Short74 = 2
                     For I = 1 To Xa - 1
                         Valu = _signalProcessor.interpolate(dum, _spectrumValues, _powerValues, I)
                         _imagSamples(I) = Valu
@@ -243,7 +243,7 @@ skip1:
                 ' Copies the filled series over the whole range 0 to Int07 and rebuilds the height
                 ' range from it.
                 If IntervalCombo.Text = _inputFileName Then  'None
-                    For J = 0 To App.EncoderState.Int07
+                    For J = 0 To App.Globals.Int07
                         _levelValues(J) = _dataSeries(J)
                         If _levelValues(J) > _currentLevel Then
                             _currentLevel = _levelValues(J)
@@ -306,7 +306,7 @@ skip1:
 
             ' Starts a fresh, zeroed profile with one slot per trace index from 0 to Int07; the
             ' node arrays restart with one element.
-            ReDim _levelValues(0 To App.EncoderState.Int07)
+            ReDim _levelValues(0 To App.Globals.Int07)
             ReDim _spectrumValues(0 To 0)
             ReDim _powerValues(0 To 0)
             ReDim _sampleOffsets(0 To 0)
@@ -320,26 +320,26 @@ skip1:
             ff = FreeFile()
             ' Each trace record holds Long08 + 4 Singles of 4 bytes each, and that count must fit
             ' in a Short.
-            Bytes = App.EncoderState.Long08 + 4
+            Bytes = App.Globals.Long08 + 4
             ReDim Gdata(0 To Bytes)
-            FileOpen(ff, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+            FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
             _minAltitude = 1000000
             _currentLevel = 0
 
             PrBar.Minimum = 0
-            PrBar.Maximum = App.EncoderState.Int07
+            PrBar.Maximum = App.Globals.Int07
             PrBar.Value = 0
 
-            For J = 1 To App.EncoderState.Int07
+            For J = 1 To App.Globals.Int07
                 ' FileGet positions start at 1 and J starts at 1, so the first record in the file
                 ' is never read. Example: Long08 = 508 gives 512 Singles, or 2048 bytes per
                 ' record, and trace 1 starts at byte 2049.
-                K = ((J * (App.EncoderState.Long08 + 4) * 4) + 1)
+                K = ((J * (App.Globals.Long08 + 4) * 4) + 1)
                 ' Stops at the first record that would run past the end of the file; later entries
                 ' stay 0.
-                If K + 1 + ((App.EncoderState.Long08 + 4) * 4) > LOF(ff) Then Exit For
+                If K + 1 + ((App.Globals.Long08 + 4) * 4) > LOF(ff) Then Exit For
                 FileGet(ff, Gdata, K)
-                Res1 = App.EncoderState.Long08 + 2 'the elevation
+                Res1 = App.Globals.Long08 + 2 'the elevation
                 Valu = Gdata(Res1)
                 ' Trace J is stored at index J - 1.
                 _dataSeries(J - 1) = Valu
@@ -371,7 +371,7 @@ skip1:
                 Earlier = _levelValues(1)   'save the first elevation
 
 
-                For J = 2 To App.EncoderState.Int07
+                For J = 2 To App.Globals.Int07
                     ' Same rule as the surface path: repeats are zeroed, and 0 counts as a gap.
                     If _levelValues(J) = Earlier Then
                         Earlier = _levelValues(J)
@@ -392,9 +392,9 @@ skip2:
                 Next
 
                 ReDim Preserve _sampleOffsets(0 To K)
-                _sampleOffsets(K) = App.EncoderState.Int07 'last line
+                _sampleOffsets(K) = App.Globals.Int07 'last line
                 If IntervalCombo.Text = _inputFileName Then
-                    App.EncoderState.Short74 = 0
+                    App.Globals.Short74 = 0
                     PrBar.Value = 0
                     Cut1 = 0
                     Cut2 = 0
@@ -422,7 +422,7 @@ skip2:
                 PrBar.Value = 0
 
 
-                For J = 0 To App.EncoderState.Int07 - 1
+                For J = 0 To App.Globals.Int07 - 1
                     If _levelValues(J) = 0 Then GoTo skip3
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
@@ -434,11 +434,11 @@ skip2:
 skip3:
                     PrBar.Value = J
                 Next
-                If Xa < App.EncoderState.Int07 Then
+                If Xa < App.Globals.Int07 Then
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
-                    _spectrumValues(Nor) = App.EncoderState.Int07
-                    Xa = App.EncoderState.Int07
+                    _spectrumValues(Nor) = App.Globals.Int07
+                    Xa = App.Globals.Int07
                     _powerValues(Nor) = Lines
                     Nor = Nor + 1
                 End If
@@ -452,7 +452,7 @@ skip3:
                 ReDim _imagSamples(0 To Xa)
 
                 If IntervalCombo.Text = _optionTwo Then ' Smart Spline
-                    App.EncoderState.Short74 = 1
+                    App.Globals.Short74 = 1
 
                     For I = 1 To Xa - 1        'so no change at start point
 
@@ -478,7 +478,7 @@ skip3:
 
 
                 If IntervalCombo.Text = _optionThree Then 'Smart
-                    App.EncoderState.Short74 = 2
+                    App.Globals.Short74 = 2
 
                     For I = 1 To Xa - 1    'so no change at start point
                         Valu = _signalProcessor.interpolate(dum, _spectrumValues, _powerValues, I)
@@ -503,7 +503,7 @@ skip3:
                 ' The height range here stays the one taken from the raw readings, not from the
                 ' filled series.
                 If IntervalCombo.Text = _inputFileName Then  'None
-                    For J = 0 To App.EncoderState.Int07
+                    For J = 0 To App.Globals.Int07
                         _levelValues(J) = _dataSeries(J)
                     Next
                 End If

@@ -11,7 +11,7 @@ Partial Public Class TopC
     ''' closes with Cancel.
     ''' </summary>
     Private Sub OnMdiChildActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If (TypeOf EncoderState.Form03 Is MainForm) Then
             Dim m_mainForm As MainForm = DirectCast(EncoderState.Form03, MainForm)
             SignalBuffers.IsLooped = False
@@ -21,7 +21,7 @@ Partial Public Class TopC
             Button1.Enabled = True
             SignalBuffers.IsPaused = False
 
-            My.Forms.MainWindow.tbSurface.Checked = False
+            My.Forms.MDIParent1.tbSurface.Checked = False
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()

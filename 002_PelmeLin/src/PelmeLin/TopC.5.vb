@@ -6,7 +6,6 @@ Namespace PelmeLin
 Partial Public Class TopC
     Inherits System.Windows.Forms.Form
 
-    Private _minAltitude As Double
 
     Private Sub OnMdiChildActivate(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 

@@ -17,22 +17,22 @@ Partial Public Class TopC
         Dim SS As String = StringTable.DecodeString(29098)
         Dim SS2 As String = StringTable.DecodeString(69599)
 
-        OP.Filter = SS + StringTable.DecodeString(11732) + SS2
-        OP.FileName = ""
+        OpenDialog.Filter = SS + StringTable.DecodeString(11732) + SS2
+        OpenDialog.FileName = ""
         ' This is set before the dialog opens, so it stays True even when the user cancels.
         _isInitialized = True
-        If OP.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If OpenDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Button1.Enabled = False
             Dim i As Long
             Dim a As Char
 
             Dim a1 As ArrayList = New ArrayList
-            If OP.FileName = Nothing Then Exit Sub
+            If OpenDialog.FileName = Nothing Then Exit Sub
             ' Gives indexes 0 to EncoderState.Int07, so the largest usable index is Int07.
             ReDim _dataSeries(EncoderState.Int07)
 
             Dim file As System.IO.StreamReader
-            file = New StreamReader(OP.FileName)
+            file = New StreamReader(OpenDialog.FileName)
             Dim A2 As String = ""
             Dim Zeil As String
             ReDim _levelValues(EncoderState.Int07)
@@ -180,7 +180,7 @@ Partial Public Class TopC
         End If
     End Sub
 
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbSm.CheckedChanged
+    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles SmallModeRadio.CheckedChanged
 
     End Sub
 
@@ -303,10 +303,10 @@ Partial Public Class TopC
         EncoderState.Long08 = _sampleCount
         EncoderState.Text12 = _defaultFileName
         EncoderState.Short05 = 16
-        SF.Filter = StringTable.DecodeString(10841)
-        SF.FileName = TextBox2.Text
-        If SF.ShowDialog = Windows.Forms.DialogResult.OK Then
-            If SF.FileName <> "" Then
+        SaveDialog.Filter = StringTable.DecodeString(10841)
+        SaveDialog.FileName = TextBox2.Text
+        If SaveDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If SaveDialog.FileName <> "" Then
                 ExportRadarData()
                 ' A successful export returns here and skips the reset of the bar and buttons
                 ' below.

@@ -56,9 +56,9 @@ Partial Public Class TopC
         ' FreeFile is called after FF1 is open, so it returns a different number.
         FF2 = FreeFile()
 
-        FileOpen(FF2, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FF2, App.Globals.Text12, OpenMode.Binary)
 
-        DataStrLen = (App.EncoderState.Long08 + 4)
+        DataStrLen = (App.Globals.Long08 + 4)
 
         ReDim y(DataStrLen)
         TrHeadEnd = (App.BinaryDataLoader.ChannelMode + 20)
@@ -66,7 +66,7 @@ Partial Public Class TopC
 
         App.AppSettings3.IsReady = True
         ' IsReady is forced True just above, so byte 78 always gets 1.
-        If App.AppSettings3.IsReady Then App.EncoderState.ByteCode02 = 1 Else App.EncoderState.ByteCode02 = 0
+        If App.AppSettings3.IsReady Then App.Globals.ByteCode02 = 1 Else App.Globals.ByteCode02 = 0
 
         App.BinaryDataLoader.Tolerance = 0.1
 
@@ -78,30 +78,30 @@ Partial Public Class TopC
 
         ' CShort throws OverflowException if Long08 exceeds 32767. The same holds for Long07 and
         ' Factor11 below.
-        App.BinaryDataLoader.ChannelMode = CShort(App.EncoderState.Long08)
+        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.Long08)
         FilePut(FF1, App.BinaryDataLoader.ChannelMode, 30)
 
-        TV = CInt(App.EncoderState.Factor09)
+        TV = CInt(App.Globals.Factor09)
 
         FilePut(FF1, TV, 32)
 
-        App.BinaryDataLoader.FrameCount = CShort(App.EncoderState.Long07)
+        App.BinaryDataLoader.FrameCount = CShort(App.Globals.Long07)
         FilePut(FF1, App.BinaryDataLoader.FrameCount, 34)
 
-        App.BinaryDataLoader.GainLeft = App.EncoderState.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
         FilePut(FF1, App.BinaryDataLoader.GainLeft, 36)
 
         FilePut(FF1, App.BinaryDataLoader.GainRight, 40)
 
         FilePut(FF1, App.BinaryDataLoader.MinLevel, 44)
 
-        App.BinaryDataLoader.TimeOffset = App.EncoderState.Factor08
+        App.BinaryDataLoader.TimeOffset = App.Globals.Factor08
         FilePut(FF1, App.BinaryDataLoader.TimeOffset, 48)
 
 
         FilePut(FF1, App.BinaryDataLoader.MaxLevel, 52)
 
-        App.BinaryDataLoader.RecordType = CShort(App.EncoderState.Factor11)
+        App.BinaryDataLoader.RecordType = CShort(App.Globals.Factor11)
 
         FilePut(FF1, App.BinaryDataLoader.RecordType, 56)
 
@@ -126,16 +126,16 @@ Partial Public Class TopC
 
         FilePut(FF1, App.BinaryDataLoader.Stride, 69)
 
-        FilePut(FF1, App.EncoderState.Int10, 71)
+        FilePut(FF1, App.Globals.Int10, 71)
 
-        If App.EncoderState.ByteCode01 = 255 Then
+        If App.Globals.ByteCode01 = 255 Then
             App.BinaryDataLoader.WaveformName = 30
             FilePut(FF1, App.BinaryDataLoader.WaveformName, 76, False)
         Else
-            FilePut(FF1, App.EncoderState.ByteCode01, 76)
+            FilePut(FF1, App.Globals.ByteCode01, 76)
         End If
 
-        FilePut(FF1, App.EncoderState.ByteCode02, 78)
+        FilePut(FF1, App.Globals.ByteCode02, 78)
 
         ' SegyHeadText is always 250 spaces here, so this write always happens.
         If SegyHeadText <> "" Then
@@ -153,7 +153,7 @@ Partial Public Class TopC
         FF3 = FreeFile()
 
 
-        FileOpen(FF3, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FF3, App.Globals.Text12, OpenMode.Binary)
 
         Dim FF0 As Integer
         FF0 = FreeFile()
@@ -162,19 +162,19 @@ Partial Public Class TopC
         FileOpen(FF0, SEGYFName, OpenMode.Binary)
         ' ChannelMode now holds Long08, so z is resized from Long08. The earlier size came from
         ' the previous ChannelMode.
-        TrHeadEnd = (App.EncoderState.Long08 + 20)
+        TrHeadEnd = (App.Globals.Long08 + 20)
         ReDim z(TrHeadEnd)
 
         'scheck
-        App.SignalBuffers.SegmentStarts = New Int64(App.EncoderState.Int07) {}
+        App.SignalBuffers.SegmentStarts = New Int64(App.Globals.Int07) {}
 
-        PrBar.Maximum = App.EncoderState.Int07 + 1
+        PrBar.Maximum = App.Globals.Int07 + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
 
 
-        For k = 0 To App.EncoderState.Int07 - 1
+        For k = 0 To App.Globals.Int07 - 1
 
             Application.DoEvents()
             PrBar.Value = k
@@ -182,33 +182,33 @@ Partial Public Class TopC
             ' Each source record holds Long08 + 4 Singles of 4 bytes, and FileGet positions are
             ' 1-based. With Long08 = 512 a record is 2064 bytes, so trace 1 is read from byte
             ' 2065.
-            j = k * (App.EncoderState.Long08 + 4) * 4 + 1
+            j = k * (App.Globals.Long08 + 4) * 4 + 1
 
             ' Conversion stops at the first record this check rejects. No later trace is
             ' converted, and their SegmentStarts entries stay 0.
-            If (j + (App.EncoderState.Long08 + 4) * 4) > LOF(FF3) Then Exit For
+            If (j + (App.Globals.Long08 + 4) * 4) > LOF(FF3) Then Exit For
 
 
             FileGet(FF3, y, j)
 
-            If App.EncoderState.Int10 > 0 Then
+            If App.Globals.Int10 > 0 Then
 
                 ' A trace whose first sample equals +Factor06 is flagged 1, and one equal to
                 ' -Factor06 is flagged 2. All others stay 0.
-                If y(0) = App.EncoderState.Factor06 Then App.SignalBuffers.SegmentStarts(k) = 1
-                If y(0) = (App.EncoderState.Factor06 * -1) Then App.SignalBuffers.SegmentStarts(k) = 2
+                If y(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(k) = 1
+                If y(0) = (App.Globals.Factor06 * -1) Then App.SignalBuffers.SegmentStarts(k) = 2
 
             End If
 
             'endcheck
 
 
-            If App.EncoderState.Short05 = 32 Then
+            If App.Globals.Short05 = 32 Then
                 ' This maps ±Factor06 to ±32767. With Factor06 = 2, a sample of 1 becomes about
                 ' 16384.
-                Dim mu As Single = App.EncoderState.Factor06 / CInt((2 ^ 15) - 1)
+                Dim mu As Single = App.Globals.Factor06 / CInt((2 ^ 15) - 1)
 
-                For i = 0 To App.EncoderState.Long08 - 1
+                For i = 0 To App.Globals.Long08 - 1
 
                     sr = y(i) / mu
 
@@ -223,9 +223,9 @@ Partial Public Class TopC
             End If
 
 
-            If App.EncoderState.Short05 = 16 Then
+            If App.Globals.Short05 = 16 Then
 
-                For i = 0 To App.EncoderState.Long08 - 1
+                For i = 0 To App.Globals.Long08 - 1
 
                     sr = y(i)
 
@@ -238,9 +238,9 @@ Partial Public Class TopC
             End If
 
 
-            If App.EncoderState.Short05 = 8 Then
+            If App.Globals.Short05 = 8 Then
 
-                For i = 0 To App.EncoderState.Long08 - 1
+                For i = 0 To App.Globals.Long08 - 1
 
                     ' 127 maps to 32767, while -128 gives about -33025 and is clamped to -32767.
                     sr = y(i) * 32767 / 127
@@ -272,21 +272,21 @@ Partial Public Class TopC
 
         ' Int10 is tested as nonzero here, but flags are only set when Int10 > 0, so a negative
         ' value writes no markers.
-        If App.EncoderState.Int10 Then
+        If App.Globals.Int10 Then
 
-            For k = 0 To App.EncoderState.Int07 - 1
+            For k = 0 To App.Globals.Int07 - 1
                 TraceNo = k + 1
                 ' SegmentStarts has Int07 + 1 entries, so TraceNo up to Int07 stays in range.
                 If App.SignalBuffers.SegmentStarts(TraceNo) = 1 Then
                     ' This uses the same stride as the sample blocks. The marker goes 40 bytes
                     ' before the block, among the unused shorts ahead of it. For k = 0 that is
                     ' byte 1460, inside the header area.
-                    TrHeadStart = CInt(1500 + ((App.EncoderState.Long08 * 2) + 20 * 2) * k)
+                    TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
                     j = TrHeadStart - 40
                     FilePut(FF0, App.BinaryDataLoader.MarkerCodeA, j)
                 End If
                 If App.SignalBuffers.SegmentStarts(TraceNo) = 2 Then
-                    TrHeadStart = CInt(1500 + ((App.EncoderState.Long08 * 2) + 20 * 2) * k)
+                    TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
                     j = TrHeadStart - 40
                     FilePut(FF0, App.BinaryDataLoader.MarkerCodeB, j)
                 End If
@@ -297,41 +297,41 @@ Partial Public Class TopC
         End If
 
 
-        PrBar.Maximum = App.EncoderState.Int07 + 1
+        PrBar.Maximum = App.Globals.Int07 + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
 
         'scheck
-        For k = 0 To App.EncoderState.Int07 - 1
+        For k = 0 To App.Globals.Int07 - 1
             PrBar.Value = k
             Application.DoEvents()
-            j = k * (App.EncoderState.Long08 + 4) * 4 + 1
+            j = k * (App.Globals.Long08 + 4) * 4 + 1
 
-            If (j + (App.EncoderState.Long08 + 4) * 4) > LOF(FF3) Then Exit For
+            If (j + (App.Globals.Long08 + 4) * 4) > LOF(FF3) Then Exit For
 
             FileGet(FF3, y, j)
 
-            TrHeadStart = CInt(1500 + ((App.EncoderState.Long08 * 2) + 20 * 2) * k)
+            TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
 
             ' The three values after the samples in each record are written as Doubles at -38, -30
             ' and -22. They fill bytes -38 to -15 before the block start, just after the marker
             ' slot at -40.
             j = TrHeadStart - 38
 
-            ValIndex = App.EncoderState.Long08
+            ValIndex = App.Globals.Long08
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 
             j = TrHeadStart - 30
 
-            ValIndex = App.EncoderState.Long08 + 1
+            ValIndex = App.Globals.Long08 + 1
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 
             j = TrHeadStart - 22
 
-            ValIndex = App.EncoderState.Long08 + 2
+            ValIndex = App.Globals.Long08 + 2
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 
@@ -347,15 +347,15 @@ Partial Public Class TopC
         FileClose(FF3)
 
 
-        App.EncoderState.Text07 = SEGYFName
+        App.Globals.Text07 = SEGYFName
 
 
-        My.Forms.MainWindow.OpenfileNow()
-        App.EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        My.Forms.MDIParent1.OpenfileNow()
+        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
 
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
+        If TypeOf App.Globals.Form03 Is MainForm Then
             Dim p1 As MainForm
-            p1 = CType(App.EncoderState.Form03, MainForm)
+            p1 = CType(App.Globals.Form03, MainForm)
             ' Altitude labels and the gain and bias settings change only when a nonzero maximum
             ' was set.
             If _maxAltitude <> 0 Then
@@ -380,14 +380,14 @@ Partial Public Class TopC
     End Sub
 
 
-    Private Sub HandleResize(sender As Object, e As EventArgs) Handles cmbInt.SelectedIndexChanged
+    Private Sub HandleResize(sender As Object, e As EventArgs) Handles IntervalCombo.SelectedIndexChanged
 
 
 
     End Sub
 
     Private Sub OpenSettingsDialog(sender As Object, e As EventArgs) Handles PictureBox1.Click
-        Dim R As DialogResult = My.Forms.SettingsDialog.ShowDialog()
+        Dim R As DialogResult = My.Forms.TopFormat.ShowDialog()
 
     End Sub
 

@@ -106,7 +106,7 @@ Partial Public Class UserGoogle
         ' Positions are read only when Form03 is a MainForm.
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim mainFrm As MainForm = CType(EncoderState.Form03, MainForm)
-            My.Forms.MainWindow.DonTDraw()
+            My.Forms.MDIParent1.DonTDraw()
             Dim lineCount As Long = TextSettings.TextMarginTop - TextSettings.TextMarginLeft - 1
             ' These arrays are indexed by trace number, so TextMarginTop must not exceed Int07.
             RuntimeOptions.Xs = New Double(EncoderState.Int07) {}
@@ -155,7 +155,7 @@ Partial Public Class UserGoogle
             FileClose(fileNumber)
             outputFile = AppSettings2.OverrideText
         End If
-        My.Forms.MainWindow.txtM.Focus()
+        My.Forms.MDIParent1.txtM.Focus()
     End Sub
 End Class
 End Namespace

@@ -259,7 +259,7 @@ TXTD5:
     ''' Form03 is reassigned here, so later code sees the window that was active at close.
     ''' </summary>
     Private Sub HandleFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf EncoderState.Form03 Is MainForm Then
             With CType(EncoderState.Form03, MainForm)
                 AppSettings2.IsEnabled = False

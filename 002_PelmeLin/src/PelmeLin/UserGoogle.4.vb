@@ -21,18 +21,18 @@ Partial Public Class UserGoogle
 
         Dim fname, extension As String
         Dim Fstr As String = Nothing
-        fname = My.Computer.FileSystem.GetName(App.EncoderState.Text23)
+        fname = My.Computer.FileSystem.GetName(App.Globals.Text23)
         extension = IO.Path.GetExtension(fname)
-        fileName.Text = My.Computer.FileSystem.GetName(App.EncoderState.Text23)
+        fileName.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
         Dim MyDoc As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         TargetDirectory.Text = MyDoc & App.StringTable.DecodeString(49071)
 
         ' Only a MainForm child supplies the labels and mode below. With any other child or none,
         ' those fields keep their previous values.
-        App.EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            Dim crntChild As MainForm = App.EncoderState.Form03
-            App.EncoderState.Text12 = crntChild.lblTempF.Text
+        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim crntChild As MainForm = App.Globals.Form03
+            App.Globals.Text12 = crntChild.lblTempF.Text
             _floatSetting = crntChild.lblSoftR.Text
             ' The label text is compared to a number through implicit conversion. Text that is not
             ' numeric throws. A value other than 0 or 1 leaves _shortSetting and the control
@@ -74,12 +74,12 @@ Partial Public Class UserGoogle
             App.StatusMessages.PreviousMessage = Trim(App.StatusMessages.Value2)
             ' Short12 values outside 0 to 3 leave LastMessage unchanged.
             If _shortSetting = 1 Then
-                If App.EncoderState.Short12 = 0 Or App.EncoderState.Short12 = 1 Then
+                If App.Globals.Short12 = 0 Or App.Globals.Short12 = 1 Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(15339)
                     App.StatusMessages.Show2()
                     App.StatusMessages.LastMessage = App.StatusMessages.Value2
                 End If
-                If App.EncoderState.Short12 = 2 Or App.EncoderState.Short12 = 3 Then
+                If App.Globals.Short12 = 2 Or App.Globals.Short12 = 3 Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(15354)
                     App.StatusMessages.Show2()
                     App.StatusMessages.LastMessage = App.StatusMessages.Value2
@@ -129,7 +129,7 @@ Partial Public Class UserGoogle
         ProgressIndicator.Minimum = 0
         ' Value is set after Maximum, so Int07 must be at least 0 or the assignment of 0 falls
         ' outside the range.
-        ProgressIndicator.Maximum = App.EncoderState.Int07
+        ProgressIndicator.Maximum = App.Globals.Int07
         ProgressIndicator.Value = 0
 
 

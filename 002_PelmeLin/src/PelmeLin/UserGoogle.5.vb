@@ -36,9 +36,9 @@ Partial Public Class UserGoogle
             ' The raw components are stored separately: green in TimeoutSeconds, blue in MaxItems
             ' and red in RetryCount.
             TimeoutSeconds = CD.Color.G
-            MaxItems = CD.Color.B
+            AppSettings2.MaxItems = CD.Color.B
             RetryCount = CD.Color.R
-            TitleText = StringTable.DecodeString(73523) & aux3 & aux2 & aux1
+            AppSettings2.TitleText = StringTable.DecodeString(73523) & aux3 & aux2 & aux1
             ' Rebuilt from R, G and B only, so the button shows the colour fully opaque.
             btnColor.BackColor = Color.FromArgb(CD.Color.R, CD.Color.G, CD.Color.B)
         End If
@@ -50,49 +50,49 @@ Partial Public Class UserGoogle
     ''' </summary>
     Private Sub OnDc2TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtD2.TextChanged
         If CorrectionBox2.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnDc3TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CorrectionBox3.TextChanged
         If CorrectionBox3.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnDc4TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CorrectionBox4.TextChanged
         If CorrectionBox4.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnDc5TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CorrectionBox5.TextChanged
         If CorrectionBox5.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnL2TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtL2.TextChanged
         If txtL2.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnL3TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtL3.TextChanged
         If txtL3.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnL4TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtL4.TextChanged
         If txtL4.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
     Private Sub OnL5TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtL5.TextChanged
         If txtL5.Text <> "" Then
-            IsLocked = True
+            AppSettings2.IsLocked = True
             CheckBox2.Checked = True
         End If
     End Sub
@@ -149,11 +149,11 @@ Partial Public Class UserGoogle
         ' Every check sets IsDirty before LoadSignalFile runs. Unchecking clears only IsDirty and
         ' does not undo the load.
         If CheckBox3.Checked = True Then
-            IsDirty = True
+            AppSettings2.IsDirty = True
             LoadSignalFile()
         End If
         If CheckBox3.Checked = False Then
-            IsDirty = False
+            AppSettings2.IsDirty = False
         End If
     End Sub
 
@@ -161,11 +161,11 @@ Partial Public Class UserGoogle
         ' txtTrash can be edited only while CheckBox5 is checked, and IsActive follows the same
         ' state.
         If CheckBox5.Checked = True Then
-            IsActive = True
+            AppSettings2.IsActive = True
             txtTrash.Enabled = True
         End If
         If CheckBox5.Checked = False Then
-            IsActive = False
+            AppSettings2.IsActive = False
             txtTrash.Enabled = False
         End If
     End Sub

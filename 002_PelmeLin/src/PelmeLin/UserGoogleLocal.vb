@@ -18,41 +18,41 @@ Partial Public Class UserGoogle
 
 
         fnum = FreeFile()
-        FileOpen(fnum, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fnum, App.Globals.Text12, OpenMode.Binary)
 
-        ReDim App.AppSettings2.Weights(App.EncoderState.Int07)
-        ReDim App.AppSettings2.Prices(App.EncoderState.Int07)
-        ReDim App.AppSettings2.Ratios(App.EncoderState.Int07)
-        ReDim App.AppSettings2.Thresholds(App.EncoderState.Int07)
+        ReDim App.AppSettings2.Weights(App.Globals.Int07)
+        ReDim App.AppSettings2.Prices(App.Globals.Int07)
+        ReDim App.AppSettings2.Ratios(App.Globals.Int07)
+        ReDim App.AppSettings2.Thresholds(App.Globals.Int07)
 
-        ProgressIndicator.Minimum = App.EncoderState.Int07
+        ProgressIndicator.Minimum = App.Globals.Int07
         ProgressIndicator.Minimum = 0
         ProgressIndicator.Value = 0
         ProgressIndicator.Visible = True
 
         ' Each trace record holds Long08 + 4 single-precision values, and this sum must fit in a
         ' Short.
-        LonPdd = App.EncoderState.Long08 + 4
+        LonPdd = App.Globals.Long08 + 4
 
         ReDim VBuf(LonPdd)
 
         Dim i, kk As Long, Valor As Double
         Dim AvgCount As Integer = 4
-        For i = 0 To App.EncoderState.Int07 - 1
+        For i = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
 
             ' FileGet offsets are 1-based and each value is 4 bytes. With Long08 = 512, a record
             ' is 2064 bytes, so trace 2 starts at byte 4129.
-            addr = (i * (App.EncoderState.Long08 + 4) * 4) + 1
+            addr = (i * (App.Globals.Long08 + 4) * 4) + 1
             ProgressIndicator.Value = i
             ' Reading stops at the first record that would run past the end of the file, and later
             ' traces keep their zero entries.
-            If addr + ((App.EncoderState.Long08 + 4) * 4) > LOF(fnum) Then
+            If addr + ((App.Globals.Long08 + 4) * 4) > LOF(fnum) Then
                 Exit For
             End If
             FileGet(fnum, VBuf, addr)
 
-            GL_Indx = App.EncoderState.Long08
+            GL_Indx = App.Globals.Long08
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Weights(i) = Valor
             ' kk, Vp1 and Vp2 keep the last trace with a positive first column, which is used
@@ -62,7 +62,7 @@ Partial Public Class UserGoogle
                 Vp2 = App.AppSettings2.Prices(i)
                 kk = i
             End If
-            GL_Indx = App.EncoderState.Long08 + 1
+            GL_Indx = App.Globals.Long08 + 1
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Prices(i) = Valor
             If Valor > 0 Then
@@ -70,7 +70,7 @@ Partial Public Class UserGoogle
                 Vp3 = i
             End If
 
-            GL_Indx = App.EncoderState.Long08 + 2
+            GL_Indx = App.Globals.Long08 + 2
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Thresholds(i) = Valor
             App.AppSettings2.Ratios(i) = Valor
@@ -82,7 +82,7 @@ Partial Public Class UserGoogle
 
         If App.AppSettings2.IsDirty Then
 
-            ProgressIndicator.Minimum = App.EncoderState.Int07
+            ProgressIndicator.Minimum = App.Globals.Int07
             ProgressIndicator.Minimum = 0
             ProgressIndicator.Value = 0
 
@@ -98,7 +98,7 @@ Partial Public Class UserGoogle
             VLp = App.AppSettings2.Prices(1)
 
             Dim ii As Long
-            For ii = 2 To App.EncoderState.Int07 - 1
+            For ii = 2 To App.Globals.Int07 - 1
                 ProgressIndicator.Value = ii
 
                 If App.AppSettings2.Weights(ii) = Valp Then
@@ -120,12 +120,12 @@ Partial Public Class UserGoogle
             Dim LastIdx As Long
             ReDim Time(0), LON(0), LAt(0)
 
-            ProgressIndicator.Maximum = App.EncoderState.Int07
+            ProgressIndicator.Maximum = App.Globals.Int07
             ProgressIndicator.Minimum = 0
             ProgressIndicator.Value = 0
 
             Dim jj As Integer
-            For ii = 0 To App.EncoderState.Int07 - 1
+            For ii = 0 To App.Globals.Int07 - 1
                 ProgressIndicator.Value = ii
                 ' Zero entries, both cleared repeats and traces recorded as zero, are left out.
                 ' Time keeps the trace index of each remaining fix.

@@ -16,7 +16,7 @@ Public Class ViewNew
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim mdiActive = TryCast(EncoderState.Form03, MainForm)
             Dim sample_S As Long
@@ -155,7 +155,7 @@ stps:
 
         SMPLANGA()
 
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         Dim CInfo As System.Globalization.CultureInfo = New Globalization.CultureInfo("en-GB")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = CInfo
         If TypeOf EncoderState.Form03 Is MainForm Then

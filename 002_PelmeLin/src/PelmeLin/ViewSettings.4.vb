@@ -45,7 +45,7 @@ Partial Public Class ViewSettings
         j = 0
         On Error Resume Next
         Dim intFile As Integer = FreeFile()
-        FileOpen(intFile, App.EncoderState.Text57, OpenMode.Binary)
+        FileOpen(intFile, App.Globals.Text57, OpenMode.Binary)
 
         ' Palette entries are 4 bytes each, starting at file position 25 (1-based); the first
         ' three bytes go to red, green and blue, so entry k's red byte is at 25 + 4k.

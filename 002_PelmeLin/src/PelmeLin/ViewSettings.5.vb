@@ -132,63 +132,63 @@ Partial Public Class ViewSettings
                 ' The language index and file name are built from the Text44 prefix. Unmatched
                 ' text keeps the current language.
                 If cmbLang.Text = _scanFolder Then
-                    StatusMessages.Language = 0
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49701)
+                    StatusMessages.LanguageIndex = 0
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
                 End If
 
                 If cmbLang.Text = _macroFile Then
-                    StatusMessages.Language = 1
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49744)
+                    StatusMessages.LanguageIndex = 1
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
                 End If
 
                 If cmbLang.Text = _layerFile Then
-                    StatusMessages.Language = 2
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49787)
+                    StatusMessages.LanguageIndex = 2
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
                 End If
 
                 If cmbLang.Text = _imageFile Then
-                    StatusMessages.Language = 3
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49830)
+                    StatusMessages.LanguageIndex = 3
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
                 End If
 
                 If cmbLang.Text = _lastSavedPath Then
-                    StatusMessages.Language = 4
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49871)
+                    StatusMessages.LanguageIndex = 4
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
                 End If
 
                 If cmbLang.Text = _pdfFile Then
-                    StatusMessages.Language = 5
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49914)
+                    StatusMessages.LanguageIndex = 5
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
                 End If
 
                 If cmbLang.Text = _colorSchemeName Then
-                    StatusMessages.Language = 6
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(49957)
+                    StatusMessages.LanguageIndex = 6
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
                 End If
 
                 If cmbLang.Text = _colorName Then
-                    StatusMessages.Language = 7
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(50000)
+                    StatusMessages.LanguageIndex = 7
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
                 End If
 
                 If cmbLang.Text = _languageName Then
-                    StatusMessages.Language = 8
-                    StatusMessages.LanguageFileName = EncoderState.Text44 & StringTable.DecodeString(50043)
+                    StatusMessages.LanguageIndex = 8
+                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
                 End If
 
                 ' _fileName holds the language file last loaded, so the reload and relabelling run
                 ' only when the choice has changed.
-                If StatusMessages.LanguageFileName = _fileName Then
+                If StatusMessages.LanguageFile = _fileName Then
                 Else
                     StatusMessages.LoadLanguage()
-                    My.Forms.MainWindow.ChangeLanguage()
-                    My.Forms.MainWindow.Update()
+                    My.Forms.MDIParent1.ChangeLanguage()
+                    My.Forms.MDIParent1.Update()
                     StatusMessages.MessageText = StringTable.DecodeString(35310)
                     StatusMessages.PrepareMessage()
                     StrFind = StatusMessages.DisplayText.Replace(StringTable.DecodeString(15333), "")
                     Me.Text = StrFind
 
-                    EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+                    EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
                     StatusMessages.MessageText = StringTable.DecodeString(76164)
                     StatusMessages.PrepareMessage()
                     MainTabs.TabPages(0).Text = StatusMessages.DisplayText
@@ -200,9 +200,9 @@ Partial Public Class ViewSettings
                     StatusMessages.PrepareMessage()
                     MainTabs.TabPages(2).Text = StatusMessages.DisplayText
                     RefreshTaggedControls()
-                    _fileName = StatusMessages.LanguageFileName
+                    _fileName = StatusMessages.LanguageFile
                 End If
-                EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+                EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
 
                 ' Everything below needs a MainForm as the active MDI child. Otherwise only the
                 ' options stored above take effect.
@@ -402,19 +402,19 @@ Partial Public Class ViewSettings
                     ' Short11 and Short09 encode the layout: wiggle is 1/any, B+A scans is 0/1,
                     ' B-scan only is 0/0. The trace-only view leaves both unchanged.
                     If btnView4.Checked = True Then
-                        My.Forms.MainWindow.ShowTraceViewOnly()
+                        My.Forms.MDIParent1.ShowTraceViewOnly()
                     End If
                     If btnView3.Checked = True Then
                         EncoderState.Short11 = 1
                         MainForm1.Save_Wiggle_Settings()
-                        My.Forms.MainWindow.ShowWiggle()
+                        My.Forms.MDIParent1.ShowWiggle()
 
                     End If
                     If btnView1.Checked = True Then
 
                         EncoderState.Short11 = 0
                         EncoderState.Short09 = 1
-                        My.Forms.MainWindow.ShowB_AScans()
+                        My.Forms.MDIParent1.ShowB_AScans()
                     End If
                     MainForm1.UppdateLocalSettings()
 
@@ -425,7 +425,7 @@ Partial Public Class ViewSettings
 
                         EncoderState.Short11 = 0
                         EncoderState.Short09 = 0
-                        My.Forms.MainWindow.ShowOnlyBscan()
+                        My.Forms.MDIParent1.ShowOnlyBscan()
                     End If
 
                     ' The waterfall and A-scan are refreshed only in the combined B+A layout.
@@ -434,7 +434,7 @@ Partial Public Class ViewSettings
                         MainForm1.picWattefall.Refresh()
                         MainForm1.UppdateAscan()
                     End If
-                    If _fileName = StatusMessages.LanguageFileName Then
+                    If _fileName = StatusMessages.LanguageFile Then
                     Else
                         MainForm1.ChangeLanguage()
                     End If

@@ -14,7 +14,7 @@ Partial Public Class ViewSettings
 
     Private Sub OnSaveAndCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ApplySettings()
-        My.Forms.MainWindow.SaveToINI()
+        My.Forms.MDIParent1.SaveToINI()
         Me.Close()
 
     End Sub
@@ -25,7 +25,7 @@ Partial Public Class ViewSettings
     ''' Short11 = 0 redraws the A-scan only when Short09 = 1.
     ''' </summary>
     Private Sub RefreshActiveMainForm()
-        Form03 = My.Forms.MainWindow.ActiveMdiChild
+        Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf (Form03) Is MainForm Then
             Dim MF As MainForm = CType(Form03, MainForm)
             If Short11 = 0 And Short09 = 1 Then
@@ -343,7 +343,7 @@ eeww:
 
     End Sub
 
-    Private Sub PickMarkerColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btMC.Click
+    Private Sub PickMarkerColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkerColorButton.Click
         If ColorSelector.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The R, G and B channels are kept in PlotWidth, PlotHeight and GridCount, and
             ' AxisColor is rebuilt from them.
@@ -375,11 +375,11 @@ eeww:
         End If
     End Sub
 
-    Private Sub OnBackgroundEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbSCa.CheckedChanged
+    Private Sub OnBackgroundEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.CheckedChanged
 
     End Sub
 
-    Private Sub OnMarkerEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbSCa.DragLeave
+    Private Sub OnMarkerEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.DragLeave
 
     End Sub
 
@@ -408,7 +408,7 @@ eeww:
     End Sub
 
     Private Sub MarkMainFormDirty(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Form03 = My.Forms.MainWindow.ActiveMdiChild
+        Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf (Form03) Is MainForm Then
             Dim MF As MainForm = CType(Form03, MainForm)
 
@@ -437,7 +437,7 @@ eeww:
 
     End Sub
 
-    Private Sub OnPageFourthEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chSGr.CheckedChanged
+    Private Sub OnPageFourthEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowGridCheck.CheckedChanged
 
     End Sub
 

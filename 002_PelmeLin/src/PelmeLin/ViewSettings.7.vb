@@ -178,7 +178,7 @@ Partial Public Class ViewSettings
             EncoderState.ByteCode03 = _headerFlags
             EncoderState.Long15 = _exportPosition
 
-            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
             ' TypeOf is False for Nothing or any other child type; in that case no view is
             ' refreshed, but the flag is still cleared.
             If TypeOf EncoderState.Form03 Is MainForm Then
@@ -232,7 +232,7 @@ Partial Public Class ViewSettings
                 If StatusMessages.LanguageFile <> _fileName Then
                     StatusMessages.LanguageFile = _fileName
                     StatusMessages.LanguageIndex = _cropTop
-                    My.Forms.MainWindow.ChangeLanguage()
+                    My.Forms.MDIParent1.ChangeLanguage()
                     activeChild.ChangeLanguage()
                 End If
                 ' Runs on every apply, even after the wiggle branch has already called ChangeView.

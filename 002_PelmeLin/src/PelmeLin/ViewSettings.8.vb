@@ -206,15 +206,15 @@ Partial Public Class ViewSettings
         Next cntrl
 
     End Sub
-    Private Sub OnUnusedHandlerOne(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rbSMaR.CheckedChanged
+    Private Sub OnUnusedHandlerOne(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ShowMarkerRangeCheck.CheckedChanged
 
     End Sub
-    Private Sub OnUnusedHandlerTwo(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbMC.SelectedIndexChanged
+    Private Sub OnUnusedHandlerTwo(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MarkerComboBox.SelectedIndexChanged
     End Sub
     Private Sub OnUnusedHandlerThree(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles pbMarker_color.Click
 
     End Sub
-    Private Sub OnUnusedHandlerFour(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cbCNN.CheckedChanged
+    Private Sub OnUnusedHandlerFour(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ConnectNearestCheck.CheckedChanged
 
     End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class ViewSettings
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtImagePath.Text = FolderBrowserDialog1.SelectedPath()
-            App.EncoderState.Text62 = txtImagePath.Text
+            App.Globals.Text62 = txtImagePath.Text
         End If
     End Sub
     ''' <summary>
@@ -239,7 +239,7 @@ Partial Public Class ViewSettings
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtPDFPath.Text = FolderBrowserDialog1.SelectedPath()
-            App.EncoderState.Text56 = txtPDFPath.Text
+            App.Globals.Text56 = txtPDFPath.Text
         End If
     End Sub
     ''' <summary>
@@ -249,7 +249,7 @@ Partial Public Class ViewSettings
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtLayerPath.Text = FolderBrowserDialog1.SelectedPath()
-            App.EncoderState.Text02 = txtLayerPath.Text
+            App.Globals.Text02 = txtLayerPath.Text
         End If
     End Sub
     ''' <summary>
@@ -270,7 +270,7 @@ Partial Public Class ViewSettings
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtGEarth.Text = FolderBrowserDialog1.SelectedPath()
-            App.EncoderState.Text61 = txtGEarth.Text
+            App.Globals.Text61 = txtGEarth.Text
         End If
     End Sub
 

@@ -10,7 +10,7 @@ Partial Public Class CustomReport
     End Sub
 
 
-    Private Sub OnPlaceholderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles chXY.CheckedChanged
+    Private Sub OnPlaceholderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles XYCheck.CheckedChanged
 
 
     End Sub
@@ -36,11 +36,11 @@ Partial Public Class CustomReport
         End If
 
         ' The all-traces and step branches below overwrite this value.
-        Global.App.EncoderState.Long23 = CLng(CSng(TextBox2.Text))
+        Global.App.Globals.Long23 = CLng(CSng(TextBox2.Text))
 
         If rbGall.Checked = True Then
 
-            Global.App.EncoderState.Long23 = 1
+            Global.App.Globals.Long23 = 1
             ' Fix truncates toward zero, so "12.9" becomes 12 and "-3.7" becomes -3.
             Global.App.TextSettings.TextMarginLeft = CLng(Fix(Val(txtF.Text)))
             Global.App.TextSettings.TextMarginTop = CLng(Fix(Val(txtTo.Text)))
@@ -51,12 +51,12 @@ Partial Public Class CustomReport
             If rbGDist.Checked Then
                 ' Distance mode turns a distance into a step count using Factor09 from the scan
                 ' header. For example, 2 * 50 gives 100.
-                Global.App.EncoderState.Long23 = Val(TextBox2.Text) * Global.App.EncoderState.Factor09
+                Global.App.Globals.Long23 = Val(TextBox2.Text) * Global.App.Globals.Factor09
 
                 Global.App.TextSettings.TextMarginLeft = CLng(Fix(Val(txtF.Text)))
                 Global.App.TextSettings.TextMarginTop = CLng(Fix(Val(txtTo.Text)))
             Else
-                Global.App.EncoderState.Long23 = Val(TextBox2.Text)
+                Global.App.Globals.Long23 = Val(TextBox2.Text)
 
                 Global.App.TextSettings.TextMarginLeft = CLng(Fix(Val(txtF.Text)))
                 Global.App.TextSettings.TextMarginTop = CLng(Fix(Val(txtTo.Text)))
@@ -82,12 +82,12 @@ Partial Public Class CustomReport
 
         ' Short78 is 0 in thickness mode and 1 otherwise.
         If rbThik.Checked = True Then
-            Global.App.EncoderState.Short78 = 0
+            Global.App.Globals.Short78 = 0
         Else
-            Global.App.EncoderState.Short78 = 1
+            Global.App.Globals.Short78 = 1
         End If
 
-        Global.App.EncoderState.Flag37 = False
+        Global.App.Globals.Flag37 = False
 
         If CmmCheckBox.Checked = True Then
 
@@ -96,17 +96,17 @@ Partial Public Class CustomReport
             If txtMaxC.Text = "" Then
                 txtMaxC.Text = 0.5
             End If
-            Global.App.EncoderState.Factor29 = txtMaxC.Text
+            Global.App.Globals.Factor29 = txtMaxC.Text
 
             If txtMinC.Text = "" Then txtMinC.Text = 0.1
-            Global.App.EncoderState.Factor30 = txtMinC.Text
+            Global.App.Globals.Factor30 = txtMinC.Text
 
             ' Short94 records whether the value limits apply.
-            Global.App.EncoderState.Short94 = 1
+            Global.App.Globals.Short94 = 1
 
         Else
 
-            Global.App.EncoderState.Short94 = 0
+            Global.App.Globals.Short94 = 0
 
         End If
 
@@ -124,13 +124,13 @@ Partial Public Class CustomReport
 
             If FolderBrowserDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
-                Global.App.EncoderState.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
+                Global.App.Globals.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
 
             End If
 
         Else
 
-            Global.App.EncoderState.Flag49 = True
+            Global.App.Globals.Flag49 = True
 
             Global.App.AppSettings2.Separator = txtGoogDesc.Text
 
@@ -162,7 +162,7 @@ Partial Public Class CustomReport
         If FolderBrowserDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
             ' Text02 is built the same way as in RunReport, so keep the two in step.
-            Global.App.EncoderState.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
+            Global.App.Globals.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
 
         End If
     End Sub
@@ -366,15 +366,15 @@ Module ReportDataLoader
 
         Else
 
-            My.Forms.MainWindow.PrBar.Minimum = 0
-            My.Forms.MainWindow.PrBar.Maximum = (EncoderState.Int07 + 1)
-            My.Forms.MainWindow.PrBar.Value = 1
-            My.Forms.MainWindow.PrBar.Visible = True
+            My.Forms.MDIParent1.PrBar.Minimum = 0
+            My.Forms.MDIParent1.PrBar.Maximum = (EncoderState.Int07 + 1)
+            My.Forms.MDIParent1.PrBar.Value = 1
+            My.Forms.MDIParent1.PrBar.Visible = True
 
             StatusMessages.StatusText = StringTable.DecodeString(16123)
             StatusMessages.Show2()
 
-            My.Forms.MainWindow.SpAm.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
 
             BinFileStreamDist = File.OpenWrite(EncoderState.Text12)
 
@@ -391,13 +391,13 @@ Module ReportDataLoader
                     BinFileStreamDist.Dispose()
 
                     EncoderState.Flag19 = False
-                    My.Forms.MainWindow.PrBar.Visible = False
-                    My.Forms.MainWindow.Cursor = System.Windows.Forms.Cursors.Default
+                    My.Forms.MDIParent1.PrBar.Visible = False
+                    My.Forms.MDIParent1.Cursor = System.Windows.Forms.Cursors.Default
                     Exit For
                 End If
 
 
-                My.Forms.MainWindow.PrBar.Value = ii + 1
+                My.Forms.MDIParent1.PrBar.Value = ii + 1
 
                 ' FileGet positions are 1-based, so trace ii starts at byte 2 * Long08 * ii + 1.
                 ' For example, with Long08 = 512 and ii = 2 it starts at 2049.
@@ -425,7 +425,7 @@ Module ReportDataLoader
             Next
 
             EncoderState.Flag19 = True
-            My.Forms.MainWindow.PrBar.Visible = False
+            My.Forms.MDIParent1.PrBar.Visible = False
 
             FileClose(handle)
             BinFileStreamDist.Close()

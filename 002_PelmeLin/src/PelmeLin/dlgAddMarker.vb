@@ -20,7 +20,7 @@ Public Class dlgAddMarker
             PlotSettings.ElapsedTicks = Val(txtTrace.Text)
             ' Stored negated, so a Factor06 of 2.5 gives a ZoomFactor of -2.5.
             PlotSettings.ZoomFactor = EncoderState.Factor06 * (-1.0F)
-            My.Forms.MarkerManager.AddMarker()
+            My.Forms.MarkersTools.AddMarker()
             StatusMessages.StatusText = "begin add new marker ..."
             StatusMessages.Show2()
             info.Text = StatusMessages.Value2

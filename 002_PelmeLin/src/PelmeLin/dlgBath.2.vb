@@ -57,11 +57,11 @@ Partial Public Class dlgBath
                 If File.Exists(VarStr1) Then
                     VarEntLag += 1
                     ReDim Preserve ArrayGuardaLargosLineas(VarEntLag)
-                    ArrayGuardaLargosLineas(VarEntLag) = App.EncoderState.Short04
+                    ArrayGuardaLargosLineas(VarEntLag) = App.Globals.Short04
 
-                    App.EncoderState.Text22 = VarStr1
+                    App.Globals.Text22 = VarStr1
                     pbFunction.Value += 1
-                    App.EncoderState.Text23 = VarStr1
+                    App.Globals.Text23 = VarStr1
                     App.BinaryDataLoader.LoadSampleFile()
                     ' lstFiles is read at the same index as lstFilePathReal, so the two lists must
                     ' match in order and lstFiles must be at least as long. Exit For ends only
@@ -143,9 +143,9 @@ Partial Public Class dlgBath
             For i = 0 To lstFilePathReal.Items.Count - 1
                 VarStr1 = lstFilePathReal.Items(i)
                 If File.Exists(VarStr1) Then
-                    App.EncoderState.Text22 = VarStr1
+                    App.Globals.Text22 = VarStr1
                     pbFunction.Value = pbFunction.Value + 1
-                    App.EncoderState.Text23 = VarStr1
+                    App.Globals.Text23 = VarStr1
                     App.BinaryDataLoader.LoadSampleFile()
                 End If
 
@@ -240,13 +240,13 @@ Partial Public Class dlgBath
 
                 ' lstTempP is indexed like lstFiles, so it needs at least as many items. A missing
                 ' temp file is skipped and gets no output.
-                App.EncoderState.Text12 = lstTempP.Items(i)
-                If Not File.Exists(App.EncoderState.Text12) Then
+                App.Globals.Text12 = lstTempP.Items(i)
+                If Not File.Exists(App.Globals.Text12) Then
                     Continue For
                 End If
 
                 lblFileN.Text = lstFiles.Items(i)
-                Label1.Text = App.EncoderState.Text12
+                Label1.Text = App.Globals.Text12
                 ' DoEvents lets a Cancel click run here, so HasMarkers is checked right after it.
                 Application.DoEvents()
                 If App.AppState.HasMarkers Then
@@ -282,7 +282,7 @@ Partial Public Class dlgBath
                         End If
                         ' The bar is reused for the progress of each step, so the file progress
                         ' set above is lost.
-                        pbFunction.Maximum = App.EncoderState.Int07
+                        pbFunction.Maximum = App.Globals.Int07
                         pbFunction.Minimum = 0
                         pbFunction.Value = 0
                         If _currentLine.IndexOf(App.StringTable.DecodeString(15330)) = 0 Then
@@ -336,7 +336,7 @@ Partial Public Class dlgBath
             Next
 
             '********************************************
-            My.Forms.MainWindow.SaveToINI()
+            My.Forms.MDIParent1.SaveToINI()
             '********************************************
             App.StatusMessages.StatusText = App.StringTable.DecodeString(16868)
             App.StatusMessages.Show2()

@@ -258,7 +258,7 @@ err_lstMacro_SelectedIndexChanged:
                     ' Only in run mode is the step executed. In list mode it is just listed.
                     If _listMode = False Then
                         FunctionLabel.Text = App.StatusMessages.PreviousMessage
-                        My.Forms.DcModule.MDCmakro()
+                        My.Forms.dlgSubDC.RunAsMacro()
                     End If
                 End If
                 If LCase(myCharString) = App.StringTable.DecodeString(17632) Then
@@ -278,7 +278,7 @@ err_lstMacro_SelectedIndexChanged:
                     End If
                     If _listMode = False Then
                         FunctionLabel.Text = App.StatusMessages.PreviousMessage
-                        My.Forms.ExitController.EE()
+                        My.Forms.Envelope.HideAndProcess()
                     End If
                 End If
 
@@ -332,7 +332,7 @@ err_lstMacro_SelectedIndexChanged:
         ' was stored last.
         If _listMode = False Then
             FunctionLabel.Text = App.StatusMessages.LastMessage
-            My.Forms.BackgroundMacros.MBackG()
+            My.Forms.dlgBkGr.MBackG()
         End If
 
     End Sub

@@ -82,7 +82,7 @@ Partial Public Class dlgBath
             App.StatusMessages.Show2()
             App.StatusMessages.PreviousMessage = App.StatusMessages.Value2
             FunctionLabel.Text = App.StatusMessages.PreviousMessage
-            My.Forms.Reporter.ResR()
+            My.Forms.Resampling.ResR()
         End If
     End Sub
     ''' <summary>
@@ -137,7 +137,7 @@ Partial Public Class dlgBath
             App.StatusMessages.Show2()
             App.StatusMessages.PreviousMessage = App.StatusMessages.Value2
             FunctionLabel.Text = App.StatusMessages.PreviousMessage
-            My.Forms.MacroModule.FMacro()
+            My.Forms.dlgFilters.FMacro()
         End If
     End Sub
 

@@ -102,7 +102,7 @@ Partial Public Class dlgBath
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             Me.FunctionLabel.Text = StatusMessages.PreviousMessage
-            My.Forms.GainModule.MGain()
+            My.Forms.dlgGain.MGain()
         End If
     End Sub
 
@@ -136,7 +136,7 @@ Partial Public Class dlgBath
             ' The text that starts the list entry is shown as the label here.
             StatusMessages.LastMessage = StatusMessages.Value2
             Me.FunctionLabel.Text = StatusMessages.LastMessage
-            My.Forms.DewowModule.MDewow()
+            My.Forms.dlgSMean.MDewow()
         End If
     End Sub
 
@@ -167,7 +167,7 @@ Partial Public Class dlgBath
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             Me.FunctionLabel.Text = StatusMessages.PreviousMessage
-            My.Forms.StackModule.MStack()
+            My.Forms.dlgStack.MStack()
         End If
     End Sub
 

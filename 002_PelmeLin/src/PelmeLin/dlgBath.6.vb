@@ -23,13 +23,13 @@ Partial Public Class dlgBath
 		' For example, "1,20,3,10,20,30,0" needs at least seven fields. Fields 0 and 3 to 6 must
 		' fit a Byte (0 to 255), and fields 1 and 2 must fit a Short.
 		sLine = sParameters.Split(","c)
-		RunFlags.Pass_Prg = CByte(sLine(0))
-		RunFlags.Pass_N_Quadra = CShort(sLine(1))
-		RunFlags.Pass_N_Prg = CShort(sLine(2))
-		RunFlags.Pass_Coord_Car_X_Asse_H = CByte(sLine(3))
-		RunFlags.Pass_Coord_Car_Y_Asse_H = CByte(sLine(4))
-		RunFlags.Pass_Coord_Car_Z_Asse_H = CByte(sLine(5))
-		RunFlags.Pass_Coord_Car_Quad = CByte(sLine(6))
+		RunFlags.bAmplLocalMinMax = CByte(sLine(0))
+		RunFlags.AmplMinLocalMinMax = CShort(sLine(1))
+		RunFlags.AmplMaxLocalMinMax = CShort(sLine(2))
+		RunFlags.TraceNumber = CByte(sLine(3))
+		RunFlags.TraceLength = CByte(sLine(4))
+		RunFlags.RangeLocalMinMax = CByte(sLine(5))
+		RunFlags.iChopLocalMinMax = CByte(sLine(6))
 		' The values are stored in RunFlags in both modes, before the list or run branch.
 		If _listMode = True Then
 			' Each text is read from Value2 right after its own Show2 call, before the next key is
@@ -50,29 +50,29 @@ Partial Public Class dlgBath
 			StatusMessages.Amount = StatusMessages.Value2
 			' Only the Quad values 0, 1 and 2 add a coordinate line. Any other value leaves just
 			' the heading.
-			If RunFlags.Pass_Coord_Car_Quad = 0 Then
+			If RunFlags.iChopLocalMinMax = 0 Then
 				StatusMessages.StatusText = StringTable.DecodeString(18254)
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
-				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.Pass_Coord_Car_X_Asse_H _
-					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.Pass_Coord_Car_Y_Asse_H _
-					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.Pass_Coord_Car_Z_Asse_H)
+				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.TraceNumber _
+					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.TraceLength _
+					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.RangeLocalMinMax)
 			End If
-			If RunFlags.Pass_Coord_Car_Quad = 1 Then
+			If RunFlags.iChopLocalMinMax = 1 Then
 				StatusMessages.StatusText = StringTable.DecodeString(18276)
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
-				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.Pass_Coord_Car_X_Asse_H _
-					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.Pass_Coord_Car_Y_Asse_H _
-					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.Pass_Coord_Car_Z_Asse_H)
+				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.TraceNumber _
+					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.TraceLength _
+					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.RangeLocalMinMax)
 			End If
-			If RunFlags.Pass_Coord_Car_Quad = 2 Then
+			If RunFlags.iChopLocalMinMax = 2 Then
 				StatusMessages.StatusText = StringTable.DecodeString(18291)
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
-				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.Pass_Coord_Car_X_Asse_H _
-					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.Pass_Coord_Car_Y_Asse_H _
-					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.Pass_Coord_Car_Z_Asse_H)
+				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & StatusMessages.LastMessage & RunFlags.TraceNumber _
+					 & StringTable.DecodeString(17908) & StatusMessages.Code & RunFlags.TraceLength _
+					 & StringTable.DecodeString(18269) & StatusMessages.Amount & RunFlags.RangeLocalMinMax)
 			End If
 		End If
 		If _listMode = False Then
@@ -80,7 +80,7 @@ Partial Public Class dlgBath
 			StatusMessages.Show2()
 			StatusMessages.SelectedFolderDescription = StatusMessages.Value2
 			FunctionLabel.Text = StatusMessages.SelectedFolderDescription
-			My.Forms.[Loop].MLoP()
+			My.Forms.LocalPeaks.LoadSettings()
 		End If
 	End Sub
 
@@ -99,9 +99,9 @@ Partial Public Class dlgBath
 		sLine = sParameters.Split(","c)
 		' CSng parses with the current culture. For example, "1.5,2,10" sets kspeed to 1.5, Axes_H
 		' to 2 and Incr_H to 10.
-		RunFlags.Pass_Task_kspeed = CSng(sLine(0))
-		RunFlags.Pass_Axes_H = CShort(sLine(1))
-		RunFlags.Pass_Incr_H = CShort(sLine(2))
+		RunFlags.MigrationExpect = CSng(sLine(0))
+		RunFlags.MigrationAperture = CShort(sLine(1))
+		RunFlags.MigrationGain = CShort(sLine(2))
 		If _listMode = True Then
 			StatusMessages.StatusText = StringTable.DecodeString(18306)
 			StatusMessages.Show2()
@@ -109,14 +109,14 @@ Partial Public Class dlgBath
 			StatusMessages.StatusText = StringTable.DecodeString(13554)
 			StatusMessages.Show2()
 			StatusMessages.LastMessage = StatusMessages.Value2
-			lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(18321) & StatusMessages.LastMessage & StringTable.DecodeString(17901) & RunFlags.Pass_Task_kspeed)
+			lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(18321) & StatusMessages.LastMessage & StringTable.DecodeString(17901) & RunFlags.MigrationExpect)
 		End If
 		If _listMode = False Then
 			StatusMessages.StatusText = StringTable.DecodeString(18306)
 			StatusMessages.Show2()
 			StatusMessages.PreviousMessage = StatusMessages.Value2
 			FunctionLabel.Text = StatusMessages.PreviousMessage
-			My.Forms.Macro.MMM()
+			My.Forms.Migration.ResetAndRun()
 		End If
 	End Sub
 
@@ -150,21 +150,21 @@ Partial Public Class dlgBath
 			End If
 			If _listMode = False Then
 				FunctionLabel.Text = sStaticText
-				My.Forms.StatModule.MAstat()
+				My.Forms.dlgSurface.MAstat()
 			End If
 		End If
 		If CDbl(sLine(0)) = 1 Then
 			' The second field is read only in mode 1, so a static step may carry a single field.
-			RunFlags.Pass_PageHom = CSng(sLine(1))
+			RunFlags.dWideScan = CSng(sLine(1))
 			If _listMode = True Then
 				StatusMessages.StatusText = StringTable.DecodeString(18358)
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
-				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & sDynamicText & StringTable.DecodeString(18373) & RunFlags.Pass_PageHom & StringTable.DecodeString(18157))
+				lstMacro2.Items.Add(StatusMessages.PreviousMessage & StringTable.DecodeString(17908) & sDynamicText & StringTable.DecodeString(18373) & RunFlags.dWideScan & StringTable.DecodeString(18157))
 			End If
 			If _listMode = False Then
 				FunctionLabel.Text = sDynamicText
-				My.Forms.Sender.MSm()
+				My.Forms.dlgSurfMan.RefreshSample()
 			End If
 		End If
 	End Sub

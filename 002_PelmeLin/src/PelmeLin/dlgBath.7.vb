@@ -44,7 +44,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.MacroModule.FMacro()
+				My.Forms.dlgFilters.FMacro()
 			End If
 
 			If k = 2 Then
@@ -52,7 +52,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.BackgroundMacros.MBackG()
+				My.Forms.dlgBkGr.MBackG()
 			End If
 
 			If k = 3 Then
@@ -60,7 +60,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.GainModule.MGain()
+				My.Forms.dlgGain.MGain()
 			End If
 
 			If k = 4 Then
@@ -68,7 +68,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.DewowModule.MDewow()
+				My.Forms.dlgSMean.MDewow()
 			End If
 
 			If k = 5 Then
@@ -76,7 +76,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.DcModule.MDC()
+				My.Forms.dlgSubDC.RunAsMacro()
 			End If
 
 			If k = 6 Then
@@ -84,7 +84,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.StatModule.MAstat()
+				My.Forms.dlgSurface.MAstat()
 				' CInt throws OverflowException if Long08 is outside the Integer range.
 				_counters(_currentIndex) = CInt(EncoderState.Long08)
 			End If
@@ -94,7 +94,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.Sender.MSm()
+				My.Forms.dlgSurfMan.RefreshSample()
 				_counters(_currentIndex) = CInt(EncoderState.Long08)
 			End If
 
@@ -103,7 +103,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.StackModule.MStack()
+				My.Forms.dlgStack.MStack()
 				_maximums(_currentIndex) = EncoderState.Int07
 			End If
 
@@ -112,7 +112,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.[Loop].MLoP()
+				My.Forms.LocalPeaks.LoadSettings()
 			End If
 
 			If k = 9 Then
@@ -120,7 +120,7 @@ Partial Public Class dlgBath
 				StatusMessages.Show2()
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
-				My.Forms.Macro.MMM()
+				My.Forms.Migration.ResetAndRun()
 			End If
 
 			Label1.Text = EncoderState.Text12

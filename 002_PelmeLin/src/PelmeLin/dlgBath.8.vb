@@ -125,8 +125,8 @@ Partial Public Class dlgBath
       For i = 0 To EncoderState.Long08 - 1
         SignalBuffers.InputSamples(i) = srcffdata(i)
       Next i
-      FFTResult = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, srcValue_q, DbmonRefImp, Index)
-      EoFFTNative.ComputeBins(FFTResult, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+      FFTResult = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, srcValue_q, DbmonRefImp, Index)
+      EoFFTNative.EoFFT(FFTResult, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
       For i = 1 To SignalBuffers.WindowType / 2
         ' The two arrays are combined bin by bin as 2·sqrt(a² + b²). For example, a = 3 and b = 4
         ' give 10.
@@ -210,7 +210,7 @@ Partial Public Class dlgBath
     ' With SampleRate = 10 and OverlapCount = 256, this gives 10 × 1,280,000 / 255 ≈ 50,196.
     SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)
 
-    y = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, Index1)
+    y = EoFFTNative.Initialize(2, SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, Index1)
     EoFFTNative.EoFFTClose(y)
     EoFFTNative.EoFFTClose(FFTResult)
     Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -226,7 +226,7 @@ Partial Public Class dlgBath
     If File.Exists(SignalBuffers.SourceFileName) Then
       Kill(SignalBuffers.SourceFileName)
     End If
-    GC.WaitForPendingFinalizers()
+    Global.System.GC.WaitForPendingFinalizers()
   End Sub
 #End Region
 #End Region

@@ -22,17 +22,17 @@ Partial Public Class dlgBath
         Dim LLL As Long = 1
         Dim SFN As Integer = FreeFile() 'output file
         FileOpen(SFN, App.AppState.LastMessage, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        App.EncoderState.Text12 = Label1.Text
-        App.EncoderState.ByteCode01 = 0
+        App.Globals.Text12 = Label1.Text
+        App.Globals.ByteCode01 = 0
         Dim ff As Integer = FreeFile()
-        FileOpen(ff, App.EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
-        Dim TraceLen As Short = CShort(App.EncoderState.Long08 + 4)
+        Dim TraceLen As Short = CShort(App.Globals.Long08 + 4)
         ReDim traces(TraceLen)
         Fmax = App.BinaryDataLoader.ChannelMode + 20
         ReDim mm(Fmax)
 
-        If App.AppSettings3.IsReady Then App.EncoderState.ByteCode02 = 1 Else App.EncoderState.ByteCode02 = 0
+        If App.AppSettings3.IsReady Then App.Globals.ByteCode02 = 1 Else App.Globals.ByteCode02 = 0
         ' CByte raises an error outside 0..255, which jumps to the error message below.
         App.BinaryDataLoader.DisplayMode = CByte(App.SampleFileConverter.TraceCount)
         App.BinaryDataLoader.Stride = 10
@@ -43,25 +43,25 @@ Partial Public Class dlgBath
         FilePut(SFN, App.BinaryDataLoader.Signature, 1, False)
         FilePut(SFN, App.BinaryDataLoader.Tolerance, 1 + 4)
         FilePut(SFN, App.BinaryDataLoader.DataTitle, 9, False)
-        App.BinaryDataLoader.ChannelMode = CShort(App.EncoderState.Long08)
+        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.Long08)
         FilePut(SFN, App.BinaryDataLoader.ChannelMode, 29 + 1)
 
-        Dim XC As Integer = CInt(App.EncoderState.Factor09)
+        Dim XC As Integer = CInt(App.Globals.Factor09)
         FilePut(SFN, XC, 31 + 1)
-        App.BinaryDataLoader.FrameCount = CShort(App.EncoderState.Long07)
+        App.BinaryDataLoader.FrameCount = CShort(App.Globals.Long07)
         FilePut(SFN, App.BinaryDataLoader.FrameCount, 33 + 1)
-        App.BinaryDataLoader.GainLeft = App.EncoderState.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
         FilePut(SFN, App.BinaryDataLoader.GainLeft, 35 + 1)
         FilePut(SFN, App.BinaryDataLoader.GainRight, 39 + 1)
         FilePut(SFN, App.BinaryDataLoader.MinLevel, 43 + 1)
-        App.BinaryDataLoader.TimeOffset = App.EncoderState.Factor08
+        App.BinaryDataLoader.TimeOffset = App.Globals.Factor08
         FilePut(SFN, App.BinaryDataLoader.TimeOffset, 47 + 1)
         FilePut(SFN, App.BinaryDataLoader.MaxLevel, 51 + 1)
 
         ' RecordType is clamped to 1..32000 so CShort cannot overflow.
-        If App.EncoderState.Factor11 < 1 Then App.EncoderState.Factor11 = 1
-        If App.EncoderState.Factor11 > 32000 Then App.EncoderState.Factor11 = 32000
-        App.BinaryDataLoader.RecordType = CShort(App.EncoderState.Factor11)
+        If App.Globals.Factor11 < 1 Then App.Globals.Factor11 = 1
+        If App.Globals.Factor11 > 32000 Then App.Globals.Factor11 = 32000
+        App.BinaryDataLoader.RecordType = CShort(App.Globals.Factor11)
         FilePut(SFN, App.BinaryDataLoader.RecordType, 55 + 1)
         If App.SampleFileConverter.TraceCount > 0 Then
             FilePut(SFN, App.SampleFileConverter.TraceCount, 57 + 1)
@@ -69,9 +69,9 @@ Partial Public Class dlgBath
             FilePut(SFN, App.BinaryDataLoader.DriftRate, 63 + 1)
         End If
         FilePut(SFN, App.BinaryDataLoader.Stride, 68 + 1)
-        FilePut(SFN, App.EncoderState.Int10, 70 + 1)
-        FilePut(SFN, App.EncoderState.ByteCode01, 75 + 1)
-        FilePut(SFN, App.EncoderState.ByteCode02, 77 + 1)
+        FilePut(SFN, App.Globals.Int10, 70 + 1)
+        FilePut(SFN, App.Globals.ByteCode01, 75 + 1)
+        FilePut(SFN, App.Globals.ByteCode02, 77 + 1)
 
         ' hold is 250 spaces, so bytes 101 to 350 are always padded.
         If hold <> "" Then FilePut(SFN, hold, 100 + 1)
@@ -82,13 +82,13 @@ Partial Public Class dlgBath
         FileOpen(GFN, App.AppState.LastMessage, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         ' Fmax and mm are sized again from Long08 because the header pass sized them from the
         ' earlier ChannelMode.
-        Fmax = CInt(App.EncoderState.Long08 + 20)
+        Fmax = CInt(App.Globals.Long08 + 20)
         ReDim mm(Fmax)
 
-        ReDim App.SignalBuffers.SegmentStarts(App.EncoderState.Int07)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
 
         ' The maximum is Int07+1 while i reaches at most Int07-1, so Value stays in range.
-        pbFunction.Maximum = App.EncoderState.Int07 + 1
+        pbFunction.Maximum = App.Globals.Int07 + 1
         pbFunction.Minimum = 0
         pbFunction.Value = 0
         App.StatusMessages.StatusText = App.StringTable.DecodeString(18462)
@@ -96,28 +96,28 @@ Partial Public Class dlgBath
         App.StatusMessages.PreviousMessage = App.StatusMessages.Value2
 
         FunctionLabel.Text = App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(3768) & App.AppState.LastMessage
-        For i = 0 To App.EncoderState.Int07 - 1
+        For i = 0 To App.Globals.Int07 - 1
             ' Lets the progress bar and label repaint during the long loop.
             Application.DoEvents()
             pbFunction.Value = i
             ' Each source trace is Long08+4 Singles of 4 bytes, and FN is 1-based. For example,
             ' Long08=512 gives 2064 bytes per record, so trace 2 starts at byte 4129.
-            FN = i * (App.EncoderState.Long08 + 4) * 4 + 1
+            FN = i * (App.Globals.Long08 + 4) * 4 + 1
             ' Leaves the loop instead of reading a record that runs past the end of the source
             ' file.
-            If (FN + ((App.EncoderState.Long08 + 4) * 4)) > LOF(ff) Then Exit For
+            If (FN + ((App.Globals.Long08 + 4) * 4)) > LOF(ff) Then Exit For
             FileGet(ff, traces, FN)
-            If App.EncoderState.Int10 > 0 Then
+            If App.Globals.Int10 > 0 Then
                 ' A trace whose first value equals +Factor06 is flagged 1, and one equal to
                 ' -Factor06 is flagged 2; all other traces keep 0.
-                If traces(0) = App.EncoderState.Factor06 Then App.SignalBuffers.SegmentStarts(i) = 1
-                If traces(0) = App.EncoderState.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(i) = 2
+                If traces(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(i) = 1
+                If traces(0) = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(i) = 2
             End If
-            If App.EncoderState.Short05 = 32 Then
+            If App.Globals.Short05 = 32 Then
                 ' Factor06 maps to full scale 32767. For example, with Factor06=1.0 a sample of
                 ' 0.5 becomes 16384 after rounding to Long.
-                Dim v As Single = App.EncoderState.Factor06 / 32767
-                For j = 0 To App.EncoderState.Long08 - 1
+                Dim v As Single = App.Globals.Factor06 / 32767
+                For j = 0 To App.Globals.Long08 - 1
                     h = traces(j) / v
                     ' The clamp is symmetric, so -32768 is never written.
                     If h > 32767 Then h = 32767
@@ -125,8 +125,8 @@ Partial Public Class dlgBath
                     mm(j) = h
                 Next
             End If
-            If App.EncoderState.Short05 = 16 Then
-                For j = 0 To App.EncoderState.Long08 - 1
+            If App.Globals.Short05 = 16 Then
+                For j = 0 To App.Globals.Long08 - 1
                     h = traces(j)
                     If h > 32767 Then h = 32767
                     If h < -32767 Then h = -32767
@@ -134,8 +134,8 @@ Partial Public Class dlgBath
                 Next
             End If
 
-            If App.EncoderState.Short05 = 8 Then
-                For j = 0 To App.EncoderState.Long08 - 1
+            If App.Globals.Short05 = 8 Then
+                For j = 0 To App.Globals.Long08 - 1
                     ' 8-bit samples are stretched so 127 becomes 32767. For example, -64 becomes
                     ' -16512.
                     h = traces(j) * 32767 / 127
@@ -152,20 +152,20 @@ Partial Public Class dlgBath
         Next i
 
         Dim MV As Short = -32767, mp As Integer = 1500, jt As Long
-        If App.EncoderState.Int10 Then ' add the moving markers
-            For i = 0 To App.EncoderState.Int07 - 1
+        If App.Globals.Int10 Then ' add the moving markers
+            For i = 0 To App.Globals.Int07 - 1
                 jt = i + 1
                 ' The flag of trace i+1 is written relative to trace i's position. SegmentStarts
                 ' has upper bound Int07, so index i+1 stays in range.
                 If App.SignalBuffers.SegmentStarts(jt) = 1 Then
                     ' This uses the same stride as the record layout, Long08*2+40 = Fmax*2. The
                     ' 2-byte code goes 40 bytes before mp, which is 1460 for i=0.
-                    mp = 1500 + (App.EncoderState.Long08 * 2 + 40) * i
+                    mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
                     FN = mp - 40
                     FilePut(GFN, App.BinaryDataLoader.MarkerCodeA, FN)
                 End If
                 If App.SignalBuffers.SegmentStarts(jt) = 2 Then
-                    mp = 1500 + (App.EncoderState.Long08 * 2 + 40) * i
+                    mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
                     FN = mp - 40
                     FilePut(GFN, App.BinaryDataLoader.MarkerCodeB, FN)
                 End If
@@ -174,24 +174,24 @@ Partial Public Class dlgBath
 
         'save gain
         If App.AppSettings3.IsReady Then
-            Dim ss As Long = App.EncoderState.Int07 - 1
+            Dim ss As Long = App.Globals.Int07 - 1
             Dim gg As Double
             Dim u As Integer
 
             For i = 0 To ss
                 Application.DoEvents()
-                FN = i * (App.EncoderState.Long08 + 4) * 4 + 1
-                If (FN + ((App.EncoderState.Long08 + 4) * 4)) > LOF(ff) Then Exit For
+                FN = i * (App.Globals.Long08 + 4) * 4 + 1
+                If (FN + ((App.Globals.Long08 + 4) * 4)) > LOF(ff) Then Exit For
                 FileGet(ff, traces, FN)
                 ' Three 8-byte Doubles sit at mp-38, mp-30 and mp-22, filling bytes mp-38 to mp-15
                 ' just after the 2-byte marker slot.
-                mp = 1500 + (App.EncoderState.Long08 * 2 + 40) * i
+                mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
                 FN = mp - 38
-                u = App.EncoderState.Long08 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.Long08 : gg = traces(u) : FilePut(GFN, gg, FN)
                 FN = mp - 30
-                u = App.EncoderState.Long08 + 1 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.Long08 + 1 : gg = traces(u) : FilePut(GFN, gg, FN)
                 FN = mp - 22
-                u = App.EncoderState.Long08 + 2 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.Long08 + 2 : gg = traces(u) : FilePut(GFN, gg, FN)
             Next
         End If
 

@@ -35,7 +35,7 @@ Partial Public Class dlgBath
     Private _channelH As Short
     Private _channelI As Short
     Private _listMode As Boolean = True
-    Private _fftEngine As MathLibX.FastFourierTransform = New MathLibX.FastFourierTransform()
+    Private _fftEngine As MathLibX.FFTX = New MathLibX.FFTX()
     Private _realPart() As Double
     Private _imagPart() As Double
     Private _spectrum() As Double

@@ -107,7 +107,7 @@ Public Class dlgBkGr
         For i = 1 To SignalBuffers.SampleCount
             System.Windows.Forms.Application.DoEvents()
             If (RunFlags.IsInteractive = True) Then
-                My.Forms.ProgressHost.pbFunction.Value = i   'Заполнение строки состояния
+                My.Forms.dlgOpenMacro.pbFunction.Value = i   'Заполнение строки состояния
                 If (RunFlags.CancelRequested = True) Then
                     FileClose(ix)
                     RunFlags.Aborted = True
@@ -115,7 +115,7 @@ Public Class dlgBkGr
                 End If
             End If
             If (RunFlags.IsCancelled = True) Then
-                My.Forms.ScanViewHost.pbFunction.Value = i
+                My.Forms.dlgBath.pbFunction.Value = i
             End If
             If ((RunFlags.IsInteractive = False) And (RunFlags.IsCancelled = False)) Then
                 If (FirstCalc = True) Then
@@ -148,7 +148,7 @@ Public Class dlgBkGr
         For i = 1 To EncoderState.Int07 - 1
             System.Windows.Forms.Application.DoEvents()
             If (RunFlags.IsInteractive = True) Then
-                My.Forms.ProgressHost.pbFunction.Value = i   'Заполнение строки состояния
+                My.Forms.dlgOpenMacro.pbFunction.Value = i   'Заполнение строки состояния
                 If (RunFlags.CancelRequested = True) Then
                     BkrFile.Close()
                     FileClose(ix)
@@ -158,7 +158,7 @@ Public Class dlgBkGr
                 End If
             End If
             If (RunFlags.IsCancelled = True) Then
-                My.Forms.ScanViewHost.pbFunction.Value = i
+                My.Forms.dlgBath.pbFunction.Value = i
             End If
             ' Button1 sets FirstCalc. DoEvents lets that click in, so the run stops at the next
             ' trace, the temp file is deleted and SSS2 redraws the unchanged view.
@@ -301,7 +301,7 @@ SSS:    ReDim vResult(0)
         End If
         If RunFlags.IsCancelled = True Then
             EncoderState.Text12 = SignalBuffers.FileTitle
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         If RunFlags.IsCancelled = False Then
             If TypeOf EncoderState.Form03 Is MainForm Then
@@ -586,8 +586,8 @@ SSS2:
 
                     End If
 
-                    ' Only user input is recorded as a macro line.
-                    If (RunFlags.UssrInput = True) Then                'Есть ввод пользователя
+                    ' Only a run while a macro is being recorded adds a macro line.
+                    If (RunFlags.Macro_Params = True) Then
                         RunFlags.Macro_Count = SignalBuffers.SampleCount         'Глобальная перемнная,число рядом стоящих трасс
 
                         RunFlags.txt_LeftTrace = CShort(xnew)
@@ -599,12 +599,12 @@ SSS2:
                         End If
 
                         ' For partial mode, N = 5 and bounds 127 to 255, the line is
-                        ' "BK1,5,127,255,0".
-                        My.Forms.MainWindow.lstMacro.Items.Add("BK" & CStr(RunFlags.txt_PartialMode) & "," & _
+                        ' "whiletrue)1,5,127,255,0);" after the quote.
+                        My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "whiletrue)" & CStr(RunFlags.txt_PartialMode) & "," & _
                                             CStr(RunFlags.Macro_Count) & "," & _
                                             CStr(RunFlags.txt_LeftTrace) & "," & _
                                             CStr(RunFlags.txt_RightTrace) & "," & _
-                                            "0")
+                                            "0);")
                     End If
 
                     Calcul()

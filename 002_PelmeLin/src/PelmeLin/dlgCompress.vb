@@ -807,7 +807,7 @@ ToSkip:
 
                 EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.Long08 + 4))
 
-                My.Forms.MainForm.SpAm.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
 
             End With
         End If
@@ -851,7 +851,7 @@ ReadLoop:
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
 
-                My.Forms.MainForm.SpAm.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
             End With
 
         End If

@@ -443,6 +443,7 @@ Partial Public Class dlgCreatePalette
 
 
         FileOpen(chanl, PaletteCodec.LoadedFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        PaletteCodec.OutputFileNumber = chanl
 
         For jj = 0 To 15
 

@@ -60,69 +60,69 @@ Partial Public Class dlgCreatePalette
     End Sub
 
     ''' <summary>
-    ''' Each of pal1 to pal16 shows a hand cursor while the pointer is over it.
+    ''' Each of PaletteSwatch1 to PaletteSwatch16 shows a hand cursor while the pointer is over it.
     ''' </summary>
-    Private Sub OnMouseEnterHandCursor01(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal1.MouseMove
+    Private Sub OnMouseEnterHandCursor01(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch1.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor02(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal2.MouseMove
+    Private Sub OnMouseEnterHandCursor02(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch2.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor03(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal3.MouseMove
+    Private Sub OnMouseEnterHandCursor03(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch3.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor04(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal5.MouseMove
+    Private Sub OnMouseEnterHandCursor04(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch5.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor05(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal4.MouseMove
+    Private Sub OnMouseEnterHandCursor05(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch4.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor06(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal6.MouseMove
+    Private Sub OnMouseEnterHandCursor06(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch6.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor07(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal7.MouseMove
+    Private Sub OnMouseEnterHandCursor07(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch7.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor08(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal8.MouseMove
+    Private Sub OnMouseEnterHandCursor08(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch8.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor09(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal9.MouseMove
+    Private Sub OnMouseEnterHandCursor09(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch9.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor10(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal10.MouseMove
+    Private Sub OnMouseEnterHandCursor10(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch10.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor11(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal11.MouseMove
+    Private Sub OnMouseEnterHandCursor11(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch11.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor12(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal12.MouseMove
+    Private Sub OnMouseEnterHandCursor12(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch12.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor13(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal13.MouseMove
+    Private Sub OnMouseEnterHandCursor13(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch13.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor14(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal14.MouseMove
+    Private Sub OnMouseEnterHandCursor14(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch14.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor15(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal15.MouseMove
+    Private Sub OnMouseEnterHandCursor15(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch15.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor16(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pal16.MouseMove
+    Private Sub OnMouseEnterHandCursor16(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch16.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
@@ -151,7 +151,7 @@ Partial Public Class dlgCreatePalette
         PaletteCodec.WriteChannelsToFile()
         ' The label shows the numeric transform code, for example "Трансформировать =3" for "Тон",
         ' not the transform name.
-        My.Forms.BmpPaletteDrawer.Ls.Text = "Трансформировать =" & CInt(EncoderState.Short31)
+        My.Forms.dlgPalette.StatusLabel.Text = "Трансформировать =" & CInt(EncoderState.Short31)
         DialogResult = DialogResult.OK
         Close()
     End Sub
@@ -176,7 +176,7 @@ Partial Public Class dlgCreatePalette
         ' are redrawn.
         EncoderState.Text25 = PaletteCodec.OutputFilePath
         EncoderState.Text36 = PaletteCodec.OutputFilePath
-        My.Forms.BmpPaletteDrawer.GorBMPNew()
+        My.Forms.dlgPalette.GorBMPNew()
         RefreshParentForms()
     End Sub
 
@@ -204,7 +204,7 @@ Partial Public Class dlgCreatePalette
         FileCopy(PaletteCodec.LoadedFilePath, EncoderState.Text34)
         ' Text36 is set before GorBMPNew so the drawer works from the saved copy.
         EncoderState.Text36 = EncoderState.Text34
-        My.Forms.BmpPaletteDrawer.GorBMPNew()
+        My.Forms.dlgPalette.GorBMPNew()
         ' After the redraw, Text25 becomes TempFileName plus the slot name, for example
         ' TempFileName + Text28 for slot 3, and RefreshParentForms shows that text in lblPalette.
         If EncoderState.Short30 = 1 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text26

@@ -47,35 +47,35 @@ Partial Public Class dlgCreatePalette
         ' value.
         If EncoderState.Short30 = 1 Then
             EncoderState.Text18 = EncoderState.Text26
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_1()
+            My.Forms.dlgPalette.DrawBMP_Paletter_1()
         End If
         If EncoderState.Short30 = 2 Then
             EncoderState.Text18 = EncoderState.Text27
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_2()
+            My.Forms.dlgPalette.DrawBMP_Paletter_2()
         End If
         If EncoderState.Short30 = 3 Then
             EncoderState.Text18 = EncoderState.Text28
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_3()
+            My.Forms.dlgPalette.DrawBMP_Paletter_3()
         End If
         If EncoderState.Short30 = 4 Then
             EncoderState.Text18 = EncoderState.Text29
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_4()
+            My.Forms.dlgPalette.DrawBMP_Paletter_4()
         End If
         If EncoderState.Short30 = 5 Then
             EncoderState.Text18 = EncoderState.Text30
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_5()
+            My.Forms.dlgPalette.DrawBMP_Paletter_5()
         End If
         If EncoderState.Short30 = 6 Then
             EncoderState.Text18 = EncoderState.Text31
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_6()
+            My.Forms.dlgPalette.DrawBMP_Paletter_6()
         End If
         If EncoderState.Short30 = 7 Then
             EncoderState.Text18 = EncoderState.Text32
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_7()
+            My.Forms.dlgPalette.DrawBMP_Paletter_7()
         End If
         If EncoderState.Short30 = 8 Then
             EncoderState.Text18 = EncoderState.Text33
-            My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_8()
+            My.Forms.dlgPalette.DrawBMP_Paletter_8()
         End If
 
 
@@ -408,7 +408,7 @@ Partial Public Class dlgCreatePalette
 
         EncoderState.Text34 = ""
         EncoderState.Text35 = ""
-        My.Forms.dlgPaletteEditor.ShowDialog()
+        My.Forms.dlgCreatePalette.ShowDialog()
 
     End Sub
 

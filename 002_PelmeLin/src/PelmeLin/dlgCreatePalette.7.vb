@@ -18,19 +18,19 @@ Partial Public Class dlgCreatePalette
 
         ' File.Copy without overwrite fails on an existing target, so the old file is deleted
         ' first.
-        Kill(App.EncoderState.Text25)
-        System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.EncoderState.Text25)
+        Kill(App.Globals.Text25)
+        System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.Globals.Text25)
         RefreshParentForms()
 
         ' Only schemes 1 to 8 redraw the palette view; any other value skips it.
-        If App.EncoderState.Short30 = 1 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_1()
-        If App.EncoderState.Short30 = 2 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_2()
-        If App.EncoderState.Short30 = 3 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_3()
-        If App.EncoderState.Short30 = 4 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_4()
-        If App.EncoderState.Short30 = 5 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_5()
-        If App.EncoderState.Short30 = 6 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_6()
-        If App.EncoderState.Short30 = 7 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_7()
-        If App.EncoderState.Short30 = 8 Then My.Forms.BmpPaletteDrawer.DrawBMP_Paletter_8()
+        If App.Globals.Short30 = 1 Then My.Forms.dlgPalette.DrawBMP_Paletter_1()
+        If App.Globals.Short30 = 2 Then My.Forms.dlgPalette.DrawBMP_Paletter_2()
+        If App.Globals.Short30 = 3 Then My.Forms.dlgPalette.DrawBMP_Paletter_3()
+        If App.Globals.Short30 = 4 Then My.Forms.dlgPalette.DrawBMP_Paletter_4()
+        If App.Globals.Short30 = 5 Then My.Forms.dlgPalette.DrawBMP_Paletter_5()
+        If App.Globals.Short30 = 6 Then My.Forms.dlgPalette.DrawBMP_Paletter_6()
+        If App.Globals.Short30 = 7 Then My.Forms.dlgPalette.DrawBMP_Paletter_7()
+        If App.Globals.Short30 = 8 Then My.Forms.dlgPalette.DrawBMP_Paletter_8()
 
         CreateGradientBitmap()
         DrawBMP_Paletter()
@@ -38,9 +38,9 @@ Partial Public Class dlgCreatePalette
         Me.picTransform.Invalidate()
 
         ' Zero means no numbered slot, so no copy is stored.
-        If App.EncoderState.Short31 <> 0 Then
+        If App.Globals.Short31 <> 0 Then
 
-            Dim tmpFileName As String = App.EncoderState.Text44 & App.StringTable.DecodeString(12877) & CInt(App.EncoderState.Short31) & App.EncoderState.Text18
+            Dim tmpFileName As String = App.Globals.Text44 & App.StringTable.DecodeString(12877) & CInt(App.Globals.Short31) & App.Globals.Text18
 
             If System.IO.File.Exists(tmpFileName) Then Kill(tmpFileName)
             System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, tmpFileName)

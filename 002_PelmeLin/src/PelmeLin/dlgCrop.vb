@@ -59,7 +59,7 @@ Public Class dlgCrop
 
         SignalBuffers.IsValid = False
 
-        My.Forms.MainWindow.btnCrop.Checked = False
+        My.Forms.MDIParent1.btnCrop.Checked = False
 
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim myMainForm As MainForm = EncoderState.Form03
@@ -263,10 +263,10 @@ err_:
             ' StRR runs from 0 to LenR - 1, which stays within Minimum 0 and Maximum LenR.
             PrBar.Value = StRR
 
-            ' FileGet positions are 1-based byte offsets and each record holds Long08 + 4 Singles
-            ' of 4 bytes. With Long08 = 512 a record is 2064 bytes, so J = 3 starts reading at
-            ' byte 6193: record index 3 counting from zero.
-            FinR = J * ((EncoderState.Long08 + 4) * 4) + 1
+            ' Trace numbers and FileGet positions are 1-based and each record holds Long08 + 4
+            ' Singles of 4 bytes. With Long08 = 512 a record is 2064 bytes, so trace J = 3 starts
+            ' reading at byte 4129: record index 2 counting from zero.
+            FinR = (J - 1) * ((EncoderState.Long08 + 4) * 4) + 1
 
             ' Worksamp has Long08 + 5 elements. Only indices 0 to Long08 + 2 are copied out.
             FileGet(Hl, Worksamp, FinR)
@@ -321,10 +321,10 @@ Errorn:
 
         ' This value only stands if Form03 is not a MainForm. Otherwise it is replaced by the
         ' size-based count below.
-        EncoderState.Int07 = SignalBuffers.EndSample - SignalBuffers.StartSample
+        EncoderState.Int07 = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
 
         Worksamp = New Single(0) {}
-        My.Forms.MainWindow.btnCrop.Checked = False
+        My.Forms.MDIParent1.btnCrop.Checked = False
         If TypeOf EncoderState.Form03 Is MainForm Then
             SignalBuffers.IsValid = False
             Dim myMainForm As MainForm = EncoderState.Form03
@@ -372,7 +372,7 @@ Errorn:
             StatusMessages.StatusText = "Amount_of_"
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
-            My.Forms.MainWindow.SpAm.Text = StatusMessages.PreviousMessage & " " & EncoderState.Int07
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & " " & EncoderState.Int07
         End If
 
         Me.Cursor = Cursors.Default
@@ -387,7 +387,7 @@ Errorn:
     Private Sub Cancel_Button_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         SignalBuffers.IsValid = False
 
-        My.Forms.MainWindow.btnCrop.Checked = False
+        My.Forms.MDIParent1.btnCrop.Checked = False
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim myMainForm As MainForm = EncoderState.Form03
 

@@ -112,12 +112,12 @@ Public Class dlgCut
         OK_Button.Enabled = False
         ApplyCut()
         SignalBuffers.IsSmoothed = False
-        My.Forms.MainWindow.btnCut.Checked = False
+        My.Forms.MDIParent1.btnCut.Checked = False
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         SignalBuffers.IsSmoothed = False
-        My.Forms.MainWindow.btnCut.Checked = False
+        My.Forms.MDIParent1.btnCut.Checked = False
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim mForm As MainForm = EncoderState.Form03
             SignalBuffers.IsSmoothed = False
@@ -315,7 +315,7 @@ NoPart:
 
         If TypeOf (EncoderState.Form03) Is MainForm Then
             SignalBuffers.IsSmoothed = False
-            My.Forms.MainWindow.btnCut.Checked = False
+            My.Forms.MDIParent1.btnCut.Checked = False
             Dim mForm As MainForm = EncoderState.Form03
 
 
@@ -351,7 +351,7 @@ NoPart:
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
 
-            My.Forms.MainWindow.SpAm.Text = StatusMessages.PreviousMessage + Chr(13) + CStr(EncoderState.Int07)
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage + Chr(13) + CStr(EncoderState.Int07)
         End If
 
 
@@ -366,7 +366,7 @@ NoPart:
         ' Any error skips to the end, so closing never raises from this handler.
         On Error GoTo NoForm
         SignalBuffers.IsSmoothed = False
-        My.Forms.MainWindow.btnCut.Checked = False
+        My.Forms.MDIParent1.btnCut.Checked = False
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim mForm As MainForm = EncoderState.Form03
             mForm.picWattefall.Refresh()

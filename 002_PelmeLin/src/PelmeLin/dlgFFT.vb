@@ -592,7 +592,7 @@ PROC_ERR:
         ' Ticks are spread evenly over the plot width. Example: width 428 and 5 ticks give 426 / 5
         ' = 85.2, stored as 85, so ticks fall at 85, 170 … 425. With XGridCount 0 the division
         ' fails and is skipped, and no ticks are stored.
-        Dim PixelStep As Short = Convert.ToInt16(Math.Floor(CDec(picFFT.Width - 2)) / CDec(XGridCount))
+        Dim PixelStep As Short = System.Convert.ToInt16(Math.Floor(CDec(picFFT.Width - 2)) / CDec(XGridCount))
         For IndexG = 1 To XGridCount
             GridXPixel = IndexG * PixelStep
             Griddata(IndexG) = GridXPixel
@@ -795,7 +795,7 @@ PROC_ERR:
     End Sub
 
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
-        My.Forms.MainWindow.ToolStripButton1.Checked = False
+        My.Forms.MDIParent1.ToolStripButton1.Checked = False
         Close()
     End Sub
 

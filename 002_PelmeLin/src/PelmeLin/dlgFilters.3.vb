@@ -81,9 +81,9 @@ Partial Public Class dlgFilters
         _labelBounds = New Rectangle(0, 0, 20, 20)
         e.Graphics.DrawString("%", _labelFont, New SolidBrush(Color.Black), _labelBounds, _labelFormat)
 
-        ' Pixels per main division of _channelIndex dB. With _channelIndex 10, dH 400 and DbSpan
+        ' Pixels per main division of _channelIndex dB. With _channelIndex 10, dH 400 and FilterOrder
         ' 80, that is 50 px. Minor ticks fall every tenth of it, with a longer tick at the fifth.
-        divisionHeight = _channelIndex * dH / SignalBuffers.DbSpan
+        divisionHeight = _channelIndex * dH / SignalBuffers.FilterOrder
 
         tickStep = divisionHeight / 10
 
@@ -208,15 +208,15 @@ err_:
     End Sub
 
     Private Sub LinearScaleChecked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' HasResult selects linear (True) or log (False) in RecalculateScales and
+        ' IsInverted selects linear (True) or log (False) in RecalculateScales and
         ' UpdateFrequencyLabel, so it must be set before recalculating.
-        SignalBuffers.HasResult = True
+        SignalBuffers.IsInverted = True
         RecalculateScales()
         Call FftPictureBox.Invalidate()
     End Sub
 
     Private Sub LogScaleChecked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        SignalBuffers.HasResult = False
+        SignalBuffers.IsInverted = False
         RecalculateScales()
         FftPictureBox.Invalidate()
     End Sub
@@ -227,13 +227,13 @@ err_:
         If txtHP.Text = "" Then txtHP.Text = 100
         If txtLP.Text = "" Then txtLP.Text = 1000
 
-        If SignalBuffers.HasResult = True Then
+        If SignalBuffers.IsInverted = True Then
 
-            ' Linear scale: x = value * Width / FrequencyResolution. 100 with Width 500 and
+            ' Linear scale: x = value * Width / MeanValue. 100 with Width 500 and
             ' resolution 1000 gives x 50.
-            _highPassX = CSng(txtHP.Text) * FftPictureBox.Width / SignalBuffers.FrequencyResolution
+            _highPassX = CSng(txtHP.Text) * FftPictureBox.Width / SignalBuffers.MeanValue
 
-            _lowPassX = CSng(txtLP.Text) * FftPictureBox.Width / SignalBuffers.FrequencyResolution
+            _lowPassX = CSng(txtLP.Text) * FftPictureBox.Width / SignalBuffers.MeanValue
 
             _cursorX = 0
 
@@ -243,12 +243,12 @@ err_:
 
         Else
 
-            ' Log scale: x = Width * log10(value * 1e6 / SampleRate2) / log10(HalfLength). With
-            ' HalfLength 1000 and Width 600, a ratio of 10 lands at x 200 and a ratio equal to
-            ' HalfLength lands at the right edge.
-            _highPassX = Math.Log10(CSng(txtHP.Text) * 1000000.0 / SignalBuffers.SampleRate2) * (FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.HalfLength)))
+            ' Log scale: x = Width * log10(value * 1e6 / Offset) / log10(OverlapCount). With
+            ' OverlapCount 1000 and Width 600, a ratio of 10 lands at x 200 and a ratio equal to
+            ' OverlapCount lands at the right edge.
+            _highPassX = Math.Log10(CSng(txtHP.Text) * 1000000.0 / SignalBuffers.Offset) * (FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.OverlapCount)))
 
-            _lowPassX = Math.Log10(CSng(txtLP.Text) * 1000000.0 / SignalBuffers.SampleRate2) * (FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.HalfLength)))
+            _lowPassX = Math.Log10(CSng(txtLP.Text) * 1000000.0 / SignalBuffers.Offset) * (FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.OverlapCount)))
 
             _cursorX = 0
 
@@ -267,15 +267,15 @@ err_:
         Dim y_avg As Single
 
         ' The loop runs downward and overwrites on every match, so the smallest multiple of 10
-        ' that yields 5 to 10 divisions wins. With FrequencyResolution 1000, both 200 (5) and 100
+        ' that yields 5 to 10 divisions wins. With MeanValue 1000, both 200 (5) and 100
         ' (10) match and 100 is kept. If nothing matches, the previous step and count stay.
         For i = 10000 To 10 Step -10
 
-            If SignalBuffers.FrequencyResolution / i >= 5 And SignalBuffers.FrequencyResolution / i <= 10 Then
+            If SignalBuffers.MeanValue / i >= 5 And SignalBuffers.MeanValue / i <= 10 Then
 
                 _frequencyStep = i
 
-                _binCount = CInt(SignalBuffers.FrequencyResolution / i)
+                _binCount = CInt(SignalBuffers.MeanValue / i)
 
             End If
 
@@ -283,7 +283,7 @@ err_:
 
         ReDim _binFrequencies(_binCount)
         ' Pixels per division, rounded. Step 100, Width 502 and resolution 1000 give 50 px.
-        _binWidth = CInt(_frequencyStep * (FftPictureBox.Width - 2) / SignalBuffers.FrequencyResolution)
+        _binWidth = CInt(_frequencyStep * (FftPictureBox.Width - 2) / SignalBuffers.MeanValue)
 
         For i = 1 To _binCount
 
@@ -317,7 +317,7 @@ err_:
 
         Dim tmp_mult As Single
 
-        Dim y_logarifmB As Long = CLng(SignalBuffers.FrequencyResolution * 1000000.0)
+        Dim y_logarifmB As Long = CLng(SignalBuffers.MeanValue * 1000000.0)
         x_axis_end = FftPictureBox.Top + FftPictureBox.Height + 10
         x_axis_begin = FftPictureBox.Left
         y_av = 0
@@ -328,7 +328,7 @@ err_:
 
         y_ = 0
 
-        x_pos_inc = CSng(FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.HalfLength)))
+        x_pos_inc = CSng(FftPictureBox.Width / Math.Log10(CDbl(SignalBuffers.OverlapCount)))
 
 
         If y_logarifmB <= 1000000 Then
@@ -407,24 +407,24 @@ err_:
 
                         ' Each branch rescales j by the same factor used for inc, so the pixel
                         ' position always refers to the unscaled value.
-                        j_av = CLng(Math.Log10(j / SignalBuffers.SampleRate2) * x_pos_inc)
+                        j_av = CLng(Math.Log10(j / SignalBuffers.Offset) * x_pos_inc)
 
                     End If
 
                     If y_logarifmB <= 10000000 And y_logarifmB > 1000000 Then
 
 
-                        j_av = Int(x_pos_inc * Math.Log10(j * 100.0 / SignalBuffers.SampleRate2))
+                        j_av = Int(x_pos_inc * Math.Log10(j * 100.0 / SignalBuffers.Offset))
 
                     End If
 
                     If y_logarifmB <= 1000000000 And y_logarifmB > 10000000 Then
-                        j_av = CLng(Math.Log10(j * 1000.0 / SignalBuffers.SampleRate2) * x_pos_inc)
+                        j_av = CLng(Math.Log10(j * 1000.0 / SignalBuffers.Offset) * x_pos_inc)
 
                     End If
                     If y_logarifmB > 1000000000 Then
 
-                        j_av = CLng(Math.Log10(j * 10000.0 / SignalBuffers.SampleRate2) * x_pos_inc)
+                        j_av = CLng(Math.Log10(j * 10000.0 / SignalBuffers.Offset) * x_pos_inc)
 
                     End If
 
@@ -502,30 +502,30 @@ err_:
         Dim cur_freq As Single
         On Error GoTo err_
 
-        ' RecalculateScales and ComputeLogTicks read SampleRate2 too. They use whatever value was
-        ' last stored here. Range 1000 gives 1 / 1e-6 = 1e6.
-        SignalBuffers.SampleRate2 = 1 / (EncoderState.Range * 10 ^ -9)
+        ' RecalculateScales and ComputeLogTicks read Offset too. They use whatever value was
+        ' last stored here. Factor05 1000 gives 1 / 1e-6 = 1e6.
+        SignalBuffers.Offset = 1 / (EncoderState.Factor05 * 10 ^ -9)
         Dim avmid As Single
         Dim volts As Single
-        If SignalBuffers.HasResult = True Then
+        If SignalBuffers.IsInverted = True Then
 
-            avmid = (_cursorX - 1) * SignalBuffers.FrequencyResolution / FftPictureBox.Width
-            cur_freq = avmid + SignalBuffers.SampleRate2 * 10 ^ -6
+            avmid = (_cursorX - 1) * SignalBuffers.MeanValue / FftPictureBox.Width
+            cur_freq = avmid + SignalBuffers.Offset * 10 ^ -6
 
         End If
 
-        If SignalBuffers.HasResult = False Then
-            avmid = (FftPictureBox.Width) / Math.Log10(CDbl(SignalBuffers.HalfLength))
+        If SignalBuffers.IsInverted = False Then
+            avmid = (FftPictureBox.Width) / Math.Log10(CDbl(SignalBuffers.OverlapCount))
             ' Inverse of the log mapping in RecalculateScales: x = Width gives
-            ' 10^log10(HalfLength) = HalfLength, and multiplying by SampleRate2 * 1e-6 turns it
+            ' 10^log10(OverlapCount) = OverlapCount, and multiplying by Offset * 1e-6 turns it
             ' into the MHz shown in the label.
             Dim j As Single = 10 ^ (CDbl(_cursorX / avmid))
-            cur_freq = j * SignalBuffers.SampleRate2 * 10 ^ -6
+            cur_freq = j * SignalBuffers.Offset * 10 ^ -6
         End If
 
-        ' dB = y * DbSpan / Height. Height 400, DbSpan 80 and y 100 give 20, shown as -20 dB
+        ' dB = y * FilterOrder / Height. Height 400, FilterOrder 80 and y 100 give 20, shown as -20 dB
         ' because y grows downward.
-        volts = (_cursorPosition * SignalBuffers.DbSpan / FftPictureBox.Height)
+        volts = (_cursorPosition * SignalBuffers.FilterOrder / FftPictureBox.Height)
 
         Dim volts1 As Single = CSng(Format(volts, "0.000"))
 

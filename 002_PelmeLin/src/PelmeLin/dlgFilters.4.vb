@@ -82,7 +82,7 @@ Partial Public Class dlgFilters
         If rb3.Checked = True Then
             ApplyFiltersFIR()
         End If
-        If App.RunFlags.IsMacroRecording = True Then
+        If App.RunFlags.Macro_Params = True Then
             ' The Style codes are not in button order: rb1 is 2, rb2 is 0, rb3 is 1.
             If rb1.Checked = True Then App.RunFlags.Style = 2
             If rb2.Checked = True Then App.RunFlags.Style = 0
@@ -97,7 +97,7 @@ Partial Public Class dlgFilters
             If str.Contains(App.StringTable.DecodeString(6080)) Then str = str.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
             lp = str
 
-            My.Forms.MainWindow.lstMacro.Items.Add(App.StringTable.DecodeString(65894) & App.RunFlags.Style & App.StringTable.DecodeString(6080) & hp & App.StringTable.DecodeString(6080) & lp & App.StringTable.DecodeString(17291))
+            My.Forms.MDIParent1.lstMacro.Items.Add(App.StringTable.DecodeString(65894) & App.RunFlags.Style & App.StringTable.DecodeString(6080) & hp & App.StringTable.DecodeString(6080) & lp & App.StringTable.DecodeString(17291))
         End If
     End Sub
 

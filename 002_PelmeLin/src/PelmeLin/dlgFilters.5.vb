@@ -64,7 +64,7 @@ Partial Public Class dlgFilters
             System.Windows.Forms.Application.DoEvents()
             If RunFlags.IsInteractive Then
 
-                My.Forms.ProgressHost.pbFunction.Value = index
+                My.Forms.dlgOpenMacro.pbFunction.Value = index
 
                 ' A cancel closes both files, deletes the partial temp file and marks the run
                 ' aborted.
@@ -113,9 +113,9 @@ Partial Public Class dlgFilters
                 SignalBuffers.InputSamples(j) = inBuffer(j + 1)
             Next
 
-            filtersize = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, _lowCutoff, _highCutoff, _designStatus)
+            filtersize = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, _lowCutoff, _highCutoff, _designStatus)
 
-            Call EoFFTNative.ComputeBins(filtersize, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+            Call EoFFTNative.EoFFT(filtersize, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
 
             ' Assigning arrays shares them, so from here on OutputImaginary and Phases refer to
             ' InputSamples, and Magnitudes and PowerValues refer to OutputReal.
@@ -165,9 +165,9 @@ Partial Public Class dlgFilters
             Next
 
 
-            temp = EoFFTNative.ProcessFrame(2, SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, _designFlag)
+            temp = EoFFTNative.Initialize(2, SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, _designFlag)
 
-            Call EoFFTNative.ComputeBins(temp, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+            Call EoFFTNative.EoFFT(temp, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
 
             ' Filtered samples are clamped to the range minus Factor06 to plus Factor06.
             For j = 1 To EncoderState.Long08 - 1
@@ -242,7 +242,7 @@ Partial Public Class dlgFilters
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = _tempFilePath
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
 
         End If
         If Not RunFlags.IsCancelled Then

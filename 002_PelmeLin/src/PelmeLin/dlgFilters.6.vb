@@ -51,7 +51,7 @@ Partial Public Class dlgFilters
         For ix = 0 To EncoderState.Int07 - 1
             Application.DoEvents()
             If RunFlags.IsInteractive Then
-                My.Forms.ProgressHost.pbFunction.Value = ix
+                My.Forms.dlgOpenMacro.pbFunction.Value = ix
                 If RunFlags.CancelRequested Then
                     FileClose(FileStr)
                     _outputStream.Close()
@@ -177,7 +177,7 @@ Partial Public Class dlgFilters
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = _tempFilePath
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
 
 

@@ -24,21 +24,21 @@ Partial Public Class dlgFilters
         _tempFilePath = My.Computer.FileSystem.GetTempFileName()
         _tempFileName = My.Computer.FileSystem.GetName(_tempFilePath)
 
-        _decimation = App.EncoderState.Long08 * 2
+        _decimation = App.Globals.Long08 * 2
 
         ' This array is sized on the first call and kept across calls. Only indices 0 to _tapCount
         ' are written, so it needs at least 5 elements.
-        Static _spectrumData(App.EncoderState.Long08) As Double
+        Static _spectrumData(App.Globals.Long08) As Double
         Static _cachedBuffer(_decimation) As Double
 
-        _dataPosition = App.EncoderState.Long08
+        _dataPosition = App.Globals.Long08
         _tapCount = 4
 
         FileNum = FreeFile()
-        FileOpen(FileNum, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FileNum, App.Globals.Text12, OpenMode.Binary)
 
         _outputStream = File.OpenWrite(_tempFilePath)
-        fn = App.EncoderState.Long08 + 4 - 1
+        fn = App.Globals.Long08 + 4 - 1
         ReDim _copyBuffer(fn)
         ReDim Dat(fn)
         _elapsedTicks = 0
@@ -54,12 +54,12 @@ Partial Public Class dlgFilters
         StopAT = Val(txtHP.Text) * 0.5 / App.SignalBuffers.MeanValue
 
         M = _tapCount * 2 - 1
-        App.EncoderState.Long09 = 0
+        App.Globals.Long09 = 0
 
-        For i = 0 To App.EncoderState.Int07 - 1
+        For i = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
             If App.RunFlags.IsInteractive = True Then
-                My.Forms.ProgressHost.pbFunction.Value = i
+                My.Forms.dlgOpenMacro.pbFunction.Value = i
 
                 If App.RunFlags.CancelRequested = True Then
                     FileClose(FileNum)
@@ -87,17 +87,17 @@ Partial Public Class dlgFilters
             End If
 
             If App.RunFlags.IsCancelled = True Then
-                My.Forms.ScanViewHost.pbFunction.Value = i
+                My.Forms.dlgBath.pbFunction.Value = i
             End If
 
             ' Each trace is Long08 + 4 singles of 4 bytes, and FileGet counts bytes from 1. With
             ' Long08 = 512, trace 2 starts at 2 * 516 * 4 + 1 = 4129.
-            L1 = i * (App.EncoderState.Long08 + 4) * 4 + 1
+            L1 = i * (App.Globals.Long08 + 4) * 4 + 1
 
             ' The loop ends at the first trace that would run past the end of the file, so a
             ' partial trailing record is never read.
-            If L1 + (App.EncoderState.Long08 + 4) * 4 > LOF(FileNum) Then
-                App.EncoderState.Long09 = i + 1
+            If L1 + (App.Globals.Long08 + 4) * 4 > LOF(FileNum) Then
+                App.Globals.Long09 = i + 1
                 Exit For
             End If
 
@@ -128,15 +128,15 @@ Partial Public Class dlgFilters
                 End If
 
                 'limiter
-                If _filterOutput > App.EncoderState.Factor06 Then _filterOutput = App.EncoderState.Factor06
-                If _filterOutput < -App.EncoderState.Factor06 Then _filterOutput = -App.EncoderState.Factor06
+                If _filterOutput > App.Globals.Factor06 Then _filterOutput = App.Globals.Factor06
+                If _filterOutput < -App.Globals.Factor06 Then _filterOutput = -App.Globals.Factor06
 
                 _displayValues(K) = _filterOutput
             Next
 
             ' The first M = 7 filter outputs are skipped. The offset plus Long08 must fit in the 2
             ' * Long08 + 1 outputs, which needs Long08 of at least 6.
-            Array.Copy(_displayValues, M, _copyBuffer, 0, App.EncoderState.Long08)
+            Array.Copy(_displayValues, M, _copyBuffer, 0, App.Globals.Long08)
             ' The first value of each record is passed through unfiltered and replaces the filter
             ' output at that position.
             _copyBuffer(0) = Dat(0)
@@ -144,7 +144,7 @@ Partial Public Class dlgFilters
             ' The output record keeps the input length of Long08 + 4 singles: Long08 filtered
             ' values, three raw values from Dat, then a zero. This keeps the trace count derived
             ' from the file size correct.
-            For N = 0 To App.EncoderState.Long08 - 1
+            For N = 0 To App.Globals.Long08 - 1
                 Fxx = _copyBuffer(N)
                 _valueBytes = BitConverter.GetBytes(Fxx)
                 _byteIndex = 0
@@ -153,7 +153,7 @@ Partial Public Class dlgFilters
                     _byteIndex = _byteIndex + 1
                 Loop While _byteIndex <= 3
             Next
-            Fxx = Dat(App.EncoderState.Long08)
+            Fxx = Dat(App.Globals.Long08)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
             Do
@@ -161,7 +161,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            J = App.EncoderState.Long08 + 1
+            J = App.Globals.Long08 + 1
             Fxx = Dat(J)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
@@ -171,7 +171,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            J = App.EncoderState.Long08 + 2
+            J = App.Globals.Long08 + 2
             Fxx = Dat(J)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
@@ -189,7 +189,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            App.EncoderState.Long09 = App.EncoderState.Long09 + 1
+            App.Globals.Long09 = App.Globals.Long09 + 1
         Next
 
         Me.Cursor = Cursors.WaitCursor
@@ -205,7 +205,7 @@ Partial Public Class dlgFilters
         ' refreshing the main window or setting DialogResult.
         If App.RunFlags.IsInteractive = True And App.RunFlags.SuppressResult = False Then
             If App.RunFlags.SuppressResult = False Then
-                App.EncoderState.Text12 = _tempFilePath
+                App.Globals.Text12 = _tempFilePath
 
                 Me.Cursor = Cursors.Default
                 Me.Close()
@@ -214,35 +214,35 @@ Partial Public Class dlgFilters
         End If
 
         If App.RunFlags.IsCancelled = True Then
-            App.EncoderState.Text12 = _tempFilePath
-            My.Forms.ScanViewHost.Label1.Text = App.EncoderState.Text12
+            App.Globals.Text12 = _tempFilePath
+            My.Forms.dlgBath.Label1.Text = App.Globals.Text12
         End If
 
         If App.RunFlags.IsCancelled = False Then
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
-                fmM = CType(App.EncoderState.Form03, MainForm)
-                App.EncoderState.Text59 = _tempFilePath
+            If TypeOf App.Globals.Form03 Is MainForm Then
+                fmM = CType(App.Globals.Form03, MainForm)
+                App.Globals.Text59 = _tempFilePath
                 App.RuntimeState.CurrentSampleName = App.StringTable.DecodeString(18709)
                 Dim F1 As Integer = FreeFile()
-                FileOpen(F1, App.EncoderState.Text59, OpenMode.Binary)
-                App.EncoderState.Long19 = LOF(F1)
+                FileOpen(F1, App.Globals.Text59, OpenMode.Binary)
+                App.Globals.Long19 = LOF(F1)
                 FileClose(F1)
                 ' The trace count comes from the file size: a 206400-byte file with Long08 = 512
                 ' gives 206400 / 4 / 516 = 100.
-                App.EncoderState.Int07 = App.EncoderState.Long19 / 4 / (App.EncoderState.Long08 + 4)
-                App.EncoderState.Int04 = fmM.lblEnd.Text
+                App.Globals.Int07 = App.Globals.Long19 / 4 / (App.Globals.Long08 + 4)
+                App.Globals.Int04 = fmM.lblEnd.Text
                 App.ScanListUpdater.UpdateScanLists()
-                fmM.lblSampl.Text = App.EncoderState.Long08
-                fmM.lblRange.Text = Format(App.EncoderState.Factor05, App.StringTable.DecodeString(20620))
+                fmM.lblSampl.Text = App.Globals.Long08
+                fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
 
-                fmM.lblAmScans.Text = App.EncoderState.Long09
-                App.EncoderState.Int07 = App.EncoderState.Long09
+                fmM.lblAmScans.Text = App.Globals.Long09
+                App.Globals.Int07 = App.Globals.Long09
                 fmM.lblTempF.Text = _tempFilePath
                 fmM.GetValue()
-                App.EncoderState.Text12 = fmM.lblTempF.Text
+                App.Globals.Text12 = fmM.lblTempF.Text
                 Application.DoEvents()
-                App.EncoderState.Text12 = App.EncoderState.Text12
-                App.EncoderState.Text25 = fmM.lblPalette.Text
+                App.Globals.Text12 = App.Globals.Text12
+                App.Globals.Text25 = fmM.lblPalette.Text
 
                 fmM.RedrawPalBMP() : fmM.REDRAW_B() : fmM.RedrawAscan_Processing()
             End If
@@ -267,24 +267,24 @@ Quit:
 
         If App.RunFlags.IsCancelled = False Then
 
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
+            If TypeOf App.Globals.Form03 Is MainForm Then
 
-                fmM = CType(App.EncoderState.Form03, MainForm)
-                fmM.lblSampl.Text = App.EncoderState.Long08
-                fmM.lblRange.Text = Format(App.EncoderState.Factor05, App.StringTable.DecodeString(20620))
+                fmM = CType(App.Globals.Form03, MainForm)
+                fmM.lblSampl.Text = App.Globals.Long08
+                fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
 
-                App.EncoderState.Text12 = fmM.lblTempF.Text
+                App.Globals.Text12 = fmM.lblTempF.Text
 
                 Application.DoEvents()
-                App.EncoderState.Text12 = App.EncoderState.Text12
-                App.EncoderState.Text25 = fmM.lblPalette.Text
+                App.Globals.Text12 = App.Globals.Text12
+                App.Globals.Text25 = fmM.lblPalette.Text
 
                 fmM.RedrawPalBMP() : fmM.REDRAW_B()
                 fmM.RedrawAscan_Processing()
             End If
 
             Button3.Enabled = True
-            PrBar.Minimum = 0 : PrBar.Maximum = App.EncoderState.Int07 + 1
+            PrBar.Minimum = 0 : PrBar.Maximum = App.Globals.Int07 + 1
 
             PrBar.Value = 1
             _hasError = False

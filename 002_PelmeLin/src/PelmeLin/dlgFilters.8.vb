@@ -14,12 +14,12 @@ Partial Public Class dlgFilters
     Public Sub FMacro()
         _hideGuides = False
         ' Factor05 is scaled by 1e-9 before taking the reciprocal, so 0.1 gives 1e10.
-        App.SignalBuffers.Offset = 1 / (App.EncoderState.Factor05 * 10 ^ -9)
+        App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
         ' This is the upper limit both filter values must stay below. For example, Long08 = 512
         ' and Factor05 = 0.1 give Offset = 1e10 and MeanValue = 256 * 1e10 * 1e-6 = 2.56e6.
-        App.SignalBuffers.MeanValue = App.EncoderState.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
+        App.SignalBuffers.MeanValue = App.Globals.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
 
-        _filterCoefficient = App.EncoderState.Long08 / (App.EncoderState.Factor05 * 10 ^ -9)
+        _filterCoefficient = App.Globals.Long08 / (App.Globals.Factor05 * 10 ^ -9)
 
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
@@ -34,8 +34,8 @@ Partial Public Class dlgFilters
         ' below 5 or of 131072 and above leave it 0.
         Do
             i = 2 ^ a
-            If i = App.EncoderState.Long08 Then
-                App.SignalBuffers.WindowType = App.EncoderState.Long08
+            If i = App.Globals.Long08 Then
+                App.SignalBuffers.WindowType = App.Globals.Long08
                 Exit Do
             End If
             a = a + 1
@@ -46,7 +46,7 @@ Partial Public Class dlgFilters
             Do
                 i = 2 ^ a
                 i1 = 2 ^ (a + 1)
-                If App.EncoderState.Long08 > i And App.EncoderState.Long08 < i1 Then
+                If App.Globals.Long08 > i And App.Globals.Long08 < i1 Then
                     App.SignalBuffers.WindowType = i1
                     Exit Do
                 End If
@@ -64,8 +64,8 @@ Partial Public Class dlgFilters
         ' These saved run settings replace the values just taken from SignalBuffers.
         txtHP.Text = App.RunFlags.Width2
         txtLP.Text = App.RunFlags.Height2
-        ' Style 1 and 2 both select rb3. Any other value besides 0 leaves the radio buttons as
-        ' they are.
+        ' The codes are those ValidateAndApply records: 0 is rb2, 1 is rb3, 2 is rb1. Any other
+        ' value leaves the radio buttons as they are.
         If App.RunFlags.Style = 0 Then
             rb2.Checked = True
         End If
@@ -73,7 +73,7 @@ Partial Public Class dlgFilters
             rb3.Checked = True
         End If
         If App.RunFlags.Style = 2 Then
-            rb3.Checked = True
+            rb1.Checked = True
         End If
         If txtHP.Text = "" Or IsNumeric(txtHP.Text) = False Or Val(txtHP.Text) >= App.SignalBuffers.MeanValue Then
             MsgBox(App.StringTable.DecodeString(65950) + CStr(App.SignalBuffers.MeanValue) + App.StringTable.DecodeString(66088) + CStr(Val(txtHP.Text)), MsgBoxStyle.Critical, App.StringTable.DecodeString(18968))
@@ -92,9 +92,9 @@ Partial Public Class dlgFilters
         ValidateAndApply()
 
         If App.RunFlags.IsCancelled = False Then
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
-                Dim mfrm As MainForm = App.EncoderState.Form03
-                mfrm.lblTempF.Text = App.EncoderState.Text12
+            If TypeOf App.Globals.Form03 Is MainForm Then
+                Dim mfrm As MainForm = App.Globals.Form03
+                mfrm.lblTempF.Text = App.Globals.Text12
             End If
         End If
 
@@ -106,7 +106,7 @@ Partial Public Class dlgFilters
 
         App.StatusMessages.StatusText = App.StringTable.DecodeString(17913)
         App.StatusMessages.Show2()
-        Me.Text = App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + My.Computer.FileSystem.GetName(App.EncoderState.Text23)
+        Me.Text = App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + My.Computer.FileSystem.GetName(App.Globals.Text23)
 
         Dim cCulture As CultureInfo
         cCulture = New CultureInfo(App.StringTable.DecodeString(7128))
@@ -114,15 +114,15 @@ Partial Public Class dlgFilters
 
         Button3.Enabled = True
         ' When Int01 is 32, rb1, rb3, Button2 and printing are unavailable.
-        If App.EncoderState.Int01 = 32 Then
+        If App.Globals.Int01 = 32 Then
             rb3.Enabled = False
             rb1.Enabled = False
             Button2.Enabled = False
             Button4.Enabled = False
         End If
         _hideGuides = False
-        App.SignalBuffers.Offset = 1 / (App.EncoderState.Factor05 * 10 ^ -9)
-        _filterCoefficient = App.EncoderState.Long08 / (App.EncoderState.Factor05 * 10 ^ -9)
+        App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
+        _filterCoefficient = App.Globals.Long08 / (App.Globals.Factor05 * 10 ^ -9)
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
 
@@ -133,8 +133,8 @@ Partial Public Class dlgFilters
 
         Do
             i = 2 ^ a
-            If i = App.EncoderState.Long08 Then
-                App.SignalBuffers.WindowType = App.EncoderState.Long08
+            If i = App.Globals.Long08 Then
+                App.SignalBuffers.WindowType = App.Globals.Long08
                 Exit Do
             End If
             a = a + 1
@@ -145,7 +145,7 @@ Partial Public Class dlgFilters
             Do
                 i = 2 ^ a
                 i1 = 2 ^ (a + 1)
-                If App.EncoderState.Long08 > i And App.EncoderState.Long08 < i1 Then
+                If App.Globals.Long08 > i And App.Globals.Long08 < i1 Then
                     App.SignalBuffers.WindowType = i1
                     Exit Do
                 End If
@@ -156,12 +156,12 @@ Partial Public Class dlgFilters
         ' WindowType is a power of two or 0, so halving it is exact and rounding changes nothing.
         App.SignalBuffers.OverlapCount = System.Math.Round(App.SignalBuffers.WindowType / 2)
 
-        App.SignalBuffers.MeanValue = App.EncoderState.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
+        App.SignalBuffers.MeanValue = App.Globals.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
         ReDim _inputSamples(App.SignalBuffers.WindowType)
         ReDim _doubleBuffer(App.SignalBuffers.WindowType)
 
         PrBar.Minimum = 0
-        PrBar.Maximum = App.EncoderState.Int07 + 1
+        PrBar.Maximum = App.Globals.Int07 + 1
 
         PrBar.Value = 0
         _isDragging = False
@@ -198,6 +198,29 @@ Partial Public Class dlgFilters
         Me.Visible = True
     End Sub
 
+    ''' <summary>
+    ''' Lays the plot, its rulers and labels out again for the new size, as dlgFFT_Resize does.
+    ''' </summary>
+    Private Sub dlgFilters_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+        picVRuller.Top = FftPictureBox.Top
+        picVRuller.Height = FftPictureBox.Height + 20
+        picVRuller.Width = 32
+        FftPictureBox.Left = picVRuller.Left + picVRuller.Width
+
+        picGRuller.Top = FftPictureBox.Top + FftPictureBox.Height
+        picGRuller.Left = FftPictureBox.Left
+        picGRuller.Width = FftPictureBox.Width
+        ComputeGridSteps()
+        picVRuller.Invalidate()
+
+        lblMax.Top = FftPictureBox.Top - lblMax.Height
+        lblMax.Left = FftPictureBox.Left
+        lblFreq.Top = FftPictureBox.Top - lblMax.Height
+
+        picGRuller.Invalidate()
+        FftPictureBox.Invalidate()
+    End Sub
+
 
     Private Sub OnCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStop.Click
         _hasError = True
@@ -205,7 +228,7 @@ Partial Public Class dlgFilters
         Application.DoEvents()
     End Sub
 
-    Private Sub HandleNoAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbLP.CheckedChanged
+    Private Sub HandleNoAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _lowPassRadio.CheckedChanged
 
     End Sub
     Private Sub OnPrintClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click

@@ -89,7 +89,7 @@ Partial Public Class dlgFilters
     Private _highPassValue As Double
     Private _isFilterReady As Boolean = False
     Private _signalProcessor As New MathLibX.SigProcX
-    Private _fourierTransformer As New MathLibX.FastFourierTransform
+    Private _fourierTransformer As New MathLibX.FFTX
     Private _displayScale As Single
     Private _sampleCount As Long
     Private _lowPassNormalized As Double

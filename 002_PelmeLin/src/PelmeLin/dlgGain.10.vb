@@ -12,27 +12,27 @@ Partial Public Class dlgGain
         ' While _isLoading is set, text changes made by code only reset the colour and recompute
         ' nothing.
         If Not _isLoading Then
-            App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.Short53 = CShort(cmbGainPoints.Text)
             Dim pointIndex As Short = 6
             Dim i As Short
             Dim inputText As String = GainPoint7.Text
             _currentText = inputText
-            If Not App.EncoderState.Flag03 Then
+            If Not App.Globals.Flag03 Then
                 If inputText.Contains(App.StringTable.DecodeString(4852)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            If App.EncoderState.Flag03 Then
+            If App.Globals.Flag03 Then
                 If inputText.Contains(App.StringTable.DecodeString(6080)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            App.EncoderState.Factors10(pointIndex) = CSng(_currentText)
+            App.Globals.Factors10(pointIndex) = CSng(_currentText)
             CreatAscan_Array()
-            ReDim _ascanBackup(CInt(App.EncoderState.Long08))
+            ReDim _ascanBackup(CInt(App.Globals.Long08))
             ' The multiply below writes into _ascanData, so it reads from this copy and never from
             ' its own output.
-            Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+            Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
             Else
@@ -40,12 +40,12 @@ Partial Public Class dlgGain
             End If
             Dim j As Integer
             Dim value As Single
-            For i = 0 To App.EncoderState.Short53 - 1
+            For i = 0 To App.Globals.Short53 - 1
                 ' Maps a gain value to a pixel row with the upper limit at the top. Height 200,
                 ' limits -20 and 20, gain 1 gives 200 - 21*200/40 = 95.
-                _ascanYPositions(i) = picAscan.Height - (App.EncoderState.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+                _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-            For j = 0 To CInt(App.EncoderState.Long08 - 1)
+            For j = 0 To CInt(App.Globals.Long08 - 1)
                 ' Sample j takes gain entry j+1, so _gainValues needs Long08+1 entries, which the
                 ' ReDim in ResetScanSettings provides.
                 value = _ascanBackup(j) * _gainValues(j + 1)
@@ -60,25 +60,25 @@ L0:
         On Error GoTo L0
         GainPoint8.BackColor = Color.White
         If Not _isLoading Then
-            App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.Short53 = CShort(cmbGainPoints.Text)
             Dim pointIndex As Short = 7
             Dim i As Short
             Dim inputText As String = GainPoint8.Text
             _currentText = inputText
-            If Not App.EncoderState.Flag03 Then
+            If Not App.Globals.Flag03 Then
                 If inputText.Contains(App.StringTable.DecodeString(4852)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            If App.EncoderState.Flag03 Then
+            If App.Globals.Flag03 Then
                 If inputText.Contains(App.StringTable.DecodeString(6080)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            App.EncoderState.Factors10(pointIndex) = CSng(_currentText)
+            App.Globals.Factors10(pointIndex) = CSng(_currentText)
             CreatAscan_Array()
-            ReDim _ascanBackup(CInt(App.EncoderState.Long08))
-            Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+            ReDim _ascanBackup(CInt(App.Globals.Long08))
+            Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
             Else
@@ -86,10 +86,10 @@ L0:
             End If
             Dim j As Integer
             Dim value As Single
-            For i = 0 To App.EncoderState.Short53 - 1
-                _ascanYPositions(i) = picAscan.Height - (App.EncoderState.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+            For i = 0 To App.Globals.Short53 - 1
+                _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-            For j = 0 To CInt(App.EncoderState.Long08 - 1)
+            For j = 0 To CInt(App.Globals.Long08 - 1)
                 value = _ascanBackup(j) * _gainValues(j + 1)
                 _ascanData(j) = value
             Next
@@ -101,10 +101,10 @@ L0:
     Private Sub StepTraceForward(ByVal sender As Object, ByVal e As EventArgs) Handles Button6.Click
         ' The label shows nextTrace before the bound check; Long22 only moves while nextTrace is
         ' at most Int07.
-        Dim nextTrace As Long = App.EncoderState.Long22 + 1
+        Dim nextTrace As Long = App.Globals.Long22 + 1
         lblTrace.Text = CStr(nextTrace)
-        If Not (nextTrace > App.EncoderState.Int07) Then
-            App.EncoderState.Long22 = nextTrace
+        If Not (nextTrace > App.Globals.Int07) Then
+            App.Globals.Long22 = nextTrace
             ' Average mode reloads through LoadAscanData instead of rebuilding and repainting
             ' here.
             If cmbFunction.Text <> _averageModeName Then
@@ -112,24 +112,24 @@ L0:
                 picAscan.Refresh()
             End If
             If cmbFunction.Text = _averageModeName Then
-                App.EncoderState.Long22 = nextTrace
+                App.Globals.Long22 = nextTrace
                 LoadAscanData()
             End If
         End If
     End Sub
 
     Private Sub StepTraceBack(ByVal sender As Object, ByVal e As EventArgs) Handles Button4.Click
-        Dim previousTrace As Long = App.EncoderState.Long22 - 1
+        Dim previousTrace As Long = App.Globals.Long22 - 1
         lblTrace.Text = CStr(previousTrace)
         If previousTrace < 0 Then lblTrace.Text = CStr(1)
         If Not (previousTrace < 0) Then
             If cmbFunction.Text <> _averageModeName Then
-                App.EncoderState.Long22 = previousTrace
+                App.Globals.Long22 = previousTrace
                 CreatAscan_Array()
                 picAscan.Refresh()
             End If
             If cmbFunction.Text = _averageModeName Then
-                App.EncoderState.Long22 = previousTrace
+                App.Globals.Long22 = previousTrace
                 LoadAscanData()
             End If
         End If
@@ -147,21 +147,21 @@ L0:
     Private Sub ResetScanSettings(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         ' Val reads the leading number of the text and gives 0 if there is none; the limits are
         ' set symmetric around 0.
-        App.EncoderState.Short72 = CShort(Val(ComboBox1.Text))
-        _upperLimit = App.EncoderState.Short72
-        _lowerLimit = CShort(App.EncoderState.Short72 * -1)
-        App.EncoderState.Flag48 = True
-        ReDim _gainValues(CInt(App.EncoderState.Long08))
+        App.Globals.Short72 = CShort(Val(ComboBox1.Text))
+        _upperLimit = App.Globals.Short72
+        _lowerLimit = CShort(App.Globals.Short72 * -1)
+        App.Globals.Flag48 = True
+        ReDim _gainValues(CInt(App.Globals.Long08))
         _isEditing = False
         _dataScale = _baselineY / _upperLimit
         Dim i As Short
-        Dim windowSize As Single = App.EncoderState.Factor05 / 3.0F
+        Dim windowSize As Single = App.Globals.Factor05 / 3.0F
         txtWS.Text = Format(windowSize, App.StringTable.DecodeString(24662))
         ' Long08 512 gives a window of 51 and a _gainIndex of 10, from 512/51 floored.
-        _peakWindowSize = CInt(App.EncoderState.Long08 / 10)
-        _gainIndex = CShort(Math.Floor(App.EncoderState.Long08 / _peakWindowSize))
+        _peakWindowSize = CInt(App.Globals.Long08 / 10)
+        _gainIndex = CShort(Math.Floor(App.Globals.Long08 / _peakWindowSize))
         ReDim _stepValues(_gainIndex)
-        _frameCount = CInt(App.EncoderState.Long08 - 1)
+        _frameCount = CInt(App.Globals.Long08 - 1)
         ReDim _gainSamples(_frameCount)
         Dim peakCount As Long = _gainIndex + 1
         ReDim _peakIndices(CInt(peakCount))
@@ -257,33 +257,33 @@ L0:
         Dim AceHas As Long = 0
         Dim midpoint As Single
         Dim accumulateAmplitue As Long
-        Dim sumIndex As Long = App.EncoderState.Long08 + 3
+        Dim sumIndex As Long = App.Globals.Long08 + 3
         ReDim _echoWeights(CInt(sumIndex))
         ' OPEN FILE DATA
         Dim intFile As Integer
         intFile = FreeFile()
         Dim ByteRead, nByte, At As Long
         Dim Point1, Point2, Point3, Point4 As Single
-        FileOpen(intFile, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(intFile, App.Globals.Text12, OpenMode.Binary)
         Dim Lens = LOF(intFile)
         Dim Data_Len = Lens
-        _peakWindowSize = CInt(App.EncoderState.Long08 / 10)
+        _peakWindowSize = CInt(App.Globals.Long08 / 10)
         Dim stStart As Integer = 3
         ByteRead = 0
         ReDim _traceAverages(0)
         Dim ending As Integer
         Dim i As Long
-        For nByte = 1 To App.EncoderState.Int07 - 1
+        For nByte = 1 To App.Globals.Int07 - 1
             ' Each record spans (Long08+4)*4 bytes and FileGet positions are 1-based; with Long08
             ' 512 a record is 2068 bytes and record 3 starts at byte 4137.
-            At = ((nByte - 1) * (App.EncoderState.Long08 + 4) * 4) + 1
+            At = ((nByte - 1) * (App.Globals.Long08 + 4) * 4) + 1
             ' A trailing partial record ends the scan, so ByteRead can end below Int07-1.
-            If At + ((App.EncoderState.Long08 + 4) * 4) > Data_Len Then Exit For
+            If At + ((App.Globals.Long08 + 4) * 4) > Data_Len Then Exit For
             FileGet(intFile, _echoWeights, At)
             ' Looks for the first zero crossing, two samples of one sign followed by two of the
             ' other, at or after _peakWindowSize. If none is found, ending keeps the previous
             ' trace's value, or 0 for the first trace.
-            For i = 3 To App.EncoderState.Long08 - 5
+            For i = 3 To App.Globals.Long08 - 5
                 Point1 = _echoWeights(i)
                 Point2 = _echoWeights(i + 1)
                 Point3 = _echoWeights(i + 2)
@@ -317,27 +317,27 @@ L0:
         Dim index As Integer
         Dim saveBytesValue As Integer
         ' All Short53+1 factors start at 1.
-        ReDim App.EncoderState.Factors10(App.EncoderState.Short53)
-        For index = 0 To App.EncoderState.Short53
-            App.EncoderState.Factors10(index) = 1
+        ReDim App.Globals.Factors10(App.Globals.Short53)
+        For index = 0 To App.Globals.Short53
+            App.Globals.Factors10(index) = 1
         Next
         Dim sa As Long
-        If App.EncoderState.Flag07 Then
-            sa = App.EncoderState.Long08 - 6
+        If App.Globals.Flag07 Then
+            sa = App.Globals.Long08 - 6
             saveBytesValue = 0
             ' The last six samples are saved into _gainTable before the loop below overwrites five
             ' of them with the sample at Long08-6, so this order must stay.
-            For index = App.EncoderState.Long08 - 6 To App.EncoderState.Long08 - 1
+            For index = App.Globals.Long08 - 6 To App.Globals.Long08 - 1
                 _gainTable(saveBytesValue) = CShort(_echoWeights(index))
                 saveBytesValue = saveBytesValue + 1
             Next
             saveBytesValue = CInt(_echoWeights(sa))
-            For index = App.EncoderState.Long08 - 5 To App.EncoderState.Long08 - 1
+            For index = App.Globals.Long08 - 5 To App.Globals.Long08 - 1
                 _echoWeights(index) = saveBytesValue
             Next
         End If
         If _isInitialized Then
-            For index = 0 To App.EncoderState.Long08 - 1
+            For index = 0 To App.Globals.Long08 - 1
                 _echoWeights(index) = _echoWeights(index) * -1
             Next
         End If
@@ -361,12 +361,12 @@ L0:
         End If
         ' Clamps peaks near Factor06: with Factor06 1000, a minimum of -850 becomes -600 and a
         ' maximum of 900 becomes 700.
-        If _pointTotal * -1 >= App.EncoderState.Factor06 * 0.8 Then
-            _pointTotal = CInt(App.EncoderState.Factor06 * 0.6 * -1)
+        If _pointTotal * -1 >= App.Globals.Factor06 * 0.8 Then
+            _pointTotal = CInt(App.Globals.Factor06 * 0.6 * -1)
 
         End If
-        If _currentIndex >= App.EncoderState.Factor06 * 0.8 Then
-            _currentIndex = CInt(App.EncoderState.Factor06 * 0.7)
+        If _currentIndex >= App.Globals.Factor06 * 0.8 Then
+            _currentIndex = CInt(App.Globals.Factor06 * 0.7)
 
         End If
         ' Equality is checked again after clamping.

@@ -83,20 +83,20 @@ Partial Public Class dlgGain
         ' Each Int01 test is a separate If, not an Else branch. For example, Int01 = 2 with
         ' Short01 = 1 gives 5 entries, and Int01 = 1 gives 4 because it omits the average mode
         ' entry.
-        If App.EncoderState.Int01 = 2 Or App.EncoderState.Int01 = 3 Or App.EncoderState.Int01 = 16 Or App.EncoderState.Int01 = -1 Then
+        If App.Globals.Int01 = 2 Or App.Globals.Int01 = 3 Or App.Globals.Int01 = 16 Or App.Globals.Int01 = -1 Then
             items = cmbFunction.Items.Add(_dacFunctionName)
             items = cmbFunction.Items.Add(_dacFunctionAltName)
             items = cmbFunction.Items.Add(_secondFunctionName)
             items = cmbFunction.Items.Add(_averageModeName)
         End If
 
-        If App.EncoderState.Int01 = 1 Then
+        If App.Globals.Int01 = 1 Then
             items = cmbFunction.Items.Add(_dacFunctionName)
             items = cmbFunction.Items.Add(_dacFunctionAltName)
             items = cmbFunction.Items.Add(_secondFunctionName)
         End If
 
-        If App.EncoderState.Int01 = 32 Then
+        If App.Globals.Int01 = 32 Then
             ' Only the first entry was added, so the list is left disabled on that one choice.
             ' Nothing in this method sets Enabled back to True.
             cmbFunction.Enabled = False
@@ -104,14 +104,14 @@ Partial Public Class dlgGain
 
         ' This check is independent of the Int01 checks, so any Short01 above 1 adds the four
         ' entries even when Int01 = 32 has disabled the list.
-        If App.EncoderState.Short01 > 1 Then
+        If App.Globals.Short01 > 1 Then
             items = cmbFunction.Items.Add(_dacFunctionName)
             items = cmbFunction.Items.Add(_dacFunctionAltName)
             items = cmbFunction.Items.Add(_secondFunctionName)
             items = cmbFunction.Items.Add(_averageModeName)
         End If
 
-        If App.EncoderState.Int01 = 0 Then
+        If App.Globals.Int01 = 0 Then
             items = cmbFunction.Items.Add(_dacFunctionName)
             items = cmbFunction.Items.Add(_dacFunctionAltName)
             items = cmbFunction.Items.Add(_secondFunctionName)

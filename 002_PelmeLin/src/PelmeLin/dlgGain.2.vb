@@ -18,7 +18,7 @@ Partial Public Class dlgGain
 
             App.RunFlags.IsInteractive = True
 
-            App.EncoderState.Flag34 = False
+            App.Globals.Flag34 = False
 
         End If
 
@@ -31,7 +31,7 @@ Partial Public Class dlgGain
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
 
             '... Update Gain Points
-            App.EncoderState.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 
         End If
 
@@ -41,18 +41,18 @@ Partial Public Class dlgGain
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
             ' ReDim without Preserve gives Long08 + 1 zeroed elements. Only indices 1 and 2 resize
             ' the array; the other paths keep whatever size it had.
-            ReDim _gainValues(CInt(App.EncoderState.Long08))
+            ReDim _gainValues(CInt(App.Globals.Long08))
             '... Update Gain Points
-            App.EncoderState.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 
         End If
 
         If App.RunFlags.GainFunctionIndex = 2 Then
             cmbFunction.Text = _dacFunctionAltName
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
-            ReDim _gainValues(CInt(App.EncoderState.Long08))
+            ReDim _gainValues(CInt(App.Globals.Long08))
             '... Update Gain Points
-            App.EncoderState.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 
         End If
 
@@ -68,13 +68,13 @@ Partial Public Class dlgGain
             cmbFunction.Text = _secondFunctionName
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
             '... Update Gain Points
-            App.EncoderState.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
         End If
 
         ' Short53 is set again outside the branches, so it follows SelectedGainPoints even when
         ' GainFunctionIndex is outside 0 to 4. In that case cmbFunction keeps its previous text,
         ' and that text alone picks the gain path below.
-        App.EncoderState.Short53 = App.RunFlags.SelectedGainPoints
+        App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 
         Me.Visible = False
 
@@ -92,9 +92,9 @@ Partial Public Class dlgGain
     Private Sub ResetMainFormGainLabel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only a MainForm in Form03 gets its gain label reset and Flag48 cleared; any other value
         ' leaves both unchanged.
-        If TypeOf App.EncoderState.Form03 Is MainForm Then
-            CType(App.EncoderState.Form03, MainForm).lblShowGain.Text = App.StringTable.DecodeString(12172)
-            App.EncoderState.Flag48 = False
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            CType(App.Globals.Form03, MainForm).lblShowGain.Text = App.StringTable.DecodeString(12172)
+            App.Globals.Flag48 = False
         End If
     End Sub
 
@@ -105,15 +105,15 @@ Partial Public Class dlgGain
     ''' </summary>
     Public Sub CalculateTimeRange()
 
-        App.EncoderState.Factor17 = App.EncoderState.Factor05
+        App.Globals.Factor17 = App.Globals.Factor05
 
         Dim divisionsCount As Long
 
         ' Ranges of 1 or less, including 0 and negatives, always get 10 divisions with step range
         ' / 10; 0.8 gives 0.08.
-        If App.EncoderState.Factor17 <= 1 Then
+        If App.Globals.Factor17 <= 1 Then
 
-            _gainValue = App.EncoderState.Factor17 / 10
+            _gainValue = App.Globals.Factor17 / 10
 
             divisionsCount = 10
 
@@ -123,7 +123,7 @@ Partial Public Class dlgGain
 
         End If
 
-        If App.EncoderState.Factor17 > 1 And App.EncoderState.Factor17 <= 20 Then
+        If App.Globals.Factor17 > 1 And App.Globals.Factor17 <= 20 Then
 
             ' For a range above 1 this step gives more than 20 divisions, so it never passes the
             ' check. The guard reads the value left by the previous call.
@@ -131,7 +131,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 1 / 20
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -150,7 +150,7 @@ Partial Public Class dlgGain
             ' divisionsCount is a Long, so the quotient is rounded to a whole number before the 4
             ' to 10 check. A range of 1.04 with step 0.1 gives 10.4, rounded to 10, so the ruler
             ' ends slightly short of the range.
-            divisionsCount = App.EncoderState.Factor17 / _gainValue
+            divisionsCount = App.Globals.Factor17 / _gainValue
             If divisionsCount >= 4 And divisionsCount <= 10 Then
 
                 _rulerDivisions = divisionsCount
@@ -162,7 +162,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 1 / 5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -176,7 +176,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 5 / 20
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -190,7 +190,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 1 / 2
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -204,7 +204,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 3 / 4
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -218,7 +218,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 1
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -232,7 +232,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 2
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -246,12 +246,12 @@ Partial Public Class dlgGain
 
         ' Above 20 the steps run 2, 5, 10, 20, 25, 50, 100, 150, 200, 250, 300, 350, 400. A range
         ' of 30 gives 15 at step 2, then 6 at step 5.
-        If App.EncoderState.Factor17 > 20 Then
+        If App.Globals.Factor17 > 20 Then
             _rulerDivisions = 0
 
             _gainValue = 2
 
-            divisionsCount = App.EncoderState.Factor17 / _gainValue
+            divisionsCount = App.Globals.Factor17 / _gainValue
 
             If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -264,7 +264,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -278,7 +278,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -292,7 +292,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 2
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -306,7 +306,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 2.5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -320,7 +320,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -334,7 +334,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -348,7 +348,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 1.5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -362,7 +362,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 2
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -376,7 +376,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 2.5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -390,7 +390,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 3
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -404,7 +404,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 3.5
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -418,7 +418,7 @@ Partial Public Class dlgGain
 
                 _gainValue = 10 * 10 * 4
 
-                divisionsCount = App.EncoderState.Factor17 / _gainValue
+                divisionsCount = App.Globals.Factor17 / _gainValue
 
                 If divisionsCount >= 4 And divisionsCount <= 10 Then
 
@@ -434,7 +434,7 @@ Partial Public Class dlgGain
 
                 divisionsCount = 10
 
-                _gainValue = App.EncoderState.Factor17 / divisionsCount
+                _gainValue = App.Globals.Factor17 / divisionsCount
 
                 _rulerDivisions = 10
 

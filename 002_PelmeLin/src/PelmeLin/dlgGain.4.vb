@@ -63,7 +63,7 @@ Namespace PelmeLin
             ' When IsCancelled is set, progress is shown on ScanViewHost's bar, and the result is
             ' later shown there instead of on MainForm.
             If RunFlags.IsCancelled Then
-                With My.Forms.ScanViewHost
+                With My.Forms.dlgBath
                     .pbFunction.Minimum = 0
                     .pbFunction.Maximum = EncoderState.Int07
                     .pbFunction.Value = 0
@@ -76,7 +76,7 @@ Namespace PelmeLin
                 Application.DoEvents()
 
                 If RunFlags.IsInteractive = True Then
-                    My.Forms.ProgressHost.pbFunction.Value = P
+                    My.Forms.dlgOpenMacro.pbFunction.Value = P
                     ' Interactive cancel removes the partial temp file and sets Aborted before
                     ' leaving the loop.
                     If RunFlags.CancelRequested Then
@@ -103,7 +103,7 @@ Namespace PelmeLin
                 End If
 
                 If RunFlags.IsCancelled Then
-                    With My.Forms.ScanViewHost
+                    With My.Forms.dlgBath
                         .pbFunction.Value = P
                     End With
                 End If
@@ -194,7 +194,7 @@ Namespace PelmeLin
 
             If RunFlags.IsCancelled = True Then
                 EncoderState.Text12 = SignalBuffers.FileTitle
-                My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+                My.Forms.dlgBath.Label1.Text = EncoderState.Text12
             End If
 
             If RunFlags.IsCancelled = False Then
@@ -234,8 +234,8 @@ Namespace PelmeLin
 
             Button2.Enabled = True
 
-            ' The gain settings are recorded as a macro line only when DIV_ShowWindow is set.
-            If RunFlags.DIV_ShowWindow = True Then
+            ' The gain settings are recorded as a macro line only while a macro is being recorded.
+            If RunFlags.Macro_Params = True Then
 
                 RunFlags.DIV_NGains = cmbGainPoints.Text
 
@@ -373,61 +373,61 @@ Namespace PelmeLin
                 ' A single gain point is recorded as a count of 2 with S0 repeated, so every macro
                 ' line lists at least two points.
                 If RunFlags.DIV_NGains = 1 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(2) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(2) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(17291))
                 End If
 
                 ' For counts 2 to 10 the line lists that many factors, S0 upward. A count outside
                 ' 1 to 10 adds no line.
                 If RunFlags.DIV_NGains = 2 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 3 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 4 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 5 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 6 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(6080) & S5 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 7 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(6080) & S5 & StringTable.DecodeString(6080) & S6 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 8 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(6080) & S5 & StringTable.DecodeString(6080) & S6 & StringTable.DecodeString(6080) _
                                                         & S7 & StringTable.DecodeString(17291))
                 End If
                 If RunFlags.DIV_NGains = 9 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(6080) & S5 & StringTable.DecodeString(6080) & S6 & StringTable.DecodeString(6080) _
                                                         & S7 & StringTable.DecodeString(6080) & S8 & StringTable.DecodeString(17291))
                 End If
 
                 If RunFlags.DIV_NGains = 10 Then
-                    My.Forms.MainWindow.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
+                    My.Forms.MDIParent1.lstMacro.Items.Add(StringTable.DecodeString(65439) & CStr(RunFlags.Macro_Function) & StringTable.DecodeString(6080) & CStr(RunFlags.DIV_NGains) & StringTable.DecodeString(6080) _
                                                         & tmpStr1 & StringTable.DecodeString(6080) & S0 & StringTable.DecodeString(6080) & S1 & StringTable.DecodeString(6080) & S2 & StringTable.DecodeString(6080) _
                                                         & S3 & StringTable.DecodeString(6080) & S4 & StringTable.DecodeString(6080) & S5 & StringTable.DecodeString(6080) & S6 & StringTable.DecodeString(6080) _
                                                         & S7 & StringTable.DecodeString(6080) & S8 & StringTable.DecodeString(6080) & S9 & StringTable.DecodeString(17291))

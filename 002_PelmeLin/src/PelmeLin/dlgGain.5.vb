@@ -130,21 +130,21 @@ System.EventArgs) Handles Button2.Click
         ' Each combo text maps to a Short73 code: first 0, DAC 1, DAC alternate 2, averaging 3,
         ' second 4. If the text matches none of the names, Short73 keeps its earlier value.
         If (Me.cmbFunction.Text = _firstFunctionName) Then
-            App.EncoderState.Short73 = 0
+            App.Globals.Short73 = 0
         End If
         If (Me.cmbFunction.Text = _dacFunctionName) Then
-            App.EncoderState.Short73 = 1
+            App.Globals.Short73 = 1
         End If
         If (Me.cmbFunction.Text = _dacFunctionAltName) Then
-            App.EncoderState.Short73 = 2
+            App.Globals.Short73 = 2
         End If
         If (Me.cmbFunction.Text = _secondFunctionName) Then
-            App.EncoderState.Short73 = 4
+            App.Globals.Short73 = 4
         End If
         ' Only averaging mode sets _averageSelected and loads A-scan data before ProcessGainFile.
         If (Me.cmbFunction.Text = _averageModeName) Then
             _averageSelected = True
-            App.EncoderState.Short73 = 3
+            App.Globals.Short73 = 3
             LoadAscanData()
 
         End If
@@ -179,18 +179,18 @@ System.EventArgs) Handles Button1.Click
         Dim NumRanges As Int16
         Dim numGainPoints As Int16
 
-        numGainPoints = App.EncoderState.Long08
+        numGainPoints = App.Globals.Long08
 
         ' The upper bound is Long08, so the array holds Long08 + 1 entries, indices 0 to Long08.
-        ReDim _gainValues(App.EncoderState.Long08)
+        ReDim _gainValues(App.Globals.Long08)
 
-        NumRanges = App.EncoderState.Short53 - 1
+        NumRanges = App.Globals.Short53 - 1
         ' With one range, the ramp runs from Precision02 to Precision03 as they already stand,
         ' with no decibel conversion. Indices 0 to Long08 - 1 are filled.
-        If App.EncoderState.Short53 = 1 Then
-            For idx = 0 To App.EncoderState.Long08 - 1
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / App.EncoderState.Long08 * idx + App.EncoderState.Precision02
+        If App.Globals.Short53 = 1 Then
+            For idx = 0 To App.Globals.Long08 - 1
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / App.Globals.Long08 * idx + App.Globals.Precision02
                 _gainValues(idx) = r
             Next
         End If
@@ -198,129 +198,129 @@ System.EventArgs) Handles Button1.Click
         ' the Short53 >= 2 block so that block runs. The string-to-number comparison relies on
         ' implicit conversion.
         If cmbGainPoints.Text = 1 Then
-            App.EncoderState.Short53 = 2
-            App.EncoderState.Factors10(1) = App.EncoderState.Factors10(0)
+            App.Globals.Short53 = 2
+            App.Globals.Factors10(1) = App.Globals.Factors10(0)
 
         End If
-        If App.EncoderState.Short53 >= 2 Then
+        If App.Globals.Short53 >= 2 Then
             ' Samples per range are rounded up, so the ranges cover every sample. Example: Long08
             ' = 512 and Short53 = 4 give Ceiling(512 / 3) = 171, so the ranges are 0-171, 171-342
             ' and 342-513, cut off at 512.
-            gainsPerRange = Math.Ceiling(App.EncoderState.Long08 / (App.EncoderState.Short53 - 1))
+            gainsPerRange = Math.Ceiling(App.Globals.Long08 / (App.Globals.Short53 - 1))
             ' Converts decibels to a linear amplitude factor: 10^(dB/20). For example, 20 dB gives
             ' 10 and 0 dB gives 1. These results are written back into EncoderState. After the
             ' method, Precision02 and Precision03 hold the ends of the last range built.
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(1) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(0) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(1) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(0) / 20)
             ' idx is Int16, so CShort throws OverflowException once a bound exceeds 32767.
             For idx = 0 To CShort(gainsPerRange)
                 ' Stops the last range at index Long08 when rounding up pushes the end past the
                 ' array.
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * idx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * idx + App.Globals.Precision02
                 _gainValues(idx) = r
             Next
         End If
 
-        If App.EncoderState.Short53 >= 3 Then
+        If App.Globals.Short53 >= 3 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(2) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(1) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(2) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(1) / 20)
             innerIdx = 0
             ' Each range starts at the previous range's last index. That sample is rewritten with
             ' this range's start value, which equals the previous end value, so the curve has no
             ' step at the joins.
             For idx = CShort(gainsPerRange) To CShort(gainsPerRange * 2)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 4 Then
+        If App.Globals.Short53 >= 4 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(3) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(2) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(3) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(2) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 2) To CShort(gainsPerRange * 3)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 5 Then
+        If App.Globals.Short53 >= 5 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(4) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(3) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(4) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(3) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 3) To CShort(gainsPerRange * 4)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 6 Then
+        If App.Globals.Short53 >= 6 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(5) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(4) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(5) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(4) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 4) To CShort(gainsPerRange * 5)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 7 Then
+        If App.Globals.Short53 >= 7 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(6) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(5) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(6) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(5) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 5) To CShort(gainsPerRange * 6)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 8 Then
+        If App.Globals.Short53 >= 8 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(7) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(6) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(7) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(6) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 6) To CShort(gainsPerRange * 7)
-                If idx > App.EncoderState.Long08 Then Exit For
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                If idx > App.Globals.Long08 Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.EncoderState.Short53 >= 9 Then
+        If App.Globals.Short53 >= 9 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(8) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(7) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(8) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(7) / 20)
             innerIdx = 0
             ' These last two ranges write first and then stop once idx reaches Long08 - 1. Index
             ' Long08 is not written by them.
             For idx = CShort(gainsPerRange * 7) To CShort(gainsPerRange * 8)
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
-                If (idx + 1) > App.EncoderState.Long08 - 1 Then Exit For
+                If (idx + 1) > App.Globals.Long08 - 1 Then Exit For
             Next
         End If
-        If App.EncoderState.Short53 >= 10 Then
+        If App.Globals.Short53 >= 10 Then
 
-            App.EncoderState.Precision03 = 10 ^ (App.EncoderState.Factors10(9) / 20)
-            App.EncoderState.Precision02 = 10 ^ (App.EncoderState.Factors10(8) / 20)
+            App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(9) / 20)
+            App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(8) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 8) To CShort(gainsPerRange * 9)
-                r = (App.EncoderState.Precision03 - App.EncoderState.Precision02) / gainsPerRange * innerIdx + App.EncoderState.Precision02
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
-                If (idx + 1) > App.EncoderState.Long08 - 1 Then Exit For
+                If (idx + 1) > App.Globals.Long08 - 1 Then Exit For
             Next
         End If
     End Sub

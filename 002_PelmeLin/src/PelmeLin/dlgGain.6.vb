@@ -10,18 +10,18 @@ Partial Public Class dlgGain
 
         ' Start and end gains are stored in dB and turned into linear amplitude by 10^(dB/20),
         ' e.g. 20 dB gives 10 and 0 dB gives 1.
-        AppState.AppSettings.Precision03 = 10 ^ (AppState.AppSettings.GainValues(1) / 20)
-        AppState.AppSettings.Precision02 = 10 ^ (AppState.AppSettings.GainValues(0) / 20)
+        App.Globals.Precision03 = 10 ^ (App.Globals.GainValues(1) / 20)
+        App.Globals.Precision02 = 10 ^ (App.Globals.GainValues(0) / 20)
         Dim m As Integer
         Dim ArrayEquation As Single
         Dim DBValues As Single
         Dim ZeroXPoint As Single
 
         If cmbFunction.Text = _dacFunctionName Then
-            _curveSlope = (AppState.AppSettings.Precision03 - AppState.AppSettings.Precision02) / ((Log10(AppState.AppSettings.SampleCount)) - 1)
-            _curveOffset = AppState.AppSettings.Precision02 - _curveSlope
+            _curveSlope = (App.Globals.Precision03 - App.Globals.Precision02) / ((Log10(App.Globals.SampleCount)) - 1)
+            _curveOffset = App.Globals.Precision02 - _curveSlope
 
-            For m = 0 To AppState.AppSettings.SampleCount - 1
+            For m = 0 To App.Globals.SampleCount - 1
 
                 ' DoEvents lets other form events run between samples, so handlers can re-enter
                 ' while _gainValues is only partly filled.
@@ -37,10 +37,10 @@ Partial Public Class dlgGain
         End If
 
         If cmbFunction.Text = _dacFunctionAltName Then
-            _curveSlope = (AppState.AppSettings.Precision03 - AppState.AppSettings.Precision02) / ((AppState.AppSettings.SampleCount ^ 2) - 1)
-            _curveOffset = AppState.AppSettings.Precision02 - _curveSlope
+            _curveSlope = (App.Globals.Precision03 - App.Globals.Precision02) / ((App.Globals.SampleCount ^ 2) - 1)
+            _curveOffset = App.Globals.Precision02 - _curveSlope
 
-            For m = 0 To AppState.AppSettings.SampleCount - 1
+            For m = 0 To App.Globals.SampleCount - 1
 
                 Application.DoEvents()
 
@@ -59,7 +59,7 @@ Partial Public Class dlgGain
         Dim Resistor_Diff As Single
         Resistor_Diff = 100
 
-        For m = 0 To AppState.AppSettings.SampleCount - 1
+        For m = 0 To App.Globals.SampleCount - 1
 
             ArrayEquation = _gainValues(m)
             ' This turns linear amplitude back into dB: an amplitude of 10 gives 20 dB. A value of
@@ -67,14 +67,14 @@ Partial Public Class dlgGain
             DBValues = 20 * Log10(ArrayEquation)
             ' The dB value is formatted with a pattern from the resource table and converted back
             ' to Single for the second test below.
-            ZeroXPoint = Format(DBValues, AppState.ResourceStrings.DecodeString(55469))
+            ZeroXPoint = Format(DBValues, StringTable.DecodeString(55469))
 
             ' Fix truncates toward zero and both sides are absolute values, so 6.3 and -6.5 both
             ' match a start gain of 6. If no sample matches, Lowest_Value keeps its default of 0.
-            If Abs(Fix(DBValues)) = Abs(Fix(AppState.AppSettings.GainValues(0))) Then
+            If Abs(Fix(DBValues)) = Abs(Fix(App.Globals.GainValues(0))) Then
 
-                If Abs(DBValues) - Abs(AppState.AppSettings.GainValues(0)) <= 0.2 Or Abs(ZeroXPoint) = Abs(AppState.AppSettings.GainValues(0)) Then
-                    Resistor_Diff = Abs(DBValues) - Abs(AppState.AppSettings.GainValues(0))
+                If Abs(DBValues) - Abs(App.Globals.GainValues(0)) <= 0.2 Or Abs(ZeroXPoint) = Abs(App.Globals.GainValues(0)) Then
+                    Resistor_Diff = Abs(DBValues) - Abs(App.Globals.GainValues(0))
                     Lowest_Value = m
 
                     Exit For
@@ -86,7 +86,7 @@ Partial Public Class dlgGain
 
         j = 0
 
-        For m = Lowest_Value To AppState.AppSettings.SampleCount - 1
+        For m = Lowest_Value To App.Globals.SampleCount - 1
 
             ArrayEquation = _gainValues(m)
 
@@ -119,21 +119,21 @@ Partial Public Class dlgGain
         On Error GoTo L0
         _isEditing = False
 
-        AppState.AppSettings.GainPointCount = cmbGainPoints.Text
+        App.Globals.GainPointCount = cmbGainPoints.Text
 
         Dim GainArrayWidth As Short
-        GainArrayWidth = AppState.AppSettings.GainPointCount - 1
+        GainArrayWidth = App.Globals.GainPointCount - 1
 
         ReDim _ascanXPositions(GainArrayWidth)
         ReDim _ascanYPositions(GainArrayWidth)
 
-        If AppState.AppSettings.GainPointCount > 1 Then
+        If App.Globals.GainPointCount > 1 Then
             ' With a width of 400 and 5 points the spacing is 100. The fifth marker would sit at
             ' 400, which is not less than the width, so it is drawn at 392.
-            _pointSpacing = picAscan.Width / (AppState.AppSettings.GainPointCount - 1)
+            _pointSpacing = picAscan.Width / (App.Globals.GainPointCount - 1)
         End If
 
-        If AppState.AppSettings.GainPointCount = 1 Then
+        If App.Globals.GainPointCount = 1 Then
             ' A single point is placed at half the width.
             _pointSpacing = picAscan.Width / 2
         End If
@@ -142,7 +142,7 @@ Partial Public Class dlgGain
 
         Dim k As Short
 
-        For GainArrayWidth = 0 To AppState.AppSettings.GainPointCount - 1
+        For GainArrayWidth = 0 To App.Globals.GainPointCount - 1
             If ((_pointSpacing * GainArrayWidth) >= picAscan.Width) Then
                 _ascanXPositions(GainArrayWidth) = picAscan.Width - 8
             Else
@@ -151,183 +151,183 @@ Partial Public Class dlgGain
             ' This maps gain linearly onto the picture height. _lowerLimit lands at the bottom and
             ' _upperLimit at the top. With limits 0..40, a height of 200 and a gain of 10, Y is
             ' 150. GainValues needs at least GainPointCount elements.
-            _ascanYPositions(GainArrayWidth) = (picAscan.Height - (((AppState.AppSettings.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
+            _ascanYPositions(GainArrayWidth) = (picAscan.Height - (((App.Globals.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
         Next
 
 
 
         ' All ten boxes are reset to 0 whatever the count is.
-        TxtPoint1.Text = 0
-        TxtPoint2.Text = 0
-        TxtPoint3.Text = 0
-        TxtPoint4.Text = 0
-        TxtPoint5.Text = 0
-        TxtPoint6.Text = 0
-        TxtPoint7.Text = 0
-        TxtPoint8.Text = 0
-        TxtPoint9.Text = 0
-        TxtPoint10.Text = 0
+        GainPoint1.Text = 0
+        GainPoint2.Text = 0
+        GainPoint3.Text = 0
+        GainPoint4.Text = 0
+        GainPoint5.Text = 0
+        GainPoint6.Text = 0
+        GainPoint7.Text = 0
+        GainPoint8.Text = 0
+        GainPoint9.Text = 0
+        GainPoint10.Text = 0
 
         ' For counts 1 to 10, the first N boxes are enabled and the rest disabled. Any other count
         ' leaves Enabled as it was.
-        If AppState.AppSettings.GainPointCount = 1 Then
+        If App.Globals.GainPointCount = 1 Then
 
-            TxtPoint2.Enabled = False
-            TxtPoint3.Enabled = False
-            TxtPoint4.Enabled = False
-            TxtPoint5.Enabled = False
-            TxtPoint6.Enabled = False
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
+            GainPoint2.Enabled = False
+            GainPoint3.Enabled = False
+            GainPoint4.Enabled = False
+            GainPoint5.Enabled = False
+            GainPoint6.Enabled = False
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
         End If
 
-        If AppState.AppSettings.GainPointCount = 2 Then
+        If App.Globals.GainPointCount = 2 Then
 
-            TxtPoint3.Enabled = False
-            TxtPoint4.Enabled = False
-            TxtPoint5.Enabled = False
-            TxtPoint6.Enabled = False
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-
-        End If
-
-        If AppState.AppSettings.GainPointCount = 3 Then
-            TxtPoint4.Enabled = False
-            TxtPoint5.Enabled = False
-            TxtPoint6.Enabled = False
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-        End If
-
-        If AppState.AppSettings.GainPointCount = 4 Then
-            TxtPoint5.Enabled = False
-            TxtPoint6.Enabled = False
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-        End If
-
-        If AppState.AppSettings.GainPointCount = 5 Then
-
-            TxtPoint6.Enabled = False
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-        End If
-
-        If AppState.AppSettings.GainPointCount = 6 Then
-            TxtPoint7.Enabled = False
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-            TxtPoint6.Enabled = True
-        End If
-
-        If AppState.AppSettings.GainPointCount = 7 Then
-            TxtPoint8.Enabled = False
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-            TxtPoint6.Enabled = True
-            TxtPoint7.Enabled = True
+            GainPoint3.Enabled = False
+            GainPoint4.Enabled = False
+            GainPoint5.Enabled = False
+            GainPoint6.Enabled = False
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
 
         End If
 
-        If AppState.AppSettings.GainPointCount = 8 Then
+        If App.Globals.GainPointCount = 3 Then
+            GainPoint4.Enabled = False
+            GainPoint5.Enabled = False
+            GainPoint6.Enabled = False
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+        End If
 
-            TxtPoint9.Enabled = False
-            TxtPoint10.Enabled = False
-            TxtPoint8.Enabled = True
+        If App.Globals.GainPointCount = 4 Then
+            GainPoint5.Enabled = False
+            GainPoint6.Enabled = False
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+        End If
 
+        If App.Globals.GainPointCount = 5 Then
 
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-            TxtPoint6.Enabled = True
-            TxtPoint7.Enabled = True
+            GainPoint6.Enabled = False
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+        End If
+
+        If App.Globals.GainPointCount = 6 Then
+            GainPoint7.Enabled = False
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+            GainPoint6.Enabled = True
+        End If
+
+        If App.Globals.GainPointCount = 7 Then
+            GainPoint8.Enabled = False
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+            GainPoint6.Enabled = True
+            GainPoint7.Enabled = True
 
         End If
 
-        If AppState.AppSettings.GainPointCount = 9 Then
+        If App.Globals.GainPointCount = 8 Then
 
-            TxtPoint9.Enabled = True
-            TxtPoint10.Enabled = False
-            TxtPoint8.Enabled = True
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-            TxtPoint6.Enabled = True
-            TxtPoint7.Enabled = True
+            GainPoint9.Enabled = False
+            GainPoint10.Enabled = False
+            GainPoint8.Enabled = True
+
+
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+            GainPoint6.Enabled = True
+            GainPoint7.Enabled = True
+
         End If
 
-        If AppState.AppSettings.GainPointCount = 10 Then
+        If App.Globals.GainPointCount = 9 Then
 
-            TxtPoint9.Enabled = True
-            TxtPoint10.Enabled = True
-            TxtPoint8.Enabled = True
+            GainPoint9.Enabled = True
+            GainPoint10.Enabled = False
+            GainPoint8.Enabled = True
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+            GainPoint6.Enabled = True
+            GainPoint7.Enabled = True
+        End If
 
-            TxtPoint1.Enabled = True
-            TxtPoint2.Enabled = True
-            TxtPoint3.Enabled = True
-            TxtPoint4.Enabled = True
-            TxtPoint5.Enabled = True
-            TxtPoint6.Enabled = True
-            TxtPoint7.Enabled = True
+        If App.Globals.GainPointCount = 10 Then
+
+            GainPoint9.Enabled = True
+            GainPoint10.Enabled = True
+            GainPoint8.Enabled = True
+
+            GainPoint1.Enabled = True
+            GainPoint2.Enabled = True
+            GainPoint3.Enabled = True
+            GainPoint4.Enabled = True
+            GainPoint5.Enabled = True
+            GainPoint6.Enabled = True
+            GainPoint7.Enabled = True
 
         End If
 
 
         ' This runs only when not interactive and not cancelled. It zeroes the point gains and
         ' recomputes the marker positions.
-        If AppState.RunFlags.IsInteractive = False And AppState.RunFlags.IsCancelled = False Then
+        If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
 
             ' The loop above leaves GainArrayWidth equal to GainPointCount, so with 5 points these
             ' arrays get 6 elements.
             ReDim _ascanXPositions(GainArrayWidth)
             ReDim _ascanYPositions(GainArrayWidth)
 
-            If AppState.AppSettings.GainPointCount > 1 Then
+            If App.Globals.GainPointCount > 1 Then
 
-                For GainArrayWidth = 0 To (AppState.AppSettings.GainPointCount - 1)
-                    AppState.AppSettings.GainValues(GainArrayWidth) = 0
-                    _ascanYPositions(GainArrayWidth) = (picAscan.Height - (((AppState.AppSettings.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
+                For GainArrayWidth = 0 To (App.Globals.GainPointCount - 1)
+                    App.Globals.GainValues(GainArrayWidth) = 0
+                    _ascanYPositions(GainArrayWidth) = (picAscan.Height - (((App.Globals.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
                     If ((_pointSpacing * GainArrayWidth) >= picAscan.Width) Then
                         _ascanXPositions(GainArrayWidth) = picAscan.Width - 8
                     Else
@@ -336,10 +336,10 @@ Partial Public Class dlgGain
                 Next
             End If
 
-            If AppState.AppSettings.GainPointCount = 1 Then
-                For GainArrayWidth = 0 To AppState.AppSettings.GainPointCount - 1
-                    AppState.AppSettings.GainValues(GainArrayWidth) = 0
-                    _ascanYPositions(0) = (picAscan.Height - (((AppState.AppSettings.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
+            If App.Globals.GainPointCount = 1 Then
+                For GainArrayWidth = 0 To App.Globals.GainPointCount - 1
+                    App.Globals.GainValues(GainArrayWidth) = 0
+                    _ascanYPositions(0) = (picAscan.Height - (((App.Globals.GainValues(GainArrayWidth) - _lowerLimit) * picAscan.Height) / (_upperLimit - _lowerLimit)))
                     _ascanXPositions(0) = CSng((picAscan.Width / 2))
                 Next
             End If
@@ -348,14 +348,14 @@ Partial Public Class dlgGain
             picAscan.Refresh()
         End If
 
-        If AppState.RunFlags.IsInteractive = False And AppState.RunFlags.IsCancelled = False Then
-            For k = 0 To AppState.AppSettings.GainPointCount - 1
-                AppState.AppSettings.GainValues(k) = 0.0
+        If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
+            For k = 0 To App.Globals.GainPointCount - 1
+                App.Globals.GainValues(k) = 0.0
             Next
 
             ' The upper bound is SampleCount inclusive, so _gainValues needs SampleCount + 1
             ' elements. A linear value of 1.0 is 0 dB.
-            For k = 0 To AppState.AppSettings.SampleCount
+            For k = 0 To App.Globals.SampleCount
                 _gainValues(k) = 1.0
             Next
 
@@ -381,7 +381,7 @@ L0:
 
                 ' Only points within the current count can be grabbed. A _selectedPoint of -1
                 ' means no point is selected.
-                If _selectedPoint <= (AppState.AppSettings.GainPointCount - 1) Then
+                If _selectedPoint <= (App.Globals.GainPointCount - 1) Then
 
                     _isLoading = True
 

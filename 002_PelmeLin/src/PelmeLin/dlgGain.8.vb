@@ -38,7 +38,7 @@ Partial Public Class dlgGain
             ' px interval.
             _fitCurve(v_TickCount) = T - _rulerMargin
             c.DrawLine(New Pen(Color.DarkBlue, 1), lLeftClipX, T, lLeftClipX - 10, T)
-            If App.EncoderState.Short05 = 8 Then
+            If App.Globals.Short05 = 8 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
@@ -52,21 +52,21 @@ Partial Public Class dlgGain
                 If (v_TickCount = 4) Then tVerCom = -256
 
             End If
-            If App.EncoderState.Short05 = 32 Then
+            If App.Globals.Short05 = 32 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
                     _labelBounds = New Rectangle(-15, T - 10, 60, 20)
                 End If
 
-                If v_TickCount = 0 Then tVerCom = App.EncoderState.Factor06
-                If v_TickCount = 1 Then tVerCom = App.EncoderState.Factor06 / 2
+                If v_TickCount = 0 Then tVerCom = App.Globals.Factor06
+                If v_TickCount = 1 Then tVerCom = App.Globals.Factor06 / 2
                 If v_TickCount = 2 Then tVerCom = 0
-                If v_TickCount = 3 Then tVerCom = -(App.EncoderState.Factor06 / 2)
-                If (v_TickCount = 4) Then tVerCom = -App.EncoderState.Factor06
+                If v_TickCount = 3 Then tVerCom = -(App.Globals.Factor06 / 2)
+                If (v_TickCount = 4) Then tVerCom = -App.Globals.Factor06
 
             End If
-            If App.EncoderState.Short05 = 16 Then
+            If App.Globals.Short05 = 16 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
@@ -155,7 +155,7 @@ Partial Public Class dlgGain
             Me.cmbGainPoints.Enabled = True
             Me.cmbGainPoints.Items.Clear()
             cmbGainPoints.Items.Add(App.StringTable.DecodeString(12175))
-            App.EncoderState.Short53 = 2
+            App.Globals.Short53 = 2
             cmbGainPoints.Text = 2
             GroupBox3.Visible = True
             GroupBox2.Visible = False
@@ -169,18 +169,18 @@ Partial Public Class dlgGain
             GroupBox3.Visible = False
         End If
         Dim hh As Short
-        hh = App.EncoderState.Short53 - 1
+        hh = App.Globals.Short53 - 1
         ReDim _ascanXPositions(hh)
         ReDim _ascanYPositions(hh)
 
         Dim i As Short
-        For i = 0 To App.EncoderState.Short53 - 1
+        For i = 0 To App.Globals.Short53 - 1
             ' Factors10 is cleared first, so every point starts on the _lowerLimit line at the
             ' bottom of picAscan.
-            App.EncoderState.Factors10(i) = 0
+            App.Globals.Factors10(i) = 0
             ' This maps _lowerLimit to the bottom (Height) and _upperLimit to the top (0).
             ' _upperLimit must differ from _lowerLimit.
-            _ascanYPositions(i) = picAscan.Height - (App.EncoderState.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+            _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             If (_pointSpacing * i >= picAscan.Width) Then
                 _ascanXPositions(i) = (picAscan.Width - 8)
             Else
@@ -194,11 +194,11 @@ Partial Public Class dlgGain
 
 
         If App.RunFlags.IsInteractive = False Then
-            For i = 0 To App.EncoderState.Short53 - 1
-                App.EncoderState.Factors10(i) = 0
+            For i = 0 To App.Globals.Short53 - 1
+                App.Globals.Factors10(i) = 0
             Next i
             ' The bound is inclusive, so Long08 + 1 gain values are reset to unity.
-            For i = 0 To App.EncoderState.Long08
+            For i = 0 To App.Globals.Long08
                 _gainValues(i) = 1
             Next i
         End If
@@ -300,39 +300,39 @@ L0:
 
     Public Sub LoadAscanData()
         ' The point count is always 10 here, so the position arrays below hold 11 entries (0..10).
-        App.EncoderState.Short53 = 10
+        App.Globals.Short53 = 10
         Dim pointIndex, upperBound As Long
         Dim fileNumber As Integer
-        If App.EncoderState.Short53 > 10 Then App.EncoderState.Short53 = 10
-        ReDim _peakIndices(App.EncoderState.Short53)
+        If App.Globals.Short53 > 10 Then App.Globals.Short53 = 10
+        ReDim _peakIndices(App.Globals.Short53)
         ' One averaging window per gain point. CInt rounds, for example 512 / 10 gives 51.
-        _averageWindow = CInt(App.EncoderState.Long08 / App.EncoderState.Short53)
-        upperBound = App.EncoderState.Long08 + 4 - 1
+        _averageWindow = CInt(App.Globals.Long08 / App.Globals.Short53)
+        upperBound = App.Globals.Long08 + 4 - 1
         ' Sized to exactly one record (Long08 + 4 elements), so the FileGet below reads one whole
         ' trace.
         ReDim _echoWeights(upperBound)
         fileNumber = FreeFile()
-        FileOpen(fileNumber, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
         ' Each trace record holds Long08 + 4 Singles of 4 bytes, and FileGet positions are
         ' 1-based, hence the + 1. For example, Long08 = 512 gives 2064-byte records, so trace
         ' Long22 = 3 starts at byte 6193.
-        App.EncoderState.Long12 = App.EncoderState.Long22 * ((App.EncoderState.Long08 + 4) * 4) + 1
-        FileGet(fileNumber, _echoWeights, App.EncoderState.Long12)
+        App.Globals.Long12 = App.Globals.Long22 * ((App.Globals.Long08 + 4) * 4) + 1
+        FileGet(fileNumber, _echoWeights, App.Globals.Long12)
         FileClose(fileNumber)
         ' Normalisation must run before the gain curve is calculated, since the curve is built
         ' from the scaled samples.
         NormalizeScanData()
         CalculateGainCurve()
 
-        pointIndex = App.EncoderState.Short53
+        pointIndex = App.Globals.Short53
         ReDim _ascanXPositions(pointIndex)
         ReDim _ascanYPositions(pointIndex)
         ' Width / 10 puts point 10 exactly at Width, and the clamp below then pulls it in to Width
         ' - 8 so it stays visible.
-        _pointSpacing = picAscan.Width / App.EncoderState.Short53
+        _pointSpacing = picAscan.Width / App.Globals.Short53
 
-        For pointIndex = 0 To App.EncoderState.Short53
-            _ascanYPositions(pointIndex) = picAscan.Height - (App.EncoderState.Factors10(pointIndex) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For pointIndex = 0 To App.Globals.Short53
+            _ascanYPositions(pointIndex) = picAscan.Height - (App.Globals.Factors10(pointIndex) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             If (_pointSpacing * pointIndex >= picAscan.Width) Then
                 _ascanXPositions(pointIndex) = (picAscan.Width - 8)
             Else
@@ -367,7 +367,7 @@ L0:
         If _isEditing = False Then Exit Sub
         If _isLoading = False Then
             ' CShort throws if the combo text is not a number.
-            App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.Short53 = CShort(cmbGainPoints.Text)
 
             Dim tmpAddr As Short
             tmpAddr = _maxPointIndex - 1
@@ -384,8 +384,8 @@ L0:
             Dim iout As Short
             ' Only the first Short53 positions are rebuilt, so _ascanYPositions must already hold
             ' at least that many entries.
-            For iout = 0 To App.EncoderState.Short53 - 1
-                _ascanYPositions(iout) = picAscan.Height - (App.EncoderState.Factors10(iout) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+            For iout = 0 To App.Globals.Short53 - 1
+                _ascanYPositions(iout) = picAscan.Height - (App.Globals.Factors10(iout) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next iout
         End If
     End Sub

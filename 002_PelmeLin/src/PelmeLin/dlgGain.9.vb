@@ -17,7 +17,7 @@ Partial Public Class dlgGain
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
 
         Dim i As Int16 = 0
         Dim GainPoint As Int16
@@ -25,14 +25,14 @@ Partial Public Class dlgGain
         ' Here the trace is rebuilt before the box text is parsed. A parse failure therefore
         ' leaves _ascanData as CreatAscan_Array produced it, without gain applied.
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
         ' The copy keeps the trace before gain is applied, so the loop below multiplies each
         ' sample once while _ascanData is overwritten. ReDim gives Long08 + 1 slots but only
         ' Long08 are copied, so the last slot stays zero.
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         _currentText = GainPoint1.Text
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 ' With Flag03 clear, dots become commas only when a comma is already present.
                 ' "1.5" stays as typed, while "1,2.5" becomes "1,2,5".
@@ -41,13 +41,13 @@ Partial Public Class dlgGain
         End If
         ' With Flag03 set, every dot becomes a comma, so "1.5" is parsed as "1,5". CSng reads the
         ' result using the current culture.
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         'Read the gain point
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
         ' The gain table must be rebuilt before the multiply below, which reads _gainValues.
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
             BuildGainTable()
@@ -57,23 +57,23 @@ Partial Public Class dlgGain
 
         ' Both branches give the same result for one point. A count of zero or less leaves the
         ' positions unchanged.
-        If App.EncoderState.Short53 > 1 Then
+        If App.Globals.Short53 > 1 Then
             ' _ascanYPositions and Factors10 need at least Short53 entries. Every point is
             ' re-mapped, not only the edited one.
-            For GainPoint = 0 To CInt(App.EncoderState.Short53) - 1
+            For GainPoint = 0 To CInt(App.Globals.Short53) - 1
                 ' Maps a gain onto the preview with Y growing downward. A gain at _lowerLimit sits
                 ' at the bottom and one at _upperLimit sits at the top. With height 200, limits 0
                 ' and 40 and gain 10, Y = 200 - 10 * 200 / 40 = 150.
-                _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+                _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-        ElseIf App.EncoderState.Short53 = 1 Then
-            _ascanYPositions(0) = picAscan.Height - (App.EncoderState.Factors10(0) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        ElseIf App.Globals.Short53 = 1 Then
+            _ascanYPositions(0) = picAscan.Height - (App.Globals.Factors10(0) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         End If
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             ' Each sample N is scaled by gain entry N + 1, so _gainValues must hold at least
             ' Long08 + 1 entries. For example, sample 0 uses _gainValues(1).
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
@@ -101,29 +101,29 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 1
         Dim GainPoint As Int16
 
         _currentText = GainPoint2.Text
 
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         ' Unlike box 1, the text is parsed before the trace is rebuilt, so a parse failure leaves
         ' the trace and gain untouched.
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -135,14 +135,14 @@ Err_:
 
 
         ' A count of zero runs no iterations.
-        For GainPoint = 0 To CInt(App.EncoderState.Short53 - 1)
-            _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+            _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             ' As in box 1, sample N uses gain entry N + 1 and reads the backup, not the scaled
             ' trace.
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
@@ -166,27 +166,27 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 2
         Dim GainPoint As Int16
 
         _currentText = GainPoint3.Text
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         ' Box 3 writes Factors10(2). A parse failure here exits before the trace is rebuilt.
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -196,14 +196,14 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.EncoderState.Short53 - 1)
-            _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+            _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -225,27 +225,27 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 3
         Dim GainPoint As Int16
 
         _currentText = GainPoint4.Text
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         ' Box 4 writes Factors10(3). A parse failure here exits before the trace is rebuilt.
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -255,14 +255,14 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.EncoderState.Short53 - 1)
-            _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+            _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -284,26 +284,26 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 4
         Dim GainPoint As Int16
         _currentText = GainPoint5.Text
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         ' Box 5 writes Factors10(4). A parse failure here exits before the trace is rebuilt.
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -313,14 +313,14 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.EncoderState.Short53 - 1)
-            _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+            _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -343,26 +343,26 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.EncoderState.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.Short53 = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 5
         Dim GainPoint As Int16
         _currentText = GainPoint6.Text
-        If App.EncoderState.Flag03 = False Then
+        If App.Globals.Flag03 = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.EncoderState.Flag03 Then
+        If App.Globals.Flag03 Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
         ' Box 6 writes Factors10(5), so Factors10 needs at least six entries.
-        App.EncoderState.Factors10(i) = CSng(_currentText)
+        App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.EncoderState.Long08)
+        ReDim _ascanBackup(App.Globals.Long08)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -372,14 +372,14 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.EncoderState.Short53 - 1)
-            _ascanYPositions(GainPoint) = picAscan.Height - (App.EncoderState.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
+        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+            _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.EncoderState.Long08 - 1)
+        For point = 0 To CInt(App.Globals.Long08 - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next

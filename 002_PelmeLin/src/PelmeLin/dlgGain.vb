@@ -142,6 +142,11 @@ Partial Public Class dlgGain
     Dim _horizontalScale As Single
     Dim _peakIndex As Single
     Dim _currentText As String
+    ''' <summary>
+    ''' Mean absolute amplitude of each trace up to its first zero crossing, filled by
+    ''' LoadScanData.
+    ''' </summary>
+    Dim _traceAverages() As Single
 
     ''' <summary>
     ''' The controls exist only after InitializeComponent returns, so any setup that touches them
@@ -150,6 +155,29 @@ Partial Public Class dlgGain
     Public Sub New()
         InitializeComponent()
     End Sub
+
+    ''' <summary>
+    ''' Loads trace Long22 of the working file Text12 into _ascanData for the preview. A record is
+    ''' Long08 samples plus 4 trailer Singles, and FileGet positions are 1-based.
+    ''' </summary>
+    Private Sub CreatAscan_Array()
+        Dim fileNumber As Integer = FreeFile()
+        ReDim _ascanData(CInt(App.Globals.Long08 + 3))
+        FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
+        FileGet(fileNumber, _ascanData, App.Globals.Long22 * ((App.Globals.Long08 + 4) * 4) + 1)
+        FileClose(fileNumber)
+    End Sub
+
+    ''' <summary>
+    ''' Middle value of the sorted copy; an even count gives the mean of the two middle values.
+    ''' </summary>
+    Private Function Median(ByVal values() As Single) As Double
+        Dim sorted() As Single = CType(values.Clone(), Single())
+        Array.Sort(sorted)
+        Dim middle As Integer = sorted.Length \ 2
+        If sorted.Length Mod 2 = 1 Then Return sorted(middle)
+        Return (CDbl(sorted(middle - 1)) + sorted(middle)) / 2
+    End Function
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

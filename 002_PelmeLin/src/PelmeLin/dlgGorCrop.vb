@@ -82,7 +82,7 @@ Public Class dlgGorCrop
         ' otherwise let a second click start another crop.
         Me.OK_Button.Enabled = False
         CropGor_old()
-        MainForm.btnHCrop.Checked = False
+        My.Forms.MDIParent1.HorizontalCropButton.Checked = False
         EncoderState.Flag36 = False
     End Sub
 
@@ -131,8 +131,8 @@ Public Class dlgGorCrop
         start = 0
         If TypeOf EncoderState.Form03 Is MainForm Then
             frm = CType(EncoderState.Form03, MainForm)
-            CropRange.cStartM = start
-            CropRange.cEndM = end_
+            CropRange.LineRedGrad = start
+            CropRange.Grad0 = end_
             frm.RedrowGorizCrop()
         End If
 
@@ -242,14 +242,14 @@ aaa:
                 .RedrawAscan_Processing()
                 StatusMessages.StatusText = "Number of scans"
                 StatusMessages.Show2()
-                MainForm.SpAm.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Int07)
                 StatusMessages.StatusText = "Start Trace/EndTrace"
                 StatusMessages.Show2()
-                MainForm.tstSamTrace.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Long08)
+                My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Long08)
                 'range(m)
                 StatusMessages.StatusText = "Range(m)"
                 StatusMessages.Show2()
-                MainForm.tstRange.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Factor22)
+                My.Forms.MDIParent1.tstRange.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Factor22)
             End With
         End If
         Me.Cursor = Cursors.Default
@@ -265,7 +265,7 @@ aaa:
             SignalBuffers.IsValid = False
             EncoderState.Flag36 = False
             Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
-            MainForm.btnHCrop.Checked = False
+            My.Forms.MDIParent1.HorizontalCropButton.Checked = False
             With frm
                 .LeftCropGor()
                 EncoderState.Flag36 = False

@@ -7,8 +7,8 @@ Public Class dlgImportFile
 
         Flag05 = True
         ' Cancel re-enables the main window's menu and toolbar.
-        MainWindow.MenuStrip.Enabled = True
-        MainWindow.ToolStrip.Enabled = True
+        MDIParent1.MenuStrip.Enabled = True
+        MDIParent1.ToolStrip.Enabled = True
         Flag19 = False
 
     End Sub

@@ -4,7 +4,7 @@ Imports App
 
 Namespace PelmeLin
 ''' <summary>
-''' Lists the .m macros in RunFlags.Path1. ReadMacroLine previews a macro's steps in ListBox3
+''' Lists the .Mac macros in RunFlags.MacroPath. ReadMacroLine previews a macro's steps in ListBox3
 ''' through Actions with DoAll True. OK runs the same parser with DoAll False, so each step calls
 ''' its module instead.
 ''' </summary>
@@ -44,11 +44,11 @@ Public Class dlgOpenMacro
 
     ''' <summary>
     ''' Appends without clearing, so every caller clears ListBox1 first or names repeat. The
-    ''' extension test is case-sensitive, so ".M" files are not listed.
+    ''' extension test is case-sensitive, so ".MAC" files are not listed.
     ''' </summary>
     Private Sub populatecomboMAC()
 
-        Dim dir As New IO.DirectoryInfo(RunFlags.Path1)
+        Dim dir As New IO.DirectoryInfo(RunFlags.MacroPath)
         Dim files() As System.IO.FileInfo
 
         files = dir.GetFiles
@@ -58,9 +58,9 @@ Public Class dlgOpenMacro
         Dim inx As Integer
 
         For inx = 0 To files.GetUpperBound(0)
-            If System.IO.Path.GetExtension(files(inx).Name) = ".m" Then
+            If System.IO.Path.GetExtension(files(inx).Name) = ".Mac" Then
                 filefull = files(inx).Name
-                filel = filefull.Replace(".m", "")
+                filel = filefull.Replace(".Mac", "")
 
                 Dim li As Integer
 
@@ -75,6 +75,17 @@ Public Class dlgOpenMacro
             ListBox1.SelectedIndex = 0
         End If
 
+    End Sub
+    ''' <summary>
+    ''' Wired in New. Takes the chosen macro file from the macro folder and previews its steps.
+    ''' </summary>
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
+        fac = RunFlags.MacroPath + "\" + CStr(ListBox1.SelectedItem) + ".Mac"
+        ListBox2.Items.Clear()
+        ListBox3.Items.Clear()
+        EoF = 0
+        ReadMacroLine()
     End Sub
     ''' <summary>
     ''' Preview pass. Every line of fac goes through Actions with DoAll True, so steps only add text
@@ -240,7 +251,7 @@ Public Class dlgOpenMacro
                     Dim tl As Integer = ListBox3.Items.Add(StatusMessages.Value2)
                     If DoAll = False Then
                         lblFun.Text = StatusMessages.PreviousMessage
-                        My.Forms.DcModule.MDCmakro()
+                        My.Forms.dlgSubDC.RunAsMacro()
                     End If
                 End If
                 If LCase(sp) = "pipette" Then
@@ -259,7 +270,7 @@ Public Class dlgOpenMacro
                     End If
                     If DoAll = False Then
                         lblFun.Text = StatusMessages.Value2
-                        My.Forms.ExitController.EE()
+                        My.Forms.Envelope.HideAndProcess()
                     End If
                 End If
             End If
@@ -280,10 +291,10 @@ Public Class dlgOpenMacro
         param = sp.Split(","c)
         ' Needs at least four comma fields; fewer raise IndexOutOfRangeException. CByte and CShort
         ' throw on values outside their ranges.
-        RunFlags.WaitMode = CByte(param(0))
-        RunFlags.WaitTime = CInt(param(1))
-        RunFlags.WaitParam2 = CShort(param(2))
-        RunFlags.WaitParam3 = CShort(param(3))
+        RunFlags.txt_PartialMode = CByte(param(0))
+        RunFlags.Macro_Count = CInt(param(1))
+        RunFlags.txt_LeftTrace = CShort(param(2))
+        RunFlags.txt_RightTrace = CShort(param(3))
         If DoAll = True Then
             StatusMessages.StatusText = StringTable.DecodeString(17676)
             StatusMessages.Show2()
@@ -291,15 +302,15 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(17691)
             StatusMessages.Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
-            If RunFlags.WaitMode = 1 Then
-                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.LastMessage + StringTable.DecodeString(3773) + CStr(RunFlags.WaitTime))
+            If RunFlags.txt_PartialMode = 1 Then
+                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.LastMessage + StringTable.DecodeString(3773) + CStr(RunFlags.Macro_Count))
             Else
-                Dim c1 As Integer = ListBox3.Items.Add(StatusMessages.LastMessage + StringTable.DecodeString(3773) + CStr(RunFlags.WaitTime))
+                Dim c1 As Integer = ListBox3.Items.Add(StatusMessages.LastMessage + StringTable.DecodeString(3773) + CStr(RunFlags.Macro_Count))
             End If
         End If
         If DoAll = False Then
             lblFun.Text = StatusMessages.LastMessage
-            My.Forms.BackgroundMacros.MBackG()
+            My.Forms.dlgBkGr.MBackG()
         End If
     End Sub
 
@@ -371,7 +382,7 @@ Public Class dlgOpenMacro
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            My.Forms.MacroModule.FMacro()
+            My.Forms.dlgFilters.FMacro()
         End If
     End Sub
 
@@ -390,20 +401,20 @@ Public Class dlgOpenMacro
             sp &= c
         Next so
         par = sp.Split(","c)
-        RunFlags.GainMode = CByte(par(0))
-        RunFlags.GainCount = CByte(par(1))
+        RunFlags.GainFunctionIndex = CByte(par(0))
+        RunFlags.SelectedGainPoints = CByte(par(1))
         RunFlags.GainFactor = CSng(par(2))
-        ' ReDim x(n) gives n+1 elements, so Factors10(1) exists whenever GainCount is at least 1,
-        ' as modes 0 to 2 below require. The line needs 3 + GainCount fields. Example:
-        ' "jump)4,2,1.0,0.5f,1.5f);" gives GainCount 2 and Factors10 {0.5, 1.5, 0}.
-        ReDim EncoderState.Factors10(RunFlags.GainCount)
-        ReDim vals(RunFlags.GainCount)
-        For so = 0 To RunFlags.GainCount - 1
+        ' ReDim x(n) gives n+1 elements, so Factors10(1) exists whenever SelectedGainPoints is at
+        ' least 1, as modes 0 to 2 below require. The line needs 3 + SelectedGainPoints fields.
+        ' Example: "jump)4,2,1.0,0.5f,1.5f);" gives SelectedGainPoints 2 and Factors10 {0.5, 1.5, 0}.
+        ReDim EncoderState.Factors10(RunFlags.SelectedGainPoints)
+        ReDim vals(RunFlags.SelectedGainPoints)
+        For so = 0 To RunFlags.SelectedGainPoints - 1
             k = so + 3
             vals(so) = par(k)
         Next
         If Not EncoderState.Flag03 Then
-            For so = 0 To RunFlags.GainCount - 1
+            For so = 0 To RunFlags.SelectedGainPoints - 1
                 p = vals(so)
                 q = p
                 If p.Contains("f") Then
@@ -412,7 +423,7 @@ Public Class dlgOpenMacro
                 EncoderState.Factors10(so) = CSng(q)
             Next
         Else
-            For so = 0 To RunFlags.GainCount - 1
+            For so = 0 To RunFlags.SelectedGainPoints - 1
                 q = vals(so)
                 EncoderState.Factors10(so) = CSng(q)
             Next
@@ -443,16 +454,16 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(18033)
             StatusMessages.Show2()
             StatusMessages.ChannelUnit = StatusMessages.Value2
-            If RunFlags.GainMode = 0 Then
+            If RunFlags.GainFunctionIndex = 0 Then
                 Dim cc As Integer = ListBox3.Items.Add(StatusMessages.LastMessage + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18048) + CStr(EncoderState.Factors10(0)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18059) + CStr(EncoderState.Factors10(1)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit)
             End If
-            If RunFlags.GainMode = 1 Then
+            If RunFlags.GainFunctionIndex = 1 Then
                 Dim df As Integer = ListBox3.Items.Add(StatusMessages.Code + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18048) + CStr(EncoderState.Factors10(0)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18059) + CStr(EncoderState.Factors10(1)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit)
             End If
-            If RunFlags.GainMode = 2 Then
+            If RunFlags.GainFunctionIndex = 2 Then
                 Dim ec As Integer = ListBox3.Items.Add(StatusMessages.Amount + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18048) + CStr(EncoderState.Factors10(0)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit + StringTable.DecodeString(3773) + StatusMessages.ChannelLabel + StringTable.DecodeString(18059) + CStr(EncoderState.Factors10(1)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit)
             End If
-            If RunFlags.GainMode = 3 Then
+            If RunFlags.GainFunctionIndex = 3 Then
                 StatusMessages.StatusText = StringTable.DecodeString(18070)
                 StatusMessages.Show2()
                 StatusMessages.FactorText = StatusMessages.Value2
@@ -461,12 +472,12 @@ Public Class dlgOpenMacro
                 StatusMessages.FactorUnit = StatusMessages.Value2
                 Dim es As Integer = ListBox3.Items.Add(StatusMessages.Unit + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StatusMessages.FactorText + StringTable.DecodeString(17901) + CStr(RunFlags.GainFactor) + StringTable.DecodeString(3773) + StatusMessages.FactorUnit)
             End If
-            If RunFlags.GainMode = 4 Then
+            If RunFlags.GainFunctionIndex = 4 Then
                 StatusMessages.StatusText = StringTable.DecodeString(18100)
                 StatusMessages.Show2()
                 StatusMessages.CountText = StatusMessages.Value2
-                Dim ff As Integer = ListBox3.Items.Add(StatusMessages.Suffix + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StringTable.DecodeString(3768) + CStr(RunFlags.GainCount) + StringTable.DecodeString(3773) + StatusMessages.CountText)
-                For so = 0 To RunFlags.GainCount - 1
+                Dim ff As Integer = ListBox3.Items.Add(StatusMessages.Suffix + StringTable.DecodeString(3773) + StatusMessages.PreviousMessage + StringTable.DecodeString(3768) + CStr(RunFlags.SelectedGainPoints) + StringTable.DecodeString(3773) + StatusMessages.CountText)
+                For so = 0 To RunFlags.SelectedGainPoints - 1
                     Dim fw As Integer = ListBox3.Items.Add(StatusMessages.ChannelLabel + StringTable.DecodeString(3773) + CStr(so + 1) + StringTable.DecodeString(18115) + CStr(EncoderState.Factors10(so)) + StringTable.DecodeString(3773) + StatusMessages.ChannelUnit)
                 Next
             End If
@@ -476,7 +487,7 @@ Public Class dlgOpenMacro
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            My.Forms.GainModule.MGain()
+            My.Forms.dlgGain.MGain()
         End If
 
     End Sub
@@ -498,9 +509,9 @@ Public Class dlgOpenMacro
             If p.Contains("f") Then
                 q = p.Replace("f", "")
             End If
-            RunFlags.DewowWindow = CSng(q)
+            RunFlags.Dewow_Window = CSng(q)
         Else
-            RunFlags.DewowWindow = CSng(sp)
+            RunFlags.Dewow_Window = CSng(sp)
         End If
 
         If DoAll = True Then
@@ -510,14 +521,14 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(18137)
             StatusMessages.Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
-            Dim aw As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(18152) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.DewowWindow) + StringTable.DecodeString(18157))
+            Dim aw As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(18152) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.Dewow_Window) + StringTable.DecodeString(18157))
         End If
         If DoAll = False Then
             StatusMessages.StatusText = StringTable.DecodeString(18122)
             StatusMessages.Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.LastMessage
-            My.Forms.DewowModule.MDewow()
+            My.Forms.dlgSMean.MDewow()
         End If
 
     End Sub
@@ -531,7 +542,7 @@ Public Class dlgOpenMacro
             c = str.Substring(so, 1)
             sp &= c
         Next so
-        RunFlags.StackCount = CShort(sp)
+        RunFlags.MacroStackCount = CShort(sp)
         If DoAll = True Then
             StatusMessages.StatusText = StringTable.DecodeString(18164)
             StatusMessages.Show2()
@@ -539,14 +550,14 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(18179)
             StatusMessages.Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
-            Dim ak As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.StackCount))
+            Dim ak As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(3773) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.MacroStackCount))
         End If
         If DoAll = False Then
             StatusMessages.StatusText = StringTable.DecodeString(18164)
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            My.Forms.StackModule.MStack()
+            My.Forms.dlgStack.MStack()
         End If
     End Sub
 
@@ -561,13 +572,13 @@ Public Class dlgOpenMacro
             sp &= c
         Next so
         par = sp.Split(","c)
-        RunFlags.LoopParam1 = CByte(par(0))
-        RunFlags.LoopParam2 = CShort(par(1))
-        RunFlags.LoopParam3 = CShort(par(2))
-        RunFlags.LoopParam4 = CByte(par(3))
-        RunFlags.LoopParam5 = CByte(par(4))
-        RunFlags.LoopParam6 = CByte(par(5))
-        RunFlags.LoopMode = CByte(par(6))
+        RunFlags.bAmplLocalMinMax = CByte(par(0))
+        RunFlags.AmplMinLocalMinMax = CShort(par(1))
+        RunFlags.AmplMaxLocalMinMax = CShort(par(2))
+        RunFlags.TraceNumber = CByte(par(3))
+        RunFlags.TraceLength = CByte(par(4))
+        RunFlags.RangeLocalMinMax = CByte(par(5))
+        RunFlags.iChopLocalMinMax = CByte(par(6))
         If DoAll = True Then
             StatusMessages.StatusText = StringTable.DecodeString(18194)
             StatusMessages.Show2()
@@ -582,23 +593,23 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(18239)
             StatusMessages.Show2()
             StatusMessages.Amount = StatusMessages.Value2 + StringTable.DecodeString(18909)
-            If RunFlags.LoopMode = 0 Then
+            If RunFlags.iChopLocalMinMax = 0 Then
                 StatusMessages.StatusText = StringTable.DecodeString(18254)
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
-                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.LoopParam4) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.LoopParam5) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.LoopParam6))
+                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.TraceNumber) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.TraceLength) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.RangeLocalMinMax))
             End If
-            If RunFlags.LoopMode = 1 Then
+            If RunFlags.iChopLocalMinMax = 1 Then
                 StatusMessages.StatusText = StringTable.DecodeString(18276)
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
-                Dim bt As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.LoopParam4) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.LoopParam5) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.LoopParam6))
+                Dim bt As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.TraceNumber) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.TraceLength) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.RangeLocalMinMax))
             End If
-            If RunFlags.LoopMode = 2 Then
+            If RunFlags.iChopLocalMinMax = 2 Then
                 StatusMessages.StatusText = StringTable.DecodeString(18291)
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
-                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.LoopParam4) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.LoopParam5) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.LoopParam6))
+                ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + CStr(RunFlags.TraceNumber) + StringTable.DecodeString(17908) + StatusMessages.Code + CStr(RunFlags.TraceLength) + StringTable.DecodeString(18269) + StatusMessages.Amount + CStr(RunFlags.RangeLocalMinMax))
             End If
         End If
         If DoAll = False Then
@@ -606,7 +617,7 @@ Public Class dlgOpenMacro
             StatusMessages.Show2()
             StatusMessages.SelectedFolderDescription = StatusMessages.Value2
             lblFun.Text = StatusMessages.SelectedFolderDescription
-            My.Forms.[Loop].MLoP()
+            My.Forms.LocalPeaks.LoadSettings()
         End If
     End Sub
 
@@ -631,7 +642,7 @@ Public Class dlgOpenMacro
                     If p.Contains("f") Then
                         q = p.Replace("f", "")
                     End If
-                    RunFlags.MacroValue = CSng(q)
+                    RunFlags.MigrationExpect = CSng(q)
                 ElseIf i = 1 Then
                     Dim p As String = param(1)
                     Dim q As String = param(1)
@@ -640,20 +651,20 @@ Public Class dlgOpenMacro
                     End If
                     ' Going through CSng lets "3.0f" convert. CShort then rounds half to even, so
                     ' 2.5 becomes 2.
-                    RunFlags.MacroParam2 = CShort(CSng(q))
+                    RunFlags.MigrationAperture = CShort(CSng(q))
                 ElseIf i = 2 Then
                     Dim p As String = param(2)
                     Dim q As String = param(2)
                     If p.Contains("f") Then
                         q = p.Replace("f", "")
                     End If
-                    RunFlags.MacroParam3 = CShort(CSng(q))
+                    RunFlags.MigrationGain = CShort(CSng(q))
                 End If
             Next
         Else
-            RunFlags.MacroValue = CSng(param(0))
-            RunFlags.MacroParam2 = CShort(param(1))
-            RunFlags.MacroParam3 = CShort(param(2))
+            RunFlags.MigrationExpect = CSng(param(0))
+            RunFlags.MigrationAperture = CShort(param(1))
+            RunFlags.MigrationGain = CShort(param(2))
         End If
 
         If DoAll = True Then
@@ -663,14 +674,14 @@ Public Class dlgOpenMacro
             StatusMessages.StatusText = StringTable.DecodeString(13554)
             StatusMessages.Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
-            Dim bj As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(18321) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.MacroValue))
+            Dim bj As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(18321) + StatusMessages.LastMessage + StringTable.DecodeString(17901) + CStr(RunFlags.MigrationExpect))
         End If
         If DoAll = False Then
             StatusMessages.StatusText = StringTable.DecodeString(18306)
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            My.Forms.Macro.MMM()
+            My.Forms.Migration.ResetAndRun()
         End If
 
     End Sub
@@ -700,7 +711,7 @@ Public Class dlgOpenMacro
                 Dim aq As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage)
             End If
             If DoAll = False Then
-                My.Forms.StatModule.MAstat()
+                My.Forms.dlgSurface.MAstat()
                 ' After the module runs, the main form's range labels are reset to 0 and Long08.
                 mForm.lblStart.Text = 0
                 mForm.lblEnd.Text = EncoderState.Long08
@@ -717,9 +728,9 @@ Public Class dlgOpenMacro
                 If p.Contains("f") Then
                     q = p.Replace("f", "")
                 End If
-                RunFlags.SendValue = CSng(q)
+                RunFlags.dWideScan = CSng(q)
             Else
-                RunFlags.SendValue = CSng(f(1))
+                RunFlags.dWideScan = CSng(f(1))
             End If
             If DoAll = True Then
                 StatusMessages.StatusText = StringTable.DecodeString(18358)
@@ -728,11 +739,11 @@ Public Class dlgOpenMacro
                 StatusMessages.StatusText = StringTable.DecodeString(18343)
                 StatusMessages.Show2()
                 StatusMessages.LastMessage = StatusMessages.Value2
-                Dim bp As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + StringTable.DecodeString(18373) + CStr(RunFlags.SendValue) + StringTable.DecodeString(18157))
+                Dim bp As Integer = ListBox3.Items.Add(StatusMessages.PreviousMessage + StringTable.DecodeString(17908) + StatusMessages.LastMessage + StringTable.DecodeString(18373) + CStr(RunFlags.dWideScan) + StringTable.DecodeString(18157))
             End If
 
             If DoAll = False Then
-                My.Forms.Sender.MSm()
+                My.Forms.dlgSurfMan.RefreshSample()
                 mForm.lblStart.Text = 0
                 mForm.lblEnd.Text = EncoderState.Long08
             End If
@@ -801,11 +812,9 @@ Public Class dlgOpenMacro
 
                 ' Pause lines are counted but never executed.
                 If Not str.Contains("Pause") Then
-                    ' NLines is a raw ListBox2 index, but EoF here counts only lines that start
-                    ' with a quote or contain "Pause". The two match only when every earlier line
-                    ' is of those kinds. When they match, SuppressResult is set before the last
-                    ' quoted step ahead of QUIT runs, so that step sees it, and the check below
-                    ' ends the loop right after it.
+                    ' NLines is a raw ListBox2 index, and EoF counts every line as the preview
+                    ' does. SuppressResult is set before the last quoted step ahead of QUIT runs,
+                    ' so that step sees it, and the check below ends the loop right after it.
                     If EoF = NLines Then
                         RunFlags.SuppressResult = True
                     End If
@@ -816,16 +825,15 @@ Public Class dlgOpenMacro
                     Me.pbFunction.Minimum = 0
                     Me.pbFunction.Value = 0
 
-                    ' Lines that do not start with a quote, such as QUIT, are neither run nor
-                    ' counted in EoF.
+                    ' Lines that do not start with a quote, such as the header, are not run.
                     If str.IndexOf(Chr(34)) = 0 Then
                         DoAll = False
                         DoAb = False
                         Actions()
                         ' Lets queued UI events, such as a Cancel click, run between steps.
                         System.Windows.Forms.Application.DoEvents()
-                        EoF = EoF + 1
                     End If
+                    EoF = EoF + 1
                 Else
                     EoF = EoF + 1
                 End If
@@ -875,7 +883,7 @@ Public Class dlgOpenMacro
     Private Sub EditVisu(ByVal sender As System.Object, ByVal e As System.EventArgs)
         On Error GoTo EditVisu
         If System.IO.File.Exists(fac) Then
-            My.Forms.EditVisual.ShowDialog()
+            My.Forms.dlgEditText.ShowDialog()
         End If
         Exit Sub
 EditVisu:
@@ -886,8 +894,8 @@ EditVisu:
 
         ' Clears the main window's macro list before macro creation starts there; this dialog then
         ' closes.
-        My.Forms.MainWindow.lstMacro.Items.Clear()
-        My.Forms.MainWindow.Call_CreateMacro()
+        My.Forms.MDIParent1.lstMacro.Items.Clear()
+        My.Forms.MDIParent1.Call_CreateMacro()
         Me.Close()
         System.Windows.Forms.Application.DoEvents()
 
@@ -903,7 +911,7 @@ EditVisu:
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
-        OP.Filter = "files (*.m) |*.m"
+        OP.Filter = "files (*.Mac) |*.Mac"
         OP.FileName = ""
         ' FileName is cleared first, so cancelling the dialog leaves it empty and nothing is
         ' copied.
@@ -913,9 +921,9 @@ EditVisu:
             Dim dest As String
             Dim fn As String
             fn = System.IO.Path.GetFileName(FrM)
-            ' An import keeps its file name and lands in RunFlags.Path1, the folder
+            ' An import keeps its file name and lands in RunFlags.MacroPath, the folder
             ' populatecomboMAC lists.
-            dest = RunFlags.Path1 + "\" + fn
+            dest = RunFlags.MacroPath + "\" + fn
             If System.IO.File.Exists(dest) Then
                 StatusMessages.StatusText = "Equalfile"
                 StatusMessages.Show2()
@@ -1009,7 +1017,7 @@ EditVisu:
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            My.Forms.Reporter.ResR()
+            My.Forms.Resampling.ResR()
         End If
 
     End Sub

@@ -59,6 +59,5 @@ Partial Class dlgPDF
 
     Private Property BendPointsO As Object
 
-    Private WithEvents docToPrint As System.Drawing.Printing.PrintDocument
 End Class
 End Namespace

@@ -15,7 +15,7 @@ Partial Public Class dlgPDF
             txtFrom.Text = CStr(_fromPage)
         End If
         ' A start at or beyond Int07 shows a warning and generates nothing.
-        If _fromPage >= App.EncoderState.Int07 Then
+        If _fromPage >= App.Globals.Int07 Then
             App.StatusMessages.StatusText = App.StringTable.DecodeString(62462)
             App.StatusMessages.Show2()
             MsgBox(App.StatusMessages.Value2, MsgBoxStyle.Exclamation)
@@ -28,10 +28,10 @@ Partial Public Class dlgPDF
                 ' For all pages, the page count is Int07 split into LineCount-sized pages and
                 ' rounded up; for example, 1000 with 300 gives 4. This count is the progress
                 ' maximum.
-                _bitsPerPixel = CInt(Ceiling(App.EncoderState.Int07 / LineCount))
-                _offsetSecond = App.EncoderState.Int07
+                _bitsPerPixel = CInt(Ceiling(App.Globals.Int07 / LineCount))
+                _offsetSecond = App.Globals.Int07
                 _offsetFirst = 0
-                RowTotal = App.EncoderState.Int07
+                RowTotal = App.Globals.Int07
             End If
             If rbCurrent.Checked Then _bitsPerPixel = 1
             If rbFomTo.Checked Then
@@ -47,7 +47,7 @@ Partial Public Class dlgPDF
                     Exit Sub
                 End If
                 ' An end value past Int07 is pulled back to Int07.
-                If CDbl(txtTo.Text) > App.EncoderState.Int07 Then txtTo.Text = CStr(App.EncoderState.Int07)
+                If CDbl(txtTo.Text) > App.Globals.Int07 Then txtTo.Text = CStr(App.Globals.Int07)
                 _offsetSecond = CLng(Val(txtTo.Text))
                 LineCount = CInt(_offsetSecond - _offsetFirst)
                 _bytesWritten = (_offsetSecond - _offsetFirst) * _multiplier
@@ -65,7 +65,7 @@ Partial Public Class dlgPDF
                     MsgBox(App.StatusMessages.Value2, MsgBoxStyle.Critical)
                     Exit Sub
                 End If
-                If CDbl(txtTo.Text) > App.EncoderState.Int07 Then txtTo.Text = CStr(App.EncoderState.Int07)
+                If CDbl(txtTo.Text) > App.Globals.Int07 Then txtTo.Text = CStr(App.Globals.Int07)
                 ' A banner spanning more than 32767 lines is refused, with a message joined from
                 ' two status texts.
                 If Val(txtTo.Text) - Val(txtFrom.Text) > 32767 Then
@@ -85,14 +85,14 @@ Partial Public Class dlgPDF
             End If
             ' This is recomputed after the mode branches, so it replaces the value set for all
             ' pages; for the current page, _offsetFirst keeps whatever it held before.
-            RowTotal = App.EncoderState.Int07 - _offsetFirst
+            RowTotal = App.Globals.Int07 - _offsetFirst
             PageProgress.Maximum = _bitsPerPixel
             PageProgress.Minimum = 0
             PageProgress.Value = 0
             PageProgress.Enabled = False
             ' LatLonPrint is only called when Form03 is a MainForm.
-            If TypeOf App.EncoderState.Form03 Is MainForm Then
-                Dim mainFrm As MainForm = DirectCast(App.EncoderState.Form03, MainForm)
+            If TypeOf App.Globals.Form03 Is MainForm Then
+                Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
                 mainFrm.LatLonPrint()
             End If
             GeneratePdf()
@@ -133,7 +133,7 @@ Partial Public Class dlgPDF
         _bitmap = New Bitmap(DisplayHeight, ScanCount, DisplayHeight, _pixelFormat, unmanagedData)
         ' The palette is set before rotating so the indexed pixel values map to the program's
         ' colours.
-        _bitmap.Palette = App.EncoderState.Palette01
+        _bitmap.Palette = App.Globals.Palette01
         ' Each trace is stored as one pixel row here, and Rotate90FlipX turns these rows into
         ' columns so that traces run across the page.
         _bitmap.RotateFlip(RotateFlipType.Rotate90FlipX)
@@ -175,7 +175,7 @@ Partial Public Class dlgPDF
 
         'Create the output image based on the height and width of the input image.
         _bitmap = New Bitmap(DisplayHeight, _byteCount, DisplayHeight, _pixelFormat, unmanagedData)
-        _bitmap.Palette = App.EncoderState.Palette01
+        _bitmap.Palette = App.Globals.Palette01
         _bitmap.RotateFlip(RotateFlipType.Rotate90FlipX)
         _rotatedImage = _bitmap
 
@@ -191,7 +191,7 @@ Partial Public Class dlgPDF
 
     Private Sub PrepareScan()
         ' Short11 selects the output: 0 builds a B-scan byte image, 1 draws wiggle traces.
-        If App.EncoderState.Short11 = 0 Then
+        If App.Globals.Short11 = 0 Then
             DisplayRows = LineCount
             ScanCount = LineCount
             DisplayHeight = LastColumn - FirstColumn
@@ -201,7 +201,7 @@ Partial Public Class dlgPDF
             If LineCount < RowTotal Then CreatBscan_Array()
             If LineCount >= RowTotal Then CreatBscan_Array_Cort()
         End If
-        If App.EncoderState.Short11 = 1 Then UppdateWiggle()
+        If App.Globals.Short11 = 1 Then UppdateWiggle()
     End Sub
 
     Public Sub UppdateWiggle()
@@ -228,7 +228,7 @@ Partial Public Class dlgPDF
         ' till arrayen
         '------------------------------------------------------
 
-        Ystart = App.EncoderState.Short35 + 1
+        Ystart = App.Globals.Short35 + 1
         arrSize = _bytesWritten * (_channelCount + 4)
         ReDim _sampleBuffer(arrSize)
         startTrace = App.TimingSettings.TimingTicks - 1
@@ -244,7 +244,7 @@ Partial Public Class dlgPDF
             startByte = 1
         End If
         fileHandle_temp = FreeFile()
-        FileOpen(fileHandle_temp, App.EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileHandle_temp, App.Globals.Text12, OpenMode.Binary)
         ' If the buffer is larger than the file, it is cut down to the number of whole Singles the
         ' file holds, minus one for the VB upper bound.
         If _sampleBuffer.Length * 4 > LOF(fileHandle_temp) Then
@@ -258,20 +258,20 @@ Partial Public Class dlgPDF
         ' Main part of the procedure.
         '***********************************************
 
-        arrSize = (Ystart * 2 + (_bytesWritten - 1) * App.EncoderState.Short36 + 1) * (LastColumn - FirstColumn)
-        ReDim App.EncoderState.Bytes02(arrSize)
+        arrSize = (Ystart * 2 + (_bytesWritten - 1) * App.Globals.Short36 + 1) * (LastColumn - FirstColumn)
+        ReDim App.Globals.Bytes02(arrSize)
         If _isBanner = False Then
-            _offsetValue = Ystart * 2 + (_bytesWritten - 1) * App.EncoderState.Short36 + 1
+            _offsetValue = Ystart * 2 + (_bytesWritten - 1) * App.Globals.Short36 + 1
         Else
 
             _offsetValue = CLng(_marginTop * _multiplier)
 
         End If
 
-        lastY = App.EncoderState.Short35 + 1
+        lastY = App.Globals.Short35 + 1
         ' The threshold is Factor06 reduced by Short44 percent; for example, 2000 with 25 gives
         ' 1500.
-        Med_mellan = App.EncoderState.Factor06 * (100 - App.EncoderState.Short44) / 100
+        Med_mellan = App.Globals.Factor06 * (100 - App.Globals.Short44) / 100
         ' The progress bar counts traces here, not pages.
         PageProgress.Maximum = CInt(_bytesWritten)
         PageProgress.Minimum = 0
@@ -279,10 +279,10 @@ Partial Public Class dlgPDF
         For j = 0 To _bytesWritten - 1
             ' lastY is reset to this trace's centre line, so each trace starts from its own
             ' baseline.
-            lastY = Ystart + j * App.EncoderState.Short36
+            lastY = Ystart + j * App.Globals.Short36
             PageProgress.Value = CInt(j)
             For h_temp = FirstColumn To LastColumn - 1
-                Ysmp = Ystart + j * App.EncoderState.Short36
+                Ysmp = Ystart + j * App.Globals.Short36
                 Pos = (_channelCount + 4) * j + h_temp
                 ' This sample row stops once the index reaches the last element of the buffer.
                 If Pos >= UBound(_sampleBuffer) Then
@@ -290,73 +290,73 @@ Partial Public Class dlgPDF
                 End If
                 ' The sample is scaled to a deflection in pixel rows; for example, 1000 * (2 * 20
                 ' + 1) / 2000 gives 20.5.
-                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.EncoderState.Short35 + 1) / App.EncoderState.Factor06
+                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.Globals.Short35 + 1) / App.Globals.Factor06
                 'Positiv del
-                If App.EncoderState.Short37 = 1 Then
-                    js = CShort(Fix(Med_mellan) * (2 * App.EncoderState.Short35 + 1) / App.EncoderState.Factor06)
+                If App.Globals.Short37 = 1 Then
+                    js = CShort(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1) / App.Globals.Factor06)
                     If js < MedDelta_Temp Then
                         For m = js To MedDelta_Temp
                             StartY_SkanW_temp = CShort(Ysmp + m)
                             ' Filled rows are clamped to within Short35 rows of the trace centre
                             ' Ysmp.
-                            If StartY_SkanW_temp > Ysmp + App.EncoderState.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp + App.EncoderState.Short35)
+                            If StartY_SkanW_temp > Ysmp + App.Globals.Short35 Then
+                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.Short35)
                             End If
-                            If StartY_SkanW_temp < Ysmp - App.EncoderState.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp - App.EncoderState.Short35)
+                            If StartY_SkanW_temp < Ysmp - App.Globals.Short35 Then
+                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.Short35)
                             End If
 
                             ' Bytes02 is row-major with rows LastColumn - FirstColumn wide, and
                             ' row numbers are 1-based, hence the -1.
                             ii_temp = (StartY_SkanW_temp - 1) * (LastColumn - FirstColumn) + h_temp
-                            App.EncoderState.Bytes02(ii_temp) = 128
+                            App.Globals.Bytes02(ii_temp) = 128
                         Next
                     End If
                 End If
 
-                If App.EncoderState.Short37 = 2 Then
-                    js = CShort(-(Fix(Med_mellan) * (2 * App.EncoderState.Short35 + 1)) / App.EncoderState.Factor06)
+                If App.Globals.Short37 = 2 Then
+                    js = CShort(-(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1)) / App.Globals.Factor06)
 
                     If js > MedDelta_Temp Then
                         For m = MedDelta_Temp To js
                             StartY_SkanW_temp = CShort(Ysmp + m)
-                            If StartY_SkanW_temp > Ysmp + App.EncoderState.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp + App.EncoderState.Short35)
+                            If StartY_SkanW_temp > Ysmp + App.Globals.Short35 Then
+                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.Short35)
                             End If
-                            If StartY_SkanW_temp < Ysmp - App.EncoderState.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp - App.EncoderState.Short35)
+                            If StartY_SkanW_temp < Ysmp - App.Globals.Short35 Then
+                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.Short35)
                             End If
                             ii_temp = (StartY_SkanW_temp - 1) * (LastColumn - FirstColumn) + h_temp
-                            App.EncoderState.Bytes02(ii_temp) = 128
+                            App.Globals.Bytes02(ii_temp) = 128
                         Next
                     End If
                 End If
 
                 StartY_SkanW = CLng(Ysmp + Ceiling(MedDelta_Temp))
-                If StartY_SkanW > Ysmp + App.EncoderState.Short35 Then
-                    StartY_SkanW = Ysmp + App.EncoderState.Short35
+                If StartY_SkanW > Ysmp + App.Globals.Short35 Then
+                    StartY_SkanW = Ysmp + App.Globals.Short35
                 End If
-                If StartY_SkanW < Ysmp - App.EncoderState.Short35 Then
-                    StartY_SkanW = Ysmp - App.EncoderState.Short35
+                If StartY_SkanW < Ysmp - App.Globals.Short35 Then
+                    StartY_SkanW = Ysmp - App.Globals.Short35
                 End If
                 ' The rows between the previous point and this one are filled, so the wiggle line
                 ' stays continuous when the deflection jumps.
                 If StartY_SkanW > lastY Then
                     For m = lastY To StartY_SkanW - 1
                         ii_temp = (m - 1) * (LastColumn - FirstColumn) + h_temp
-                        App.EncoderState.Bytes02(ii_temp) = 128
+                        App.Globals.Bytes02(ii_temp) = 128
                     Next
                 End If
                 If StartY_SkanW < lastY Then
                     For m = StartY_SkanW To lastY
                         ii_temp = (m - 1) * (LastColumn - FirstColumn) + h_temp
-                        App.EncoderState.Bytes02(ii_temp) = 128
+                        App.Globals.Bytes02(ii_temp) = 128
                     Next
                 End If
 
                 ii_temp = (StartY_SkanW - 1) * (LastColumn - FirstColumn) + h_temp
 
-                App.EncoderState.Bytes02(ii_temp) = 128
+                App.Globals.Bytes02(ii_temp) = 128
                 lastY = StartY_SkanW
 
             Next

@@ -58,7 +58,7 @@ Partial Public Class dlgPDF
             blue = BlueChannel(entry)
             pal.Entries(entry) = Drawing.Color.FromArgb(255, red, green, blue)
         Next entry
-        App.EncoderState.Palette01 = pal
+        App.Globals.Palette01 = pal
 
     End Sub
 
@@ -71,7 +71,7 @@ Partial Public Class dlgPDF
         index = 0
         On Error Resume Next
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, App.EncoderState.Text57, OpenMode.Binary)
+        FileOpen(fileNumber, App.Globals.Text57, OpenMode.Binary)
 
         ' Uses the same layout as DrawBMP_Paletter, but reads the file named by Text57 and stores
         ' the result in Palette.
@@ -139,14 +139,14 @@ Partial Public Class dlgPDF
         fileNumber = FreeFile()
 
         If UseAlternateSource Then
-            upperBound = LineCount * (App.EncoderState.Long08 + 4) - 1
+            upperBound = LineCount * (App.Globals.Long08 + 4) - 1
 
             ReDim Samples(upperBound)
 
             ' FileGet positions are 1-based, and each trace holds Long08 + 4 Singles of 4 bytes
             ' each. With Long08 = 508, one trace is 2048 bytes, so StartLine 3 starts at byte
             ' 6145.
-            FileOffset = StartLine * ((App.EncoderState.Long08 + 4) * 4) + 1
+            FileOffset = StartLine * ((App.Globals.Long08 + 4) * 4) + 1
 
             If FileOffset < 0 Then
                 FileOffset = 1
@@ -176,9 +176,9 @@ Partial Public Class dlgPDF
             For row = 0 To LineCount - 1
                 For column = FirstColumn To LastColumn - 1
 
-                    sampleIndex = row * (App.EncoderState.Long08 + 4) + column
+                    sampleIndex = row * (App.Globals.Long08 + 4) + column
 
-                    If App.EncoderState.Short48 = 1 Then
+                    If App.Globals.Short48 = 1 Then
                         ' Any nonzero column counts as True, so every sample except the first of
                         ' each trace is negated. The first sample is left as stored, so the marker
                         ' test below still sees its recorded sign. The negation is written back
@@ -205,11 +205,11 @@ Partial Public Class dlgPDF
                 ' The first Single of each trace is the marker. It sets an upper mark when it
                 ' equals Factor06 and a lower mark when it equals -Factor06. Entries that are not
                 ' set stay 0.
-                markIndex = row * (App.EncoderState.Long08 + 4)
-                If Samples(markIndex) = App.EncoderState.Factor06 Then
+                markIndex = row * (App.Globals.Long08 + 4)
+                If Samples(markIndex) = App.Globals.Factor06 Then
                     UpperMarks(row) = 1
                 End If
-                If Samples(markIndex) = App.EncoderState.Factor06 * -1 Then
+                If Samples(markIndex) = App.Globals.Factor06 * -1 Then
                     LowerMarks(row) = 1
                 End If
 
@@ -252,7 +252,7 @@ Partial Public Class dlgPDF
 
                     sampleIndex = row * App.AppSettings.SamplesPerTrace + column
 
-                    If App.EncoderState.Short48 = 1 Then
+                    If App.Globals.Short48 = 1 Then
                         If column Then
                             Samples(sampleIndex) = Samples(sampleIndex) * -1
                         End If
@@ -325,7 +325,7 @@ ErrorHandler:
 
         If UseAlternateSource Then
             fileNumber = FreeFile()
-            FileOffset = StartLine * (App.EncoderState.Long08 + 4) * 4 + 1
+            FileOffset = StartLine * (App.Globals.Long08 + 4) * 4 + 1
             FileOpen(fileNumber, DataFilePath, OpenMode.Binary)
             fileLength = LOF(fileNumber)
             ' Reads every remaining whole Single from FileOffset to the end of the file. For
@@ -351,11 +351,11 @@ ErrorHandler:
                 For column = FirstColumn To LastColumn - 1
 
 
-                    sampleIndex = row * (App.EncoderState.Long08 + 4) + column
+                    sampleIndex = row * (App.Globals.Long08 + 4) + column
                     ' Samples at or past the last index produce no byte, and byteIndex does not
                     ' advance for them.
                     If sampleIndex <= UBound(Samples) - 1 Then
-                        If App.EncoderState.Short48 = 1 Then
+                        If App.Globals.Short48 = 1 Then
                             If column Then
                                 Samples(sampleIndex) = Samples(sampleIndex) * -1
                             End If
@@ -383,9 +383,9 @@ ErrorHandler:
             For row = 0 To RowTotal - 3
 
 
-                markIndex = row * (App.EncoderState.Long08 + 4)
-                If Samples(markIndex) = App.EncoderState.Factor06 Then UpperMarks(row) = 1
-                If Samples(markIndex) = App.EncoderState.Factor06 * -1 Then LowerMarks(row) = 1
+                markIndex = row * (App.Globals.Long08 + 4)
+                If Samples(markIndex) = App.Globals.Factor06 Then UpperMarks(row) = 1
+                If Samples(markIndex) = App.Globals.Factor06 * -1 Then LowerMarks(row) = 1
             Next row
 
             BuildStrip()
@@ -426,7 +426,7 @@ ErrorHandler:
 
                     traceSampleIndex = row * App.AppSettings.SamplesPerTrace + sampleColumn
 
-                    If App.EncoderState.Short48 = 1 Then
+                    If App.Globals.Short48 = 1 Then
                         If sampleColumn Then
                             Samples(traceSampleIndex) = Samples(traceSampleIndex) * -1
                         End If

@@ -162,10 +162,10 @@ Partial Public Class dlgPDF
             Dim tmpPDFName As String
 
             If TextSettings.ShowGrid = True Then
-                tmpPDFName = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.FolderName & StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & StringTable.DecodeString(62453)
+                tmpPDFName = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.PdfFolderName & StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & StringTable.DecodeString(62453)
                 _pdfDocument.SaveToFile(tmpPDFName, False)
-                My.Forms.MainWindow.CallNodes()
-                My.Forms.MainWindow.treeFiles.Refresh()
+                My.Forms.MDIParent1.CallNodes()
+                My.Forms.MDIParent1.treeFiles.Refresh()
                 ShowPdfChild(tmpPDFName)
             Else
                 tmpPDFName = EncoderState.Text56 & StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & StringTable.DecodeString(62453)
@@ -190,7 +190,7 @@ err_PdfHandler:
 
     Private Sub ShowPdfChild(ByVal pdfPath As String)
         Dim f As New LoadPDF
-        f.MdiParent = My.Forms.MainWindow
+        f.MdiParent = My.Forms.MDIParent1
         f.Text = pdfPath
         f.wbDocument.Navigate(pdfPath)
         For Each frm As Form In Me.MdiChildren

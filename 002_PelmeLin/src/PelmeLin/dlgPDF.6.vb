@@ -558,10 +558,10 @@ Partial Public Class dlgPDF
                         noteText = Globals.Grid(i, 17)
                         _pdfDocument.SetLineWidth(0.5)
                         fontIndex = CInt(Globals.Grid(i, 4))
-                        If fontIndex >= My.Forms.MainWindow.cboFont.Items.Count Then
-                            fontIndex = My.Forms.MainWindow.cboFont.Items.Count - 1
+                        If fontIndex >= My.Forms.MDIParent1.cboFont.Items.Count Then
+                            fontIndex = My.Forms.MDIParent1.cboFont.Items.Count - 1
                         End If
-                        fontName = CStr(My.Forms.MainWindow.cboFont.Items(fontIndex))
+                        fontName = CStr(My.Forms.MDIParent1.cboFont.Items(fontIndex))
                         isBold = False
                         isItalic = False
                         If CDbl(Globals.Grid(i, 5)) = 0 Then

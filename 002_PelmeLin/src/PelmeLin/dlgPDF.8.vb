@@ -3,7 +3,43 @@ Partial Public Class dlgPDF
     Inherits System.Windows.Forms.Form
 
 #Region "wiggle Method"
-    Private Sub HandleLoad(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HandleLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ApplyLocalizedText()
+        _pdfDocument = New PDFCreatorPilotLib.PDFDocument4
+        _cancelRequested = False
+        ' Orientation: TimingFlagA 1 is landscape (_savedValueTwo), anything else portrait.
+        cmbO.Items.Clear()
+        cmbO.Items.Add(_savedValueOne)
+        cmbO.Items.Add(_savedValueTwo)
+        cmbO.SelectedIndex = If(App.TimingSettings.TimingFlagA = 1, 1, 0)
+        ' Paper formats in the order SavePdfClick maps them to TimingFlagB.
+        Dim formats As Integer() = {61459, 61472, 61477, 61482, 61493, 61498, 61503, 61508, 61513, 61524}
+        Dim flags As Short() = {1, 2, 3, 4, 5, 6, 8, 9, 10, 11}
+        cmbF.Items.Clear()
+        For i As Integer = 0 To formats.Length - 1
+            cmbF.Items.Add(App.StringTable.DecodeString(formats(i)))
+            If flags(i) = App.TimingSettings.TimingFlagB Then cmbF.SelectedIndex = i
+        Next
+        If cmbF.SelectedIndex < 0 Then cmbF.SelectedIndex = 1
+        cmbRes.SelectedIndex = Math.Max(0, cmbRes.Items.IndexOf(CStr(App.Globals.Short47)))
+        txtPath.Text = App.Globals.Text56
+        TextBox4.Text = App.GeneralSettings.UserName
+        TextBox3.Text = App.GeneralSettings.LanguageCode
+        txtPDFName.Text = System.IO.Path.GetFileNameWithoutExtension(App.Globals.Text23)
+        _caption = txtPDFName.Text
+        ' The sample window shown in the main form is the one printed; one trace per unit.
+        _channelCount = CShort(App.Globals.Long08)
+        _multiplier = 1
+        FirstColumn = 0
+        LastColumn = CInt(App.Globals.Long08)
+        If TypeOf App.Globals.Form03 Is MainForm Then
+            Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
+            FirstColumn = CInt(Val(mainFrm.lblStart.Text))
+            LastColumn = CInt(Val(mainFrm.lblEnd.Text))
+        End If
+        If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.Long08)
+        txtFrom.Text = 0
+        txtTo.Text = App.Globals.Int07
     End Sub
 
     Private Sub HandlePanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -24,13 +60,13 @@ Partial Public Class dlgPDF
             Dim dataIndex As Long
             Dim traceX As Single
             Dim gr As Graphics = e.Graphics
-            Dim pn As New Pen(App.EncoderState.Color06, 1)
-            Dim brush As New SolidBrush(App.EncoderState.Color06)
+            Dim pn As New Pen(App.Globals.Color06, 1)
+            Dim brush As New SolidBrush(App.Globals.Color06)
             ' One fill point per sample. fillIndex runs from 0 to _channelCount - 1 and restarts
             ' for each trace, so the array is reused and never resized.
             Dim pointsarray(_channelCount - 1) As Point, fillIndex As Short = 0
 
-            If App.EncoderState.Short37 = 0 Then
+            If App.Globals.Short37 = 0 Then
 
                 For traceIndex = 1 To _bytesWritten
                     'Store x position of trace
@@ -55,7 +91,7 @@ Partial Public Class dlgPDF
                 Next
                 gr = Nothing
             Else
-                If App.EncoderState.Short37 > 0 Then
+                If App.Globals.Short37 > 0 Then
                     ' Loop through each trace
                     For traceIndex = 1 To _bytesWritten
                         'Store x position of trace
@@ -69,7 +105,7 @@ Partial Public Class dlgPDF
                             yPos = _barWidth * sampleIndex
 
                             'check for Positive wiggles
-                            If App.EncoderState.Short37 = 1 Then
+                            If App.Globals.Short37 = 1 Then
 
                                 ' Every sample starts on the fill baseline. It moves out to the
                                 ' wiggle point only while its amplitude lies strictly between
@@ -77,12 +113,12 @@ Partial Public Class dlgPDF
                                 ' baseline between lobes.
                                 fillX = traceX + _scaleFactorF * _barHeight
                                 pointsarray(fillIndex) = New Point(fillX, yPos)
-                                If _zCoords(dataIndex) > _scaleFactorF And _zCoords(dataIndex) < App.EncoderState.Factor06 Then
+                                If _zCoords(dataIndex) > _scaleFactorF And _zCoords(dataIndex) < App.Globals.Factor06 Then
 
                                     pointsarray(fillIndex) = New Point(xPos, yPos)
                                 End If
                             End If
-                            If App.EncoderState.Short37 = 2 Then
+                            If App.Globals.Short37 = 2 Then
 
                                 ' Mirror of the positive case. The baseline sits at -_scaleFactorF
                                 ' and has no outer limit.
@@ -125,8 +161,8 @@ Partial Public Class dlgPDF
 
         bmp = New Bitmap(y, Height)
         Gi = Graphics.FromImage(bmp)
-        Dim pnt As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Runtime.InteropServices.Marshal.SizeOf(GetType(Byte)) * App.EncoderState.Bytes02.Length())
-        System.Runtime.InteropServices.Marshal.Copy(App.EncoderState.Bytes02, 0, pnt, App.EncoderState.Bytes02.Length())
+        Dim pnt As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Runtime.InteropServices.Marshal.SizeOf(GetType(Byte)) * App.Globals.Bytes02.Length())
+        System.Runtime.InteropServices.Marshal.Copy(App.Globals.Bytes02, 0, pnt, App.Globals.Bytes02.Length())
 
         ' The Bitmap reads its pixels straight from pnt, so the buffer must outlive every use of
         ' _bitmap, including the save below. Stride equals Width, which means one byte per pixel,
@@ -162,7 +198,7 @@ Partial Public Class dlgPDF
         Dim dAa_Start As Integer
         Dim dFs As Single
         'PROCESS FUNCTION
-        dFs = CSng(My.Forms.MainWindow.txtR.Text)
+        dFs = CSng(My.Forms.MDIParent1.txtR.Text)
         ' Placeholders are added first so that the indexed assignments below have slots to write
         ' into. The bounds are inclusive, giving LastIndex + 1 entries. These slots line up with
         ' the indexes only if both lists start empty.
@@ -174,10 +210,10 @@ Partial Public Class dlgPDF
         ' ComputeWiggleStep reads the four HyperbolaState values set just above, so they must be
         ' assigned before each call.
         For dAa_Start = 0 To App.HyperbolaState.LastIndex
-            App.HyperbolaState.HepValueA = CSng(My.Forms.MainWindow.lsthepval_A.Items(dAa_Start))
-            App.HyperbolaState.HepValueB = CSng(My.Forms.MainWindow.lsthepval_B.Items(dAa_Start))
-            App.HyperbolaState.TraceValue = CSng(My.Forms.MainWindow.lstHypTrace.Items(dAa_Start))
-            App.HyperbolaState.SampleNumber = CInt(My.Forms.MainWindow.lstP_y.Items(dAa_Start))
+            App.HyperbolaState.HepValueA = CSng(My.Forms.MDIParent1.lsthepval_A.Items(dAa_Start))
+            App.HyperbolaState.HepValueB = CSng(My.Forms.MDIParent1.lsthepval_B.Items(dAa_Start))
+            App.HyperbolaState.TraceValue = CSng(My.Forms.MDIParent1.lstHypTrace.Items(dAa_Start))
+            App.HyperbolaState.SampleNumber = CInt(My.Forms.MDIParent1.PyList.Items(dAa_Start))
 
             ComputeWiggleStep()
 
@@ -216,7 +252,7 @@ errorhandler:
         If App.TextSettings.ShowGrid = True Then
             output = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PdfFolderName & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
         Else
-            output = App.EncoderState.Text56 & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
+            output = App.Globals.Text56 & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
         End If
 
         If (My.Computer.FileSystem.FileExists(output)) Then
@@ -241,7 +277,7 @@ errorhandler:
         App.GeneralSettings.LanguageCode = TextBox3.Text
         _cancelRequested = False
         App.TimingSettings.TimingTicks = 1
-        RowTotal = App.EncoderState.Int07
+        RowTotal = App.Globals.Int07
         If cmbO.Text = _savedValueTwo Then
             _gridStep = 1
         Else
@@ -294,7 +330,7 @@ errorhandler:
             txtTo.Text = App.GeneralSettings.LastOpenTicks
             _columnSpan = App.GeneralSettings.LastOpenTicks - App.GeneralSettings.LastSaveTicks
             ' CInt overflows if Long15 exceeds the Integer range.
-            LineCount = CInt(App.EncoderState.Long15)
+            LineCount = CInt(App.Globals.Long15)
             txtFrom.Enabled = False
             txtTo.Enabled = False
         End If
@@ -314,10 +350,10 @@ errorhandler:
             txtFrom.Text = 0
             ' Counts above the Short range are shown as a fixed table string instead of the
             ' number.
-            If App.EncoderState.Int07 > 32767 Then
+            If App.Globals.Int07 > 32767 Then
                 txtTo.Text = App.StringTable.DecodeString(62845)
             Else
-                txtTo.Text = App.EncoderState.Int07
+                txtTo.Text = App.Globals.Int07
             End If
             txtFrom.Enabled = False
             txtTo.Enabled = False
@@ -328,7 +364,7 @@ errorhandler:
         If rbAll.Checked = True Then
             txtTo.Enabled = False
             txtFrom.Enabled = False
-            txtTo.Text = App.EncoderState.Int07
+            txtTo.Text = App.Globals.Int07
             txtFrom.Text = 0
             txtFrom.Enabled = False
             txtTo.Enabled = False
@@ -341,12 +377,12 @@ errorhandler:
         DirectoryBrowser.Description = App.StatusMessages.Value2
         If DirectoryBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then
             txtPath.Text = DirectoryBrowser.SelectedPath
-            App.EncoderState.Text56 = txtPath.Text
+            App.Globals.Text56 = txtPath.Text
             RefreshOutputName()
         End If
     End Sub
     Private Sub RefreshOutputName()
-        Dim Source As String = App.EncoderState.Text01
+        Dim Source As String = App.Globals.Text01
         Dim Dest As String = App.StringTable.DecodeString(50190)
         Dim Name As String = App.StringTable.DecodeString(51350)
         Dim s As String = CStr(CInt(App.TimingSettings.TimingFlagA))
@@ -357,7 +393,7 @@ errorhandler:
         s = CStr(CInt(App.TimingSettings.TimingFlagB))
         ss = CStr(App.IniFile.WriteIniString(Dest, Name, s, Source))
         Name = App.StringTable.DecodeString(62856)
-        s = App.EncoderState.Text56
+        s = App.Globals.Text56
         ss = CStr(App.IniFile.WriteIniString(Dest, Name, s, Source))
     End Sub
     Private Sub ConfigurePens()

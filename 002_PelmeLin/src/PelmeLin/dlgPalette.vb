@@ -52,6 +52,13 @@ Public Class dlgPalette
         AddHandler Me.FormClosing, AddressOf dlgPalette_FormClosing
     End Sub
 
+    ''' <summary>
+    ''' Wired in New. A close during a redraw leaves no wait cursor behind.
+    ''' </summary>
+    Private Sub dlgPalette_FormClosing(sender As Object, e As FormClosingEventArgs)
+        Me.Cursor = Cursors.Default
+    End Sub
+
     Private Sub dlgPalette_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         ' The form stays hidden while the eight previews and the selection frame are built.
         Me.Visible = False
@@ -573,7 +580,7 @@ Public Class dlgPalette
     Private Sub btnCreate_Click(sender As System.Object, e As System.EventArgs) Handles btnCreate.Click
 
         EncoderState.Flag26 = True 'Не очищ Массив
-        My.Forms.ColorDef.ShowDialog()
+        My.Forms.dlgCreatePalette.ShowDialog()
     End Sub
 
     Private Sub btnEdit_Click(sender As System.Object, e As System.EventArgs) Handles btnEdit.Click
@@ -581,7 +588,7 @@ Public Class dlgPalette
         ' The editor works on the currently selected file, which is passed through Text20.
         EncoderState.Text20 = EncoderState.Text25
         EncoderState.Flag26 = False
-        Dim result As System.Windows.Forms.DialogResult = My.Forms.ColorDef.ShowDialog()
+        Dim result As System.Windows.Forms.DialogResult = My.Forms.dlgCreatePalette.ShowDialog()
 
     End Sub
 

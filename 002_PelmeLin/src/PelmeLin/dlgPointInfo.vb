@@ -8,13 +8,13 @@ Public Class dlgPointInfo
     Private Sub dlgPointInfo_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Flags are reset only when the active MDI child is a MainForm; otherwise closing leaves
         ' them set.
-        Form03 = My.Forms.MainWindow.ActiveMdiChild
+        Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf Form03 Is MainForm Then
             Dim aradar As MainForm = Form03
             UseDecibels = False
             ShowPeaks = False
             UseLogScale = False
-            My.Forms.MainWindow.btnPointInfo.Checked = False
+            My.Forms.MDIParent1.btnPointInfo.Checked = False
             ' Redraw the waterfall so the cleared flags take effect.
             aradar.picWattefall.Invalidate()
         End If
@@ -31,18 +31,18 @@ Public Class dlgPointInfo
             ' получим текст из контрола в переменную
             txt = ctrl.Tag
 
-            If txt = or_vbnullstring Then Continue For
-            ' Controls whose Tag lacks lng_tag_parse_pref keep their designer text.
-            If txt = or_vbnullstring Or txt = lbl_empty Or Not txt.Contains(lng_tag_parse_pref) Then Continue For
-            If txt.Contains(lng_tag_parse_pref) Then
+            If txt = vbNullString Then Continue For
+            ' Controls whose Tag lacks the string-table marker keep their designer text.
+            If txt = vbNullString Or txt = "" Or Not txt.Contains("LNG:") Then Continue For
+            If txt.Contains("LNG:") Then
                 ' присвоим значение для перевода из Tag переводчику
                 ' 1 - obr - назначаем переводчику
-                tr_toTranslate = ctrl.Tag
+                StatusMessages.StatusText = ctrl.Tag
                 ' 2 - переведём строку
-                tr_Translate()
+                StatusMessages.Show2()
                 ' 3 - получаем результат перевода
                 ' и назначим форме
-                ctrl.Text = tr_Translated
+                ctrl.Text = StatusMessages.Value2
 
             End If
         Next
@@ -54,15 +54,15 @@ Public Class dlgPointInfo
         ShowPeaks = True
         grouptranslator()
         ' 1 - obr
-        tr_toTranslate = My.Resources.msg.str_dlg_PointInfo
+        StatusMessages.StatusText = My.Resources.msg.str_dlg_PointInfo
         ' 2 - tr
-        tr_Translate()
+        StatusMessages.Show2()
         ' 3 - получили перевод
         ' назначим форме
-        Me.Text = tr_Translated
+        Me.Text = StatusMessages.Value2
 
         ' This changes the process-wide default culture, not just this dialog's.
-        Dim cultureInfo As New System.Globalization.CultureInfo(or_ru)
+        Dim cultureInfo As New System.Globalization.CultureInfo("ru-RU")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = cultureInfo
 
     End Sub

@@ -114,7 +114,7 @@ Public Class dlgSMean
         Dim SGPRTime As Double = 0
         txtTW.Text = 0
         InitLanguage_DialogSMean()
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         Dim newCultureInfo As New CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = newCultureInfo
         If TypeOf (EncoderState.Form03) Is MainForm Then
@@ -194,7 +194,7 @@ Public Class dlgSMean
             Application.DoEvents()
 
             If RunFlags.IsInteractive = True Then
-                My.Forms.ProgressHost.pbFunction.Value = i0
+                My.Forms.dlgOpenMacro.pbFunction.Value = i0
                 If RunFlags.CancelRequested = True Then
                     ' Cancelling deletes the partial output before the loop is left.
                     fs.Close()
@@ -245,7 +245,7 @@ Public Class dlgSMean
                 For i = Rg1 To Rg1 + TL2
                     Ttx = Ttx + Trace(i)
                 Next
-                Work = Ttx / TL2
+                Work = Ttx / (TL2 + 1)
 
                 'Dewow
                 i = (Rg1 + MeanTrace)
@@ -332,7 +332,7 @@ NextDose:
         If RunFlags.IsCancelled = True Then
 
             EncoderState.Text12 = SignalBuffers.FileTitle
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
 
         End If
 
@@ -380,7 +380,7 @@ NextDose:
             OK_Button.Enabled = True
         End If
 
-        If RunFlags.Macro = True Then
+        If RunFlags.Macro_Params = True Then
             Dim StrX As String
             Dim NewString As String
             Dim DemoString As String = ""
@@ -396,7 +396,7 @@ NextDose:
                 DemoString = NewString
             End If
 
-            My.Forms.MainWindow.lstMacro.Items.Add("Mean filter:" & DemoString & " Back")
+            My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "preparebarcode)" & DemoString & ");")
         End If
         Me.DialogResult = Windows.Forms.DialogResult.OK
 

@@ -62,15 +62,17 @@ Public Class dlgSaveMacro
             ' For an empty lstMacro this is -1, so MyLines is empty and the loop never runs. The
             ' file then holds only the header and "// eof". Int16 limits the index to 32767; a
             ' larger count raises OverflowException.
-            Dim idx1r As Int16 = My.Forms.MainWindow.lstMacro.Items.Count - 1
+            Dim idx1r As Int16 = My.Forms.MDIParent1.lstMacro.Items.Count - 1
             Dim MyLines(idx1r) As String
-            ' File layout is a header comment, one recorded command per line copied verbatim, then
-            ' the "// eof" footer.
+            ' File layout is a header comment, one recorded command per line copied verbatim, QUIT,
+            ' then the "// eof" footer.
             outputFile.WriteLine("// Macro File Created by " & RunFlags.ProgramName & "")
             For idx1 As Int16 = 0 To idx1r
-                MyLines(idx1) = My.Forms.MainWindow.lstMacro.Items(idx1)
+                MyLines(idx1) = My.Forms.MDIParent1.lstMacro.Items(idx1)
                 outputFile.WriteLine(MyLines(idx1))
             Next
+            ' QUIT ends the steps that dlgOpenMacro replays.
+            outputFile.WriteLine("QUIT")
             outputFile.WriteLine("// eof")
 
             outputFile.Close()
@@ -138,7 +140,7 @@ Public Class dlgSaveMacro
         While vb6FileExists = False
 
             NextNumber = NextNumber + 1
-            mstrFileName = RunFlags.MacroPath & "macro" & CStr(NextNumber) & ".Mac"
+            mstrFileName = RunFlags.MacroPath & "\macro" & CStr(NextNumber) & ".Mac"
 
             If (System.IO.File.Exists(mstrFileName)) = True Then
 
@@ -146,7 +148,7 @@ Public Class dlgSaveMacro
 
             Else
                 vb6FileExists = True
-                mstrFileName = RunFlags.MacroPath & "macro" & CStr(NextNumber) & ".Mac"
+                mstrFileName = RunFlags.MacroPath & "\macro" & CStr(NextNumber) & ".Mac"
                 ' The name is kept without its extension. mstrFileTitle lets OK_Button_Click
                 ' restore it when overwriting is declined.
                 RunFlags.TempMac = "macro" & CStr(NextNumber)
@@ -185,17 +187,17 @@ Public Class dlgSaveMacro
         Dim x1, y1, z1 As Int16
         Dim strsubstring2 As String
         Dim strsubstring As String
-        For x1 = 0 To My.Forms.MainWindow.lstMacro.Items.Count - 1
+        For x1 = 0 To My.Forms.MDIParent1.lstMacro.Items.Count - 1
 
-            strLine = My.Forms.MainWindow.lstMacro.Items(x1)
+            strLine = My.Forms.MDIParent1.lstMacro.Items(x1)
 
-            ' Command lines lack the header text, so IndexOf gives -1 and the name is read from
-            ' index 0 up to "(". For "circle(5)", y1 = -1 and z1 = 6, giving "circle".
-            y1 = strLine.IndexOf("// Macro File Created by ")
-            z1 = strLine.IndexOf("(")
+            ' A command line is a quote, the name, ")", the values and ");", as dlgOpenMacro
+            ' replays it. For a quote then "fill)5);", y1 = 0 and z1 = 5, giving "fill".
+            y1 = strLine.IndexOf(Chr(34))
+            z1 = strLine.IndexOf(")")
             strsubstring = Nothing
 
-            ' A line without "(" gives z1 = -1. The loop then does not run, so the line matches no
+            ' A line without ")" gives z1 = -1. The loop then does not run, so the line matches no
             ' command.
             For cntr1 = y1 + 1 To z1 - 1
 
@@ -203,62 +205,62 @@ Public Class dlgSaveMacro
                 strsubstring += strsubstring2
             Next
 
-            ' Names are compared in lower case, so "FloodFill" and "floodfill" both match.
-            If LCase(strsubstring) = "floodfill" Then
+            ' Names are compared in lower case, so "WhileTrue" and "whiletrue" both match.
+            If LCase(strsubstring) = "whiletrue" Then
                 y1 = z1
                 DrawFloodFill()
             End If
 
-            If LCase(strsubstring) = "boxmode" Then
+            If LCase(strsubstring) = "jumpif" Then
                 y1 = z1
                 DrawBoxMode()
             End If
 
-            If LCase(strsubstring) = "freehand" Then
+            If LCase(strsubstring) = "jump" Then
                 y1 = z1
                 DrawFreeHand()
             End If
 
-            If LCase(strsubstring) = "rectangle" Then
+            If LCase(strsubstring) = "preparebarcode" Then
                 y1 = z1
                 DrawRectangle()
             End If
 
-            If LCase(strsubstring) = "circle" Then
+            If LCase(strsubstring) = "fill" Then
                 y1 = z1
                 DrawCircle()
             End If
 
-            If LCase(strsubstring) = "line" Then
+            If LCase(strsubstring) = "wait" Then
                 y1 = z1
                 DrawLine()
             End If
 
-            If LCase(strsubstring) = "panmode" Then
+            If LCase(strsubstring) = "acquire" Then
                 y1 = z1
                 DrawPanMode()
 
             End If
 
             ' Zoom-in takes no arguments, so its line is not parsed.
-            If LCase(strsubstring) = "zoomin" Then
+            If LCase(strsubstring) = "waitall" Then
                 StatusMessages.StatusText = ""
                 StatusMessages.Show2()
                 Dim temp = ListBox1.Items.Add(StatusMessages.Value2)
             End If
 
-            If LCase(strsubstring) = "zoomout" Then
+            If LCase(strsubstring) = "pipette" Then
                 y1 = z1
 
                 DrawZoomOut()
             End If
 
-            If LCase(strsubstring) = "zoomwindow" Then
+            If LCase(strsubstring) = StringTable.DecodeString(17643) Then
                 y1 = z1
                 DrawZoomWindow()
             End If
 
-            If LCase(strsubstring) = "zoomextends" Then
+            If LCase(strsubstring) = StringTable.DecodeString(17654) Then
                 Dim temp = ListBox1.Items.Add("Zoom extends")
             End If
 
@@ -273,10 +275,10 @@ Public Class dlgSaveMacro
         Dim strTemp As String = Nothing
         Dim arr As String()
 
-        ' Arguments are the text between the first "(" and the first ")". If either is missing,
+        ' Arguments are the text between the first ")" and the ");". If either is missing,
         ' the loop does not run and strTemp stays Nothing.
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -319,8 +321,8 @@ Public Class dlgSaveMacro
             Dim strTemp As String = Nothing
             Dim arr As String()
 
-            m_Idx = strLine.IndexOf(")")
-            m_Idx1 = strLine.IndexOf("(")
+            m_Idx = strLine.IndexOf(");")
+            m_Idx1 = strLine.IndexOf(")")
 
 
             For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -362,8 +364,8 @@ Public Class dlgSaveMacro
         Dim arr As String()
         Dim strPart, strPart1 As String
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 = m_Idx1 + 1 To m_Idx - 1
@@ -404,8 +406,8 @@ Public Class dlgSaveMacro
         Dim strTemp As String = Nothing
         Dim arr As String()
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -442,8 +444,8 @@ Public Class dlgSaveMacro
         Dim szub As Char
         Dim strTemp As String = Nothing
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -465,8 +467,8 @@ Public Class dlgSaveMacro
         Dim strTemp As String = Nothing
         Dim strPart, strPart1 As String
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -502,8 +504,8 @@ Public Class dlgSaveMacro
         Dim arrValues As String()
         Dim strPart, strPart1 As String
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
         For cntr1 = m_Idx1 + 1 To m_Idx - 1
             szub = strLine.Substring(cntr1, 1)
@@ -512,7 +514,7 @@ Public Class dlgSaveMacro
         Next
 
         ' Layout is mode, count N, a value, then N numbers at positions 3 to N+2. For
-        ' "freehand(4,2,0,1.5,2.5)" the numbers are "1.5" and "2.5".
+        ' "jump)4,2,0,1.5,2.5);" the numbers are "1.5" and "2.5".
         arr = strTemp.Split(New Char() {","c})
         RunFlags.FreehandMode = CByte(arr(0))
         RunFlags.FreehandCount = CByte(arr(1))
@@ -569,8 +571,8 @@ Public Class dlgSaveMacro
         Dim arr As String()
         Dim strPart, strPart1 As String
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1
@@ -609,8 +611,8 @@ Public Class dlgSaveMacro
         Dim strTemp As String = Nothing
         Dim arr As String()
 
-        m_Idx = strLine.IndexOf(")")
-        m_Idx1 = strLine.IndexOf("(")
+        m_Idx = strLine.IndexOf(");")
+        m_Idx1 = strLine.IndexOf(")")
 
 
         For cntr1 As Int16 = m_Idx1 + 1 To m_Idx - 1

@@ -441,10 +441,10 @@ Public Class dlgStack
         End If
 
 
-        If RunFlags.Macro_Recording_Is_ON Then
+        If RunFlags.Macro_Params Then
             ' The count recorded here is the one MStack later replays through MacroStackCount.
             RunFlags.MacroStackCount = CShort(Val(txtIndex.Text))
-            MDIParent1.lstMacro.Items.Add("Stack scans" & RunFlags.MacroStackCount & "")
+            MDIParent1.lstMacro.Items.Add(Chr(34) & "fill)" & RunFlags.MacroStackCount & ");")
 
         End If
 

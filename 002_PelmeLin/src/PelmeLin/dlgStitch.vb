@@ -79,7 +79,7 @@ Public Class dlgStitch
 
         ' Shared loader state is cleared before the dialog opens, so stale paths from the open
         ' file are not reused for the second file.
-        My.Forms.MainWindow.TextBox1.Text = ""
+        My.Forms.MDIParent1.TextBox1.Text = ""
         SampleFileConverter.TextFlag = 0
         EncoderState.Text21 = ""
         EncoderState.Text12 = ""
@@ -127,12 +127,12 @@ Public Class dlgStitch
 
 
         If openDz.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            My.Forms.MainWindow.tbStop.Visible = True
+            My.Forms.MDIParent1.tbStop.Visible = True
             Application.DoEvents()
 
             Me.Cursor = Cursors.WaitCursor
-            My.Forms.MainWindow.MenuStrip.Enabled = False
-            My.Forms.MainWindow.ToolStrip.Enabled = False
+            My.Forms.MDIParent1.MenuStrip.Enabled = False
+            My.Forms.MDIParent1.ToolStrip.Enabled = False
 
             EncoderState.Flag20 = False
 
@@ -344,8 +344,8 @@ Public Class dlgStitch
                 ' once its metrics are read.
                 If EncoderState.Text21 <> "" Then FileSystem.Kill(EncoderState.Text21)
 
-                My.Forms.MainWindow.MenuStrip.Enabled = True
-                My.Forms.MainWindow.ToolStrip.Enabled = True
+                My.Forms.MDIParent1.MenuStrip.Enabled = True
+                My.Forms.MDIParent1.ToolStrip.Enabled = True
 
                 DirTemp = EncoderState.Text12
                 Label2.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
@@ -370,12 +370,12 @@ Public Class dlgStitch
         ' main window's menus are restored.
         If EncoderState.Flag19 = False Then
             EncoderState.Flag20 = True
-            My.Forms.MainWindow.MenuStrip.Enabled = True
-            My.Forms.MainWindow.ToolStrip.Enabled = True
+            My.Forms.MDIParent1.MenuStrip.Enabled = True
+            My.Forms.MDIParent1.ToolStrip.Enabled = True
         End If
-        My.Forms.MainWindow.tbFileInfo.Enabled = True
-        My.Forms.MainWindow.btRulerSettings.Enabled = True
-        My.Forms.MainWindow.btnPalette.Enabled = True
+        My.Forms.MDIParent1.tbFileInfo.Enabled = True
+        My.Forms.MDIParent1.btRulerSettings.Enabled = True
+        My.Forms.MDIParent1.btnPalette.Enabled = True
 
         Me.Cursor = Cursors.Default
     End Sub
@@ -604,7 +604,7 @@ Public Class dlgStitch
         ' The stitched temp file becomes the data path (Text12) before the new MDI child is shown.
         EncoderState.Form01 = New MainForm()
         EncoderState.Text12 = dirTemp2
-        EncoderState.Form01.MdiParent = My.Forms.MainWindow
+        EncoderState.Form01.MdiParent = My.Forms.MDIParent1
         EncoderState.Form01.Tag = EncoderState.Int33
         EncoderState.Form01.Text = strTitle
         EncoderState.Form01.Show()

@@ -194,8 +194,8 @@ Public Class dlgSubDC
         filereading.Close()
         FileClose(FileNum)
         '
-        If RunFlags.ShowOfflineFile = True Then
-            My.Forms.MDIParent1.lstMacro.Items.Add("S129")
+        If RunFlags.Macro_Params = True Then
+            My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "waitall);")
         End If
 
         ' When run interactively, the new file becomes current and the dialog closes without

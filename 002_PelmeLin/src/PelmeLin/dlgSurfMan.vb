@@ -67,14 +67,14 @@ Public Class dlgSurfMan
         If SignalBuffers.RepeatCount <= 0 Then
             SignalBuffers.RepeatCount = 0
         End If
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If Not RunFlags.IsCancelled Then
             If TypeOf (EncoderState.Form03) Is MainForm Then
                 With DirectCast(EncoderState.Form03, MainForm)
                     EncoderState.Text12 = .lblTempF.Text
                     filenbr = FreeFile()
                     FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
-                    My.Forms.MainWindow.tbSurface.Checked = False
+                    My.Forms.MDIParent1.tbSurface.Checked = False
                     ' calc_nieww calls DoEvents on every trace, so OK stays disabled to keep a
                     ' second click from starting another pass over the same files.
                     OK_Button.Enabled = False
@@ -91,7 +91,7 @@ Public Class dlgSurfMan
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
 
-        EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf (EncoderState.Form03) Is MainForm Then
             With DirectCast(EncoderState.Form03, MainForm)
                 ' The cancel path only resets flags and repaints the ruler and waterfall; no file
@@ -102,7 +102,7 @@ Public Class dlgSurfMan
                 .picWattefall.Invalidate()
                 OK_Button.Enabled = True
                 SignalBuffers.IsPaused = False
-                My.Forms.MainWindow.tbSurface.Checked = False
+                My.Forms.MDIParent1.tbSurface.Checked = False
 
             End With
         End If
@@ -306,7 +306,7 @@ Public Class dlgSurfMan
         End If
 
         If Not RunFlags.IsCancelled Then
-            EncoderState.Form03 = My.Forms.MainWindow.ActiveMdiChild
+            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
             If TypeOf (EncoderState.Form03) Is MainForm Then
                 Dim mdichild As MainForm = EncoderState.Form03
                 SignalBuffers.IsValid = False
@@ -352,12 +352,12 @@ Public Class dlgSurfMan
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = SignalBuffers.FileTitle
             EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
             RunFlags.IsCancelled = False
         End If
 
         SignalBuffers.IsLooped = False
-        If RunFlags.IsRecordingMacro Then
+        If RunFlags.Macro_Params Then
             Dim varLocalText As String = ""
             Dim varLocalText2 As String = ""
             Dim varLocalText3 As String = ""
@@ -371,7 +371,7 @@ Public Class dlgSurfMan
                 End If
                 varLocalText = varLocalText3
             End If
-            Dim ind5 As Integer = My.Forms.MainWindow.lstMacro.Items.Add("Wide Scan Time Adjust: " & varLocalText & " ns")
+            Dim ind5 As Integer = My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "pipette)1," & varLocalText & ");")
         End If
         Me.Cursor = Cursors.Default
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

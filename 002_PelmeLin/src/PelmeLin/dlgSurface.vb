@@ -276,7 +276,7 @@ Nxt:
         If RunFlags.IsCancelled = True Then
             EncoderState.Text12 = SignalBuffers.FileTitle
             EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / (lSmp)      'Здесь полная ширина трассы
-            My.Forms.ScanViewHost.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         '=========================================
         If RunFlags.IsCancelled = False Then
@@ -317,8 +317,8 @@ Nxt:
             End If
         End If
         SignalBuffers.IsLooped = False
-        If RunFlags.IsRecordingMacro Then
-            My.Forms.MainWindow.lstMacro.Items.Add("")
+        If RunFlags.Macro_Params Then
+            My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "pipette)0);")
         End If
         Me.Cursor = Cursors.Default
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

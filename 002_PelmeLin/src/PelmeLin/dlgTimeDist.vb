@@ -43,9 +43,9 @@ Public Class dlgTimeDist
         ' Sets the default culture of new threads to English (US).
         CultureInfo.DefaultThreadCurrentCulture = C
         Dim ctrl As Control
-        StatusText = "dlgTimeDist"
-        Call Show2()
-        Me.Text = Value2
+        StatusMessages.StatusText = "dlgTimeDist"
+        Call StatusMessages.Show2()
+        Me.Text = StatusMessages.Value2
         For Each ctrl In Me.GroupBox1.Controls
             ' On Error Resume Next stays in force until the sub exits, so errors in the rest of
             ' Load are skipped too.
@@ -53,18 +53,18 @@ Public Class dlgTimeDist
             ctrlText = CStr(ctrl.Tag)
             If ctrlText = vbNullString Then Continue For
             If ctrlText.Contains("<name>") Then
-                StatusText = CStr(ctrl.Tag)
-                Call Show2()
-                ctrl.Text = Value2
+                StatusMessages.StatusText = CStr(ctrl.Tag)
+                Call StatusMessages.Show2()
+                ctrl.Text = StatusMessages.Value2
             End If
         Next
         If Short12 = 0 Or Short12 = 1 Then
-            StatusText = "Distance or time for scan"
+            StatusMessages.StatusText = "Distance or time for scan"
         Else
-            StatusText = "Distanza o tempo per scan"
+            StatusMessages.StatusText = "Distanza o tempo per scan"
         End If
-        Call Show2()
-        Label1.Text = Label1.Text & vbCrLf & Value2 & ""
+        Call StatusMessages.Show2()
+        Label1.Text = Label1.Text & vbCrLf & StatusMessages.Value2 & ""
         lblFname.Text = My.Computer.FileSystem.GetName(Text23)
     End Sub
 
@@ -73,18 +73,18 @@ Public Class dlgTimeDist
         Dim Dist As Single
         Dim dzt As String
 
-        StatusText = "Impostare parametro Metro/n/Intervallo Tempo/n"
-        Call Show2()
+        StatusMessages.StatusText = "Impostare parametro Metro/n/Intervallo Tempo/n"
+        Call StatusMessages.Show2()
 
         If txtDist.Text = "" Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             txtDist.Focus()
             Exit Sub
         End If
 
         dzt = CStr(txtDist.Text)
         If NOT IsNumeric(dzt) Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             txtDist.Text = ""
             txtDist.Focus()
             Exit Sub
@@ -92,7 +92,7 @@ Public Class dlgTimeDist
             ' Val reads only a dot as decimal separator and stops at the first other character. So
             ' "0,5" gives 0 and is rejected even when IsNumeric accepts it.
             If Val(txtDist.Text) <= 0 Then
-                MsgBox(Value2)
+                MsgBox(StatusMessages.Value2)
                 txtDist.Text = ""
                 txtDist.Focus()
                 Exit Sub
@@ -100,18 +100,18 @@ Public Class dlgTimeDist
         End If
 
         If txtUM.Text = "" Then
-            MsgBox(Value2)
+            MsgBox(StatusMessages.Value2)
             Exit Sub
         Else
             dzt = CStr(txtUM.Text)
             If NOT IsNumeric(dzt) Then
-                MsgBox(Value2)
+                MsgBox(StatusMessages.Value2)
                 txtUM.Text = ""
                 txtUM.Focus()
                 Exit Sub
             Else
                 If Val(txtUM.Text) <= 0 Then
-                    MsgBox(Value2)
+                    MsgBox(StatusMessages.Value2)
                     txtUM.Text = ""
                     txtUM.Focus()
                     Exit Sub
@@ -136,46 +136,46 @@ Public Class dlgTimeDist
             frm = DirectCast(formCorr, MainForm)
 
             If txtDist.Text = "" Or Val(txtDist.Text) < 0 Then
-                StatusText = "Attenzione: impostare valore corretto"
-                Call Show2()
-                PreviousMessage = Value2
-                StatusText = "Impostare <name> distanza="
-                Call Show2()
-                LastMessage = Value2
-                MsgBox(PreviousMessage & vbCrLf & LastMessage)
+                StatusMessages.StatusText = "Attenzione: impostare valore corretto"
+                Call StatusMessages.Show2()
+                StatusMessages.PreviousMessage = StatusMessages.Value2
+                StatusMessages.StatusText = "Impostare <name> distanza="
+                Call StatusMessages.Show2()
+                StatusMessages.LastMessage = StatusMessages.Value2
+                MsgBox(StatusMessages.PreviousMessage & vbCrLf & StatusMessages.LastMessage)
                 Exit Sub
 
             ElseIf CSng(txtDist.Text) = 0 Then
-                StatusText = "Attenzione: impostare valore corretto"
-                Call Show2()
-                PreviousMessage = Value2
-                StatusText = "Impostare <name> distanza="
-                Call Show2()
-                LastMessage = Value2
-                MsgBox(PreviousMessage & vbCrLf & LastMessage)
+                StatusMessages.StatusText = "Attenzione: impostare valore corretto"
+                Call StatusMessages.Show2()
+                StatusMessages.PreviousMessage = StatusMessages.Value2
+                StatusMessages.StatusText = "Impostare <name> distanza="
+                Call StatusMessages.Show2()
+                StatusMessages.LastMessage = StatusMessages.Value2
+                MsgBox(StatusMessages.PreviousMessage & vbCrLf & StatusMessages.LastMessage)
                 Exit Sub
             ElseIf Not IsNumeric(txtDist.Text) Then
                 txtDist.BackColor = System.Drawing.Color.Red
                 txtDist.Text = ""
-                StatusText = "Attenzione: impostare valore corretto"
-                Call Show2()
-                MsgBox(Value2)
+                StatusMessages.StatusText = "Attenzione: impostare valore corretto"
+                Call StatusMessages.Show2()
+                MsgBox(StatusMessages.Value2)
                 Exit Sub
             ElseIf txtUM.Text = "" Or Val(txtUM.Text) < 0 Then
-                StatusText = "Attenzione: impostare valore corretto"
-                Call Show2()
-                PreviousMessage = Value2
-                StatusText = "Impostare <name> tempo="
-                Call Show2()
-                LastMessage = Value2
-                MsgBox(PreviousMessage & vbCrLf & LastMessage)
+                StatusMessages.StatusText = "Attenzione: impostare valore corretto"
+                Call StatusMessages.Show2()
+                StatusMessages.PreviousMessage = StatusMessages.Value2
+                StatusMessages.StatusText = "Impostare <name> tempo="
+                Call StatusMessages.Show2()
+                StatusMessages.LastMessage = StatusMessages.Value2
+                MsgBox(StatusMessages.PreviousMessage & vbCrLf & StatusMessages.LastMessage)
                 Exit Sub
             ElseIf Not IsNumeric(txtUM.Text) Then
                 txtUM.BackColor = System.Drawing.Color.Red
                 txtUM.Text = ""
-                StatusText = "Attenzione: impostare valore corretto"
-                Call Show2()
-                MsgBox(Value2)
+                StatusMessages.StatusText = "Attenzione: impostare valore corretto"
+                Call StatusMessages.Show2()
+                MsgBox(StatusMessages.Value2)
                 Exit Sub
             Else
                 dzt = CStr(txtDist.Text)
@@ -203,7 +203,7 @@ Public Class dlgTimeDist
                 End If
                 txtUM.Text = CStr(CType(dzt, Single))
 
-                ReDim SegmentStarts(Int07)
+                ReDim App.SignalBuffers.SegmentStarts(Int07)
 
                 Dist = CType((txtDist.Text), Single)
 
@@ -278,7 +278,7 @@ Public Class dlgTimeDist
                         If ValP1 = StartM Or ValP1 = EndM Then
                             FilePut(NLin1, EndM, NLoc1)
                             retRec = retRec + 1
-                            SegmentStarts(Rec) = 2
+                            App.SignalBuffers.SegmentStarts(Rec) = 2
                         End If
                     End If
                 Next
@@ -293,7 +293,7 @@ Public Class dlgTimeDist
                         NLoc1 = Rec * ((Long08 + 4) * 4) + 1
 
                         FilePut(NLin1, StartM, NLoc1)
-                        SegmentStarts(Rec) = 1
+                        App.SignalBuffers.SegmentStarts(Rec) = 1
                         retVal = retVal + 1
                     Next
                 End If
@@ -305,10 +305,10 @@ Public Class dlgTimeDist
                 ' writing.
                 Int10 = retRec + retVal
 
-                MarkerSize = 1
-                LeftMargin = 0
+                App.PlotSettings.MarkerSize = 1
+                App.PlotSettings.LeftMargin = 0
 
-                Precision = 1
+                App.PlotSettings.Precision = 1
 
                 OpenRawData()
                 Me.Close()
@@ -363,7 +363,7 @@ Public Class dlgTimeDist
 
         Dim CurrTime As New DateTime
         CurrTime = System.DateTime.Now
-        DataTitle = CurrTime.ToString("HH:mm.ss")
+        App.BinaryDataLoader.DataTitle = CurrTime.ToString("HH:mm.ss")
 
         TmpArr = 1
         Nlin = FreeFile()
@@ -377,42 +377,42 @@ Public Class dlgTimeDist
 
         ReDim ArrPr(ValT)
 
-        nHead = ChannelMode + 20
+        nHead = App.BinaryDataLoader.ChannelMode + 20
         ReDim ArrDataI(nHead)
 
         ' IsReady is set just before the test, so ByteCode02 is always 1.
-        IsReady = True
-        If IsReady Then
+        App.AppSettings3.IsReady = True
+        If App.AppSettings3.IsReady Then
             ByteCode02 = 1
         Else
             ByteCode02 = 0
         End If
 
-        Tolerance = 0.1F
+        App.BinaryDataLoader.Tolerance = 0.1F
         ' Header fields go at fixed 1-based byte offsets. Changing a variable's type changes its
         ' width and can overlap the next field.
-        FilePut(Nlin, Signature, 1)
-        FilePut(Nlin, Tolerance, 5)
-        FilePut(Nlin, DataTitle, 9)
+        FilePut(Nlin, App.BinaryDataLoader.Signature, 1)
+        FilePut(Nlin, App.BinaryDataLoader.Tolerance, 5)
+        FilePut(Nlin, App.BinaryDataLoader.DataTitle, 9)
 
-        ChannelMode = Long08
-        FilePut(Nlin, ChannelMode, 30)
+        App.BinaryDataLoader.ChannelMode = Long08
+        FilePut(Nlin, App.BinaryDataLoader.ChannelMode, 30)
         TmpData = FlgTimeS
         FilePut(Nlin, TmpData, 32)
-        FrameCount = Long07
-        FilePut(Nlin, FrameCount, 34)
-        GainLeft = Factor05
-        FilePut(Nlin, GainLeft, 36)
-        FilePut(Nlin, GainRight, 40)
-        FilePut(Nlin, MinLevel, 44)
-        TimeOffset = Factor08
-        FilePut(Nlin, TimeOffset, 48)
-        FilePut(Nlin, MaxLevel, 52)
-        RecordType = CShort(Factor11)
+        App.BinaryDataLoader.FrameCount = Long07
+        FilePut(Nlin, App.BinaryDataLoader.FrameCount, 34)
+        App.BinaryDataLoader.GainLeft = Factor05
+        FilePut(Nlin, App.BinaryDataLoader.GainLeft, 36)
+        FilePut(Nlin, App.BinaryDataLoader.GainRight, 40)
+        FilePut(Nlin, App.BinaryDataLoader.MinLevel, 44)
+        App.BinaryDataLoader.TimeOffset = Factor08
+        FilePut(Nlin, App.BinaryDataLoader.TimeOffset, 48)
+        FilePut(Nlin, App.BinaryDataLoader.MaxLevel, 52)
+        App.BinaryDataLoader.RecordType = CShort(Factor11)
 
-        FilePut(Nlin, RecordType, 56)
-        If TraceCount > 0 Then
-            FilePut(Nlin, TraceCount, 58)
+        FilePut(Nlin, App.BinaryDataLoader.RecordType, 56)
+        If App.SampleFileConverter.TraceCount > 0 Then
+            FilePut(Nlin, App.SampleFileConverter.TraceCount, 58)
 
             ' HeaderTemp is never assigned, so each of these writes a Single 0.
             n1 = HeaderTemp(0)
@@ -433,11 +433,11 @@ Public Class dlgTimeDist
             n1 = HeaderTemp(5)
             FilePut(Nlin, n1, 96)
         End If
-        FilePut(Nlin, Stride, 69)
+        FilePut(Nlin, App.BinaryDataLoader.Stride, 69)
         FilePut(Nlin, Int10, 71)
         If ByteCode01 = 255 Then
-            WaveformName = CStr(30)
-            FilePut(Nlin, WaveformName, 76, 0)
+            App.BinaryDataLoader.WaveformName = CStr(30)
+            FilePut(Nlin, App.BinaryDataLoader.WaveformName, 76, 0)
         Else
             FilePut(Nlin, ByteCode01, 76)
         End If
@@ -539,17 +539,17 @@ Public Class dlgTimeDist
         If Int10 <> 0 Then
             For Rec = 0 To ValDzt - 1
                 ValRec = Rec + 1
-                If SegmentStarts(ValRec) = 1 Then
+                If App.SignalBuffers.SegmentStarts(ValRec) = 1 Then
                     'write command
                     NumT = 1500 + (Long08 * 2 + 40) * Rec
                     NLoc = NumT - 40
-                    FilePut(NLin3, MarkerCodeA, NLoc)
+                    FilePut(NLin3, App.BinaryDataLoader.MarkerCodeA, NLoc)
                 End If
-                If SegmentStarts(ValRec) = 2 Then
+                If App.SignalBuffers.SegmentStarts(ValRec) = 2 Then
                     'write command
                     NumT = 1500 + (Long08 * 2 + 40) * Rec
                     NLoc = NumT - 40
-                    FilePut(NLin3, MarkerCodeB, NLoc)
+                    FilePut(NLin3, App.BinaryDataLoader.MarkerCodeB, NLoc)
 
                 End If
 
@@ -583,9 +583,9 @@ Public Class dlgTimeDist
             valNum = ArrPr(NumSamp2)
             FilePut(NLin3, valNum, NLoc)
         Next
-        StatusText = "Timezero shift = "
-        Call Show2()
-        MsgBox(Value2)
+        StatusMessages.StatusText = "Timezero shift = "
+        Call StatusMessages.Show2()
+        MsgBox(StatusMessages.Value2)
 
         FileClose(NLin3)
         FileClose(NLin2)

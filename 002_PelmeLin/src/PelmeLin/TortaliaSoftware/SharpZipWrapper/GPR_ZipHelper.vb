@@ -238,7 +238,7 @@ Namespace PelmeLin.TortaliaSoftware.SharpZipWrapper
 
             Do While bytesRead > 0
 
-                digester.Update(barData, 0, bytesRead)
+                digester.Update(New ArraySegment(Of Byte)(barData, 0, bytesRead))
                 outStream.Write(barData, 0, bytesRead)
 
                 bytesRead = dataStream.Read(barData, 0, barData.Length)

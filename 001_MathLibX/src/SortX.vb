@@ -1,0 +1,3 @@
+' SortX: MainForm keeps one as _sorter and calls none of its members.
+Public Class SortX
+End Class

@@ -1,0 +1,87 @@
+Namespace App
+''' <summary>
+''' Run, macro and processing flags shared by the processing dialogs and the macro runner.
+''' </summary>
+Friend NotInheritable Class RunFlags
+    Public Shared IsInteractive As Boolean
+    Public Shared IsCancelled As Boolean
+    Public Shared StepCodes() As Int16
+    Public Shared Aborted As Boolean
+    Public Shared CancelRequested As Boolean
+    Public Shared SuppressResult As Boolean
+    Public Shared MacroPath As String
+    Public Shared ProgramName As String
+    Public Shared ChannelTotal As Int16
+    Public Shared ActionResults As Boolean
+    Public Shared TempMac As String
+    Public Shared gvintLanguageDatabaseFilename As String
+    Public Shared Category As Int16
+    Public Shared Subtype As Int16
+    Public Shared Extra As Int16
+    Public Shared ZoomFactor As Single
+    Public Shared PanFactor As Single
+    Public Shared PanX As Int16
+    Public Shared PanY As Int16
+    Public Shared LineMode As Byte
+    Public Shared LineX As Int16
+    Public Shared LineY As Int16
+    Public Shared theRed As Byte
+    Public Shared theGreen As Byte
+    Public Shared TheBlue As Byte
+    Public Shared LineStyle As Byte
+    Public Shared pmY3 As Int16
+    Public Shared RectangleValue As Single
+    Public Shared FreehandMode As Byte
+    Public Shared FreehandCount As Byte
+    Public Shared FreehandValue As Single
+    Public Shared Style As Int32
+    Public Shared Width2 As Single
+    Public Shared Height2 As Single
+    Public Shared pmX As Byte
+    Public Shared pmY As Int32
+    Public Shared pmX1 As Int16
+    Public Shared pmY1 As Int16
+    Public Shared vbMotionEvent As Boolean
+    Public Shared GainFunctionIndex As Int32
+    Public Shared SelectedGainPoints As Int16
+    Public Shared MultipleData As Boolean
+    Public Shared MigrationExpect As Single
+    Public Shared MigrationGain As Single
+    Public Shared MigrationAperture As Single
+    Public Shared RepeatRatio As Single
+    Public Shared Dewow_Window As Single
+    Public Shared Macro As Boolean
+    Public Shared iChopLocalMinMax As Int32
+    Public Shared AmplMinLocalMinMax As Int16
+    Public Shared AmplMaxLocalMinMax As Int16
+    Public Shared bAmplLocalMinMax As Int32
+    Public Shared TraceNumber As Int32
+    Public Shared TraceLength As Byte
+    Public Shared RangeLocalMinMax As Int16
+    Public Shared DIV_NGains As Int16
+    Public Shared Macro_Function As Int32
+    Public Shared DIV_WindowStartSec As Single
+    Public Shared MacroFolder As String
+    Public Shared MacroBaseCollect As Byte
+    Public Shared MacroWidthCollect As Int32
+    Public Shared WidthLost As Int16
+    Public Shared MemberLength As Int16
+    Public Shared iFunc As Int16
+    Public Shared iNum As Byte
+    Public Shared sngMin As Single
+    Public Shared sngSpeed As Single
+    Public Shared iStack As Int16
+    Public Shared UsingMacro As Boolean
+    Public Shared RecWorc As Boolean
+    Public Shared dWideScan As Single
+    Public Shared txt_LeftTrace As Int16
+    Public Shared txt_RightTrace As Int16
+    Public Shared txt_PartialMode As Byte
+    Public Shared Macro_Count As Int32
+    Public Shared pSubProgrammPath As String
+    Public Shared SavedChannelCount As Int16
+    Public Shared Macro_Params As Boolean
+    Public Shared MacroStackCount As Int16
+    Public Shared GainFactor As Single
+End Class
+End Namespace

@@ -1,0 +1,338 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' The processing dialogs of issue 10 on a small working file (Globals.Text12: per trace Long08
+''' Singles plus 4 trailer Singles). Macro entries run as dlgOpenMacro calls them
+''' (IsInteractive set, the result handed on in Text12); a batch run (IsCancelled) hands it on the
+''' same way.
+''' </summary>
+Public Class Dialogs10Tests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String
+
+    Public Sub New()
+        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-dialogs10-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_folder)
+        App.RunFlags.IsInteractive = False
+        App.RunFlags.IsCancelled = False
+        App.RunFlags.SuppressResult = False
+        App.RunFlags.CancelRequested = False
+        App.RunFlags.Aborted = False
+        App.RunFlags.Macro_Params = False
+        App.Globals.Form03 = Nothing
+        App.Globals.Factor05 = 100
+        App.Globals.Factor06 = 1000
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.RunFlags.Macro_Params = False
+        Directory.Delete(_folder, True)
+    End Sub
+
+    ''' <summary>Closes the message boxes a dialog shows, and counts them.</summary>
+    Private NotInheritable Class MessageBoxCloser
+        Implements IDisposable
+        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        Public Closed As Integer
+
+        Public Sub New()
+            AddHandler _timer.Tick, AddressOf CloseBoxes
+            _timer.Start()
+        End Sub
+
+        Private Sub CloseBoxes(sender As Object, e As EventArgs)
+            For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                box.Close()
+                Closed += 1
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Writes the traces as the working file and sets Text12, Long08 and Int07.</summary>
+    Private Function WorkingFile(samples As Integer, data As Single()()) As String
+        Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
+        Using w As New BinaryWriter(File.Create(name))
+            For Each record In data
+                For i = 0 To samples + 3
+                    w.Write(If(i < record.Length, record(i), 0.0F))
+                Next
+            Next
+        End Using
+        App.Globals.Text12 = name
+        App.Globals.Long08 = samples
+        App.Globals.Int07 = data.Length
+        Return name
+    End Function
+
+    Private Shared Function ReadTraces(fileName As String, samples As Integer) As Single()()
+        Dim bytes = File.ReadAllBytes(fileName)
+        Dim values = Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
+        Return Enumerable.Range(0, values.Length \ (samples + 4)).Select(Function(t) values.Skip(t * (samples + 4)).Take(samples + 4).ToArray()).ToArray()
+    End Function
+
+    ''' <summary>A trace whose sample i (from 1) is value(i); sample 0 is the marker slot.</summary>
+    Private Shared Function MakeTrace(samples As Integer, value As Func(Of Integer, Single)) As Single()
+        Return Enumerable.Range(0, samples).Select(Function(i) If(i = 0, 0.0F, value(i))).ToArray()
+    End Function
+
+    ''' <summary>The program's own default instance of a form (its My.Forms member).</summary>
+    Private Shared Function DefaultForm(Of T As Form)() As T
+        Dim project = GetType(PelmeLin.MDIParent1).Assembly.GetType("My.MyProject")
+        Dim forms = project.GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty(GetType(T).Name).GetValue(forms), T)
+    End Function
+
+    Private Shared Sub Run(form As Object, method As String, ParamArray args As Object())
+        form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
+    End Sub
+
+    <Fact>
+    Public Sub DcRemovalSubtractsEachTraceMeanAndClips()
+        App.Globals.Factor06 = 2.5F
+        WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 5 + i + 10 * k)).ToArray())
+
+        Call New PelmeLin.dlgSubDC().RunAsMacro()
+
+        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Assert.Equal(App.Globals.Int07, result.Length)
+        For Each t In result
+            ' Samples 1..7 have the mean 9 + 10k, so sample 5 becomes 1 and sample 1 (-3) is clipped.
+            Assert.Equal(1.0F, t(5), 4)
+            Assert.Equal(0.0F, t(4), 4)
+            Assert.Equal(-2.5F, t(1), 4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub StackAveragesEachGroupOfTraces()
+        ' The fifth trace makes no full group and is left out.
+        WorkingFile(8, {MakeTrace(8, Function(i) 2), MakeTrace(8, Function(i) 4), MakeTrace(8, Function(i) 6), MakeTrace(8, Function(i) 8), MakeTrace(8, Function(i) 10)})
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.MacroStackCount = 2
+
+        Call New PelmeLin.dlgStack().MStack()
+
+        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Assert.Equal(2, result.Length)
+        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal(3.0F, result(0)(3), 4)
+        Assert.Equal(7.0F, result(1)(3), 4)
+    End Sub
+
+    <Fact>
+    Public Sub DewowTakesTheWindowMeanFromTheCentreSample()
+        App.Globals.Factor05 = 16
+        WorkingFile(16, {MakeTrace(16, Function(i) 7), MakeTrace(16, Function(i) 7)})
+        ' 5 ns of 16 ns over 16 samples: TL2 4, a window of samples 1..5 centred on sample 3.
+        App.RunFlags.Dewow_Window = 5
+
+        Call New PelmeLin.dlgSMean().MDewow()
+
+        Dim result = ReadTraces(App.Globals.Text12, 16)
+        Assert.Equal(2, result.Length)
+        Assert.Equal(0.0F, result(0)(3), 4)
+        Assert.Equal(7.0F, result(0)(1), 4)
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundOfIdenticalTracesIsRemoved()
+        WorkingFile(8, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(8, Function(i) CSng(i))).ToArray())
+        App.RunFlags.Macro_Count = 2
+        App.RunFlags.txt_LeftTrace = 0
+        App.RunFlags.txt_RightTrace = 0
+        App.RunFlags.txt_PartialMode = 0
+
+        Call New PelmeLin.dlgBkGr().MBackG()
+
+        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Assert.NotEmpty(result)
+        For Each t In result
+            Assert.Equal(0.0F, t(5), 4)
+            ' Samples 0 to 2 are written raw.
+            Assert.Equal(2.0F, t(2), 4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GainRampsLinearlyBetweenTwoPoints()
+        WorkingFile(10, {MakeTrace(10, Function(i) 1), MakeTrace(10, Function(i) 1)})
+        App.RunFlags.GainFunctionIndex = 0
+        App.RunFlags.SelectedGainPoints = 2
+        App.Globals.Factors10 = New Single() {0, 20}
+
+        Call New PelmeLin.dlgGain().MGain()
+
+        ' 0 dB to 20 dB is a factor 1 to 10 over 10 samples; sample 5 takes the factor of index 4.
+        Dim result = ReadTraces(App.Globals.Text12, 10)
+        Assert.Equal(4.6F, result(1)(5), 3)
+        Assert.Equal(1.0F, result(1)(2), 4)
+    End Sub
+
+    <Fact>
+    Public Sub CropKeepsTheTracesFromStartToEnd()
+        WorkingFile(8, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        Dim dialog As New PelmeLin.dlgCrop()
+        dialog.txtTStart.Text = "2"
+        dialog.txtTEnd.Text = "3"
+
+        Run(dialog, "OK_Button_Click_1", Nothing, EventArgs.Empty)
+
+        ' Trace numbers count from 1, so traces 2 and 3 hold the values 2 and 3.
+        Dim result = ReadTraces(App.SignalBuffers.FileTitle, 8)
+        Assert.Equal(2, result.Length)
+        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal(2.0F, result(0)(3), 4)
+        Assert.Equal(3.0F, result(1)(3), 4)
+    End Sub
+
+    <Fact>
+    Public Sub ManualSurfaceRemovalCutsTheShiftFromEachTrace()
+        App.Globals.Factor05 = 16
+        WorkingFile(16, {MakeTrace(16, Function(i) CSng(i)), MakeTrace(16, Function(i) CSng(i)), MakeTrace(16, Function(i) CSng(i))})
+        App.RunFlags.IsCancelled = True
+        ' 4 ns of 16 ns over 16 samples: 4 samples are cut, leaving 12.
+        App.RunFlags.dWideScan = 4
+
+        Call New PelmeLin.dlgSurfMan().RefreshSample()
+
+        Assert.Equal(12, App.Globals.Long08)
+        Assert.Equal(12.0F, App.Globals.Factor05, 4)
+        Dim result = ReadTraces(App.Globals.Text12, 12)
+        Assert.NotEmpty(result)
+        Assert.Equal(9.0F, result(0)(5), 4)
+    End Sub
+
+    <Fact>
+    Public Sub SkipKeepsEveryNthTrace()
+        WorkingFile(8, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        Dim dialog As New PelmeLin.dlgSkip()
+        dialog.txtSkip.Text = "2"
+
+        Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+
+        Dim output = CStr(GetType(PelmeLin.dlgSkip).GetField("TempF1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
+        Dim result = ReadTraces(output, 8)
+        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal({1.0F, 3.0F}, result.Select(Function(t) t(3)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SkipRefusesAStepOfTheWholeFile()
+        Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
+        Dim dialog As New PelmeLin.dlgSkip()
+        dialog.txtSkip.Text = "3"
+        Using closer As New MessageBoxCloser()
+            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(1, closer.Closed)
+        End Using
+        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(source, App.Globals.Text12)
+    End Sub
+
+    <Fact>
+    Public Sub ImageViewerShowsTheSavedPicture()
+        Dim picture = Path.Combine(_folder, "bscan.png")
+        Using image As New Bitmap(20, 10)
+            image.Save(picture, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        App.Globals.Text67 = picture
+        Dim viewer As New PelmeLin.ShowImage()
+
+        viewer.LoadConfiguredImage()
+
+        Assert.Equal(New Size(20, 10), viewer.PictureBox1.Image.Size)
+        Assert.Equal(picture, viewer.Text)
+    End Sub
+
+    <Fact>
+    Public Sub FilterMacroRefusesALimitAboveTheSpectrum()
+        App.Globals.Long08 = 512
+        ' Factor05 100 ns gives a spectrum up to 2560 MHz.
+        App.RunFlags.Width2 = 5000
+        App.RunFlags.Height2 = 100
+        App.RunFlags.Style = 0
+        Using closer As New MessageBoxCloser()
+            Call New PelmeLin.dlgFilters().FMacro()
+            Assert.Equal(1, closer.Closed)
+        End Using
+        Assert.True(App.RunFlags.Aborted)
+    End Sub
+
+    <Fact>
+    Public Sub DewowRefusesAnEmptyWindow()
+        Dim source = WorkingFile(16, {MakeTrace(16, Function(i) 7)})
+        Dim dialog As New PelmeLin.dlgSMean()
+        dialog.txtTW.Text = ""
+        Using closer As New MessageBoxCloser()
+            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(1, closer.Closed)
+        End Using
+        Assert.Equal(source, App.Globals.Text12)
+    End Sub
+
+    <Fact>
+    Public Sub SavingAnEmptyMacroWritesNoFile()
+        App.RunFlags.MacroPath = _folder
+        DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Clear()
+        Dim dialog As New PelmeLin.dlgSaveMacro()
+        Using closer As New MessageBoxCloser()
+            Run(dialog, "SaveMacro_Load", Nothing, EventArgs.Empty)
+            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(1, closer.Closed)
+        End Using
+        Assert.Empty(Directory.GetFiles(_folder, "*.Mac"))
+    End Sub
+
+    ''' <summary>
+    ''' Records DC removal and dewow while recording is on, saves the macro, lists it and replays it
+    ''' on a second copy of the file: the replay gives the same traces as the two recorded runs.
+    ''' </summary>
+    <Fact>
+    Public Sub RecordedMacroIsSavedListedAndReplays()
+        App.RunFlags.MacroPath = _folder
+        App.Globals.Factor05 = 16
+        Dim data = Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) CSng(i Mod 5 + k))).ToArray()
+        DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Clear()
+        App.RunFlags.Macro_Params = True
+
+        ' Recorded runs, as from the dialogs' own buttons; the next step reads the previous result.
+        WorkingFile(16, data)
+        Run(New PelmeLin.dlgSubDC(), "SubtractDC")
+        App.Globals.Text12 = App.SignalBuffers.FileTitle
+        Dim dewow As New PelmeLin.dlgSMean()
+        dewow.txtTW.Text = "5"
+        Run(dewow, "OK_Button_Click", Nothing, EventArgs.Empty)
+        Dim recorded = ReadTraces(App.SignalBuffers.FileTitle, 16)
+        App.RunFlags.Macro_Params = False
+        Assert.Equal({Chr(34) & "waitall);", Chr(34) & "preparebarcode)5);"}, DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Cast(Of String)().ToArray())
+
+        App.Globals.Form03 = New PelmeLin.MainForm()
+        Dim save As New PelmeLin.dlgSaveMacro()
+        Using closer As New MessageBoxCloser()
+            Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
+            Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
+        End Using
+        Dim lines = File.ReadAllLines(Path.Combine(_folder, "macro1.Mac"))
+        Assert.Equal({Chr(34) & "waitall);", Chr(34) & "preparebarcode)5);", "QUIT"}, lines.Skip(1).Take(3).ToArray())
+
+        Dim open = DefaultForm(Of PelmeLin.dlgOpenMacro)()
+        Run(open, "rlgOpenMacro_Load", Nothing, EventArgs.Empty)
+        Assert.Equal({"macro1"}, open.ListBox1.Items.Cast(Of String)().ToArray())
+        Assert.Equal(2, open.ListBox3.Items.Count)
+
+        WorkingFile(16, data)
+        Run(open, "OK_Button_Click", Nothing, EventArgs.Empty)
+        Dim replayed = ReadTraces(App.SignalBuffers.FileTitle, 16)
+        Assert.Equal(recorded.Length, replayed.Length)
+        For t = 0 To recorded.Length - 1
+            Assert.Equal(recorded(t).Take(16), replayed(t).Take(16))
+        Next
+    End Sub
+End Class

@@ -1,0 +1,317 @@
+Imports System.IO
+Imports System.Linq
+
+''' <summary>
+''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace Long08
+''' Singles plus 4: latitude, longitude, elevation, spare; a marker is ±Factor06 in the first
+''' sample). Each test writes a small file of the loader's format and calls the loader as
+''' MDIParent1.OpenfileNow does once the extension has matched.
+''' </summary>
+Public Class LoadersTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String
+
+    Public Sub New()
+        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-loaders-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_folder)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(_folder, True)
+    End Sub
+
+    ''' <summary>Closes the message boxes a loader shows, and counts them.</summary>
+    Private NotInheritable Class MessageBoxCloser
+        Implements IDisposable
+        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        Public Closed As Integer
+
+        Public Sub New()
+            AddHandler _timer.Tick, AddressOf CloseBoxes
+            _timer.Start()
+        End Sub
+
+        Private Sub CloseBoxes(sender As Object, e As EventArgs)
+            For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                box.Close()
+                Closed += 1
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Puts bytes at a 1-based position, as FilePut counts.</summary>
+    Private Shared Sub PutAt(buffer As Byte(), position As Integer, data As Byte())
+        Array.Copy(data, 0, buffer, position - 1, data.Length)
+    End Sub
+
+    Private Shared Function WorkingFile() As Single()
+        Dim bytes = File.ReadAllBytes(App.Globals.Text12)
+        Return Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
+    End Function
+
+    ''' <summary>What OpenfileNow sets before it calls a reader.</summary>
+    Private Sub PrepareOpen(fileName As String)
+        App.Globals.Text12 = Path.GetTempFileName()
+        App.Globals.Flag19 = True
+        App.Globals.Text23 = fileName
+        App.Globals.Text22 = fileName
+        App.Globals.Flag05 = False
+        App.AppSettings3.IsReady = False
+        App.PlotSettings.StartTicks = 0
+        App.PlotSettings.LastDrawTicks = 0
+    End Sub
+
+    <Fact>
+    Public Sub DataConverter_RefusesWrongSignature()
+        Dim fileName = Path.Combine(_folder, "other.dat")
+        File.WriteAllBytes(fileName, Enumerable.Repeat(CByte(65), 2000).ToArray())
+        PrepareOpen(fileName)
+        App.Globals.Long06 = -1
+
+        Using closer As New MessageBoxCloser()
+            App.DataConverter.LoadHeader()
+            Assert.Equal(1, closer.Closed)
+        End Using
+
+        Assert.Equal(-1L, CLng(App.Globals.Long06))
+    End Sub
+
+    ''' <summary>Profiles of a 128-byte header (Singles: columns at 9, bytes per sample at 21,
+    ''' range at 33, tag at 97) and int16 samples.</summary>
+    Private Function WriteProfileFile(bytesPerSample As Single) As String
+        Dim data(3 * 144 - 1) As Byte
+        PutAt(data, 9, BitConverter.GetBytes(8.0F))
+        PutAt(data, 21, BitConverter.GetBytes(bytesPerSample))
+        PutAt(data, 33, BitConverter.GetBytes(40.0F))
+        PutAt(data, 97, BitConverter.GetBytes(1.0F))
+        PutAt(data, 2 * 144 + 5, BitConverter.GetBytes(2.0F))
+        For n = 0 To 2
+            For j = 0 To 7
+                PutAt(data, 129 + 144 * n + 2 * j, BitConverter.GetBytes(CShort(100 * n + j)))
+            Next
+        Next
+        Dim fileName = Path.Combine(_folder, "profile.dat")
+        File.WriteAllBytes(fileName, data)
+        Return fileName
+    End Function
+
+    <Fact>
+    Public Sub BinaryConverter_Convert_WritesProfilesAndTagMarker()
+        PrepareOpen(WriteProfileFile(2.0F))
+        App.Globals.Int05 = 5
+
+        App.BinaryConverter.Convert()
+
+        Assert.True(App.Globals.Flag19)
+        Assert.Equal(8L, CLng(App.Globals.Long08))
+        Assert.Equal(1, CInt(App.Globals.Int10))
+        ' Profiles 0 and 1 are written; the tag of profile 0 marks the record after it.
+        Dim traces = WorkingFile()
+        Assert.Equal(2 * 12, traces.Length)
+        Assert.Equal({0.0F, 1.0F, 2.0F, 3.0F, 4.0F, 5.0F, 6.0F, 7.0F, 0.0F, 0.0F, 0.0F, 0.0F}, traces.Take(12).ToArray())
+        Assert.Equal(32768.0F, traces(12))
+        Assert.Equal(101.0F, traces(13))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryConverter_Convert_RefusesZeroSampleSize()
+        PrepareOpen(WriteProfileFile(0.0F))
+
+        Using closer As New MessageBoxCloser()
+            App.BinaryConverter.Convert()
+            Assert.Equal(1, closer.Closed)
+        End Using
+
+        Assert.False(App.Globals.Flag19)
+        Assert.Equal("", App.Globals.Text12)
+    End Sub
+
+    <Fact>
+    Public Sub DataLoader_LoadDataFile_FindsHeaderAndWritesRecords()
+        ' Text header: " H" 21 4 at byte 100, channel count 4 bytes later +13, eight 'E' then the
+        ' trace spacing text, the range "01.2500P-03", and records from two bytes before "R" 0 0 0.
+        Dim data(197 + 3 * 20 - 1) As Byte
+        For i = 0 To 196
+            data(i) = 32
+        Next
+        PutAt(data, 100, New Byte() {32, CByte(Asc("H")), 21, 4})
+        PutAt(data, 113, BitConverter.GetBytes(8))
+        PutAt(data, 135, System.Text.Encoding.ASCII.GetBytes("EEEEEEEE"))
+        PutAt(data, 149, System.Text.Encoding.ASCII.GetBytes("0.25"))
+        PutAt(data, 165, System.Text.Encoding.ASCII.GetBytes("."))
+        PutAt(data, 170, System.Text.Encoding.ASCII.GetBytes("01.2500P-03"))
+        For k = 0 To 2
+            For j = 0 To 7
+                Dim sample As Short = CShort(10 * k + j + 1)
+                If k = 0 And j = 1 Then sample = 82
+                If k = 0 And j = 2 Then sample = 0
+                PutAt(data, 198 + 20 * k + 2 * j, BitConverter.GetBytes(sample))
+            Next
+        Next
+        Dim fileName = Path.Combine(_folder, "record.bin")
+        File.WriteAllBytes(fileName, data)
+        PrepareOpen(fileName)
+        App.Globals.Flag03 = True
+        App.Globals.Int05 = 6
+
+        App.DataLoader.LoadDataFile()
+
+        Assert.Equal(8L, CLng(App.Globals.Long08))
+        Assert.Equal(3, CInt(App.Globals.Int07))
+        Assert.Equal(1250000.0, CDbl(App.Globals.Factor05), 1)
+        Assert.Equal(4.0, CDbl(App.Globals.Factor09), 3)
+        Dim traces = WorkingFile()
+        Assert.Equal({1.0F, 82.0F, 0.0F, 4.0F, 5.0F, 6.0F, 7.0F, 8.0F}, traces.Take(8).ToArray())
+        Assert.Equal({21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F, 28.0F}, traces.Skip(24).Take(8).ToArray())
+    End Sub
+
+    ''' <summary>An .LQG header whose numbers are range, offset, interval, -, -, samples, bits.</summary>
+    Private Function WriteTrackFiles(fields As String, withData As Boolean) As String
+        Dim header = New String("A"c, 143) & fields & vbCrLf
+        Dim headerName = Path.Combine(_folder, "survey.LQG")
+        File.WriteAllText(headerName, header)
+        If withData Then
+            ' Trace 0 is read from byte 1 and trace t from (t + 1) * 16 + t.
+            Dim data(95) As Byte
+            For t = 0 To 2
+                Dim start = If(t = 0, 1, (t + 1) * 16 + t)
+                For j = 0 To 7
+                    PutAt(data, start + 2 * j, BitConverter.GetBytes(CShort((t + 1) * 10 + j)))
+                Next
+            Next
+            File.WriteAllBytes(Path.Combine(_folder, "survey_GPRData"), data)
+            File.WriteAllLines(Path.Combine(_folder, "survey.LQH"), {
+                "$GPGGA,120000,4807.038,N,01131.000,E,1,08,0.9,545.4,M,4650.0,M,,",
+                "$GPGGA,120002,4808.000,N,01132.000,E,1,08,0.9,545.4,M,4650.0,M,,"})
+            File.WriteAllLines(Path.Combine(_folder, "survey.LQL"), {"0", "2"})
+        End If
+        Return headerName
+    End Function
+
+    <Fact>
+    Public Sub TrackFileProcessor_Execute_WritesTracesPositionsAndMarkers()
+        PrepareOpen(WriteTrackFiles("50;6;4;0;0;8;16;", True))
+        App.Globals.Int05 = 12
+
+        App.TrackFileProcessor.Execute()
+
+        Assert.True(App.Globals.Flag19)
+        Assert.Equal(5, CInt(App.Globals.Int07))
+        Assert.Equal(2, CInt(App.Globals.Int10))
+        Dim traces = WorkingFile()
+        Assert.Equal(3 * 12, traces.Length)
+        ' Marked traces 0 and 2 start with minus the largest sample.
+        Assert.Equal(-37.0F, traces(0))
+        Assert.Equal(-37.0F, traces(24))
+        Assert.Equal({20.0F, 21.0F, 22.0F}, traces.Skip(12).Take(3).ToArray())
+        ' Trace 1 lies halfway between the fixes of the markers at traces 0 and 2.
+        Assert.Equal((48.1173 + 48.133333) / 2, CDbl(traces(12 + 8)), 4)
+        Assert.Equal(11.533333, CDbl(traces(24 + 9)), 4)
+        Assert.Equal(0.0F, traces(24 + 11))
+    End Sub
+
+    <Fact>
+    Public Sub TrackFileProcessor_Execute_RefusesMissingDataAndEmptyHeader()
+        PrepareOpen(WriteTrackFiles("50;6;4;0;0;8;16;", False))
+        Using closer As New MessageBoxCloser()
+            App.TrackFileProcessor.Execute()
+            Assert.Equal(1, closer.Closed)
+        End Using
+        Assert.False(App.Globals.Flag19)
+
+        WriteTrackFiles("0;6;4;0;0;8;16;", True)
+        PrepareOpen(Path.Combine(_folder, "survey.LQG"))
+        Using closer As New MessageBoxCloser()
+            App.TrackFileProcessor.Execute()
+            Assert.True(closer.Closed >= 1)
+        End Using
+        Assert.False(App.Globals.Flag19)
+        Assert.Equal(0L, New FileInfo(App.Globals.Text12).Length)
+    End Sub
+
+    <Fact>
+    Public Sub Palette_WrittenByCodec_ReadsBack()
+        ' The 24-byte header comes from hidden strings, so the test writes a blank one.
+        App.PaletteAssets.TempFileName = Path.Combine(_folder, "pal")
+        App.Globals.Text20 = "test.pal"
+        Dim paletteFile = App.PaletteAssets.TempFileName & App.StringTable.DecodeString(11907) & App.Globals.Text20
+        File.WriteAllBytes(paletteFile, New Byte(23) {})
+        App.PaletteCodec.LoadedFilePath = paletteFile
+        App.PaletteCodec.ActiveFlags = Enumerable.Repeat(CShort(1), 16).ToArray()
+        For i = 0 To 15
+            App.PaletteCodec.PrimaryValues(i) = CByte(i * 17)
+            App.PaletteCodec.SecondaryValues(i) = CByte(255 - i * 17)
+            App.PaletteCodec.TertiaryValues(i) = 60
+        Next
+        App.Globals.Short31 = 0
+        App.PaletteCodec.BuildRowTables()
+
+        App.PaletteCodec.WriteChannelsToFile()
+        Array.Clear(App.PaletteCodec.PrimaryValues, 0, 16)
+        App.PaletteCodec.ReadPaletteData()
+        App.Globals.Text25 = paletteFile
+        App.PaletteAssets.LoadPalette()
+
+        Assert.Equal(paletteFile, App.PaletteCodec.LoadedFilePath)
+        Assert.Equal(0, CInt(App.PaletteCodec.PrimaryValues(0)))
+        Assert.Equal(255, CInt(App.PaletteCodec.PrimaryValues(15)))
+        Assert.Equal(Color.FromArgb(255, 0, 255, 60), App.PaletteAssets.GrayPalette.Entries(0))
+        Assert.Equal(Color.FromArgb(255, 255, 0, 60), App.PaletteAssets.GrayPalette.Entries(255))
+    End Sub
+
+    Private Function HistoryForm(count As Integer, position As Integer) As PelmeLin.MainForm
+        Dim form As New PelmeLin.MainForm()
+        For i = 0 To count - 1
+            Dim stepFile = Path.Combine(_folder, "step" & i)
+            File.WriteAllText(stepFile, "")
+            form.lstPath.Items.Add(stepFile)
+            form.lstSampl.Items.Add(512)
+            form.ScaleMarkerList.Items.Add(1)
+            form.lstRange.Items.Add(50)
+            form.lstScansB.Items.Add(0)
+            form.SpectraList.Items.Add(100)
+            form.lstEnd.Items.Add(99)
+        Next
+        form.UrLabel.Text = CStr(position)
+        App.Globals.Form03 = form
+        App.Globals.Text59 = Path.Combine(_folder, "new")
+        App.Globals.Factor09 = 2
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ScanListUpdater_AfterUndo_DropsLaterStepsAndAppends()
+        App.SignalBuffers.ChannelCount = 10
+        Dim form = HistoryForm(3, 0)
+
+        App.ScanListUpdater.UpdateScanLists()
+
+        Assert.Equal({Path.Combine(_folder, "step0"), Path.Combine(_folder, "new")}, form.lstPath.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray())
+        Assert.Equal(2, form.ScaleMarkerList.Items.Count)
+        Assert.Equal("1", form.UrLabel.Text)
+        Assert.Equal(1, CInt(App.SignalBuffers.ChannelIndex))
+        Assert.False(File.Exists(Path.Combine(_folder, "step1")))
+        Assert.True(File.Exists(Path.Combine(_folder, "step0")))
+    End Sub
+
+    <Fact>
+    Public Sub ScanListUpdater_FullHistory_DropsOldestAndKeepsListsInStep()
+        App.SignalBuffers.ChannelCount = 3
+        Dim form = HistoryForm(3, 2)
+
+        App.ScanListUpdater.UpdateScanLists()
+
+        Assert.False(File.Exists(Path.Combine(_folder, "step0")))
+        Assert.Equal(Path.Combine(_folder, "step1"), CStr(form.lstPath.Items(0)))
+        Assert.Equal(Path.Combine(_folder, "new"), CStr(form.lstPath.Items(2)))
+        For Each list In {form.lstSampl, form.ScaleMarkerList, form.lstRange, form.lstScansB, form.SpectraList, form.lstEnd}
+            Assert.Equal(3, list.Items.Count)
+        Next
+        Assert.Equal(2, CInt(form.ScaleMarkerList.Items(2)))
+    End Sub
+End Class
