@@ -308,12 +308,12 @@ Namespace PelmeLin
                 btnItalic.Checked = True
             End If
 
-            RedObjectLabel.Text = DrawState.objColorR
-            GreenObjectLabel.Text = DrawState.objColorG
-            BlueObjectLabel.Text = DrawState.objColorB
+            RedObjectLabel.Text = DrawState.ObjR
+            GreenObjectLabel.Text = DrawState.ObjG
+            BlueObjectLabel.Text = DrawState.ObjB
             ' FromArgb throws when any of the three object colour parts is outside 0–255.
-            DrawState.colorObj = Color.FromArgb(DrawState.objColorR, DrawState.objColorG, DrawState.objColorB)
-            picColor.BackColor = DrawState.colorObj
+            DrawState.ObjColor = Color.FromArgb(DrawState.ObjR, DrawState.ObjG, DrawState.ObjB)
+            picColor.BackColor = DrawState.ObjColor
             ' The button shows a 14×14 snapshot of picColor. Later changes to picColor do not
             ' reach btnObjColor until it is redrawn.
             Dim pic As New Bitmap(14, 14)

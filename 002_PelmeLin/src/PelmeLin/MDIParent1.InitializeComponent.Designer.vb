@@ -609,7 +609,6 @@ Partial Class MDIParent1
         Me.lstFiles.Visible = False
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ToolStrip1.CanOverflow = False
         Me.btnLastG.Name = "btnLastG"
         Me.btnLastG.Text = "Last G"
         Me.btnLastG.Tag = "Last G"
@@ -748,7 +747,6 @@ Partial Class MDIParent1
         Me.AddDataFileToolStripMenuItem.Tag = "Add Data File"
         Me.ToolStrip2.Name = "ToolStrip2"
         Me.ToolStrip2.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ToolStrip2.CanOverflow = False
         Me.BgrButton.Name = "BgrButton"
         Me.BgrButton.Text = "Bgr Button"
         Me.BgrButton.Tag = "Bgr Button"
@@ -863,7 +861,6 @@ Partial Class MDIParent1
         Me.picColor2.Visible = False
         Me.ToolStrip3.Name = "ToolStrip3"
         Me.ToolStrip3.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ToolStrip3.CanOverflow = False
         Me.ToolStrip3.Visible = False
         Me.tsCallOutLine.Name = "tsCallOutLine"
         Me.tsCallOutLine.Text = "Call Out Line"
@@ -1089,7 +1086,6 @@ Partial Class MDIParent1
         Me.picIcon.Visible = False
         Me.toolLayers.Name = "toolLayers"
         Me.toolLayers.Dock = System.Windows.Forms.DockStyle.Top
-        Me.toolLayers.CanOverflow = False
         Me.toolLayers.Visible = False
         Me.btnLayerColor.Name = "btnLayerColor"
         Me.btnLayerColor.Text = "Layer Color"
@@ -1453,7 +1449,6 @@ Partial Class MDIParent1
         Me.SaveToolStripButton.Tag = "Save"
         Me.ToolStrip.Name = "ToolStrip"
         Me.ToolStrip.Dock = System.Windows.Forms.DockStyle.Top
-        Me.ToolStrip.CanOverflow = False
         Me.OpenNewFile.Name = "OpenNewFile"
         Me.OpenNewFile.Text = "Open New File"
         Me.OpenNewFile.Tag = "Open New File"
@@ -1605,7 +1600,7 @@ Partial Class MDIParent1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1184, 761)
+        Me.ClientSize = New System.Drawing.Size(1000, 700)
         Me.Controls.Add(Me.WindowDockingArea3)
         Me.Controls.Add(Me._MDIParent1UnpinnedTabAreaTop)
         Me.Controls.Add(Me._MDIParent1UnpinnedTabAreaBottom)

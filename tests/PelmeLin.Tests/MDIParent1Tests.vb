@@ -1,0 +1,110 @@
+Imports System.IO
+
+''' <summary>
+''' The main window's jobs that run without a screen: the recent-files list kept in the INI file,
+''' and the undo / redo step through the active scan's history.
+''' </summary>
+Public Class MDIParent1Tests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String
+
+    Public Sub New()
+        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-mdi-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_folder)
+        App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
+        ClearRecentList()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(_folder, True)
+    End Sub
+
+    Private Shared Sub ClearRecentList()
+        App.Globals.Int27 = 0
+        App.Globals.Strings01 = New String(3) {}
+        App.Globals.Strings02 = New String(3) {}
+        App.Globals.Shorts02 = New Short(3) {}
+    End Sub
+
+    Private Sub AddRecent(main As PelmeLin.MDIParent1, name As String)
+        App.Globals.Text23 = Path.Combine(_folder, name)
+        App.Globals.Text43 = name
+        main.AddToRecentFiles()
+    End Sub
+
+    <Fact>
+    Public Sub RecentFilesAreListedOnceAndComeBackFromTheIni()
+        Using main As New PelmeLin.MDIParent1()
+            AddRecent(main, "a.gsf")
+            AddRecent(main, "b.gsf")
+            AddRecent(main, "a.gsf")
+            Assert.Equal(2, App.Globals.Int27)
+        End Using
+
+        ClearRecentList()
+        Using main As New PelmeLin.MDIParent1()
+            main.ReadINI()
+            Assert.Equal(2, App.Globals.Int27)
+            Assert.Equal("a.gsf", main.mnuFile1.Text)
+            Assert.Equal("b.gsf", main.mnuFile2.Text)
+            Assert.Equal(Path.Combine(_folder, "b.gsf"), App.Globals.Strings02(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFullRecentListDropsItsOldestEntry()
+        Using main As New PelmeLin.MDIParent1()
+            For Each name In {"a.gsf", "b.gsf", "c.gsf", "d.gsf", "e.gsf"}
+                AddRecent(main, name)
+            Next
+            Assert.Equal({"b.gsf", "c.gsf", "d.gsf", "e.gsf"}, {main.mnuFile1.Text, main.mnuFile2.Text, main.mnuFile3.Text, main.mnuFile4.Text})
+            Assert.Equal(Path.Combine(_folder, "e.gsf"), App.Globals.Strings02(3))
+        End Using
+    End Sub
+
+    Private Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    <Fact>
+    Public Sub UndoStepsBackThroughTheScanHistoryAndRedoForward()
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan As New PelmeLin.MainForm()
+            ' The step begins behind both windows' Load (the main window's start reads the installed
+            ' folder; MainForm's stops at New CultureInfo(hidden string) under Mono): the history it
+            ' walks is the scan's own lists.
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            For i As Integer = 0 To 1
+                scan.lstPath.Items.Add(Path.Combine(_folder, "step" & i & ".tmp"))
+                scan.lstSampl.Items.Add(256 * (i + 1))
+                scan.ScaleMarkerList.Items.Add(1)
+                scan.lstRange.Items.Add(50)
+                scan.SpectraList.Items.Add(10 * (i + 1))
+                scan.lstScansB.Items.Add(10 * (i + 1))
+                scan.lstEnd.Items.Add(50)
+            Next
+            scan.UrLabel.Text = "1"
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            Application.DoEvents()
+
+            main.UndoButton.PerformClick()
+            Assert.Equal("0", scan.UrLabel.Text)
+            Assert.Equal(Path.Combine(_folder, "step0.tmp"), scan.lblTempF.Text)
+            Assert.Equal(256L, App.Globals.Long08)
+
+            main.RedoButton.PerformClick()
+            Assert.Equal("1", scan.UrLabel.Text)
+            Assert.Equal(Path.Combine(_folder, "step1.tmp"), scan.lblTempF.Text)
+            Assert.Equal(512L, App.Globals.Long08)
+            scan.Close()
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,175 @@
+Imports System.IO
+Imports System.Linq
+
+''' <summary>
+''' MainForm's jobs that run without a screen, on a working file the test writes (per trace Long08
+''' Singles plus latitude, longitude, elevation and a spare Single).
+''' </summary>
+Public Class MainFormTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String
+
+    Public Sub New()
+        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-mainform-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_folder)
+        App.Globals.Short48 = 0
+        App.Globals.Int10 = 0
+        App.TextSettings.ShowGrid = False
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(_folder, True)
+    End Sub
+
+    ''' <summary>Closes the message boxes a job shows at its end.</summary>
+    Private NotInheritable Class MessageBoxCloser
+        Implements IDisposable
+        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
+
+        Public Sub New()
+            AddHandler _timer.Tick, Sub(sender, e)
+                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            box.Close()
+                                        Next
+                                    End Sub
+            _timer.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Writes the traces (samples, then latitude, longitude, elevation) as the working file.</summary>
+    Private Function WorkingFile(samples As Integer, traces As Single()()) As String
+        Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
+        Using w As New BinaryWriter(File.Create(name))
+            For Each trace In traces
+                For i = 0 To samples + 3
+                    w.Write(If(i < trace.Length, trace(i), 0.0F))
+                Next
+            Next
+        End Using
+        App.Globals.Text12 = name
+        App.Globals.Long08 = samples
+        App.Globals.Int07 = traces.Length
+        Return name
+    End Function
+
+    <Fact>
+    Public Sub CreatBscan_Array_DrawsEachSampleInThePaletteColourOfItsScaledValue()
+        ' With the amplitude scale 1000, -scale maps to palette index 0, zero to 127, +scale to
+        ' 254, and more than that is clamped to 255.
+        WorkingFile(4, {New Single() {-1000, 0, 600, 2000}, New Single() {1000, -600, 0, -3000}})
+        App.Globals.Factor06 = 1000
+        ' A grey palette file (24-byte header, then R, G, B and a spare byte per entry), so a
+        ' pixel's red value is its palette index.
+        Dim palette = Path.Combine(_folder, "grey.pal")
+        Using w As New BinaryWriter(File.Create(palette))
+            w.Write(New Byte(23) {})
+            For i = 0 To 255
+                w.Write(New Byte() {CByte(i), CByte(i), CByte(i), 0})
+            Next
+        End Using
+        App.RuntimeOptions.Locked = True
+        Dim pixels As New List(Of Byte)
+        Using f As New PelmeLin.MainForm()
+            f.SaveGlobalToMe()
+            f.lblPalette.Text = palette
+            f.lblStart.Text = "0"
+            f.lblEnd.Text = "4"
+            f.lblScansBscan.Text = "2"
+            f.RedrawPalBMP()
+            f.CreatBscan_Array()
+            ' Trace t is column t and sample s row s - 1: the radargram is drawn one row up.
+            Dim image = CType(f.picWattefall.Image, Bitmap)
+            For t = 0 To 1
+                For y = 0 To 2
+                    pixels.Add(image.GetPixel(t, y).R)
+                Next
+            Next
+        End Using
+        Assert.Equal(New Byte() {127, 203, 255, 51, 127, 0}, pixels.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub NormGPS_ProjectsTheTrackToUtmAndLatLonPrintHandsItOn()
+        ' 120 traces on the meridian 3 E (central meridian of UTM zone 31): trace 100 lies at 1 N,
+        ' the others on the equator. More traces than the progress bar's default maximum of 100.
+        Dim traces = Enumerable.Range(0, 120).Select(Function(i) New Single() {0, 0, If(i = 100, 1.0F, 0.0F), 3.0F, 50.0F}).ToArray()
+        Dim file = WorkingFile(2, traces)
+        App.AppSettings3.DataIndexValue = 4326
+        App.AppSettings3.SampleCount = 3031
+        App.AppSettings3.Channel = 0
+        App.AppSettings3.IsReady = True
+        App.AppSettings3.IsRecording = True
+        App.RuntimeState.SampleOffsets = New Long(120) {}
+        Using f As New PelmeLin.MainForm()
+            f.lblTempF.Text = file
+            f.NormGPS()
+            f.LatLonPrint()
+        End Using
+        Assert.Equal(1.0F, App.AppSettings3.ChannelA(100))
+        Assert.Equal(3.0F, App.AppSettings3.ChannelB(100))
+        ' Northing of 1 N on the central meridian: the meridian arc 110574.39 m times 0.9996,
+        ' truncated (Channel 0).
+        Assert.Equal(110530.0F, App.AppSettings3.ChannelC(100))
+        Assert.Equal(500000.0F, App.AppSettings3.ChannelD(100))
+    End Sub
+
+    <Fact>
+    Public Sub GetImageBscan_SavesTheBscanInTheChosenFileAndFormat()
+        ' The file the save dialog returned (Text10) and its format (Short50 2 = PNG).
+        Dim png = Path.Combine(_folder, "bscan.png")
+        App.Globals.Text10 = png
+        App.Globals.Short50 = 2
+        Using f As New PelmeLin.MainForm()
+            f.picBscan_Zoom.Size = New Size(40, 30)
+            f.GetImageBscan()
+        End Using
+        App.Globals.Form01.Close()
+        Using saved = Image.FromFile(png)
+            Assert.Equal(New Size(40, 30), saved.Size)
+            Assert.Equal(Imaging.ImageFormat.Png, saved.RawFormat)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GoogleEarth_WritesTheTrackIntoAKmz()
+        Dim source = Path.Combine(_folder, "source") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(source)
+        ' The KML's template files, named as the resource names give them back.
+        File.WriteAllText(source & App.LocRM.GetString("tcKmld"), "d")
+        File.WriteAllText(source & App.LocRM.GetString("tcKmlImg"), "i")
+        Dim kmz = Path.Combine(_folder, "track.kmz")
+        App.AppSettings3.Comment = source
+        App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
+        App.AppSettings2.OverrideText = kmz
+        App.AppSettings3.IsReady = True
+        App.AppSettings2.IsReady = True
+        App.AppSettings2.IsActive = False
+        App.AppSettings2.IsLocked = False
+        App.RuntimeOptions.Gamma = 0
+        App.Globals.Long23 = 1
+        App.AppSettings2.Prices = {0, 0, 18.5, 18.625}
+        App.AppSettings2.Weights = {0, 0, 59.25, 59.5}
+        App.AppSettings2.Ratios = {0, 0, 10, 11}
+        Using closer As New MessageBoxCloser(), f As New PelmeLin.MainForm()
+            f.lblSoftR.Text = "5"
+            f.GoogleEarth()
+        End Using
+        Dim kml As String
+        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(kmz)
+            Dim entry = zip.GetEntry(App.LocRM.GetString("tcKmlf"))
+            Assert.NotNull(entry)
+            Using reader As New StreamReader(zip.GetInputStream(entry))
+                kml = reader.ReadToEnd()
+            End Using
+        End Using
+        ' Each point is written as longitude, latitude, altitude.
+        Assert.Contains("18.5,59.25,10" & vbCrLf & "18.625,59.5,11", kml)
+        Assert.False(Directory.Exists(App.AppSettings3.Title))
+    End Sub
+
+End Class
