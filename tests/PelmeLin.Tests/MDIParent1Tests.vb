@@ -107,4 +107,37 @@ Public Class MDIParent1Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReverseWritesTheTracesInReverseOrderAsANewHistoryStep()
+        Dim working = Path.Combine(_folder, "work.tmp")
+        Dim traces As Single() = {1, 2, 0, 0, 0, 0, 3, 4, 0, 0, 0, 0, 5, 6, 0, 0, 0, 0}
+        Dim bytes(traces.Length * 4 - 1) As Byte
+        Buffer.BlockCopy(traces, 0, bytes, 0, bytes.Length)
+        File.WriteAllBytes(working, bytes)
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan As New PelmeLin.MainForm()
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            scan.lblSampl.Text = "2"
+            scan.lblTempF.Text = working
+            scan.lblTsize.Text = CStr(bytes.Length)
+            scan.lblAmScans.Text = "3"
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            Application.DoEvents()
+
+            main.ReverseToolStripMenuItem.PerformClick()
+
+            Assert.NotEqual(working, scan.lblTempF.Text)
+            Dim result = File.ReadAllBytes(scan.lblTempF.Text)
+            Dim reversed(result.Length \ 4 - 1) As Single
+            Buffer.BlockCopy(result, 0, reversed, 0, result.Length)
+            Assert.Equal(New Single() {5, 6, 0, 0, 0, 0, 3, 4, 0, 0, 0, 0, 1, 2, 0, 0, 0, 0}, reversed)
+            scan.Close()
+        End Using
+    End Sub
+
 End Class

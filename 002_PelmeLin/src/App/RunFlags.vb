@@ -44,7 +44,6 @@ Friend NotInheritable Class RunFlags
     Public Shared vbMotionEvent As Boolean
     Public Shared GainFunctionIndex As Int32
     Public Shared SelectedGainPoints As Int16
-    Public Shared MultipleData As Boolean
     Public Shared MigrationExpect As Single
     Public Shared MigrationGain As Single
     Public Shared MigrationAperture As Single
@@ -72,7 +71,6 @@ Friend NotInheritable Class RunFlags
     Public Shared sngSpeed As Single
     Public Shared iStack As Int16
     Public Shared UsingMacro As Boolean
-    Public Shared RecWorc As Boolean
     Public Shared dWideScan As Single
     Public Shared txt_LeftTrace As Int16
     Public Shared txt_RightTrace As Int16

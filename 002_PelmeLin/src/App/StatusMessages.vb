@@ -68,7 +68,6 @@ Friend Module StatusMessages
     Public UnitFeet As String
     Public UnitInches As String
     Public DepthText As String
-    Public FolderName As String
     Public Cursor1Prefix As String
     Public Cursor2Prefix As String
     Public PdfFolderName As String

@@ -322,7 +322,7 @@ err_:
         ShowAnalysisDialog()
     End Sub
 
-    Private Sub OnThirdMenuClick(sender As Object, e As EventArgs) Handles JoinToolStripMenuItem.Click, btnStitch.Click
+    Private Sub OnThirdMenuClick(sender As Object, e As EventArgs) Handles JoinToolStripMenuItem.Click
         ShowSettingsDialog(sender, e)
     End Sub
 

@@ -60,6 +60,8 @@ Partial Public Class MDIParent1
         File.WriteAllBytes(EncoderState.Text59, reversed)
         ScanListUpdater.UpdateScanLists()
         frm.lblTempF.Text = EncoderState.Text59
+        ' As in the undo step, a redraw that fails leaves the new step in place.
+        On Error Resume Next
         frm.GetValue()
         EncoderState.Text12 = frm.lblTempF.Text
         frm.REDRAW_B()
@@ -69,6 +71,10 @@ Partial Public Class MDIParent1
 
     Private Sub PrepareReport()
         If ActiveScan() IsNot Nothing Then dlgPDF.ShowDialog()
+    End Sub
+
+    Private Sub ShowStitchDialog(sender As Object, e As EventArgs) Handles btnStitch.Click
+        If ActiveScan() IsNot Nothing Then dlgStitch.ShowDialog()
     End Sub
 
     Private Sub ShowRulerSettings(sender As Object, e As EventArgs) Handles btRulerSettings.Click, RulerSettingsToolStripMenuItem.Click
@@ -184,9 +190,9 @@ Partial Public Class MDIParent1
         If File.Exists(EncoderState.Text07) Then OpenfileNow()
     End Sub
 
-    Private Sub StopPlayback(sender As Object, e As EventArgs) Handles tbStop.Click
-        RunFlags.IsCancelled = True
-        ResetPlaybackControls(sender, e)
+    ''' <summary>Stops the file being read: the readers end their loop when Flag05 is set, as the import dialog's Cancel does.</summary>
+    Private Sub StopReading(sender As Object, e As EventArgs) Handles tbStop.Click
+        EncoderState.Flag05 = True
     End Sub
 
 #End Region

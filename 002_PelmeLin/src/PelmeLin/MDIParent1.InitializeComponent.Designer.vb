@@ -1598,9 +1598,7 @@ Partial Class MDIParent1
         '
         'MDIParent1
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1000, 700)
+        Me.ClientSize = New System.Drawing.Size(1184, 761)
         Me.Controls.Add(Me.WindowDockingArea3)
         Me.Controls.Add(Me._MDIParent1UnpinnedTabAreaTop)
         Me.Controls.Add(Me._MDIParent1UnpinnedTabAreaBottom)
@@ -1674,11 +1672,9 @@ Partial Class MDIParent1
         Me.ToolB.DockAreas.Add(rightArea)
         Me.ToolB.DockAreas.Add(bottomArea)
         Me.ToolB.HostControl = Me
-        Me.KeyPreview = True
         Me.MainMenuStrip = Me.MenuStrip
         Me.Name = "MDIParent1"
         Me.Text = "MDIParent1"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.MenuStrip.ResumeLayout(False)
         Me.MenuStrip.PerformLayout()
         Me.StatusBar.ResumeLayout(False)

@@ -69,7 +69,7 @@ Partial Public Class Resampling
     End Function
 
     Private Sub ComputeSamplingParameters()
-        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Range * 0.000000001)
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Factor05 * 0.000000001)
         App.SignalBuffers.FrequencyResolution = App.Globals.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001
 
         Dim scaleMHz As Single = 1
@@ -109,8 +109,8 @@ Partial Public Class Resampling
     End Sub
 
     Private Sub AllocateFftBuffers()
-        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Range * 0.000000001)
-        App.SignalBuffers.FftLength = 0
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Factor05 * 0.000000001)
+        App.SignalBuffers.WindowType = 0
 
         Dim scaleMHz, targetRes, lowFreq, highFreq As Single
         Dim exponent As Long
@@ -118,29 +118,29 @@ Partial Public Class Resampling
 
         ' Exact powers from 4 through 65536 are kept as they are; any other count rounds up in the
         ' next loop, so 500 samples give 512. Counts below 4, or of 131072 and more, leave
-        ' FftLength at 0.
+        ' WindowType at 0.
         For exponent = 2 To 16
             power = CLng(2 ^ exponent)
             If power = App.Globals.SampleCount Then
-                App.SignalBuffers.FftLength = CInt(App.Globals.SampleCount)
+                App.SignalBuffers.WindowType = CInt(App.Globals.SampleCount)
                 Exit For
             End If
         Next exponent
 
-        If App.SignalBuffers.FftLength = 0 Then
+        If App.SignalBuffers.WindowType = 0 Then
             For exponent = 2 To 16
                 power = CLng(2 ^ exponent)
                 nextPower = CLng(2 ^ (exponent + 1))
                 If App.Globals.SampleCount > power And App.Globals.SampleCount < nextPower Then
-                    App.SignalBuffers.FftLength = CInt(nextPower)
+                    App.SignalBuffers.WindowType = CInt(nextPower)
                     Exit For
                 End If
             Next exponent
         End If
 
-        ' FftLength is a power of two or 0, so halving is exact.
-        App.SignalBuffers.HalfLength = CInt(App.SignalBuffers.FftLength / 2)
-        App.SignalBuffers.FrequencyResolution = App.SignalBuffers.FftLength / 2 * App.SignalBuffers.SampleRate2 * 0.000001
+        ' WindowType is a power of two or 0, so halving is exact.
+        App.SignalBuffers.HalfLength = CInt(App.SignalBuffers.WindowType / 2)
+        App.SignalBuffers.FrequencyResolution = App.SignalBuffers.WindowType / 2 * App.SignalBuffers.SampleRate2 * 0.000001
 
         scaleMHz = 1
         If Val(scaleMHz) > 0 Then lowFreq = scaleMHz * 1000000.0
@@ -172,32 +172,32 @@ Partial Public Class Resampling
         If ep_range = 0 Then ep_range = 0.001
         App.SignalBuffers.LastIndex = CLng(90 / ep_range)
 
-        ' This pass recomputes FftLength from _sampleCount, and only this value sizes the buffers
+        ' This pass recomputes WindowType from _sampleCount, and only this value sizes the buffers
         ' below; HalfLength and FrequencyResolution keep the length found from
         ' AppSettings.SampleCount.
-        App.SignalBuffers.FftLength = 0
+        App.SignalBuffers.WindowType = 0
         For exponent = 2 To 16
             power = CLng(2 ^ exponent)
             If power = _sampleCount Then
-                App.SignalBuffers.FftLength = _sampleCount
+                App.SignalBuffers.WindowType = _sampleCount
                 Exit For
             End If
         Next exponent
 
-        If App.SignalBuffers.FftLength = 0 Then
+        If App.SignalBuffers.WindowType = 0 Then
             For exponent = 2 To 16
                 power = CLng(2 ^ exponent)
                 nextPower = CLng(2 ^ (exponent + 1))
                 If _sampleCount > power And _sampleCount < nextPower Then
-                    App.SignalBuffers.FftLength = CInt(nextPower)
+                    App.SignalBuffers.WindowType = CInt(nextPower)
                     Exit For
                 End If
             Next exponent
         End If
 
-        ' ReDim takes an upper bound, so each array holds FftLength + 1 elements.
-        ReDim _realPart2(App.SignalBuffers.FftLength)
-        ReDim _imagPart(App.SignalBuffers.FftLength)
+        ' ReDim takes an upper bound, so each array holds WindowType + 1 elements.
+        ReDim _realPart2(App.SignalBuffers.WindowType)
+        ReDim _imagPart(App.SignalBuffers.WindowType)
 
     End Sub
 

@@ -28,7 +28,7 @@ Partial Public Class dlgBath
         FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
         Dim TraceLen As Short = CShort(App.Globals.Long08 + 4)
-        ReDim traces(TraceLen)
+        ReDim traces(TraceLen - 1)
         Fmax = App.BinaryDataLoader.ChannelMode + 20
         ReDim mm(Fmax)
 
@@ -105,7 +105,7 @@ Partial Public Class dlgBath
             FN = i * (App.Globals.Long08 + 4) * 4 + 1
             ' Leaves the loop instead of reading a record that runs past the end of the source
             ' file.
-            If (FN + ((App.Globals.Long08 + 4) * 4)) > LOF(ff) Then Exit For
+            If (FN + ((App.Globals.Long08 + 4) * 4)) - 1 > LOF(ff) Then Exit For
             FileGet(ff, traces, FN)
             If App.Globals.Int10 > 0 Then
                 ' A trace whose first value equals +Factor06 is flagged 1, and one equal to
@@ -181,7 +181,7 @@ Partial Public Class dlgBath
             For i = 0 To ss
                 Application.DoEvents()
                 FN = i * (App.Globals.Long08 + 4) * 4 + 1
-                If (FN + ((App.Globals.Long08 + 4) * 4)) > LOF(ff) Then Exit For
+                If (FN + ((App.Globals.Long08 + 4) * 4)) - 1 > LOF(ff) Then Exit For
                 FileGet(ff, traces, FN)
                 ' Three 8-byte Doubles sit at mp-38, mp-30 and mp-22, filling bytes mp-38 to mp-15
                 ' just after the 2-byte marker slot.

@@ -27,7 +27,12 @@ Partial Public Class dlgPDF
         TextBox3.Text = App.GeneralSettings.LanguageCode
         txtPDFName.Text = System.IO.Path.GetFileNameWithoutExtension(App.Globals.Text23)
         _caption = txtPDFName.Text
-        ' The sample window shown in the main form is the one printed; one trace per unit.
+        ' The working file (Long08 + 4 Singles per trace) and the sample window shown in the main
+        ' form are printed with its palette and amplitude scale; one trace per unit.
+        UseAlternateSource = True
+        DataFilePath = App.Globals.Text12
+        PaletteFilePath = App.Globals.Text25
+        Scale = App.Globals.Factor06
         _channelCount = CShort(App.Globals.Long08)
         _multiplier = 1
         FirstColumn = 0
@@ -36,8 +41,14 @@ Partial Public Class dlgPDF
             Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
             FirstColumn = CInt(Val(mainFrm.lblStart.Text))
             LastColumn = CInt(Val(mainFrm.lblEnd.Text))
+            DataFilePath = mainFrm.lblTempF.Text
+            PaletteFilePath = mainFrm.lblPalette.Text
+            Scale = CSng(Val(mainFrm.lblMaxB_y.Text))
         End If
+        DrawBMP_Paletter()
+        BuildPalette()
         If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.Long08)
+        DisplayWidth = LastColumn - FirstColumn
         txtFrom.Text = 0
         txtTo.Text = App.Globals.Int07
     End Sub
