@@ -6,7 +6,6 @@
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Reflection
-Imports System.Xml.Linq
 Imports Infragistics.Shared
 
 Namespace Infragistics.Win.UltraWinDock

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Linq
 Imports System.Reflection
 
 ''' <summary>
@@ -9,13 +8,9 @@ Imports System.Reflection
 ''' same way.
 ''' </summary>
 Public Class Dialogs10Tests
-    Implements IDisposable
-
-    Private ReadOnly _folder As String
+    Inherits FolderTest
 
     Public Sub New()
-        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-dialogs10-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_folder)
         App.RunFlags.IsInteractive = False
         App.RunFlags.IsCancelled = False
         App.RunFlags.SuppressResult = False
@@ -27,55 +22,10 @@ Public Class Dialogs10Tests
         App.Globals.Factor06 = 1000
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         App.RunFlags.Macro_Params = False
-        Directory.Delete(_folder, True)
+        MyBase.Dispose()
     End Sub
-
-    ''' <summary>Closes the message boxes a dialog shows, and counts them.</summary>
-    Private NotInheritable Class MessageBoxCloser
-        Implements IDisposable
-        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
-        Public Closed As Integer
-
-        Public Sub New()
-            AddHandler _timer.Tick, AddressOf CloseBoxes
-            _timer.Start()
-        End Sub
-
-        Private Sub CloseBoxes(sender As Object, e As EventArgs)
-            For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                box.Close()
-                Closed += 1
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
-
-    ''' <summary>Writes the traces as the working file and sets Text12, Long08 and Int07.</summary>
-    Private Function WorkingFile(samples As Integer, data As Single()()) As String
-        Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
-        Using w As New BinaryWriter(File.Create(name))
-            For Each record In data
-                For i = 0 To samples + 3
-                    w.Write(If(i < record.Length, record(i), 0.0F))
-                Next
-            Next
-        End Using
-        App.Globals.Text12 = name
-        App.Globals.Long08 = samples
-        App.Globals.Int07 = data.Length
-        Return name
-    End Function
-
-    Private Shared Function ReadTraces(fileName As String, samples As Integer) As Single()()
-        Dim bytes = File.ReadAllBytes(fileName)
-        Dim values = Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
-        Return Enumerable.Range(0, values.Length \ (samples + 4)).Select(Function(t) values.Skip(t * (samples + 4)).Take(samples + 4).ToArray()).ToArray()
-    End Function
 
     ''' <summary>A trace whose sample i (from 1) is value(i); sample 0 is the marker slot.</summary>
     Private Shared Function MakeTrace(samples As Integer, value As Func(Of Integer, Single)) As Single()
@@ -228,10 +178,9 @@ Public Class Dialogs10Tests
         Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
         Dim dialog As New PelmeLin.dlgSkip()
         dialog.txtSkip.Text = "3"
-        Using closer As New MessageBoxCloser()
-            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, closer.Texts.Count)
         Assert.Equal(3, App.Globals.Int07)
         Assert.Equal(source, App.Globals.Text12)
     End Sub
@@ -258,10 +207,9 @@ Public Class Dialogs10Tests
         App.RunFlags.Width2 = 5000
         App.RunFlags.Height2 = 100
         App.RunFlags.Style = 0
-        Using closer As New MessageBoxCloser()
-            Call New PelmeLin.dlgFilters().FMacro()
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        Call New PelmeLin.dlgFilters().FMacro()
+        Assert.Equal(1, closer.Texts.Count)
         Assert.True(App.RunFlags.Aborted)
     End Sub
 
@@ -270,10 +218,9 @@ Public Class Dialogs10Tests
         Dim source = WorkingFile(16, {MakeTrace(16, Function(i) 7)})
         Dim dialog As New PelmeLin.dlgSMean()
         dialog.txtTW.Text = ""
-        Using closer As New MessageBoxCloser()
-            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, closer.Texts.Count)
         Assert.Equal(source, App.Globals.Text12)
     End Sub
 
@@ -282,11 +229,10 @@ Public Class Dialogs10Tests
         App.RunFlags.MacroPath = _folder
         DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Clear()
         Dim dialog As New PelmeLin.dlgSaveMacro()
-        Using closer As New MessageBoxCloser()
-            Run(dialog, "SaveMacro_Load", Nothing, EventArgs.Empty)
-            Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        Run(dialog, "SaveMacro_Load", Nothing, EventArgs.Empty)
+        Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, closer.Texts.Count)
         Assert.Empty(Directory.GetFiles(_folder, "*.Mac"))
     End Sub
 
@@ -315,10 +261,8 @@ Public Class Dialogs10Tests
 
         App.Globals.Form03 = New PelmeLin.MainForm()
         Dim save As New PelmeLin.dlgSaveMacro()
-        Using closer As New MessageBoxCloser()
-            Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
-            Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
-        End Using
+        Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
+        Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
         Dim lines = File.ReadAllLines(Path.Combine(_folder, "macro1.Mac"))
         Assert.Equal({Chr(34) & "waitall);", Chr(34) & "preparebarcode)5);", "QUIT"}, lines.Skip(1).Take(3).ToArray())
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Linq
 
 ''' <summary>
 ''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace Long08
@@ -8,55 +7,22 @@ Imports System.Linq
 ''' MDIParent1.OpenfileNow does once the extension has matched.
 ''' </summary>
 Public Class LoadersTests
-    Implements IDisposable
-
-    Private ReadOnly _folder As String
-
-    Public Sub New()
-        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-loaders-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_folder, True)
-    End Sub
-
-    ''' <summary>Closes the message boxes a loader shows, and counts them.</summary>
-    Private NotInheritable Class MessageBoxCloser
-        Implements IDisposable
-        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
-        Public Closed As Integer
-
-        Public Sub New()
-            AddHandler _timer.Tick, AddressOf CloseBoxes
-            _timer.Start()
-        End Sub
-
-        Private Sub CloseBoxes(sender As Object, e As EventArgs)
-            For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                box.Close()
-                Closed += 1
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
+    Inherits FolderTest
 
     ''' <summary>Puts bytes at a 1-based position, as FilePut counts.</summary>
     Private Shared Sub PutAt(buffer As Byte(), position As Integer, data As Byte())
         Array.Copy(data, 0, buffer, position - 1, data.Length)
     End Sub
 
-    Private Shared Function WorkingFile() As Single()
+    Private Shared Function ReadWorkingFile() As Single()
         Dim bytes = File.ReadAllBytes(App.Globals.Text12)
         Return Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
     End Function
 
     ''' <summary>What OpenfileNow sets before it calls a reader.</summary>
     Private Sub PrepareOpen(fileName As String)
-        App.Globals.Text12 = Path.GetTempFileName()
+        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        File.WriteAllBytes(App.Globals.Text12, {})
         App.Globals.Flag19 = True
         App.Globals.Text23 = fileName
         App.Globals.Text22 = fileName
@@ -73,10 +39,9 @@ Public Class LoadersTests
         PrepareOpen(fileName)
         App.Globals.Long06 = -1
 
-        Using closer As New MessageBoxCloser()
-            App.DataConverter.LoadHeader()
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        App.DataConverter.LoadHeader()
+        Assert.Equal(1, closer.Texts.Count)
 
         Assert.Equal(-1L, CLng(App.Globals.Long06))
     End Sub
@@ -111,7 +76,7 @@ Public Class LoadersTests
         Assert.Equal(8L, CLng(App.Globals.Long08))
         Assert.Equal(1, CInt(App.Globals.Int10))
         ' Profiles 0 and 1 are written; the tag of profile 0 marks the record after it.
-        Dim traces = WorkingFile()
+        Dim traces = ReadWorkingFile()
         Assert.Equal(2 * 12, traces.Length)
         Assert.Equal({0.0F, 1.0F, 2.0F, 3.0F, 4.0F, 5.0F, 6.0F, 7.0F, 0.0F, 0.0F, 0.0F, 0.0F}, traces.Take(12).ToArray())
         Assert.Equal(32768.0F, traces(12))
@@ -122,10 +87,9 @@ Public Class LoadersTests
     Public Sub BinaryConverter_Convert_RefusesZeroSampleSize()
         PrepareOpen(WriteProfileFile(0.0F))
 
-        Using closer As New MessageBoxCloser()
-            App.BinaryConverter.Convert()
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        App.BinaryConverter.Convert()
+        Assert.Equal(1, closer.Texts.Count)
 
         Assert.False(App.Globals.Flag19)
         Assert.Equal("", App.Globals.Text12)
@@ -165,7 +129,7 @@ Public Class LoadersTests
         Assert.Equal(3, CInt(App.Globals.Int07))
         Assert.Equal(1250000.0, CDbl(App.Globals.Factor05), 1)
         Assert.Equal(4.0, CDbl(App.Globals.Factor09), 3)
-        Dim traces = WorkingFile()
+        Dim traces = ReadWorkingFile()
         Assert.Equal({1.0F, 82.0F, 0.0F, 4.0F, 5.0F, 6.0F, 7.0F, 8.0F}, traces.Take(8).ToArray())
         Assert.Equal({21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F, 28.0F}, traces.Skip(24).Take(8).ToArray())
     End Sub
@@ -203,7 +167,7 @@ Public Class LoadersTests
         Assert.True(App.Globals.Flag19)
         Assert.Equal(5, CInt(App.Globals.Int07))
         Assert.Equal(2, CInt(App.Globals.Int10))
-        Dim traces = WorkingFile()
+        Dim traces = ReadWorkingFile()
         Assert.Equal(3 * 12, traces.Length)
         ' Marked traces 0 and 2 start with minus the largest sample.
         Assert.Equal(-37.0F, traces(0))
@@ -218,18 +182,16 @@ Public Class LoadersTests
     <Fact>
     Public Sub TrackFileProcessor_Execute_RefusesMissingDataAndEmptyHeader()
         PrepareOpen(WriteTrackFiles("50;6;4;0;0;8;16;", False))
-        Using closer As New MessageBoxCloser()
-            App.TrackFileProcessor.Execute()
-            Assert.Equal(1, closer.Closed)
-        End Using
+        Dim closer As New MessageBoxCloser()
+        App.TrackFileProcessor.Execute()
+        Assert.Equal(1, closer.Texts.Count)
         Assert.False(App.Globals.Flag19)
 
         WriteTrackFiles("0;6;4;0;0;8;16;", True)
         PrepareOpen(Path.Combine(_folder, "survey.LQG"))
-        Using closer As New MessageBoxCloser()
-            App.TrackFileProcessor.Execute()
-            Assert.True(closer.Closed >= 1)
-        End Using
+        closer = New MessageBoxCloser()
+        App.TrackFileProcessor.Execute()
+        Assert.True(closer.Texts.Count >= 1)
         Assert.False(App.Globals.Flag19)
         Assert.Equal(0L, New FileInfo(App.Globals.Text12).Length)
     End Sub

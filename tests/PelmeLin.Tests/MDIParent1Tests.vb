@@ -5,19 +5,11 @@ Imports System.IO
 ''' and the undo / redo step through the active scan's history.
 ''' </summary>
 Public Class MDIParent1Tests
-    Implements IDisposable
-
-    Private ReadOnly _folder As String
+    Inherits FolderTest
 
     Public Sub New()
-        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-mdi-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_folder)
         App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
         ClearRecentList()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_folder, True)
     End Sub
 
     Private Shared Sub ClearRecentList()

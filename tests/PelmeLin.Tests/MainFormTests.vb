@@ -1,61 +1,17 @@
 Imports System.IO
-Imports System.Linq
 
 ''' <summary>
 ''' MainForm's jobs that run without a screen, on a working file the test writes (per trace Long08
 ''' Singles plus latitude, longitude, elevation and a spare Single).
 ''' </summary>
 Public Class MainFormTests
-    Implements IDisposable
-
-    Private ReadOnly _folder As String
+    Inherits FolderTest
 
     Public Sub New()
-        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-mainform-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_folder)
         App.Globals.Short48 = 0
         App.Globals.Int10 = 0
         App.TextSettings.ShowGrid = False
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_folder, True)
-    End Sub
-
-    ''' <summary>Closes the message boxes a job shows at its end.</summary>
-    Private NotInheritable Class MessageBoxCloser
-        Implements IDisposable
-        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 100}
-
-        Public Sub New()
-            AddHandler _timer.Tick, Sub(sender, e)
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            _timer.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
-
-    ''' <summary>Writes the traces (samples, then latitude, longitude, elevation) as the working file.</summary>
-    Private Function WorkingFile(samples As Integer, traces As Single()()) As String
-        Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
-        Using w As New BinaryWriter(File.Create(name))
-            For Each trace In traces
-                For i = 0 To samples + 3
-                    w.Write(If(i < trace.Length, trace(i), 0.0F))
-                Next
-            Next
-        End Using
-        App.Globals.Text12 = name
-        App.Globals.Long08 = samples
-        App.Globals.Int07 = traces.Length
-        Return name
-    End Function
 
     <Fact>
     Public Sub CreatBscan_Array_DrawsEachSampleInThePaletteColourOfItsScaledValue()
@@ -155,7 +111,7 @@ Public Class MainFormTests
         App.AppSettings2.Prices = {0, 0, 18.5, 18.625}
         App.AppSettings2.Weights = {0, 0, 59.25, 59.5}
         App.AppSettings2.Ratios = {0, 0, 10, 11}
-        Using closer As New MessageBoxCloser(), f As New PelmeLin.MainForm()
+        Using f As New PelmeLin.MainForm()
             f.lblSoftR.Text = "5"
             f.GoogleEarth()
         End Using

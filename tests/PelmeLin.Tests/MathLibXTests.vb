@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Linq
 Imports MathLibX
 
 Public Class MathLibXTests
@@ -61,19 +60,6 @@ Public Class MathLibXTests
         Assert.Equal(10, sig.interpolate(2, xs, ys, 5), 9)
         Assert.Equal(5, sig.interpolate(2, xs, ys, 0), 9)
         Assert.Equal(-5, sig.interpolate(2, xs, ys, 8), 9)
-    End Sub
-
-    <Fact>
-    Public Sub CFFT_OfADcSignalIsAllInBinZero()
-        Dim fft As New FFTX()
-        Dim re() As Double = {3, 3, 3, 3, 3, 3, 3, 3}
-        Dim im(7) As Double
-        fft.CFFT(re, im, 8)
-        Assert.Equal(24, re(0), 9)
-        For k As Integer = 1 To 7
-            Assert.Equal(0, re(k), 9)
-            Assert.Equal(0, im(k), 9)
-        Next
     End Sub
 
     <Fact>
@@ -151,6 +137,16 @@ Public Class MathLibXTests
         Assert.InRange(Peak(result(0), 40, 60), 0, 2)
         Assert.InRange(Peak(result(1), 40, 60), 70, 100)
         Assert.InRange(Peak(result(2), 40, 60), 0, 35)
+    End Sub
+
+    <Fact>
+    Public Sub FftFilterStepKeepsTheBandBetweenItsCutoffs()
+        ' The spectrum's bins at or below 20 MHz and above 100 MHz are zeroed, the mirror half
+        ' included, so DC dies away, 50 MHz comes back at half its amplitude and 500 MHz is cut down.
+        Dim result = RunFilterMacro(2, 20, 100, Function(i) 100, Function(i) 100 * Math.Sin(2 * Math.PI * 0.05 * i), Function(i) If(i Mod 2 = 0, 100, -100))
+        Assert.InRange(Peak(result(0), 16, 48), 0, 10)
+        Assert.InRange(Peak(result(1), 16, 48), 40, 60)
+        Assert.InRange(Peak(result(2), 16, 48), 0, 35)
     End Sub
 
     <Fact>

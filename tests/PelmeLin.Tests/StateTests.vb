@@ -1,29 +1,15 @@
 Imports System.IO
 
 ''' <summary>
-''' The shared state: the hidden-string table, the message helper, the settings that MDIParent1
-''' writes to and reads from its INI file.
+''' The shared state: the messages' language lookup, the settings that MDIParent1 writes to and
+''' reads from its INI file.
 ''' </summary>
 Public Class StateTests
-    Implements IDisposable
+    Inherits FolderTest
 
-    Private ReadOnly _folder As String
-
-    Public Sub New()
-        _folder = Path.Combine(Path.GetTempPath(), "pelmelin-state-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         App.StatusMessages.LanguageFile = Nothing
-        Directory.Delete(_folder, True)
-    End Sub
-
-    <Fact>
-    Public Sub HiddenStringsComeBackAsTheirIdsDigits()
-        Assert.Equal("77996", App.StringTable.DecodeString(77996))
-        Assert.Equal("10046", App.StringTable.GetString2(10046))
-        Assert.Equal("20870", App.StringTable.LoadResString(20870))
+        MyBase.Dispose()
     End Sub
 
     <Fact>

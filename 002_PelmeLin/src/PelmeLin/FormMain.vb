@@ -1,5 +1,3 @@
-Imports App
-
 Namespace PelmeLin
 ''' <summary>
 ''' Stand-in for the 3D project window that For3DDir opens once a project folder is chosen. The 3D

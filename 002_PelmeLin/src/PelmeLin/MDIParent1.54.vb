@@ -79,7 +79,7 @@ Partial Public Class MDIParent1
 
         ' Converts the typed value into sample units. For example, Pitch 10, Range 50 and
         ' SampleCount 512 give a Threshold of 102.4.
-        RuntimeOptions.Threshold = RuntimeOptions.Pitch / EncoderState.Range * EncoderState.SampleCount
+        RuntimeOptions.Threshold = RuntimeOptions.Pitch / EncoderState.Factor05 * EncoderState.SampleCount
 
         cmdFindL.Visible = False
         ' Running False lets FindLayer run. The stop button sets it to True.
@@ -266,7 +266,7 @@ Partial Public Class MDIParent1
 
                         ' Reverses the scaling used for Threshold. For example, 102.4 * 50 / 512
                         ' gives 10.
-                        mydi = RuntimeOptions.LayerValues(I_RL, I_Am) * EncoderState.Range / EncoderState.SampleCount
+                        mydi = RuntimeOptions.LayerValues(I_RL, I_Am) * EncoderState.Factor05 / EncoderState.SampleCount
 
                         V = Format(mydi, StringTable.GetString2(57049))
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports App
 
 Namespace PelmeLin
 Partial Public Class MDIParent1

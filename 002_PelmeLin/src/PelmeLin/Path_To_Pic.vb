@@ -1,5 +1,3 @@
-Imports App
-
 Namespace PelmeLin
 ''' <summary>
 ''' Opened by MainForm.WaterfallMouseUp in the layers' remove-section mode (RuntimeOptions.Ready):

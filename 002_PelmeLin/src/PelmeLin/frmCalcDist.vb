@@ -1,5 +1,3 @@
-Imports App
-
 Namespace PelmeLin
 ''' <summary>
 ''' Shows the distance measured with the waterfall's distance tool (MainForm.WaterfallMouseUp):

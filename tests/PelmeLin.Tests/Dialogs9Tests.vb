@@ -1,0 +1,234 @@
+Imports System.IO
+
+''' <summary>
+''' The issue-9 dialogs: each test builds a small working file (per trace Long08 Singles plus 4,
+''' as the loaders write App.Globals.Text12) or the lists a form fills, and drives the form through
+''' its own handlers and entry points.
+''' </summary>
+Public Class Dialogs9Tests
+    Inherits FolderTest
+
+    Public Sub New()
+        RunFlags.IsCancelled = False
+        RunFlags.IsInteractive = False
+        RunFlags.SuppressResult = False
+        RunFlags.CancelRequested = False
+        RunFlags.Macro_Params = False
+        App.Globals.Form03 = Nothing
+    End Sub
+
+    ''' <summary>Writes traces of Long08 samples, a sine scaled by the trace, as the working file.</summary>
+    Private Function WriteTraces(traces As Integer, samples As Integer) As String
+        Return WorkingFile(samples, Enumerable.Range(0, traces).Select(Function(t) Enumerable.Range(0, samples).Select(Function(s) CSng(Math.Sin(s / 3.0) * 1000 * (1 + t Mod 3))).ToArray()).ToArray())
+    End Function
+
+    <Fact>
+    Public Sub GridNameAndDecimalsFeedTheCoordinateSettings()
+        Using report As New CustomReport()
+            SelectGrid(report.lstGridIndex, report.lstGridName, report.cmbDec)
+            Assert.Equal("3021", report.Label4.Text)
+        End Using
+        Using coordinates As New GPSPos()
+            SelectGrid(coordinates.lstGridIndex, coordinates.lstGridName, coordinates.cmbDec)
+            Assert.Equal("3021", coordinates.Label4.Text)
+        End Using
+    End Sub
+
+    Private Shared Sub SelectGrid(ids As ListBox, names As ComboBox, decimals As ComboBox)
+        AppSettings3.SampleCount = 0
+        ids.Items.AddRange(New Object() {"3031", "3021"})
+        names.Items.AddRange(New Object() {"Polar", "Gauss"})
+        names.SelectedIndex = 1
+        Assert.Equal(1, AppSettings3.SelectedGridNameIndex)
+        Assert.Equal(3021, AppSettings3.SampleCount)
+        decimals.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        decimals.SelectedIndex = 3
+        Assert.Equal(3S, AppSettings3.Channel)
+    End Sub
+
+    <Fact>
+    Public Sub MigrationWritesANewFileOfTheSameTraces()
+        Dim source = WriteTraces(20, 32)
+        App.Globals.Factor05 = 100
+        App.Globals.Factor08 = 9
+        App.Globals.Factor09 = 1
+        HyperbolaState.Wavelength = 0.3F
+        RunFlags.MigrationExpect = 0.1F
+        RunFlags.MigrationAperture = 4
+        RunFlags.MigrationGain = 0
+        Using f As New Migration()
+            f.ResetAndRun()
+        End Using
+        Assert.NotEqual(source, App.Globals.Text12)
+        Assert.Equal(New FileInfo(source).Length, New FileInfo(App.Globals.Text12).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ResamplingDoublesTheSamplesOfABatchFile()
+        WriteTraces(6, 64)
+        App.Globals.Factor05 = 100
+        App.Globals.Factor06 = 32767
+        RunFlags.IsCancelled = True
+        RunFlags.Category = 0
+        RunFlags.Subtype = 1
+        RunFlags.Extra = 128
+        Using f As New Resampling()
+            f.ResR()
+        End Using
+        Assert.Equal(128L, App.Globals.Long08)
+        ' The writing pass takes records 0 to Int07 - 2, so 6 traces come out as 5.
+        Assert.Equal(5L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
+    End Sub
+
+    <Fact>
+    Public Sub CoordinateTableListsTheSegmentStartsOfATrack()
+        App.Globals.Int07 = 4
+        AppSettings3.GridXValues = {0, 48.5, 48.6, 48.7}
+        AppSettings3.GridYValues = {0, 11.25, 11.3, 11.35}
+        AppSettings3.TimeValues = {0, 1, 2, 3}
+        SignalBuffers.SegmentStarts = {0, 1, 0, 1}
+        AppSettings3.FilterMode = 0
+        Dim table = Path.Combine(_folder, "track.txt")
+        Using f As New GPSPos()
+            f.IncludeGridCheckBox.Checked = False
+            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
+            f.CreateReport_txt()
+        End Using
+        Dim rows = File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()
+        Assert.Equal(3, rows.Length)
+        Assert.StartsWith("1     48.5     11.25", rows(1))
+        Assert.StartsWith("3     48.7     11.35", rows(2))
+    End Sub
+
+    <Fact>
+    Public Sub PdfReportOfAShortFileHasOnePage()
+        WriteTraces(40, 32)
+        App.Globals.Factor05 = 100
+        App.Globals.Factor06 = 32767
+        App.Globals.Short11 = 0
+        App.Globals.Short47 = 72
+        TextSettings.ShowGrid = False
+        GeneralSettings.LastSaveTicks = 0
+        GeneralSettings.LastOpenTicks = 40
+        TimingSettings.TimingFlagA = 1
+        TimingSettings.TimingFlagB = 5
+        App.Globals.Text01 = Path.Combine(_folder, "settings.ini")
+        ' The PDF is named folder & separator & name & extension (hidden strings): it lands in _folder.
+        App.Globals.Text56 = Path.Combine(_folder, "pdf")
+        App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+        Dim boxes As New MessageBoxCloser()
+        Using f As New dlgPDF()
+            f.Show()
+            Assert.Equal(StringTable.DecodeString(61493), f.cmbF.Text)
+            Assert.Equal(1, f.cmbO.SelectedIndex)
+            Assert.Equal("line7", f.txtPDFName.Text)
+            f.rbAll.Checked = True
+            f.OK_Button.PerformClick()
+            Assert.Empty(boxes.Texts)
+        End Using
+        Dim pdf = App.Globals.Text56 & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453)
+        Dim content = File.ReadAllText(pdf, System.Text.Encoding.ASCII)
+        Assert.StartsWith("%PDF", content)
+        Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(content, "/Type\s*/Page[^s]").Count)
+    End Sub
+
+    <Fact>
+    Public Sub DialogsRefuseEmptyAndWrongFields()
+        WriteTraces(40, 32)
+        Dim source = App.Globals.Text12
+        RuntimeOptions.Height = 0
+        RuntimeOptions.Names = {"Layer 1"}
+        RuntimeOptions.Levels = {0.1F}
+        App.Globals.Text56 = Path.Combine(_folder, "pdf")
+        App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+        Dim boxes As New MessageBoxCloser()
+        Using layer As New LayerSettings()
+            layer.Show()
+            layer.txtVel.Text = "fast"
+            layer.OK_Button.PerformClick()
+            Assert.Contains("ErrorLayerVel", boxes.Texts.Last())
+        End Using
+        Using folder As New For3DDir()
+            folder.Show()
+            folder.TargetDirectory.Text = ""
+            folder.OK_Button.PerformClick()
+            Assert.Contains(StringTable.DecodeString(11862), boxes.Texts.Last())
+            Assert.NotEqual(DialogResult.OK, folder.DialogResult)
+        End Using
+        Using migration As New Migration()
+            migration.Show()
+            migration.TextBox1.Text = "abc"
+            migration.OK_Button.PerformClick()
+            Assert.Contains("46", boxes.Texts.Last())
+            Assert.True(migration.OK_Button.Enabled)
+        End Using
+        Using pdf As New dlgPDF()
+            pdf.Show()
+            pdf.rbFomTo.Checked = True
+            pdf.txtFrom.Text = "50"
+            pdf.OK_Button.PerformClick()
+            Assert.Contains(StringTable.DecodeString(62462), boxes.Texts.Last())
+        End Using
+        Using topography As New TopC()
+            App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+            topography.Show()
+            topography.Visible = True
+            AppSettings3.IsReady = False
+            topography.RadioButton2.Checked = True
+            topography.OK_Button.PerformClick()
+            Assert.Contains(StringTable.DecodeString(27165), boxes.Texts.Last())
+        End Using
+        Using gps As New ImportGPS()
+            gps.txtScSek.Text = ""
+            gps.Show()
+            Assert.False(gps.Button1.Enabled)
+        End Using
+        Assert.Equal(5, boxes.Texts.Count)
+        Assert.Equal(source, App.Globals.Text12)
+    End Sub
+
+    <Fact>
+    Public Sub BatchWritesOneGsfFilePerWorkingFile()
+        App.Globals.Factor06 = 32767
+        App.Globals.Short05 = 16
+        App.Globals.Int10 = 0
+        AppSettings3.IsReady = False
+        Dim boxes As New MessageBoxCloser()
+        Using batch As New dlgBath()
+            For Each traces In {3, 5}
+                batch.Label1.Text = WriteTraces(traces, 32)
+                AppState.LastMessage = Path.Combine(_folder, "out" & traces & ".gsf")
+                batch.CreateFileGSF()
+                Dim gsf = File.ReadAllBytes(AppState.LastMessage)
+                ' Header up to byte 1499, then one record per trace every Long08 + 20 Shorts (the
+                ' last one written with its Long08 + 21 Shorts), every trace included.
+                Assert.Equal(1499 + (traces - 1) * (32 + 20) * 2 + (32 + 21) * 2, gsf.Length)
+                Assert.Equal(CShort(Math.Round(Math.Sin(1 / 3.0) * 1000)), BitConverter.ToInt16(gsf, 1499 + 2))
+                Dim lastTrace = traces - 1
+                Assert.Equal(CShort(Math.Round(Math.Sin(1 / 3.0) * 1000 * (1 + lastTrace Mod 3))), BitConverter.ToInt16(gsf, 1499 + lastTrace * (32 + 20) * 2 + 2))
+            Next
+            Assert.Empty(boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FileInformationListsTheHeaderOfAConvertedFile()
+        App.Globals.Text23 = WriteTraces(40, 32)
+        App.Globals.Flag07 = False : App.Globals.Flag09 = False : App.Globals.Flag10 = False : App.Globals.Flag11 = False
+        App.Globals.Flag13 = False : App.Globals.Flag14 = False : App.Globals.Flag15 = False : App.Globals.Flag16 = False
+        App.Globals.Flag08 = True
+        Using scan As New MainForm(), info As New FileAbout()
+            scan.lblTempSize.Text = "6"
+            scan.lblYear.Text = "2024"
+            scan.lblAmScans.Text = "40"
+            scan.lblBits.Text = "16"
+            scan.lblDconst.Text = "9"
+            scan.lblMarkerAm.Text = "0"
+            scan.lblMetrMark.Text = "0"
+            App.Globals.Form03 = scan
+            info.Show()
+            Assert.Contains("Amount of scans 40", info.ListBox1.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,102 @@
+Imports System.IO
+Imports System.Reflection
+
+<Assembly: TestRun>
+
+''' <summary>
+''' Set on the whole test assembly: from the first test on, a timer thread closes every message
+''' box the program shows, whatever thread shows it, and keeps its text (MessageBoxCloser), so
+''' that no box waits for a click and hangs the run.
+''' </summary>
+Public NotInheritable Class TestRunAttribute
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Private Shared _watch As System.Threading.Timer
+
+    Public Overrides Sub Before(methodUnderTest As MethodInfo)
+        If _watch Is Nothing Then _watch = New System.Threading.Timer(AddressOf MessageBoxCloser.CloseBoxes, Nothing, 50, 50)
+    End Sub
+End Class
+
+''' <summary>The message boxes shown since it was made: their texts (each box's string fields), in order.</summary>
+Public NotInheritable Class MessageBoxCloser
+    Private Shared ReadOnly Shown As New List(Of String)
+    Private Shared ReadOnly Closing As New List(Of Form)
+    Private ReadOnly _first As Integer
+
+    Public Sub New()
+        SyncLock Shown
+            _first = Shown.Count
+        End SyncLock
+    End Sub
+
+    Public ReadOnly Property Texts As List(Of String)
+        Get
+            SyncLock Shown
+                Return Shown.Skip(_first).ToList()
+            End SyncLock
+        End Get
+    End Property
+
+    ''' <summary>Keeps the text of each box not seen before and has the box's own thread close it.</summary>
+    Friend Shared Sub CloseBoxes(state As Object)
+        SyncLock Shown
+            Try
+                Dim boxes = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.IsHandleCreated).ToList()
+                Closing.RemoveAll(Function(f) Not boxes.Contains(f))
+                For Each box In boxes.Except(Closing).ToList()
+                    Closing.Add(box)
+                    Shown.Add(String.Join(" ", box.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(box)))))
+                    box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+                Next
+            Catch ex As Exception
+                ' The forms changed while they were read: the next round looks again.
+            End Try
+        End SyncLock
+    End Sub
+End Class
+
+''' <summary>A folder of its own for each test, deleted after it.</summary>
+Public MustInherit Class FolderTest
+    Implements IDisposable
+
+    Protected ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "pelmelin-tests-" & Guid.NewGuid().ToString("N"))
+
+    Protected Sub New()
+        Directory.CreateDirectory(_folder)
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Directory.Delete(_folder, True)
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the traces as the working file, as the loaders write it: per trace Long08 Singles, then
+    ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets
+    ''' Text12, Long08 and Int07.
+    ''' </summary>
+    Protected Function WorkingFile(samples As Integer, traces As Single()()) As String
+        Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
+        Using w As New BinaryWriter(File.Create(name))
+            For Each trace In traces
+                For i = 0 To samples + 3
+                    w.Write(If(i < trace.Length, trace(i), 0.0F))
+                Next
+            Next
+        End Using
+        App.Globals.Text12 = name
+        App.Globals.Long08 = samples
+        App.Globals.Int07 = traces.Length
+        Return name
+    End Function
+
+    ''' <summary>The traces of a working file of the given samples per trace, each with its 4 trailing Singles.</summary>
+    Protected Shared Function ReadTraces(fileName As String, samples As Integer) As Single()()
+        Dim bytes = File.ReadAllBytes(fileName)
+        Dim values = Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
+        Return Enumerable.Range(0, values.Length \ (samples + 4)).Select(Function(t) values.Skip(t * (samples + 4)).Take(samples + 4).ToArray()).ToArray()
+    End Function
+End Class
