@@ -1,7 +1,8 @@
 /* Stand-in for eofft.dll, the native FFT of PelmeLin (App/EoFFTNative.vb), for Mono on Linux
  * (mapped by a dllmap in PelmeLin.exe.config). Written from the callers, which all call
  *   EoFFTInit(2, N, direction, 0, 0, winpars, 130, pre, post, &length)
- * and then EoFFT(handle, re, im) on two Single arrays of N values, transformed in place. The
+ * and then EoFFT(handle, re, im) on two Single arrays of N values, transformed in place. A forward
+ * transform takes real data (the callers leave the last trace's values in im), an inverse the pair. The
  * forward transform (direction 1) is scaled by 1/N, so twice a bin's magnitude is the amplitude
  * of that frequency; the inverse (direction -1) is not, so forward then inverse gives the samples
  * back. WINDOWS = 0 (the only value passed) means no window: the window data are all 1.
@@ -82,7 +83,7 @@ int EoFFT(int h, float *re, float *im)
     if (!p || !re) return -1;
     r = malloc(p->n * sizeof(double));
     m = malloc(p->n * sizeof(double));
-    for (i = 0; i < p->n; i++) { r[i] = re[i]; m[i] = im ? im[i] : 0; }
+    for (i = 0; i < p->n; i++) { r[i] = re[i]; m[i] = im && p->inverse ? im[i] : 0; }
     transform(r, m, p->n, p->inverse);
     scale = p->inverse ? 1.0 : 1.0 / p->n;
     for (i = 0; i < p->n; i++) {

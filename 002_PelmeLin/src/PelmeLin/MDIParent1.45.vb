@@ -174,7 +174,6 @@ Partial Public Class MDIParent1
                     SignalBuffers.DecibelValues(i - 1) = ((((SignalBuffers.InputSamples(i) ^ 2) + _
                                             (SignalBuffers.OutputReal(i) ^ 2)) ^ 0.5) * 2)
                 Next i
-                MyFFT = 0
                 Call EoFFTNative.EoFFTClose(MyFFT)
                 If cntr = 1 Then
                     For i = 2 To (SignalBuffers.WindowType / 2) - 1

@@ -182,10 +182,11 @@ Partial Public Class MDIParent1
         treeFiles.Refresh()
     End Sub
 
-    ''' <summary>Opens the recent file of the clicked item: Strings02 holds its path at the item's slot.</summary>
+    ''' <summary>Opens the recent file of the clicked item: Strings02 holds its path and Strings01 its caption at the item's slot.</summary>
     Private Sub OpenRecentFile(sender As Object, e As EventArgs) Handles mnuFile1.Click, mnuFile2.Click, mnuFile3.Click, mnuFile4.Click
         Dim slot As Integer = Array.IndexOf(New Object() {mnuFile1, mnuFile2, mnuFile3, mnuFile4}, sender)
         EncoderState.Text07 = EncoderState.Strings02(slot)
+        EncoderState.Text43 = EncoderState.Strings01(slot)
         If File.Exists(EncoderState.Text07) Then OpenfileNow()
     End Sub
 
