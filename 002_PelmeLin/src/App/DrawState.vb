@@ -35,10 +35,6 @@ Friend NotInheritable Class DrawState
     Public Shared linetype As Int32
     Public Shared objType As Int32
     Public Shared bfsE As Int32
-    Public Shared objColorR As Int32
-    Public Shared objColorG As Int32
-    Public Shared objColorB As Int32
-    Public Shared colorObj As Color
     Public Shared fontSizeA As Int32
     Public Shared lw As Single
     Public Shared fontsType() As String

@@ -105,7 +105,6 @@ Module SignalBuffers
     Public PlotStyle As Short
 
     Public RealParts() As Single
-    Public FftLength As Int32
     Public FrequencyResolution As Single
     Public HalfLength As Int32
     Public SampleRate2 As Single

@@ -395,7 +395,7 @@ Partial Public Class MDIParent1
                 If Not IsPrinting And DrawState.DrawMode = 4 Then
                     ' Updatetext runs only in WorkMode 4 while HeaderLabels(17) holds
                     ' smChangeText.
-                    If HeaderLabels(17) = StringTable.DecodeString(11732) Then Fcv.Updatetext()
+                    If HeaderLabels(17) = smChangeText Then Fcv.Updatetext()
                 End If
 
             End If
@@ -460,7 +460,7 @@ lEx:
             ' and only while HeaderLabels(17) holds smChangeText. Unlike the bold handler, this
             ' path does not check WorkMode.
             If Not IsPrinting Then
-                If HeaderLabels(17) = StringTable.DecodeString(11732) Then Fcv.Updatetext()
+                If HeaderLabels(17) = smChangeText Then Fcv.Updatetext()
             End If
 
             If IsPrinting Then

@@ -317,7 +317,6 @@ Partial Public Class MDIParent1
         tsRender.Visible = False
         objRender.Visible = False
         ToolStripLabel2.Visible = False
-        DT_Selected_Index = 0
     End Sub
 
     Public Sub CallLineOutline()
@@ -357,7 +356,6 @@ Partial Public Class MDIParent1
         txtFSize.Visible = False
         btnBold.Visible = False
         btnItalic.Visible = False
-        DT_Selected_Index = 1
     End Sub
 
     Public Sub CallShapeEllipse()
@@ -383,7 +381,6 @@ Partial Public Class MDIParent1
         tsCallOutLine.Checked = False
         tsCallShaps.Checked = False
         tsCallText.Checked = False
-        bNONE = True
     End Sub
 
     Private Sub SetLineStyle(style As Integer, item As ToolStripMenuItem)

@@ -134,6 +134,7 @@ Partial Public Class MDIParent1
     Private bNONE As Boolean
     Private DT_Selected_Index As Integer
     Private ParLayer As String = "Layer "
+    Private smChangeText As String
     Private ParFramat As String = "0.0000"
     Private ProjectName As String
     Private EnvePage As Boolean
