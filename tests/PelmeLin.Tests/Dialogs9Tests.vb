@@ -231,4 +231,26 @@ Public Class Dialogs9Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ChosenReportPaletteColoursTheReportColourBar()
+        ' The palette that GoogPalette_dl's OK hands to CustomReport.ChangePalette: a 24-byte header,
+        ' then red, green, blue and a spare byte per entry; entry i is (i, 255 - i, 7).
+        App.Globals.Text44 = _folder & Path.DirectorySeparatorChar
+        App.Globals.Text72 = "report.pal"
+        Using w As New BinaryWriter(File.Create(App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72))
+            w.Write(New Byte(23) {})
+            For i = 0 To 255
+                w.Write(New Byte() {CByte(i), CByte(255 - i), 7, 0})
+            Next
+        End Using
+        Using report As New PelmeLin.CustomReport()
+            report.ChangePalette()
+            ' The colour bar is the ramp 0 to 255 from left to right, in the chosen palette.
+            Dim bar = App.PaletteAssets.BaseBitmap
+            Assert.Equal(New Integer() {256, 50}, New Integer() {bar.Width, bar.Height})
+            For Each x In {0, 100, 255}
+                Assert.Equal(Color.FromArgb(255, x, 255 - x, 7), bar.GetPixel(x, 49))
+            Next
+        End Using
+    End Sub
 End Class

@@ -59,11 +59,7 @@ Partial Public Class CustomReport
     Private _secondGridParameters As GpsToolkit.GpsGridParameters
 
 
-    ''' <summary>
-    ''' Until assigned this holds the enum's zero value, which is not a pixel format a Bitmap can be
-    ''' created with.
-    ''' </summary>
-    Private _pixelFormat As PixelFormat
+    Private _pixelFormat As PixelFormat = PixelFormat.Format8bppIndexed
 
     Private _datumParameters As GpsToolkit.GpsDatumParameters
 
@@ -110,14 +106,11 @@ Partial Public Class CustomReport
     Private _bitmap As Bitmap
 
 
-    ''' <summary>
-    ''' These buffers are Nothing until allocated, so reading their length before then throws.
-    ''' </summary>
-    Private _byteBuffer1 As Byte()
-    Private _byteBuffer2 As Byte()
-    Private _blueChannel As Byte()
-    Private _binCount As Long
-    Private _height As Long
+    Private _byteBuffer1(256) As Byte
+    Private _byteBuffer2(256) As Byte
+    Private _blueChannel(256) As Byte
+    Private _binCount As Long = 256
+    Private _height As Long = 50
     Private _byteBuffer4 As Byte()
 
 #End Region

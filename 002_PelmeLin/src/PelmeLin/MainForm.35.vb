@@ -52,7 +52,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub HandleEmptyEvent3(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HandleEmptyEvent3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayerLabel.Click
 
     End Sub
 

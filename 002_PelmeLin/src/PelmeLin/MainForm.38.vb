@@ -277,7 +277,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Original Functions From PictureBox (picS_Paint)"
-    Private Sub picS_Paint(sender As Object, e As Windows.Forms.PaintEventArgs)
+    Private Sub picS_Paint(sender As Object, e As Windows.Forms.PaintEventArgs) Handles SourcePicture.Paint
 
     End Sub
 #End Region

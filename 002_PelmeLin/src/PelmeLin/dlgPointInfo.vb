@@ -33,8 +33,8 @@ Public Class dlgPointInfo
 
             If txt = vbNullString Then Continue For
             ' Controls whose Tag lacks the string-table marker keep their designer text.
-            If txt = vbNullString Or txt = "" Or Not txt.Contains("LNG:") Then Continue For
-            If txt.Contains("LNG:") Then
+            If txt = vbNullString Or txt = "" Or Not txt.Contains(StringTable.DecodeString(12845)) Then Continue For
+            If txt.Contains(StringTable.DecodeString(12845)) Then
                 ' присвоим значение для перевода из Tag переводчику
                 ' 1 - obr - назначаем переводчику
                 StatusMessages.StatusText = ctrl.Tag
