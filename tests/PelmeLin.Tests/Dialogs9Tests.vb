@@ -232,6 +232,24 @@ Public Class Dialogs9Tests
     End Sub
 
     <Fact>
+    Public Sub ReportPalettesRestoreTheirDefaults()
+        ' The program's folder holds the six palette slots and their defaults, as the build ships them.
+        For Each name In {"Pal1", "Pal2", "Pal3", "Pal4", "Pal5", "Pal6", "palefault.bmp", "paHigh.bmp", "paLow.bmp", "paVHigh.bmp", "paVLow.bmp", "paStandard.bmp"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(_folder, name))
+        Next
+        App.Globals.Text44 = _folder & Path.DirectorySeparatorChar
+        File.WriteAllBytes(Path.Combine(_folder, "Pal2"), New Byte(1047) {})
+        Using palettes As New PelmeLin.GoogPalette_dl()
+            palettes.Show()
+            Assert.Equal(Color.FromArgb(255, 0, 0, 0), DirectCast(palettes.pal2P.Image, Bitmap).GetPixel(200, 10))
+            palettes.Button3.PerformClick()
+            ' Slot 2 is the high-contrast default again: entry 200 of paHigh.bmp.
+            Dim high = File.ReadAllBytes(Path.Combine(_folder, "paHigh.bmp"))
+            Assert.Equal(Color.FromArgb(255, high(24 + 4 * 200), high(25 + 4 * 200), high(26 + 4 * 200)), DirectCast(palettes.pal2P.Image, Bitmap).GetPixel(200, 10))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChosenReportPaletteColoursTheReportColourBar()
         ' The palette that GoogPalette_dl's OK hands to CustomReport.ChangePalette: a 24-byte header,
         ' then red, green, blue and a spare byte per entry; entry i is (i, 255 - i, 7).
