@@ -282,7 +282,7 @@ L0:
             Permutat(Index1) = Permutat(Index2)
             Permutat(Index2) = Temp
 
-            Offset1 = (Permutat(Index1) + Permutat(Index2) + 1) Mod 256
+            Offset1 = (CInt(Permutat(Index1)) + Permutat(Index2) + 1) Mod 256
 
             DRQArray(Offset2) = DRQArray(Offset2) Xor Permutat(Offset1)
         Next
@@ -342,7 +342,7 @@ L0:
             Permutat(Index1) = Permutat(Index2)
             Permutat(Index2) = Temp
 
-            Offset1 = (Permutat(Index1) + Permutat(Index2) + 1) Mod 256
+            Offset1 = (CInt(Permutat(Index1)) + Permutat(Index2) + 1) Mod 256
 
             Data(Offset2) = Data(Offset2) Xor Permutat(Offset1)
         Next
