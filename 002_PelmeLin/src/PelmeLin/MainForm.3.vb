@@ -145,6 +145,7 @@ Partial Public Class MainForm
             EncoderState.Factor06 = lblMaxB_y.Text
             _amplitudeScale = lblMaxB_y.Text
             EncoderState.Factor07 = lblmin_y.Text
+            EncoderState.Factor05 = lblRange.Text
             _channelWidth = lblRange.Text
             EncoderState.Factor10 = lbldistans.Text
             EncoderState.Short07 = MBiLabel.Text
