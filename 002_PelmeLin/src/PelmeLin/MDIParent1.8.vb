@@ -175,7 +175,7 @@ Namespace PelmeLin
             ' from Text44 is based on that value.
             Dim rkey_read As Microsoft.Win32.RegistryKey = Registry.CurrentUser.CreateSubKey(StringTable.DecodeString(23309))
             ' The installer registers the program's folder; a copy that was not installed registers it here.
-            If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then rkey_read.SetValue(StringTable.DecodeString(23350), Application.StartupPath & "\")
+            If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then rkey_read.SetValue(StringTable.DecodeString(23350), Application.StartupPath & Path.DirectorySeparatorChar)
             If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then
                 MessageBox.Show(StringTable.DecodeString(23365), StringTable.DecodeString(5326), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else

@@ -647,7 +647,7 @@ Public Class dlgPalette
         ' GetParentPath returns no trailing separator, while PaletteAssets.TempFileName is joined
         ' directly to file names throughout. A separator is therefore appended before the
         ' case-insensitive compare.
-        Dim parentPath As String = My.Computer.FileSystem.GetParentPath(OpenPal.FileName) & "\"
+        Dim parentPath As String = My.Computer.FileSystem.GetParentPath(OpenPal.FileName) & Path.DirectorySeparatorChar
 
         strF = OpenPal.FileName
         strN = PaletteAssets.TempFileName & dlgDirectory
@@ -1308,16 +1308,19 @@ Public Class dlgPalette
         Paletter.Palette = palette
 
         ' Short30 selects the single layer whose box and file are replaced, and a value outside 1
-        ' to 8 changes nothing. The old file at that layer's path is deleted before the preview is
-        ' saved there.
-        If EncoderState.Short30 = 1 Then Palette1Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text26) : Palette1Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text26) : pathC = PaletteAssets.TempFileName & EncoderState.Text26
-        If EncoderState.Short30 = 2 Then Palette2Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text27) : Palette2Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text27) : pathC = PaletteAssets.TempFileName & EncoderState.Text27
-        If EncoderState.Short30 = 3 Then Palette3Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text28) : Palette3Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text28) : pathC = PaletteAssets.TempFileName & EncoderState.Text28
-        If EncoderState.Short30 = 4 Then Palette4Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text29) : Palette4Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text29) : pathC = PaletteAssets.TempFileName & EncoderState.Text29
-        If EncoderState.Short30 = 5 Then Palette5Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text30) : Palette5Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text30) : pathC = PaletteAssets.TempFileName & EncoderState.Text30
-        If EncoderState.Short30 = 6 Then Palette6Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text31) : Palette6Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text31) : pathC = PaletteAssets.TempFileName & EncoderState.Text31
-        If EncoderState.Short30 = 7 Then Palette7Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text32) : Palette7Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text32) : pathC = PaletteAssets.TempFileName & EncoderState.Text32
-        If EncoderState.Short30 = 8 Then Palette8Box.Image = Paletter : File.Delete(PaletteAssets.TempFileName & EncoderState.Text33) : Palette8Box.Image.Save(PaletteAssets.TempFileName & EncoderState.Text33) : pathC = PaletteAssets.TempFileName & EncoderState.Text33
+        ' to 8 changes nothing.
+        If EncoderState.Short30 = 1 Then Palette1Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text26
+        If EncoderState.Short30 = 2 Then Palette2Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text27
+        If EncoderState.Short30 = 3 Then Palette3Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text28
+        If EncoderState.Short30 = 4 Then Palette4Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text29
+        If EncoderState.Short30 = 5 Then Palette5Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text30
+        If EncoderState.Short30 = 6 Then Palette6Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text31
+        If EncoderState.Short30 = 7 Then Palette7Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text32
+        If EncoderState.Short30 = 8 Then Palette8Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text33
+        ' The layer's file takes the palette itself, in the layout its readers take (24-byte header,
+        ' then red, green, blue and a spare byte per entry), which a saved preview image would not
+        ' keep. A palette drawn from that very file stays as it is.
+        If pathC <> "" AndAlso Not pathC.Equals(EncoderState.Text36, StringComparison.OrdinalIgnoreCase) Then File.Copy(EncoderState.Text36, pathC, True)
 
     End Sub
 End Class
