@@ -78,7 +78,7 @@ Partial Module BinaryDataLoader
                     Exit For
                 End If
                 ' A partial record at the end of the file stops the loop instead of being read.
-                If CurPos + (ChannelCount * 2 + 40) > FileSystem.LOF(Fh) Then Exit For
+                If CurPos + ChannelCount * 2 - 1 > FileSystem.LOF(Fh) Then Exit For
                 CurPos = EncoderState.Long04 + (ChannelCount * 2 + 40) * n
                 ' The marker byte sits at a different offset before the record start depending on
                 ' file version.

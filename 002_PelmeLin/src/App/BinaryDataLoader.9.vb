@@ -117,7 +117,7 @@ Partial Module BinaryDataLoader
                         Exit For
                     End If
                     ' A final scan that would run past the end of the file is not read.
-                    If position + ChannelCount * 2 + 40 > LOF(inputFile) Then Exit For
+                    If position + ChannelCount * 2 - 1 > LOF(inputFile) Then Exit For
                     position = EncoderState.Long04 + (ChannelCount * 2 + 40) * scanIndex
 
                     ' Read the channel number stored with the scan.

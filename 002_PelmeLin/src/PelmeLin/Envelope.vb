@@ -168,7 +168,7 @@ Public Class Envelope
                 ' 1-based. With Long08 = 512 a record is 2064 bytes, and trace 3 starts at byte
                 ' 4129.
                 Pos = ((HDel - 1) * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) > LOF(fnu1) Then Exit For
+                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fnu1) Then Exit For
                 FileGet(fnu1, InputfX, Pos)
                 ' Only the Long08 samples are copied, but WritePos advances a whole record. The
                 ' temp file so keeps the input stride, and the loop below can reuse the same Pos
@@ -187,7 +187,7 @@ Public Class Envelope
             For HDel = 1 To Samp_Fs Step 1
                 Application.DoEvents()
                 Pos = ((HDel - 1) * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) > LOF(fnu2) Then
+                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fnu2) Then
                     Exit For
                 End If
                 FileGet(fnu2, InputfX, Pos)
@@ -354,9 +354,9 @@ Public Class Envelope
                 ProgressIndicator.Value = CInt(RecCount1)
 
                 Pos = (RecCount1 * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) > LOF(linX) Then
-                    ' The main window later shows Long09 as the scan count.
-                    EncoderState.Long09 = RecCount1 + 1
+                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(linX) Then
+                    ' The main window later shows Long09 as the scan count: the RecCount1 traces written.
+                    EncoderState.Long09 = RecCount1
                     Exit For
                 End If
 

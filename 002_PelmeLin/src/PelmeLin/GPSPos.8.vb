@@ -152,7 +152,7 @@ Namespace PelmeLin
             Dim vlen As Integer
 
             Dim DL As Short = EncoderState.Long08 + 4 'The length of a float array which is needed by the solution
-            Dim Arr(DL) As Single
+            Dim Arr(DL - 1) As Single
             On Error Resume Next
 
             FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
@@ -175,7 +175,7 @@ Namespace PelmeLin
                 ' With Long08 = 512 a record is 2064 bytes, so record 2 starts at byte 4129.
                 ByteStep = point * (EncoderState.Long08 + 4) * 4 + 1
                 ' A trailing partial record ends the read, and later entries stay at zero.
-                If ByteStep + (EncoderState.Long08 + 4) * 4 > LOF(fn) Then Exit For
+                If ByteStep + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fn) Then Exit For
                 FileGet(fn, Arr, ByteStep)
                 vlen = CInt(EncoderState.Long08)
                 ' Index Long08 holds the first numbering column and Long08 + 1 holds the second.
@@ -302,7 +302,7 @@ Namespace PelmeLin
 
             On Error Resume Next
             Dim bs As Long = EncoderState.Long08 + 4
-            Dim fl(bs) As Single
+            Dim fl(bs - 1) As Single
             With Me.ProgressBar
                 .Maximum = EncoderState.Int07
                 .Minimum = 0
@@ -320,7 +320,7 @@ Namespace PelmeLin
 
                 ' Trace point is read from source record point - 1.
                 Dim ByteStep As Long = (point - 1) * (EncoderState.Long08 + 4) * 4 + 1
-                If ByteStep + (EncoderState.Long08 + 4) * 4 > LOF(fnum2) Then Exit For
+                If ByteStep + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fnum2) Then Exit For
                 FileGet(fnum2, fl, ByteStep)
                 ' The first Long08 singles are the trace samples and are copied unchanged.
                 For index = 0 To EncoderState.Long08 - 1

@@ -76,7 +76,7 @@ Public Class LocalPeaks
         FileOpen(Ifc, EncoderState.Text12, OpenMode.Binary)
         FSN = File.OpenWrite(FileTemp)
         traceLen = EncoderState.Long08 + 4
-        ReDim aN(traceLen)
+        ReDim aN(traceLen - 1)
         ' A percent value such as 20 sets the threshold to 20% of the trace extreme.
         Dim SC As Short = CShort(Val(cmbTr.Text))
         Dim MDI As MainForm
@@ -119,7 +119,7 @@ Public Class LocalPeaks
             ' 1. With Long08 = 512 a record is 516 * 4 = 2064 bytes, so trace 2 starts at byte 2 *
             ' 2064 + 1 = 4129.
             posStart = step1 * ((EncoderState.Long08 + 4) * 4) + 1
-            If posStart + (EncoderState.Long08 + 4) * 4 > LOF(Ifc) Then Exit For
+            If posStart + (EncoderState.Long08 + 4) * 4 - 1 > LOF(Ifc) Then Exit For
             FileGet(Ifc, aN, posStart)
             ' The mode is matched against the localized strings loaded in frmProc_Load, so
             ' cmbChop.Text must hold one of those exact strings. StrChopBig runs LocalMax_Min,

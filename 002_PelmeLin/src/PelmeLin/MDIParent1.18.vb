@@ -179,7 +179,7 @@ Partial Public Class MDIParent1
                 posTrace = (ir - 1) * ((App.Globals.Long08 + 4) * 4) + 1
                 ' For a short last trace, the buffer shrinks so FileGet reads only the floats that
                 ' remain.
-                If posTrace + (App.Globals.Long08 + 4) * 4 > LOF(Fl) Then
+                If posTrace + (App.Globals.Long08 + 4) * 4 - 1 > LOF(Fl) Then
                     posl_dat = CLng((LOF(Fl) - posTrace) / 4 - 1)
                     ReDim _floatsC(CInt(posl_dat))
                 End If

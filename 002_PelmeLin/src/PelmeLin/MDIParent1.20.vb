@@ -262,7 +262,7 @@ Partial Public Class MDIParent1
                         ' The last record may be short. Buf1 is shrunk to the bytes that remain so
                         ' FileGet stays inside the file. For example, 1000 bytes left gives 250
                         ' values (n2 = 249).
-                        If lpt + ((EncoderState.Long08 + 4) * 4) > LOF(fn2) Then
+                        If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
                             n2 = (LOF(fn2) - lpt) / 4 - 1
                             ReDim Buf1(n2)
                         End If
@@ -335,7 +335,7 @@ Partial Public Class MDIParent1
 
 
                             lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                            If lpt + ((EncoderState.Long08 + 4) * 4) > LOF(fn2) Then
+                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
@@ -386,7 +386,7 @@ Partial Public Class MDIParent1
                             pbSave.Value = i
                             Application.DoEvents()
                             lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                            If lpt + ((EncoderState.Long08 + 4) * 4) > LOF(fn2) Then
+                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
@@ -551,7 +551,7 @@ Partial Public Class MDIParent1
                             ' Buf1 is reset to a full record for every trace because the ReDim
                             ' Preserve below resizes it.
                             ReDim Buf1(SP1)
-                            If lpt + (((EncoderState.Long08 + 4) * 4)) > LOF(fn2) Then
+                            If lpt + (((EncoderState.Long08 + 4) * 4)) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
@@ -622,7 +622,7 @@ Partial Public Class MDIParent1
                             lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
                             ' When truncating, SPT is below Long08, so a full record already holds
                             ' every sample read by the loop below.
-                            If lpt + ((EncoderState.Long08 + 4) * 4) > LOF(fn2) Then
+                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If

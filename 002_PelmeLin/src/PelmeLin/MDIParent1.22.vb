@@ -225,7 +225,7 @@ Partial Public Class MDIParent1
             UltraLabel8.Text = i
             ' 1-based byte offset of record i, e.g. i=3 with 512 samples gives 4129.
             j = (i - 1) * ((EncoderState.Long08 + 4) * 4) + 1
-            If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then
+            If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then
                 ' A short final record shrinks c so FileGet reads only the bytes that exist.
                 g = (LOF(fd11w) - j) / 4 - 1
                 ReDim c(g)
@@ -326,7 +326,7 @@ Partial Public Class MDIParent1
                 j = i * ((EncoderState.Long08 + 4) * 4) + 1
                 ' A record that would run past the end of the source ends the pass, so its values
                 ' are not written.
-                If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then Exit For
+                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
                 w = 1500 + (EncoderState.Long08 * 2 + 40) * i
                 j = w - 38
@@ -340,7 +340,7 @@ Partial Public Class MDIParent1
                 pbSave.Value = i
                 Application.DoEvents()
                 j = i * ((EncoderState.Long08 + 4) * 4) + 1
-                If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then Exit For
+                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
                 w = 1500 + (EncoderState.Long08 * 2 + 40) * i
                 ' Three Doubles of 8 bytes each sit back to back at w-38, w-30 and w-22.

@@ -220,7 +220,7 @@ Partial Class MDIParent1
             firstN = ((z - 1) * ((EncoderState.Long08 + 4) * 4) + 1)
             ' The last record may be shorter than a full record. data is shrunk so FileGet reads
             ' only the bytes that remain.
-            If firstN + (EncoderState.Long08 + 4) * 4 > LOF(fileGPR) Then
+            If firstN + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileGPR) Then
                 fil = ((LOF(fileGPR) - firstN) / 4) - 1
                 ReDim data(fil)
             End If
@@ -319,7 +319,7 @@ Partial Class MDIParent1
                 firstN = ((d) * ((EncoderState.Long08 + 4) * 4) + 1)
 
                 ' Unlike the first pass, this loop stops at the first incomplete record.
-                If firstN + (EncoderState.Long08 + 4) * 4 > LOF(fileGPR) Then Exit For
+                If firstN + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileGPR) Then Exit For
 
                 FileGet(fileGPR, data, firstN, False)
 

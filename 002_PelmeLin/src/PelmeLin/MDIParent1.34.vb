@@ -82,7 +82,7 @@ Partial Public Class MDIParent1
                 tPos = (i - 1) * (_counterB + 4) * 4 + 1
                 ' Stops at the first record that would run past the end of the file instead of
                 ' reading a partial trace.
-                If (tPos + (_counterB + 4) * 4) > LOF(fV) Then Exit For
+                If (tPos + (_counterB + 4) * 4) - 1 > LOF(fV) Then Exit For
                 FileGet(fV, _floatsC, tPos)
 
 

@@ -139,7 +139,7 @@ Partial Public Class MDIParent1
                 ' 4129.
                 Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
                 ' This stops before a record that would run past the end of the file.
-                If (Pt + (EncoderState.Long08 + 4) * 4) > LOF(filenum) Then
+                If (Pt + (EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum) Then
                     Exit For
                 End If
                 FileGet(filenum, bufy, Pt)
@@ -157,7 +157,7 @@ Partial Public Class MDIParent1
             For cntr = 1 To SignalBuffers.TotalSamples - 1 Step 1
                 System.Windows.Forms.Application.DoEvents()
                 Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
-                If Pt + ((EncoderState.Long08 + 4) * 4) > LOF(filenum1) Then
+                If Pt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum1) Then
                     Exit For
                 End If
                 FileGet(filenum1, bufy, Pt)
@@ -314,7 +314,7 @@ Partial Public Class MDIParent1
             For cntr = 1 To (EncoderState.Int07 - 1)
                 System.Windows.Forms.Application.DoEvents()
                 Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
-                If Pt + ((EncoderState.Long08 + 4) * 4) > LOF(filenum3) Then
+                If Pt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum3) Then
                     Exit For
                 End If
                 FileGet(filenum3, mBuffer, Pt)

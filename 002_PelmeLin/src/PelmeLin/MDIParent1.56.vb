@@ -136,7 +136,7 @@ Partial Public Class MDIParent1
                 SS1 = (i - 1) * (_counterB + 4) * 4 + 1
 
                 ' Stop rather than read a record that would run past the end of the file.
-                If SS1 + (_counterB + 4) * 4 > LOF(ij) Then Exit For
+                If SS1 + (_counterB + 4) * 4 - 1 > LOF(ij) Then Exit For
 
                 Dim StrAdd As Integer
 

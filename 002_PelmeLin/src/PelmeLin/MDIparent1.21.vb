@@ -112,7 +112,7 @@ Partial Public Class MDIParent1
 
             ' Stops at the first record that would run past the end of the source, so a short file
             ' yields fewer traces without an error.
-            If k2 + (EncoderState.Long08 + 4) * 4 > LOF(ff3) Then
+            If k2 + (EncoderState.Long08 + 4) * 4 - 1 > LOF(ff3) Then
                 Exit For
             End If
 

@@ -275,7 +275,7 @@ Partial Public Class MainForm
             ' starts at byte 2*516*4 + 1 = 4129. A trace that would run past the end of the file
             ' stops the loop.
             pFFT = ((i - 1) * (_sampleCount + 4) * 4) + 1
-            If (pFFT + (_sampleCount + 4) * 4) > LOF(TmpFileNum) Then Exit For
+            If (pFFT + (_sampleCount + 4) * 4) - 1 > LOF(TmpFileNum) Then Exit For
             FileGet(TmpFileNum, ReadData, pFFT)
 
             For j = MinIndex To MaxIndex - 1

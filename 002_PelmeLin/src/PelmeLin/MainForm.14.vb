@@ -71,7 +71,7 @@ Partial Public Class MainForm
         ' the last trace read survives.
         For h = 1 To 10
             iEndOfPar = CType((h - 1) * (_sampleCount + 4) * 4 + 1, Long)
-            If iEndOfPar + (_sampleCount + 4) * 4 > LOF(fsource) Then Exit For
+            If iEndOfPar + (_sampleCount + 4) * 4 - 1 > LOF(fsource) Then Exit For
             'if raw data file, this code works because size of trace is the same for all
             FileGet(fsource, fTempBuffer, iEndOfPar)
             ' Re-dimensioning clears both arrays so no values from the previous trace reach CFFT.
@@ -193,7 +193,7 @@ Partial Public Class MainForm
                 ' position. With 512 samples a record is 2064 bytes, and trace 3 starts at byte
                 ' 4129.
                 d = ((j - 1) * (_sampleCount + 4) * 4) + 1
-                If d + (_sampleCount + 4) * 4 > LOF(fDest2) Then Exit For
+                If d + (_sampleCount + 4) * 4 - 1 > LOF(fDest2) Then Exit For
 
                 FileGet(fDest2, fTempBuffer, d)
 
@@ -228,7 +228,7 @@ Partial Public Class MainForm
                 End If
                 For j = SignalBuffers.StartSample To SignalBuffers.EndSample Step iSkipFact
                     lCurrentTrPos = CType((j - 1) * (_sampleCount + 4) * 4 + 1, Long)
-                    If lCurrentTrPos + (_sampleCount + 4) * 4 > LOF(fDest2) Then Exit For
+                    If lCurrentTrPos + (_sampleCount + 4) * 4 - 1 > LOF(fDest2) Then Exit For
                     FileGet(fDest2, fTempBuffer, lCurrentTrPos)
                     FilePut(secondDest, fTempBuffer, PPS)
                     PPS = PPS + (_sampleCount + 4) * 4
@@ -247,7 +247,7 @@ Partial Public Class MainForm
             ' This lets the form repaint and the progress bar advance during the loop.
             Application.DoEvents()
             lCurrentTrPos = CType((j - 1) * (_sampleCount + 4) * 4 + 1, Long)
-            If lCurrentTrPos + (_sampleCount + 4) * 4 > LOF(secondDest) Then Exit For
+            If lCurrentTrPos + (_sampleCount + 4) * 4 - 1 > LOF(secondDest) Then Exit For
             FileGet(secondDest, fTempBuffer, lCurrentTrPos)
             k = 0
             ' Only samples MinIndex to MaxIndex - 1 enter the transform, packed from index 0.

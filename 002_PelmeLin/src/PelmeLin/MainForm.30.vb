@@ -32,7 +32,7 @@ Partial Public Class MainForm
 			k3 = _sampleCount + 4
 			Dim RecWith As Double
 			Dim RecHeigth As Double
-			Dim buffer(k3) As Single
+			Dim buffer(k3 - 1) As Single
 			RecWith = 0
 			RecHeigth = 0
 
@@ -93,7 +93,7 @@ Partial Public Class MainForm
 				My.Forms.MDIParent1.pbSave.Value = I
 				' Stops at the first record that would run past the end of the file. Later slots
 				' keep the zeros left by ReDim.
-				If fred + ((_sampleCount + 4) * 4) > LOF(fd) Then
+				If fred + ((_sampleCount + 4) * 4) - 1 > LOF(fd) Then
 					Exit For
 				End If
 

@@ -169,7 +169,7 @@ Partial Public Class MainForm
 
         bDistMax = _sampleCount + iStep
 
-        Dim FResult As Single() = New Single(bDistMax) {}
+        Dim FResult As Single() = New Single(bDistMax - 1) {}
 
         Dim FPos As Integer = FreeFile()
         Dim RecPosD As Long 'задаем позицию чтения
@@ -187,7 +187,7 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.pbSave.Value = F
 
             'чтение из файла
-            If (RecPosD + ((_sampleCount + iStep) * 4)) > LOF(FPos) Then
+            If (RecPosD + ((_sampleCount + iStep) * 4)) - 1 > LOF(FPos) Then
                 Exit For
             End If
 

@@ -52,7 +52,7 @@ Partial Public Class MainForm
         ' Long08 must not exceed 32763, or the conversion to Short throws.
         Dim iRow As Short = EncoderState.Long08 + 4
 
-        Dim StrSTb As Single() = New Single(iRow) {}
+        Dim StrSTb As Single() = New Single(iRow - 1) {}
 
         _projection = New GpsToolkit.GpsProjection
         _gridParams = New GpsToolkit.GpsGridParameters
@@ -102,7 +102,7 @@ Partial Public Class MainForm
             MDIParent1.pbSave.Value = k
             ' Stops at the first record that does not fit in the file. Traces after it keep 0
             ' coordinates.
-            If Pos + (EncoderState.Long08 + 4) * 4 > LOF(iFilee) Then Exit For
+            If Pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(iFilee) Then Exit For
             FileGet(iFilee, StrSTb, Pos)
             GPSIndex = EncoderState.Long08
             ' The GPS values follow the Long08 radar samples in each record.

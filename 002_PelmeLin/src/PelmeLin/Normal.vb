@@ -288,7 +288,7 @@ Public Class Normal
 
         NewAmountOfSample = Long08 + 4
 
-        ReDim ArrViewFile(NewAmountOfSample)
+        ReDim ArrViewFile(NewAmountOfSample - 1)
 
         Dim JumpAhead As Integer
         Dim ConnectTrace As Integer
@@ -354,7 +354,7 @@ Public Class Normal
 
                         ' The loop stops at the first trace that does not fit completely inside
                         ' the file.
-                        If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -380,7 +380,7 @@ Public Class Normal
 
                     Mstart = X * (Long08 + 4) * 4 + 1
 
-                    If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                    If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                         Exit For
                     End If
 
@@ -433,7 +433,7 @@ Public Class Normal
 
         NewAmountOfSample = Long08 + 4
 
-        ReDim ArrViewFile(NewAmountOfSample)
+        ReDim ArrViewFile(NewAmountOfSample - 1)
 
         Dim JumpAhead As Integer
         Dim ConnectTrace As Integer
@@ -492,7 +492,7 @@ Public Class Normal
 
                         Mstart = X * (Long08 + 4) * 4 + 1
 
-                        If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -516,7 +516,7 @@ Public Class Normal
 
                     Mstart = X * (Long08 + 4) * 4 + 1
 
-                    If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                    If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                         Exit For
                     End If
 
@@ -572,7 +572,7 @@ Public Class Normal
         Long08 = lblMulSamp.Text
 
         NewAmountOfSample = Long08 + 4
-        ReDim ArrViewFile(NewAmountOfSample)
+        ReDim ArrViewFile(NewAmountOfSample - 1)
 
         Dim Count As Integer = 0
         Dim Tr_w_temp As Integer = 0
@@ -604,7 +604,7 @@ Public Class Normal
 
             Mstart = X * (Long08 + 4) * 4 + 1
 
-            If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                 Exit For
             End If
 
@@ -1172,7 +1172,7 @@ Public Class Normal
             StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
             Dim NewAmountOfSample As Long = Long08 + 4
-            ReDim ArrViewFile(NewAmountOfSample)
+            ReDim ArrViewFile(NewAmountOfSample - 1)
 
             ReDim TempArray(4)
 
@@ -1201,7 +1201,7 @@ Public Class Normal
                     For x = TimeFile(t - 1) + 1 To TimeFile(t)
                         Mstart = x * (Long08 + 4) * 4 + 1
 
-                        If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -1236,7 +1236,7 @@ Public Class Normal
 
                             ' This only leaves the loop for the current gap. The later gaps are
                             ' still processed.
-                            If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                                 Exit For
                             End If
 
@@ -1292,7 +1292,7 @@ Public Class Normal
 
                             Mstart = x * (Long08 + 4) * 4 + 1
 
-                            If Mstart + (Long08 + 4) * 4 > LOF(DataFil) Then
+                            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
                                 Exit For
                             End If
 

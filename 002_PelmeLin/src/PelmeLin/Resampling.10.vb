@@ -86,7 +86,7 @@ Partial Public Class Resampling
             'Compute the pointer for the loc:
             no = (trc * (EncoderState.Long08 + 4) * 4) + 1
             'setup buffer for trace and load:
-            If (no + (EncoderState.Long08 + 4) * 4) > LOF(fhin) Then
+            If (no + (EncoderState.Long08 + 4) * 4) - 1 > LOF(fhin) Then
                 Exit For
             End If
             FileGet(fhin, tr, no)
@@ -185,7 +185,7 @@ Partial Public Class Resampling
             'Compute the pointer for the loc:
             no = ((trc - 1) * (EncoderState.Long08 + 4) * 4) + 1
             'setup buffer for trace and load:
-            If (no + (EncoderState.Long08 + 4) * 4) > LOF(fhin) Then
+            If (no + (EncoderState.Long08 + 4) * 4) - 1 > LOF(fhin) Then
                 Exit For
             End If
             FileGet(fhin, tr, no)

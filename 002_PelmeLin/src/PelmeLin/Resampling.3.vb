@@ -136,7 +136,7 @@ Partial Public Class Resampling
       ' FileGet takes 1-based byte positions, hence the + 1.
       xra = CLng((ii - 1) * (EncoderState.Long08 + 4) * RecLen + 1)
       ' Stops rather than reading a trace past the end of the file.
-      If xra + (EncoderState.Long08 + 4) * RecLen > LOF(fi) Then
+      If xra + (EncoderState.Long08 + 4) * RecLen - 1 > LOF(fi) Then
         Exit For
       End If
       FileGet(fi, record, xra)
@@ -280,7 +280,7 @@ Partial Public Class Resampling
       PrBar.Value = CInt(ii)
 
       xra = CLng((ii - 1) * (EncoderState.Long08 + 4) * RecLen + 1)
-      If xra + (EncoderState.Long08 + 4) * RecLen > LOF(fi) Then
+      If xra + (EncoderState.Long08 + 4) * RecLen - 1 > LOF(fi) Then
         Exit For
       End If
       FileGet(fi, record, xra)

@@ -88,7 +88,7 @@ Partial Public Class Resampling
             ' bytes, so trace 2 starts at byte 2065.
             filePos = (traceIndex - 1) * (App.Globals.SampleCount + 4) * 4 + 1
             ' Stops before reading a partial trace at the end of the file.
-            If filePos + (App.Globals.SampleCount + 4) * 4 > LOF(fileNum) Then
+            If filePos + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(fileNum) Then
                 Exit For
             End If
             FileGet(fileNum, traceData, filePos)

@@ -83,7 +83,7 @@ Partial Public Class Resampling
             ' FileGet positions are 1-based. With Long08 = 512 a record is 2064 bytes, so trace 2
             ' starts at byte 4129.
             I_Tracep2 = ((Ii * (App.Globals.Long08 + 4) * 4) + 1)
-            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
+            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0
@@ -178,7 +178,7 @@ Partial Public Class Resampling
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = CInt(Ii)
             I_Tracep2 = ((Ii - 1) * (App.Globals.Long08 + 4) * 4) + 1
-            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) > LOF(n_freep2) Then Exit For
+            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0

@@ -84,7 +84,7 @@ Namespace PelmeLin
                 ' With Long08 512 a record is 2064 bytes and trace 2 starts at byte 4129.
                 filePos = trace * (App.Globals.Long08 + 4) * 4 + 1
                 ' Stops before a partial record at the end of the file instead of reading past it.
-                If filePos + (App.Globals.Long08 + 4) * 4 > LOF(fileNo) Then
+                If filePos + (App.Globals.Long08 + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)
@@ -222,7 +222,7 @@ Namespace PelmeLin
                 PrBar.Value = CInt(trace)
                 ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 2.
                 filePos = (trace - 1) * (App.Globals.Long08 + 4) * 4 + 1
-                If filePos + (App.Globals.Long08 + 4) * 4 > LOF(fileNo) Then
+                If filePos + (App.Globals.Long08 + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)

@@ -77,7 +77,7 @@ Namespace PelmeLin
                 ' Each source trace is _sampleCount samples followed by 4 extra Singles. The
                 ' position fields are read from those extra values.
                 NH = _sampleCount + 4
-                ReDim Fbf(NH)
+                ReDim Fbf(NH - 1)
 
                 tmp = App.BinaryDataLoader.ChannelMode + 20
 
@@ -189,7 +189,7 @@ Namespace PelmeLin
 
                     ' Stops early if the source file is shorter than Int07 traces. Later traces
                     ' are then left unwritten.
-                    If l + (_sampleCount + 4) * 4 > LOF(sourceFile) Then Exit For
+                    If l + (_sampleCount + 4) * 4 - 1 > LOF(sourceFile) Then Exit For
                     FileGet(sourceFile, Fbf, l, False)
                     If App.Globals.Int10 > 0 Then
                         ' The first sample equal to plus or minus Factor06 flags a segment start
@@ -265,7 +265,7 @@ Namespace PelmeLin
                         PrBar.Value = times
                         System.Windows.Forms.Application.DoEvents()
                         l = times * (_sampleCount + 4) * 4 + 1
-                        If l + (_sampleCount + 4) * 4 > LOF(sourceFile) Then Exit For
+                        If l + (_sampleCount + 4) * 4 - 1 > LOF(sourceFile) Then Exit For
                         FileGet(sourceFile, Fbf, l, False)
 
                         ' Three trailing source values are stored as 8-byte Doubles at 38, 30 and

@@ -181,7 +181,7 @@ Partial Public Class Resampling
                     ' the first Long08 values are read into trace; the stride skips the other
                     ' four.
                     pos = (i - 1) * (EncoderState.Long08 + 4) * 4 + 1
-                    If pos + (EncoderState.Long08 + 4) * 4 > LOF(srcFile) Then
+                    If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(srcFile) Then
                         Exit For
                     End If
                     FileGet(srcFile, trace, pos)
@@ -200,7 +200,7 @@ Partial Public Class Resampling
         For j = 1 To SignalBuffers.TotalSamples - 1
             Application.DoEvents()
             pos = (j - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            If pos + (EncoderState.Long08 + 4) * 4 > LOF(tmpFile) Then
+            If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(tmpFile) Then
                 Exit For
             End If
             FileGet(tmpFile, trace, pos)

@@ -116,7 +116,7 @@ Public Class SaveAsDat
             'Represents the byte position where you want to retrieve data.
             'The data conversion will handle the SEGY
 
-            If (indiceraw + ((EncoderState.Long08 + 4) * 4)) > LOF(riftemp) Then
+            If (indiceraw + ((EncoderState.Long08 + 4) * 4)) - 1 > LOF(riftemp) Then
                 ' When a full trace would run past the end of the file, the buffer is shrunk to
                 ' the singles that remain, so FileGet reads only what is left.
                 startbyte = (LOF(riftemp) - indiceraw) / 4 - 1

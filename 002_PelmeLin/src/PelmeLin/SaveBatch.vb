@@ -1022,7 +1022,7 @@ Public Class SaveBatch
         For cnt = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
             rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-            If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f1) Then
+            If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f1) Then
                 Exit For
             End If
             FileGet(f1, indexrec, rec3rec)
@@ -1105,7 +1105,7 @@ Public Class SaveBatch
             For cnt = 0 To App.Globals.Int07 - 1
                 Application.DoEvents()
                 rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-                If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f1) Then
+                If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f1) Then
                     Exit For
                 End If
                 FileGet(f1, indexrec, rec3rec)
@@ -1211,7 +1211,7 @@ skiptofileDT1:
             ' rec3rec is reused here as the read position in the temp file, since the header
             ' position is no longer needed.
             rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-            If rec3rec + (App.Globals.Long08 + 4) * 4 > LOF(f2) Then
+            If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f2) Then
                 Exit For
             End If
             FileGet(f2, indexrec, rec3rec)

@@ -321,7 +321,7 @@ skip1:
             ' Each trace record holds Long08 + 4 Singles of 4 bytes each, and that count must fit
             ' in a Short.
             Bytes = App.Globals.Long08 + 4
-            ReDim Gdata(0 To Bytes)
+            ReDim Gdata(0 To Bytes - 1)
             FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
             _minAltitude = 1000000
             _currentLevel = 0
@@ -337,7 +337,7 @@ skip1:
                 K = ((J * (App.Globals.Long08 + 4) * 4) + 1)
                 ' Stops at the first record that would run past the end of the file; later entries
                 ' stay 0.
-                If K + 1 + ((App.Globals.Long08 + 4) * 4) > LOF(ff) Then Exit For
+                If K - 1 + ((App.Globals.Long08 + 4) * 4) > LOF(ff) Then Exit For
                 FileGet(ff, Gdata, K)
                 Res1 = App.Globals.Long08 + 2 'the elevation
                 Valu = Gdata(Res1)

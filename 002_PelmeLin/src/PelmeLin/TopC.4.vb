@@ -98,7 +98,7 @@ Partial Public Class TopC
             offset = i * (EncoderState.Long08 + 4) * 4 + 1
             ' Stops early when the record would extend past the end of the file. FileGet offsets
             ' are 1-based, hence the + 1.
-            If offset + (EncoderState.Long08 + 4) * 4 > LOF(m_chan) Then Exit For
+            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(m_chan) Then Exit For
 
             FileGet(m_chan, rfft, offset)
 
@@ -207,7 +207,7 @@ Partial Public Class TopC
             maxs1 = 0
             PrBar.Value = i
             offset = (i - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            If offset + (EncoderState.Long08 + 4) * 4 > LOF(m_chan) Then Exit For
+            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(m_chan) Then Exit For
 
             FileGet(m_chan, rfft, offset)
 

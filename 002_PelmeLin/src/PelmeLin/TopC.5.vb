@@ -196,7 +196,7 @@ Partial Public Class TopC
             LenFileFinale = (j - 1) * (EncoderState.Long08 + 4) * 4 + 1
             ' Stop before a trace that would run past the end of the file, so a partial trace is
             ' never read.
-            If LenFileFinale + (EncoderState.Long08 + 4) * 4 > LOF(l) Then
+            If LenFileFinale + (EncoderState.Long08 + 4) * 4 - 1 > LOF(l) Then
                 Exit For
             End If
             FileGet(l, sngtemp, LenFileFinale) ' leggo le linee del file BINARY

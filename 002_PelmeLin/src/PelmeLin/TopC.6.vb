@@ -156,7 +156,7 @@ Partial Public Class TopC
 
             ' Stops before a record that would run past the end of the file, so no partial record
             ' is read.
-            If posLng + (EncoderState.Long08 + 4) * 4 > LOF(fileNumberInt) Then Exit For
+            If posLng + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileNumberInt) Then Exit For
             FileGet(fileNumberInt, saveBuffSngArr, posLng)
 
             ' *****************************************

@@ -60,7 +60,7 @@ Partial Public Class TopC
 
         DataStrLen = (App.Globals.Long08 + 4)
 
-        ReDim y(DataStrLen)
+        ReDim y(DataStrLen - 1)
         TrHeadEnd = (App.BinaryDataLoader.ChannelMode + 20)
         ReDim z(TrHeadEnd)
 
@@ -186,7 +186,7 @@ Partial Public Class TopC
 
             ' Conversion stops at the first record this check rejects. No later trace is
             ' converted, and their SegmentStarts entries stay 0.
-            If (j + (App.Globals.Long08 + 4) * 4) > LOF(FF3) Then Exit For
+            If (j + (App.Globals.Long08 + 4) * 4) - 1 > LOF(FF3) Then Exit For
 
 
             FileGet(FF3, y, j)
@@ -308,7 +308,7 @@ Partial Public Class TopC
             Application.DoEvents()
             j = k * (App.Globals.Long08 + 4) * 4 + 1
 
-            If (j + (App.Globals.Long08 + 4) * 4) > LOF(FF3) Then Exit For
+            If (j + (App.Globals.Long08 + 4) * 4) - 1 > LOF(FF3) Then Exit For
 
             FileGet(FF3, y, j)
 

@@ -34,7 +34,7 @@ Partial Public Class UserGoogle
         ' Short.
         LonPdd = App.Globals.Long08 + 4
 
-        ReDim VBuf(LonPdd)
+        ReDim VBuf(LonPdd - 1)
 
         Dim i, kk As Long, Valor As Double
         Dim AvgCount As Integer = 4
@@ -47,7 +47,7 @@ Partial Public Class UserGoogle
             ProgressIndicator.Value = i
             ' Reading stops at the first record that would run past the end of the file, and later
             ' traces keep their zero entries.
-            If addr + ((App.Globals.Long08 + 4) * 4) > LOF(fnum) Then
+            If addr + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(fnum) Then
                 Exit For
             End If
             FileGet(fnum, VBuf, addr)

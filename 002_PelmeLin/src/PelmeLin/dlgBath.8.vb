@@ -102,7 +102,7 @@ Partial Public Class dlgBath
       ' = 512 a record is 2064 bytes, so trace 3 starts at byte 4129. Only the first Long08
       ' singles are read.
       m = (((i - 1) * (EncoderState.Long08 + 4)) * 4) + 1
-      If m + ((EncoderState.Long08 + 4) * 4) > LOF(nTempFileNum) Then Exit For
+      If m + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(nTempFileNum) Then Exit For
       FileGet(nTempFileNum, srcffdata, m, False, False)
       ' Copied traces are packed with the same stride, so the loop below uses the same offset
       ' formula.
@@ -118,7 +118,7 @@ Partial Public Class dlgBath
     For k = 1 To SignalBuffers.TotalSamples - 1
       System.Windows.Forms.Application.DoEvents()
       m = (((k - 1) * (EncoderState.Long08 + 4)) * 4) + 1
-      If m + ((EncoderState.Long08 + 4) * 4) > LOF(nTempFile1Num) Then Exit For
+      If m + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(nTempFile1Num) Then Exit For
 
       FileGet(nTempFile1Num, srcffdata, m, False, False)
 

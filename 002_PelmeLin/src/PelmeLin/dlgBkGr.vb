@@ -131,7 +131,7 @@ Public Class dlgBkGr
             ' = 4129.
             pos = ((i - 1) * (EncoderState.Long08 + 4) * 4) + 1
             ' The summing pass stops before a record that would run past the end of the file.
-            If pos + (EncoderState.Long08 + 4) * 4 > LOF(ix) Then Exit For
+            If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(ix) Then Exit For
             FileGet(ix, a1, pos)
             For k = 2 To EncoderState.Long08 - 1
                 xdbl = a1(k)

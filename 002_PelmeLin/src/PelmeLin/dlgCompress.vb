@@ -174,7 +174,7 @@ Public Class dlgCompress
 
         fLn = EncoderState.Long08 + 4
 
-        ReDim value(fLn)
+        ReDim value(fLn - 1)
         ReDim value_comp(EncoderState.Long08)
 
         FileArr = EncoderState.Int07 * EncoderState.Long08
@@ -241,7 +241,7 @@ Public Class dlgCompress
 
             ' A trace whose record would run past the end of the file is not read. The loop ends
             ' there and keeps what has already been written.
-            If filnum + ((EncoderState.Long08 + 4) * 4) > LOF(FileNumb) Then
+            If filnum + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(FileNumb) Then
                 Exit For
             End If
 

@@ -149,7 +149,7 @@ Public Class dlgCut
         Dim BuffN1() As Single
 
 
-        Dim bBuf(FileCopyBufferSize) As Single
+        Dim bBuf(FileCopyBufferSize - 1) As Single
 
         Dim indx As Long = 0
 
@@ -180,7 +180,7 @@ Public Class dlgCut
             PosR = iCnt * ((EncoderState.Long08 + 4) * 4) + 1
 
             ' Stops copying before a record that would run past the end of the file.
-            If PosR + (EncoderState.Long08 + 4) * 4 > LOF(FL) Then
+            If PosR + (EncoderState.Long08 + 4) * 4 - 1 > LOF(FL) Then
                 Exit For
             Else
 

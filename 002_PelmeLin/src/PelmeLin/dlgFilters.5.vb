@@ -99,7 +99,7 @@ Partial Public Class dlgFilters
 
             ' Stops before a trace that would run past the end of the file, so a short tail is
             ' never read as a partial record.
-            If offset + (EncoderState.Long08 + 4) * 4 > LOF(infile) Then
+            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(infile) Then
                 EncoderState.Long09 = index + 1
                 Exit For
             End If

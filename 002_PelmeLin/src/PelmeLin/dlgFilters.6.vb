@@ -83,7 +83,7 @@ Partial Public Class dlgFilters
 
             ' A partial record at the end of the file ends the loop, and no record is written for
             ' it.
-            If (offset_ + (EncoderState.Long08 + 4) * 4) > LOF(FileStr) Then
+            If (offset_ + (EncoderState.Long08 + 4) * 4) - 1 > LOF(FileStr) Then
                 EncoderState.Long09 = ix + 1
                 Exit For
             End If

@@ -96,7 +96,7 @@ Partial Public Class dlgFilters
 
             ' The loop ends at the first trace that would run past the end of the file, so a
             ' partial trailing record is never read.
-            If L1 + (App.Globals.Long08 + 4) * 4 > LOF(FileNum) Then
+            If L1 + (App.Globals.Long08 + 4) * 4 - 1 > LOF(FileNum) Then
                 App.Globals.Long09 = i + 1
                 Exit For
             End If

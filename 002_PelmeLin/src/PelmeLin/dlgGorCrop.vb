@@ -98,7 +98,7 @@ Public Class dlgGorCrop
         Dim chStart As Long
         ' Each source trace is Long08 samples followed by 4 header values, all 4-byte singles.
         CHBlkLth = EncoderState.Long08 + 4
-        ReDim oHdr(CHBlkLth)
+        ReDim oHdr(CHBlkLth - 1)
         chStart = 0
         chEND_L = EncoderState.Long08 - 1
 

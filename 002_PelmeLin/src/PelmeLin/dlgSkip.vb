@@ -90,7 +90,7 @@ Public Class dlgSkip
         EncoderState.Long16 = EncoderState.Long16 * Sk
         ReDim TmpVT1(TFSize)
         FPos_f1 = EncoderState.Long08 + 4
-        ReDim Data1(FPos_f1)
+        ReDim Data1(FPos_f1 - 1)
 
         PrBar.Minimum = 0
         PrBar.Maximum = vt1
@@ -144,7 +144,7 @@ Public Class dlgSkip
             ' 66049.
             i = TraceNo * Sk * (EncoderState.Long08 + 4) * 4 + 1
             TraceNo = TraceNo + 1
-            If i + (EncoderState.Long08 + 4) * 4 > LOF(TempFF11) Then
+            If i + (EncoderState.Long08 + 4) * 4 - 1 > LOF(TempFF11) Then
                 Exit For
             End If
 

@@ -208,7 +208,7 @@ Public Class dlgStack
         currScan = 1
         processedScans = 0
 
-        ReDim Me.TffileArray((EncoderState.Long08 + 4) * vIndex)
+        ReDim Me.TffileArray((EncoderState.Long08 + 4) * vIndex - 1)
 
         REM Stack
         For j = 0 To CLng(EncoderState.Int07 - vIndex) Step vIndex
@@ -252,7 +252,7 @@ Public Class dlgStack
 
             ' Stops before a group that would run past the end of the file, so a partial last
             ' group is never averaged.
-            If bytePosition + (EncoderState.Long08 + 4) * 4 * vIndex > (LOF(FileIndex)) Then
+            If bytePosition + (EncoderState.Long08 + 4) * 4 * vIndex - 1 > (LOF(FileIndex)) Then
                 Exit For
             End If
 

@@ -512,7 +512,7 @@ Public Class dlgStitch
             lPos = lTrace * ((samplesOriginal + 4) * 4) + 1
             ' A trailing partial record ends the loop early instead of being read, so fewer traces
             ' than tracesOriginal can be copied.
-            If lPos + (samplesOriginal + 4) * 4 > LOF(iFile1) Then
+            If lPos + (samplesOriginal + 4) * 4 - 1 > LOF(iFile1) Then
                 Exit For
             End If
             FileGet(iFile1, sTrace, lPos)
@@ -558,7 +558,7 @@ Public Class dlgStitch
             ' The second file is read with the first file's record size. This only holds because
             ' CompareFiles calls StitchFiles once samplesTemp equals samplesOriginal.
             lPos = lTrace * ((samplesOriginal + 4) * 4) + 1
-            If lPos + (samplesOriginal + 4) * 4 > LOF(iFile2) Then
+            If lPos + (samplesOriginal + 4) * 4 - 1 > LOF(iFile2) Then
                 Exit For
             End If
             FileGet(iFile2, sTrace, lPos)

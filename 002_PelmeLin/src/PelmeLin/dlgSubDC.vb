@@ -132,7 +132,7 @@ Public Class dlgSubDC
 
             ' FileGet positions are 1-based: trace j starts at byte j * record size + 1.
             LPos = (j * ((EncoderState.Long08 + 4) * 4)) + 1
-            If LPos + ((EncoderState.Long08 + 4) * 4) > LOF(FileNum) Then Exit For
+            If LPos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(FileNum) Then Exit For
             FileGet(FileNum, bufferDCTrace, LPos)
             Call MeanVal() 'mv'>>mean
 

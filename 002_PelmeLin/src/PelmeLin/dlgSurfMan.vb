@@ -208,7 +208,7 @@ Public Class dlgSurfMan
             ' Each trace record is Long08 + 4 Singles of 4 bytes each; FileGet positions are
             ' 1-based, hence the + 1.
             index = I * (EncoderState.Long08 + 4) * 4 + 1
-            If index + ((EncoderState.Long08 + 4) * 4) > LOF(filenbr) Then Exit For
+            If index + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenbr) Then Exit For
             FileGet(filenbr, traceData, index)
 
             ' The first three values of the trace are copied onto the first kept positions, so

@@ -164,7 +164,7 @@ Nxt:
             ' the file.
             TekPos = ((km * (EncoderState.Long08 + 4)) * 4) + 1
             'Определим попадание заадидтм
-            If TekPos + ((EncoderState.Long08 + 4) * 4) > LOF(NumF) Then Exit For
+            If TekPos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(NumF) Then Exit For
 
             FileGet(NumF, fArr, TekPos)
             ' The seeds cap the extremes: if every sample is below -1000 the maximum stays -1000,

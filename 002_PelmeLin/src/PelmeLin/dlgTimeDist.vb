@@ -253,7 +253,7 @@ Public Class dlgTimeDist
                 retRec = 0
                 ValT = Long08 + 4
 
-                ReDim ArrPr(ValT)
+                ReDim ArrPr(ValT - 1)
 
                 For Rec = 0 To Int07 - 1
                     PrBar.Value = Rec
@@ -262,7 +262,7 @@ Public Class dlgTimeDist
                     ' 2064 bytes, and trace 1 starts at byte 2065.
                     NLoc1 = Rec * (Long08 + 4) * 4 + 1
                     ' A trailing partial record is not copied.
-                    If NLoc1 + (Long08 + 4) * 4 > LOF(Nlin) Then Exit For
+                    If NLoc1 + (Long08 + 4) * 4 - 1 > LOF(Nlin) Then Exit For
 
                     FileGet(Nlin, ArrPr, NLoc1)
                     FilePut(NLin1, ArrPr, NLoc1)
@@ -375,7 +375,7 @@ Public Class dlgTimeDist
 
         ValT = Long08 + 4
 
-        ReDim ArrPr(ValT)
+        ReDim ArrPr(ValT - 1)
 
         nHead = App.BinaryDataLoader.ChannelMode + 20
         ReDim ArrDataI(nHead)
@@ -477,7 +477,7 @@ Public Class dlgTimeDist
             Application.DoEvents()
             PrBar.Value = Rec
             NLoc = Rec * (Long08 + 4) * 4 + 1
-            If NLoc + (Long08 + 4) * 4 > LOF(NLin2) Then Exit For
+            If NLoc + (Long08 + 4) * 4 - 1 > LOF(NLin2) Then Exit For
             ' Trims the output at Dist × FlgTimeS traces. With Int07 = 1005 and Dist = 10,
             ' FlgTimeS is 100, so the loop stops at Rec 1000 and the last 5 traces are dropped.
             ' ValDzt records that cut.
@@ -565,7 +565,7 @@ Public Class dlgTimeDist
             PrBar.Value = Rec
             Application.DoEvents()
             NLoc = Rec * (Long08 + 4) * 4 + 1
-            If NLoc + (Long08 + 4) * 4 > LOF(NLin2) Then Exit For
+            If NLoc + (Long08 + 4) * 4 - 1 > LOF(NLin2) Then Exit For
             FileGet(NLin2, ArrPr, NLoc)
             NumT = 1500 + (Long08 * 2 + 40) * Rec
             NLoc = NumT - 38
