@@ -209,7 +209,8 @@ Partial Module SampleFileConverter
 
         If EncoderState.Short05 = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
-            ReDim RawBuffer(LastByteIndex)
+            ' The read starts 2 bytes into the trace (Long05 1027), so it takes the trace's other bytes.
+            ReDim RawBuffer(LastByteIndex - 2)
             blockSize = samplesPerTrace * bytesPerSample
         End If
         If EncoderState.Short05 = 8 Then
@@ -545,10 +546,10 @@ L0:
         ' below nonzero.
         If EncoderState.Short04 = 0 Then EncoderState.Short04 = 1
         Dim traceTotal As Single
-        ' Trace count is the data bytes divided by the bytes per trace across all channels,
-        ' truncated. For example, a length of 2098179 with Long05 1027, 512 samples, 2 bytes and 2
-        ' channels gives 2097152 / 2048 = 1024 traces.
-        traceTotal = CSng((EncoderState.Long06 - EncoderState.Long05) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        ' Trace count is the data bytes after the 1024-byte header divided by the bytes per trace
+        ' across all channels, truncated. For example, a length of 2098176 with 512 samples, 2 bytes
+        ' and 2 channels gives 2097152 / 2048 = 1024 traces.
+        traceTotal = CSng((EncoderState.Long06 - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
         EncoderState.Int07 = CInt(Fix(traceTotal))
         ' One Samples slot per trace plus one spare, 0 to Int07.
         ReDim Samples(EncoderState.Int07)
@@ -700,7 +701,8 @@ L0:
 
         If EncoderState.Short05 = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
-            ReDim RawBuffer(LastByteIndex)
+            ' The read starts 2 bytes into the trace (Long05 1027), so it takes the trace's other bytes.
+            ReDim RawBuffer(LastByteIndex - 2)
             blockSize = samplesPerTrace * bytesPerSample
         End If
         If EncoderState.Short05 = 8 Then
