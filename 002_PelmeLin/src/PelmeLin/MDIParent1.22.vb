@@ -211,7 +211,7 @@ Partial Public Class MDIParent1
         b = EncoderState.Long08 + 20
         ReDim t(b)
 
-        ' Holds Int07+1 entries, so the marker loop's index g+1 stays in range.
+        ' One flag per trace, counted from 0 as the slots the marker loop writes.
         ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
         pbSave.Maximum = EncoderState.Int07 + 1
         pbSave.Minimum = 0
@@ -288,7 +288,7 @@ Partial Public Class MDIParent1
 
             ' Each trace slot steps by b*2 = Long08*2+40 bytes, the same stride used below for
             ' markers and extra values.
-            FilePut(fd11, t, 1500 + i * (b * 2))
+            FilePut(fd11, t, 1500 + (i - 1) * (b * 2))
             DTHStart = DTHStart + b
 
         Next
@@ -299,7 +299,7 @@ Partial Public Class MDIParent1
         ' Nothing compares as zero, so markers are placed only when the marker amount is nonzero.
         If EncoderState.Int10 <> Nothing Then
             For g = 0 To EncoderState.Int07 - 1
-                l = g + 1
+                l = g
                 If SignalBuffers.SegmentStarts(l) = 1 Then
                     w = 1500 + (EncoderState.Long08 * 2 + 40) * g
                     j = w - 40

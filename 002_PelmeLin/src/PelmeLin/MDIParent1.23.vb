@@ -195,8 +195,8 @@ Partial Class MDIParent1
         ii = FreeFile()
         FileOpen(ii, _outputFilePath, OpenMode.Binary)
 
-        ' Output trace z (1-based) starts at 1500 + z * uBound * 2. For example, Long08 = 512
-        ' gives uBound 532, a slot of 1064 bytes, and trace 1 at byte 2564.
+        ' Output trace z (1-based) starts at 1500 + (z - 1) * uBound * 2. For example, Long08 = 512
+        ' gives uBound 532, a slot of 1064 bytes, trace 1 at byte 1500 and trace 2 at byte 2564.
         uBound = CInt(EncoderState.Long08 + 20)
         ReDim idata(uBound)
 
@@ -267,7 +267,7 @@ Partial Class MDIParent1
             End If
 
 
-            firstN = 1500 + (z * (uBound * 2))
+            firstN = 1500 + ((z - 1) * (uBound * 2))
             FilePut(ii, idata, firstN, False)
 
 
@@ -286,7 +286,7 @@ Partial Class MDIParent1
         ' MarkerCodeB (-16500) for flag 2.
         If EncoderState.Int10 <> 0 Then
             For z = 0 To EncoderState.Int07 - 1
-                i = z + 1
+                i = z
                 If SignalBuffers.SegmentStarts(i) = 1 Then
                     newBufsize = 1500 + (EncoderState.Long08 * 2 + 40) * z
                     firstN = newBufsize - 40
