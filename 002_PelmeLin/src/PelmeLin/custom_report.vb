@@ -223,9 +223,8 @@ Module ReportDataLoader
         ' Conversion runs only when the header supplied a nonzero trace count, sample count and
         ' Factor05.
         If EncoderState.Int07 <> 0 And EncoderState.Long08 <> 0 And (EncoderState.Factor05 <> 0) Then
-            ' ReDim sets the upper bound, so Data has Long08 + 1 elements. The conversion loop
-            ' uses only the first Long08 of them.
-            ReDim Data(EncoderState.Long08)
+            ' ReDim sets the upper bound, so Data has Long08 elements: one trace.
+            ReDim Data(EncoderState.Long08 - 1)
             ReadDhData()
         End If
 
@@ -357,10 +356,11 @@ Module ReportDataLoader
         EncoderState.Long06 = LOF(handle)
 
         ' The input must hold Int07 * Long08 * 2 bytes. For example, 100 traces of 512 samples
-        ' need 102400 bytes. A shorter file only shows the message and nothing is written.
+        ' need 102400 bytes. A shorter file shows the message, clears Flag19 and writes nothing.
         If EncoderState.Long06 < EncoderState.Int07 * (EncoderState.Long08 * 2) Then
 
             Dim rezult As MsgBoxResult = MsgBox(StringTable.DecodeString(16094), MsgBoxStyle.OkOnly)
+            EncoderState.Flag19 = False
 
             FileClose(handle)
 
