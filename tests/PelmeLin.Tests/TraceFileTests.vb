@@ -1,0 +1,175 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' Reading and writing traces: a file of N traces keeps N (FileGet positions count from 1, so a
+''' record that ends at the end of the file is read), the program's own format saves and reopens
+''' its traces and markers in place, and the loaders read the last trace of a correct file.
+''' </summary>
+Public Class TraceFileTests
+    Inherits FolderTest
+
+    Public Sub New()
+        App.RunFlags.IsInteractive = False
+        App.RunFlags.IsCancelled = False
+        App.RunFlags.SuppressResult = False
+        App.RunFlags.CancelRequested = False
+        App.RunFlags.Aborted = False
+        App.RunFlags.Macro_Params = False
+        App.Globals.Form03 = Nothing
+        App.Globals.Flag05 = False
+        App.Globals.Flag41 = False
+        App.AppSettings3.IsReady = False
+    End Sub
+
+    Private Shared Sub Run(target As Type, instance As Object, method As String)
+        target.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static Or BindingFlags.Instance).Invoke(instance, Nothing)
+    End Sub
+
+    Private Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    <Fact>
+    Public Sub FilterMacroKeepsEveryTrace()
+        App.Globals.Factor05 = 100
+        App.Globals.Factor06 = 1000
+        WorkingFile(16, Enumerable.Range(0, 8).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) CSng(Math.Sin(s + k) * 100)).ToArray()).ToArray())
+        ' 16 samples over 100 ns: the spectrum reaches 80 MHz; a band of 10 to 50 MHz.
+        App.RunFlags.Width2 = 10
+        App.RunFlags.Height2 = 50
+        App.RunFlags.Style = 0
+
+        Call New PelmeLin.dlgFilters().FMacro()
+
+        Assert.False(App.RunFlags.Aborted)
+        Assert.Equal(8, ReadTraces(App.Globals.Text12, 16).Length)
+        Assert.Equal(8, App.Globals.Int07)
+    End Sub
+
+    ''' <summary>
+    ''' A 16-bit file of one channel: a 1024-byte header (samples at 5, bits at 7, channels at 53),
+    ''' then per trace its unsigned words; word j of trace k is 32768 + 100k + j. The converter
+    ''' reads from byte 1027, so output sample j is word j + 1.
+    ''' </summary>
+    <Fact>
+    Public Sub DztLoaderReadsTheLastTrace()
+        Dim data(1024 + 5 * 16 - 1) As Byte
+        BitConverter.GetBytes(8S).CopyTo(data, 4)
+        BitConverter.GetBytes(16S).CopyTo(data, 6)
+        BitConverter.GetBytes(1S).CopyTo(data, 52)
+        For k = 0 To 4
+            For j = 0 To 7
+                BitConverter.GetBytes(CUShort(32768 + 100 * k + j)).CopyTo(data, 1024 + 16 * k + 2 * j)
+            Next
+        Next
+        Dim fileName = Path.Combine(_folder, "line.dzt")
+        File.WriteAllBytes(fileName, data)
+        ' What RunConversion sets after its culture (id 7128) and before the readers.
+        App.Globals.Text22 = fileName
+        App.Globals.Text23 = fileName
+        App.Globals.Long06 = data.Length
+        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        App.Globals.Flag19 = True
+        Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
+        For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
+            Run(converter, Nothing, reader)
+        Next
+
+        App.SampleFileConverter.ConvertWithProgress()
+
+        Assert.Equal(5, App.Globals.Int07)
+        Dim traces = ReadTraces(App.Globals.Text12, 8)
+        Assert.Equal(5, traces.Length)
+        Assert.Equal({401.0F, 402.0F, 403.0F, 404.0F, 405.0F, 406.0F, 407.0F}, traces(4).Take(7).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Saves four traces, the second marked (+Factor06 in its first sample), in the program's own
+    ''' format and reads the file back as BinaryDataLoader.LoadSampleFile does after its culture
+    ''' (id 7128): records of Long08 words behind a 40-byte head from byte 1500, the marker word
+    ''' at the head's start.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedFileReopensWithItsTracesAndMarker()
+        App.Globals.Factor06 = 1000
+        App.Globals.Short05 = 16
+        App.Globals.Int10 = 1
+        Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
+        Dim saved = Path.Combine(_folder, "line.gsf")
+        Dim boxes As New MessageBoxCloser()
+        Using main As New PelmeLin.MDIParent1()
+            ' The save begins behind both windows' Load, as MDIParent1Tests does: the active scan's labels.
+            Dim scan As New PelmeLin.MainForm()
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            scan.lblTempF.Text = working
+            scan.lblSampl.Text = "16"
+            scan.lblSystem.Text = "10"
+            scan.lblAmountP.Text = "0"
+            scan.lblMarkerAm.Text = "1"
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            Application.DoEvents()
+            main.ResaveGSF(saved)
+            scan.Close()
+        End Using
+
+        App.Globals.Text22 = saved
+        App.Globals.Text23 = saved
+        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
+        App.Globals.Long04 = 1500
+        App.Globals.Long06 = New FileInfo(saved).Length
+        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
+        App.Globals.Factor06 = 32767
+        ReDim App.BinaryDataLoader.RawShortSamples(15)
+        Dim loader = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader")
+        Run(loader, Nothing, "ScanRecords")
+        Run(loader, Nothing, "ExportTrackFile")
+
+        Assert.Equal(4, App.Globals.Int07)
+        Dim traces = ReadTraces(App.Globals.Text12, 16)
+        Assert.Equal(4, traces.Length)
+        Assert.Equal({0.0F, 32767.0F, 0.0F, 0.0F}, traces.Select(Function(t) t(0)).ToArray())
+        For k = 0 To 3
+            Assert.Equal(CSng(100 * k + 5), traces(k)(5))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Format 15991: Int07 traces of Long08 16-bit samples. Its header (the same name with the
+    ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
+    ''' sets what it would give.
+    ''' </summary>
+    <Fact>
+    Public Sub ReportFormatReadsACorrectFile()
+        Dim folder = Path.Combine(_folder, "d")
+        Directory.CreateDirectory(folder)
+        Dim fileName = Path.Combine(folder, "line" & App.StringTable.DecodeString(15991))
+        Using w As New BinaryWriter(File.Create(fileName))
+            For k = 0 To 2
+                For j = 0 To 7
+                    w.Write(CShort(10 * k + j))
+                Next
+            Next
+        End Using
+        File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
+        App.Globals.Text22 = fileName
+        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        App.Globals.Int07 = 3
+        App.Globals.Long08 = 8
+        App.Globals.Factor05 = 50
+        App.Globals.Flag19 = False
+
+        App.ReportDataLoader.LoadReportData()
+
+        Assert.True(App.Globals.Flag19)
+        Dim traces = ReadTraces(App.Globals.Text12, 8)
+        Assert.Equal(3, traces.Length)
+        Assert.Equal({20.0F, 21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F}, traces(2).Take(8).ToArray())
+    End Sub
+End Class
