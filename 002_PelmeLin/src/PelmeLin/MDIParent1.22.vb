@@ -211,7 +211,7 @@ Partial Public Class MDIParent1
         b = EncoderState.Long08 + 20
         ReDim t(b)
 
-        ' Holds Int07+1 entries, so the marker loop's index g+1 stays in range.
+        ' One flag per trace, counted from 0 as the slots the marker loop writes.
         ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
         pbSave.Maximum = EncoderState.Int07 + 1
         pbSave.Minimum = 0
@@ -225,7 +225,7 @@ Partial Public Class MDIParent1
             UltraLabel8.Text = i
             ' 1-based byte offset of record i, e.g. i=3 with 512 samples gives 4129.
             j = (i - 1) * ((EncoderState.Long08 + 4) * 4) + 1
-            If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then
+            If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then
                 ' A short final record shrinks c so FileGet reads only the bytes that exist.
                 g = (LOF(fd11w) - j) / 4 - 1
                 ReDim c(g)
@@ -288,7 +288,7 @@ Partial Public Class MDIParent1
 
             ' Each trace slot steps by b*2 = Long08*2+40 bytes, the same stride used below for
             ' markers and extra values.
-            FilePut(fd11, t, 1500 + i * (b * 2))
+            FilePut(fd11, t, 1500 + (i - 1) * (b * 2))
             DTHStart = DTHStart + b
 
         Next
@@ -299,7 +299,7 @@ Partial Public Class MDIParent1
         ' Nothing compares as zero, so markers are placed only when the marker amount is nonzero.
         If EncoderState.Int10 <> Nothing Then
             For g = 0 To EncoderState.Int07 - 1
-                l = g + 1
+                l = g
                 If SignalBuffers.SegmentStarts(l) = 1 Then
                     w = 1500 + (EncoderState.Long08 * 2 + 40) * g
                     j = w - 40
@@ -326,7 +326,7 @@ Partial Public Class MDIParent1
                 j = i * ((EncoderState.Long08 + 4) * 4) + 1
                 ' A record that would run past the end of the source ends the pass, so its values
                 ' are not written.
-                If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then Exit For
+                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
                 w = 1500 + (EncoderState.Long08 * 2 + 40) * i
                 j = w - 38
@@ -340,7 +340,7 @@ Partial Public Class MDIParent1
                 pbSave.Value = i
                 Application.DoEvents()
                 j = i * ((EncoderState.Long08 + 4) * 4) + 1
-                If j + (EncoderState.Long08 + 4) * 4 > LOF(fd11w) Then Exit For
+                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
                 w = 1500 + (EncoderState.Long08 * 2 + 40) * i
                 ' Three Doubles of 8 bytes each sit back to back at w-38, w-30 and w-22.
