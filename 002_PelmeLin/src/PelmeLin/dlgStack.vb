@@ -296,7 +296,7 @@ Public Class dlgStack
             Next k
 
             For i = 0 To EncoderState.Long08 - 1
-                tempArray(i) = slice(i + 1) / vIndex
+                tempArray(i) = slice(i) / vIndex
             Next i
 
             If FlagAddsc Then
