@@ -17,7 +17,7 @@ Partial Public Class dlgBath
         szMacroFileName = lstMacro.Items(_mode).ToString
         lstMacro2.Items.Clear()
         ListBox2.Items.Clear()
-        _currentFilePath = App.RunFlags.MacroFolder & "\" & szMacroFileName & "]"
+        _currentFilePath = App.RunFlags.MacroPath & "\" & szMacroFileName & ".Mac"
         LoadMacroFile()
 
 err_lstMacro_SelectedIndexChanged:

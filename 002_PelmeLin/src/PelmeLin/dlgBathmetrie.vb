@@ -55,17 +55,17 @@ Partial Public Class dlgBath
 
 	Private Sub LoadMacroList()
 
-		Dim di As New DirectoryInfo(RunFlags.pSubProgrammPath)
+		Dim di As New DirectoryInfo(RunFlags.MacroPath)
 		Dim aryFi As FileInfo() = di.GetFiles()
 		Dim fi As FileInfo
 		Dim strTemp As String, strFileN As String
 
 		For Each fi In aryFi
 			' The comparison is case-sensitive, so a file ending in ".MAC" is not listed.
-			If Path.GetExtension(fi.Name) = ".mac" Then
+			If Path.GetExtension(fi.Name) = ".Mac" Then
 				strTemp = fi.Name
-				' Replace removes every ".mac" in the name, not only the extension.
-				strFileN = strTemp.Replace(".mac", "")
+				' Replace removes every ".Mac" in the name, not only the extension.
+				strFileN = strTemp.Replace(".Mac", "")
 				Dim idx As Integer = lstMacro.Items.Add(strFileN)
 			End If
 		Next fi
