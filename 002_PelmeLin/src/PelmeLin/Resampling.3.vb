@@ -142,7 +142,7 @@ Partial Public Class Resampling
       FileGet(fi, record, xra)
 
       If _resampleMode = 0 Then
-        i = 1
+        i = 0
         For j = 0 To EncoderState.Long08 Step _stride
           rec(i) = record(j)
           i = i + 1
@@ -150,7 +150,7 @@ Partial Public Class Resampling
       End If
 
       If _resampleMode = 1 Then
-        i = 1
+        i = 0
         maxi = CInt(EncoderState.Long08)
         _stride = CShort(Ceiling(EncoderState.Long08 / _sampleCount))
         For j = 0 To EncoderState.Long08 - _stride Step _stride
