@@ -115,9 +115,9 @@ Nxt:
         'Поиск максимума функционала
         TekPosOld = 0
 
-        ' Estimates the surface from the first 10 traces only; this scan starts at sample 1, while
+        ' Estimates the surface from the first 10 traces only (all of a shorter file); this scan starts at sample 1, while
         ' the min/max search and the per-trace scan start at 3.
-        For ik = 1 To 10
+        For ik = 1 To Math.Min(10, EncoderState.Int07)
             System.Windows.Forms.Application.DoEvents()
 
             If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
