@@ -2,7 +2,9 @@
  * (mapped by a dllmap in PelmeLin.exe.config). Written from the callers, which all call
  *   EoFFTInit(2, N, direction, 0, 0, winpars, 130, pre, post, &length)
  * and then EoFFT(handle, re, im) on two Single arrays of N values, transformed in place. A forward
- * transform takes real data (the callers leave the last trace's values in im), an inverse the pair. The
+ * transform takes real data (the callers leave the last trace's values in im), an inverse the pair
+ * of a real signal's spectrum: it reads bins 0 to N/2 and takes the upper half as their mirror, so
+ * bins a caller zeroes above its cut-off (the upper half among them) do not halve the result. The
  * forward transform (direction 1) is scaled by 1/N, so twice a bin's magnitude is the amplitude
  * of that frequency; the inverse (direction -1) is not, so forward then inverse gives the samples
  * back. WINDOWS = 0 (the only value passed) means no window: the window data are all 1.
@@ -84,6 +86,8 @@ int EoFFT(int h, float *re, float *im)
     r = malloc(p->n * sizeof(double));
     m = malloc(p->n * sizeof(double));
     for (i = 0; i < p->n; i++) { r[i] = re[i]; m[i] = im && p->inverse ? im[i] : 0; }
+    if (p->inverse)
+        for (i = 1; i < (p->n + 1) / 2; i++) { r[p->n - i] = r[i]; m[p->n - i] = -m[i]; }
     transform(r, m, p->n, p->inverse);
     scale = p->inverse ? 1.0 : 1.0 / p->n;
     for (i = 0; i < p->n; i++) {

@@ -141,11 +141,12 @@ Public Class MathLibXTests
 
     <Fact>
     Public Sub FftFilterStepKeepsTheBandBetweenItsCutoffs()
-        ' The spectrum's bins at or below 20 MHz and above 100 MHz are zeroed, the mirror half
-        ' included, so DC dies away, 50 MHz comes back at half its amplitude and 500 MHz is cut down.
+        ' The spectrum's bins at or below 20 MHz and above 100 MHz are zeroed (the inverse takes the
+        ' upper half as the mirror of the lower), so DC dies away, 50 MHz comes back at its
+        ' amplitude and 500 MHz is cut down.
         Dim result = RunFilterMacro(2, 20, 100, Function(i) 100, Function(i) 100 * Math.Sin(2 * Math.PI * 0.05 * i), Function(i) If(i Mod 2 = 0, 100, -100))
         Assert.InRange(Peak(result(0), 16, 48), 0, 10)
-        Assert.InRange(Peak(result(1), 16, 48), 40, 60)
+        Assert.InRange(Peak(result(1), 16, 48), 90, 110)
         Assert.InRange(Peak(result(2), 16, 48), 0, 35)
     End Sub
 
