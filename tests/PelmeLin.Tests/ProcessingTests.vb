@@ -1,0 +1,110 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The processing jobs of issue 14 on small working files (Globals.Text12: per trace Long08
+''' Singles plus 4 trailer Singles): stacking, a batch run with a saved macro, and resampling.
+''' </summary>
+Public Class ProcessingTests
+    Inherits FolderTest
+
+    Public Sub New()
+        App.RunFlags.IsInteractive = False
+        App.RunFlags.IsCancelled = False
+        App.RunFlags.SuppressResult = False
+        App.RunFlags.CancelRequested = False
+        App.RunFlags.Aborted = False
+        App.RunFlags.Macro_Params = False
+        App.Globals.Form03 = Nothing
+        App.Globals.Factor05 = 100
+        App.Globals.Factor06 = 32767
+    End Sub
+
+    ''' <summary>Traces whose sample s holds value(trace, s).</summary>
+    Private Shared Function MakeTraces(traces As Integer, samples As Integer, value As Func(Of Integer, Integer, Single)) As Single()()
+        Return Enumerable.Range(0, traces).Select(Function(t) Enumerable.Range(0, samples).Select(Function(s) value(t, s)).ToArray()).ToArray()
+    End Function
+
+    Private Shared Sub Run(form As Object, method As String, ParamArray args As Object())
+        form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
+    End Sub
+
+    <Fact>
+    Public Sub StackOfTwoGivesTheMeanOfEachPairAtTheSameSample()
+        WorkingFile(8, MakeTraces(4, 8, Function(t, s) If(s = 0, 0, 10 * s + 2 * t)))
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.MacroStackCount = 2
+
+        Call New PelmeLin.dlgStack().MStack()
+
+        ' Traces 0 and 1 hold 10s and 10s + 2 at sample s: their mean is 10s + 1 there.
+        Dim first = ReadTraces(App.Globals.Text12, 8)(0)
+        For s = 1 To 7
+            Assert.Equal(10.0F * s + 1, first(s), 3)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Saves a recorded macro as dlgSaveMacro does, lists and loads it in the batch dialog and runs
+    ''' the batch over two working files; the run starts behind the loaders (whose dispatch compares
+    ''' extensions with hidden texts), with the working files as the batch's temp files.
+    ''' </summary>
+    <Fact>
+    Public Sub BatchListsTheSavedMacroAndWritesAnOutputPerFile()
+        App.RunFlags.MacroPath = _folder
+        App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
+        Dim main = My.Forms.MDIParent1
+        main.lstMacro.Items.Clear()
+        main.lstMacro.Items.Add(Chr(34) & "waitall);")
+        App.Globals.Form03 = New PelmeLin.MainForm()
+        Dim save As New PelmeLin.dlgSaveMacro()
+        Dim closer As New MessageBoxCloser()
+        Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
+        Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
+        App.Globals.Form03 = Nothing
+
+        Dim output = Path.Combine(_folder, "out")
+        Directory.CreateDirectory(output)
+        App.Globals.Short05 = 16
+        App.Globals.Int10 = 0
+        App.AppState.IsBusy = False
+        App.AppSettings3.IsReady = False
+        Dim files = {WorkingFile(32, MakeTraces(3, 32, Function(t, s) 100 + s)), WorkingFile(32, MakeTraces(3, 32, Function(t, s) 200 + s))}
+        Using batch As New PelmeLin.dlgBath()
+            Run(batch, "LoadMacroList")
+            Assert.Equal({"macro1"}, batch.lstMacro.Items.Cast(Of String)().ToArray())
+            batch.txtPath.Text = output
+            For Each name In {"lineA", "lineB"}
+                batch.lstFiles.Items.Add(name)
+            Next
+            For Each f In files
+                batch.lstFilePathReal.Items.Add(f)
+                batch.lstTempP.Items.Add(f)
+            Next
+            Run(batch, "HandleProcessClick", Nothing, EventArgs.Empty)
+        End Using
+
+        ' Each output is named folder & string 11907 & file name & strings 16948 and 11735.
+        For Each pair In {("lineA", 101S), ("lineB", 201S)}
+            Dim gsf = File.ReadAllBytes(output & App.StringTable.DecodeString(11907) & pair.Item1 & App.StringTable.DecodeString(16948) & App.StringTable.DecodeString(11735))
+            ' Header up to byte 1499, then the first trace's samples as Shorts.
+            Assert.Equal(pair.Item2, BitConverter.ToInt16(gsf, 1499 + 2))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DownSamplingByTwoKeepsSampleZeroAndEverySecondSample()
+        WorkingFile(128, MakeTraces(4, 128, Function(t, s) s + 1))
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.Category = 2
+        App.RunFlags.Subtype = 0
+        App.RunFlags.Extra = 2
+
+        Using f As New PelmeLin.Resampling()
+            f.ResR()
+        End Using
+
+        Dim first = ReadTraces(App.SignalBuffers.FileTitle, 64)(0)
+        Assert.Equal(Enumerable.Range(0, 64).Select(Function(k) CSng(2 * k + 1)), first.Take(64))
+    End Sub
+End Class
