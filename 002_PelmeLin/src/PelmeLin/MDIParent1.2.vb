@@ -147,18 +147,18 @@ Partial Public Class MDIParent1
         ' this area get the same translation.
         ToolB.DockAreas(2).Tag = StringTable.DecodeString(43160)
         StatusMessages.StatusText = CStr(ToolB.DockAreas(2).Tag) : StatusMessages.Show2() : ToolB.DockAreas(2).Text = StatusMessages.Value2
-        ' These lines fill shared message texts rather than control captions, so later messages
+        ' These lines fill the project's folder names rather than control captions, so new projects
         ' follow the chosen language. The keys are fixed numbers decoded through StringTable
         ' instead of being read from a Tag.
-        StatusMessages.StatusText = StringTable.DecodeString(47237) : StatusMessages.Show2() : StatusMessages.MessageText1 = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(47252) : StatusMessages.Show2() : StatusMessages.MessageText2 = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(27022) : StatusMessages.Show2() : StatusMessages.MessageText3 = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(47237) : StatusMessages.Show2() : StatusMessages.ScriptFolder = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(47252) : StatusMessages.Show2() : StatusMessages.OutputFolder = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(27022) : StatusMessages.Show2() : StatusMessages.TextFolder = StatusMessages.Value2
         ' SubFolder also comes from a translation, so its value differs between languages.
         StatusMessages.StatusText = StringTable.DecodeString(47267) : StatusMessages.Show2() : StatusMessages.SubFolder = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(47282) : StatusMessages.Show2() : StatusMessages.MessageText4 = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(47297) : StatusMessages.Show2() : StatusMessages.MessageText5 = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(47312) : StatusMessages.Show2() : StatusMessages.MessageText6 = StatusMessages.Value2
-        StatusMessages.StatusText = StringTable.DecodeString(47327) : StatusMessages.Show2() : StatusMessages.MessageText7 = StringTable.DecodeString(47342)
+        StatusMessages.StatusText = StringTable.DecodeString(47282) : StatusMessages.Show2() : StatusMessages.DataFolder = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(47297) : StatusMessages.Show2() : StatusMessages.ResultFolder = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(47312) : StatusMessages.Show2() : StatusMessages.MediaFolder = StatusMessages.Value2
+        StatusMessages.StatusText = StringTable.DecodeString(47327) : StatusMessages.Show2() : StatusMessages.SheetFolder = StringTable.DecodeString(47342)
         StatusMessages.StatusText = CStr(UltraLabel1.Tag) : StatusMessages.Show2() : UltraLabel1.Text = StatusMessages.Value2
         StatusMessages.StatusText = CStr(UltraLabel3.Tag) : StatusMessages.Show2() : UltraLabel3.Text = StatusMessages.Value2
         StatusMessages.StatusText = CStr(Button1.Tag) : StatusMessages.Show2() : Button1.Text = StatusMessages.Value2
