@@ -222,9 +222,13 @@ Namespace PelmeLin
             SignalBuffers.IsLooped = False
 
             'citim parametrii
+            ' ReadINI runs after the defaults are set. The checks below replace any folder
+            ' it supplies that does not exist with the Documents default.
+            Call ReadINI()
+
             If StatusMessages.LanguageIndex = 0 Then
                 ' Only LanguageIndex 0 to 8 sets a file. Any other value leaves LanguageFile
-                ' unchanged. The index is read before ReadINI runs.
+                ' unchanged. The index is the one ReadINI has just read.
                 StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
             End If
             If StatusMessages.LanguageIndex = 1 Then
@@ -251,10 +255,6 @@ Namespace PelmeLin
             If StatusMessages.LanguageIndex = 8 Then
                 StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
             End If
-
-            ' ReadINI runs after the defaults are set. The checks that follow replace any folder
-            ' it supplies that does not exist with the Documents default.
-            Call ReadINI()
 
             If Not Directory.Exists(EncoderState.Text62) Then
                 EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
