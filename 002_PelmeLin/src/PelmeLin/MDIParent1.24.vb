@@ -90,7 +90,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ShowOptionsDialog2(sender As System.Object, e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        Dim res As DialogResult = TopFormat.ShowDialog()
+        Dim res As DialogResult = OptionsDialog2.ShowDialog()
     End Sub
 
     Private Sub ResetState(sender As System.Object, e As System.EventArgs) Handles StackToolStripMenuItem.Click
