@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
 
         With Me.treeFiles
             For Each SubDir As DirectoryInfo In Dir.GetDirectories()
-                rpath = SubDir.ToString
+                rpath = SubDir.Name
                 Node1 = .Nodes.Add(rpath)
                 ' The numbers passed to LeftImages are slots in the tree's image list; each folder
                 ' kind below uses its own slot.

@@ -57,7 +57,7 @@ Partial Public Class MDIParent1
             ' anything.
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -70,10 +70,10 @@ Partial Public Class MDIParent1
             ' reload.
             Me.Cursor = Cursors.WaitCursor
 
-            ' The path is plain concatenation, BaseDirectory\folder\name. With base "C:\App",
+            ' The path is plain concatenation, DisplayAuthor\folder\name. With base "C:\App",
             ' folder "Other" and name "a.data" it gives "C:\App\Other\a.data". The folder must
             ' already exist for FileCopy to succeed.
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -117,7 +117,7 @@ err:
             ' directory rather than the data folder.
             If System.IO.File.Exists(_selectedFileName) = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DataFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DataFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -129,7 +129,7 @@ err:
 
             Me.Cursor = Cursors.WaitCursor
 
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DataFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DataFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -186,9 +186,9 @@ err:
                 End If
             End If
             Me.Cursor = Cursors.WaitCursor
-            ' The destination is the document folder under BaseDirectory, built the same way as in
+            ' The destination is the document folder under DisplayAuthor, built the same way as in
             ' the other importers.
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DocumentFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -222,7 +222,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -236,7 +236,7 @@ err:
             Me.Cursor = Cursors.WaitCursor
             ' The DocumentCheckFolder copy is followed by LaunchProjectFile() instead of a
             ' document viewer.
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -279,7 +279,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.SubFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.SubFolder + "\" + _selectedFileName)
                 Else
 
                     Me.Cursor = Cursors.Default
@@ -290,7 +290,7 @@ err:
                 End If
             End If
             Me.Cursor = Cursors.WaitCursor
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.SubFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.SubFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -331,7 +331,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.BaseDirectory + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -341,7 +341,7 @@ err:
                 End If
             End If
             Me.Cursor = Cursors.WaitCursor
-            Dim Path1 As String = App.TextSettings.BaseDirectory + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default

@@ -15,6 +15,17 @@ Partial Public Class MDIParent1
 
 #Region "SINGLE CLICKS"
 
+    ''' <summary>
+    ''' A clicked node gives its folder (the node itself, or a file node's parent) to Add Data File
+    ''' (_currentAction), and the folder and file name to the tree's open and delete (DisplayLabelX/Y).
+    ''' </summary>
+    Private Sub ChooseTreeNode(sender As Object, e As TreeNodeMouseClickEventArgs) Handles treeFiles.NodeMouseClick
+        Dim folder As TreeNode = If(e.Node.Parent, e.Node)
+        _currentAction = folder.Text
+        App.TextSettings.DisplayLabelX = folder.Text
+        App.TextSettings.DisplayLabelY = e.Node.Text
+    End Sub
+
 
     ''' <summary>
     ''' The tree records the clicked node's folder key and file name. The name is copied into the

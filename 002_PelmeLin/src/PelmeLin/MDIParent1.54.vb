@@ -137,7 +137,7 @@ Partial Public Class MDIParent1
         MyStange_123 = My.Computer.FileSystem.GetName(EncoderState.SourcePath2)
 
         If TextSettings.ShowTree Then
-            SaveDialog.InitialDirectory = TextSettings.BaseDirectory & StringTable.GetString2(11907) & StatusMessages.ProjectFolderName & StringTable.GetString2(11907)
+            SaveDialog.InitialDirectory = TextSettings.DisplayAuthor & StringTable.GetString2(11907) & StatusMessages.ProjectFolderName & StringTable.GetString2(11907)
             SaveDialog.ShowDialog()
         Else
             SaveDialog.InitialDirectory = EncoderState.TargetFolderPath

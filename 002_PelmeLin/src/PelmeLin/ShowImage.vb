@@ -55,7 +55,7 @@ Public Class ShowImage
         Me.Text = App.TextSettings.DisplayFontName
         Dim imagePath As String = App.TextSettings.DisplayAuthor + "\" _
                                 + App.StatusMessages.SubFolder + "\" + App.TextSettings.DisplayFontName
-        Dim ii As Bitmap = New Bitmap(imagePath)
+        Dim ii As Bitmap = New Bitmap(imagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         Dim imageheight As Integer = ii.Height
         Dim imagewidth As Integer = ii.Width
