@@ -85,7 +85,12 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub PrintActiveScan(sender As Object, e As EventArgs) Handles PrintToolStripButton.Click, PrintToolStripMenuItem.Click
-        If ActiveScan() IsNot Nothing Then PrintB.ShowDialog()
+        Dim scan As MainForm = ActiveScan()
+        If scan Is Nothing Then Exit Sub
+        ' PrintB prints the capture that GetImage keeps in Text86 when Flag39 is set.
+        EncoderState.Flag39 = True
+        scan.GetImage()
+        PrintB.ShowDialog()
     End Sub
 
     Private Sub SaveFileTR()

@@ -197,7 +197,7 @@ Namespace PelmeLin
 
 #Region "PRINT OF SHAPES"
 
-        Private Sub SampleDoc_BeginPrint(sender As Object, e As PrintEventArgs) Handles SampleDoc.BeginPrint
+        Private Sub SampleDoc_BeginPrint(sender As Object, e As PrintEventArgs) Handles SampleDoc.BeginPrint, docToPrint.BeginPrint
 
             currentPrintPage = 0
         End Sub
@@ -211,6 +211,7 @@ Namespace PelmeLin
             If totalRowCount <= 0 Then Exit Sub
 
             currentPrintPage += 1
+            pageNumber = currentPrintPage
 
             ' DoEvents lets the dialog repaint during printing; btnPrint is disabled meanwhile so
             ' it cannot start a second job.
