@@ -74,4 +74,27 @@ Public Class OutputTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CoordinateCsvCarriesTheGridCoordinatesOfEachPoint()
+        ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
+        ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,
+        ' truncated (Channel 0).
+        App.Globals.Int07 = 2
+        AppSettings3.GridXValues = {0, 1}
+        AppSettings3.GridYValues = {0, 3}
+        AppSettings3.TimeValues = {0, 5}
+        SignalBuffers.SegmentStarts = {0, 1}
+        AppSettings3.FilterMode = 0
+        AppSettings3.DataIndexValue = 4326
+        AppSettings3.SampleCount = 32631
+        AppSettings3.Channel = 0
+        Dim csv = Path.Combine(_folder, "track.csv")
+        Using f As New GPSPos()
+            f.IncludeGridCheckBox.Checked = True
+            GetType(GPSPos).GetField("_outputPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, csv)
+            f.CreateReport_csv()
+        End Using
+        Assert.Equal("1,1,3,5,110530,500000,", File.ReadAllLines(csv)(1))
+    End Sub
+
 End Class

@@ -139,9 +139,9 @@ fine:       Next
         ' objects are not loaded.
         If AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
 
-            _projection = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("628FC2EF-6CA0-4205-89B5-105F1885AED7"))), GpsProjection)
+            _projection = New GpsProjection()
 
-            _datumParameters = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("4D1C0D9A-1E12-407D-A32D-145F9F60A55C"))), GpsDatumParameters)
+            _datumParameters = New GpsDatumParameters()
 
             _datumParameters.LoadFromId(4326)
 
@@ -150,11 +150,11 @@ fine:       Next
         End If
 
 
-        _projection = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("628FC2EF-6CA0-4205-89B5-105F1885AED7"))), GpsProjection)
+        _projection = New GpsProjection()
 
-        _gridParameters = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("6A74BE4B-CC3C-4A1E-9EC7-3FB7B265EC8B"))), GpsGridParameters)
+        _gridParameters = New GpsGridParameters()
 
-        _secondGridParameters = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("6A74BE4B-CC3C-4A1E-9EC7-3FB7B265EC8B"))), GpsGridParameters)
+        _secondGridParameters = New GpsGridParameters()
 
         _gridParameters.LoadFromId(AppSettings3.DataIndexValue)
 
