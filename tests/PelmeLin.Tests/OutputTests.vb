@@ -75,6 +75,53 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub LayerReportListsTheChosenLayerOverTheTraceRange()
+        ' Three picked layers over 20 traces (unused layers are marked -100 at trace 0), as the
+        ' layer tools leave them; the report shows the trace number, time and depth columns.
+        WorkingFile(64, Enumerable.Range(0, 20).Select(Function(t) New Single(63) {}).ToArray())
+        App.Globals.Factor05 = 100
+        App.Globals.Factor09 = 1
+        App.Globals.Int30 = 0
+        App.Globals.Short82 = 0 : App.Globals.Short83 = 0 : App.Globals.Short86 = 0 : App.Globals.Short88 = 0
+        App.Globals.Short89 = 0 : App.Globals.Short90 = 0 : App.Globals.Short91 = 0 : App.Globals.Short93 = 0
+        App.Globals.Short84 = 1 : App.Globals.Short85 = 1 : App.Globals.Short92 = 1
+        HyperbolaState.Wavelength = 0.3F
+        ReDim RuntimeOptions.Matrix(99, 20)
+        ReDim RuntimeOptions.Grid(99, 20)
+        ReDim RuntimeOptions.Levels(99)
+        ReDim RuntimeOptions.Names(99)
+        For k = 0 To 99
+            RuntimeOptions.Matrix(k, 0) = -100
+            RuntimeOptions.Names(k) = "L" & (k + 1)
+            RuntimeOptions.Levels(k) = 0.1F
+        Next
+        For k = 0 To 2
+            For i = 0 To 20
+                RuntimeOptions.Matrix(k, i) = 10 * (k + 1) + i
+            Next
+        Next
+        RuntimeOptions.Offset = 3
+        Dim scan As New PelmeLin.MainForm()
+        scan.lblAmScans.Text = "20"
+        App.Globals.Form03 = scan
+        Dim target = Path.Combine(_folder, "reports")
+        Directory.CreateDirectory(target)
+        Using report As New PelmeLin.CustomReport()
+            report.Show()
+            report.Button1.PerformClick()
+            report.TargetDirectory.Text = target
+            report.txtReportName.Text = "layers"
+            report.GetType().GetMethod("GenerateReportClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(report, {report.btnCreateR1, EventArgs.Empty})
+        End Using
+        scan.Dispose()
+        ' The file is the folder, separator and name joined with hidden strings (11907, 15173).
+        Dim lines = File.ReadAllLines(target & StringTable.DecodeString(11907) & "layers" & StringTable.DecodeString(15173))
+        Assert.Equal("L1", lines(0))
+        ' A row per trace of the range 1 to 19, after the title, level and column lines.
+        Assert.Equal(Enumerable.Range(1, 19).Select(Function(i) CStr(i)).ToArray(), lines.Skip(3).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Trim().Split(" "c)(0)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub CoordinateCsvCarriesTheGridCoordinatesOfEachPoint()
         ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
         ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,

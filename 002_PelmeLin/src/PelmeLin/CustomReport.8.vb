@@ -16,7 +16,7 @@ Partial Public Class CustomReport
         Dim Vv As String = TextBox4.Text
         RuntimeOptions.Damping = Vv
         ProgressBar.Visible = True
-        ProgressBar.Maximum = App.Globals.RecordCount
+        ProgressBar.Maximum = App.Globals.Int07
         ProgressBar.Value = 0
 
         RuntimeOptions.Muted = False
@@ -55,11 +55,11 @@ Partial Public Class CustomReport
                 AppState.RangeEnd = Fix(Val(txtTo.Text))
 
 
-                ' The range is clamped to 0 and RecordCount only for this option. The other
+                ' The range is clamped to 0 and Int07 only for this option. The other
                 ' options store the typed values unchanged.
                 If AppState.RangeStart < 0 Then AppState.RangeStart = 0
-                If AppState.RangeEnd > App.Globals.RecordCount Then
-                    AppState.RangeEnd = App.Globals.RecordCount
+                If AppState.RangeEnd > App.Globals.Int07 Then
+                    AppState.RangeEnd = App.Globals.Int07
                 End If
 
 
@@ -196,18 +196,18 @@ Partial Public Class CustomReport
                 End If
             End If
 
-            ProgressBar.Maximum = App.Globals.RecordCount
+            ProgressBar.Maximum = App.Globals.Int07
             ProgressBar.Minimum = 0
             ProgressBar.Value = 0
             ProgressBar.Visible = True
-            ' ReDim Preserve on arrays just shrunk to one element gives upper bound RecordCount,
-            ' so RecordCount + 1 slots. The loop fills only 0 to RecordCount - 1, and the last
+            ' ReDim Preserve on arrays just shrunk to one element gives upper bound Int07,
+            ' so Int07 + 1 slots. The loop fills only 0 to Int07 - 1, and the last
             ' slot keeps its default.
-            ReDim Preserve AppSettings3.BaseValues(App.Globals.RecordCount)
-            ReDim Preserve AppSettings3.OffsetValues(App.Globals.RecordCount)
+            ReDim Preserve AppSettings3.BaseValues(App.Globals.Int07)
+            ReDim Preserve AppSettings3.OffsetValues(App.Globals.Int07)
             ProgressBar.Value = 0
 
-            For i = 0 To App.Globals.RecordCount - 1
+            For i = 0 To App.Globals.Int07 - 1
                 ProgressBar.Value = i
                 ' Records are projected only when both grid ids are nonzero. Otherwise their slots
                 ' keep the default value.
