@@ -363,8 +363,10 @@ Public Class ImportGPS
 
         Next
 
-        ' Traces after the last interpolated one copy its position up to index Int07. That index
-        ' exists because the arrays were sized with ReDim (Int07).
+        ' Traces after the last filled segment's end anchor (the trace after the last interpolated
+        ' one) copy its fix up to index Int07. That index exists because the arrays were sized
+        ' with ReDim (Int07).
+        i_pv2 = i_pv2 + 1
         If i_pv2 < EncoderState.Int07 Then
             For i = i_pv2 To EncoderState.Int07
 
