@@ -93,13 +93,10 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub GoogleEarth_WritesTheTrackIntoAKmz()
-        Dim source = Path.Combine(_folder, "source") & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(source)
-        ' The KML's template files, named as the resource names give them back.
-        File.WriteAllText(source & App.LocRM.GetString("tcKmld"), "d")
-        File.WriteAllText(source & App.LocRM.GetString("tcKmlImg"), "i")
+        ' The KML's template files, shipped beside the program where the main window's start points
+        ' AppSettings3.Comment: the program's folder joined to a hidden string (49664).
         Dim kmz = Path.Combine(_folder, "track.kmz")
-        App.AppSettings3.Comment = source
+        App.AppSettings3.Comment = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, StringTable.DecodeString(49664))
         App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
         App.AppSettings2.OverrideText = kmz
         App.AppSettings3.IsReady = True
