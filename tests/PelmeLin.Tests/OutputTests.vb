@@ -1,0 +1,147 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The issue-16 outputs, each from its menu or button: the print of the active scan, the layer
+''' report and the coordinate export.
+''' </summary>
+Public Class OutputTests
+    Inherits FolderTest
+
+    Public Sub New()
+        App.Globals.Short48 = 0
+        App.Globals.Int10 = 0
+        App.TextSettings.ShowGrid = False
+    End Sub
+
+    Private Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    <Fact>
+    Public Sub PrintShowsThePrintDialogWithTheCaptureOfTheActiveScan()
+        ' A B-scan of one colour: every sample is -1000 at the amplitude scale 1000, palette index
+        ' 0, which this palette (24-byte header, then R, G, B and a spare byte) makes pure blue.
+        WorkingFile(32, Enumerable.Range(0, 40).Select(Function(t) Enumerable.Repeat(-1000.0F, 32).ToArray()).ToArray())
+        App.Globals.Factor06 = 1000
+        Dim palette = Path.Combine(_folder, "blue.pal")
+        Using w As New BinaryWriter(File.Create(palette))
+            w.Write(New Byte(23) {})
+            For i = 0 To 255
+                w.Write(New Byte() {CByte(i), 0, CByte(255 - i), 0})
+            Next
+        End Using
+        App.Globals.Text86 = Nothing
+        App.RuntimeOptions.Locked = True
+        Dim capture As Bitmap = Nothing
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan As New PelmeLin.MainForm()
+            ' Behind the windows' Load (the installed folder; New CultureInfo(hidden string)),
+            ' PrintB's among them: the dialog, once shown, takes the capture and closes.
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            WithoutLoad(My.Forms.PrintB, "PrintB_Load")
+            Dim shown As EventHandler = Sub()
+                                            If App.Globals.Text86 IsNot Nothing Then capture = New Bitmap(App.Globals.Text86)
+                                            My.Forms.PrintB.Close()
+                                        End Sub
+            AddHandler My.Forms.PrintB.Shown, shown
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            scan.SaveGlobalToMe()
+            scan.lblPalette.Text = palette
+            scan.lblStart.Text = "0"
+            scan.lblEnd.Text = "32"
+            scan.lblScansBscan.Text = "40"
+            scan.RedrawPalBMP()
+            scan.CreatBscan_Array()
+            scan.picWattefall.Dock = DockStyle.Fill
+            Application.DoEvents()
+
+            main.PrintToolStripMenuItem.PerformClick()
+            RemoveHandler My.Forms.PrintB.Shown, shown
+
+            Assert.True(App.Globals.Flag39)
+            Assert.NotNull(capture)
+            Assert.Equal(scan.SplitContainer1.Panel1.Size, capture.Size)
+            Dim blue = Color.FromArgb(255, 0, 0, 255)
+            Assert.Contains(blue, Enumerable.Range(0, capture.Width * capture.Height).Select(Function(i) capture.GetPixel(i Mod capture.Width, i \ capture.Width)))
+            scan.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayerReportListsTheChosenLayerOverTheTraceRange()
+        ' Three picked layers over 20 traces (unused layers are marked -100 at trace 0), as the
+        ' layer tools leave them; the report shows the trace number, time and depth columns.
+        WorkingFile(64, Enumerable.Range(0, 20).Select(Function(t) New Single(63) {}).ToArray())
+        App.Globals.Factor05 = 100
+        App.Globals.Factor09 = 1
+        App.Globals.Int30 = 0
+        App.Globals.Short82 = 0 : App.Globals.Short83 = 0 : App.Globals.Short86 = 0 : App.Globals.Short88 = 0
+        App.Globals.Short89 = 0 : App.Globals.Short90 = 0 : App.Globals.Short91 = 0 : App.Globals.Short93 = 0
+        App.Globals.Short84 = 1 : App.Globals.Short85 = 1 : App.Globals.Short92 = 1
+        HyperbolaState.Wavelength = 0.3F
+        ReDim RuntimeOptions.Matrix(99, 20)
+        ReDim RuntimeOptions.Grid(99, 20)
+        ReDim RuntimeOptions.Levels(99)
+        ReDim RuntimeOptions.Names(99)
+        For k = 0 To 99
+            RuntimeOptions.Matrix(k, 0) = -100
+            RuntimeOptions.Names(k) = "L" & (k + 1)
+            RuntimeOptions.Levels(k) = 0.1F
+        Next
+        For k = 0 To 2
+            For i = 0 To 20
+                RuntimeOptions.Matrix(k, i) = 10 * (k + 1) + i
+            Next
+        Next
+        RuntimeOptions.Offset = 3
+        Dim scan As New PelmeLin.MainForm()
+        scan.lblAmScans.Text = "20"
+        App.Globals.Form03 = scan
+        Dim target = Path.Combine(_folder, "reports")
+        Directory.CreateDirectory(target)
+        Using report As New PelmeLin.CustomReport()
+            report.Show()
+            report.Button1.PerformClick()
+            report.TargetDirectory.Text = target
+            report.txtReportName.Text = "layers"
+            report.GetType().GetMethod("GenerateReportClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(report, {report.btnCreateR1, EventArgs.Empty})
+        End Using
+        scan.Dispose()
+        ' The file is the folder, separator and name joined with hidden strings (11907, 15173).
+        Dim lines = File.ReadAllLines(target & StringTable.DecodeString(11907) & "layers" & StringTable.DecodeString(15173))
+        Assert.Equal("L1", lines(0))
+        ' A row per trace of the range 1 to 19, after the title, level and column lines.
+        Assert.Equal(Enumerable.Range(1, 19).Select(Function(i) CStr(i)).ToArray(), lines.Skip(3).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Trim().Split(" "c)(0)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CoordinateCsvCarriesTheGridCoordinatesOfEachPoint()
+        ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
+        ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,
+        ' truncated (Channel 0).
+        App.Globals.Int07 = 2
+        AppSettings3.GridXValues = {0, 1}
+        AppSettings3.GridYValues = {0, 3}
+        AppSettings3.TimeValues = {0, 5}
+        SignalBuffers.SegmentStarts = {0, 1}
+        AppSettings3.FilterMode = 0
+        AppSettings3.DataIndexValue = 4326
+        AppSettings3.SampleCount = 32631
+        AppSettings3.Channel = 0
+        Dim csv = Path.Combine(_folder, "track.csv")
+        Using f As New GPSPos()
+            f.IncludeGridCheckBox.Checked = True
+            GetType(GPSPos).GetField("_outputPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, csv)
+            f.CreateReport_csv()
+        End Using
+        Assert.Equal("1,1,3,5,110530,500000,", File.ReadAllLines(csv)(1))
+    End Sub
+
+End Class
