@@ -28,7 +28,7 @@ Partial Public Class MainForm
         ' never runs.
         If _frameWidth = 0 Then _sliderLimit = 1
         If CDbl(lblZoom.Text) = 0 Then _paletteStep = App.Globals.Long16 / 10
-        If lblScan_Show.Text <> CStr("Ручной") Then _paletteStep = CDbl(Val(lblScan_Show.Text)) / 10
+        If lblScan_Show.Text <> App.StringTable.DecodeString(12172) Then _paletteStep = CDbl(Val(lblScan_Show.Text)) / 10
         G_Ruler.Width = picWattefall.Width + 30
         G_Ruler.Left = picWattefall.Left - 15
         _palWidth = (picWattefall.Width)
