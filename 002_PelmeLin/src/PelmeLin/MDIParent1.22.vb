@@ -209,7 +209,7 @@ Partial Public Class MDIParent1
         FileOpen(fd11, _outputFilePath, OpenMode.Binary)
 
         b = EncoderState.Long08 + 20
-        ReDim t(b)
+        ReDim t(b - 1)
 
         ' One flag per trace, counted from 0 as the slots the marker loop writes.
         ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)

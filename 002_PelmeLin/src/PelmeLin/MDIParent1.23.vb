@@ -198,7 +198,7 @@ Partial Class MDIParent1
         ' Output trace z (1-based) starts at 1500 + (z - 1) * uBound * 2. For example, Long08 = 512
         ' gives uBound 532, a slot of 1064 bytes, trace 1 at byte 1500 and trace 2 at byte 2564.
         uBound = CInt(EncoderState.Long08 + 20)
-        ReDim idata(uBound)
+        ReDim idata(uBound - 1)
 
         ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
 
