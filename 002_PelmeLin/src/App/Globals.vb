@@ -46,7 +46,15 @@ Module Globals
     Public Factors01 As Single()
     Public FileLength As Int64
     Public Long07 As Int64
-    Public SampleCount As Int64
+    ''' <summary>The open file's samples per trace, the same value as Long08.</summary>
+    Public Property SampleCount As Int64
+        Get
+            Return Long08
+        End Get
+        Set(value As Int64)
+            Long08 = value
+        End Set
+    End Property
     Public Precision01 As Double
     ''' <summary>
     ''' Int16 tops out at 32,767, so CShort on a larger value read from a file throws
