@@ -42,7 +42,7 @@ Partial Public Class MDIParent1
 
         ' If the selected text matches none of the first three items, the previously stored mode
         ' is kept.
-        RuntimeOptions.CurrentLayerMode = RuntimeOptions.PreviousLayerMode
+        RuntimeOptions.Width = RuntimeOptions.PreviousLayerMode
         Dim b = txtM.Focus
     End Sub
 
@@ -181,7 +181,7 @@ Partial Public Class MDIParent1
 
             MyLayerI = FreeFile()
 
-            ProgressBar2.Maximum = EncoderState.RecordCount
+            ProgressBar2.Maximum = EncoderState.Int07
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
@@ -207,25 +207,25 @@ Partial Public Class MDIParent1
             Dim L As Long
 
             For L = 0 To RuntimeOptions.Offset - 1
-                ' Column 0 of LayerValues decides which layers are included. The export loop
+                ' Column 0 of Matrix decides which layers are included. The export loop
                 ' applies the same test, so header and rows list the same layers.
-                If Not RuntimeOptions.LayerValues(L, 0) = -100 Then
+                If Not RuntimeOptions.Matrix(L, 0) = -100 Then
                     ' MySaveData is still empty here, so the header carries no unit text.
-                    FileData = FileData & StringTable.GetString2(6080) & RuntimeOptions.LayerNames(L) & StringTable.GetString2(56958) & MySaveData
+                    FileData = FileData & StringTable.GetString2(6080) & RuntimeOptions.Names(L) & StringTable.GetString2(56958) & MySaveData
                 End If
             Next
 
 
             Print(FreeFileH, FileData & StringTable.GetString2(6616))
 
-            ProgressBar2.Maximum = EncoderState.RecordCount
+            ProgressBar2.Maximum = EncoderState.Int07
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
             Dim I_Am As Long
 
-            ' Trace 0 is never written. Rows start at trace 1 and end at RecordCount - 1.
-            For I_Am = 1 To EncoderState.RecordCount - 1
+            ' Trace 0 is never written. Rows start at trace 1 and end at Int07 - 1.
+            For I_Am = 1 To EncoderState.Int07 - 1
                 Application.DoEvents()
                 ProgressBar2.Value = I_Am
 
@@ -234,11 +234,11 @@ Partial Public Class MDIParent1
                 Dim I_RL As Long
 
                 For I_RL = 0 To RuntimeOptions.Offset - 1
-                    If Not RuntimeOptions.LayerValues(I_RL, 0) = -100 Then
+                    If Not RuntimeOptions.Matrix(I_RL, 0) = -100 Then
                         ' With Wavelength*0.000000001 / velocity = 0.5, L_Depth is 0.25 and
                         ' VariantIndex is 0.3 / (2 * 0.5) = 0.3. A zero velocity gives an infinite
                         ' L_Depth and a VariantIndex of 0.
-                        L_Depth = System.Math.Pow(HyperbolaState.Wavelength * 0.000000001 / RuntimeOptions.LayerVelocities(I_RL), 2)
+                        L_Depth = System.Math.Pow(HyperbolaState.Wavelength * 0.000000001 / RuntimeOptions.Levels(I_RL), 2)
 
                         VariantIndex = 0.3 / (2 * L_Depth ^ 0.5)
 
@@ -266,7 +266,7 @@ Partial Public Class MDIParent1
 
                         ' Reverses the scaling used for Threshold. For example, 102.4 * 50 / 512
                         ' gives 10.
-                        mydi = RuntimeOptions.LayerValues(I_RL, I_Am) * EncoderState.Factor05 / EncoderState.SampleCount
+                        mydi = RuntimeOptions.Matrix(I_RL, I_Am) * EncoderState.Factor05 / EncoderState.SampleCount
 
                         V = Format(mydi, StringTable.GetString2(57049))
 
@@ -281,7 +281,7 @@ Partial Public Class MDIParent1
 
                         Res_Gamma = Format(myLayer, StringTable.GetString2(57049))
 
-                        B4 = RuntimeOptions.LayerCounts(I_RL, I_Am)
+                        B4 = RuntimeOptions.Grid(I_RL, I_Am)
 
                         If B4.Contains(StringTable.GetString2(6080)) = True Then
                             tmp_as = B4.Replace(StringTable.GetString2(6080), StringTable.GetString2(4852))
@@ -295,7 +295,7 @@ Partial Public Class MDIParent1
                             B2 = tmp_as
                         End If
 
-                        B1 = RuntimeOptions.LayerVelocities(I_RL)
+                        B1 = RuntimeOptions.Levels(I_RL)
 
                         If B1.Contains(StringTable.GetString2(6080)) = True Then
                             tmp_as = B1.Replace(StringTable.GetString2(6080), StringTable.GetString2(4852))
