@@ -56,10 +56,12 @@ Partial Public Class MDIParent1
         If App.SignalBuffers.UseDecibels = False Then
             btnPointInfo.Checked = True
             App.SignalBuffers.UseDecibels = True
+            My.Forms.dlgPointInfo.Show(Me)
         Else
             If App.SignalBuffers.UseDecibels = True Then
                 btnPointInfo.Checked = False
                 App.SignalBuffers.UseDecibels = False
+                My.Forms.dlgPointInfo.Close()
             End If
         End If
     End Sub

@@ -652,6 +652,22 @@ next_shape:
                 _ascanDirty = SignalBuffers.ElapsedSamples
                 picAscan.Refresh()
             End If
+            ' In point-info mode its window shows these values; the sample is picked as a layer
+            ' pick does, and the amplitude and position are read from the trace as the A-scan does.
+            If SignalBuffers.UseDecibels Then
+                Dim infoSample As Long = CLng(e.Y * (MaxIndex - MinIndex) / picWattefall.Height) + MinIndex
+                Dim infoBase As Long = (SignalBuffers.ElapsedSamples - DepOff) * (_sampleCount + 4)
+                With My.Forms.dlgPointInfo
+                    .lblTrace.Text = CStr(SignalBuffers.ElapsedSamples)
+                    .lblSamp.Text = CStr(infoSample)
+                    .lblTime.Text = CStr(EncoderState.Factor16)
+                    .lblDepth.Text = EncoderState.Text60
+                    .lblDist.Text = EncoderState.Text40
+                    .lblAmpl.Text = CStr(_channelValues(infoBase + infoSample))
+                    .lblLat.Text = CStr(_channelValues(infoBase + _sampleCount))
+                    .lblLon.Text = CStr(_channelValues(infoBase + _sampleCount + 1))
+                End With
+            End If
             My.Forms.MDIParent1.UpdateStatusBar()
         End If
         ' This runs on every move and overwrites the 1 set above. Non-numeric label text leaves
