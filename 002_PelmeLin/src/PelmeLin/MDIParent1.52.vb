@@ -80,10 +80,7 @@ Partial Public Class MDIParent1
 
             For scount = My.Application.OpenForms.Count - 1 To 0 Step -1
                 If My.Application.OpenForms.Item(scount).IsMdiChild Then
-                    ' Focus makes this child the active one, so ActiveMdiChild returns the form
-                    ' being visited.
-                    My.Application.OpenForms.Item(scount).Focus()
-                    EncoderState.Form03 = ActiveMdiChild
+                    EncoderState.Form03 = My.Application.OpenForms.Item(scount)
 
                     If TypeOf EncoderState.Form03 Is MainForm Then
                         tform = EncoderState.Form03
@@ -121,9 +118,19 @@ Partial Public Class MDIParent1
 
             AppSettings.LayerTotal = tt
 
-            ' If children are open but none qualify, nothing is shown and LayerTotal is 0.
+            ' If children are open but none qualify, nothing is shown and LayerTotal is 0. On OK the
+            ' chosen windows (found by their list index through Indexes) are stacked in the order
+            ' chosen, each the full width and an equal share of the height.
             If tt > 0 Then
-                My.Forms.ExportDialog.ShowDialog(Me)
+                If My.Forms.ExportDialog.ShowDialog(Me) = DialogResult.OK Then
+                    Dim area As Size = Controls.OfType(Of MdiClient)().First().ClientSize
+                    Dim chosen As ListBox.ObjectCollection = My.Forms.ExportDialog.lstRes.Items
+                    For d = 0 To chosen.Count - 1
+                        tform = My.Application.OpenForms.Item(Array.IndexOf(AppSettings.Indexes, My.Forms.ExportDialog.lstSource.Items.IndexOf(chosen(d))))
+                        tform.WindowState = FormWindowState.Normal
+                        tform.SetBounds(0, d * area.Height \ chosen.Count, area.Width, area.Height \ chosen.Count)
+                    Next
+                End If
             End If
         End If
     End Sub
