@@ -1,0 +1,94 @@
+Imports System.IO
+
+''' <summary>
+''' The data view's layers and time crop, through MDIParent1's and MainForm's own code on a working
+''' file the test writes (per trace Long08 Singles plus latitude, longitude, elevation and a spare).
+''' </summary>
+Public Class LayerTests
+    Inherits FolderTest
+
+    Private Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    <Fact>
+    Public Sub ALayerDrawnWithTheMouseInTheChosenModeKeepsItsPickPerTrace()
+        ' 3 traces of 4 samples; trace 1 holds 7 at sample 2.
+        Dim file = WorkingFile(4, {New Single() {0, 0, 0, 0}, New Single() {0, 0, 7, 0}, New Single() {0, 0, 0, 0}})
+        App.RuntimeOptions.Dirty = False
+        App.RuntimeOptions.Priority = 0
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan As New PelmeLin.MainForm()
+            ' Both windows' Load stop at hidden strings; the mode list's three items are the ids
+            ' the main window's start lists.
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            main.cmbLayerMode.Items.AddRange({"47391", "47406", "47421"})
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "4"
+            scan.lblAmScans.Text = "3"
+            scan.lblStart.Text = "0"
+            scan.lblEnd.Text = "4"
+            scan.lblScansBscan.Text = "3"
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            Application.DoEvents()
+            scan.CreatBscan_Array()
+            scan.ResizeMe()
+
+            main.tsLayers.PerformClick()
+            main.cmbLayerMode.SelectedIndex = 1
+            main.btnAddLayer.PerformClick()
+            ' A drag over trace 1, half way down the view: sample 2.
+            Dim view = scan.picWattefall
+            Dim x = CInt(view.Width * 2.5 / 3)
+            GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, {New MouseEventArgs(MouseButtons.Left, 0, x, view.Height \ 2, 0)})
+
+            Assert.Equal(2.0, App.RuntimeOptions.Matrix(App.RuntimeOptions.Height, 1))
+            Assert.Equal(7L, App.RuntimeOptions.Grid(App.RuntimeOptions.Height, 1))
+            scan.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TimeCropKeepsTheSamplesAboveTheEnteredTime()
+        ' 2 traces of 8 samples over 40 ns: a crop at 20 ns keeps samples 0 to 3 and the trailer.
+        ' No resampling has run since the start (it sets SampleCount).
+        App.Globals.SampleCount = 0
+        Dim file = WorkingFile(8, {New Single() {1, 2, 3, 4, 5, 6, 7, 8, 50, 60, 70}, New Single() {9, 10, 11, 12, 13, 14, 15, 16, 51, 61, 71}})
+        App.Globals.Factor05 = 40
+        Using scan As New PelmeLin.MainForm()
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "8"
+            ' What an open puts in the labels that the view's refresh after the crop reads.
+            For Each label In {scan.lblTsize, scan.lblTempSize}
+                label.Text = CStr(New FileInfo(file).Length)
+            Next
+            scan.lblBits.Text = "32"
+            scan.lblmin_y.Text = "0"
+            scan.lblRange.Text = "40"
+            scan.lblAmScans.Text = "2"
+            scan.PFrLabel.Text = "1"
+            scan.lblDconst.Text = "9"
+            scan.GstLabel.Text = "0"
+            scan.lblMaxAltitValue.Text = "0"
+            scan.lblStart_samp.Text = "0"
+            scan.lblEnd_Samp.Text = "8"
+            scan.lblRange_start.Text = "0"
+            scan.lblRange_end.Text = "40"
+            App.Globals.Form03 = scan
+            Using crop As New PelmeLin.dlgGorCrop()
+                crop.Show()
+                crop.txtTEnd.Text = "20"
+                crop.OK_Button.PerformClick()
+            End Using
+            Assert.Equal(4L, App.Globals.Long08)
+            Assert.Equal(New Single() {1, 2, 3, 4, 50, 60, 70, 0}, ReadTraces(scan.lblTempF.Text, 4)(0))
+        End Using
+    End Sub
+
+End Class
