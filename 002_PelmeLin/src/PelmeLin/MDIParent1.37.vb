@@ -16,13 +16,13 @@ Partial Public Class MDIParent1
 
         Dim Op As String = ""
 
-        If _currentAction = App.StatusMessages.SelectedFilesFolder Then Call OpenSelectedFiles()
+        If _currentAction = App.StatusMessages.ScriptFolder Then Call OpenSelectedFiles()
         If _currentAction = App.StatusMessages.SubFolder Then Call ImportMultiFilterFile()
         If _currentAction = App.StatusMessages.DataFolder Then Call ImportArchiveFile()
-        If _currentAction = App.StatusMessages.ImageFolder Then Call ImportImageFile()
-        If _currentAction = App.StatusMessages.OtherFolder Then Call ImportSpreadsheetFile()
-        If _currentAction = App.StatusMessages.DocumentCheckFolder Then Call ImportDocumentFileWithCheck()
-        If _currentAction = App.StatusMessages.DocumentFolder Then Call ImportDocumentFile()
+        If _currentAction = App.StatusMessages.TextFolder Then Call ImportImageFile()
+        If _currentAction = App.StatusMessages.ResultFolder Then Call ImportSpreadsheetFile()
+        If _currentAction = App.StatusMessages.MediaFolder Then Call ImportDocumentFileWithCheck()
+        If _currentAction = App.StatusMessages.SheetFolder Then Call ImportDocumentFile()
         txtM.Focus()
     End Sub
 
@@ -57,7 +57,7 @@ Partial Public Class MDIParent1
             ' anything.
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ResultFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -73,7 +73,7 @@ Partial Public Class MDIParent1
             ' The path is plain concatenation, DisplayAuthor\folder\name. With base "C:\App",
             ' folder "Other" and name "a.data" it gives "C:\App\Other\a.data". The folder must
             ' already exist for FileCopy to succeed.
-            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.OtherFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ResultFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -188,7 +188,7 @@ err:
             Me.Cursor = Cursors.WaitCursor
             ' The destination is the document folder under DisplayAuthor, built the same way as in
             ' the other importers.
-            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.SheetFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -222,7 +222,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.MediaFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -234,9 +234,9 @@ err:
 
 
             Me.Cursor = Cursors.WaitCursor
-            ' The DocumentCheckFolder copy is followed by LaunchProjectFile() instead of a
+            ' The media folder copy is followed by LaunchProjectFile() instead of a
             ' document viewer.
-            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.DocumentCheckFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.MediaFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default
@@ -331,7 +331,7 @@ err:
 
             If _confirmOverwrite = True Then
                 If MsgBox(App.StatusMessages.PreviousMessage & " file exists, do you want to overwrite file?" & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, "Confirm") = MsgBoxResult.Ok Then
-                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName)
+                    Kill(App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.TextFolder + "\" + _selectedFileName)
                 Else
                     Me.Cursor = Cursors.Default
                     MenuStrip.Enabled = True
@@ -341,7 +341,7 @@ err:
                 End If
             End If
             Me.Cursor = Cursors.WaitCursor
-            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.ImageFolder + "\" + _selectedFileName
+            Dim Path1 As String = App.TextSettings.DisplayAuthor + "\" + App.StatusMessages.TextFolder + "\" + _selectedFileName
 
             FileCopy(Path, Path1)
             Me.Cursor = Cursors.Default

@@ -201,7 +201,7 @@ Partial Public Class MDIParent1
                     If MsgBox(MsgText, MsgBoxStyle.OkCancel, StringTable.DecodeString(4922)) = MsgBoxResult.Ok Then
                         ' This path must be built the same way as newFileName below, or the file
                         ' deleted here is not the one the copy replaces.
-                        Dim str_Path As String = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.ProjectFolder & StringTable.DecodeString(11907) & _selectedFileName
+                        Dim str_Path As String = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.ScriptFolder & StringTable.DecodeString(11907) & _selectedFileName
                         Kill(str_Path)
                     Else
                         Me.Cursor = Cursors.Default
@@ -401,7 +401,7 @@ Partial Public Class MDIParent1
                     ' the window is shown.
                     Me.Cursor = Cursors.WaitCursor
                     Dim newFileName As String
-                    newFileName = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.ProjectFolder & StringTable.DecodeString(11907) & _selectedFileName
+                    newFileName = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.ScriptFolder & StringTable.DecodeString(11907) & _selectedFileName
                     ' From here Text23 points at the project copy rather than the source file, so
                     ' the window title and anything reading Text23 later refer to the copy.
                     EncoderState.Text23 = newFileName

@@ -56,7 +56,7 @@ Partial Public Class MDIParent1
         Dim strFilePath As String
         ' The path is three settings joined by the same decoded separator.
         strFilePath = TextSettings.DisplayAuthor & _
-                      StringTable.DecodeString(11907) & StatusMessages.DataFolder & _
+                      StringTable.DecodeString(11907) & StatusMessages.ScriptFolder & _
                       StringTable.DecodeString(11907) & TextSettings.DisplayUnits
         Dim extName As String '扩展名
         extName = System.IO.Path.GetExtension(strFilePath)

@@ -32,15 +32,15 @@ Partial Public Class MDIParent1
     ''' field the matching opener reads, so each copy must come before its call.
     ''' </summary>
     Private Sub DispatchMenuCommand(sender As Object, e As EventArgs) Handles treeFiles.DoubleClick
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.FilesNodeKey Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.ScriptFolder Then
             App.TextSettings.DisplayUnits = App.TextSettings.DisplayLabelY
             OpenFileAndRefreshMenu()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.PresentationFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.OutputFolder Then
             App.TextSettings.DefaultSuffix = App.TextSettings.DisplayLabelY
             OpenPresentationDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.DocumentFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.TextFolder Then
             App.TextSettings.ExportFolder = App.TextSettings.DisplayLabelY
             OpenOfficeDocument()
         End If
@@ -48,19 +48,19 @@ Partial Public Class MDIParent1
             App.TextSettings.DisplayFontName = App.TextSettings.DisplayLabelY
             ShowImageChildWindow()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.SpreadsheetFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.DataFolder Then
             App.TextSettings.ExportFileName = App.TextSettings.DisplayLabelY
             OpenSpreadsheetDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.PdfFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.ResultFolder Then
             App.TextSettings.DisplayFormat = App.TextSettings.DisplayLabelY
             OpenPdfDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.ProjectFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.MediaFolder Then
             App.Globals.Text63 = App.TextSettings.DisplayLabelY
             LaunchProjectFile()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.ExternalFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.SheetFolder Then
             App.Globals.Text64 = App.TextSettings.DisplayLabelY
             ' The program is looked for under Program Files first. If it is not there, the same
             ' relative path is tried under a folder read from an environment variable.
@@ -104,7 +104,7 @@ Partial Public Class MDIParent1
 
         If LCase(fexte) = App.StringTable.DecodeString(55153) Then
             ' The full path is the root, then the category folder key, then the file name.
-            Dim Arguments As String = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PdfFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DisplayFormat
+            Dim Arguments As String = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.ResultFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DisplayFormat
             ShowPdfChildWindow(Arguments)
         End If
     End Sub
@@ -128,7 +128,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.SpreadsheetFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFileName
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.DataFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFileName
 
         fexte = Path.GetExtension(App.TextSettings.ExportFileName)
 
@@ -146,7 +146,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.DocumentFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFolder
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.TextFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFolder
 
         fexte = Path.GetExtension(App.TextSettings.ExportFolder)
 
@@ -185,7 +185,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PresentationFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DefaultSuffix
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.OutputFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DefaultSuffix
 
         fexte = Path.GetExtension(App.TextSettings.DefaultSuffix)
 
