@@ -17,12 +17,13 @@ Partial Public Class MDIParent1
 
     ''' <summary>
     ''' A clicked node gives its folder (the node itself, or a file node's parent) to Add Data File
-    ''' (_currentAction), and the folder and file name to the tree's open and delete (DisplayLabelX/Y).
+    ''' (_currentAction); a file node gives its folder and name to the tree's open and delete
+    ''' (DisplayLabelX/Y), a folder node no folder, so that they have no file to act on.
     ''' </summary>
     Private Sub ChooseTreeNode(sender As Object, e As TreeNodeMouseClickEventArgs) Handles treeFiles.NodeMouseClick
         Dim folder As TreeNode = If(e.Node.Parent, e.Node)
         _currentAction = folder.Text
-        App.TextSettings.DisplayLabelX = folder.Text
+        App.TextSettings.DisplayLabelX = If(e.Node.Parent Is Nothing, "", folder.Text)
         App.TextSettings.DisplayLabelY = e.Node.Text
     End Sub
 
