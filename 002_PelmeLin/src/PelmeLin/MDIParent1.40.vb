@@ -17,12 +17,13 @@ Partial Public Class MDIParent1
 
     ''' <summary>
     ''' A clicked node gives its folder (the node itself, or a file node's parent) to Add Data File
-    ''' (_currentAction), and the folder and file name to the tree's open and delete (DisplayLabelX/Y).
+    ''' (_currentAction); a file node gives its folder and name to the tree's open and delete
+    ''' (DisplayLabelX/Y), a folder node no folder, so that they have no file to act on.
     ''' </summary>
     Private Sub ChooseTreeNode(sender As Object, e As TreeNodeMouseClickEventArgs) Handles treeFiles.NodeMouseClick
         Dim folder As TreeNode = If(e.Node.Parent, e.Node)
         _currentAction = folder.Text
-        App.TextSettings.DisplayLabelX = folder.Text
+        App.TextSettings.DisplayLabelX = If(e.Node.Parent Is Nothing, "", folder.Text)
         App.TextSettings.DisplayLabelY = e.Node.Text
     End Sub
 
@@ -32,15 +33,15 @@ Partial Public Class MDIParent1
     ''' field the matching opener reads, so each copy must come before its call.
     ''' </summary>
     Private Sub DispatchMenuCommand(sender As Object, e As EventArgs) Handles treeFiles.DoubleClick
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.FilesNodeKey Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.ScriptFolder Then
             App.TextSettings.DisplayUnits = App.TextSettings.DisplayLabelY
             OpenFileAndRefreshMenu()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.PresentationFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.OutputFolder Then
             App.TextSettings.DefaultSuffix = App.TextSettings.DisplayLabelY
             OpenPresentationDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.DocumentFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.TextFolder Then
             App.TextSettings.ExportFolder = App.TextSettings.DisplayLabelY
             OpenOfficeDocument()
         End If
@@ -48,19 +49,19 @@ Partial Public Class MDIParent1
             App.TextSettings.DisplayFontName = App.TextSettings.DisplayLabelY
             ShowImageChildWindow()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.SpreadsheetFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.DataFolder Then
             App.TextSettings.ExportFileName = App.TextSettings.DisplayLabelY
             OpenSpreadsheetDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.PdfFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.ResultFolder Then
             App.TextSettings.DisplayFormat = App.TextSettings.DisplayLabelY
             OpenPdfDocument()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.ProjectFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.MediaFolder Then
             App.Globals.Text63 = App.TextSettings.DisplayLabelY
             LaunchProjectFile()
         End If
-        If App.TextSettings.DisplayLabelX = App.StatusMessages.ExternalFolder Then
+        If App.TextSettings.DisplayLabelX = App.StatusMessages.SheetFolder Then
             App.Globals.Text64 = App.TextSettings.DisplayLabelY
             ' The program is looked for under Program Files first. If it is not there, the same
             ' relative path is tried under a folder read from an environment variable.
@@ -104,7 +105,7 @@ Partial Public Class MDIParent1
 
         If LCase(fexte) = App.StringTable.DecodeString(55153) Then
             ' The full path is the root, then the category folder key, then the file name.
-            Dim Arguments As String = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PdfFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DisplayFormat
+            Dim Arguments As String = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.ResultFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DisplayFormat
             ShowPdfChildWindow(Arguments)
         End If
     End Sub
@@ -128,7 +129,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.SpreadsheetFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFileName
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.DataFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFileName
 
         fexte = Path.GetExtension(App.TextSettings.ExportFileName)
 
@@ -146,7 +147,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.DocumentFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFolder
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.TextFolder & App.StringTable.DecodeString(11907) & App.TextSettings.ExportFolder
 
         fexte = Path.GetExtension(App.TextSettings.ExportFolder)
 
@@ -185,7 +186,7 @@ Partial Public Class MDIParent1
         Dim Arguments As String
         Dim fexte As String
 
-        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PresentationFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DefaultSuffix
+        Arguments = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.OutputFolder & App.StringTable.DecodeString(11907) & App.TextSettings.DefaultSuffix
 
         fexte = Path.GetExtension(App.TextSettings.DefaultSuffix)
 
