@@ -151,7 +151,7 @@ mHS:
 		End If
 		If eventArgs.Button <> System.Windows.Forms.MouseButtons.Left Then Exit Sub
 
-		If lblDistCalc.Text = 1 Then
+		If lblDistCalc.Text = "1" Then
 			' Start of the measured line, in pixels for the paint and in metres for MouseUp.
 			_smoothingFactor = eventArgs.X
 			_decayRate = eventArgs.Y

@@ -86,7 +86,7 @@ Partial Public Class MainForm
         End If
 
         Dim depthValue As Single
-        If lblDistCalc.Text = 1 Then
+        If lblDistCalc.Text = "1" Then
             If e.Button = Windows.Forms.MouseButtons.Left Then
                 ' The cursor's trace count plus the scrolled-off count, divided by _frameWidth.
                 ' For example, x = 300 with Long16 = 2000, PixelScale = 600, FromCountN = 400 and

@@ -79,7 +79,7 @@ Partial Public Class MainForm
             My.Forms.dlgFFT.ShowDialog()
         Else
             Dim d As Long
-            If lblDistCalc.Text = 1 Then
+            If lblDistCalc.Text = "1" Then
                 Dim d_x, d_y, d_xy As Single
                 Dim strLog As String = Nothing
 

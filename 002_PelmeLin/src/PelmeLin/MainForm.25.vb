@@ -79,7 +79,7 @@ Namespace PelmeLin
                 g.DrawLine(Pens.Red, 0, _dragOffsetY, picWattefall.Width, _dragOffsetY)
             End If
 
-            If lblDistCalc.Text = 1 Then
+            If lblDistCalc.Text = "1" Then
                 Dim startR As Short
                 If _decayRate <> 0 And _releaseRate <> 0 Then
 
