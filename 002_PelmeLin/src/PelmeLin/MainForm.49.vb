@@ -110,7 +110,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Fills Globals.Grid from the object file, one row per non-blank line and one cell per
     ''' comma-separated field. On Error Resume Next means that lines or fields beyond the grid
-    ''' bounds, or a missing file, are dropped silently instead of raising.
+    ''' bounds are dropped silently instead of raising; the file must exist (MainForm's Load makes it).
     ''' </summary>
     Public Sub ReadOjectsFromFile()
         On Error Resume Next

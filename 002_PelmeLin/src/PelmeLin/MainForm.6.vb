@@ -14,9 +14,14 @@ Partial Public Class MainForm
         _dragOffsetY = -1
         If Not AppState.IsLoaded Then
             lblOpenGof.Text = StringTable.DecodeString(12172)
+            Globals.ReadStatus = 0
         Else
             lblOpenGof.Text = StringTable.DecodeString(9950)
         End If
+        ' The opened file's objects file: the loader of a file with objects has written it; for
+        ' a file without any it starts empty.
+        Globals.FileName = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & StringTable.DecodeString(22125)
+        If Globals.ReadStatus = 0 Then IO.File.Create(Globals.FileName).Dispose()
         Dim chg As New System.Globalization.CultureInfo(StringTable.DecodeString(7128))
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = chg
         EncoderState.Flag45 = True
