@@ -29,7 +29,8 @@ Friend Module HyperbolaState
     Public dt_Range As Single
     Public Scale As Single
     Public dScale As Single
-    Public Wavelength As Single
+    ' The speed of light in m/s; times 1e-9 it is 0.3 m/ns.
+    Public Wavelength As Single = 300000000.0F
     Public NextLineIndex As Int32
     Public mv As Single
     Public mtwt As Single

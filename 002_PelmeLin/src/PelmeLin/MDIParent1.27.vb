@@ -106,9 +106,9 @@ Partial Public Class MDIParent1
             en = currGPRForm.lblEnd.Text
 
             y = HyperbolaState.PValue
-            ' Scales PValue by the time window (MeterNs in ns, converted to seconds) per pixel of
+            ' Scales PValue by the time window (Factor05 in ns, converted to seconds) per pixel of
             ' waterfall height.
-            HyperbolaState.PixelY = y * (HyperbolaState.MeterNs * 1E-09) / currGPRForm.picWattefall.Height
+            HyperbolaState.PixelY = y * (EncoderState.Factor05 * 1E-09) / currGPRForm.picWattefall.Height
         End If
 
     End Sub

@@ -1,0 +1,104 @@
+Imports System.IO
+
+''' <summary>
+''' The data view's tools: the objects file of the opened scan, and migration from the main
+''' window's Processing menu.
+''' </summary>
+Public Class ViewToolsTests
+    Inherits FolderTest
+
+    Private Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    <Fact>
+    Public Sub AnObjectOnANewlyOpenedScanIsWrittenToItsObjectsFileAndReadBack()
+        ' An earlier scan's objects are still counted; the scan opened now (not the program's own
+        ' format) brings none.
+        App.AppState.IsLoaded = False
+        App.Globals.ReadStatus = 2
+        App.Globals.ColumnCount = 0
+        App.Globals.FileName = Nothing
+        App.Globals.HeaderLabels = Enumerable.Range(0, 18).Select(Function(i) "7" & i).ToArray()
+        Using f As New PelmeLin.MainForm()
+            ' MainForm's Load stops at New CultureInfo(hidden string) under Mono; the objects file
+            ' is named before it.
+            Dim load = GetType(PelmeLin.MainForm).GetMethod("InitializeView", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Assert.ThrowsAny(Of Exception)(Sub() load.Invoke(f, {f, EventArgs.Empty}))
+            ' A text object, stored as the view stores it when its text is entered (without the
+            ' live preview that places it on the view).
+            RemoveHandler f.txtStringD.TextChanged, CType([Delegate].CreateDelegate(GetType(EventHandler), f, "HandleStringTextChanged"), EventHandler)
+            f.txtStringD.Text = "label"
+            f.SaveLastText()
+        End Using
+        Dim objects = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & App.StringTable.DecodeString(22125)
+        Try
+            Assert.Equal(objects, App.Globals.FileName)
+            Assert.Equal(1, App.Globals.ReadStatus)
+            Assert.Equal(1, File.ReadAllLines(objects).Length)
+            Assert.StartsWith("70", App.Globals.Grid(0, 0))
+        Finally
+            File.Delete(objects)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Clicks OK on the migration dialog once it is shown (it is opened modally); closes it if
+    ''' OK was refused and left it open.
+    ''' </summary>
+    Private Shared Sub PressOk(pressed As Boolean())
+        For Each dialog In Application.OpenForms.OfType(Of PelmeLin.Migration)().Where(Function(d) d.Visible AndAlso d.OK_Button.Enabled).ToList()
+            Dim again = pressed(0)
+            dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                      If again Then dialog.Close() : Return
+                                                      ' Sample mode takes a start of 1 or more; the dialog offers 0.
+                                                      dialog.txtStart.Text = "1"
+                                                      dialog.OK_Button.PerformClick()
+                                                  End Sub))
+            pressed(0) = True
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MigrationFromTheProcessingMenuGivesAMigratedScanThatIsNotAllZero()
+        ' 30 traces of 64 samples over 50 ns, a flat reflector at sample 30 (the first samples,
+        ' which the migration copies as they are, stay 0).
+        Dim trace(63) As Single
+        trace(30) = 1000
+        Dim working = WorkingFile(64, Enumerable.Repeat(trace, 30).ToArray())
+        App.RunFlags.IsInteractive = False
+        App.RunFlags.IsCancelled = False
+        App.RunFlags.Macro_Params = False
+        App.Globals.Factor06 = 32768
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan As New PelmeLin.MainForm()
+            WithoutLoad(main, "HandleFormLoad")
+            WithoutLoad(scan, "InitializeView")
+            main.IsMdiContainer = True
+            scan.MdiParent = main
+            scan.lblTempF.Text = working
+            scan.lblSampl.Text = "64"
+            scan.lblAmScans.Text = "30"
+            scan.lblRange.Text = "50"
+            scan.lblScMet.Text = "20"
+            scan.lblDconst.Text = "9"
+            main.Show()
+            scan.Show()
+            scan.Activate()
+            Application.DoEvents()
+
+            Dim pressed = {False}
+            Using press As New Threading.Timer(Sub(s) PressOk(pressed), Nothing, 300, 300)
+                main.MigrationToolStripMenuItem.PerformClick()
+            End Using
+
+            Assert.NotEqual(working, App.Globals.Text12)
+            Dim migrated = ReadTraces(App.Globals.Text12, 64)
+            Assert.Equal(30, migrated.Length)
+            Assert.Contains(migrated, Function(t) t.Take(64).Any(Function(v) v <> 0))
+            scan.Close()
+        End Using
+    End Sub
+
+End Class
