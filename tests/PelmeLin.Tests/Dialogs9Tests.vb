@@ -52,7 +52,6 @@ Public Class Dialogs9Tests
         App.Globals.Factor05 = 100
         App.Globals.Factor08 = 9
         App.Globals.Factor09 = 1
-        HyperbolaState.Wavelength = 0.3F
         RunFlags.MigrationExpect = 0.1F
         RunFlags.MigrationAperture = 4
         RunFlags.MigrationGain = 0

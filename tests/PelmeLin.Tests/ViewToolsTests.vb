@@ -44,19 +44,21 @@ Public Class ViewToolsTests
     End Sub
 
     ''' <summary>
-    ''' Clicks OK on the migration dialog once it is shown (it is opened modally); closes it if
-    ''' OK was refused and left it open.
+    ''' Clicks OK on the migration dialog once it has been shown for a while (it is opened
+    ''' modally); closes it if OK was refused and the dialog is still open with OK enabled.
     ''' </summary>
-    Private Shared Sub PressOk(pressed As Boolean())
+    Private Shared Sub PressOk(ticks As Integer())
         For Each dialog In Application.OpenForms.OfType(Of PelmeLin.Migration)().Where(Function(d) d.Visible AndAlso d.OK_Button.Enabled).ToList()
-            Dim again = pressed(0)
-            dialog.BeginInvoke(New MethodInvoker(Sub()
-                                                      If again Then dialog.Close() : Return
-                                                      ' Sample mode takes a start of 1 or more; the dialog offers 0.
-                                                      dialog.txtStart.Text = "1"
-                                                      dialog.OK_Button.PerformClick()
-                                                  End Sub))
-            pressed(0) = True
+            ticks(0) += 1
+            If ticks(0) = 3 Then
+                dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                          ' Sample mode takes a start of 1 or more; the dialog offers 0.
+                                                          dialog.txtStart.Text = "1"
+                                                          dialog.OK_Button.PerformClick()
+                                                      End Sub))
+            ElseIf ticks(0) = 15 Then
+                dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
+            End If
         Next
     End Sub
 
@@ -88,8 +90,8 @@ Public Class ViewToolsTests
             scan.Activate()
             Application.DoEvents()
 
-            Dim pressed = {False}
-            Using press As New Threading.Timer(Sub(s) PressOk(pressed), Nothing, 300, 300)
+            Dim ticks = {0}
+            Using press As New Threading.Timer(Sub(s) PressOk(ticks), Nothing, 300, 300)
                 main.MigrationToolStripMenuItem.PerformClick()
             End Using
 
