@@ -27,7 +27,7 @@ Partial Public Class MDIParent1
             child.picBscan_Zoom.Height = child.picWattefall.Height
 
             child.picBscan_Zoom.Visible = True
-            child.lblZoom.Text = "Z"
+            child.lblZoom.Text = "null"
 
             child.picWattefall.Visible = False
 

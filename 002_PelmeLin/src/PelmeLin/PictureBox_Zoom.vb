@@ -101,7 +101,7 @@ Namespace PelmeLin
             If TypeOf EncoderState.Form03 Is MainForm Then
                 Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
                 If e.Button = MouseButtons.Left Then
-                    ' A drag can start only while lblZoom reads "null", which BackOriginal sets.
+                    ' A drag can start only while lblZoom reads "null", which opening the zoom view and BackOriginal set.
                     ' While zoomed, a left press starts nothing.
                     If mFm.lblZoom.Text = "null" Then
                         ' A press while a selection exists clears it rather than starting a new
@@ -280,7 +280,9 @@ Namespace PelmeLin
             If TypeOf EncoderState.Form03 Is MainForm Then
                 Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
                 mFm.lblZoom.Text = "All"
-                mFm.lblDoZoom.Text = "All"
+                ' The window is worked out from the dragged rows (the cut indices).
+                mFm.lblDoZoom.Text = "No"
+                mFm.RvLabel.Text = "RV"
                 mFm.HorizontalScroll.Visible = False
                 mFm.CalculateForZoom()
                 ' If Factor17 is below 1.0, the selection is dropped and a message is shown. No
