@@ -85,7 +85,6 @@ Public Class OutputTests
         App.Globals.Short82 = 0 : App.Globals.Short83 = 0 : App.Globals.Short86 = 0 : App.Globals.Short88 = 0
         App.Globals.Short89 = 0 : App.Globals.Short90 = 0 : App.Globals.Short91 = 0 : App.Globals.Short93 = 0
         App.Globals.Short84 = 1 : App.Globals.Short85 = 1 : App.Globals.Short92 = 1
-        HyperbolaState.Wavelength = 0.3F
         ReDim RuntimeOptions.Matrix(99, 20)
         ReDim RuntimeOptions.Grid(99, 20)
         ReDim RuntimeOptions.Levels(99)
