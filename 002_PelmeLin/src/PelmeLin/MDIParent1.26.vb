@@ -113,7 +113,7 @@ Partial Public Class MDIParent1
         RadiusList.Items(ActiveIndex) = r
 
 
-        ' T0List is not written here, so this reads the t0 stored by an earlier FillCoff_array.
+        ' T0List is not written here, so this reads the PixelY stored by an earlier FillCoff_array.
         T0_hep(ActiveIndex) = CSng(T0List.Items(ActiveIndex))
 
         Dim Temp As Single
@@ -123,9 +123,9 @@ Partial Public Class MDIParent1
         Dim DC As Single
 
         ' Temp is stored as the dielectric constant and DC as the speed. For example, Wavelength *
-        ' t0 = 10 and HepValueA - r = 1 give Temp = 25 and DC = Wavelength / 5 * 1e-9. HepValueA
+        ' PixelY = 10 and HepValueA - r = 1 give Temp = 25 and DC = Wavelength / 5 * 1e-9. HepValueA
         ' equal to r divides by zero.
-        Temp = (Wavelength * t0 / (2 * (HepValueA - r))) ^ 2    'trace division
+        Temp = (Wavelength * HyperbolaState.PixelY / (2 * (HepValueA - r))) ^ 2    'trace division
         DC = ((Wavelength / Temp ^ 0.5) * 0.000000001) 'enhets konversion
         lstSpeed.Items(ActiveIndex) = DC
         DcList.Items(ActiveIndex) = Temp
@@ -187,7 +187,7 @@ Partial Public Class MDIParent1
             UpdateChartScale()
 
             ' T0List must be written before T0_hep is rebuilt from it.
-            T0List.Items(ActiveIndex) = t0
+            T0List.Items(ActiveIndex) = HyperbolaState.PixelY
             ReDim T0_hep(HyperbolaState.LastIndex)
             For Z As Short = 0 To HyperbolaState.LastIndex
                 T0_hep(Z) = CSng(T0List.Items(Z))
@@ -198,7 +198,7 @@ Partial Public Class MDIParent1
 
             Dim DC As Single
 
-            Temp = (Wavelength * t0 / (2 * (HepValueA - r))) ^ 2    'trace division
+            Temp = (Wavelength * HyperbolaState.PixelY / (2 * (HepValueA - r))) ^ 2    'trace division
             DC = ((Wavelength / Temp ^ 0.5) * 0.000000001) 'enhets konversion
             lstSpeed.Items(ActiveIndex) = DC
             DcList.Items(ActiveIndex) = Temp

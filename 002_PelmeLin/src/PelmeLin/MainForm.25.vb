@@ -586,7 +586,7 @@ L5:
                         ' X1, Y1 are used directly as the top-left corner, so stored rows are
                         ' expected to hold the start as the upper-left point.
                         If ShapeType = 1 Then
-                            g.DrawEllipse(DrawState.ShapePen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                            g.DrawEllipse(DrawState.PEN, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
                         End If
                         '****************************
                         If ShapeType = 10 Then
@@ -678,7 +678,7 @@ L6:
 L7:
                         ' An empty point list is skipped.
                         If _curveSourcePoints.Count > 0 Then
-                            g.DrawCurve(DrawState.ShapePen, _curveSourcePoints.ToArray, 0)
+                            g.DrawCurve(DrawState.PEN, _curveSourcePoints.ToArray, 0)
                         End If
 
                         If Globals.IsPrinting Then
@@ -877,7 +877,7 @@ L10:
 L11:
                         ' SeriesType carries over from earlier steps or rows when not set in this
                         ' pass.
-                        If SeriesType = 5 Then g.DrawRectangle(DrawState.ShapePen, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
+                        If SeriesType = 5 Then g.DrawRectangle(DrawState.PEN, DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
                         If SeriesType = 11 Then
 
                             Dim rec As New Rectangle(DrawState.X1, DrawState.Y1, DrawState.RectWidth, DrawState.RectHeight)
@@ -940,11 +940,11 @@ L12:
                             Continue For
                         End If
 L13:
-                        If ShapeType = 8 Then g.DrawLine(DrawState.ShapePen, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
+                        If ShapeType = 8 Then g.DrawLine(DrawState.PEN, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
 
                         If ShapeType = 3 Then
                             'LineArrow
-                            With DrawState.ShapePen
+                            With DrawState.PEN
                                 ' This also changes the pen object held in DrawState itself.
                                 .EndCap = Drawing2D.LineCap.Custom
                                 If .EndCap = Drawing2D.LineCap.Custom Then
@@ -952,7 +952,7 @@ L13:
 
                                 End If
                                 .StartCap = Drawing2D.LineCap.Triangle
-                                e.Graphics.DrawLine(DrawState.ShapePen, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
+                                e.Graphics.DrawLine(DrawState.PEN, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
                             End With
                         End If
 
@@ -968,7 +968,7 @@ L13:
 
                                 ' The shape pen is drawn again last so the line itself stays
                                 ' visible above the selection pens.
-                                g.DrawLine(DrawState.ShapePen, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
+                                g.DrawLine(DrawState.PEN, DrawState.X1, DrawState.Y1, DrawState.X2, DrawState.Y2)
                                 '****** for print doc
 
                                 Globals.TabStop = CShort(hlplon)
