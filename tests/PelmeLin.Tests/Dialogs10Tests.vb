@@ -11,13 +11,7 @@ Public Class Dialogs10Tests
     Inherits FolderTest
 
     Public Sub New()
-        App.RunFlags.IsInteractive = False
-        App.RunFlags.IsCancelled = False
-        App.RunFlags.SuppressResult = False
-        App.RunFlags.CancelRequested = False
-        App.RunFlags.Aborted = False
-        App.RunFlags.Macro_Params = False
-        App.Globals.Form03 = Nothing
+        ResetRunFlags()
         App.Globals.Factor05 = 100
         App.Globals.Factor06 = 1000
     End Sub
@@ -38,10 +32,6 @@ Public Class Dialogs10Tests
         Dim forms = project.GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
         Return CType(forms.GetType().GetProperty(GetType(T).Name).GetValue(forms), T)
     End Function
-
-    Private Shared Sub Run(form As Object, method As String, ParamArray args As Object())
-        form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
-    End Sub
 
     <Fact>
     Public Sub DcRemovalSubtractsEachTraceMeanAndClips()

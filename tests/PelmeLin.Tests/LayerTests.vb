@@ -7,11 +7,6 @@ Imports System.IO
 Public Class LayerTests
     Inherits FolderTest
 
-    Private Shared Sub WithoutLoad(form As Form, handler As String)
-        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
-    End Sub
-
     <Fact>
     Public Sub ALayerDrawnWithTheMouseInTheChosenModeKeepsItsPickPerTrace()
         ' 3 traces of 4 samples; trace 1 holds 7 at sample 2.
@@ -19,24 +14,17 @@ Public Class LayerTests
         App.RuntimeOptions.Dirty = False
         App.RuntimeOptions.Priority = 0
         Using main As New PelmeLin.MDIParent1()
-            Dim scan As New PelmeLin.MainForm()
             ' Both windows' Load stop at hidden strings; the mode list's three items are the ids
             ' the main window's start lists.
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
+            Dim scan = ChildScan(main)
             main.cmbLayerMode.Items.AddRange({"47391", "47406", "47421"})
-            main.IsMdiContainer = True
-            scan.MdiParent = main
             scan.lblTempF.Text = file
             scan.lblSampl.Text = "4"
             scan.lblAmScans.Text = "3"
             scan.lblStart.Text = "0"
             scan.lblEnd.Text = "4"
             scan.lblScansBscan.Text = "3"
-            main.Show()
-            scan.Show()
-            scan.Activate()
-            Application.DoEvents()
+            ShowActive(main, scan)
             scan.CreatBscan_Array()
             scan.ResizeMe()
 

@@ -55,22 +55,13 @@ Public Class MDIParent1Tests
         End Using
     End Sub
 
-    Private Shared Sub WithoutLoad(form As Form, handler As String)
-        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
-    End Sub
-
     <Fact>
     Public Sub UndoStepsBackThroughTheScanHistoryAndRedoForward()
         Using main As New PelmeLin.MDIParent1()
-            Dim scan As New PelmeLin.MainForm()
             ' The step begins behind both windows' Load (the main window's start reads the installed
             ' folder; MainForm's stops at New CultureInfo(hidden string) under Mono): the history it
             ' walks is the scan's own lists.
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
-            main.IsMdiContainer = True
-            scan.MdiParent = main
+            Dim scan = ChildScan(main)
             For i As Integer = 0 To 1
                 scan.lstPath.Items.Add(Path.Combine(_folder, "step" & i & ".tmp"))
                 scan.lstSampl.Items.Add(256 * (i + 1))
@@ -81,10 +72,7 @@ Public Class MDIParent1Tests
                 scan.lstEnd.Items.Add(50)
             Next
             scan.UrLabel.Text = "1"
-            main.Show()
-            scan.Show()
-            scan.Activate()
-            Application.DoEvents()
+            ShowActive(main, scan)
 
             main.UndoButton.PerformClick()
             Assert.Equal("0", scan.UrLabel.Text)
@@ -107,19 +95,12 @@ Public Class MDIParent1Tests
         Buffer.BlockCopy(traces, 0, bytes, 0, bytes.Length)
         File.WriteAllBytes(working, bytes)
         Using main As New PelmeLin.MDIParent1()
-            Dim scan As New PelmeLin.MainForm()
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
-            main.IsMdiContainer = True
-            scan.MdiParent = main
+            Dim scan = ChildScan(main)
             scan.lblSampl.Text = "2"
             scan.lblTempF.Text = working
             scan.lblTsize.Text = CStr(bytes.Length)
             scan.lblAmScans.Text = "3"
-            main.Show()
-            scan.Show()
-            scan.Activate()
-            Application.DoEvents()
+            ShowActive(main, scan)
 
             main.ReverseToolStripMenuItem.PerformClick()
 

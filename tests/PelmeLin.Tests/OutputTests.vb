@@ -14,11 +14,6 @@ Public Class OutputTests
         App.TextSettings.ShowGrid = False
     End Sub
 
-    Private Shared Sub WithoutLoad(form As Form, handler As String)
-        Dim method = form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
-    End Sub
-
     <Fact>
     Public Sub PrintShowsThePrintDialogWithTheCaptureOfTheActiveScan()
         ' A B-scan of one colour: every sample is -1000 at the amplitude scale 1000, palette index
@@ -36,19 +31,15 @@ Public Class OutputTests
         App.RuntimeOptions.Locked = True
         Dim capture As Bitmap = Nothing
         Using main As New PelmeLin.MDIParent1()
-            Dim scan As New PelmeLin.MainForm()
             ' Behind the windows' Load (the installed folder; New CultureInfo(hidden string)),
             ' PrintB's among them: the dialog, once shown, takes the capture and closes.
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
+            Dim scan = ChildScan(main)
             WithoutLoad(My.Forms.PrintB, "PrintB_Load")
             Dim shown As EventHandler = Sub()
                                             If App.Globals.Text86 IsNot Nothing Then capture = New Bitmap(App.Globals.Text86)
                                             My.Forms.PrintB.Close()
                                         End Sub
             AddHandler My.Forms.PrintB.Shown, shown
-            main.IsMdiContainer = True
-            scan.MdiParent = main
             main.Show()
             scan.Show()
             scan.Activate()

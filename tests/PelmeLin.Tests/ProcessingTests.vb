@@ -9,13 +9,7 @@ Public Class ProcessingTests
     Inherits FolderTest
 
     Public Sub New()
-        App.RunFlags.IsInteractive = False
-        App.RunFlags.IsCancelled = False
-        App.RunFlags.SuppressResult = False
-        App.RunFlags.CancelRequested = False
-        App.RunFlags.Aborted = False
-        App.RunFlags.Macro_Params = False
-        App.Globals.Form03 = Nothing
+        ResetRunFlags()
         App.Globals.Factor05 = 100
         App.Globals.Factor06 = 32767
     End Sub
@@ -24,10 +18,6 @@ Public Class ProcessingTests
     Private Shared Function MakeTraces(traces As Integer, samples As Integer, value As Func(Of Integer, Integer, Single)) As Single()()
         Return Enumerable.Range(0, traces).Select(Function(t) Enumerable.Range(0, samples).Select(Function(s) value(t, s)).ToArray()).ToArray()
     End Function
-
-    Private Shared Sub Run(form As Object, method As String, ParamArray args As Object())
-        form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
-    End Sub
 
     <Fact>
     Public Sub StackOfTwoGivesTheMeanOfEachPairAtTheSameSample()

@@ -9,11 +9,6 @@ Public Class ProjectTests
 
     Private ReadOnly _installed As String = _folder & Path.DirectorySeparatorChar
 
-    Private Shared Sub WithoutLoad(form As Form)
-        Dim method = form.GetType().GetMethod("HandleFormLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
-    End Sub
-
     <Fact>
     Public Sub ANewProjectIsMadeWithItsEightFolders()
         ' The program's folder holds the first language file and the dock layout the project reloads.
@@ -39,7 +34,7 @@ Public Class ProjectTests
         File.WriteAllText(_installed & "49496", "[50190]" & vbLf & "50197=3" & vbLf)
         Try
             Using main As New PelmeLin.MDIParent1()
-                WithoutLoad(main)
+                WithoutLoad(main, "HandleFormLoad")
                 main.StartAplicationX()
             End Using
         Finally

@@ -74,6 +74,49 @@ Public MustInherit Class FolderTest
     End Sub
 
     ''' <summary>
+    ''' Removes a form's Load handler: a job begins behind it (the main window's start reads the
+    ''' installed folder; MainForm's stops at New CultureInfo(hidden string) under Mono).
+    ''' </summary>
+    Protected Shared Sub WithoutLoad(form As Form, handler As String)
+        Dim method = form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic)
+        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
+    End Sub
+
+    ''' <summary>A scan window made the main window's child, both behind their Load.</summary>
+    Protected Shared Function ChildScan(main As PelmeLin.MDIParent1) As PelmeLin.MainForm
+        Dim scan As New PelmeLin.MainForm()
+        WithoutLoad(main, "HandleFormLoad")
+        WithoutLoad(scan, "InitializeView")
+        main.IsMdiContainer = True
+        scan.MdiParent = main
+        Return scan
+    End Function
+
+    ''' <summary>Shows the main window and its scan, the scan active.</summary>
+    Protected Shared Sub ShowActive(main As Form, scan As Form)
+        main.Show()
+        scan.Show()
+        scan.Activate()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The run flags as an interactive run leaves them, with no active scan.</summary>
+    Protected Shared Sub ResetRunFlags()
+        App.RunFlags.IsInteractive = False
+        App.RunFlags.IsCancelled = False
+        App.RunFlags.SuppressResult = False
+        App.RunFlags.CancelRequested = False
+        App.RunFlags.Aborted = False
+        App.RunFlags.Macro_Params = False
+        App.Globals.Form03 = Nothing
+    End Sub
+
+    ''' <summary>Calls a form's own (private) method.</summary>
+    Protected Shared Sub Run(form As Object, method As String, ParamArray args As Object())
+        form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
+    End Sub
+
+    ''' <summary>
     ''' Writes the traces as the working file, as the loaders write it: per trace Long08 Singles, then
     ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets
     ''' Text12, Long08 and Int07.

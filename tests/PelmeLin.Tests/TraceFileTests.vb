@@ -10,13 +10,7 @@ Public Class TraceFileTests
     Inherits FolderTest
 
     Public Sub New()
-        App.RunFlags.IsInteractive = False
-        App.RunFlags.IsCancelled = False
-        App.RunFlags.SuppressResult = False
-        App.RunFlags.CancelRequested = False
-        App.RunFlags.Aborted = False
-        App.RunFlags.Macro_Params = False
-        App.Globals.Form03 = Nothing
+        ResetRunFlags()
         App.Globals.Flag05 = False
         App.Globals.Flag41 = False
         App.AppSettings3.IsReady = False
@@ -24,11 +18,6 @@ Public Class TraceFileTests
 
     Private Shared Sub Run(target As Type, instance As Object, method As String)
         target.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static Or BindingFlags.Instance).Invoke(instance, Nothing)
-    End Sub
-
-    Private Shared Sub WithoutLoad(form As Form, handler As String)
-        Dim method = form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
     End Sub
 
     <Fact>
@@ -101,20 +90,13 @@ Public Class TraceFileTests
         Dim boxes As New MessageBoxCloser()
         Using main As New PelmeLin.MDIParent1()
             ' The save begins behind both windows' Load, as MDIParent1Tests does: the active scan's labels.
-            Dim scan As New PelmeLin.MainForm()
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
-            main.IsMdiContainer = True
-            scan.MdiParent = main
+            Dim scan = ChildScan(main)
             scan.lblTempF.Text = working
             scan.lblSampl.Text = "16"
             scan.lblSystem.Text = "10"
             scan.lblAmountP.Text = "0"
             scan.lblMarkerAm.Text = "1"
-            main.Show()
-            scan.Show()
-            scan.Activate()
-            Application.DoEvents()
+            ShowActive(main, scan)
             main.ResaveGSF(saved)
             scan.Close()
         End Using

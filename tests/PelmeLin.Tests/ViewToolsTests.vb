@@ -7,11 +7,6 @@ Imports System.IO
 Public Class ViewToolsTests
     Inherits FolderTest
 
-    Private Shared Sub WithoutLoad(form As Form, handler As String)
-        Dim method = form.GetType().GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
-    End Sub
-
     <Fact>
     Public Sub AnObjectOnANewlyOpenedScanIsWrittenToItsObjectsFileAndReadBack()
         ' An earlier scan's objects are still counted; the scan opened now (not the program's own
@@ -74,21 +69,14 @@ Public Class ViewToolsTests
         App.RunFlags.Macro_Params = False
         App.Globals.Factor06 = 32768
         Using main As New PelmeLin.MDIParent1()
-            Dim scan As New PelmeLin.MainForm()
-            WithoutLoad(main, "HandleFormLoad")
-            WithoutLoad(scan, "InitializeView")
-            main.IsMdiContainer = True
-            scan.MdiParent = main
+            Dim scan = ChildScan(main)
             scan.lblTempF.Text = working
             scan.lblSampl.Text = "64"
             scan.lblAmScans.Text = "30"
             scan.lblRange.Text = "50"
             scan.lblScMet.Text = "20"
             scan.lblDconst.Text = "9"
-            main.Show()
-            scan.Show()
-            scan.Activate()
-            Application.DoEvents()
+            ShowActive(main, scan)
 
             Dim ticks = {0}
             Using press As New Threading.Timer(Sub(s) PressOk(ticks), Nothing, 300, 300)
