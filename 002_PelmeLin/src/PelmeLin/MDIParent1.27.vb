@@ -127,7 +127,7 @@ Partial Public Class MDIParent1
             Dim hyp_step As Integer
             Dim samplnr As Integer = Val(currGPRForm.lblScansBscanGSkip.Text)
             ' Integer assignment rounds the quotient rather than truncating it.
-            hyp_step = samplnr / HyperbolaState.HypCount
+            hyp_step = samplnr / HyperbolaState.HyperbolaCount
             HyperbolaState.AHep = HyperbolaState.HepValueA * (currGPRForm.picWattefall.Width - 2) / hyp_step
         End If
 err_Renamed:

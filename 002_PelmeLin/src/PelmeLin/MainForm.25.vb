@@ -1064,8 +1064,8 @@ L14:
                         '*****************************************************
                         If HyperbolaState.CurrentMode = 0 Then
 
-                            Pen1 = New Pen(HyperbolaState.CurveColor, 2)
-                            Dim drawBrush As New SolidBrush(HyperbolaState.CurveColor)
+                            Pen1 = New Pen(HyperbolaState.iHyp, 2)
+                            Dim drawBrush As New SolidBrush(HyperbolaState.iHyp)
                             _rulerFontStyle = FontStyle.Regular
                             _labelFont = New Font(StringTable.DecodeString(3078), 8, _rulerFontStyle)
 
@@ -1089,13 +1089,13 @@ L14:
                             ' draw C1 ,C2 from record
                             For pk = 0 To HyperbolaState.LastIndex
 
-                                F1 = HyperbolaState.TracePositions(pk)
+                                F1 = HyperbolaState.HypTrace(pk)
                                 ' Only hyperbolas whose trace lies strictly inside the visible
                                 ' window are drawn.
                                 If F1 > k And F1 < k + _windowSize Then
 
                                     Astring5 = StatusMessages.LastMessage & StringTable.DecodeString(3773) & _
-                                        Format(HyperbolaState.Velocities(pk), StringTable.DecodeString(20970)) & StringTable.DecodeString(3773) & StatusMessages.PreviousMessage & StringTable.DecodeString(3773) & Format(HyperbolaState.Depths(pk), StringTable.DecodeString(62696))
+                                        Format(HyperbolaState.HypSpeeds(pk), StringTable.DecodeString(20970)) & StringTable.DecodeString(3773) & StatusMessages.PreviousMessage & StringTable.DecodeString(3773) & Format(HyperbolaState.HypDc(pk), StringTable.DecodeString(62696))
 
                                     ' The 1 by 1 bitmap only supplies a Graphics object for
                                     ' measuring text.
@@ -1109,8 +1109,8 @@ L14:
                                     i = CLng((F1 - k) * picWattefall.Width / _windowSize)
 
 
-                                    px1 = HyperbolaState.CurveWidths(pk)
-                                    py1 = HyperbolaState.CurveDepths(pk)
+                                    px1 = HyperbolaState.a_hep(pk)
+                                    py1 = HyperbolaState.b_hep(pk)
 
                                     _curvePoints2.Clear()
 
@@ -1140,7 +1140,7 @@ L14:
                                     ' px high, keeps the 8 pt label readable over the radar image.
                                     g.FillRectangle(Brushes.White, SpA1 - 5, LabelY - 2, TextWidth + 10, 14)
 
-                                    g.DrawString(Astring5, _labelFont, New SolidBrush(HyperbolaState.CurveColor), SpA1, LabelY)
+                                    g.DrawString(Astring5, _labelFont, New SolidBrush(HyperbolaState.iHyp), SpA1, LabelY)
 
                                 End If
                             Next
