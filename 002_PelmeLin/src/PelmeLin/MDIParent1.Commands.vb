@@ -297,6 +297,11 @@ Partial Public Class MDIParent1
             DT_O = True
             TransByHandOff = True
             InObjectMode()
+            ' The outline, text, shape and none buttons, as the object-loading tick shows them.
+            tsCallShaps.Visible = True
+            tsCallOutLine.Visible = True
+            tsCallText.Visible = True
+            tbnNone.Visible = True
             DrawState.IsDrawingMode = True
             frm.lblDrawing.Text = StringTable.DecodeString(9950)
         End If
