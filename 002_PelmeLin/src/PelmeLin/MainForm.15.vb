@@ -216,7 +216,9 @@ mHS:
 		_curvePoints.Add(New Point(x, y))
 
 		If App.DrawState.DrawMode = 7 Then
-			' The object under the cursor (found by the hover in OnWaterfallMouse) in pixels.
+			' The object under the cursor (found by the hover in OnWaterfallMouse) in pixels; the
+			' press selects it (IsPrinting), as a drag on it does, for the style, width,
+			' transparency and delete handlers.
 			If App.Globals.FontSize <> -1 And App.Globals.FieldNames IsNot Nothing Then
 				Dim f As String() = App.Globals.FieldNames
 				If App.Globals.PageIndex = 4 Then
@@ -231,6 +233,7 @@ mHS:
 					App.Globals.MarginTop = CSng(CDbl(f(9)) * picWattefall.Height / (MaxIndex - MinIndex))
 				End If
 				App.Globals.TabStop = CShort(App.Globals.RecordCount)
+				App.Globals.IsPrinting = True
 			End If
 			Exit Sub
 		End If
