@@ -400,6 +400,11 @@ Partial Public Class MDIParent1
         DotsToolStripMenuItem1.Checked = item Is DotsToolStripMenuItem1
         DashToolStripMenuItem1.Checked = item Is DashToolStripMenuItem1
         tsLineType.Text = item.Text
+        ' A selected object (None mode) takes the style in its row's field 4, as the width handlers write field 5.
+        If EncoderState.IsPrinting And TypeOf ActiveMdiChild Is MainForm Then
+            EncoderState.Grid(EncoderState.TabStop, 4) = CStr(style)
+            CType(ActiveMdiChild, MainForm).SaveObjChanges()
+        End If
     End Sub
 
     Public Sub CallSolid()
