@@ -222,8 +222,6 @@ Namespace PelmeLin
             SignalBuffers.IsLooped = False
 
             'citim parametrii
-            ' ReadINI runs after the defaults are set. The checks below replace any folder
-            ' it supplies that does not exist with the Documents default.
             Call ReadINI()
 
             If StatusMessages.LanguageIndex = 0 Then
@@ -256,6 +254,8 @@ Namespace PelmeLin
                 StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
             End If
 
+            ' ReadINI runs after the defaults are set. The checks that follow replace any folder
+            ' it supplies that does not exist with the Documents default.
             If Not Directory.Exists(EncoderState.Text62) Then
                 EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
             End If
