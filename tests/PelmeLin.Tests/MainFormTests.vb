@@ -125,4 +125,15 @@ Public Class MainFormTests
         Assert.False(Directory.Exists(App.AppSettings3.Title))
     End Sub
 
+    <Fact>
+    Public Sub VelocityPaneSpeedIsThatOfTheFilesDielectric()
+        ' The file's dielectric 9 gives 0.3 m/ns / 3 = 0.1 m/ns when the pane's speed group opens.
+        App.Globals.Factor08 = 9
+        Using main As New PelmeLin.MDIParent1()
+            Dim velocity As Object = main.Controls.Find("Velocity", True)(0)
+            velocity.ActiveGroup = velocity.Groups(2)
+            Assert.Equal(0.1, CDbl(main.Controls.Find("txtSpeed", True)(0).Text), 6)
+        End Using
+    End Sub
+
 End Class

@@ -68,7 +68,12 @@ Module Globals
     Public Range As Single
     Public ClampLimit As Single
     Public Factor07 As Single
-    Public TraceCount As Single
+    ''' <summary>The open file's dielectric, the same value as Factor08.</summary>
+    Public ReadOnly Property TraceCount As Single
+        Get
+            Return Factor08
+        End Get
+    End Property
     Public Text13 As String
     Public Short06 As Int16
     Public Text14 As String

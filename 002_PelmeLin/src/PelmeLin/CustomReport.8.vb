@@ -11,7 +11,7 @@ Partial Public Class CustomReport
         Dim strP As String
         Dim sYYY As String
 
-        ' A value of 1 or less is replaced by the trace count before it is stored as Damping.
+        ' A value of 1 or less is replaced by the file's dielectric before it is stored as Damping.
         If (TextBox4.Text <= 1) Then TextBox4.Text = App.Globals.TraceCount
         Dim Vv As String = TextBox4.Text
         RuntimeOptions.Damping = Vv

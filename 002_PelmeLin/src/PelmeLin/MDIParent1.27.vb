@@ -106,9 +106,10 @@ Partial Public Class MDIParent1
             en = currGPRForm.lblEnd.Text
 
             y = HyperbolaState.PValue
-            ' Scales PValue by the time window (Factor05 in ns, converted to seconds) per pixel of
-            ' waterfall height.
-            HyperbolaState.PixelY = y * (EncoderState.Factor05 * 1E-09) / currGPRForm.picWattefall.Height
+            ' PValue is a sample of the view (lblStart to lblEnd); MeterNs is the time window shown
+            ' (ns) over those samples, times the waterfall height, so PixelY is its time in seconds.
+            HyperbolaState.MeterNs = (currGPRForm.lblRange_end.Text - currGPRForm.lblRange_start.Text) * currGPRForm.picWattefall.Height / (en - Start)
+            HyperbolaState.PixelY = y * (HyperbolaState.MeterNs * 1E-09) / currGPRForm.picWattefall.Height
         End If
 
     End Sub
@@ -127,7 +128,7 @@ Partial Public Class MDIParent1
             Dim hyp_step As Integer
             Dim samplnr As Integer = Val(currGPRForm.lblScansBscanGSkip.Text)
             ' Integer assignment rounds the quotient rather than truncating it.
-            hyp_step = samplnr / HyperbolaState.HyperbolaCount
+            hyp_step = samplnr / HyperbolaState.dScale
             HyperbolaState.AHep = HyperbolaState.HepValueA * (currGPRForm.picWattefall.Width - 2) / hyp_step
         End If
 err_Renamed:

@@ -168,8 +168,8 @@ Partial Public Class MDIParent1
         End If
 
         If (Velocity.ActiveGroup.Key = 2) Then
-            ' This inverts the scale formula used at Button5 with TraceCount as the scale. For
-            ' example, Wavelength 100 and TraceCount 4 give 100 / 2 * 1e-9 = 5E-8.
+            ' This inverts the scale formula used at Button5 with the file's dielectric (TraceCount,
+            ' Factor08) as the scale. For example, Wavelength 0.3e9 and dielectric 9 give 0.1 m/ns.
             Dim SN As Double = Wavelength / (Globals.TraceCount ^ 0.5) * 0.000000001
             txtSpeed.Text = Format(SN, "0.0000000E+0")
             Dim StrFl As String
