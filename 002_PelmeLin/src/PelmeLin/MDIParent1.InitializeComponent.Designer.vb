@@ -1540,7 +1540,7 @@ Partial Class MDIParent1
         Me._MDIParent1UnpinnedTabAreaRight.Dock = System.Windows.Forms.DockStyle.Right
         Me._MDIParent1UnpinnedTabAreaRight.Size = New System.Drawing.Size(0, 600)
         Me.AmplitudeTrackBar.MinValue = 1
-        Me.AmplitudeTrackBar.MaxValue = 100
+        Me.AmplitudeTrackBar.MaxValue = 8100
         Me.utAngle.MinValue = 0
         Me.utAngle.MaxValue = 90
         Me.UltraExplorerBarContainerControl1.Controls.Add(Me.DataGrid)
