@@ -151,6 +151,15 @@ Public Class MathLibXTests
     End Sub
 
     <Fact>
+    Public Sub FilterStepKeepsAnImpulseAtItsSample()
+        ' A 1 to 100 MHz band, by the FFT filter (Style 2) and the IIR filter (Style 0).
+        For Each style In {2, 0}
+            Dim trace = RunFilterMacro(style, 1, 100, Function(i) If(i = 20, 1000, 0))(0)
+            Assert.Equal(20, Array.IndexOf(trace, trace.Max()))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub FirFilterStepPassesItsBandAndNoDc()
         ' High-pass 10 MHz, low-pass 450 MHz ask the filter for its band at 125 MHz and for no DC.
         Dim result = RunFilterMacro(1, 10, 450, Function(i) 100, Function(i) 100 * Math.Cos(2 * Math.PI * i / 8))

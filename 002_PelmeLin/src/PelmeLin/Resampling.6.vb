@@ -291,7 +291,7 @@ Namespace PelmeLin
                 For j = 1 To _sampleCount - 1
                     If _realPart2(j) > App.Globals.Factor06 Then _realPart2(j) = App.Globals.Factor06
                     If _realPart2(j) < -App.Globals.Factor06 Then _realPart2(j) = -App.Globals.Factor06
-                    stretched(j - 1) = CSng(_realPart2(j))
+                    stretched(j) = CSng(_realPart2(j))
                 Next
 
                 ' The first sample skips the filtering, and in the write loop below it also skips

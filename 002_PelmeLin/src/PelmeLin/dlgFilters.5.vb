@@ -107,10 +107,10 @@ Partial Public Class dlgFilters
 
             FileSystem.FileGet(infile, inBuffer, offset)
 
-            ' Samples 2 to Long08 feed the transform at positions 1 to Long08-1. inBuffer(0) stays
+            ' Samples 1 to Long08-1 feed the transform at the same positions. inBuffer(0) stays
             ' out of filtering and is put back at the start of the output.
             For j = 1 To EncoderState.Long08 - 1
-                SignalBuffers.InputSamples(j) = inBuffer(j + 1)
+                SignalBuffers.InputSamples(j) = inBuffer(j)
             Next
 
             filtersize = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, _lowCutoff, _highCutoff, _designStatus)
@@ -178,9 +178,8 @@ Partial Public Class dlgFilters
                     SignalBuffers.InputSamples(j) = -EncoderState.Factor06
                 End If
 
-                _copyBuffer(j - 1) = SignalBuffers.InputSamples(j)
-                ' Slot 0 always gets the untouched inBuffer(0), whatever the shifted sample wrote
-                ' there.
+                _copyBuffer(j) = SignalBuffers.InputSamples(j)
+                ' Slot 0 always gets the untouched inBuffer(0).
                 _copyBuffer(0) = inBuffer(0)
             Next
 

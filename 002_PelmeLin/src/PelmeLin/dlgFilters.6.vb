@@ -88,10 +88,10 @@ Partial Public Class dlgFilters
                 Exit For
             End If
             FileGet(FileStr, Temp, offset_)
-            ' Temp(0) is not a sample, so the trace data is shifted down by one into
-            ' _inputSamples.
+            ' Temp(0) is not a sample, so only samples 1 to Long08-1 go into _inputSamples, at
+            ' the same positions.
             For jj = 1 To EncoderState.Long08 - 1
-                _inputSamples(jj) = Temp(jj + 1)
+                _inputSamples(jj) = Temp(jj)
             Next
             For jj = 0 To EncoderState.Long08 - 1
                 If jj = 0 Then
