@@ -123,6 +123,51 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' Save As 11744 (SaveDataFile) of 20 traces, + on trace 5, − on trace 12 and on the last, read
+    ''' back as DataConverter.LoadHeader does behind its signature (hidden text 21768): each marker
+    ''' comes back on its trace with its sign (±Factor06 in its first sample).
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAs11744ReopensWithItsMarkersAndSigns()
+        App.Globals.Factor06 = 1000
+        App.Globals.Short05 = 16
+        App.Globals.ReadStatus = 0
+        Dim sign = Function(k As Integer) If(k = 4, 1, If(k = 11 Or k = 19, -1, 0))
+        Dim working = WorkingFile(64, Enumerable.Range(0, 20).Select(Function(k) Enumerable.Range(0, 64).Select(Function(s) If(s = 0 And sign(k) <> 0, 1000.0F * sign(k), CSng(100 * k + s + 1))).ToArray()).ToArray())
+        Dim saved = Path.Combine(_folder, "line.11744")
+        Dim boxes As New MessageBoxCloser()
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = working
+            scan.lblSampl.Text = "64"
+            scan.lblSystem.Text = "10"
+            scan.lblAmountP.Text = "0"
+            scan.lblMarkerAm.Text = "3"
+            ShowActive(main, scan)
+            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+            Run(GetType(PelmeLin.MDIParent1), main, "SaveDataFile")
+            scan.Close()
+        End Using
+
+        App.Globals.Text22 = saved
+        App.Globals.Text23 = saved
+        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
+        App.Globals.Long04 = 1500
+        App.Globals.Long06 = New FileInfo(saved).Length
+        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
+        App.Globals.Factor06 = Short.MaxValue
+        ReDim App.BinaryDataLoader.RawShortSamples(59)
+        Dim converter = GetType(App.Globals).Assembly.GetType("App.DataConverter")
+        Run(converter, Nothing, "ScanMarkers")
+        Run(converter, Nothing, "ConvertTraces")
+
+        Dim traces = ReadTraces(App.Globals.Text12, 64)
+        Assert.Equal(20, traces.Length)
+        Assert.Equal(Enumerable.Range(0, 20).Select(Function(k) 32767.0F * sign(k)).ToArray(), traces.Select(Function(t) t(0)).ToArray())
+        Assert.Equal(1906.0F, traces(19)(5))
+    End Sub
+
+    ''' <summary>
     ''' Format 15991: Int07 traces of Long08 16-bit samples. Its header (the same name with the
     ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
     ''' sets what it would give.

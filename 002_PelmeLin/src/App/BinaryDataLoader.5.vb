@@ -217,7 +217,7 @@ Partial Module BinaryDataLoader
         PlotSettings.LastDrawTicks = 0
         ReDim ItemIds(0)
         PlotSettings.StartTicks = 0
-        For record = 0 To EncoderState.Int07 - 2
+        For record = 0 To EncoderState.Int07 - 1
             Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = CInt(record + 1)
             position = 1460 + (EncoderState.Long08 * 2 + 40) * record

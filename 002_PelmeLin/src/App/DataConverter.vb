@@ -200,11 +200,11 @@ Module DataConverter
         PlotSettings.StartTicks = 0
 
         ' 1st step
-        For i = 0 To EncoderState.Int07 - 2
+        For i = 0 To EncoderState.Int07 - 1
 
             System.Windows.Forms.Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = i + 1
-            position = 1500 + (EncoderState.Long08 * 2 + 40) * i
+            position = 1460 + (EncoderState.Long08 * 2 + 40) * i
             FileGet(chan3, marker, position)
             If marker = BinaryDataLoader.MarkerCodeA Then
                 ReDim Preserve BinaryDataLoader.BlockFlags(PlotSettings.LastDrawTicks)

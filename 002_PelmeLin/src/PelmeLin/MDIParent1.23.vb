@@ -361,7 +361,7 @@ Partial Class MDIParent1
                 pbSave.Value = d
                 Application.DoEvents()
                 Save_line = "FF FE "
-                For j As Long = 0 To Globals.ColumnCount - 1
+                For j As Long = 0 To Globals.ColumnCount
                     Save_line = Save_line & " , " & Globals.Grid(d, j)
                 Next
                 Save_line = Save_line & " FF FE 50 49 4D 54   16 "
