@@ -187,6 +187,12 @@ mHS:
 			App.SignalBuffers.StartSample = CLng(eventArgs.X * _windowSize / PixelScale + DepOff - 1)
 			App.Globals.Long02 = CLng(Fix(eventArgs.X * _windowSize / PixelScale) + Math.Max(0, HorizontalScroll.Value) - 1)
 			_rubberBand.Stretch(CInt(eventArgs.X + _selectionX1), CInt(_selectionY1))
+		ElseIf App.RuntimeOptions.Dirty And Not App.RuntimeOptions.Failed And LayerLabel.Text = App.StringTable.DecodeString(9950) Then
+			' Layer modes 0 and 2 start at the pressed trace and sample: in mode 0 Find tracks from
+			' there (LoadWaveFile), in mode 2 a drag draws the layer on from there (CallEditLAyer).
+			App.SignalBuffers.ElapsedSamples = CLng(Fix(eventArgs.X * _windowSize / PixelScale) + DepOff - 1)
+			If App.RuntimeOptions.Width = 0 Then LoadWaveFile()
+			If App.RuntimeOptions.Width = 2 Then App.RuntimeOptions.Latency = App.SignalBuffers.ElapsedSamples : App.RuntimeOptions.Period = CInt(eventArgs.Y * (MaxIndex - MinIndex) / picWattefall.Height)
 		End If
 	End Sub
 

@@ -128,6 +128,12 @@ Partial Public Class MainForm
                             ' The trace index at the cursor marks the end of the selection.
                             SignalBuffers.EndSample = CLng(e.X * _windowSize / PixelScale + DepOff - 1)
                             picWattefall.Refresh()
+                        ElseIf RuntimeOptions.Width = 2 Then
+                            ' A straight layer segment from the last point to the cursor's trace
+                            ' and sample.
+                            _channelHead = CInt(e.Y * (MaxIndex - MinIndex) / picWattefall.Height)
+                            SignalBuffers.ElapsedSamples = CLng(Fix(e.X * _windowSize / PixelScale) + DepOff - 1)
+                            CallEditLAyer()
                         ElseIf RuntimeOptions.Width = 1 Then
                             _channelSpare = CInt(e.Y * (MaxIndex - MinIndex) / picWattefall.Height)
                             _channelHead = _channelSpare
