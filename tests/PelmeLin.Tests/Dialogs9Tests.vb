@@ -75,8 +75,8 @@ Public Class Dialogs9Tests
             f.ResR()
         End Using
         Assert.Equal(128L, App.Globals.Long08)
-        ' The writing pass takes records 0 to Int07 - 2, so 6 traces come out as 5.
-        Assert.Equal(5L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
+        ' The writing pass takes records 0 to Int07 - 1, so all 6 traces come out.
+        Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
     End Sub
 
     <Fact>

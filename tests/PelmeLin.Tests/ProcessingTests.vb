@@ -97,4 +97,18 @@ Public Class ProcessingTests
         Dim first = ReadTraces(App.SignalBuffers.FileTitle, 64)(0)
         Assert.Equal(Enumerable.Range(0, 64).Select(Function(k) CSng(2 * k + 1)), first.Take(64))
     End Sub
+
+    <Fact>
+    Public Sub DcRemovalKeepsEveryTraceToTheLast()
+        ' Trace t holds 1000 t + (t + 1) s at sample s: its mean over samples 1 to 63 is 1000 t + 32 (t + 1).
+        WorkingFile(64, MakeTraces(20, 64, Function(t, s) 1000 * t + (t + 1) * s))
+
+        Run(New PelmeLin.dlgSubDC(), "Button1_Click", Nothing, EventArgs.Empty)
+
+        Dim result = ReadTraces(App.SignalBuffers.FileTitle, 64)
+        Assert.Equal(20, result.Length)
+        ' The last trace keeps sample 0; the others lose its mean, leaving 20 (s - 32).
+        Assert.Equal(19000.0F, result(19)(0))
+        Assert.Equal(Enumerable.Range(1, 63).Select(Function(s) 20.0F * (s - 32)), result(19).Skip(1).Take(63))
+    End Sub
 End Class

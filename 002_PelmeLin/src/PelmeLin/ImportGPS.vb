@@ -129,13 +129,12 @@ Public Class ImportGPS
         Dim lastCol As Integer = EncoderState.Long08 - 1
         Dim restCount As Long
         Dim Mess_fFrm As MainForm
-        For rowIdx = 1 To EncoderState.Int07 - 1
+        For rowIdx = 1 To EncoderState.Int07
             System.Windows.Forms.Application.DoEvents()
             pb.Value = rowIdx
             readPos = (rowIdx - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            ' Stops at the first row that would not fit entirely before the end of the source
-            ' file.
-            If Not (readPos + (EncoderState.Long08 + 4) * 4 < LOF_0) Then
+            ' Stops at the first row that would not fit entirely within the source file.
+            If readPos + (EncoderState.Long08 + 4) * 4 - 1 > LOF_0 Then
                 restCount = (LOF_0 - readPos) / 4 - 1
                 ReDim file_number(restCount)
                 Exit For

@@ -176,7 +176,7 @@ Partial Public Class Resampling
         PrBar.Minimum = 0
         PrBar.Value = 0
         ' Go onto FFT stuff
-        For trc = 1 To EncoderState.Int07 - 1
+        For trc = 1 To EncoderState.Int07
             Application.DoEvents()
             'Initialise
             n1 = 0 : n2 = 0

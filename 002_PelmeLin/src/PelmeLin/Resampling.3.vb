@@ -127,7 +127,7 @@ Partial Public Class Resampling
     PrBar.Maximum = EncoderState.Int07
     PrBar.Value = 0
 
-    For ii = 1 To EncoderState.Int07 - 1
+    For ii = 1 To EncoderState.Int07
 
       ' Lets the form repaint the progress bar and handle clicks during the loop.
       Application.DoEvents()
@@ -274,7 +274,7 @@ Partial Public Class Resampling
     PrBar.Maximum = EncoderState.Int07
     PrBar.Value = 0
 
-    For ii = 1 To EncoderState.Int07 - 1
+    For ii = 1 To EncoderState.Int07
 
       Application.DoEvents()
       PrBar.Value = CInt(ii)

@@ -174,7 +174,7 @@ Partial Public Class Resampling
         PrBar.Minimum = 0
         PrBar.Value = 0
         ' Record Ii-1 is read, so output trace k comes from input record k-1.
-        For Ii = 1 To App.Globals.Int07 - 1
+        For Ii = 1 To App.Globals.Int07
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = CInt(Ii)
             I_Tracep2 = ((Ii - 1) * (App.Globals.Long08 + 4) * 4) + 1

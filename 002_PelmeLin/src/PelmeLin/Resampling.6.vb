@@ -215,12 +215,12 @@ Namespace PelmeLin
             PrBar.Value = 0
 
             'Второй проход: обработка и запись всех трасс
-            For trace = 1 To App.Globals.Int07 - 1
+            For trace = 1 To App.Globals.Int07
                 Application.DoEvents()
                 inMax = 0
                 outMax = 0
                 PrBar.Value = CInt(trace)
-                ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 2.
+                ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 1.
                 filePos = (trace - 1) * (App.Globals.Long08 + 4) * 4 + 1
                 If filePos + (App.Globals.Long08 + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For

@@ -145,7 +145,7 @@ Public Class dlgBkGr
         ' From here any error jumps to SSS. SSS closes both files and carries on as a normal
         ' finish with whatever was written so far.
         On Error GoTo SSS
-        For i = 1 To EncoderState.Int07 - 1
+        For i = 1 To EncoderState.Int07
             System.Windows.Forms.Application.DoEvents()
             If (RunFlags.IsInteractive = True) Then
                 My.Forms.dlgOpenMacro.pbFunction.Value = i   'Заполнение строки состояния

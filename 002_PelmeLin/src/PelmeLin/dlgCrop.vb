@@ -235,7 +235,7 @@ err_:
 
         WorksamL = EncoderState.Long08 + 4
 
-        ReDim Worksamp(WorksamL)
+        ReDim Worksamp(WorksamL - 1)
 
         StRR = 0
 
@@ -268,7 +268,8 @@ err_:
             ' reading at byte 4129: record index 2 counting from zero.
             FinR = (J - 1) * ((EncoderState.Long08 + 4) * 4) + 1
 
-            ' Worksamp has Long08 + 5 elements. Only indices 0 to Long08 + 2 are copied out.
+            ' Worksamp holds one record, Long08 + 4 elements. Only indices 0 to Long08 + 2 are
+            ' copied out.
             FileGet(Hl, Worksamp, FinR)
 
             ' Each output record keeps the input layout: Long08 samples, the three trailing

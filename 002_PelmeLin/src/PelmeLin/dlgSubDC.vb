@@ -79,9 +79,8 @@ Public Class dlgSubDC
         LenChrTrace = LOF(FileNum)
         EncoderState.Long19 = LenChrTrace
         FileClose(FileNum)
-        ' Int07 is the record count minus one; a 206400-byte file with Long08 = 512 gives 100 - 1
-        ' = 99.
-        EncoderState.Int07 = CInt(EncoderState.Long19 / ((EncoderState.Long08 + 4) * 4) - 1)
+        ' Int07 is the record count; a 206400-byte file with Long08 = 512 gives 100.
+        EncoderState.Int07 = CInt(EncoderState.Long19 / ((EncoderState.Long08 + 4) * 4))
         FileNum = FreeFile()
         FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
         Dim LenChrArray As Short
@@ -233,8 +232,8 @@ Public Class dlgSubDC
 
                 EncoderState.Long19 = LenChrTrace_OF
                 FileClose(FileNumOF)
-                ' Here Int07 is the full record count (no minus one): 206400 bytes with Long08 =
-                ' 512 gives 100.
+                ' Int07 is recounted from the output file: 206400 bytes with Long08 = 512 gives
+                ' 100.
                 EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
 
                 EncoderState.Int04 = CInt(f.lblEnd.Text)
