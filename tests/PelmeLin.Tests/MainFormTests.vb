@@ -50,6 +50,72 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AStoredTextObjectIsDrawnOnTheView()
+        ' A window of 4 traces by 4 samples on a 200 x 100 view: trace 1 lies at x 0 and sample 1
+        ' at y 25.
+        WorkingFile(4, {New Single() {0}, New Single() {0}})
+        ' The font list the main window's Load fills.
+        App.DrawState.fontsType = New Drawing.Text.InstalledFontCollection().Families.Select(Function(ff) ff.Name).ToArray()
+        ' A text row as the view stores it: type 4, colour, font, style, size 20 at width 200,
+        ' trace 1, sample 1, no border, id 0, font name, text.
+        App.Globals.ColumnCount = 17
+        App.Globals.Grid = New String(1, 17) {}
+        Dim row = {"4", "10", "200", "30", "0", "0", "20", "1", "1", "0", "0", "0", "0", "0", "200", "0", StringTable.DecodeString(3078), "TEXT"}
+        For i = 0 To 17
+            App.Globals.Grid(0, i) = row(i)
+        Next
+        App.Globals.ReadStatus = 1
+        App.Globals.IsInitialized = False
+        Dim drawn As Integer
+        Using f As New PelmeLin.MainForm()
+            f.picWattefall.Size = New Size(200, 100)
+            f.SaveGlobalToMe()
+            f.lblStart.Text = "0"
+            f.lblEnd.Text = "4"
+            f.lblScansBscan.Text = "4"
+            f.CreatBscan_Array()
+            ' The objects view, as the Objects button marks it.
+            f.lblDrawing.Text = StringTable.DecodeString(9950)
+            Using view As New Bitmap(200, 100), g = Graphics.FromImage(view)
+                Run(f, "PaintWaterfall", f.picWattefall, New PaintEventArgs(g, New Rectangle(0, 0, 200, 100)))
+                For x = 0 To 199
+                    For y = 0 To 99
+                        If view.GetPixel(x, y).ToArgb() = Color.FromArgb(10, 200, 30).ToArgb() Then drawn += 1
+                    Next
+                Next
+            End Using
+        End Using
+        Assert.True(drawn > 0)
+    End Sub
+
+    <Fact>
+    Public Sub TransparencyFiftyGoesIntoTheSelectedObjectsRow()
+        ' A filled rectangle (type 11, transparency 0 in field 4), the one row of the scan's
+        ' objects file, selected in None mode as a press on it selects it.
+        Dim sep = StringTable.DecodeString(6080)
+        Dim row = {"11", "255", "0", "0", "0", "1", "1", "1", "3", "3", "0"}
+        App.Globals.FileName = Path.Combine(_folder, "objects")
+        File.WriteAllText(App.Globals.FileName, String.Join(sep, row) & sep & StringTable.DecodeString(22142) & vbCrLf)
+        App.Globals.ColumnCount = 10
+        App.Globals.Grid = New String(1, 10) {}
+        For i = 0 To 10
+            App.Globals.Grid(0, i) = row(i)
+        Next
+        App.Globals.ReadStatus = 1
+        App.DrawState.DrawMode = 7
+        App.Globals.TabStop = 0
+        App.Globals.IsPrinting = True
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            ShowActive(main, scan)
+            main.Transparency50MenuItem.PerformClick()
+            scan.Close()
+        End Using
+        Dim saved = File.ReadAllLines(App.Globals.FileName).Single().Split({sep}, StringSplitOptions.None)
+        Assert.Equal("50", saved(4))
+    End Sub
+
+    <Fact>
     Public Sub NormGPS_ProjectsTheTrackToUtmAndLatLonPrintHandsItOn()
         ' 120 traces on the meridian 3 E (central meridian of UTM zone 31): trace 100 lies at 1 N,
         ' the others on the equator. More traces than the progress bar's default maximum of 100.

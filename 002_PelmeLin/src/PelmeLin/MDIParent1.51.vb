@@ -14,7 +14,7 @@ Partial Public Class MDIParent1
         ' This check runs after DisactLayers and DoneHyperbola, so those still happen when the
         ' message box cancels the change. The checkmarks, the button text and WorkProcTransp stay
         ' as they were. Both operands of And are always evaluated.
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -48,7 +48,7 @@ Partial Public Class MDIParent1
 
                 ' Column 4 of the selected object's row holds its transparency percent. It is
                 ' written before SaveObjChanges so that the save picks up the new value.
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -68,7 +68,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom40Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency40MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -98,7 +98,7 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -116,7 +116,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom50Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency50MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -145,7 +145,7 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -163,7 +163,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom60Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency60MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -192,7 +192,7 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -210,7 +210,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom70Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency70MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -239,7 +239,7 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -257,7 +257,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom80Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency80MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -285,7 +285,7 @@ Partial Public Class MDIParent1
             Fcv = Form03
 
             If IsPrinting Then
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -303,7 +303,7 @@ Partial Public Class MDIParent1
     Private Sub OnZoom90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency90MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If
@@ -332,7 +332,7 @@ Partial Public Class MDIParent1
 
             If IsPrinting Then
 
-                Globals.Grid(TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
+                Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
 
                 Fcv.SaveObjChanges()
                 Globals.RecordCount = -1 ' сохраняем в БД
@@ -363,7 +363,7 @@ Partial Public Class MDIParent1
 
         End If
 
-        If DrawState.DrawMode = 7 And TabStop = -1 Then
+        If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
             Dim ret As MsgBoxResult : ret = MsgBox(StringTable.DecodeString(56604))
             Exit Sub
         End If

@@ -400,9 +400,10 @@ Partial Public Class MDIParent1
         DotsToolStripMenuItem1.Checked = item Is DotsToolStripMenuItem1
         DashToolStripMenuItem1.Checked = item Is DashToolStripMenuItem1
         tsLineType.Text = item.Text
-        ' A selected object (None mode) takes the style in its row's field 4, as the width handlers write field 5.
+        ' A selected object (None mode) takes the style in its row's field 4, as the width handlers write field 5,
+        ' where its type takes a style (below 9, not text 4; there field 4 is the transparency or the font).
         If EncoderState.IsPrinting And TypeOf ActiveMdiChild Is MainForm Then
-            EncoderState.Grid(EncoderState.TabStop, 4) = CStr(style)
+            If EncoderState.Grid(EncoderState.TabStop, 0) < 9 And EncoderState.Grid(EncoderState.TabStop, 0) <> 4 Then EncoderState.Grid(EncoderState.TabStop, 4) = CStr(style)
             CType(ActiveMdiChild, MainForm).SaveObjChanges()
         End If
     End Sub

@@ -755,19 +755,19 @@ L9:
                                 ' text.
                                 Select Case NewStr(5)
                                     Case 0 'algorithm.Regular
-                                        grp1.AddString(DrawState.ShapeText, DrawState.ShapeFont.FontFamily, 0, _
+                                        grp1.AddString(DrawState.ShapeText, DrawState.Step_TextFontName.FontFamily, 0, _
                                         RSize, New Point(DrawState.TextX, DrawState.TextY), _
                                        StringFormat.GenericTypographic)
                                     Case 1 'algorithm.Bold
-                                        grp1.AddString(DrawState.ShapeText, DrawState.ShapeFont.FontFamily, 1, _
+                                        grp1.AddString(DrawState.ShapeText, DrawState.Step_TextFontName.FontFamily, 1, _
                                         RSize, New Point(DrawState.TextX, DrawState.TextY), _
                                         StringFormat.GenericTypographic)
                                     Case 2 'algorithm.Italic
-                                        grp1.AddString(DrawState.ShapeText, DrawState.ShapeFont.FontFamily, 2, _
+                                        grp1.AddString(DrawState.ShapeText, DrawState.Step_TextFontName.FontFamily, 2, _
                                         RSize, New Point(DrawState.TextX, DrawState.TextY), _
                                         StringFormat.GenericTypographic)
                                     Case 3 'algorithm.BoldItalic
-                                        grp1.AddString(DrawState.ShapeText, DrawState.ShapeFont.FontFamily, 3, _
+                                        grp1.AddString(DrawState.ShapeText, DrawState.Step_TextFontName.FontFamily, 3, _
                                         RSize, New Point(DrawState.TextX, DrawState.TextY), _
                                         StringFormat.GenericTypographic)
 
@@ -814,7 +814,7 @@ L9:
                                     ' origin.
                                     Dim selX As Single = DrawState.TextX - 2
                                     Dim selY As Single = DrawState.TextY - 2
-                                    lblString.Font = DrawState.ShapeFont
+                                    lblString.Font = DrawState.Step_TextFontName
                                     lblString.Text = DrawState.ShapeText
                                     DrawState.AnchorTrace = CLng(Math.Round((DrawState.TextX + lblString.Width * 0.75 - DrawState.TextOffset / 2) * EncoderState.Long15 / PixelScale) + k)
                                     ' The box is the label size plus 4, scaled by 0.75: a 100 by

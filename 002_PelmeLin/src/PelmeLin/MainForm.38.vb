@@ -140,18 +140,18 @@ Partial Public Class MainForm
         If TF44 = Nothing Then
             loc1 = -1
         Else
-            loc1 = Array.IndexOf(DrawState.FontNames, TF44)
+            loc1 = Array.IndexOf(DrawState.fontsType, TF44)
         End If
         ' An empty or unknown stored font name falls back to the default name. Buffer(16),
         ' Buffer(4) and the combo selection are all rewritten so they agree.
         If loc1 < 0 Then
             Globals.Buffer(16) = StringTable.DecodeString(3078)
-            Globals.Buffer(4) = Array.IndexOf(DrawState.FontNames, StringTable.DecodeString(3078))
+            Globals.Buffer(4) = Array.IndexOf(DrawState.fontsType, StringTable.DecodeString(3078))
             FName = Globals.Buffer(16)
             My.Forms.MDIParent1.cboFont.SelectedIndex = Globals.Buffer(4)
         End If
         If loc1 >= 0 Then
-            Globals.Buffer(4) = Array.IndexOf(DrawState.FontNames, Globals.Buffer(16))
+            Globals.Buffer(4) = Array.IndexOf(DrawState.fontsType, Globals.Buffer(16))
             FName = Globals.Buffer(16)
             My.Forms.MDIParent1.cboFont.SelectedIndex = Globals.Buffer(4)
         End If
