@@ -20,6 +20,36 @@ Public Class TraceFileTests
         target.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static Or BindingFlags.Instance).Invoke(instance, Nothing)
     End Sub
 
+    ''' <summary>
+    ''' Saves a working file through the main window's own save, behind both windows' Load, as
+    ''' MDIParent1Tests does: the active scan's labels.
+    ''' </summary>
+    Private Shared Sub SaveFromScan(working As String, samples As String, markers As String, save As Action(Of PelmeLin.MDIParent1))
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = working
+            scan.lblSampl.Text = samples
+            scan.lblSystem.Text = "10"
+            scan.lblAmountP.Text = "0"
+            scan.lblMarkerAm.Text = markers
+            ShowActive(main, scan)
+            save(main)
+            scan.Close()
+        End Using
+    End Sub
+
+    ''' <summary>What the program's format's readers set before they read a saved file: records of Long08 words behind a 40-byte head from byte 1500.</summary>
+    Private Sub Reopen(saved As String, lastWord As Integer)
+        App.Globals.Text22 = saved
+        App.Globals.Text23 = saved
+        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
+        App.Globals.Long04 = 1500
+        App.Globals.Long06 = New FileInfo(saved).Length
+        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
+        App.Globals.Factor06 = Short.MaxValue
+        ReDim App.BinaryDataLoader.RawShortSamples(lastWord)
+    End Sub
+
     <Fact>
     Public Sub FilterMacroKeepsEveryTrace()
         App.Globals.Factor05 = 100
@@ -88,27 +118,8 @@ Public Class TraceFileTests
         Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.gsf")
         Dim boxes As New MessageBoxCloser()
-        Using main As New PelmeLin.MDIParent1()
-            ' The save begins behind both windows' Load, as MDIParent1Tests does: the active scan's labels.
-            Dim scan = ChildScan(main)
-            scan.lblTempF.Text = working
-            scan.lblSampl.Text = "16"
-            scan.lblSystem.Text = "10"
-            scan.lblAmountP.Text = "0"
-            scan.lblMarkerAm.Text = "1"
-            ShowActive(main, scan)
-            main.ResaveGSF(saved)
-            scan.Close()
-        End Using
-
-        App.Globals.Text22 = saved
-        App.Globals.Text23 = saved
-        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
-        App.Globals.Long04 = 1500
-        App.Globals.Long06 = New FileInfo(saved).Length
-        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
-        App.Globals.Factor06 = 32767
-        ReDim App.BinaryDataLoader.RawShortSamples(15)
+        SaveFromScan(working, "16", "1", Sub(main) main.ResaveGSF(saved))
+        Reopen(saved, 15)
         Dim loader = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader")
         Run(loader, Nothing, "ScanRecords")
         Run(loader, Nothing, "ExportTrackFile")
@@ -136,27 +147,11 @@ Public Class TraceFileTests
         Dim working = WorkingFile(64, Enumerable.Range(0, 20).Select(Function(k) Enumerable.Range(0, 64).Select(Function(s) If(s = 0 And sign(k) <> 0, 1000.0F * sign(k), CSng(100 * k + s + 1))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.11744")
         Dim boxes As New MessageBoxCloser()
-        Using main As New PelmeLin.MDIParent1()
-            Dim scan = ChildScan(main)
-            scan.lblTempF.Text = working
-            scan.lblSampl.Text = "64"
-            scan.lblSystem.Text = "10"
-            scan.lblAmountP.Text = "0"
-            scan.lblMarkerAm.Text = "3"
-            ShowActive(main, scan)
-            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
-            Run(GetType(PelmeLin.MDIParent1), main, "SaveDataFile")
-            scan.Close()
-        End Using
-
-        App.Globals.Text22 = saved
-        App.Globals.Text23 = saved
-        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
-        App.Globals.Long04 = 1500
-        App.Globals.Long06 = New FileInfo(saved).Length
-        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
-        App.Globals.Factor06 = Short.MaxValue
-        ReDim App.BinaryDataLoader.RawShortSamples(59)
+        SaveFromScan(working, "64", "3", Sub(main)
+                                             GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                             Run(GetType(PelmeLin.MDIParent1), main, "SaveDataFile")
+                                         End Sub)
+        Reopen(saved, 59)
         Dim converter = GetType(App.Globals).Assembly.GetType("App.DataConverter")
         Run(converter, Nothing, "ScanMarkers")
         Run(converter, Nothing, "ConvertTraces")
