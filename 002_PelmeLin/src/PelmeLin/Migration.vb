@@ -339,7 +339,7 @@ Public Class Migration
             ' When the pool would run past the end of the file, the trace is taken from buf
             ' without averaging or gain. The last traces therefore pass through with only clipping
             ' applied.
-            If lPos + lPoolLen + 1 > LOF(iFile) Then
+            If lPos + lPoolLen * 4 + 1 > LOF(iFile) Then
                 blReset = True
             End If
 
