@@ -668,14 +668,14 @@ Public Class ImportGPS
         Dim StartPos As Long
         Dim q As Integer
         Dim rowLen As Short = EncoderState.Long08 + 4
-        Dim tempInf(rowLen) As Single
+        Dim tempInf(rowLen - 1) As Single
 
         pb.Maximum = EncoderState.Int07
         pb.Minimum = 0
         pb.Value = 0
 
         Dim is_i As Long
-        For is_i = 0 To EncoderState.Int07 - 2
+        For is_i = 0 To EncoderState.Int07 - 1
 
             pb.Value = is_i
             System.Windows.Forms.Application.DoEvents()
