@@ -117,7 +117,6 @@ Public Class TraceFileTests
         App.Globals.Int10 = 1
         Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.gsf")
-        Dim boxes As New MessageBoxCloser()
         SaveFromScan(working, "16", "1", Sub(main) main.ResaveGSF(saved))
         Reopen(saved, 15)
         Dim loader = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader")
@@ -146,7 +145,6 @@ Public Class TraceFileTests
         Dim sign = Function(k As Integer) If(k = 4, 1, If(k = 11 Or k = 19, -1, 0))
         Dim working = WorkingFile(64, Enumerable.Range(0, 20).Select(Function(k) Enumerable.Range(0, 64).Select(Function(s) If(s = 0 And sign(k) <> 0, 1000.0F * sign(k), CSng(100 * k + s + 1))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.11744")
-        Dim boxes As New MessageBoxCloser()
         SaveFromScan(working, "64", "3", Sub(main)
                                              GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
                                              Run(GetType(PelmeLin.MDIParent1), main, "SaveDataFile")
