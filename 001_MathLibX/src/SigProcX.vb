@@ -18,19 +18,26 @@ Public Class SigProcX
     End Function
 
     ' FIR filter, one sample a call. spectrum(0 To taps) is the gain wanted at k / taps of the
-    ' Nyquist frequency; reset designs from it, by frequency sampling, the linear-phase filter of
-    ' 2 * taps coefficients (order 2 * taps - 1; such a filter has no gain at Nyquist itself, so
-    ' spectrum(taps) drops out) and empties the delay line. output is the input convolved with it.
+    ' Nyquist frequency, on a straight line between those points; reset designs from it, by
+    ' frequency sampling, the linear-phase filter of 4 * taps - 1 coefficients, whose delay is the
+    ' 2 * taps - 1 samples that its callers drop, and empties the delay line. output is the input
+    ' convolved with it.
     Public Function FIR_Filter(ByVal reset As Boolean, ByVal input As Double, ByVal taps As Long, ByVal spectrum() As Double, ByRef output As Double) As Long
-        Dim n, k, length As Long
-        length = 2 * taps
+        Dim n, k, length, delay, i As Long
+        Dim f, gain As Double
+        delay = 2 * taps - 1
+        length = 2 * delay + 1
         If reset Then
             ReDim _firDelay(length - 1)
             ReDim _firCoefficients(length - 1)
             For n = 0 To length - 1
                 _firCoefficients(n) = spectrum(0)
-                For k = 1 To taps - 1
-                    _firCoefficients(n) += 2 * spectrum(k) * Math.Cos(Math.PI * k * (2 * n - length + 1) / length)
+                For k = 1 To delay
+                    ' The filter's frequency k / length of the sampling rate is f steps of spectrum.
+                    f = 2 * taps * k / length
+                    i = Fix(f)
+                    gain = spectrum(i) + (spectrum(i + 1) - spectrum(i)) * (f - i)
+                    _firCoefficients(n) += 2 * gain * Math.Cos(2 * Math.PI * k * (n - delay) / length)
                 Next
                 _firCoefficients(n) /= length
             Next

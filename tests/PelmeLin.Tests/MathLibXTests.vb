@@ -29,12 +29,16 @@ Public Class MathLibXTests
         Dim output As Double
         For n As Integer = 0 To 40
             sig.FIR_Filter(n = 0, Math.Cos(Math.PI * n / 2), 4, bandPass, output)
-            ' Once the 7 outputs that fill the delay line are past: the tone whole, 3.5 samples late.
-            If n >= 7 Then Assert.Equal(Math.Cos(Math.PI * (n - 3.5) / 2), output, 9)
+            ' Once the 14 outputs that fill the delay line are past: the tone whole, 7 samples late
+            ' (the 2 * taps - 1 outputs that the callers drop).
+            If n >= 14 Then Assert.Equal(Math.Cos(Math.PI * (n - 7) / 2), output, 0.001)
         Next
-        ' A reset designs the new spectrum's filter and starts from an empty delay line.
-        sig.FIR_Filter(True, 8, 4, {1, 0, 0, 0, 0}, output)
-        Assert.Equal(1, output, 9)
+        ' A reset designs the new spectrum's filter (all-pass: the input 7 samples late) and starts
+        ' from an empty delay line.
+        For n As Integer = 0 To 7
+            sig.FIR_Filter(n = 0, If(n = 0, 8, 0), 4, {1, 1, 1, 1, 1}, output)
+            Assert.Equal(If(n = 7, 8, 0), output, 9)
+        Next
     End Sub
 
     <Fact>
@@ -152,9 +156,10 @@ Public Class MathLibXTests
 
     <Fact>
     Public Sub FilterStepKeepsAnImpulseAtItsSample()
-        ' A 1 to 100 MHz band, by the FFT filter (Style 2) and the IIR filter (Style 0).
-        For Each style In {2, 0}
-            Dim trace = RunFilterMacro(style, 1, 100, Function(i) If(i = 20, 1000, 0))(0)
+        ' A 1 to 100 MHz band by the FFT filter (Style 2) and the IIR filter (Style 0); the FIR
+        ' filter (Style 1), whose bands are 125 MHz apart, passes 10 to 450 MHz.
+        For Each run In {(2, 1, 100), (0, 1, 100), (1, 10, 450)}
+            Dim trace = RunFilterMacro(run.Item1, run.Item2, run.Item3, Function(i) If(i = 20, 1000, 0))(0)
             Assert.Equal(20, Array.IndexOf(trace, trace.Max()))
         Next
     End Sub

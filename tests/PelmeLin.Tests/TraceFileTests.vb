@@ -133,6 +133,39 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' A file with no markers opened from the recent files list (OpenRecentFile, OpenfileNow) after a
+    ''' marked one: its loader (behind the culture id 7128) finds no markers, so it scans none, and
+    ''' its working file gets none of the earlier file's.
+    ''' </summary>
+    <Fact>
+    Public Sub FileOpenedAfterAMarkedOneCarriesNoneOfItsMarkers()
+        App.Globals.Factor06 = 1000
+        App.Globals.Short05 = 16
+        Dim marked = Path.Combine(_folder, "marked.gsf"), plain = Path.Combine(_folder, "plain.gsf")
+        For Each saved In {marked, plain}
+            Dim mark = If(saved = marked, 1000.0F, 0.0F)
+            SaveFromScan(WorkingFile(16, Enumerable.Range(0, 8).Select(Function(k) New Single() {If(k = 1, mark, If(k = 6, -mark, 0.0F)), 5}).ToArray()), "16", "2", Sub(main) main.ResaveGSF(saved))
+        Next
+        Dim loader = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader")
+        Reopen(marked, 15)
+        Run(loader, Nothing, "ScanRecords")
+        Assert.Equal(2, App.PlotSettings.LastDrawTicks + App.PlotSettings.StartTicks)
+
+        App.Globals.Strings02 = {plain, "", "", ""}
+        App.Globals.Strings01 = {"plain.gsf", "", "", ""}
+        Using main As New PelmeLin.MDIParent1()
+            WithoutLoad(main, "HandleFormLoad")
+            FolderTest.Run(main, "OpenRecentFile", main.mnuFile1, EventArgs.Empty)
+        End Using
+        App.Globals.Long08 = 16
+        Reopen(plain, 15)
+        Run(loader, Nothing, "ExportTrackFile")
+        Dim traces = ReadTraces(App.Globals.Text12, 16)
+        Assert.Equal(8, traces.Length)
+        Assert.All(traces, Sub(t) Assert.Equal(0.0F, t(0)))
+    End Sub
+
+    ''' <summary>
     ''' Save As 11744 (SaveDataFile) of 20 traces, + on trace 5, − on trace 12 and on the last, read
     ''' back as DataConverter.LoadHeader does behind its signature (hidden text 21768): each marker
     ''' comes back on its trace with its sign (±Factor06 in its first sample).

@@ -125,9 +125,9 @@ Partial Public Class MDIParent1
             HyperbolaState.TotalDepth = CInt(currGPRForm.lblEnd.Text - currGPRForm.lblStart.Text)
 
             HyperbolaState.BHep = HyperbolaState.SampleNumber * currGPRForm.picWattefall.Height / HyperbolaState.TotalDepth
-            Dim hyp_step As Integer
+            Dim hyp_step As Single
             Dim samplnr As Integer = Val(currGPRForm.lblScansBscanGSkip.Text)
-            ' Integer assignment rounds the quotient rather than truncating it.
+            ' The metres shown, fraction kept: 500 traces at 40 a metre give 12.5.
             hyp_step = samplnr / HyperbolaState.dScale
             HyperbolaState.AHep = HyperbolaState.HepValueA * (currGPRForm.picWattefall.Width - 2) / hyp_step
         End If

@@ -60,8 +60,11 @@ Partial Public Class MDIParent1
 
         App.AppState.IsLoaded = False
 
-        ' This keeps a single element and discards the previous file's block flags.
+        ' This keeps a single element and discards the previous file's block flags; both marker
+        ' counts go back to 0, as File > Open sets them, so the working file gets no old markers.
         ReDim BinaryDataLoader.BlockFlags(0)
+        PlotSettings.StartTicks = 0
+        PlotSettings.LastDrawTicks = 0
 
         Me.TextBox1.Text = ""
 

@@ -281,9 +281,7 @@ Partial Public Class MDIParent1
 
                         Res_Gamma = Format(myLayer, StringTable.GetString2(57049))
 
-                        ' The loader puts row I_Am's pick at trace I_Am but its amplitude at trace
-                        ' I_Am - 2 (MDIParent1.55.vb), so the row carries that trace's amplitude.
-                        B4 = RuntimeOptions.Grid(I_RL, I_Am - 2)
+                        B4 = RuntimeOptions.Grid(I_RL, I_Am)
 
                         If B4.Contains(StringTable.GetString2(6080)) = True Then
                             tmp_as = B4.Replace(StringTable.GetString2(6080), StringTable.GetString2(4852))

@@ -51,8 +51,8 @@ Partial Public Class MDIParent1
         xLine = allDatastring(0).Split(",")
         xDim = UBound(xLine)
 
-        ' Row 0 holds names, row 1 holds levels and data starts at row 2, so three or fewer split
-        ' entries leave no data.
+        ' Row 0 holds names and data starts at row 1, whose levels stand for every row. Three or
+        ' fewer split entries are refused.
         If TotalLines <= 2 Then
             StatusMessages.StatusText = DecodeString(22868)
             Show2()
@@ -100,9 +100,9 @@ Partial Public Class MDIParent1
 
         Dim cPos As Int32 = 0
 
-        ' Matrix is written at column k1 (2 and up), but Grid is written at column k1 - 2 (0 and
-        ' up).
-        For k1 = 2 To TotalLines - 1
+        ' Row k1 holds trace k1 (Save writes trace 1 in row 1), so Matrix and Grid are both
+        ' written at column k1.
+        For k1 = 1 To TotalLines - 1
             cPos = 0
 
             For k = 1 To xDim Step 4
@@ -135,7 +135,7 @@ Partial Public Class MDIParent1
             For k = 3 To xDim Step 4
                 If k >= TotalLines - 1 Then Exit For
 
-                Pos1 = k1 - 2
+                Pos1 = k1
                 Pos2 = k - 1
                 tmp = DUMPARRAY(k1, k)
 

@@ -165,12 +165,12 @@ L0:
         Dim slope, span, baseSample As Single
         Dim fileNumber As Integer = FreeFile()
         Dim firstVisible As Long
-        ' When every trace fits in the window, drawing starts at trace 1 instead of the scroll
-        ' position.
+        ' The view's buffer (_channelValues) starts at record HorizontalScroll.Value - 1, or at
+        ' record 0 when every trace fits in the window (the scroll value is then 0).
         If _sampleCount3 < _windowSize Then
-            firstVisible = 1
+            firstVisible = 0
         Else
-            firstVisible = HorizontalScroll.Value
+            firstVisible = Math.Max(HorizontalScroll.Value - 1, 0)
         End If
         Dim bufferSize As Short = EncoderState.Long08 + 4
         ReDim _sweepValues(bufferSize)
@@ -192,10 +192,10 @@ L0:
                     ' The matrix holds absolute sample numbers, so MinIndex is added back.
                     RuntimeOptions.Matrix(RuntimeOptions.Height, column) = position + MinIndex
                     sampleIndex = RuntimeOptions.Matrix(RuntimeOptions.Height, column)
-                    ' The column is taken relative to the first visible trace and multiplied by
-                    ' the record stride. Samples in the layer matrix count from 1, so the offset
-                    ' drops one.
-                    bufferIndex = Fix(column - firstVisible) * (_sampleCount + 4) + sampleIndex - 1
+                    ' The column is taken relative to the buffer's first record and multiplied by
+                    ' the record stride; the sample is the record's value at that index, as mode 1
+                    ' reads it.
+                    bufferIndex = Fix(column - firstVisible) * (_sampleCount + 4) + sampleIndex
                     RuntimeOptions.Grid(RuntimeOptions.Height, column) = _channelValues(bufferIndex)
                     stepCount += 1
                 Next

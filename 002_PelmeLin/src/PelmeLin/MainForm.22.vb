@@ -148,8 +148,8 @@ Partial Public Class MainForm
                             Dim smplcnt As Short
                             smplcnt = CShort(_sampleCount + 4)
                             ' The array's size sets how many values FileGet reads from
-                            ' _fileReadOffset, so it must follow _sampleCount.
-                            ReDim _sweepValues(smplcnt)
+                            ' _fileReadOffset, so it holds one record (_sampleCount + 4 values).
+                            ReDim _sweepValues(smplcnt - 1)
                             Dim wFile As Integer
                             wFile = FreeFile()
 

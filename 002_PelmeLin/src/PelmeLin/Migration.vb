@@ -114,9 +114,6 @@ Public Class Migration
         Else
             Expect = StrTmp
         End If
-        ' Disabled so that a second click cannot start another pass while the loop pumps messages
-        ' with DoEvents. Cancel_Button_Click and the end of MigrateData enable it again.
-        OK_Button.Enabled = False
         StrTmp = txtStart.Text
 
 
@@ -228,6 +225,10 @@ Public Class Migration
         ' The square root of Scale is Wavelength*1e-9/ddMin, so PExpect reduces to ddMin/2e-9. For
         ' example, ddMin = 0.1 gives 5e7.
         PExpect = HyperbolaState.Wavelength / (2 * CDbl(HyperbolaState.Scale) ^ 0.5)
+        ' Disabled once the entries are accepted, so that a second click cannot start another
+        ' pass while the loop pumps messages with DoEvents. Cancel_Button_Click and the end of
+        ' MigrateData enable it again.
+        OK_Button.Enabled = False
         GetApertArr()
         MigrateData()
 

@@ -81,7 +81,7 @@ Partial Public Class Resampling
         PrBar.Minimum = 0
         PrBar.Value = 0
 
-        For traceIndex = 1 To App.Globals.RecordCount - 1
+        For traceIndex = 1 To App.Globals.RecordCount
             Application.DoEvents()
             PrBar.Value = CInt(traceIndex)
             ' FileGet positions are 1-based. With 512 samples a trace is 516 Singles, or 2064

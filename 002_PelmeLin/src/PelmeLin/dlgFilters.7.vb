@@ -103,8 +103,9 @@ Partial Public Class dlgFilters
 
             FileGet(FileNum, Dat, L1)
 
-            For K = 1 To _dataPosition
-                _cachedBuffer(K) = Dat(K + 1)
+            ' Samples 1 to Long08-1 go in at the same positions; Dat(0) and the trailer stay out.
+            For K = 1 To _dataPosition - 1
+                _cachedBuffer(K) = Dat(K)
             Next
 
             ' A first set of FIR filter coefficients
@@ -134,8 +135,8 @@ Partial Public Class dlgFilters
                 _displayValues(K) = _filterOutput
             Next
 
-            ' The first M = 7 filter outputs are skipped. The offset plus Long08 must fit in the 2
-            ' * Long08 + 1 outputs, which needs Long08 of at least 6.
+            ' The first M = 7 filter outputs, the filter's delay, are skipped. The offset plus
+            ' Long08 must fit in the 2 * Long08 + 1 outputs, which needs Long08 of at least 6.
             Array.Copy(_displayValues, M, _copyBuffer, 0, App.Globals.Long08)
             ' The first value of each record is passed through unfiltered and replaces the filter
             ' output at that position.
