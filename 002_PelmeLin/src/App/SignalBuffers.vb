@@ -108,7 +108,6 @@ Module SignalBuffers
     Public FrequencyResolution As Single
     Public HalfLength As Int32
     Public SampleRate2 As Single
-    Public TempPath As String
 
 End Module
 End Namespace

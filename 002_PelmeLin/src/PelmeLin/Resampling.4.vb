@@ -3,20 +3,20 @@ Partial Public Class Resampling
     Inherits System.Windows.Forms.Form
 
     Private Sub ResampleFile2()
-        App.SignalBuffers.TempPath = My.Computer.FileSystem.GetTempFileName()
+        App.SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
         Dim outIndex As Integer
-        Dim tempName As String = My.Computer.FileSystem.GetName(App.SignalBuffers.TempPath)
+        Dim tempName As String = My.Computer.FileSystem.GetName(App.SignalBuffers.FileTitle)
         Dim targetPath As String = GPR_temp & App.StringTable.DecodeString(11907) & tempName
-        ' TempPath is updated after the move so later steps use the new location.
-        System.IO.File.Move(App.SignalBuffers.TempPath, targetPath)
-        App.SignalBuffers.TempPath = targetPath
+        ' FileTitle is updated after the move so later steps, the save too, use the new location.
+        System.IO.File.Move(App.SignalBuffers.FileTitle, targetPath)
+        App.SignalBuffers.FileTitle = targetPath
         Dim traceIndex, filePos, i As Long
         Dim sampleTotal As Integer = CInt(App.Globals.SampleCount)
         Dim lastIndex As Long = App.Globals.SampleCount - 1
         Dim traceUpper As Short = CShort(App.Globals.SampleCount + 4 - 1)
         Dim traceData(traceUpper) As Single
-        _outputStream = System.IO.File.OpenWrite(App.SignalBuffers.TempPath)
-        App.Globals.ProcessedFile = App.SignalBuffers.TempPath
+        _outputStream = System.IO.File.OpenWrite(App.SignalBuffers.FileTitle)
+        App.Globals.ProcessedFile = App.SignalBuffers.FileTitle
         Dim fileNum As Integer = FreeFile()
         FileOpen(fileNum, App.Globals.DataFilePath, OpenMode.Binary)
         Dim fileLength As Long = LOF(fileNum)

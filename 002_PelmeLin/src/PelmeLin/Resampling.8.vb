@@ -171,8 +171,7 @@ Namespace PelmeLin
                 tmp = _sampleCount + 20
                 ReDim Sbf(tmp)
 
-                ' The array holds Int07 + 1 entries, so the marker loop can read index times + 1
-                ' on its last pass.
+                ' One entry a trace; the marker loop reads each trace's own.
                 ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
                 ' The maximum is Int07 + 1, so the largest value set, Int07 - 1, stays in range.
                 PrBar.Maximum = App.Globals.Int07 + 1
@@ -240,7 +239,7 @@ Namespace PelmeLin
                 val1 = 1500
                 If App.Globals.Int10 Then
                     For times = 0 To App.Globals.Int07 - 1
-                        nextTrace = times + 1
+                        nextTrace = times
                         If App.SignalBuffers.SegmentStarts(nextTrace) = 1 Then
                             ' The marker goes 40 bytes before the computed trace start, in the
                             ' area between traces.
@@ -249,7 +248,7 @@ Namespace PelmeLin
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeA, l)
                         End If
                         If App.SignalBuffers.SegmentStarts(nextTrace) = 2 Then
-                            val1 = 1500 + (App.Globals.Long08 * 2 + 20 * 2) * times
+                            val1 = 1500 + (_sampleCount * 2 + 20 * 2) * times
                             l = val1 - 20 * 2
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeB, l)
                         End If
