@@ -166,7 +166,7 @@ L0:
         Dim fileNumber As Integer = FreeFile()
         Dim firstVisible As Long
         ' The view's buffer (_channelValues) starts at record HorizontalScroll.Value - 1, or at
-        ' record 0 when every trace fits in the window (the scroll value is then 0).
+        ' record 0 when every trace fits in the window.
         If _sampleCount3 < _windowSize Then
             firstVisible = 0
         Else
