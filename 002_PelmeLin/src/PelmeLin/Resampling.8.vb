@@ -25,7 +25,6 @@ Namespace PelmeLin
 
             Dim MyNewFilename As String
             Dim NH As Short
-            Dim nextTrace As Long
             Dim val1 As Integer
             Dim val2 As Long
 
@@ -239,15 +238,14 @@ Namespace PelmeLin
                 val1 = 1500
                 If App.Globals.Int10 Then
                     For times = 0 To App.Globals.Int07 - 1
-                        nextTrace = times
-                        If App.SignalBuffers.SegmentStarts(nextTrace) = 1 Then
+                        If App.SignalBuffers.SegmentStarts(times) = 1 Then
                             ' The marker goes 40 bytes before the computed trace start, in the
                             ' area between traces.
                             val1 = 1500 + (_sampleCount * 2 + 20 * 2) * times
                             l = val1 - 20 * 2
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeA, l)
                         End If
-                        If App.SignalBuffers.SegmentStarts(nextTrace) = 2 Then
+                        If App.SignalBuffers.SegmentStarts(times) = 2 Then
                             val1 = 1500 + (_sampleCount * 2 + 20 * 2) * times
                             l = val1 - 20 * 2
                             FilePut(targetFile, App.BinaryDataLoader.MarkerCodeB, l)
