@@ -18,7 +18,7 @@ Public Class SigProcX
     End Function
 
     ' FIR filter, one sample a call. spectrum(0 To taps) is the gain wanted at k / taps of the
-    ' Nyquist frequency, on a straight line between those points; reset designs from it, by
+    ' sampling rate, on a straight line between those points; reset designs from it, by
     ' frequency sampling, the linear-phase filter of 4 * taps - 1 coefficients, whose delay is the
     ' 2 * taps - 1 samples that its callers drop, and empties the delay line. output is the input
     ' convolved with it.
@@ -34,7 +34,7 @@ Public Class SigProcX
                 _firCoefficients(n) = spectrum(0)
                 For k = 1 To delay
                     ' The filter's frequency k / length of the sampling rate is f steps of spectrum.
-                    f = 2 * taps * k / length
+                    f = taps * k / length
                     i = Fix(f)
                     gain = spectrum(i) + (spectrum(i + 1) - spectrum(i)) * (f - i)
                     _firCoefficients(n) += 2 * gain * Math.Cos(2 * Math.PI * k * (n - delay) / length)

@@ -28,10 +28,10 @@ Public Class MathLibXTests
         Dim bandPass() As Double = {0, 1, 1, 1, 0}
         Dim output As Double
         For n As Integer = 0 To 40
-            sig.FIR_Filter(n = 0, Math.Cos(Math.PI * n / 2), 4, bandPass, output)
+            sig.FIR_Filter(n = 0, Math.Cos(0.8 * Math.PI * n), 4, bandPass, output)
             ' Once the 14 outputs that fill the delay line are past: the tone whole, 7 samples late
             ' (the 2 * taps - 1 outputs that the callers drop).
-            If n >= 14 Then Assert.Equal(Math.Cos(Math.PI * (n - 7) / 2), output, 0.001)
+            If n >= 14 Then Assert.Equal(Math.Cos(0.8 * Math.PI * (n - 7)), output, 0.001)
         Next
         ' A reset designs the new spectrum's filter (all-pass: the input 7 samples late) and starts
         ' from an empty delay line.
@@ -157,7 +157,7 @@ Public Class MathLibXTests
     <Fact>
     Public Sub FilterStepKeepsAnImpulseAtItsSample()
         ' A 1 to 100 MHz band by the FFT filter (Style 2) and the IIR filter (Style 0); the FIR
-        ' filter (Style 1), whose bands are 125 MHz apart, passes 10 to 450 MHz.
+        ' filter (Style 1), whose points are 250 MHz apart, passes 10 to 450 MHz.
         For Each run In {(2, 1, 100), (0, 1, 100), (1, 10, 450)}
             Dim trace = RunFilterMacro(run.Item1, run.Item2, run.Item3, Function(i) If(i = 20, 1000, 0))(0)
             Assert.Equal(20, Array.IndexOf(trace, trace.Max()))
@@ -166,8 +166,8 @@ Public Class MathLibXTests
 
     <Fact>
     Public Sub FirFilterStepPassesItsBandAndNoDc()
-        ' High-pass 10 MHz, low-pass 450 MHz ask the filter for its band at 125 MHz and for no DC.
-        Dim result = RunFilterMacro(1, 10, 450, Function(i) 100, Function(i) 100 * Math.Cos(2 * Math.PI * i / 8))
+        ' High-pass 10 MHz, low-pass 450 MHz ask the filter for its band at 250 MHz and for no DC.
+        Dim result = RunFilterMacro(1, 10, 450, Function(i) 100, Function(i) 100 * Math.Cos(2 * Math.PI * i / 4))
         Assert.InRange(Peak(result(0), 8, 48), 0, 0.01)
         Assert.InRange(Peak(result(1), 8, 48), 90, 100)
     End Sub

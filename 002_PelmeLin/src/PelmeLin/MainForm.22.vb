@@ -659,10 +659,11 @@ next_shape:
                 picAscan.Refresh()
             End If
             ' In point-info mode its window shows these values; the sample is picked as a layer
-            ' pick does, and the amplitude and position are read from the trace as the A-scan does.
+            ' pick does, and the amplitude and position are read from the labelled trace's record
+            ' in the view's buffer, which starts at record HorizontalScroll.Value - 1, or at 0.
             If SignalBuffers.UseDecibels Then
                 Dim infoSample As Long = CLng(e.Y * (MaxIndex - MinIndex) / picWattefall.Height) + MinIndex
-                Dim infoBase As Long = (SignalBuffers.ElapsedSamples - DepOff) * (_sampleCount + 4)
+                Dim infoBase As Long = (SignalBuffers.ElapsedSamples - Math.Max(HorizontalScroll.Value - 1, 0)) * (_sampleCount + 4)
                 With My.Forms.dlgPointInfo
                     .lblTrace.Text = CStr(SignalBuffers.ElapsedSamples)
                     .lblSamp.Text = CStr(infoSample)
