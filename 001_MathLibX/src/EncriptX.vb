@@ -23,7 +23,7 @@ Public Class EncriptX
         Dim sa As String, sb As String, sc As String
         Dim se As String, lpw As Int64, lPas As Int64, i As Int64
         Dim iEncrRj As Int64
-        Dim JumpChar As Integer = 255
+        Dim JumpChar As Integer = 256
         Dim Range As Long
         Dim LargestAmount As Integer = 200
         On Error GoTo EncrErr
@@ -110,7 +110,7 @@ Public Class EncriptX
             If (lPas < 0) Then
                 lPas = lPas + JumpChar
             End If
-            If lPas > JumpChar Then
+            If lPas >= JumpChar Then
                 lPas = lPas - JumpChar
             End If
             ' Convert the result to it's character value and append to our
