@@ -131,7 +131,7 @@ Module BinaryConverter
         FileGet(infile, ls, l)
         c1 = CLng(ls)
         EncoderState.Factor09 = EncoderState.Int07 / c1
-        EncoderState.Short05 = 16
+        EncoderState.Short05 = If(bytesPerSample = 1, 8S, 16S)
         EncoderState.Factor08 = 6
         EncoderState.Short04 = 1
         FileClose(infile)
@@ -205,7 +205,7 @@ Module BinaryConverter
         Dim infile As Integer
         infile = FreeFile()
         FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        outputStream = File.OpenWrite(EncoderState.Text12)
+        outputStream = New FileStream(EncoderState.Text12, FileMode.Create, FileAccess.Write)
         c1 = 1
 
         recordLength = ColumnCount * bytesPerSample + 128
@@ -233,7 +233,15 @@ Module BinaryConverter
             ' header. With 1152-byte records, profile 2 starts at 129 + 2304 = 2433.
             c21 = headerOffset + recordLength * n
             ' traceBuffer holds ColumnCount+1 Shorts; only the first Long08 of them are used.
-            FileGet(infile, traceBuffer, c21)
+            If bytesPerSample = 1 Then
+                Dim rawBytes(ColumnCount) As Byte
+                FileGet(infile, rawBytes, c21)
+                For c2 = 0 To EncoderState.Long08 - 1
+                    traceBuffer(c2) = If(rawBytes(c2) > 127, rawBytes(c2) - 256, rawBytes(c2))
+                Next c2
+            Else
+                FileGet(infile, traceBuffer, c21)
+            End If
             ReDim EncoderState.Factors01(EncoderState.Long08)
             For c2 = 0 To EncoderState.Long08 - 1 'laser up till down
                 ' Raw sample values are copied without scaling.
@@ -280,8 +288,10 @@ ErrHand:
         EncoderState.Flag19 = False
         EncoderState.Text12 = ""
         FileClose(infile)
-        outputStream.Close()
-        outputStream.Dispose()
+        If outputStream IsNot Nothing Then
+            outputStream.Close()
+            outputStream.Dispose()
+        End If
 
     End Sub
 
@@ -336,7 +346,7 @@ ErrHand:
         FileClose(infile)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10 + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -351,8 +361,8 @@ ErrHand:
                 Application.DoEvents()
                 My.Forms.MDIParent1.PrBar.Value = n + 1
                 ' This is the 1-based output position of record number BlockFlags(n). With Long08
-                ' = 512, each record is 2064 bytes, so flag 3 lands at 6193.
-                c24 = BinaryDataLoader.BlockFlags(n) * (EncoderState.Long08 + 4) * 4 + 1
+                ' = 512, each record is 2064 bytes, so flag 3 lands at 4129.
+                c24 = (BinaryDataLoader.BlockFlags(n) - 1) * (EncoderState.Long08 + 4) * 4 + 1
                 FilePut(outfile, ls, c24)
             Next
         End If
@@ -362,6 +372,12 @@ ErrHand:
         Exit Sub
 
 ErrHand:
+        My.Forms.MDIParent1.PrBar.Visible = False
+        FileClose(infile)
+        If outfile <> 0 Then FileClose(outfile)
+        MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
+        EncoderState.Flag19 = False
+        EncoderState.Text12 = ""
 
     End Sub
 
@@ -389,6 +405,7 @@ ErrHand:
         ' unchanged.
         Dim objReader As System.IO.StreamReader
         objReader = New System.IO.StreamReader(ParameterFilePath)
+        objReader.Close()
 
 
         objReader = New System.IO.StreamReader(ParameterFilePath)
