@@ -8,6 +8,7 @@ Partial Module BinaryDataLoader
         Dim shortVal As Short, longVal As Long, intVal As Integer
         f = FreeFile()
         FileOpen(f, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        Try
         EncoderState.Short05 = 32
         Dim y As Single
         FileGet(f, y, 5)                            ' Offset = 4 (single), length = 4
@@ -54,15 +55,15 @@ Partial Module BinaryDataLoader
         AppSettings3.IsReady = z <> 0
         FileGet(f, y, 63)                           ' Offset = 62 (single), length = 4
         EncoderState.Factor08 = y
-        FileGet(f, intVal, 68)                           ' Offset = 67 (integer), length = 4
-        PlotSettings.StartTicks = intVal
+        FileGet(f, shortVal, 68)                           ' Offset = 67 (short), length = 2
+        PlotSettings.StartTicks = shortVal
         If PlotSettings.StartTicks > 0 Then
             ReDim ItemIds(PlotSettings.StartTicks)  ' 1 based so one too many
         End If
-        FileGet(f, intVal, 70)                           ' Offset = 69 (integer), length = 4
-        PlotSettings.LastDrawTicks = intVal
+        FileGet(f, shortVal, 70)                           ' Offset = 69 (short), length = 2
+        PlotSettings.LastDrawTicks = shortVal
         If PlotSettings.LastDrawTicks > 0 Then
-            ReDim BlockFlags(intVal)  ' 1 based so one too many
+            ReDim BlockFlags(shortVal)  ' 1 based so one too many
         Else
             PlotSettings.LastDrawTicks = 0
         End If
@@ -179,11 +180,13 @@ Partial Module BinaryDataLoader
             pos = j + 86
             FileGet(f, z, pos)                                   ' number of leds in this case 00
             pos = j + 87
-            FileGet(f, longVal, pos)                                   ' and a 4 byte address to the led data
-            _levelCurve(x) = longVal
-            RecordCount = longVal
+            FileGet(f, intVal, pos)                                   ' and a 4 byte address to the led data
+            _levelCurve(x) = intVal
+            RecordCount = intVal
         Next
-        FileClose(f)
+        Finally
+            FileClose(f)
+        End Try
         ChannelCount = 0
         For x = 0 To EncoderState.Short04 - 1
             If PeakLevels(x) > ChannelCount Then ChannelCount = PeakLevels(x)
