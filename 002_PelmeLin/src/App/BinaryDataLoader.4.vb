@@ -19,6 +19,7 @@ Partial Module BinaryDataLoader
 
         Dim fileNumber As Integer = FreeFile()
         FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        Try
 
         EncoderState.Short05 = 32
 
@@ -63,16 +64,16 @@ Partial Module BinaryDataLoader
         EncoderState.Factor08 = singleValue
 
         'New in file ver 1.2
-        FileGet(fileNumber, i, 68)                               'grid lines for horiz axis for profile data in mm, marker offset for tring/marker only
-        PlotSettings.StartTicks = i
+        FileGet(fileNumber, shortValue, 68)                               'grid lines for horiz axis for profile data in mm, marker offset for tring/marker only
+        PlotSettings.StartTicks = shortValue
         If PlotSettings.StartTicks > 0 Then
             ReDim ItemIds(CInt(PlotSettings.StartTicks))
         End If
 
-        FileGet(fileNumber, i, 70)                               'grid lines for horiz axis for ground wall marker offset, ground location for trend/marker only
-        PlotSettings.LastDrawTicks = i
+        FileGet(fileNumber, shortValue, 70)                               'grid lines for horiz axis for ground wall marker offset, ground location for trend/marker only
+        PlotSettings.LastDrawTicks = shortValue
         If PlotSettings.LastDrawTicks > 0 Then
-            ReDim BlockFlags(i)
+            ReDim BlockFlags(shortValue)
         Else
             PlotSettings.LastDrawTicks = 0
         End If
@@ -211,7 +212,9 @@ Partial Module BinaryDataLoader
         Next i
         FileGet(fileNumber, position, 148)
         RecordCount = position
-        FileClose(fileNumber)
+        Finally
+            FileClose(fileNumber)
+        End Try
 
         'Get highest bin number in file
         ChannelCount = 0
@@ -231,6 +234,7 @@ Partial Module BinaryDataLoader
     Private Sub ReadFileSummary(ByVal fileName As String)
         Dim fileNumber As Integer = FreeFile()
         FileOpen(fileNumber, fileName, OpenMode.Binary, OpenAccess.Read)
+        Try
 
         Dim byteValue As Byte
         FileGet(fileNumber, byteValue, 25)
@@ -248,7 +252,9 @@ Partial Module BinaryDataLoader
         FileGet(fileNumber, maxSamplesIndex, 353)   'index to max number of samples in all traces
         EncoderState.Long04 = maxSamplesIndex
 
-        FileClose(fileNumber)
+        Finally
+            FileClose(fileNumber)
+        End Try
 
         'open as .dt1 file
         LoadFile(fileName)
