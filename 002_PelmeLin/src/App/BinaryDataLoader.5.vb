@@ -68,7 +68,7 @@ Partial Module BinaryDataLoader
         FileGet(fileNum, longValue, 345)
         RecordCount = longValue
         FileGet(fileNum, shortValue, 58)
-        EncoderState.Long07 = CLng(shortValue / EncoderState.Short04)
+        EncoderState.Long07 = If(EncoderState.Short04 > 0, CLng(shortValue / EncoderState.Short04), 0L)
         If EncoderState.Short04 < 1 Then EncoderState.Short04 = 0
         Dim intValue As Integer
         FileGet(fileNum, intValue, 69)
