@@ -247,6 +247,7 @@ Partial Module BinaryDataLoader
                 EncoderState.Flag19 = False 'no header exists (Binary file starts with data)
                 FileSystem.FileClose(fileNumber)
             Else
+                Try
                 FileSystem.FileGet(fileNumber, Tolerance, 5)
                 ' A 20-character header string, so this reads the 20 bytes from position 9 to 28.
                 header = Space(20)
@@ -371,6 +372,10 @@ Partial Module BinaryDataLoader
                 ' With Long08 = 0, ReDim gets -1 and gives an empty array.
                 lastIndex = (EncoderState.Long08 - 1)
                 ReDim RawShortSamples(lastIndex)
+                Catch
+                    FileSystem.FileClose(fileNumber)
+                    Throw
+                End Try
                 ' The file is closed before ScanRecords and ExportTrackFile run, so they cannot
                 ' use this file number.
                 FileSystem.FileClose(fileNumber) 'finally, close the file after reading data
