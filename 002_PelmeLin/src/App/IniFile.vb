@@ -11,7 +11,7 @@ Module IniFile
         ' characters come back cut short.
         temp = New String(Chr(0), 255)
         Dim size As Int32
-        size = GetPrivateProfileString(Section, KeyName, "", temp, Len(temp), FileName)
+        size = GetPrivateProfileString(Section, KeyName, DefaultValue, temp, Len(temp), FileName)
         ' Keep only the text before the first null the API wrote.
         ReadIniString = Left(temp, InStr(temp, Chr(0)) - 1)
     End Function
