@@ -29,28 +29,31 @@ Module PaletteAssets
         Dim red, green, blue As Short
         Dim reds(255), greens(255), blues(255) As Byte
         Dim fileNumber As Integer = FreeFile()
-        ' Errors from here on are skipped and execution resumes at the next statement, so a
-        ' missing or short file raises nothing.
-        On Error Resume Next
+        ' Errors from here on are raised to the caller, so a missing or short file is reported.
+        On Error GoTo 0
         If EncoderState.Text25 <> "" Then
             FileOpen(fileNumber, EncoderState.Text25, OpenMode.Binary)
+            If LOF(fileNumber) < startOffset + 1022 Then
+                FileClose(fileNumber)
+                Throw New System.IO.InvalidDataException("Palette file is shorter than 256 entries.")
+            End If
             Dim bmp As Bitmap
             Dim palette As ColorPalette
             ' FileGet positions start at 1. Each entry is a 4-byte record from byte 25 (red,
             ' green, blue, unread byte), so entry 255 ends at byte 1047.
-            For offset = startOffset To LOF(fileNumber) Step 4
+            For offset = startOffset To startOffset + 1020 Step 4
                 FileGet(fileNumber, value, offset)
                 reds(index) = value
                 index += 1
             Next
             index = 0
-            For offset = startOffset + 1 To LOF(fileNumber) Step 4
+            For offset = startOffset + 1 To startOffset + 1021 Step 4
                 FileGet(fileNumber, value, offset)
                 greens(index) = value
                 index += 1
             Next
             index = 0
-            For offset = startOffset + 2 To LOF(fileNumber) Step 4
+            For offset = startOffset + 2 To startOffset + 1022 Step 4
                 FileGet(fileNumber, value, offset)
                 blues(index) = value
                 index += 1
