@@ -60,7 +60,7 @@ Module PaletteCodec
 
         ' All writes in this module go to OutputFileNumber, so the target file must be open under
         ' that number.
-        For position = CShort(BaseOffset) To 1049 Step 4
+        For position = CShort(BaseOffset) To 1045 Step 4
             Dim value As Byte = PrimaryTarget
             FilePut(OutputFileNumber, value, CLng(position))
         Next
@@ -94,7 +94,7 @@ Module PaletteCodec
             ' CByte rounds to nearest, with ties going to even.
             stepSize = diff / StepCount
             level = PrimaryLevel
-            For position = CShort(BaseOffset) To 1052 Step 4
+            For position = CShort(BaseOffset) To 1045 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 ' The ramp keeps going past the target, so without this clamp CByte would throw
@@ -108,7 +108,7 @@ Module PaletteCodec
             diff = CByte(PrimaryTarget - PrimaryLevel)
             stepSize = diff / StepCount
             level = PrimaryLevel
-            For position = CShort(BaseOffset) To 1052 Step 4
+            For position = CShort(BaseOffset) To 1045 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 ' Same clamp toward 255. With StepCount 0, every entry after the first becomes
@@ -118,7 +118,7 @@ Module PaletteCodec
         End If
 
         If PrimaryLevel = PrimaryTarget Then
-            For position = CShort(BaseOffset) To 1052 Step 4
+            For position = CShort(BaseOffset) To 1045 Step 4
                 value = PrimaryLevel
                 FilePut(OutputFileNumber, value, CLng(position))
             Next
@@ -446,17 +446,17 @@ Module PaletteCodec
         Dim position As Short
         Dim value As Byte
 
-        For position = 25 To 1052 Step 4
+        For position = 25 To 1045 Step 4
             value = PrimaryValues(0)
             FilePut(OutputFileNumber, value, CLng(position))
         Next
 
-        For position = 26 To 1052 Step 4
+        For position = 26 To 1046 Step 4
             value = SecondaryValues(0)
             FilePut(OutputFileNumber, value, CLng(position))
         Next
 
-        For position = 27 To 1052 Step 4
+        For position = 27 To 1047 Step 4
             value = TertiaryValues(0)
             FilePut(OutputFileNumber, value, CLng(position))
         Next
@@ -755,21 +755,12 @@ Module PaletteCodec
 
         Dim index As Short
         Dim slot As Short
-        Dim divisor As Short = 1
 
         For index = 1 To 15
 
             ' Lets the window repaint. Events handled here may call into this module and change
             ' the shared ramp state in the middle of the loop.
             System.Windows.Forms.Application.DoEvents()
-
-            ' If the previous stop is active, the end bands count at half width. If it is
-            ' inactive, they count at full width.
-            If ActiveFlags(index - 1) = 1 Then
-                divisor = 2
-            Else
-                divisor = CShort(1)
-            End If
 
             If ActiveFlags(index) = 1 Then
 
@@ -783,26 +774,28 @@ Module PaletteCodec
 
                 If PreviousIndex = 0 And index < 15 Then
                     StepCount = 0
-                    For slot = 1 To index - 2
+                    For slot = 1 To index - 1
                         StepCount += ColumnSteps(slot)
                     Next
-                    StepCount = CShort(StepCount + ColumnSteps(0) / divisor + ColumnSteps(index - 1) / divisor)
+                    StepCount = CShort(StepCount + ColumnSteps(0) / 2 + ColumnSteps(index) / 2)
                 End If
 
                 If PreviousIndex > 0 And index < 15 Then
                     StepCount = 0
-                    For slot = PreviousIndex + 1 To index - 2
+                    For slot = PreviousIndex + 1 To index - 1
                         StepCount += ColumnSteps(slot)
                     Next
-                    StepCount = CShort(StepCount + ColumnSteps(PreviousIndex) / divisor + ColumnSteps(index - 1) / divisor)
+                    StepCount = CShort(StepCount + ColumnSteps(PreviousIndex) / 2 + ColumnSteps(index) / 2)
                 End If
 
                 If PreviousIndex > 0 And index = 15 Then
                     StepCount = 0
-                    For slot = PreviousIndex + 1 To 13
+                    For slot = PreviousIndex + 1 To 14
                         StepCount += ColumnSteps(slot)
                     Next
-                    StepCount = CShort(StepCount + ColumnSteps(PreviousIndex) / divisor + ColumnSteps(14) / divisor)
+                    ' Stop 15 is kept in the last entry (ReadPaletteData reads it there), so this
+                    ' ramp ends at entry 255.
+                    StepCount = CShort(StepCount + ColumnSteps(PreviousIndex) / 2 + 255 - ColumnBoundaries(15))
                 End If
 
                 WriteLevelRamps()
