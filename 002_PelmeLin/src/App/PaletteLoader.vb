@@ -296,6 +296,7 @@ Module PaletteLoader
     Private Sub BuildGradientPalette()
         palFile = My.Computer.FileSystem.GetTempFileName
         Dim hName As String = My.Computer.FileSystem.GetName(palFile)
+        File.Delete(palFile)
         ' WriteHeader replaces palFile with its own path and recreates that file, so it has to run
         ' before the open below. The temporary name obtained above is not the file that receives
         ' the palette.
@@ -305,6 +306,12 @@ Module PaletteLoader
         fromChannel0 = pointChannel0(0)
         fromChannel1 = pointChannel1(0)
         fromChannel2 = pointChannel2(0)
+        ' Entries before the middle of segment 0 take the first colour.
+        startAddress = 25
+        toChannel0 = fromChannel0
+        toChannel1 = fromChannel1
+        toChannel2 = fromChannel2
+        WriteGradient()
         startAddress = segmentAddress(0)
         ' Nothing sets a Short to 0, so the first ramp counts as starting from point 0.
         lastPoint = Nothing
@@ -330,27 +337,27 @@ Module PaletteLoader
 
                 If lastPoint = 0 And point < 15 Then
                     stepCount = 0
-                    For m As Short = 1 To point - 2
+                    For m As Short = 1 To point - 1
                         stepCount += segmentWidth(m)
                     Next m
                     ' stepCount is the number of entries the ramp takes to reach the new colour.
                     ' Distribution 0 with neighbouring points gives 16 / 2 + 16 / 2 = 16.
-                    stepCount += (segmentWidth(0) / A) + (segmentWidth(point - 1) / A)
+                    stepCount += (segmentWidth(0) / A) + (segmentWidth(point) / A)
                 End If
 
                 If lastPoint > 0 And point < 15 Then
                     stepCount = 0
-                    For m As Short = lastPoint + 1 To point - 2
+                    For m As Short = lastPoint + 1 To point - 1
                         stepCount += segmentWidth(m)
                     Next m
-                    stepCount += (segmentWidth(lastPoint) / A) + (segmentWidth(point - 1) / A)
+                    stepCount += (segmentWidth(lastPoint) / A) + (segmentWidth(point) / A)
                 End If
                 If lastPoint > 0 And point = 15 Then
                     stepCount = 0
-                    For m As Short = lastPoint + 1 To 13
+                    For m As Short = lastPoint + 1 To 14
                         stepCount += segmentWidth(m)
                     Next m
-                    stepCount += (segmentWidth(lastPoint) / A) + (segmentWidth(14) / A)
+                    stepCount += (segmentWidth(lastPoint) / A) + (segmentWidth(15) / A)
                 End If
 
                 WriteGradient()
@@ -371,28 +378,33 @@ Module PaletteLoader
         palFile = My.Computer.FileSystem.GetTempFileName
 
         Dim hName As String = My.Computer.FileSystem.GetName(palFile)
+        File.Delete(palFile)
         WriteHeader()
         Dim hFile As Integer = FreeFile()
 
         FileOpen(hFile, palFile, OpenMode.Binary)
-        Dim point As Short
-        ' Each WriteStep fills from its start address to the end of the palette, so later points
-        ' overwrite the tail of earlier ones. Points must therefore be written in ascending
-        ' address order.
-        For point = 0 To 15 Step 1
-            startAddress = stepAddress(point)
+        Try
+            Dim point As Short
+            ' Each WriteStep fills from its start address to the end of the palette, so later points
+            ' overwrite the tail of earlier ones. Points must therefore be written in ascending
+            ' address order.
+            For point = 0 To 15 Step 1
+                stepAddress(point) = 25 + boundaries(point) * 4
+                startAddress = stepAddress(point)
 
-            toChannel0 = pointChannel0(point)
-            toChannel1 = pointChannel1(point)
-            toChannel2 = pointChannel2(point)
-            WriteStep()
-        Next point
-        FileClose(hFile)
+                toChannel0 = pointChannel0(point)
+                toChannel1 = pointChannel1(point)
+                toChannel2 = pointChannel2(point)
+                WriteStep()
+            Next point
+        Finally
+            FileClose(hFile)
+        End Try
     End Sub
     Private Sub WriteStep()
         Dim point As Short
         Dim B As Byte
-        For point = CShort(startAddress) To 1049 Step 4
+        For point = CShort(startAddress) To 1045 Step 4
             B = toChannel0
             FilePut(1, B, point)
         Next point
