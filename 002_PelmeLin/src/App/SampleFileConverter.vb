@@ -170,9 +170,9 @@ Partial Module SampleFileConverter
         Dim blockSize As Long
         Dim outFileNumber As Integer
         Dim inFileNumber As Integer
-        ' With On Error Resume Next, a failing read, write or Kill is skipped and execution
-        ' continues with the next statement.
-        On Error Resume Next
+        ' A failing read, write or Kill jumps to L0, which reports it and removes the partial
+        ' temp file.
+        On Error GoTo L0
         wordIndex = 0
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
@@ -246,6 +246,7 @@ Partial Module SampleFileConverter
                 ' Cancel deletes the partial temp file and clears Flag19, which makes the check
                 ' after the loop return.
                 If EncoderState.Flag05 = True Then
+                    outputStream.Close()
                     Kill(EncoderState.Text12)
                     EncoderState.Text12 = ""
 
@@ -304,9 +305,9 @@ Partial Module SampleFileConverter
 
             LastByteIndex = EncoderState.Long08 * EncoderState.Short04
 
-            ' Holds every channel of a trace, Long08 * Short04 + 1 integers. Only the first
+            ' Holds every channel of a trace, Long08 * Short04 integers. Only the first
             ' Long08, this channel's, are written.
-            ReDim intBuffer(LastByteIndex)
+            ReDim intBuffer(LastByteIndex - 1)
 
             ' The 32-bit layout uses a base position of 1024 * 128 = 131072, plus Long08 * 4 bytes
             ' for each earlier channel.
@@ -316,6 +317,7 @@ Partial Module SampleFileConverter
             For sampleIndex = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
+                    outputStream.Close()
                     Kill(EncoderState.Text12)
                     EncoderState.Text12 = ""
 
@@ -417,10 +419,10 @@ Partial Module SampleFileConverter
         End If
         EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
-        ' The first float of every trace except the last is cleared before the markers are
+        ' The first float of every trace is cleared before the markers are
         ' written, so only flagged traces carry a nonzero first value. With 512 samples, trace 7
         ' starts at 7 * 2064 + 1 = 14449.
-        For sampleIndex = 0 To EncoderState.Int07 - 2
+        For sampleIndex = 0 To EncoderState.Int07 - 1
             filePosition = ((sampleIndex * ((EncoderState.Long08 + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
@@ -454,10 +456,11 @@ Partial Module SampleFileConverter
 L0:
         If EncoderState.Flag05 <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
         EncoderState.Flag19 = False
-        EncoderState.Text12 = ""
-        Kill(EncoderState.Text12)
         FileClose(outFileNumber)
         FileClose(inFileNumber)
+        If outputStream IsNot Nothing Then outputStream.Close()
+        Kill(EncoderState.Text12)
+        EncoderState.Text12 = ""
     End Sub
     Private Sub ReadField11()
         Dim singleValue As Single
@@ -514,8 +517,8 @@ L0:
         If shortValue = 8 Then
             bytesPerSample = 1
             LastByteIndex = samplesPerTrace - 1
-            ' Start position of the first trace: 1025 for 8-bit data, 1027 for 16- and 32-bit
-            ' data.
+            ' Start position of the first trace: 1025 for 8-bit data, 1027 for 16-bit data and
+            ' 131072 for 32-bit data.
             EncoderState.Long05 = 1024 + 1
         End If
         If shortValue = 16 Then
@@ -526,7 +529,7 @@ L0:
         If shortValue = 32 Then
             bytesPerSample = 4
             LastByteIndex = (samplesPerTrace * 4) - 1
-            EncoderState.Long05 = 1024 + 3
+            EncoderState.Long05 = 1024 * 128
         End If
     End Sub
     ''' <summary>
@@ -550,6 +553,8 @@ L0:
         ' across all channels, truncated. For example, a length of 2098176 with 512 samples, 2 bytes
         ' and 2 channels gives 2097152 / 2048 = 1024 traces.
         traceTotal = CSng((EncoderState.Long06 - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        ' 32-bit data starts at Long05, 1024 * 128.
+        If bytesPerSample = 4 Then traceTotal = CSng((EncoderState.Long06 - EncoderState.Long05 + 1) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
         EncoderState.Int07 = CInt(Fix(traceTotal))
         ' One Samples slot per trace plus one spare, 0 to Int07.
         ReDim Samples(EncoderState.Int07)
@@ -666,7 +671,7 @@ L0:
         Dim blockSize As Long
         Dim outFileNumber As Integer
         Dim inFileNumber As Integer
-        On Error Resume Next
+        On Error GoTo L0
         wordIndex = 0
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
@@ -720,6 +725,7 @@ L0:
             For sampleIndex = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
+                    outputStream.Close()
                     Kill(EncoderState.Text12)
                     EncoderState.Text12 = ""
 
@@ -767,7 +773,7 @@ L0:
 
             LastByteIndex = EncoderState.Long08 * EncoderState.Short04
 
-            ReDim intBuffer(LastByteIndex)
+            ReDim intBuffer(LastByteIndex - 1)
 
             EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.Long08 * 4))
             blockSize = EncoderState.Long08 * 4 * EncoderState.Short04
@@ -775,6 +781,7 @@ L0:
             For sampleIndex = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
+                    outputStream.Close()
                     Kill(EncoderState.Text12)
                     EncoderState.Text12 = ""
 
@@ -864,7 +871,7 @@ L0:
         End If
         EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
-        For sampleIndex = 0 To EncoderState.Int07 - 2
+        For sampleIndex = 0 To EncoderState.Int07 - 1
             filePosition = ((sampleIndex * ((EncoderState.Long08 + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
@@ -894,10 +901,11 @@ L0:
 L0:
         If EncoderState.Flag05 <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
         EncoderState.Flag19 = False
-        EncoderState.Text12 = ""
-        Kill(EncoderState.Text12)
         FileClose(outFileNumber)
         FileClose(inFileNumber)
+        If outputStream IsNot Nothing Then outputStream.Close()
+        Kill(EncoderState.Text12)
+        EncoderState.Text12 = ""
     End Sub
     Private Sub ReloadField11()
         Dim singleValue As Single
