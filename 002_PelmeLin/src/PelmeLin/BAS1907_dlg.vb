@@ -143,6 +143,7 @@ Public Class BAS1907_dlg
         Dim CountMarkers As Object
 
         intNum = 0
+        countergsf = 0
 
         FileOpen(FN, pathEnc, OpenMode.Binary, OpenAccess.Read)
         maxByte = LOF(FN) - 1
@@ -150,6 +151,7 @@ Public Class BAS1907_dlg
         If maxByte < 100 Then
             Dim result As MsgBoxResult
             result = MsgBox("Incorrect file. File is too short.", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+            FileClose(FN)
             btnSelGSF.Enabled = False
         Else
             Factor32 = 8.13
@@ -171,6 +173,7 @@ Public Class BAS1907_dlg
             ' upped is at least 1 when a pair is found, so 0 means no marker.
             If upped = 0 Then
                 MsgBox("Incorrect data in file.", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+                FileClose(FN)
             Else
                 Array.Clear(buff, 0, buff.Length)   'clear 1-byte array
                 If upped <> 0 Then
