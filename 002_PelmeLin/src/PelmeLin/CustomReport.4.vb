@@ -98,6 +98,8 @@ Pointer_Dans_le_vide7:
         Next
     End Sub
 
+    Private radioButton2BaseText As String
+
     Private Sub OnFirstOptionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If RadioButton1.Checked = True Then
             StatusMessages.StatusText = "224♣×704♠270♠198♠194♠3782♣224♣×763♠602♠3782♣"
@@ -117,9 +119,10 @@ Pointer_Dans_le_vide7:
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
             End If
-            ' This appends to the current caption, so each time RadioButton1 is unchecked the
-            ' caption grows by another copy.
-            RadioButton2.Text = RadioButton2.Text + " " + StatusMessages.Value2
+            ' This appends to the caption RadioButton2 had the first time, so the caption holds
+            ' one copy of the message.
+            If radioButton2BaseText Is Nothing Then radioButton2BaseText = RadioButton2.Text
+            RadioButton2.Text = radioButton2BaseText + " " + StatusMessages.Value2
         End If
     End Sub
 
@@ -207,13 +210,13 @@ Pointer_Dans_le_vide7:
         yBessel = yWgs + 0.000038117239 * xWgs + 0.000004123137 * zWgs - 98.36878004
         zBessel = 0.000008810252 * xWgs - yWgs * 0.000004123137 + zWgs - 585.9905459
         semiMajorAxis = 6377397.155
-        Dim besselLongitude, besselLatitude As Single
+        Dim besselLongitude, besselLatitude As Double
         Dim besselEccentricitySquared As Double = 0.00667437223180215
         ' Longitude comes from atan(y/x), computed through the shared Tangent and ArcDegrees
         ' fields.
         Tangent = Val(yBessel) / Val(xBessel)
         Arctan()
-        besselLongitude = CSng(ArcDegrees)
+        besselLongitude = CDbl(ArcDegrees)
         horizontalDistance = (xBessel ^ 2 + yBessel ^ 2) ^ 0.5
         ' This first pass gives the parametric latitude. The next Arctan corrects it to geodetic
         ' latitude on Bessel.
@@ -222,7 +225,7 @@ Pointer_Dans_le_vide7:
         parametricLatitude = ArcDegrees
         Tangent = (zBessel + semiMajorAxis * besselEccentricitySquared / (1 - besselEccentricitySquared) ^ 0.5 * Sin(parametricLatitude * PI / 180) ^ 3) / (horizontalDistance - semiMajorAxis * besselEccentricitySquared * Cos(parametricLatitude * PI / 180) ^ 3)
         Arctan()
-        besselLatitude = CSng(ArcDegrees)
+        besselLatitude = CDbl(ArcDegrees)
         ' The series correction is in radians, and *180/PI returns it to degrees before it is
         ' subtracted.
         Dim conformalLatitude As Double = besselLatitude - Sin(besselLatitude * PI / 180) * Cos(besselLatitude * PI / 180) * (besselEccentricitySquared + latCoefficient2 * Sin(besselLatitude * PI / 180) ^ 2 + latCoefficient4 * Sin(besselLatitude * PI / 180) ^ 4 + latCoefficient6 * Sin(besselLatitude * PI / 180) ^ 6) * 180 / PI
