@@ -52,9 +52,9 @@ Partial Public Class CustomReport
             J = i * ((EncoderState.Long08 + 4) * 4) + 1 + EncoderState.Long08 * 4
             ProgressBar.Value = i
 
-            ' Rows whose fields would reach the end of the file are skipped, so k2 can fall behind
+            ' Rows whose fields would run past the end of the file are skipped, so k2 can fall behind
             ' i.
-            If J + 1 + EncoderState.Long08 * 4 < LOF(fn) Then
+            If J + 3 * 4 - 1 <= LOF(fn) Then
                 FileGet(fn, Gng, J)
 
                 RuntimeOptions.Xs(i) = Gng
