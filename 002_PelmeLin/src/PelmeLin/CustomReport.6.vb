@@ -137,7 +137,7 @@ Partial Public Class CustomReport
                 ' Records that would run past the end of the file are skipped. Xs, Ys and Zs stay
                 ' indexed by q1, while Weights, Prices and Ratios are packed by nRow, so they hold
                 ' only the rows actually read.
-                If (pp + 1 + (EncoderState.Long08 * 4)) < LOF(fl) Then
+                If (pp + 11) <= LOF(fl) Then
                     FileGet(fl, sd, pp)
                     RuntimeOptions.Xs(q1) = sd
                     AppSettings2.Weights(nRow) = sd
