@@ -22,7 +22,7 @@ Partial Public Class CustomReport
         RuntimeOptions.Muted = False
         ProgressBar.Value = 1
         If Option2Radio.Checked = True Then
-            If CSng(TextBox1.Text) <= 0 Then
+            If IsNumeric(TextBox1.Text) AndAlso CSng(TextBox1.Text) <= 0 Then
                 TextBox1.BackColor = Color.Red
                 TextBox1.Focus()
                 ProgressBar.Visible = False
