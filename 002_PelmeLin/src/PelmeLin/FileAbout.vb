@@ -754,7 +754,7 @@ skip:
         Dim buf2 As String = ""
 
         If StatusMessages.LanguageIndex = 0 Then
-            Do While reader.Peek <> -1 'Works but may not be the best solution
+            Do While reader IsNot Nothing AndAlso reader.Peek <> -1 'Works but may not be the best solution
                 buf2 = reader.ReadLine()
                 ListBox1.Items.Add(buf2)
             Loop
@@ -817,7 +817,7 @@ skip:
         If BinaryConverter.FileExists Then
             Dim line As String
             Dim reader As New System.IO.StreamReader(BinaryConverter.ParameterFilePath)
-            Do While reader.Peek <> -1
+            Do While reader IsNot Nothing AndAlso reader.Peek <> -1
                 line = reader.ReadLine()
                 ' Comparing a string with Nothing is also true for an empty string, so blank lines
                 ' are skipped.
