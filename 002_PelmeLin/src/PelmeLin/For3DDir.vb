@@ -4,8 +4,8 @@ Imports App
 Namespace PelmeLin
 Public Class For3DDir
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Only an empty box is rejected; blanks or a missing folder get through.
-        If TargetDirectory.Text = "" Then
+        ' A blank box or a folder that does not exist is rejected.
+        If String.IsNullOrWhiteSpace(TargetDirectory.Text) OrElse Not System.IO.Directory.Exists(TargetDirectory.Text) Then
             StatusMessages.StatusText = StringTable.DecodeString(11862)
             StatusMessages.Show2()
             MsgBox(StatusMessages.Value2, MsgBoxStyle.Critical)
@@ -13,9 +13,9 @@ Public Class For3DDir
         Else
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
-            ' Close only ends this modal dialog after the handler returns, so the caller's
-            ' ShowDialog stays blocked until FormMain is closed.
-            FormMain.ShowDialog()
+            ' Close ends this modal dialog after the handler returns; FormMain is shown
+            ' without blocking the caller's ShowDialog.
+            FormMain.Show()
             Exit Sub
         End If
     End Sub
