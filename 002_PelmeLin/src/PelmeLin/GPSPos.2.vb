@@ -263,6 +263,7 @@ Partial Public Class GPSPos
                 _gridFileText = _gridFileText & _gridText & StringTable.DecodeString(15321)
             End If
         Loop
+        oText.Close()
 
         stemp = AppSettings3.NameText
         oText = New StreamReader(stemp)
@@ -277,6 +278,7 @@ Partial Public Class GPSPos
             Dim iiok As Integer = cmbData.Items.Add(_outputText)
             Dim iiok2 As Integer = cmbDataIndex.Items.Add(_labelText)
         Loop
+        oText.Close()
         ' SelectedDataIndex must be less than the number of lines read, or the item lookup throws.
         cmbData.Text = cmbData.Items(AppSettings3.SelectedDataIndex)
     End Sub
