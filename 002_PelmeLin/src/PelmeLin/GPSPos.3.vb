@@ -57,6 +57,7 @@ Partial Public Class GPSPos
 
         Dim F As Integer = FreeFile()
         FileOpen(F, DataFileName, OpenMode.Append)
+        Try
 
 
         Dim strText As String = Nothing
@@ -172,7 +173,9 @@ Partial Public Class GPSPos
 
         ' The file has to be closed before FileCopy, or buffered output may be missing from the
         ' copy.
-        FileClose(F)
+        Finally
+            FileClose(F)
+        End Try
 
         FileCopy(DataFileName, OutDirName & App.StringTable.DecodeString(28752))
         Dim SourceFileName As String = App.AppSettings3.Comment & App.StringTable.DecodeString(28785)
