@@ -79,7 +79,7 @@ Partial Public Class GPSPos
 
                 t = Numero
 
-                n = BinaryDataLoader.Longitudes(k)
+                n = System.Convert.ToString(BinaryDataLoader.Longitudes(k), System.Globalization.CultureInfo.InvariantCulture)
 
                 If n = "" Then
                     GoTo fine
@@ -89,11 +89,11 @@ Partial Public Class GPSPos
 
                 t = t + "," + n
 
-                n = BinaryDataLoader.Latitudes(k)
+                n = System.Convert.ToString(BinaryDataLoader.Latitudes(k), System.Globalization.CultureInfo.InvariantCulture)
 
                 t = t + "," + n
 
-                n = BinaryDataLoader.NoiseFloor(k)
+                n = System.Convert.ToString(BinaryDataLoader.NoiseFloor(k), System.Globalization.CultureInfo.InvariantCulture)
 
                 t = t + "," + n
 
@@ -188,6 +188,7 @@ fine:       Next
 
             Application.DoEvents()
             If SignalBuffers.SegmentStarts(k) = 1 Then
+                t = ""
 
                 If FormatComboBox.Text <> "HTML" Then
 
@@ -223,27 +224,27 @@ fine:       Next
 
                         ' Floor and the fraction split the value. For example, 45.5125 gives 45,
                         ' 0.5125 and 30 minutes, and the remaining 0.75 minutes give 45 seconds.
-                        ' For a negative value, Floor rounds down, so -45.5 gives -46 and a
-                        ' fraction of 0.5.
-                        _wholeDegrees = Math.Floor(AppSettings3.GridXValues(k))
-                        _fractionalDegrees = AppSettings3.GridXValues(k) - _wholeDegrees
+                        ' For a negative value, the magnitude is split and the sign is written in
+                        ' front, so -45.5 gives -45 degrees and 30 minutes.
+                        _wholeDegrees = Math.Floor(Math.Abs(AppSettings3.GridXValues(k)))
+                        _fractionalDegrees = Math.Abs(AppSettings3.GridXValues(k)) - _wholeDegrees
                         _minutes = Math.Truncate(_fractionalDegrees * 60!)
                         _exactSeconds = (_fractionalDegrees * 60! - _minutes) * 60!
                         ' The formatted text is stored back into a Single, so trailing zeros are
                         ' lost and 45.000 is written as 45.
                         _roundedSeconds = Microsoft.VisualBasic.Strings.Format$(_exactSeconds, "0.000")
-                        n = _wholeDegrees & "°" & _minutes & "'" & _roundedSeconds
+                        n = If(AppSettings3.GridXValues(k) < 0, "-", "") & _wholeDegrees & "°" & _minutes & "'" & System.Convert.ToString(_roundedSeconds, System.Globalization.CultureInfo.InvariantCulture)
                         Numero = n
                         t = Numero
 
 
-                        _wholeDegrees = Math.Floor(AppSettings3.GridYValues(k))
-                        _fractionalDegrees = AppSettings3.GridYValues(k) - _wholeDegrees
+                        _wholeDegrees = Math.Floor(Math.Abs(AppSettings3.GridYValues(k)))
+                        _fractionalDegrees = Math.Abs(AppSettings3.GridYValues(k)) - _wholeDegrees
                         _minutes = Math.Truncate(_fractionalDegrees * 60!)
                         _exactSeconds = (_fractionalDegrees * 60! - _minutes) * 60!
                         _roundedSeconds = Microsoft.VisualBasic.Strings.Format$(_exactSeconds, "0.000")
-                        ' Only this second value gets the seconds mark and the " E" suffix.
-                        n = _wholeDegrees & "°" & _minutes & "'" & _roundedSeconds & """" & " E"
+                        ' Only this second value gets the seconds mark and the " E" or " W" suffix.
+                        n = _wholeDegrees & "°" & _minutes & "'" & System.Convert.ToString(_roundedSeconds, System.Globalization.CultureInfo.InvariantCulture) & """" & If(AppSettings3.GridYValues(k) < 0, " W", " E")
                         t = t + "," + n
 
                         n = Format$(AppSettings3.TimeValues(k), "#####0")
@@ -306,18 +307,18 @@ fine:       Next
                         End If
 
                         If AppSettings3.Channel = 1 Then
-                            sLat = Microsoft.VisualBasic.Strings.Format$(_northing, "0.000")
-                            sLon = Microsoft.VisualBasic.Strings.Format$(_easting, "0.000")
+                            sLat = _northing.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
+                            sLon = _easting.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                         If AppSettings3.Channel = 2 Then
-                            sLat = Microsoft.VisualBasic.Strings.Format$(_northing, "#####0.0")
-                            sLon = Microsoft.VisualBasic.Strings.Format$(_easting, "#####0.0")
+                            sLat = _northing.ToString("#####0.0", System.Globalization.CultureInfo.InvariantCulture)
+                            sLon = _easting.ToString("#####0.0", System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                         If AppSettings3.Channel = 3 Then
-                            sLat = Microsoft.VisualBasic.Strings.Format$(_northing, "#####0.00")
-                            sLon = Microsoft.VisualBasic.Strings.Format$(_easting, "#####0.00")
+                            sLat = _northing.ToString("#####0.00", System.Globalization.CultureInfo.InvariantCulture)
+                            sLon = _easting.ToString("#####0.00", System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                     Else
