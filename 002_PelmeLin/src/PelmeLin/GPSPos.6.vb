@@ -26,12 +26,12 @@ Namespace PelmeLin
                 _secondGridParameters.LoadFromId(AppSettings3.SampleCount)
             End If
 
-            ' From here on, any runtime error is skipped and the next statement runs, so a failed
-            ' open or write does not stop the export.
-            On Error Resume Next
+            ' From here on, a runtime error stops the export and is reported, so a failed
+            ' open or write does not go unnoticed.
+            On Error GoTo ExportFailed
             Dim ln As String
             Dim strPath As String = _outputPath
-            Dim rwFile As StreamWriter
+            Dim rwFile As StreamWriter = Nothing
             ' AppendText adds to an existing file, so each run appends a new header, rows and
             ' footer to it.
             rwFile = File.AppendText(strPath)
@@ -121,8 +121,15 @@ Namespace PelmeLin
             ProgressBar.Minimum = 0
             ProgressBar.Value = 0
 
+            ' The file is written; a viewer that cannot start is not reported as a failed write.
+            On Error Resume Next
             ' The path is quoted so a path with spaces reaches Notepad as one argument.
             Shell("notepad.exe " & """" & strPath & """", AppWinStyle.MaximizedFocus)
+            Exit Sub
+ExportFailed:
+            Dim errText As String = Err.Description
+            If rwFile IsNot Nothing Then rwFile.Dispose()
+            MsgBox("The export file could not be written: " & errText, MsgBoxStyle.Exclamation)
         End Sub
 
     End Class
