@@ -77,9 +77,9 @@ Namespace PelmeLin
                         MaxProgress = False
                     End If
 
-                    ' A record is read only while num + 97 does not exceed the file length. With a
-                    ' 291-byte file, positions 1 and 98 are read and the loop stops at 195.
-                    Do While num + 97 <= fileLength
+                    ' A record is read only while its 96 bytes lie within the file. With a
+                    ' 291-byte file, positions 1, 98 and 195 are read and the loop stops at 292.
+                    Do While num + 95 <= fileLength
                         FileGet(fp, temp, num)
 
                         st = temp.Split(","c)
@@ -234,25 +234,25 @@ Namespace PelmeLin
                             ' Work with degree min sec
                             If AppSettings3.FilterMode = 1 Then
 
-                                ' Math.Floor rounds negatives down, so minutes and seconds count
-                                ' up from the lower degree. 12.5125 gives 12°30'45" and -12.5
-                                ' gives -13°30'0".
-                                _wholeDegrees = Math.Floor(AppSettings3.GridXValues(i))
-                                _fractionalDegrees = AppSettings3.GridXValues(i) - _wholeDegrees
+                                ' Degrees are truncated toward zero and the sign is written once,
+                                ' so minutes and seconds count from the whole degree. 12.5125
+                                ' gives 12°30'45" and -12.5 gives -12°30'0".
+                                _wholeDegrees = Math.Truncate(AppSettings3.GridXValues(i))
+                                _fractionalDegrees = Math.Abs(AppSettings3.GridXValues(i) - _wholeDegrees)
                                 _minutes = Math.Truncate(_fractionalDegrees * 60)
                                 _exactSeconds = (_fractionalDegrees * 60 - _minutes) * 60
                                 ' Seconds are rounded to two decimals through text and converted
                                 ' back to Single.
                                 _roundedSeconds = CSng(Format(_exactSeconds, "###.##"))
-                                coord = CStr(_wholeDegrees) & ChrW(176) & _minutes & ChrW(39) & _roundedSeconds & ChrW(34)
+                                coord = If(AppSettings3.GridXValues(i) < 0, "-", "") & CStr(Math.Abs(_wholeDegrees)) & ChrW(176) & _minutes & ChrW(39) & _roundedSeconds & ChrW(34)
                                 temp = coord
                                 S = temp
-                                _wholeDegrees = Math.Floor(AppSettings3.GridYValues(i))
-                                _fractionalDegrees = AppSettings3.GridYValues(i) - _wholeDegrees
+                                _wholeDegrees = Math.Truncate(AppSettings3.GridYValues(i))
+                                _fractionalDegrees = Math.Abs(AppSettings3.GridYValues(i) - _wholeDegrees)
                                 _minutes = Math.Truncate(_fractionalDegrees * 60)
                                 _exactSeconds = (_fractionalDegrees * 60 - _minutes) * 60
                                 _roundedSeconds = CSng(Format(_exactSeconds, "###.##"))
-                                coord = CStr(_wholeDegrees) & ChrW(176) & _minutes & ChrW(39) & _roundedSeconds & ChrW(34)
+                                coord = If(AppSettings3.GridYValues(i) < 0, "-", "") & CStr(Math.Abs(_wholeDegrees)) & ChrW(176) & _minutes & ChrW(39) & _roundedSeconds & ChrW(34)
                                 S = S & Space(5) & coord
                                 chStr = Format(AppSettings3.TimeValues(i), "##.#################")
                                 S = S & Space(5) & chStr
