@@ -32,7 +32,7 @@ Partial Public Class GPSPos
             WF = CType(App.Globals.Form03, MainForm)
             If CDbl(lblMinV.Text) = 0 Then
                 WF.FindMin_stepDist()
-                If (CDbl(WF.lblDrawGPS_Markers.Text) = 0) Then Exit Sub
+                If (CDbl(WF.lblDrawGPS_Markers.Text) = 0) Then Apply.Enabled = True : OK_Button.Enabled = True : Exit Sub
             End If
             App.StatusMessages.StatusText = "Found setings"
             App.StatusMessages.Show2()
