@@ -41,6 +41,22 @@ Public Class GoogPalette_dl
     ''' sets it.
     ''' </summary>
     Dim PalNum As Short
+    Dim pixelMem As IntPtr = IntPtr.Zero
+    Dim orgText72 As String
+
+    Private Sub ReleasePaletteThings()
+        pal1P.Image = Nothing : pal2P.Image = Nothing : pal3P.Image = Nothing
+        pal4P.Image = Nothing : pal5P.Image = Nothing : pal6P.Image = Nothing
+        For Each bm As Bitmap In New Bitmap() {bm1, bm2, bm3, bm4, bm5, bm6}
+            If bm IsNot Nothing Then bm.Dispose()
+        Next
+        If pixelMem <> IntPtr.Zero Then Runtime.InteropServices.Marshal.FreeHGlobal(pixelMem)
+        pixelMem = IntPtr.Zero
+    End Sub
+
+    Private Sub GoogPalette_dl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        ReleasePaletteThings()
+    End Sub
 
     Private Sub btnCancel_Click(ByVal FSender As System.Object, ByVal ee As System.EventArgs)
         DialogResult = Windows.Forms.DialogResult.OK
@@ -87,8 +103,10 @@ Public Class GoogPalette_dl
         Next
 
         'Get some memory, the size of the pixel_array
+        ReleasePaletteThings()
         Dim nativeMemStart As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal( _
   System.Runtime.InteropServices.Marshal.SizeOf(GetType(Byte)) * pixel_array.Length)
+        pixelMem = nativeMemStart
 
         'Copy the pixel array into that memory
         System.Runtime.InteropServices.Marshal.Copy(pixel_array, 0, nativeMemStart, pixel_array.Length)
@@ -115,6 +133,7 @@ Public Class GoogPalette_dl
         StatusMessages.StatusText = ""
         StatusMessages.Show2()
         Me.Text = StatusMessages.Value2
+        orgText72 = EncoderState.Text72
 
         ' The radio buttons are matched against "1" to "6", while the frame below is matched
         ' against Text74 to Text79, so the two can point at different strips.
@@ -543,6 +562,7 @@ Public Class GoogPalette_dl
     End Sub
 
     Private Sub Button1_Click(ByVal FSender As System.Object, ByVal ee As System.EventArgs) Handles Button1.Click
+        EncoderState.Text72 = orgText72
         Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub
