@@ -45,7 +45,7 @@ Public Class ImportGPS
         OK_Button.Enabled = False
         ' The three position arrays are re-created zeroed here, and only the optTrac path fills
         ' them. With any other option, calculate_dMatr writes zero positions into the rows.
-        If Not start_point_and_D_matr Then
+        If Not start_point_and_D_matr And Not (optTrac.Checked And (txtGPSUp.Text = "" Or tempGPSPos_Laenge Is Nothing)) Then
             ReDim AppSettings3.PowerValues(EncoderState.Int07)
             ReDim AppSettings3.PowerSamples(EncoderState.Int07)
             ReDim AppSettings3.ScratchValues(EncoderState.Int07)
@@ -329,12 +329,12 @@ Public Class ImportGPS
             i_p = temp_l_m(i + 1)
 
 
-            ' A segment is filled only when its end anchor has a positive first or second value
-            ' and its start anchor has both values above zero. Otherwise its traces keep their
+            ' A segment is filled only when its end anchor has a nonzero first or second value
+            ' and its start anchor has both values nonzero. Otherwise its traces keep their
             ' previous values.
-            If (AppSettings3.PowerValues(i_p) > 0 Or AppSettings3.PowerSamples(i_p) > 0) Then
+            If (AppSettings3.PowerValues(i_p) <> 0 Or AppSettings3.PowerSamples(i_p) <> 0) Then
 
-                If (AppSettings3.PowerValues(i_p1) > 0 And AppSettings3.PowerSamples(i_p1) > 0) Then
+                If (AppSettings3.PowerValues(i_p1) <> 0 And AppSettings3.PowerSamples(i_p1) <> 0) Then
 
                     delt_d = AppSettings3.PowerValues(i_p) - AppSettings3.PowerValues(i_p1)
                     delt_x = AppSettings3.PowerSamples(i_p) - AppSettings3.PowerSamples(i_p1)
@@ -421,15 +421,17 @@ Public Class ImportGPS
             templ_gps = -1
             GPS_line_count = ""
 
-            Do While file.Peek <> -1
+            Try
+                Do While file.Peek <> -1
 
-                GPS_line_count = file.ReadLine
-                read_GPS_file_line()
-                j += 1
+                    GPS_line_count = file.ReadLine
+                    read_GPS_file_line()
+                    j += 1
 
-            Loop
-
-            file.Dispose()
+                Loop
+            Finally
+                file.Dispose()
+            End Try
 
 
             ' templ_gps is the last index, not a count, so a value below 2 means fewer than three
@@ -487,8 +489,8 @@ Public Class ImportGPS
         Dim ScrLine As String() = GPS_line_count.Split(",")
 
         ' Only $GPGGA sentences are used. Other talker prefixes such as $GNGGA, and all other
-        ' sentence types, are skipped without being counted.
-        If ScrLine(0) = "$GPGGA" Then
+        ' sentence types, are skipped without being counted, as are sentences with missing fields.
+        If ScrLine(0) = "$GPGGA" AndAlso ScrLine.Length > 9 AndAlso ScrLine(1) <> "" AndAlso ScrLine(2) <> "" AndAlso ScrLine(4) <> "" AndAlso ScrLine(7) <> "" AndAlso ScrLine(9) <> "" Then
 
             templ_gps += 1
 
