@@ -568,9 +568,8 @@ Partial Public Class MDIParent1
         PlotSettings.MaxX = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52163)
         PlotSettings.MinY = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        ' GridColor is built from the same three values as AxisColor above, so both colours get
-        ' the same components.
-        PlotSettings.GridColor = Color.FromArgb(PlotSettings.PlotWidth, PlotSettings.PlotHeight, PlotSettings.GridCount)
+        ' GridColor is built from the three values read just above, as red, green and blue.
+        PlotSettings.GridColor = Color.FromArgb(PlotSettings.MinX, PlotSettings.MaxX, PlotSettings.MinY)
 
         sz3 = StringTable.DecodeString(52182)
         PlotSettings.MarkerSize = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -594,12 +593,13 @@ Partial Public Class MDIParent1
                 Dim sr As New StreamReader(szFile)
                 Do While sr.Peek() <> -1
                     Dim szLine As String = sr.ReadLine()
-                    If EncoderState.Text03 = "" Then EncoderState.Text03 = szLine
-                    ' Text04 ends up holding the last line of the file. For the lines "A", "B",
-                    ' the first pass sets both Text03 and Text04 to "A", and the second pass sets
-                    ' Text04 to "B". A file with a single line leaves both names equal to that
-                    ' line.
-                    If EncoderState.Text03 <> "" Then EncoderState.Text04 = szLine
+                    ' Text03 takes the first non-empty line and Text04 the next non-empty line.
+                    ' A file with a single line leaves Text04 empty, and later lines are ignored.
+                    If EncoderState.Text03 = "" Then
+                        EncoderState.Text03 = szLine
+                    ElseIf EncoderState.Text04 = "" Then
+                        EncoderState.Text04 = szLine
+                    End If
                 Loop
                 sr.Close()
                 Kill(szFile)
