@@ -110,8 +110,8 @@ Partial Public Class MDIParent1
 
 
             End If
-        ' This check runs even when no MDI child is active. It tests Form03, which this method
-        ' does not set, so it sees whatever PlayForward or SeekEnd stored last.
+        ' This check tests Form03, which this method does not set: its callers, StartAutoPlay and
+        ' ResumeContinuousPlay, set it to the active child just before the call.
         If TypeOf (EncoderState.Form03) Is RealMulti Then
 
             EncoderState.Text12 = AppSettings.TempF
@@ -179,7 +179,7 @@ Partial Public Class MDIParent1
 
         End If
 
-        If TypeOf (EncoderState.Form03) Is RealMulti Then
+        If TypeOf (EncoderState.Form03) Is RealMulti AndAlso Not TypeOf (ActiveMdiChild) Is MainForm Then
             EncoderState.Flag27 = True
             RealMulti.HS.Value = RealMulti.HS.Minimum
             ' The multi-channel buffer size comes from AppSettings, not from Long08 and Long15.
