@@ -126,7 +126,7 @@ Partial Public Class MDIParent1
             ' Redo steps one entry forward from the position in UrLabel.
             SignalBuffers.ChannelIndex = CDbl(Ac.UrLabel.Text) + 1
 
-            If RunFlags.UsingMacro Then
+            If RunFlags.UsingMacro AndAlso SignalBuffers.ChannelIndex <= Ac.lstPath.Items.Count - 1 Then
                 Dim Index As Int16 = lstMacro.Items.Count - 1
                 Dim List3 As String = lstMacro.Items.Item(Index)
                 lstMacro.Items.RemoveAt(Index)
