@@ -166,6 +166,7 @@ Namespace PelmeLin
                 FileOpen(FileN, _outputFilePath, OpenMode.Binary)
                 Dim MyTempFile As String
                 MyTempFile = My.Computer.FileSystem.GetTempFileName()
+                My.Computer.FileSystem.DeleteFile(MyTempFile)
 
                 Dim counter1, Count2 As Long
                 Dim Am As Integer
@@ -175,7 +176,7 @@ Namespace PelmeLin
                 Count2 = LOF(FNin1)
                 ' Each input trace is Long08 data Singles plus 4 more, 4 bytes each. For example,
                 ' with 512 samples a 2,113,536-byte file gives 2,113,536 / 4 / 516 = 1024 traces.
-                EncoderState.Int07 = CInt((Count2 / 4) / (EncoderState.Long08 + 4))  'SWS_M
+                EncoderState.Int07 = Count2 \ 4 \ (EncoderState.Long08 + 4)  'SWS_M
                 _bufferLength = CInt((EncoderState.Int07 * (EncoderState.Long08 + 4)) - 1)
                 Dim DZFTraceByte As Long
                 DZFTraceByte = (EncoderState.Long08 + 4) - 1
@@ -285,7 +286,7 @@ Namespace PelmeLin
                     lblPS.Text = StatusMessages.Msg1
                     ' When the length is cut down, only the first rhf_hdr_data_offset samples are
                     ' converted. Otherwise all Long08 are converted, and the padding bytes after
-                    ' them stay 0 from the fresh array.
+                    ' them are set to 128.
                     If SignalBuffers.SegmentIndex = 1 Then
                         DZF_HDR_SPT16 = rhf_hdr_data_offset - 1
                     Else
@@ -316,31 +317,31 @@ Namespace PelmeLin
                             System.Windows.Forms.Application.DoEvents()
                             BOS(counter1) = CByte(Am)
                         Next counter1
-                        If SignalBuffers.SegmentIndex = 1 Then
+                        If SignalBuffers.SegmentIndex = 0 Then
                             For counter1 = EncoderState.Long08 To rhf_hdr_data_offset - 1
                                 BOS(counter1) = 128 'SEPARATION BETEEN TR
                             Next
                         End If
+                        If counter <= UBound(SignalBuffers.SegmentStarts) Then
+                            If SignalBuffers.SegmentStarts(counter) = 0 Then
+                                BOS(0) = 255
+                                BOS(1) = 255
+                            End If
+                            If SignalBuffers.SegmentStarts(counter) = 1 Then
+                                BOS(0) = 255
+                                BOS(1) = 100
+                            End If
+                            If SignalBuffers.SegmentStarts(counter) = 2 Then
+                                BOS(0) = 255
+                                BOS(1) = 104
+                            End If
+                        End If
                         Dim OffsetFN1 As Long
-                        OffsetFN1 = 1026 + (counter * rhf_hdr_data_offset)
+                        OffsetFN1 = 1025 + (counter * rhf_hdr_data_offset)
                         FilePut(FileN, BOS, OffsetFN1)
                     Next counter
                     pbSave.Visible = False
                     lblPS.Visible = False
-                    If counter <= UBound(SignalBuffers.SegmentStarts) Then
-                        If SignalBuffers.SegmentStarts(counter) = 0 Then
-                            BOS(0) = 255
-                            BOS(1) = 255
-                        End If
-                        If SignalBuffers.SegmentStarts(counter) = 1 Then
-                            BOS(0) = 255
-                            BOS(1) = 100
-                        End If
-                        If SignalBuffers.SegmentStarts(counter) = 2 Then
-                            BOS(0) = 255
-                            BOS(1) = 104
-                        End If
-                    End If
                     ' The range grows or shrinks in step with the stored length. For example, a
                     ' range of 50 with 500 samples stored as 512 becomes 51.2.
                     rhf_hdr_range = (rhf_hdr_data_offset * EncoderState.Factor05) / EncoderState.Long08  '14/07/2011 range
@@ -360,6 +361,7 @@ Namespace PelmeLin
             End If
             Exit Sub
 ErrHandler:
+            FileClose()
             StatusMessages.Msg = "Check Selection Ch/Ex File out to save"
             StatusMessages.BoxMessage()
             StatusMessages.LastMessage = StatusMessages.Msg1
