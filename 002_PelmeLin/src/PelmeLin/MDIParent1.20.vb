@@ -200,7 +200,7 @@ Partial Public Class MDIParent1
             DtE = LOF(fn2)
             ' Trace count = file bytes / 4 / (Long08 + 4). For example, 206400 bytes with Long08 =
             ' 512 gives 206400 / 4 / 516 = 100 traces.
-            EncoderState.Int07 = DtE / 4 / (EncoderState.Long08 + 4)
+            EncoderState.Int07 = DtE \ 4 \ (EncoderState.Long08 + 4)
             _bufferLength = EncoderState.Int07 * (EncoderState.Long08 + 4) - 1
 
             ' SP1 is the upper bound that lets Buf1 hold one whole record.
@@ -350,22 +350,22 @@ Partial Public Class MDIParent1
                                 TS = TS + 1
                             Next
 
-                            ' Padded traces are written SPT bytes apart, starting at byte 1026.
-                            lpt = 1024 + 1 + 1 + (i * SPT)
+                            If i <= UBound(SignalBuffers.SegmentStarts) Then
+                                If SignalBuffers.SegmentStarts(i) = 0 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 255
+                                ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 100
+                                ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 104
+                                End If
+                            End If
+                            ' Padded traces are written SPT bytes apart, starting at byte 1025.
+                            lpt = 1024 + 1 + (i * SPT)
                             FilePut(fn1, Mb1, lpt)
                         Next
-                        If i <= UBound(SignalBuffers.SegmentStarts) Then
-                            If SignalBuffers.SegmentStarts(i) = 0 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 255
-                            ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 100
-                            ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 104
-                            End If
-                        End If
                         ' The range is scaled by the change in sample count and written to byte
                         ' 27, replacing the earlier dZ. For example, Factor05 = 50 with 500 -> 512
                         ' gives 51.2, and with 500 -> 256 gives 25.6.
@@ -403,23 +403,23 @@ Partial Public Class MDIParent1
                                 TS = TS + 1
 
                             Next
-                            lpt = 1024 + 1 + 1 + (i * SPT)
+                            If i <= UBound(SignalBuffers.SegmentStarts) Then
+                                If SignalBuffers.SegmentStarts(i) = 0 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 255
+                                ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 100
+                                ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
+                                    Mb1(0) = 255
+                                    Mb1(1) = 104
+                                End If
+                            End If
+                            lpt = 1024 + 1 + (i * SPT)
                             FilePut(fn1, Mb1, lpt)
                         Next
                         pbSave.Visible = False
                         lblPS.Visible = False
-                        If i <= UBound(SignalBuffers.SegmentStarts) Then
-                            If SignalBuffers.SegmentStarts(i) = 0 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 255
-                            ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 100
-                            ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 104
-                            End If
-                        End If
                         dZ = (SPT * EncoderState.Factor05) / EncoderState.Long08
                         FilePut(fn1, dZ, 27)
                     End If
@@ -485,6 +485,7 @@ Partial Public Class MDIParent1
                             ' Adding 32768 moves zero to mid-scale, and values at or above 65535
                             ' are pinned. For example, -100.4 + 32768 rounds to 32668.
                             traceint = Buf1(j) + 32768
+                            If traceint < 0 Then traceint = 0
                             If traceint >= 65535 Then
                                 traceshort = 65535
                             Else
@@ -569,6 +570,7 @@ Partial Public Class MDIParent1
                             Dim jn4 As Long = SPT - 4
                             For j = 0 To jn4
                                 traceint = Buf1(j) + 32768
+                                If traceint < 0 Then traceint = 0
                                 If traceint >= 65535 Then
                                     traceshort = 65535
                                 Else
@@ -630,6 +632,7 @@ Partial Public Class MDIParent1
                             Dim jn3 As Long = SPT - 4
                             For j = 0 To jn3
                                 traceint = Buf1(j) + 32768
+                                If traceint < 0 Then traceint = 0
                                 If traceint >= 65535 Then
                                     traceshort = 65535
                                 Else
@@ -676,6 +679,7 @@ Partial Public Class MDIParent1
         End If
         Exit Sub
 Err_Hand:
+        FileClose()
         StatusMessages.StatusText = StringTable.DecodeString(18477)
         StatusMessages.Show2()
         MsgBox(StatusMessages.Value2)
