@@ -392,7 +392,7 @@ Partial Public Class MDIParent1
             dcc_kvadrad = (HyperbolaState.Wavelength ^ 2)
             Vo_kvadrat = HyperbolaState.VoFromV0 ^ 2
 
-            If HyperbolaState.VoFromV0 = 0 Then
+            If HyperbolaState.VoFromV0 <= 0 Then
                 ' The new line is rejected, so the index is stepped back to the last accepted
                 ' line.
                 HyperbolaState.LineIndex = HyperbolaState.LineIndex - 1
@@ -403,9 +403,9 @@ Partial Public Class MDIParent1
                 dc = (tre_kvadrat - tre) / Vo_kvadrat
                 dcdist = HyperbolaState.Wavelength / dc ^ 0.5 * 10 ^ -9
 
-                ' If mtwt is smaller in size than mv, dc is negative and ^0.5 gives NaN. NaN fails
-                ' both tests, so nothing is added to the lists.
-                If dcdist = 0 Then
+                ' If mtwt is smaller in size than mv, dc is negative and ^0.5 gives NaN. NaN is not
+                ' greater than zero, so the line is rejected and nothing is added to the lists.
+                If Not (dcdist > 0) Then
                     HyperbolaState.LineIndex = HyperbolaState.LineIndex - 1
                     Exit Sub
                 ElseIf dcdist > 0 Then
