@@ -84,7 +84,7 @@ Partial Public Class MDIParent1
             With LeftDataGrid.Rows
                 .Add(row)
             End With
-            With DataGrid
+            With LeftDataGrid
                 .Columns(0).DisplayIndex = 0
                 .Columns(1).DisplayIndex = 1
                 .Columns(2).DisplayIndex = 2
