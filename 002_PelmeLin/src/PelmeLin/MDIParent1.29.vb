@@ -208,8 +208,8 @@ Partial Public Class MDIParent1
 
     Private Sub BuildDelayTables()
 
-        ' An overflowing CShort skips only its own statement, so CMI keeps the value from the
-        ' previous k.
+        ' A failing statement is skipped. The delay is capped before CShort, so it stays in
+        ' range.
         On Error Resume Next
 
         Dim theta As Single
@@ -245,7 +245,7 @@ Partial Public Class MDIParent1
 
                 ' The delay is x * sqrt(1 + k²/θ²). With x = 100, k = 3 and θ = 10 that is 100 *
                 ' 1.044 = 104.4, which CShort rounds to 104.
-                CMI = CShort(((x ^ 2) * i2) ^ (1 / 2))
+                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
 
                 ' Keeps the delay from running past the samples of one trace.
                 If CMI > EncoderState.Long08 Then CMI = CShort(EncoderState.Long08)
@@ -280,7 +280,7 @@ Partial Public Class MDIParent1
 
                 i2 = CSng(1 + (k ^ 2 / theta ^ 2))
 
-                CMI = CShort(((x ^ 2) * i2) ^ (1 / 2))
+                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
 
                 If CMI > EncoderState.Long08 Then CMI = CShort(EncoderState.Long08)
 
@@ -336,7 +336,7 @@ Partial Public Class MDIParent1
 
             Dim TraceEl As Long
             Dim ps As Long
-            Dim Ra As Long, offset As Long, x As Long, y As Long
+            Dim Ra As Double, offset As Long, x As Long, y As Long
 
             Dim dist As Integer
             Dim shVal As Integer
@@ -357,7 +357,7 @@ Partial Public Class MDIParent1
             ' Level = 5 that is 516 * 11 = 5676 values.
             TraceEl = (EncoderState.Long08 + 4) * ((CoreValues.Level * 2) + 1)
 
-            ReDim fEcho(CInt(TraceEl))
+            ReDim fEcho(CInt(TraceEl) - 1)
 
             Dim stepX As Integer = 0
 
@@ -374,7 +374,7 @@ Partial Public Class MDIParent1
                 ' With Long08 = 512 a trace is 2064 bytes, so trace 3 starts at byte 6193.
                 Trace_In = ps * ((EncoderState.Long08 + 4) * 4) + 1
 
-                If (Trace_In + TraceEl + 1) > FileSystem.LOF(FileNum) Then
+                If (Trace_In + (TraceEl * 4) - 1) > FileSystem.LOF(FileNum) Then
                     Exit For
                 Else
 
@@ -397,13 +397,17 @@ Partial Public Class MDIParent1
 
                         Next
 
-                        echoMig(x) = CSng(Ra / a)
+                        echoMig(x) = CSng(Ra / (a + 1))
 
+                    Next x
+
+                    For x = EncoderState.Long08 To (EncoderState.Long08 + 2)
+                        echoMig(x) = fEcho(CInt(x + (CoreValues.Level * CalcFS_iSampl)))
                     Next x
 
                 End If
 
-                If DistNegative <= 0 Then
+                If DistNegative < 0 Then
 
                     For x = 4 To (EncoderState.Long08 - 1)
 
@@ -416,15 +420,18 @@ Partial Public Class MDIParent1
 
                         Next
 
-                        echoMig(x) = CSng(Ra / CoreValues.Level)
+                        echoMig(x) = CSng(Ra / (CoreValues.Level + 1))
 
                     Next x
 
+                    For x = EncoderState.Long08 To (EncoderState.Long08 + 2)
+                        echoMig(x) = fEcho(CInt(x))
+                    Next x
+
                     DistNegative = DistNegative + 1
+                    If DistNegative = 0 Then ps = HSL - 1
 
                 End If
-
-                If DistNegative = 0 Then ps = 0
 
                 For y = 0 To (EncoderState.Long08 - 1)
 
