@@ -361,7 +361,8 @@ error_Renamed:
 
             Dim ang As Double
             ' |dx| / length is the cosine of the angle from horizontal. Both branches give the
-            ' same value, and when y1 equals y2 it stays 0.
+            ' same value, and when y1 equals y2 it is 1.
+            If y1 = y2 Then ang = 1
             If y1 > y2 Then ang = Math.Abs(x1 - x2) / HyperbolaState.ZoomX1Label
             If y1 < y2 Then ang = Math.Abs(x2 - x1) / HyperbolaState.ZoomX1Label
 
