@@ -60,8 +60,8 @@ Partial Public Class MDIParent1
     ' #################################################################################################
     Private Sub ValidateAndApplyInputs(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.Click
         ' #################################################################################################
-        On Error Resume Next
-        ' Speed must be numeric and not negative, and gain must be numeric. Each failure shows the
+        On Error GoTo ApplyFailed
+        ' Speed must be numeric and above zero, and gain must be numeric. Each failure shows the
         ' status message, focuses the field and leaves before anything is derived.
         CurrentMode = 2
         Dim StringX1 As String = txtSpeed.Text
@@ -73,7 +73,7 @@ Partial Public Class MDIParent1
             txtSpeed.Text = ""
             txtSpeed.Focus()
             Exit Sub
-        ElseIf txtSpeed.Text = "" Or Val(txtSpeed.Text) < 0 Then
+        ElseIf txtSpeed.Text = "" Or Val(txtSpeed.Text.Replace(",", ".")) <= 0 Then
             StatusMessages.StatusText = My.Resources.str0756
             Call Show2()
             txtSpeed.Focus()
@@ -141,6 +141,10 @@ Partial Public Class MDIParent1
         ExportAscanData()
 
         txtM.Focus()
+        Exit Sub
+ApplyFailed:
+        _isDrawReady = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, My.Resources.str0754)
     End Sub
     '########################################################################################################
     Private Sub ResetAndFocusMeasure(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button6.Click
