@@ -159,7 +159,7 @@ Partial Public Class MDIParent1
     End Sub
     Private Sub OnContextMenuOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmData.Opening
         ' Only the project's root node allows the first context menu item.
-        If treeFiles.ActiveNode.Text <> ProjectName Then
+        If treeFiles.ActiveNode Is Nothing OrElse treeFiles.ActiveNode.Text <> ProjectName Then
             cmData.Items(0).Enabled = False
         Else
             cmData.Items(0).Enabled = True
@@ -223,6 +223,7 @@ Partial Public Class MDIParent1
             ' The whole project folder is moved to the chosen path, with the extension text
             ' removed from the name.
             My.Computer.FileSystem.MoveDirectory(tmpPath, dirName)
+            DisplayAuthor = dirName
             Dim tmpName As String = My.Computer.FileSystem.GetName(dirName)
             dirName = SaveFileDialog1.FileName
             Dim newTmpName As String = dirName.Replace(DecodeString(54626), "")
@@ -232,8 +233,8 @@ Partial Public Class MDIParent1
             ' RenameFile takes the full old path but only the new file name, not a path.
             If sApp <> sst Then My.Computer.FileSystem.RenameFile(sApp, sst)
 
-            ' DisplayComment and DisplayAuthor are updated only after the move and rename, and
-            ' before CallNodes, so the tree is rebuilt from the new folder.
+            ' DisplayAuthor follows the moved folder; DisplayComment is updated only after the
+            ' move and rename, and before CallNodes, so the tree is rebuilt from the new folder.
             DisplayComment = tmpName.ToString
             DisplayAuthor = parentPath & DecodeString(11907) & DisplayComment
             CallNodes()
@@ -241,6 +242,7 @@ Partial Public Class MDIParent1
             Me.TreeView.Groups(0).Text = tmpName.ToString
         End If
 EndIt:
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub OnMouseUpdateRename(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ProjectToolStripMenuItem.MouseDown
