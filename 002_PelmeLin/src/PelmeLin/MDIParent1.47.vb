@@ -93,6 +93,7 @@ Partial Public Class MDIParent1
             Else
                 'none style is active
             End If
+            fntfam.Dispose()
             App.Globals.HeaderLabels(1) = CStr(DrawState.TextR)
             App.Globals.HeaderLabels(2) = CStr(DrawState.TextG)
             App.Globals.HeaderLabels(3) = CStr(DrawState.TextB)
@@ -136,7 +137,12 @@ Partial Public Class MDIParent1
             If btnBold.Checked = False And btnItalic.Checked = True Then DrawState.FontNumber = 2 : FontStyleGr = FontStyle.Italic
             If btnBold.Checked = True And btnItalic.Checked = True Then DrawState.FontNumber = 3 : FontStyleGr = FontStyle.Bold Or FontStyle.Italic
             DrawState.FontName = cboFont.Text
-            Dim fntfam As New FontFamily(DrawState.FontName)
+            Dim fntfam As FontFamily = Nothing
+            Try
+                fntfam = New FontFamily(DrawState.FontName)
+            Catch ex As ArgumentException
+                Exit Sub
+            End Try
             If DrawState.FontNumber = 0 Then
                 If fntfam.IsStyleAvailable(FontStyle.Regular) = True Then
                     DrawState.FontNumber = 0 : FontStyleGr = FontStyle.Regular
@@ -195,6 +201,7 @@ Partial Public Class MDIParent1
             Else
                 'none style is active
             End If
+            fntfam.Dispose()
             ' Row TabStop of Grid holds the settings for the current note. Columns 4, 16, 5 and 6
             ' get the font index, name, resolved style number and size.
             App.Globals.Grid(App.Globals.TabStop, 4) = CStr(cboFont.SelectedIndex)
@@ -207,7 +214,13 @@ Partial Public Class MDIParent1
 
             ' The implicit string-to-Integer conversion throws InvalidCastException on non-numeric
             ' text. A fraction is rounded to even, so "12.5" gives 12 and "13.5" gives 14.
-            Dim afsize As Integer = txtFSize.Text
+            Dim afsize As Integer
+            Try
+                afsize = txtFSize.Text
+            Catch ex As InvalidCastException
+                Exit Sub
+            End Try
+            If afsize <= 0 Then Exit Sub
             ' The grid keeps the raw text, so with "12.5" the grid holds 12.5 while the font is
             ' built at 12.
             App.Globals.Grid(App.Globals.TabStop, 6) = txtFSize.Text
@@ -228,14 +241,15 @@ Partial Public Class MDIParent1
 
     Private Sub CreateFontFromStyle()
         Dim hstl As FontStyle
+        hstl = DrawState.FontStyleGr
         ' A failed Font construction jumps to err7 instead of raising, so the caller never sees
         ' the error.
         On Error GoTo err7
         DrawState.BoxFont = New Font(DrawState.FontName, DrawState.FontSiz, DrawState.FontStyleGr)
         Exit Sub
 err7:
-        ' hstl still holds its default, FontStyle.Regular, at this point, so this branch runs and
-        ' selects Bold.
+        ' hstl holds the requested style at this point, so Regular falls back to Bold and Bold
+        ' falls back to Regular.
         If hstl = FontStyle.Regular Then
             btnBold.Checked = True
             btnItalic.Checked = False
@@ -300,13 +314,11 @@ err7:
         ' edges fall on pixels 39 and 19.
         Dim r As Rectangle = New Rectangle(0, 0, picColor.Width - 1, picColor.Height - 1)
         g.DrawRectangle(Pens.Black, r)
-        g.Dispose()
     End Sub
     Private Sub OnPicColor2Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picColor2.Paint
         Dim g As Graphics = e.Graphics
         Dim r As Rectangle = New Rectangle(0, 0, picColor2.Width - 1, picColor2.Height - 1)
         g.DrawRectangle(Pens.Black, r)
-        g.Dispose()
     End Sub
     Private Sub HandleEmptyEvent5(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
