@@ -306,7 +306,9 @@ Partial Public Class MDIParent1
                 ' the current colour.
                 Dim bmp As New Bitmap(14, 14)
                 picColor.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                Dim oldImage As Image = btnObjColor.Image
                 btnObjColor.Image = bmp
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 If Not Globals.IsPrinting And DrawState.DrawMode = 4 Then
                     ' If HeaderLabels has fewer than 18 entries, as after CallText resets it to
                     ' one element, the index below raises and control jumps to L0, skipping
