@@ -25,10 +25,11 @@ Partial Public Class MDIParent1
             MsgBox(StatusMessages.SelectedFolderDescription, vbOKOnly)
         Else
             Dim ss As Integer = 0
-            ' When layers exist, the export lists are not cleared, so new sources are added after
-            ' earlier entries.
+            ' When layers exist, the results list is not cleared. The source list is always
+            ' rebuilt, so its positions match the arrays filled from index 0 below.
             If AppSettings.HasLayers Then
                 ss = n
+                My.Forms.ExportDialog.lstSource.Items.Clear()
             End If
             If AppSettings.HasLayers = False Then
                 My.Forms.ExportDialog.lstSource.Items.Clear()
