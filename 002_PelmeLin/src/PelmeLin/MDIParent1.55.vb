@@ -44,6 +44,7 @@ Partial Public Class MDIParent1
         Dim allDatastring() As String
 
         allDatastring = file.ReadToEnd().Split(Environment.NewLine)
+        file.Close()
 
         ' TotalLines is the highest split index, and the loops stop at TotalLines - 1, so the last
         ' split entry is never read. A file ending in a newline gives an empty last entry.
@@ -70,7 +71,8 @@ Partial Public Class MDIParent1
 
         Sequence = TotalLines
 
-        ' The width comes from the first row only, and every later row is read up to xDim.
+        ' The width comes from the first row only, and every later row is read up to xDim or its own
+        ' last field, whichever comes first.
         ReDim DUMPARRAY(TotalLines, xDim)
 
         ProgressBar2.Maximum = CInt(TotalLines)
@@ -79,7 +81,7 @@ Partial Public Class MDIParent1
 
         For k1 = 0 To TotalLines - 1
             xLine = allDatastring(k1).Split(",")
-            For k = 0 To xDim
+            For k = 0 To Math.Min(xDim, UBound(xLine))
                 DUMPARRAY(k1, k) = xLine(k)
             Next
             ProgressBar2.Value = k1
@@ -107,9 +109,9 @@ Partial Public Class MDIParent1
 
             For k = 1 To xDim Step 4
 
-                ' The column loop also ends once k reaches TotalLines - 1, so the row count caps
+                ' The column loop also ends once all layer slots are used, so the slot count caps
                 ' how many columns are read.
-                If k >= TotalLines - 1 Then Exit For
+                If cPos > UBound(Matrix, 1) Then Exit For
 
                 Pos1 = k1 : Pos2 = k - 1
 
@@ -117,7 +119,7 @@ Partial Public Class MDIParent1
 
                 If Not Flag03 Then
                     Xdummy = DUMPARRAY(k1, k)
-                    If Xdummy.Contains(DecodeString(4852)) Then
+                    If InStr(Xdummy, DecodeString(4852)) > 0 Then
 
                         ResolutionString = Xdummy.Replace(DecodeString(4852), DecodeString(6080))
                         tmp = CSng(ResolutionString)
@@ -133,7 +135,7 @@ Partial Public Class MDIParent1
             Next
             cPos = 0
             For k = 3 To xDim Step 4
-                If k >= TotalLines - 1 Then Exit For
+                If cPos > UBound(RuntimeOptions.Grid, 1) Then Exit For
 
                 Pos1 = k1
                 Pos2 = k - 1
