@@ -29,6 +29,7 @@ Partial Public Class MDIParent1
             ' its key at the same index.
             Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
             EncoderState.Strings01(3) = EncoderState.Text43
+            Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
             ' Shorts02 is also paired by index and records 1 only when _currentIndex is 1.
             If _currentIndex = 1 Then
                 EncoderState.Shorts02(3) = 1
@@ -42,6 +43,7 @@ Partial Public Class MDIParent1
             ' Int27 stays above 3 after this increment, so the append block below is skipped for a
             ' full list.
             EncoderState.Int27 = EncoderState.Int27 + 1
+            SaveResentlyINI()
             txtM.Focus()
         End If
 
