@@ -11,7 +11,7 @@ Partial Public Class MDIParent1
         ' image.
 
         Const celllen As Short = 25 ' record pointer in 4 bytes with divisor at 25
-        Dim i As Short
+        Dim i As Integer
         Dim tbyte As Byte
         Dim j As Short = 0
         On Error GoTo err_Renamed
@@ -22,7 +22,7 @@ Partial Public Class MDIParent1
             FileOpen(hndle, App.Globals.Text71, OpenMode.Binary)
 
             ' Binary positions are 1-based, so this reads bytes 25, 29, 33 and so on.
-            For i = celllen To LOF(hndle) Step 4
+            For i = celllen To System.Math.Min(LOF(hndle), celllen + 4 * UBound(App.Globals.Bytes03)) Step 4
                 FileGet(hndle, tbyte, i)
                 App.Globals.Bytes03(j) = tbyte
                 j = j + 1
@@ -31,14 +31,14 @@ Partial Public Class MDIParent1
             ' Resetting j fills each table from element 0.
             j = 0
             ' Starting one byte later (26, 30, ...) takes the next byte of each 4-byte record.
-            For i = celllen + 1 To LOF(hndle) Step 4
+            For i = celllen + 1 To System.Math.Min(LOF(hndle), celllen + 1 + 4 * UBound(App.Globals.Bytes04)) Step 4
                 FileGet(hndle, tbyte, i)
                 App.Globals.Bytes04(j) = tbyte
                 j = j + 1
             Next
 
             j = 0
-            For i = celllen + 2 To LOF(hndle) Step 4
+            For i = celllen + 2 To System.Math.Min(LOF(hndle), celllen + 2 + 4 * UBound(App.Globals.Bytes05)) Step 4
                 FileGet(hndle, tbyte, i)
                 App.Globals.Bytes05(j) = tbyte
                 j = j + 1
@@ -49,6 +49,7 @@ Partial Public Class MDIParent1
 
 err_Renamed:
         MsgBox("Rgbval " & Err.Number & " " & Err.Description)
+        FileClose(hndle)
     End Sub
 
     Private Sub HandleFormEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.HandleDestroyed
