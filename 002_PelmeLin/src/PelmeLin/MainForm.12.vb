@@ -143,6 +143,7 @@ Partial Public Class MainForm
         If _displayMode = 2 Then
             ' From here on, a failure ends the routine instead of being skipped.
             On Error GoTo L0
+            If _ascanBitmap IsNot Nothing Then _ascanBitmap.Dispose()
             _ascanBitmap = New Bitmap(picAscan.Width, picAscan.Height)
 
             Bytes = _ascanBitmap.Height
@@ -170,9 +171,9 @@ L0:
         ReDim EncoderState.Factors03(ArrSize)
         Dim iutilSt As Integer = FreeFile()
         FileOpen(iutilSt, _tempFilePath, OpenMode.Binary)
-        FileGet(iutilSt, EncoderState.Factors03, 1, , False)
+        FileGet(iutilSt, EncoderState.Factors03, EncoderState.Long17 * _frameByteStride + 1, , False)
         FileClose(iutilSt)
-        ArrSize = UBound(EncoderState.Factors03) - 1
+        ArrSize = UBound(EncoderState.Factors03)
         For ILL = 0 To ArrSize
             ValL = (EncoderState.Factors03(ILL) + _amplitudeScale) / _amplitudeScale * 127
             If ValL > 255 Then ValL = 255
@@ -306,12 +307,13 @@ L0:
 
             For I2 = 0 To EncoderState.Short10 - 1
                 il = I2 * EncoderState.Long08
-                If _channelValues(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
-                If _channelValues(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
             Next
         End If
 
         Dim dwC As Long = UBound(EncoderState.Factors03)
+        If UBound(EncoderState.Bytes02) < dwC Then ReDim EncoderState.Bytes02(dwC)
         For I2 = 0 To dwC
             Y = (EncoderState.Factors03(I2) + _amplitudeScale) / _amplitudeScale * 127
             If Y > 255 Then Y = 255
@@ -339,7 +341,7 @@ L0:
         Dim st_1 As Integer = FreeFile()
         EncoderState.Flag22 = True
         EncoderState.Long17 = EncoderState.Long17 - EncoderState.Short10
-        HorizontalScroll.Value = HorizontalScroll.Value - EncoderState.Short10
+        HorizontalScroll.Value = Math.Max(HorizontalScroll.Minimum, HorizontalScroll.Value - EncoderState.Short10)
         _fileReadOffset = EncoderState.Long17 * _frameByteStride + 1
         ' If less than a full page lies before the new position, or the scroll bar is at its
         ' minimum, the view restarts at the first trace through CreatBscan_Array.
@@ -362,12 +364,13 @@ L0:
 
             For I2 = 0 To EncoderState.Short10 - 1
                 il = I2 * EncoderState.Long08
-                If _channelValues(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
-                If _channelValues(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
             Next
         End If
 
         Dim dwC As Long = UBound(EncoderState.Factors03)
+        If UBound(EncoderState.Bytes02) < dwC Then ReDim EncoderState.Bytes02(dwC)
         For I2 = 0 To dwC
             Y = (EncoderState.Factors03(I2) + _amplitudeScale) / _amplitudeScale * 127
             If Y > 255 Then Y = 255
