@@ -141,6 +141,8 @@ Partial Public Class MainForm
         SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
         ' This throws an InvalidCastException if the label text is not numeric.
         _sampleCount = CType(lblSampl.Text, Long)
+        iNumChan = CType(_sampleCount - 1, Short)
+        ReDim fTempBuffer(0 To iNumChan)
 
         'initializing input and output arrays
         SignalBuffers.WindowType = 0
@@ -243,14 +245,14 @@ Partial Public Class MainForm
         FftProgressBar.Minimum = 0
         FftProgressBar.Value = 0
 
-        For j = 1 To SignalBuffers.TotalSamples - 1
+        For j = 1 To SignalBuffers.TotalSamples
             ' This lets the form repaint and the progress bar advance during the loop.
             Application.DoEvents()
             lCurrentTrPos = CType((j - 1) * (_sampleCount + 4) * 4 + 1, Long)
-            If lCurrentTrPos + (_sampleCount + 4) * 4 - 1 > LOF(secondDest) Then Exit For
+            If lCurrentTrPos + _sampleCount * 4 - 1 > LOF(secondDest) Then Exit For
             FileGet(secondDest, fTempBuffer, lCurrentTrPos)
-            k = 0
-            ' Only samples MinIndex to MaxIndex - 1 enter the transform, packed from index 0.
+            k = 1
+            ' Only samples MinIndex to MaxIndex - 1 enter the transform, packed from index 1.
             For d = MinIndex To MaxIndex - 1
                 fReadFrom = fTempBuffer(d)
                 SignalBuffers.InputSamples(k) = fReadFrom
