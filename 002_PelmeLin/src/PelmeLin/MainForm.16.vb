@@ -143,9 +143,8 @@ Partial Public Class MainForm
 
 
             lblStart_samp.Text = _ruleIndexA
-            ' Val reads only a period as the decimal point, unlike the culture-aware CSng used for
-            ' the range labels.
-            Dim endPosition1 As Single = DepthDiff + Val(RvLabel.Text)
+            ' CSng reads the width with the current culture, as for the range labels.
+            Dim endPosition1 As Single = DepthDiff + CSng(RvLabel.Text)
             _endIndex = CShort(endPosition1 * _ruleSpan)
             lblEnd_Samp.Text = _endIndex
         End If
@@ -161,6 +160,7 @@ Partial Public Class MainForm
             _altStep = EncoderState.Factor17 / 10
             rangefact = 10
             _altMaxSample = rangefact
+            Exit Sub
         End If
 
         If _altMaxSample = 0 Then
