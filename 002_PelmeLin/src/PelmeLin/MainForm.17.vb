@@ -174,13 +174,13 @@ Partial Public Class MainForm
                 End If
             End If
 
-            ' For steps of 50 and above, _bufferStart is set but AmplitudeSdLabel keeps its
-            ' earlier text.
+            ' For steps of 50 and above, _bufferStart is set and AmplitudeSdLabel shows it.
             If (_bufferStart = 0) Then
                 _defaultStep = 50
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -189,6 +189,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -197,6 +198,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -205,6 +207,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -213,6 +216,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -221,6 +225,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -229,6 +234,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -237,6 +243,7 @@ Partial Public Class MainForm
                 amSD = EncoderState.Factor15 / _defaultStep
                 If (amSD >= 4 And amSD <= 8) Then
                     _bufferStart = amSD
+                    AmplitudeSdLabel.Text = CStr(_bufferStart)
                     Exit Sub
                 End If
             End If
@@ -250,6 +257,7 @@ Partial Public Class MainForm
                     _defaultStep = 4000
                 End If
                 _bufferStart = EncoderState.Factor15 / _defaultStep
+                AmplitudeSdLabel.Text = CStr(_bufferStart)
                 Exit Sub
             End If
 
@@ -406,8 +414,9 @@ L0:
         ' skipped and painting continues.
         On Error Resume Next
         Dim f As New Font(StringTable.DecodeString(3078), 8)
-        If _displayMode = 2 Then Exit Sub
+        If _displayMode = 2 Then f.Dispose() : Exit Sub
         Dim sf As New StringFormat
+        Dim br As New SolidBrush(_rulerColor)
 
         ' These are read from the labels on every paint, so the fields follow the label text.
         _unitMode = CShort(lblUn_dp.Text)
@@ -425,7 +434,7 @@ L0:
                 sf.FormatFlags = StringFormatFlags.DirectionVertical
                 lblRRuler.Text = _footerText
                 YR = picWattefall.Height / 2 + picWattefall.Top * 1.5 - lblRRuler.Width
-                e.Graphics.DrawString(_footerText, f, New SolidBrush(_rulerColor), CSng(X1), CSng(YR), sf)
+                e.Graphics.DrawString(_footerText, f, br, CSng(X1), CSng(YR), sf)
 
             End If
 
@@ -439,7 +448,7 @@ L0:
                 Dim X1 As Short = CShort(Rlayers.Left + Rlayers.Width)
                 sf.FormatFlags = StringFormatFlags.DirectionVertical
                 YR = picLayers.Height / 2 + picLayers.Top - lblRRuler.Width
-                e.Graphics.DrawString(_footerText, f, New SolidBrush(_rulerColor), CSng(X1), CSng(YR), sf)
+                e.Graphics.DrawString(_footerText, f, br, CSng(X1), CSng(YR), sf)
 
             End If
 
@@ -451,7 +460,7 @@ L0:
                 ' Centres the status text on Panel1 using lblDRF's width.
                 X1 = CSng(SplitContainer1.Panel1.Width / 2 - lblDRF.Width / 2)
                 sf.FormatFlags = StringFormatFlags.DisplayFormatControl
-                e.Graphics.DrawString(_statusText, f, New SolidBrush(_rulerColor), X1, 10.0,
+                e.Graphics.DrawString(_statusText, f, br, X1, 10.0,
                                       sf)
 
             End If
@@ -463,21 +472,24 @@ L0:
                 ' panel. The negative YD therefore puts the caption 6 pixels from the left edge,
                 ' at a depth of picWattefall.Height / 2 + 1.5 * picWattefall.Top, running upward.
                 e.Graphics.RotateTransform(-90.0)
-                e.Graphics.DrawString(_headerText, f, New SolidBrush(_rulerColor), YD, 6.0)
+                e.Graphics.DrawString(_headerText, f, br, YD, 6.0)
 
             End If
 
-            ' The rotation set above is not reset. When it was applied, this caption is also
-            ' vertical and the negative YD again measures down the panel.
+            ' The rotation set above is not reset, and is applied here when it was not, so this
+            ' caption is also vertical and the negative YD again measures down the panel.
             If RuntimeOptions.Closed Then
                 YD = -(picLayers.Height / 2 + picLayers.Top)
                 e.Graphics.TranslateTransform(0, 0)
-                e.Graphics.DrawString(_headerText, f, New SolidBrush(_rulerColor), YD, 6.0)
+                If EncoderState.Short16 <> 0 Then e.Graphics.RotateTransform(-90.0)
+                e.Graphics.DrawString(_headerText, f, br, YD, 6.0)
 
             End If
 
         End If
 
+        f.Dispose()
+        br.Dispose()
     End Sub
 
     Public Sub GorBMP()
