@@ -59,6 +59,7 @@ Partial Public Class MainForm
                 If _sweepValues(i) >= 0 Then Exit For
                 If _sweepValues(i) - _sweepValues(ii) < 0 Then
                     _currentValue2 = _sweepValues(i)
+                    lblAmpVal.Text = _currentValue2
                     q = True
                     Exit For
                 Else
