@@ -121,7 +121,8 @@ Partial Public Class MainForm
                 LabelTemp.Font = NormalFont
             End If
             LabelTemp.Visible = True
-            ' Each call adds one more Click handler to the same label.
+            ' Any earlier Click handler is taken off first, so each label keeps exactly one.
+            RemoveHandler LabelTemp.Click, AddressOf OnLabelClick
             AddHandler LabelTemp.Click, AddressOf OnLabelClick
             LabelTemp = Nothing
             ptrBV = CShort(ptrBV + 1)
@@ -146,6 +147,7 @@ Partial Public Class MainForm
                 LabelTemp.Font = NormalFont
             End If
             LabelTemp.Visible = True
+            RemoveHandler LabelTemp.Click, AddressOf OnLabelClick
             AddHandler LabelTemp.Click, AddressOf OnLabelClick
             LabelTemp = Nothing
             ptrBV = CShort(ptrBV + 1)
@@ -179,14 +181,14 @@ Partial Public Class MainForm
         Dim MtmStartXBV, MtmStartX As Long
         If HypLabel.Text = StringTable.DecodeString(12172) Then Exit Sub
         ReDim _labelArray(HyperbolaState.LineIndex)
-        ' When all traces fit in the window, the origin is trace 1. Otherwise it follows the
-        ' scroll position.
+        ' The origin follows the scroll position, clamped at 0 and less one, as in
+        ' UpdateVelocityLines.
         If _sampleCount3 < _windowSize Then
             MtmStartX = _sampleCount3 - 1
-            MtmStartXBV = 1
+            MtmStartXBV = Math.Max(HorizontalScroll.Value, 0) - 1
         Else
             MtmStartX = _windowSize - 1
-            MtmStartXBV = HorizontalScroll.Value
+            MtmStartXBV = Math.Max(HorizontalScroll.Value, 0) - 1
         End If
 
         ctrl = 0
@@ -222,12 +224,12 @@ Partial Public Class MainForm
             Dim j As Short
             j = 0
             While j <= ctrl - 1
-                picWattefall.Controls.RemoveAt(j)
+                DisposeChildAt(j)
                 j += 1
             End While
             cHr = CShort(cHr + 1)
         End While
-        picWattefall.Controls.RemoveAt(0)
+        DisposeChildAt(0)
 
         Dim FontBV As Font
 
@@ -283,9 +285,9 @@ Partial Public Class MainForm
         _markerOffset = 0
         Dim TempNextY As Integer
         _channelOffset = 0
+        _markerSize = 0
         ' The loop reads i + 1 up to _sampleCount, so _sweepValues needs at least _sampleCount + 1
-        ' elements. _markerSize is not reset here, so if no peak is found it keeps the value from
-        ' the previous call.
+        ' elements. _markerSize is reset to 0 here and stays 0 if no peak is found.
         For i = (_channelHead + 1) To (_sampleCount - 1)
             TempNextY = i + 1
             If _sweepValues(TempNextY) > 0 Then
@@ -310,7 +312,7 @@ Partial Public Class MainForm
 
         ' Zero means "no falling edge found", so an edge that really starts at index 0 also leaves
         ' _channelOffset at 0.
-        If _markerOffset <> 0 Then
+        If _markerOffset <> 0 And _markerSize <> 0 Then
             OS = (_sweepValues(CInt(_markerSize)) - _sweepValues(CInt(_markerOffset)))
             DL = _markerSize - _markerOffset
             ' This is the rise over run between the two turning points. For example, values 3 at
@@ -329,6 +331,7 @@ Partial Public Class MainForm
         _markerOffset = 0
         Dim TempNextY As Integer
         _channelOffset = 0
+        _markerSize = 0
         ' This is the same edge search as ComputeSlope, run on EncoderState.Factors03. It needs at
         ' least _sampleCount + 1 elements.
         For i = (_channelHead + 1) To (_sampleCount - 1)
@@ -352,13 +355,20 @@ Partial Public Class MainForm
                 End If
             End If
         Next i
-        If _markerOffset <> 0 Then
+        If _markerOffset <> 0 And _markerSize <> 0 Then
             OS = (EncoderState.Factors03(CInt(_markerSize)) - EncoderState.Factors03(CInt(_markerOffset)))
             DL = _markerSize - _markerOffset
             _channelOffset = OS / DL
         Else
             Exit Sub
         End If
+    End Sub
+
+    Private Sub DisposeChildAt(ByVal index As Integer)
+        Dim child As Control = picWattefall.Controls(index)
+        Dim childFont As Font = child.Font
+        child.Dispose()
+        If childFont IsNot picWattefall.Font AndAlso Not picWattefall.Controls.Cast(Of Control)().Any(Function(c) c.Font Is childFont) Then childFont.Dispose()
     End Sub
 
     Private Sub RefreshDisplay()
