@@ -420,7 +420,7 @@ Partial Public Class MainForm
 
                                             ' ColumnCount only ever grows, up to the current label
                                             ' count.
-                                            If Globals.ColumnCount < UBound(Globals.HeaderLabels) Then
+                                            If Globals.ColumnCount < UBound(Globals.HeaderLabels) + 1 Then
                                                 Globals.ColumnCount = UBound(Globals.HeaderLabels) + 1
                                             End If
 
@@ -443,11 +443,14 @@ Partial Public Class MainForm
                                             ' absent and otherwise adds one row. The writer is
                                             ' closed before ReadOjectsFromFile so the reload sees
                                             ' the new row.
+                                            Err.Clear()
                                             SWAdd = New StreamWriter(Globals.FileName, True)
                                             SWAdd.WriteLine(StrTmp)
                                             SWAdd.Close()
-                                            Globals.ReadStatus += 1
-                                            ReadOjectsFromFile()
+                                            If Err.Number = 0 Then
+                                                Globals.ReadStatus += 1
+                                                ReadOjectsFromFile()
+                                            End If
                                         End If
                                         DrawState.MARKER_INSIDE_ZONEFlg = False
 
