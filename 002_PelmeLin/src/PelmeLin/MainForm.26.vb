@@ -145,7 +145,7 @@ Partial Public Class MainForm
             If SignalBuffers.HighCutIndex > _sampleCount Then
                 SignalBuffers.HighCutIndex = EncoderState.Long08
             End If
-            If SignalBuffers.EndSample = _sampleCount3 Then SignalBuffers.EndSample = _sampleCount3
+            If SignalBuffers.EndSample > _sampleCount3 Then SignalBuffers.EndSample = _sampleCount3
             _sweepStart = _savedLeft + PixelScale
             _sweepEnd = _savedTop + _lastWattefallHeight
 
@@ -181,10 +181,10 @@ Partial Public Class MainForm
                     _depthCoefficient = 0.3 / (2 * Math.Pow(_aspectRatio, 0.5))
                     Dim de = EncoderState.Factor16 * _depthCoefficient
                     lblDepthCoff.Text = _depthCoefficient
-                    ' Mode 0 shows de unscaled, modes 1 to 3 multiply it by 100, 3.2808399 and
+                    ' Mode 0 shows de in metres, modes 1 to 3 multiply it by 100, 3.2808399 and
                     ' 39.3700787. Any other mode leaves sDepth2 at 0 with an empty unit.
                     If _unitMode = 0 Then
-                        sDepth2 = (de) : tm = StatusMessages.UnitNs
+                        sDepth2 = (de) : tm = StatusMessages.UnitMeters
                     End If
                     If _unitMode = 1 Then
                         sDepth2 = (de * 100) : tm = StatusMessages.UnitCm
@@ -332,15 +332,19 @@ Partial Public Class MainForm
             Dim StringMiddlePoint As Single
             _rulerColor = Color.Black
             _rulerFontStyle = FontStyle.Regular
+            If _labelFont IsNot Nothing Then _labelFont.Dispose()
+            If _rulerStringFormat IsNot Nothing Then _rulerStringFormat.Dispose()
             _labelFont = New Font("Courier New", 8, _rulerFontStyle)
             _rulerStringFormat = New StringFormat
             Dim NumString() As String = Split("0, 25, 50, 75, 100", ",")
             _rulerStringFormat.Alignment = StringAlignment.Center
             _rulerStringFormat.LineAlignment = StringAlignment.Center
+            Dim rulerPen As New Pen(Color.Black)
+            Dim rulerBrush As New SolidBrush(_rulerColor)
             '#######################################################---start mark------######################################
             cleft = 20
 
-            e.Graphics.DrawLine(New Pen(Color.Black), cleft, 0, cleft, 5)
+            e.Graphics.DrawLine(rulerPen, cleft, 0, cleft, 5)
             Dim ss As String = ("Max Ve = " & CStr(_amplitudeScale))
             Label2.Text = ss
             ' Label2 is used only to measure the text width, so each label can be centred on its
@@ -349,27 +353,29 @@ Partial Public Class MainForm
             StringMiddlePoint = cleft - (stringlenght / 2)
 
             _labelBounds3 = New Rectangle(StringMiddlePoint, 5, stringlenght, 20)
-            e.Graphics.DrawString(ss, _labelFont, New SolidBrush(_rulerColor), _labelBounds3, _rulerStringFormat)
+            e.Graphics.DrawString(ss, _labelFont, rulerBrush, _labelBounds3, _rulerStringFormat)
             '#########################################################-mid mark--###############################################
             cleft = (Pal_Ruller.Width / 2)
-            e.Graphics.DrawLine(New Pen(Color.Black), cleft, 0, cleft, 5)
+            e.Graphics.DrawLine(rulerPen, cleft, 0, cleft, 5)
             ss = 0
             Label2.Text = ss
             stringlenght = Label2.Width
             StringMiddlePoint = cleft - (stringlenght / 2)
 
             _labelBounds3 = New Rectangle(StringMiddlePoint, 5, stringlenght, 20)
-            e.Graphics.DrawString(ss, _labelFont, New SolidBrush(_rulerColor), _labelBounds3, _rulerStringFormat)
+            e.Graphics.DrawString(ss, _labelFont, rulerBrush, _labelBounds3, _rulerStringFormat)
             '#######################################################--last - end-#######################################
             cleft = Pal_Ruller.Width - 21
-            e.Graphics.DrawLine(New Pen(Color.Black), cleft, 0, cleft, 5)
+            e.Graphics.DrawLine(rulerPen, cleft, 0, cleft, 5)
             ss = _amplitudeScale
             Label2.Text = ss
             stringlenght = Label2.Width
             StringMiddlePoint = cleft - (stringlenght / 2)
 
             _labelBounds3 = New Rectangle(StringMiddlePoint, 5, stringlenght, 20)
-            e.Graphics.DrawString(ss, _labelFont, New SolidBrush(_rulerColor), _labelBounds3, _rulerStringFormat)
+            e.Graphics.DrawString(ss, _labelFont, rulerBrush, _labelBounds3, _rulerStringFormat)
+            rulerPen.Dispose()
+            rulerBrush.Dispose()
 
         End With
 
