@@ -151,6 +151,7 @@ Partial Public Class MainForm
             picAscan.Refresh()
             SplitContainer1.Panel2.Refresh()
             _ascanWidth = picAscan.Width
+            If _ascanBitmap IsNot Nothing Then _ascanBitmap.Dispose()
             _ascanBitmap = New Bitmap(picAscan.Width, picAscan.Height)
             Dim i As Short
             Dim hh, ww As Short
