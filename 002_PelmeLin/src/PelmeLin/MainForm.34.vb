@@ -61,6 +61,7 @@ Partial Public Class MainForm
             End If
         End If
 
+        hImg2.Dispose()
     End Sub
 
     Public Sub GetImageBscan()
@@ -127,6 +128,8 @@ Partial Public Class MainForm
         ' Both device contexts are released before the Graphics objects are used again.
         g.ReleaseHdc(dc2)
         gp.ReleaseHdc(dc1)
+        gp.Dispose()
+        g.Dispose()
 
         ' Restored only when enabled, so a bar that was disabled before the capture stays hidden.
         If Not _isDrawing Then If HorizontalScroll.Enabled Then HorizontalScroll.Visible = True
