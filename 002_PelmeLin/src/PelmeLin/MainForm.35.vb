@@ -121,7 +121,10 @@ Partial Public Class MainForm
         Dim pref As System.Drawing.Graphics = e.Graphics
 
         _rulerColor = lblSelColor.BackColor
+        Dim rulerPen As New System.Drawing.Pen(_rulerColor, 1)
+        Dim rulerBrush As New System.Drawing.SolidBrush(_rulerColor)
 
+        If _labelFont IsNot Nothing Then _labelFont.Dispose()
         _labelFont = New System.Drawing.Font("Verdana", 8.0!, _boldStyle)
         _labelFormat2 = New System.Drawing.StringFormat
 
@@ -133,16 +136,16 @@ Partial Public Class MainForm
         _labelFormat2.LineAlignment = StringAlignment.Center
         ' This block draws one run of minor ticks from _fontSize down: ten divisions with 3 px
         ' ticks, a 6 px tick at the fifth and a 10 px line at the top.
-        pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(_fontSize), CSng(10), CSng(_fontSize))
+        pref.DrawLine(rulerPen, CSng(0), CSng(_fontSize), CSng(10), CSng(_fontSize))
         For i = 1 To 4
             Center_y = _tickSpacing * i + _fontSize
-            pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y), CSng(3), CSng(Center_y))
+            pref.DrawLine(rulerPen, CSng(0), CSng(Center_y), CSng(3), CSng(Center_y))
         Next i
         Center_y = _tickSpacing * 5 + _fontSize
-        pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y), CSng(6), CSng(Center_y))
+        pref.DrawLine(rulerPen, CSng(0), CSng(Center_y), CSng(6), CSng(Center_y))
         For i = 6 To 10
             Center_y = _tickSpacing * i + _fontSize
-            pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y), CSng(3), CSng(Center_y))
+            pref.DrawLine(rulerPen, CSng(0), CSng(Center_y), CSng(3), CSng(Center_y))
         Next i
 
         LastAmplitudeLabel.Text = _drawTicks
@@ -165,18 +168,18 @@ Partial Public Class MainForm
             ' The label box is 20 px tall and centred on the tick, so stopping 10 px above the
             ' bottom keeps it fully inside the ruler.
             If Center_y <= Rlayers.Height - 10 Then
-                pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y), CSng(10), CSng(Center_y))
+                pref.DrawLine(rulerPen, CSng(0), CSng(Center_y), CSng(10), CSng(Center_y))
                 ok = True
             End If
 
             _labelBounds2 = New Rectangle(0, CInt(Center_y - 10), 50, 20)
             _coefficientsB(J) = depth
-            If ok = True Then e.Graphics.DrawString(depth, _labelFont, New System.Drawing.SolidBrush(_rulerColor), _labelBounds2, _labelFormat2)
+            If ok = True Then e.Graphics.DrawString(depth, _labelFont, rulerBrush, _labelBounds2, _labelFormat2)
             For i = 1 To 4
                 Center_y2 = _tickSpacing * i + Center_y
                 If Center_y2 < Rlayers.Height - 10 Then
 
-                    pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y2), CSng(3), CSng(Center_y2))
+                    pref.DrawLine(rulerPen, CSng(0), CSng(Center_y2), CSng(3), CSng(Center_y2))
                 End If
 
             Next i
@@ -184,14 +187,14 @@ Partial Public Class MainForm
 
             Center_y2 = _tickSpacing * 5 + Center_y
             If Center_y2 < Rlayers.Height - 10 Then
-                pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y2), CSng(6), CSng(Center_y2))
+                pref.DrawLine(rulerPen, CSng(0), CSng(Center_y2), CSng(6), CSng(Center_y2))
 
 
             End If
             For i = 6 To 10
                 Center_y2 = _tickSpacing * i + Center_y
                 If Center_y2 < Rlayers.Height - 10 Then
-                    pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(0), CSng(Center_y2), CSng(3), CSng(Center_y2))
+                    pref.DrawLine(rulerPen, CSng(0), CSng(Center_y2), CSng(3), CSng(Center_y2))
 
 
                 End If
@@ -199,7 +202,8 @@ Partial Public Class MainForm
             Next i
         Next J
         picAscan.Refresh()
-        e.Dispose()
+        rulerPen.Dispose()
+        rulerBrush.Dispose()
     End Sub
 
     Private Sub Llayers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Llayers.Click
@@ -238,7 +242,10 @@ Partial Public Class MainForm
         Dim pref As System.Drawing.Graphics = e.Graphics
 
         _rulerColor = lblSelColor.BackColor
+        Dim rulerPen As New System.Drawing.Pen(_rulerColor, 1)
+        Dim rulerBrush As New System.Drawing.SolidBrush(_rulerColor)
 
+        If _labelFont IsNot Nothing Then _labelFont.Dispose()
         _labelFont = New System.Drawing.Font("Verdana", 8.0!, _labelFontStyle)
         _labelFormat = New System.Drawing.StringFormat
         Dim arr() As String = Split(App.StringTable.DecodeString(59965), App.StringTable.DecodeString(6080))
@@ -247,16 +254,16 @@ Partial Public Class MainForm
 
         _labelFormat.Alignment = StringAlignment.Center
         _labelFormat.LineAlignment = StringAlignment.Center
-        pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY + 2), CSng(_fontSize), CSng(_labelPaddingY - 10), CSng(_fontSize))
+        pref.DrawLine(rulerPen, CSng(_labelPaddingY + 2), CSng(_fontSize), CSng(_labelPaddingY - 10), CSng(_fontSize))
         For I2 = 1 To 4
             Center_y = _tickSpacing * I2 + _fontSize
-            pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 3), CSng(Center_y))
+            pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 3), CSng(Center_y))
         Next I2
         Center_y = _tickSpacing * 5 + _fontSize
-        pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 6), CSng(Center_y))
+        pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 6), CSng(Center_y))
         For I2 = 6 To 10
             Center_y = _tickSpacing * I2 + _fontSize
-            pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 3), CSng(Center_y))
+            pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center_y), CSng(_labelPaddingY - 3), CSng(Center_y))
         Next I2
 
         LastAmplitudeLabel.Text = _cacheTicks
@@ -312,7 +319,7 @@ Partial Public Class MainForm
             ' _coefficientsA at the same index.
             _coefficientsD(J) = Center_y2 - _fontSize
             If Center_y2 <= Llayers.Height - 10 Then
-                pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center_y2), CSng(_labelPaddingY - 10), CSng(Center_y2))
+                pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center_y2), CSng(_labelPaddingY - 10), CSng(Center_y2))
                 ok = True
 
             End If
@@ -320,30 +327,31 @@ Partial Public Class MainForm
             _coefficientsA(J) = de
             If ok = True Then
                 _labelBounds = New Rectangle(0, CInt(Center_y2 - 10), 50, 20)
-                e.Graphics.DrawString(de, _labelFont, New System.Drawing.SolidBrush(_rulerColor), _labelBounds, _labelFormat)
+                e.Graphics.DrawString(de, _labelFont, rulerBrush, _labelBounds, _labelFormat)
             End If
 
             For I2 = 1 To 4
                 Center2_y2 = _tickSpacing * I2 + Center_y2
                 If Center2_y2 <= Llayers.Height - 10 Then
-                    pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 3), CSng(Center2_y2))
+                    pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 3), CSng(Center2_y2))
                 End If
             Next I2
 
 
             Center2_y2 = _tickSpacing * 5 + Center_y2
             If Center2_y2 <= Llayers.Height - 10 Then
-                pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 6), CSng(Center2_y2))
+                pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 6), CSng(Center2_y2))
             End If
             For I2 = 6 To 10
                 Center2_y2 = _tickSpacing * I2 + Center_y2
                 If Center2_y2 <= Llayers.Height - 10 Then
-                    pref.DrawLine(New System.Drawing.Pen(_rulerColor, 1), CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 3), CSng(Center2_y2))
+                    pref.DrawLine(rulerPen, CSng(_labelPaddingY), CSng(Center2_y2), CSng(_labelPaddingY - 3), CSng(Center2_y2))
                 End If
             Next I2
 
         Next J
-        e.Dispose()
+        rulerPen.Dispose()
+        rulerBrush.Dispose()
 
     End Sub
 
