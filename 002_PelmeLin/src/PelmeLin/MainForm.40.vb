@@ -30,12 +30,14 @@ Partial Public Class MainForm
 
         Dim Temp2 As Single
         Dim fileNo As Integer = FreeFile()
+        Dim iPos As Long
+        If PlotSettings.ElapsedTicks >= 0 Then
         FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
         ' Each record is (Long08 + 4) four-byte Singles, and FileGet positions start at 1. With
         ' Long08 = 512 a record is 516 * 4 = 2064 bytes, so record 10 starts at byte 10 * 2064 + 1
         ' = 20641. Only the first Single of the record is read and compared.
-        Dim iPos As Long = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+        iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
         FileGet(fileNo, Temp2, (iPos))
         FileClose(fileNo)
 
@@ -49,9 +51,10 @@ Partial Public Class MainForm
             My.Forms.MarkersTools.DeleteMarkers()
             Exit Sub
         End If
+        End If
 
         ' Only these lower offsets are guarded with > 0, so record 0 is never read for them. The
-        ' first check above has no such guard.
+        ' first check above is guarded with >= 0 instead.
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 2
         If PlotSettings.ElapsedTicks > 0 Then
 
@@ -135,6 +138,7 @@ Partial Public Class MainForm
             End If
         End If
 1:
+        FileClose(fileNo)
     End Sub
 
     ''' <summary>
@@ -151,12 +155,16 @@ Partial Public Class MainForm
 
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
         Dim fileNo As Integer = FreeFile()
+        If PlotSettings.ElapsedTicks >= 0 Then
         FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
         iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
 
-        FileGet(fileNo, Temp2, (iPos))
-        FileClose(fileNo)
+        Try
+            FileGet(fileNo, Temp2, (iPos))
+        Finally
+            FileClose(fileNo)
+        End Try
 
         If Temp2 = EncoderState.Factor06 Then
             ' ZoomFactor gets the sign opposite to the stored value, and it is set before
@@ -172,6 +180,7 @@ Partial Public Class MainForm
             PlotSettings.ZoomFactor = EncoderState.Factor06
             My.Forms.MarkersTools.ChangeType()
             Exit Sub
+        End If
         End If
 
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 2
