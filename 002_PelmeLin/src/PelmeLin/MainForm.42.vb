@@ -67,6 +67,7 @@ Partial Public Class MainForm
             End If
             chk = FreeFile()
             FileOpen(chk, filePath, OpenMode.Append)
+            Try
 
             ' The KML is built line by line from resource strings and label texts written as they
             ' are. The order of these Print calls is therefore the document structure, and every
@@ -197,7 +198,7 @@ Partial Public Class MainForm
 
                         ' KML coordinates are written as longitude, latitude, altitude, which is
                         ' why dLng comes before dLat.
-                        strTrackName = dLng & "," & dLat & "," & _filterCoefficients(k) & vbCrLf
+                        strTrackName = System.Convert.ToString(dLng, System.Globalization.CultureInfo.InvariantCulture) & "," & System.Convert.ToString(dLat, System.Globalization.CultureInfo.InvariantCulture) & "," & System.Convert.ToString(_filterCoefficients(k), System.Globalization.CultureInfo.InvariantCulture) & vbCrLf
                         sBliub = sBliub & strTrackName
                         fLastAA = _sampleBufferA(k)
 
@@ -316,7 +317,7 @@ Partial Public Class MainForm
                                 ' The values are written in the order Prices, Weights, Ratios,
                                 ' which the KML coordinates element reads as longitude, latitude,
                                 ' altitude.
-                                strTrackName = AppSettings2.Prices(j) & "," & AppSettings2.Weights(j) & "," & AppSettings2.Ratios(j)
+                                strTrackName = System.Convert.ToString(AppSettings2.Prices(j), System.Globalization.CultureInfo.InvariantCulture) & "," & System.Convert.ToString(AppSettings2.Weights(j), System.Globalization.CultureInfo.InvariantCulture) & "," & System.Convert.ToString(AppSettings2.Ratios(j), System.Globalization.CultureInfo.InvariantCulture)
                                 Print(chk, strTrackName & vbCrLf)
                             Next
 
@@ -560,7 +561,9 @@ Partial Public Class MainForm
             Print(chk, strTrackName & vbCrLf)
 
             ' The file must be closed before the copies below so that all printed text is on disk.
-            FileClose(chk)
+            Finally
+                FileClose(chk)
+            End Try
 
             Dim Infile As String
             Dim Outfile As String
