@@ -171,11 +171,11 @@ Partial Public Class MainForm
         Dim diffY As Double = 0
         Dim diffX As Double = 0
         Dim sngElAvg As Double = 0
-        ' CountEl starts at -1, so the first repeated position only brings the count to 0. Later
-        ' runs count every repeat. For example, two repeats with depths 4 and 6 give a sum of 10
+        ' CountEl starts at 0, so every run counts every repeat. For example, two repeats with
+        ' depths 4 and 6 give a sum of 10
         ' and a count of 2, so the next distinct point gets depth 5. The average replaces that
         ' next point's own depth.
-        Dim CountEl As Integer = -1
+        Dim CountEl As Integer = 0
 
         If AppSettings2.IsReady = True Then
             J = 0
@@ -254,11 +254,11 @@ Partial Public Class MainForm
                         End If
 
                         strr = Hex$(hexR)
-                        If Len(strr) < 2 Then strr = "00" & strr
+                        If Len(strr) < 2 Then strr = "0" & strr
                         strBalloon = Hex$(hexG)
-                        If Len(strBalloon) < 2 Then strBalloon = "00" & strBalloon
+                        If Len(strBalloon) < 2 Then strBalloon = "0" & strBalloon
                         Dim strbb As String = Hex$(hexB)
-                        If Len(strbb) < 2 Then strbb = "00" & strbb
+                        If Len(strbb) < 2 Then strbb = "0" & strbb
                         ' The colour string is built as alpha, blue, green, red, the byte order a
                         ' placemark colour uses. Swapping the pieces would change the hue.
                         AppSettings2.TitleText = "7D" & strbb & strBalloon & strr
@@ -288,7 +288,6 @@ Partial Public Class MainForm
                         Print(fNum, strRes & Chr(13) & Chr(10))
                         strRes = LoadResString(21003)
                         Print(fNum, strRes & Chr(13) & Chr(10))
-                        strRes = LoadResString(82619)
                         ' Points at or below the low bound get an extra label line carrying their
                         ' depth.
                         If blnMax Then
@@ -299,6 +298,7 @@ Partial Public Class MainForm
                             Print(fNum, strRes & Chr(13) & Chr(10))
                             blnMax = False
                         End If
+                        strRes = LoadResString(82619)
                         Print(fNum, strRes & Chr(13) & Chr(10))
                         strRes = "<color>" & AppSettings2.TitleText & LoadResString(21119)
                         Print(fNum, strRes & Chr(13) & Chr(10))
@@ -348,7 +348,7 @@ Partial Public Class MainForm
                         Print(fNum, strRes & Chr(13) & Chr(10))
                         strRes = LoadResString(21338)
                         Print(fNum, strRes & Chr(13) & Chr(10))
-                        strBalloon = CStr(AppSettings2.Prices(I)) & LoadResString(21316) & CStr(AppSettings2.Weights(I)) & Chr(34) & LoadResString(21351)
+                        strBalloon = System.Convert.ToString(AppSettings2.Prices(I), System.Globalization.CultureInfo.InvariantCulture) & LoadResString(21316) & System.Convert.ToString(AppSettings2.Weights(I), System.Globalization.CultureInfo.InvariantCulture) & Chr(34) & LoadResString(21351)
                         strRes = LoadResString(21304) & strBalloon & LoadResString(21335)
 
                         Print(fNum, strRes & Chr(13) & Chr(10))
