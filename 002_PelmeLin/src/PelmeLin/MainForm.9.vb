@@ -216,7 +216,9 @@ Namespace PelmeLin
             Handles Me.Paint
             If SignalBuffers.IsNormalized = True Then
                 Dim g As System.Drawing.Graphics = e.Graphics
-                g.DrawString(_rubberBand.Rectangle.ToString(), New System.Drawing.Font("Arial", 12), Brushes.Black, 0, 0)
+                Using labelFont As New System.Drawing.Font("Arial", 12)
+                    g.DrawString(_rubberBand.Rectangle.ToString(), labelFont, Brushes.Black, 0, 0)
+                End Using
                 g.DrawRectangle(Pens.Blue, _rubberBand.Rectangle)
             End If
         End Sub
@@ -266,10 +268,10 @@ Namespace PelmeLin
 
             _ascanWidth = picAscan.Width
             _ascanHeight = picAscan.Height
-            _longitudeDegrees = _halfHeight / _amplitudeScale
-            _offsetLatitude = (_ascanHeight) / (_sampleCount)
             ' Half the A-scan width, e.g. 600 gives 300.
             _halfHeight = _ascanWidth / 2
+            _longitudeDegrees = _halfHeight / _amplitudeScale
+            _offsetLatitude = (_ascanHeight) / (_sampleCount)
             picWattefall.Invalidate()
 
             ' The scroll position is stored before picAscan is invalidated so its repaint uses the
@@ -383,9 +385,12 @@ Namespace PelmeLin
             ' Drawn one row up, so the top row of the image falls outside Bmp.
             g.DrawImage(_previewImage, 0, -1)
 
+            Dim oldImage As Image = picWattefall.Image
             picWattefall.Image = Bmp
+            If oldImage IsNot Nothing AndAlso oldImage IsNot picBscan_Zoom.Image Then oldImage.Dispose()
             picWattefall.Refresh()
             picAscan.Refresh()
+            _overlayBitmap.Dispose()
 
 
             ' Cleans up:
