@@ -26,7 +26,7 @@ Public Class MarkersTools
     Dim mem_2() As Long
     Dim mark_ant As Long = -1
     Dim type_in_danger As Int16
-    Dim last_pos As Long
+    Dim last_pos As Long = -1
 
     ''' <summary>
     ''' Localised texts loaded in Load_marker_ref. SetUp and the marker handlers compare control
@@ -46,7 +46,8 @@ Public Class MarkersTools
     Dim click_ref As Boolean = False
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' R_r, R_g, R_b and User_Sir hold the values read in ExamineForm_Load. They are written
+        ' R_r, R_g and R_b hold the colour read in ExamineForm_Load or picked in ColorR_Click,
+        ' and User_Sir the value read at load. They are written
         ' back before SetUp applies the combo and checkbox state.
         PlotSettings.PlotWidth = R_r
         PlotSettings.PlotHeight = R_g
@@ -168,6 +169,7 @@ Public Class MarkersTools
     End Sub
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        If Val(txtSearch.Text) < 1 Then Exit Sub
         If rbsM.Checked = True Then
             Dim Mark_po As Int16 = Val(txtSearch.Text) - 1
             ' Label3 holds the type of the current marker: click_ref3 for system and click_ref0
@@ -201,8 +203,8 @@ Public Class MarkersTools
                 PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
 
                 Dim ft As Integer
-                For ft = 0 To UBound(PlotSettings.LabelTicks)
-                    If PlotSettings.LabelTicks(ft) = Mark_po Then
+                For ft = 0 To UBound(PlotSettings.TickMarks)
+                    If PlotSettings.TickMarks(ft) = PlotSettings.ElapsedTicks Then
                         PlotSettings.LabelTicks(ft) = 1
                         Exit For
                     End If
@@ -214,8 +216,8 @@ Public Class MarkersTools
             ElseIf Label3.Text = click_ref0 Then
                 Label3.Text = click_ref3
                 Dim ft As Integer
-                For ft = 0 To UBound(PlotSettings.LabelTicks)
-                    If PlotSettings.LabelTicks(ft) = Mark_po Then
+                For ft = 0 To UBound(PlotSettings.TickMarks)
+                    If PlotSettings.TickMarks(ft) = PlotSettings.ElapsedTicks Then
                         PlotSettings.LabelTicks(ft) = 0
                         Exit For
                     End If
@@ -324,6 +326,9 @@ Public Class MarkersTools
             PlotSettings.PlotHeight = ColorSelector.Color.G
             PlotSettings.GridCount = ColorSelector.Color.B
             PlotSettings.AxisColor = Drawing.Color.FromArgb(PlotSettings.PlotWidth, PlotSettings.PlotHeight, PlotSettings.GridCount)
+            R_r = PlotSettings.PlotWidth
+            R_g = PlotSettings.PlotHeight
+            R_b = PlotSettings.GridCount
             ColorR.BackColor = PlotSettings.AxisColor
 
             If TypeOf (EncoderState.Form03) Is MainForm Then
@@ -613,23 +618,28 @@ Public Class MarkersTools
     End Sub
 
     Private Sub Reord_M()
-        Dim ri_1 As Integer = mark_ant - 2
+        Dim ri_1 As Integer = mark_ant - 1
+        ' Only a trace just set by AddMarker is inserted; a type change moves no trace.
+        If last_pos < 0 Then Exit Sub
 
-        ' With fewer than two markers counted, the index is pinned to 0 and mark_ant to 1 so that
+        ' With no marker counted, the index is pinned to 0 and mark_ant to 1 so that
         ' ReDim never gets a negative bound.
         If ri_1 < 0 Then
             ri_1 = 0
             mark_ant = 1
         End If
         ReDim Preserve PlotSettings.TickMarks(ri_1)
+        ReDim Preserve PlotSettings.LabelTicks(ri_1)
 
 
-        ' The slot written is mark_ant - 2. For example, with mark_ant = 5, TickMarks is resized
-        ' to indices 0..3 and slot 3 receives last_pos. The sort keeps trace indices in ascending
-        ' order. A single element needs no sort.
+        ' The slot written is mark_ant - 1. For example, with mark_ant = 5, TickMarks is resized
+        ' to indices 0..4 and slot 4 receives last_pos. The sort keeps trace indices in ascending
+        ' order and moves LabelTicks with them. A single element needs no sort.
         PlotSettings.TickMarks(ri_1) = last_pos
+        PlotSettings.LabelTicks(ri_1) = 1
+        last_pos = -1
 
-        If ri_1 > 0 Then Array.Sort(PlotSettings.TickMarks)
+        If ri_1 > 0 Then Array.Sort(PlotSettings.TickMarks, PlotSettings.LabelTicks)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -822,21 +832,23 @@ Public Class MarkersTools
 
 
             main_pos = (PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4)) + 1
+            ' Type 2 marks a trace looked up by number that holds no marker.
+            ' DeleteMarkers then changes neither counter.
+            type_in_danger = 2
             If main_pos + 4 < FileSystem.LOF(fnm) Then
                 FileGet(fnm, idpk, main_pos)
                 If idpk = EncoderState.Factor06 Then
                     Label3.Text = click_ref3
+                    type_in_danger = 0
                 ElseIf idpk = EncoderState.Factor06 * -1 Then
                     Label3.Text = click_ref0
+                    type_in_danger = 1
                 Else
                     Label3.Text = click_ref5
                 End If
 
             End If
             FileClose(fnm)
-            ' Type 2 marks a trace looked up by number rather than through the marker list.
-            ' DeleteMarkers then changes neither counter.
-            type_in_danger = 2
 
 
             ' The clamp runs after the file read, so it affects only the scroll target, not which
@@ -881,7 +893,7 @@ L1:
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If rbsM.Checked = True Then
 
-            If Val(txtSearch.Text) < mark_ant + 1 Then txtSearch.Text = Val(txtSearch.Text) + 1
+            If Val(txtSearch.Text) < mark_ant Then txtSearch.Text = Val(txtSearch.Text) + 1
         Else
 
 
