@@ -158,8 +158,8 @@ Public Class Normal
     End Sub
 
     ''' <summary>
-    ''' Recomputes the average marker spacing from the markers InputTrSamp found. The same
-    ''' single-marker rule applies here.
+    ''' Recomputes the average marker spacing from the markers InputTrSamp found. With fewer than
+    ''' two markers the spacing is set to 0.
     ''' </summary>
     Private Sub NormTrSamp()
         StatusMessages.StatusText = "100"
@@ -188,7 +188,11 @@ Public Class Normal
 
             PrBar.Value = 0
 
-            MedianValue = Tottal / (amountOfFiles - 1)
+            If amountOfFiles > 1 Then
+                MedianValue = Tottal / (amountOfFiles - 1)
+            Else
+                MedianValue = 0
+            End If
 
             lblMedian.Text = MedianValue
 
@@ -1387,9 +1391,9 @@ Public Class Normal
 
         InputTrSamp()
 
-        GPS_DistValue = Math.Round(MedianValue / TracePerMeter, 1)
-
         NormTrSamp()
+
+        GPS_DistValue = Math.Round(MedianValue / TracePerMeter, 1)
 
         txtMM.Text = GPS_DistValue
         GPS_DistValue = txtMM.Text
