@@ -268,6 +268,7 @@ Namespace PelmeLin
             Dim cHistSheet As New Bitmap(EncoderState.Text86)
 
             e.Graphics.DrawImage(cHistSheet, tMarginx, tMarginy, ppHeight, ppWidth)
+            cHistSheet.Dispose()
             Dim sss As String
 
             ' The hidden AutoSize labels resize to fit their text, so their Width is used to place
@@ -280,14 +281,14 @@ Namespace PelmeLin
             Dim xxx As Single = x - lblLabel.Width - 10
             drawFormat.FormatFlags = StringFormatFlags.DisplayFormatControl
 
-            e.Graphics.DrawString(sss, font, New SolidBrush(Color.Black), xxx, y - 20, drawFormat)
+            e.Graphics.DrawString(sss, font, Brushes.Black, xxx, y - 20, drawFormat)
             lblHeader.Text = TextBox3.Text
             sss = TextBox3.Text
             ' The title is centred at the top, 30 units down.
             xxx = x / 2 - lblHeader.Width / 2
             drawFormat.FormatFlags = StringFormatFlags.DisplayFormatControl
 
-            e.Graphics.DrawString(sss, font1, New SolidBrush(Color.Black), xxx, 30, drawFormat)
+            e.Graphics.DrawString(sss, font1, Brushes.Black, xxx, 30, drawFormat)
 
             lblLabel.Text = TextBox4.Text
             sss = TextBox4.Text
@@ -296,8 +297,10 @@ Namespace PelmeLin
 
             drawFormat.FormatFlags = StringFormatFlags.DisplayFormatControl
 
-            e.Graphics.DrawString(sss, font, New SolidBrush(Color.Black), xxx, y - 40, drawFormat)
+            e.Graphics.DrawString(sss, font, Brushes.Black, xxx, y - 40, drawFormat)
 
+            font.Dispose()
+            font1.Dispose()
             e.Graphics.Dispose()
 
         End Sub
@@ -309,9 +312,9 @@ Namespace PelmeLin
 
             PrintDialog1.Document = docToPrint
             dr = PrintDialog1.ShowDialog()
-            ' PrintPage reads its sizes from this new PageSettings, not from the printer chosen in
+            ' PrintPage reads its sizes from this new PageSettings, built for the printer chosen in
             ' the dialog.
-            PgSettings = New System.Drawing.Printing.PageSettings
+            PgSettings = New System.Drawing.Printing.PageSettings(docToPrint.PrinterSettings)
             If dr = DialogResult.OK Then
 
                 Me.Cursor = Cursors.WaitCursor
