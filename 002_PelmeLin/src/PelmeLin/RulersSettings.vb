@@ -263,6 +263,9 @@ ExitFor:
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Short19 (captions) is not part of this restore. UpdateRulers redraws with the restored
         ' values.
+        EncoderState.Int12 = oldRed
+        EncoderState.Int13 = oldGreen
+        EncoderState.Int14 = oldBlue
         EncoderState.Color01 = Color.FromArgb(oldRed, oldGreen, oldBlue)
         EncoderState.Short13 = old_L_Mode
         EncoderState.Short14 = old_R_Mode
