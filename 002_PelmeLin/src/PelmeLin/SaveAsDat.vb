@@ -21,9 +21,8 @@ Public Class SaveAsDat
             txtAmTr.Text = EncoderState.Int07
         End If
 
-        ' WriteDat recomputes Int07 from the raw file length, so the typed count reaches only the
-        ' header.
-        EncoderState.Int07 = txtAmTr.Text
+        ' WriteDat writes no more than this many traces.
+        EncoderState.Int07 = CInt(Val(txtAmTr.Text))
 
         StrFullPath = EncoderState.Text09
         ' For example, "scan_USAGI.dat" gives the header file "scan.sgy".
@@ -78,8 +77,10 @@ Public Class SaveAsDat
 
         Dim rifSEGY As Integer
         rifSEGY = FreeFile()
+        File.Create(StrFullPath).Dispose()
         FileOpen(rifSEGY, StrFullPath, OpenMode.Binary)
         'It opens the SEGY file
+        Try
 
         ReDim ValoreSc16(EncoderState.Long08)
 
@@ -102,8 +103,8 @@ Public Class SaveAsDat
         'The vector is resized aimed to consent a track start
 
         Dim SampleRealSegy As Long
-        SampleRealSegy = EncoderState.Int07
-        'The number of track in segy file Is equal to number in raw file
+        SampleRealSegy = Math.Min(CInt(Val(txtAmTr.Text)), EncoderState.Int07)
+        'The number of track in segy file is the typed count, at most the number in raw file
 
 
         For i = 1 To SampleRealSegy
@@ -127,6 +128,7 @@ Public Class SaveAsDat
             'If it is the last trace of the file RAW will be recalculated start byte
             'in order to read the lines that are still in the file.
             FileGet(riftemp, ValoreSc32, indiceraw)
+            If UBound(ValoreSc32) < TraceUpperIndex Then ReDim Preserve ValoreSc32(TraceUpperIndex)
             'Get the track you want to correct
 
 
@@ -193,8 +195,10 @@ Public Class SaveAsDat
             indicetrace = indicetrace + EncoderState.Long08
             'The value is written
         Next
+        Finally
         FileClose(rifSEGY)
         FileClose(riftemp)
+        End Try
 
         PB.Visible = False
         ' DialogResult is set before Close so the caller of ShowDialog sees OK.
