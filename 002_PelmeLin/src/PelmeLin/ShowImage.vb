@@ -45,6 +45,7 @@ Public Class ShowImage
         Dim ib As Bitmap = New Bitmap(ii)
         ii.Dispose()
         Dim g As Graphics = Graphics.FromImage(ib)
+        g.Dispose()
         Me.PictureBox1.Image = ib
     End Sub
 
@@ -64,6 +65,7 @@ Public Class ShowImage
         Dim ib As Bitmap = New Bitmap(ii)
         ii.Dispose()
         Dim g As Graphics = Graphics.FromImage(ib)
+        g.Dispose()
         Me.PictureBox1.Image = ib
     End Sub
 
@@ -76,11 +78,11 @@ Public Class ShowImage
     ''' </summary>
     Private Sub ShowImage_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         ' The ratio stays zero until LoadConfiguredImage runs, so the check avoids dividing by
-        ' zero. After LoadImageNow the window resizes freely. The height is taken from the outer
-        ' width: a width of 800 with a ratio of 1.6 gives 500.
+        ' zero. After LoadImageNow the window resizes freely. The client height is taken from the
+        ' client width: a width of 800 with a ratio of 1.6 gives 500.
         If DrawingLoadRatio > 0 Then
             '' and change width or height to keep aspect ratio
-            Me.Height = CInt(Me.Width / DrawingLoadRatio)
+            Me.ClientSize = New Size(Me.ClientSize.Width, CInt(Me.ClientSize.Width / DrawingLoadRatio))
             Me.Refresh()
         End If
     End Sub
