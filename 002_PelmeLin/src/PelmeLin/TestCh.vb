@@ -18,9 +18,9 @@ Public Class TestCh
             On Error Resume Next
             ctrl.Dispose()
         Next
-        For Each ctrl As Control In Me.Controls
+        For ctrlIndex As Integer = Me.Controls.Count - 1 To 0 Step -1
                 On Error Resume Next
-                ctrl.Dispose()
+                Me.Controls(ctrlIndex).Dispose()
             Next
             Dim intOpenForms As Integer = Application.OpenForms.Count
             ' Walk backwards, since closing a form removes it from Application.OpenForms; a
