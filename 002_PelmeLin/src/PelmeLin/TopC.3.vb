@@ -140,7 +140,7 @@ skip:
                         If _dataSeries(_sampleOffsets(J)) = 0 Then _dataSeries(_sampleOffsets(J)) = _dataSeries(_sampleOffsets(J - 1))
                         Da1 = _sampleOffsets(J) - _sampleOffsets(J - 1)
                         Difference = _dataSeries(_sampleOffsets(J)) - _dataSeries(_sampleOffsets(J - 1))
-                        Dx1 = Difference / Da1
+                        If Da1 = 0 Then Dx1 = 0 Else Dx1 = Difference / Da1
                         Cum = 0
                         For I = _sampleOffsets(J - 1) To _sampleOffsets(J)
                             TempVal = _dataSeries(_sampleOffsets(J - 1)) + Cum * Dx1
@@ -169,6 +169,7 @@ skip:
                     Xa = J
                     If NodCount = 0 Then NodCount = J
                     _powerValues(Nor) = _levelValues(J)
+                    Lines = _levelValues(J)
                     Nor = Nor + 1
 skip1:
                     PrBar.Value = J
@@ -182,6 +183,7 @@ skip1:
                     ReDim Preserve _powerValues(0 To Nor)
                     _spectrumValues(Nor) = App.Globals.Int07
                     Xa = App.Globals.Int07
+                    If _levelValues(Xa) <> 0 Then Lines = _levelValues(Xa)
                     _powerValues(Nor) = Lines
                     Nor = Nor + 1
 
@@ -216,6 +218,7 @@ skip1:
 
                         PrBar.Value = I
                     Next
+                    _imagSamples(Xa) = _powerValues(dum)
                     For J = 1 To Xa
                         _levelValues(J) = _imagSamples(J)
                     Next
@@ -235,6 +238,7 @@ skip1:
                         End If
                         PrBar.Value = I
                     Next
+                    _imagSamples(Xa) = _powerValues(dum)
                     For J = 1 To Xa
                         _levelValues(J) = _imagSamples(J)
                     Next
@@ -470,6 +474,7 @@ skip3:
 
 
                     Next
+                    _imagSamples(Xa) = _powerValues(dum)
                     For J = 1 To Xa
                         _levelValues(J) = _imagSamples(J)
                     Next
@@ -494,6 +499,7 @@ skip3:
 
 
                     Next
+                    _imagSamples(Xa) = _powerValues(dum)
                     For J = 1 To Xa
                         _levelValues(J) = _imagSamples(J)
                     Next
