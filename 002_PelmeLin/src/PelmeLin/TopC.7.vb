@@ -51,6 +51,8 @@ Partial Public Class TopC
             Application.DoEvents()
 
             Dim nrmaxreal As Long = 0
+            Dim parseError As Boolean = False
+            Try
             Do While file.Peek <> -1
                 Zeil = file.ReadLine
                 Dim LLen As String = Nothing
@@ -73,7 +75,7 @@ Partial Public Class TopC
                         Exit For
                     End If
                 Next
-                x = CLng(LLen)
+                x = CLng(Val(LLen))
                 ' Out-of-range indexes are clamped to UBound, but the x < UBound test below then
                 ' drops them, so the last slot is never filled.
                 If x > UBound(_dataSeries) Then x = UBound(_dataSeries)
@@ -144,6 +146,7 @@ Partial Public Class TopC
                                 Button1.Enabled = True
                                 OK_Button.Enabled = False
                                 _dataValid = False
+                                parseError = True
                                 Exit Do
                             End If
                             _levelValues(x) = CDbl(SScut)
@@ -159,11 +162,13 @@ Partial Public Class TopC
                     End If
                 End If
             Loop
+            Finally
             file.Close()
-            OK_Button.Enabled = True '10.09.2019
+            End Try
+            If Not parseError Then OK_Button.Enabled = True '10.09.2019
             ' nrmaxreal counts every line read, including skipped ones, so more than three lines
             ' are required.
-            If nrmaxreal > 3 Then
+            If nrmaxreal > 3 And Not parseError Then
                 _dataValid = True '10.09.2019 
                 OK_Button.Enabled = True '10.09.2019 
             End If
@@ -171,7 +176,7 @@ Partial Public Class TopC
                 StatusMessages.StatusText = StringTable.DecodeString(22853)
                 StatusMessages.Show2()
                 MsgBox(StatusMessages.Value2, MsgBoxStyle.OkOnly)
-                _dataValid = True
+                _dataValid = False
                 Button1.Enabled = True
                 OK_Button.Enabled = False
             Else
