@@ -126,6 +126,8 @@ Namespace PelmeLin.TortaliaSoftware.SharpZipWrapper
                 ' still there.
                 If Not tempStream Is Nothing Then tempStream.Close()
 
+                If Not existingZipInStream Is Nothing Then existingZipInStream.Close()
+
                 If IO.File.Exists(tempFilename) Then
                     IO.File.Delete(tempFilename)
                 End If
@@ -368,8 +370,8 @@ Namespace PelmeLin.TortaliaSoftware.SharpZipWrapper
                                             ByVal destFilename As String,
                                             ByVal expectedSizeUncompressed As Long)
 
-            ' When the stream reports no length, no file is created.
-            If Not inStream.CanRead OrElse inStream.Length <= 0 Then Exit Sub
+            ' When the stream cannot be read, no file is created.
+            If Not inStream.CanRead Then Exit Sub
 
             Dim outStream As IO.FileStream = Nothing
 
@@ -378,7 +380,7 @@ Namespace PelmeLin.TortaliaSoftware.SharpZipWrapper
                 outStream = New IO.FileStream(destFilename, IO.FileMode.Create)
 
                 ' Keep writing to disk until hiting the end of the data
-                If expectedSizeUncompressed > 0 Then
+                If expectedSizeUncompressed <> 0 Then
                     Dim bytesRead As Integer = inStream.Read(barData, 0, barData.Length)
 
                     Do While bytesRead > 0
