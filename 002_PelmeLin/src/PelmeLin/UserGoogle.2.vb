@@ -23,7 +23,7 @@ Partial Public Class UserGoogle
         End If
 
         If rbGcstep.Checked = True Then
-            EncoderState.Long23 = CLng(CSng(TextBox2.Text))
+            EncoderState.Long23 = CLng(Val(TextBox2.Text))
         End If
         If rbGall.Checked Then
             EncoderState.Long23 = 1
@@ -136,7 +136,7 @@ Partial Public Class UserGoogle
                 ProgressIndicator.Value = CInt(lineIndex)
                 ' Traces whose record runs past the end of the file are skipped. pointIndex then
                 ' stops advancing, so the tail of Weights, Prices and Ratios stays zero.
-                If recordPos + 1 + EncoderState.Long08 * 4 < LOF(fileNumber) Then
+                If (lineIndex + 1) * ((EncoderState.Long08 + 4) * 4) <= LOF(fileNumber) Then
                     FileGet(fileNumber, sampleValue, recordPos)
                     RuntimeOptions.Xs(CInt(lineIndex)) = sampleValue
                     AppSettings2.Weights(pointIndex) = sampleValue
