@@ -71,7 +71,11 @@ Partial Public Class UserGoogle
                     End If
                     If _shortSetting = 1 = True Then
                         ' distance menu selected
-                        distIndex = CSng(CorrectionBox1.Text) * _intSetting
+                        If CorrectionBox1.Text <> "" AndAlso CDbl(CorrectionBox1.Text) >= 0 Then
+                            distIndex = CSng(CorrectionBox1.Text) * _intSetting
+                        Else
+                            distIndex = Fix(txtL1.Text)
+                        End If
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(0) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(0) = RuntimeOptions.Ys(distIndex)
@@ -112,7 +116,11 @@ TXTD1:
                     End If
                     If _shortSetting = 1 = True Then
                         ' distance menu selected
-                        distIndex = CSng(CorrectionBox2.Text) * _intSetting
+                        If CorrectionBox2.Text <> "" AndAlso CDbl(CorrectionBox2.Text) >= 0 Then
+                            distIndex = CSng(CorrectionBox2.Text) * _intSetting
+                        Else
+                            distIndex = Fix(txtL2.Text)
+                        End If
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(1) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(1) = RuntimeOptions.Ys(distIndex)
@@ -146,7 +154,11 @@ TXTD2:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        distIndex = CSng(CorrectionBox3.Text) * _intSetting
+                        If CorrectionBox3.Text <> "" AndAlso CDbl(CorrectionBox3.Text) >= 0 Then
+                            distIndex = CSng(CorrectionBox3.Text) * _intSetting
+                        Else
+                            distIndex = Fix(txtL3.Text)
+                        End If
                         If distIndex >= UBound(RuntimeOptions.Xs) = True Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(2) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(2) = RuntimeOptions.Ys(distIndex)
@@ -180,7 +192,11 @@ TXTD3:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        distIndex = CSng(CorrectionBox4.Text) * _intSetting
+                        If CorrectionBox4.Text <> "" AndAlso CDbl(CorrectionBox4.Text) >= 0 Then
+                            distIndex = CSng(CorrectionBox4.Text) * _intSetting
+                        Else
+                            distIndex = Fix(txtL4.Text)
+                        End If
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(3) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(3) = RuntimeOptions.Ys(distIndex)
@@ -215,7 +231,11 @@ TXTD4:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        distIndex = CSng(CorrectionBox5.Text) * _intSetting
+                        If CorrectionBox5.Text <> "" AndAlso CDbl(CorrectionBox5.Text) >= 0 Then
+                            distIndex = CSng(CorrectionBox5.Text) * _intSetting
+                        Else
+                            distIndex = Fix(txtL5.Text)
+                        End If
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(4) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(4) = RuntimeOptions.Ys(distIndex)
