@@ -48,7 +48,7 @@ Partial Public Class UserGoogle
     ''' Each of these handlers reacts only to non-empty text: it sets IsLocked and checks CheckBox2.
     ''' Clearing a box never resets either of them.
     ''' </summary>
-    Private Sub OnDc2TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtD2.TextChanged
+    Private Sub OnDc2TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CorrectionBox2.TextChanged
         If CorrectionBox2.Text <> "" Then
             AppSettings2.IsLocked = True
             CheckBox2.Checked = True
