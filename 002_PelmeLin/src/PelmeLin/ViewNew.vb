@@ -65,7 +65,7 @@ Public Class ViewNew
             If rbTime.Checked = True Then
                 ' Nanoseconds become a sample index as ns × Long08 / Factor05. With 512 samples
                 ' over 100 ns, 50 ns gives 256.
-                trcks = d1 * Long08 / Factor05
+                trcks = Val(txtStart.Text) * Long08 / Factor05
                 trcke = CInt(Val(txtEnd.Text) * Long08 / Factor05 - 1)
 
                 ' A start outside the open range (0, Long08) falls back to the first sample. An
@@ -82,8 +82,8 @@ Public Class ViewNew
 
             If rbSamp.Checked = True Then
 
-                trcks = d1 - 1
-                trcke = Val(txtEnd.Text) - 1
+                trcks = d1
+                trcke = Val(txtEnd.Text)
 
                 If trcks <= 0 Or trcks >= Long08 Then
                     trcks = 0
@@ -168,6 +168,7 @@ stps:
             End If
             ' Meters are only offered when lblScMet is not zero, because the distance is the trace
             ' count divided by it.
+            rbDist.Enabled = mdiActive.lblScMet.Text <> 0
             If mdiActive.lblScMet.Text <> 0 Then
                 If mdiActive.GstLabel.Text = 0 Then
                     rbDist.Checked = True
