@@ -43,25 +43,25 @@ Partial Public Class ViewSettings
         Dim tV As Byte
         Dim j As Short = 0
         j = 0
-        On Error Resume Next
+        On Error GoTo PaletteReadFailed
         Dim intFile As Integer = FreeFile()
         FileOpen(intFile, App.Globals.Text57, OpenMode.Binary)
 
         ' Palette entries are 4 bytes each, starting at file position 25 (1-based); the first
         ' three bytes go to red, green and blue, so entry k's red byte is at 25 + 4k.
-        For i = startOffset To LOF(intFile) Step 4
+        For i = startOffset To startOffset + 1020 Step 4
             FileGet(intFile, tV, i)
             _rawTraceData(j) = tV
             j += 1
         Next i
         j = 0
-        For i = startOffset + 1 To LOF(intFile) Step 4
+        For i = startOffset + 1 To startOffset + 1021 Step 4
             FileGet(intFile, tV, i)
             _greenChannel(j) = tV
             j += 1
         Next i
         j = 0
-        For i = startOffset + 2 To LOF(intFile) Step 4
+        For i = startOffset + 2 To startOffset + 1022 Step 4
             FileGet(intFile, tV, i)
             _blueChannel(j) = tV
             j += 1
@@ -82,6 +82,9 @@ Partial Public Class ViewSettings
         _palette = TmpPAL
         ' Edits to Entries only take effect once the palette is assigned back.
         Me._radarImage.Palette = _palette
+        Exit Sub
+PaletteReadFailed:
+        FileClose(intFile)
     End Sub
 
     Public Sub BeginDraw()
@@ -102,8 +105,10 @@ Partial Public Class ViewSettings
         objG.DrawImage(bmPP, 0, 0)
         _previewBox.Image = bmpBMP
         _previewBox.Refresh()
+        objG.Dispose()
         objG = Nothing
         bmPP.Dispose()
+        Marshal.FreeHGlobal(srcPtr)
     End Sub
 End Class
 End Namespace
