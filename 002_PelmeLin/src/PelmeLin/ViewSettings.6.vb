@@ -257,6 +257,8 @@ WW:
 ' Any error above, such as a colour out of range or a short amplitude array, skips the remaining
 ' drawing.
 eeww:
+        If pnWiggleLine IsNot Nothing Then pnWiggleLine.Dispose()
+        If myBrush IsNot Nothing Then myBrush.Dispose()
         g = Nothing
     End Sub
 
