@@ -2,9 +2,11 @@ Imports App
 
 Namespace PelmeLin
 Public Class dlgAddMarker
+    Private previousCulture As Globalization.CultureInfo
+
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim trace As String = txtTrace.Text
-        ' IsNumeric follows the current culture, but Val always reads only a period as decimal
+        ' IsNumeric and CDbl both follow the current culture for the decimal
         ' separator.
         If Not IsNumeric(trace) Then
             txtTrace.Text = ""
@@ -13,11 +15,10 @@ Public Class dlgAddMarker
             Call MsgBox(StatusMessages.Value2)
             Exit Sub
         Else
-            ' Values below 1 become 0; values above Int07 become Int07 - 1, while Int07 itself
-            ' passes unchanged.
-            If Val(txtTrace.Text) < 1 Then txtTrace.Text = "0"
-            If Val(txtTrace.Text) > EncoderState.Int07 Then txtTrace.Text = EncoderState.Int07 - 1
-            PlotSettings.ElapsedTicks = Val(txtTrace.Text)
+            ' Values below 1 become 0; values of Int07 and above become Int07 - 1.
+            If CDbl(txtTrace.Text) < 1 Then txtTrace.Text = "0"
+            If CDbl(txtTrace.Text) >= EncoderState.Int07 Then txtTrace.Text = EncoderState.Int07 - 1
+            PlotSettings.ElapsedTicks = CDbl(txtTrace.Text)
             ' Stored negated, so a Factor06 of 2.5 gives a ZoomFactor of -2.5.
             PlotSettings.ZoomFactor = EncoderState.Factor06 * (-1.0F)
             My.Forms.MarkersTools.AddMarker()
@@ -43,8 +44,13 @@ Public Class dlgAddMarker
         Label1.Text = StatusMessages.Value2
         txtTrace.Text = "0"
         Dim ci As New Globalization.CultureInfo("fr-FR")
-        ' This sets the default culture for the whole app domain, not only for this dialog.
+        ' This sets the default culture for the whole app domain until the dialog closes.
+        previousCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Globalization.CultureInfo.DefaultThreadCurrentCulture = ci
+    End Sub
+
+    Private Sub dlgAddMarker_FormClosed(ByVal sender As System.Object, ByVal e As Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = previousCulture
     End Sub
 End Class
 End Namespace
