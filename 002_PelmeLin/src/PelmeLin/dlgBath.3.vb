@@ -37,6 +37,7 @@ err_lstMacro_SelectedIndexChanged:
 
         Dim writer As System.IO.StreamReader
         writer = New System.IO.StreamReader(_currentFilePath)
+        Try
         _currentLine = ""
         Do While writer.Peek <> -1
             _currentLine = writer.ReadLine
@@ -47,8 +48,9 @@ err_lstMacro_SelectedIndexChanged:
         Loop
 
         _channelH = 0
+        _channelI = 0
         ' After this loop _channelI is the index of the last line equal to "*]". If no line
-        ' matches, it keeps its earlier value.
+        ' matches, it stays 0.
         For iSearchIndex = 0 To ListBox2.Items.Count - 1
             szIndex = CType(ListBox2.Items(iSearchIndex), String)
             If szIndex = "*]" Then _channelI = iSearchIndex
@@ -68,6 +70,9 @@ err_lstMacro_SelectedIndexChanged:
             End If
         Next
         _channelG = _channelD
+        Finally
+            writer.Close()
+        End Try
     End Sub
 
     Private Sub ParseLine()
@@ -158,7 +163,7 @@ err_lstMacro_SelectedIndexChanged:
 
                         App.AppState.IsReady = False
 
-                        App.AppState.ProjectFiles = iscbeaminosearch.Split(", ")
+                        App.AppState.ProjectFiles = iscbeaminosearch.Split(New String() {", "}, StringSplitOptions.None)
                         App.AppState.IsDirty = False
                         lstMacro2.Items.Add("Importdaten")
                         For i = 0 To App.AppState.ProjectFiles.Length - 1
@@ -254,7 +259,9 @@ err_lstMacro_SelectedIndexChanged:
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(17617)
                     App.StatusMessages.Show2()
                     App.StatusMessages.PreviousMessage = App.StatusMessages.Value2
-                    lstMacro2.Items.Add(App.StatusMessages.Value2)
+                    If _listMode = True Then
+                        lstMacro2.Items.Add(App.StatusMessages.Value2)
+                    End If
                     ' Only in run mode is the step executed. In list mode it is just listed.
                     If _listMode = False Then
                         FunctionLabel.Text = App.StatusMessages.PreviousMessage
