@@ -230,6 +230,8 @@ Partial Public Class dlgCreatePalette
     End Sub
 
 
+    Private _gradientPtr As IntPtr = IntPtr.Zero
+
     Public Sub CreateGradientBitmap()
 
         Dim ii As Long
@@ -274,6 +276,12 @@ Partial Public Class dlgCreatePalette
         ' must stay allocated while _paletteBitmap is in use. The buffer must hold at least 256 ×
         ' 50 bytes, so _paletteSize * _sampleStep must be at least 12800, as with 256 × 50.
         _paletteBitmap = New Bitmap(256, 50, 256, _sourcePixelFormat, ptr)
+
+        ' The block behind the previous bitmap is released once the new bitmap replaces it, also
+        ' in picPalette, which DrawBMP_Paletter may leave unset.
+        If picPalette.Image IsNot Nothing Then picPalette.Image = _paletteBitmap
+        If _gradientPtr <> IntPtr.Zero Then Marshal.FreeHGlobal(_gradientPtr)
+        _gradientPtr = ptr
 
 
     End Sub
@@ -346,9 +354,8 @@ Partial Public Class dlgCreatePalette
 
         bm.Dispose()
 
-        ' Only entries 0 to 254 are filled; entry 255 keeps the value from the 1x1 bitmap's
-        ' default palette.
-        For k2 As Integer = 0 To 254
+        ' Entries 0 to 255 are all filled from the lookup tables.
+        For k2 As Integer = 0 To 255
             a0 = _redLookupTable(k2)
 
             x = a0
@@ -485,8 +492,12 @@ Partial Public Class dlgCreatePalette
 
 ' This label is reached both after an error and by falling through after normal completion.
 Err1:
+        Dim errNo As Integer = Err.Number
+        Dim errText As String = Err.Description
 
         FileClose(chanl)
+
+        If errNo <> 0 Then MsgBox(errText, MsgBoxStyle.OkOnly)
 
     End Sub
 
@@ -575,6 +586,8 @@ Err1:
 
         On Error GoTo Err2
 
+        Button2.Enabled = False
+
         Call PaletteCodec.BuildRowTables()
 
         PaletteCodec.LoadedFilePath = PaletteCodec.ReservedText
@@ -592,8 +605,11 @@ Err1:
 
         Button1.Enabled = False
 
-' Any error ends the handler silently, and Button1 keeps its state.
+' Any error shows its message and ends the handler, and Button1 keeps its state.
 Err2:
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.OkOnly)
+
+        Button2.Enabled = True
 
     End Sub
 
@@ -629,7 +645,9 @@ Err2:
             wx = rWi * PaletteCodec.ColumnSteps(li)
 
             gr.DrawRectangle(Pens.Black, x, picHi - gi, wx, gi)
-            gr.FillRectangle(New SolidBrush(Color.FromArgb(127, Color.Gray)), x, picHi - gi, wx, gi)
+            Using br As New SolidBrush(Color.FromArgb(127, Color.Gray))
+                gr.FillRectangle(br, x, picHi - gi, wx, gi)
+            End Using
 
             gi = gi + vert
             ' Bars sit side by side, each starting where the previous one ended.
