@@ -156,6 +156,7 @@ Public Class dlgCut
 
         Dim FL As Integer = FreeFile()
         FileOpen(FL, EncoderState.Text12, OpenMode.Binary)
+        On Error GoTo NoPart
         hFilef = File.OpenWrite(SignalBuffers.FileTitle)
 
         ' Traces StartSample to EndSample - 1 are dropped, and trace EndSample is kept.
@@ -167,7 +168,7 @@ Public Class dlgCut
 
         PrBar.Minimum = 0
         PrBar.Maximum = lfnr
-        PrBar.Value = 1
+        PrBar.Value = 0
 
         ' Copies, not skips, traces 0 to StartSample - 1.
         For iCnt = 0 To SignalBuffers.StartSample - 1 ' skip
@@ -300,6 +301,13 @@ Public Class dlgCut
             indx += 1
         Next
 NoPart:
+        If Err.Number <> 0 Then
+            FileClose(FL)
+            If hFilef IsNot Nothing Then hFilef.Close()
+            MsgBox(Err.Description)
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
 
 
         Me.Cursor = Cursors.WaitCursor
@@ -310,7 +318,7 @@ NoPart:
         hFilef.Close()
         ' This count stays only when Form03 is not a MainForm; otherwise it is recomputed from the
         ' file length below.
-        EncoderState.Int07 = CInt(lfnr)
+        EncoderState.Int07 = CInt(indx)
         ReDim bBuf(0)
 
         If TypeOf (EncoderState.Form03) Is MainForm Then
