@@ -186,6 +186,7 @@ Public Class dlgFFT
             If (tmpFreq < IndexRef) Then
                 MouseOffset = IndexRef - tmpFreq
             End If
+            LogMouse = MouseOffset
             idxEx = 1
             ' One bin per pixel: bin IndexG + 1 is placed at log10(IndexG + 1), so only the first
             ' width - 1 bins are drawn.
@@ -198,7 +199,7 @@ Public Class dlgFFT
                 ' back, so reads never go beyond UBound.
                 If (idxEx > UBound(SignalBuffers.SmoothedValues)) Then
                     GridYValueExtract = picFFT.Height
-                    idxEx = UBound(SignalBuffers.SmoothedValues) - 1
+                    idxEx = UBound(SignalBuffers.SmoothedValues)
                 End If
                 YDATA.Add(New Point(GridXPixel, GridYValueExtract))
             Next
@@ -230,6 +231,8 @@ Public Class dlgFFT
             gg.DrawLine(GridYPen, GridXPixel, 0, GridXPixel, BaseYaxis)
         Next
 PROC_ERR:
+        GridYPen.Dispose()
+        If PlotPen IsNot Nothing Then PlotPen.Dispose()
 
     End Sub
 
@@ -273,8 +276,8 @@ PROC_ERR:
 
     ''' <summary>
     ''' Picks the dB step per major division (VGridY) and the number of divisions (YGridX) from the
-    ''' span in FilterOrder. The Or test holds for any quotient, so spans 5 to 100 always get a step
-    ''' of 10 (span 80 gives 8 divisions). Spans above 100 always get 50 (span 150 gives 3).
+    ''' span in FilterOrder. The first step giving 3 to 10 divisions is kept, trying 10 down to 1 for
+    ''' spans 5 to 100 (span 80 gives 8 divisions) and 50 down to 10 above 100 (span 150 gives 3).
     ''' </summary>
     Private Sub picVRuller_Set()
         On Error GoTo ReplaceTicks
@@ -296,7 +299,7 @@ PROC_ERR:
         If VgridTickValue >= 5 And VgridTickValue <= 100 Then
             VgridTick = 10
             Do While VgridTick >= 1
-                If (VgridTickValue / VgridTick >= 3) Or (VgridTickValue / VgridTick <= 10) Then
+                If (VgridTickValue / VgridTick >= 3) And (VgridTickValue / VgridTick <= 10) Then
                     VGridY = VgridTick
                     YGridX = VgridTickValue / VGridY
                     Exit Do
@@ -308,7 +311,7 @@ PROC_ERR:
         If VgridTickValue > 100 Then
             VgridTick = 50
             Do While VgridTick >= 10
-                If (VgridTickValue / VgridTick >= 3) Or (VgridTickValue / VgridTick <= 10) Then
+                If (VgridTickValue / VgridTick >= 3) And (VgridTickValue / VgridTick <= 10) Then
                     VGridY = VgridTick
                     YGridX = VgridTickValue / VGridY
                     Exit Do
@@ -357,7 +360,8 @@ ReplaceTicks: YGridX = 4
         Dim GridValueList() As String
         Dim BaseXaxis As Short = picVRuller.Width - 1
 
-        StrFont = New Font("Tahoma", 8, StrFontStyle)
+        If StrFont Is Nothing Then StrFont = New Font("Tahoma", 8, StrFontStyle)
+        If StrFormat IsNot Nothing Then StrFormat.Dispose()
         StrFormat = New StringFormat()
         GridValueList = Split("", "*", -1)
         StrFormat.Alignment = StringAlignment.Center
@@ -381,21 +385,21 @@ ReplaceTicks: YGridX = 4
                 ' Linear label: GridVarXStart times the tick number, plus Offset * 0.000001.
                 ' Example: GridVarXStart 400, tick 3 and an Offset term of 0 give 1200.
                 GridXFreq = GridVarXStart * XaxisDisplay + SignalBuffers.Offset * 0.000001
-                rect1 = New Rectangle(GridXPixel - (XStringLength / 2), 10, XStringLength, 10)
                 ' "##0.0#####" keeps one to six decimals. Converting back through CSng drops a
                 ' trailing ".0", so 1200 shows as "1200".
                 GridXValue = CSng(Format(GridXFreq, "##0.0#####"))
                 GridValueText = GridXValue.ToString
                 lblX.Text = GridValueText
                 XStringLength = lblX.Width
+                rect1 = New Rectangle(GridXPixel - (XStringLength / 2), 10, XStringLength, 10)
                 If (XaxisDisplay < UBound(Griddata)) Then
-                    e.Graphics.DrawString(GridValueText, StrFont, New SolidBrush(Color.Black), rect1, StrFormat)
+                    e.Graphics.DrawString(GridValueText, StrFont, Brushes.Black, rect1, StrFormat)
                 Else
                     ' The last label is right-aligned to the last grid position so it stays inside
                     ' the ruler.
                     GridXPixel = EndGridPosition - XStringLength
                     rect1 = New Rectangle(GridXPixel, 10, XStringLength, 10)
-                    e.Graphics.DrawString(GridValueText, StrFont, New SolidBrush(Color.Black), rect1, StrFormat)
+                    e.Graphics.DrawString(GridValueText, StrFont, Brushes.Black, rect1, StrFormat)
                 End If
             Next
         End If
@@ -420,7 +424,7 @@ ReplaceTicks: YGridX = 4
                     rect1 = New Rectangle(GridXPixel - (XStringLength / 2), 10, XStringLength, 10)
                     GridValueText = lblX.Text
                     MarkerData(XaxisDisplay) = GridValueText
-                    e.Graphics.DrawString(GridValueText, StrFont, New SolidBrush(Color.Black), rect1, StrFormat)
+                    e.Graphics.DrawString(GridValueText, StrFont, Brushes.Black, rect1, StrFormat)
                     PrevXGridPixel = GridXPixel + (XStringLength / 2)
                 Else
                     MarkerData(XaxisDisplay) = " " 'remove data point
@@ -452,15 +456,16 @@ PROC_ERR:
         Dim GridValue As Single
         Dim BaseXaxis As Short = picVRuller.Width - 1
         BaseYaxis = picVRuller.Height - 20
-        StrFont = New Font("Tahoma", 8, StrFontStyle)
+        If StrFont Is Nothing Then StrFont = New Font("Tahoma", 8, StrFontStyle)
+        If StrFormat IsNot Nothing Then StrFormat.Dispose()
         StrFormat = New StringFormat()
         GridValueText = Split("", "*", -1)
         StrFormat.Alignment = StringAlignment.Center
         StrFormat.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawLine(New Pen(Color.Black, 1), BaseXaxis + 2, 0, BaseXaxis - 10, 0)
+        e.Graphics.DrawLine(Pens.Black, BaseXaxis + 2, 0, BaseXaxis - 10, 0)
         rect1 = New Rectangle(0, 0, 20, 20)
 
-        e.Graphics.DrawString("dBm", StrFont, New SolidBrush(Color.Black), rect1, StrFormat)
+        e.Graphics.DrawString("dBm", StrFont, Brushes.Black, rect1, StrFormat)
         ' Pixels per major division; GridYExtract is a tenth of it. Example: VGridY 10, height 264
         ' and FilterOrder 80 give 33 px per 10 dB and 3.3 px per dB.
         Dim GridYExtractPrev As Single = VGridY * BaseYaxis / SignalBuffers.FilterOrder
@@ -469,19 +474,19 @@ PROC_ERR:
         For GridYAxisDisplay = 1 To 4
             GridY = GridYExtract * GridYAxisDisplay
             If GridY < BaseYaxis Then
-                e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 3, GridY)
+                e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 3, GridY)
             End If
         Next
 
         GridY = GridYExtract * 5
         If GridY < BaseYaxis Then
-            e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 6, GridY)
+            e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 6, GridY)
         End If
 
         For GridYAxisDisplay = 6 To 10
             GridY = GridYExtract * GridYAxisDisplay
             If GridY < BaseYaxis Then
-                e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 3, GridY)
+                e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 3, GridY)
             End If
         Next
 
@@ -503,7 +508,7 @@ PROC_ERR:
             YGriddata(IndexofGrid) = GridYPixel - 1
             IndexofGrid = IndexofGrid + 1
             If GridYPixel < BaseYaxis Then
-                e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridYPixel, BaseXaxis - 10, GridYPixel)
+                e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridYPixel, BaseXaxis - 10, GridYPixel)
             End If
             If GridYAxis < YGridX Then
                 rect1 = New Rectangle(0, GridYPixel - 10, 20, 20)
@@ -513,25 +518,25 @@ PROC_ERR:
                 rect1 = New Rectangle(0, GridYPixel - 20, 20, 20)
             End If
             If (GridYPixel - 20) <= (BaseYaxis - 20) Then
-                e.Graphics.DrawString(CStr(GridValue), StrFont, New SolidBrush(Color.Black), rect1, StrFormat)
+                e.Graphics.DrawString(CStr(GridValue), StrFont, Brushes.Black, rect1, StrFormat)
             End If
 
             For GridYAxisDisplay = 1 To 4
                 GridY = GridYExtract * GridYAxisDisplay + GridYPixel
                 If GridY < BaseYaxis Then
-                    e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 3, GridY)
+                    e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 3, GridY)
                 End If
             Next
 
             GridY = GridYExtract * 5 + GridYPixel
             If GridY < BaseYaxis Then
-                e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 6, GridY)
+                e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 6, GridY)
             End If
 
             For GridYAxisDisplay = 6 To 10
                 GridY = GridYExtract * GridYAxisDisplay + GridYPixel
                 If GridY < BaseYaxis Then
-                    e.Graphics.DrawLine(New Pen(System.Drawing.Color.Black, 1), BaseXaxis, GridY, BaseXaxis - 3, GridY)
+                    e.Graphics.DrawLine(Pens.Black, BaseXaxis, GridY, BaseXaxis - 3, GridY)
                 End If
             Next
         Next
@@ -621,7 +626,7 @@ PROC_ERR:
         GridCount = 0
         ReDim Griddata(0)
         ReDim LogGriddata(0)
-        GridIndex = 0
+        GridIndex = 1
         Dim LogPos As Single
         ' Pixels per decade. Example: width 428 and Long08 1024 give 428 / log10(512) ≈ 158.
         Dim LogScale As Single = picFFT.Width / Math.Log10(EncoderState.Long08 / 2)
@@ -779,9 +784,10 @@ PROC_ERR:
             MarkerFreq = FreqValue + SignalBuffers.Offset * 0.000001
         End If
         If Not SignalBuffers.IsInverted Then
-            ' Log mode: inverts pixel = log10(f) * (width - 2) / log10(OverlapCount).
-            FreqValue = (picFFT.Width - 2) / Math.Log10(SignalBuffers.OverlapCount)
-            Dim LogFreq As Single = 10 ^ (MouseX / FreqValue)
+            ' Log mode: inverts pixel = log10(f) * (width - 2) / log10(OverlapCount - 2) - LogMouse,
+            ' the scale and shift the plot uses.
+            FreqValue = (picFFT.Width - 2) / Math.Log10(SignalBuffers.OverlapCount - 2)
+            Dim LogFreq As Single = 10 ^ ((MouseX + LogMouse) / FreqValue)
             MarkerFreq = LogFreq * SignalBuffers.Offset * 0.000001
         End If
         ' Level in dB measured down from the top edge, without GainDb. Example: FilterOrder 80,
@@ -822,6 +828,7 @@ PROC_ERR:
         On Error Resume Next
         MarkerDisplay = True
         picFFT.Refresh()
+        If memoryImage IsNot Nothing Then memoryImage.Dispose()
         memoryImage = New Bitmap(picFFT.Width, picFFT.Height)
         picFFT.DrawToBitmap(memoryImage, New Rectangle(0, 0, memoryImage.Width, memoryImage.Height))
         Dim TempName As String
@@ -831,12 +838,14 @@ PROC_ERR:
         ' FFT_TEXT.
         memoryImage.Save(TempPath)
         FFT_TEXT = TempPath
+        memoryImage.Dispose()
         memoryImage = New Bitmap(picVRuller.Width, picVRuller.Height)
         picVRuller.DrawToBitmap(memoryImage, New Rectangle(0, 0, memoryImage.Width, memoryImage.Height))
         TempPath = My.Computer.FileSystem.GetTempFileName()
         TempName = My.Computer.FileSystem.GetName(TempPath)
         memoryImage.Save(TempPath)
         Marker_TEXT = TempPath
+        memoryImage.Dispose()
         memoryImage = New Bitmap(picGRuller.Width, picGRuller.Height)
         picGRuller.DrawToBitmap(memoryImage, New Rectangle(0, 0, memoryImage.Width, memoryImage.Height))
         TempPath = My.Computer.FileSystem.GetTempFileName()
@@ -853,6 +862,7 @@ PROC_ERR:
         If PrintResult = DialogResult.OK Then
             docToPrint.DefaultPageSettings.Landscape = True
             docToPrint.Print()
+            Kill(FFT_TEXT)
         Else
             If Not (PrintResult = DialogResult.OK) Then
                 On Error Resume Next
@@ -861,6 +871,8 @@ PROC_ERR:
             MarkerDisplay = False
             picFFT.Refresh()
         End If
+        Kill(Marker_TEXT)
+        Kill(IMA_TEXT)
     End Sub
 
     ''' <summary>
@@ -883,6 +895,7 @@ PROC_ERR:
         GraphRight = PageLeft + GraphWidth
         GraphBottom = GraphHeight + PageTop
         e.Graphics.DrawImage(FFTImage, PageLeft, PageTop, GraphWidth, GraphHeight)
+        FFTImage.Dispose()
         Dim IndexV As Integer
         ' Same major spacing as on screen, but ticks start at index 0, so label 0 sits on the top
         ' edge. Example: height 500, FilterOrder 80 and VGridY 10 give 62.5 per division.
@@ -1079,6 +1092,7 @@ PROC_ERR:
         If EncoderState.Short50 = 2 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Png)
         If EncoderState.Short50 = 3 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Jpeg)
         If EncoderState.Short50 = 4 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Tiff)
+        bmp.Dispose()
 
         Beep()
 
@@ -1111,6 +1125,8 @@ PROC_ERR:
         ' returned.
         g1.ReleaseHdc(hdcDest)
         panelGraph.ReleaseHdc(hdcSrc)
+        g1.Dispose()
+        panelGraph.Dispose()
 
 
         Return bmp
