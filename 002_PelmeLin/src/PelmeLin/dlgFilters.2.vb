@@ -99,7 +99,7 @@ Partial Public Class dlgFilters
     ' is stepped back, so the array is never read past its end.
     If nel1 > UBound(App.SignalBuffers.SmoothedValues) Then
      coY = FftPictureBox.Height
-     nel1 = UBound(App.SignalBuffers.SmoothedValues) - 1
+     nel1 = UBound(App.SignalBuffers.SmoothedValues)
     End If
 
     _curvePoints.Add(New Point(CInt(Pas), CInt(coY)))
@@ -130,6 +130,8 @@ Partial Public Class dlgFilters
   Next
 
 L0:
+  If p1 IsNot Nothing Then p1.Dispose()
+  If p2 IsNot Nothing Then p2.Dispose()
  End Sub
 
 
@@ -157,7 +159,7 @@ L0:
 
   If TotalPix >= 5 And TotalPix <= 100 Then
    For i = 10 To 1 Step -1
-    If TotalPix / i >= 3 Or TotalPix / i <= 10 Then
+    If TotalPix / i >= 3 And TotalPix / i <= 10 Then
      _channelIndex = i
      _divisionCount = CShort(TotalPix / _channelIndex)
      Exit For
@@ -168,7 +170,7 @@ L0:
 
   If TotalPix > 100 Then
    For i = 50 To 10 Step -1
-    If TotalPix / i >= 3 Or TotalPix / i <= 10 Then
+    If TotalPix / i >= 3 And TotalPix / i <= 10 Then
      _channelIndex = i
      _divisionCount = CShort(TotalPix / _channelIndex)
      Exit For
@@ -226,7 +228,9 @@ L0: _divisionCount = 4
   Dim Txx() As String
 
   ' the font type, size and style 
+  If _labelFont IsNot Nothing Then _labelFont.Dispose()
   _labelFont = New Font("MS Sans Serif", 8, _labelFontStyle)
+  If _labelFormat IsNot Nothing Then _labelFormat.Dispose()
   _labelFormat = New StringFormat()
 
 
@@ -253,7 +257,7 @@ L0: _divisionCount = 4
     OrdeFmt = CSng(FormatNumber(Orde))
 
     TxXX = OrdeFmt.ToString
-    e.Graphics.DrawString(TxXX, _labelFont, New SolidBrush(Color.Black), _labelBounds, _labelFormat)
+    e.Graphics.DrawString(TxXX, _labelFont, Brushes.Black, _labelBounds, _labelFormat)
 
    Next i
 
@@ -282,7 +286,7 @@ L0: _divisionCount = 4
      _labelBounds = New Rectangle(pas - (TxxXSi / 2), 10, TxxXSi, 10)
      TxXX = lblX.Text
      _frequencyLabels(i) = TxXX
-     e.Graphics.DrawString(TxXX, _labelFont, New SolidBrush(Color.Black), _labelBounds, _labelFormat)
+     e.Graphics.DrawString(TxXX, _labelFont, Brushes.Black, _labelBounds, _labelFormat)
 
      te = pas + (TxxXSi / 2)
     Else
