@@ -241,6 +241,7 @@ Partial Public Class dlgFilters
 
         FftPictureBox.Refresh()
 
+        If _captureBitmap IsNot Nothing Then _captureBitmap.Dispose()
         _captureBitmap = New Bitmap(FftPictureBox.Width, FftPictureBox.Height)
 
         FftPictureBox.DrawToBitmap(_captureBitmap, New Rectangle(0, 0, _captureBitmap.Width, _captureBitmap.Height))
@@ -256,6 +257,7 @@ Partial Public Class dlgFilters
         ' horizontal ruler to _horizontalRulerPath.
         _exportFileName = sTmp
 
+        _captureBitmap.Dispose()
         _captureBitmap = New Bitmap(picVRuller.Width, picVRuller.Height)
 
         picVRuller.DrawToBitmap(_captureBitmap, New Rectangle(0, 0, _captureBitmap.Width, _captureBitmap.Height))
@@ -267,6 +269,7 @@ Partial Public Class dlgFilters
 
         _pageTitle = sTmp
 
+        _captureBitmap.Dispose()
         _captureBitmap = New Bitmap(picGRuller.Width, picGRuller.Height)
 
         picGRuller.DrawToBitmap(_captureBitmap, New Rectangle(0, 0, _captureBitmap.Width, _captureBitmap.Height))
@@ -297,8 +300,10 @@ Partial Public Class dlgFilters
         Else
             If dr <> System.Windows.Forms.DialogResult.OK Then
                 On Error Resume Next
-                ' Only the spectrum capture is deleted here; the two ruler files remain.
+                ' The spectrum capture and the two ruler files are deleted here.
                 Kill(_exportFileName)
+                Kill(_pageTitle)
+                Kill(_horizontalRulerPath)
             End If
             ' Guides are restored here only when the print dialog is not confirmed.
             _hideGuides = False
