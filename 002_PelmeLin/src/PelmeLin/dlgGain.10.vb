@@ -186,6 +186,9 @@ L0:
         Dim i, Partition As Short
         Dim X, Y As Single
         Dim myFont As New Font("Arial", 8, _rulerFontStyle)
+        Dim redPen As New Pen(Color.Red, 1)
+        Dim redBrush As New SolidBrush(Color.Red)
+        If _rulerStringFormat IsNot Nothing Then _rulerStringFormat.Dispose()
         _rulerStringFormat = New StringFormat()
         Dim Wthu As Single
         Dim strs() As String
@@ -214,7 +217,7 @@ L0:
             'Draw Short Line (bignote)
             val_Track = Distance * i + _rulerMargin
             _fitCurve(i) = val_Track - _rulerMargin
-            g.DrawLine(New Pen(Color.Red, 1), Wthu, val_Track, Wthu + 10, val_Track)
+            g.DrawLine(redPen, Wthu, val_Track, Wthu + 10, val_Track)
 
             Y = nullvTrack - (i * 10)
             If Y = 0 Then
@@ -222,21 +225,21 @@ L0:
                 _selectedFunction = i
             End If
             _labelBounds = New Rectangle(0, CInt(val_Track - 10), 50, 20)
-            e.Graphics.DrawString(CStr(Y), myFont, New SolidBrush(Color.Red), _labelBounds, _rulerStringFormat)
+            e.Graphics.DrawString(CStr(Y), myFont, redBrush, _labelBounds, _rulerStringFormat)
             ' Draw Short Line Extend ( smallnote)
             X = val_Track + DeltaY * 5
             ' Ticks lower than Height - 8 are not drawn.
-            If X <= (picRRuler.Height - 8) Then g.DrawLine(New Pen(Color.Red, 1), Wthu, X, Wthu + 5, X)
+            If X <= (picRRuler.Height - 8) Then g.DrawLine(redPen, Wthu, X, Wthu + 5, X)
 
             ' Minor ticks at each tenth of a partition appear only when _upperLimit is 40 or less.
             If _upperLimit <= 40 Then
                 For j = 1 To 4 'Draw 1,2,3,4
                     X = DeltaY * j + val_Track
-                    If X <= (picRRuler.Height - 8) Then g.DrawLine(New Pen(Color.Red, 1), Wthu, X, Wthu + 3, X)
+                    If X <= (picRRuler.Height - 8) Then g.DrawLine(redPen, Wthu, X, Wthu + 3, X)
                 Next
                 For j = 6 To 10 'Draw 6,7,8,9,10
                     X = DeltaY * j + val_Track
-                    If X <= (picRRuler.Height - 8) Then g.DrawLine(New Pen(Color.Red, 1), Wthu, X, Wthu + 3, X)
+                    If X <= (picRRuler.Height - 8) Then g.DrawLine(redPen, Wthu, X, Wthu + 3, X)
                 Next
             End If
         Next i
@@ -249,7 +252,12 @@ L0:
         vposy = picRRuler.Height / 2 - 29
         vposx = picRRuler.Width - 16
         strCap = "Khoảng cách (m)"
-        e.Graphics.DrawString(strCap, font1, New SolidBrush(Color.Red), vposx, vposy, sfm)
+        e.Graphics.DrawString(strCap, font1, redBrush, vposx, vposy, sfm)
+        sfm.Dispose()
+        font1.Dispose()
+        redBrush.Dispose()
+        redPen.Dispose()
+        myFont.Dispose()
         e.Dispose()
     End Sub
 
