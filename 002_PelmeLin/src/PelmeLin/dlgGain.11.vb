@@ -27,6 +27,7 @@ Partial Public Class dlgGain
 
         Dim Val As Double
         Dim Bb As Long
+        Dim hasEcho As Boolean
 
         Bb = 2 * EncoderState.Long08
 
@@ -59,7 +60,7 @@ Partial Public Class dlgGain
                 ymin = nCP
             End If
         Next k
-        If (ymin >= EncoderState.Factor06) Then
+        If (ymin * (-1) >= EncoderState.Factor06) Then
             ymin = EncoderState.Factor06 * 0.8 * (-1)
         End If
 
@@ -109,14 +110,23 @@ Partial Public Class dlgGain
                 Next n
 
 
+                hasEcho = False
                 For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 6)
                     ' The product is stored in a Long, so peaks are compared as rounded whole
                     ' numbers.
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
+                    If _echoWeights(n) <> 0 Then hasEcho = True
                     If G_TempCEU >= GT Then GT = G_TempCEU
                     If (Math.Abs(G_TempCEU) > G_Tempn) Then G_Tempn = Math.Abs(G_TempCEU)
 
                 Next n
+
+                ' With no echo in this segment, no gain can change the peak.
+                If Not hasEcho Then
+                    P = True
+                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    Exit Do
+                End If
 
                 ' Stops when any sample's magnitude reaches 80% of Factor06, before the ymax test
                 ' is reached.
@@ -183,14 +193,18 @@ Partial Public Class dlgGain
                         Exit Do
                     End If
 
+                    hasEcho = False
                     For n = _averageWindow * (j - 1) To _averageWindow * (j + 1)
                         If n >= (EncoderState.Long08 - 6) Then Exit For
                         G_TempCEU = _gainValues(n) * _echoWeights(n)
+                        If _echoWeights(n) <> 0 Then hasEcho = True
 
                         If (Math.Abs(G_TempCEU) > G_Tempn) Then
                             G_Tempn = Math.Abs(G_TempCEU)
                         End If
                     Next n
+                    ' With no echo around this point, no gain can change the peak.
+                    If Not hasEcho Then Exit Do
                     ' Earlier points use a 90% limit on both neighbouring segments, looser than
                     ' the 80% used for the last point.
                     If (G_Tempn >= EncoderState.Factor06 * 0.9) Then
@@ -232,12 +246,20 @@ Partial Public Class dlgGain
                     i = i + 1
                 Next n
 
+                hasEcho = False
                 For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 6)
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
+                    If _echoWeights(n) <> 0 Then hasEcho = True
                     If G_TempCEU < GT Then GT = G_TempCEU
                     If (Math.Abs(G_TempCEU) > G_Tempn) Then G_Tempn = Math.Abs(G_TempCEU)
 
                 Next n
+
+                If Not hasEcho Then
+                    P = True
+                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    Exit Do
+                End If
 
                 If (G_Tempn >= EncoderState.Factor06 * 0.8) Then
                     P = True
@@ -295,14 +317,18 @@ Partial Public Class dlgGain
                         Exit Do
                     End If
 
+                    hasEcho = False
                     For n = _averageWindow * (j - 1) To _averageWindow * (j + 1)
                         If n >= (EncoderState.Long08 - 6) Then Exit For
                         G_TempCEU = _gainValues(n) * _echoWeights(n)
+                        If _echoWeights(n) <> 0 Then hasEcho = True
 
                         If (Math.Abs(G_TempCEU) > G_Tempn) Then
                             G_Tempn = Math.Abs(G_TempCEU)
                         End If
                     Next n
+                    ' With no echo around this point, no gain can change the peak.
+                    If Not hasEcho Then Exit Do
                     If (G_Tempn >= EncoderState.Factor06 * 0.9) Then
                         P = True
                         Exit Do
