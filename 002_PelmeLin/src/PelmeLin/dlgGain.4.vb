@@ -84,7 +84,8 @@ Namespace PelmeLin
                         FileClose(F1%)
                         Kill(SignalBuffers.FileTitle)
                         RunFlags.Aborted = True
-                        Exit For
+                        Me.Close()
+                        Exit Sub
                     End If
                 End If
                 If RunFlags.IsInteractive = False Then
@@ -468,11 +469,11 @@ GainStopped:
                         .RedrawAscan_Processing()
                     End With
                 End If
-                Button2.Enabled = True
                 PrBar.Minimum = 0
                 PrBar.Maximum = EncoderState.Int07 + 1
                 PrBar.Value = 1
             End If
+            Button2.Enabled = True
 
             FileClose(F1%)
             ' Clears the request so the next run does not stop at its first trace.
