@@ -44,7 +44,7 @@ Partial Public Class dlgGain
 
                 Application.DoEvents()
 
-                ArrayEquation = _curveSlope * m ^ 2 + _curveOffset
+                ArrayEquation = _curveSlope * (m + 1) ^ 2 + _curveOffset
 
                 _gainValues(m) = ArrayEquation
 
