@@ -261,6 +261,10 @@ fin:
             Next
             grfx.DrawCurve(p1, _curvePoints.ToArray, _curveTension)
         End If
+        p1.Dispose()
+        p2.Dispose()
+        p3.Dispose()
+        p4.Dispose()
         grfx = Nothing
     End Sub
 
@@ -286,26 +290,29 @@ fin:
         ' major tick.
         Dim divWidth As Single = (picGRuller.Width - 2 - 16) / _rulerDivisions
         Dim subWidth As Single = divWidth / 10
+        Dim tickPen As New Pen(Color.Black, 1)
+        Dim textBrush As New SolidBrush(Color.Black)
         ' Any error ends the paint, and the rest of the ruler is left undrawn.
         On Error GoTo L0
         rulerFont = New System.Drawing.Font(StringTable.DecodeString(3078), 8, _rulerFontStyle)
+        If _rulerStringFormat IsNot Nothing Then _rulerStringFormat.Dispose()
         _rulerStringFormat = New System.Drawing.StringFormat
         Dim lRulerRight As Single = picLRuler.Width - 1
         parts = Split(StringTable.DecodeString(59965), StringTable.DecodeString(6080))
         _rulerStringFormat.Alignment = StringAlignment.Center
         _rulerStringFormat.LineAlignment = StringAlignment.Center
         xPos = 8
-        g.DrawLine(New Pen(Color.Black, 1), xPos, baseY, xPos, baseY - 10)
+        g.DrawLine(tickPen, xPos, baseY, xPos, baseY - 10)
         lblGRuller.Text = CStr(0)
         ' The width of lblGRuller after its text is set becomes the width of the label box, so
         ' each label is centered on its tick.
         labelWidth = lblGRuller.Width
         labelLeft = xPos - labelWidth / 2
         halfX = xPos + subWidth * 5
-        g.DrawLine(New Pen(Color.Black, 1), halfX, baseY, halfX, baseY - 5)
+        g.DrawLine(tickPen, halfX, baseY, halfX, baseY - 5)
         _labelBounds = New Rectangle(CInt(labelLeft), CInt(baseY - 25), CInt(labelWidth), 20)
         ' labelValue still holds its default of 0 here, so the first label always reads 0.
-        e.Graphics.DrawString(CStr(labelValue), rulerFont, New SolidBrush(Color.Black), _labelBounds, _rulerStringFormat)
+        e.Graphics.DrawString(CStr(labelValue), rulerFont, textBrush, _labelBounds, _rulerStringFormat)
         Dim titleFont As System.Drawing.Font
         Dim titleFormat As System.Drawing.StringFormat
         Dim title As String
@@ -318,11 +325,11 @@ fin:
             End If
             ' Ticks beyond the right margin are skipped, but their labels are still drawn.
             If xPos <= picGRuller.Width - 8 Then
-                g.DrawLine(New Pen(Color.Black, 1), xPos, baseY, xPos, baseY - 10)
+                g.DrawLine(tickPen, xPos, baseY, xPos, baseY - 10)
             End If
             halfX = xPos + subWidth * 5
             If halfX <= picGRuller.Width - 8 Then
-                g.DrawLine(New Pen(Color.Black, 1), halfX, baseY, halfX, baseY - 5)
+                g.DrawLine(tickPen, halfX, baseY, halfX, baseY - 5)
             End If
             value = unitsPerDiv * i
             labelValue = CSng(Format(value, StringTable.DecodeString(21587)))
@@ -330,7 +337,7 @@ fin:
             labelWidth = lblGRuller.Width
             labelLeft = xPos - labelWidth / 2
             _labelBounds = New Rectangle(CInt(labelLeft), CInt(baseY - 25), CInt(labelWidth), 20)
-            e.Graphics.DrawString(CStr(labelValue), rulerFont, New SolidBrush(Color.Black), _labelBounds, _rulerStringFormat)
+            e.Graphics.DrawString(CStr(labelValue), rulerFont, textBrush, _labelBounds, _rulerStringFormat)
         Next
         titleFont = New System.Drawing.Font(StringTable.DecodeString(3078), 8)
         titleFormat = New System.Drawing.StringFormat
@@ -338,8 +345,13 @@ fin:
         xPos = CSng(picGRuller.Width / 2 - 8)
         title = StringTable.DecodeString(65459)
         titleFormat.FormatFlags = StringFormatFlags.DisplayFormatControl
-        e.Graphics.DrawString(title, titleFont, New SolidBrush(Color.Black), xPos, 10, titleFormat)
+        e.Graphics.DrawString(title, titleFont, textBrush, xPos, 10, titleFormat)
 L0:
+        tickPen.Dispose()
+        textBrush.Dispose()
+        If rulerFont IsNot Nothing Then rulerFont.Dispose()
+        If titleFont IsNot Nothing Then titleFont.Dispose()
+        If titleFormat IsNot Nothing Then titleFormat.Dispose()
     End Sub
 
     Private Sub OnPlaceholderEvent2(ByVal sender As Object, ByVal e As System.EventArgs) Handles picLRuler.Click
