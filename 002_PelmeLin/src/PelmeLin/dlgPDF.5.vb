@@ -52,7 +52,6 @@ Partial Public Class dlgPDF
             If _pdfDocument.PageWidth < 1000 Then
                 _pdfDocument.PageWidth = 1000
             End If
-            _pdfDocument.PageWidth = 1000
             _pdfDocument.PageHeight = 500
             _isBanner = True
         End If
@@ -193,7 +192,7 @@ err_PdfHandler:
         f.MdiParent = My.Forms.MDIParent1
         f.Text = pdfPath
         f.wbDocument.Navigate(pdfPath)
-        For Each frm As Form In Me.MdiChildren
+        For Each frm As Form In My.Forms.MDIParent1.MdiChildren
             frm.WindowState = FormWindowState.Normal
         Next
         f.Show()
