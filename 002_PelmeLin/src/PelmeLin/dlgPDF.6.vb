@@ -123,9 +123,11 @@ Partial Public Class dlgPDF
                         zoomBitmap = New Bitmap(picImage.Width, picImage.Height)
                         picImage.DrawToBitmap(zoomBitmap, New Rectangle(0, 0, zoomBitmap.Width, zoomBitmap.Height))
                         zoomBitmap.Save(zoomFile)
+                        zoomBitmap.Dispose()
                         If EncoderState.Flag33 Then
                             imageHandle = _pdfDocument.AddImageFromFile(zoomFile)
                         End If
+                        Kill(zoomFile)
                     End If
                     ' The other lblDoZoom state captures mainFrm.picBscan_Zoom's image the same
                     ' way.
@@ -138,9 +140,11 @@ Partial Public Class dlgPDF
                         plainFile = My.Computer.FileSystem.GetTempFileName()
                         Kill(_imagePath)
                         plainBitmap.Save(plainFile)
+                        plainBitmap.Dispose()
                         If EncoderState.Flag33 Then
                             imageHandle = _pdfDocument.AddImageFromFile(plainFile)
                         End If
+                        Kill(plainFile)
                     End If
                 End If
                 ' Banner pages embed the stored image file unchanged.
@@ -717,7 +721,7 @@ Partial Public Class dlgPDF
                         _pdfDocument.SetColorFill(0, 0, 0, 0)
                         _pdfDocument.UseFont(fontId, 8)
                         labelValue = Format(HyperbolaState.Velocities(i), StringTable.DecodeString(62696))
-                        _pdfDocument.ShowUnicodeTextAligned(labelX, labelY, textWidth * labelX, labelY + textHeight, PDFCreatorPilotLib.TextAlign.taLeft, PDFCreatorPilotLib.VerticalAlign.vaCenter, labelValue)
+                        _pdfDocument.ShowUnicodeTextAligned(labelX, labelY, textWidth + labelX, labelY + textHeight, PDFCreatorPilotLib.TextAlign.taLeft, PDFCreatorPilotLib.VerticalAlign.vaCenter, labelValue)
                         _pdfDocument.Stroke()
                     Next
                 End If
@@ -927,7 +931,7 @@ Partial Public Class dlgPDF
                 _pdfDocument.Stroke()
                 If _pageOrientationCode = 1 Then
                     _pdfDocument.SetColorStroke(1, 1, 1, 0)
-                    _pdfDocument.MoveTo(posX, textTop)
+                    _pdfDocument.MoveTo(posX, _marginTopPx)
                     _pdfDocument.DrawLineTo(posX, _tickMarkD + EncoderState.Short47 * _contentHeight)
                     _pdfDocument.Stroke()
                 End If
