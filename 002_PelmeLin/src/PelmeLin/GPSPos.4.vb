@@ -100,7 +100,7 @@ Partial Public Class GPSPos
                 ProgressBar.Value = i
                 ' Traces whose fields would run past the end of the file are skipped. Their X, Y
                 ' and time stay 0 and SegmentStarts stays 0 from the array initialisation.
-                If (loc + 1 + App.Globals.Long08 * 4) < LOF(f) Then
+                If (i + 1) * ((App.Globals.Long08 + 4) * 4) <= LOF(f) Then
                     ' x is a Single, so each read takes four bytes, which are then widened to
                     ' Double when stored.
                     FileGet(f, x, loc)
