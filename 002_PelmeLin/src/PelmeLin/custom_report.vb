@@ -36,7 +36,7 @@ Partial Public Class CustomReport
         End If
 
         ' The all-traces and step branches below overwrite this value.
-        Global.App.Globals.Long23 = CLng(CSng(TextBox2.Text))
+        Global.App.Globals.Long23 = CLng(Val(TextBox2.Text))
 
         If rbGall.Checked = True Then
 
