@@ -194,6 +194,54 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' Format 15991 written by SaveAsDat over a longer old file, 2 of the 3 traces typed: the file
+    ''' holds just those 2 traces of Long08 words (the last with one more), and the open scan keeps
+    ''' its 3 traces.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAsDatHoldsTheTypedTraces()
+        App.Globals.Short05 = 16
+        WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) CSng(10 * k + s)).ToArray()).ToArray())
+        App.Globals.Text09 = Path.Combine(_folder, "line_USAGI.dat")
+        App.Globals.Text23 = App.Globals.Text09
+        File.WriteAllBytes(App.Globals.Text09, New Byte(99) {})
+        Using dialog As New PelmeLin.SaveAsDat()
+            dialog.Show()
+            dialog.txtAmTr.Text = "2"
+            dialog.OK_Button.PerformClick()
+        End Using
+
+        Dim dat = File.ReadAllBytes(App.Globals.Text09)
+        Assert.Equal((8 + 9) * 2, dat.Length)
+        Assert.Equal(15S, BitConverter.ToInt16(dat, (8 + 5) * 2))
+        Assert.Equal(3, App.Globals.Int07)
+    End Sub
+
+    ''' <summary>
+    ''' SaveAsDat of a working file that ends in the first half of a 4th trace, counted as a trace:
+    ''' the 4th trace is written with what the file holds of it.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAsDatKeepsAShortLastTrace()
+        App.Globals.Short05 = 16
+        Dim working = WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) CSng(10 * k + s)).ToArray()).ToArray())
+        Using f As New FileStream(working, FileMode.Open)
+            f.SetLength(3 * 12 * 4 + 6 * 4)
+        End Using
+        App.Globals.Text09 = Path.Combine(_folder, "short_USAGI.dat")
+        App.Globals.Text23 = App.Globals.Text09
+        Using dialog As New PelmeLin.SaveAsDat()
+            dialog.Show()
+            dialog.txtAmTr.Text = "4"
+            dialog.OK_Button.PerformClick()
+        End Using
+
+        Dim dat = File.ReadAllBytes(App.Globals.Text09)
+        Assert.Equal((3 * 8 + 9) * 2, dat.Length)
+        Assert.Equal(35S, BitConverter.ToInt16(dat, (3 * 8 + 5) * 2))
+    End Sub
+
+    ''' <summary>
     ''' Format 15991: Int07 traces of Long08 16-bit samples. Its header (the same name with the
     ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
     ''' sets what it would give.

@@ -57,6 +57,35 @@ Public Class ViewToolsTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' The marker manager of a scan with a system marker on trace 2 and a user marker on trace 7,
+    ''' then a user marker added on trace 5 (AddMarker, as the view's menu does): its list holds all
+    ''' three in trace order, each with its type.
+    ''' </summary>
+    <Fact>
+    Public Sub AMarkerAddedAfterTheManagerReadTheScanJoinsItsList()
+        App.Globals.Factor06 = 1000
+        Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
+        App.PlotSettings.LastDrawTicks = 1
+        App.PlotSettings.StartTicks = 1
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = working
+            ShowActive(main, scan)
+            App.Globals.Form03 = scan
+            Using tools As New PelmeLin.MarkersTools()
+                tools.ReadMarkers()
+                App.PlotSettings.ElapsedTicks = 5
+                App.PlotSettings.ZoomFactor = -1000
+                tools.AddMarker()
+            End Using
+            scan.Close()
+        End Using
+
+        Assert.Equal({2L, 5L, 7L}, App.PlotSettings.TickMarks)
+        Assert.Equal({0L, 1L, 1L}, App.PlotSettings.LabelTicks)
+    End Sub
+
     <Fact>
     Public Sub MigrationFromTheProcessingMenuGivesAMigratedScanThatIsNotAllZero()
         ' 30 traces of 64 samples over 50 ns, a flat reflector at sample 30 (the first samples,
