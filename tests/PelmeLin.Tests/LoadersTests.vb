@@ -75,12 +75,49 @@ Public Class LoadersTests
         Assert.True(App.Globals.Flag19)
         Assert.Equal(8L, CLng(App.Globals.Long08))
         Assert.Equal(1, CInt(App.Globals.Int10))
-        ' Profiles 0 and 1 are written; the tag of profile 0 marks the record after it.
+        ' Profiles 0 and 1 are written; the tag of profile 0 marks its own record.
         Dim traces = ReadWorkingFile()
         Assert.Equal(2 * 12, traces.Length)
-        Assert.Equal({0.0F, 1.0F, 2.0F, 3.0F, 4.0F, 5.0F, 6.0F, 7.0F, 0.0F, 0.0F, 0.0F, 0.0F}, traces.Take(12).ToArray())
-        Assert.Equal(32768.0F, traces(12))
+        Assert.Equal({32768.0F, 1.0F, 2.0F, 3.0F, 4.0F, 5.0F, 6.0F, 7.0F, 0.0F, 0.0F, 0.0F, 0.0F}, traces.Take(12).ToArray())
+        Assert.Equal(100.0F, traces(12))
         Assert.Equal(101.0F, traces(13))
+    End Sub
+
+    <Fact>
+    Public Sub BinaryConverter_Convert_ReadsOneByteSamples()
+        Dim data(3 * 136 - 1) As Byte
+        PutAt(data, 9, BitConverter.GetBytes(8.0F))
+        PutAt(data, 21, BitConverter.GetBytes(1.0F))
+        PutAt(data, 33, BitConverter.GetBytes(40.0F))
+        PutAt(data, 2 * 136 + 5, BitConverter.GetBytes(2.0F))
+        PutAt(data, 129, New Byte() {5, 6, 7, 8, 253, 254, 255, 0})
+        Dim fileName = Path.Combine(_folder, "profile8.dat")
+        File.WriteAllBytes(fileName, data)
+        PrepareOpen(fileName)
+
+        App.BinaryConverter.Convert()
+
+        Assert.True(App.Globals.Flag19)
+        Assert.Equal(8, CInt(App.Globals.Short05))
+        Assert.Equal({5.0F, 6.0F, 7.0F, 8.0F, -3.0F, -2.0F, -1.0F, 0.0F}, ReadWorkingFile().Take(8).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BinaryDataLoader_LoadFile_ReadsMarkerCounts()
+        ' Header: the start time text of 19 at byte 28 (year from its second character) and the
+        ' two marker counts as Shorts at 68 and 70.
+        Dim data(2999) As Byte
+        PutAt(data, 28, System.Text.Encoding.ASCII.GetBytes(" 2024-05-06 07:08:09"))
+        PutAt(data, 68, BitConverter.GetBytes(2S))
+        PutAt(data, 70, BitConverter.GetBytes(3S))
+        Dim fileName = Path.Combine(_folder, "markers.dat")
+        File.WriteAllBytes(fileName, data)
+        PrepareOpen(fileName)
+
+        GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader").GetMethod("LoadFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing, Nothing)
+
+        Assert.Equal(2L, App.PlotSettings.StartTicks)
+        Assert.Equal(3L, App.PlotSettings.LastDrawTicks)
     End Sub
 
     <Fact>
