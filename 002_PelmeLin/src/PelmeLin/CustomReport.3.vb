@@ -320,6 +320,7 @@ Partial Public Class CustomReport
                 End If
             End If
         Loop
+        sr.Close()
 
         gpstr = App.AppSettings3.NameText
         sr = New StreamReader(gpstr)
@@ -339,6 +340,7 @@ Partial Public Class CustomReport
 
 
         Loop
+        sr.Close()
 
         ' LoadGridConfig has no handler of its own; an out-of-range SelectedDataIndex raises an
         ' error that OnFormLoad's Resume Next absorbs, continuing after the LoadGridConfig call.
