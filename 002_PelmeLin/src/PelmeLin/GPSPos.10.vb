@@ -162,7 +162,7 @@ Partial Public Class GPSPos
         _arctanInput = Val(Y) / Val(X)
 
         Call Arctan()
-        Dim LAT_deg_BLC As Single
+        Dim LAT_deg_BLC As Double
         LAT_deg_BLC = _arctanResultDegrees
 
         ' s is the distance from the polar axis; the first Arctan gives a starting latitude, the
@@ -176,7 +176,7 @@ Partial Public Class GPSPos
         _arctanInput = (Recycle_Z + ((a2 * esq) / (1 - esq) ^ 0.5) * Math.Pow((Math.Sin((lat8 * Math.PI) / 180)), 3)) / (s - (a2 * esq * Math.Pow((Math.Cos((lat8 * Math.PI) / 180)), 3)))
 
         Call Arctan()
-        Dim lbessel As Single
+        Dim lbessel As Double
 
 
         lbessel = _arctanResultDegrees
