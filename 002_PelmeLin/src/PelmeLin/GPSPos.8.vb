@@ -91,28 +91,28 @@ Namespace PelmeLin
                     y = y.PadRight(10)
                     sl &= Space(5) & y
                     If AppSettings3.FilterMode = 1 Then
-                        ' Int rounds down, so for a negative value the degrees part is the next
-                        ' lower integer and the fraction stays positive. For example, -12.25 gives
-                        ' -13 degrees and 45 minutes.
-                        _wholeDegrees = CInt(Int(AppSettings3.GridXValues(point)))
-                        _fractionalDegrees = CSng(AppSettings3.GridXValues(point) - _wholeDegrees)
+                        ' Fix truncates toward zero and the sign is written once, so minutes and
+                        ' seconds count from the whole degree. For example, -12.25 gives -12
+                        ' degrees and 15 minutes.
+                        _wholeDegrees = CInt(Fix(AppSettings3.GridXValues(point)))
+                        _fractionalDegrees = CSng(Math.Abs(AppSettings3.GridXValues(point) - _wholeDegrees))
                         _minutes = Fix(_fractionalDegrees * 60)
                         ' For 12.3456 the fraction 0.3456 gives 20 minutes and about 44.16
                         ' seconds.
                         _exactSeconds = (_fractionalDegrees * 60 - _minutes) * 60
                         _roundedSeconds = CSng(Format(_exactSeconds, StringTable.DecodeString(15813)))
-                        dms = _wholeDegrees & StringTable.DecodeString(29265) & _minutes & StringTable.DecodeString(29270) & _roundedSeconds
+                        dms = If(AppSettings3.GridXValues(point) < 0, "-", "") & Math.Abs(_wholeDegrees) & StringTable.DecodeString(29265) & _minutes & StringTable.DecodeString(29270) & _roundedSeconds
                         dms = dms.PadRight(10)
                         sl &= Space(5) & dms
 
                         ' The second coordinate is split into degrees, minutes and seconds by the
                         ' same steps as the first.
-                        _wholeDegrees = CInt(Int(AppSettings3.GridYValues(point)))
-                        _fractionalDegrees = CSng(AppSettings3.GridYValues(point) - _wholeDegrees)
+                        _wholeDegrees = CInt(Fix(AppSettings3.GridYValues(point)))
+                        _fractionalDegrees = CSng(Math.Abs(AppSettings3.GridYValues(point) - _wholeDegrees))
                         _minutes = Fix(_fractionalDegrees * 60)
                         _exactSeconds = (_fractionalDegrees * 60 - _minutes) * 60
                         _roundedSeconds = CSng(Format(_exactSeconds, StringTable.DecodeString(15813)))
-                        dms = _wholeDegrees & StringTable.DecodeString(29265) & _minutes & StringTable.DecodeString(29270) & _roundedSeconds
+                        dms = If(AppSettings3.GridYValues(point) < 0, "-", "") & Math.Abs(_wholeDegrees) & StringTable.DecodeString(29265) & _minutes & StringTable.DecodeString(29270) & _roundedSeconds
                         dms = dms.PadRight(10)
                         sl &= Space(5) & dms
                     End If
