@@ -100,6 +100,27 @@ Public Class Dialogs9Tests
     End Sub
 
     <Fact>
+    Public Sub CoordinateTableWritesNegativeDegreesFromTheWholeDegree()
+        ' -12.5125 is 12 degrees 30 minutes 45 seconds south of the equator, not -13 degrees 29
+        ' minutes.
+        App.Globals.Int07 = 2
+        AppSettings3.GridXValues = {0, -12.5125}
+        AppSettings3.GridYValues = {0, -11.2625}
+        AppSettings3.TimeValues = {0, 1}
+        SignalBuffers.SegmentStarts = {0, 1}
+        AppSettings3.FilterMode = 1
+        Dim table = Path.Combine(_folder, "track.txt")
+        Using f As New GPSPos()
+            f.IncludeGridCheckBox.Checked = False
+            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
+            f.CreateReport_txt()
+        End Using
+        Dim row = File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()(1)
+        Assert.StartsWith("1     -12" & ChrW(176) & "30'", row)
+        Assert.Contains("     -11" & ChrW(176) & "15'", row)
+    End Sub
+
+    <Fact>
     Public Sub PdfReportOfAShortFileHasOnePage()
         WriteTraces(40, 32)
         App.Globals.Factor05 = 100

@@ -112,6 +112,20 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub ReportPositionsIncludeTheLastTraceOfTheFile()
+        ' Three traces of 8 samples, each followed by its latitude, longitude and elevation; the
+        ' last trace's record ends the file.
+        WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) New Single() {0, 0, 0, 0, 0, 0, 0, 0, 10 + t, 20 + t, 30 + t}).ToArray())
+        TextSettings.TextMarginLeft = 0
+        TextSettings.TextMarginTop = 2
+        Using report As New PelmeLin.CustomReport()
+            Run(report, "LoadBinaryData")
+        End Using
+        Assert.Equal(New Double() {10, 11, 12}, AppSettings3.GridXValues.Take(3).ToArray())
+        Assert.Equal(22.0, AppSettings3.GridYValues(2))
+    End Sub
+
+    <Fact>
     Public Sub CoordinateCsvCarriesTheGridCoordinatesOfEachPoint()
         ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
         ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,
@@ -132,6 +146,28 @@ Public Class OutputTests
             f.CreateReport_csv()
         End Using
         Assert.Equal("1,1,3,5,110530,500000,", File.ReadAllLines(csv)(1))
+    End Sub
+
+    <Fact>
+    Public Sub PositionCsvKeepsDecimalPointsUnderACommaLocale()
+        BinaryDataLoader.Longitudes = {0, 12.5}
+        BinaryDataLoader.Latitudes = {0, 45.25}
+        BinaryDataLoader.NoiseFloor = {0, 100.5}
+        AppSettings3.Description = Path.Combine(_folder, "track.pos")
+        Dim csv = Path.Combine(_folder, "track.csv")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using f As New GPSPos()
+                f.FormatComboBox.Items.AddRange(New Object() {"txt", "csv", "pos"})
+                f.FormatComboBox.SelectedIndex = 2
+                GetType(GPSPos).GetField("_outputPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, csv)
+                f.CreateReport_csv()
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal("1,12.5,45.25,100.5,", File.ReadAllLines(csv)(2))
     End Sub
 
 End Class
