@@ -263,6 +263,30 @@ Public Class LoadersTests
         Assert.Equal(Color.FromArgb(255, 255, 0, 60), App.PaletteAssets.GrayPalette.Entries(255))
     End Sub
 
+    <Fact>
+    Public Sub Palette_CodecRampsReachEachStop()
+        ' Profile 1's bands differ in width; with stop 1 off, stop 0 ramps straight to stop 2.
+        App.PaletteAssets.TempFileName = Path.Combine(_folder, "pal")
+        App.Globals.Text20 = "ramp.pal"
+        Dim paletteFile = App.PaletteAssets.TempFileName & App.StringTable.DecodeString(11907) & App.Globals.Text20
+        File.WriteAllBytes(paletteFile, New Byte(23) {})
+        App.PaletteCodec.LoadedFilePath = paletteFile
+        App.PaletteCodec.ActiveFlags = Enumerable.Repeat(CShort(1), 16).ToArray()
+        App.PaletteCodec.ActiveFlags(1) = 0
+        For i = 0 To 15
+            App.PaletteCodec.PrimaryValues(i) = CByte(i * 17)
+        Next
+        App.Globals.Short31 = 1
+        App.PaletteCodec.BuildRowTables()
+
+        App.PaletteCodec.WriteChannelsToFile()
+
+        ' Stop 2 starts at entry 67 and stop 7 at entry 127; the entry before each is one step short.
+        Dim bytes = File.ReadAllBytes(paletteFile)
+        Assert.Equal(33, CInt(bytes(24 + 4 * 66)))
+        Assert.Equal(115, CInt(bytes(24 + 4 * 126)))
+    End Sub
+
     Private Function HistoryForm(count As Integer, position As Integer) As PelmeLin.MainForm
         Dim form As New PelmeLin.MainForm()
         For i = 0 To count - 1

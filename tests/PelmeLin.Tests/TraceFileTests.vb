@@ -70,7 +70,8 @@ Public Class TraceFileTests
     ''' <summary>
     ''' A 16-bit file of one channel: a 1024-byte header (samples at 5, bits at 7, channels at 53),
     ''' then per trace its unsigned words; word j of trace k is 32768 + 100k + j. The converter
-    ''' reads from byte 1027, so output sample j is word j + 1.
+    ''' reads from byte 1027, so output sample j is word j + 1; sample 0 of every trace is cleared for
+    ''' the markers.
     ''' </summary>
     <Fact>
     Public Sub DztLoaderReadsTheLastTrace()
@@ -101,7 +102,42 @@ Public Class TraceFileTests
         Assert.Equal(5, App.Globals.Int07)
         Dim traces = ReadTraces(App.Globals.Text12, 8)
         Assert.Equal(5, traces.Length)
-        Assert.Equal({401.0F, 402.0F, 403.0F, 404.0F, 405.0F, 406.0F, 407.0F}, traces(4).Take(7).ToArray())
+        Assert.Equal({0.0F, 402.0F, 403.0F, 404.0F, 405.0F, 406.0F, 407.0F}, traces(4).Take(7).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' A 32-bit file of one channel, its traces from byte 1024 * 128 (1-based) as the converter
+    ''' reads them: three traces of four samples, sample j of trace k is 100k + j.
+    ''' </summary>
+    <Fact>
+    Public Sub ConverterReadsThe32BitTracesOnly()
+        Dim data(1024 * 128 - 1 + 3 * 16 - 1) As Byte
+        BitConverter.GetBytes(4S).CopyTo(data, 4)
+        BitConverter.GetBytes(32S).CopyTo(data, 6)
+        BitConverter.GetBytes(1S).CopyTo(data, 52)
+        For k = 0 To 2
+            For j = 0 To 3
+                BitConverter.GetBytes(100 * k + j).CopyTo(data, 1024 * 128 - 1 + 16 * k + 4 * j)
+            Next
+        Next
+        Dim fileName = Path.Combine(_folder, "line32.dzt")
+        File.WriteAllBytes(fileName, data)
+        App.Globals.Text22 = fileName
+        App.Globals.Text23 = fileName
+        App.Globals.Long06 = data.Length
+        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        App.Globals.Flag19 = True
+        Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
+        For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
+            Run(converter, Nothing, reader)
+        Next
+
+        App.SampleFileConverter.ConvertWithProgress()
+
+        Assert.Equal(3, App.Globals.Int07)
+        Dim traces = ReadTraces(App.Globals.Text12, 4)
+        Assert.Equal(3, traces.Length)
+        Assert.Equal({0.0F, 201.0F, 202.0F, 203.0F}, traces(2).Take(4).ToArray())
     End Sub
 
     ''' <summary>
