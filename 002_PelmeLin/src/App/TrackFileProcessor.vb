@@ -209,10 +209,10 @@ Module TrackFileProcessor
             Dim startTrace As Long = markerTraces(markerIndex)
             Dim endTrace As Long = markerTraces(markerIndex + 1)
             ' A span is filled only when its end trace is in range with a nonzero latitude or
-            ' longitude and its start has both above zero, so a start fix with a south or west
-            ' (negative) coordinate is never interpolated from. Altitude is not interpolated.
-            If startTrace >= 0 AndAlso endTrace <= UBound(AppSettings3.PowerValues) AndAlso (AppSettings3.PowerValues(endTrace) > 0.0 Or AppSettings3.PowerSamples(endTrace) > 0.0) Then
-                If AppSettings3.PowerValues(startTrace) > 0.0 And AppSettings3.PowerSamples(startTrace) > 0.0 Then
+            ' longitude and its start has both nonzero, so south and west (negative) fixes are
+            ' interpolated too. Altitude is not interpolated.
+            If startTrace >= 0 AndAlso endTrace <= UBound(AppSettings3.PowerValues) AndAlso (AppSettings3.PowerValues(endTrace) <> 0.0 Or AppSettings3.PowerSamples(endTrace) <> 0.0) Then
+                If AppSettings3.PowerValues(startTrace) <> 0.0 And AppSettings3.PowerSamples(startTrace) <> 0.0 Then
                     Dim latitudeDelta As Double = AppSettings3.PowerValues(endTrace) - AppSettings3.PowerValues(startTrace)
                     Dim longitudeDelta As Double = AppSettings3.PowerSamples(endTrace) - AppSettings3.PowerSamples(startTrace)
                     Dim traceSpan As Double = endTrace - startTrace
