@@ -207,6 +207,32 @@ Public Class Dialogs9Tests
         Assert.Equal(source, App.Globals.Text12)
     End Sub
 
+    ''' <summary>
+    ''' GPS import, OK with the track option, of three fixes south and west (as read_GPS_file_line
+    ''' leaves them: degrees, south and west negative), one fix every 4 scans: the traces between
+    ''' two fixes lie evenly between them in the working file's position values.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedSouthWestTrackIsSpreadBetweenItsFixes()
+        WorkingFile(4, Enumerable.Range(0, 9).Select(Function(t) New Single() {1, 2, 3, 4}).ToArray())
+        App.Globals.Form02 = Nothing
+        Using gps As New ImportGPS()
+            Dim setField = Sub(name As String, value As Object) GetType(ImportGPS).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(gps, value)
+            setField("tempGPSPos_Laenge", New Double() {-10.0, -10.4, -10.8})
+            setField("tempGPSPos_Breite", New Double() {-20.0, -20.8, -21.6})
+            setField("tempGPSPos_meter", New Double() {5.0, 5.0, 5.0})
+            setField("templ_gps", 2L)
+            gps.txtScSek.Text = "4"
+            gps.txtGPSUp.Text = "1"
+            Run(gps, "OK_Button_Click", Nothing, EventArgs.Empty)
+        End Using
+        Dim rows = ReadTraces(App.SignalBuffers.FileTitle, 4)
+        Assert.Equal(9, rows.Length)
+        Assert.Equal(-10.1, CDbl(rows(1)(4)), 4)
+        Assert.Equal(-21.2, CDbl(rows(6)(5)), 4)
+        Assert.Equal(-10.8, CDbl(rows(8)(4)), 4)
+    End Sub
+
     <Fact>
     Public Sub BatchWritesOneGsfFilePerWorkingFile()
         App.Globals.Factor06 = 32767

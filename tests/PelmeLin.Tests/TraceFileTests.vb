@@ -169,6 +169,69 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' Save As 52992 (WriteDztFile) of 6 samples, padded to 8 (SegmentIndex 0), the second trace
+    ''' marked (+Factor06 in its first sample): as the 8-bit DZT reader reads it (SampleFileConverter,
+    ''' byte by byte from position 1025, the marker byte second), each trace lies 8 bytes apart right
+    ''' behind the 1024-byte header, its marker in its first two bytes and its padding 128.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAsDztPadsEachTraceInPlaceWithItsMarker()
+        App.Globals.Factor06 = 1000
+        App.Globals.Int10 = 1
+        App.SignalBuffers.SegmentIndex = 0
+        App.SignalBuffers.Label = ""
+        App.Globals.Text23 = Path.Combine(_folder, "line.gsf")
+        Dim working = WorkingFile(6, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 6).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng((10 * k + s) * 257))).ToArray()).ToArray())
+        Dim saved = Path.Combine(_folder, "line.52992")
+        SaveFromScan(working, "6", "1", Sub(main)
+                                            Dim scan = CType(main.ActiveMdiChild, PelmeLin.MainForm)
+                                            scan.lblBits.Text = "16"
+                                            scan.lblScMet.Text = "10"
+                                            scan.lblScansBscanGSkip.Text = "1"
+                                            scan.SampleIntervalLabel.Text = "1"
+                                            scan.lblRange.Text = "50"
+                                            scan.lblDrawGPS_Markers.Text = "wNOTsave"
+                                            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                            Run(GetType(PelmeLin.MDIParent1), main, "WriteDztFile")
+                                        End Sub)
+
+        Dim data = File.ReadAllBytes(saved)
+        Assert.Equal(8S, BitConverter.ToInt16(data, 4))
+        Assert.Equal(New Byte() {255, 255, 130, 131, 132, 133, 128, 128}, data.Skip(1024).Take(8).ToArray())
+        Assert.Equal(New Byte() {255, 100, 140, 141, 142, 143, 128, 128}, data.Skip(1032).Take(8).ToArray())
+        Assert.Equal(New Byte() {255, 255, 150, 151, 152, 153, 128, 128}, data.Skip(1040).Take(8).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Save As 11753 (SaveScanToFile) at 16 bits, a sample of the first trace below -32768: the
+    ''' save goes on, that sample is written as 0 and the later traces are written too, word j + 1
+    ''' of trace k (the DZT reader reads from position 1027) holding sample j + 32768.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAt16BitsKeepsTheTracesAfterASampleBelowTheRange()
+        App.Globals.Short05 = 16
+        App.Globals.Int10 = 0
+        App.SignalBuffers.Label = ""
+        App.Globals.Text23 = Path.Combine(_folder, "line.gsf")
+        Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) If(k = 0 And s = 2, -40000.0F, CSng(100 * k + s))).ToArray()).ToArray())
+        Dim saved = Path.Combine(_folder, "line.11753")
+        SaveFromScan(working, "8", "0", Sub(main)
+                                            Dim scan = CType(main.ActiveMdiChild, PelmeLin.MainForm)
+                                            scan.lblScMet.Text = "10"
+                                            scan.lblScansBscanGSkip.Text = "1"
+                                            scan.SampleIntervalLabel.Text = "1"
+                                            scan.lblRange.Text = "50"
+                                            scan.lblDrawGPS_Markers.Text = ""
+                                            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                            Run(GetType(PelmeLin.MDIParent1), main, "SaveScanToFile")
+                                        End Sub)
+
+        Dim data = File.ReadAllBytes(saved)
+        Assert.Equal(0US, BitConverter.ToUInt16(data, 1024 + 2 * 3))
+        Assert.Equal(CUShort(32768 + 203), BitConverter.ToUInt16(data, 1024 + 2 * (2 * 8 + 4)))
+    End Sub
+
+    ''' <summary>
     ''' A file with no markers opened from the recent files list (OpenRecentFile, OpenfileNow) after a
     ''' marked one: its loader (behind the culture id 7128) finds no markers, so it scans none, and
     ''' its working file gets none of the earlier file's.
