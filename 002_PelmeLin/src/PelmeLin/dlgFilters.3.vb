@@ -69,17 +69,19 @@ Partial Public Class dlgFilters
         dH = picVRuller.Height - 25
 
 
+        If _labelFont IsNot Nothing Then _labelFont.Dispose()
         _labelFont = New Font("Arial", 8, _labelFontStyle)
+        If _labelFormat IsNot Nothing Then _labelFormat.Dispose()
         _labelFormat = New StringFormat
 
         ls_Arr = Split("5 10 50 100 500 1000 5000 10000 50000 100000 100000", ",")
         _labelFormat.Alignment = StringAlignment.Center
         _labelFormat.LineAlignment = StringAlignment.Center
 
-        G.DrawLine(New Pen(Color.Black, 1), center + 2, 0, center - 10, 0)
+        G.DrawLine(Pens.Black, center + 2, 0, center - 10, 0)
 
         _labelBounds = New Rectangle(0, 0, 20, 20)
-        e.Graphics.DrawString("%", _labelFont, New SolidBrush(Color.Black), _labelBounds, _labelFormat)
+        e.Graphics.DrawString("%", _labelFont, Brushes.Black, _labelBounds, _labelFormat)
 
         ' Pixels per main division of _channelIndex dB. With _channelIndex 10, dH 400 and FilterOrder
         ' 80, that is 50 px. Minor ticks fall every tenth of it, with a longer tick at the fifth.
@@ -94,7 +96,7 @@ Partial Public Class dlgFilters
 
 
             If yR < dH Then
-                G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 3, yR)
+                G.DrawLine(Pens.Black, center, yR, center - 3, yR)
 
             End If
 
@@ -104,7 +106,7 @@ Partial Public Class dlgFilters
 
         If yR < dH Then
 
-            G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 6, yR)
+            G.DrawLine(Pens.Black, center, yR, center - 6, yR)
 
         End If
 
@@ -114,7 +116,7 @@ Partial Public Class dlgFilters
 
 
             If yR <= dH Then
-                G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 3, yR)
+                G.DrawLine(Pens.Black, center, yR, center - 3, yR)
 
             End If
 
@@ -155,14 +157,14 @@ Partial Public Class dlgFilters
 
             If y_last < FftPictureBox.Height Then
 
-                G.DrawLine(New Pen(Color.Black, 1), center, y_last, center - 10, y_last)
+                G.DrawLine(Pens.Black, center, y_last, center - 10, y_last)
 
             End If
             _labelBounds = New Rectangle(0, y_last - 10, 20, 20)
 
             If y_last - 20 < FftPictureBox.Height - 20 Then
 
-                e.Graphics.DrawString(xR, _labelFont, New SolidBrush(Color.Black), _labelBounds, _labelFormat)
+                e.Graphics.DrawString(xR, _labelFont, Brushes.Black, _labelBounds, _labelFormat)
 
             End If
             For z = 1 To 4
@@ -171,7 +173,7 @@ Partial Public Class dlgFilters
 
 
                 If yR < dH Then
-                    G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 3, yR)
+                    G.DrawLine(Pens.Black, center, yR, center - 3, yR)
 
                 End If
 
@@ -181,7 +183,7 @@ Partial Public Class dlgFilters
 
             If yR < dH Then
 
-                G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 6, yR)
+                G.DrawLine(Pens.Black, center, yR, center - 6, yR)
 
             End If
 
@@ -190,7 +192,7 @@ Partial Public Class dlgFilters
                 yR = tickStep * z + y_last
 
                 If yR < dH Then
-                    G.DrawLine(New Pen(Color.Black, 1), center, yR, center - 3, yR)
+                    G.DrawLine(Pens.Black, center, yR, center - 3, yR)
 
                 End If
 
