@@ -26,6 +26,7 @@ Partial Public Class dlgGain
         m_fLeftScaleTickFrequencyY = (picLRuler.Height - 1 - 16) / 4
         m_LeftScaleTickFrequencyY = m_fLeftScaleTickFrequencyY / 10
         Dim drawFont As New System.Drawing.Font(App.StringTable.DecodeString(3078), 8, _rulerFontStyle)
+        If _rulerStringFormat IsNot Nothing Then _rulerStringFormat.Dispose()
         _rulerStringFormat = New System.Drawing.StringFormat()
 
         lLeftClipX = picLRuler.Width - 1
@@ -37,7 +38,7 @@ Partial Public Class dlgGain
             ' Stores each major tick's offset from the top margin: 0, 50, 100, 150, 200 for a 50
             ' px interval.
             _fitCurve(v_TickCount) = T - _rulerMargin
-            c.DrawLine(New Pen(Color.DarkBlue, 1), lLeftClipX, T, lLeftClipX - 10, T)
+            c.DrawLine(Pens.DarkBlue, lLeftClipX, T, lLeftClipX - 10, T)
             If App.Globals.Short05 = 8 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
@@ -82,19 +83,19 @@ Partial Public Class dlgGain
             ' With Short05 of 8, 16 or 32, the zero label is always tick 2. For any other value
             ' tVerCom stays 0, so every tick sets this and it ends at 4.
             If tVerCom = 0 Then _selectedFunction = v_TickCount
-            e.Graphics.DrawString(CStr(tVerCom), drawFont, New System.Drawing.SolidBrush(Color.DarkBlue), _labelBounds, _rulerStringFormat)
+            e.Graphics.DrawString(CStr(tVerCom), drawFont, Brushes.DarkBlue, _labelBounds, _rulerStringFormat)
             ' The fifth minor step is drawn longer (5 px) as a half mark, which is why i = 5 is
             ' skipped in the loops below. Ticks below Height - 8 are not drawn.
             lY1 = T + m_LeftScaleTickFrequencyY * 5
-            If lY1 <= picLRuler.Height - 8 Then c.DrawLine(New Pen(Color.DarkBlue, 1), lLeftClipX, lY1, lLeftClipX - 5, lY1)
+            If lY1 <= picLRuler.Height - 8 Then c.DrawLine(Pens.DarkBlue, lLeftClipX, lY1, lLeftClipX - 5, lY1)
 
             For i = 1 To 4
                 lSmallLeft = m_LeftScaleTickFrequencyY * i + T
-                If lSmallLeft <= picLRuler.Height - 8 Then c.DrawLine(New Pen(Color.DarkBlue, 1), lLeftClipX, lSmallLeft, lLeftClipX - 3, lSmallLeft)
+                If lSmallLeft <= picLRuler.Height - 8 Then c.DrawLine(Pens.DarkBlue, lLeftClipX, lSmallLeft, lLeftClipX - 3, lSmallLeft)
             Next i
             For i = 6 To 10
                 lSmallLeft = m_LeftScaleTickFrequencyY * i + T
-                If lSmallLeft <= picLRuler.Height - 8 Then c.DrawLine(New Pen(Color.DarkBlue, 1), lLeftClipX, lSmallLeft, lLeftClipX - 3, lSmallLeft)
+                If lSmallLeft <= picLRuler.Height - 8 Then c.DrawLine(Pens.DarkBlue, lLeftClipX, lSmallLeft, lLeftClipX - 3, lSmallLeft)
             Next i
         Next
         Dim lLeftVericalRulerLabelY As Single
@@ -106,12 +107,14 @@ Partial Public Class dlgGain
         e.Graphics.TranslateTransform(0, 0)
         e.Graphics.RotateTransform(-90)
         m_stLeftVerticalRulerLabel = (_extraTextOne)
-        e.Graphics.DrawString(m_stLeftVerticalRulerLabel, m_fleftRulerFont2, New System.Drawing.SolidBrush(Color.DarkBlue), lLeftVericalRulerLabelY, 1)
+        e.Graphics.DrawString(m_stLeftVerticalRulerLabel, m_fleftRulerFont2, Brushes.DarkBlue, lLeftVericalRulerLabelY, 1)
 
         m_stLeftVerticalRulerLabel = App.StringTable.DecodeString(17071) & _extraTextTwo & App.StringTable.DecodeString(17291)
 
         lLeftVericalRulerLabelY = -(picLRuler.Height / 2 + 8)
-        e.Graphics.DrawString(m_stLeftVerticalRulerLabel, m_fleftRulerFont2, New System.Drawing.SolidBrush(Color.DarkBlue), lLeftVericalRulerLabelY, 12)
+        e.Graphics.DrawString(m_stLeftVerticalRulerLabel, m_fleftRulerFont2, Brushes.DarkBlue, lLeftVericalRulerLabelY, 12)
+        drawFont.Dispose()
+        m_fleftRulerFont2.Dispose()
         e.Dispose()  'Clean up
     End Sub
     Private Sub InitializeGainView()
