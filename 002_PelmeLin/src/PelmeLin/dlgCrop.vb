@@ -251,9 +251,9 @@ err_:
         PrBar.Maximum = LenR
         PrBar.Value = 1
 
-        ' From here, any error in the copy loop jumps to Errorn. The file is then closed and the
-        ' profile is reloaded from whatever was written. Normal completion also falls through to
-        ' Errorn.
+        ' From here, any error in the copy loop jumps to Errorn. The files are then closed, the
+        ' error is shown and the profile is left as it was. Normal completion also falls through
+        ' to Errorn.
         On Error GoTo Errorn
 
         For J = SignalBuffers.StartSample To SignalBuffers.EndSample
@@ -314,6 +314,13 @@ err_:
             StRR = StRR + 1
         Next J
 Errorn:
+        If Err.Number <> 0 Then
+            pData.Close()
+            FileClose(Hl)
+            MsgBox(Err.Description)
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
         Me.Cursor = Cursors.WaitCursor
         Dim WSampA(0) As Single
         ' Both files are closed before LOF is read, so the length counts every byte written.
