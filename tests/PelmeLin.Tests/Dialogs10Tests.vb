@@ -116,6 +116,46 @@ Public Class Dialogs10Tests
     End Sub
 
     <Fact>
+    Public Sub AutomaticGainEndsOnATraceSilentInItsLastSegment()
+        ' Samples 80 to 99 are 0: the last two of the ten segments have no echo to raise.
+        WorkingFile(100, {MakeTrace(100, Function(i) If(i < 80, 500.0F, 0.0F))})
+        App.Globals.Long22 = 0
+        App.Globals.Flag07 = False
+        Dim gain As New PelmeLin.dlgGain()
+        ' The gain array as the dialog's Load sizes it (Long08 + 1 entries).
+        gain.GetType().GetField("_gainValues", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(gain, New Single(100) {})
+
+        Dim fit As New Threading.Thread(Sub() gain.LoadAscanData())
+        fit.IsBackground = True
+        fit.Start()
+
+        Dim ended = fit.Join(TimeSpan.FromSeconds(20))
+        ' A fit that does not end is let out through its limit, so that it leaves the next tests alone.
+        If Not ended Then App.Globals.Factor06 = 0 : fit.Join()
+        Assert.True(ended, "the gain fit did not end")
+    End Sub
+
+    <Fact>
+    Public Sub QuadraticGainRunsFromTheStartToTheEndPoint()
+        WorkingFile(10, {MakeTrace(10, Function(i) 1), MakeTrace(10, Function(i) 1)})
+        App.Globals.Int01 = 2
+        App.RunFlags.GainFunctionIndex = 2
+        App.RunFlags.SelectedGainPoints = 2
+        App.Globals.GainValues = New Single() {0, 20}
+        Dim gain As New PelmeLin.dlgGain()
+        ' The function names and list, as the dialog's Load sets them.
+        Run(gain, "LoadCaptionsAndItems")
+
+        gain.MGain()
+
+        ' 0 dB to 20 dB is a factor 1 at index 0 to 10 at index 9, as 1 + 9 (k² - 1) / 99 for k = index + 1;
+        ' sample i takes the factor of index i - 1.
+        Dim result = ReadTraces(App.Globals.Text12, 10)
+        Assert.Equal(1 + 9 * (9 - 1) / 99.0F, result(1)(3), 3)
+        Assert.Equal(1 + 9 * (81 - 1) / 99.0F, result(1)(9), 3)
+    End Sub
+
+    <Fact>
     Public Sub CropKeepsTheTracesFromStartToEnd()
         WorkingFile(8, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
         Dim dialog As New PelmeLin.dlgCrop()
@@ -130,6 +170,22 @@ Public Class Dialogs10Tests
         Assert.Equal(2, App.Globals.Int07)
         Assert.Equal(2.0F, result(0)(3), 4)
         Assert.Equal(3.0F, result(1)(3), 4)
+    End Sub
+
+    <Fact>
+    Public Sub CutFromTheFirstTraceThroughTheLastKeepsTraceZero()
+        WorkingFile(8, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        Dim dialog As New PelmeLin.dlgCut()
+        dialog.txtTStart.Text = "1"
+        dialog.txtTEnd.Text = "5"
+
+        Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
+
+        ' Traces 1 to 4 are cut; trace 0 is kept, and it is the one trace counted.
+        Dim result = ReadTraces(App.SignalBuffers.FileTitle, 8)
+        Assert.Single(result)
+        Assert.Equal(1, App.Globals.Int07)
+        Assert.Equal(1.0F, result(0)(3), 4)
     End Sub
 
     <Fact>
