@@ -77,7 +77,7 @@ Partial Public Class MainForm
         If txtStringD.Text <> "" Then
             ' The column count is raised so the grid has room for every header field when it is
             ' reloaded.
-            If Globals.ColumnCount < UBound(Globals.HeaderLabels, 1) Then Globals.ColumnCount = UBound(Globals.HeaderLabels, 1) + 1
+            If Globals.ColumnCount < UBound(Globals.HeaderLabels, 1) + 1 Then Globals.ColumnCount = UBound(Globals.HeaderLabels, 1) + 1
             Globals.HeaderLabels(10) = Globals.ReadStatus
             ' The field separator is replaced inside this field so the text reads back as a single
             ' field.
