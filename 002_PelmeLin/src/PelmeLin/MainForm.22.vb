@@ -482,7 +482,7 @@ next_shape:
                     If SignalBuffers.HighCutIndex > _sampleCount Then
                         SignalBuffers.HighCutIndex = CShort(EncoderState.Long08)
                     End If
-                    If SignalBuffers.EndSample = _sampleCount3 Then
+                    If SignalBuffers.EndSample > _sampleCount3 Then
                         SignalBuffers.EndSample = _sampleCount3
                     End If
                     picWattefall.Refresh()
