@@ -197,10 +197,10 @@ Partial Public Class Resampling
         ReDim _imagPart3(CInt(fftLen))
         ReDim SignalBuffers.DecibelValues(CInt(fftLen))
         SignalBuffers.OverlapCount = CInt(SignalBuffers.WindowType / 2)
-        For j = 1 To SignalBuffers.TotalSamples - 1
+        For j = 1 To SignalBuffers.TotalSamples
             Application.DoEvents()
             pos = (j - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(tmpFile) Then
+            If pos + EncoderState.Long08 * 4 - 1 > LOF(tmpFile) Then
                 Exit For
             End If
             FileGet(tmpFile, trace, pos)
