@@ -177,11 +177,11 @@ Partial Public Class MainForm
                 b = EncoderState.Bytes05(colorIndex)
 
                 rhex = Hex$(R)
-                If Len(rhex) < 2 Then rhex = "00" & rhex
+                If Len(rhex) < 2 Then rhex = "0" & rhex
                 ghex = Hex$(G)
-                If Len(ghex) < 2 Then ghex = "00" & ghex
+                If Len(ghex) < 2 Then ghex = "0" & ghex
                 bhex = Hex$(b)
-                If Len(bhex) < 2 Then bhex = "00" & bhex
+                If Len(bhex) < 2 Then bhex = "0" & bhex
                 ' Written alpha first, then blue, green, red, the aabbggrr order Google Earth
                 ' colours use. FF makes the line fully opaque.
                 AppSettings2.TitleText = "FF" & bhex & ghex & rhex
@@ -221,7 +221,7 @@ Partial Public Class MainForm
                             HSDHeadStar = StartHeadStar
                         End If
 
-                        m = CStr(HSDHead) & ", " & CStr(HSDHeadStar) & ", " & CStr(BinaryDataLoader.NoiseFloor(i_loop)) & ",0,0, 0.00"
+                        m = System.Convert.ToString(HSDHead, System.Globalization.CultureInfo.InvariantCulture) & ", " & System.Convert.ToString(HSDHeadStar, System.Globalization.CultureInfo.InvariantCulture) & ", " & System.Convert.ToString(BinaryDataLoader.NoiseFloor(i_loop), System.Globalization.CultureInfo.InvariantCulture) & ",0,0, 0.00"
                         Print(i, m & vbCrLf)
                     End If
                 Next k
