@@ -184,7 +184,7 @@ Partial Class MainForm
 					PrevCECoordinate = CECoordinate
 					PrevCNCoordinate = CNCoordinate
 				End If
-				s = CECoordinate & StringTable.DecodeString(6080) & CNCoordinate & StringTable.DecodeString(6080) & _filterCoefficients(i) & StringTable.DecodeString(3773)
+				s = System.Convert.ToString(CECoordinate, System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(6080) & System.Convert.ToString(CNCoordinate, System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(6080) & System.Convert.ToString(_filterCoefficients(i), System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(3773)
 				CurSector += s
 				PrevDepth = _sampleBufferA(i)
 				' Samples at the same rounded position as the last written placemark are summed
@@ -337,7 +337,7 @@ Partial Class MainForm
 					s = StringTable.DecodeString(81338)
 					Print(ff, s & StringTable.DecodeString(6616))
 					' East value first, then north.
-					PointText = CECoordinate & StringTable.DecodeString(6080) & CNCoordinate & StringTable.DecodeString(28211)
+					PointText = System.Convert.ToString(CECoordinate, System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(6080) & System.Convert.ToString(CNCoordinate, System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(28211)
 					s = StringTable.DecodeString(28184) & PointText & StringTable.DecodeString(28216)
 					Print(ff, s & StringTable.DecodeString(6616))
 					s = StringTable.DecodeString(81386)
