@@ -195,7 +195,7 @@ Partial Public Class MainForm
                                 AppSettings2.Weights(k) = AppSettings2.Weights(k - 1)
                             End If
 
-                            stringData = CStr(AppSettings2.Prices(k)) & StringTable.DecodeString(6080) & CStr(AppSettings2.Weights(k)) & CStr(AppSettings2.Ratios(k))
+                            stringData = System.Convert.ToString(AppSettings2.Prices(k), System.Globalization.CultureInfo.InvariantCulture) & StringTable.DecodeString(6080) & System.Convert.ToString(AppSettings2.Weights(k), System.Globalization.CultureInfo.InvariantCulture) & System.Convert.ToString(AppSettings2.Ratios(k), System.Globalization.CultureInfo.InvariantCulture)
                             Print(iFileNo, stringData & StringTable.DecodeString(6616))
                         End If
                     Next i
