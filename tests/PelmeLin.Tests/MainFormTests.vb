@@ -192,6 +192,97 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub GoogleEarth_WritesTheNewerTrackWithDecimalPointsUnderACommaCulture()
+        ' Revision 6 takes the newer branch: positions in degrees and minutes (4807.5 is 48.125)
+        ' become longitude, latitude, altitude, with decimal points whatever the culture.
+        Dim kmz = Path.Combine(_folder, "track.kmz")
+        App.AppSettings3.Comment = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, StringTable.DecodeString(49664))
+        App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
+        App.AppSettings2.OverrideText = kmz
+        App.AppSettings3.IsReady = True
+        App.AppSettings2.IsReady = True
+        App.AppSettings2.IsActive = False
+        App.AppSettings2.IsLocked = False
+        App.RuntimeOptions.Gamma = 0
+        App.AppSettings2.Prices = {0, 0, 0, 0}
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using f As New PelmeLin.MainForm()
+                f.lblSoftR.Text = "6"
+                ' Order (_sampleBufferA, rising), latitude, longitude and altitude of each point.
+                Dim values = {New Double() {0, 0, 1, 2}, New Double() {0, 0, 4807.5, 4815}, New Double() {0, 0, 1130, 1145}, New Double() {0, 0, 10.5, 11.25}}
+                Dim fields = {"_sampleBufferA", "_sampleBufferB", "_sampleBufferC", "_filterCoefficients"}
+                For i = 0 To 3
+                    GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+                Next
+                f.GoogleEarth()
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim kml As String
+        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(kmz)
+            Using reader As New StreamReader(zip.GetInputStream(zip.GetEntry(App.LocRM.GetString("tcKmlf"))))
+                kml = reader.ReadToEnd()
+            End Using
+        End Using
+        Assert.Contains("11.5,48.125,10.5" & vbCrLf & "11.75,48.25,11.25", kml)
+    End Sub
+
+    <Fact>
+    Public Sub GoogleEarthRepOldFormat_WritesEachColourComponentAsTwoHexDigits()
+        ' With Flag38 the placemark colour is the settings' red 5, green 200 and blue 10, written
+        ' as alpha 7D, then blue, green, red: 7D0AC805.
+        Dim comment = Path.Combine(_folder, "kml-")
+        For Each id In {22325, 55616}
+            File.WriteAllText(comment & StringTable.LoadResString(id), "")
+        Next
+        App.AppSettings3.Comment = comment
+        App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
+        App.AppSettings2.OverrideText = Path.Combine(_folder, "track.kmz")
+        App.AppSettings3.IsReady = True
+        App.AppSettings2.IsReady = True
+        App.RuntimeOptions.Gamma = 0
+        App.Globals.Short94 = 0
+        App.Globals.Flag38 = True
+        App.Globals.Factor25 = 20
+        App.Globals.Factor26 = 10
+        App.AppSettings2.RetryCount = 5
+        App.AppSettings2.TimeoutSeconds = 200
+        App.AppSettings2.MaxItems = 10
+        App.AppSettings2.Prices = {0, 0, 18.5, 0}
+        App.AppSettings2.Weights = {0, 0, 59.25, 0}
+        App.Globals.Factors07 = {0, 0, 5, 0}
+        Using f As New PelmeLin.MainForm()
+            f.GoogleEarthRepOldFormat()
+        End Using
+        Dim kml = File.ReadAllText(comment & StringTable.LoadResString(5114))
+        Assert.Contains("<color>7D0AC805" & StringTable.LoadResString(21119), kml)
+    End Sub
+
+    <Fact>
+    Public Sub DoFastFFT_TransformsASingleTraceFromItsFirstSample()
+        ' One trace of 8 samples, cosines of amplitude 1, 0.5 and 0.25 at bins 1, 2 and 3: the
+        ' 8-point spectrum (twice each bin's magnitude over 8) gives them back, and 0 at bin 0.
+        Dim file = WorkingFile(8, {New Single() {1.75, 0.5303301, -0.5, -0.5303301, -0.75, -0.5303301, -0.5, 0.5303301}})
+        App.Globals.Factor06 = 1000
+        App.SignalBuffers.StartSample = 1
+        App.SignalBuffers.EndSample = 1
+        App.SignalBuffers.IsNormalized = False
+        App.SignalBuffers.ScaleShift = 0
+        App.SignalBuffers.PeakIndex = 0
+        Using f As New PelmeLin.MainForm()
+            f.lblTempF.Text = file
+            f.lblSampl.Text = "8"
+            ' The view's sample window, 0 to 8, as the labels lblStart and lblEnd set it.
+            GetType(PelmeLin.MainForm).GetField("MaxIndex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 8)
+            f.DoFastFFT()
+        End Using
+        Assert.Equal({0.0, 1.0, 0.5, 0.25}, App.SignalBuffers.DecibelValues.Take(4).Select(Function(v) Math.Round(CDbl(v), 4)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub VelocityPaneSpeedIsThatOfTheFilesDielectric()
         ' The file's dielectric 9 gives 0.3 m/ns / 3 = 0.1 m/ns when the pane's speed group opens.
         App.Globals.Factor08 = 9
