@@ -18,9 +18,8 @@ Partial Public Class MDIParent1
         Dim upfile As String = App.Globals.Text01
         Dim sSectionName As String = App.StringTable.DecodeString(50190)
         Dim sKeyName As String = App.StringTable.DecodeString(51040)
-        Dim sVariable As String = CStr(App.Globals.Int27)
-        ' The count is written before the cap at four below, so a count above four is stored as it
-        ' stands while only four entries are saved.
+        Dim sVariable As String = CStr(System.Math.Min(App.Globals.Int27, 4))
+        ' The count is capped at four, as the entries saved below are, so ReadINI loads the fourth.
         Dim sResult As String = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         Dim tempFileName As String
         If App.Globals.Int27 >= 1 Then
