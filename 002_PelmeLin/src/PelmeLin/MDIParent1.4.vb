@@ -326,6 +326,7 @@ Partial Public Class MDIParent1
                     EncoderState.Strings02(3) = EncoderState.Text23
                     Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
                     EncoderState.Strings01(3) = EncoderState.Text43
+                    Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
 
                     If isCreatTemp = 1 Then
                         EncoderState.Shorts02(3) = 1
@@ -338,9 +339,10 @@ Partial Public Class MDIParent1
                     Me.mnuFile3.Text = EncoderState.Strings01(2)
                     Me.mnuFile4.Text = EncoderState.Strings01(3)
 
-                    ' Int27 keeps growing past 4. Only its comparison with 3 matters, so the block
-                    ' below does not also run in this call.
+                    ' Int27 stays above 3 (the save caps it at 4). Only its comparison with 3
+                    ' matters, so the block below does not also run in this call.
                     EncoderState.Int27 += 1
+                    Me.SaveResentlyINI()
                     Me.txtM.Focus()
 
                 End If
