@@ -279,6 +279,7 @@ Partial Public Class MDIParent1
                 ' Strings02 holds full paths, and Strings01 holds the menu captions taken from
                 ' Text43.
                 EncoderState.Strings01(3) = EncoderState.Text43
+                Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
                 If ndValue = 1 Then
 
                     EncoderState.Shorts02(3) = 1
@@ -292,8 +293,10 @@ Partial Public Class MDIParent1
                 Me.mnuFile2.Text = EncoderState.Strings01(1)
                 Me.mnuFile3.Text = EncoderState.Strings01(2)
                 Me.mnuFile4.Text = EncoderState.Strings01(3)
-                ' Int27 keeps counting past 4, so this shifting branch runs for every later file.
+                ' Int27 stays above 3 (the save caps it at 4), so this shifting branch runs for
+                ' every later file.
                 EncoderState.Int27 = EncoderState.Int27 + 1
+                SaveResentlyINI()
                 txtM.Focus()
 
             End If
