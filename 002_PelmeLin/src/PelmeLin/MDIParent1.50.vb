@@ -42,7 +42,9 @@ Partial Public Class MDIParent1
                             ' button image.
                             Dim bmpR As New Bitmap(14, 14)
                             Me.picColor2.DrawToBitmap(bmpR, New Rectangle(0, 0, bmpR.Width, bmpR.Height))
+                            Dim oldImage As Image = Me.objRender.Image
                             Me.objRender.Image = bmpR
+                            If oldImage IsNot Nothing Then oldImage.Dispose()
                         End If
                         f.Updatetext()
                         f.picWattefall.Refresh()
@@ -117,7 +119,9 @@ errorL:
                             Me.picColor2.BackColor = App.DrawState.varColorC
                             Dim bmpR As New Bitmap(14, 14)
                             Me.picColor2.DrawToBitmap(bmpR, New Rectangle(0, 0, bmpR.Width, bmpR.Height))
+                            Dim oldImage As Image = Me.objRender.Image
                             Me.objRender.Image = bmpR
+                            If oldImage IsNot Nothing Then oldImage.Dispose()
                             ' On page 4 the flag goes to column 9 and RGB to columns 11 to 13.
                             ' Other pages use column 11 and columns 12 to 14. Reads above and
                             ' writes here must keep the same layout.
@@ -150,7 +154,9 @@ errorL:
                             Me.picColor2.BackColor = App.DrawState.varColorC
                             Dim bmpR As New Bitmap(14, 14)
                             Me.picColor2.DrawToBitmap(bmpR, New Rectangle(0, 0, bmpR.Width, bmpR.Height))
+                            Dim oldImage As Image = Me.objRender.Image
                             Me.objRender.Image = bmpR
+                            If oldImage IsNot Nothing Then oldImage.Dispose()
                             App.Globals.Grid(App.Globals.TabStop, 11) = App.StringTable.DecodeString(9950)
                             App.Globals.Grid(App.Globals.TabStop, 12) = CStr(App.DrawState.varR)
                             App.Globals.Grid(App.Globals.TabStop, 13) = CStr(App.DrawState.varG)
