@@ -27,7 +27,9 @@ Partial Public Class MDIParent1
                 ' button shows the current layer colour.
                 Dim bmp As Bitmap = New Bitmap(14, 14)
                 Me.picColor.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                Dim oldImage As Image = btnLayerColor.Image
                 btnLayerColor.Image = bmp
+                If oldImage IsNot Nothing Then oldImage.Dispose()
 
             End If
         End If
