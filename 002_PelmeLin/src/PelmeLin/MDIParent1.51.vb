@@ -455,6 +455,7 @@ lEx:
                 btnBold.Enabled = False
                 btnBold.Checked = False
             End If
+            fam.Dispose()
 
             ' With no object being edited, the font reaches the window only through Updatetext,
             ' and only while HeaderLabels(17) holds smChangeText. Unlike the bold handler, this
