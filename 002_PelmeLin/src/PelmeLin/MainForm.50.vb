@@ -29,6 +29,7 @@ Partial Public Class MainForm
         ' Constructing the family throws ArgumentException when the combo text is not an installed
         ' font, so a bad name stops here before the font or brushes are replaced.
         Dim myF As New FontFamily(DrawState.strSCRFontName)
+        myF.Dispose()
 
         ' The four branches cover every Bold/Italic combination, so exactly one sets the style
         ' code. For example, Bold and Italic both checked gives code 3 and Italic Or Bold.
