@@ -262,7 +262,7 @@ Public Class Migration
         ReDim baPool(lPoolLen)
         Dim iCnt As Integer = 0
         Dim lCnt As Long = 0
-        Dim iSmp As Long
+        Dim iSmp As Double
         Dim iAp As Integer
         Dim iApLen As Integer = CoreValues.Level * 2
         Dim ind As Integer
@@ -353,7 +353,7 @@ Public Class Migration
                             ind = CoreValues.Weights(x, iAp)
                             iSmp = iSmp + baPool(ind)
                         Next iAp
-                        baTrace(x) = iSmp / iApLen
+                        baTrace(x) = iSmp / (iApLen + 1)
                     Next
                 End If
                 If Not (kt > 0) Then
@@ -364,7 +364,7 @@ Public Class Migration
                             ind = CoreValues.Offsets(x, iAp)
                             iSmp = iSmp + baPool(ind)
                         Next iAp
-                        baTrace(x) = iSmp / CoreValues.Level
+                        baTrace(x) = iSmp / (CoreValues.Level + 1)
                     Next
                     kt += 1
                 End If
