@@ -56,6 +56,22 @@ Public Class MDIParent1Tests
     End Sub
 
     <Fact>
+    Public Sub AFullRecentListComesBackFromTheIniAsLastSaved()
+        Using main As New PelmeLin.MDIParent1()
+            For Each name In {"a.gsf", "b.gsf", "c.gsf", "d.gsf", "e.gsf", "f.gsf"}
+                AddRecent(main, name)
+            Next
+        End Using
+
+        ClearRecentList()
+        Using main As New PelmeLin.MDIParent1()
+            main.ReadINI()
+            Assert.Equal({"c.gsf", "d.gsf", "e.gsf", "f.gsf"}, {main.mnuFile1.Text, main.mnuFile2.Text, main.mnuFile3.Text, main.mnuFile4.Text})
+            Assert.Equal(Path.Combine(_folder, "f.gsf"), App.Globals.Strings02(3))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UndoStepsBackThroughTheScanHistoryAndRedoForward()
         Using main As New PelmeLin.MDIParent1()
             ' The step begins behind both windows' Load (the main window's start reads the installed

@@ -111,4 +111,34 @@ Public Class ProcessingTests
         Assert.Equal(19000.0F, result(19)(0))
         Assert.Equal(Enumerable.Range(1, 63).Select(Function(s) 20.0F * (s - 32)), result(19).Skip(1).Take(63))
     End Sub
+
+    <Fact>
+    Public Sub HyperbolaSumOfApertureTwoAveragesEachTraceWithItsNeighbours()
+        ' 5 traces of 8 samples, trace t holding 30 t and the trailer 100 + t, 200 + t, 300 + t; at
+        ' 0.29 m/ns the hyperbola is flat over one trace, so each trace becomes its neighbours' mean.
+        Dim file = WorkingFile(8, MakeTraces(5, 12, Function(t, s) If(s < 8, 30 * t, 100 * (s - 7) + t)))
+        App.Globals.Factor05 = 40
+        App.Globals.Factor09 = 1000
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "8"
+            scan.lblScansBscanGSkip.Text = "4"
+            ' The velocity pane's fields, and Label1: the active scan's working file, as activating
+            ' the scan sets it.
+            For Each box In {"txtSpeed|0.29", "txtGain|0", "txtApert|2", "Label1|" & file}
+                CType(main.GetType().GetProperty(box.Split("|"c)(0), BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), Control).Text = box.Split("|"c)(1)
+            Next
+            ShowActive(main, scan)
+
+            Run(main, "ValidateAndApplyInputs", Nothing, EventArgs.Empty)
+
+            ' Trace 0 takes the mean of traces 0 and 1, traces 1 to 3 that of three, each with its own
+            ' trailer.
+            Dim result = ReadTraces(scan.lblTempF.Text, 8)
+            Assert.Equal(New Single() {15, 30, 60, 90}, result.Take(4).Select(Function(r) r(4)))
+            Assert.Equal(New Single() {101, 201, 301, 0}, result(1).Skip(8))
+            scan.Close()
+        End Using
+    End Sub
 End Class
