@@ -19,13 +19,14 @@ Public Class dlgImportFile
 
         StatusMessages.StatusText = "VAR_dlgImportFile"
         StatusMessages.Show2()
+        Dim sTitle As String = StatusMessages.Value2
 
         ' Tag holds the lookup key, so replacing Button1.Text below leaves the key intact.
         StatusMessages.StatusText = CStr(Button1.Tag)
         StatusMessages.Show2()
         Button1.Text = StatusMessages.Value2
 
-        Me.Text = StatusMessages.Value2 & ": " & Text43
+        Me.Text = sTitle & ": " & Text43
 
         Me.WindowState = FormWindowState.Normal
 
