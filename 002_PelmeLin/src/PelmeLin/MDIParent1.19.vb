@@ -164,9 +164,6 @@ Namespace PelmeLin
                 FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
                 FileN = FreeFile()
                 FileOpen(FileN, _outputFilePath, OpenMode.Binary)
-                Dim MyTempFile As String
-                MyTempFile = My.Computer.FileSystem.GetTempFileName()
-                My.Computer.FileSystem.DeleteFile(MyTempFile)
 
                 Dim counter1, Count2 As Long
                 Dim Am As Integer

@@ -408,7 +408,7 @@ Partial Public Class MDIParent1
                 If Not (dcdist > 0) Then
                     HyperbolaState.LineIndex = HyperbolaState.LineIndex - 1
                     Exit Sub
-                ElseIf dcdist > 0 Then
+                Else
 
 
                     lstSpeedL.Items.Add(dcdist)

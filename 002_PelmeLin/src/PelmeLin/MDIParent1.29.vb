@@ -244,11 +244,9 @@ Partial Public Class MDIParent1
                 i2 = CSng(1 + (k ^ 2 / theta ^ 2))
 
                 ' The delay is x * sqrt(1 + k²/θ²). With x = 100, k = 3 and θ = 10 that is 100 *
-                ' 1.044 = 104.4, which CShort rounds to 104.
+                ' 1.044 = 104.4, which CShort rounds to 104. It is capped at Long08, so it never runs
+                ' past the samples of one trace.
                 CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
-
-                ' Keeps the delay from running past the samples of one trace.
-                If CMI > EncoderState.Long08 Then CMI = CShort(EncoderState.Long08)
 
                 ' The index points into that flattened window. y picks the neighbouring trace
                 ' (stride Long08 + 4) and CMI picks the sample on the hyperbola. For example, CMI
@@ -281,8 +279,6 @@ Partial Public Class MDIParent1
                 i2 = CSng(1 + (k ^ 2 / theta ^ 2))
 
                 CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
-
-                If CMI > EncoderState.Long08 Then CMI = CShort(EncoderState.Long08)
 
                 CoreValues.Offsets(s, y) = CInt(CMI + (y * (EncoderState.Long08 + 4)))
 

@@ -25,14 +25,13 @@ Partial Public Class MDIParent1
             MsgBox(StatusMessages.SelectedFolderDescription, vbOKOnly)
         Else
             Dim ss As Integer = 0
-            ' When layers exist, the results list is not cleared. The source list is always
-            ' rebuilt, so its positions match the arrays filled from index 0 below.
+            ' The source list is always rebuilt, so its positions match the arrays filled from
+            ' index 0 below. When layers exist, the results list is not cleared.
+            My.Forms.ExportDialog.lstSource.Items.Clear()
             If AppSettings.HasLayers Then
                 ss = n
-                My.Forms.ExportDialog.lstSource.Items.Clear()
             End If
             If AppSettings.HasLayers = False Then
-                My.Forms.ExportDialog.lstSource.Items.Clear()
                 My.Forms.ExportDialog.lstRes.Items.Clear()
                 ss = 0
             End If

@@ -183,12 +183,11 @@ Partial Public Class MainForm
         ReDim _labelArray(HyperbolaState.LineIndex)
         ' The origin follows the scroll position, clamped at 0 and less one, as in
         ' UpdateVelocityLines.
+        MtmStartXBV = Math.Max(HorizontalScroll.Value, 0) - 1
         If _sampleCount3 < _windowSize Then
             MtmStartX = _sampleCount3 - 1
-            MtmStartXBV = Math.Max(HorizontalScroll.Value, 0) - 1
         Else
             MtmStartX = _windowSize - 1
-            MtmStartXBV = Math.Max(HorizontalScroll.Value, 0) - 1
         End If
 
         ctrl = 0

@@ -21,7 +21,8 @@ Public Class SaveAsDat
             txtAmTr.Text = EncoderState.Int07
         End If
 
-        ' WriteDat writes no more than this many traces.
+        ' The header records the typed count. WriteDat writes as many traces and then takes Int07
+        ' back from the working file.
         EncoderState.Int07 = CInt(Val(txtAmTr.Text))
 
         StrFullPath = EncoderState.Text09

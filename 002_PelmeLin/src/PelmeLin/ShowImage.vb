@@ -44,8 +44,6 @@ Public Class ShowImage
         ' the file is no longer held open.
         Dim ib As Bitmap = New Bitmap(ii)
         ii.Dispose()
-        Dim g As Graphics = Graphics.FromImage(ib)
-        g.Dispose()
         Me.PictureBox1.Image = ib
     End Sub
 
@@ -64,8 +62,6 @@ Public Class ShowImage
 
         Dim ib As Bitmap = New Bitmap(ii)
         ii.Dispose()
-        Dim g As Graphics = Graphics.FromImage(ib)
-        g.Dispose()
         Me.PictureBox1.Image = ib
     End Sub
 

@@ -71,11 +71,7 @@ Partial Public Class UserGoogle
                     End If
                     If _shortSetting = 1 = True Then
                         ' distance menu selected
-                        If CorrectionBox1.Text <> "" AndAlso CDbl(CorrectionBox1.Text) >= 0 Then
-                            distIndex = CSng(CorrectionBox1.Text) * _intSetting
-                        Else
-                            distIndex = Fix(txtL1.Text)
-                        End If
+                        distIndex = DistanceIndex(CorrectionBox1, txtL1)
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(0) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(0) = RuntimeOptions.Ys(distIndex)
@@ -116,11 +112,7 @@ TXTD1:
                     End If
                     If _shortSetting = 1 = True Then
                         ' distance menu selected
-                        If CorrectionBox2.Text <> "" AndAlso CDbl(CorrectionBox2.Text) >= 0 Then
-                            distIndex = CSng(CorrectionBox2.Text) * _intSetting
-                        Else
-                            distIndex = Fix(txtL2.Text)
-                        End If
+                        distIndex = DistanceIndex(CorrectionBox2, txtL2)
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(1) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(1) = RuntimeOptions.Ys(distIndex)
@@ -154,11 +146,7 @@ TXTD2:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        If CorrectionBox3.Text <> "" AndAlso CDbl(CorrectionBox3.Text) >= 0 Then
-                            distIndex = CSng(CorrectionBox3.Text) * _intSetting
-                        Else
-                            distIndex = Fix(txtL3.Text)
-                        End If
+                        distIndex = DistanceIndex(CorrectionBox3, txtL3)
                         If distIndex >= UBound(RuntimeOptions.Xs) = True Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(2) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(2) = RuntimeOptions.Ys(distIndex)
@@ -192,11 +180,7 @@ TXTD3:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        If CorrectionBox4.Text <> "" AndAlso CDbl(CorrectionBox4.Text) >= 0 Then
-                            distIndex = CSng(CorrectionBox4.Text) * _intSetting
-                        Else
-                            distIndex = Fix(txtL4.Text)
-                        End If
+                        distIndex = DistanceIndex(CorrectionBox4, txtL4)
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(3) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(3) = RuntimeOptions.Ys(distIndex)
@@ -231,11 +215,7 @@ TXTD4:
                     End If
                     If _shortSetting = 1 Then
                         ' distance menu selected
-                        If CorrectionBox5.Text <> "" AndAlso CDbl(CorrectionBox5.Text) >= 0 Then
-                            distIndex = CSng(CorrectionBox5.Text) * _intSetting
-                        Else
-                            distIndex = Fix(txtL5.Text)
-                        End If
+                        distIndex = DistanceIndex(CorrectionBox5, txtL5)
                         If distIndex >= UBound(RuntimeOptions.Xs) Then distIndex = UBound(RuntimeOptions.Xs) - 1
                         AppSettings2.ItemKeys(4) = RuntimeOptions.Xs(distIndex)
                         AppSettings2.ErrorMessages(4) = RuntimeOptions.Ys(distIndex)
@@ -287,6 +267,13 @@ TXTD5:
             End With
         End If
     End Sub
+
+    ' The row for a point's distance: the distance times _intSetting, or the row box's row when
+    ' the distance box is empty or negative.
+    Private Function DistanceIndex(ByVal distanceBox As TextBox, ByVal rowBox As TextBox) As Long
+        If distanceBox.Text <> "" AndAlso CDbl(distanceBox.Text) >= 0 Then Return CSng(distanceBox.Text) * _intSetting
+        Return Fix(rowBox.Text)
+    End Function
 
 End Class
 End Namespace
