@@ -79,6 +79,17 @@ Public Class Dialogs9Tests
         Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
     End Sub
 
+    ''' <summary>GPSPos's coordinate table of the positions set, without the grid columns: its non-blank lines.</summary>
+    Private Function CoordinateTableRows() As String()
+        Dim table = Path.Combine(_folder, "track.txt")
+        Using f As New GPSPos()
+            f.IncludeGridCheckBox.Checked = False
+            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
+            f.CreateReport_txt()
+        End Using
+        Return File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()
+    End Function
+
     <Fact>
     Public Sub CoordinateTableListsTheSegmentStartsOfATrack()
         App.Globals.Int07 = 4
@@ -87,13 +98,7 @@ Public Class Dialogs9Tests
         AppSettings3.TimeValues = {0, 1, 2, 3}
         SignalBuffers.SegmentStarts = {0, 1, 0, 1}
         AppSettings3.FilterMode = 0
-        Dim table = Path.Combine(_folder, "track.txt")
-        Using f As New GPSPos()
-            f.IncludeGridCheckBox.Checked = False
-            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
-            f.CreateReport_txt()
-        End Using
-        Dim rows = File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()
+        Dim rows = CoordinateTableRows()
         Assert.Equal(3, rows.Length)
         Assert.StartsWith("1     48.5     11.25", rows(1))
         Assert.StartsWith("3     48.7     11.35", rows(2))
@@ -109,13 +114,7 @@ Public Class Dialogs9Tests
         AppSettings3.TimeValues = {0, 1}
         SignalBuffers.SegmentStarts = {0, 1}
         AppSettings3.FilterMode = 1
-        Dim table = Path.Combine(_folder, "track.txt")
-        Using f As New GPSPos()
-            f.IncludeGridCheckBox.Checked = False
-            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
-            f.CreateReport_txt()
-        End Using
-        Dim row = File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()(1)
+        Dim row = CoordinateTableRows()(1)
         Assert.StartsWith("1     -12" & ChrW(176) & "30'", row)
         Assert.Contains("     -11" & ChrW(176) & "15'", row)
     End Sub

@@ -233,15 +233,23 @@ Public Class LoadersTests
         Assert.Equal(0L, New FileInfo(App.Globals.Text12).Length)
     End Sub
 
-    <Fact>
-    Public Sub Palette_WrittenByCodec_ReadsBack()
-        ' The 24-byte header comes from hidden strings, so the test writes a blank one.
+    ''' <summary>
+    ''' A palette file of the codec's with every stop active. The 24-byte header comes from hidden
+    ''' strings, so the test writes a blank one.
+    ''' </summary>
+    Private Function NewPaletteFile(name As String) As String
         App.PaletteAssets.TempFileName = Path.Combine(_folder, "pal")
-        App.Globals.Text20 = "test.pal"
+        App.Globals.Text20 = name
         Dim paletteFile = App.PaletteAssets.TempFileName & App.StringTable.DecodeString(11907) & App.Globals.Text20
         File.WriteAllBytes(paletteFile, New Byte(23) {})
         App.PaletteCodec.LoadedFilePath = paletteFile
         App.PaletteCodec.ActiveFlags = Enumerable.Repeat(CShort(1), 16).ToArray()
+        Return paletteFile
+    End Function
+
+    <Fact>
+    Public Sub Palette_WrittenByCodec_ReadsBack()
+        Dim paletteFile = NewPaletteFile("test.pal")
         For i = 0 To 15
             App.PaletteCodec.PrimaryValues(i) = CByte(i * 17)
             App.PaletteCodec.SecondaryValues(i) = CByte(255 - i * 17)
@@ -266,12 +274,7 @@ Public Class LoadersTests
     <Fact>
     Public Sub Palette_CodecRampsReachEachStop()
         ' Profile 1's bands differ in width; with stop 1 off, stop 0 ramps straight to stop 2.
-        App.PaletteAssets.TempFileName = Path.Combine(_folder, "pal")
-        App.Globals.Text20 = "ramp.pal"
-        Dim paletteFile = App.PaletteAssets.TempFileName & App.StringTable.DecodeString(11907) & App.Globals.Text20
-        File.WriteAllBytes(paletteFile, New Byte(23) {})
-        App.PaletteCodec.LoadedFilePath = paletteFile
-        App.PaletteCodec.ActiveFlags = Enumerable.Repeat(CShort(1), 16).ToArray()
+        Dim paletteFile = NewPaletteFile("ramp.pal")
         App.PaletteCodec.ActiveFlags(1) = 0
         For i = 0 To 15
             App.PaletteCodec.PrimaryValues(i) = CByte(i * 17)

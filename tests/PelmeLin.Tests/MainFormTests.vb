@@ -157,10 +157,12 @@ Public Class MainFormTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub GoogleEarth_WritesTheTrackIntoAKmz()
-        ' The KML's template files, shipped beside the program where the main window's start points
-        ' AppSettings3.Comment: the program's folder joined to a hidden string (49664).
+    ''' <summary>
+    ''' Points the KML export at track.kmz and at the template files shipped beside the program,
+    ''' where the main window's start points AppSettings3.Comment: the program's folder joined to a
+    ''' hidden string (49664). No layer, lock or gamma applies.
+    ''' </summary>
+    Private Function PrepareKmz() As String
         Dim kmz = Path.Combine(_folder, "track.kmz")
         App.AppSettings3.Comment = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, StringTable.DecodeString(49664))
         App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
@@ -170,6 +172,22 @@ Public Class MainFormTests
         App.AppSettings2.IsActive = False
         App.AppSettings2.IsLocked = False
         App.RuntimeOptions.Gamma = 0
+        Return kmz
+    End Function
+
+    Private Shared Function ReadKml(kmz As String) As String
+        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(kmz)
+            Dim entry = zip.GetEntry(App.LocRM.GetString("tcKmlf"))
+            Assert.NotNull(entry)
+            Using reader As New StreamReader(zip.GetInputStream(entry))
+                Return reader.ReadToEnd()
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub GoogleEarth_WritesTheTrackIntoAKmz()
+        Dim kmz = PrepareKmz()
         App.Globals.Long23 = 1
         App.AppSettings2.Prices = {0, 0, 18.5, 18.625}
         App.AppSettings2.Weights = {0, 0, 59.25, 59.5}
@@ -178,14 +196,7 @@ Public Class MainFormTests
             f.lblSoftR.Text = "5"
             f.GoogleEarth()
         End Using
-        Dim kml As String
-        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(kmz)
-            Dim entry = zip.GetEntry(App.LocRM.GetString("tcKmlf"))
-            Assert.NotNull(entry)
-            Using reader As New StreamReader(zip.GetInputStream(entry))
-                kml = reader.ReadToEnd()
-            End Using
-        End Using
+        Dim kml = ReadKml(kmz)
         ' Each point is written as longitude, latitude, altitude.
         Assert.Contains("18.5,59.25,10" & vbCrLf & "18.625,59.5,11", kml)
         Assert.False(Directory.Exists(App.AppSettings3.Title))
@@ -195,15 +206,7 @@ Public Class MainFormTests
     Public Sub GoogleEarth_WritesTheNewerTrackWithDecimalPointsUnderACommaCulture()
         ' Revision 6 takes the newer branch: positions in degrees and minutes (4807.5 is 48.125)
         ' become longitude, latitude, altitude, with decimal points whatever the culture.
-        Dim kmz = Path.Combine(_folder, "track.kmz")
-        App.AppSettings3.Comment = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, StringTable.DecodeString(49664))
-        App.AppSettings3.Title = Path.Combine(_folder, "kml") & Path.DirectorySeparatorChar
-        App.AppSettings2.OverrideText = kmz
-        App.AppSettings3.IsReady = True
-        App.AppSettings2.IsReady = True
-        App.AppSettings2.IsActive = False
-        App.AppSettings2.IsLocked = False
-        App.RuntimeOptions.Gamma = 0
+        Dim kmz = PrepareKmz()
         App.AppSettings2.Prices = {0, 0, 0, 0}
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -221,12 +224,7 @@ Public Class MainFormTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
-        Dim kml As String
-        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(kmz)
-            Using reader As New StreamReader(zip.GetInputStream(zip.GetEntry(App.LocRM.GetString("tcKmlf"))))
-                kml = reader.ReadToEnd()
-            End Using
-        End Using
+        Dim kml = ReadKml(kmz)
         Assert.Contains("11.5,48.125,10.5" & vbCrLf & "11.75,48.25,11.25", kml)
     End Sub
 

@@ -38,6 +38,25 @@ Public Class TraceFileTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Writes the file and converts it to the working file work.tmp, as RunConversion does after
+    ''' its culture (id 7128): the globals it sets, its header readers, then the conversion.
+    ''' </summary>
+    Private Sub ConvertSampleFile(data As Byte(), name As String)
+        Dim fileName = Path.Combine(_folder, name)
+        File.WriteAllBytes(fileName, data)
+        App.Globals.Text22 = fileName
+        App.Globals.Text23 = fileName
+        App.Globals.Long06 = data.Length
+        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        App.Globals.Flag19 = True
+        Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
+        For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
+            Run(converter, Nothing, reader)
+        Next
+        App.SampleFileConverter.ConvertWithProgress()
+    End Sub
+
     ''' <summary>What the program's format's readers set before they read a saved file: records of Long08 words behind a 40-byte head from byte 1500.</summary>
     Private Sub Reopen(saved As String, lastWord As Integer)
         App.Globals.Text22 = saved
@@ -84,20 +103,7 @@ Public Class TraceFileTests
                 BitConverter.GetBytes(CUShort(32768 + 100 * k + j)).CopyTo(data, 1024 + 16 * k + 2 * j)
             Next
         Next
-        Dim fileName = Path.Combine(_folder, "line.dzt")
-        File.WriteAllBytes(fileName, data)
-        ' What RunConversion sets after its culture (id 7128) and before the readers.
-        App.Globals.Text22 = fileName
-        App.Globals.Text23 = fileName
-        App.Globals.Long06 = data.Length
-        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
-        App.Globals.Flag19 = True
-        Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
-        For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
-            Run(converter, Nothing, reader)
-        Next
-
-        App.SampleFileConverter.ConvertWithProgress()
+        ConvertSampleFile(data, "line.dzt")
 
         Assert.Equal(5, App.Globals.Int07)
         Dim traces = ReadTraces(App.Globals.Text12, 8)
@@ -120,19 +126,7 @@ Public Class TraceFileTests
                 BitConverter.GetBytes(100 * k + j).CopyTo(data, 1024 * 128 - 1 + 16 * k + 4 * j)
             Next
         Next
-        Dim fileName = Path.Combine(_folder, "line32.dzt")
-        File.WriteAllBytes(fileName, data)
-        App.Globals.Text22 = fileName
-        App.Globals.Text23 = fileName
-        App.Globals.Long06 = data.Length
-        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
-        App.Globals.Flag19 = True
-        Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
-        For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
-            Run(converter, Nothing, reader)
-        Next
-
-        App.SampleFileConverter.ConvertWithProgress()
+        ConvertSampleFile(data, "line32.dzt")
 
         Assert.Equal(3, App.Globals.Int07)
         Dim traces = ReadTraces(App.Globals.Text12, 4)
