@@ -105,7 +105,9 @@ Namespace PelmeLin
             If Not rbBanner.Checked Then
 
                 ' Image.FromFile keeps _imagePath locked while picImage holds the image.
+                Dim vobjOldImage As Image = picImage.Image
                 picImage.Image = Image.FromFile(_imagePath)
+                If vobjOldImage IsNot Nothing AndAlso vobjOldImage IsNot picImage.Image Then vobjOldImage.Dispose()
                 picImage.Refresh()
 
                 picImage.SizeMode = PictureBoxSizeMode.StretchImage
@@ -119,8 +121,10 @@ Namespace PelmeLin
                 ' Save with a path and no format writes PNG for a bitmap built in memory, whatever
                 ' the temporary name's extension.
                 vobjBit.Save(vstrLogo)
+                vobjBit.Dispose()
 
                 vintBitMapHandle = _pdfDocument.AddImageFromFile(vstrLogo)
+                My.Computer.FileSystem.DeleteFile(vstrLogo)
 
             End If
 
@@ -186,6 +190,8 @@ Namespace PelmeLin
             Else
                 ' When Short11 is not 0, the full width is drawn whatever RowTotal is.
                 _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, _loadStartTicks, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                ' The markers still take RowTotal's share of the width, at the ruler's units per line.
+                vsngImageWidth = CLng(RowTotal * _loadStartTicks / LineCount)
             End If
 
             Dim vintBmpLogo As Object
@@ -400,6 +406,7 @@ Namespace PelmeLin
             vsngRightX = _marginLeftPx - EncoderState.Short47 * _contentHeight + _loadStartTicks
             vsngSectionBottom = _marginTopPx - EncoderState.Short47 * _contentHeight
             vshtLabelIndex = 0
+            vsngLastTextY = 0
 
             _pdfDocument.MoveTo(vsngRightX, _marginTopPx)
             _pdfDocument.DrawLineTo(vsngRightX, _marginTopPx + _tickMarkB)
@@ -445,9 +452,8 @@ Namespace PelmeLin
 
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
 
-                    ' This follows the same spacing rule as the left labels. vsngLastTextY is not
-                    ' cleared between the two scales, so it starts from the left scale's last
-                    ' value.
+                    ' This follows the same spacing rule as the left labels. vsngLastTextY is
+                    ' cleared before this scale, so it starts from 0.
                     If vsngYPos < vsngSectionBottom And vsngYPos - EncoderState.Short47 * _pageWidth > vsngLastTextY Then
                         _pdfDocument.ShowTextAt(vsngRightX + EncoderState.Short47 * _pageBottom, vsngYPos - EncoderState.Short47 * _pageWidth, strTitle)
                         vsngLastTextY = vsngYPos + EncoderState.Short47 * _pageWidth
@@ -557,14 +563,13 @@ Namespace PelmeLin
                             vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
                         End If
 
-                        ' Markers at or left of _marginLeftPx are skipped, but Stroke runs either
-                        ' way.
-                        If vsngXPos > _marginLeftPx Then
+                        ' Markers left of the image's left edge are skipped, but Stroke runs
+                        ' either way.
+                        If vsngXPos >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
                             _pdfDocument.MoveTo(vsngXPos, vsngYPos)
                             ' Each marker is a third of a band long. It uses the band height of
-                            ' the channel held in vshtChannel, which at this point is the last
-                            ' channel of the right-scale loop.
-                            vsngTickY = vsngYPos + AppSettings.Samples(vshtChannel) * _tickMarkB / AppSettings.SampleTotal / 3
+                            ' its own channel.
+                            vsngTickY = vsngYPos + AppSettings.Samples(AppSettings.ChannelIndex(intLoop2)) * _tickMarkB / AppSettings.SampleTotal / 3
                             _pdfDocument.DrawLineTo(vsngXPos, vsngTickY)
                         End If
                         _pdfDocument.Stroke()
@@ -639,9 +644,9 @@ Namespace PelmeLin
                                 vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
                             End If
 
-                            If vsngXPos > _marginLeftPx Then
+                            If vsngXPos >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
                                 _pdfDocument.MoveTo(vsngXPos, vsngYPos)
-                                vsngTickY = vsngYPos + AppSettings.Samples(vshtChannel) * _tickMarkB / AppSettings.SampleTotal / 3
+                                vsngTickY = vsngYPos + AppSettings.Samples(AppSettings.ChannelIndex(intLoop2)) * _tickMarkB / AppSettings.SampleTotal / 3
                                 _pdfDocument.DrawLineTo(vsngXPos, vsngTickY)
                             End If
                             _pdfDocument.Stroke()
@@ -727,7 +732,7 @@ Namespace PelmeLin
             vsngTraceStep = LineCount / 20
 
             Dim vsngLastTextX, vsngLabelWidth As Single
-            Dim vshtTextX As Short
+            Dim vshtTextX As Integer
 
             ' Only 20 labels are drawn, 0 to 19, so the tick at the right end has none.
             For intLoop = 0 To 19
@@ -806,15 +811,15 @@ Namespace PelmeLin
                     End If
                 End If
 
-                ' vsngLastTextX is reset on every pass, so a label is printed whenever its x
-                ' exceeds Short47 * _pageTop.
-                vsngLastTextX = 0
+                ' vsngLastTextX is reset on the first pass only, so a label is printed when its x
+                ' exceeds the previous label's x by Short47 * _pageTop.
+                If intLoop = 0 Then vsngLastTextX = 0
                 lblGRuller.Text = CStr(vsngDistance)
                 vsngLabelWidth = lblGRuller.Width
 
                 If vsngXPos > vsngLastTextX + EncoderState.Short47 * _pageTop Then
-                    ' The x position is rounded to a Short before drawing.
-                    vshtTextX = CShort(vsngXPos)
+                    ' The x position is rounded to an Integer before drawing.
+                    vshtTextX = CInt(vsngXPos)
                     _pdfDocument.ShowTextAt(vshtTextX, _tickMarkD + EncoderState.Short47 * _pageLeft, CStr(vsngDistance))
                     vsngLastTextX = vshtTextX
                 End If
@@ -963,8 +968,8 @@ Namespace PelmeLin
             '---- Page number
 
             strTitle = CStr(_currentPage)
-            ' The page number text starts at x = PageWidth.
-            vsngXPos = _pdfDocument.PageWidth
+            ' The page number text ends at the right margin.
+            vsngXPos = _pdfDocument.PageWidth - _marginLeftPx - _pdfDocument.GetUnicodeTextWidth(strTitle)
             vsngYPos = _pdfDocument.PageHeight - EncoderState.Short47 * _pageLeft
             _pdfDocument.ShowTextAt(vsngXPos, vsngYPos, strTitle)
 
@@ -985,7 +990,7 @@ Namespace PelmeLin
             ' TextAngle stays in force for every later ShowTextAt. After the change to -90 further
             ' down, the right title and all per-channel labels are drawn rotated as well.
             _pdfDocument.TextAngle = 90
-            _pdfDocument.ShowTextAt(vsngMarginX, vsngMiddleY, vstrLeftTitle)
+            _pdfDocument.ShowTextAt(vsngMarginX, vsngMiddleY + vlngLabelWidth / 2, vstrLeftTitle)
 
             vsngTextY = vsngMiddleY
             vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageScale
