@@ -67,10 +67,12 @@ Partial Public Class dlgPDF
             Dim xml As String = EncoderState.Text44 & StringTable.DecodeString(52382) & My.Computer.FileSystem.GetName(PdfOpenDialog.FileName)
             FileCopy(PdfOpenDialog.FileName, xml)
             GeneralSettings.ProfileName = xml
-            ' Image.FromFile keeps the file open until the image is disposed, so each of these
-            ' loads holds the copied logo open.
+            ' Image.FromFile keeps the file open until the image is disposed, so the loaded logo
+            ' is copied into in-memory bitmaps and then disposed.
             Dim imgActual As System.Drawing.Image = System.Drawing.Image.FromFile(GeneralSettings.ProfileName)
-            picRealLogo.Image = System.Drawing.Image.FromFile(GeneralSettings.ProfileName)
+            Dim oldReal As System.Drawing.Image = picRealLogo.Image
+            picRealLogo.Image = New System.Drawing.Bitmap(imgActual)
+            If oldReal IsNot Nothing Then oldReal.Dispose()
             Dim picHeight As Single = imgActual.Height
             Dim picWidth As Single = imgActual.Width
             Dim aspect As Single = picWidth / picHeight
@@ -81,7 +83,10 @@ Partial Public Class dlgPDF
             ' Width follows the box height times the image aspect, so the preview keeps its
             ' proportions; e.g. a 300x150 logo in a 60-high box gets width 120.
             picLogoXL.Width = picLogoXL.Height * aspect
-            picLogoXL.Image = System.Drawing.Image.FromFile(GeneralSettings.ProfileName)
+            Dim oldXL As System.Drawing.Image = picLogoXL.Image
+            picLogoXL.Image = New System.Drawing.Bitmap(imgActual)
+            If oldXL IsNot Nothing Then oldXL.Dispose()
+            imgActual.Dispose()
             picLogoXL.Visible = True
         End If
 
