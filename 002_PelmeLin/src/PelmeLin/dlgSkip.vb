@@ -6,7 +6,7 @@ Imports App
 
 Namespace PelmeLin
 Public Class dlgSkip
-    Private Sk As Int16
+    Private Sk As Integer
     Private TmpVT1() As Single
     Private Data1() As Single
     Private TempF1 As String
@@ -41,14 +41,14 @@ Public Class dlgSkip
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Only a number above zero and below the trace count Int07 gets through.
+        ' Only a number of one or more and below the trace count Int07 gets through.
         If txtSkip.Text = "" Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
         ElseIf Not IsNumeric(txtSkip.Text) Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
-        ElseIf txtSkip.Text <= 0 Or Val(txtSkip.Text) >= EncoderState.Int07 Then
+        ElseIf txtSkip.Text < 1 Or Val(txtSkip.Text) >= EncoderState.Int07 Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
         End If
@@ -61,6 +61,9 @@ Public Class dlgSkip
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         DialogResult = DialogResult.Cancel
         Me.Close()
+    End Sub
+    Private Sub dlgSkip_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If Not OK_Button.Enabled Then loop1 = True
     End Sub
     ''' <summary>
     ''' Copies every Sk-th trace of Text12 to a new temp file, then loads that file into the main
@@ -82,12 +85,12 @@ Public Class dlgSkip
 
         FileOpen(TempFF11, EncoderState.Text12, OpenMode.Binary)
 
+        Try
         fs = System.IO.File.OpenWrite(TempF1)
         ' Number of traces kept and the progress maximum. For example, Int07 = 1000 with Sk = 16
         ' gives 62.
         vt1 = EncoderState.Int07 \ Sk
         TFSize = vt1 * EncoderState.Long08
-        EncoderState.Long16 = EncoderState.Long16 * Sk
         ReDim TmpVT1(TFSize)
         FPos_f1 = EncoderState.Long08 + 4
         ReDim Data1(FPos_f1 - 1)
@@ -197,6 +200,12 @@ Public Class dlgSkip
             Next
 
         Next TrPos
+        Catch
+            FileClose(TempFF11)
+            If fs IsNot Nothing Then fs.Close()
+            If File.Exists(TempF1) Then Kill(TempF1)
+            Throw
+        End Try
 
         Cursor = Cursors.WaitCursor
         ReDim TmpVT1(0)
@@ -207,6 +216,7 @@ Public Class dlgSkip
 
         ' Replaced by the size-based count below when Form03 is a MainForm.
         EncoderState.Int07 = EncoderState.Int07 \ Sk
+        EncoderState.Long16 = EncoderState.Long16 * Sk
 
         ReDim Data1(0)
         If TypeOf EncoderState.Form03 Is MainForm Then
