@@ -181,7 +181,7 @@ Public Class dlgTimeDist
                 dzt = CStr(txtDist.Text)
                 If Flag03 = False Then
                     If dzt.Contains(",") Then
-                        dzt = dzt.Replace(".", ",")
+                        dzt = dzt.Replace(",", ".")
                     End If
                 End If
                 If Flag03 = True Then
@@ -193,7 +193,7 @@ Public Class dlgTimeDist
                 dzt = CStr(txtUM.Text)
                 If Flag03 = False Then
                     If dzt.Contains(",") Then
-                        dzt = dzt.Replace(".", ",")
+                        dzt = dzt.Replace(",", ".")
                     End If
                 End If
                 If Flag03 = True Then
@@ -229,7 +229,7 @@ Public Class dlgTimeDist
 
                 ' n is the marker step in traces: 100 traces per unit × time 0.1 gives 10. CInt
                 ' rounds, so a product under 0.5 gives 0 and no start markers are placed.
-                n = CInt(FlgTimeS * Val(txtUM.Text))
+                n = CInt(FlgTimeS * CSng(txtUM.Text))
                 PrBar.Maximum = Int07
                 PrBar.Minimum = 0
                 PrBar.Value = 0
@@ -285,9 +285,9 @@ Public Class dlgTimeDist
                 If n > 0 Then
 
                     ' retVal is 0 here, and VB evaluates For bounds once, so start markers go on
-                    ' traces 0, n, 2n and so on up to Int07. A flag of 1 replaces any flag of 2
+                    ' traces 0, n, 2n and so on up to Int07 - 1. A flag of 1 replaces any flag of 2
                     ' already set on the same trace.
-                    For Rec = 0 To Int07 - retVal Step n
+                    For Rec = 0 To Int07 - 1 - retVal Step n
                         Application.DoEvents()
                         PrBar.Value = Rec
                         NLoc1 = Rec * ((Long08 + 4) * 4) + 1
@@ -311,6 +311,7 @@ Public Class dlgTimeDist
                 App.PlotSettings.Precision = 1
 
                 OpenRawData()
+                File.Delete(TmpFilter)
                 Me.Close()
             End If
         End If
@@ -318,7 +319,6 @@ Public Class dlgTimeDist
     End Sub
 
     Private Sub OpenRawData()
-        Text12 = TmpFilter
         ' 16 selects the branch in SaveNfilter that clamps samples to ±32767 without scaling.
         Short05 = 16
         SF.Filter = "Filtered DZT files(*.dztf)|*.dztf"
@@ -538,7 +538,7 @@ Public Class dlgTimeDist
         NumT = 1500
         If Int10 <> 0 Then
             For Rec = 0 To ValDzt - 1
-                ValRec = Rec + 1
+                ValRec = Rec
                 If App.SignalBuffers.SegmentStarts(ValRec) = 1 Then
                     'write command
                     NumT = 1500 + (Long08 * 2 + 40) * Rec
