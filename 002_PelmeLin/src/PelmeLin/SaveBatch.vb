@@ -1083,10 +1083,10 @@ Public Class SaveBatch
         ExPos = 1500
         If App.Globals.Int10 <> 0 Then
             For cnt = 0 To App.Globals.Int07 - 1
-                ExIndex = cnt + 1
+                ExIndex = cnt
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 1 Then
                     ' The marker goes in the 40 bytes just before record cnt starts, using the
-                    ' state stored at SegmentStarts(cnt + 1). Example: Long08 = 512 and cnt = 2
+                    ' state stored at SegmentStarts(cnt). Example: Long08 = 512 and cnt = 2
                     ' give ExPos 3628 and the marker at 3588.
                     ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
                     rec3rec = ExPos - 40

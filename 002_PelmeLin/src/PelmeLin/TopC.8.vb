@@ -275,8 +275,7 @@ Partial Public Class TopC
         If App.Globals.Int10 Then
 
             For k = 0 To App.Globals.Int07 - 1
-                TraceNo = k + 1
-                ' SegmentStarts has Int07 + 1 entries, so TraceNo up to Int07 stays in range.
+                TraceNo = k
                 If App.SignalBuffers.SegmentStarts(TraceNo) = 1 Then
                     ' This uses the same stride as the sample blocks. The marker goes 40 bytes
                     ' before the block, among the unused shorts ahead of it. For k = 0 that is

@@ -154,9 +154,7 @@ Partial Public Class dlgBath
         Dim MV As Short = -32767, mp As Integer = 1500, jt As Long
         If App.Globals.Int10 Then ' add the moving markers
             For i = 0 To App.Globals.Int07 - 1
-                jt = i + 1
-                ' The flag of trace i+1 is written relative to trace i's position. SegmentStarts
-                ' has upper bound Int07, so index i+1 stays in range.
+                jt = i
                 If App.SignalBuffers.SegmentStarts(jt) = 1 Then
                     ' This uses the same stride as the record layout, Long08*2+40 = Fmax*2. The
                     ' 2-byte code goes 40 bytes before mp, which is 1460 for i=0.
