@@ -36,7 +36,7 @@ Partial Public Class dlgPDF
         Dim timeScale, tickY, tickValue, minorStep As Single
         Dim tick As Short
         Dim leftAxisX, majorStep, rightMajorStep, rightAxisX, xStep, xMinorStep, tickX, scaledValue, feetValue, traceStep As Single
-        Dim rulerWidth, labelPos As Short
+        Dim rulerWidth As Short, labelPos As Integer
         Dim timeStep, lastLabelPos As Single
         Dim axisTitle As String
         Dim captionY, captionX, rightCaptionY, rightCaptionX As Single
@@ -1030,7 +1030,7 @@ Partial Public Class dlgPDF
                 ' printed one, so crowded labels are dropped rather than overlapping. lastLabelPos
                 ' starts at 0, so a first label nearer than that to the page edge is dropped too.
                 If posX > lastLabelPos + EncoderState.Short47 * _pageTop Then
-                    labelPos = CShort(posX)
+                    labelPos = CInt(posX)
                     _pdfDocument.ShowTextAt(labelPos, _tickMarkD + EncoderState.Short47 * _pageLeft, CStr(tickValue))
                     lastLabelPos = labelPos
                 End If
@@ -1194,13 +1194,13 @@ Partial Public Class dlgPDF
             ' scaled to page units, so 144 px at 300 dpi is 600.
             labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
             _pdfDocument.TextAngle = 90
-            _pdfDocument.ShowUnicodeTextAt(captionX, captionY, leftCaption)
+            _pdfDocument.ShowUnicodeTextAt(captionX, captionY + labelOffset / 2, leftCaption)
             rightCaptionY = captionY
             rightCaptionX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageLeft
             Label7.Text = rightCaption
             labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
             ' The right caption runs downward at −90° and is raised by half its length so it
-            ' centres on the plot's middle. The left caption, at +90°, starts at the middle.
+            ' centres on the plot's middle, as the left caption, at +90°, is lowered by half its own.
             rightCaptionY = rightCaptionY - labelOffset / 2
             ' TextAngle stays −90 after this; the position marks below set 90 before printing.
             _pdfDocument.TextAngle = -90
@@ -1219,8 +1219,8 @@ Partial Public Class dlgPDF
                     _spacingJ = PlotSettings.GridCount / 255
                     _pdfDocument.SetColorStroke(_spacingH, _spacingI, _spacingJ, 0)
                     _pdfDocument.SetLineWidth(1)
-                    ' Marks are checked for indices 1 to min(LineCount, RowTotal) − 1, so index 0
-                    ' is never drawn. Marks at or left of the left margin are also not drawn.
+                    ' Marks are checked for indices 0 to min(LineCount, RowTotal) − 1. Marks left
+                    ' of the image's left edge are not drawn.
                     If LineCount > RowTotal Then
                         markLimit = RowTotal
                     Else
@@ -1247,7 +1247,7 @@ Partial Public Class dlgPDF
                     If PlotSettings.RightMargin = 1 Then
                         _pdfDocument.SetLineDash(StringTable.DecodeString(62681))
                     End If
-                    For i = 1 To CInt(markLimit - 1)
+                    For i = 0 To CInt(markLimit - 1)
                         If UpperMarks(i) = 1 Then
                             cellValue = i + StartLine
                             posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
@@ -1255,7 +1255,7 @@ Partial Public Class dlgPDF
                                 scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
                                 posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
                             End If
-                            If posX > _marginLeftPx Then
+                            If posX >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
                                 _pdfDocument.MoveTo(posX, _marginTopPx)
                                 _pdfDocument.DrawLineTo(posX, posY)
                             End If
@@ -1297,7 +1297,7 @@ Partial Public Class dlgPDF
                     If PlotSettings.FontSize = 1 Then
                         _pdfDocument.SetLineDash(StringTable.DecodeString(62681))
                     End If
-                    For i = 1 To CInt(markLimit - 1)
+                    For i = 0 To CInt(markLimit - 1)
                         If LowerMarks(i) = 1 Then
                             cellValue = i + StartLine
                             posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
@@ -1305,7 +1305,7 @@ Partial Public Class dlgPDF
                                 scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
                                 posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
                             End If
-                            If posX > _marginLeftPx Then
+                            If posX >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
                                 _pdfDocument.MoveTo(posX, _marginTopPx)
                                 _pdfDocument.DrawLineTo(posX, posY)
                             End If
