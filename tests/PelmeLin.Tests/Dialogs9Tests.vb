@@ -119,22 +119,27 @@ Public Class Dialogs9Tests
         Assert.Contains("     -11" & ChrW(176) & "15'", row)
     End Sub
 
-    <Fact>
-    Public Sub PdfReportOfAShortFileHasOnePage()
-        WriteTraces(40, 32)
+    ''' <summary>The report dialog's settings for line7.gsf, all 40 traces, at this resolution and paper size.</summary>
+    Private Sub PdfSettings(resolution As Short, paper As Short)
         App.Globals.Factor05 = 100
         App.Globals.Factor06 = 32767
         App.Globals.Short11 = 0
-        App.Globals.Short47 = 72
+        App.Globals.Short47 = resolution
         TextSettings.ShowGrid = False
         GeneralSettings.LastSaveTicks = 0
         GeneralSettings.LastOpenTicks = 40
         TimingSettings.TimingFlagA = 1
-        TimingSettings.TimingFlagB = 5
+        TimingSettings.TimingFlagB = paper
         App.Globals.Text01 = Path.Combine(_folder, "settings.ini")
         ' The PDF is named folder & separator & name & extension (hidden strings): it lands in _folder.
         App.Globals.Text56 = Path.Combine(_folder, "pdf")
         App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+    End Sub
+
+    <Fact>
+    Public Sub PdfReportOfAShortFileHasOnePage()
+        WriteTraces(40, 32)
+        PdfSettings(72, 5)
         Dim boxes As New MessageBoxCloser()
         Using f As New dlgPDF()
             f.Show()
@@ -149,6 +154,28 @@ Public Class Dialogs9Tests
         Dim content = File.ReadAllText(pdf, System.Text.Encoding.ASCII)
         Assert.StartsWith("%PDF", content)
         Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(content, "/Type\s*/Page[^s]").Count)
+    End Sub
+
+    <Fact>
+    Public Sub PdfReportRulerLabelsPastShortRangeKeepTheirPlaces()
+        ' At 2640 dpi the A3 page is about 43670 units wide, so the ruler's last labels lie past 32767.
+        WriteTraces(40, 32)
+        PdfSettings(2640, 1)
+        ' Distances in metres, one per trace.
+        App.Globals.Short15 = 0 : App.Globals.Short12 = 0 : App.Globals.Factor09 = 1 : GeneralSettings.WindowHeight = 1
+        App.Globals.Form03 = New MainForm()
+        Dim boxes As New MessageBoxCloser()
+        Using f As New dlgPDF()
+            f.Show()
+            f.rbAll.Checked = True
+            f.OK_Button.PerformClick()
+        End Using
+        Assert.Empty(boxes.Texts)
+        Dim content = File.ReadAllText(App.Globals.Text56 & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
+        ' The numbers shown on the line that holds the most of them, the ruler: each at its own x.
+        Dim numbers = System.Text.RegularExpressions.Regex.Matches(content, "([-\d.]+) ([-\d.]+) Td\s*\(\d+\) Tj").Cast(Of System.Text.RegularExpressions.Match)()
+        Dim ruler = numbers.GroupBy(Function(m) m.Groups(2).Value).OrderByDescending(Function(g) g.Count()).First()
+        Assert.Equal(ruler.Count(), ruler.Select(Function(m) m.Groups(1).Value).Distinct().Count())
     End Sub
 
     <Fact>

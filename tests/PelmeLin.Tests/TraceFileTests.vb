@@ -259,6 +259,34 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' dlgTimeDist's save (SaveNfilter) of 6 traces, + on trace 0 and − on trace 3, read back as the
+    ''' program's format's loader reads it (ScanRecords): each marker is on its own trace.
+    ''' </summary>
+    <Fact>
+    Public Sub TimeDistSaveWritesEachMarkerAtItsTrace()
+        App.Globals.Short05 = 16
+        App.Globals.Int10 = 2
+        App.SignalBuffers.SegmentStarts = {1, 0, 0, 2, 0, 0, 0}
+        Dim working = WorkingFile(16, Enumerable.Range(0, 6).Select(Function(k) New Single() {0, k}).ToArray())
+        Dim saved = Path.Combine(_folder, "line.dztf")
+        Dim boxes As New MessageBoxCloser()
+        Using dialog As New PelmeLin.dlgTimeDist()
+            GetType(PelmeLin.dlgTimeDist).GetField("TmpFilter", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, working)
+            GetType(PelmeLin.dlgTimeDist).GetField("FlgTimeS", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, 1S)
+            dialog.txtDist.Text = "6"
+            dialog.SF.FileName = saved
+            Run(GetType(PelmeLin.dlgTimeDist), dialog, "SaveNfilter")
+        End Using
+        App.Globals.Long08 = 16
+        Reopen(saved, 15)
+        Run(GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader"), Nothing, "ScanRecords")
+
+        Assert.Equal(1, CInt(App.PlotSettings.LastDrawTicks))
+        Assert.Equal({0L}, App.BinaryDataLoader.BlockFlags)
+        Assert.Equal({3L}, App.BinaryDataLoader.ItemIds)
+    End Sub
+
+    ''' <summary>
     ''' Save As 11744 (SaveDataFile) of 20 traces, + on trace 5, − on trace 12 and on the last, read
     ''' back as DataConverter.LoadHeader does behind its signature (hidden text 21768): each marker
     ''' comes back on its trace with its sign (±Factor06 in its first sample).
