@@ -45,7 +45,7 @@ Public Class dlgCompress
 
             Exit Sub
         Else
-            If Val(txtIndex.Text) <= 0 Then
+            If Val(txtIndex.Text) < 1 Then
 
                 StatusMessages.StatusText = "16344"
                 StatusMessages.Show2()
@@ -86,6 +86,9 @@ Public Class dlgCompress
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
 
+    End Sub
+    Private Sub dlgCompress_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not OK_Button.Enabled Then Exit_flag = True
     End Sub
 
     Private Sub dlgCompress_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -546,9 +549,6 @@ ReadLoop:
         Dim fi As String
         fi = My.Computer.FileSystem.GetName(TempFile)
 
-        ' The scan-skip count grows by the same factor. For example, 1 with NewR 4 becomes 4.
-        EncoderState.Long16 = EncoderState.Long16 * NewR
-
         Dim Sav As Long
         Dim savValue As Single
         Dim ReadArr, SCCont, wa, ColArr, g1, filnum, LenVal, NewScans, FIn_BS, arco As Long
@@ -761,6 +761,8 @@ ToSkip:
 
         ' This count is replaced further down by one derived from the new file's length.
         EncoderState.Int07 = EncoderState.Int07 \ NewR
+        ' The scan-skip count grows by the same factor. For example, 1 with NewR 4 becomes 4.
+        EncoderState.Long16 = EncoderState.Long16 * NewR
 
 
         ReDim value(0)

@@ -40,9 +40,9 @@ Public Class dlgStack
             txtIndex.Focus()
             Exit Sub
         End If
-        ' Rejecting zero and negatives keeps vIndex at least 1, which the division in Stack and
+        ' Rejecting values below one keeps vIndex at least 1, which the division in Stack and
         ' the loop step rely on.
-        If Val(txtIndex.Text) <= 0 Then
+        If Val(txtIndex.Text) < 1 Then
             MsgBox(StatusMessages.Value2)
             txtIndex.Text = ""
             txtIndex.Focus()
@@ -457,6 +457,8 @@ Public Class dlgStack
 
 ' Reached only from the Stop path.
 Quit:
+        ' The original file stays, so the scan spacing grown in OK_Button_Click is undone.
+        EncoderState.Long16 = EncoderState.Long16 \ vIndex
         ReDim Me.vData(0)
         ReDim Me.bData(0)
         bytePosition = 0
