@@ -232,6 +232,46 @@ Public Class Dialogs10Tests
     End Sub
 
     <Fact>
+    Public Sub SkipStackAndCompressRefuseACountBelowOne()
+        ' A count below one would be rounded to 0, the step the trace count is divided by.
+        Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
+        Dim closer As New MessageBoxCloser()
+        For Each box As TextBox In {New PelmeLin.dlgSkip().txtSkip, New PelmeLin.dlgStack().txtIndex, New PelmeLin.dlgCompress().txtIndex}
+            box.Text = CStr(0.4)
+            Run(box.FindForm(), "OK_Button_Click", Nothing, EventArgs.Empty)
+        Next
+        Assert.Equal(3, closer.Texts.Count)
+        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(source, App.Globals.Text12)
+    End Sub
+
+    ''' <summary>
+    ''' Closing the skip or compress dialog while it runs stops the run as its Stop button does:
+    ''' the scan, its trace count and its spacing stay, and the skip's output is removed.
+    ''' </summary>
+    <Fact>
+    Public Sub SkipAndCompressClosedWhileRunningKeepTheScan()
+        Dim source = WorkingFile(8, Enumerable.Range(0, 6).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
+        App.Globals.Text23 = source
+        App.Globals.Long16 = 500
+        Dim closer As New MessageBoxCloser()
+        Using skip As New PelmeLin.dlgSkip(), compress As New PelmeLin.dlgCompress()
+            skip.txtSkip.Text = "2"
+            compress.txtIndex.Text = "2"
+            For Each dialog In {(Form:=CType(skip, Form), OK:=skip.OK_Button, Cancel:=skip.Cancel_Button), (compress, compress.OK_Button, compress.Cancel_Button)}
+                Dim handle = dialog.Form.Handle
+                dialog.Form.BeginInvoke(New MethodInvoker(AddressOf dialog.OK.PerformClick))
+                dialog.Form.BeginInvoke(New MethodInvoker(AddressOf dialog.Cancel.PerformClick))
+                dialog.Form.ShowDialog()
+                Assert.Equal(6, App.Globals.Int07)
+                Assert.Equal(500, App.Globals.Long16)
+                Assert.Equal(source, App.Globals.Text12)
+            Next
+            Assert.False(File.Exists(CStr(GetType(PelmeLin.dlgSkip).GetField("TempF1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skip))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImageViewerShowsTheSavedPicture()
         Dim picture = Path.Combine(_folder, "bscan.png")
         Using image As New Bitmap(20, 10)
