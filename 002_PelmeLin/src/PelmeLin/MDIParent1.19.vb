@@ -246,20 +246,7 @@ Namespace PelmeLin
 
                         ' The first two bytes of each trace are overwritten with a marker: 255,255
                         ' for no mark, 255,100 for mark 1 and 255,104 for mark 2.
-                        If counter <= UBound(SignalBuffers.SegmentStarts) Then
-                            If SignalBuffers.SegmentStarts(counter) = 0 Then
-                                BOS(0) = 255
-                                BOS(1) = 255
-                            End If
-                            If SignalBuffers.SegmentStarts(counter) = 1 Then
-                                BOS(0) = 255
-                                BOS(1) = 100
-                            End If
-                            If SignalBuffers.SegmentStarts(counter) = 2 Then
-                                BOS(0) = 255
-                                BOS(1) = 104
-                            End If
-                        End If
+                        MarkTraceHead(BOS, counter)
                         Dim OffsetFN1 As Long
                         OffsetFN1 = 1025 + (counter * EncoderState.Long08)
                         FilePut(FileN, BOS, OffsetFN1)
@@ -319,20 +306,7 @@ Namespace PelmeLin
                                 BOS(counter1) = 128 'SEPARATION BETEEN TR
                             Next
                         End If
-                        If counter <= UBound(SignalBuffers.SegmentStarts) Then
-                            If SignalBuffers.SegmentStarts(counter) = 0 Then
-                                BOS(0) = 255
-                                BOS(1) = 255
-                            End If
-                            If SignalBuffers.SegmentStarts(counter) = 1 Then
-                                BOS(0) = 255
-                                BOS(1) = 100
-                            End If
-                            If SignalBuffers.SegmentStarts(counter) = 2 Then
-                                BOS(0) = 255
-                                BOS(1) = 104
-                            End If
-                        End If
+                        MarkTraceHead(BOS, counter)
                         Dim OffsetFN1 As Long
                         OffsetFN1 = 1025 + (counter * rhf_hdr_data_offset)
                         FilePut(FileN, BOS, OffsetFN1)
@@ -365,6 +339,20 @@ ErrHandler:
             Me.Cursor = Cursors.Default
             pbSave.Visible = False
             lblPS.Visible = False
+        End Sub
+
+        ''' <summary>
+        ''' Tags the first two bytes of an 8-bit trace record with the trace's marker from
+        ''' SegmentStarts: 255,255 for none, 255,100 for mark 1 and 255,104 for mark 2. A trace past
+        ''' the end of SegmentStarts keeps its bytes.
+        ''' </summary>
+        Private Shared Sub MarkTraceHead(ByVal record() As Byte, ByVal trace As Long)
+            If trace > UBound(SignalBuffers.SegmentStarts) Then Exit Sub
+            Select Case SignalBuffers.SegmentStarts(trace)
+                Case 0 : record(0) = 255 : record(1) = 255
+                Case 1 : record(0) = 255 : record(1) = 100
+                Case 2 : record(0) = 255 : record(1) = 104
+            End Select
         End Sub
 
     End Class

@@ -283,20 +283,7 @@ Partial Public Class MDIParent1
                         ' The first two bytes of each trace carry a marker tag: 255/255 for none,
                         ' 255/100 for type 1, 255/104 for type 2. These are the same 100 and 104
                         ' (&H64 and &H68) used in the 16-bit tags.
-                        If i <= UBound(SignalBuffers.SegmentStarts) Then
-                            If SignalBuffers.SegmentStarts(i) = 0 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 255
-                            End If
-                            If SignalBuffers.SegmentStarts(i) = 1 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 100
-                            End If
-                            If SignalBuffers.SegmentStarts(i) = 2 Then
-                                Mb1(0) = 255
-                                Mb1(1) = 104
-                            End If
-                        End If
+                        MarkTraceHead(Mb1, i)
                         ' Trace i starts at byte 1025 + i * Long08, directly after the 1024-byte
                         ' header.
                         lpt = 1024 + 1 + (i * EncoderState.Long08)
@@ -350,18 +337,7 @@ Partial Public Class MDIParent1
                                 TS = TS + 1
                             Next
 
-                            If i <= UBound(SignalBuffers.SegmentStarts) Then
-                                If SignalBuffers.SegmentStarts(i) = 0 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 255
-                                ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 100
-                                ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 104
-                                End If
-                            End If
+                            MarkTraceHead(Mb1, i)
                             ' Padded traces are written SPT bytes apart, starting at byte 1025.
                             lpt = 1024 + 1 + (i * SPT)
                             FilePut(fn1, Mb1, lpt)
@@ -403,18 +379,7 @@ Partial Public Class MDIParent1
                                 TS = TS + 1
 
                             Next
-                            If i <= UBound(SignalBuffers.SegmentStarts) Then
-                                If SignalBuffers.SegmentStarts(i) = 0 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 255
-                                ElseIf SignalBuffers.SegmentStarts(i) = 1 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 100
-                                ElseIf SignalBuffers.SegmentStarts(i) = 2 Then
-                                    Mb1(0) = 255
-                                    Mb1(1) = 104
-                                End If
-                            End If
+                            MarkTraceHead(Mb1, i)
                             lpt = 1024 + 1 + (i * SPT)
                             FilePut(fn1, Mb1, lpt)
                         Next
