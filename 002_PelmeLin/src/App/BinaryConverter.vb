@@ -405,10 +405,6 @@ ErrHand:
         ' unchanged.
         Dim objReader As System.IO.StreamReader
         objReader = New System.IO.StreamReader(ParameterFilePath)
-        objReader.Close()
-
-
-        objReader = New System.IO.StreamReader(ParameterFilePath)
 
         Do While objReader.Peek() <> -1
             l = objReader.ReadLine()
