@@ -121,16 +121,9 @@ Partial Public Class dlgGain
 
                 Next n
 
-                ' With no echo in this segment, no gain can change the peak.
-                If Not hasEcho Then
-                    P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
-                    Exit Do
-                End If
-
-                ' Stops when any sample's magnitude reaches 80% of Factor06, before the ymax test
-                ' is reached.
-                If (G_Tempn >= EncoderState.Factor06 * 0.8) Then
+                ' Stops when the segment holds no echo, as no gain can change its peak, or when any
+                ' sample's magnitude reaches 80% of Factor06, before the ymax test is reached.
+                If Not hasEcho Or (G_Tempn >= EncoderState.Factor06 * 0.8) Then
                     P = True
                     GUP = EncoderState.Factors10(EncoderState.Short53)
                     Exit Do
@@ -255,13 +248,7 @@ Partial Public Class dlgGain
 
                 Next n
 
-                If Not hasEcho Then
-                    P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
-                    Exit Do
-                End If
-
-                If (G_Tempn >= EncoderState.Factor06 * 0.8) Then
+                If Not hasEcho Or (G_Tempn >= EncoderState.Factor06 * 0.8) Then
                     P = True
                     GUP = EncoderState.Factors10(EncoderState.Short53)
                     Exit Do
