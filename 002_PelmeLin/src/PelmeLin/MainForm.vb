@@ -112,7 +112,7 @@ Partial Public Class MainForm
     Private _markerSize2 As Short
     Private _endIndex2 As Short
     Private _markerCount As Integer
-    ' Set when the drawn objects are (re)opened (MainForm.41); nothing reads them.
+    ' Set when the drawn objects are (re)opened (ReopenObjects); nothing reads them.
     Private CBintGraph As Boolean, CBMessege As Boolean
     Private _layerCount As Integer
     Private _tracePointCount As Integer
