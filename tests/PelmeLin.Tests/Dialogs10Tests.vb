@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The processing dialogs of issue 10 on a small working file (Globals.Text12: per trace Long08
+''' The processing dialogs of issue 10 on a small working file (Globals.Text12: per trace SampleCount
 ''' Singles plus 4 trailer Singles). Macro entries run as dlgOpenMacro calls them
 ''' (IsInteractive set, the result handed on in Text12); a batch run (IsCancelled) hands it on the
 ''' same way.
@@ -122,7 +122,7 @@ Public Class Dialogs10Tests
         App.Globals.Long22 = 0
         App.Globals.Flag07 = False
         Dim gain As New PelmeLin.dlgGain()
-        ' The gain array as the dialog's Load sizes it (Long08 + 1 entries).
+        ' The gain array as the dialog's Load sizes it (SampleCount + 1 entries).
         gain.GetType().GetField("_gainValues", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(gain, New Single(100) {})
 
         Dim fit As New Threading.Thread(Sub() gain.LoadAscanData())
@@ -198,7 +198,7 @@ Public Class Dialogs10Tests
 
         Call New PelmeLin.dlgSurfMan().RefreshSample()
 
-        Assert.Equal(12, App.Globals.Long08)
+        Assert.Equal(12, App.Globals.SampleCount)
         Assert.Equal(12.0F, App.Globals.Factor05, 4)
         Dim result = ReadTraces(App.Globals.Text12, 12)
         Assert.NotEmpty(result)
@@ -288,7 +288,7 @@ Public Class Dialogs10Tests
 
     <Fact>
     Public Sub FilterMacroRefusesALimitAboveTheSpectrum()
-        App.Globals.Long08 = 512
+        App.Globals.SampleCount = 512
         ' Factor05 100 ns gives a spectrum up to 2560 MHz.
         App.RunFlags.Width2 = 5000
         App.RunFlags.Height2 = 100

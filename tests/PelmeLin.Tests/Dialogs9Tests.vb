@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The issue-9 dialogs: each test builds a small working file (per trace Long08 Singles plus 4,
+''' The issue-9 dialogs: each test builds a small working file (per trace SampleCount Singles plus 4,
 ''' as the loaders write App.Globals.Text12) or the lists a form fills, and drives the form through
 ''' its own handlers and entry points.
 ''' </summary>
@@ -17,7 +17,7 @@ Public Class Dialogs9Tests
         App.Globals.Form03 = Nothing
     End Sub
 
-    ''' <summary>Writes traces of Long08 samples, a sine scaled by the trace, as the working file.</summary>
+    ''' <summary>Writes traces of SampleCount samples, a sine scaled by the trace, as the working file.</summary>
     Private Function WriteTraces(traces As Integer, samples As Integer) As String
         Return WorkingFile(samples, Enumerable.Range(0, traces).Select(Function(t) Enumerable.Range(0, samples).Select(Function(s) CSng(Math.Sin(s / 3.0) * 1000 * (1 + t Mod 3))).ToArray()).ToArray())
     End Function
@@ -74,7 +74,7 @@ Public Class Dialogs9Tests
         Using f As New Resampling()
             f.ResR()
         End Using
-        Assert.Equal(128L, App.Globals.Long08)
+        Assert.Equal(128L, App.Globals.SampleCount)
         ' The writing pass takes records 0 to Int07 - 1, so all 6 traces come out.
         Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
     End Sub
@@ -272,8 +272,8 @@ Public Class Dialogs9Tests
                 AppState.LastMessage = Path.Combine(_folder, "out" & traces & ".gsf")
                 batch.CreateFileGSF()
                 Dim gsf = File.ReadAllBytes(AppState.LastMessage)
-                ' Header up to byte 1499, then one record per trace every Long08 + 20 Shorts (the
-                ' last one written with its Long08 + 21 Shorts), every trace included.
+                ' Header up to byte 1499, then one record per trace every SampleCount + 20 Shorts (the
+                ' last one written with its SampleCount + 21 Shorts), every trace included.
                 Assert.Equal(1499 + (traces - 1) * (32 + 20) * 2 + (32 + 21) * 2, gsf.Length)
                 Assert.Equal(CShort(Math.Round(Math.Sin(1 / 3.0) * 1000)), BitConverter.ToInt16(gsf, 1499 + 2))
                 Dim lastTrace = traces - 1

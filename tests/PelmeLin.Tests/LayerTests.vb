@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' The data view's layers and time crop, through MDIParent1's and MainForm's own code on a working
-''' file the test writes (per trace Long08 Singles plus latitude, longitude, elevation and a spare).
+''' file the test writes (per trace SampleCount Singles plus latitude, longitude, elevation and a spare).
 ''' </summary>
 Public Class LayerTests
     Inherits FolderTest
@@ -74,7 +74,7 @@ Public Class LayerTests
                 crop.txtTEnd.Text = "20"
                 crop.OK_Button.PerformClick()
             End Using
-            Assert.Equal(4L, App.Globals.Long08)
+            Assert.Equal(4L, App.Globals.SampleCount)
             Assert.Equal(New Single() {1, 2, 3, 4, 50, 60, 70, 0}, ReadTraces(scan.lblTempF.Text, 4)(0))
         End Using
     End Sub

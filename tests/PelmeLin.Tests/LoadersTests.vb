@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace Long08
+''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace SampleCount
 ''' Singles plus 4: latitude, longitude, elevation, spare; a marker is ±Factor06 in the first
 ''' sample). Each test writes a small file of the loader's format and calls the loader as
 ''' MDIParent1.OpenfileNow does once the extension has matched.
@@ -73,7 +73,7 @@ Public Class LoadersTests
         App.BinaryConverter.Convert()
 
         Assert.True(App.Globals.Flag19)
-        Assert.Equal(8L, CLng(App.Globals.Long08))
+        Assert.Equal(8L, CLng(App.Globals.SampleCount))
         Assert.Equal(1, CInt(App.Globals.Int10))
         ' Profiles 0 and 1 are written; the tag of profile 0 marks its own record.
         Dim traces = ReadWorkingFile()
@@ -162,7 +162,7 @@ Public Class LoadersTests
 
         App.DataLoader.LoadDataFile()
 
-        Assert.Equal(8L, CLng(App.Globals.Long08))
+        Assert.Equal(8L, CLng(App.Globals.SampleCount))
         Assert.Equal(3, CInt(App.Globals.Int07))
         Assert.Equal(1250000.0, CDbl(App.Globals.Factor05), 1)
         Assert.Equal(4.0, CDbl(App.Globals.Factor09), 3)

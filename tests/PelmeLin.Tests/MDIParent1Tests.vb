@@ -93,12 +93,12 @@ Public Class MDIParent1Tests
             main.UndoButton.PerformClick()
             Assert.Equal("0", scan.UrLabel.Text)
             Assert.Equal(Path.Combine(_folder, "step0.tmp"), scan.lblTempF.Text)
-            Assert.Equal(256L, App.Globals.Long08)
+            Assert.Equal(256L, App.Globals.SampleCount)
 
             main.RedoButton.PerformClick()
             Assert.Equal("1", scan.UrLabel.Text)
             Assert.Equal(Path.Combine(_folder, "step1.tmp"), scan.lblTempF.Text)
-            Assert.Equal(512L, App.Globals.Long08)
+            Assert.Equal(512L, App.Globals.SampleCount)
             scan.Close()
         End Using
     End Sub

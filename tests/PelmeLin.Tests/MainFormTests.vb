@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' MainForm's jobs that run without a screen, on a working file the test writes (per trace Long08
+''' MainForm's jobs that run without a screen, on a working file the test writes (per trace SampleCount
 ''' Singles plus latitude, longitude, elevation and a spare Single).
 ''' </summary>
 Public Class MainFormTests

@@ -111,7 +111,7 @@ Public Class MathLibXTests
             Next
         End Using
         App.Globals.Text12 = source
-        App.Globals.Long08 = 64
+        App.Globals.SampleCount = 64
         App.Globals.Int07 = traces.Length + 1
         App.Globals.Factor05 = 64
         App.Globals.Factor06 = 10000

@@ -117,9 +117,9 @@ Public MustInherit Class FolderTest
     End Sub
 
     ''' <summary>
-    ''' Writes the traces as the working file, as the loaders write it: per trace Long08 Singles, then
+    ''' Writes the traces as the working file, as the loaders write it: per trace SampleCount Singles, then
     ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets
-    ''' Text12, Long08 and Int07.
+    ''' Text12, SampleCount and Int07.
     ''' </summary>
     Protected Function WorkingFile(samples As Integer, traces As Single()()) As String
         Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
@@ -131,7 +131,7 @@ Public MustInherit Class FolderTest
             Next
         End Using
         App.Globals.Text12 = name
-        App.Globals.Long08 = samples
+        App.Globals.SampleCount = samples
         App.Globals.Int07 = traces.Length
         Return name
     End Function

@@ -57,14 +57,14 @@ Public Class TraceFileTests
         App.SampleFileConverter.ConvertWithProgress()
     End Sub
 
-    ''' <summary>What the program's format's readers set before they read a saved file: records of Long08 words behind a 40-byte head from byte 1500.</summary>
+    ''' <summary>What the program's format's readers set before they read a saved file: records of SampleCount words behind a 40-byte head from byte 1500.</summary>
     Private Sub Reopen(saved As String, lastWord As Integer)
         App.Globals.Text22 = saved
         App.Globals.Text23 = saved
         App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
         App.Globals.Long04 = 1500
         App.Globals.Long06 = New FileInfo(saved).Length
-        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.Long08 * 2 + 40))
+        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.SampleCount * 2 + 40))
         App.Globals.Factor06 = Short.MaxValue
         ReDim App.BinaryDataLoader.RawShortSamples(lastWord)
     End Sub
@@ -137,7 +137,7 @@ Public Class TraceFileTests
     ''' <summary>
     ''' Saves four traces, the second marked (+Factor06 in its first sample), in the program's own
     ''' format and reads the file back as BinaryDataLoader.LoadSampleFile does after its culture
-    ''' (id 7128): records of Long08 words behind a 40-byte head from byte 1500, the marker word
+    ''' (id 7128): records of SampleCount words behind a 40-byte head from byte 1500, the marker word
     ''' at the head's start.
     ''' </summary>
     <Fact>
@@ -250,7 +250,7 @@ Public Class TraceFileTests
             WithoutLoad(main, "HandleFormLoad")
             FolderTest.Run(main, "OpenRecentFile", main.mnuFile1, EventArgs.Empty)
         End Using
-        App.Globals.Long08 = 16
+        App.Globals.SampleCount = 16
         Reopen(plain, 15)
         Run(loader, Nothing, "ExportTrackFile")
         Dim traces = ReadTraces(App.Globals.Text12, 16)
@@ -277,7 +277,7 @@ Public Class TraceFileTests
             dialog.SF.FileName = saved
             Run(GetType(PelmeLin.dlgTimeDist), dialog, "SaveNfilter")
         End Using
-        App.Globals.Long08 = 16
+        App.Globals.SampleCount = 16
         Reopen(saved, 15)
         Run(GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader"), Nothing, "ScanRecords")
 
@@ -316,7 +316,7 @@ Public Class TraceFileTests
 
     ''' <summary>
     ''' Format 15991 written by SaveAsDat over a longer old file, 2 of the 3 traces typed: the file
-    ''' holds just those 2 traces of Long08 words (the last with one more), and the open scan keeps
+    ''' holds just those 2 traces of SampleCount words (the last with one more), and the open scan keeps
     ''' its 3 traces.
     ''' </summary>
     <Fact>
@@ -363,7 +363,7 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
-    ''' Format 15991: Int07 traces of Long08 16-bit samples. Its header (the same name with the
+    ''' Format 15991: Int07 traces of SampleCount 16-bit samples. Its header (the same name with the
     ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
     ''' sets what it would give.
     ''' </summary>
@@ -383,7 +383,7 @@ Public Class TraceFileTests
         App.Globals.Text22 = fileName
         App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
         App.Globals.Int07 = 3
-        App.Globals.Long08 = 8
+        App.Globals.SampleCount = 8
         App.Globals.Factor05 = 50
         App.Globals.Flag19 = False
 

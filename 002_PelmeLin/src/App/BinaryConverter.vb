@@ -48,7 +48,7 @@ Module BinaryConverter
         End If
         ' These three are zeroed so that a setting missing from the header or the parameter file
         ' leaves them at 0, which the check below rejects.
-        EncoderState.Long08 = 0
+        EncoderState.SampleCount = 0
         bytesPerSample = 0
         EncoderState.Factor05 = 0
         Dim lmult As Single
@@ -73,9 +73,9 @@ Module BinaryConverter
             ReadBinaryHeader()
         End If
 
-        ' Long08 is also 0 when the column count is below 4, because it is rounded down to a
+        ' SampleCount is also 0 when the column count is below 4, because it is rounded down to a
         ' multiple of 4.
-        If bytesPerSample = 0 Or EncoderState.Factor05 = 0 Or EncoderState.Long08 = 0 Then
+        If bytesPerSample = 0 Or EncoderState.Factor05 = 0 Or EncoderState.SampleCount = 0 Then
 
             Dim res As MsgBoxResult
             res = MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
@@ -139,20 +139,20 @@ Module BinaryConverter
     End Sub
 
     ''' <summary>
-    ''' Rounds ColumnCount down to a multiple of 4 and stores the result in Long08. For example, 514
+    ''' Rounds ColumnCount down to a multiple of 4 and stores the result in SampleCount. For example, 514
     ''' gives 512, and 3 gives 0.
     ''' </summary>
     Private Sub RoundSampleCount()
 
         If ColumnCount / 4 = Fix(ColumnCount / 4) Then
-            EncoderState.Long08 = ColumnCount
+            EncoderState.SampleCount = ColumnCount
             Exit Sub
         End If
 
         If ColumnCount / 4 <> Fix(ColumnCount / 4) Then
             Dim subs As Short
             subs = CShort(Fix(ColumnCount / 4))
-            EncoderState.Long08 = subs * 4
+            EncoderState.SampleCount = subs * 4
             Exit Sub
         End If
 
@@ -232,23 +232,23 @@ Module BinaryConverter
             ' This is the 1-based position of profile n's first sample, just past its 128-byte
             ' header. With 1152-byte records, profile 2 starts at 129 + 2304 = 2433.
             c21 = headerOffset + recordLength * n
-            ' traceBuffer holds ColumnCount+1 Shorts; only the first Long08 of them are used.
+            ' traceBuffer holds ColumnCount+1 Shorts; only the first SampleCount of them are used.
             If bytesPerSample = 1 Then
                 Dim rawBytes(ColumnCount) As Byte
                 FileGet(infile, rawBytes, c21)
-                For c2 = 0 To EncoderState.Long08 - 1
+                For c2 = 0 To EncoderState.SampleCount - 1
                     traceBuffer(c2) = If(rawBytes(c2) > 127, rawBytes(c2) - 256, rawBytes(c2))
                 Next c2
             Else
                 FileGet(infile, traceBuffer, c21)
             End If
-            ReDim EncoderState.Factors01(EncoderState.Long08)
-            For c2 = 0 To EncoderState.Long08 - 1 'laser up till down
+            ReDim EncoderState.Factors01(EncoderState.SampleCount)
+            For c2 = 0 To EncoderState.SampleCount - 1 'laser up till down
                 ' Raw sample values are copied without scaling.
                 ls = traceBuffer(c2)
                 EncoderState.Factors01(c2) = ls
             Next c2
-            For c2 = 0 To EncoderState.Long08 - 1
+            For c2 = 0 To EncoderState.SampleCount - 1
                 'this would not apply the topo profile, but the smoothing best fit sin-approach profile
                 ls = EncoderState.Factors01(c2)
                 ' BitConverter uses the machine byte order, which is little-endian on the usual
@@ -260,7 +260,7 @@ Module BinaryConverter
             Next c2
             'Emptybytes
             For c2 = 0 To 3 Step 1
-                ' Four zero floats close each profile, so every output record is (Long08 + 4) * 4
+                ' Four zero floats close each profile, so every output record is (SampleCount + 4) * 4
                 ' bytes; MarkTrailingProfiles depends on this size.
                 ls = 0
                 sampleBytes = BitConverter.GetBytes(ls)
@@ -360,9 +360,9 @@ ErrHand:
             For n = 0 To (EncoderState.Int10 - 1)
                 Application.DoEvents()
                 My.Forms.MDIParent1.PrBar.Value = n + 1
-                ' This is the 1-based output position of record number BlockFlags(n). With Long08
+                ' This is the 1-based output position of record number BlockFlags(n). With SampleCount
                 ' = 512, each record is 2064 bytes, so flag 3 lands at 4129.
-                c24 = (BinaryDataLoader.BlockFlags(n) - 1) * (EncoderState.Long08 + 4) * 4 + 1
+                c24 = (BinaryDataLoader.BlockFlags(n) - 1) * (EncoderState.SampleCount + 4) * 4 + 1
                 FilePut(outfile, ls, c24)
             Next
         End If

@@ -95,7 +95,7 @@ Partial Module BinaryDataLoader
         outFileNumber = FreeFile()
         ' The scan parameters come from channel 0 only.
         EncoderState.Int07 = counters(0)
-        EncoderState.Long08 = PeakLevels(0)
+        EncoderState.SampleCount = PeakLevels(0)
         EncoderState.Factor05 = GainValues(0)
         EncoderState.Long11 = OffsetsD(0)
         EncoderState.Long10 = OffsetsC(0)

@@ -87,7 +87,7 @@ Partial Module BinaryDataLoader
             PeakLevels(x) = shortVal
             Bank = PeakLevels(x)
             ComputeBlockSize()
-            ValueCounts(x) = EncoderState.Long08
+            ValueCounts(x) = EncoderState.SampleCount
             pos = j + 7
             FileGet(f, y, pos)
             ScaleFactors(x) = y

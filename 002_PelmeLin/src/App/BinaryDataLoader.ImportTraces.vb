@@ -69,11 +69,11 @@ Partial Module BinaryDataLoader
         My.Forms.MDIParent1.PrBar.Value = 1
         Bank = PeakLevels(levelIndex)
         Call ComputeBlockSize()
-        PeakLevels(levelIndex) = CShort(EncoderState.Long08)
+        PeakLevels(levelIndex) = CShort(EncoderState.SampleCount)
         lineTotal = 0
-        ' ReDim takes an upper bound, so this buffer holds Long08 + 1 integers, and one FileGet
+        ' ReDim takes an upper bound, so this buffer holds SampleCount + 1 integers, and one FileGet
         ' reads a whole trace.
-        ReDim RecordValues(CInt(EncoderState.Long08))
+        ReDim RecordValues(CInt(EncoderState.SampleCount))
         Dim ratio As Single = 1 / 33
 
         Dim column As Object = 0
@@ -183,7 +183,7 @@ Partial Module BinaryDataLoader
 
         outFile = FreeFile()
         EncoderState.Int07 = CInt(traceCount)
-        EncoderState.Long08 = PeakLevels(0)
+        EncoderState.SampleCount = PeakLevels(0)
         EncoderState.Factor05 = GainValues(0)
         EncoderState.Long11 = CLng(OffsetsD(0))
         EncoderState.Long10 = CLng(OffsetsC(0))

@@ -101,7 +101,7 @@ Partial Module BinaryDataLoader
             Bank = PeakLevels(i)
             ComputeBlockSize()
 
-            ValueCounts(i) = EncoderState.Long08
+            ValueCounts(i) = EncoderState.SampleCount
 
             offset = position + 7
             FileGet(fileNumber, singleValue, offset)                                'Sample interval in ns

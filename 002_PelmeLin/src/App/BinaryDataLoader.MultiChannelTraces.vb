@@ -126,14 +126,14 @@ Partial Module BinaryDataLoader
             My.Forms.MDIParent1.PrBar.Value = 1
 
             ' Bank passes the stored sample count in. The count after ComputeBlockSize is read
-            ' back from Long08.
+            ' back from SampleCount.
             Bank = PeakLevels(iFRQ)
             ComputeBlockSize()
-            PeakLevels(iFRQ) = EncoderState.Long08
+            PeakLevels(iFRQ) = EncoderState.SampleCount
             b_fl_rec = 0
             c_arx = 0
-            ' The array gets Long08 + 1 elements, and FileGet fills all of them in one read.
-            ReDim RecordValues(EncoderState.Long08)
+            ' The array gets SampleCount + 1 elements, and FileGet fills all of them in one read.
+            ReDim RecordValues(EncoderState.SampleCount)
 
             For i = 0 To RecordCount - 1
                 Application.DoEvents()
@@ -345,7 +345,7 @@ next_itr:
 
             Dim iFP As Int32 = FreeFile()
             EncoderState.Int07 = b_fl_rec
-            EncoderState.Long08 = PeakLevels(iFRQ)
+            EncoderState.SampleCount = PeakLevels(iFRQ)
             EncoderState.Factor05 = GainValues(iFRQ)
             EncoderState.Long11 = CLng(OffsetsD(iFRQ))
             EncoderState.Long10 = CLng(OffsetsC(iFRQ))

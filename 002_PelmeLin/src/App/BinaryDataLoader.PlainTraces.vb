@@ -56,7 +56,7 @@ Partial Module BinaryDataLoader
             MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
             EncoderState.Flag19 = False
         Else
-            If Not (EncoderState.Long08 > 10) Then
+            If Not (EncoderState.SampleCount > 10) Then
                 MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66814), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
                 EncoderState.Flag19 = False
             Else
@@ -80,9 +80,9 @@ Partial Module BinaryDataLoader
                     End If
 
                     line = ""
-                    ' Each trace record is Long08 two-byte samples after a 40-byte header. With
-                    ' Long08 = 512 the stride is 1064 bytes, so trace 3 starts at Long04 + 3192.
-                    file_byte_index = EncoderState.Long04 + (EncoderState.Long08 * 2 + 40) * ic0
+                    ' Each trace record is SampleCount two-byte samples after a 40-byte header. With
+                    ' SampleCount = 512 the stride is 1064 bytes, so trace 3 starts at Long04 + 3192.
+                    file_byte_index = EncoderState.Long04 + (EncoderState.SampleCount * 2 + 40) * ic0
 
                     If EncoderState.Flag41 Then
                         event_count_real = event_count_real + 1
@@ -140,8 +140,8 @@ Partial Module BinaryDataLoader
                         End If
                     End If
 
-                    ' Each record must yield Long08 output floats plus four extras, so 516 floats
-                    ' (2064 bytes) per trace when Long08 is 512. The offsets used for marking
+                    ' Each record must yield SampleCount output floats plus four extras, so 516 floats
+                    ' (2064 bytes) per trace when SampleCount is 512. The offsets used for marking
                     ' further down depend on this layout.
                     FileGet(file_num_main, RawShortSamples, file_byte_index)
 
@@ -153,17 +153,17 @@ Partial Module BinaryDataLoader
                         _dataStream.WriteByte(ByteBuffer(ByteCounter))
                     Next
 
-                    For jj = 1 To EncoderState.Long08 - 5
+                    For jj = 1 To EncoderState.SampleCount - 5
                         deger = RawShortSamples(jj)
                         ByteBuffer = BitConverter.GetBytes(deger)
                         For ByteCounter = 0 To 3
                             _dataStream.WriteByte(ByteBuffer(ByteCounter))
                         Next
                     Next
-                    ' Positions Long08-4 to Long08-1 repeat sample Long08-6. This needs Long08 of
+                    ' Positions SampleCount-4 to SampleCount-1 repeat sample SampleCount-6. This needs SampleCount of
                     ' at least 6, and the check above demands more than 10.
-                    For jj = EncoderState.Long08 - 4 To EncoderState.Long08 - 1
-                        tek_kanal_data_sayisi = EncoderState.Long08 - 6
+                    For jj = EncoderState.SampleCount - 4 To EncoderState.SampleCount - 1
+                        tek_kanal_data_sayisi = EncoderState.SampleCount - 6
                         deger = RawShortSamples(tek_kanal_data_sayisi)
                         ByteBuffer = BitConverter.GetBytes(deger)
                         For ByteCounter = 0 To 3
@@ -228,9 +228,9 @@ Partial Module BinaryDataLoader
                 If PlotSettings.LastDrawTicks <> 0 Then
                     For ii = 0 To PlotSettings.LastDrawTicks - 1
                         ' FilePut positions are 1-based, so this lands on the first float of trace
-                        ' BlockFlags(ii). With Long08 = 512 and trace 10, the position is 10 * 516
+                        ' BlockFlags(ii). With SampleCount = 512 and trace 10, the position is 10 * 516
                         ' * 4 + 1 = 20641.
-                        pointer_okunan = BlockFlags(ii) * (EncoderState.Long08 + 4) * 4 + 1
+                        pointer_okunan = BlockFlags(ii) * (EncoderState.SampleCount + 4) * 4 + 1
                         FilePut(file_num, Sinyal_, pointer_okunan)
                     Next ii
                 End If
@@ -240,7 +240,7 @@ Partial Module BinaryDataLoader
                 Sinyal_ = EncoderState.Factor06 * -1
                 If PlotSettings.StartTicks <> 0 Then
                     For ii = 0 To PlotSettings.StartTicks - 1
-                        pointer_okunan = ItemIds(ii) * (EncoderState.Long08 + 4) * 4 + 1
+                        pointer_okunan = ItemIds(ii) * (EncoderState.SampleCount + 4) * 4 + 1
                         FilePut(file_num, Sinyal_, pointer_okunan)
                     Next ii
                 End If

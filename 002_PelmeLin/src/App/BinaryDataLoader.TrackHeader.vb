@@ -195,10 +195,10 @@ Partial Module BinaryDataLoader
     End Sub
 
     Private Sub ComputeBlockSize()
-        If Bank / 4 = Fix(Bank / 4) Then EncoderState.Long08 = Bank
+        If Bank / 4 = Fix(Bank / 4) Then EncoderState.SampleCount = Bank
         If Not (Bank / 4 = Fix(Bank / 4)) Then
             Dim quarter As Short = CShort(Fix(Bank / 4))
-            EncoderState.Long08 = quarter * 4
+            EncoderState.SampleCount = quarter * 4
         End If
     End Sub
 
@@ -220,7 +220,7 @@ Partial Module BinaryDataLoader
         For record = 0 To EncoderState.Int07 - 1
             Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = CInt(record + 1)
-            position = 1460 + (EncoderState.Long08 * 2 + 40) * record
+            position = 1460 + (EncoderState.SampleCount * 2 + 40) * record
             FileGet(fileNum, marker, position)
             If marker = MarkerCodeA Then
                 ReDim Preserve BlockFlags(CInt(PlotSettings.LastDrawTicks))

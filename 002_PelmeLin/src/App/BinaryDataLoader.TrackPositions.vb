@@ -54,7 +54,7 @@ Partial Module BinaryDataLoader
             startampl = 1
             Bank = PeakLevels(p_ampl)
             ComputeBlockSize()
-            PeakLevels(p_ampl) = EncoderState.Long08
+            PeakLevels(p_ampl) = EncoderState.SampleCount
             cnt = 0
             pc = 0
             For n = 0 To RecordCount - 1

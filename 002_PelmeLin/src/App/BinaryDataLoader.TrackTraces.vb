@@ -95,7 +95,7 @@ Partial Module BinaryDataLoader
 
                 ' PeakLevels takes the column count produced by ComputeBlockSize, and the sample
                 ' loops and marker offsets below depend on it.
-                PeakLevels(channelIndex) = EncoderState.Long08  ' Create new number of data columns
+                PeakLevels(channelIndex) = EncoderState.SampleCount  ' Create new number of data columns
                 scanCount = 0
                 trackIndex = 0
                 For scanIndex = 0 To RecordCount - 1
@@ -308,7 +308,7 @@ ReadSamples:
 
                 Dim markerFile As Integer = FreeFile()
                 EncoderState.Int07 = scanCount
-                EncoderState.Long08 = PeakLevels(channelIndex)
+                EncoderState.SampleCount = PeakLevels(channelIndex)
                 EncoderState.Factor05 = GainValues(channelIndex)
                 EncoderState.Long11 = CLng(OffsetsD(channelIndex))
                 EncoderState.Long10 = CLng(OffsetsC(channelIndex))

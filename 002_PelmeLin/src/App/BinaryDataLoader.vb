@@ -256,7 +256,7 @@ Partial Module BinaryDataLoader
                 EncoderState.Text19 = header
                 FileSystem.FileGet(fileNumber, shortValue, 30)
                 Bank = shortValue
-                EncoderState.Long08 = shortValue
+                EncoderState.SampleCount = shortValue
                 FileSystem.FileGet(fileNumber, shortValue, 32)
                 EncoderState.Factor09 = shortValue
                 FileSystem.FileGet(fileNumber, shortValue, 34)
@@ -344,12 +344,12 @@ Partial Module BinaryDataLoader
                 ' Cleared first so that only a value of exactly 1 at byte 78 sets the flag.
                 AppSettings3.IsReady = False
                 If byteValue = 1 Then AppSettings3.IsReady = True
-                ' Records follow the 1500-byte header, each being Long08 16-bit samples plus 40
-                ' bytes. For example, a 41500-byte file with Long08 = 500 gives 40000 / 1040 =
+                ' Records follow the 1500-byte header, each being SampleCount 16-bit samples plus 40
+                ' bytes. For example, a 41500-byte file with SampleCount = 500 gives 40000 / 1040 =
                 ' 38.46, which CInt rounds to 38. CInt uses banker's rounding, so a remainder of
                 ' exactly half rounds to the even count.
-                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.Long08 * 2 + 40))
-                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.Long08 * 2 + 40))
+                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
+                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
 
                 ReDim AppSettings3.PowerValues(EncoderState.Int07)
                 ReDim AppSettings3.PowerSamples(EncoderState.Int07)
@@ -369,8 +369,8 @@ Partial Module BinaryDataLoader
                 End If
                 My.Forms.MDIParent1.TextBox1.Text = notes
                 Dim lastIndex As Integer
-                ' With Long08 = 0, ReDim gets -1 and gives an empty array.
-                lastIndex = (EncoderState.Long08 - 1)
+                ' With SampleCount = 0, ReDim gets -1 and gives an empty array.
+                lastIndex = (EncoderState.SampleCount - 1)
                 ReDim RawShortSamples(lastIndex)
                 Catch
                     FileSystem.FileClose(fileNumber)

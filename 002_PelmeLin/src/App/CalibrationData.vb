@@ -457,10 +457,10 @@ L0:
 			readPosition = samplesPerTrace * 2 * frameIndex + 1
 			FileGet(fileNumber, frameBuffer, readPosition)
 
-			' Only the first Long08 samples are written, a multiple of 4. Any remainder of the
+			' Only the first SampleCount samples are written, a multiple of 4. Any remainder of the
 			' trace is dropped, so the record length here must match the stride used when events
 			' are marked.
-			For sampleIndex = 0 To EncoderState.Long08 - 1
+			For sampleIndex = 0 To EncoderState.SampleCount - 1
 				sampleValue = frameBuffer(sampleIndex)
 				sampleBytes = System.BitConverter.GetBytes(sampleValue)
 
@@ -503,10 +503,10 @@ L0:
 			If PlotSettings.StartTicks <> 0 Then
 
 				For frameIndex = 0 To PlotSettings.StartTicks - 1
-					' Each output record holds Long08 + 4 floats of 4 bytes. With Long08 = 512 and
+					' Each output record holds SampleCount + 4 floats of 4 bytes. With SampleCount = 512 and
 					' an event at trace 10 this gives 10 * 516 * 4 + 1 = 20641, the first sample
 					' of that trace, which is overwritten with -32767.
-					writePosition = BinaryDataLoader.ItemIds(frameIndex) * (EncoderState.Long08 + 4) * 4 + 1
+					writePosition = BinaryDataLoader.ItemIds(frameIndex) * (EncoderState.SampleCount + 4) * 4 + 1
 					FilePut(fileNumber, sampleValue, writePosition)
 
 				Next frameIndex
@@ -530,13 +530,13 @@ L0:
 		' Rounds the sample count down to a multiple of 4, e.g. 514 becomes 512. Int29 keeps the
 		' unrounded count.
 		If samplesPerTrace / 4 = Fix(samplesPerTrace / 4) Then
-			EncoderState.Long08 = samplesPerTrace
+			EncoderState.SampleCount = samplesPerTrace
 		End If
 
 		If samplesPerTrace / 4 <> Fix(samplesPerTrace / 4) Then
 			Dim quarterCount As Short
 			quarterCount = CShort(Fix(samplesPerTrace / 4))
-			EncoderState.Long08 = quarterCount * 4
+			EncoderState.SampleCount = quarterCount * 4
 
 		End If
 		EncoderState.Int29 = samplesPerTrace

@@ -48,8 +48,8 @@ Module DataConverter
         Dim shortValue As Short
         FileGet(fileNumber, shortValue, 30)
         BinaryDataLoader.Bank = shortValue
-        EncoderState.Long08 = shortValue
-        If EncoderState.Long08 < 6 Then
+        EncoderState.SampleCount = shortValue
+        If EncoderState.SampleCount < 6 Then
             Dim answer As MsgBoxResult = MsgBox(StringTable.DecodeString(21777))
             FileClose(fileNumber)
             Exit Sub
@@ -140,9 +140,9 @@ Module DataConverter
         FileGet(fileNumber, _tableOffset, 519)
 
         If _tableOffset >= EncoderState.Long04 AndAlso _tableOffset <= EncoderState.Long06 Then
-            EncoderState.Int07 = ((_tableOffset - EncoderState.Long04) / (EncoderState.Long08 * 2 + 40))
+            EncoderState.Int07 = ((_tableOffset - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
         Else
-            EncoderState.Int07 = ((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.Long08 * 2 + 40))
+            EncoderState.Int07 = ((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
         End If
         ReDim AppSettings3.PowerValues(EncoderState.Int07)
         ReDim AppSettings3.PowerSamples(EncoderState.Int07)
@@ -158,7 +158,7 @@ Module DataConverter
         End If
         My.Forms.MDIParent1.TextBox1.Text = commentText
 
-        Dim sampleUpper As Integer = EncoderState.Long08 - 5
+        Dim sampleUpper As Integer = EncoderState.SampleCount - 5
 
         ReDim BinaryDataLoader.RawShortSamples(sampleUpper)
 
@@ -173,11 +173,11 @@ Module DataConverter
 
     Private Sub AlignSampleCount()
         If BinaryDataLoader.Bank / 4.0# = Fix(BinaryDataLoader.Bank / 4.0#) Then
-            EncoderState.Long08 = BinaryDataLoader.Bank
+            EncoderState.SampleCount = BinaryDataLoader.Bank
         End If
         If BinaryDataLoader.Bank / 4.0# <> Fix(BinaryDataLoader.Bank / 4.0#) Then
             Dim quarter As Short = Fix(BinaryDataLoader.Bank / 4.0#)
-            EncoderState.Long08 = quarter * 4
+            EncoderState.SampleCount = quarter * 4
         End If
     End Sub
 
@@ -204,7 +204,7 @@ Module DataConverter
 
             System.Windows.Forms.Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = i + 1
-            position = 1460 + (EncoderState.Long08 * 2 + 40) * i
+            position = 1460 + (EncoderState.SampleCount * 2 + 40) * i
             FileGet(chan3, marker, position)
             If marker = BinaryDataLoader.MarkerCodeA Then
                 ReDim Preserve BinaryDataLoader.BlockFlags(PlotSettings.LastDrawTicks)
@@ -296,7 +296,7 @@ Module DataConverter
             End If
 
             My.Forms.MDIParent1.PrBar.Value = i + 1
-            position = 1500 + (EncoderState.Long08 * 2 + 40) * i
+            position = 1500 + (EncoderState.SampleCount * 2 + 40) * i
             If AppSettings3.IsReady Then
                 coun2 = coun2 + 1
                 Jj = coun2 - 1
@@ -334,15 +334,15 @@ Module DataConverter
                 _outputStream.WriteByte(_floatBytes(_byteIndex))
             Next
 
-            For Jj = 1 To EncoderState.Long08 - 5
+            For Jj = 1 To EncoderState.SampleCount - 5
                 sampleValue = BinaryDataLoader.RawShortSamples(Jj)
                 _floatBytes = BitConverter.GetBytes(sampleValue)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_floatBytes(_byteIndex))
                 Next
             Next
-            For Jj = EncoderState.Long08 - 4 To EncoderState.Long08 - 1
-                position = EncoderState.Long08 - 6
+            For Jj = EncoderState.SampleCount - 4 To EncoderState.SampleCount - 1
+                position = EncoderState.SampleCount - 6
                 sampleValue = BinaryDataLoader.RawShortSamples(position)
                 _floatBytes = BitConverter.GetBytes(sampleValue)
                 For _byteIndex = 0 To 3
@@ -443,20 +443,20 @@ Module DataConverter
         FileOpen(chan4, EncoderState.Text12, OpenMode.Binary)
         fMinEx = 0
         For i = 0 To EncoderState.Int07 - 2
-            position = i * ((EncoderState.Long08 + 4) * 4) + 1
+            position = i * ((EncoderState.SampleCount + 4) * 4) + 1
             FilePut(chan4, fMinEx, position)
         Next i
         fMinEx = EncoderState.Factor06
         If PlotSettings.LastDrawTicks <> 0 Then
             For i = 0 To PlotSettings.LastDrawTicks - 1
-                position = BinaryDataLoader.BlockFlags(i) * (EncoderState.Long08 + 4) * 4 + 1
+                position = BinaryDataLoader.BlockFlags(i) * (EncoderState.SampleCount + 4) * 4 + 1
                 FilePut(chan4, fMinEx, position)
             Next i
         End If
         fMinEx = EncoderState.Factor06 * -1
         If PlotSettings.StartTicks <> 0 Then
             For i = 0 To PlotSettings.StartTicks - 1
-                position = BinaryDataLoader.ItemIds(i) * (EncoderState.Long08 + 4) * 4 + 1
+                position = BinaryDataLoader.ItemIds(i) * (EncoderState.SampleCount + 4) * 4 + 1
                 FilePut(chan4, fMinEx, position)
             Next i
         End If

@@ -174,12 +174,12 @@ Module DataLoader
     End Sub
 
     Private Sub CompleteDecadePairs()
-        ' Long08 is BlockSize rounded down to a multiple of 4, e.g. 10 gives 8.
-        If BlockSize / 4 = Fix(BlockSize / 4) Then EncoderState.Long08 = BlockSize
+        ' SampleCount is BlockSize rounded down to a multiple of 4, e.g. 10 gives 8.
+        If BlockSize / 4 = Fix(BlockSize / 4) Then EncoderState.SampleCount = BlockSize
         If (BlockSize / 4) <> Fix(BlockSize / 4) Then
             Dim b As Short
             b = CShort(Fix(BlockSize / 4))
-            EncoderState.Long08 = b * 4
+            EncoderState.SampleCount = b * 4
         End If
     End Sub
 
@@ -224,18 +224,18 @@ Module DataLoader
 
             FileGet(File1Num, aSignal, PP1)
 
-            ReDim EncoderState.Factors01(EncoderState.Long08)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
-            For i = 0 To EncoderState.Long08 - 1
+            For i = 0 To EncoderState.SampleCount - 1
                 Value = aSignal(i)
                 EncoderState.Factors01(i) = Value
             Next i
 
             FilePut(File2Num, EncoderState.Factors01, PP)
 
-            ' Output records are spaced (Long08 + 4) * 4 bytes apart, e.g. 48 bytes for Long08 =
+            ' Output records are spaced (SampleCount + 4) * 4 bytes apart, e.g. 48 bytes for SampleCount =
             ' 8.
-            PP = (EncoderState.Long08 + 4) * 4 + PP
+            PP = (EncoderState.SampleCount + 4) * 4 + PP
             My.Forms.MDIParent1.PrBar.Value = k
         Next
 

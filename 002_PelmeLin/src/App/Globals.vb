@@ -46,15 +46,7 @@ Module Globals
     Public Factors01 As Single()
     Public FileLength As Int64
     Public Long07 As Int64
-    ''' <summary>The open file's samples per trace, the same value as Long08.</summary>
-    Public Property SampleCount As Int64
-        Get
-            Return Long08
-        End Get
-        Set(value As Int64)
-            Long08 = value
-        End Set
-    End Property
+    Public SampleCount As Int64
     Public Precision01 As Double
     ''' <summary>
     ''' Int16 tops out at 32,767, so CShort on a larger value read from a file throws
@@ -468,7 +460,6 @@ Module Globals
     Public Int29 As Int32
     Public Long04 As Int64
     Public Long06 As Int64
-    Public Long08 As Int64
     Public Long09 As Int64
     Public Long12 As Int64
     Public Long15 As Int64

@@ -604,9 +604,9 @@ Module PaletteLoader
             Dim FormMain As MainForm = Form03
             FormMain.RedrawPalBMP()
             Dim p As Long
-            p = Long08 * Long15
+            p = Globals.SampleCount * Long15
             ' ReDim without Preserve discards the old contents. The upper bound is the product, so
-            ' the array has one more element than Long08 * Long15.
+            ' the array has one more element than SampleCount * Long15.
             ReDim Factors03(p)
             ' Which builder runs depends on how Long15 compares with Int07.
             If Long15 > Int07 Then FormMain.CreatBscan_Array_Cort() Else FormMain.CreatBscan_Array()

@@ -64,7 +64,7 @@ Partial Module SampleFileConverter
     ''' <summary>
     ''' The readers run in a fixed order. ReadBitsPerSample sets bytesPerSample and Long05, and
     ''' ReadChannelCount sets Short04, before ReadSampleCount divides by them. ComputeSampleRate
-    ''' needs Long08 from ReadSampleCount and Factor05 from ReadRange.
+    ''' needs SampleCount from ReadSampleCount and Factor05 from ReadRange.
     ''' </summary>
     Sub RunConversion()
 
@@ -220,25 +220,25 @@ Partial Module SampleFileConverter
         End If
 
 
-        ' Holds one decoded trace, elements 0 to Long08.
-        ReDim EncoderState.Factors01(EncoderState.Long08)
+        ' Holds one decoded trace, elements 0 to SampleCount.
+        ReDim EncoderState.Factors01(EncoderState.SampleCount)
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
 
         If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
             If EncoderState.Short05 = 16 Then
-                ' Channels are interleaved inside each trace: all Long08 samples of one channel,
-                ' then the next channel's. With Long08 = 512 at 16 bits, channel 1 starts at 1027
+                ' Channels are interleaved inside each trace: all SampleCount samples of one channel,
+                ' then the next channel's. With SampleCount = 512 at 16 bits, channel 1 starts at 1027
                 ' + 1024 = 2051.
-                EncoderState.Long05 = 1024 + 3 + (channelIndex * (EncoderState.Long08 * 2))
+                EncoderState.Long05 = 1024 + 3 + (channelIndex * (EncoderState.SampleCount * 2))
                 ' One step spans every channel of a trace and replaces the single-channel size set
                 ' above. With 512 samples and 2 channels the reader advances 2048 bytes per trace.
-                blockSize = EncoderState.Long08 * 2 * EncoderState.Short04
+                blockSize = EncoderState.SampleCount * 2 * EncoderState.Short04
 
             End If
             If EncoderState.Short05 = 8 Then
-                EncoderState.Long05 = 1024 + 1 + (channelIndex * EncoderState.Long08)
-                blockSize = EncoderState.Long08 * EncoderState.Short04
+                EncoderState.Long05 = 1024 + 1 + (channelIndex * EncoderState.SampleCount)
+                blockSize = EncoderState.SampleCount * EncoderState.Short04
             End If
 
             For sampleIndex = 0 To EncoderState.Int07 - 1
@@ -278,7 +278,7 @@ Partial Module SampleFileConverter
                     EncoderState.Factors01(1) = 0
                 End If
 
-                ' Every trace ends with four zero floats, so each trace takes (Long08 + 4) * 4
+                ' Every trace ends with four zero floats, so each trace takes (SampleCount + 4) * 4
                 ' bytes in the temp file. With 512 samples that is 2064 bytes per trace. The
                 ' marker positions below depend on this record size.
                 For wordIndex = 0 To 3
@@ -303,16 +303,16 @@ Partial Module SampleFileConverter
             EncoderState.Factor06 = 65536
             EncoderState.Factor07 = 32768
 
-            LastByteIndex = EncoderState.Long08 * EncoderState.Short04
+            LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
 
-            ' Holds every channel of a trace, Long08 * Short04 integers. Only the first
-            ' Long08, this channel's, are written.
+            ' Holds every channel of a trace, SampleCount * Short04 integers. Only the first
+            ' SampleCount, this channel's, are written.
             ReDim intBuffer(LastByteIndex - 1)
 
-            ' The 32-bit layout uses a base position of 1024 * 128 = 131072, plus Long08 * 4 bytes
+            ' The 32-bit layout uses a base position of 1024 * 128 = 131072, plus SampleCount * 4 bytes
             ' for each earlier channel.
-            EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.Long08 * 4))
-            blockSize = EncoderState.Long08 * 4 * EncoderState.Short04
+            EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
+            blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
 
             For sampleIndex = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
@@ -335,7 +335,7 @@ Partial Module SampleFileConverter
 
                 FileGet(inFileNumber, intBuffer, EncoderState.Long04)
 
-                For wordIndex = 0 To EncoderState.Long08 - 1
+                For wordIndex = 0 To EncoderState.SampleCount - 1
                     sampleFloat = intBuffer(wordIndex)
                     If sampleFloat > EncoderState.Factor06 Then
                         EncoderState.Factor06 = sampleFloat
@@ -423,7 +423,7 @@ Partial Module SampleFileConverter
         ' written, so only flagged traces carry a nonzero first value. With 512 samples, trace 7
         ' starts at 7 * 2064 + 1 = 14449.
         For sampleIndex = 0 To EncoderState.Int07 - 1
-            filePosition = ((sampleIndex * ((EncoderState.Long08 + 4) * 4)) + 1)
+            filePosition = ((sampleIndex * ((EncoderState.SampleCount + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
         ' Positive markers overwrite the first float of each flagged trace with Factor06, which is
@@ -432,7 +432,7 @@ Partial Module SampleFileConverter
         If PlotSettings.LastDrawTicks Then
 
             For sampleIndex = 0 To PlotSettings.LastDrawTicks - 1
-                filePosition = (BinaryDataLoader.BlockFlags(sampleIndex) * ((EncoderState.Long08 + 4) * 4)) + 1
+                filePosition = (BinaryDataLoader.BlockFlags(sampleIndex) * ((EncoderState.SampleCount + 4) * 4)) + 1
                 FilePut(outFileNumber, markValue, filePosition)
             Next
         End If
@@ -443,7 +443,7 @@ Partial Module SampleFileConverter
         If PlotSettings.StartTicks Then
 
             For sampleIndex = 0 To PlotSettings.StartTicks - 1
-                filePosition = (BinaryDataLoader.ItemIds(sampleIndex) * ((EncoderState.Long08 + 4) * 4)) + 1
+                filePosition = (BinaryDataLoader.ItemIds(sampleIndex) * ((EncoderState.SampleCount + 4) * 4)) + 1
                 FilePut(outFileNumber, markValue, filePosition)
             Next
 
@@ -543,8 +543,8 @@ L0:
         FileGet(fileNumber, shortValue, 5)
         FileClose(fileNumber)
 
-        EncoderState.Long08 = CLng(shortValue)
-        samplesPerTrace = CLng(EncoderState.Long08)
+        EncoderState.SampleCount = CLng(shortValue)
+        samplesPerTrace = CLng(EncoderState.SampleCount)
         ' A channel count of 0 is treated as one channel, keeping the channel term of the division
         ' below nonzero.
         If EncoderState.Short04 = 0 Then EncoderState.Short04 = 1
@@ -588,12 +588,12 @@ L0:
         EncoderState.Factor05 = singleValue
     End Sub
     ''' <summary>
-    ''' The interval is Factor05 * 1e-9 / Long08 and the rate is its reciprocal. Factor05 = 50 with
+    ''' The interval is Factor05 * 1e-9 / SampleCount and the rate is its reciprocal. Factor05 = 50 with
     ''' 512 samples gives about 9.77e-11 and 1.024e10.
     ''' </summary>
     Private Sub ComputeSampleRate()
         Dim sampleInterval As Single
-        sampleInterval = CSng((((EncoderState.Factor05 * 0.000000001) / EncoderState.Long08)))
+        sampleInterval = CSng((((EncoderState.Factor05 * 0.000000001) / EncoderState.SampleCount)))
         EncoderState.Precision01 = 1 / sampleInterval
     End Sub
     ''' <summary>
@@ -717,7 +717,7 @@ L0:
         End If
 
 
-        ReDim EncoderState.Factors01(EncoderState.Long08)
+        ReDim EncoderState.Factors01(EncoderState.SampleCount)
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
 
@@ -771,12 +771,12 @@ L0:
             EncoderState.Factor06 = 65536
             EncoderState.Factor07 = 32768
 
-            LastByteIndex = EncoderState.Long08 * EncoderState.Short04
+            LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
 
             ReDim intBuffer(LastByteIndex - 1)
 
-            EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.Long08 * 4))
-            blockSize = EncoderState.Long08 * 4 * EncoderState.Short04
+            EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
+            blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
 
             For sampleIndex = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
@@ -799,7 +799,7 @@ L0:
 
                 FileGet(inFileNumber, intBuffer, EncoderState.Long04)
 
-                For wordIndex = 0 To EncoderState.Long08 - 1
+                For wordIndex = 0 To EncoderState.SampleCount - 1
                     sampleFloat = intBuffer(wordIndex)
                     If sampleFloat > EncoderState.Factor06 Then
                         EncoderState.Factor06 = sampleFloat
@@ -872,14 +872,14 @@ L0:
         EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
         For sampleIndex = 0 To EncoderState.Int07 - 1
-            filePosition = ((sampleIndex * ((EncoderState.Long08 + 4) * 4)) + 1)
+            filePosition = ((sampleIndex * ((EncoderState.SampleCount + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
         markValue = EncoderState.Factor06
         If PlotSettings.LastDrawTicks Then
 
             For sampleIndex = 0 To PlotSettings.LastDrawTicks - 1
-                filePosition = (BinaryDataLoader.BlockFlags(sampleIndex) * ((EncoderState.Long08 + 4) * 4)) + 1
+                filePosition = (BinaryDataLoader.BlockFlags(sampleIndex) * ((EncoderState.SampleCount + 4) * 4)) + 1
                 FilePut(outFileNumber, markValue, filePosition)
             Next
         End If
@@ -889,7 +889,7 @@ L0:
         If PlotSettings.StartTicks Then
 
             For sampleIndex = 0 To PlotSettings.StartTicks - 1
-                filePosition = (BinaryDataLoader.ItemIds(sampleIndex) * ((EncoderState.Long08 + 4) * 4)) + 1
+                filePosition = (BinaryDataLoader.ItemIds(sampleIndex) * ((EncoderState.SampleCount + 4) * 4)) + 1
                 FilePut(outFileNumber, markValue, filePosition)
             Next
 
@@ -924,13 +924,13 @@ L0:
         If EncoderState.Short05 = 32 Then WriteSamples32()
     End Sub
     ''' <summary>
-    ''' Writes Long08 floats per trace: bytes 1 to Long08 - 1, then byte Long08 - 1 again, so byte 0
+    ''' Writes SampleCount floats per trace: bytes 1 to SampleCount - 1, then byte SampleCount - 1 again, so byte 0
     ''' is not written. Each unsigned byte is centred, so 0 becomes -128 and 255 becomes 127.
     ''' </summary>
     Private Sub WriteSamples8()
         Dim index As Long, byteSample As Single
 
-        For index = 1 To EncoderState.Long08 - 1
+        For index = 1 To EncoderState.SampleCount - 1
             byteSample = RawBuffer(index) - 128
             floatBytes = BitConverter.GetBytes(byteSample)
             For byteIndex = 0 To 3
@@ -938,7 +938,7 @@ L0:
             Next
 
         Next
-        index = EncoderState.Long08 - 1
+        index = EncoderState.SampleCount - 1
         byteSample = RawBuffer(index) - 128
         floatBytes = BitConverter.GetBytes(byteSample)
         For byteIndex = 0 To 3
@@ -963,8 +963,8 @@ L0:
             EncoderState.Factors01(valueIndex) = sampleValue
             valueIndex = valueIndex + 1
         Next
-        ' Writes Long08 floats, so the record has the same size as in the 8- and 32-bit paths.
-        For index = 0 To EncoderState.Long08 - 1
+        ' Writes SampleCount floats, so the record has the same size as in the 8- and 32-bit paths.
+        For index = 0 To EncoderState.SampleCount - 1
             floatBytes = BitConverter.GetBytes(EncoderState.Factors01(index))
             For byteIndex = 0 To 3
                 outputStream.WriteByte(floatBytes(byteIndex))
@@ -974,7 +974,7 @@ L0:
     Private Sub WriteSamples32()
         Dim index As Long, byteSample As Single
 
-        For index = 0 To EncoderState.Long08 - 1
+        For index = 0 To EncoderState.SampleCount - 1
             byteSample = RawBuffer(index) - 128
             floatBytes = BitConverter.GetBytes(byteSample)
             For byteIndex = 0 To 3
@@ -1047,7 +1047,7 @@ L0:
         Dim thirdAttempt As Boolean
         secondAttempt = False
         thirdAttempt = False
-        sampleCount = EncoderState.Long08
+        sampleCount = EncoderState.SampleCount
         rangeValue = EncoderState.Factor05
         position = factorOffset
 

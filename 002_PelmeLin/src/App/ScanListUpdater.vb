@@ -21,7 +21,7 @@ Module ScanListUpdater
                 ' 4, label "3" appends, and the label becomes "4".
                 If Val(mdimain.UrLabel.Text) = c - 1 Then
                     mdimain.lstPath.Items.Add(EncoderState.Text59)
-                    mdimain.lstSampl.Items.Add(EncoderState.Long08)
+                    mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
                     mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
                     mdimain.lstRange.Items.Add(EncoderState.Factor05)
                     mdimain.lstScansB.Items.Add(EncoderState.Long16)
@@ -65,7 +65,7 @@ Module ScanListUpdater
                 Next
 
                 mdimain.lstPath.Items.Add(EncoderState.Text59)
-                mdimain.lstSampl.Items.Add(EncoderState.Long08)
+                mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
                 mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
                 mdimain.lstRange.Items.Add(EncoderState.Factor05)
                 mdimain.lstScansB.Items.Add(EncoderState.Long16)
@@ -114,7 +114,7 @@ Module ScanListUpdater
                     mdimain.lstEnd.EndUpdate()
 
                     mdimain.lstPath.Items.Add(EncoderState.Text59)
-                    mdimain.lstSampl.Items.Add(EncoderState.Long08)
+                    mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
                     mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
                     mdimain.lstRange.Items.Add(EncoderState.Factor05)
                     mdimain.lstScansB.Items.Add(EncoderState.Long16)

@@ -189,7 +189,7 @@ Module SpectrumFileReader
             hexText = hexPair
             ParseHexValue()
             samplesPerTrace = hexValue
-            EncoderState.Long08 = samplesPerTrace
+            EncoderState.SampleCount = samplesPerTrace
 
             hexPair = ""
             hexValue = 0
@@ -215,7 +215,7 @@ Module SpectrumFileReader
 
             ' Int07 is provisional here: ConvertExtendedByFormat and the converter it calls both
             ' recompute it.
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.Long08 + 240)
+            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
 
             EncoderState.Factor08 = 6
             ' SampleRate is a Short, so this assignment overflows for sample counts above 32767.
@@ -332,7 +332,7 @@ Module SpectrumFileReader
             hexText = headerHex
             ParseHexValue()
             samplesPerTrace = hexValue
-            EncoderState.Long08 = samplesPerTrace
+            EncoderState.SampleCount = samplesPerTrace
 
 
             headerHex = ""
@@ -362,7 +362,7 @@ Module SpectrumFileReader
             headerSize = 3841
 
 
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.Long08 + 240)
+            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
 
             SampleRate = samplesPerTrace
             ComputeRecordCount()
@@ -384,7 +384,7 @@ Module SpectrumFileReader
             hexText = headerHex
             ParseHexValue()
             samplesPerTrace = hexValue
-            EncoderState.Long08 = samplesPerTrace
+            EncoderState.SampleCount = samplesPerTrace
 
             headerHex = ""
             hexValue = 0
@@ -412,7 +412,7 @@ Module SpectrumFileReader
             headerSize = 3841
 
 
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.Long08 + 240)
+            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
             EncoderState.Factor08 = 6
             SampleRate = samplesPerTrace
 
@@ -511,7 +511,7 @@ Module SpectrumFileReader
         headerSize = 3841
 
         ' Each converter recomputes Int07 again from its own header offset.
-        EncoderState.Int07 = (EncoderState.Long06 - headerSize) / (EncoderState.Long08 + 240)
+        EncoderState.Int07 = (EncoderState.Long06 - headerSize) / (EncoderState.SampleCount + 240)
 
         If dataFormat = 3 Then
             ComputeRecordCount()
@@ -538,7 +538,7 @@ Module SpectrumFileReader
     End Sub
 
     ''' <summary>
-    ''' Rounds SampleRate down to a multiple of 4 and stores it in Long08, which sets how many
+    ''' Rounds SampleRate down to a multiple of 4 and stores it in SampleCount, which sets how many
     ''' samples per trace are written. Example: 1001 gives 1000, and 1000 stays 1000. Input strides
     ''' still use samplesPerTrace, so with 1001 samples the last one of each trace is read but not
     ''' written.
@@ -546,13 +546,13 @@ Module SpectrumFileReader
     Public Sub ComputeRecordCount()
 
         If SampleRate / 4.0# = Fix(SampleRate / 4.0#) Then
-            EncoderState.Long08 = SampleRate
+            EncoderState.SampleCount = SampleRate
         End If
 
         If SampleRate / 4.0# <> Fix(SampleRate / 4.0#) Then
             Dim quarterRate As Short
             quarterRate = CShort(Fix(SampleRate / 4.0#))
-            EncoderState.Long08 = quarterRate * 4
+            EncoderState.SampleCount = quarterRate * 4
         End If
 
     End Sub
@@ -590,7 +590,7 @@ Module SpectrumFileReader
 
         writePosition = 1
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.Long08 + 240)
+        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
 
         My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
         My.Forms.dlgImportFile.ImportProgressBar.Value = 0
@@ -634,9 +634,9 @@ Module SpectrumFileReader
 
             FileGet(inputFile, shortSamples, traceOffset)
 
-            ReDim EncoderState.Factors01(EncoderState.Long08)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
 
                 If shortSamples(sampleIndex) > 32767 Then shortSamples(sampleIndex) = 32767
                 ' Only -32768 is affected, becoming -32767, so samples stay within ±32767.
@@ -654,12 +654,12 @@ Module SpectrumFileReader
             Next
 
             FilePut(outputFile, EncoderState.Factors01, writePosition)
-            ' Every output record is Long08 + 4 Singles long, the same layout the float converters
-            ' write explicitly. FilePut writes Long08 + 1 values, because ReDim gives upper bound
-            ' Long08, so the step comes from the layout and not from what was written. Example:
-            ' Long08 = 500 gives 2016 bytes per record, and record 3 starts at position 1 + 3 ×
+            ' Every output record is SampleCount + 4 Singles long, the same layout the float converters
+            ' write explicitly. FilePut writes SampleCount + 1 values, because ReDim gives upper bound
+            ' SampleCount, so the step comes from the layout and not from what was written. Example:
+            ' SampleCount = 500 gives 2016 bytes per record, and record 3 starts at position 1 + 3 ×
             ' 2016 = 6049.
-            writePosition = (EncoderState.Long08 + 4) * 4 + writePosition
+            writePosition = (EncoderState.SampleCount + 4) * 4 + writePosition
 
             My.Forms.MDIParent1.PrBar.Value = traceIndex
 
@@ -759,7 +759,7 @@ Module SpectrumFileReader
         writePosition = 1
 
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.Long08 + 240)
+        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
 
 
         My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
@@ -795,9 +795,9 @@ Module SpectrumFileReader
             ' Reads Integers in machine byte order. byteOrder is not consulted by any converter.
             FileGet(inputFile, intSamples, traceOffset)
 
-            ReDim EncoderState.Factors01(EncoderState.Long08)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
                 sampleValue = intSamples(sampleIndex)
                 EncoderState.Factors01(sampleIndex) = sampleValue
                 If sampleValue > peakMax Then
@@ -809,7 +809,7 @@ Module SpectrumFileReader
             Next
 
             FilePut(outputFile, EncoderState.Factors01, writePosition)
-            writePosition = (EncoderState.Long08 + 4) * 4 + writePosition
+            writePosition = (EncoderState.SampleCount + 4) * 4 + writePosition
 
             My.Forms.MDIParent1.PrBar.Value = traceIndex
 
@@ -904,9 +904,9 @@ Module SpectrumFileReader
 
 
         ' This is a first estimate of the trace count from the file length. Example: 227840 bytes
-        ' with Long08 = 500 gives (227840 - 3840) / 2240 = 100. The end-of-file check in the loops
+        ' with SampleCount = 500 gives (227840 - 3840) / 2240 = 100. The end-of-file check in the loops
         ' can lower it.
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
+        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
@@ -915,7 +915,7 @@ Module SpectrumFileReader
         AppSettings3.IsReady = False
         maxValue = -32000
         minValue = 32000
-        ReDim EncoderState.Factors01(EncoderState.Long08)
+        ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
         Dim byteStart As Integer
         Dim power As Short
@@ -1035,7 +1035,7 @@ Module SpectrumFileReader
 
             Next
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
 
 
                 ' Values are clamped to ±32767 before writing, so the output stays within the
@@ -1059,7 +1059,7 @@ Module SpectrumFileReader
 
             Next
 
-            ' Pads each record with four zero Singles so it is Long08 + 4 values long, matching
+            ' Pads each record with four zero Singles so it is SampleCount + 4 values long, matching
             ' the record stride of Convert16Bit and Convert32Bit.
             For sampleIndex = 0 To 3
 
@@ -1159,7 +1159,7 @@ Module SpectrumFileReader
 
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
+        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
@@ -1168,7 +1168,7 @@ Module SpectrumFileReader
         AppSettings3.IsReady = False
         maxValue = -32000
         minValue = 32000
-        ReDim EncoderState.Factors01(EncoderState.Long08)
+        ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
         Dim byteStart As Integer
         Dim power As Short
@@ -1227,7 +1227,7 @@ Module SpectrumFileReader
                 writeIndex = writeIndex + 1
             Next
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
                 If EncoderState.Factors01(sampleIndex) > 32767 Then EncoderState.Factors01(sampleIndex) = 32767
                 If EncoderState.Factors01(sampleIndex) < -32767 Then EncoderState.Factors01(sampleIndex) = -32767
 
@@ -1324,7 +1324,7 @@ Module SpectrumFileReader
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
 
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.Long08 * 4 + 240)
+        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
@@ -1347,7 +1347,7 @@ Module SpectrumFileReader
 
 
         EncoderState.Factor09 = 0
-        ReDim EncoderState.Factors01(EncoderState.Long08)
+        ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
         Dim sampleValue As Single
         Dim traceCountValue As Integer, traceScale As Short
@@ -1400,7 +1400,7 @@ Module SpectrumFileReader
 
             Next
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
 
                 If EncoderState.Factors01(sampleIndex) > 32767 Then EncoderState.Factors01(sampleIndex) = 32767
                 If EncoderState.Factors01(sampleIndex) < -32767 Then EncoderState.Factors01(sampleIndex) = -32767
@@ -1522,7 +1522,7 @@ Module SpectrumFileReader
         Dim writePosition As Long
         writePosition = 1
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.Long08 + 240)
+        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
 
         EncoderState.Factor09 = 0
         AppSettings3.IsReady = False
@@ -1554,9 +1554,9 @@ Module SpectrumFileReader
 
             FileGet(inputFile, shortSamples, traceOffset)
 
-            ReDim EncoderState.Factors01(EncoderState.Long08)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
                 If shortSamples(sampleIndex) > 32767 Then shortSamples(sampleIndex) = 32767
                 If shortSamples(sampleIndex) < -32767 Then shortSamples(sampleIndex) = -32767
                 sampleValue = shortSamples(sampleIndex)
@@ -1572,7 +1572,7 @@ Module SpectrumFileReader
             ' IsReady is set False at the start of this routine, so this branch runs only if it
             ' becomes True during DoEvents. PowerValues and PowerSamples then need an entry for
             ' every traceIndex. Either branch writes exactly four Singles, keeping the record at
-            ' Long08 + 4 values.
+            ' SampleCount + 4 values.
             If AppSettings3.IsReady = True Then
                 sampleValue = AppSettings3.PowerValues(traceIndex)     'date:4/8/05
                 valueBytes = BitConverter.GetBytes(sampleValue)

@@ -382,9 +382,9 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.Text12)
-        readPosition = EncoderState.Long08 - 1
-        SampleFileConverter.LastByteIndex = (EncoderState.Long08 * 2) - 1
-        samplesPerTrace = EncoderState.Long08
+        readPosition = EncoderState.SampleCount - 1
+        SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
+        samplesPerTrace = EncoderState.SampleCount
         Dim traceSamples() As Integer
         ReDim traceSamples(samplesPerTrace)
 
@@ -425,7 +425,7 @@ Module TrackFileProcessor
                     If traceSamples(valueIndex) > EncoderState.Factor06 Then EncoderState.Factor06 = traceSamples(valueIndex)
                 Next
             End If
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
                 sampleValue = traceSamples(sampleIndex)
                 valueBytes = BitConverter.GetBytes(sampleValue)
                 For byteIndex = 0 To 3
@@ -471,10 +471,10 @@ Module TrackFileProcessor
             markerValue = EncoderState.Factor06 * -1
             If PlotSettings.StartTicks <> 0 Then
                 For traceIndex = 0 To PlotSettings.StartTicks - 1
-                    ' Each output trace is Long08 samples plus four values, four bytes each, so a
+                    ' Each output trace is SampleCount samples plus four values, four bytes each, so a
                     ' marker lands on the first sample of its trace. With 512 samples a trace is
                     ' 2064 bytes, and marker trace 10 starts at byte 10 * 2064 + 1 = 20641.
-                    readPosition = BinaryDataLoader.ItemIds(traceIndex) * (EncoderState.Long08 + 4) * 4 + 1
+                    readPosition = BinaryDataLoader.ItemIds(traceIndex) * (EncoderState.SampleCount + 4) * 4 + 1
                     If readPosition >= 1 And readPosition + 3 <= LOF(outputFileNumber) Then
                         ' The marked trace's first sample is overwritten with the negated peak;
                         ' markers past the written traces fail the length check and are skipped.
@@ -511,9 +511,9 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.Text12)
-        readPosition = EncoderState.Long08 - 1
-        SampleFileConverter.LastByteIndex = (EncoderState.Long08 * 2) - 1
-        samplesPerTrace = EncoderState.Long08
+        readPosition = EncoderState.SampleCount - 1
+        SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
+        samplesPerTrace = EncoderState.SampleCount
         Dim traceSamples() As Short
         ReDim traceSamples(samplesPerTrace)
         EncoderState.Factor06 = 0.0
@@ -546,7 +546,7 @@ Module TrackFileProcessor
             For valueIndex = 0 To samplesPerTrace - 1
                 If traceSamples(valueIndex) > EncoderState.Factor06 Then EncoderState.Factor06 = traceSamples(valueIndex)
             Next
-            For sampleIndex = 0 To EncoderState.Long08 - 1
+            For sampleIndex = 0 To EncoderState.SampleCount - 1
                 sampleValue = traceSamples(sampleIndex)
                 If Math.Abs(sampleValue) > EncoderState.Factor06 Then EncoderState.Factor06 = Math.Abs(sampleValue)
 
@@ -589,7 +589,7 @@ Module TrackFileProcessor
             markerValue = EncoderState.Factor06 * -1
             If PlotSettings.StartTicks <> 0 Then
                 For traceIndex = 0 To PlotSettings.StartTicks - 1
-                    readPosition = BinaryDataLoader.ItemIds(traceIndex) * (EncoderState.Long08 + 4) * 4 + 1
+                    readPosition = BinaryDataLoader.ItemIds(traceIndex) * (EncoderState.SampleCount + 4) * 4 + 1
                     If readPosition >= 1 And readPosition + 3 <= LOF(outputFileNumber) Then
                         FilePut(outputFileNumber, markerValue, readPosition)
                     End If
@@ -664,9 +664,9 @@ Module TrackFileProcessor
                             If fieldNumber = 5 Then
                                 If CDbl(numberText) = 0.0 Or numberText = "" Then
                                     ' Zero samples per trace falls back to 256.
-                                    EncoderState.Long08 = 256
+                                    EncoderState.SampleCount = 256
                                 Else
-                                    EncoderState.Long08 = CLng(Val(numberText))
+                                    EncoderState.SampleCount = CLng(Val(numberText))
                                 End If
 
                             End If
@@ -684,23 +684,23 @@ Module TrackFileProcessor
             ' Exactly five numbers means no sample count or bit depth was given, so 256 samples at
             ' 16 bits are assumed.
             If fieldNumber = 5 Then
-                EncoderState.Long08 = 256
+                EncoderState.SampleCount = 256
                 EncoderState.Short05 = 16
             End If
             ' The header passes only with a sample count no larger than the data file's size in
             ' bytes and nonzero values in fields 0 and 1.
-            If EncoderState.Long08 > 0 AndAlso EncoderState.Long08 <= FileLen(gprDataFilePath) AndAlso EncoderState.Factor05 <> 0.0 And EncoderState.Factor08 <> 0.0 Then
+            If EncoderState.SampleCount > 0 AndAlso EncoderState.SampleCount <= FileLen(gprDataFilePath) AndAlso EncoderState.Factor05 <> 0.0 And EncoderState.Factor08 <> 0.0 Then
                 headerValid = True
                 Dim dataFileNumber As Integer = FreeFile()
                 FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Default)
-                ' 16-bit traces take Long08 two-byte words. A 1,024,000-byte file with 512 samples
+                ' 16-bit traces take SampleCount two-byte words. A 1,024,000-byte file with 512 samples
                 ' gives 1024000 / 2 / 512 - 1 = 999. CInt rounds rather than truncates when the
                 ' size is not an exact multiple.
-                If EncoderState.Short05 = 16 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.Long08) - 1)
-                ' 32-bit traces take Long08 + 2 four-byte words, and Int07 ends one below the
+                If EncoderState.Short05 = 16 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.SampleCount) - 1)
+                ' 32-bit traces take SampleCount + 2 four-byte words, and Int07 ends one below the
                 ' number of whole traces. A 520,000-byte file with 128 samples gives 520000 / 4 /
                 ' 130 - 1 = 999.
-                If EncoderState.Short05 = 32 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.Long08 + 2) - 1)
+                If EncoderState.Short05 = 32 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.SampleCount + 2) - 1)
                 FileClose(dataFileNumber)
             Else
                 headerValid = False

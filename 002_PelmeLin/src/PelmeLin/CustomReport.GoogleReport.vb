@@ -126,11 +126,11 @@ Partial Public Class CustomReport
             For q1 = TextSettings.TextMarginLeft To TextSettings.TextMarginTop
 
                 Application.DoEvents()
-                ' Each trace record holds Long08 four-byte values plus four more, so a record is
-                ' (Long08 + 4) * 4 bytes. X sits right after the Long08 values, and Y and Z follow
+                ' Each trace record holds SampleCount four-byte values plus four more, so a record is
+                ' (SampleCount + 4) * 4 bytes. X sits right after the SampleCount values, and Y and Z follow
                 ' it. The + 1 is needed because FileGet positions are 1-based. For example, with
-                ' Long08 = 512 and q1 = 3 this gives 3 * 2064 + 1 + 2048 = 8241.
-                pp = q1 * ((EncoderState.Long08 + 4) * 4) + 1 + EncoderState.Long08 * 4
+                ' SampleCount = 512 and q1 = 3 this gives 3 * 2064 + 1 + 2048 = 8241.
+                pp = q1 * ((EncoderState.SampleCount + 4) * 4) + 1 + EncoderState.SampleCount * 4
 
                 ProgressBar.Value = CInt(q1)
 
@@ -141,11 +141,11 @@ Partial Public Class CustomReport
                     FileGet(fl, sd, pp)
                     RuntimeOptions.Xs(q1) = sd
                     AppSettings2.Weights(nRow) = sd
-                    pp = q1 * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 1) * 4
+                    pp = q1 * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 1) * 4
                     FileGet(fl, sd, pp)
                     RuntimeOptions.Ys(q1) = sd
                     AppSettings2.Prices(nRow) = sd
-                    pp = q1 * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 2) * 4
+                    pp = q1 * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 2) * 4
                     FileGet(fl, sd, pp)
                     RuntimeOptions.Zs(q1) = sd
                     AppSettings2.Ratios(nRow) = sd

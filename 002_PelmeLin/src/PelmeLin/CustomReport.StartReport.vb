@@ -13,7 +13,7 @@ Partial Public Class CustomReport
 
     ''' <summary>
     ''' Reads X, Y and Z for rows TextMarginLeft to TextMarginTop from a file of fixed-size records,
-    ''' each of Long08 + 4 four-byte Singles.
+    ''' each of SampleCount + 4 four-byte Singles.
     ''' </summary>
     Private Sub LoadBinaryData()
 
@@ -46,10 +46,10 @@ Partial Public Class CustomReport
 
         For i = TextSettings.TextMarginLeft To TextSettings.TextMarginTop
             System.Windows.Forms.Application.DoEvents()
-            ' FileGet positions are 1-based, and X is field Long08 of record i. With Long08 = 10 a
+            ' FileGet positions are 1-based, and X is field SampleCount of record i. With SampleCount = 10 a
             ' record is 56 bytes, so row 2 gives 2 * 56 + 1 + 40 = 153, then Y at 157 and Z at
             ' 161.
-            J = i * ((EncoderState.Long08 + 4) * 4) + 1 + EncoderState.Long08 * 4
+            J = i * ((EncoderState.SampleCount + 4) * 4) + 1 + EncoderState.SampleCount * 4
             ProgressBar.Value = i
 
             ' Rows whose fields would run past the end of the file are skipped, so k2 can fall behind
@@ -64,14 +64,14 @@ Partial Public Class CustomReport
                 AppSettings3.GridXValues(i) = Gng
 
                 'READING YY
-                J = i * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 1) * 4
+                J = i * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 1) * 4
                 FileGet(fn, Gng, J)
                 RuntimeOptions.Ys(i) = Gng
                 AppSettings2.Prices(k2) = Gng
                 AppSettings3.GridYValues(i) = Gng
 
                 'READING ZZ
-                J = i * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 2) * 4
+                J = i * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 2) * 4
                 FileGet(fn, Gng, J)
                 RuntimeOptions.Zs(i) = Gng
                 AppSettings2.Ratios(k2) = Gng

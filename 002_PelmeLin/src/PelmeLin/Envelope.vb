@@ -39,14 +39,14 @@ Public Class Envelope
                     FileOpen(fnum, EncoderState.Text59, OpenMode.Binary)
                     EncoderState.Long19 = LOF(fnum)
                     FileClose(fnum)
-                    ' This is the trace count from the file length. 2,064,000 bytes with Long08 =
+                    ' This is the trace count from the file length. 2,064,000 bytes with SampleCount =
                     ' 512 gives 2,064,000 / 4 / 516 = 1000. The count DoEnvelope stored in Long09
                     ' replaces it below.
-                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
                     EncoderState.Int04 = CInt(.lblEnd.Text)
                     ScanListUpdater.UpdateScanLists()
 
-                    .lblSampl.Text = EncoderState.Long08
+                    .lblSampl.Text = EncoderState.SampleCount
                     .lblRange.Text = Format(EncoderState.Factor05, "##,##0")
                     .lblAmScans.Text = EncoderState.Long09
                     EncoderState.Int07 = CInt(EncoderState.Long09)
@@ -84,8 +84,8 @@ Public Class Envelope
         Dim iX As Long
         Dim re As Long
         Dim WritePos As Long = 1
-        ' CShort throws OverflowException when Long08 exceeds 32768.
-        Dim LastSample As Short = CShort(EncoderState.Long08 - 1)
+        ' CShort throws OverflowException when SampleCount exceeds 32768.
+        Dim LastSample As Short = CShort(EncoderState.SampleCount - 1)
         Dim MinIndex As Long
         Dim MaxAmp, MinAmp As Single
         Dim InputfX(LastSample) As Single
@@ -114,15 +114,15 @@ Public Class Envelope
             ' SignalBuffers into the second pass.
             If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.Int07 - 2
             SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
-            ' WindowType becomes the FFT length. It is Long08 itself when that is a power of two
+            ' WindowType becomes the FFT length. It is SampleCount itself when that is a power of two
             ' from 4 to 65536, otherwise the next power of two above it, so 500 gives 512.
             SignalBuffers.WindowType = 0
             '*****************************
             'Se selecciona el valor exponencial 2,3...16 del FFT
             For pow = 2 To 16
                 NLvl = 2 ^ pow
-                If NLvl = EncoderState.Long08 Then
-                    SignalBuffers.WindowType = CInt(EncoderState.Long08)
+                If NLvl = EncoderState.SampleCount Then
+                    SignalBuffers.WindowType = CInt(EncoderState.SampleCount)
                     Exit For
                 End If
             Next
@@ -130,7 +130,7 @@ Public Class Envelope
                 For pow = 2 To 16
                     NLvl = 2 ^ pow
                     NSwt = 2 ^ (pow + 1)
-                    If (EncoderState.Long08 > NLvl) And (EncoderState.Long08 < NSwt) Then
+                    If (EncoderState.SampleCount > NLvl) And (EncoderState.SampleCount < NSwt) Then
                         SignalBuffers.WindowType = CInt(NSwt)
                         Exit For
                     End If
@@ -164,18 +164,18 @@ Public Class Envelope
             End If
 
             For HDel = SignalBuffers.StartSample To SignalBuffers.EndSample Step VDel
-                ' Each trace record is Long08 + 4 singles of 4 bytes, and FileGet positions are
-                ' 1-based. With Long08 = 512 a record is 2064 bytes, and trace 3 starts at byte
+                ' Each trace record is SampleCount + 4 singles of 4 bytes, and FileGet positions are
+                ' 1-based. With SampleCount = 512 a record is 2064 bytes, and trace 3 starts at byte
                 ' 4129.
-                Pos = ((HDel - 1) * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fnu1) Then Exit For
+                Pos = ((HDel - 1) * (EncoderState.SampleCount + 4) * 4) + 1
+                If Pos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fnu1) Then Exit For
                 FileGet(fnu1, InputfX, Pos)
-                ' Only the Long08 samples are copied, but WritePos advances a whole record. The
+                ' Only the SampleCount samples are copied, but WritePos advances a whole record. The
                 ' temp file so keeps the input stride, and the loop below can reuse the same Pos
                 ' formula.
                 FilePut(fnu2, InputfX, WritePos)
 
-                WritePos = WritePos + ((EncoderState.Long08 + 4) * 4)
+                WritePos = WritePos + ((EncoderState.SampleCount + 4) * 4)
                 SignalBuffers.TotalSamples = SignalBuffers.TotalSamples + 1
             Next
 
@@ -186,14 +186,14 @@ Public Class Envelope
 
             For HDel = 1 To Samp_Fs Step 1
                 Application.DoEvents()
-                Pos = ((HDel - 1) * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fnu2) Then
+                Pos = ((HDel - 1) * (EncoderState.SampleCount + 4) * 4) + 1
+                If Pos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fnu2) Then
                     Exit For
                 End If
                 FileGet(fnu2, InputfX, Pos)
                 ' Elements 0 to 2 of InputSamples are never written, so they stay zero in every
                 ' FFT frame.
-                For iX = 3 To EncoderState.Long08 - 1
+                For iX = 3 To EncoderState.SampleCount - 1
                     SignalBuffers.InputSamples(iX) = InputfX(iX)
                 Next
                 IndexP = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FftIn, FftOut, FftFlags)
@@ -261,9 +261,9 @@ Public Class Envelope
 
             SignalBuffers.RmsValue = CSng(SignalBuffers.SampleRate * SignalBuffers.Offset * 0.000001)
 
-            ' With Long08 = 512 and Factor05 = 100, Offset is 1e7 and MeanValue is 254.5 × 10 =
+            ' With SampleCount = 512 and Factor05 = 100, Offset is 1e7 and MeanValue is 254.5 × 10 =
             ' 2545.
-            SignalBuffers.MeanValue = CSng((EncoderState.Long08 - 3) / 2 * SignalBuffers.Offset * 0.000001)
+            SignalBuffers.MeanValue = CSng((EncoderState.SampleCount - 3) / 2 * SignalBuffers.Offset * 0.000001)
 
             ' This maps the peak bin onto the 0..MeanValue scale. Bin 20 with MeanValue 2545 and
             ' 256 bins gives 20 × 2545 / 255 ≈ 199.6, which goes to Factor03.
@@ -319,13 +319,13 @@ Public Class Envelope
             ReDim IIR_Signal_In(SignalBuffers.WindowType), IIR_Signal_Out(SignalBuffers.WindowType)
             ' This divides the samples per trace by Factor05 × 1e-9, so 512 samples with Factor05
             ' = 100 give 5.12e9.
-            Dim SAM_RATE As Double = EncoderState.Long08 / (EncoderState.Factor05 * 0.000000001)
+            Dim SAM_RATE As Double = EncoderState.SampleCount / (EncoderState.Factor05 * 0.000000001)
 
             Dim linX As Integer = FreeFile()
             FileOpen(linX, EncoderState.Text12, OpenMode.Binary)
             WriteBinFile = File.OpenWrite(PathSettings.LogFolder)
 
-            Dim CG As Int16 = (EncoderState.Long08 + 4) - 1
+            Dim CG As Int16 = (EncoderState.SampleCount + 4) - 1
 
             ReDim InputfX(CG)
             Dim OutFX(CG) As Single
@@ -353,8 +353,8 @@ Public Class Envelope
                 If UserCancel = True Then Exit For
                 ProgressIndicator.Value = CInt(RecCount1)
 
-                Pos = (RecCount1 * (EncoderState.Long08 + 4) * 4) + 1
-                If Pos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(linX) Then
+                Pos = (RecCount1 * (EncoderState.SampleCount + 4) * 4) + 1
+                If Pos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(linX) Then
                     ' The main window later shows Long09 as the scan count: the RecCount1 traces written.
                     EncoderState.Long09 = RecCount1
                     Exit For
@@ -363,11 +363,11 @@ Public Class Envelope
                 FileGet(linX, OutFX, Pos)
                 ' The samples are full-wave rectified and shifted down by one element.
                 ' IIR_Signal_In(0) is never written, so it is always 0.
-                For iX = 1 To EncoderState.Long08 - 1
+                For iX = 1 To EncoderState.SampleCount - 1
                     IIR_Signal_In(iX) = OutFX(iX + 1)
                     If IIR_Signal_In(iX) < 0 Then IIR_Signal_In(iX) *= -1
                 Next
-                For iX = 0 To EncoderState.Long08 - 1
+                For iX = 0 To EncoderState.SampleCount - 1
                     If iX = 0 Then
                         re = mySIG.IIR_Filter(True, IIR_Signal_In(iX), SigFc0X, SAM_RATE, Ex, IIR_Filter1)
                     Else
@@ -379,7 +379,7 @@ Public Class Envelope
                 Next iX
                 ' This second pass always uses cutoff 0, because Cur_FcM is 0. Its output is taken
                 ' from IIR_Filter1, not Ex.
-                For iX = 0 To EncoderState.Long08 - 1
+                For iX = 0 To EncoderState.SampleCount - 1
                     If iX = 0 Then
                         re = mySIG.IIR_Filter(True, IIR_Signal_Out(iX), SigFcMX, SAM_RATE, Ex, IIR_Filter1)
                     Else
@@ -395,10 +395,10 @@ Public Class Envelope
                     ' Sample 0 is copied unchanged from the input record.
                     InputfX(0) = OutFX(0)
                 Next iX
-                ' The output record matches the input layout: Long08 filtered singles, then the
-                ' original singles at Long08 to Long08+2, then a zero in place of the last one.
+                ' The output record matches the input layout: SampleCount filtered singles, then the
+                ' original singles at SampleCount to SampleCount+2, then a zero in place of the last one.
                 ' BitConverter gives the machine byte order.
-                For LS = 0 To EncoderState.Long08 - 1
+                For LS = 0 To EncoderState.SampleCount - 1
                     BX = InputfX(LS)
                     BufferX = BitConverter.GetBytes(BX)
                     RecCount = 0
@@ -407,14 +407,14 @@ Public Class Envelope
                         RecCount = RecCount + 1
                     Loop
                 Next LS
-                BX = OutFX(EncoderState.Long08)
+                BX = OutFX(EncoderState.SampleCount)
                 BufferX = BitConverter.GetBytes(BX)
                 RecCount = 0
                 Do While (RecCount <= 3)
                     WriteBinFile.WriteByte(BufferX(RecCount))
                     RecCount = RecCount + 1
                 Loop
-                LS = EncoderState.Long08 + 1
+                LS = EncoderState.SampleCount + 1
                 BX = OutFX(LS)
                 BufferX = BitConverter.GetBytes(BX)
                 RecCount = 0
@@ -422,7 +422,7 @@ Public Class Envelope
                     WriteBinFile.WriteByte(BufferX(RecCount))
                     RecCount = RecCount + 1
                 Loop
-                LS = EncoderState.Long08 + 2
+                LS = EncoderState.SampleCount + 2
                 BX = OutFX(LS)
                 BufferX = BitConverter.GetBytes(BX)
                 RecCount = 0

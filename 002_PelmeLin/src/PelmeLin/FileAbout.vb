@@ -276,7 +276,7 @@ skip:
 
         StatusMessages.StatusText = "Record lenght, mks"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Long08))
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.SampleCount))
 
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()
@@ -322,7 +322,7 @@ skip:
 
             BinaryDataLoader.RecordCount2 = frm.lblMarkerAm.Text
             EncoderState.Int07 = frm.lblAmScans.Text
-            EncoderState.Long08 = frm.lblSampl.Text
+            EncoderState.SampleCount = frm.lblSampl.Text
             EncoderState.Factor05 = frm.lblRange.Text
             EncoderState.Factor14 = frm.lblPos.Text
             EncoderState.Factor09 = frm.lblScMet.Text
@@ -439,7 +439,7 @@ skip:
 
             StatusMessages.StatusText = "Record lenght, mks"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Long08))
+            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.SampleCount))
 
             StatusMessages.StatusText = "Sample size, bytes"
             StatusMessages.Show2()
@@ -577,7 +577,7 @@ skip:
         StatusMessages.StatusText = "Record lenght, mks"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                            CStr(EncoderState.Long08))
+                            CStr(EncoderState.SampleCount))
 
         StatusMessages.StatusText = "Sample size, bytes"
         StatusMessages.Show2()
@@ -664,7 +664,7 @@ skip:
             frm = CType(EncoderState.Form03, MainForm)
 
             EncoderState.Int07 = CInt(frm.lblAmScans.Text)
-            EncoderState.Long08 = CLng(frm.lblSampl.Text)
+            EncoderState.SampleCount = CLng(frm.lblSampl.Text)
             EncoderState.Factor05 = CSng(frm.lblRange.Text)
             EncoderState.Factor14 = CSng(frm.lblPos.Text)
             EncoderState.Factor09 = CSng(frm.lblScMet.Text)
@@ -690,7 +690,7 @@ skip:
             StatusMessages.StatusText = "Record lenght, mks"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                CStr(EncoderState.Long08))
+                                CStr(EncoderState.SampleCount))
 
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
@@ -762,7 +762,7 @@ skip:
             StatusMessages.StatusText = "Record lenght, mks"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                CStr(EncoderState.Long08))
+                                CStr(EncoderState.SampleCount))
 
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
@@ -902,7 +902,7 @@ skip:
 
         StatusMessages.StatusText = "Record lenght, mks"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Long08))
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.SampleCount))
 
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()

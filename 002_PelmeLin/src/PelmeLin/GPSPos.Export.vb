@@ -91,26 +91,26 @@ Partial Public Class GPSPos
             For i As Long = 1 To App.Globals.Int07 - 1
                 ' DoEvents lets the progress bar repaint during the read loop.
                 Application.DoEvents()
-                ' Each trace record is (Long08 + 4) * 4 bytes: Long08 four-byte fields, then four
-                ' more. X sits in the field after the first Long08 fields, Y in the next and time
+                ' Each trace record is (SampleCount + 4) * 4 bytes: SampleCount four-byte fields, then four
+                ' more. X sits in the field after the first SampleCount fields, Y in the next and time
                 ' in the one after. FileGet positions are 1-based, hence the + 1. For example,
-                ' Long08 = 512 and i = 3 give a record of 2064 bytes and X at 3 * 2064 + 1 + 2048
+                ' SampleCount = 512 and i = 3 give a record of 2064 bytes and X at 3 * 2064 + 1 + 2048
                 ' = 8241, with Y at 8245 and time at 8249.
-                Dim loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + App.Globals.Long08 * 4
+                Dim loc = i * ((App.Globals.SampleCount + 4) * 4) + 1 + App.Globals.SampleCount * 4
                 ProgressBar.Value = i
                 ' Traces whose fields would run past the end of the file are skipped. Their X, Y
                 ' and time stay 0 and SegmentStarts stays 0 from the array initialisation.
-                If (i + 1) * ((App.Globals.Long08 + 4) * 4) <= LOF(f) Then
+                If (i + 1) * ((App.Globals.SampleCount + 4) * 4) <= LOF(f) Then
                     ' x is a Single, so each read takes four bytes, which are then widened to
                     ' Double when stored.
                     FileGet(f, x, loc)
                     App.AppSettings3.GridXValues(i) = x
 
-                    loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + (App.Globals.Long08 + 1) * 4
+                    loc = i * ((App.Globals.SampleCount + 4) * 4) + 1 + (App.Globals.SampleCount + 1) * 4
                     FileGet(f, x, loc)
                     App.AppSettings3.GridYValues(i) = x
 
-                    loc = i * ((App.Globals.Long08 + 4) * 4) + 1 + (App.Globals.Long08 + 2) * 4
+                    loc = i * ((App.Globals.SampleCount + 4) * 4) + 1 + (App.Globals.SampleCount + 2) * 4
                     FileGet(f, x, loc)
                     App.AppSettings3.TimeValues(i) = x
 

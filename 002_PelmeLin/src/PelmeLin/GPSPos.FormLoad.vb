@@ -187,7 +187,7 @@ Partial Public Class GPSPos
             oMForm = DirectCast(EncoderState.Form03, MainForm)
             EncoderState.Text12 = oMForm.lblTempF.Text
             Dim iFF0 As Int16 = oMForm.lblIsFile.Text
-            EncoderState.Long08 = oMForm.lblSampl.Text
+            EncoderState.SampleCount = oMForm.lblSampl.Text
             ' ReDim takes an upper bound, so each array gets Int07 + 1 elements and any earlier
             ' contents are cleared.
             ReDim _gridXValues(EncoderState.Int07)

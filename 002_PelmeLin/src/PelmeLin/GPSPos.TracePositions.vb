@@ -151,7 +151,7 @@ Namespace PelmeLin
             Dim value As Double
             Dim vlen As Integer
 
-            Dim DL As Short = EncoderState.Long08 + 4 'The length of a float array which is needed by the solution
+            Dim DL As Short = EncoderState.SampleCount + 4 'The length of a float array which is needed by the solution
             Dim Arr(DL - 1) As Single
             On Error Resume Next
 
@@ -171,17 +171,17 @@ Namespace PelmeLin
             Dim point As Long
             For point = 0 To EncoderState.Int07 - 1
                 Application.DoEvents()
-                ' Each record is Long08 + 4 singles of 4 bytes, and FileGet positions start at 1.
-                ' With Long08 = 512 a record is 2064 bytes, so record 2 starts at byte 4129.
-                ByteStep = point * (EncoderState.Long08 + 4) * 4 + 1
+                ' Each record is SampleCount + 4 singles of 4 bytes, and FileGet positions start at 1.
+                ' With SampleCount = 512 a record is 2064 bytes, so record 2 starts at byte 4129.
+                ByteStep = point * (EncoderState.SampleCount + 4) * 4 + 1
                 ' A trailing partial record ends the read, and later entries stay at zero.
-                If ByteStep + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fn) Then Exit For
+                If ByteStep + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fn) Then Exit For
                 FileGet(fn, Arr, ByteStep)
-                vlen = CInt(EncoderState.Long08)
-                ' Index Long08 holds the first numbering column and Long08 + 1 holds the second.
+                vlen = CInt(EncoderState.SampleCount)
+                ' Index SampleCount holds the first numbering column and SampleCount + 1 holds the second.
                 value = Arr(vlen)
                 AppSettings3.PowerValues(point) = value
-                vlen = CInt(EncoderState.Long08 + 1)
+                vlen = CInt(EncoderState.SampleCount + 1)
                 value = Arr(vlen)
                 AppSettings3.PowerSamples(point) = value
 
@@ -301,7 +301,7 @@ Namespace PelmeLin
             EncoderState.Text59 = TmpCDIntFileLine
 
             On Error Resume Next
-            Dim bs As Long = EncoderState.Long08 + 4
+            Dim bs As Long = EncoderState.SampleCount + 4
             Dim fl(bs - 1) As Single
             With Me.ProgressBar
                 .Maximum = EncoderState.Int07
@@ -319,11 +319,11 @@ Namespace PelmeLin
                 Me.ProgressBar.Value = point 'progressbar
 
                 ' Trace point is read from source record point - 1.
-                Dim ByteStep As Long = (point - 1) * (EncoderState.Long08 + 4) * 4 + 1
-                If ByteStep + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fnum2) Then Exit For
+                Dim ByteStep As Long = (point - 1) * (EncoderState.SampleCount + 4) * 4 + 1
+                If ByteStep + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fnum2) Then Exit For
                 FileGet(fnum2, fl, ByteStep)
-                ' The first Long08 singles are the trace samples and are copied unchanged.
-                For index = 0 To EncoderState.Long08 - 1
+                ' The first SampleCount singles are the trace samples and are copied unchanged.
+                For index = 0 To EncoderState.SampleCount - 1
                     fLN = fl(index)   'float value write fl(index)
                     ' Each single becomes 4 bytes in machine order, the same layout FileGet reads
                     ' back.
@@ -352,9 +352,9 @@ Namespace PelmeLin
                     _byteIndex += 1
                 Loop Until _byteIndex > 3
 
-                ' The source value at Long08 + 2 is kept and the last slot is written as zero, so
-                ' each record stays Long08 + 4 singles long.
-                index2 = EncoderState.Long08 + 2
+                ' The source value at SampleCount + 2 is kept and the last slot is written as zero, so
+                ' each record stays SampleCount + 4 singles long.
+                index2 = EncoderState.SampleCount + 2
                 fLN = fl(index2)
                 _buffer = BitConverter.GetBytes(fLN) ' changing to byte array
                 _byteIndex = 0
@@ -391,14 +391,14 @@ Namespace PelmeLin
                     FileOpen(fl2, EncoderState.Text59, OpenMode.Binary)
                     EncoderState.Long19 = LOF(fl2)
                     FileClose(fl2)
-                    ' The trace count now comes from the rebuilt file. With Long08 = 512, a
+                    ' The trace count now comes from the rebuilt file. With SampleCount = 512, a
                     ' 2,064,000-byte file gives 1000 traces.
-                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
 
                     EncoderState.Int04 = CInt(.lblEnd.Text)
 
                     ScanListUpdater.UpdateScanLists()
-                    .lblSampl.Text = CStr(EncoderState.Long08)
+                    .lblSampl.Text = CStr(EncoderState.SampleCount)
                     .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                     .lblTempF.Text = TmpCDIntFileLine
                     .GetValue()

@@ -78,9 +78,9 @@ Public Class ImportGPS
 
         For File_Integor = 0 To EncoderState.Int07 - 1
 
-            ' Each trace row is Long08 + 4 singles of 4 bytes, and FileGet positions start at 1.
-            ' For example, with Long08 = 512 a row is 2064 bytes and row 2 starts at byte 4129.
-            delt_D_int_pos = (File_Integor * (EncoderState.Long08 + 4) * 4) + 1
+            ' Each trace row is SampleCount + 4 singles of 4 bytes, and FileGet positions start at 1.
+            ' For example, with SampleCount = 512 a row is 2064 bytes and row 2 starts at byte 4129.
+            delt_D_int_pos = (File_Integor * (EncoderState.SampleCount + 4) * 4) + 1
 
             If delt_D_int_pos + 4 < LOF(F_Int) Then
                 FileGet(F_Int, tmp_f, delt_D_int_pos)
@@ -103,12 +103,12 @@ Public Class ImportGPS
     End Sub
 
     ''' <summary>
-    ''' Copies the rows to a new temporary file. Each row's Long08 samples are written unchanged,
+    ''' Copies the rows to a new temporary file. Each row's SampleCount samples are written unchanged,
     ''' and its four trailing values are replaced by the three position arrays and a zero. That file
     ''' then becomes EncoderState.Text12.
     ''' </summary>
     Private Sub calculate_dMatr()
-        Dim lastIdx As Long = EncoderState.Long08 + 4 - 1
+        Dim lastIdx As Long = EncoderState.SampleCount + 4 - 1
         ReDim file_number(lastIdx)
         On Error Resume Next
         SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
@@ -124,23 +124,23 @@ Public Class ImportGPS
         pb.Maximum = EncoderState.Int07 + 1
         pb.Value = 1
         pb.Visible = True
-        Dim lastCol16 As Short = EncoderState.Long08 - 1
+        Dim lastCol16 As Short = EncoderState.SampleCount - 1
         outPos = 0
-        Dim lastCol As Integer = EncoderState.Long08 - 1
+        Dim lastCol As Integer = EncoderState.SampleCount - 1
         Dim restCount As Long
         Dim Mess_fFrm As MainForm
         For rowIdx = 1 To EncoderState.Int07
             System.Windows.Forms.Application.DoEvents()
             pb.Value = rowIdx
-            readPos = (rowIdx - 1) * (EncoderState.Long08 + 4) * 4 + 1
+            readPos = (rowIdx - 1) * (EncoderState.SampleCount + 4) * 4 + 1
             ' Stops at the first row that would not fit entirely within the source file.
-            If readPos + (EncoderState.Long08 + 4) * 4 - 1 > LOF_0 Then
+            If readPos + (EncoderState.SampleCount + 4) * 4 - 1 > LOF_0 Then
                 restCount = (LOF_0 - readPos) / 4 - 1
                 ReDim file_number(restCount)
                 Exit For
             End If
             FileGet(F_Int, file_number, readPos)
-            For colIdx = 0 To EncoderState.Long08 - 1
+            For colIdx = 0 To EncoderState.SampleCount - 1
                 sVal = file_number(colIdx)
                 Scr_byte = BitConverter.GetBytes(sVal)
                 For File_Position = 0 To 3
@@ -669,7 +669,7 @@ Public Class ImportGPS
         Label5.Text = EncoderState.Text12
         Dim StartPos As Long
         Dim q As Integer
-        Dim rowLen As Short = EncoderState.Long08 + 4
+        Dim rowLen As Short = EncoderState.SampleCount + 4
         Dim tempInf(rowLen - 1) As Single
 
         pb.Maximum = EncoderState.Int07
@@ -682,15 +682,15 @@ Public Class ImportGPS
             pb.Value = is_i
             System.Windows.Forms.Application.DoEvents()
 
-            StartPos = is_i * (EncoderState.Long08 + 4) * 4 + 1
+            StartPos = is_i * (EncoderState.SampleCount + 4) * 4 + 1
 
             FileGet(FP, tempInf, StartPos)
 
-            q = EncoderState.Long08
+            q = EncoderState.SampleCount
             tempInf(q) = AppSettings3.PowerValues(is_i)
-            q = EncoderState.Long08 + 1
+            q = EncoderState.SampleCount + 1
             tempInf(q) = AppSettings3.PowerSamples(is_i)
-            q = EncoderState.Long08 + 2
+            q = EncoderState.SampleCount + 2
             tempInf(q) = AppSettings3.ScratchValues(is_i)
 
             FilePut(FP, tempInf, StartPos)

@@ -60,7 +60,7 @@ Public Class LocalPeaks
 
     ''' <summary>
     ''' Reads every trace from Text12, runs the selected peak routine, and writes the result to a
-    ''' new temp file. Int07 must hold the trace count and Long08 the samples per trace.
+    ''' new temp file. Int07 must hold the trace count and SampleCount the samples per trace.
     ''' </summary>
     Private Sub CalcLocMaxMin()
         ' A runtime error here skips to the next statement of this procedure. An error raised
@@ -75,7 +75,7 @@ Public Class LocalPeaks
 
         FileOpen(Ifc, EncoderState.Text12, OpenMode.Binary)
         FSN = File.OpenWrite(FileTemp)
-        traceLen = EncoderState.Long08 + 4
+        traceLen = EncoderState.SampleCount + 4
         ReDim aN(traceLen - 1)
         ' A percent value such as 20 sets the threshold to 20% of the trace extreme.
         Dim SC As Short = CShort(Val(cmbTr.Text))
@@ -115,11 +115,11 @@ Public Class LocalPeaks
                 PrBar.Value = CInt(step1)
             End If
 
-            ' Each trace record is Long08 + 4 Singles of 4 bytes, and FileGet positions count from
-            ' 1. With Long08 = 512 a record is 516 * 4 = 2064 bytes, so trace 2 starts at byte 2 *
+            ' Each trace record is SampleCount + 4 Singles of 4 bytes, and FileGet positions count from
+            ' 1. With SampleCount = 512 a record is 516 * 4 = 2064 bytes, so trace 2 starts at byte 2 *
             ' 2064 + 1 = 4129.
-            posStart = step1 * ((EncoderState.Long08 + 4) * 4) + 1
-            If posStart + (EncoderState.Long08 + 4) * 4 - 1 > LOF(Ifc) Then Exit For
+            posStart = step1 * ((EncoderState.SampleCount + 4) * 4) + 1
+            If posStart + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(Ifc) Then Exit For
             FileGet(Ifc, aN, posStart)
             ' The mode is matched against the localized strings loaded in frmProc_Load, so
             ' cmbChop.Text must hold one of those exact strings. StrChopBig runs LocalMax_Min,
@@ -127,7 +127,7 @@ Public Class LocalPeaks
             If cmbChop.Text = StrChopBig Then
                 MIN_F = -32000
                 k1 = 3
-                Do While k1 <= EncoderState.Long08 - 3
+                Do While k1 <= EncoderState.SampleCount - 3
                     If aN(k1) >= MIN_F Then MIN_F = CLng(aN(k1))
                     k1 = k1 + 1
                 Loop
@@ -139,13 +139,13 @@ Public Class LocalPeaks
 
             If cmbChop.Text = StrAmpl Then
                 k1 = 3
-                Do While k1 <= EncoderState.Long08 - 3
+                Do While k1 <= EncoderState.SampleCount - 3
                     If aN(k1) > MIN_F Then MIN_F = CLng(aN(k1))
                     k1 = k1 + 1
                 Loop
                 MIN_F = 32000
                 k1 = 3
-                Do While k1 <= EncoderState.Long08 - 3
+                Do While k1 <= EncoderState.SampleCount - 3
                     If aN(k1) <= MIN_F Then MIN_F = CLng(aN(k1))
                     k1 = k1 + 1
                 Loop
@@ -158,7 +158,7 @@ Public Class LocalPeaks
             If cmbChop.Text = StrChopNg Then
                 MIN_F = -32000
                 k1 = 3
-                Do While k1 <= EncoderState.Long08 - 3
+                Do While k1 <= EncoderState.SampleCount - 3
                     If Math.Abs(aN(k1)) > MIN_F Then MIN_F = CLng(Math.Abs(aN(k1)))
                     k1 = k1 + 1
                 Loop
@@ -172,31 +172,31 @@ Public Class LocalPeaks
             For k1 = 0 To iCh1
                 aNN(k1) = aN(k1)
             Next
-            For k1 = iCh2 To EncoderState.Long08 - 1
+            For k1 = iCh2 To EncoderState.SampleCount - 1
                 aNN(k1) = aN(k1)
             Next
 
-            ' The output record keeps the input length of Long08 + 4 Singles: Long08 samples, the
-            ' three values at Long08..Long08+2, and a zero in the last slot.
-            For kOut = 0 To EncoderState.Long08 - 1
+            ' The output record keeps the input length of SampleCount + 4 Singles: SampleCount samples, the
+            ' three values at SampleCount..SampleCount+2, and a zero in the last slot.
+            For kOut = 0 To EncoderState.SampleCount - 1
                 s = aNN(kOut)
                 ByteArr = BitConverter.GetBytes(s)
                 For i = 0 To 3
                     FSN.WriteByte(ByteArr(i))
                 Next
             Next
-            s = aNN(EncoderState.Long08)
+            s = aNN(EncoderState.SampleCount)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
                 FSN.WriteByte(ByteArr(i))
             Next
-            kIdx = EncoderState.Long08 + 1
+            kIdx = EncoderState.SampleCount + 1
             s = aNN(kIdx)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
                 FSN.WriteByte(ByteArr(i))
             Next
-            kIdx = EncoderState.Long08 + 2
+            kIdx = EncoderState.SampleCount + 2
             s = aNN(kIdx)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
@@ -241,12 +241,12 @@ Public Class LocalPeaks
                 FileClose(F)
                 ' The trace count is recomputed from the written file. 100 traces of 2064 bytes
                 ' give 206400 / 4 / 516 = 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = CInt(MDI.lblEnd.Text)
 
                 ScanListUpdater.UpdateScanLists()
 
-                MDI.lblSampl.Text = CStr(EncoderState.Long08)
+                MDI.lblSampl.Text = CStr(EncoderState.SampleCount)
                 MDI.lblRange.Text = Format(EncoderState.Factor05, "#")
                 MDI.lblTempF.Text = FileTemp
 
@@ -275,7 +275,7 @@ Public Class LocalPeaks
                     RunFlags.AmplMinLocalMinMax = CShort(iCh1)
                     RunFlags.AmplMaxLocalMinMax = CShort(iCh2)
                     ' Flag 1 means the window is narrower than the whole trace.
-                    If Not (iCh2 = EncoderState.Long08 - 1) Or Not (iCh1 = 1) Then
+                    If Not (iCh2 = EncoderState.SampleCount - 1) Or Not (iCh1 = 1) Then
                         RunFlags.bAmplLocalMinMax = 1
                     Else
                         RunFlags.bAmplLocalMinMax = 0
@@ -305,7 +305,7 @@ L0:
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.Form03 Is MainForm Then
                 MDI = CType(EncoderState.Form03, MainForm)
-                MDI.lblSampl.Text = CStr(EncoderState.Long08)
+                MDI.lblSampl.Text = CStr(EncoderState.SampleCount)
                 MDI.lblRange.Text = Format(EncoderState.Factor05, "#")
                 MDI.GetValue()
                 EncoderState.Text12 = MDI.lblTempF.Text
@@ -337,9 +337,9 @@ L0:
 
         k = 3
         index = 0
-        For k1 = k To EncoderState.Long08 - 1
+        For k1 = k To EncoderState.SampleCount - 1
             If aN(k1) <= AMPL Then
-                For k2 = k1 To EncoderState.Long08 - 3
+                For k2 = k1 To EncoderState.SampleCount - 3
                     If aN(k2) >= 0 Then
                         ReDim Preserve Amp(index)
                         Amp(index) = k2
@@ -403,7 +403,7 @@ L0:
 
         SampleChanged = 0
 
-        For k1 = index - 1 To EncoderState.Long08 - 1 ' to end sample
+        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
             If aN(k1) <= Ns Then
                 Ns = CInt(aN(k1))
                 SampleChanged = k1
@@ -411,7 +411,7 @@ L0:
         Next
 
         If SampleChanged <> 0 Then
-            For k3 = Amp(NN) To EncoderState.Long08 - 1
+            For k3 = Amp(NN) To EncoderState.SampleCount - 1
                 aNN(k3) = 0
             Next
             ReDim Preserve a3(Nap)
@@ -467,10 +467,10 @@ L0:
 
         k = 3
         index = 0
-        For k1 = k To EncoderState.Long08 - 1
+        For k1 = k To EncoderState.SampleCount - 1
             If Math.Abs(aN(k1)) >= AMPL Then
                 If aN(k1) >= 0 Then
-                    For k2 = k1 To EncoderState.Long08 - 3
+                    For k2 = k1 To EncoderState.SampleCount - 3
                         If aN(k2) <= 0 Then
                             ReDim Preserve Amp(index)
                             Amp(index) = k2
@@ -482,7 +482,7 @@ L0:
                     Next
                 End If
                 If aN(k1) < 0 Then
-                    For k2 = k1 To EncoderState.Long08 - 3
+                    For k2 = k1 To EncoderState.SampleCount - 3
                         If aN(k2) >= 0 Then
                             ReDim Preserve Amp(index)
                             Amp(index) = k2
@@ -542,7 +542,7 @@ L0:
 
         Ns = -32000
         SampleChanged = 0
-        For k1 = index - 1 To EncoderState.Long08 - 1 ' to end sample
+        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
             If Math.Abs(aN(k1)) > Ns Then
                 Ns = CInt(Math.Abs(aN(k1)))
                 SampleChanged = k1
@@ -550,7 +550,7 @@ L0:
         Next
 
         If SampleChanged <> 0 Then
-            For k3 = Amp(NN) To EncoderState.Long08 - 1
+            For k3 = Amp(NN) To EncoderState.SampleCount - 1
                 aNN(k3) = 0
             Next
             ReDim Preserve a3(Nap)
@@ -619,9 +619,9 @@ L0:
         index = 0
         ' Each sample at or above AMPL adds the index of the next sample at or below zero to Amp;
         ' these crossings are the segment borders.
-        For k1 = k To EncoderState.Long08 - 1
+        For k1 = k To EncoderState.SampleCount - 1
             If aN(k1) >= AMPL Then
-                For k2 = k1 To EncoderState.Long08 - 3
+                For k2 = k1 To EncoderState.SampleCount - 3
                     If aN(k2) <= 0 Then
                         ReDim Preserve Amp(index)
                         Amp(index) = k2
@@ -688,7 +688,7 @@ L0:
 
         Ns = -32000
         SampleChanged = 0
-        For k1 = index - 1 To EncoderState.Long08 - 1 ' to end sample
+        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
             If aN(k1) > Ns Then
                 Ns = CInt(aN(k1))
                 SampleChanged = k1
@@ -696,7 +696,7 @@ L0:
         Next
 
         If SampleChanged <> 0 Then
-            For k3 = Amp(NN) To EncoderState.Long08 - 1
+            For k3 = Amp(NN) To EncoderState.SampleCount - 1
                 aNN(k3) = 0
             Next
             ReDim Preserve a3(Nap)
@@ -738,7 +738,7 @@ L0:
         End If
         For k1 = N1 To NapLast - 1
             j = a2(k1)
-            ' The window is 2 * iW + 1 samples wide; OK_Button_Click limits iW to Long08 / 2.
+            ' The window is 2 * iW + 1 samples wide; OK_Button_Click limits iW to SampleCount / 2.
             For index = j - iW To j + iW
                 If aN(index) >= 0 Then
                     aNN(index) = aN(index)
@@ -759,11 +759,11 @@ L0:
         End If
 
         ' Width is limited to half the trace length, the same bound OK_Button_Click enforces.
-        If RunFlags.TraceLength > EncoderState.Long08 / 2 Then RunFlags.TraceLength = CByte(EncoderState.Long08 / 2)
+        If RunFlags.TraceLength > EncoderState.SampleCount / 2 Then RunFlags.TraceLength = CByte(EncoderState.SampleCount / 2)
         iW = RunFlags.TraceLength
         iUP = RunFlags.TraceNumber
         iCh1 = RunFlags.AmplMinLocalMinMax
-        If RunFlags.AmplMaxLocalMinMax > EncoderState.Long08 Then RunFlags.AmplMaxLocalMinMax = CShort(EncoderState.Long08)
+        If RunFlags.AmplMaxLocalMinMax > EncoderState.SampleCount Then RunFlags.AmplMaxLocalMinMax = CShort(EncoderState.SampleCount)
         iCh2 = RunFlags.AmplMaxLocalMinMax
 
         ' Sample 3 is the lowest start, matching the peak routines, which never look at samples
@@ -837,7 +837,7 @@ L0:
         cmbTr.Text = "885"
 
         txtStart.Text = "1"
-        txtEnd.Text = CStr(EncoderState.Long08)
+        txtEnd.Text = CStr(EncoderState.SampleCount)
         lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         PrBar.Minimum = 0
@@ -862,7 +862,7 @@ L0:
         On Error GoTo L0
         If rbSamp.Checked Then
             txtStart.Text = 1
-            txtEnd.Text = CStr(EncoderState.Long08)
+            txtEnd.Text = CStr(EncoderState.SampleCount)
         End If
 
 L0:
@@ -935,16 +935,16 @@ L0:
         End If
 
         If rbSamp.Checked Then
-            ' Sample numbers are 1-based here: start must lie in 1..Long08 and end in
-            ' start..Long08.
-            If CDbl(txtStart.Text) <= 0 Or CDbl(txtStart.Text) > EncoderState.Long08 Then
+            ' Sample numbers are 1-based here: start must lie in 1..SampleCount and end in
+            ' start..SampleCount.
+            If CDbl(txtStart.Text) <= 0 Or CDbl(txtStart.Text) > EncoderState.SampleCount Then
                 Dim resp3 As MsgBoxResult = MsgBox(strTrNum, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
             End If
             ' Val parses with '.' as the decimal separator regardless of culture, while IsNumeric
             ' and CDbl follow the current culture.
-            If CDbl(txtEnd.Text) < Val(txtStart.Text) Or CDbl(txtEnd.Text) > EncoderState.Long08 Then
+            If CDbl(txtEnd.Text) < Val(txtStart.Text) Or CDbl(txtEnd.Text) > EncoderState.SampleCount Then
                 Dim resp4 As MsgBoxResult = MsgBox(strNum, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
@@ -988,9 +988,9 @@ L0:
             OK_Button.Enabled = True
             Exit Sub
         Else
-            ' Interval and width must both lie in 1..Long08 / 2.
-            If itest > EncoderState.Long08 / 2 Then
-                Dim respi As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & " " & CStr(EncoderState.Long08 / 2 - 1) & " " & StatusMessages.LastMessage, vbCritical, "Error")
+            ' Interval and width must both lie in 1..SampleCount / 2.
+            If itest > EncoderState.SampleCount / 2 Then
+                Dim respi As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & " " & CStr(EncoderState.SampleCount / 2 - 1) & " " & StatusMessages.LastMessage, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
             End If
@@ -1002,8 +1002,8 @@ L0:
             OK_Button.Enabled = True
             Exit Sub
         Else
-            If itest > EncoderState.Long08 / 2 Then
-                Dim respi As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & " " & CStr(EncoderState.Long08 / 2 - 1) & " " & StatusMessages.LastMessage, vbCritical, "Error")
+            If itest > EncoderState.SampleCount / 2 Then
+                Dim respi As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & " " & CStr(EncoderState.SampleCount / 2 - 1) & " " & StatusMessages.LastMessage, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
             End If
@@ -1019,18 +1019,18 @@ L0:
         End If
 
         If rbTime.Checked = True Then
-            ' Time converts to samples as Long08 samples over the full range Factor05. With 512
+            ' Time converts to samples as SampleCount samples over the full range Factor05. With 512
             ' samples over 100, a start of 25 gives sample 128 and an end of 50 gives 255.
-            iCh1 = CInt(Val(txtStart.Text) * EncoderState.Long08 / EncoderState.Factor05)
-            iCh2 = CInt(Val(txtEnd.Text) * EncoderState.Long08 / EncoderState.Factor05 - 1)
+            iCh1 = CInt(Val(txtStart.Text) * EncoderState.SampleCount / EncoderState.Factor05)
+            iCh2 = CInt(Val(txtEnd.Text) * EncoderState.SampleCount / EncoderState.Factor05 - 1)
 
             ' A time outside the trace falls back to the full range.
-            If iCh1 <= 0 Or iCh1 >= EncoderState.Long08 Then
+            If iCh1 <= 0 Or iCh1 >= EncoderState.SampleCount Then
                 iCh1 = 0
                 txtStart.Text = CStr(0)
             End If
-            If iCh2 >= EncoderState.Long08 Or iCh2 <= 0 Then
-                iCh2 = CInt(EncoderState.Long08)
+            If iCh2 >= EncoderState.SampleCount Or iCh2 <= 0 Then
+                iCh2 = CInt(EncoderState.SampleCount)
                 txtEnd.Text = CStr(EncoderState.Factor05)
             End If
 
@@ -1069,7 +1069,7 @@ L0:
         On Error GoTo 10
         If rbSamp.Checked Then
             txtStart.Text = 1
-            txtEnd.Text = CStr(EncoderState.Long08)
+            txtEnd.Text = CStr(EncoderState.SampleCount)
         End If
 
 10:

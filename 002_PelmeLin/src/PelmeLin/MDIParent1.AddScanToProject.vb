@@ -150,7 +150,7 @@ Partial Public Class MDIParent1
                 EncoderState.Text23 = ""
 
                 EncoderState.Long06 = 0
-                EncoderState.Long08 = 0
+                EncoderState.SampleCount = 0
                 EncoderState.Short05 = 0
                 EncoderState.Int07 = 0
 

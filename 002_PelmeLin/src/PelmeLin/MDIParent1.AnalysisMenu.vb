@@ -74,8 +74,8 @@ Partial Public Class MDIParent1
             App.SignalBuffers.StartSample = 1
             App.SignalBuffers.EndSample = App.Globals.Int07
             App.SignalBuffers.LowCutIndex = 1
-            ' CShort throws OverflowException when Long08 is above 32767.
-            App.SignalBuffers.HighCutIndex = CShort(App.Globals.Long08)
+            ' CShort throws OverflowException when SampleCount is above 32767.
+            App.SignalBuffers.HighCutIndex = CShort(App.Globals.SampleCount)
             child.GetFFT_Data()
             Dim res As DialogResult = dlgFFT.ShowDialog()
         End If

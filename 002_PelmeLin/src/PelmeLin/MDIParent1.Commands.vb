@@ -39,7 +39,7 @@ Partial Public Class MDIParent1
     End Sub
 
     ''' <summary>
-    ''' Reverse: writes the active scan's traces (Long08 samples plus four trailing floats each) in
+    ''' Reverse: writes the active scan's traces (SampleCount samples plus four trailing floats each) in
     ''' reverse order to a new temp file, adds it to the scan's history and redraws, as the other
     ''' processing steps do.
     ''' </summary>
@@ -47,8 +47,8 @@ Partial Public Class MDIParent1
         Dim frm As MainForm = ActiveScan()
         If frm Is Nothing Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
-        EncoderState.Long08 = CLng(frm.lblSampl.Text)
-        Dim record As Integer = CInt((EncoderState.Long08 + 4) * 4)
+        EncoderState.SampleCount = CLng(frm.lblSampl.Text)
+        Dim record As Integer = CInt((EncoderState.SampleCount + 4) * 4)
         Dim data() As Byte = File.ReadAllBytes(EncoderState.Text12)
         Dim count As Integer = data.Length \ record
         Dim reversed(count * record - 1) As Byte

@@ -27,9 +27,9 @@ Partial Public Class MDIParent1
         Dim filenum, filenum1, filenum3, filenum4 As Integer
         Dim Pt As Long
         Dim Pt1 As Long = 1
-        ' BufferSize is a Short, so a Long08 above 32768 overflows CShort. bufy then holds Long08
+        ' BufferSize is a Short, so a SampleCount above 32768 overflows CShort. bufy then holds SampleCount
         ' Singles, which is the samples of a record without its 4 trailing values.
-        Dim BufferSize As Short = CShort(EncoderState.Long08 - 1)
+        Dim BufferSize As Short = CShort(EncoderState.SampleCount - 1)
         Dim FFTStartPt As Long
         Dim MaxAmp As Single
         Dim MinAmp As Single
@@ -84,14 +84,14 @@ Partial Public Class MDIParent1
             End If
             SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
             SignalBuffers.WindowType = 0
-            ' The window length is Long08 when Long08 is a power of two from 4 to 65536. Otherwise
+            ' The window length is SampleCount when SampleCount is a power of two from 4 to 65536. Otherwise
             ' the next loop rounds it up, so 500 samples give 512. Outside that span WindowType
             ' stays 0.
             For cntr = 2 To 16
                 MyFFTLen = CLng(2 ^ cntr)
-                If MyFFTLen = EncoderState.Long08 Then
+                If MyFFTLen = EncoderState.SampleCount Then
                     'intitialize the FFT length since it is found in the sweep array
-                    SignalBuffers.WindowType = CInt(EncoderState.Long08)
+                    SignalBuffers.WindowType = CInt(EncoderState.SampleCount)
                     Exit For
                 End If
             Next
@@ -104,7 +104,7 @@ Partial Public Class MDIParent1
                     'If the number of samples is not in the sweep array, go
                     'find the iteration of 2 that is the lower limit greater
                     'than the length of the Samples
-                    If EncoderState.Long08 > MyFFTLen And EncoderState.Long08 < FFTLen Then
+                    If EncoderState.SampleCount > MyFFTLen And EncoderState.SampleCount < FFTLen Then
                         SignalBuffers.WindowType = CInt(FFTLen)
                         Exit For
                     End If
@@ -134,19 +134,19 @@ Partial Public Class MDIParent1
             End If
 
             For cntr = SignalBuffers.StartSample To SignalBuffers.EndSample Step BuffQty
-                ' Each record is Long08 + 4 Singles of 4 bytes each, and FileGet positions are
-                ' 1-based. With Long08 = 512 a record is 2064 bytes, so sweep 3 starts at byte
+                ' Each record is SampleCount + 4 Singles of 4 bytes each, and FileGet positions are
+                ' 1-based. With SampleCount = 512 a record is 2064 bytes, so sweep 3 starts at byte
                 ' 4129.
-                Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
+                Pt = ((cntr - 1) * (EncoderState.SampleCount + 4) * 4 + 1)
                 ' This stops before a record that would run past the end of the file.
-                If (Pt + (EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum) Then
+                If (Pt + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(filenum) Then
                     Exit For
                 End If
                 FileGet(filenum, bufy, Pt)
                 ' Copied sweeps are packed from byte 1 at the same stride, so the read loop below
                 ' can use the same position formula with its own counter.
                 FilePut(filenum1, bufy, Pt1)
-                Pt1 += ((EncoderState.Long08 + 4) * 4)
+                Pt1 += ((EncoderState.SampleCount + 4) * 4)
                 SignalBuffers.TotalSamples += 1
             Next
             FileClose(filenum)
@@ -156,13 +156,13 @@ Partial Public Class MDIParent1
             'This finds the FFT mag for each data block
             For cntr = 1 To SignalBuffers.TotalSamples - 1 Step 1
                 System.Windows.Forms.Application.DoEvents()
-                Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
-                If Pt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum1) Then
+                Pt = ((cntr - 1) * (EncoderState.SampleCount + 4) * 4 + 1)
+                If Pt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(filenum1) Then
                     Exit For
                 End If
                 FileGet(filenum1, bufy, Pt)
                 'Find the FFT
-                For i = 3 To EncoderState.Long08 - 1
+                For i = 3 To EncoderState.SampleCount - 1
                     SignalBuffers.InputSamples(i) = bufy(i)
                 Next
                 MyFFT = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, FFTMag, ImagData, ArrayPtr)
@@ -233,8 +233,8 @@ Partial Public Class MDIParent1
             SignalBuffers.Offset = 1 / (EncoderState.Factor05 * 1.0E-9)
             SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.Offset * 1.0E-6
 
-            SignalBuffers.MeanValue = (EncoderState.Long08 - 3) / 2 * SignalBuffers.Offset * 1.0E-6
-            ' This scales the peak bin so that bin OverlapCount - 1 maps to MeanValue. Long08 =
+            SignalBuffers.MeanValue = (EncoderState.SampleCount - 3) / 2 * SignalBuffers.Offset * 1.0E-6
+            ' This scales the peak bin so that bin OverlapCount - 1 maps to MeanValue. SampleCount =
             ' 512 and Factor05 = 100 give a MeanValue of 2545, and a peak at bin 51 then gives
             ' 509.
             SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)
@@ -286,15 +286,15 @@ Partial Public Class MDIParent1
 
             ReDim Y1(SignalBuffers.WindowType)
             ReDim Y2(SignalBuffers.WindowType)
-            ' This is Long08 divided by Factor05 scaled by 1e-9, so 512 and 100 give 5.12e9.
-            FSBPFNew = EncoderState.Long08 / (EncoderState.Factor05 * 1.0E-9)
+            ' This is SampleCount divided by Factor05 scaled by 1e-9, so 512 and 100 give 5.12e9.
+            FSBPFNew = EncoderState.SampleCount / (EncoderState.Factor05 * 1.0E-9)
 
             filenum3 = FreeFile()
             FileOpen(filenum3, EncoderState.Text12, OpenMode.Binary)
             _outputStream = System.IO.File.OpenWrite(PathSettings.LogFolder)
-            ' Unlike bufy above, the full record of Long08 + 4 Singles is read here, so Long08 + 3
+            ' Unlike bufy above, the full record of SampleCount + 4 Singles is read here, so SampleCount + 3
             ' must fit in a Short.
-            UWLen = CShort(EncoderState.Long08 + 4 - 1)
+            UWLen = CShort(EncoderState.SampleCount + 4 - 1)
 
             ReDim bufy(UWLen)
             ReDim mBuffer(UWLen)
@@ -313,19 +313,19 @@ Partial Public Class MDIParent1
             ' decimated sweeps or the StartSample to EndSample range.
             For cntr = 1 To (EncoderState.Int07 - 1)
                 System.Windows.Forms.Application.DoEvents()
-                Pt = ((cntr - 1) * (EncoderState.Long08 + 4) * 4 + 1)
-                If Pt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenum3) Then
+                Pt = ((cntr - 1) * (EncoderState.SampleCount + 4) * 4 + 1)
+                If Pt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(filenum3) Then
                     Exit For
                 End If
                 FileGet(filenum3, mBuffer, Pt)
                 ' This rectifies with a one-value shift. Y1(i) takes mBuffer(i + 1), and Y1(0) is
                 ' never written, so it stays 0.
-                For i = 1 To EncoderState.Long08 - 1
+                For i = 1 To EncoderState.SampleCount - 1
                     tmpa = mBuffer(i + 1)
                     If tmpa < 0 Then tmpa *= -1
                     Y1(i) = tmpa
                 Next
-                For i = 0 To EncoderState.Long08 - 1
+                For i = 0 To EncoderState.SampleCount - 1
                     ' True is passed only at index 0 of each sweep.
                     If i = 0 Then
                         BPFilter = _signalProcessor.IIR_Filter(True, Y1(i), dblAmp2, FSBPFNew, B0, B1)
@@ -334,7 +334,7 @@ Partial Public Class MDIParent1
                     End If
                     Y2(i) = B0
                 Next
-                For i = 0 To EncoderState.Long08 - 1
+                For i = 0 To EncoderState.SampleCount - 1
                     If i = 0 Then
                         BPFilter = _signalProcessor.IIR_Filter(True, Y2(i), dblAmp, FSBPFNew, B0, B1)
                     Else
@@ -353,10 +353,10 @@ Partial Public Class MDIParent1
                 Next
                 Dim FtsAmp As Single
 
-                ' Each record is rewritten as Long08 values, then three of the input's four
-                ' trailing values, then a zero. This keeps the Long08 + 4 stride that the reads
+                ' Each record is rewritten as SampleCount values, then three of the input's four
+                ' trailing values, then a zero. This keeps the SampleCount + 4 stride that the reads
                 ' above assume.
-                For countbyte = 0 To EncoderState.Long08 - 1
+                For countbyte = 0 To EncoderState.SampleCount - 1
                     FtsAmp = bufy(countbyte)
                     _floatBytes = BitConverter.GetBytes(FtsAmp)
                     _byteIndex = 0
@@ -365,14 +365,14 @@ Partial Public Class MDIParent1
                         _byteIndex = _byteIndex + 1
                     Loop Until _byteIndex > 3
                 Next
-                FtsAmp = mBuffer(EncoderState.Long08)
+                FtsAmp = mBuffer(EncoderState.SampleCount)
                 _floatBytes = BitConverter.GetBytes(FtsAmp)
                 _byteIndex = 0
                 Do
                     _outputStream.WriteByte(_floatBytes(_byteIndex))
                     _byteIndex = _byteIndex + 1
                 Loop Until _byteIndex > 3
-                i = EncoderState.Long08 + 1
+                i = EncoderState.SampleCount + 1
                 FtsAmp = mBuffer(i)
                 _floatBytes = BitConverter.GetBytes(FtsAmp)
                 _byteIndex = 0
@@ -380,7 +380,7 @@ Partial Public Class MDIParent1
                     _outputStream.WriteByte(_floatBytes(_byteIndex))
                     _byteIndex = _byteIndex + 1
                 Loop Until _byteIndex > 3
-                i = EncoderState.Long08 + 2
+                i = EncoderState.SampleCount + 2
                 FtsAmp = mBuffer(i)
                 _floatBytes = BitConverter.GetBytes(FtsAmp)
                 _byteIndex = 0

@@ -93,7 +93,7 @@ Partial Public Class MDIParent1
                     bnrH.Write(App.Globals.Factor05)
                     pos% = posto + 5
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.Globals.Long08)
+                    bnrH.Write(App.Globals.SampleCount)
                     pos% = posto + 7
                     pos% = posto + 11
                     sbFileH.Seek(pos, SeekOrigin.Begin)
@@ -130,9 +130,9 @@ Partial Public Class MDIParent1
 
             num = 1
 
-            ' The array bound is inclusive, so this gives Long08 + 4 floats, one full trace. For
-            ' example, Long08 = 512 gives 516 floats, or 2064 bytes.
-            iSTep = CType(App.Globals.Long08 + 2 * 2 - 1, Short)
+            ' The array bound is inclusive, so this gives SampleCount + 4 floats, one full trace. For
+            ' example, SampleCount = 512 gives 516 floats, or 2064 bytes.
+            iSTep = CType(App.Globals.SampleCount + 2 * 2 - 1, Short)
 
             ReDim _floatsC(iSTep)
 
@@ -145,7 +145,7 @@ Partial Public Class MDIParent1
 
             ' The trace count is the file length over the trace size. For example, 20640 / 2064 =
             ' 10. CInt rounds, so a partial last trace can be counted.
-            App.Globals.Int07 = CInt(loc / ((App.Globals.Long08 + 4) * 4))
+            App.Globals.Int07 = CInt(loc / ((App.Globals.SampleCount + 4) * 4))
 
             Dim fl2 As Integer
             fl2 = FreeFile()
@@ -159,7 +159,7 @@ Partial Public Class MDIParent1
             pbSave.Value = 0
             pbSave.Visible = True
 
-            iLengthS = CInt(App.Globals.Long08 + 4)
+            iLengthS = CInt(App.Globals.SampleCount + 4)
             Dim GeoZeroAdj(0) As Int16
             ReDim GeoZeroAdj(iLengthS)
 
@@ -176,10 +176,10 @@ Partial Public Class MDIParent1
                 Application.DoEvents()
                 pbSave.Value = CInt(ir - 1)
                 UltraLabel8.Text = CStr(ir)
-                posTrace = (ir - 1) * ((App.Globals.Long08 + 4) * 4) + 1
+                posTrace = (ir - 1) * ((App.Globals.SampleCount + 4) * 4) + 1
                 ' For a short last trace, the buffer shrinks so FileGet reads only the floats that
                 ' remain.
-                If posTrace + (App.Globals.Long08 + 4) * 4 - 1 > LOF(Fl) Then
+                If posTrace + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(Fl) Then
                     posl_dat = CLng((LOF(Fl) - posTrace) / 4 - 1)
                     ReDim _floatsC(CInt(posl_dat))
                 End If
@@ -194,7 +194,7 @@ Partial Public Class MDIParent1
                         App.SignalBuffers.SegmentStarts(ir - 1) = 2
                     End If
                 End If
-                For K = 0 To CInt(App.Globals.Long08 - 1)
+                For K = 0 To CInt(App.Globals.SampleCount - 1)
                     sampleVal = CLng(_floatsC(K))
                     ' Samples are clamped to ±32767 so CShort cannot overflow. -32768 is never
                     ' written.

@@ -34,9 +34,9 @@ Partial Public Class MDIParent1
         Dim msMax As Single
         Dim ns As Single
 
-        ' Factor05 is taken as nanoseconds and split over Long08 samples. msMax is the resulting
+        ' Factor05 is taken as nanoseconds and split over SampleCount samples. msMax is the resulting
         ' rate in MHz: 100 ns over 512 samples gives 5120.
-        ns = EncoderState.Factor05 * 0.000000001 / EncoderState.Long08
+        ns = EncoderState.Factor05 * 0.000000001 / EncoderState.SampleCount
         msMax = 1 / ns * 0.000001
 
         ' This changes the shared EncoderState value as well as the value written to the header.
@@ -51,7 +51,7 @@ Partial Public Class MDIParent1
             PulseWidth = 1 / EncoderState.Factor09
         End If
 
-        Print(ff1, StringTable.DecodeString(53189) & EncoderState.Long08 & StringTable.DecodeString(6616))
+        Print(ff1, StringTable.DecodeString(53189) & EncoderState.SampleCount & StringTable.DecodeString(6616))
         Print(ff1, StringTable.DecodeString(53208) & msMax & StringTable.DecodeString(6616))
         Print(ff1, StringTable.DecodeString(53231))
         Print(ff1, StringTable.DecodeString(53272))
@@ -92,7 +92,7 @@ Partial Public Class MDIParent1
         Dim tot As Long, v As Int16, avg As Single
         Dim ii As Long
         Dim k2 As Long, filepos As Long
-        Dim ArrLen As Int16 = EncoderState.Long08 - 1
+        Dim ArrLen As Int16 = EncoderState.SampleCount - 1
         Dim arrAvg(ArrLen) As Single
         Dim arrInt16(ArrLen) As Int16
 
@@ -106,17 +106,17 @@ Partial Public Class MDIParent1
             pbSave.Value = tot
             Application.DoEvents()
 
-            ' Each stored trace takes Long08 + 4 Singles of 4 bytes, and FileGet positions start
-            ' at 1. With Long08 = 512 a record is 2064 bytes, so trace 1 starts at byte 2065.
-            k2 = tot * (EncoderState.Long08 + 4) * 4 + 1
+            ' Each stored trace takes SampleCount + 4 Singles of 4 bytes, and FileGet positions start
+            ' at 1. With SampleCount = 512 a record is 2064 bytes, so trace 1 starts at byte 2065.
+            k2 = tot * (EncoderState.SampleCount + 4) * 4 + 1
 
             ' Stops at the first record that would run past the end of the source, so a short file
             ' yields fewer traces without an error.
-            If k2 + (EncoderState.Long08 + 4) * 4 - 1 > LOF(ff3) Then
+            If k2 + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(ff3) Then
                 Exit For
             End If
 
-            ' Reads only Long08 Singles, the size of arrAvg. The 4 extra Singles per record are
+            ' Reads only SampleCount Singles, the size of arrAvg. The 4 extra Singles per record are
             ' skipped by the stride above.
             FileGet(ff3, arrAvg, k2)
 
@@ -140,9 +140,9 @@ Partial Public Class MDIParent1
             Next
 
 
-            ' Output traces are packed with no extra slots: Long08 Int16 values of 2 bytes each,
+            ' Output traces are packed with no extra slots: SampleCount Int16 values of 2 bytes each,
             ' so 512 samples give 1024 bytes per trace.
-            filepos = tot * (EncoderState.Long08 * 2) + 1
+            filepos = tot * (EncoderState.SampleCount * 2) + 1
             FilePut(ff1, arrInt16, filepos)
         Next
 

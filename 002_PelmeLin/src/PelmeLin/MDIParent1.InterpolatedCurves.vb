@@ -20,7 +20,7 @@ Namespace PelmeLin
             Dim Cmp2 As Double
             Dim EndValue2 As Double = 0
             Dim EndValue3 As Double = 0
-            Dim NbrPixels As Short = CShort(App.Globals.Long08 + 4)
+            Dim NbrPixels As Short = CShort(App.Globals.SampleCount + 4)
             Dim Data(NbrPixels) As Single
             Dim CmptV1 As Long = 0
             Dim CmptV2 As Long = 0

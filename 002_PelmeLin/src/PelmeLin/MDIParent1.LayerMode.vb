@@ -170,9 +170,9 @@ Partial Public Class MDIParent1
                     StatusMessages.Show2()
                     VelocityLabel.Text = StatusMessages.Value2 & StringTable.DecodeString(54611) & RuntimeOptions.Levels(0)
                     RuntimeOptions.Latency = -1 : RuntimeOptions.Period = -1
-                    ' Long08 is set by implicit conversion from the label text, which must hold a
+                    ' SampleCount is set by implicit conversion from the label text, which must hold a
                     ' number.
-                    EncoderState.Long08 = MForm.lblSampl.Text 'sampling aus dem hauptfenster
+                    EncoderState.SampleCount = MForm.lblSampl.Text 'sampling aus dem hauptfenster
                     txtSignalBred.Text = RuntimeOptions.Pitch
                     ' CDbl throws if Pitch does not convert to a number; a zero or negative value
                     ' falls back to 0.3.

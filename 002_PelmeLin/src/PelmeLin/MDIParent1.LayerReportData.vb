@@ -35,7 +35,7 @@ Partial Public Class MDIParent1
         Dim maxRates As Single, minRates As Single, maxVol As Single, minVol As Single, maxProv As Single, minProv As Single
         Dim indexofperiods As Integer = 0
         Dim deltaTau As Single = 0, Dvg As Single = 0, STau0 As Single = 0, STaud As Single = 0
-        Dim VpsrTP As Single = EncoderState.Factor05 / EncoderState.Long08
+        Dim VpsrTP As Single = EncoderState.Factor05 / EncoderState.SampleCount
         Dim reas_sh70 As Single, pogint As Single, prv As Single, tmp As Single, reas_sh70znam As Single, pogintznam As Single
         Dim slref As String = Nothing
         Dim i As Long

@@ -39,7 +39,7 @@ Partial Public Class MDIParent1
         Dim sag As Single = 0.0#
         Dim sah, sai, SAMC As Single
 
-        SAMC = App.Globals.Factor05 / App.Globals.Long08
+        SAMC = App.Globals.Factor05 / App.Globals.SampleCount
 
         Dim mSW As StreamWriter
         ' AppendText creates the file if it is missing and otherwise adds after its current

@@ -128,7 +128,7 @@ Partial Public Class MDIParent1
                 End If
 
                 ' Fix truncates toward zero. For example, 2.5 * 10 / 4 = 6.25 is stored as 6.
-                Matrix(cPos, CInt(Pos1)) = Fix((tmp * Long08 / Factor05))
+                Matrix(cPos, CInt(Pos1)) = Fix((tmp * Globals.SampleCount / Factor05))
                 Matrix(cPos, 0) = cPos
                 cPos = cPos + 1
 

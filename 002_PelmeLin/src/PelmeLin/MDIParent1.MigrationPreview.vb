@@ -83,7 +83,7 @@ Partial Public Class MDIParent1
 
                 I = M.lstPath.Items.Add(EncoderState.Text12)
 
-                I = M.lstSampl.Items.Add(EncoderState.Long08)
+                I = M.lstSampl.Items.Add(EncoderState.SampleCount)
 
                 M.ScaleMarkerList.Items.Add(EncoderState.Factor09)
 
@@ -162,7 +162,7 @@ Partial Public Class MDIParent1
             SignalBuffers.StartSample = 1
             SignalBuffers.EndSample = EncoderState.Int07
             SignalBuffers.LowCutIndex = 1
-            SignalBuffers.HighCutIndex = CShort(EncoderState.Long08)
+            SignalBuffers.HighCutIndex = CShort(EncoderState.SampleCount)
             EncoderState.Text12 = M.lblTempF.Text
 
             M.GetFFT_Data()
@@ -221,16 +221,16 @@ Partial Public Class MDIParent1
 
         n_M = 2 * CoreValues.Level
 
-        ReDim CoreValues.Weights(CInt(EncoderState.Long08), n_M)
-        ReDim CoreValues.Offsets(CInt(EncoderState.Long08), n_M)
+        ReDim CoreValues.Weights(CInt(EncoderState.SampleCount), n_M)
+        ReDim CoreValues.Offsets(CInt(EncoderState.SampleCount), n_M)
 
-        For s = 4 To CInt(EncoderState.Long08 - 1)
+        For s = 4 To CInt(EncoderState.SampleCount - 1)
 
             x = CShort(s)
 
-            ' This is x times Factor05·1e-9/Long08. With Factor05 = 50, Long08 = 512 and x = 100
+            ' This is x times Factor05·1e-9/SampleCount. With Factor05 = 50, SampleCount = 512 and x = 100
             ' it is about 9.77e-9.
-            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.Long08
+            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.SampleCount
 
             theta = CSng(CoreValues.Ratio * _
                     _halfWidth * _
@@ -244,14 +244,14 @@ Partial Public Class MDIParent1
                 i2 = CSng(1 + (k ^ 2 / theta ^ 2))
 
                 ' The delay is x * sqrt(1 + k²/θ²). With x = 100, k = 3 and θ = 10 that is 100 *
-                ' 1.044 = 104.4, which CShort rounds to 104. It is capped at Long08, so it never runs
+                ' 1.044 = 104.4, which CShort rounds to 104. It is capped at SampleCount, so it never runs
                 ' past the samples of one trace.
-                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
+                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.SampleCount)))
 
                 ' The index points into that flattened window. y picks the neighbouring trace
-                ' (stride Long08 + 4) and CMI picks the sample on the hyperbola. For example, CMI
-                ' 104 at y = 2 with Long08 = 512 gives 104 + 1032 = 1136.
-                CoreValues.Weights(s, y) = CInt(CMI + (y * (EncoderState.Long08 + 4)))
+                ' (stride SampleCount + 4) and CMI picks the sample on the hyperbola. For example, CMI
+                ' 104 at y = 2 with SampleCount = 512 gives 104 + 1032 = 1136.
+                CoreValues.Weights(s, y) = CInt(CMI + (y * (EncoderState.SampleCount + 4)))
 
                 y += 1
 
@@ -261,11 +261,11 @@ Partial Public Class MDIParent1
 
         Next s
 
-        For s = 4 To CInt(EncoderState.Long08 - 1)
+        For s = 4 To CInt(EncoderState.SampleCount - 1)
 
             x = CShort(s)
 
-            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.Long08
+            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.SampleCount
 
             theta = CSng(CoreValues.Ratio * _
                     _halfWidth * _
@@ -278,9 +278,9 @@ Partial Public Class MDIParent1
 
                 i2 = CSng(1 + (k ^ 2 / theta ^ 2))
 
-                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.Long08)))
+                CMI = CShort(Math.Min(((x ^ 2) * i2) ^ (1 / 2), CDbl(EncoderState.SampleCount)))
 
-                CoreValues.Offsets(s, y) = CInt(CMI + (y * (EncoderState.Long08 + 4)))
+                CoreValues.Offsets(s, y) = CInt(CMI + (y * (EncoderState.SampleCount + 4)))
 
                 y += 1
 
@@ -347,11 +347,11 @@ Partial Public Class MDIParent1
 
             strSegBin = File.OpenWrite(fileTmp)
 
-            CalcFS_iSampl = EncoderState.Long08 + 4
+            CalcFS_iSampl = EncoderState.SampleCount + 4
 
-            ' One FileGet reads 2*Level + 1 consecutive traces into fEcho. With Long08 = 512 and
+            ' One FileGet reads 2*Level + 1 consecutive traces into fEcho. With SampleCount = 512 and
             ' Level = 5 that is 516 * 11 = 5676 values.
-            TraceEl = (EncoderState.Long08 + 4) * ((CoreValues.Level * 2) + 1)
+            TraceEl = (EncoderState.SampleCount + 4) * ((CoreValues.Level * 2) + 1)
 
             ReDim fEcho(CInt(TraceEl) - 1)
 
@@ -366,9 +366,9 @@ Partial Public Class MDIParent1
 
                 Application.DoEvents()
 
-                ' Each trace holds Long08 + 4 four-byte singles, and FileGet positions start at 1.
-                ' With Long08 = 512 a trace is 2064 bytes, so trace 3 starts at byte 6193.
-                Trace_In = ps * ((EncoderState.Long08 + 4) * 4) + 1
+                ' Each trace holds SampleCount + 4 four-byte singles, and FileGet positions start at 1.
+                ' With SampleCount = 512 a trace is 2064 bytes, so trace 3 starts at byte 6193.
+                Trace_In = ps * ((EncoderState.SampleCount + 4) * 4) + 1
 
                 If (Trace_In + (TraceEl * 4) - 1) > FileSystem.LOF(FileNum) Then
                     Exit For
@@ -383,7 +383,7 @@ Partial Public Class MDIParent1
                 ' sum from then on.
                 If DistNegative >= 0 Then
 
-                    For x = 4 To (EncoderState.Long08 - 1)
+                    For x = 4 To (EncoderState.SampleCount - 1)
 
                         Ra = 0
                         For y = 0 To a
@@ -397,7 +397,7 @@ Partial Public Class MDIParent1
 
                     Next x
 
-                    For x = EncoderState.Long08 To (EncoderState.Long08 + 2)
+                    For x = EncoderState.SampleCount To (EncoderState.SampleCount + 2)
                         echoMig(x) = fEcho(CInt(x + (CoreValues.Level * CalcFS_iSampl)))
                     Next x
 
@@ -405,7 +405,7 @@ Partial Public Class MDIParent1
 
                 If DistNegative < 0 Then
 
-                    For x = 4 To (EncoderState.Long08 - 1)
+                    For x = 4 To (EncoderState.SampleCount - 1)
 
                         Ra = 0
 
@@ -420,7 +420,7 @@ Partial Public Class MDIParent1
 
                     Next x
 
-                    For x = EncoderState.Long08 To (EncoderState.Long08 + 2)
+                    For x = EncoderState.SampleCount To (EncoderState.SampleCount + 2)
                         echoMig(x) = fEcho(CInt(x))
                     Next x
 
@@ -429,7 +429,7 @@ Partial Public Class MDIParent1
 
                 End If
 
-                For y = 0 To (EncoderState.Long08 - 1)
+                For y = 0 To (EncoderState.SampleCount - 1)
 
 
                     ' Samples are scaled and then clamped to ±Factor06 before being stored as
@@ -453,7 +453,7 @@ Partial Public Class MDIParent1
                 Next
 
                 'Time
-                fSingVal = echoMig(EncoderState.Long08)
+                fSingVal = echoMig(EncoderState.SampleCount)
 
                 Content = System.BitConverter.GetBytes(fSingVal)
 
@@ -464,7 +464,7 @@ Partial Public Class MDIParent1
                 Loop Until BI = 4
 
                 'Ntr
-                offset = (EncoderState.Long08 + 1)
+                offset = (EncoderState.SampleCount + 1)
 
                 fSingVal = echoMig(offset)
 
@@ -477,7 +477,7 @@ Partial Public Class MDIParent1
                 Loop Until BI = 4
 
                 'Na
-                offset = (EncoderState.Long08 + 2)
+                offset = (EncoderState.SampleCount + 2)
 
                 fSingVal = echoMig(offset)
 

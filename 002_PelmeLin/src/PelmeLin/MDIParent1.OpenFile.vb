@@ -95,12 +95,12 @@ Partial Public Class MDIParent1
             For Each CurPath In OpenDialog.FileNames
 
                 ' Clear the values a reader fills in, so the check at 312 sees only this file's
-                ' Int07 and Long08 and not the previous file's.
+                ' Int07 and SampleCount and not the previous file's.
                 EncoderState.Text21 = ""
                 EncoderState.Text12 = ""
                 EncoderState.Text23 = ""
                 EncoderState.Long06 = 0
-                EncoderState.Long08 = 0
+                EncoderState.SampleCount = 0
                 EncoderState.Short05 = 0
                 EncoderState.Int07 = 0
                 EncoderState.Factor06 = 0
@@ -138,7 +138,7 @@ Partial Public Class MDIParent1
                 DataConverter._isBusy = False
 
                 ' The extension includes the leading dot and is lower-cased, so matching ignores
-                ' case. An extension that matches no branch runs no reader. Int07 and Long08 then
+                ' case. An extension that matches no branch runs no reader. Int07 and SampleCount then
                 ' stay 0, and the file is not shown.
                 If LCase(FileExt) = StringTable.DecodeString(11735) Then
 
@@ -263,7 +263,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    ' This branch calls no reader. Int07 and Long08 stay at the 0 set at 90-92, so
+                    ' This branch calls no reader. Int07 and SampleCount stay at the 0 set at 90-92, so
                     ' such a file always clears Flag19 at 313 and gets no window.
                     EncoderState.Int05 = 4
 
@@ -341,9 +341,9 @@ Partial Public Class MDIParent1
 
                 End If
 
-                ' A file counts as holding data only when both Int07 and Long08 are positive. For
-                ' example, Int07 = 3 with Long08 = 0 clears Flag19.
-                If EncoderState.Int07 <= 0 Or EncoderState.Long08 <= 0 Then
+                ' A file counts as holding data only when both Int07 and SampleCount are positive. For
+                ' example, Int07 = 3 with SampleCount = 0 clears Flag19.
+                If EncoderState.Int07 <= 0 Or EncoderState.SampleCount <= 0 Then
                     EncoderState.Flag19 = False
                 End If
 

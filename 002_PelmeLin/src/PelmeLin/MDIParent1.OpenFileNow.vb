@@ -45,7 +45,7 @@ Partial Public Class MDIParent1
 
         BinaryDataLoader.Depth = 0
         EncoderState.Long06 = 0
-        EncoderState.Long08 = 0
+        EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
         EncoderState.Int07 = 0
 
@@ -79,7 +79,7 @@ Partial Public Class MDIParent1
         EncoderState.Text12 = ""
         EncoderState.Text23 = ""
         EncoderState.Long06 = 0
-        EncoderState.Long08 = 0
+        EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
         EncoderState.Int07 = 0
         EncoderState.Factor06 = 0.0!

@@ -31,7 +31,7 @@ Partial Public Class MDIParent1
         ' Clearing Text21 here means the later Kill only deletes a file named during this load.
         EncoderState.Text23 = ""
         EncoderState.Long06 = 0
-        EncoderState.Long08 = 0
+        EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
         EncoderState.Int07 = 0
         EncoderState.Factor06 = 0.0

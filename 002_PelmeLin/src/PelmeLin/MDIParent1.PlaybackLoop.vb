@@ -52,11 +52,11 @@ Partial Public Class MDIParent1
                     EncoderState.Long17 = MP.HorizontalScroll.Value - EncoderState.Long15
                     MP.lblPlayBack.Text = 1
                     EncoderState.Flag21 = False
-                    ' Int11 is the upper bound, so Factors03 has Short10*Long08 elements. With
-                    ' Short10 2 and Long08 512, that is Int11 1023 and 1024 elements.
-                    EncoderState.Int11 = EncoderState.Short10 * EncoderState.Long08 - 1
-                    _bufferLength = EncoderState.Long08 * EncoderState.Long15
-                    ' A VB array upper bound makes Bytes02 one byte longer than Long08*Long15.
+                    ' Int11 is the upper bound, so Factors03 has Short10*SampleCount elements. With
+                    ' Short10 2 and SampleCount 512, that is Int11 1023 and 1024 elements.
+                    EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+                    _bufferLength = EncoderState.SampleCount * EncoderState.Long15
+                    ' A VB array upper bound makes Bytes02 one byte longer than SampleCount*Long15.
                     EncoderState.Bytes02 = New Byte(_bufferLength) {}
                     EncoderState.Factors03 = New Single(EncoderState.Int11) {}
                     While EncoderState.Flag21 = False
@@ -120,8 +120,8 @@ Partial Public Class MDIParent1
             EncoderState.Long17 = RealMulti.HS.Value - EncoderState.Long15
             RealMulti.lblPlayBack.Text = 1
             EncoderState.Flag21 = False
-            EncoderState.Int11 = EncoderState.Short10 * EncoderState.Long08 - 1
-            _bufferLength = EncoderState.Long08 * EncoderState.Long15
+            EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+            _bufferLength = EncoderState.SampleCount * EncoderState.Long15
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
             While EncoderState.Flag21 = False
@@ -158,11 +158,11 @@ Partial Public Class MDIParent1
             If EncoderState.Short11 = 0 Then
                 EncoderState.Flag27 = True
                 MP.HorizontalScroll.Value = MP.HorizontalScroll.Minimum
-                _bufferLength = EncoderState.Long08 * EncoderState.Long15
+                _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                 ' Long17 is recomputed from the scroll value before playback uses it.
                 EncoderState.Long17 = EncoderState.Long15
-                ' Factors03 gets Long08*Long15+1 elements here, while playback reallocates it from
-                ' Short10*Long08.
+                ' Factors03 gets SampleCount*Long15+1 elements here, while playback reallocates it from
+                ' Short10*SampleCount.
                 EncoderState.Factors03 = New Single(_bufferLength) {}
                 MP.CreatBscan_Array()
                 EncoderState.Flag27 = False
@@ -182,7 +182,7 @@ Partial Public Class MDIParent1
         If TypeOf (EncoderState.Form03) Is RealMulti AndAlso Not TypeOf (ActiveMdiChild) Is MainForm Then
             EncoderState.Flag27 = True
             RealMulti.HS.Value = RealMulti.HS.Minimum
-            ' The multi-channel buffer size comes from AppSettings, not from Long08 and Long15.
+            ' The multi-channel buffer size comes from AppSettings, not from SampleCount and Long15.
             _bufferLength = (AppSettings.NsmpX * AppSettings.NavgX)
             EncoderState.Long17 = EncoderState.Long15
             EncoderState.Factors03 = New Single(_bufferLength) {}
@@ -204,9 +204,9 @@ Partial Public Class MDIParent1
 
         If TypeOf (EncoderState.Form03) Is MainForm Then
             Dim MP As MainForm = EncoderState.Form03
-            ' Long08 is set only here and for the multi-channel case, so RunPlayback uses the
+            ' SampleCount is set only here and for the multi-channel case, so RunPlayback uses the
             ' sample count from the last forward play.
-            EncoderState.Long08 = MP.lblSampl.Text
+            EncoderState.SampleCount = MP.lblSampl.Text
             EncoderState.Text12 = MP.lblTempF.Text
             If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
             If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
@@ -220,8 +220,8 @@ Partial Public Class MDIParent1
                 ' Each tick moves forward Long15 traces from the current scroll value.
                 EncoderState.Long17 = EncoderState.Long15 + MP.HorizontalScroll.Value
 
-                EncoderState.Int11 = EncoderState.Short10 * EncoderState.Long08 - 1
-                _bufferLength = EncoderState.Long08 * EncoderState.Long15
+                EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+                _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                 EncoderState.Bytes02 = New Byte(_bufferLength) {}
                 EncoderState.Factors03 = New Single(EncoderState.Int11) {}
                 MP.lblPlayBack.Text = 0
@@ -284,7 +284,7 @@ Partial Public Class MDIParent1
         End If
 
         If TypeOf (EncoderState.Form03) Is RealMulti Then
-            EncoderState.Long08 = AppSettings.NsmpX
+            EncoderState.SampleCount = AppSettings.NsmpX
             EncoderState.Text12 = AppSettings.TempF
 
 
@@ -295,8 +295,8 @@ Partial Public Class MDIParent1
 
             EncoderState.Long17 = EncoderState.Long15 + RealMulti.HS.Value
 
-            EncoderState.Int11 = EncoderState.Short10 * EncoderState.Long08 - 1
-            _bufferLength = EncoderState.Long08 * EncoderState.Long15
+            EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+            _bufferLength = EncoderState.SampleCount * EncoderState.Long15
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
             RealMulti.lblPlayBack.Text = 0

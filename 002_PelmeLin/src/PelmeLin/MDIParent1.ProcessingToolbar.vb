@@ -145,7 +145,7 @@ Partial Public Class MDIParent1
             Dim Frm As MainForm = DirectCast(Form03, MainForm)
             ' CLng and CSng throw when the label text is not numeric, so the report form opens
             ' only if both labels hold numbers.
-            Long08 = CLng(Frm.lblSampl.Text)
+            Globals.SampleCount = CLng(Frm.lblSampl.Text)
             Text12 = Frm.lblTempF.Text
             Factor05 = CSng(Frm.lblRange.Text)
             Form01 = New TestCh

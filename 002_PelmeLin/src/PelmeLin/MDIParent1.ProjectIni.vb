@@ -150,7 +150,7 @@ Partial Public Class MDIParent1
                 ' This path has no error handler. A PFrLabel text that isn't a number throws out
                 ' of the click handler, and Reporter never opens.
                 App.Globals.Factor03 = CSng(.PFrLabel.Text)
-                My.Forms.Resampling.lblSp_Samples.Text = CStr(App.Globals.Long08)
+                My.Forms.Resampling.lblSp_Samples.Text = CStr(App.Globals.SampleCount)
                 My.Forms.Resampling.ShowDialog()
             End With
         End If

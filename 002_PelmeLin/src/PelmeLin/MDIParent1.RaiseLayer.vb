@@ -55,19 +55,19 @@ Partial Public Class MDIParent1
             End If
 
             ' _counterB keeps the old sample count. It is the record stride of the input file and
-            ' the divisor for rescaling the range, so it must be captured before Long08 changes.
+            ' the divisor for rescaling the range, so it must be captured before SampleCount changes.
             _counterB = CInt(RF.lblSampl.Text)
 
-            EncoderState.Long08 = CLng(RF.lblSampl.Text)
+            EncoderState.SampleCount = CLng(RF.lblSampl.Text)
 
 
             Dim ss As Long
             ' One record is the samples plus 4 trailer floats. With 512 samples, ss = 515 and each
             ' buffer holds 516 floats, which is exactly one record.
-            ss = EncoderState.Long08 + 4 - 1
+            ss = EncoderState.SampleCount + 4 - 1
             ReDim _floatsC(ss)
             ReDim _floatsD(ss)
-            _counterB = CInt(EncoderState.Long08)
+            _counterB = CInt(EncoderState.SampleCount)
 
             ' Results go to a new temp file, and the input file is only read.
             SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
@@ -91,7 +91,7 @@ Partial Public Class MDIParent1
             ProgressBar2.Visible = True
 
             Dim LayBt As Short
-            LayBt = CShort(EncoderState.Long08 - 1)
+            LayBt = CShort(EncoderState.SampleCount - 1)
 
             Dim InpLen As Integer
 
@@ -101,13 +101,13 @@ Partial Public Class MDIParent1
             SS2 = 0
             ' Shorten each trace by Retries samples, then round up to a multiple of 4. For
             ' example, 512 - 10 = 502 becomes 504.
-            InpLen = CInt(EncoderState.Long08 - RuntimeOptions.Retries - 1)
+            InpLen = CInt(EncoderState.SampleCount - RuntimeOptions.Retries - 1)
 
-            EncoderState.Long08 = EncoderState.Long08 - RuntimeOptions.Retries
+            EncoderState.SampleCount = EncoderState.SampleCount - RuntimeOptions.Retries
 
             ' Round the sample count up to a multiple of 4
             Dim St As Integer = 0
-            Dim En As Integer = CInt(EncoderState.Long08)
+            Dim En As Integer = CInt(EncoderState.SampleCount)
             Dim Dif As Integer = En - St
             ' At most 3 steps are ever needed, so the 11-step loop always reaches a multiple of 4.
             If Not Dif / 4 = Fix(Dif / 4) Then
@@ -118,8 +118,8 @@ Partial Public Class MDIParent1
                 Next
             End If
 
-            EncoderState.Long08 = En
-            ' Writing samples 0..InpLen gives En samples, which matches the new Long08.
+            EncoderState.SampleCount = En
+            ' Writing samples 0..InpLen gives En samples, which matches the new SampleCount.
             InpLen = En - 1
 
             ProgressBar2.Maximum = EncoderState.Int07 + 2
@@ -229,10 +229,10 @@ Partial Public Class MDIParent1
 
             FileClose(ij)
 
-            RF.lblSampl.Text = CStr(EncoderState.Long08)
+            RF.lblSampl.Text = CStr(EncoderState.SampleCount)
 
             ' The range scales with the sample count. For example, 100 × 504 / 512 = 98.4375.
-            EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / _counterB
+            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / _counterB
 
 
 
@@ -251,12 +251,12 @@ Partial Public Class MDIParent1
 
             FileClose(Jg)
             ' Trace count is recomputed from the new file size: bytes / 4 / (samples + 4).
-            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
 
 
             ScanListUpdater.UpdateScanLists()
 
-            RF.lblEnd.Text = CStr(EncoderState.Long08)
+            RF.lblEnd.Text = CStr(EncoderState.SampleCount)
             RF.lblRange_end.Text = CStr(EncoderState.Factor05)
 
             ' From here on the form reads the rewritten temp file.

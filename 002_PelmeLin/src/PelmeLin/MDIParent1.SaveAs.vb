@@ -15,7 +15,7 @@ If TypeOf (EncoderState.Form03) Is MainForm Then
     frm = EncoderState.Form03
 
     frm.GetGlobalSettings()
-    EncoderState.Long08 = CLng(frm.lblSampl.Text)
+    EncoderState.SampleCount = CLng(frm.lblSampl.Text)
     EncoderState.Text12 = frm.lblTempF.Text
     EncoderState.Factor05 = CSng(frm.lblRange.Text)
 

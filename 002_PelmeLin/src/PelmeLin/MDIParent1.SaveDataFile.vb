@@ -63,9 +63,9 @@ Partial Class MDIParent1
             shFile = FreeFile()
             FileOpen(shFile, EncoderState.Text12, OpenMode.Binary)
 
-            ' Each source record is Long08 samples plus 4 extra Singles. For example, Long08 = 512
+            ' Each source record is SampleCount samples plus 4 extra Singles. For example, SampleCount = 512
             ' gives 516 Singles, which is 2064 bytes per record.
-            hlengs = CShort(EncoderState.Long08 + 4 - 1)
+            hlengs = CShort(EncoderState.SampleCount + 4 - 1)
             ReDim data(hlengs)
 
             uBound = BinaryDataLoader.ChannelMode + 20
@@ -190,14 +190,14 @@ Partial Class MDIParent1
         fis = LOF(fileGPR)
         ' This is the number of whole source records, and CInt rounds it. A short trailing record
         ' is handled by shrinking data in the loop below.
-        EncoderState.Int07 = CInt(fis / ((EncoderState.Long08 + 4) * 4))
+        EncoderState.Int07 = CInt(fis / ((EncoderState.SampleCount + 4) * 4))
 
         ii = FreeFile()
         FileOpen(ii, _outputFilePath, OpenMode.Binary)
 
-        ' Output trace z (1-based) starts at 1500 + (z - 1) * uBound * 2. For example, Long08 = 512
+        ' Output trace z (1-based) starts at 1500 + (z - 1) * uBound * 2. For example, SampleCount = 512
         ' gives uBound 532, a slot of 1064 bytes, trace 1 at byte 1500 and trace 2 at byte 2564.
-        uBound = CInt(EncoderState.Long08 + 20)
+        uBound = CInt(EncoderState.SampleCount + 20)
         ReDim idata(uBound - 1)
 
         ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
@@ -217,10 +217,10 @@ Partial Class MDIParent1
 
             UltraLabel8.Text = z
 
-            firstN = ((z - 1) * ((EncoderState.Long08 + 4) * 4) + 1)
+            firstN = ((z - 1) * ((EncoderState.SampleCount + 4) * 4) + 1)
             ' The last record may be shorter than a full record. data is shrunk so FileGet reads
             ' only the bytes that remain.
-            If firstN + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileGPR) Then
+            If firstN + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fileGPR) Then
                 fil = ((LOF(fileGPR) - firstN) / 4) - 1
                 ReDim data(fil)
             End If
@@ -242,7 +242,7 @@ Partial Class MDIParent1
             ' In the 8 branch, 127 becomes 32767.
             If EncoderState.Short05 = 32 Then
                 Dim sc As Single = EncoderState.Factor06 / 32767
-                For j As Long = 0 To EncoderState.Long08 - 1
+                For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j) / sc)
                     If fil > 32767 Then fil = 32767
                     If fil < -32767 Then fil = -32767
@@ -250,7 +250,7 @@ Partial Class MDIParent1
                 Next
             End If
             If EncoderState.Short05 = 16 Then
-                For j As Long = 0 To EncoderState.Long08 - 1
+                For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j))
                     If fil > 32767 Then fil = 32767
                     If fil < -32767 Then fil = -32767
@@ -258,7 +258,7 @@ Partial Class MDIParent1
                 Next
             End If
             If EncoderState.Short05 = 8 Then
-                For j As Long = 0 To EncoderState.Long08 - 1
+                For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j) * 32767 / 127)
                     If fil > 32767 Then fil = 32767
                     If fil < -32767 Then fil = -32767
@@ -288,13 +288,13 @@ Partial Class MDIParent1
             For z = 0 To EncoderState.Int07 - 1
                 i = z
                 If SignalBuffers.SegmentStarts(i) = 1 Then
-                    newBufsize = 1500 + (EncoderState.Long08 * 2 + 40) * z
+                    newBufsize = 1500 + (EncoderState.SampleCount * 2 + 40) * z
                     firstN = newBufsize - 40
                     FilePut(ii, BinaryDataLoader.MarkerCodeA, firstN)
 
                 End If
                 If SignalBuffers.SegmentStarts(i) = 2 Then
-                    newBufsize = 1500 + (EncoderState.Long08 * 2 + 40) * z
+                    newBufsize = 1500 + (EncoderState.SampleCount * 2 + 40) * z
                     firstN = newBufsize - 40
                     FilePut(ii, BinaryDataLoader.MarkerCodeB, firstN)
 
@@ -316,20 +316,20 @@ Partial Class MDIParent1
                 pbSave.Value = d
                 Application.DoEvents()
 
-                firstN = ((d) * ((EncoderState.Long08 + 4) * 4) + 1)
+                firstN = ((d) * ((EncoderState.SampleCount + 4) * 4) + 1)
 
                 ' Unlike the first pass, this loop stops at the first incomplete record.
-                If firstN + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileGPR) Then Exit For
+                If firstN + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fileGPR) Then Exit For
 
                 FileGet(fileGPR, data, firstN, False)
 
-                newBufsize = 1500 + (EncoderState.Long08 * 2 + 40) * d
+                newBufsize = 1500 + (EncoderState.SampleCount * 2 + 40) * d
                 firstN = newBufsize - 38
-                FilePut(ii, CDbl(data(EncoderState.Long08)), firstN)
+                FilePut(ii, CDbl(data(EncoderState.SampleCount)), firstN)
                 firstN = newBufsize - 30
-                FilePut(ii, CDbl(data(EncoderState.Long08 + 1)), firstN)
+                FilePut(ii, CDbl(data(EncoderState.SampleCount + 1)), firstN)
                 firstN = newBufsize - 22
-                FilePut(ii, CDbl(data(EncoderState.Long08 + 2)), firstN)
+                FilePut(ii, CDbl(data(EncoderState.SampleCount + 2)), firstN)
 
             Next
 

@@ -13,7 +13,7 @@ Partial Public Class MDIParent1
             Dim ActiveForm As MainForm = EncoderState.Form03
             Dim lpt As Long
             Dim IDT As Short = 16
-            Dim SF As Short = EncoderState.Long08
+            Dim SF As Short = EncoderState.SampleCount
             Dim dZ As Single = EncoderState.Factor05
             Dim gpsta As Single = EncoderState.Factor08
             Dim TravUnit As Single
@@ -28,22 +28,22 @@ Partial Public Class MDIParent1
             Dim t1 As Long
             Dim n2 As Long
             Dim SPT As Short = 0
-            ' SPT is set to Long08 only when Long08 is an exact power of two between 4 and 65536.
+            ' SPT is set to SampleCount only when SampleCount is an exact power of two between 4 and 65536.
             ' Otherwise it stays 0 and is chosen below.
             For t1 = 2 To 16
                 n2 = 2 ^ t1
-                If n2 = EncoderState.Long08 Then
-                    SPT = EncoderState.Long08
+                If n2 = EncoderState.SampleCount Then
+                    SPT = EncoderState.SampleCount
                     Exit For
                 End If
             Next
             Dim SpT9 As Short
             If SPT = 0 Then
-                ' SpT9 is the exponent of the first power of two above Long08. For example, Long08
+                ' SpT9 is the exponent of the first power of two above SampleCount. For example, SampleCount
                 ' = 500 gives SpT9 = 9.
                 For t1 = 2 To 16
                     n2 = 2 ^ t1
-                    If n2 > EncoderState.Long08 Then
+                    If n2 > EncoderState.SampleCount Then
                         SpT9 = t1
                         Exit For
                     End If
@@ -188,8 +188,8 @@ Partial Public Class MDIParent1
             End If
 
             fn2 = FreeFile()
-            ' Text12 holds the trace records as Singles. Each record is Long08 + 4 values, which
-            ' is (Long08 + 4) * 4 bytes.
+            ' Text12 holds the trace records as Singles. Each record is SampleCount + 4 values, which
+            ' is (SampleCount + 4) * 4 bytes.
             FileOpen(fn2, EncoderState.Text12, OpenMode.Binary)
 
             fn1 = FreeFile()
@@ -198,16 +198,16 @@ Partial Public Class MDIParent1
             j = 0
             Dt0 = 0
             DtE = LOF(fn2)
-            ' Trace count = file bytes / 4 / (Long08 + 4). For example, 206400 bytes with Long08 =
+            ' Trace count = file bytes / 4 / (SampleCount + 4). For example, 206400 bytes with SampleCount =
             ' 512 gives 206400 / 4 / 516 = 100 traces.
-            EncoderState.Int07 = DtE \ 4 \ (EncoderState.Long08 + 4)
-            _bufferLength = EncoderState.Int07 * (EncoderState.Long08 + 4) - 1
+            EncoderState.Int07 = DtE \ 4 \ (EncoderState.SampleCount + 4)
+            _bufferLength = EncoderState.Int07 * (EncoderState.SampleCount + 4) - 1
 
             ' SP1 is the upper bound that lets Buf1 hold one whole record.
-            SP1 = EncoderState.Long08 + 4 - 1
+            SP1 = EncoderState.SampleCount + 4 - 1
             ReDim Buf1(SP1)
 
-            Dt0 = EncoderState.Long08 - 1
+            Dt0 = EncoderState.SampleCount - 1
             lx = 0
 
             Me.Cursor = Cursors.WaitCursor
@@ -224,11 +224,11 @@ Partial Public Class MDIParent1
                     ' The first Single of each record is compared with Factor06. Equal gives 1,
                     ' its negation gives 2, and anything else leaves 0.
                     For i = 0 To jn
-                        Dt0 = i * (EncoderState.Long08 + 4)
+                        Dt0 = i * (EncoderState.SampleCount + 4)
                         SignalBuffers.SegmentStarts(i) = 0
-                        ' Record i starts at byte i * (Long08 + 4) * 4 + 1. For example, with
-                        ' Long08 = 512, record 3 starts at byte 6193.
-                        lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
+                        ' Record i starts at byte i * (SampleCount + 4) * 4 + 1. For example, with
+                        ' SampleCount = 512, record 3 starts at byte 6193.
+                        lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
                         FileGet(fn2, Val1, lpt)
                         If Val1 = EncoderState.Factor06 Then
                             SignalBuffers.SegmentStarts(i) = 1
@@ -251,24 +251,24 @@ Partial Public Class MDIParent1
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
                 lblPS.Text = StatusMessages.SelectedFolderDescription
 
-                If EncoderState.Long08 = SPT Then
+                If EncoderState.SampleCount = SPT Then
                     _bufferLength = SPT
                     ReDim Mb1(_bufferLength)
                     Dim jn As Long = EncoderState.Int07 - 1
                     For i = 0 To jn
                         Application.DoEvents()
                         pbSave.Value = i
-                        lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
+                        lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
                         ' The last record may be short. Buf1 is shrunk to the bytes that remain so
                         ' FileGet stays inside the file. For example, 1000 bytes left gives 250
                         ' values (n2 = 249).
-                        If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
+                        If lpt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fn2) Then
                             n2 = (LOF(fn2) - lpt) / 4 - 1
                             ReDim Buf1(n2)
                         End If
                         FileGet(fn2, Buf1, lpt)
                         TS = 0
-                        Dim jnn As Long = EncoderState.Long08 - 1
+                        Dim jnn As Long = EncoderState.SampleCount - 1
                         For j = 0 To jnn
                             ' The sample is shifted by 128 and clamped to 0..255. For example,
                             ' -5.4 becomes 122.6, which is rounded to 123 when assigned to the
@@ -284,15 +284,15 @@ Partial Public Class MDIParent1
                         ' 255/100 for type 1, 255/104 for type 2. These are the same 100 and 104
                         ' (&H64 and &H68) used in the 16-bit tags.
                         MarkTraceHead(Mb1, i)
-                        ' Trace i starts at byte 1025 + i * Long08, directly after the 1024-byte
+                        ' Trace i starts at byte 1025 + i * SampleCount, directly after the 1024-byte
                         ' header.
-                        lpt = 1024 + 1 + (i * EncoderState.Long08)
+                        lpt = 1024 + 1 + (i * EncoderState.SampleCount)
                         FilePut(fn1, Mb1, lpt)
                     Next
                     pbSave.Visible = False
                     lblPS.Visible = False
                 End If
-                If EncoderState.Long08 <> SPT Then
+                If EncoderState.SampleCount <> SPT Then
                     _bufferLength = SPT
                     ReDim Mb1(_bufferLength)
                     pbSave.Maximum = EncoderState.Int07 + 1
@@ -301,8 +301,8 @@ Partial Public Class MDIParent1
                     pbSave.Visible = True
                     If SignalBuffers.SegmentIndex = 0 Then
                         ' Mb1 is prefilled with -Factor06, clamped to 255, with negatives mapped
-                        ' to 128. Only the first Long08 bytes are overwritten per trace, so bytes
-                        ' Long08..SPT-1 keep this fill on every trace. For example, with Long08 =
+                        ' to 128. Only the first SampleCount bytes are overwritten per trace, so bytes
+                        ' SampleCount..SPT-1 keep this fill on every trace. For example, with SampleCount =
                         ' 500 and SPT = 512, bytes 500–511 hold the fill.
                         lx = SPT - 1
                         For i = 0 To lx
@@ -321,14 +321,14 @@ Partial Public Class MDIParent1
                             Application.DoEvents()
 
 
-                            lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
+                            lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
+                            If lpt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
                             FileGet(fn2, Buf1, lpt)
                             TS = 0
-                            Dim jnn As Long = EncoderState.Long08 - 1
+                            Dim jnn As Long = EncoderState.SampleCount - 1
                             For j = 0 To jnn
                                 ival = Buf1(j) + 128
                                 If ival >= 255 Then ival = 255
@@ -345,7 +345,7 @@ Partial Public Class MDIParent1
                         ' The range is scaled by the change in sample count and written to byte
                         ' 27, replacing the earlier dZ. For example, Factor05 = 50 with 500 -> 512
                         ' gives 51.2, and with 500 -> 256 gives 25.6.
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.Long08
+                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                         pbSave.Visible = False
                         lblPS.Visible = False
@@ -361,14 +361,14 @@ Partial Public Class MDIParent1
                             Application.DoEvents()
                             pbSave.Value = i
                             Application.DoEvents()
-                            lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
+                            lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
+                            If lpt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
                             FileGet(fn2, Buf1, lpt)
                             TS = 0
-                            ' Only the first SPT samples are converted. SPT is below Long08 here,
+                            ' Only the first SPT samples are converted. SPT is below SampleCount here,
                             ' so Buf1 always has them.
                             Dim jnn As Long = SPT - 1
                             For j = 0 To jnn
@@ -385,7 +385,7 @@ Partial Public Class MDIParent1
                         Next
                         pbSave.Visible = False
                         lblPS.Visible = False
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.Long08
+                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                     End If
                 End If
@@ -412,12 +412,12 @@ Partial Public Class MDIParent1
                 tracebytesspace(1) = 0
                 tracebytesspace(2) = 0
                 tracebytesspace(3) = &H0
-                ' Long08 equals SPT here, so samples are copied without padding or truncation.
-                If EncoderState.Long08 = SPT Then 'Write 16 bits
+                ' SampleCount equals SPT here, so samples are copied without padding or truncation.
+                If EncoderState.SampleCount = SPT Then 'Write 16 bits
                     Dim jn1 As Long
-                    ' Each output record uses (Long08 + 4) * 2 bytes. The + 4 matches the
+                    ' Each output record uses (SampleCount + 4) * 2 bytes. The + 4 matches the
                     ' per-record extra the source carries.
-                    _bufferLength = (EncoderState.Long08 + 4) * 2
+                    _bufferLength = (EncoderState.SampleCount + 4) * 2
                     ReDim Mb1(_bufferLength)
                     pbSave.Maximum = EncoderState.Int07 + 1
                     pbSave.Minimum = 0
@@ -439,13 +439,13 @@ Partial Public Class MDIParent1
                         pbSave.Value = i
 
 
-                        lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                        If lpt + (((EncoderState.Long08 + 4) * 4) - 1) > LOF(fn2) Then
+                        lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
+                        If lpt + (((EncoderState.SampleCount + 4) * 4) - 1) > LOF(fn2) Then
                             n2 = (LOF(fn2) - lpt) / 4 - 1
                             ReDim Buf1(n2)
                         End If
                         FileGet(fn2, Buf1, lpt)
-                        Dim jn2 As Long = EncoderState.Long08 - 4
+                        Dim jn2 As Long = EncoderState.SampleCount - 4
                         For j = 0 To jn2
                             ' Adding 32768 moves zero to mid-scale, and values at or above 65535
                             ' are pinned. For example, -100.4 + 32768 rounds to 32668.
@@ -472,15 +472,15 @@ Partial Public Class MDIParent1
                             Array.Copy(tracebytes, 0, Mb1, TS, 2)
                             TS = TS + 2
                         Next
-                        ' Trace i is written at byte 1023 + i * Long08 * 2. For example, with
-                        ' Long08 = 512, trace 2 is written at byte 3071.
-                        lpt = 1023 + (i * (EncoderState.Long08 * 2))
+                        ' Trace i is written at byte 1023 + i * SampleCount * 2. For example, with
+                        ' SampleCount = 512, trace 2 is written at byte 3071.
+                        lpt = 1023 + (i * (EncoderState.SampleCount * 2))
                         FilePut(fn1, Mb1, lpt)
                     Next
                     pbSave.Visible = False
                     lblPS.Visible = False
                 End If
-                If EncoderState.Long08 <> SPT Then 'not equal to
+                If EncoderState.SampleCount <> SPT Then 'not equal to
                     ReDim Buf1(SP1)
                     _bufferLength = (SPT + 4) * 2
                     ReDim Mb1(_bufferLength)
@@ -513,23 +513,23 @@ Partial Public Class MDIParent1
 
                             pbSave.Value = i
                             Application.DoEvents()
-                            lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
+                            lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
                             ' Buf1 is reset to a full record for every trace because the ReDim
                             ' Preserve below resizes it.
                             ReDim Buf1(SP1)
-                            If lpt + (((EncoderState.Long08 + 4) * 4)) - 1 > LOF(fn2) Then
+                            If lpt + (((EncoderState.SampleCount + 4) * 4)) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
                             FileGet(fn2, Buf1, lpt)
 
-                            ' Buf1 is grown to SPT, and values from Long08 - 4 up are zeroed, so
+                            ' Buf1 is grown to SPT, and values from SampleCount - 4 up are zeroed, so
                             ' the padded tail converts to the mid-scale 32768. For example, with
-                            ' Long08 = 500 and SPT = 512, indices 496–511 are zeroed.
+                            ' SampleCount = 500 and SPT = 512, indices 496–511 are zeroed.
                             ReDim Preserve Buf1(SPT)
 
                             Dim jn3 As Long = SPT - 1
-                            For j = EncoderState.Long08 - 4 To jn3
+                            For j = EncoderState.SampleCount - 4 To jn3
                                 Buf1(j) = 0.0F
                             Next
                             Dim jn4 As Long = SPT - 4
@@ -558,11 +558,11 @@ Partial Public Class MDIParent1
                                 TS = TS + 2
                             Next
                             ' Padded 16-bit traces are spaced SPT * 2 bytes apart instead of
-                            ' Long08 * 2.
+                            ' SampleCount * 2.
                             lpt = 1023 + (i * (SPT * 2))
                             FilePut(fn1, Mb1, lpt)
                         Next
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.Long08
+                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                         pbSave.Visible = False
                         lblPS.Visible = False
@@ -586,10 +586,10 @@ Partial Public Class MDIParent1
                             Application.DoEvents()
                             pbSave.Value = i
                             Application.DoEvents()
-                            lpt = i * ((EncoderState.Long08 + 4) * 4) + 1
-                            ' When truncating, SPT is below Long08, so a full record already holds
+                            lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
+                            ' When truncating, SPT is below SampleCount, so a full record already holds
                             ' every sample read by the loop below.
-                            If lpt + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(fn2) Then
+                            If lpt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(fn2) Then
                                 n2 = (LOF(fn2) - lpt) / 4 - 1
                                 ReDim Buf1(n2)
                             End If
@@ -622,7 +622,7 @@ Partial Public Class MDIParent1
                             lpt = 1023 + (i * (SPT * 2))
                             FilePut(fn1, Mb1, lpt)
                         Next
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.Long08
+                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                     End If
                     pbSave.Visible = False

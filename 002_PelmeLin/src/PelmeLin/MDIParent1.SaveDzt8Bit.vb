@@ -28,7 +28,7 @@ Namespace PelmeLin
 
                 Dim Pow As Short
                 Dim rhf_hdr_bps As Short = 8
-                Dim rhf_hdr_spt As Short = CShort(EncoderState.Long08)
+                Dim rhf_hdr_spt As Short = CShort(EncoderState.SampleCount)
                 Dim rhf_hdr_range As Single = EncoderState.Factor05
                 Dim rhf_hdr_rhf_lat As Single = EncoderState.Factor08
                 Dim rhf_hdr_dzdt As Single
@@ -44,8 +44,8 @@ Namespace PelmeLin
                 ' An exact power of two from 4 to 65536 is used as the stored trace length without
                 ' resampling.
                 For counter = 2 To 16 '65536 as the maximam value of the
-                    If 2 ^ counter = EncoderState.Long08 Then
-                        rhf_hdr_data_offset = CShort(EncoderState.Long08)
+                    If 2 ^ counter = EncoderState.SampleCount Then
+                        rhf_hdr_data_offset = CShort(EncoderState.SampleCount)
                         Exit For
                     End If
                 Next
@@ -54,7 +54,7 @@ Namespace PelmeLin
                 ' as the next power, so the result is 512 or 256.
                 If rhf_hdr_data_offset = 0 Then
                     For counter = 2 To 16 '65536 as the maximam value of the
-                        If 2 ^ counter > EncoderState.Long08 Then
+                        If 2 ^ counter > EncoderState.SampleCount Then
                             Pow = CShort(counter)
                             Exit For
                         End If
@@ -171,12 +171,12 @@ Namespace PelmeLin
                 Dim ByteIndex As Long
                 ByteIndex = 0
                 Count2 = LOF(FNin1)
-                ' Each input trace is Long08 data Singles plus 4 more, 4 bytes each. For example,
+                ' Each input trace is SampleCount data Singles plus 4 more, 4 bytes each. For example,
                 ' with 512 samples a 2,113,536-byte file gives 2,113,536 / 4 / 516 = 1024 traces.
-                EncoderState.Int07 = Count2 \ 4 \ (EncoderState.Long08 + 4)  'SWS_M
-                _bufferLength = CInt((EncoderState.Int07 * (EncoderState.Long08 + 4)) - 1)
+                EncoderState.Int07 = Count2 \ 4 \ (EncoderState.SampleCount + 4)  'SWS_M
+                _bufferLength = CInt((EncoderState.Int07 * (EncoderState.SampleCount + 4)) - 1)
                 Dim DZFTraceByte As Long
-                DZFTraceByte = (EncoderState.Long08 + 4) - 1
+                DZFTraceByte = (EncoderState.SampleCount + 4) - 1
                 Dim DZF(DZFTraceByte) As Single
                 ' The array has Int07+1 zeroed entries, so every trace that is not tagged below
                 ' keeps 0 and gets the 255,255 marker.
@@ -198,7 +198,7 @@ Namespace PelmeLin
                             ' This is the 1-based position of the first Single in the trace
                             ' record. A value equal to Factor06 tags the trace 1, and its negation
                             ' tags it 2.
-                            Whe = (TrNu * ((EncoderState.Long08 + 4) * 4)) + 1
+                            Whe = (TrNu * ((EncoderState.SampleCount + 4) * 4)) + 1
                             'check the Mark at end of MODEL trace
                             Dim WhereNM As Single
                             FileGet(FNin1, WhereNM, Whe)
@@ -217,9 +217,9 @@ Namespace PelmeLin
                 StatusMessages.BoxMessage()
                 StatusMessages.LastMessage = StatusMessages.Msg1
                 lblPS.Text = StatusMessages.LastMessage
-                ' With no resampling, each trace takes Long08 bytes right after the 1024-byte
+                ' With no resampling, each trace takes SampleCount bytes right after the 1024-byte
                 ' header, starting at position 1025.
-                If EncoderState.Long08 = rhf_hdr_data_offset Then   'file needed no resampling
+                If EncoderState.SampleCount = rhf_hdr_data_offset Then   'file needed no resampling
                     _bufferLength = rhf_hdr_data_offset
                     Dim BOS(_bufferLength) As Byte
                     FNin1 = FreeFile() 'INPUT PROCESS SAVED FILE
@@ -230,10 +230,10 @@ Namespace PelmeLin
                         System.Windows.Forms.Application.DoEvents()
                         pbSave.Value = CInt(counter)
                         System.Windows.Forms.Application.DoEvents()
-                        Offst = counter * ((EncoderState.Long08 + 4) * 4) + 1 'data file offset
+                        Offst = counter * ((EncoderState.SampleCount + 4) * 4) + 1 'data file offset
                         FileGet(FNin1, DZF, Offst)
                         ByteIndex = 0
-                        For counter1 = 0 To (EncoderState.Long08 - 1)
+                        For counter1 = 0 To (EncoderState.SampleCount - 1)
                             ' This maps the sample to one byte centred on 128. A value of 0 gives
                             ' 128, 32768 gives 255 and -32768 gives 0, and anything beyond is
                             ' clamped to 0..255.
@@ -248,7 +248,7 @@ Namespace PelmeLin
                         ' for no mark, 255,100 for mark 1 and 255,104 for mark 2.
                         MarkTraceHead(BOS, counter)
                         Dim OffsetFN1 As Long
-                        OffsetFN1 = 1025 + (counter * EncoderState.Long08)
+                        OffsetFN1 = 1025 + (counter * EncoderState.SampleCount)
                         FilePut(FileN, BOS, OffsetFN1)
                     Next counter
                     pbSave.Visible = False
@@ -257,7 +257,7 @@ Namespace PelmeLin
                 End If
                 '----------------------------------------------------------------------
                 Dim DZF_HDR_SPT16 As Integer
-                If EncoderState.Long08 <> rhf_hdr_data_offset Then ''file needed 
+                If EncoderState.SampleCount <> rhf_hdr_data_offset Then ''file needed 
                     _bufferLength = rhf_hdr_data_offset
                     Dim BOS(_bufferLength) As Byte
                     pbSave.Maximum = EncoderState.Int07 + 1
@@ -269,12 +269,12 @@ Namespace PelmeLin
                     StatusMessages.BoxMessage()
                     lblPS.Text = StatusMessages.Msg1
                     ' When the length is cut down, only the first rhf_hdr_data_offset samples are
-                    ' converted. Otherwise all Long08 are converted, and the padding bytes after
+                    ' converted. Otherwise all SampleCount are converted, and the padding bytes after
                     ' them are set to 128.
                     If SignalBuffers.SegmentIndex = 1 Then
                         DZF_HDR_SPT16 = rhf_hdr_data_offset - 1
                     Else
-                        DZF_HDR_SPT16 = CInt(EncoderState.Long08 - 1)
+                        DZF_HDR_SPT16 = CInt(EncoderState.SampleCount - 1)
                     End If
                     pbSave.Maximum = EncoderState.Int07 + 1
                     pbSave.Minimum = 0
@@ -291,7 +291,7 @@ Namespace PelmeLin
                         System.Windows.Forms.Application.DoEvents()
                         pbSave.Value = CInt(counter)
                         System.Windows.Forms.Application.DoEvents()
-                        Offst = counter * ((EncoderState.Long08 + 4) * 4) + 1 'data file offset
+                        Offst = counter * ((EncoderState.SampleCount + 4) * 4) + 1 'data file offset
                         FileGet(FNin1, DZF, Offst)
                         ByteIndex = 0
                         For counter1 = 0 To DZF_HDR_SPT16
@@ -302,7 +302,7 @@ Namespace PelmeLin
                             BOS(counter1) = CByte(Am)
                         Next counter1
                         If SignalBuffers.SegmentIndex = 0 Then
-                            For counter1 = EncoderState.Long08 To rhf_hdr_data_offset - 1
+                            For counter1 = EncoderState.SampleCount To rhf_hdr_data_offset - 1
                                 BOS(counter1) = 128 'SEPARATION BETEEN TR
                             Next
                         End If
@@ -315,7 +315,7 @@ Namespace PelmeLin
                     lblPS.Visible = False
                     ' The range grows or shrinks in step with the stored length. For example, a
                     ' range of 50 with 500 samples stored as 512 becomes 51.2.
-                    rhf_hdr_range = (rhf_hdr_data_offset * EncoderState.Factor05) / EncoderState.Long08  '14/07/2011 range
+                    rhf_hdr_range = (rhf_hdr_data_offset * EncoderState.Factor05) / EncoderState.SampleCount  '14/07/2011 range
                     FilePut(FileN, rhf_hdr_range, 27) 'offset 4 float
 
                 End If

@@ -48,9 +48,9 @@ Partial Public Class MDIParent1
                 fd2 = FreeFile()
                 FileOpen(fd2, EncoderState.Text12, OpenMode.Binary)
 
-                ' One stored trace record is Long08 samples plus 4 extra Singles, so (Long08+4)*4
+                ' One stored trace record is SampleCount samples plus 4 extra Singles, so (SampleCount+4)*4
                 ' bytes, e.g. 2064 bytes for 512 samples.
-                a = EncoderState.Long08 + 4 - 1
+                a = EncoderState.SampleCount + 4 - 1
                 ReDim c(a)
                 b = BinaryDataLoader.ChannelMode + 20
                 ReDim t(b)
@@ -202,13 +202,13 @@ Partial Public Class MDIParent1
 
         f = LOF(fd11w)   'byte
         ' Trace count is the source length divided by the record size, e.g. 20640 / 2064 = 10.
-        EncoderState.Int07 = f / ((EncoderState.Long08 + 4) * 4)
+        EncoderState.Int07 = f / ((EncoderState.SampleCount + 4) * 4)
 
         fd11 = FreeFile()
 
         FileOpen(fd11, _outputFilePath, OpenMode.Binary)
 
-        b = EncoderState.Long08 + 20
+        b = EncoderState.SampleCount + 20
         ReDim t(b - 1)
 
         ' One flag per trace, counted from 0 as the slots the marker loop writes.
@@ -224,8 +224,8 @@ Partial Public Class MDIParent1
             pbSave.Value = i - 1
             UltraLabel8.Text = i
             ' 1-based byte offset of record i, e.g. i=3 with 512 samples gives 4129.
-            j = (i - 1) * ((EncoderState.Long08 + 4) * 4) + 1
-            If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then
+            j = (i - 1) * ((EncoderState.SampleCount + 4) * 4) + 1
+            If j + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fd11w) Then
                 ' A short final record shrinks c so FileGet reads only the bytes that exist.
                 g = (LOF(fd11w) - j) / 4 - 1
                 ReDim c(g)
@@ -248,7 +248,7 @@ Partial Public Class MDIParent1
             ' maps 127 to 32767 (64 gives about 16512). All results are clamped to ±32767.
             If EncoderState.Short05 = 32 Then
                 Dim h As Single = EncoderState.Factor06 / 32767
-                For k = 0 To EncoderState.Long08 - 1
+                For k = 0 To EncoderState.SampleCount - 1
                     q = c(k) / h
                     If q > 32767 Then
                         q = 32767
@@ -261,7 +261,7 @@ Partial Public Class MDIParent1
             End If
 
             If EncoderState.Short05 = 16 Then
-                For k = 0 To EncoderState.Long08 - 1
+                For k = 0 To EncoderState.SampleCount - 1
                     q = c(k)
                     If q > 32767 Then
                         q = 32767
@@ -274,7 +274,7 @@ Partial Public Class MDIParent1
             End If
 
             If EncoderState.Short05 = 8 Then
-                For k = 0 To EncoderState.Long08 - 1
+                For k = 0 To EncoderState.SampleCount - 1
                     q = c(k) * 32767 / 127
                     If q > 32767 Then
                         q = 32767
@@ -286,7 +286,7 @@ Partial Public Class MDIParent1
                 Next
             End If
 
-            ' Each trace slot steps by b*2 = Long08*2+40 bytes, the same stride used below for
+            ' Each trace slot steps by b*2 = SampleCount*2+40 bytes, the same stride used below for
             ' markers and extra values.
             FilePut(fd11, t, 1500 + (i - 1) * (b * 2))
             DTHStart = DTHStart + b
@@ -301,12 +301,12 @@ Partial Public Class MDIParent1
             For g = 0 To EncoderState.Int07 - 1
                 l = g
                 If SignalBuffers.SegmentStarts(l) = 1 Then
-                    w = 1500 + (EncoderState.Long08 * 2 + 40) * g
+                    w = 1500 + (EncoderState.SampleCount * 2 + 40) * g
                     j = w - 40
                     FilePut(fd11, BinaryDataLoader.MarkerCodeA, j)
                 End If
                 If SignalBuffers.SegmentStarts(l) = 2 Then
-                    w = 1500 + (EncoderState.Long08 * 2 + 40) * g
+                    w = 1500 + (EncoderState.SampleCount * 2 + 40) * g
                     j = w - 40
                     FilePut(fd11, BinaryDataLoader.MarkerCodeB, j)
                 End If
@@ -323,14 +323,14 @@ Partial Public Class MDIParent1
             For i = 0 To EncoderState.Int07 - 1
                 pbSave.Value = i
                 Application.DoEvents()
-                j = i * ((EncoderState.Long08 + 4) * 4) + 1
+                j = i * ((EncoderState.SampleCount + 4) * 4) + 1
                 ' A record that would run past the end of the source ends the pass, so its values
                 ' are not written.
-                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
+                If j + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
-                w = 1500 + (EncoderState.Long08 * 2 + 40) * i
+                w = 1500 + (EncoderState.SampleCount * 2 + 40) * i
                 j = w - 38
-                dVal = c(EncoderState.Long08)
+                dVal = c(EncoderState.SampleCount)
                 FilePut(fd11, dVal, j)
             Next
         End If
@@ -339,19 +339,19 @@ Partial Public Class MDIParent1
             For i = 0 To EncoderState.Int07 - 1
                 pbSave.Value = i
                 Application.DoEvents()
-                j = i * ((EncoderState.Long08 + 4) * 4) + 1
-                If j + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fd11w) Then Exit For
+                j = i * ((EncoderState.SampleCount + 4) * 4) + 1
+                If j + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fd11w) Then Exit For
                 FileGet(fd11w, c, j)
-                w = 1500 + (EncoderState.Long08 * 2 + 40) * i
+                w = 1500 + (EncoderState.SampleCount * 2 + 40) * i
                 ' Three Doubles of 8 bytes each sit back to back at w-38, w-30 and w-22.
                 j = w - 38
-                dVal = c(EncoderState.Long08)
+                dVal = c(EncoderState.SampleCount)
                 FilePut(fd11, dVal, j)
                 j = w - 30
-                dVal = c(EncoderState.Long08 + 1)
+                dVal = c(EncoderState.SampleCount + 1)
                 FilePut(fd11, dVal, j)
                 j = w - 22
-                dVal = c(EncoderState.Long08 + 2)
+                dVal = c(EncoderState.SampleCount + 2)
                 FilePut(fd11, dVal, j)
             Next
         End If

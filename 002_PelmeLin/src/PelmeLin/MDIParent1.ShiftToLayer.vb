@@ -24,14 +24,14 @@ Partial Public Class MDIParent1
             FORM1 = EncoderState.Form03
             ' Assigning the label text converts it implicitly, so non-numeric text throws here.
             _counterB = FORM1.lblSampl.Text
-            EncoderState.Long08 = FORM1.lblSampl.Text
+            EncoderState.SampleCount = FORM1.lblSampl.Text
             ' One source record is the samples plus four trailing floats; ReDim's upper bound
-            ' N_sampl4 gives exactly Long08 + 4 elements.
-            N_sampl4 = EncoderState.Long08 + 4 - 1
+            ' N_sampl4 gives exactly SampleCount + 4 elements.
+            N_sampl4 = EncoderState.SampleCount + 4 - 1
             ReDim _floatsC(N_sampl4)
             ReDim _floatsD(N_sampl4)
 
-            _counterB = EncoderState.Long08
+            _counterB = EncoderState.SampleCount
             SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
             Name_of_real_file = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
             fV = FreeFile()
@@ -46,14 +46,14 @@ Partial Public Class MDIParent1
             ProgressBar2.Visible = True
 
 
-            ii1 = EncoderState.Long08 - 1
+            ii1 = EncoderState.SampleCount - 1
             t1 = 0
-            Xt = EncoderState.Long08 - RuntimeOptions.Retries - 1
+            Xt = EncoderState.SampleCount - RuntimeOptions.Retries - 1
 
-            EncoderState.Long08 = EncoderState.Long08 - RuntimeOptions.Retries
+            EncoderState.SampleCount = EncoderState.SampleCount - RuntimeOptions.Retries
 
             TStep = 0
-            Nt = EncoderState.Long08
+            Nt = EncoderState.SampleCount
             TSt = Nt - TStep
             ' The output sample count is rounded up to a multiple of 4, trying at most 11 values,
             ' e.g. 500 samples with Retries 6 gives 494, raised to 496.
@@ -65,7 +65,7 @@ Partial Public Class MDIParent1
                 Next
             End If
 
-            EncoderState.Long08 = Nt
+            EncoderState.SampleCount = Nt
 
             Xt = Nt - 1
             ProgressBar2.Maximum = EncoderState.Int07 + 2
@@ -120,12 +120,12 @@ Partial Public Class MDIParent1
 
                 ' Each output record is Nt samples plus four trailing floats, the layout the trace
                 ' count below divides by.
-                temp4 = _floatsC(EncoderState.Long08)
+                temp4 = _floatsC(EncoderState.SampleCount)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_floatBytes(_byteIndex))
                 Next
-                j = EncoderState.Long08 + 1
+                j = EncoderState.SampleCount + 1
                 temp4 = _floatsC(j)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
@@ -133,7 +133,7 @@ Partial Public Class MDIParent1
                 Next
 
 
-                j = EncoderState.Long08 + 2
+                j = EncoderState.SampleCount + 2
                 temp4 = _floatsC(j)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
@@ -163,10 +163,10 @@ Partial Public Class MDIParent1
                     Exit Sub
                 End If
             End If
-            FORM1.lblSampl.Text = EncoderState.Long08
+            FORM1.lblSampl.Text = EncoderState.SampleCount
 
             ' The range scales by new over old sample count, e.g. 50 * 496 / 500 = 49.6.
-            EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / _counterB
+            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / _counterB
             FORM1.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
 
             EncoderState.Text59 = SignalBuffers.FileTitle
@@ -177,12 +177,12 @@ Partial Public Class MDIParent1
             EncoderState.Long19 = LOF(fV)
             FileClose(fV)
             ' Trace count = bytes / 4 / floats per record, e.g. 200000 / 4 / 500 = 100.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
 
             ScanListUpdater.UpdateScanLists()
 
 
-            FORM1.lblEnd.Text = EncoderState.Long08
+            FORM1.lblEnd.Text = EncoderState.SampleCount
             FORM1.lblRange_end.Text = EncoderState.Factor05
             FORM1.lblTempF.Text = SignalBuffers.FileTitle
 

@@ -53,7 +53,7 @@ Partial Public Class MDIParent1
             ' parallel lists read at the same index. All of them must hold one item per history
             ' entry.
             EncoderState.Text12 = Ac.lstPath.Items(SignalBuffers.ChannelIndex)
-            EncoderState.Long08 = Ac.lstSampl.Items(SignalBuffers.ChannelIndex)
+            EncoderState.SampleCount = Ac.lstSampl.Items(SignalBuffers.ChannelIndex)
             EncoderState.Factor09 = Ac.ScaleMarkerList.Items(SignalBuffers.ChannelIndex)
             EncoderState.Factor05 = Ac.lstRange.Items(SignalBuffers.ChannelIndex)
             EncoderState.Int07 = Ac.SpectraList.Items(SignalBuffers.ChannelIndex)
@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
             Ac.lblTsize.Text = EncoderState.Long06
             Ac.lblAmScans.Text = EncoderState.Int07
             Ac.lblScansBscanGSkip.Text = EncoderState.Long16
-            Ac.lblSampl.Text = EncoderState.Long08
+            Ac.lblSampl.Text = EncoderState.SampleCount
             Ac.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
             Ac.lblScMet.Text = EncoderState.Factor09
             Ac.lblEnd.Text = Ac.lstEnd.Items(SignalBuffers.ChannelIndex)
@@ -98,7 +98,7 @@ Partial Public Class MDIParent1
 
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
-            tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Long08
+            tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.SampleCount
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
@@ -153,7 +153,7 @@ Partial Public Class MDIParent1
             ' From here the lists are indexed by UrLabel's text, which VB converts to the integer
             ' position.
             EncoderState.Text12 = Ac.lstPath.Items(Ac.UrLabel.Text)
-            EncoderState.Long08 = Ac.lstSampl.Items(Ac.UrLabel.Text)
+            EncoderState.SampleCount = Ac.lstSampl.Items(Ac.UrLabel.Text)
             EncoderState.Factor09 = Ac.ScaleMarkerList.Items(Ac.UrLabel.Text)
             EncoderState.Factor05 = Ac.lstRange.Items(Ac.UrLabel.Text)
             EncoderState.Long16 = Ac.lstScansB.Items(Ac.UrLabel.Text)
@@ -163,7 +163,7 @@ Partial Public Class MDIParent1
             EncoderState.Int07 = Ac.SpectraList.Items(Ac.UrLabel.Text)
             Ac.lblAmScans.Text = EncoderState.Int07
             Ac.lblScansBscanGSkip.Text = EncoderState.Long16
-            Ac.lblSampl.Text = EncoderState.Long08
+            Ac.lblSampl.Text = EncoderState.SampleCount
             Ac.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
             Ac.lblScMet.Text = EncoderState.Factor09
             Ac.lblEnd.Text = Ac.lstEnd.Items(Ac.UrLabel.Text)
@@ -192,7 +192,7 @@ Partial Public Class MDIParent1
 
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
-            tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Long08
+            tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.SampleCount
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
@@ -242,12 +242,12 @@ Partial Public Class MDIParent1
 
             Ac.GetGlobalSettings()
 
-            ' The analysis range covers scans 1 to Int07 and samples 1 to Long08. Both must be set
+            ' The analysis range covers scans 1 to Int07 and samples 1 to SampleCount. Both must be set
             ' before GetFFT_Data.
             SignalBuffers.StartSample = 1
             SignalBuffers.EndSample = EncoderState.Int07
             SignalBuffers.LowCutIndex = 1
-            SignalBuffers.HighCutIndex = EncoderState.Long08
+            SignalBuffers.HighCutIndex = EncoderState.SampleCount
             EncoderState.Text12 = Ac.lblTempF.Text
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
             Ac.GetFFT_Data()
@@ -278,12 +278,12 @@ Partial Public Class MDIParent1
             SignalBuffers.StartSample = 1
             SignalBuffers.EndSample = EncoderState.Int07
             SignalBuffers.LowCutIndex = 1
-            SignalBuffers.HighCutIndex = EncoderState.Long08
+            SignalBuffers.HighCutIndex = EncoderState.SampleCount
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
             EncoderState.Text12 = Ac.lblTempF.Text
             ' The progress range is 0 to the sample count per trace. The bar stays hidden while
             ' GetFFT_Data runs.
-            ProgressBar.Maximum = EncoderState.Long08
+            ProgressBar.Maximum = EncoderState.SampleCount
             ProgressBar.Minimum = 0
             ProgressBar.Visible = False
             Ac.GetFFT_Data()

@@ -319,9 +319,9 @@ Partial Public Class MDIParent1
                 InHyperbolaMode()
 
                 Velocity.Groups(0).Expanded = True
-                ' If the shown end differs from Long08, the view is reset to the full range stored
+                ' If the shown end differs from SampleCount, the view is reset to the full range stored
                 ' at the UrLabel index.
-                If CDbl(MyActiveForm.lblEnd.Text) <> EncoderState.Long08 Then
+                If CDbl(MyActiveForm.lblEnd.Text) <> EncoderState.SampleCount Then
                     MyActiveForm.lblEnd.Text = MyActiveForm.lstEnd.Items.Item(CInt(MyActiveForm.UrLabel.Text))
                     MyActiveForm.lblStart.Text = CStr(0)
                     MyActiveForm.lblRange_start.Text = CStr(0)

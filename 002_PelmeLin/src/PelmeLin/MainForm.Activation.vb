@@ -138,7 +138,7 @@ Partial Public Class MainForm
             EncoderState.Text23 = lblOpenFile.Text
             EncoderState.Text25 = lblPalette.Text
             EncoderState.Long06 = lblTempSize.Text
-            EncoderState.Long08 = lblSampl.Text
+            EncoderState.SampleCount = lblSampl.Text
             EncoderState.Short05 = lblBits.Text
             EncoderState.Int07 = lblAmScans.Text
             _sampleCount3 = EncoderState.Int07
@@ -357,7 +357,7 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.tstTotDepth.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & Format(EncoderState.Factor15, StringTable.DecodeString(77755)) & StringTable.DecodeString(3768) & tmpMsgW
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
-            My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Long08)
+            My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.SampleCount)
 
             ' Only the file name is shown, without its folder.
             My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(_lastOpenedPath)

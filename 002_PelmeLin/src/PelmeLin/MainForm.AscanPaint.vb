@@ -310,8 +310,8 @@ Partial Public Class MainForm
             _halfHeight = _ascanWidth / 2
             _longitudeDegrees = _halfHeight / _amplitudeScale
 
-            ' The vertical scale spreads Long08 rows over the panel height.
-            _offsetLatitude = _ascanHeight / App.Globals.Long08
+            ' The vertical scale spreads SampleCount rows over the panel height.
+            _offsetLatitude = _ascanHeight / App.Globals.SampleCount
 
             picAscan.Invalidate()
             picPalette.Width = picAscan.Width

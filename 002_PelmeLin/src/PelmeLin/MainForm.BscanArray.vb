@@ -306,7 +306,7 @@ L0:
             ReDim _negativePeaks(_sampleCount3)
 
             For I2 = 0 To EncoderState.Short10 - 1
-                il = I2 * EncoderState.Long08
+                il = I2 * EncoderState.SampleCount
                 If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
                 If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
             Next
@@ -363,7 +363,7 @@ L0:
             ReDim _negativePeaks(_sampleCount3)
 
             For I2 = 0 To EncoderState.Short10 - 1
-                il = I2 * EncoderState.Long08
+                il = I2 * EncoderState.SampleCount
                 If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
                 If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
             Next

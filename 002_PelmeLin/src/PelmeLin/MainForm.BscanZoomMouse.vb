@@ -141,9 +141,9 @@ Partial Public Class MainForm
             SignalBuffers.HighCutIndex = (e.Y * (MaxIndex - MinIndex)) / Me.picBscan_Zoom.Height ' get  Nth sample point on screen
             SignalBuffers.RightChannel = SignalBuffers.HighCutIndex
 
-            ' A row index past _sampleCount is replaced with Long08.
+            ' A row index past _sampleCount is replaced with SampleCount.
             If SignalBuffers.HighCutIndex > _sampleCount Then
-                SignalBuffers.HighCutIndex = EncoderState.Long08
+                SignalBuffers.HighCutIndex = EncoderState.SampleCount
             End If
             If SignalBuffers.EndSample > _sampleCount3 Then SignalBuffers.EndSample = _sampleCount3
             _sweepStart = _savedLeft + PixelScale

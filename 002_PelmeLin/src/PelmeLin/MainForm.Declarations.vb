@@ -59,7 +59,7 @@ Partial Public Class MainForm
     Private _pixelFormat As System.Drawing.Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format8bppIndexed
 
 #Region "Nextels Vars"
-    Private _imageHeight As Int32 = CInt(App.Globals.Long08)
+    Private _imageHeight As Int32 = CInt(App.Globals.SampleCount)
     Private _channelCount As Int32 = App.Globals.Short97
     Private _clientHeight As Int32 = App.Globals.Short97
     Private _offsetValue As Int64 = 0

@@ -77,7 +77,7 @@ Partial Public Class MainForm
         lblTrN.Text = CStr(EncoderState.Short31)
         lblPalette.Text = EncoderState.Text25
         lblTempSize.Text = CStr(EncoderState.Long06)
-        lblSampl.Text = CStr(EncoderState.Long08)
+        lblSampl.Text = CStr(EncoderState.SampleCount)
         lblBits.Text = CStr(EncoderState.Short05)
         lblAmScans.Text = CStr(EncoderState.Int07)
         lblMaxB_y.Text = CStr(EncoderState.Factor06)
@@ -268,7 +268,7 @@ Partial Public Class MainForm
         lstRange.Items.Add(EncoderState.Factor05)
         lstScansB.Items.Add(EncoderState.Long15)
         SpectraList.Items.Add(EncoderState.Int07)
-        lstEnd.Items.Add(EncoderState.Long08)
+        lstEnd.Items.Add(EncoderState.SampleCount)
 
         lblMode.Text = CStr(BinaryDataLoader.Depth)
         HorizontalGridLabel.Text = CStr(BinaryDataLoader.CurrentFlag)

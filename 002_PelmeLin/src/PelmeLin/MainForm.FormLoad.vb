@@ -56,13 +56,13 @@ Partial Public Class MainForm
         _gridPen2.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
         _lastOpenedPath = EncoderState.Text23
         _startTicks = EncoderState.Long06
-        _sampleCount = EncoderState.Long08
+        _sampleCount = EncoderState.SampleCount
         _bitsPerSample = EncoderState.Short05
         _lineSpacing = EncoderState.Factor07
         _depthScale = EncoderState.Factor05
         _aspectRatio = EncoderState.Factor08
         _windowSize = EncoderState.Long15
-        lblEnd.Text = EncoderState.Long08
+        lblEnd.Text = EncoderState.SampleCount
         EncoderState.Int04 = CInt(lblEnd.Text)
         lblStart.Text = 0
         If BinaryDataLoader.FileVersion2 >= 6.5 And BinaryDataLoader.StatusText <> StringTable.DecodeString(21039) Then

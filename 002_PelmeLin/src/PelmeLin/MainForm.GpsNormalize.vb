@@ -49,8 +49,8 @@ Partial Public Class MainForm
 
         Dim iFilee As Integer = FreeFile()
 
-        ' Long08 must not exceed 32763, or the conversion to Short throws.
-        Dim iRow As Short = EncoderState.Long08 + 4
+        ' SampleCount must not exceed 32763, or the conversion to Short throws.
+        Dim iRow As Short = EncoderState.SampleCount + 4
 
         Dim StrSTb As Single() = New Single(iRow - 1) {}
 
@@ -95,22 +95,22 @@ Partial Public Class MainForm
 
         For k = 0 To EncoderState.Int07 - 1
             Application.DoEvents()
-            ' Each trace record is (Long08 + 4) Singles of 4 bytes, and FileGet positions start at
-            ' 1. For example, with Long08 = 512 a record is 2064 bytes, so trace 2 starts at byte
+            ' Each trace record is (SampleCount + 4) Singles of 4 bytes, and FileGet positions start at
+            ' 1. For example, with SampleCount = 512 a record is 2064 bytes, so trace 2 starts at byte
             ' 4129.
-            Pos = k * (EncoderState.Long08 + 4) * 4 + 1
+            Pos = k * (EncoderState.SampleCount + 4) * 4 + 1
             MDIParent1.pbSave.Value = k
             ' Stops at the first record that does not fit in the file. Traces after it keep 0
             ' coordinates.
-            If Pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(iFilee) Then Exit For
+            If Pos + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(iFilee) Then Exit For
             FileGet(iFilee, StrSTb, Pos)
-            GPSIndex = EncoderState.Long08
-            ' The GPS values follow the Long08 radar samples in each record.
+            GPSIndex = EncoderState.SampleCount
+            ' The GPS values follow the SampleCount radar samples in each record.
             _latitudes(k) = CDbl(StrSTb(GPSIndex))
 
-            GPSIndex = EncoderState.Long08 + 1
+            GPSIndex = EncoderState.SampleCount + 1
             _longitudes(k) = CDbl(StrSTb(GPSIndex))
-            GPSIndex = EncoderState.Long08 + 2
+            GPSIndex = EncoderState.SampleCount + 2
             _elevations(k) = CDbl(StrSTb(GPSIndex))
         Next k
         FileClose(iFilee)

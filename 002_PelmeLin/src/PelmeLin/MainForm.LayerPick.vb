@@ -39,7 +39,7 @@ Partial Public Class MainForm
         ' peak.
         If _currentValue2 > 0 Then
 
-            For i = _channelSpare To EncoderState.Long08 - 1
+            For i = _channelSpare To EncoderState.SampleCount - 1
                 ii = i + 1
                 If _sweepValues(ii) - _sweepValues(i) < 0 Then
                     _currentValue2 = _sweepValues(i)
@@ -173,7 +173,7 @@ L0:
         Else
             firstVisible = Math.Max(HorizontalScroll.Value - 1, 0)
         End If
-        Dim bufferSize As Short = EncoderState.Long08 + 4
+        Dim bufferSize As Short = EncoderState.SampleCount + 4
         ReDim _sweepValues(bufferSize)
         FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary)
         For lineIndex = startTrace To endTrace

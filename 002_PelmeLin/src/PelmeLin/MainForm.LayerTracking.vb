@@ -203,7 +203,7 @@ Partial Public Class MainForm
 
         maxLocation = _channelHead
         _channelTail = _channelHead
-        bufferPosL = EncoderState.Long08
+        bufferPosL = EncoderState.SampleCount
         ReDim EncoderState.Factors03(bufferPosL)
         maxCh = _currentValue2
         Dim j1 As Int16 = 0

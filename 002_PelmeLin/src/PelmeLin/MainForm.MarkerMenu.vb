@@ -34,10 +34,10 @@ Partial Public Class MainForm
         If PlotSettings.ElapsedTicks >= 0 Then
         FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-        ' Each record is (Long08 + 4) four-byte Singles, and FileGet positions start at 1. With
-        ' Long08 = 512 a record is 516 * 4 = 2064 bytes, so record 10 starts at byte 10 * 2064 + 1
+        ' Each record is (SampleCount + 4) four-byte Singles, and FileGet positions start at 1. With
+        ' SampleCount = 512 a record is 516 * 4 = 2064 bytes, so record 10 starts at byte 10 * 2064 + 1
         ' = 20641. Only the first Single of the record is read and compared.
-        iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+        iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
         FileGet(fileNo, Temp2, (iPos))
         FileClose(fileNo)
 
@@ -61,7 +61,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -81,7 +81,7 @@ Partial Public Class MainForm
 
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -101,7 +101,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -122,7 +122,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -158,7 +158,7 @@ Partial Public Class MainForm
         If PlotSettings.ElapsedTicks >= 0 Then
         FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-        iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+        iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
 
         Try
             FileGet(fileNo, Temp2, (iPos))
@@ -190,7 +190,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -210,7 +210,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -230,7 +230,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then
@@ -251,7 +251,7 @@ Partial Public Class MainForm
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
-            iPos = PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4) + 1
+            iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
             If Temp2 = EncoderState.Factor06 Then

@@ -21,7 +21,7 @@ Partial Public Class MainForm
         EncoderState.Text23 = lblOpenFile.Text
         EncoderState.Text12 = lblTempF.Text
         EncoderState.Long06 = lblTempSize.Text
-        EncoderState.Long08 = lblSampl.Text
+        EncoderState.SampleCount = lblSampl.Text
         EncoderState.Short05 = lblBits.Text
         EncoderState.Int07 = lblAmScans.Text
 

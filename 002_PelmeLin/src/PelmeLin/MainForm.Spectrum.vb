@@ -214,14 +214,14 @@ Partial Public Class MainForm
         i = 2
         Do
 
-            ' If _sampleCount is a power of two from 4 to 65536, WindowType comes from Long08.
+            ' If _sampleCount is a power of two from 4 to 65536, WindowType comes from SampleCount.
             ' Otherwise the next loop picks the next power of two above it, e.g. 500 samples gives
             ' 512.
             TempNum = 2 ^ i
 
             'Criteria to select the number of FFT samples related to the number of sample per scan
             If TempNum = _sampleCount Then
-                App.SignalBuffers.WindowType = CInt(App.Globals.Long08)
+                App.SignalBuffers.WindowType = CInt(App.Globals.SampleCount)
                 Exit Do
             End If
             i += 1

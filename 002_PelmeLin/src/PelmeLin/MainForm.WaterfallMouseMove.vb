@@ -478,9 +478,9 @@ next_shape:
                     _cropSpan = EncoderState.Short49 - _cropTop
                     SignalBuffers.EndSample = CLng(e.X * _windowSize / PixelScale + DepOff)
                     SignalBuffers.HighCutIndex = CShort(e.Y * (MaxIndex - MinIndex) / _fontSizeIndex)
-                    ' A cut index past the recorded sample count is replaced by Long08.
+                    ' A cut index past the recorded sample count is replaced by SampleCount.
                     If SignalBuffers.HighCutIndex > _sampleCount Then
-                        SignalBuffers.HighCutIndex = CShort(EncoderState.Long08)
+                        SignalBuffers.HighCutIndex = CShort(EncoderState.SampleCount)
                     End If
                     If SignalBuffers.EndSample > _sampleCount3 Then
                         SignalBuffers.EndSample = _sampleCount3

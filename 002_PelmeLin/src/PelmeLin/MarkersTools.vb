@@ -399,11 +399,11 @@ Public Class MarkersTools
 
 
             FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
-            ' Each trace record is (Long08 + 4) * 4 bytes, and its first four bytes hold a Single
-            ' marker slot. FilePut positions are 1-based, hence the + 1. With Long08 = 508 a
+            ' Each trace record is (SampleCount + 4) * 4 bytes, and its first four bytes hold a Single
+            ' marker slot. FilePut positions are 1-based, hence the + 1. With SampleCount = 508 a
             ' record is 2048 bytes, so trace 10 starts at byte 20481. Writing 0 there clears the
             ' marker on the trace in ElapsedTicks.
-            main_pos = ((EncoderState.Long08 + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
+            main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
             FilePut(fn_2, be_no, main_pos)
             FileClose(fn_2)
 
@@ -494,7 +494,7 @@ Public Class MarkersTools
 
 
             FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
-            main_pos = ((EncoderState.Long08 + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
+            main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
             ' be_no is ±Factor06 and sets the stored type directly. The counters move the same
             ' way: becoming a system marker takes one from NoSelection and adds one to CursorTime.
             FilePut(fn_2, be_no, main_pos)
@@ -563,7 +563,7 @@ Public Class MarkersTools
 
 
             FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
-            main_pos = ((EncoderState.Long08 + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
+            main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
 
             FilePut(fn_2, be_no, main_pos)
             FileClose(fn_2)
@@ -710,7 +710,7 @@ Public Class MarkersTools
                 ' Same record layout as DeleteMarkers: trace lIndex starts at lIndex * record size
                 ' + 1. A slot is read only if it lies strictly before the end of the file, so a
                 ' short trailing record is skipped rather than read past the end.
-                lByte = (lIndex * ((EncoderState.Long08 + 4) * 4)) + 1
+                lByte = (lIndex * ((EncoderState.SampleCount + 4) * 4)) + 1
 
                 If lByte + 4 < LOF(fn_2000) Then
 
@@ -831,7 +831,7 @@ Public Class MarkersTools
             FileOpen(fnm, EncoderState.Text12, OpenMode.Binary)
 
 
-            main_pos = (PlotSettings.ElapsedTicks * ((EncoderState.Long08 + 4) * 4)) + 1
+            main_pos = (PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4)) + 1
             ' Type 2 marks a trace looked up by number that holds no marker.
             ' DeleteMarkers then changes neither counter.
             type_in_danger = 2

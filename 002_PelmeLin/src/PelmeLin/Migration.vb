@@ -148,9 +148,9 @@ Public Class Migration
             dblEnd = StrTmp
         End If
         If rbSamp.Checked Then
-            ' In sample mode the window must start at 1 or later. An end past Long08 is clamped to
-            ' Long08.
-            If dblStart <= 0 Or dblStart > EncoderState.Long08 Then
+            ' In sample mode the window must start at 1 or later. An end past SampleCount is clamped to
+            ' SampleCount.
+            If dblStart <= 0 Or dblStart > EncoderState.SampleCount Then
                 StatusMessages.StatusText = "46"
                 StatusMessages.Show2()
                 Dim msgRes As MsgBoxResult = MsgBox(StatusMessages.Value2, MsgBoxStyle.Critical, "")
@@ -163,7 +163,7 @@ Public Class Migration
                 MsgBox(StatusMessages.Value2, MsgBoxStyle.Critical, "")
                 Exit Sub
             End If
-            If dblEnd > EncoderState.Long08 Then dblEnd = EncoderState.Long08
+            If dblEnd > EncoderState.SampleCount Then dblEnd = EncoderState.SampleCount
 
         End If
         If Not rbSamp.Checked Then
@@ -197,16 +197,16 @@ Public Class Migration
         End If
         If rbTime.Checked Then
 
-            ' A time window is converted to samples as t*Long08/Factor05. With Long08 = 512,
+            ' A time window is converted to samples as t*SampleCount/Factor05. With SampleCount = 512,
             ' Factor05 = 100 and t = 25, the result is sample 128.
-            MinAm = CInt((dblStart * EncoderState.Long08) / EncoderState.Factor05)
-            MaxAm = CInt((dblEnd * EncoderState.Long08) / EncoderState.Factor05 - 1)
-            If MinAm <= 0 Or MinAm >= EncoderState.Long08 Then
+            MinAm = CInt((dblStart * EncoderState.SampleCount) / EncoderState.Factor05)
+            MaxAm = CInt((dblEnd * EncoderState.SampleCount) / EncoderState.Factor05 - 1)
+            If MinAm <= 0 Or MinAm >= EncoderState.SampleCount Then
                 MinAm = 0
                 dblStart = 0
             End If
-            If MaxAm >= EncoderState.Long08 Or MaxAm <= 0 Then
-                MaxAm = CInt(EncoderState.Long08)
+            If MaxAm >= EncoderState.SampleCount Or MaxAm <= 0 Then
+                MaxAm = CInt(EncoderState.SampleCount)
                 dblEnd = EncoderState.Factor05
             End If
         End If
@@ -253,12 +253,12 @@ Public Class Migration
         Dim iFile As Integer = FreeFile()
         FileOpen(iFile, EncoderState.Text12, OpenMode.Binary)
         fsOut = System.IO.File.OpenWrite(Fn)
-        lTrLen = EncoderState.Long08 + 4
+        lTrLen = EncoderState.SampleCount + 4
         ReDim baTrace(lTrLen)
         ' The pool holds 2*Level+1 consecutive traces, read from the current trace onward. Each
         ' output trace is built from the current trace and the 2*Level traces after it. With Level
         ' 5 that is 11 traces.
-        Dim lPoolLen As Long = (EncoderState.Long08 + 4) * (CoreValues.Level * 2 + 1)
+        Dim lPoolLen As Long = (EncoderState.SampleCount + 4) * (CoreValues.Level * 2 + 1)
         ReDim baPool(lPoolLen)
         Dim iCnt As Integer = 0
         Dim lCnt As Long = 0
@@ -288,7 +288,7 @@ Public Class Migration
         ' GetApertArr has already built the index tables from the Level set before it, so this
         ' value has to match that one.
         CoreValues.Level = Val(txtApert.Text) / 2
-        Dim ilSample As Long = EncoderState.Long08 + 4 - 1
+        Dim ilSample As Long = EncoderState.SampleCount + 4 - 1
         Dim buf(ilSample) As Single
         Dim blReset As Boolean = False
         Dim mainfrm As MainForm
@@ -331,9 +331,9 @@ Public Class Migration
                 End If
             End If
             System.Windows.Forms.Application.DoEvents()
-            ' Each trace takes Long08+4 Singles of 4 bytes, and FileGet positions start at 1. With
-            ' Long08 = 512, trace 2 starts at byte 2*516*4+1 = 4129.
-            lPos = n * (EncoderState.Long08 + 4) * 4 + 1
+            ' Each trace takes SampleCount+4 Singles of 4 bytes, and FileGet positions start at 1. With
+            ' SampleCount = 512, trace 2 starts at byte 2*516*4+1 = 4129.
+            lPos = n * (EncoderState.SampleCount + 4) * 4 + 1
             FileGet(iFile, buf, lPos)
 
             blReset = False
@@ -347,7 +347,7 @@ Public Class Migration
             If blReset = False Then
                 FileGet(iFile, baPool, lPos)
                 If Not (kt < 0) Then
-                    For x = 4 To EncoderState.Long08 - 1
+                    For x = 4 To EncoderState.SampleCount - 1
                         iSmp = 0
                         For iAp = 0 To iApLen
                             ind = CoreValues.Weights(x, iAp)
@@ -358,7 +358,7 @@ Public Class Migration
                 End If
                 If Not (kt > 0) Then
 
-                    For x = 4 To EncoderState.Long08 - 1
+                    For x = 4 To EncoderState.SampleCount - 1
                         iSmp = 0
                         For iAp = 0 To CoreValues.Level
                             ind = CoreValues.Offsets(x, iAp)
@@ -378,7 +378,7 @@ Public Class Migration
                 baTrace(lSmp) = buf(lSmp)
             Next
             If Not (kt < 0) Then
-                For lSmp = 0 To EncoderState.Long08 - 1
+                For lSmp = 0 To EncoderState.SampleCount - 1
 
                     If blReset Then
                         iAmp = buf(lSmp)
@@ -400,16 +400,16 @@ Public Class Migration
                 Next
 
 
-                ' Three trailing values and a zero fill each output record to Long08+4 Singles.
+                ' Three trailing values and a zero fill each output record to SampleCount+4 Singles.
                 ' This is the same layout as the input, and the trace count taken from the file
                 ' size depends on it.
-                iVal = baTrace(EncoderState.Long08)
+                iVal = baTrace(EncoderState.SampleCount)
 
                 temp = BitConverter.GetBytes(iVal)
                 For x0 = 0 To 3
                     fsOut.WriteByte(temp(x0))
                 Next
-                iPos = EncoderState.Long08 + 1
+                iPos = EncoderState.SampleCount + 1
 
                 iVal = baTrace(iPos)
                 temp = BitConverter.GetBytes(iVal)
@@ -417,7 +417,7 @@ Public Class Migration
                     fsOut.WriteByte(temp(x0))
                 Next
 
-                iPos = EncoderState.Long08 + 2
+                iPos = EncoderState.SampleCount + 2
 
                 iVal = baTrace(iPos)
 
@@ -506,13 +506,13 @@ Public Class Migration
                 FileOpen(iFile2, EncoderState.Text59, OpenMode.Binary)
                 EncoderState.Long19 = LOF(iFile2)
                 FileClose(iFile2)
-                ' The trace count comes from the file size: 4 bytes per Single and Long08+4
-                ' Singles per trace. With Long08 = 512, a file of 2,113,536 bytes gives 1024
+                ' The trace count comes from the file size: 4 bytes per Single and SampleCount+4
+                ' Singles per trace. With SampleCount = 512, a file of 2,113,536 bytes gives 1024
                 ' traces.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
                 EncoderState.Int04 = mainfrm.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
-                mainfrm.lblSampl.Text = EncoderState.Long08
+                mainfrm.lblSampl.Text = EncoderState.SampleCount
                 mainfrm.lblRange.Text = Format(EncoderState.Factor05, "")
                 mainfrm.lblTempF.Text = Fn
                 mainfrm.GetValue()
@@ -537,7 +537,7 @@ lblCancelled:
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.Form03 Is MainForm Then
                 mainfrm = EncoderState.Form03
-                mainfrm.lblSampl.Text = EncoderState.Long08
+                mainfrm.lblSampl.Text = EncoderState.SampleCount
                 mainfrm.lblRange.Text = Format(EncoderState.Factor05, "")
                 mainfrm.GetValue()
                 EncoderState.Text12 = mainfrm.lblTempF.Text
@@ -560,14 +560,14 @@ lblCancelled:
         ' Both tables are indexed by sample and pool position. Offsets uses only positions 0 to
         ' Level, Weights uses 0 to 2*Level. Their sizes come from Level, so Level must not change
         ' between this call and MigrateData.
-        ReDim CoreValues.Weights(EncoderState.Long08, iLen)
-        ReDim CoreValues.Offsets(EncoderState.Long08, iLen)
+        ReDim CoreValues.Weights(EncoderState.SampleCount, iLen)
+        ReDim CoreValues.Offsets(EncoderState.SampleCount, iLen)
         On Error Resume Next
-        For x8 = 4 To EncoderState.Long08 - 1
+        For x8 = 4 To EncoderState.SampleCount - 1
             i = x8
-            ' Ratio maps sample i onto Factor05*1e-9 spread over Long08 samples. With Factor05 =
-            ' 100 and Long08 = 512, sample 256 maps to 5e-8.
-            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.Long08
+            ' Ratio maps sample i onto Factor05*1e-9 spread over SampleCount samples. With Factor05 =
+            ' 100 and SampleCount = 512, sample 256 maps to 5e-8.
+            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.SampleCount
             Curv = CoreValues.Ratio * PExpect * EncoderState.Factor09
             index = 0
             For x9 = -CoreValues.Level To CoreValues.Level
@@ -575,31 +575,31 @@ lblCancelled:
                 ' Curv = 4 this is sqrt(10000*1.5625) = 125.
                 a1 = 1 + x9 ^ 2 / Curv ^ 2
                 AperLen = (i ^ 2 * a1) ^ 0.5
-                ' Clamping keeps the index inside its own pool trace. An AperLen past Long08 would
+                ' Clamping keeps the index inside its own pool trace. An AperLen past SampleCount would
                 ' read into the next trace.
-                If AperLen > EncoderState.Long08 Then
-                    AperLen = EncoderState.Long08
+                If AperLen > EncoderState.SampleCount Then
+                    AperLen = EncoderState.SampleCount
                 End If
                 ' The stored value is a flat index into baPool: sample AperLen of pool trace
-                ' number index, where each trace is Long08+4 values long. With index 2, AperLen
-                ' 125 and Long08 512 the result is 125 + 2*516 = 1157.
-                CoreValues.Weights(x8, index) = AperLen + index * (EncoderState.Long08 + 4)
+                ' number index, where each trace is SampleCount+4 values long. With index 2, AperLen
+                ' 125 and SampleCount 512 the result is 125 + 2*516 = 1157.
+                CoreValues.Weights(x8, index) = AperLen + index * (EncoderState.SampleCount + 4)
                 index += 1
             Next
             index = 0
         Next
-        For x8 = 4 To EncoderState.Long08 - 1
+        For x8 = 4 To EncoderState.SampleCount - 1
             i = x8
-            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.Long08
+            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.SampleCount
             Curv = CoreValues.Ratio * PExpect * EncoderState.Factor09
             index = 0
             For x9 = 0 To CoreValues.Level
                 a1 = 1 + x9 ^ 2 / Curv ^ 2
                 AperLen = (i ^ 2 * a1) ^ 0.5
-                If AperLen > EncoderState.Long08 Then
-                    AperLen = EncoderState.Long08
+                If AperLen > EncoderState.SampleCount Then
+                    AperLen = EncoderState.SampleCount
                 End If
-                CoreValues.Offsets(x8, index) = AperLen + index * (EncoderState.Long08 + 4)
+                CoreValues.Offsets(x8, index) = AperLen + index * (EncoderState.SampleCount + 4)
                 index += 1
             Next
             index = 0
@@ -620,11 +620,11 @@ lblCancelled:
         HyperbolaState.Scale = (HyperbolaState.Wavelength * 1.0E-09 / ddMin) ^ 2
         PExpect = HyperbolaState.Wavelength / (2 * CDbl(HyperbolaState.Scale) ^ 0.5)
         txtStart.Text = CInt(0)
-        txtEnd.Text = EncoderState.Long08
+        txtEnd.Text = EncoderState.SampleCount
         MinAm = CInt(Val(txtStart.Text))
         MaxAm = CInt(Val(txtEnd.Text) - 1)
         txtStart.Text = "0"
-        txtEnd.Text = EncoderState.Long08
+        txtEnd.Text = EncoderState.SampleCount
         txtGain.Text = CInt(RunFlags.MigrationGain)
         txtApert.Text = CInt(RunFlags.MigrationAperture)
         If txtGain.Text = "" Then txtGain.Text = CInt(1)
@@ -652,7 +652,7 @@ lblCancelled:
 
         txtStart.Text = "0"
 
-        txtEnd.Text = EncoderState.Long08
+        txtEnd.Text = EncoderState.SampleCount
 
 
         If rbTime.Checked Then
@@ -686,7 +686,7 @@ lblCancelled:
             ' Starts at 1 because sample mode rejects a start of 0 or less.
             txtStart.Text = 1
 
-            txtEnd.Text = EncoderState.Long08
+            txtEnd.Text = EncoderState.SampleCount
         End If
 
 lbl5:

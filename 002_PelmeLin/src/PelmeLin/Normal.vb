@@ -4,7 +4,7 @@ Imports App
 
 Namespace PelmeLin
 ''' <summary>
-''' Dialog that evens out trace spacing. A trace is (Long08 + 4) Singles of 4 bytes each, and a
+''' Dialog that evens out trace spacing. A trace is (SampleCount + 4) Singles of 4 bytes each, and a
 ''' marker trace has Factor06 in its first Single.
 ''' </summary>
 Public Class Normal
@@ -83,9 +83,9 @@ Public Class Normal
         ' Only traces 0 to Int07 - 2 are checked.
         For X = 0 To Int07 - 2
 
-            ' Byte position for FileGet, which is 1-based. With Long08 = 512 a trace is 2064
+            ' Byte position for FileGet, which is 1-based. With SampleCount = 512 a trace is 2064
             ' bytes, so trace 3 starts at byte 6193.
-            Mstart = X * ((Long08 + 4) * 4) + 1
+            Mstart = X * ((Globals.SampleCount + 4) * 4) + 1
             MDIParent1.PrBar.Value = CInt(X)
 
             ' A Single is read here only when its 4 bytes lie inside the file.
@@ -290,7 +290,7 @@ Public Class Normal
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
-        NewAmountOfSample = Long08 + 4
+        NewAmountOfSample = Globals.SampleCount + 4
 
         ReDim ArrViewFile(NewAmountOfSample - 1)
 
@@ -354,11 +354,11 @@ Public Class Normal
 
                     If Counter_TR / ConnectTrace <> Fix(Counter_TR / ConnectTrace) Then
 
-                        Mstart = X * (Long08 + 4) * 4 + 1
+                        Mstart = X * (Globals.SampleCount + 4) * 4 + 1
 
                         ' The loop stops at the first trace that does not fit completely inside
                         ' the file.
-                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                        If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -382,9 +382,9 @@ Public Class Normal
 
                 If Counter_TR / JumpAhead <> Fix(Counter_TR / JumpAhead) Then
 
-                    Mstart = X * (Long08 + 4) * 4 + 1
+                    Mstart = X * (Globals.SampleCount + 4) * 4 + 1
 
-                    If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                    If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                         Exit For
                     End If
 
@@ -435,7 +435,7 @@ Public Class Normal
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
-        NewAmountOfSample = Long08 + 4
+        NewAmountOfSample = Globals.SampleCount + 4
 
         ReDim ArrViewFile(NewAmountOfSample - 1)
 
@@ -494,9 +494,9 @@ Public Class Normal
 
                     If Counter_TR / ConnectTrace <> Fix(Counter_TR / ConnectTrace) Then
 
-                        Mstart = X * (Long08 + 4) * 4 + 1
+                        Mstart = X * (Globals.SampleCount + 4) * 4 + 1
 
-                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                        If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -518,9 +518,9 @@ Public Class Normal
 
                 If Counter_TR / JumpAhead <> Fix(Counter_TR / JumpAhead) Then
 
-                    Mstart = X * (Long08 + 4) * 4 + 1
+                    Mstart = X * (Globals.SampleCount + 4) * 4 + 1
 
-                    If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                    If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                         Exit For
                     End If
 
@@ -573,9 +573,9 @@ Public Class Normal
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
-        Long08 = lblMulSamp.Text
+        Globals.SampleCount = lblMulSamp.Text
 
-        NewAmountOfSample = Long08 + 4
+        NewAmountOfSample = Globals.SampleCount + 4
         ReDim ArrViewFile(NewAmountOfSample - 1)
 
         Dim Count As Integer = 0
@@ -606,9 +606,9 @@ Public Class Normal
 
             PrBar.Value = CInt(X)
 
-            Mstart = X * (Long08 + 4) * 4 + 1
+            Mstart = X * (Globals.SampleCount + 4) * 4 + 1
 
-            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+            If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                 Exit For
             End If
 
@@ -655,14 +655,14 @@ Public Class Normal
 #End Region
 
     ''' <summary>
-    ''' Writes one output trace of (Long08 + 4) Singles, the same stride the readers use. The output
+    ''' Writes one output trace of (SampleCount + 4) Singles, the same stride the readers use. The output
     ''' byte order is the machine order that BitConverter uses.
     ''' </summary>
     Private Sub NextTrace()
         Dim X As Long
         Dim _FloatV As Single
 
-        For X = 0 To Long08 - 1
+        For X = 0 To Globals.SampleCount - 1
 
             _FloatV = ArrViewFile(X)
             FileDat = BitConverter.GetBytes(_FloatV)
@@ -673,7 +673,7 @@ Public Class Normal
 
         Next X
 
-        X = Long08
+        X = Globals.SampleCount
         _FloatV = ArrViewFile(X)
         FileDat = BitConverter.GetBytes(_FloatV)
 
@@ -681,7 +681,7 @@ Public Class Normal
             StreamDat.WriteByte(FileDat(Bytes))
         Next Bytes
 
-        X = Long08 + 1
+        X = Globals.SampleCount + 1
         _FloatV = ArrViewFile(X)
         FileDat = BitConverter.GetBytes(_FloatV)
 
@@ -689,7 +689,7 @@ Public Class Normal
             StreamDat.WriteByte(FileDat(Bytes))
         Next Bytes
 
-        X = Long08 + 2
+        X = Globals.SampleCount + 2
         _FloatV = ArrViewFile(X)
         FileDat = BitConverter.GetBytes(_FloatV)
 
@@ -862,7 +862,7 @@ Public Class Normal
 
                     MDIParent1.pbSave.Value = CInt(t)
 
-                    Sampl = t * ((Long08 + 4) * 4) + 1
+                    Sampl = t * ((Globals.SampleCount + 4) * 4) + 1
                     FilePut(StreamData, _Float, Sampl)
 
                 Next t
@@ -881,7 +881,7 @@ Public Class Normal
 
                     MDIParent1.pbSave.Value = CInt(t)
 
-                    Sampl = t * ((Long08 + 4) * 4) + 1
+                    Sampl = t * ((Globals.SampleCount + 4) * 4) + 1
                     FilePut(StreamData, _Float, Sampl)
                     TrOffset = TrOffset + 1
                 Next t
@@ -1175,7 +1175,7 @@ Public Class Normal
 
             StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
-            Dim NewAmountOfSample As Long = Long08 + 4
+            Dim NewAmountOfSample As Long = Globals.SampleCount + 4
             ReDim ArrViewFile(NewAmountOfSample - 1)
 
             ReDim TempArray(4)
@@ -1203,9 +1203,9 @@ Public Class Normal
                 If GPSTimeDiff = temp_Tr_u Then
 
                     For x = TimeFile(t - 1) + 1 To TimeFile(t)
-                        Mstart = x * (Long08 + 4) * 4 + 1
+                        Mstart = x * (Globals.SampleCount + 4) * 4 + 1
 
-                        If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                        If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                             Exit For
                         End If
 
@@ -1236,11 +1236,11 @@ Public Class Normal
                         If Counttex >= Helpex Then
                             Counttex = 0
                         Else
-                            Mstart = x * (Long08 + 4) * 4 + 1
+                            Mstart = x * (Globals.SampleCount + 4) * 4 + 1
 
                             ' This only leaves the loop for the current gap. The later gaps are
                             ' still processed.
-                            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                            If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                                 Exit For
                             End If
 
@@ -1294,9 +1294,9 @@ Public Class Normal
                                 Counttex = 0
                             End If
 
-                            Mstart = x * (Long08 + 4) * 4 + 1
+                            Mstart = x * (Globals.SampleCount + 4) * 4 + 1
 
-                            If Mstart + (Long08 + 4) * 4 - 1 > LOF(DataFil) Then
+                            If Mstart + (Globals.SampleCount + 4) * 4 - 1 > LOF(DataFil) Then
                                 Exit For
                             End If
 
@@ -1333,9 +1333,9 @@ Public Class Normal
             Long19 = LOF(DataFileRead)
             FileClose(DataFileRead)
 
-            ' Trace count taken from the file length. 206400 bytes / 4 / 516 gives 100 when Long08
+            ' Trace count taken from the file length. 206400 bytes / 4 / 516 gives 100 when SampleCount
             ' is 512.
-            Int07 = Math.Round(Long19 / 4 / (Long08 + 4))
+            Int07 = Math.Round(Long19 / 4 / (Globals.SampleCount + 4))
 
             ' Int07 has to be updated before this call, because SaveMarkers visits Int07 traces of
             ' the new file.
@@ -1346,7 +1346,7 @@ Public Class Normal
             Factor09 = Val(txtTr_u.Text)
             UpdateScanLists()
             participant2.SampleIntervalLabel.Text = txtMM.Text
-            participant2.lblSampl.Text = Long08
+            participant2.lblSampl.Text = Globals.SampleCount
             participant2.lblRange.Text = Format(Factor05, "#,0.00")
             participant2.lblScansBscanGSkip.Text = Long16
             participant2.lblAmScans.Text = Int07

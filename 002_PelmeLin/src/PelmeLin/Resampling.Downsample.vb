@@ -77,11 +77,11 @@ Partial Public Class Resampling
     Dim xrl As Long
     Dim min, max As Long
 
-    xrb = CInt(EncoderState.Long08)
-    max = EncoderState.Long08 - 1
-    xmax = CShort(EncoderState.Long08 + 4 - 1)
+    xrb = CInt(EncoderState.SampleCount)
+    max = EncoderState.SampleCount - 1
+    xmax = CShort(EncoderState.SampleCount + 4 - 1)
 
-    ' Holds one whole input trace: Long08 samples followed by 4 trailing values.
+    ' Holds one whole input trace: SampleCount samples followed by 4 trailing values.
     Dim record(xmax) As Single
     _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
     EncoderState.Text59 = SignalBuffers.FileTitle
@@ -91,15 +91,15 @@ Partial Public Class Resampling
     FileOpen(fi, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
     xrl = LOF(fi)
 
-    ' Each trace is Long08 + 4 singles of 4 bytes, e.g. 100 traces of 512 samples take 206400
+    ' Each trace is SampleCount + 4 singles of 4 bytes, e.g. 100 traces of 512 samples take 206400
     ' bytes.
-    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.Long08 + 4)) 'traces
+    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
     min = 0
 
 
-    ' CInt rounds, so Long08 = 500 with a stride of 3 gives 167 samples before the multiple-of-4
+    ' CInt rounds, so SampleCount = 500 with a stride of 3 gives 167 samples before the multiple-of-4
     ' step.
-    If _resampleMode = 0 Then _sampleCount = CInt(EncoderState.Long08 / _stride)
+    If _resampleMode = 0 Then _sampleCount = CInt(EncoderState.SampleCount / _stride)
     If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
 
     ' Output sample counts are rounded up to a multiple of 4, e.g. 250 becomes 252, and the stride
@@ -108,7 +108,7 @@ Partial Public Class Resampling
       For j = 0 To 4
         _sampleCount = _sampleCount + 1
         If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-          _stride = CShort(EncoderState.Long08 / _sampleCount)
+          _stride = CShort(EncoderState.SampleCount / _sampleCount)
           Exit For
         End If
       Next
@@ -134,16 +134,16 @@ Partial Public Class Resampling
       PrBar.Value = CInt(ii)
 
       ' FileGet takes 1-based byte positions, hence the + 1.
-      xra = CLng((ii - 1) * (EncoderState.Long08 + 4) * RecLen + 1)
+      xra = CLng((ii - 1) * (EncoderState.SampleCount + 4) * RecLen + 1)
       ' Stops rather than reading a trace past the end of the file.
-      If xra + (EncoderState.Long08 + 4) * RecLen - 1 > LOF(fi) Then
+      If xra + (EncoderState.SampleCount + 4) * RecLen - 1 > LOF(fi) Then
         Exit For
       End If
       FileGet(fi, record, xra)
 
       If _resampleMode = 0 Then
         i = 0
-        For j = 0 To EncoderState.Long08 Step _stride
+        For j = 0 To EncoderState.SampleCount Step _stride
           rec(i) = record(j)
           i = i + 1
         Next
@@ -151,12 +151,12 @@ Partial Public Class Resampling
 
       If _resampleMode = 1 Then
         i = 0
-        maxi = CInt(EncoderState.Long08)
-        _stride = CShort(Ceiling(EncoderState.Long08 / _sampleCount))
-        For j = 0 To EncoderState.Long08 - _stride Step _stride
+        maxi = CInt(EncoderState.SampleCount)
+        _stride = CShort(Ceiling(EncoderState.SampleCount / _sampleCount))
+        For j = 0 To EncoderState.SampleCount - _stride Step _stride
           rec(i) = record(j)
           i = i + 1
-          maxi = CInt(EncoderState.Long08 - j)
+          maxi = CInt(EncoderState.SampleCount - j)
           If maxi + i < _sampleCount - 1 Then _stride = 1
         Next
       End If
@@ -174,20 +174,20 @@ Partial Public Class Resampling
 
       ' The three values after the samples are copied unchanged and a fourth is written as 0, so
       ' each output trace keeps the input layout of samples plus 4 values.
-      value = record(EncoderState.Long08)
+      value = record(EncoderState.SampleCount)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
         _outputStream.WriteByte(_valueBytes(_byteIndex))
       Next
 
-      k = EncoderState.Long08 + 1
+      k = EncoderState.SampleCount + 1
       value = record(k)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
         _outputStream.WriteByte(_valueBytes(_byteIndex))
       Next
 
-      k = EncoderState.Long08 + 2
+      k = EncoderState.SampleCount + 2
       value = record(k)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
@@ -232,9 +232,9 @@ Partial Public Class Resampling
     Dim xrl As Long
     Dim min, max As Long
 
-    xrb = CInt(EncoderState.Long08)
-    max = EncoderState.Long08 - 1
-    xmax = CShort(EncoderState.Long08 + 4 - 1)
+    xrb = CInt(EncoderState.SampleCount)
+    max = EncoderState.SampleCount - 1
+    xmax = CShort(EncoderState.SampleCount + 4 - 1)
 
     Dim record(xmax) As Single
     _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
@@ -245,7 +245,7 @@ Partial Public Class Resampling
     FileOpen(fi, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
     xrl = LOF(fi)
 
-    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.Long08 + 4)) 'traces
+    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
     min = 0
     _sampleCount = AppSettings.newNsamples
 
@@ -255,7 +255,7 @@ Partial Public Class Resampling
       For j = 0 To 4
         _sampleCount = _sampleCount + 1
         If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-          _stride = CShort(EncoderState.Long08 / _sampleCount)
+          _stride = CShort(EncoderState.SampleCount / _sampleCount)
           Exit For
         End If
       Next
@@ -279,23 +279,23 @@ Partial Public Class Resampling
       Application.DoEvents()
       PrBar.Value = CInt(ii)
 
-      xra = CLng((ii - 1) * (EncoderState.Long08 + 4) * RecLen + 1)
-      If xra + (EncoderState.Long08 + 4) * RecLen - 1 > LOF(fi) Then
+      xra = CLng((ii - 1) * (EncoderState.SampleCount + 4) * RecLen + 1)
+      If xra + (EncoderState.SampleCount + 4) * RecLen - 1 > LOF(fi) Then
         Exit For
       End If
       FileGet(fi, record, xra)
 
       i = 0
-      maxi = CInt(EncoderState.Long08)
-      ' The target must be below Long08 so the divisor stays positive. With Long08 = 512 and a
+      maxi = CInt(EncoderState.SampleCount)
+      ' The target must be below SampleCount so the divisor stays positive. With SampleCount = 512 and a
       ' target of 256 the stride is 2.
-      _stride = CShort(Ceiling(EncoderState.Long08 / (EncoderState.Long08 - _sampleCount)))
+      _stride = CShort(Ceiling(EncoderState.SampleCount / (EncoderState.SampleCount - _sampleCount)))
       Dim id As Integer = -1
       ReDim rec(0)
 
 
       ' Keeps stride + 1 samples and then drops one, so a stride of 2 keeps 3 of every 4.
-      For j = 0 To EncoderState.Long08 - 1
+      For j = 0 To EncoderState.SampleCount - 1
         id = id + 1
         If id <= _stride Then
           ReDim Preserve rec(i)
@@ -317,20 +317,20 @@ Partial Public Class Resampling
 
       Next
 
-      value = record(EncoderState.Long08)
+      value = record(EncoderState.SampleCount)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
         _outputStream.WriteByte(_valueBytes(_byteIndex))
       Next
 
-      k = EncoderState.Long08 + 1
+      k = EncoderState.SampleCount + 1
       value = record(k)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
         _outputStream.WriteByte(_valueBytes(_byteIndex))
       Next
 
-      k = EncoderState.Long08 + 2
+      k = EncoderState.SampleCount + 2
       value = record(k)
       _valueBytes = BitConverter.GetBytes(value)
       For _byteIndex = 0 To 3
@@ -350,7 +350,7 @@ Partial Public Class Resampling
     EncoderState.Text12 = SignalBuffers.FileTitle
 
     ' Later reads take the resampled file as input with traces of _sampleCount + 4 values.
-    EncoderState.Long08 = _sampleCount
+    EncoderState.SampleCount = _sampleCount
 
   End Sub
 End Class

@@ -25,19 +25,19 @@ Partial Public Class Resampling
         App.SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
         Dim sFileName As String = My.Computer.FileSystem.GetName(App.SignalBuffers.FileTitle)
         Dim Ii, I_Tracep2, I As Long
-        Dim NSPU As Integer = CInt(App.Globals.Long08)
-        Dim ds2 As Long = App.Globals.Long08 - 1
-        Dim ALD As Short = CShort((App.Globals.Long08 + 4) - 1)
+        Dim NSPU As Integer = CInt(App.Globals.SampleCount)
+        Dim ds2 As Long = App.Globals.SampleCount - 1
+        Dim ALD As Short = CShort((App.Globals.SampleCount + 4) - 1)
         ReDim CData(ALD)
         _outputStream = File.OpenWrite(App.SignalBuffers.FileTitle)
         App.Globals.Text59 = App.SignalBuffers.FileTitle
         n_freep2 = FreeFile()
         FileOpen(n_freep2, App.Globals.Text12, OpenMode.Binary)
         Dim nloft As Long = LOF(n_freep2)
-        ' Each record holds Long08 samples plus 4 trailing values, all 4-byte singles, so a
-        ' 2064-byte record means Long08 = 512.
-        App.Globals.Int07 = CInt(nloft / 4 / (App.Globals.Long08 + 4))
-        If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.Long08 * _stride)
+        ' Each record holds SampleCount samples plus 4 trailing values, all 4-byte singles, so a
+        ' 2064-byte record means SampleCount = 512.
+        App.Globals.Int07 = CInt(nloft / 4 / (App.Globals.SampleCount + 4))
+        If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.SampleCount * _stride)
         If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
         ' Rounds the target count up to the next multiple of 4, e.g. 1001 becomes 1004, then
         ' re-derives the stride from it.
@@ -45,7 +45,7 @@ Partial Public Class Resampling
             For I = 0 To 4
                 _sampleCount = _sampleCount + 1
                 If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                    _stride = CShort(_sampleCount / App.Globals.Long08)
+                    _stride = CShort(_sampleCount / App.Globals.SampleCount)
                     Exit For
                 End If
             Next
@@ -80,36 +80,36 @@ Partial Public Class Resampling
             Mbv = 0
             Mbm = 0
             PrBar.Value = CInt(Ii)
-            ' FileGet positions are 1-based. With Long08 = 512 a record is 2064 bytes, so trace 2
+            ' FileGet positions are 1-based. With SampleCount = 512 a record is 2064 bytes, so trace 2
             ' starts at byte 4129.
-            I_Tracep2 = ((Ii * (App.Globals.Long08 + 4) * 4) + 1)
-            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
+            I_Tracep2 = ((Ii * (App.Globals.SampleCount + 4) * 4) + 1)
+            If I_Tracep2 + ((App.Globals.SampleCount + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0
-                ' Stops at Long08-3 so that CData(u2+1), used in the main pass, stays inside the
+                ' Stops at SampleCount-3 so that CData(u2+1), used in the main pass, stays inside the
                 ' sample block.
-                For u2 = 0 To App.Globals.Long08 - 3
+                For u2 = 0 To App.Globals.SampleCount - 3
                     Tr2(M2) = CData(u2)
                     M2 = M2 + _stride
-                    ' The peak skips samples near both trace ends, so only u2 from 5 to Long08-6
+                    ' The peak skips samples near both trace ends, so only u2 from 5 to SampleCount-6
                     ' counts.
-                    If u2 > 4 And u2 < (App.Globals.Long08 - 5) Then If Math.Abs(CData(u2)) > Mbv Then Mbv = CLng(Math.Abs(CData(u2)))
+                    If u2 > 4 And u2 < (App.Globals.SampleCount - 5) Then If Math.Abs(CData(u2)) > Mbv Then Mbv = CLng(Math.Abs(CData(u2)))
                 Next u2
             End If
             If _resampleMode = 1 Then
                 M2 = 0
-                Dim iTI As Integer = CInt(App.Globals.Long08)
-                For ui = 0 To App.Globals.Long08 - 3
+                Dim iTI As Integer = CInt(App.Globals.SampleCount)
+                For ui = 0 To App.Globals.SampleCount - 3
                     Tr2(M2) = CData(ui)
-                    iTI = CInt(App.Globals.Long08 - ui)
+                    iTI = CInt(App.Globals.SampleCount - ui)
                     ' While the remaining input still fits, each sample advances by the stride.
                     ' After that it advances one slot, so the trace stops within _sampleCount.
                     If (iTI + M2) < _sampleCount Then
                         M2 = M2 + _stride
                     Else : M2 = M2 + 1
                     End If
-                    If ui > 4 And ui < (App.Globals.Long08 - 5) Then If Math.Abs(CData(ui)) > Mbv Then Mbv = CLng(Math.Abs(CData(ui)))
+                    If ui > 4 And ui < (App.Globals.SampleCount - 5) Then If Math.Abs(CData(ui)) > Mbv Then Mbv = CLng(Math.Abs(CData(ui)))
                 Next ui
             End If
             ' One extra slot lets index WindowType be addressed.
@@ -177,12 +177,12 @@ Partial Public Class Resampling
         For Ii = 1 To App.Globals.Int07
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = CInt(Ii)
-            I_Tracep2 = ((Ii - 1) * (App.Globals.Long08 + 4) * 4) + 1
-            If I_Tracep2 + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
+            I_Tracep2 = ((Ii - 1) * (App.Globals.SampleCount + 4) * 4) + 1
+            If I_Tracep2 + ((App.Globals.SampleCount + 4) * 4) - 1 > LOF(n_freep2) Then Exit For
             FileGet(n_freep2, CData, I_Tracep2)
             If _resampleMode = 0 Then
                 M2 = 0
-                For u2 = 0 To App.Globals.Long08 - 3
+                For u2 = 0 To App.Globals.SampleCount - 3
                     Tr2(M2) = CData(u2)
                     M1 = Tr2(M2)
                     ' CInt rounds the step between neighbours to a whole number before it is
@@ -198,10 +198,10 @@ Partial Public Class Resampling
             End If
             If _resampleMode = 1 Then
                 M2 = 0
-                Dim iTI As Integer = CInt(App.Globals.Long08)
-                For ui = 0 To App.Globals.Long08 - 3
+                Dim iTI As Integer = CInt(App.Globals.SampleCount)
+                For ui = 0 To App.Globals.SampleCount - 3
                     Tr2(M2) = CData(ui)
-                    iTI = CInt(App.Globals.Long08 - ui)
+                    iTI = CInt(App.Globals.SampleCount - ui)
                     If (iTI + M2) < _sampleCount Then
                         IniT = CInt(CData(ui + 1) - CData(ui))
                         NST0 = CSng(IniT / _stride)
@@ -266,14 +266,14 @@ Partial Public Class Resampling
             Next u3
             ' The first three trailer values are copied through. The fourth is written as 0, so
             ' every output record is _sampleCount + 4 singles.
-            Scale = CData(CInt(App.Globals.Long08))
+            Scale = CData(CInt(App.Globals.SampleCount))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
             Do
                 _outputStream.WriteByte(_valueBytes(CInt(_byteIndex)))
                 _byteIndex += 1
             Loop Until _byteIndex > 3
-            x0 = App.Globals.Long08 + 1
+            x0 = App.Globals.SampleCount + 1
             Scale = CData(CInt(x0))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
@@ -281,7 +281,7 @@ Partial Public Class Resampling
                 _outputStream.WriteByte(_valueBytes(CInt(_byteIndex)))
                 _byteIndex += 1
             Loop Until _byteIndex > 3
-            x0 = App.Globals.Long08 + 2
+            x0 = App.Globals.SampleCount + 2
             Scale = CData(CInt(x0))
             _valueBytes = BitConverter.GetBytes(Scale)
             _byteIndex = 0
@@ -305,8 +305,8 @@ Partial Public Class Resampling
         If App.RunFlags.IsCancelled Then
 
             App.Globals.Text12 = App.SignalBuffers.FileTitle
-            ' Long08 must follow the file switch, since record size is derived from it.
-            App.Globals.Long08 = _sampleCount
+            ' SampleCount must follow the file switch, since record size is derived from it.
+            App.Globals.SampleCount = _sampleCount
             My.Forms.dlgBath.Label1.Text = App.Globals.Text12
 
         End If

@@ -119,7 +119,7 @@ Partial Public Class Resampling
     Public Sub DoFastFFT()
         Dim i, pos, j, k As Long
         Dim writePos As Long = 1
-        Dim upperIdx As Short = CShort(EncoderState.Long08 - 1)
+        Dim upperIdx As Short = CShort(EncoderState.SampleCount - 1)
         Dim minIdx As Long
         Dim maxVal, minVal As Single
         Dim trace(upperIdx) As Single
@@ -131,12 +131,12 @@ Partial Public Class Resampling
         If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.Int07 - 2
         SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
         SignalBuffers.WindowType = 0
-        ' WindowType becomes Long08 when it is a power of two from 4 to 65536, otherwise the next
+        ' WindowType becomes SampleCount when it is a power of two from 4 to 65536, otherwise the next
         ' power of two above it, so 500 gives 512. Other counts leave it at 0.
         For i = 2 To 16
             j = CLng(2 ^ i)
-            If j = EncoderState.Long08 Then
-                SignalBuffers.WindowType = CInt(EncoderState.Long08)
+            If j = EncoderState.SampleCount Then
+                SignalBuffers.WindowType = CInt(EncoderState.SampleCount)
                 Exit For
             End If
         Next
@@ -144,7 +144,7 @@ Partial Public Class Resampling
             For i = 2 To 16
                 j = CLng(2 ^ i)
                 pos = CLng(2 ^ (i + 1))
-                If EncoderState.Long08 > j And EncoderState.Long08 < pos Then
+                If EncoderState.SampleCount > j And EncoderState.SampleCount < pos Then
                     SignalBuffers.WindowType = CInt(pos)
                     Exit For
                 End If
@@ -176,17 +176,17 @@ Partial Public Class Resampling
                     stepSize = 1
                 End If
                 For i = SignalBuffers.StartSample To SignalBuffers.EndSample Step stepSize
-                    ' Each trace record is Long08 + 4 four-byte values and positions are 1-based.
-                    ' With Long08 = 512 a record is 2064 bytes and record 3 starts at 4129. Only
-                    ' the first Long08 values are read into trace; the stride skips the other
+                    ' Each trace record is SampleCount + 4 four-byte values and positions are 1-based.
+                    ' With SampleCount = 512 a record is 2064 bytes and record 3 starts at 4129. Only
+                    ' the first SampleCount values are read into trace; the stride skips the other
                     ' four.
-                    pos = (i - 1) * (EncoderState.Long08 + 4) * 4 + 1
-                    If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(srcFile) Then
+                    pos = (i - 1) * (EncoderState.SampleCount + 4) * 4 + 1
+                    If pos + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(srcFile) Then
                         Exit For
                     End If
                     FileGet(srcFile, trace, pos)
                     FilePut(tmpFile, trace, writePos)
-                    writePos = writePos + (EncoderState.Long08 + 4) * 4
+                    writePos = writePos + (EncoderState.SampleCount + 4) * 4
                     SignalBuffers.TotalSamples = SignalBuffers.TotalSamples + 1
                 Next
             End If
@@ -199,8 +199,8 @@ Partial Public Class Resampling
         SignalBuffers.OverlapCount = CInt(SignalBuffers.WindowType / 2)
         For j = 1 To SignalBuffers.TotalSamples
             Application.DoEvents()
-            pos = (j - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            If pos + EncoderState.Long08 * 4 - 1 > LOF(tmpFile) Then
+            pos = (j - 1) * (EncoderState.SampleCount + 4) * 4 + 1
+            If pos + EncoderState.SampleCount * 4 - 1 > LOF(tmpFile) Then
                 Exit For
             End If
             FileGet(tmpFile, trace, pos)
@@ -208,8 +208,8 @@ Partial Public Class Resampling
             ' padding and CFFT's in-place output from the previous trace is not reused.
             ReDim _realPart2(CInt(fftLen))
             ReDim _imagPart3(CInt(fftLen))
-            ' Samples 2 to Long08 - 2 are shifted down by two to start at index 0.
-            For k = 2 To EncoderState.Long08 - 2
+            ' Samples 2 to SampleCount - 2 are shifted down by two to start at index 0.
+            For k = 2 To EncoderState.SampleCount - 2
                 _realPart2(k - 2) = trace(k)
                 _imagPart3(k) = 0
             Next
@@ -283,11 +283,11 @@ Partial Public Class Resampling
         SignalBuffers.FilterOrder = CInt(SignalBuffers.LowCutHz * -1 - SignalBuffers.HighCutHz * -1 + 5)
         ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
         SignalBuffers.MaxValue = CSng(20 * Math.Log10(ratio))
-        ' Offset = 1 / (Factor05 × 1e-9) and MeanValue = Long08 / 2 × Offset × 1e-6. With Factor05
-        ' = 0.5 and Long08 = 512, Offset is 2e9 and MeanValue is 512000; RmsValue then scales the
+        ' Offset = 1 / (Factor05 × 1e-9) and MeanValue = SampleCount / 2 × Offset × 1e-6. With Factor05
+        ' = 0.5 and SampleCount = 512, Offset is 2e9 and MeanValue is 512000; RmsValue then scales the
         ' peak bin by MeanValue / (OverlapCount - 1), so bin 10 of 256 gives about 20078.
         SignalBuffers.Offset = CSng(1 / (EncoderState.Factor05 * 0.000000001))
-        SignalBuffers.MeanValue = CSng(EncoderState.Long08 / 2 * SignalBuffers.Offset * 0.000001)
+        SignalBuffers.MeanValue = CSng(EncoderState.SampleCount / 2 * SignalBuffers.Offset * 0.000001)
         SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)
         SignalBuffers.IsInverted = True
         SignalBuffers.IsNormalized = False

@@ -13,10 +13,10 @@ Partial Public Class Resampling
         ' Create files to store data
         SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
 
-        Dim nt% = EncoderState.Long08, no As Long, lop As Long, max As Long = EncoderState.Long08 - 1, trc As Long
-        ' tr runs from 0 to Long08 + 3, so one FileGet fills exactly one whole record, trailer
+        Dim nt% = EncoderState.SampleCount, no As Long, lop As Long, max As Long = EncoderState.SampleCount - 1, trc As Long
+        ' tr runs from 0 to SampleCount + 3, so one FileGet fills exactly one whole record, trailer
         ' included.
-        Dim x As Long, y As Integer, idx As Long, sample As Short = EncoderState.Long08 + 4 - 1
+        Dim x As Long, y As Integer, idx As Long, sample As Short = EncoderState.SampleCount + 4 - 1
         Dim tr() As Single = New Single(sample) {}
         'Create a file to hold the resampled data:
         _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
@@ -27,9 +27,9 @@ Partial Public Class Resampling
         FileOpen(fhin, EncoderState.Text12, OpenMode.Binary)
         'Determine the number of traces to be processed
         Dim lenghtX As Long = LOF(fhin)
-        ' Each record holds Long08 samples plus four trailer values, all 4-byte singles. For
-        ' example, with Long08 = 512, a file of 206400 bytes gives 206400 / 4 / 516 = 100 traces.
-        EncoderState.Int07 = lenghtX / 4 / (EncoderState.Long08 + 4)
+        ' Each record holds SampleCount samples plus four trailer values, all 4-byte singles. For
+        ' example, with SampleCount = 512, a file of 206400 bytes gives 206400 / 4 / 516 = 100 traces.
+        EncoderState.Int07 = lenghtX / 4 / (EncoderState.SampleCount + 4)
 
         'Setup the progress bar
         If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
@@ -52,7 +52,7 @@ Partial Public Class Resampling
             For lop = 0 To 4
                 _sampleCount = _sampleCount + 1
                 If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                    _stride = _sampleCount / EncoderState.Long08
+                    _stride = _sampleCount / EncoderState.SampleCount
                     Exit For
                 End If
             Next lop
@@ -84,19 +84,19 @@ Partial Public Class Resampling
             ' Set the progress bar
             PrBar.Value = trc
             'Compute the pointer for the loc:
-            no = (trc * (EncoderState.Long08 + 4) * 4) + 1
+            no = (trc * (EncoderState.SampleCount + 4) * 4) + 1
             'setup buffer for trace and load:
-            If (no + (EncoderState.Long08 + 4) * 4) - 1 > LOF(fhin) Then
+            If (no + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(fhin) Then
                 Exit For
             End If
             FileGet(fhin, tr, no)
             y = 0
             ' Raw samples are spread out _stride slots apart in ab. Slots in between keep whatever
             ' an earlier trace left there.
-            For lop = 0 To EncoderState.Long08 - 3
+            For lop = 0 To EncoderState.SampleCount - 3
                 ab(y) = tr(lop)
                 y = y + _stride
-                If lop > 4 And lop < (EncoderState.Long08 - 5) Then
+                If lop > 4 And lop < (EncoderState.SampleCount - 5) Then
                     ' The raw peak ignores the first five samples, the last few samples, and any
                     ' value above Factor06, so saturated samples do not inflate the gain.
                     If Math.Abs(tr(lop)) > n1 Then
@@ -155,7 +155,7 @@ Partial Public Class Resampling
                 If _realPart2(ns) > EncoderState.Factor06 Then _realPart2(ns) = EncoderState.Factor06
                 If _realPart2(ns) < -EncoderState.Factor06 Then _realPart2(ns) = -EncoderState.Factor06
                 ab(ns - 1) = _realPart2(ns)
-                If ns > 4 And ns < (EncoderState.Long08 - 5) Then
+                If ns > 4 And ns < (EncoderState.SampleCount - 5) Then
                     If Math.Abs(ab(ns - 1)) > n2 Then n2 = Math.Abs(ab(ns - 1))
                 End If
             Next ns
@@ -183,14 +183,14 @@ Partial Public Class Resampling
             ' Set the progress bar
             PrBar.Value = trc
             'Compute the pointer for the loc:
-            no = ((trc - 1) * (EncoderState.Long08 + 4) * 4) + 1
+            no = ((trc - 1) * (EncoderState.SampleCount + 4) * 4) + 1
             'setup buffer for trace and load:
-            If (no + (EncoderState.Long08 + 4) * 4) - 1 > LOF(fhin) Then
+            If (no + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(fhin) Then
                 Exit For
             End If
             FileGet(fhin, tr, no)
             y = 0
-            For lop = 0 To EncoderState.Long08 - 3
+            For lop = 0 To EncoderState.SampleCount - 3
                 ab(y) = tr(lop)
                 y = y + _stride
             Next lop
@@ -259,7 +259,7 @@ Partial Public Class Resampling
 
             ' The three trailer values are copied unchanged and the fourth is written as 0. Each
             ' output record is therefore _sampleCount + 4 singles, the same layout as the input.
-            S1 = tr(EncoderState.Long08)
+            S1 = tr(EncoderState.SampleCount)
             _valueBytes = BitConverter.GetBytes(S1)
             _byteIndex = 0
             Do
@@ -267,7 +267,7 @@ Partial Public Class Resampling
                 _byteIndex = _byteIndex + 1
             Loop Until _byteIndex > 3
 
-            idx = EncoderState.Long08 + 1
+            idx = EncoderState.SampleCount + 1
             S1 = tr(idx)
             _valueBytes = BitConverter.GetBytes(S1)
             _byteIndex = 0
@@ -276,7 +276,7 @@ Partial Public Class Resampling
                 _byteIndex = _byteIndex + 1
             Loop Until _byteIndex > 3
 
-            idx = EncoderState.Long08 + 2
+            idx = EncoderState.SampleCount + 2
             S1 = tr(idx)
             _valueBytes = BitConverter.GetBytes(S1)
             _byteIndex = 0
@@ -296,11 +296,11 @@ Partial Public Class Resampling
         _outputStream.Close()
         FileClose(fhin)
 
-        ' Later steps read the resampled file. Long08 must match its new record length, or every
+        ' Later steps read the resampled file. SampleCount must match its new record length, or every
         ' record position above would be wrong.
         EncoderState.Text12 = SignalBuffers.FileTitle
-        EncoderState.Long08 = _sampleCount
-        EncoderState.Long08 = _sampleCount
+        EncoderState.SampleCount = _sampleCount
+        EncoderState.SampleCount = _sampleCount
 
         Call ResampleToTargetLength()
     End Sub

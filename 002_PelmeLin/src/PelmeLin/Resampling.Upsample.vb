@@ -11,20 +11,20 @@ Namespace PelmeLin
             App.SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
             Dim outIdx As Integer
             Dim trace, filePos, j As Long
-            Dim pointCount As Integer = CInt(App.Globals.Long08)
-            Dim lastPoint As Long = App.Globals.Long08 - 1
-            ' An upper bound of Long08 + 3 gives the Long08 + 4 elements of one record. CShort
-            ' limits Long08 to 32764.
-            Dim traceLen As Short = CShort(App.Globals.Long08 + 4 - 1)
+            Dim pointCount As Integer = CInt(App.Globals.SampleCount)
+            Dim lastPoint As Long = App.Globals.SampleCount - 1
+            ' An upper bound of SampleCount + 3 gives the SampleCount + 4 elements of one record. CShort
+            ' limits SampleCount to 32764.
+            Dim traceLen As Short = CShort(App.Globals.SampleCount + 4 - 1)
             Dim traceBuf(traceLen) As Single
             _outputStream = IO.File.OpenWrite(App.SignalBuffers.FileTitle)
             App.Globals.Text59 = App.SignalBuffers.FileTitle
             Dim fileNo As Integer = FreeFile()
             FileOpen(fileNo, App.Globals.Text12, OpenMode.Binary)
             Dim fileLen As Long = LOF(fileNo)
-            ' This is the count of whole records. A file of 20640 bytes with Long08 512 holds 10
+            ' This is the count of whole records. A file of 20640 bytes with SampleCount 512 holds 10
             ' traces.
-            App.Globals.Int07 = CInt(fileLen / 4 / (App.Globals.Long08 + 4))
+            App.Globals.Int07 = CInt(fileLen / 4 / (App.Globals.SampleCount + 4))
             If Not App.RunFlags.IsInteractive And Not App.RunFlags.IsCancelled Then
                 PrBar.Minimum = 0
                 PrBar.Maximum = App.Globals.Int07
@@ -35,7 +35,7 @@ Namespace PelmeLin
             Dim total As Long = 0
 
             'Новая длина трассы
-            If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.Long08 * _stride)
+            If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.SampleCount * _stride)
             If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
 
             'Длина должна быть кратна 4
@@ -43,7 +43,7 @@ Namespace PelmeLin
                 For j = 0 To 4
                     _sampleCount = _sampleCount + 1
                     If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                        _stride = CShort(_sampleCount / App.Globals.Long08)
+                        _stride = CShort(_sampleCount / App.Globals.SampleCount)
                         Exit For
                     End If
                 Next
@@ -80,24 +80,24 @@ Namespace PelmeLin
                 inMax = 0
                 outMax = 0
                 PrBar.Value = CInt(trace)
-                ' Each record is Long08 + 4 singles of 4 bytes, and FileGet positions are 1-based.
-                ' With Long08 512 a record is 2064 bytes and trace 2 starts at byte 4129.
-                filePos = trace * (App.Globals.Long08 + 4) * 4 + 1
+                ' Each record is SampleCount + 4 singles of 4 bytes, and FileGet positions are 1-based.
+                ' With SampleCount 512 a record is 2064 bytes and trace 2 starts at byte 4129.
+                filePos = trace * (App.Globals.SampleCount + 4) * 4 + 1
                 ' Stops before a partial record at the end of the file instead of reading past it.
-                If filePos + (App.Globals.Long08 + 4) * 4 - 1 > LOF(fileNo) Then
+                If filePos + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)
 
                 If _resampleMode = 0 Then
                     outIdx = 0
-                    For j = 0 To App.Globals.Long08 - 3
+                    For j = 0 To App.Globals.SampleCount - 3
                         stretched(outIdx) = traceBuf(j)
                         outIdx = outIdx + _stride
                         ' Samples near both ends and samples above Factor06 are skipped when
                         ' finding the input peak, so edge values and already clipped values do not
                         ' set the gain.
-                        If j > 4 And j < App.Globals.Long08 - 5 Then
+                        If j > 4 And j < App.Globals.SampleCount - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
                                 If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
@@ -109,10 +109,10 @@ Namespace PelmeLin
 
                 If _resampleMode = 1 Then
                     outIdx = 0
-                    remaining = CInt(App.Globals.Long08)
-                    For j = 0 To App.Globals.Long08 - 3
+                    remaining = CInt(App.Globals.SampleCount)
+                    For j = 0 To App.Globals.SampleCount - 3
                         stretched(outIdx) = traceBuf(j)
-                        remaining = CInt(App.Globals.Long08 - j)
+                        remaining = CInt(App.Globals.SampleCount - j)
                         ' Once the input samples still to place plus the current output index
                         ' would reach _sampleCount, the step drops to 1 so the rest of the trace
                         ' still fits.
@@ -121,7 +121,7 @@ Namespace PelmeLin
                         Else
                             outIdx = outIdx + 1
                         End If
-                        If j > 4 And j < App.Globals.Long08 - 5 Then
+                        If j > 4 And j < App.Globals.SampleCount - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
                                 If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
@@ -221,15 +221,15 @@ Namespace PelmeLin
                 outMax = 0
                 PrBar.Value = CInt(trace)
                 ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 1.
-                filePos = (trace - 1) * (App.Globals.Long08 + 4) * 4 + 1
-                If filePos + (App.Globals.Long08 + 4) * 4 - 1 > LOF(fileNo) Then
+                filePos = (trace - 1) * (App.Globals.SampleCount + 4) * 4 + 1
+                If filePos + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For
                 End If
                 FileGet(fileNo, traceBuf, filePos)
 
                 If _resampleMode = 0 Then
                     outIdx = 0
-                    For j = 0 To App.Globals.Long08 - 3
+                    For j = 0 To App.Globals.SampleCount - 3
                         stretched(outIdx) = traceBuf(j)
                         outIdx = outIdx + _stride
                     Next
@@ -237,10 +237,10 @@ Namespace PelmeLin
 
                 If _resampleMode = 1 Then
                     outIdx = 0
-                    remaining = CInt(App.Globals.Long08)
-                    For j = 0 To App.Globals.Long08 - 3
+                    remaining = CInt(App.Globals.SampleCount)
+                    For j = 0 To App.Globals.SampleCount - 3
                         stretched(outIdx) = traceBuf(j)
-                        remaining = CInt(App.Globals.Long08 - j)
+                        remaining = CInt(App.Globals.SampleCount - j)
                         If remaining + outIdx < _sampleCount Then
                             outIdx = outIdx + _stride
                         Else
@@ -313,20 +313,20 @@ Namespace PelmeLin
                 Next
 
                 'Служебные точки в конце трассы
-                sample = traceBuf(CInt(App.Globals.Long08))
+                sample = traceBuf(CInt(App.Globals.SampleCount))
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_valueBytes(_byteIndex))
                 Next
 
-                tailIdx = App.Globals.Long08 + 1
+                tailIdx = App.Globals.SampleCount + 1
                 sample = traceBuf(tailIdx)
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_valueBytes(_byteIndex))
                 Next
 
-                tailIdx = App.Globals.Long08 + 2
+                tailIdx = App.Globals.SampleCount + 2
                 sample = traceBuf(tailIdx)
                 _valueBytes = BitConverter.GetBytes(sample)
                 For _byteIndex = 0 To 3
@@ -345,9 +345,9 @@ Namespace PelmeLin
 
             If App.RunFlags.IsCancelled Then
                 App.Globals.Text12 = App.SignalBuffers.FileTitle
-                ' Later reads of the temp file must use the new record length, so Long08 takes the
+                ' Later reads of the temp file must use the new record length, so SampleCount takes the
                 ' resampled count.
-                App.Globals.Long08 = _sampleCount
+                App.Globals.SampleCount = _sampleCount
                 My.Forms.dlgBath.Label1.Text = App.Globals.Text12
             End If
             ' When IsCancelled is not set, the user picks where to save unless AutoSave is on.

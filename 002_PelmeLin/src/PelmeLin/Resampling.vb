@@ -41,7 +41,7 @@ Inherits System.Windows.Forms.Form
                 MainForm.DoFastFFT()
                 ' This conversion throws if the label text is not numeric.
                 App.Globals.Factor03 = CType(MainForm.PFrLabel.Text, Single)
-                lblSp_Samples.Text = CType(App.Globals.Long08, String)
+                lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
                 lblTepmF.Text = App.Globals.Text12
                 RunResampling()
             End If
@@ -50,7 +50,7 @@ Inherits System.Windows.Forms.Form
         ' In this path the form's own DoFastFFT is used, with the stored EncoderState values.
         If App.RunFlags.IsCancelled Then
             DoFastFFT()
-            lblSp_Samples.Text = CType(App.Globals.Long08, String)
+            lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
             lblTepmF.Text = App.Globals.Text12
             RunResampling()
         End If
@@ -58,12 +58,12 @@ Inherits System.Windows.Forms.Form
 
     Public Sub CallFromMultyFiles()
         DoFastFFT()
-        lblSp_Samples.Text = CType(App.Globals.Long08, String)
+        lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
         lblTepmF.Text = App.Globals.Text12
         OK_Button.Enabled = False 'грем заблокируем кнопку чтобы не могли нажать сейчас
         ' Val reads the leading number of the label, so "1024" gives 1024 and non-numeric text
         ' gives 0.
-        App.Globals.Long08 = CType(Val(lblSp_Samples.Text), Long)
+        App.Globals.SampleCount = CType(Val(lblSp_Samples.Text), Long)
         App.Globals.Text12 = CType(lblTepmF.Text, String)
         _headerBitsPerSample = 0
         ResampleRecording()

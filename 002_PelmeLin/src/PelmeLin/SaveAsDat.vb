@@ -35,7 +35,7 @@ Public Class SaveAsDat
         wf.WriteLine(s)
         s = "Nr Traces: " + EncoderState.Int07.ToString
         wf.WriteLine(s)
-        s = "Sample x Traces: " + EncoderState.Long08.ToString
+        s = "Sample x Traces: " + EncoderState.SampleCount.ToString
         wf.WriteLine(s)
         s = "Sample Rate: " + EncoderState.Factor05.ToString
         wf.WriteLine(s)
@@ -73,7 +73,7 @@ Public Class SaveAsDat
         'name of the file to be opened was previously selected by a special dialog.
         Dim rifLungF As Long = LOF(riftemp)
         'This command returns the length of the file.
-        EncoderState.Int07 = CInt(rifLungF / ((EncoderState.Long08 + 4) * 4))
+        EncoderState.Int07 = CInt(rifLungF / ((EncoderState.SampleCount + 4) * 4))
         'Retrieves the number of tracks that contains the file.
 
         Dim rifSEGY As Integer
@@ -83,7 +83,7 @@ Public Class SaveAsDat
         'It opens the SEGY file
         Try
 
-        ReDim ValoreSc16(EncoderState.Long08)
+        ReDim ValoreSc16(EncoderState.SampleCount)
 
         'Progressbar
         PB.Maximum = EncoderState.Int07 + 1
@@ -99,7 +99,7 @@ Public Class SaveAsDat
         Dim startbyte As Long
         'Declares and initializes your variable
 
-        Dim TraceUpperIndex As Short = EncoderState.Long08 + 4 - 1
+        Dim TraceUpperIndex As Short = EncoderState.SampleCount + 4 - 1
         ReDim ValoreSc32(TraceUpperIndex)
         'The vector is resized aimed to consent a track start
 
@@ -112,13 +112,13 @@ Public Class SaveAsDat
             ' The loop runs on the UI thread; DoEvents lets the progress bar repaint.
             Application.DoEvents()
             PB.Value = i - 1
-            ' Each raw trace holds Long08 + 4 singles of 4 bytes, and FileGet positions start at
-            ' 1; with Long08 = 512 a trace takes 2064 bytes, so trace 2 starts at byte 2065.
-            indiceraw = ((i - 1) * ((EncoderState.Long08 + 4) * 4)) + 1
+            ' Each raw trace holds SampleCount + 4 singles of 4 bytes, and FileGet positions start at
+            ' 1; with SampleCount = 512 a trace takes 2064 bytes, so trace 2 starts at byte 2065.
+            indiceraw = ((i - 1) * ((EncoderState.SampleCount + 4) * 4)) + 1
             'Represents the byte position where you want to retrieve data.
             'The data conversion will handle the SEGY
 
-            If (indiceraw + ((EncoderState.Long08 + 4) * 4)) - 1 > LOF(riftemp) Then
+            If (indiceraw + ((EncoderState.SampleCount + 4) * 4)) - 1 > LOF(riftemp) Then
                 ' When a full trace would run past the end of the file, the buffer is shrunk to
                 ' the singles that remain, so FileGet reads only what is left.
                 startbyte = (LOF(riftemp) - indiceraw) / 4 - 1
@@ -144,7 +144,7 @@ Public Class SaveAsDat
 
                 'Check that a value is reached Maxampl 32767 (32767)
                 'in order to normalize the trace that will be written
-                For indicecur = 1 To EncoderState.Long08 - 1
+                For indicecur = 1 To EncoderState.SampleCount - 1
 
                     ValoreSc = ValoreSc32(indicecur) / Maxampl
                     ' Clamping to ±32767 keeps the value inside Int16 range, so -32768 is never
@@ -158,7 +158,7 @@ Public Class SaveAsDat
 
             If EncoderState.Short05 = 16 Then
                 Dim ValoreSc As Long
-                For indicecur = 1 To EncoderState.Long08
+                For indicecur = 1 To EncoderState.SampleCount
 
                     ' 16-bit samples are copied unscaled and only clamped.
                     ValoreSc = ValoreSc32(indicecur)
@@ -176,7 +176,7 @@ Public Class SaveAsDat
 
                 Dim ValoreSc As Long
 
-                For indicecur = 1 To EncoderState.Long08 - 1
+                For indicecur = 1 To EncoderState.SampleCount - 1
 
                     ' 8-bit samples are scaled from ±127 to ±32767; a sample of 64 becomes about
                     ' 16512.
@@ -189,11 +189,11 @@ Public Class SaveAsDat
             End If
 
             'SEGY
-            indiceraw = (i - 1) * (EncoderState.Long08 * 2) + 1
-            ' Output traces hold Long08 two-byte samples from byte 1; with Long08 = 512, trace 2
+            indiceraw = (i - 1) * (EncoderState.SampleCount * 2) + 1
+            ' Output traces hold SampleCount two-byte samples from byte 1; with SampleCount = 512, trace 2
             ' starts at byte 1025.
             FilePut(rifSEGY, ValoreSc16, indiceraw)
-            indicetrace = indicetrace + EncoderState.Long08
+            indicetrace = indicetrace + EncoderState.SampleCount
             'The value is written
         Next
         Finally

@@ -450,7 +450,7 @@ Public Class SaveBatch
     Private Sub ConvertSEGRAW()
         Dim rec3rec As Long
         Dim bitsPerSample As Short = App.Globals.Short05
-        Dim sp As Short = App.Globals.Long08
+        Dim sp As Short = App.Globals.SampleCount
         Dim dx As Single = App.Globals.Factor05
         Dim dt As Single = App.Globals.Factor08
         Dim fixedval As Single
@@ -464,22 +464,22 @@ Public Class SaveBatch
         Dim k As Short
         Dim nextmult As Short = 0
 
-        ' nextmult becomes Long08 when Long08 is an exact power of two from 4 to 65536.
+        ' nextmult becomes SampleCount when SampleCount is an exact power of two from 4 to 65536.
         For cnt = 2 To 16
             db = 2 ^ cnt
-            If db = App.Globals.Long08 Then
-                nextmult = App.Globals.Long08
+            If db = App.Globals.SampleCount Then
+                nextmult = App.Globals.SampleCount
                 Exit For
             End If
         Next
 
         ' Otherwise k is the exponent of the next larger power of two. SegmentIndex 0 rounds the
-        ' sample count up to 2^k, and 1 rounds it down to 2^(k - 1). Example: Long08 = 500 gives k
+        ' sample count up to 2^k, and 1 rounds it down to 2^(k - 1). Example: SampleCount = 500 gives k
         ' = 9, so 512 or 256. Any other SegmentIndex leaves nextmult at 0.
         If nextmult = 0 Then
             For cnt = 2 To 16
                 db = 2 ^ cnt
-                If db > App.Globals.Long08 Then
+                If db > App.Globals.SampleCount Then
                     k = cnt
                     Exit For
                 End If
@@ -493,7 +493,7 @@ Public Class SaveBatch
             End If
         End If
 
-        ' The sample count written at byte 5 is the rounded value, not Long08.
+        ' The sample count written at byte 5 is the rounded value, not SampleCount.
         sp = nextmult
 
         trstr = strExt
@@ -585,15 +585,15 @@ Public Class SaveBatch
         NewLength = 0
         N1Length = LOF(f1rec)
 
-        ' Each temp-file trace is Long08 + 4 Singles. Example: Long08 = 512 and a 206,400-byte
+        ' Each temp-file trace is SampleCount + 4 Singles. Example: SampleCount = 512 and a 206,400-byte
         ' file give 100 traces.
-        App.Globals.Int07 = N1Length / 4 / (App.Globals.Long08 + 4)
+        App.Globals.Int07 = N1Length / 4 / (App.Globals.SampleCount + 4)
 
-        dzLength = App.Globals.Int07 * (App.Globals.Long08 + 4) - 1
-        N2Length = App.Globals.Long08 + 4 - 1
+        dzLength = App.Globals.Int07 * (App.Globals.SampleCount + 4) - 1
+        N2Length = App.Globals.SampleCount + 4 - 1
         ReDim indexrec(N2Length)
 
-        rec1rec = App.Globals.Long08 - 1
+        rec1rec = App.Globals.SampleCount - 1
         Me.Cursor = Cursors.WaitCursor
         ' SegmentStarts has Int07 + 1 entries. Each is 0 for no marker, 1 when the trace's first
         ' sample equals Factor06, and 2 when it equals -Factor06. Unless Int10 > 0, every entry
@@ -601,11 +601,11 @@ Public Class SaveBatch
         ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
         If App.Globals.Int10 > 0 Then
             For cnt = 0 To App.Globals.Int07 - 1
-                rec1rec = cnt * (App.Globals.Long08 + 4)
+                rec1rec = cnt * (App.Globals.SampleCount + 4)
                 App.SignalBuffers.SegmentStarts(cnt) = 0
-                ' Record positions are 1-based, so trace cnt starts at cnt * (Long08 + 4) * 4 + 1,
+                ' Record positions are 1-based, so trace cnt starts at cnt * (SampleCount + 4) * 4 + 1,
                 ' and the Single read there is its first sample.
-                rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                 FileGet(f1rec, N1, rec3rec)
 
                 If N1 = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(cnt) = 1
@@ -615,17 +615,17 @@ Public Class SaveBatch
 
         If App.Globals.Short05 = 8 Then
             Label2.Text = SavingText
-            If App.Globals.Long08 = nextmult Then
+            If App.Globals.SampleCount = nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
                 For cnt = 0 To App.Globals.Int07 - 1
                     Application.DoEvents()
                     Application.DoEvents()
-                    rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                    rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                     FileGet(f1rec, indexrec, rec3rec)
                     NewLength = 0
 
-                    For j1 = 0 To App.Globals.Long08 - 1
+                    For j1 = 0 To App.Globals.SampleCount - 1
                         ' 8-bit samples are shifted by 128 and clamped to 0..255. Example: -3.4
                         ' becomes 124.6, stored as 125.
                         temptb = indexrec(j1) + 128
@@ -655,15 +655,15 @@ Public Class SaveBatch
                     ' bites holds nextmult + 1 bytes, one more than the stride, so each write's
                     ' last byte lands on the next trace's first byte. Writing in ascending order
                     ' lets the next trace overwrite it.
-                    rec2rec = 1025 + cnt * App.Globals.Long08
+                    rec2rec = 1025 + cnt * App.Globals.SampleCount
                     FilePut(op, bites, rec2rec)
                 Next
             End If
-            If App.Globals.Long08 <> nextmult Then
+            If App.Globals.SampleCount <> nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
                 ' Rounding up: the buffer is filled once with CByte(-Factor06) before the loop.
-                ' Each trace overwrites only its first Long08 bytes, so the tail up to nextmult
+                ' Each trace overwrites only its first SampleCount bytes, so the tail up to nextmult
                 ' keeps that fill.
                 If App.SignalBuffers.SegmentIndex = 0 Then
                     For cnt = 0 To nextmult - 1
@@ -672,11 +672,11 @@ Public Class SaveBatch
                     For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
                         NewLength = 0
 
-                        For j1 = 0 To App.Globals.Long08 - 1
+                        For j1 = 0 To App.Globals.SampleCount - 1
                             temptb = indexrec(j1) + 128
                             If temptb >= 255 Then temptb = 255
                             If temptb < 0 Then temptb = 0
@@ -705,9 +705,9 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    ' dx is scaled by nextmult / Long08 and rewritten at byte 27. Example:
-                    ' Factor05 = 50, Long08 = 500 and nextmult = 512 give 51.2.
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
+                    ' dx is scaled by nextmult / SampleCount and rewritten at byte 27. Example:
+                    ' Factor05 = 50, SampleCount = 500 and nextmult = 512 give 51.2.
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
                 ' Rounding down: only the first nextmult samples of each trace are kept. Example:
@@ -716,7 +716,7 @@ Public Class SaveBatch
                     For cnt = 0 To App.Globals.Int07 - 1
                         Application.DoEvents()
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
                         NewLength = 0
 
@@ -747,7 +747,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -776,22 +776,22 @@ Public Class SaveBatch
             bytek3(2) = 0
             bytek3(3) = 104
 
-            If App.Globals.Long08 = nextmult Then
-                dzLength = (App.Globals.Long08 + 4) * 2
+            If App.Globals.SampleCount = nextmult Then
+                dzLength = (App.Globals.SampleCount + 4) * 2
                 ReDim bites(dzLength)
                 Label2.Text = SavingText
 
                 For cnt = 0 To App.Globals.Int07 - 1
                     ' Samples start at byte 4 of the buffer, after the marker prefix, and the loop
-                    ' writes Long08 - 3 of them. Example: Long08 = 512 fills buffer bytes 4 to
+                    ' writes SampleCount - 3 of them. Example: SampleCount = 512 fills buffer bytes 4 to
                     ' 1021.
                     NewLength = 4
                     Application.DoEvents()
                     Application.DoEvents()
-                    rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                    rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                     FileGet(f1rec, indexrec, rec3rec)
 
-                    For j1 = 0 To App.Globals.Long08 - 4
+                    For j1 = 0 To App.Globals.SampleCount - 4
                         ' Samples are shifted by 32768 and stored as unsigned 16-bit values in
                         ' machine byte order. Only the top is clamped; a sum below 0 makes CUShort
                         ' raise OverflowException.
@@ -811,14 +811,14 @@ Public Class SaveBatch
                         System.Array.Copy(By, 0, bites, NewLength, 2)
                         NewLength = NewLength + 2
                     Next
-                    ' The stride is Long08 * 2 bytes after the 1024-byte header, but bites holds
-                    ' (Long08 + 4) * 2 + 1 bytes. Each write therefore runs into the next trace's
+                    ' The stride is SampleCount * 2 bytes after the 1024-byte header, but bites holds
+                    ' (SampleCount + 4) * 2 + 1 bytes. Each write therefore runs into the next trace's
                     ' area and relies on ascending order to be overwritten.
-                    rec2rec = 1025 + cnt * (App.Globals.Long08 * 2)
+                    rec2rec = 1025 + cnt * (App.Globals.SampleCount * 2)
                     FilePut(op, bites, rec2rec)
                 Next
             End If
-            If App.Globals.Long08 <> nextmult Then
+            If App.Globals.SampleCount <> nextmult Then
                 ReDim indexrec(N2Length)
                 dzLength = (nextmult + 4) * 2
                 ReDim bites(dzLength)
@@ -841,15 +841,15 @@ Public Class SaveBatch
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                         ReDim indexrec(N2Length)
                         FileGet(f1rec, indexrec, rec3rec)
 
-                        ' indexrec is widened to nextmult + 1 entries and cleared from Long08 - 4
+                        ' indexrec is widened to nextmult + 1 entries and cleared from SampleCount - 4
                         ' upward. Positions past the source's samples read as 0, which maps to
-                        ' 32768. Example: Long08 = 500 and nextmult = 512 clear 496 to 511.
+                        ' 32768. Example: SampleCount = 500 and nextmult = 512 clear 496 to 511.
                         ReDim Preserve indexrec(nextmult)
-                        For j1 = App.Globals.Long08 - 4 To nextmult - 1
+                        For j1 = App.Globals.SampleCount - 4 To nextmult - 1
                             indexrec(j1) = 0
                         Next
                         For j1 = 0 To nextmult - 4
@@ -873,7 +873,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
                 If App.SignalBuffers.SegmentIndex = 1 Then
@@ -886,10 +886,10 @@ Public Class SaveBatch
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
-                        rec3rec = cnt * ((App.Globals.Long08 + 4) * 4) + 1
+                        rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                         FileGet(f1rec, indexrec, rec3rec)
 
-                        ' Rounding down: indexrec has Long08 + 4 entries, more than nextmult, so
+                        ' Rounding down: indexrec has SampleCount + 4 entries, more than nextmult, so
                         ' no padding is needed.
                         For j1 = 0 To nextmult - 4
                             val1 = indexrec(j1) + 32768
@@ -912,7 +912,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.Long08
+                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -950,7 +950,7 @@ Public Class SaveBatch
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
         FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        Dim N3 As Short = App.Globals.Long08 + 4 - 1
+        Dim N3 As Short = App.Globals.SampleCount + 4 - 1
         ReDim indexrec(N3)
         recLength = App.BinaryDataLoader.ChannelMode + 20
         ReDim shortrec(recLength)
@@ -970,7 +970,7 @@ Public Class SaveBatch
         FilePut(op1, App.BinaryDataLoader.Signature, 1, False)
         FilePut(op1, App.BinaryDataLoader.Tolerance, 5)
         FilePut(op1, App.BinaryDataLoader.DataTitle, 9, False)
-        App.BinaryDataLoader.ChannelMode = App.Globals.Long08
+        App.BinaryDataLoader.ChannelMode = App.Globals.SampleCount
         FilePut(op1, App.BinaryDataLoader.ChannelMode, 30)
         dxin = App.Globals.Factor09
         FilePut(op1, dxin, 32)
@@ -1004,16 +1004,16 @@ Public Class SaveBatch
         Dim f1 As Integer = FreeFile()
         FileOpen(f1, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim N1Length As Long = LOF(f1)
-        ' The trace count is the temp file length divided by (Long08 + 4) Singles of 4 bytes.
-        ' Example: Long08 = 512 gives 2064 bytes per trace, so 206,400 bytes hold 100 traces.
-        App.Globals.Int07 = N1Length / ((App.Globals.Long08 + 4) * 4)
+        ' The trace count is the temp file length divided by (SampleCount + 4) Singles of 4 bytes.
+        ' Example: SampleCount = 512 gives 2064 bytes per trace, so 206,400 bytes hold 100 traces.
+        App.Globals.Int07 = N1Length / ((App.Globals.SampleCount + 4) * 4)
         Dim op2 As Integer = FreeFile()
         FileOpen(op2, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        ' Each output trace is written as recLength + 1 shorts: Long08 samples, then zeros. The
+        ' Each output trace is written as recLength + 1 shorts: SampleCount samples, then zeros. The
         ' stride is only recLength shorts, so the last short of one trace lands on the first short
         ' of the next. It is overwritten only because traces go out in ascending order. Example:
-        ' Long08 = 512 gives a stride of 1064 bytes.
-        recLength = App.Globals.Long08 + 20
+        ' SampleCount = 512 gives a stride of 1064 bytes.
+        recLength = App.Globals.SampleCount + 20
         ReDim shortrec(recLength)
         ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
         Dim ExIndex As Long
@@ -1021,8 +1021,8 @@ Public Class SaveBatch
         Dim ExPos As Integer
         For cnt = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
-            rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-            If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f1) Then
+            rec3rec = cnt * (App.Globals.SampleCount + 4) * 4 + 1
+            If rec3rec + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(f1) Then
                 Exit For
             End If
             FileGet(f1, indexrec, rec3rec)
@@ -1038,7 +1038,7 @@ Public Class SaveBatch
                 ' A sample equal to Factor06 maps to 32767. Example: Factor06 = 1000 gives -32767
                 ' for a sample of -1000, and a sample of 2000 is clamped to 32767.
                 Dim fact As Single = App.Globals.Factor06 / 32767
-                For j1 = 0 To App.Globals.Long08 - 1
+                For j1 = 0 To App.Globals.SampleCount - 1
                     val1 = indexrec(j1) / fact
                     If val1 > 32767 Then
                         val1 = 32767
@@ -1050,7 +1050,7 @@ Public Class SaveBatch
                 Next
             End If
             If App.Globals.Short05 = 16 Then
-                For j1 = 0 To App.Globals.Long08 - 1
+                For j1 = 0 To App.Globals.SampleCount - 1
                     val1 = indexrec(j1)
                     If val1 > 32767 Then
                         val1 = 32767
@@ -1062,7 +1062,7 @@ Public Class SaveBatch
                 Next
             End If
             If App.Globals.Short05 = 8 Then
-                For j1 = 0 To App.Globals.Long08 - 1
+                For j1 = 0 To App.Globals.SampleCount - 1
                     ' 8-bit values are scaled by 32767 / 127, so ±127 becomes ±32767. All three
                     ' branches clamp to ±32767, so -32768 is never written.
                     val1 = indexrec(j1) * 32767 / 127
@@ -1086,14 +1086,14 @@ Public Class SaveBatch
                 ExIndex = cnt
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 1 Then
                     ' The marker goes in the 40 bytes just before record cnt starts, using the
-                    ' state stored at SegmentStarts(cnt). Example: Long08 = 512 and cnt = 2
+                    ' state stored at SegmentStarts(cnt). Example: SampleCount = 512 and cnt = 2
                     ' give ExPos 3628 and the marker at 3588.
-                    ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
+                    ExPos = 1500 + (App.Globals.SampleCount * 2 + 40) * cnt
                     rec3rec = ExPos - 40
                     FilePut(op2, App.BinaryDataLoader.MarkerCodeA, rec3rec)
                 End If
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 2 Then
-                    ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
+                    ExPos = 1500 + (App.Globals.SampleCount * 2 + 40) * cnt
                     rec3rec = ExPos - 40
                     FilePut(op2, App.BinaryDataLoader.MarkerCodeB, rec3rec)
                 End If
@@ -1104,22 +1104,22 @@ Public Class SaveBatch
             Dim extIndex As Integer
             For cnt = 0 To App.Globals.Int07 - 1
                 Application.DoEvents()
-                rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-                If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f1) Then
+                rec3rec = cnt * (App.Globals.SampleCount + 4) * 4 + 1
+                If rec3rec + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(f1) Then
                     Exit For
                 End If
                 FileGet(f1, indexrec, rec3rec)
                 ' The first two of the four extra values after a trace's samples are stored as
                 ' 8-byte Doubles at ExPos - 38 and ExPos - 30, in the same 40-byte block as the
                 ' marker. Example: ExPos 3628 puts them at 3590 and 3598.
-                ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
+                ExPos = 1500 + (App.Globals.SampleCount * 2 + 40) * cnt
                 rec3rec = ExPos - 38
-                extIndex = App.Globals.Long08
+                extIndex = App.Globals.SampleCount
                 extValue = indexrec(extIndex)
                 FilePut(op2, extValue, rec3rec)
-                ExPos = 1500 + (App.Globals.Long08 * 2 + 40) * cnt
+                ExPos = 1500 + (App.Globals.SampleCount * 2 + 40) * cnt
                 rec3rec = ExPos - 30
-                extIndex = App.Globals.Long08 + 1
+                extIndex = App.Globals.SampleCount + 1
                 extValue = indexrec(extIndex)
                 FilePut(op2, extValue, rec3rec)
             Next
@@ -1148,7 +1148,7 @@ skiptofileDT1:
         Dim rec3rec As Long
         Dim indexrec() As Single
         Dim bitsPerSample As Short = App.Globals.Short05
-        Dim sp As Short = App.Globals.Long08
+        Dim sp As Short = App.Globals.SampleCount
         Dim dx As Single = App.Globals.Factor05
         Dim dt As Single = App.Globals.Factor08
         Dim cnt As Long
@@ -1165,7 +1165,7 @@ skiptofileDT1:
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
         FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
-        Dim N2 As Short = App.Globals.Long08 + 4
+        Dim N2 As Short = App.Globals.SampleCount + 4
         ReDim indexrec(N2)
         Dim N3 As Short = sp - 1
         Dim ShortFend(N3) As Short
@@ -1210,8 +1210,8 @@ skiptofileDT1:
             FilePut(op1, distVal, pos)
             ' rec3rec is reused here as the read position in the temp file, since the header
             ' position is no longer needed.
-            rec3rec = cnt * (App.Globals.Long08 + 4) * 4 + 1
-            If rec3rec + (App.Globals.Long08 + 4) * 4 - 1 > LOF(f2) Then
+            rec3rec = cnt * (App.Globals.SampleCount + 4) * 4 + 1
+            If rec3rec + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(f2) Then
                 Exit For
             End If
             FileGet(f2, indexrec, rec3rec)

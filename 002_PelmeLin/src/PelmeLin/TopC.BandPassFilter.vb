@@ -32,11 +32,11 @@ Partial Public Class TopC
         Dim idx As Integer
         Dim c_fname As String = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
         Dim i, offset, k As Long
-        Dim MaxScanRange As Integer = CInt(EncoderState.Long08)
-        Dim j As Long = EncoderState.Long08 - 1
-        ' The buffer holds Long08 + 4 values (indices 0 to Long08 + 3), so one FileGet reads one
+        Dim MaxScanRange As Integer = CInt(EncoderState.SampleCount)
+        Dim j As Long = EncoderState.SampleCount - 1
+        ' The buffer holds SampleCount + 4 values (indices 0 to SampleCount + 3), so one FileGet reads one
         ' whole trace record: the samples plus four trailer values.
-        Dim ns_c As Short = EncoderState.Long08 + 4 - 1
+        Dim ns_c As Short = EncoderState.SampleCount + 4 - 1
         Dim rfft() As Single
         ReDim rfft(ns_c)
         _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
@@ -44,9 +44,9 @@ Partial Public Class TopC
         Dim m_chan As Integer = FreeFile()
         FileOpen(m_chan, EncoderState.Text12, OpenMode.Binary)
         Dim rfft_l As Long = LOF(m_chan)
-        ' Trace count is file length divided by the record size. For example, with Long08 = 512 a
+        ' Trace count is file length divided by the record size. For example, with SampleCount = 512 a
         ' record is 516 singles (2064 bytes), so a 20640-byte file gives 10 traces.
-        EncoderState.Int07 = rfft_l / 4 / (EncoderState.Long08 + 4)
+        EncoderState.Int07 = rfft_l / 4 / (EncoderState.SampleCount + 4)
         If (Not RunFlags.IsInteractive And Not RunFlags.IsCancelled) Then
             PrBar.Minimum = 0
             PrBar.Maximum = EncoderState.Int07
@@ -55,14 +55,14 @@ Partial Public Class TopC
         End If
         Dim x, t2, nsr As Long
         Dim temp_int As Single
-        _sampleCount = EncoderState.Long08 * _channelCount
+        _sampleCount = EncoderState.SampleCount * _channelCount
         ' Pads the sample count up to the next multiple of 4, for example 510 becomes 512, and
         ' recomputes the channel count from the padded length.
         If _sampleCount / 4 <> Fix(_sampleCount / 4) Then
             For k = 0 To 4
                 _sampleCount = _sampleCount + 1
                 If _sampleCount / 4 = Fix(_sampleCount / 4) Then
-                    _channelCount = _sampleCount / EncoderState.Long08
+                    _channelCount = _sampleCount / EncoderState.SampleCount
                     Exit For
                 End If
             Next
@@ -95,10 +95,10 @@ Partial Public Class TopC
             maxs0 = 0
             maxs1 = 0
             PrBar.Value = i
-            offset = i * (EncoderState.Long08 + 4) * 4 + 1
+            offset = i * (EncoderState.SampleCount + 4) * 4 + 1
             ' Stops early when the record would extend past the end of the file. FileGet offsets
             ' are 1-based, hence the + 1.
-            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(m_chan) Then Exit For
+            If offset + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(m_chan) Then Exit For
 
             FileGet(m_chan, rfft, offset)
 
@@ -106,12 +106,12 @@ Partial Public Class TopC
             'scan for maximum amplitude
             '----------------------------------------
             idx = 0
-            For k = 0 To EncoderState.Long08 - 3
+            For k = 0 To EncoderState.SampleCount - 3
                 ftr(idx) = rfft(k)
                 idx = idx + _channelCount
                 ' Samples near either end are left out of the peak search. Magnitudes above 32768
                 ' are never taken as the peak.
-                If (k > 4 And k < EncoderState.Long08 - 5) Then
+                If (k > 4 And k < EncoderState.SampleCount - 5) Then
                     If (Math.Abs(rfft(k))) > maxs0 Then
                         If (Math.Abs(rfft(k)) <= 32768) Then
                             maxs0 = Math.Abs(rfft(k))
@@ -206,13 +206,13 @@ Partial Public Class TopC
             maxs0 = 0
             maxs1 = 0
             PrBar.Value = i
-            offset = (i - 1) * (EncoderState.Long08 + 4) * 4 + 1
-            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(m_chan) Then Exit For
+            offset = (i - 1) * (EncoderState.SampleCount + 4) * 4 + 1
+            If offset + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(m_chan) Then Exit For
 
             FileGet(m_chan, rfft, offset)
 
             idx = 0
-            For k = 0 To EncoderState.Long08 - 3
+            For k = 0 To EncoderState.SampleCount - 3
                 ftr(idx) = rfft(k)
                 idx = idx + _channelCount
 
@@ -292,18 +292,18 @@ Partial Public Class TopC
             Next
             ' Three raw trailer values and a zero follow the samples, so each output record is
             ' _sampleCount + 4 values long, the same shape as the input.
-            temp_int = rfft(EncoderState.Long08)
+            temp_int = rfft(EncoderState.SampleCount)
             _byteBuffer = System.BitConverter.GetBytes(temp_int)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_byteBuffer(_byteIndex))
             Next
-            nsr = EncoderState.Long08 + 1
+            nsr = EncoderState.SampleCount + 1
             temp_int = rfft(nsr)
             _byteBuffer = System.BitConverter.GetBytes(temp_int)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_byteBuffer(_byteIndex))
             Next
-            nsr = EncoderState.Long08 + 2
+            nsr = EncoderState.SampleCount + 2
             temp_int = rfft(nsr)
             _byteBuffer = System.BitConverter.GetBytes(temp_int)
             For _byteIndex = 0 To 3
@@ -322,7 +322,7 @@ Partial Public Class TopC
         FileClose(m_chan)
         ' Later reads must use the padded record length and the temporary file, so both are
         ' updated only after the output is closed.
-        EncoderState.Long08 = _sampleCount
+        EncoderState.SampleCount = _sampleCount
 
 
         EncoderState.Text12 = SignalBuffers.FileTitle

@@ -322,9 +322,9 @@ skip1:
             System.Windows.Forms.Application.DoEvents()
 
             ff = FreeFile()
-            ' Each trace record holds Long08 + 4 Singles of 4 bytes each, and that count must fit
+            ' Each trace record holds SampleCount + 4 Singles of 4 bytes each, and that count must fit
             ' in a Short.
-            Bytes = App.Globals.Long08 + 4
+            Bytes = App.Globals.SampleCount + 4
             ReDim Gdata(0 To Bytes - 1)
             FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
             _minAltitude = 1000000
@@ -336,14 +336,14 @@ skip1:
 
             For J = 1 To App.Globals.Int07
                 ' FileGet positions start at 1 and J starts at 1, so the first record in the file
-                ' is never read. Example: Long08 = 508 gives 512 Singles, or 2048 bytes per
+                ' is never read. Example: SampleCount = 508 gives 512 Singles, or 2048 bytes per
                 ' record, and trace 1 starts at byte 2049.
-                K = ((J * (App.Globals.Long08 + 4) * 4) + 1)
+                K = ((J * (App.Globals.SampleCount + 4) * 4) + 1)
                 ' Stops at the first record that would run past the end of the file; later entries
                 ' stay 0.
-                If K - 1 + ((App.Globals.Long08 + 4) * 4) > LOF(ff) Then Exit For
+                If K - 1 + ((App.Globals.SampleCount + 4) * 4) > LOF(ff) Then Exit For
                 FileGet(ff, Gdata, K)
-                Res1 = App.Globals.Long08 + 2 'the elevation
+                Res1 = App.Globals.SampleCount + 2 'the elevation
                 Valu = Gdata(Res1)
                 ' Trace J is stored at index J - 1.
                 _dataSeries(J - 1) = Valu

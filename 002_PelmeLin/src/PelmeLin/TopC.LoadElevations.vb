@@ -305,7 +305,7 @@ Partial Public Class TopC
 
     Private Sub SaveResults()
         ' These values are set before the dialog, so they change even if the save is cancelled.
-        EncoderState.Long08 = _sampleCount
+        EncoderState.SampleCount = _sampleCount
         EncoderState.Text12 = _defaultFileName
         EncoderState.Short05 = 16
         SaveDialog.Filter = StringTable.DecodeString(10841)

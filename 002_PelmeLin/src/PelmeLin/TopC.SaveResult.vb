@@ -58,7 +58,7 @@ Partial Public Class TopC
 
         FileOpen(FF2, App.Globals.Text12, OpenMode.Binary)
 
-        DataStrLen = (App.Globals.Long08 + 4)
+        DataStrLen = (App.Globals.SampleCount + 4)
 
         ReDim y(DataStrLen - 1)
         TrHeadEnd = (App.BinaryDataLoader.ChannelMode + 20)
@@ -76,9 +76,9 @@ Partial Public Class TopC
 
         FilePut(FF1, App.BinaryDataLoader.DataTitle, 9)
 
-        ' CShort throws OverflowException if Long08 exceeds 32767. The same holds for Long07 and
+        ' CShort throws OverflowException if SampleCount exceeds 32767. The same holds for Long07 and
         ' Factor11 below.
-        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.Long08)
+        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.SampleCount)
         FilePut(FF1, App.BinaryDataLoader.ChannelMode, 30)
 
         TV = CInt(App.Globals.Factor09)
@@ -160,9 +160,9 @@ Partial Public Class TopC
 
 
         FileOpen(FF0, SEGYFName, OpenMode.Binary)
-        ' ChannelMode now holds Long08, so z is resized from Long08. The earlier size came from
+        ' ChannelMode now holds SampleCount, so z is resized from SampleCount. The earlier size came from
         ' the previous ChannelMode.
-        TrHeadEnd = (App.Globals.Long08 + 20)
+        TrHeadEnd = (App.Globals.SampleCount + 20)
         ReDim z(TrHeadEnd)
 
         'scheck
@@ -179,14 +179,14 @@ Partial Public Class TopC
             Application.DoEvents()
             PrBar.Value = k
             Application.DoEvents()
-            ' Each source record holds Long08 + 4 Singles of 4 bytes, and FileGet positions are
-            ' 1-based. With Long08 = 512 a record is 2064 bytes, so trace 1 is read from byte
+            ' Each source record holds SampleCount + 4 Singles of 4 bytes, and FileGet positions are
+            ' 1-based. With SampleCount = 512 a record is 2064 bytes, so trace 1 is read from byte
             ' 2065.
-            j = k * (App.Globals.Long08 + 4) * 4 + 1
+            j = k * (App.Globals.SampleCount + 4) * 4 + 1
 
             ' Conversion stops at the first record this check rejects. No later trace is
             ' converted, and their SegmentStarts entries stay 0.
-            If (j + (App.Globals.Long08 + 4) * 4) - 1 > LOF(FF3) Then Exit For
+            If (j + (App.Globals.SampleCount + 4) * 4) - 1 > LOF(FF3) Then Exit For
 
 
             FileGet(FF3, y, j)
@@ -208,7 +208,7 @@ Partial Public Class TopC
                 ' 16384.
                 Dim mu As Single = App.Globals.Factor06 / CInt((2 ^ 15) - 1)
 
-                For i = 0 To App.Globals.Long08 - 1
+                For i = 0 To App.Globals.SampleCount - 1
 
                     sr = y(i) / mu
 
@@ -225,7 +225,7 @@ Partial Public Class TopC
 
             If App.Globals.Short05 = 16 Then
 
-                For i = 0 To App.Globals.Long08 - 1
+                For i = 0 To App.Globals.SampleCount - 1
 
                     sr = y(i)
 
@@ -240,7 +240,7 @@ Partial Public Class TopC
 
             If App.Globals.Short05 = 8 Then
 
-                For i = 0 To App.Globals.Long08 - 1
+                For i = 0 To App.Globals.SampleCount - 1
 
                     ' 127 maps to 32767, while -128 gives about -33025 and is clamped to -32767.
                     sr = y(i) * 32767 / 127
@@ -254,8 +254,8 @@ Partial Public Class TopC
             End If
 
             ' Output traces start at byte 1500, and each block is TrHeadEnd Int16 values, that is,
-            ' Long08 + 20 shorts. With Long08 = 512 a block is 1064 bytes, so trace 1 starts at
-            ' byte 2564. Only z(0) to z(Long08 - 1) are filled, so the trailing shorts stay 0.
+            ' SampleCount + 20 shorts. With SampleCount = 512 a block is 1064 bytes, so trace 1 starts at
+            ' byte 2564. Only z(0) to z(SampleCount - 1) are filled, so the trailing shorts stay 0.
             j = 1500 + k * (TrHeadEnd * 2)
 
             ' For any Short05 other than 32, 16 or 8, z still holds the previous trace's samples,
@@ -280,12 +280,12 @@ Partial Public Class TopC
                     ' This uses the same stride as the sample blocks. The marker goes 40 bytes
                     ' before the block, among the unused shorts ahead of it. For k = 0 that is
                     ' byte 1460, inside the header area.
-                    TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
+                    TrHeadStart = CInt(1500 + ((App.Globals.SampleCount * 2) + 20 * 2) * k)
                     j = TrHeadStart - 40
                     FilePut(FF0, App.BinaryDataLoader.MarkerCodeA, j)
                 End If
                 If App.SignalBuffers.SegmentStarts(TraceNo) = 2 Then
-                    TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
+                    TrHeadStart = CInt(1500 + ((App.Globals.SampleCount * 2) + 20 * 2) * k)
                     j = TrHeadStart - 40
                     FilePut(FF0, App.BinaryDataLoader.MarkerCodeB, j)
                 End If
@@ -305,32 +305,32 @@ Partial Public Class TopC
         For k = 0 To App.Globals.Int07 - 1
             PrBar.Value = k
             Application.DoEvents()
-            j = k * (App.Globals.Long08 + 4) * 4 + 1
+            j = k * (App.Globals.SampleCount + 4) * 4 + 1
 
-            If (j + (App.Globals.Long08 + 4) * 4) - 1 > LOF(FF3) Then Exit For
+            If (j + (App.Globals.SampleCount + 4) * 4) - 1 > LOF(FF3) Then Exit For
 
             FileGet(FF3, y, j)
 
-            TrHeadStart = CInt(1500 + ((App.Globals.Long08 * 2) + 20 * 2) * k)
+            TrHeadStart = CInt(1500 + ((App.Globals.SampleCount * 2) + 20 * 2) * k)
 
             ' The three values after the samples in each record are written as Doubles at -38, -30
             ' and -22. They fill bytes -38 to -15 before the block start, just after the marker
             ' slot at -40.
             j = TrHeadStart - 38
 
-            ValIndex = App.Globals.Long08
+            ValIndex = App.Globals.SampleCount
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 
             j = TrHeadStart - 30
 
-            ValIndex = App.Globals.Long08 + 1
+            ValIndex = App.Globals.SampleCount + 1
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 
             j = TrHeadStart - 22
 
-            ValIndex = App.Globals.Long08 + 2
+            ValIndex = App.Globals.SampleCount + 2
             TrValue = y(ValIndex)
             FilePut(FF0, TrValue, j)
 

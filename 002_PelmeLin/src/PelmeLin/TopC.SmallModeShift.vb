@@ -75,9 +75,9 @@ Partial Public Class TopC
 
         _currentTime = EncoderState.Factor05 + delayInSnapshotsDbl
 
-        ' Stretches the record length by the level range, e.g. Long08=512, td=25, Factor15=100
+        ' Stretches the record length by the level range, e.g. SampleCount=512, td=25, Factor15=100
         ' gives 640 samples.
-        _sampleCount = CInt(EncoderState.Long08 + EncoderState.Long08 * td / EncoderState.Factor15)
+        _sampleCount = CInt(EncoderState.SampleCount + EncoderState.SampleCount * td / EncoderState.Factor15)
 
         ' Rounds _sampleCount up to a multiple of 4, e.g. 641 becomes 644; at most three steps are
         ' needed, so the loop always exits early.
@@ -97,17 +97,17 @@ Partial Public Class TopC
 
         newNN = _sampleCount + 10
 
-        ' When levelDbl is at least _minAltitude, RepeatCount + Long08 stays within _sampleCount,
+        ' When levelDbl is at least _minAltitude, RepeatCount + SampleCount stays within _sampleCount,
         ' and the 10 spare slots absorb rounding.
         ReDim buffSngArr(newNN)
 
-        offsetHzInt = CInt(EncoderState.Long08)
+        offsetHzInt = CInt(EncoderState.SampleCount)
 
-        lastIndexInt = CInt(EncoderState.Long08 - 1)
+        lastIndexInt = CInt(EncoderState.SampleCount - 1)
 
-        ' A record holds Long08 samples followed by 4 trailing floats, so it is (Long08 + 4) * 4
+        ' A record holds SampleCount samples followed by 4 trailing floats, so it is (SampleCount + 4) * 4
         ' bytes long.
-        buffUpperShort = CShort(EncoderState.Long08 + 4 - 1)
+        buffUpperShort = CShort(EncoderState.SampleCount + 4 - 1)
 
         ReDim saveBuffSngArr(buffUpperShort)
 
@@ -130,7 +130,7 @@ Partial Public Class TopC
         FileOpen(fileNumberInt, EncoderState.Text12, OpenMode.Binary)
         EncoderState.Long19 = LOF(fileNumberInt)   ' СКОЛЬКО ВСЕГО
 
-        FN = CInt(EncoderState.Long08 - 5)
+        FN = CInt(EncoderState.SampleCount - 5)
 
         PrBar.Maximum = EncoderState.Int07 + 1
         PrBar.Minimum = 0
@@ -150,13 +150,13 @@ Partial Public Class TopC
 
             PrBar.Value = CInt(ll)
 
-            ' FileGet positions are 1-based bytes, e.g. with Long08=512 record 2 starts at byte
+            ' FileGet positions are 1-based bytes, e.g. with SampleCount=512 record 2 starts at byte
             ' 2065.
-            posLng = (ll - 1) * (EncoderState.Long08 + 4) * 4 + 1
+            posLng = (ll - 1) * (EncoderState.SampleCount + 4) * 4 + 1
 
             ' Stops before a record that would run past the end of the file, so no partial record
             ' is read.
-            If posLng + (EncoderState.Long08 + 4) * 4 - 1 > LOF(fileNumberInt) Then Exit For
+            If posLng + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(fileNumberInt) Then Exit For
             FileGet(fileNumberInt, saveBuffSngArr, posLng)
 
             ' *****************************************
@@ -166,12 +166,12 @@ Partial Public Class TopC
 
             deltaSng = _currentLevel - levelDbl
 
-            ' Shift in samples, e.g. deltaSng=10, Long08=512, Factor15=100 gives 51.
+            ' Shift in samples, e.g. deltaSng=10, SampleCount=512, Factor15=100 gives 51.
             SignalBuffers.RepeatCount = CInt(deltaSng * offsetHzInt / EncoderState.Factor15)
 
             FN = _sampleCount - SignalBuffers.RepeatCount
 
-            ' Record samples from index 1 are placed at the shift position; only the first Long08
+            ' Record samples from index 1 are placed at the shift position; only the first SampleCount
             ' buffer slots are written below, so samples pushed past them are dropped.
             Array.Copy(saveBuffSngArr, 1, buffSngArr, SignalBuffers.RepeatCount, offsetHzInt)
             ' Element 0 keeps its original value rather than being shifted.
@@ -193,7 +193,7 @@ Partial Public Class TopC
 
             ' The first three trailing floats are copied unchanged, so each output record keeps
             ' the input record size.
-            xSng = saveBuffSngArr(CInt(EncoderState.Long08))
+            xSng = saveBuffSngArr(CInt(EncoderState.SampleCount))
 
 
             'если хот записать число с плавющею точкой удлинной 4 
@@ -203,7 +203,7 @@ Partial Public Class TopC
                 _outputStream.WriteByte(_byteBuffer(CInt(_byteIndex)))
             Next
 
-            idxInt = CInt(EncoderState.Long08 + 1)
+            idxInt = CInt(EncoderState.SampleCount + 1)
             xSng = saveBuffSngArr(idxInt)
 
             'если хот записать число с плавющею точкой удлинной 4 
@@ -214,7 +214,7 @@ Partial Public Class TopC
                 _outputStream.WriteByte(_byteBuffer(CInt(_byteIndex)))
             Next
 
-            idxInt = CInt(EncoderState.Long08 + 2)
+            idxInt = CInt(EncoderState.SampleCount + 2)
             xSng = saveBuffSngArr(idxInt)
 
             'если хот записать число с плавющею точкой удлинной 4 
@@ -243,7 +243,7 @@ Partial Public Class TopC
 
         FileClose(fileNumberInt)
 
-        ' Each written trace holds Long08 samples, so _sampleCount is set back to that before
+        ' Each written trace holds SampleCount samples, so _sampleCount is set back to that before
         ' SaveResults.
         _sampleCount = offsetHzInt
 
@@ -265,13 +265,13 @@ Partial Public Class TopC
         Dim sngHz1 As Long
         Dim sngHz As Long
 
-        ' WindowType becomes Long08 when it is a power of two from 4 to 65536, otherwise the next
+        ' WindowType becomes SampleCount when it is a power of two from 4 to 65536, otherwise the next
         ' power up, e.g. 500 gives 512; below 4 or above 131072 it stays 0.
         For i = 2 To 16
             sngHz = CLng(2 ^ i)
 
-            If sngHz = EncoderState.Long08 Then
-                SignalBuffers.WindowType = CInt(EncoderState.Long08)
+            If sngHz = EncoderState.SampleCount Then
+                SignalBuffers.WindowType = CInt(EncoderState.SampleCount)
                 Exit For
             End If
         Next i
@@ -281,7 +281,7 @@ Partial Public Class TopC
                 sngHz = CLng(2 ^ i)
                 sngHz1 = CLng(2 ^ (i + 1))
 
-                If EncoderState.Long08 > sngHz And EncoderState.Long08 < sngHz1 Then
+                If EncoderState.SampleCount > sngHz And EncoderState.SampleCount < sngHz1 Then
                     SignalBuffers.WindowType = CInt(sngHz1)
                     Exit For
                 End If

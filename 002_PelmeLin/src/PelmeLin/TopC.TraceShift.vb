@@ -66,8 +66,8 @@ Partial Public Class TopC
         appoggio = CLng(EncoderState.Factor15 * 100)
         ' From 50 upward, the factor is 10 instead of 100.
         If EncoderState.Factor15 >= 50 Then appoggio = CLng(EncoderState.Factor15 * 10)
-        Dim sngval As Single = CSng(appoggio / EncoderState.Long08)
-        ' For example, Factor15 = 20 and Long08 = 512 give 2000 / 512 = 3.906, which becomes 4 + 1
+        Dim sngval As Single = CSng(appoggio / EncoderState.SampleCount)
+        ' For example, Factor15 = 20 and SampleCount = 512 give 2000 / 512 = 3.906, which becomes 4 + 1
         ' = 5.
         _channelCount = CShort(Ceiling(sngval / 1) + 1)
         Dim ss As String = My.Computer.FileSystem.GetName(EncoderState.Text23)
@@ -149,7 +149,7 @@ Partial Public Class TopC
         _currentTime = EncoderState.Factor05 + DeltaMisD
         ' The trace grows in proportion to the elevation difference. For example, 512 + 512 * 3 /
         ' 20 = 588.8, which becomes 589 when stored as Integer.
-        _sampleCount = EncoderState.Long08 + (EncoderState.Long08 * sng) / EncoderState.Factor15
+        _sampleCount = EncoderState.SampleCount + (EncoderState.SampleCount * sng) / EncoderState.Factor15
         ' Round up to a multiple of 4. Three increments are always enough, for example 589 becomes
         ' 592.
         If Fix(_sampleCount / 4) <> (_sampleCount / 4) Then
@@ -161,9 +161,9 @@ Partial Public Class TopC
         gapint = 0.3 * _currentTime / 2
         LenCountinuous = _sampleCount + 10
         ReDim sngout(LenCountinuous)
-        Dim Col As Integer = CInt(EncoderState.Long08)
-        Dim inttempo As Integer = CInt(EncoderState.Long08 - 1)
-        Dim lentemp As Short = CShort(EncoderState.Long08 + 4 - 1)
+        Dim Col As Integer = CInt(EncoderState.SampleCount)
+        Dim inttempo As Integer = CInt(EncoderState.SampleCount - 1)
+        Dim lentemp As Short = CShort(EncoderState.SampleCount + 4 - 1)
         ReDim sngtemp(lentemp)
         _outputStream = File.OpenWrite(_defaultFileName) 'Open a file for writing.
         EncoderState.Text59 = _defaultFileName
@@ -178,7 +178,7 @@ Partial Public Class TopC
         FileOpen(l, EncoderState.Text12, OpenMode.Binary)
         EncoderState.Long19 = LOF(l)
         ' calcolo il numero massimo possibile di ciclo esterno
-        Dim intCicloEnterno As Integer = CInt(EncoderState.Long08 - 5)
+        Dim intCicloEnterno As Integer = CInt(EncoderState.SampleCount - 5)
         PrBar.Maximum = EncoderState.Int07 + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
@@ -190,13 +190,13 @@ Partial Public Class TopC
             ' front of the shifted samples.
             ReDim sngout(LenCountinuous)
             PrBar.Value = CInt(j)
-            ' Each input trace is Long08 + 4 singles, so 4 * (Long08 + 4) bytes, and FileGet
-            ' counts from byte 1. For example, Long08 = 512 gives 2064 bytes per trace, and trace
+            ' Each input trace is SampleCount + 4 singles, so 4 * (SampleCount + 4) bytes, and FileGet
+            ' counts from byte 1. For example, SampleCount = 512 gives 2064 bytes per trace, and trace
             ' 3 starts at byte 4129.
-            LenFileFinale = (j - 1) * (EncoderState.Long08 + 4) * 4 + 1
+            LenFileFinale = (j - 1) * (EncoderState.SampleCount + 4) * 4 + 1
             ' Stop before a trace that would run past the end of the file, so a partial trace is
             ' never read.
-            If LenFileFinale + (EncoderState.Long08 + 4) * 4 - 1 > LOF(l) Then
+            If LenFileFinale + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(l) Then
                 Exit For
             End If
             FileGet(l, sngtemp, LenFileFinale) ' leggo le linee del file BINARY
@@ -225,14 +225,14 @@ Partial Public Class TopC
             Next int1
             ' The three values after the samples are written unshifted, and a zero follows them,
             ' so each output trace is _sampleCount + 4 singles.
-            ValIn = sngtemp(CInt(EncoderState.Long08))
+            ValIn = sngtemp(CInt(EncoderState.SampleCount))
             _byteBuffer = System.BitConverter.GetBytes(ValIn)
             _byteIndex = 0
             Do While _byteIndex < 4
                 _outputStream.WriteByte(_byteBuffer(CInt(_byteIndex)))
                 _byteIndex = _byteIndex + 1
             Loop
-            int4 = CInt(EncoderState.Long08 + 1)
+            int4 = CInt(EncoderState.SampleCount + 1)
             ValIn = sngtemp(int4)
             _byteBuffer = System.BitConverter.GetBytes(ValIn)
             _byteIndex = 0
@@ -240,7 +240,7 @@ Partial Public Class TopC
                 _outputStream.WriteByte(_byteBuffer(CInt(_byteIndex)))
                 _byteIndex = _byteIndex + 1
             Loop
-            int2 = CInt(EncoderState.Long08 + 2)
+            int2 = CInt(EncoderState.SampleCount + 2)
             ValIn = sngtemp(int2)
             _byteBuffer = System.BitConverter.GetBytes(ValIn)
             _byteIndex = 0

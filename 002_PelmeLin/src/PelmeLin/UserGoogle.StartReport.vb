@@ -128,23 +128,23 @@ Partial Public Class UserGoogle
             For lineIndex = TextSettings.TextMarginLeft To TextSettings.TextMarginTop
                 ' This keeps the form and the progress bar repainting during the read.
                 Application.DoEvents()
-                ' Each trace record is (Long08 + 4) * 4 bytes: Long08 four-byte samples followed
+                ' Each trace record is (SampleCount + 4) * 4 bytes: SampleCount four-byte samples followed
                 ' by X, Y and Z. The +1 is there because FileGet positions start at 1. For
-                ' example, with Long08 = 512 a record is 2064 bytes, so X of trace 2 is read at 2
+                ' example, with SampleCount = 512 a record is 2064 bytes, so X of trace 2 is read at 2
                 ' * 2064 + 1 + 2048 = 6177.
-                recordPos = lineIndex * ((EncoderState.Long08 + 4) * 4) + 1 + EncoderState.Long08 * 4
+                recordPos = lineIndex * ((EncoderState.SampleCount + 4) * 4) + 1 + EncoderState.SampleCount * 4
                 ProgressIndicator.Value = CInt(lineIndex)
                 ' Traces whose record runs past the end of the file are skipped. pointIndex then
                 ' stops advancing, so the tail of Weights, Prices and Ratios stays zero.
-                If (lineIndex + 1) * ((EncoderState.Long08 + 4) * 4) <= LOF(fileNumber) Then
+                If (lineIndex + 1) * ((EncoderState.SampleCount + 4) * 4) <= LOF(fileNumber) Then
                     FileGet(fileNumber, sampleValue, recordPos)
                     RuntimeOptions.Xs(CInt(lineIndex)) = sampleValue
                     AppSettings2.Weights(pointIndex) = sampleValue
-                    recordPos = lineIndex * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 1) * 4
+                    recordPos = lineIndex * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 1) * 4
                     FileGet(fileNumber, sampleValue, recordPos)
                     RuntimeOptions.Ys(CInt(lineIndex)) = sampleValue
                     AppSettings2.Prices(pointIndex) = sampleValue
-                    recordPos = lineIndex * ((EncoderState.Long08 + 4) * 4) + 1 + (EncoderState.Long08 + 2) * 4
+                    recordPos = lineIndex * ((EncoderState.SampleCount + 4) * 4) + 1 + (EncoderState.SampleCount + 2) * 4
                     FileGet(fileNumber, sampleValue, recordPos)
                     RuntimeOptions.Zs(CInt(lineIndex)) = sampleValue
                     AppSettings2.Ratios(pointIndex) = sampleValue

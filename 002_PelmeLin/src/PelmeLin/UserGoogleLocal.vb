@@ -30,9 +30,9 @@ Partial Public Class UserGoogle
         ProgressIndicator.Value = 0
         ProgressIndicator.Visible = True
 
-        ' Each trace record holds Long08 + 4 single-precision values, and this sum must fit in a
+        ' Each trace record holds SampleCount + 4 single-precision values, and this sum must fit in a
         ' Short.
-        LonPdd = App.Globals.Long08 + 4
+        LonPdd = App.Globals.SampleCount + 4
 
         ReDim VBuf(LonPdd - 1)
 
@@ -41,18 +41,18 @@ Partial Public Class UserGoogle
         For i = 0 To App.Globals.Int07 - 1
             Application.DoEvents()
 
-            ' FileGet offsets are 1-based and each value is 4 bytes. With Long08 = 512, a record
+            ' FileGet offsets are 1-based and each value is 4 bytes. With SampleCount = 512, a record
             ' is 2064 bytes, so trace 2 starts at byte 4129.
-            addr = (i * (App.Globals.Long08 + 4) * 4) + 1
+            addr = (i * (App.Globals.SampleCount + 4) * 4) + 1
             ProgressIndicator.Value = i
             ' Reading stops at the first record that would run past the end of the file, and later
             ' traces keep their zero entries.
-            If addr + ((App.Globals.Long08 + 4) * 4) - 1 > LOF(fnum) Then
+            If addr + ((App.Globals.SampleCount + 4) * 4) - 1 > LOF(fnum) Then
                 Exit For
             End If
             FileGet(fnum, VBuf, addr)
 
-            GL_Indx = App.Globals.Long08
+            GL_Indx = App.Globals.SampleCount
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Weights(i) = Valor
             ' kk, Vp1 and Vp2 keep the last trace with a positive first column, which is used
@@ -62,7 +62,7 @@ Partial Public Class UserGoogle
                 Vp2 = App.AppSettings2.Prices(i)
                 kk = i
             End If
-            GL_Indx = App.Globals.Long08 + 1
+            GL_Indx = App.Globals.SampleCount + 1
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Prices(i) = Valor
             If Valor > 0 Then
@@ -70,7 +70,7 @@ Partial Public Class UserGoogle
                 Vp3 = i
             End If
 
-            GL_Indx = App.Globals.Long08 + 2
+            GL_Indx = App.Globals.SampleCount + 2
             Valor = VBuf(GL_Indx)
             App.AppSettings2.Thresholds(i) = Valor
             App.AppSettings2.Ratios(i) = Valor

@@ -40,7 +40,7 @@ Public Class ViewNew
                 mdiActive.lblScansBscan.Text = Val(TextBox1.Text) * Val(lblScM.Text)
                 ' The buffer size is samples per trace times the number of traces. Factors03 is
                 ' resized to it below.
-                sample_S = Long08 * Val(mdiActive.lblScansBscan.Text)
+                sample_S = Globals.SampleCount * Val(mdiActive.lblScansBscan.Text)
                 ' GstLabel records the chosen unit, 0 for meters and 1 for traces. Load reads it
                 ' back to pick the radio button.
                 mdiActive.GstLabel.Text = "0"
@@ -50,7 +50,7 @@ Public Class ViewNew
             If rbTraces.Checked = True Then
                 mdiActive.lblScansBscanGSkip.Text = Val(TextBox1.Text)
                 mdiActive.lblScansBscan.Text = Val(TextBox1.Text)
-                sample_S = Long08 * Val(TextBox1.Text)
+                sample_S = Globals.SampleCount * Val(TextBox1.Text)
                 mdiActive.GstLabel.Text = "1"
             End If
 
@@ -63,19 +63,19 @@ Public Class ViewNew
             d1 = Val(txtStart.Text)
 
             If rbTime.Checked = True Then
-                ' Nanoseconds become a sample index as ns × Long08 / Factor05. With 512 samples
+                ' Nanoseconds become a sample index as ns × SampleCount / Factor05. With 512 samples
                 ' over 100 ns, 50 ns gives 256.
-                trcks = Val(txtStart.Text) * Long08 / Factor05
-                trcke = CInt(Val(txtEnd.Text) * Long08 / Factor05 - 1)
+                trcks = Val(txtStart.Text) * Globals.SampleCount / Factor05
+                trcke = CInt(Val(txtEnd.Text) * Globals.SampleCount / Factor05 - 1)
 
-                ' A start outside the open range (0, Long08) falls back to the first sample. An
+                ' A start outside the open range (0, SampleCount) falls back to the first sample. An
                 ' end outside it falls back to the whole window.
-                If trcks <= 0 Or trcks >= Long08 Then
+                If trcks <= 0 Or trcks >= Globals.SampleCount Then
                     trcks = 0
                     txtStart.Text = 0
                 End If
-                If trcke >= Long08 Or trcke <= 0 Then
-                    trcke = Long08
+                If trcke >= Globals.SampleCount Or trcke <= 0 Then
+                    trcke = Globals.SampleCount
                     txtEnd.Text = Factor05
                 End If
             End If
@@ -85,13 +85,13 @@ Public Class ViewNew
                 trcks = d1
                 trcke = Val(txtEnd.Text)
 
-                If trcks <= 0 Or trcks >= Long08 Then
+                If trcks <= 0 Or trcks >= Globals.SampleCount Then
                     trcks = 0
                     txtStart.Text = 0
                 End If
-                If trcke >= Long08 Or trcke <= 0 Then
-                    trcke = Long08 - 1
-                    txtEnd.Text = Long08 - 1
+                If trcke >= Globals.SampleCount Or trcke <= 0 Then
+                    trcke = Globals.SampleCount - 1
+                    txtEnd.Text = Globals.SampleCount - 1
                 End If
 
             End If
@@ -101,13 +101,13 @@ Public Class ViewNew
             ls = trcke - trcks
             ' When the span is not a multiple of four, the end moves up one sample at a time, for
             ' at most eleven tries. For example, 0 to 509 becomes 0 to 512. Once the end reaches
-            ' Long08 it stays there and the start moves down instead.
+            ' SampleCount it stays there and the start moves down instead.
             If ls / 4 <> Fix(ls / 4) Then
 
                 For iter = 0 To 10 Step 1
                     trcke = trcke + 1
-                    If trcke > Long08 Then
-                        trcke = Long08
+                    If trcke > Globals.SampleCount Then
+                        trcke = Globals.SampleCount
                         trcks = trcks - 1
                     End If
 
@@ -122,8 +122,8 @@ stps:
             mdiActive.lblDoZoom.Text = "0"
             mdiActive.picBscan_Zoom.Visible = False
             ' The clamped sample indices are turned back into nanoseconds for the range labels.
-            Dim RangeStart As Single = trcks * Factor05 / Long08
-            Dim RangeEnd As Single = trcke * Factor05 / Long08
+            Dim RangeStart As Single = trcks * Factor05 / Globals.SampleCount
+            Dim RangeEnd As Single = trcke * Factor05 / Globals.SampleCount
 
             mdiActive.lblStart.Text = trcks
             mdiActive.lblEnd.Text = trcke
@@ -188,7 +188,7 @@ stps:
 
             ' These are read before the vertical fields are filled, because both unit conversions
             ' depend on them.
-            Long08 = (mdiActive.lblSampl.Text)
+            Globals.SampleCount = (mdiActive.lblSampl.Text)
             Factor05 = (mdiActive.lblRange.Text)
 
             tmn = mdiActive.lblRange_start.Text
@@ -233,8 +233,8 @@ stps:
             d1 = txtStart.Text
             d2 = txtEnd.Text
             ' Nanoseconds become samples, with the result truncated toward zero.
-            trcks = d1 * Long08 / Factor05
-            trcke = d2 * Long08 / Factor05
+            trcks = d1 * Globals.SampleCount / Factor05
+            trcke = d2 * Globals.SampleCount / Factor05
             txtStart.Text = Fix(trcks)
             txtEnd.Text = Fix(trcke)
 
@@ -249,8 +249,8 @@ ErrorHandler:
             trcke = txtEnd.Text
             Dim d1, d2 As Single
             ' Samples become nanoseconds, shown with two decimals.
-            d1 = trcks * Factor05 / Long08
-            d2 = trcke * Factor05 / Long08
+            d1 = trcks * Factor05 / Globals.SampleCount
+            d2 = trcke * Factor05 / Globals.SampleCount
             txtStart.Text = Format(d1, "0.00")
             txtEnd.Text = Format(d2, "0.00")
         End If

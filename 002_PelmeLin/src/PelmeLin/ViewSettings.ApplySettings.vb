@@ -317,51 +317,51 @@ Partial Public Class ViewSettings
                         If rbTime.Checked = True Then
 
                             ' In time mode the typed start and end are scaled to sample indices by
-                            ' Long08 / Factor05. With Long08 = 512 and Factor05 = 50, a start of
+                            ' SampleCount / Factor05. With SampleCount = 512 and Factor05 = 50, a start of
                             ' 10 gives 102.4. The end is taken one sample lower.
-                            _rowCount = (KStart * EncoderState.Long08) / EncoderState.Factor05
-                            _columnCount = (Val(txtEnd.Text) * EncoderState.Long08) / EncoderState.Factor05 - 1
-                            ' A start at or below 0, or at or beyond Long08, resets to 0. A bad
-                            ' end resets to the full Long08 samples, and its box shows Factor05.
-                            If _rowCount <= 0 Or _rowCount >= EncoderState.Long08 Then
+                            _rowCount = (KStart * EncoderState.SampleCount) / EncoderState.Factor05
+                            _columnCount = (Val(txtEnd.Text) * EncoderState.SampleCount) / EncoderState.Factor05 - 1
+                            ' A start at or below 0, or at or beyond SampleCount, resets to 0. A bad
+                            ' end resets to the full SampleCount samples, and its box shows Factor05.
+                            If _rowCount <= 0 Or _rowCount >= EncoderState.SampleCount Then
                                 _rowCount = 0
                                 txtStart.Text = 0
                             End If
-                            If _columnCount >= EncoderState.Long08 Or _columnCount <= 0 Then
-                                _columnCount = EncoderState.Long08
+                            If _columnCount >= EncoderState.SampleCount Or _columnCount <= 0 Then
+                                _columnCount = EncoderState.SampleCount
                                 txtEnd.Text = EncoderState.Factor05
                             End If
                         End If
 
                         If rbSamp.Checked = True Then
                             ' Sample mode takes 1-based numbers, so both ends move down by one. A
-                            ' bad end is clamped to the last index, Long08 - 1.
+                            ' bad end is clamped to the last index, SampleCount - 1.
                             _rowCount = KStart - 1
                             _columnCount = Val(txtEnd.Text) - 1
 
 
-                            If _rowCount <= 0 Or _rowCount >= EncoderState.Long08 Then
+                            If _rowCount <= 0 Or _rowCount >= EncoderState.SampleCount Then
 
                                 _rowCount = 0
                                 txtStart.Text = 0
                             End If
-                            If _columnCount >= EncoderState.Long08 Or _columnCount <= 0 Then
+                            If _columnCount >= EncoderState.SampleCount Or _columnCount <= 0 Then
 
-                                _columnCount = EncoderState.Long08 - 1
-                                txtEnd.Text = EncoderState.Long08 - 1
+                                _columnCount = EncoderState.SampleCount - 1
+                                txtEnd.Text = EncoderState.SampleCount - 1
                             End If
                         End If
 
                         ' The span from first to last sample must be a multiple of 4. The end is
                         ' pushed up one sample at a time, at most 11 times, and once it reaches
-                        ' Long08 the start moves down instead. Example: 0 to 101 becomes 0 to 104.
+                        ' SampleCount the start moves down instead. Example: 0 to 101 becomes 0 to 104.
                         Dim Detla As Integer = _columnCount - _rowCount
                         If Detla / 4 = Fix(Detla / 4) Then
                         Else
                             For i = 0 To 10
                                 _columnCount = _columnCount + 1
-                                If _columnCount > EncoderState.Long08 Then
-                                    _columnCount = EncoderState.Long08
+                                If _columnCount > EncoderState.SampleCount Then
+                                    _columnCount = EncoderState.SampleCount
                                     _rowCount = _rowCount - 1
                                 End If
                                 Detla = _columnCount - _rowCount
@@ -379,8 +379,8 @@ Partial Public Class ViewSettings
                         Dim StarRangetF, EndRangetf As Single
                         ' The range labels turn the sample indices back into time with the inverse
                         ' of the scaling above.
-                        StarRangetF = _rowCount * EncoderState.Factor05 / EncoderState.Long08
-                        EndRangetf = _columnCount * EncoderState.Factor05 / EncoderState.Long08
+                        StarRangetF = _rowCount * EncoderState.Factor05 / EncoderState.SampleCount
+                        EndRangetf = _columnCount * EncoderState.Factor05 / EncoderState.SampleCount
 
                         MainForm1.lblStart.Text = _rowCount
                         MainForm1.lblEnd.Text = _columnCount
@@ -420,7 +420,7 @@ Partial Public Class ViewSettings
 
 
                     If btnView2.Checked = True Then
-                        StartInt = EncoderState.Long08 * EncoderState.Long15
+                        StartInt = EncoderState.SampleCount * EncoderState.Long15
 
 
                         EncoderState.Short11 = 0
@@ -430,7 +430,7 @@ Partial Public Class ViewSettings
 
                     ' The waterfall and A-scan are refreshed only in the combined B+A layout.
                     If EncoderState.Short11 = 0 And EncoderState.Short09 = 1 Then
-                        StartInt = EncoderState.Long08 * EncoderState.Long15
+                        StartInt = EncoderState.SampleCount * EncoderState.Long15
                         MainForm1.picWattefall.Refresh()
                         MainForm1.UppdateAscan()
                     End If

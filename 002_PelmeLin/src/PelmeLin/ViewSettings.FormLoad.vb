@@ -353,7 +353,7 @@ Partial Public Class ViewSettings
             _maxValue = CSng(Val(MFf.lblRange_end.Text))
 
 
-            EncoderState.Long08 = CLng(MFf.lblSampl.Text)
+            EncoderState.SampleCount = CLng(MFf.lblSampl.Text)
             EncoderState.Factor05 = CSng(MFf.lblRange.Text)
             Label10.Text = _notesText
             TextBox1.Text = txtScansBscan.Text

@@ -46,14 +46,14 @@ Partial Public Class ViewSettings
                 If Me.rbTime.Checked = True Then 'Calc in time
                     txtEnd.Text = Format(CalcTemp, "##0.00")
                     ' Time mode keeps two decimals and caps the end at EncoderState.Factor05;
-                    ' trace mode below truncates and caps at EncoderState.Long08.
+                    ' trace mode below truncates and caps at EncoderState.SampleCount.
                     If CDbl(txtEnd.Text) > EncoderState.Factor05 Then
                         txtEnd.Text = CStr(EncoderState.Factor05)
                     End If
                 Else
                     txtEnd.Text = CStr(Fix(CalcTemp))
-                    If CDbl(txtEnd.Text) > EncoderState.Long08 Then
-                        txtEnd.Text = CStr(EncoderState.Long08)
+                    If CDbl(txtEnd.Text) > EncoderState.SampleCount Then
+                        txtEnd.Text = CStr(EncoderState.SampleCount)
                     End If
                 End If
 
@@ -212,7 +212,7 @@ Partial Public Class ViewSettings
                 If EncoderState.Short11 = 0 Then
                     ' ReDim without Preserve drops the old contents; the product is the upper
                     ' bound, so e.g. 512 by 100 gives 51201 elements.
-                    Dim percen As Long = EncoderState.Long08 * EncoderState.Long15
+                    Dim percen As Long = EncoderState.SampleCount * EncoderState.Long15
                     ReDim EncoderState.Factors03(percen)
                     activeChild.lblWigg.Text = "Wait..."
                     If EncoderState.Short09 = 1 Then

@@ -128,10 +128,10 @@ Partial Public Class ViewSettings
             Dim F1A As Single
             Dim F2A As Single
 
-            ' Converts samples to time. With Factor05 = 50 and Long08 = 512, sample 256 becomes
+            ' Converts samples to time. With Factor05 = 50 and SampleCount = 512, sample 256 becomes
             ' 25.
-            F1A = F1 * Factor05 / Long08
-            F2A = F2 * Factor05 / Long08
+            F1A = F1 * Factor05 / Globals.SampleCount
+            F2A = F2 * Factor05 / Globals.SampleCount
 
             Me.txtStart.Text = Format(F1A, StringTable.DecodeString(20970))
             Me.txtEnd.Text = Format(F2A, StringTable.DecodeString(20970))
@@ -155,8 +155,8 @@ WW:
             F2 = CSng(txtEnd.Text)
 
             ' Converts time back to samples and rounds. With the same values, 25 becomes 256.
-            F1A = CInt(F1 * Long08 / Factor05)
-            F2A = CInt(F2 * Long08 / Factor05)
+            F1A = CInt(F1 * Globals.SampleCount / Factor05)
+            F2A = CInt(F2 * Globals.SampleCount / Factor05)
             txtStart.Text = Fix(F1A)
             txtEnd.Text = Fix(F2A)
         End If
@@ -396,7 +396,7 @@ eeww:
         End If
         If rbSamp.Checked = True Then
             txtStart.Text = 0
-            txtEnd.Text = Long08
+            txtEnd.Text = Globals.SampleCount
         End If
         If rbTraces.Checked = True Then
             TextBox1.Text = _fileOffset

@@ -222,9 +222,9 @@ Module ReportDataLoader
 
         ' Conversion runs only when the header supplied a nonzero trace count, sample count and
         ' Factor05.
-        If EncoderState.Int07 <> 0 And EncoderState.Long08 <> 0 And (EncoderState.Factor05 <> 0) Then
-            ' ReDim sets the upper bound, so Data has Long08 elements: one trace.
-            ReDim Data(EncoderState.Long08 - 1)
+        If EncoderState.Int07 <> 0 And EncoderState.SampleCount <> 0 And (EncoderState.Factor05 <> 0) Then
+            ' ReDim sets the upper bound, so Data has SampleCount elements: one trace.
+            ReDim Data(EncoderState.SampleCount - 1)
             ReadDhData()
         End If
 
@@ -288,7 +288,7 @@ Module ReportDataLoader
                         txt = txt & u
                     Next
 
-                    EncoderState.Long08 = txt
+                    EncoderState.SampleCount = txt
 
                 End If
 
@@ -341,7 +341,7 @@ Module ReportDataLoader
 
 
     ''' <summary>
-    ''' Converts Int07 traces of Long08 16-bit samples from Text22 into 4-byte Singles in Text12,
+    ''' Converts Int07 traces of SampleCount 16-bit samples from Text22 into 4-byte Singles in Text12,
     ''' and pads each trace with four zero floats. For example, 512 samples read 1024 bytes and
     ''' write 512 * 4 + 16 = 2064 bytes.
     ''' </summary>
@@ -355,9 +355,9 @@ Module ReportDataLoader
 
         EncoderState.Long06 = LOF(handle)
 
-        ' The input must hold Int07 * Long08 * 2 bytes. For example, 100 traces of 512 samples
+        ' The input must hold Int07 * SampleCount * 2 bytes. For example, 100 traces of 512 samples
         ' need 102400 bytes. A shorter file shows the message, clears Flag19 and writes nothing.
-        If EncoderState.Long06 < EncoderState.Int07 * (EncoderState.Long08 * 2) Then
+        If EncoderState.Long06 < EncoderState.Int07 * (EncoderState.SampleCount * 2) Then
 
             Dim rezult As MsgBoxResult = MsgBox(StringTable.DecodeString(16094), MsgBoxStyle.OkOnly)
             EncoderState.Flag19 = False
@@ -399,12 +399,12 @@ Module ReportDataLoader
 
                 My.Forms.MDIParent1.PrBar.Value = ii + 1
 
-                ' FileGet positions are 1-based, so trace ii starts at byte 2 * Long08 * ii + 1.
-                ' For example, with Long08 = 512 and ii = 2 it starts at 2049.
-                LonPos = ((EncoderState.Long08 * 2) * ii) + 1
+                ' FileGet positions are 1-based, so trace ii starts at byte 2 * SampleCount * ii + 1.
+                ' For example, with SampleCount = 512 and ii = 2 it starts at 2049.
+                LonPos = ((EncoderState.SampleCount * 2) * ii) + 1
                 FileGet(handle, Data, LonPos)
 
-                For i = 0 To (EncoderState.Long08 - 1)
+                For i = 0 To (EncoderState.SampleCount - 1)
                     ll = Data(i)
                     ' BitConverter.GetBytes on a Single gives 4 bytes in machine byte order.
                     Bytes = System.BitConverter.GetBytes(ll)
@@ -448,7 +448,7 @@ Module ReportDataLoader
             EncoderState.Factor06 = 32767
             EncoderState.Factor07 = EncoderState.Factor06 * (-1)
             SampleFileConverter.LowerBound = 0.0
-            EncoderState.Int29 = EncoderState.Long08
+            EncoderState.Int29 = EncoderState.SampleCount
             SampleFileConverter.TraceCount = 0
 
         End If

@@ -27,7 +27,7 @@ Partial Public Class dlgBath
         Dim ff As Integer = FreeFile()
         FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
-        Dim TraceLen As Short = CShort(App.Globals.Long08 + 4)
+        Dim TraceLen As Short = CShort(App.Globals.SampleCount + 4)
         ReDim traces(TraceLen - 1)
         Fmax = App.BinaryDataLoader.ChannelMode + 20
         ReDim mm(Fmax)
@@ -43,7 +43,7 @@ Partial Public Class dlgBath
         FilePut(SFN, App.BinaryDataLoader.Signature, 1, False)
         FilePut(SFN, App.BinaryDataLoader.Tolerance, 1 + 4)
         FilePut(SFN, App.BinaryDataLoader.DataTitle, 9, False)
-        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.Long08)
+        App.BinaryDataLoader.ChannelMode = CShort(App.Globals.SampleCount)
         FilePut(SFN, App.BinaryDataLoader.ChannelMode, 29 + 1)
 
         Dim XC As Integer = CInt(App.Globals.Factor09)
@@ -80,9 +80,9 @@ Partial Public Class dlgBath
         Me.Cursor = Cursors.WaitCursor
         Dim GFN As Integer = FreeFile() 'output file
         FileOpen(GFN, App.AppState.LastMessage, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        ' Fmax and mm are sized again from Long08 because the header pass sized them from the
+        ' Fmax and mm are sized again from SampleCount because the header pass sized them from the
         ' earlier ChannelMode.
-        Fmax = CInt(App.Globals.Long08 + 20)
+        Fmax = CInt(App.Globals.SampleCount + 20)
         ReDim mm(Fmax)
 
         ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
@@ -100,12 +100,12 @@ Partial Public Class dlgBath
             ' Lets the progress bar and label repaint during the long loop.
             Application.DoEvents()
             pbFunction.Value = i
-            ' Each source trace is Long08+4 Singles of 4 bytes, and FN is 1-based. For example,
-            ' Long08=512 gives 2064 bytes per record, so trace 2 starts at byte 4129.
-            FN = i * (App.Globals.Long08 + 4) * 4 + 1
+            ' Each source trace is SampleCount+4 Singles of 4 bytes, and FN is 1-based. For example,
+            ' SampleCount=512 gives 2064 bytes per record, so trace 2 starts at byte 4129.
+            FN = i * (App.Globals.SampleCount + 4) * 4 + 1
             ' Leaves the loop instead of reading a record that runs past the end of the source
             ' file.
-            If (FN + ((App.Globals.Long08 + 4) * 4)) - 1 > LOF(ff) Then Exit For
+            If (FN + ((App.Globals.SampleCount + 4) * 4)) - 1 > LOF(ff) Then Exit For
             FileGet(ff, traces, FN)
             If App.Globals.Int10 > 0 Then
                 ' A trace whose first value equals +Factor06 is flagged 1, and one equal to
@@ -117,7 +117,7 @@ Partial Public Class dlgBath
                 ' Factor06 maps to full scale 32767. For example, with Factor06=1.0 a sample of
                 ' 0.5 becomes 16384 after rounding to Long.
                 Dim v As Single = App.Globals.Factor06 / 32767
-                For j = 0 To App.Globals.Long08 - 1
+                For j = 0 To App.Globals.SampleCount - 1
                     h = traces(j) / v
                     ' The clamp is symmetric, so -32768 is never written.
                     If h > 32767 Then h = 32767
@@ -126,7 +126,7 @@ Partial Public Class dlgBath
                 Next
             End If
             If App.Globals.Short05 = 16 Then
-                For j = 0 To App.Globals.Long08 - 1
+                For j = 0 To App.Globals.SampleCount - 1
                     h = traces(j)
                     If h > 32767 Then h = 32767
                     If h < -32767 Then h = -32767
@@ -135,7 +135,7 @@ Partial Public Class dlgBath
             End If
 
             If App.Globals.Short05 = 8 Then
-                For j = 0 To App.Globals.Long08 - 1
+                For j = 0 To App.Globals.SampleCount - 1
                     ' 8-bit samples are stretched so 127 becomes 32767. For example, -64 becomes
                     ' -16512.
                     h = traces(j) * 32767 / 127
@@ -144,7 +144,7 @@ Partial Public Class dlgBath
                     mm(j) = h
                 Next
             End If
-            ' Output records start at byte 1500 and are Fmax*2 bytes each. With Long08=512,
+            ' Output records start at byte 1500 and are Fmax*2 bytes each. With SampleCount=512,
             ' Fmax=532, a record is 1064 bytes and trace 1 starts at 2564.
             FN = 1500 + (i * (Fmax * 2))
             FilePut(GFN, mm, FN)
@@ -156,14 +156,14 @@ Partial Public Class dlgBath
             For i = 0 To App.Globals.Int07 - 1
                 jt = i
                 If App.SignalBuffers.SegmentStarts(jt) = 1 Then
-                    ' This uses the same stride as the record layout, Long08*2+40 = Fmax*2. The
+                    ' This uses the same stride as the record layout, SampleCount*2+40 = Fmax*2. The
                     ' 2-byte code goes 40 bytes before mp, which is 1460 for i=0.
-                    mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
+                    mp = 1500 + (App.Globals.SampleCount * 2 + 40) * i
                     FN = mp - 40
                     FilePut(GFN, App.BinaryDataLoader.MarkerCodeA, FN)
                 End If
                 If App.SignalBuffers.SegmentStarts(jt) = 2 Then
-                    mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
+                    mp = 1500 + (App.Globals.SampleCount * 2 + 40) * i
                     FN = mp - 40
                     FilePut(GFN, App.BinaryDataLoader.MarkerCodeB, FN)
                 End If
@@ -178,18 +178,18 @@ Partial Public Class dlgBath
 
             For i = 0 To ss
                 Application.DoEvents()
-                FN = i * (App.Globals.Long08 + 4) * 4 + 1
-                If (FN + ((App.Globals.Long08 + 4) * 4)) - 1 > LOF(ff) Then Exit For
+                FN = i * (App.Globals.SampleCount + 4) * 4 + 1
+                If (FN + ((App.Globals.SampleCount + 4) * 4)) - 1 > LOF(ff) Then Exit For
                 FileGet(ff, traces, FN)
                 ' Three 8-byte Doubles sit at mp-38, mp-30 and mp-22, filling bytes mp-38 to mp-15
                 ' just after the 2-byte marker slot.
-                mp = 1500 + (App.Globals.Long08 * 2 + 40) * i
+                mp = 1500 + (App.Globals.SampleCount * 2 + 40) * i
                 FN = mp - 38
-                u = App.Globals.Long08 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.SampleCount : gg = traces(u) : FilePut(GFN, gg, FN)
                 FN = mp - 30
-                u = App.Globals.Long08 + 1 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.SampleCount + 1 : gg = traces(u) : FilePut(GFN, gg, FN)
                 FN = mp - 22
-                u = App.Globals.Long08 + 2 : gg = traces(u) : FilePut(GFN, gg, FN)
+                u = App.Globals.SampleCount + 2 : gg = traces(u) : FilePut(GFN, gg, FN)
             Next
         End If
 

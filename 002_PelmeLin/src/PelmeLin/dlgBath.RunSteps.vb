@@ -85,8 +85,8 @@ Partial Public Class dlgBath
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
 				My.Forms.dlgSurface.MAstat()
-				' CInt throws OverflowException if Long08 is outside the Integer range.
-				_counters(_currentIndex) = CInt(EncoderState.Long08)
+				' CInt throws OverflowException if SampleCount is outside the Integer range.
+				_counters(_currentIndex) = CInt(EncoderState.SampleCount)
 			End If
 
 			If k = 66 Then
@@ -95,7 +95,7 @@ Partial Public Class dlgBath
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
 				My.Forms.dlgSurfMan.RefreshSample()
-				_counters(_currentIndex) = CInt(EncoderState.Long08)
+				_counters(_currentIndex) = CInt(EncoderState.SampleCount)
 			End If
 
 			If k = 7 Then
@@ -138,7 +138,7 @@ Partial Public Class dlgBath
 
 		EncoderState.Text12 = Label1.Text
 		EncoderState.Long06 = _fileTicks(_currentIndex)
-		EncoderState.Long08 = _counters(_currentIndex)
+		EncoderState.SampleCount = _counters(_currentIndex)
 		EncoderState.Short05 = _byteBuffer(_currentIndex)
 		EncoderState.Int07 = CInt(_maximums(_currentIndex))
 		' Factor07 is the negative of Factor06. For example, index 5 gives Factor06 = 5 and

@@ -16,7 +16,7 @@ Partial Public Class dlgBath
   Public Sub DoFastFFT()
     Dim i, j, k, m As Long
     Dim lngPosition As Long = 1
-    Dim n As Short = EncoderState.Long08 - 1
+    Dim n As Short = EncoderState.SampleCount - 1
     Dim m_FftScanEndIndex As Long
     Dim srcffdata(0 To n) As Single
     Dim maxValue, minValue As Single
@@ -46,12 +46,12 @@ Partial Public Class dlgBath
     SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
 
     SignalBuffers.WindowType = 0
-    ' WindowType is Long08 when Long08 is a power of two from 4 to 65536. Otherwise it is the next
+    ' WindowType is SampleCount when SampleCount is a power of two from 4 to 65536. Otherwise it is the next
     ' power up, so 500 becomes 512. Outside that range it stays 0.
     For i = 2 To 16
       k = 2 ^ i
-      If k = EncoderState.Long08 Then
-        SignalBuffers.WindowType = EncoderState.Long08
+      If k = EncoderState.SampleCount Then
+        SignalBuffers.WindowType = EncoderState.SampleCount
         Exit For
       End If
     Next i
@@ -60,7 +60,7 @@ Partial Public Class dlgBath
       For i = 2 To 16
         k = 2 ^ i
         m = 2 ^ (i + 1)
-        If EncoderState.Long08 > k And EncoderState.Long08 < m Then
+        If EncoderState.SampleCount > k And EncoderState.SampleCount < m Then
           SignalBuffers.WindowType = m
           Exit For
         End If
@@ -98,16 +98,16 @@ Partial Public Class dlgBath
 
     '    Start record
     For i = SignalBuffers.StartSample To SignalBuffers.EndSample Step FFTStep
-      ' Each trace is stored as Long08 + 4 four-byte values, and offsets are 1-based. With Long08
-      ' = 512 a record is 2064 bytes, so trace 3 starts at byte 4129. Only the first Long08
+      ' Each trace is stored as SampleCount + 4 four-byte values, and offsets are 1-based. With SampleCount
+      ' = 512 a record is 2064 bytes, so trace 3 starts at byte 4129. Only the first SampleCount
       ' singles are read.
-      m = (((i - 1) * (EncoderState.Long08 + 4)) * 4) + 1
-      If m + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(nTempFileNum) Then Exit For
+      m = (((i - 1) * (EncoderState.SampleCount + 4)) * 4) + 1
+      If m + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(nTempFileNum) Then Exit For
       FileGet(nTempFileNum, srcffdata, m, False, False)
       ' Copied traces are packed with the same stride, so the loop below uses the same offset
       ' formula.
       FilePut(nTempFile1Num, srcffdata, lngPosition, False, False)
-      lngPosition = lngPosition + ((EncoderState.Long08 + 4) * 4)
+      lngPosition = lngPosition + ((EncoderState.SampleCount + 4) * 4)
       SignalBuffers.TotalSamples = SignalBuffers.TotalSamples + 1
     Next i
     FileClose(nTempFileNum)
@@ -117,12 +117,12 @@ Partial Public Class dlgBath
     'Start FFT
     For k = 1 To SignalBuffers.TotalSamples - 1
       System.Windows.Forms.Application.DoEvents()
-      m = (((k - 1) * (EncoderState.Long08 + 4)) * 4) + 1
-      If m + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(nTempFile1Num) Then Exit For
+      m = (((k - 1) * (EncoderState.SampleCount + 4)) * 4) + 1
+      If m + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(nTempFile1Num) Then Exit For
 
       FileGet(nTempFile1Num, srcffdata, m, False, False)
 
-      For i = 0 To EncoderState.Long08 - 1
+      For i = 0 To EncoderState.SampleCount - 1
         SignalBuffers.InputSamples(i) = srcffdata(i)
       Next i
       FFTResult = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, srcValue_q, DbmonRefImp, Index)
@@ -204,8 +204,8 @@ Partial Public Class dlgBath
     srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
     SignalBuffers.MaxValue = 20 * System.Math.Log10(srcValue_i)
     SignalBuffers.Offset = (1 / (EncoderState.Factor05 * 0.000000001))
-    ' With Factor05 = 0.2 and Long08 = 512, Offset is 5e9 and MeanValue is 1,280,000.
-    SignalBuffers.MeanValue = (EncoderState.Long08 / 2 * SignalBuffers.Offset * 0.000001)
+    ' With Factor05 = 0.2 and SampleCount = 512, Offset is 5e9 and MeanValue is 1,280,000.
+    SignalBuffers.MeanValue = (EncoderState.SampleCount / 2 * SignalBuffers.Offset * 0.000001)
 
     ' With SampleRate = 10 and OverlapCount = 256, this gives 10 × 1,280,000 / 255 ≈ 50,196.
     SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)

@@ -311,7 +311,7 @@ Partial Public Class dlgBath
 					' so its indices match the per-file arrays only when no file was skipped.
 					Dim a As Integer = lstTempP.Items.Add(EncoderState.Text12)
 
-					_counters(i) = CInt(EncoderState.Long08)
+					_counters(i) = CInt(EncoderState.SampleCount)
 					' CByte throws OverflowException outside 0 to 255. The CInt and CShort
 					' conversions below likewise throw when a value does not fit.
 					_byteBuffer(i) = CByte(EncoderState.Short05)

@@ -5,7 +5,7 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Background-removal dialog. Each trace loses the average of a window of N traces and is clipped
-''' to ±Factor06. The output goes to a new temp file whose records keep the input layout of Long08 +
+''' to ±Factor06. The output goes to a new temp file whose records keep the input layout of SampleCount +
 ''' 4 singles.
 ''' </summary>
 Public Class dlgBkGr
@@ -35,12 +35,12 @@ Public Class dlgBkGr
         End If
         txtFrom.Text = CStr(RunFlags.txt_LeftTrace)
         txtTo.Text = CStr(RunFlags.txt_RightTrace)
-        ' A stored right bound above Long08, or 0 or less, becomes the whole trace.
-        If RunFlags.txt_RightTrace > EncoderState.Long08 Then
-            txtTo.Text = CStr(EncoderState.Long08)
+        ' A stored right bound above SampleCount, or 0 or less, becomes the whole trace.
+        If RunFlags.txt_RightTrace > EncoderState.SampleCount Then
+            txtTo.Text = CStr(EncoderState.SampleCount)
         End If
         If RunFlags.txt_RightTrace <= 0 Then
-            txtTo.Text = CStr(EncoderState.Long08)
+            txtTo.Text = CStr(EncoderState.SampleCount)
         End If
         ' Stored bounds are sample indices (xnew and xold), so partial replay must run in sample
         ' mode.
@@ -69,9 +69,9 @@ Public Class dlgBkGr
         Dim i, j, sp, pos, k As Long
         Dim xdbl As Single
         Dim delta As Single
-        ' For Long08 = 512, nBound is 515, so every array holds 516 singles. That is one 2064-byte
+        ' For SampleCount = 512, nBound is 515, so every array holds 516 singles. That is one 2064-byte
         ' record, and FileGet fills it exactly.
-        Dim nBound As Long = EncoderState.Long08 + 4 - 1
+        Dim nBound As Long = EncoderState.SampleCount + 4 - 1
         Dim sngNSum As Long
         Dim breakDet As Boolean = False
         Dim BCKGR(nBound) As Long
@@ -127,18 +127,18 @@ Public Class dlgBkGr
                     GoTo SSS2
                 End If
             End If
-            ' FileGet positions start at 1. For Long08 = 512, trace 3 starts at byte 2 * 2064 + 1
+            ' FileGet positions start at 1. For SampleCount = 512, trace 3 starts at byte 2 * 2064 + 1
             ' = 4129.
-            pos = ((i - 1) * (EncoderState.Long08 + 4) * 4) + 1
+            pos = ((i - 1) * (EncoderState.SampleCount + 4) * 4) + 1
             ' The summing pass stops before a record that would run past the end of the file.
-            If pos + (EncoderState.Long08 + 4) * 4 - 1 > LOF(ix) Then Exit For
+            If pos + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(ix) Then Exit For
             FileGet(ix, a1, pos)
-            For k = 2 To EncoderState.Long08 - 1
+            For k = 2 To EncoderState.SampleCount - 1
                 xdbl = a1(k)
                 BCKGR(k) = BCKGR(k) + xdbl
             Next
         Next i
-        For k = 2 To EncoderState.Long08 - 1
+        For k = 2 To EncoderState.SampleCount - 1
             ' The window average for a sample. With N = 4 and a summed sample of 40, yn is 10.
             yn(k) = BCKGR(k) / SignalBuffers.SampleCount
         Next
@@ -175,7 +175,7 @@ Public Class dlgBkGr
             If ((RunFlags.IsInteractive = False) And (RunFlags.IsCancelled = False)) Then
                 PrBar.Value = i + 1  'Заполнение строки состояния
             End If
-            pos = ((i - 1) * (EncoderState.Long08 + 4) * 4) + 1
+            pos = ((i - 1) * (EncoderState.SampleCount + 4) * 4) + 1
             FileGet(ix, a1, pos)
             ' A fresh, zeroed buffer for each trace.
             ReDim EncoderState.Factors01(nBound)
@@ -183,7 +183,7 @@ Public Class dlgBkGr
                 For j = 0 To 2
                     EncoderState.Factors01(j) = a1(j)
                 Next
-                For j = 2 To EncoderState.Long08 - 1
+                For j = 2 To EncoderState.SampleCount - 1
                     xdbl = a1(j) - yn(j)
                     EncoderState.Factors01(j) = xdbl
                     If (EncoderState.Factors01(j) > EncoderState.Factor06) Then EncoderState.Factors01(j) = EncoderState.Factor06
@@ -196,7 +196,7 @@ Public Class dlgBkGr
                 If ((xnew = 1) Or (xnew = 2)) Then
                     xnew = 3
                 End If
-                For j = 0 To EncoderState.Long08 - 1
+                For j = 0 To EncoderState.SampleCount - 1
                     EncoderState.Factors01(j) = a1(j)
                 Next
                 ' xnew and xold are Single and are rounded into Long loop bounds here.
@@ -211,7 +211,7 @@ Public Class dlgBkGr
             End If
             ' Start of trace i + N, the trace that enters the window. With N = 5 and i = 1 it
             ' reads trace 6, so the window becomes traces 2 to 6.
-            pos = (i + (SignalBuffers.SampleCount - 1)) * (EncoderState.Long08 + 4) * 4 + 1  'Положение указателя    
+            pos = (i + (SignalBuffers.SampleCount - 1)) * (EncoderState.SampleCount + 4) * 4 + 1  'Положение указателя    
             ' Once i + N reaches Int07, the last record of the file is read instead. With 100
             ' traces and N = 5, this happens from i = 95 on.
             brBk = EncoderState.Int07 - (i + SignalBuffers.SampleCount)
@@ -222,7 +222,7 @@ Public Class dlgBkGr
                 pos = (LOF(ix)) - spEnd + 1
             End If
             FileGet(ix, yBk, pos)
-            For j = 3 To EncoderState.Long08 - 1
+            For j = 3 To EncoderState.SampleCount - 1
                 xdbl = yBk(j)
                 delta = a1(j)
                 ' Adds the entering trace and drops trace i, keeping BCKGR the sum of N traces.
@@ -239,7 +239,7 @@ Public Class dlgBkGr
                 EncoderState.Factors01(j) = a1(j)
             Next
             'записываем обработанные средой du/dt
-            For j = 0 To EncoderState.Long08 - 1
+            For j = 0 To EncoderState.SampleCount - 1
                 xdbl = EncoderState.Factors01(j)
                 data = BitConverter.GetBytes(xdbl)
                 br = 0
@@ -250,16 +250,16 @@ Public Class dlgBkGr
                 Loop
             Next
             'записываем исходные данные поправку и усредненное
-            xdbl = a1(EncoderState.Long08)
-            ' The trailer values a1(Long08) to a1(Long08 + 2) are copied unchanged. A zero takes
-            ' the fourth slot, so output records keep the length Long08 + 4.
+            xdbl = a1(EncoderState.SampleCount)
+            ' The trailer values a1(SampleCount) to a1(SampleCount + 2) are copied unchanged. A zero takes
+            ' the fourth slot, so output records keep the length SampleCount + 4.
             data = BitConverter.GetBytes(xdbl)
             br = 0
             Do While (br <= 3)
                 BkrFile.WriteByte(data(br))
                 br = br + 1
             Loop
-            k = EncoderState.Long08 + 1
+            k = EncoderState.SampleCount + 1
             xdbl = a1(k)
             data = BitConverter.GetBytes(xdbl)
             br = 0
@@ -268,7 +268,7 @@ Public Class dlgBkGr
                 br = br + 1
             Loop
 
-            k = EncoderState.Long08 + 2
+            k = EncoderState.SampleCount + 2
             xdbl = a1(k)
             data = BitConverter.GetBytes(xdbl)
             br = 0
@@ -315,19 +315,19 @@ SSS:    ReDim vResult(0)
 
                 Dim fh As Integer = FreeFile()
                 FileOpen(fh, EncoderState.Text59, OpenMode.Binary)
-                ' The file size sets the trace count. For Long08 = 512, 99 records of 2064 bytes
+                ' The file size sets the trace count. For SampleCount = 512, 99 records of 2064 bytes
                 ' (204336 bytes) give Int07 = 99.
                 EncoderState.Long19 = LOF(fh)
                 FileClose(fh)
 
                 ' вычисляем число трасс в файле в зависимости от числа точек в трассе.
 
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
 
                 EncoderState.Int04 = CInt(i_MainForm.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
 
-                i_MainForm.lblSampl.Text = CStr(EncoderState.Long08)
+                i_MainForm.lblSampl.Text = CStr(EncoderState.SampleCount)
                 i_MainForm.lblRange.Text = Format(EncoderState.Factor05, "0.0")
                 i_MainForm.lblTempF.Text = SignalBuffers.FileTitle
 
@@ -374,7 +374,7 @@ SSS2:
         If TypeOf EncoderState.Form03 Is MainForm Then
             Dim i_MainForm As MainForm = CType(EncoderState.Form03, MainForm)
 
-            i_MainForm.lblSampl.Text = CStr(EncoderState.Long08)
+            i_MainForm.lblSampl.Text = CStr(EncoderState.SampleCount)
             i_MainForm.lblRange.Text = Format(EncoderState.Factor05, "0.0")
 
             EncoderState.Text12 = i_MainForm.lblTempF.Text
@@ -486,7 +486,7 @@ SSS2:
                                 End If
                             End If
                             ' In sample mode, From is raised to at least 1 and To is capped to
-                            ' Long08.
+                            ' SampleCount.
                             If rbTime.Checked = False Then
                                 If Val(txtFrom.Text) >= Val(txtTo.Text) Then
                                     StatusMessages.StatusText = "#5285"  'Заносим в номер сообщения заданный номер.
@@ -501,11 +501,11 @@ SSS2:
                                 If Val(txtFrom.Text) <= 0 Then
                                     txtFrom.Text = CStr(1)
                                 End If
-                                If Val(txtTo.Text) > EncoderState.Long08 Then
-                                    txtTo.Text = CStr(EncoderState.Long08)
+                                If Val(txtTo.Text) > EncoderState.SampleCount Then
+                                    txtTo.Text = CStr(EncoderState.SampleCount)
                                 End If
                                 If Val(txtTo.Text) <= 0 Then
-                                    txtTo.Text = CStr(EncoderState.Long08)
+                                    txtTo.Text = CStr(EncoderState.SampleCount)
                                 End If
                             End If
                         End If
@@ -554,18 +554,18 @@ SSS2:
                     If (Not SignalBuffers.IsFiltered) Then
                         Dim xOrds As Single = xORD1
                         If (rbTime.Checked = True) Then
-                            ' Time to sample index. With Long08 = 512 and Factor05 = 100, From 25
+                            ' Time to sample index. With SampleCount = 512 and Factor05 = 100, From 25
                             ' gives xnew = 128 and To 50 gives xold = 255.
-                            xnew = xOrds * EncoderState.Long08 / EncoderState.Factor05
-                            xold = xORD * EncoderState.Long08 / EncoderState.Factor05 - 1
+                            xnew = xOrds * EncoderState.SampleCount / EncoderState.Factor05
+                            xold = xORD * EncoderState.SampleCount / EncoderState.Factor05 - 1
                             ' A start out of range falls back to 0 and an end out of range to
-                            ' Long08 - 1, giving the whole trace.
-                            If (xnew <= 0) Or (xnew >= EncoderState.Long08) Then
+                            ' SampleCount - 1, giving the whole trace.
+                            If (xnew <= 0) Or (xnew >= EncoderState.SampleCount) Then
                                 xnew = 0
                                 xORD1 = 1
                             End If
-                            If (xold >= EncoderState.Long08) Or (xold <= 0) Then
-                                xold = EncoderState.Long08 - 1
+                            If (xold >= EncoderState.SampleCount) Or (xold <= 0) Then
+                                xold = EncoderState.SampleCount - 1
                                 xORD = EncoderState.Factor05
                             End If
                         End If
@@ -574,13 +574,13 @@ SSS2:
                             ' 9.
                             xnew = xOrds - 1
                             xold = xORD - 1
-                            If (xnew <= 0) Or (xnew >= EncoderState.Long08) Then
+                            If (xnew <= 0) Or (xnew >= EncoderState.SampleCount) Then
                                 xnew = 0
                                 xORD1 = 1
                             End If
-                            If (xold >= EncoderState.Long08) Or (xold <= 0) Then
-                                xold = EncoderState.Long08 - 1
-                                xORD = EncoderState.Long08 - 1
+                            If (xold >= EncoderState.SampleCount) Or (xold <= 0) Then
+                                xold = EncoderState.SampleCount - 1
+                                xORD = EncoderState.SampleCount - 1
                             End If
                         End If
 
@@ -642,7 +642,7 @@ SSS2:
     ''' </summary>
     Private Sub rbSamp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbSamp.Click
         txtFrom.Text = CStr(1)
-        txtTo.Text = CStr(EncoderState.Long08)
+        txtTo.Text = CStr(EncoderState.SampleCount)
 
     End Sub
 

@@ -156,8 +156,8 @@ Public Class dlgCompress
 
         'Procedure that reads the file of data and creates a new one with the more concise data
         Dim uu As Integer
-        ' uu keeps Long08 from entry, so the stop path can put it back.
-        uu = EncoderState.Long08
+        ' uu keeps SampleCount from entry, so the stop path can put it back.
+        uu = EncoderState.SampleCount
 
         TempFile = My.Computer.FileSystem.GetTempFileName()
         Dim fi As String
@@ -175,32 +175,32 @@ Public Class dlgCompress
 
         localStream = File.OpenWrite(TempFile)
 
-        fLn = EncoderState.Long08 + 4
+        fLn = EncoderState.SampleCount + 4
 
         ReDim value(fLn - 1)
-        ReDim value_comp(EncoderState.Long08)
+        ReDim value_comp(EncoderState.SampleCount)
 
-        FileArr = EncoderState.Int07 * EncoderState.Long08
+        FileArr = EncoderState.Int07 * EncoderState.SampleCount
 
         ReDim value_all(FileArr)
 
-        Dim CompData(EncoderState.Long08) As Single
+        Dim CompData(EncoderState.SampleCount) As Single
 
-        NewColumns = EncoderState.Long08 \ NewR
+        NewColumns = EncoderState.SampleCount \ NewR
 
         Dim Ncont As Long
         Dim MinV As Single
         Dim NewSampl As Short
 
         ' The column count is rounded down to a multiple of 4, and NewR is then derived again from
-        ' it. With Long08 = 512 and NewR = 5, 102 becomes 100 and NewR stays 512 \ 100 = 5. Long08
+        ' it. With SampleCount = 512 and NewR = 5, 102 becomes 100 and NewR stays 512 \ 100 = 5. SampleCount
         ' \ NewR must be at least 4 here, or NewColumns becomes 0.
         If NewColumns / 4 <> Fix(NewColumns / 4) Then
             QuarterInd = NewColumns \ 4
             NewColumns = QuarterInd * 4
         End If
 
-        NewR = EncoderState.Long08 \ NewColumns
+        NewR = EncoderState.SampleCount \ NewColumns
 
         fLn = uu - 1
         RowInUsefFile = 0
@@ -210,8 +210,8 @@ Public Class dlgCompress
         PrBar.Value = 1
         Ncont = 0
 
-        LastInd = EncoderState.Long08 - 1
-        NewSampl = Math.Floor(EncoderState.Long08 / NewR)
+        LastInd = EncoderState.SampleCount - 1
+        NewSampl = Math.Floor(EncoderState.SampleCount / NewR)
 
         For AcT = 0 To EncoderState.Int07 - 1
 
@@ -237,14 +237,14 @@ Public Class dlgCompress
                 GoTo ReadLoop
             End If
 
-            ' Each source trace is a record of Long08 samples plus 4 trailing floats, so (Long08 +
-            ' 4) * 4 bytes, and FileGet positions are 1-based. With Long08 = 512 a record is 2064
+            ' Each source trace is a record of SampleCount samples plus 4 trailing floats, so (SampleCount +
+            ' 4) * 4 bytes, and FileGet positions are 1-based. With SampleCount = 512 a record is 2064
             ' bytes, so trace 1 starts at byte 2065.
-            filnum = AcT * ((EncoderState.Long08 + 4) * 4) + 1
+            filnum = AcT * ((EncoderState.SampleCount + 4) * 4) + 1
 
             ' A trace whose record would run past the end of the file is not read. The loop ends
             ' there and keeps what has already been written.
-            If filnum + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(FileNumb) Then
+            If filnum + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(FileNumb) Then
                 Exit For
             End If
 
@@ -254,9 +254,9 @@ Public Class dlgCompress
             Ncont = 0
 
 
-            ' This loop runs floor(Long08 / NewR) times, so Ncont ends equal to NewSampl. That is
+            ' This loop runs floor(SampleCount / NewR) times, so Ncont ends equal to NewSampl. That is
             ' exactly the number of values written below. With 512 and 3 it runs 170 times.
-            For kli = 0 To EncoderState.Long08 - NewR Step NewR
+            For kli = 0 To EncoderState.SampleCount - NewR Step NewR
                 MinV = 0
 
                 For ser = 0 To NewR - 1
@@ -298,7 +298,7 @@ Public Class dlgCompress
 
             'Introducing the incremental value
 
-            savValue = value(EncoderState.Long08)
+            savValue = value(EncoderState.SampleCount)
             ourBytes = BitConverter.GetBytes(savValue)
 
             For CurrByte = 0 To 3
@@ -309,7 +309,7 @@ Public Class dlgCompress
 
             'Introducing the x valuequivalent 
 
-            RowInUsefFile = EncoderState.Long08 + 1
+            RowInUsefFile = EncoderState.SampleCount + 1
             savValue = value(RowInUsefFile)
 
             ourBytes = BitConverter.GetBytes(savValue)
@@ -323,7 +323,7 @@ Public Class dlgCompress
 
             'Introducing the y valuequivalent 
 
-            RowInUsefFile = EncoderState.Long08 + 2
+            RowInUsefFile = EncoderState.SampleCount + 2
             savValue = value(RowInUsefFile)
 
             ourBytes = BitConverter.GetBytes(savValue)
@@ -374,12 +374,12 @@ Public Class dlgCompress
                 SpanLen = EndInd - StartInd
 
                 ' The sample span is widened to the next multiple of 4, with at most 11 tries. If
-                ' it passes Long08 it is clamped there. For example, 170 becomes 172.
+                ' it passes SampleCount it is clamped there. For example, 170 becomes 172.
                 If SpanLen / 4 <> Fix(SpanLen / 4) Then
                     For TryCount = 0 To 10
                         EndInd = EndInd + 1
-                        If EndInd > EncoderState.Long08 Then
-                            EndInd = EncoderState.Long08
+                        If EndInd > EncoderState.SampleCount Then
+                            EndInd = EncoderState.SampleCount
                             StartInd = StartInd - 1
                         End If
                         SpanLen = EndInd - StartInd
@@ -392,12 +392,12 @@ Public Class dlgCompress
                 NewSampl = EndInd
 
                 ' Factor05 is scaled by the ratio of new to old samples, so it must run before
-                ' Long08 is overwritten below. With 100, 172 and 512 it gives 33.59.
-                EncoderState.Factor05 = NewSampl * EncoderState.Factor05 / EncoderState.Long08
+                ' SampleCount is overwritten below. With 100, 172 and 512 it gives 33.59.
+                EncoderState.Factor05 = NewSampl * EncoderState.Factor05 / EncoderState.SampleCount
                 .lblRange.Text = Format(EncoderState.Factor05, "#,###.##")
                 EncoderState.Text59 = TempFile
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
-                EncoderState.Long08 = NewSampl
+                EncoderState.SampleCount = NewSampl
 
                 filnumbDDD = FreeFile()
 
@@ -405,8 +405,8 @@ Public Class dlgCompress
                 EncoderState.Long19 = LOF(filnumbDDD)
                 FileClose(filnumbDDD)
                 ' The trace count is taken again from the temporary file's length: bytes / 4 /
-                ' (Long08 + 4). It depends on the new Long08 set just above.
-                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.Long08 + 4))
+                ' (SampleCount + 4). It depends on the new SampleCount set just above.
+                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = NewSampl
                 ScanListUpdater.UpdateScanLists()
                 .lblEnd.Text = CStr(NewSampl)
@@ -455,8 +455,8 @@ ReadLoop:
 
         If TypeOf EncoderState.Form03 Is MainForm Then
             With CType(EncoderState.Form03, MainForm)
-                EncoderState.Long08 = uu
-                .lblSampl.Text = CStr(EncoderState.Long08)
+                EncoderState.SampleCount = uu
+                .lblSampl.Text = CStr(EncoderState.SampleCount)
                 .lblRange.Text = Format(EncoderState.Factor05, "#,###.##")
                 EncoderState.Text12 = .lblTempF.Text
                 Application.DoEvents()
@@ -554,7 +554,7 @@ ReadLoop:
         Dim ReadArr, SCCont, wa, ColArr, g1, filnum, LenVal, NewScans, FIn_BS, arco As Long
 
         Dim LastInd As Integer
-        LastInd = EncoderState.Long08 - 1
+        LastInd = EncoderState.SampleCount - 1
 
         ' CreatePassfile sets FreeFile_ind, and the next line reuses that number. It also writes
         ' byte 255 at position 1 of Text12.
@@ -565,19 +565,19 @@ ReadLoop:
         ' Traces left over after whole groups are dropped. For example, 1003 traces with NewR 4
         ' give 250 scans, and 3 are dropped.
         NewScans = EncoderState.Int07 \ NewR
-        ReadArr = NewScans * EncoderState.Long08
-        Dim TempData(EncoderState.Long08) As Single
+        ReadArr = NewScans * EncoderState.SampleCount
+        Dim TempData(EncoderState.SampleCount) As Single
 
         Dim Check_head As Integer
-        Check_head = EncoderState.Long08 + 4
+        Check_head = EncoderState.SampleCount + 4
         Dim ArrV(Check_head) As Single
 
         ReDim value_all(ReadArr)
 
         ' This buffer holds NewR consecutive source records, so one FileGet reads a whole group.
-        LenVal = (EncoderState.Long08 + 4) * NewR
+        LenVal = (EncoderState.SampleCount + 4) * NewR
         ReDim value(LenVal)
-        LenVal = EncoderState.Long08 * NewR
+        LenVal = EncoderState.SampleCount * NewR
         FIn_BS = 0
 
         PrBar.Minimum = 0
@@ -591,7 +591,7 @@ ReadLoop:
         Dim contTrue As Boolean = False
         Dim contFalse As Boolean = False
 
-        LenVal = (EncoderState.Long08 + 4) * NewR
+        LenVal = (EncoderState.SampleCount + 4) * NewR
         ' From here on, any run-time error jumps to ToSkip. That closes both files and finishes as
         ' normal with the traces written so far.
         On Error GoTo ToSkip
@@ -619,22 +619,22 @@ ReadLoop:
                 GoTo ReadLoop
             End If
 
-            ' This is the byte position of group Ncont. With Long08 = 512 and NewR = 4, group 1
+            ' This is the byte position of group Ncont. With SampleCount = 512 and NewR = 4, group 1
             ' starts at 1 + 4 * 2064 = 8257.
-            filnum = Ncont * NewR * (EncoderState.Long08 + 4) * 4 + 1
+            filnum = Ncont * NewR * (EncoderState.SampleCount + 4) * 4 + 1
             Ncont = Ncont + 1
 
             FileGet(FreeFile_ind, value_comp, filnum)
             ' The accumulators are cleared for each group because TempData is summed across the
             ' group's traces.
-            ReDim TempData(EncoderState.Long08)
+            ReDim TempData(EncoderState.SampleCount)
             contTrue = False
             ReDim ArrV(Check_head)
 
             For arco = 0 To NewR - 1
 
                 uuCont = SCCont + arco
-                LenVal = (arco * (EncoderState.Long08 + 4))
+                LenVal = (arco * (EncoderState.SampleCount + 4))
 
                 ' When the first sample of any trace in the group equals Factor06 or its negative,
                 ' that marker is put back into the averaged trace. If both occur, the negative is
@@ -648,32 +648,32 @@ ReadLoop:
                 End If
 
                 ' Sample 0 of each trace is not summed here.
-                For wa = 1 To EncoderState.Long08 - 1
+                For wa = 1 To EncoderState.SampleCount - 1
 
-                    LenVal = (arco * (EncoderState.Long08 + 4) + wa)
+                    LenVal = (arco * (EncoderState.SampleCount + 4) + wa)
                     TempData(wa) = value_comp(LenVal) + TempData(wa)
 
                 Next wa
 
                 ' The trailer values are overwritten for every trace, so the last trace of the
                 ' group supplies them.
-                ArrInd = EncoderState.Long08
-                LenVal = (arco * (EncoderState.Long08 + 4) + EncoderState.Long08)
+                ArrInd = EncoderState.SampleCount
+                LenVal = (arco * (EncoderState.SampleCount + 4) + EncoderState.SampleCount)
                 ArrV(ArrInd) = value_comp(LenVal)
 
-                ArrInd = EncoderState.Long08 + 1
-                LenVal = (arco * (EncoderState.Long08 + 4) + (EncoderState.Long08 + 1))
+                ArrInd = EncoderState.SampleCount + 1
+                LenVal = (arco * (EncoderState.SampleCount + 4) + (EncoderState.SampleCount + 1))
                 ArrV(ArrInd) = value_comp(LenVal)
 
-                ArrInd = EncoderState.Long08 + 2
-                LenVal = (arco * (EncoderState.Long08 + 4) + (EncoderState.Long08 + 2))
+                ArrInd = EncoderState.SampleCount + 2
+                LenVal = (arco * (EncoderState.SampleCount + 4) + (EncoderState.SampleCount + 2))
                 ArrV(ArrInd) = value_comp(LenVal)
 
             Next arco
 
-            For ColArr = 0 To EncoderState.Long08 - 1
+            For ColArr = 0 To EncoderState.SampleCount - 1
                 ' Output sample i is the mean of input sample i + 1 over the group.
-                ' TempData(Long08) is never summed, so the last output sample is 0.
+                ' TempData(SampleCount) is never summed, so the last output sample is 0.
                 ArrV(ColArr) = TempData(ColArr + 1) / NewR
             Next ColArr
 
@@ -685,7 +685,7 @@ ReadLoop:
                 ArrV(0) = EncoderState.Factor06 * -1
             End If
 
-            For Sav = 0 To EncoderState.Long08 - 1
+            For Sav = 0 To EncoderState.SampleCount - 1
 
                 savValue = ArrV(Sav)
 
@@ -701,7 +701,7 @@ ReadLoop:
 
             'Introducing the incremental value
 
-            savValue = ArrV(EncoderState.Long08)
+            savValue = ArrV(EncoderState.SampleCount)
             ourBytes = BitConverter.GetBytes(savValue)
 
             For CurrByte = 0 To 3
@@ -712,7 +712,7 @@ ReadLoop:
 
             'Introducing the x valuequivalent 
 
-            g1 = EncoderState.Long08 + 1
+            g1 = EncoderState.SampleCount + 1
             savValue = ArrV(g1)
             ourBytes = BitConverter.GetBytes(savValue)
 
@@ -725,7 +725,7 @@ ReadLoop:
 
             'Introducing the y valuequivalent 
 
-            g1 = EncoderState.Long08 + 2
+            g1 = EncoderState.SampleCount + 2
             savValue = ArrV(g1)
 
             ourBytes = BitConverter.GetBytes(savValue)
@@ -807,7 +807,7 @@ ToSkip:
                 EncoderState.Long19 = LOF(filnumb)
                 FileClose(filnumb)
 
-                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.Long08 + 4))
+                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.SampleCount + 4))
 
                 My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
 

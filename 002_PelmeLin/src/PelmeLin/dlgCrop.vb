@@ -233,14 +233,14 @@ err_:
         SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName()
         Dim TempName As String = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
 
-        WorksamL = EncoderState.Long08 + 4
+        WorksamL = EncoderState.SampleCount + 4
 
         ReDim Worksamp(WorksamL - 1)
 
         StRR = 0
 
 
-        a1 = EncoderState.Long08 - 1
+        a1 = EncoderState.SampleCount - 1
         Dim Hl = FreeFile()
         FileOpen(Hl, EncoderState.Text12, OpenMode.Binary)
 
@@ -263,19 +263,19 @@ err_:
             ' StRR runs from 0 to LenR - 1, which stays within Minimum 0 and Maximum LenR.
             PrBar.Value = StRR
 
-            ' Trace numbers and FileGet positions are 1-based and each record holds Long08 + 4
-            ' Singles of 4 bytes. With Long08 = 512 a record is 2064 bytes, so trace J = 3 starts
+            ' Trace numbers and FileGet positions are 1-based and each record holds SampleCount + 4
+            ' Singles of 4 bytes. With SampleCount = 512 a record is 2064 bytes, so trace J = 3 starts
             ' reading at byte 4129: record index 2 counting from zero.
-            FinR = (J - 1) * ((EncoderState.Long08 + 4) * 4) + 1
+            FinR = (J - 1) * ((EncoderState.SampleCount + 4) * 4) + 1
 
-            ' Worksamp holds one record, Long08 + 4 elements. Only indices 0 to Long08 + 2 are
+            ' Worksamp holds one record, SampleCount + 4 elements. Only indices 0 to SampleCount + 2 are
             ' copied out.
             FileGet(Hl, Worksamp, FinR)
 
-            ' Each output record keeps the input layout: Long08 samples, the three trailing
-            ' values, then a zero in the last slot. This keeps the record size at Long08 + 4
+            ' Each output record keeps the input layout: SampleCount samples, the three trailing
+            ' values, then a zero in the last slot. This keeps the record size at SampleCount + 4
             ' Singles, which the recount below relies on.
-            For K = 0 To EncoderState.Long08 - 1
+            For K = 0 To EncoderState.SampleCount - 1
                 SerL = Worksamp(K)
                 bytData = BitConverter.GetBytes(SerL)
 
@@ -284,21 +284,21 @@ err_:
                 Next K1
             Next K
 
-            K = EncoderState.Long08
+            K = EncoderState.SampleCount
             SerL = Worksamp(K)
             bytData = BitConverter.GetBytes(SerL)
             For K1 = 0 To 3
                 pData.WriteByte(bytData(K1))
             Next K1
 
-            K = EncoderState.Long08 + 1
+            K = EncoderState.SampleCount + 1
             SerL = Worksamp(K)
             bytData = BitConverter.GetBytes(SerL)
             For K1 = 0 To 3
                 pData.WriteByte(bytData(K1))
             Next K1
 
-            K = EncoderState.Long08 + 2
+            K = EncoderState.SampleCount + 2
             SerL = Worksamp(K)
             bytData = BitConverter.GetBytes(SerL)
             For K1 = 0 To 3
@@ -345,9 +345,9 @@ Errorn:
             EncoderState.Long19 = LOF(Hl1)
             FileClose(Hl1)
 
-            ' Recount the scans from the temp file's size. For example, 100 records with Long08 =
+            ' Recount the scans from the temp file's size. For example, 100 records with SampleCount =
             ' 512 give 206400 bytes, and 206400 / 4 / 516 = 100.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
 
             EncoderState.Int04 = CInt(myMainForm.lblEnd.Text)
 

@@ -145,7 +145,7 @@ Public Class dlgCut
         Dim lfnr As Long
         Dim fChk As Long
         Dim IAmScans As Long
-        Dim FileCopyBufferSize As Long = EncoderState.Long08 + 4
+        Dim FileCopyBufferSize As Long = EncoderState.SampleCount + 4
         Dim BuffN1() As Single
 
 
@@ -163,7 +163,7 @@ Public Class dlgCut
         IAmScans = SignalBuffers.EndSample - SignalBuffers.StartSample
 
         lfnr = EncoderState.Int07 - IAmScans - 1
-        fChk = lfnr * EncoderState.Long08
+        fChk = lfnr * EncoderState.SampleCount
         ReDim BuffN1(fChk)
 
         PrBar.Minimum = 0
@@ -175,20 +175,20 @@ Public Class dlgCut
             Application.DoEvents()
             PrBar.Value = indx
 
-            ' Each record is Long08 samples plus four Singles, 4 bytes each, and FileGet positions
-            ' start at 1. With Long08 = 512, a record is 2064 bytes and trace 3 starts at 3 * 2064
+            ' Each record is SampleCount samples plus four Singles, 4 bytes each, and FileGet positions
+            ' start at 1. With SampleCount = 512, a record is 2064 bytes and trace 3 starts at 3 * 2064
             ' + 1 = 6193.
-            PosR = iCnt * ((EncoderState.Long08 + 4) * 4) + 1
+            PosR = iCnt * ((EncoderState.SampleCount + 4) * 4) + 1
 
             ' Stops copying before a record that would run past the end of the file.
-            If PosR + (EncoderState.Long08 + 4) * 4 - 1 > LOF(FL) Then
+            If PosR + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(FL) Then
                 Exit For
             Else
 
                 FileGet(FL, bBuf, PosR)
 
 
-                For ii As Int16 = 0 To EncoderState.Long08 - 1
+                For ii As Int16 = 0 To EncoderState.SampleCount - 1
 
                     qNtr = bBuf(ii)
                     byHdx = BitConverter.GetBytes(qNtr)
@@ -198,7 +198,7 @@ Public Class dlgCut
 
                 Next
 
-                NtR = EncoderState.Long08
+                NtR = EncoderState.SampleCount
                 qNtr = bBuf(NtR) 'time
 
                 byHdx = BitConverter.GetBytes(qNtr)
@@ -207,7 +207,7 @@ Public Class dlgCut
 
                 Next
 
-                NtR = EncoderState.Long08 + 1 ' x
+                NtR = EncoderState.SampleCount + 1 ' x
                 qNtr = bBuf(NtR)
 
                 byHdx = BitConverter.GetBytes(qNtr)
@@ -216,7 +216,7 @@ Public Class dlgCut
 
                 Next
 
-                NtR = EncoderState.Long08 + 2 ' y
+                NtR = EncoderState.SampleCount + 2 ' y
                 qNtr = bBuf(NtR)
 
                 byHdx = BitConverter.GetBytes(qNtr)
@@ -244,11 +244,11 @@ Public Class dlgCut
             Application.DoEvents()
             PrBar.Value = indx
 
-            PosR = iCnt * ((EncoderState.Long08 + 4) * 4) + 1
+            PosR = iCnt * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(FL, bBuf, PosR)
 
 
-            For ii As Int16 = 0 To EncoderState.Long08 - 1
+            For ii As Int16 = 0 To EncoderState.SampleCount - 1
 
                 qNtr = bBuf(ii)
 
@@ -261,7 +261,7 @@ Public Class dlgCut
             Next
 
 
-            NtR = EncoderState.Long08
+            NtR = EncoderState.SampleCount
             qNtr = bBuf(NtR) 'time
 
             byHdx = BitConverter.GetBytes(qNtr)
@@ -271,7 +271,7 @@ Public Class dlgCut
             Next
 
 
-            NtR = EncoderState.Long08 + 1 '' x
+            NtR = EncoderState.SampleCount + 1 '' x
             qNtr = bBuf(NtR)
 
             byHdx = BitConverter.GetBytes(qNtr)
@@ -280,7 +280,7 @@ Public Class dlgCut
 
             Next
 
-            NtR = EncoderState.Long08 + 2 '' y
+            NtR = EncoderState.SampleCount + 2 '' y
             qNtr = bBuf(NtR)
 
             byHdx = BitConverter.GetBytes(qNtr)
@@ -337,9 +337,9 @@ NoPart:
 
             FileClose(lfn)
 
-            ' The count comes from the new file length. With 206400 bytes and Long08 = 512: 206400
+            ' The count comes from the new file length. With 206400 bytes and SampleCount = 512: 206400
             ' / 4 / 516 = 100 traces.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
             EncoderState.Int04 = mForm.lblEnd.Text
             ScanListUpdater.UpdateScanLists()
             mForm.Cursor = Cursors.Default

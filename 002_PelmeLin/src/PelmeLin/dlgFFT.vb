@@ -628,8 +628,8 @@ PROC_ERR:
         ReDim LogGriddata(0)
         GridIndex = 1
         Dim LogPos As Single
-        ' Pixels per decade. Example: width 428 and Long08 1024 give 428 / log10(512) ≈ 158.
-        Dim LogScale As Single = picFFT.Width / Math.Log10(EncoderState.Long08 / 2)
+        ' Pixels per decade. Example: width 428 and SampleCount 1024 give 428 / log10(512) ≈ 158.
+        Dim LogScale As Single = picFFT.Width / Math.Log10(EncoderState.SampleCount / 2)
         If SpanHz <= 1000000 Then
             ScaleLimit = SpanHz
             GridStep = 1
@@ -719,12 +719,12 @@ PROC_ERR:
         SignalBuffers.WindowType = 0
         Dim FftSize As Integer
         Dim PowIndex As Long
-        ' WindowType becomes Long08 rounded up to a power of two. Example: 1000 gives 1024, and
+        ' WindowType becomes SampleCount rounded up to a power of two. Example: 1000 gives 1024, and
         ' 1024 stays 1024. Below 4, or from 131072 up, it stays 0.
         For PowIndex = 2 To 16
             FftSize = 2 ^ PowIndex
-            If FftSize = EncoderState.Long08 Then
-                SignalBuffers.WindowType = EncoderState.Long08
+            If FftSize = EncoderState.SampleCount Then
+                SignalBuffers.WindowType = EncoderState.SampleCount
                 Exit For
             End If
         Next
@@ -732,7 +732,7 @@ PROC_ERR:
             For PowIndex = 2 To 16
                 FftSize = 2 ^ PowIndex
                 Dim NextSize As Long = 2 ^ (PowIndex + 1)
-                If EncoderState.Long08 > FftSize And EncoderState.Long08 < NextSize Then
+                If EncoderState.SampleCount > FftSize And EncoderState.SampleCount < NextSize Then
                     SignalBuffers.WindowType = NextSize
                     Exit For
                 End If
@@ -740,9 +740,9 @@ PROC_ERR:
         End If
         ' Half the window. Example: 1024 gives 512.
         SignalBuffers.OverlapCount = SignalBuffers.WindowType / 2
-        ' Uses Long08 itself, not the rounded size, and the Offset already set. In this dialog
-        ' only lblFREQUncHz recomputes Offset. Example: Long08 1000 gives 500 * Offset * 0.000001.
-        SignalBuffers.MeanValue = EncoderState.Long08 / 2 * SignalBuffers.Offset * 0.000001
+        ' Uses SampleCount itself, not the rounded size, and the Offset already set. In this dialog
+        ' only lblFREQUncHz recomputes Offset. Example: SampleCount 1000 gives 500 * Offset * 0.000001.
+        SignalBuffers.MeanValue = EncoderState.SampleCount / 2 * SignalBuffers.Offset * 0.000001
         MarkerDisplay = False
         picFFT.Invalidate()
         MouseInMarker = False

@@ -50,7 +50,7 @@ Partial Public Class dlgFilters
         FileSystem.FileOpen(infile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         _outputStream = File.OpenWrite(_tempFilePath)
 
-        toInt = EncoderState.Long08 + 4 - 1
+        toInt = EncoderState.SampleCount + 4 - 1
         ReDim _copyBuffer(toInt) : Dim inBuffer(toInt) As Single
         ReDim SignalBuffers.InputSamples(SignalBuffers.WindowType)
         ReDim SignalBuffers.OutputReal(SignalBuffers.WindowType)
@@ -95,11 +95,11 @@ Partial Public Class dlgFilters
                 End If
             End If
             'read from input file
-            offset = index * (EncoderState.Long08 + 4) * 4 + 1
+            offset = index * (EncoderState.SampleCount + 4) * 4 + 1
 
             ' Stops before a trace that would run past the end of the file, so a short tail is
             ' never read as a partial record.
-            If offset + (EncoderState.Long08 + 4) * 4 - 1 > LOF(infile) Then
+            If offset + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(infile) Then
                 EncoderState.Long09 = index + 1
                 Exit For
             End If
@@ -107,9 +107,9 @@ Partial Public Class dlgFilters
 
             FileSystem.FileGet(infile, inBuffer, offset)
 
-            ' Samples 1 to Long08-1 feed the transform at the same positions. inBuffer(0) stays
+            ' Samples 1 to SampleCount-1 feed the transform at the same positions. inBuffer(0) stays
             ' out of filtering and is put back at the start of the output.
-            For j = 1 To EncoderState.Long08 - 1
+            For j = 1 To EncoderState.SampleCount - 1
                 SignalBuffers.InputSamples(j) = inBuffer(j)
             Next
 
@@ -170,7 +170,7 @@ Partial Public Class dlgFilters
             Call EoFFTNative.EoFFT(temp, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
 
             ' Filtered samples are clamped to the range minus Factor06 to plus Factor06.
-            For j = 1 To EncoderState.Long08 - 1
+            For j = 1 To EncoderState.SampleCount - 1
                 If SignalBuffers.InputSamples(j) > EncoderState.Factor06 Then
                     SignalBuffers.InputSamples(j) = EncoderState.Factor06
                 End If
@@ -184,7 +184,7 @@ Partial Public Class dlgFilters
             Next
 
             'write to temp file
-            For k = 0 To EncoderState.Long08 - 1
+            For k = 0 To EncoderState.SampleCount - 1
                 CurValue = _copyBuffer(k)
                 _valueBytes = System.BitConverter.GetBytes(CurValue)
                 For _byteIndex = 0 To 3
@@ -193,20 +193,20 @@ Partial Public Class dlgFilters
             Next
 
 
-            CurValue = inBuffer(EncoderState.Long08)
+            CurValue = inBuffer(EncoderState.SampleCount)
             _valueBytes = System.BitConverter.GetBytes(CurValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next
 
-            toInt = EncoderState.Long08 + 1
+            toInt = EncoderState.SampleCount + 1
             CurValue = inBuffer(toInt)
             _valueBytes = System.BitConverter.GetBytes(CurValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next
 
-            toInt = EncoderState.Long08 + 2
+            toInt = EncoderState.SampleCount + 2
             CurValue = inBuffer(toInt)
             _valueBytes = System.BitConverter.GetBytes(CurValue)
             For _byteIndex = 0 To 3
@@ -256,12 +256,12 @@ Partial Public Class dlgFilters
                 FileSystem.FileOpen(filterHandle, EncoderState.Text59, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
                 EncoderState.Long19 = FileSystem.LOF(filterHandle)
                 FileSystem.FileClose(filterHandle)
-                ' The record count comes from the output length. 206400 bytes with Long08 = 512
+                ' The record count comes from the output length. 206400 bytes with SampleCount = 512
                 ' gives 206400 / 4 / 516 = 100. It is then replaced by Long09 further down.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
                 EncoderState.Int04 = F.lblEnd.Text
                 Call ScanListUpdater.UpdateScanLists()
-                F.lblSampl.Text = CStr(EncoderState.Long08)
+                F.lblSampl.Text = CStr(EncoderState.SampleCount)
                 F.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                 F.lblAmScans.Text = CStr(EncoderState.Long09)
 
@@ -293,7 +293,7 @@ L0:
                 Dim F As MainForm
                 F = EncoderState.Form03
 
-                F.lblSampl.Text = CStr(EncoderState.Long08)
+                F.lblSampl.Text = CStr(EncoderState.SampleCount)
                 F.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                 EncoderState.Text12 = F.lblTempF.Text
                 Application.DoEvents()

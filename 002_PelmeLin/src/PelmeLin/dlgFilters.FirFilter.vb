@@ -24,26 +24,26 @@ Partial Public Class dlgFilters
         _tempFilePath = My.Computer.FileSystem.GetTempFileName()
         _tempFileName = My.Computer.FileSystem.GetName(_tempFilePath)
 
-        _decimation = App.Globals.Long08 * 2
+        _decimation = App.Globals.SampleCount * 2
 
         ' This array is sized on the first call and kept across calls. Only indices 0 to _tapCount
         ' are written, so it needs at least 5 elements.
-        Static _spectrumData(App.Globals.Long08) As Double
+        Static _spectrumData(App.Globals.SampleCount) As Double
         Static _cachedBuffer(_decimation) As Double
 
-        _dataPosition = App.Globals.Long08
+        _dataPosition = App.Globals.SampleCount
         _tapCount = 4
 
         FileNum = FreeFile()
         FileOpen(FileNum, App.Globals.Text12, OpenMode.Binary)
 
         _outputStream = File.OpenWrite(_tempFilePath)
-        fn = App.Globals.Long08 + 4 - 1
+        fn = App.Globals.SampleCount + 4 - 1
         ReDim _copyBuffer(fn)
         ReDim Dat(fn)
         _elapsedTicks = 0
         ReDim App.SignalBuffers.InputSamples(App.SignalBuffers.WindowType)
-        ' ReDim zeroes the buffer on every call. Index 0 and the indices above Long08 are never
+        ' ReDim zeroes the buffer on every call. Index 0 and the indices above SampleCount are never
         ' written, so the filter runs over the trace followed by zero padding.
         ReDim _cachedBuffer(_decimation)
         ReDim _doubleBuffer(_decimation)
@@ -90,20 +90,20 @@ Partial Public Class dlgFilters
                 My.Forms.dlgBath.pbFunction.Value = i
             End If
 
-            ' Each trace is Long08 + 4 singles of 4 bytes, and FileGet counts bytes from 1. With
-            ' Long08 = 512, trace 2 starts at 2 * 516 * 4 + 1 = 4129.
-            L1 = i * (App.Globals.Long08 + 4) * 4 + 1
+            ' Each trace is SampleCount + 4 singles of 4 bytes, and FileGet counts bytes from 1. With
+            ' SampleCount = 512, trace 2 starts at 2 * 516 * 4 + 1 = 4129.
+            L1 = i * (App.Globals.SampleCount + 4) * 4 + 1
 
             ' The loop ends at the first trace that would run past the end of the file, so a
             ' partial trailing record is never read.
-            If L1 + (App.Globals.Long08 + 4) * 4 - 1 > LOF(FileNum) Then
+            If L1 + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(FileNum) Then
                 App.Globals.Long09 = i + 1
                 Exit For
             End If
 
             FileGet(FileNum, Dat, L1)
 
-            ' Samples 1 to Long08-1 go in at the same positions; Dat(0) and the trailer stay out.
+            ' Samples 1 to SampleCount-1 go in at the same positions; Dat(0) and the trailer stay out.
             For K = 1 To _dataPosition - 1
                 _cachedBuffer(K) = Dat(K)
             Next
@@ -136,16 +136,16 @@ Partial Public Class dlgFilters
             Next
 
             ' The first M = 7 filter outputs, the filter's delay, are skipped. The offset plus
-            ' Long08 must fit in the 2 * Long08 + 1 outputs, which needs Long08 of at least 6.
-            Array.Copy(_displayValues, M, _copyBuffer, 0, App.Globals.Long08)
+            ' SampleCount must fit in the 2 * SampleCount + 1 outputs, which needs SampleCount of at least 6.
+            Array.Copy(_displayValues, M, _copyBuffer, 0, App.Globals.SampleCount)
             ' The first value of each record is passed through unfiltered and replaces the filter
             ' output at that position.
             _copyBuffer(0) = Dat(0)
 
-            ' The output record keeps the input length of Long08 + 4 singles: Long08 filtered
+            ' The output record keeps the input length of SampleCount + 4 singles: SampleCount filtered
             ' values, three raw values from Dat, then a zero. This keeps the trace count derived
             ' from the file size correct.
-            For N = 0 To App.Globals.Long08 - 1
+            For N = 0 To App.Globals.SampleCount - 1
                 Fxx = _copyBuffer(N)
                 _valueBytes = BitConverter.GetBytes(Fxx)
                 _byteIndex = 0
@@ -154,7 +154,7 @@ Partial Public Class dlgFilters
                     _byteIndex = _byteIndex + 1
                 Loop While _byteIndex <= 3
             Next
-            Fxx = Dat(App.Globals.Long08)
+            Fxx = Dat(App.Globals.SampleCount)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
             Do
@@ -162,7 +162,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            J = App.Globals.Long08 + 1
+            J = App.Globals.SampleCount + 1
             Fxx = Dat(J)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
@@ -172,7 +172,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            J = App.Globals.Long08 + 2
+            J = App.Globals.SampleCount + 2
             Fxx = Dat(J)
             _valueBytes = BitConverter.GetBytes(Fxx)
             _byteIndex = 0
@@ -228,12 +228,12 @@ Partial Public Class dlgFilters
                 FileOpen(F1, App.Globals.Text59, OpenMode.Binary)
                 App.Globals.Long19 = LOF(F1)
                 FileClose(F1)
-                ' The trace count comes from the file size: a 206400-byte file with Long08 = 512
+                ' The trace count comes from the file size: a 206400-byte file with SampleCount = 512
                 ' gives 206400 / 4 / 516 = 100.
-                App.Globals.Int07 = App.Globals.Long19 / 4 / (App.Globals.Long08 + 4)
+                App.Globals.Int07 = App.Globals.Long19 / 4 / (App.Globals.SampleCount + 4)
                 App.Globals.Int04 = fmM.lblEnd.Text
                 App.ScanListUpdater.UpdateScanLists()
-                fmM.lblSampl.Text = App.Globals.Long08
+                fmM.lblSampl.Text = App.Globals.SampleCount
                 fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
 
                 fmM.lblAmScans.Text = App.Globals.Long09
@@ -271,7 +271,7 @@ Quit:
             If TypeOf App.Globals.Form03 Is MainForm Then
 
                 fmM = CType(App.Globals.Form03, MainForm)
-                fmM.lblSampl.Text = App.Globals.Long08
+                fmM.lblSampl.Text = App.Globals.SampleCount
                 fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
 
                 App.Globals.Text12 = fmM.lblTempF.Text

@@ -29,8 +29,8 @@ Partial Public Class dlgFilters
         Dim jj As Long, kk As Long, mm As Long
         Dim ByteValue As Single
 
-        ' Upper bound Long08 + 3 gives Long08 + 4 elements, which is exactly one record.
-        ii = EncoderState.Long08 + 4 - 1
+        ' Upper bound SampleCount + 3 gives SampleCount + 4 elements, which is exactly one record.
+        ii = EncoderState.SampleCount + 4 - 1
         ReDim _copyBuffer(0 To ii)
         ReDim Temp(0 To ii)
 
@@ -76,24 +76,24 @@ Partial Public Class dlgFilters
             End If
 
 
-            ' Each trace is one record of Long08 + 4 singles, and FileGet offsets start at 1. For
-            ' example, with Long08 = 512 a record is 516 × 4 = 2064 bytes, so trace 2 starts at
+            ' Each trace is one record of SampleCount + 4 singles, and FileGet offsets start at 1. For
+            ' example, with SampleCount = 512 a record is 516 × 4 = 2064 bytes, so trace 2 starts at
             ' byte 4129.
-            offset_ = ix * (EncoderState.Long08 + 4) * 4 + 1
+            offset_ = ix * (EncoderState.SampleCount + 4) * 4 + 1
 
             ' A partial record at the end of the file ends the loop, and no record is written for
             ' it.
-            If (offset_ + (EncoderState.Long08 + 4) * 4) - 1 > LOF(FileStr) Then
+            If (offset_ + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(FileStr) Then
                 EncoderState.Long09 = ix + 1
                 Exit For
             End If
             FileGet(FileStr, Temp, offset_)
-            ' Temp(0) is not a sample, so only samples 1 to Long08-1 go into _inputSamples, at
+            ' Temp(0) is not a sample, so only samples 1 to SampleCount-1 go into _inputSamples, at
             ' the same positions.
-            For jj = 1 To EncoderState.Long08 - 1
+            For jj = 1 To EncoderState.SampleCount - 1
                 _inputSamples(jj) = Temp(jj)
             Next
-            For jj = 0 To EncoderState.Long08 - 1
+            For jj = 0 To EncoderState.SampleCount - 1
                 If jj = 0 Then
 
                     ' The first argument differs only on the first sample of each trace, so each
@@ -105,7 +105,7 @@ Partial Public Class dlgFilters
                 _doubleBuffer(jj) = _filterOutput
             Next
 
-            For jj = 0 To EncoderState.Long08 - 1
+            For jj = 0 To EncoderState.SampleCount - 1
                 If jj = 0 Then
 
                     kk = _signalProcessor.IIR_Filter(1, _doubleBuffer(jj), _centerFrequency, _filterCoefficient, _filterOutput, _filterLastOutput)
@@ -122,9 +122,9 @@ Partial Public Class dlgFilters
                 _copyBuffer(0) = Temp(0)
             Next
 
-            ' The output record keeps the input size: Long08 samples, then three trailing values
+            ' The output record keeps the input size: SampleCount samples, then three trailing values
             ' copied unchanged, then a zero. This lets the same offset formula read the temp file.
-            For mm = 0 To EncoderState.Long08 - 1
+            For mm = 0 To EncoderState.SampleCount - 1
                 ByteValue = _copyBuffer(mm)
                 _valueBytes = BitConverter.GetBytes(ByteValue)
                 For _byteIndex = 0 To 3
@@ -133,20 +133,20 @@ Partial Public Class dlgFilters
             Next mm
 
 
-            ByteValue = Temp(EncoderState.Long08)
+            ByteValue = Temp(EncoderState.SampleCount)
             _valueBytes = BitConverter.GetBytes(ByteValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next _byteIndex
 
-            kk = EncoderState.Long08 + 1
+            kk = EncoderState.SampleCount + 1
             ByteValue = Temp(kk)
             _valueBytes = BitConverter.GetBytes(ByteValue)
             For _byteIndex = 0 To 3
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next _byteIndex
 
-            kk = EncoderState.Long08 + 2
+            kk = EncoderState.SampleCount + 2
             ByteValue = Temp(kk)
             _valueBytes = BitConverter.GetBytes(ByteValue)
             For _byteIndex = 0 To 3
@@ -194,10 +194,10 @@ Partial Public Class dlgFilters
                     FileClose(FileStr2)
                     ' Int07 is set from the file size while the scan lists update, and is then
                     ' replaced by Long09. For example, 20640 bytes / 4 / 516 gives 10 traces.
-                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
                     EncoderState.Int04 = .lblEnd.Text
                     ScanListUpdater.UpdateScanLists()
-                    .lblSampl.Text = EncoderState.Long08
+                    .lblSampl.Text = EncoderState.SampleCount
                     .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                     .lblAmScans.Text = EncoderState.Long09
                     EncoderState.Int07 = EncoderState.Long09
@@ -232,7 +232,7 @@ DONE:
         offset_ = 0
         If TypeOf EncoderState.Form03 Is MainForm Then
             With CType(EncoderState.Form03, MainForm)
-                .lblSampl.Text = EncoderState.Long08
+                .lblSampl.Text = EncoderState.SampleCount
                 .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                 EncoderState.Text12 = .lblTempF.Text
                 Application.DoEvents()

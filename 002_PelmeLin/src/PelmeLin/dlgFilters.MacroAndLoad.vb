@@ -15,11 +15,11 @@ Partial Public Class dlgFilters
         _hideGuides = False
         ' Factor05 is scaled by 1e-9 before taking the reciprocal, so 0.1 gives 1e10.
         App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
-        ' This is the upper limit both filter values must stay below. For example, Long08 = 512
+        ' This is the upper limit both filter values must stay below. For example, SampleCount = 512
         ' and Factor05 = 0.1 give Offset = 1e10 and MeanValue = 256 * 1e10 * 1e-6 = 2.56e6.
-        App.SignalBuffers.MeanValue = App.Globals.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
+        App.SignalBuffers.MeanValue = App.Globals.SampleCount / 2 * App.SignalBuffers.Offset * 10 ^ -6
 
-        _filterCoefficient = App.Globals.Long08 / (App.Globals.Factor05 * 10 ^ -9)
+        _filterCoefficient = App.Globals.SampleCount / (App.Globals.Factor05 * 10 ^ -9)
 
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
@@ -29,13 +29,13 @@ Partial Public Class dlgFilters
         Dim a As Long = 2
         Dim i As Long
 
-        ' WindowType becomes Long08 itself when Long08 is a power of two from 4 to 65536.
+        ' WindowType becomes SampleCount itself when SampleCount is a power of two from 4 to 65536.
         ' Otherwise the next loop rounds it up to the next power of two, so 500 gives 512. Values
         ' below 5 or of 131072 and above leave it 0.
         Do
             i = 2 ^ a
-            If i = App.Globals.Long08 Then
-                App.SignalBuffers.WindowType = App.Globals.Long08
+            If i = App.Globals.SampleCount Then
+                App.SignalBuffers.WindowType = App.Globals.SampleCount
                 Exit Do
             End If
             a = a + 1
@@ -46,7 +46,7 @@ Partial Public Class dlgFilters
             Do
                 i = 2 ^ a
                 i1 = 2 ^ (a + 1)
-                If App.Globals.Long08 > i And App.Globals.Long08 < i1 Then
+                If App.Globals.SampleCount > i And App.Globals.SampleCount < i1 Then
                     App.SignalBuffers.WindowType = i1
                     Exit Do
                 End If
@@ -122,7 +122,7 @@ Partial Public Class dlgFilters
         End If
         _hideGuides = False
         App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
-        _filterCoefficient = App.Globals.Long08 / (App.Globals.Factor05 * 10 ^ -9)
+        _filterCoefficient = App.Globals.SampleCount / (App.Globals.Factor05 * 10 ^ -9)
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
 
@@ -133,8 +133,8 @@ Partial Public Class dlgFilters
 
         Do
             i = 2 ^ a
-            If i = App.Globals.Long08 Then
-                App.SignalBuffers.WindowType = App.Globals.Long08
+            If i = App.Globals.SampleCount Then
+                App.SignalBuffers.WindowType = App.Globals.SampleCount
                 Exit Do
             End If
             a = a + 1
@@ -145,7 +145,7 @@ Partial Public Class dlgFilters
             Do
                 i = 2 ^ a
                 i1 = 2 ^ (a + 1)
-                If App.Globals.Long08 > i And App.Globals.Long08 < i1 Then
+                If App.Globals.SampleCount > i And App.Globals.SampleCount < i1 Then
                     App.SignalBuffers.WindowType = i1
                     Exit Do
                 End If
@@ -156,7 +156,7 @@ Partial Public Class dlgFilters
         ' WindowType is a power of two or 0, so halving it is exact and rounding changes nothing.
         App.SignalBuffers.OverlapCount = System.Math.Round(App.SignalBuffers.WindowType / 2)
 
-        App.SignalBuffers.MeanValue = App.Globals.Long08 / 2 * App.SignalBuffers.Offset * 10 ^ -6
+        App.SignalBuffers.MeanValue = App.Globals.SampleCount / 2 * App.SignalBuffers.Offset * 10 ^ -6
         ReDim _inputSamples(App.SignalBuffers.WindowType)
         ReDim _doubleBuffer(App.SignalBuffers.WindowType)
 

@@ -90,8 +90,8 @@ Partial Public Class dlgGain
             CreatAscan_Array()
             ' The trace is rebuilt and copied before gain is applied. Each move then scales the
             ' unscaled samples, so gain never compounds across moves.
-            ReDim _ascanBackup(EncoderState.Long08)
-            Array.Copy(_ascanData, _ascanBackup, EncoderState.Long08)
+            ReDim _ascanBackup(EncoderState.SampleCount)
+            Array.Copy(_ascanData, _ascanBackup, EncoderState.SampleCount)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
                 For i = 0 To EncoderState.Short53 - 1
@@ -103,7 +103,7 @@ Partial Public Class dlgGain
                 _altPointScreenY(i) = e.Y
                 ComputeGainCurve()
             End If
-            For k = 0 To EncoderState.Long08 - 1
+            For k = 0 To EncoderState.SampleCount - 1
                 ' Gain values are offset by one, so sample k uses gain k + 1.
                 gc = _ascanBackup(k) * _gainValues(k + 1)
                 _ascanData(k) = gc
@@ -147,15 +147,15 @@ fin:
         Me.BackColor = Color.White
         ' k scales samples so that Factor06 maps to the distance from the top to the baseline.
         k = _baselineY / EncoderState.Factor06
-        ' The divisor is Long08 - 4 because plotting starts at sample 2.
-        dx = Width / (EncoderState.Long08 - 4)
+        ' The divisor is SampleCount - 4 because plotting starts at sample 2.
+        dx = Width / (EncoderState.SampleCount - 4)
         lblTrace.Text = CStr(EncoderState.Long22 + 1)
         _curvePoints.Clear()
 
         ' The raw trace is drawn only until gain has been calculated. After that, the gained trace
         ' at the end replaces it.
         If Not _gainCalculated Then
-            For i = 2 To EncoderState.Long08 - 1
+            For i = 2 To EncoderState.SampleCount - 1
                 x = dx * i
                 If _isInitialized Then
                     ' With _isInitialized set, the trace is drawn with inverted polarity.
@@ -253,8 +253,8 @@ fin:
 
         If _gainCalculated Then
             _curvePoints.Clear()
-            ' Indexing from 1 to Long08 matches the one-based offset of _gainValues.
-            For i = 1 To EncoderState.Long08
+            ' Indexing from 1 to SampleCount matches the one-based offset of _gainValues.
+            For i = 1 To EncoderState.SampleCount
                 x = dx * i
                 y = (_baselineY - _gainValues(i) * _echoWeights(i) * k)
                 _curvePoints.Add(New Point(x, y))

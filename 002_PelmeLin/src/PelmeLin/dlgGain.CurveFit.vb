@@ -29,7 +29,7 @@ Partial Public Class dlgGain
         Dim Bb As Long
         Dim hasEcho As Boolean
 
-        Bb = 2 * EncoderState.Long08
+        Bb = 2 * EncoderState.SampleCount
 
         ' Every point starts at 1 before fitting. Points 0 and 1 are never refitted below, so they
         ' keep this value.
@@ -101,7 +101,7 @@ Partial Public Class dlgGain
                 i = 0
                 GT = 0
                 G_Tempn = 0
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 4)
+                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 4)
                     ' Straight-line interpolation across the segment. With _averageWindow = 50,
                     ' P02 = 1 and P03 = 2, sample i = 25 gets 1.5.
                     Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
@@ -111,7 +111,7 @@ Partial Public Class dlgGain
 
 
                 hasEcho = False
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 6)
+                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 6)
                     ' The product is stored in a Long, so peaks are compared as rounded whole
                     ' numbers.
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
@@ -171,7 +171,7 @@ Partial Public Class dlgGain
                     ' Point j also starts the following segment, so that segment is interpolated
                     ' again. It stops before the final sample.
                     For n = _averageWindow * j To _averageWindow * (j + 1)
-                        If n >= (EncoderState.Long08 - 1) Then
+                        If n >= (EncoderState.SampleCount - 1) Then
                             Exit For
                         End If
                         Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
@@ -188,7 +188,7 @@ Partial Public Class dlgGain
 
                     hasEcho = False
                     For n = _averageWindow * (j - 1) To _averageWindow * (j + 1)
-                        If n >= (EncoderState.Long08 - 6) Then Exit For
+                        If n >= (EncoderState.SampleCount - 6) Then Exit For
                         G_TempCEU = _gainValues(n) * _echoWeights(n)
                         If _echoWeights(n) <> 0 Then hasEcho = True
 
@@ -233,14 +233,14 @@ Partial Public Class dlgGain
                 i = 0
                 GT = 0
                 G_Tempn = 0
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 4)
+                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 4)
                     Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
                     _gainValues(n) = Val
                     i = i + 1
                 Next n
 
                 hasEcho = False
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.Long08 - 6)
+                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 6)
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
                     If _echoWeights(n) <> 0 Then hasEcho = True
                     If G_TempCEU < GT Then GT = G_TempCEU
@@ -290,7 +290,7 @@ Partial Public Class dlgGain
                     EncoderState.Precision03 = Math.Pow(10, (EncoderState.Factors10(j + 1) / 20))
                     i = 0
                     For n = _averageWindow * j To _averageWindow * (j + 1)
-                        If n >= (EncoderState.Long08 - 1) Then
+                        If n >= (EncoderState.SampleCount - 1) Then
                             Exit For
                         End If
                         Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
@@ -306,7 +306,7 @@ Partial Public Class dlgGain
 
                     hasEcho = False
                     For n = _averageWindow * (j - 1) To _averageWindow * (j + 1)
-                        If n >= (EncoderState.Long08 - 6) Then Exit For
+                        If n >= (EncoderState.SampleCount - 6) Then Exit For
                         G_TempCEU = _gainValues(n) * _echoWeights(n)
                         If _echoWeights(n) <> 0 Then hasEcho = True
 
@@ -371,8 +371,8 @@ Partial Public Class dlgGain
         Call CreatAscan_Array()
         ' _ascanData is rewritten from this copy further down, so the copy has to be taken before
         ' that loop.
-        ReDim _ascanBackup(EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, EncoderState.Long08)
+        ReDim _ascanBackup(EncoderState.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, EncoderState.SampleCount)
 
 
         ' Implicit text-to-number conversion. Invalid text jumps to ErrExit after the copy has
@@ -390,9 +390,9 @@ Partial Public Class dlgGain
             ' upper 40 and 10 dB, the row is 200 - 30*200/60 = 100.
             _ascanYPositions(n) = picAscan.Height - (EncoderState.Factors10(n) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
-        For i = 0 To EncoderState.Long08 - 1
+        For i = 0 To EncoderState.SampleCount - 1
             Dim DD1 As Single
-            ' Sample i uses gain entry i+1, so _gainValues needs at least Long08+1 entries.
+            ' Sample i uses gain entry i+1, so _gainValues needs at least SampleCount+1 entries.
             DD1 = _ascanBackup(i) * _gainValues(i + 1)
             _ascanData(i) = DD1
         Next
@@ -416,7 +416,7 @@ ErrExit:
 
         ' ReDim without Preserve zero-fills the array, so entries above Int07 stay 0 and those up
         ' to Int07 become unity.
-        ReDim _gainValues(EncoderState.Long08)
+        ReDim _gainValues(EncoderState.SampleCount)
 
         Dim n As Long
 
@@ -466,8 +466,8 @@ err_ex:
         End If
 
         Call CreatAscan_Array()
-        ReDim _ascanBackup(EncoderState.Long08)
-        Array.Copy(_ascanData, _ascanBackup, EncoderState.Long08)
+        ReDim _ascanBackup(EncoderState.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, EncoderState.SampleCount)
 
 
         EncoderState.Factors10(GCount) = GainPoint9.Text
@@ -481,7 +481,7 @@ err_ex:
         For n = 0 To EncoderState.Short53 - 1
             _ascanYPositions(n) = picAscan.Height - (EncoderState.Factors10(n) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
-        For i = 0 To EncoderState.Long08 - 1
+        For i = 0 To EncoderState.SampleCount - 1
             Dim DD1 As Single
             DD1 = _ascanBackup(i) * _gainValues(i + 1)
             _ascanData(i) = DD1

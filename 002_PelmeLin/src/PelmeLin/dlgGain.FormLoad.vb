@@ -58,9 +58,9 @@ Partial Public Class dlgGain
             FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
             EncoderState.Long19 = LOF(fn)
             FileClose(fn)
-            ' Each trace holds Long08 + 4 four-byte values. For example, 1,040,000 bytes with
-            ' Long08 = 256 gives 1,040,000 / 4 / 260 = 1000 traces.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+            ' Each trace holds SampleCount + 4 four-byte values. For example, 1,040,000 bytes with
+            ' SampleCount = 256 gives 1,040,000 / 4 / 260 = 1000 traces.
+            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
 
             lblTrace.Text = EncoderState.Long22 + 1
             ' This scales the upper limit to half the picture height. For example, a baseline of
@@ -90,7 +90,7 @@ Partial Public Class dlgGain
             If (Mf.lblRev.Text = StringTable.DecodeString(9950)) Then _isInitialized = True Else _isInitialized = False
             Call CalculateTimeRange()
             ' ReDim zeroes every gain value, so in interactive mode entries past index 9 stay 0.
-            ReDim _gainValues(EncoderState.Long08)
+            ReDim _gainValues(EncoderState.SampleCount)
             Dim i As Short
             Dim r As Single
             Dim l As Long
@@ -99,7 +99,7 @@ Partial Public Class dlgGain
                 For i = 0 To 9
                     EncoderState.Factors10(i) = 0.0
                 Next i
-                For i = 0 To EncoderState.Long08
+                For i = 0 To EncoderState.SampleCount
                     _gainValues(i) = 1
                 Next i
             End If
@@ -113,12 +113,12 @@ Partial Public Class dlgGain
             r = EncoderState.Factor05 / 3
             txtWS.Text = Format(r, StringTable.DecodeString(24662))
 
-            ' For example, Long08 = 512 gives a window of 51 and a gain index of Floor(512 / 51) =
+            ' For example, SampleCount = 512 gives a window of 51 and a gain index of Floor(512 / 51) =
             ' 10, so _stepValues has 11 entries.
-            _peakWindowSize = EncoderState.Long08 / 10
-            _gainIndex = Floor(EncoderState.Long08 / _peakWindowSize)
+            _peakWindowSize = EncoderState.SampleCount / 10
+            _gainIndex = Floor(EncoderState.SampleCount / _peakWindowSize)
             ReDim _stepValues(_gainIndex)
-            _frameCount = CInt(EncoderState.Long08 - 1)
+            _frameCount = CInt(EncoderState.SampleCount - 1)
             ReDim _gainSamples(_frameCount)
             l = _gainIndex + 1
             ReDim _peakIndices(CInt(l))
@@ -144,9 +144,9 @@ Partial Public Class dlgGain
         Call CreatAscan_Array()
         Dim i As Long
         Dim gained As Single
-        For i = 0 To EncoderState.Long08 - 1
-            ' Sample i uses gain i + 1. _gainValues has Long08 + 1 entries, so the last sample
-            ' reads index Long08.
+        For i = 0 To EncoderState.SampleCount - 1
+            ' Sample i uses gain i + 1. _gainValues has SampleCount + 1 entries, so the last sample
+            ' reads index SampleCount.
             gained = _ascanData(i) * _gainValues(i + 1)
             _ascanData(i) = gained
         Next i

@@ -29,10 +29,10 @@ Partial Public Class dlgGain
             End If
             App.Globals.Factors10(pointIndex) = CSng(_currentText)
             CreatAscan_Array()
-            ReDim _ascanBackup(CInt(App.Globals.Long08))
+            ReDim _ascanBackup(CInt(App.Globals.SampleCount))
             ' The multiply below writes into _ascanData, so it reads from this copy and never from
             ' its own output.
-            Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+            Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
             Else
@@ -45,8 +45,8 @@ Partial Public Class dlgGain
                 ' limits -20 and 20, gain 1 gives 200 - 21*200/40 = 95.
                 _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-            For j = 0 To CInt(App.Globals.Long08 - 1)
-                ' Sample j takes gain entry j+1, so _gainValues needs Long08+1 entries, which the
+            For j = 0 To CInt(App.Globals.SampleCount - 1)
+                ' Sample j takes gain entry j+1, so _gainValues needs SampleCount+1 entries, which the
                 ' ReDim in ResetScanSettings provides.
                 value = _ascanBackup(j) * _gainValues(j + 1)
                 _ascanData(j) = value
@@ -77,8 +77,8 @@ L0:
             End If
             App.Globals.Factors10(pointIndex) = CSng(_currentText)
             CreatAscan_Array()
-            ReDim _ascanBackup(CInt(App.Globals.Long08))
-            Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+            ReDim _ascanBackup(CInt(App.Globals.SampleCount))
+            Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
             Else
@@ -89,7 +89,7 @@ L0:
             For i = 0 To App.Globals.Short53 - 1
                 _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-            For j = 0 To CInt(App.Globals.Long08 - 1)
+            For j = 0 To CInt(App.Globals.SampleCount - 1)
                 value = _ascanBackup(j) * _gainValues(j + 1)
                 _ascanData(j) = value
             Next
@@ -151,17 +151,17 @@ L0:
         _upperLimit = App.Globals.Short72
         _lowerLimit = CShort(App.Globals.Short72 * -1)
         App.Globals.Flag48 = True
-        ReDim _gainValues(CInt(App.Globals.Long08))
+        ReDim _gainValues(CInt(App.Globals.SampleCount))
         _isEditing = False
         _dataScale = _baselineY / _upperLimit
         Dim i As Short
         Dim windowSize As Single = App.Globals.Factor05 / 3.0F
         txtWS.Text = Format(windowSize, App.StringTable.DecodeString(24662))
-        ' Long08 512 gives a window of 51 and a _gainIndex of 10, from 512/51 floored.
-        _peakWindowSize = CInt(App.Globals.Long08 / 10)
-        _gainIndex = CShort(Math.Floor(App.Globals.Long08 / _peakWindowSize))
+        ' SampleCount 512 gives a window of 51 and a _gainIndex of 10, from 512/51 floored.
+        _peakWindowSize = CInt(App.Globals.SampleCount / 10)
+        _gainIndex = CShort(Math.Floor(App.Globals.SampleCount / _peakWindowSize))
         ReDim _stepValues(_gainIndex)
-        _frameCount = CInt(App.Globals.Long08 - 1)
+        _frameCount = CInt(App.Globals.SampleCount - 1)
         ReDim _gainSamples(_frameCount)
         Dim peakCount As Long = _gainIndex + 1
         ReDim _peakIndices(CInt(peakCount))
@@ -265,7 +265,7 @@ L0:
         Dim AceHas As Long = 0
         Dim midpoint As Single
         Dim accumulateAmplitue As Long
-        Dim sumIndex As Long = App.Globals.Long08 + 3
+        Dim sumIndex As Long = App.Globals.SampleCount + 3
         ReDim _echoWeights(CInt(sumIndex))
         ' OPEN FILE DATA
         Dim intFile As Integer
@@ -275,23 +275,23 @@ L0:
         FileOpen(intFile, App.Globals.Text12, OpenMode.Binary)
         Dim Lens = LOF(intFile)
         Dim Data_Len = Lens
-        _peakWindowSize = CInt(App.Globals.Long08 / 10)
+        _peakWindowSize = CInt(App.Globals.SampleCount / 10)
         Dim stStart As Integer = 3
         ByteRead = 0
         ReDim _traceAverages(0)
         Dim ending As Integer
         Dim i As Long
         For nByte = 1 To App.Globals.Int07 - 1
-            ' Each record spans (Long08+4)*4 bytes and FileGet positions are 1-based; with Long08
+            ' Each record spans (SampleCount+4)*4 bytes and FileGet positions are 1-based; with SampleCount
             ' 512 a record is 2068 bytes and record 3 starts at byte 4137.
-            At = ((nByte - 1) * (App.Globals.Long08 + 4) * 4) + 1
+            At = ((nByte - 1) * (App.Globals.SampleCount + 4) * 4) + 1
             ' A trailing partial record ends the scan, so ByteRead can end below Int07-1.
-            If At + ((App.Globals.Long08 + 4) * 4) > Data_Len Then Exit For
+            If At + ((App.Globals.SampleCount + 4) * 4) > Data_Len Then Exit For
             FileGet(intFile, _echoWeights, At)
             ' Looks for the first zero crossing, two samples of one sign followed by two of the
             ' other, at or after _peakWindowSize. If none is found, ending keeps the previous
             ' trace's value, or 0 for the first trace.
-            For i = 3 To App.Globals.Long08 - 5
+            For i = 3 To App.Globals.SampleCount - 5
                 Point1 = _echoWeights(i)
                 Point2 = _echoWeights(i + 1)
                 Point3 = _echoWeights(i + 2)
@@ -331,21 +331,21 @@ L0:
         Next
         Dim sa As Long
         If App.Globals.Flag07 Then
-            sa = App.Globals.Long08 - 6
+            sa = App.Globals.SampleCount - 6
             saveBytesValue = 0
             ' The last six samples are saved into _gainTable before the loop below overwrites five
-            ' of them with the sample at Long08-6, so this order must stay.
-            For index = App.Globals.Long08 - 6 To App.Globals.Long08 - 1
+            ' of them with the sample at SampleCount-6, so this order must stay.
+            For index = App.Globals.SampleCount - 6 To App.Globals.SampleCount - 1
                 _gainTable(saveBytesValue) = CShort(_echoWeights(index))
                 saveBytesValue = saveBytesValue + 1
             Next
             saveBytesValue = CInt(_echoWeights(sa))
-            For index = App.Globals.Long08 - 5 To App.Globals.Long08 - 1
+            For index = App.Globals.SampleCount - 5 To App.Globals.SampleCount - 1
                 _echoWeights(index) = saveBytesValue
             Next
         End If
         If _isInitialized Then
-            For index = 0 To App.Globals.Long08 - 1
+            For index = 0 To App.Globals.SampleCount - 1
                 _echoWeights(index) = _echoWeights(index) * -1
             Next
         End If

@@ -168,7 +168,7 @@ System.EventArgs) Handles Button1.Click
     End Sub
 
     ''' <summary>
-    ''' Fills _gainValues with a piecewise linear gain curve over Long08 samples. The Short53 set
+    ''' Fills _gainValues with a piecewise linear gain curve over SampleCount samples. The Short53 set
     ''' points in Factors10 are in decibels and are split into Short53 - 1 equal ranges.
     ''' </summary>
     Private Sub BuildGainTable()
@@ -179,18 +179,18 @@ System.EventArgs) Handles Button1.Click
         Dim NumRanges As Int16
         Dim numGainPoints As Int16
 
-        numGainPoints = App.Globals.Long08
+        numGainPoints = App.Globals.SampleCount
 
-        ' The upper bound is Long08, so the array holds Long08 + 1 entries, indices 0 to Long08.
-        ReDim _gainValues(App.Globals.Long08)
+        ' The upper bound is SampleCount, so the array holds SampleCount + 1 entries, indices 0 to SampleCount.
+        ReDim _gainValues(App.Globals.SampleCount)
 
         NumRanges = App.Globals.Short53 - 1
         ' With one range, the ramp runs from Precision02 to Precision03 as they already stand,
-        ' with no decibel conversion. Indices 0 to Long08 - 1 are filled.
+        ' with no decibel conversion. Indices 0 to SampleCount - 1 are filled.
         If App.Globals.Short53 = 1 Then
-            For idx = 0 To App.Globals.Long08 - 1
-                If idx > App.Globals.Long08 Then Exit For
-                r = (App.Globals.Precision03 - App.Globals.Precision02) / App.Globals.Long08 * idx + App.Globals.Precision02
+            For idx = 0 To App.Globals.SampleCount - 1
+                If idx > App.Globals.SampleCount Then Exit For
+                r = (App.Globals.Precision03 - App.Globals.Precision02) / App.Globals.SampleCount * idx + App.Globals.Precision02
                 _gainValues(idx) = r
             Next
         End If
@@ -203,10 +203,10 @@ System.EventArgs) Handles Button1.Click
 
         End If
         If App.Globals.Short53 >= 2 Then
-            ' Samples per range are rounded up, so the ranges cover every sample. Example: Long08
+            ' Samples per range are rounded up, so the ranges cover every sample. Example: SampleCount
             ' = 512 and Short53 = 4 give Ceiling(512 / 3) = 171, so the ranges are 0-171, 171-342
             ' and 342-513, cut off at 512.
-            gainsPerRange = Math.Ceiling(App.Globals.Long08 / (App.Globals.Short53 - 1))
+            gainsPerRange = Math.Ceiling(App.Globals.SampleCount / (App.Globals.Short53 - 1))
             ' Converts decibels to a linear amplitude factor: 10^(dB/20). For example, 20 dB gives
             ' 10 and 0 dB gives 1. These results are written back into EncoderState. After the
             ' method, Precision02 and Precision03 hold the ends of the last range built.
@@ -214,9 +214,9 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(0) / 20)
             ' idx is Int16, so CShort throws OverflowException once a bound exceeds 32767.
             For idx = 0 To CShort(gainsPerRange)
-                ' Stops the last range at index Long08 when rounding up pushes the end past the
+                ' Stops the last range at index SampleCount when rounding up pushes the end past the
                 ' array.
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * idx + App.Globals.Precision02
                 _gainValues(idx) = r
             Next
@@ -231,7 +231,7 @@ System.EventArgs) Handles Button1.Click
             ' this range's start value, which equals the previous end value, so the curve has no
             ' step at the joins.
             For idx = CShort(gainsPerRange) To CShort(gainsPerRange * 2)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -243,7 +243,7 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(2) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 2) To CShort(gainsPerRange * 3)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -255,7 +255,7 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(3) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 3) To CShort(gainsPerRange * 4)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -267,7 +267,7 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(4) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 4) To CShort(gainsPerRange * 5)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -279,7 +279,7 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(5) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 5) To CShort(gainsPerRange * 6)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -291,7 +291,7 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(6) / 20)
             innerIdx = 0
             For idx = CShort(gainsPerRange * 6) To CShort(gainsPerRange * 7)
-                If idx > App.Globals.Long08 Then Exit For
+                If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
@@ -302,13 +302,13 @@ System.EventArgs) Handles Button1.Click
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(8) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(7) / 20)
             innerIdx = 0
-            ' These last two ranges write first and then stop once idx reaches Long08 - 1. Index
-            ' Long08 is not written by them.
+            ' These last two ranges write first and then stop once idx reaches SampleCount - 1. Index
+            ' SampleCount is not written by them.
             For idx = CShort(gainsPerRange * 7) To CShort(gainsPerRange * 8)
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
-                If (idx + 1) > App.Globals.Long08 - 1 Then Exit For
+                If (idx + 1) > App.Globals.SampleCount - 1 Then Exit For
             Next
         End If
         If App.Globals.Short53 >= 10 Then
@@ -320,7 +320,7 @@ System.EventArgs) Handles Button1.Click
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / gainsPerRange * innerIdx + App.Globals.Precision02
                 _gainValues(idx) = r
                 innerIdx = innerIdx + 1
-                If (idx + 1) > App.Globals.Long08 - 1 Then Exit For
+                If (idx + 1) > App.Globals.SampleCount - 1 Then Exit For
             Next
         End If
     End Sub

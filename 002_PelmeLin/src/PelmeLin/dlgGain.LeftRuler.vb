@@ -200,8 +200,8 @@ Partial Public Class dlgGain
             For i = 0 To App.Globals.Short53 - 1
                 App.Globals.Factors10(i) = 0
             Next i
-            ' The bound is inclusive, so Long08 + 1 gain values are reset to unity.
-            For i = 0 To App.Globals.Long08
+            ' The bound is inclusive, so SampleCount + 1 gain values are reset to unity.
+            For i = 0 To App.Globals.SampleCount
                 _gainValues(i) = 1
             Next i
         End If
@@ -309,17 +309,17 @@ L0:
         If App.Globals.Short53 > 10 Then App.Globals.Short53 = 10
         ReDim _peakIndices(App.Globals.Short53)
         ' One averaging window per gain point. CInt rounds, for example 512 / 10 gives 51.
-        _averageWindow = CInt(App.Globals.Long08 / App.Globals.Short53)
-        upperBound = App.Globals.Long08 + 4 - 1
-        ' Sized to exactly one record (Long08 + 4 elements), so the FileGet below reads one whole
+        _averageWindow = CInt(App.Globals.SampleCount / App.Globals.Short53)
+        upperBound = App.Globals.SampleCount + 4 - 1
+        ' Sized to exactly one record (SampleCount + 4 elements), so the FileGet below reads one whole
         ' trace.
         ReDim _echoWeights(upperBound)
         fileNumber = FreeFile()
         FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
-        ' Each trace record holds Long08 + 4 Singles of 4 bytes, and FileGet positions are
-        ' 1-based, hence the + 1. For example, Long08 = 512 gives 2064-byte records, so trace
+        ' Each trace record holds SampleCount + 4 Singles of 4 bytes, and FileGet positions are
+        ' 1-based, hence the + 1. For example, SampleCount = 512 gives 2064-byte records, so trace
         ' Long22 = 3 starts at byte 6193.
-        App.Globals.Long12 = App.Globals.Long22 * ((App.Globals.Long08 + 4) * 4) + 1
+        App.Globals.Long12 = App.Globals.Long22 * ((App.Globals.SampleCount + 4) * 4) + 1
         FileGet(fileNumber, _echoWeights, App.Globals.Long12)
         FileClose(fileNumber)
         ' Normalisation must run before the gain curve is calculated, since the curve is built

@@ -25,11 +25,11 @@ Partial Public Class dlgGain
         ' Here the trace is rebuilt before the box text is parsed. A parse failure therefore
         ' leaves _ascanData as CreatAscan_Array produced it, without gain applied.
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
         ' The copy keeps the trace before gain is applied, so the loop below multiplies each
-        ' sample once while _ascanData is overwritten. ReDim gives Long08 + 1 slots but only
-        ' Long08 are copied, so the last slot stays zero.
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ' sample once while _ascanData is overwritten. ReDim gives SampleCount + 1 slots but only
+        ' SampleCount are copied, so the last slot stays zero.
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         _currentText = GainPoint1.Text
         If App.Globals.Flag03 = False Then
@@ -73,9 +73,9 @@ Partial Public Class dlgGain
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             ' Each sample N is scaled by gain entry N + 1, so _gainValues must hold at least
-            ' Long08 + 1 entries. For example, sample 0 uses _gainValues(1).
+            ' SampleCount + 1 entries. For example, sample 0 uses _gainValues(1).
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -122,8 +122,8 @@ Err_:
         App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -142,7 +142,7 @@ Err_:
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             ' As in box 1, sample N uses gain entry N + 1 and reads the backup, not the scaled
             ' trace.
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
@@ -185,8 +185,8 @@ Err_:
         App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -203,7 +203,7 @@ Err_:
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -244,8 +244,8 @@ Err_:
         App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -262,7 +262,7 @@ Err_:
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -302,8 +302,8 @@ Err_:
         App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -320,7 +320,7 @@ Err_:
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next
@@ -361,8 +361,8 @@ Err_:
         App.Globals.Factors10(i) = CSng(_currentText)
 
         CreatAscan_Array()
-        ReDim _ascanBackup(App.Globals.Long08)
-        Array.Copy(_ascanData, _ascanBackup, App.Globals.Long08)
+        ReDim _ascanBackup(App.Globals.SampleCount)
+        Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         'Determine which calculation should be used
         If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
@@ -379,7 +379,7 @@ Err_:
         'Calculate the final gain cueve
         Dim point As Integer
         Dim multi_ans As Single
-        For point = 0 To CInt(App.Globals.Long08 - 1)
+        For point = 0 To CInt(App.Globals.SampleCount - 1)
             multi_ans = _ascanBackup(point) * _gainValues(point + 1)
             _ascanData(point) = multi_ans
         Next

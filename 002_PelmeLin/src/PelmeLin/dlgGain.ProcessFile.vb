@@ -12,9 +12,9 @@ Namespace PelmeLin
         ''' failing statement fall through to the next one.
         ''' </summary>
         Private Sub ProcessGainFile()
-            ' The upper bound is Long08 + 3, so the array holds Long08 + 4 singles, which is
+            ' The upper bound is SampleCount + 3, so the array holds SampleCount + 4 singles, which is
             ' exactly one trace record.
-            Dim n As Long = EncoderState.Long08 + 4 - 1
+            Dim n As Long = EncoderState.SampleCount + 4 - 1
             ReDim _echoWeights(n)
 
             On Error Resume Next
@@ -54,12 +54,12 @@ Namespace PelmeLin
                 PrBar.Value = 1
                 PrBar.Visible = True
             End If
-            Ch = EncoderState.Long08 - 1
+            Ch = EncoderState.SampleCount - 1
             Button5.Enabled = True
 
             P = 0
             Dim Nend As Integer
-            Nend = CInt(EncoderState.Long08 - 1)
+            Nend = CInt(EncoderState.SampleCount - 1)
             ' When IsCancelled is set, progress is shown on ScanViewHost's bar, and the result is
             ' later shown there instead of on MainForm.
             If RunFlags.IsCancelled Then
@@ -109,17 +109,17 @@ Namespace PelmeLin
                     End With
                 End If
 
-                ' Each trace is Long08 + 4 singles of 4 bytes, and FileGet positions start at 1.
-                ' Example: with Long08 = 512 a record is 2064 bytes, so trace P = 2 starts at byte
+                ' Each trace is SampleCount + 4 singles of 4 bytes, and FileGet positions start at 1.
+                ' Example: with SampleCount = 512 a record is 2064 bytes, so trace P = 2 starts at byte
                 ' 4129.
-                CurPos& = P * ((EncoderState.Long08 + 4) * 4) + 1
+                CurPos& = P * ((EncoderState.SampleCount + 4) * 4) + 1
 
                 FileGet(F1%, _echoWeights, CurPos&)
 
                 Dim i1&, m2!
-                ' Indices 0 to 2 and Long08 to Long08 + 2 are left unscaled. Sample i uses gain
+                ' Indices 0 to 2 and SampleCount to SampleCount + 2 are left unscaled. Sample i uses gain
                 ' entry i - 1.
-                For i1& = 3 To EncoderState.Long08 - 1
+                For i1& = 3 To EncoderState.SampleCount - 1
                     m2! = _echoWeights(i1&) * _gainValues(i1& - 1)
 
                     ' Clips to ±Factor06. Example: with Factor06 = 1000, a product of 1500 becomes
@@ -135,8 +135,8 @@ Namespace PelmeLin
                 Next i1&
 
                 'Save the temp file
-                For Z& = 0 To EncoderState.Long08 - 1
-                    ' Writes samples 0 to Long08 - 1 as little-endian singles in the same layout
+                For Z& = 0 To EncoderState.SampleCount - 1
+                    ' Writes samples 0 to SampleCount - 1 as little-endian singles in the same layout
                     ' FileGet reads.
                     tmp = _echoWeights(Z&)
                     _readBuffer = BitConverter.GetBytes(tmp)
@@ -144,15 +144,15 @@ Namespace PelmeLin
                         _dataStream.WriteByte(_readBuffer(_fileOffset))
                     Next
                 Next Z&
-                ' The three trailing values at Long08 to Long08 + 2 are copied through unchanged.
-                tmp = _echoWeights(EncoderState.Long08)
+                ' The three trailing values at SampleCount to SampleCount + 2 are copied through unchanged.
+                tmp = _echoWeights(EncoderState.SampleCount)
                 _readBuffer = BitConverter.GetBytes(tmp)
                 For _fileOffset = 0 To 3
                     _dataStream.WriteByte(_readBuffer(_fileOffset))
                 Next
 
                 Dim Dum1 As Short
-                Dum1 = EncoderState.Long08 + 1
+                Dum1 = EncoderState.SampleCount + 1
                 tmp = _echoWeights(Dum1)
                 _readBuffer = BitConverter.GetBytes(tmp)
                 For _fileOffset = 0 To 3
@@ -160,7 +160,7 @@ Namespace PelmeLin
                 Next
 
                 Dim Dum2 As Short
-                Dum2 = EncoderState.Long08 + 2
+                Dum2 = EncoderState.SampleCount + 2
                 tmp = _echoWeights(Dum2)
                 _readBuffer = BitConverter.GetBytes(tmp)
                 For _fileOffset = 0 To 3
@@ -168,7 +168,7 @@ Namespace PelmeLin
                 Next
 
                 ' The last slot of every output record is written as zero rather than copied. This
-                ' keeps the record at Long08 + 4 singles.
+                ' keeps the record at SampleCount + 4 singles.
                 tmp = 0
                 _readBuffer = BitConverter.GetBytes(tmp)
                 For _fileOffset = 0 To 3
@@ -208,12 +208,12 @@ Namespace PelmeLin
                     EncoderState.Long19 = LOF(F1mf%)
                     FileClose(F1mf%)
                     ' The trace count is recomputed from the new file length. Example: 2,064,000
-                    ' bytes / 4 / 516 = 1000 traces for Long08 = 512.
-                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                    ' bytes / 4 / 516 = 1000 traces for SampleCount = 512.
+                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
                     EncoderState.Int04 = MF.lblEnd.Text
                     Call ScanListUpdater.UpdateScanLists()
                     With MF
-                        .lblSampl.Text = EncoderState.Long08
+                        .lblSampl.Text = EncoderState.SampleCount
                         .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                         .lblAmScans.Text = EncoderState.Int07
                         .lblTempF.Text = SignalBuffers.FileTitle
@@ -454,7 +454,7 @@ GainStopped:
                 If TypeOf EncoderState.Form03 Is MainForm Then
                     MF = CType(EncoderState.Form03, MainForm)
                     With MF
-                        .lblSampl.Text = EncoderState.Long08
+                        .lblSampl.Text = EncoderState.SampleCount
                         .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
                         .GetValue()
                         EncoderState.Text12 = .lblTempF.Text

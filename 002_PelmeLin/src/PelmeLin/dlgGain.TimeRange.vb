@@ -39,9 +39,9 @@ Partial Public Class dlgGain
         If App.RunFlags.GainFunctionIndex = 1 Then
             cmbFunction.Text = _dacFunctionName
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
-            ' ReDim without Preserve gives Long08 + 1 zeroed elements. Only indices 1 and 2 resize
+            ' ReDim without Preserve gives SampleCount + 1 zeroed elements. Only indices 1 and 2 resize
             ' the array; the other paths keep whatever size it had.
-            ReDim _gainValues(CInt(App.Globals.Long08))
+            ReDim _gainValues(CInt(App.Globals.SampleCount))
             '... Update Gain Points
             App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 
@@ -50,7 +50,7 @@ Partial Public Class dlgGain
         If App.RunFlags.GainFunctionIndex = 2 Then
             cmbFunction.Text = _dacFunctionAltName
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
-            ReDim _gainValues(CInt(App.Globals.Long08))
+            ReDim _gainValues(CInt(App.Globals.SampleCount))
             '... Update Gain Points
             App.Globals.Short53 = App.RunFlags.SelectedGainPoints
 

@@ -158,13 +158,13 @@ Partial Public Class dlgGain
 
     ''' <summary>
     ''' Loads trace Long22 of the working file Text12 into _ascanData for the preview. A record is
-    ''' Long08 samples plus 4 trailer Singles, and FileGet positions are 1-based.
+    ''' SampleCount samples plus 4 trailer Singles, and FileGet positions are 1-based.
     ''' </summary>
     Private Sub CreatAscan_Array()
         Dim fileNumber As Integer = FreeFile()
-        ReDim _ascanData(CInt(App.Globals.Long08 + 3))
+        ReDim _ascanData(CInt(App.Globals.SampleCount + 3))
         FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
-        FileGet(fileNumber, _ascanData, App.Globals.Long22 * ((App.Globals.Long08 + 4) * 4) + 1)
+        FileGet(fileNumber, _ascanData, App.Globals.Long22 * ((App.Globals.SampleCount + 4) * 4) + 1)
         FileClose(fileNumber)
     End Sub
 

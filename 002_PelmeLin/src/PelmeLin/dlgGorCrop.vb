@@ -96,11 +96,11 @@ Public Class dlgGorCrop
         Dim ss As Long, ScCnt As Long, slen As Long, chEND_L As Integer
         Dim oHdr() As Single, CHBlkLth As Short
         Dim chStart As Long
-        ' Each source trace is Long08 samples followed by 4 header values, all 4-byte singles.
-        CHBlkLth = EncoderState.Long08 + 4
+        ' Each source trace is SampleCount samples followed by 4 header values, all 4-byte singles.
+        CHBlkLth = EncoderState.SampleCount + 4
         ReDim oHdr(CHBlkLth - 1)
         chStart = 0
-        chEND_L = EncoderState.Long08 - 1
+        chEND_L = EncoderState.SampleCount - 1
 
         ch = FreeFile()
         FileOpen(ch, EncoderState.Text12, OpenMode.Binary)
@@ -109,9 +109,9 @@ Public Class dlgGorCrop
         slen = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
         EncoderState.Factor22 = CSng(txtTEnd.Text)
         Dim start As Integer = 0
-        ' The entered depth is scaled to a sample index: depth 5 with Long08 = 512 and Factor05 =
+        ' The entered depth is scaled to a sample index: depth 5 with SampleCount = 512 and Factor05 =
         ' 10 gives 256.
-        Dim end_ As Integer = CInt(EncoderState.Factor22 * EncoderState.Long08 / (EncoderState.Factor05))
+        Dim end_ As Integer = CInt(EncoderState.Factor22 * EncoderState.SampleCount / (EncoderState.Factor05))
         Dim chlen As Integer = end_ - start
         ' The length is raised to the next multiple of 4, so 254 becomes 256. At most 11 extra
         ' steps are tried.
@@ -119,7 +119,7 @@ Public Class dlgGorCrop
             Dim dd As Integer = 0
             Do
                 end_ = end_ + 1
-                If end_ > EncoderState.Long08 Then end_ = CInt(EncoderState.Long08) : start = start - 1
+                If end_ > EncoderState.SampleCount Then end_ = CInt(EncoderState.SampleCount) : start = start - 1
                 chlen = end_ - start
                 If chlen / 4 = Fix(chlen / 4) Then Exit Do
                 dd = dd + 1
@@ -136,7 +136,7 @@ Public Class dlgGorCrop
             frm.RedrowGorizCrop()
         End If
 
-        If end_ > EncoderState.Long08 Then end_ = CInt(EncoderState.Long08)
+        If end_ > EncoderState.SampleCount Then end_ = CInt(EncoderState.SampleCount)
         If start < 0 Then start = 0
 
         PrBar.Minimum = 0
@@ -150,9 +150,9 @@ Public Class dlgGorCrop
         For ss = 0 To EncoderState.Int07 - 1
             Application.DoEvents()
             PrBar.Value = CInt(ss)
-            ' FileGet positions are 1-based bytes: with Long08 = 512, trace 2 starts at 2 * 516 *
+            ' FileGet positions are 1-based bytes: with SampleCount = 512, trace 2 starts at 2 * 516 *
             ' 4 + 1 = 4129.
-            ScCnt = ss * ((EncoderState.Long08 + 4) * 4) + 1
+            ScCnt = ss * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(ch, oHdr, ScCnt)
 
             ' Each output trace is samples start to end_ - 1, then the first three header values,
@@ -168,18 +168,18 @@ Public Class dlgGorCrop
             'write time headers
 
             ' convert Acscan to SGY format
-            tmp = oHdr(EncoderState.Long08)
+            tmp = oHdr(EncoderState.SampleCount)
             lbt = BitConverter.GetBytes(tmp)
             For l = 0 To 3 ' byte
                 fstr.WriteByte(lbt(l))
             Next
 
-            tmp = oHdr(EncoderState.Long08 + 1)
+            tmp = oHdr(EncoderState.SampleCount + 1)
             lbt = BitConverter.GetBytes(tmp)
             For l = 0 To 3 ' byte
                 fstr.WriteByte(lbt(l))
             Next
-            tmp = oHdr(EncoderState.Long08 + 2)
+            tmp = oHdr(EncoderState.SampleCount + 2)
             lbt = BitConverter.GetBytes(tmp)
             For l = 0 To 3 ' byte
                 fstr.WriteByte(lbt(l))
@@ -205,17 +205,17 @@ aaa:
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = ""
                 .Cursor = Cursors.Default
-                ' Long08 must hold the new sample count before the labels and the scan count below
+                ' SampleCount must hold the new sample count before the labels and the scan count below
                 ' use it.
-                EncoderState.Long08 = end_ - start
+                EncoderState.SampleCount = end_ - start
 
                 .lblSampl.Text = CStr(end_ - start)
                 ' The cut depth becomes the new full range.
                 EncoderState.Factor05 = EncoderState.Factor22
                 .lblStart_samp.Text = CStr(0)
-                .lblEnd_Samp.Text = CStr(EncoderState.Long08)
+                .lblEnd_Samp.Text = CStr(EncoderState.SampleCount)
                 .lblStart.Text = CStr(0)
-                .lblEnd.Text = CStr(EncoderState.Long08)
+                .lblEnd.Text = CStr(EncoderState.SampleCount)
                 .lblRange.Text = CStr(EncoderState.Factor22)
                 .lblRange_start.Text = CStr(0)
                 .lblRange_end.Text = CStr(EncoderState.Factor22)
@@ -226,7 +226,7 @@ aaa:
                 FileClose(ch)
                 ' The scan count is recovered from the written file: 100 traces of 256 samples
                 ' take 100 * 260 * 4 = 104000 bytes, and 104000 / 4 / 260 = 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = CInt(.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
                 .lblAmScans.Text = CStr(EncoderState.Int07)
@@ -245,7 +245,7 @@ aaa:
                 My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Int07)
                 StatusMessages.StatusText = "Start Trace/EndTrace"
                 StatusMessages.Show2()
-                My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Long08)
+                My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.SampleCount)
                 'range(m)
                 StatusMessages.StatusText = "Range(m)"
                 StatusMessages.Show2()

@@ -712,9 +712,9 @@ Public Class dlgOpenMacro
             End If
             If DoAll = False Then
                 My.Forms.dlgSurface.MAstat()
-                ' After the module runs, the main form's range labels are reset to 0 and Long08.
+                ' After the module runs, the main form's range labels are reset to 0 and SampleCount.
                 mForm.lblStart.Text = 0
-                mForm.lblEnd.Text = EncoderState.Long08
+                mForm.lblEnd.Text = EncoderState.SampleCount
             End If
         End If
         If CDbl(f(0)) = 1 Then
@@ -745,7 +745,7 @@ Public Class dlgOpenMacro
             If DoAll = False Then
                 My.Forms.dlgSurfMan.RefreshSample()
                 mForm.lblStart.Text = 0
-                mForm.lblEnd.Text = EncoderState.Long08
+                mForm.lblEnd.Text = EncoderState.SampleCount
             End If
         End If
     End Sub

@@ -139,14 +139,14 @@ Partial Public Class dlgPDF
         fileNumber = FreeFile()
 
         If UseAlternateSource Then
-            upperBound = LineCount * (App.Globals.Long08 + 4) - 1
+            upperBound = LineCount * (App.Globals.SampleCount + 4) - 1
 
             ReDim Samples(upperBound)
 
-            ' FileGet positions are 1-based, and each trace holds Long08 + 4 Singles of 4 bytes
-            ' each. With Long08 = 508, one trace is 2048 bytes, so StartLine 3 starts at byte
+            ' FileGet positions are 1-based, and each trace holds SampleCount + 4 Singles of 4 bytes
+            ' each. With SampleCount = 508, one trace is 2048 bytes, so StartLine 3 starts at byte
             ' 6145.
-            FileOffset = StartLine * ((App.Globals.Long08 + 4) * 4) + 1
+            FileOffset = StartLine * ((App.Globals.SampleCount + 4) * 4) + 1
 
             If FileOffset < 0 Then
                 FileOffset = 1
@@ -176,7 +176,7 @@ Partial Public Class dlgPDF
             For row = 0 To LineCount - 1
                 For column = FirstColumn To LastColumn - 1
 
-                    sampleIndex = row * (App.Globals.Long08 + 4) + column
+                    sampleIndex = row * (App.Globals.SampleCount + 4) + column
 
                     If App.Globals.Short48 = 1 Then
                         ' Any nonzero column counts as True, so every sample except the first of
@@ -205,7 +205,7 @@ Partial Public Class dlgPDF
                 ' The first Single of each trace is the marker. It sets an upper mark when it
                 ' equals Factor06 and a lower mark when it equals -Factor06. Entries that are not
                 ' set stay 0.
-                markIndex = row * (App.Globals.Long08 + 4)
+                markIndex = row * (App.Globals.SampleCount + 4)
                 If Samples(markIndex) = App.Globals.Factor06 Then
                     UpperMarks(row) = 1
                 End If
@@ -325,7 +325,7 @@ ErrorHandler:
 
         If UseAlternateSource Then
             fileNumber = FreeFile()
-            FileOffset = StartLine * (App.Globals.Long08 + 4) * 4 + 1
+            FileOffset = StartLine * (App.Globals.SampleCount + 4) * 4 + 1
             FileOpen(fileNumber, DataFilePath, OpenMode.Binary)
             fileLength = LOF(fileNumber)
             ' Reads every remaining whole Single from FileOffset to the end of the file. For
@@ -351,7 +351,7 @@ ErrorHandler:
                 For column = FirstColumn To LastColumn - 1
 
 
-                    sampleIndex = row * (App.Globals.Long08 + 4) + column
+                    sampleIndex = row * (App.Globals.SampleCount + 4) + column
                     ' Samples at or past the last index produce no byte, and byteIndex does not
                     ' advance for them.
                     If sampleIndex <= UBound(Samples) - 1 Then
@@ -383,7 +383,7 @@ ErrorHandler:
             For row = 0 To RowTotal - 3
 
 
-                markIndex = row * (App.Globals.Long08 + 4)
+                markIndex = row * (App.Globals.SampleCount + 4)
                 If Samples(markIndex) = App.Globals.Factor06 Then UpperMarks(row) = 1
                 If Samples(markIndex) = App.Globals.Factor06 * -1 Then LowerMarks(row) = 1
             Next row

@@ -27,16 +27,16 @@ Partial Public Class dlgPDF
         TextBox3.Text = App.GeneralSettings.LanguageCode
         txtPDFName.Text = System.IO.Path.GetFileNameWithoutExtension(App.Globals.Text23)
         _caption = txtPDFName.Text
-        ' The working file (Long08 + 4 Singles per trace) and the sample window shown in the main
+        ' The working file (SampleCount + 4 Singles per trace) and the sample window shown in the main
         ' form are printed with its palette and amplitude scale; one trace per unit.
         UseAlternateSource = True
         DataFilePath = App.Globals.Text12
         PaletteFilePath = App.Globals.Text25
         Scale = App.Globals.Factor06
-        _channelCount = CShort(App.Globals.Long08)
+        _channelCount = CShort(App.Globals.SampleCount)
         _multiplier = 1
         FirstColumn = 0
-        LastColumn = CInt(App.Globals.Long08)
+        LastColumn = CInt(App.Globals.SampleCount)
         If TypeOf App.Globals.Form03 Is MainForm Then
             Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
             FirstColumn = CInt(Val(mainFrm.lblStart.Text))
@@ -47,7 +47,7 @@ Partial Public Class dlgPDF
         End If
         DrawBMP_Paletter()
         BuildPalette()
-        If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.Long08)
+        If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.SampleCount)
         DisplayWidth = LastColumn - FirstColumn
         txtFrom.Text = 0
         txtTo.Text = App.Globals.Int07

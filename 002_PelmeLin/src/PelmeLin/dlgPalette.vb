@@ -200,9 +200,9 @@ Public Class dlgPalette
 
                 f1.RedrawPalBMP()
 
-                LenghtBmp = EncoderState.Long08 * EncoderState.Long15
+                LenghtBmp = EncoderState.SampleCount * EncoderState.Long15
                 ' ReDim without Preserve discards the previous contents and gives LenghtBmp + 1
-                ' elements. For example, Long08 = 100 and Long15 = 512 give 51201.
+                ' elements. For example, SampleCount = 100 and Long15 = 512 give 51201.
                 ReDim EncoderState.Factors03(LenghtBmp)
                 If EncoderState.Long15 > EncoderState.Int07 Then
                     f1.CreatBscan_Array_Cort()
@@ -219,7 +219,7 @@ Public Class dlgPalette
 
                 My.Forms.RealMultiView.RedrawPalBMP()
 
-                LenghtBmp = EncoderState.Long08 * EncoderState.Long15
+                LenghtBmp = EncoderState.SampleCount * EncoderState.Long15
                 ReDim EncoderState.Factors03(LenghtBmp)
 
                 My.Forms.RealMultiView.REDRAW_B()

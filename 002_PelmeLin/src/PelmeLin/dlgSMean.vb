@@ -78,10 +78,10 @@ Public Class dlgSMean
             End If
 
             TW = txtTW.Text
-            ' Converts the window to a sample count using Long08 samples over the range Factor05.
-            ' Example: TW 5, Long08 512, Factor05 50 gives 512*5/50-1 = 50.2, stored as 50, so
+            ' Converts the window to a sample count using SampleCount samples over the range Factor05.
+            ' Example: TW 5, SampleCount 512, Factor05 50 gives 512*5/50-1 = 50.2, stored as 50, so
             ' MeanTrace is 25.
-            TL2 = (TW * EncoderState.Long08 / EncoderState.Factor05 - 1)
+            TL2 = (TW * EncoderState.SampleCount / EncoderState.Factor05 - 1)
             MeanTrace = (TL2 / 2)
             ' The loop calls DoEvents, so OK stays disabled to stop a second click from starting
             ' another run. Both finishing paths enable it again.
@@ -99,7 +99,7 @@ Public Class dlgSMean
         txtTW.Text = RunFlags.Dewow_Window
         If IsNumeric(txtTW.Text) Then TW = txtTW.Text
 
-        TL2 = (TW * EncoderState.Long08 / EncoderState.Factor05 - 1)
+        TL2 = (TW * EncoderState.SampleCount / EncoderState.Factor05 - 1)
         MeanTrace = (TL2 / 2)
         Me.Visible = False
         OKButtonClick()
@@ -159,8 +159,8 @@ Public Class dlgSMean
 
         FNameRes = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
 
-        Dim LastSample As Integer = EncoderState.Long08 - 1
-        ReDim Trace((EncoderState.Long08 - 1 + 4))
+        Dim LastSample As Integer = EncoderState.SampleCount - 1
+        ReDim Trace((EncoderState.SampleCount - 1 + 4))
 
         Dim iSingle As Single
         Dim Fnumb = FreeFile()
@@ -168,7 +168,7 @@ Public Class dlgSMean
 
 
         fs = File.OpenWrite(SignalBuffers.FileTitle)
-        NTRR = (EncoderState.Long08 * EncoderState.Int07)
+        NTRR = (EncoderState.SampleCount * EncoderState.Int07)
         ReDim TempData(0 To (NTRR))
         Rg2 = 0
         'Open File and save the Mean data
@@ -227,10 +227,10 @@ Public Class dlgSMean
 
             End If
 
-            ' Each stored trace is Long08 samples plus 4 trailing values, all 4-byte singles, and
+            ' Each stored trace is SampleCount samples plus 4 trailing values, all 4-byte singles, and
             ' FileGet positions are 1-based. Example: with 512 samples, trace 2 starts at byte
             ' 2*516*4+1 = 4129.
-            filelocation = (i0 * ((EncoderState.Long08 + 4) * 4) + 1)
+            filelocation = (i0 * ((EncoderState.SampleCount + 4) * 4) + 1)
             FileGet(Fnumb, Trace, filelocation)
             'Find Mean
             Ttx = 0
@@ -239,7 +239,7 @@ Public Class dlgSMean
             ' Slides the window along the trace and writes the result only to the sample at its
             ' centre, so the first MeanTrace samples and sample 0 keep their values. Results are
             ' clamped to plus or minus Factor06.
-            For Rg1 = 1 To EncoderState.Long08 - TL2 - 1
+            For Rg1 = 1 To EncoderState.SampleCount - TL2 - 1
                 Ttx = 0
                 Work = 0
                 For i = Rg1 To Rg1 + TL2
@@ -258,7 +258,7 @@ Public Class dlgSMean
 
             ' Samples past the last window centre reuse Work from the final window, because no
             ' full window fits around them.
-            For Rg1 = (EncoderState.Long08 - TL2 + MeanTrace) To EncoderState.Long08 - 1
+            For Rg1 = (EncoderState.SampleCount - TL2 + MeanTrace) To EncoderState.SampleCount - 1
                 GroundWave = (Trace(Rg1) - Work)
                 If GroundWave > EncoderState.Factor06 Then GroundWave = EncoderState.Factor06
                 If GroundWave < -EncoderState.Factor06 Then GroundWave = -EncoderState.Factor06
@@ -346,7 +346,7 @@ NextDose:
 
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
-                MFT1.lblSampl.Text = EncoderState.Long08
+                MFT1.lblSampl.Text = EncoderState.SampleCount
                 MFT1.lblRange.Text = Format(EncoderState.Factor05, "0.0000")
                 MFT1.lblTempF.Text = SignalBuffers.FileTitle
                 MFT1.GetValue()
@@ -360,7 +360,7 @@ NextDose:
                 ' The trace count is recomputed from the output file length, which only holds
                 ' because each record keeps the 4 trailing values. Example: 2,064,000 bytes / 4 /
                 ' 516 = 1000 traces.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.Long08 + 4)
+                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
                 TL2 = MFT1.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
 
@@ -415,7 +415,7 @@ StopDose:
                 Dim MFT5 As MainForm
                 MFT5 = TryCast(EncoderState.Form03, MainForm)
 
-                MFT5.lblSampl.Text = CStr(EncoderState.Long08)
+                MFT5.lblSampl.Text = CStr(EncoderState.SampleCount)
                 MFT5.lblRange.Text = Format(EncoderState.Factor05, "0.0000")
                 EncoderState.Text12 = MFT5.lblTempF.Text
                 Application.DoEvents()
@@ -453,7 +453,7 @@ StopDose:
         On Error GoTo NextDose
         Work = 0
         Ttx = 0
-        For i0 = (MeanTrace + 1) To EncoderState.Long08 - 1
+        For i0 = (MeanTrace + 1) To EncoderState.SampleCount - 1
             Ttx = Ttx + Trace(i0)
         Next
 

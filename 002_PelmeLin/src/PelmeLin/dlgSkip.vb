@@ -90,9 +90,9 @@ Public Class dlgSkip
         ' Number of traces kept and the progress maximum. For example, Int07 = 1000 with Sk = 16
         ' gives 62.
         vt1 = EncoderState.Int07 \ Sk
-        TFSize = vt1 * EncoderState.Long08
+        TFSize = vt1 * EncoderState.SampleCount
         ReDim TmpVT1(TFSize)
-        FPos_f1 = EncoderState.Long08 + 4
+        FPos_f1 = EncoderState.SampleCount + 4
         ReDim Data1(FPos_f1 - 1)
 
         PrBar.Minimum = 0
@@ -142,12 +142,12 @@ Public Class dlgSkip
                 Exit Sub
             End If
 
-            ' 1-based byte offset of the kept trace for FileGet. Each record is Long08 + 4 singles
-            ' of 4 bytes. For example, Long08 = 512, Sk = 16 and TraceNo = 2 give 2*16*516*4+1 =
+            ' 1-based byte offset of the kept trace for FileGet. Each record is SampleCount + 4 singles
+            ' of 4 bytes. For example, SampleCount = 512, Sk = 16 and TraceNo = 2 give 2*16*516*4+1 =
             ' 66049.
-            i = TraceNo * Sk * (EncoderState.Long08 + 4) * 4 + 1
+            i = TraceNo * Sk * (EncoderState.SampleCount + 4) * 4 + 1
             TraceNo = TraceNo + 1
-            If i + (EncoderState.Long08 + 4) * 4 - 1 > LOF(TempFF11) Then
+            If i + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(TempFF11) Then
                 Exit For
             End If
 
@@ -164,8 +164,8 @@ Public Class dlgSkip
                 If loopf Then Data1(0) = EncoderState.Factor06
                 If loopb Then Data1(0) = EncoderState.Factor06 * -1
             Next jj
-            ' J is Int16, so Long08 must not exceed 32768.
-            For J = 0 To EncoderState.Long08 - 1
+            ' J is Int16, so SampleCount must not exceed 32768.
+            For J = 0 To EncoderState.SampleCount - 1
                 tdata1 = Data1(J)
                 BTs = BitConverter.GetBytes(tdata1)
                 For loop2 = 0 To 3
@@ -173,19 +173,19 @@ Public Class dlgSkip
                 Next
             Next J
             ' --------------------------------------- +  the coordinates - into the end
-            CoordJ = EncoderState.Long08
+            CoordJ = EncoderState.SampleCount
             tdata1 = Data1(CoordJ)
             BTs = BitConverter.GetBytes(tdata1)
             For loop2 = 0 To 3
                 fs.WriteByte(BTs(loop2))
             Next
-            CoordJ = EncoderState.Long08 + 1
+            CoordJ = EncoderState.SampleCount + 1
             tdata1 = Data1(CoordJ)
             BTs = BitConverter.GetBytes(tdata1)
             For loop2 = 0 To 3
                 fs.WriteByte(BTs(loop2))
             Next
-            CoordJ = EncoderState.Long08 + 2
+            CoordJ = EncoderState.SampleCount + 2
             tdata1 = Data1(CoordJ)
             BTs = BitConverter.GetBytes(tdata1)
             For loop2 = 0 To 3
@@ -236,13 +236,13 @@ Public Class dlgSkip
 
             ' Trace count comes back from the temp file's size. For example, 62 records of 512
             ' samples give 62*516*4 = 127968 bytes, and 127968/4/516 = 62.
-            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
 
             EncoderState.Int04 = CInt(Mdiform1.lblEnd.Text)
 
             ScanListUpdater.UpdateScanLists()
 
-            Mdiform1.lblSampl.Text = EncoderState.Long08
+            Mdiform1.lblSampl.Text = EncoderState.SampleCount
             Mdiform1.lblRange.Text = Format(EncoderState.Factor05, "")
             Mdiform1.lblScansBscanGSkip.Text = EncoderState.Long16
             Mdiform1.lblAmScans.Text = EncoderState.Int07

@@ -168,7 +168,7 @@ Public Class dlgStack
 
         Dim CleanFileName As String = My.Computer.FileSystem.GetName(tempFileName)
 
-        Dim N As Integer = EncoderState.Long08 - 1
+        Dim N As Integer = EncoderState.SampleCount - 1
 
         MarkSourceFile()
 
@@ -179,15 +179,15 @@ Public Class dlgStack
         ' Integer division drops leftover scans. With 103 scans and vIndex 4, 25 scans are written
         ' and the last 3 are discarded.
         stackedScans = EncoderState.Int07 \ vIndex
-        savedScans = stackedScans * EncoderState.Long08
+        savedScans = stackedScans * EncoderState.SampleCount
 
-        ReDim slice(EncoderState.Long08)
-        ReDim tempArray(EncoderState.Long08 + 4)
+        ReDim slice(EncoderState.SampleCount)
+        ReDim tempArray(EncoderState.SampleCount + 4)
 
         ReDim Me.bData(CInt(savedScans))
-        JInc = (EncoderState.Long08 + 4) * vIndex
+        JInc = (EncoderState.SampleCount + 4) * vIndex
         ReDim Me.vData((JInc))
-        JInc = EncoderState.Long08 * vIndex
+        JInc = EncoderState.SampleCount * vIndex
         offset = 0
 
 
@@ -208,7 +208,7 @@ Public Class dlgStack
         currScan = 1
         processedScans = 0
 
-        ReDim Me.TffileArray((EncoderState.Long08 + 4) * vIndex - 1)
+        ReDim Me.TffileArray((EncoderState.SampleCount + 4) * vIndex - 1)
 
         REM Stack
         For j = 0 To CLng(EncoderState.Int07 - vIndex) Step vIndex
@@ -244,15 +244,15 @@ Public Class dlgStack
             End If
 
 
-            ' Input scans are (Long08 + 4) Singles of 4 bytes each, and FileGet positions are
-            ' 1-based. With Long08 = 512 and vIndex = 4, group n starts at byte n * 8256 + 1.
-            bytePosition = (processedScans * vIndex * (EncoderState.Long08 + 4) * 4) + 1
+            ' Input scans are (SampleCount + 4) Singles of 4 bytes each, and FileGet positions are
+            ' 1-based. With SampleCount = 512 and vIndex = 4, group n starts at byte n * 8256 + 1.
+            bytePosition = (processedScans * vIndex * (EncoderState.SampleCount + 4) * 4) + 1
 
             processedScans = processedScans + 1
 
             ' Stops before a group that would run past the end of the file, so a partial last
             ' group is never averaged.
-            If bytePosition + (EncoderState.Long08 + 4) * 4 * vIndex - 1 > (LOF(FileIndex)) Then
+            If bytePosition + (EncoderState.SampleCount + 4) * 4 * vIndex - 1 > (LOF(FileIndex)) Then
                 Exit For
             End If
 
@@ -261,13 +261,13 @@ Public Class dlgStack
 
             ' Re-dimensioning zeroes the sums for each group; without it, totals would carry over
             ' from the previous group.
-            ReDim slice(EncoderState.Long08)
+            ReDim slice(EncoderState.SampleCount)
 
             FlagAddsc = False
-            ReDim tempArray(EncoderState.Long08 + 4)
+            ReDim tempArray(EncoderState.SampleCount + 4)
             For k = 0 To vIndex - 1
                 jj = j + k
-                Nsam = k * (EncoderState.Long08 + 4)
+                Nsam = k * (EncoderState.SampleCount + 4)
                 ' Element 0 of each scan holds the marker. If any scan in the group carries
                 ' +Factor06 or -Factor06, the stacked scan keeps that marker, and the negative one
                 ' wins because it is applied last.
@@ -277,25 +277,25 @@ Public Class dlgStack
                 If Me.TffileArray(Nsam) = EncoderState.Factor06 * -1 Then
                     FlagRemsc = True
                 End If
-                ' Only elements 1 to Long08 - 1 are summed. The three trailer values after the
+                ' Only elements 1 to SampleCount - 1 are summed. The three trailer values after the
                 ' samples are copied, so the last scan in the group supplies them.
-                For i = 1 To EncoderState.Long08 - 1
-                    Nsam = k * (EncoderState.Long08 + 4) + i
+                For i = 1 To EncoderState.SampleCount - 1
+                    Nsam = k * (EncoderState.SampleCount + 4) + i
                     slice(i) = Me.TffileArray(Nsam) + slice(i)
                 Next i
-                Nsampl = EncoderState.Long08
-                Nsam = (k * (EncoderState.Long08 + 4)) + EncoderState.Long08
+                Nsampl = EncoderState.SampleCount
+                Nsam = (k * (EncoderState.SampleCount + 4)) + EncoderState.SampleCount
                 tempArray(Nsampl) = Me.TffileArray(Nsam)
-                Nsampl = EncoderState.Long08 + 1
-                Nsam = (k * (EncoderState.Long08 + 4)) + EncoderState.Long08 + 1
+                Nsampl = EncoderState.SampleCount + 1
+                Nsam = (k * (EncoderState.SampleCount + 4)) + EncoderState.SampleCount + 1
                 tempArray(Nsampl) = Me.TffileArray(Nsam)
-                Nsampl = EncoderState.Long08 + 2
-                Nsam = (k * (EncoderState.Long08 + 4)) + EncoderState.Long08 + 2
+                Nsampl = EncoderState.SampleCount + 2
+                Nsam = (k * (EncoderState.SampleCount + 4)) + EncoderState.SampleCount + 2
                 tempArray(Nsampl) = Me.TffileArray(Nsam)
 
             Next k
 
-            For i = 0 To EncoderState.Long08 - 1
+            For i = 0 To EncoderState.SampleCount - 1
                 tempArray(i) = slice(i) / vIndex
             Next i
 
@@ -306,9 +306,9 @@ Public Class dlgStack
             If FlagRemsc Then
                 tempArray(0) = EncoderState.Factor06 * -1
             End If
-            ' Each output scan is written as Long08 + 4 Singles in the platform byte order, the
-            ' same stride as the input. With Long08 = 512 that is 2064 bytes per scan.
-            For i = 0 To EncoderState.Long08 - 1
+            ' Each output scan is written as SampleCount + 4 Singles in the platform byte order, the
+            ' same stride as the input. With SampleCount = 512 that is 2064 bytes per scan.
+            For i = 0 To EncoderState.SampleCount - 1
                 aValue = tempArray(i)
                 numArray = BitConverter.GetBytes(aValue)
                 bInc = 0
@@ -317,7 +317,7 @@ Public Class dlgStack
                     bInc += 1
                 Loop Until bInc >= 4
             Next i
-            aValue = tempArray(EncoderState.Long08)
+            aValue = tempArray(EncoderState.SampleCount)
             numArray = BitConverter.GetBytes(aValue)
             bInc = 0
             Do
@@ -325,7 +325,7 @@ Public Class dlgStack
                 bInc += 1
             Loop Until bInc >= 4
 
-            i = EncoderState.Long08 + 1
+            i = EncoderState.SampleCount + 1
             aValue = tempArray(i)
             numArray = BitConverter.GetBytes(aValue)
             bInc = 0
@@ -333,7 +333,7 @@ Public Class dlgStack
                 swBDFile.WriteByte(numArray(bInc))
                 bInc += 1
             Loop Until bInc >= 4
-            i = EncoderState.Long08 + 2
+            i = EncoderState.SampleCount + 2
             aValue = tempArray(i)
             numArray = BitConverter.GetBytes(aValue)
             bInc = 0
@@ -404,7 +404,7 @@ Public Class dlgStack
                     EncoderState.Int04 = Nsampl
                     ScanListUpdater.UpdateScanLists()
                     .lblAmScans.Text = EncoderState.Int07
-                    .lblSampl.Text = EncoderState.Long08
+                    .lblSampl.Text = EncoderState.SampleCount
                     .lblRange.Text = Format(EncoderState.Factor05, "0.000")
                     .lblTempF.Text = tempFileName
                     .lblScansBscanGSkip.Text = EncoderState.Long16

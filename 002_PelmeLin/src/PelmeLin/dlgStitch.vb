@@ -21,7 +21,7 @@ Public Class dlgStitch
 
     ''' <summary>
     ''' The open file's name, path and metrics must be copied here. Button2_Click clears Text12 and
-    ''' Text23, and loading the second file rewrites Long08, Factor05, Short05 and Int07.
+    ''' Text23, and loading the second file rewrites SampleCount, Factor05, Short05 and Int07.
     ''' </summary>
     Private Sub dlgStitch_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         rtForm()
@@ -50,7 +50,7 @@ Public Class dlgStitch
 
         nameOriginal = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
-        samplesOriginal = CShort(EncoderState.Long08)
+        samplesOriginal = CShort(EncoderState.SampleCount)
         dzOriginal = EncoderState.Factor05
         ntracesOriginal = EncoderState.Short05
         tracesOriginal = EncoderState.Int07
@@ -333,7 +333,7 @@ Public Class dlgStitch
             ' Flag19 is set True before loading. Only if it is still True are the second file's
             ' metrics taken and OK enabled.
             If EncoderState.Flag19 = True Then
-                samplesTemp = CShort(EncoderState.Long08)
+                samplesTemp = CShort(EncoderState.SampleCount)
                 ' dz is rounded by a round-trip through text. Format and CSng both use the current
                 ' culture, so they agree on the decimal separator.
                 dzTemp = CSng(Format(EncoderState.Factor05, StringTable.DecodeString(20620)))

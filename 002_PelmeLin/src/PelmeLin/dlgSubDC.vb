@@ -3,8 +3,8 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Dialog that subtracts each trace's mean from the current scan file and writes the result to a
-''' temporary file. Each record is Long08 samples plus 4 trailer values, all Singles, so it is
-''' (Long08 + 4) * 4 bytes; Long08 = 512 gives 2064 bytes.
+''' temporary file. Each record is SampleCount samples plus 4 trailer values, all Singles, so it is
+''' (SampleCount + 4) * 4 bytes; SampleCount = 512 gives 2064 bytes.
 ''' </summary>
 Public Class dlgSubDC
     Dim bufferDCTrace() As Single
@@ -72,25 +72,25 @@ Public Class dlgSubDC
         SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
         x = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
         ' LenChr is the index of the last sample in a record; the trailer starts at LenChr + 1.
-        LenChr = CInt(EncoderState.Long08 - 1)
+        LenChr = CInt(EncoderState.SampleCount - 1)
         Dim FileNum As Integer
         FileNum = FreeFile()
         FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
         LenChrTrace = LOF(FileNum)
         EncoderState.Long19 = LenChrTrace
         FileClose(FileNum)
-        ' Int07 is the record count; a 206400-byte file with Long08 = 512 gives 100.
-        EncoderState.Int07 = CInt(EncoderState.Long19 / ((EncoderState.Long08 + 4) * 4))
+        ' Int07 is the record count; a 206400-byte file with SampleCount = 512 gives 100.
+        EncoderState.Int07 = CInt(EncoderState.Long19 / ((EncoderState.SampleCount + 4) * 4))
         FileNum = FreeFile()
         FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
         Dim LenChrArray As Short
-        ' The buffer holds exactly one record (indices 0 to Long08 + 3), so FileGet fills it with
+        ' The buffer holds exactly one record (indices 0 to SampleCount + 3), so FileGet fills it with
         ' one whole trace.
-        LenChrArray = CShort(EncoderState.Long08 + 4 - 1)
+        LenChrArray = CShort(EncoderState.SampleCount + 4 - 1)
         ReDim bufferDCTrace(LenChrArray)
         filereading = System.IO.File.OpenWrite(SignalBuffers.FileTitle)
         Dim dim2DC As Long
-        dim2DC = EncoderState.Long08 * EncoderState.Int07
+        dim2DC = EncoderState.SampleCount * EncoderState.Int07
 
         ReDim GSample(dim2DC)
         FLn = 0
@@ -130,8 +130,8 @@ Public Class dlgSubDC
             End If
 
             ' FileGet positions are 1-based: trace j starts at byte j * record size + 1.
-            LPos = (j * ((EncoderState.Long08 + 4) * 4)) + 1
-            If LPos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(FileNum) Then Exit For
+            LPos = (j * ((EncoderState.SampleCount + 4) * 4)) + 1
+            If LPos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(FileNum) Then Exit For
             FileGet(FileNum, bufferDCTrace, LPos)
             Call MeanVal() 'mv'>>mean
 
@@ -232,13 +232,13 @@ Public Class dlgSubDC
 
                 EncoderState.Long19 = LenChrTrace_OF
                 FileClose(FileNumOF)
-                ' Int07 is recounted from the output file: 206400 bytes with Long08 = 512 gives
+                ' Int07 is recounted from the output file: 206400 bytes with SampleCount = 512 gives
                 ' 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
 
                 EncoderState.Int04 = CInt(f.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
-                f.lblSampl.Text = CStr(EncoderState.Long08)
+                f.lblSampl.Text = CStr(EncoderState.SampleCount)
                 f.lblRange.Text = Format(EncoderState.Factor05, "0.00")
                 '-- change to DC Trace
 
@@ -270,7 +270,7 @@ EndSub:
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.Form03 Is MainForm Then
                 Dim f As MainForm = CType(EncoderState.Form03, MainForm)
-                f.lblSampl.Text = CStr(EncoderState.Long08)
+                f.lblSampl.Text = CStr(EncoderState.SampleCount)
                 f.lblRange.Text = Format(EncoderState.Factor05, "0.00")
 
                 EncoderState.Text12 = f.lblTempF.Text
@@ -297,18 +297,18 @@ EndSub:
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Averages samples 1 to Long08 - 1, which is Long08 - 1 values with index 0 excluded. When
-    ''' Long08 = 1 the divisor is zero and MeanV becomes NaN.
+    ''' Averages samples 1 to SampleCount - 1, which is SampleCount - 1 values with index 0 excluded. When
+    ''' SampleCount = 1 the divisor is zero and MeanV becomes NaN.
     ''' </summary>
     Private Sub MeanVal()
         Dim i As Integer
         MeanV = 0
         Dim m As Single
         m = 0
-        For i = 1 To EncoderState.Long08 - 1
+        For i = 1 To EncoderState.SampleCount - 1
             m = m + bufferDCTrace(i)
         Next
-        MeanV = (m) / (EncoderState.Long08 - 1)
+        MeanV = (m) / (EncoderState.SampleCount - 1)
     End Sub
     ''' <summary>
     ''' Works on GSampleDC, not the argument, and sorts it in place. With 5 elements it returns

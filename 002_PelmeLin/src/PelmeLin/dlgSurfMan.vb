@@ -27,12 +27,12 @@ Public Class dlgSurfMan
             EncoderState.Flag34 = False
         End If
         TextBox1.Text = RunFlags.dWideScan
-        SignalBuffers.RepeatCount = prevs * EncoderState.Long08 / EncoderState.Factor05
+        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.Factor05
         If SignalBuffers.RepeatCount <= 0 Then
             SignalBuffers.RepeatCount = 0
         End If
         ' A shift that covers the whole trace falls back to skipping one sample.
-        If SignalBuffers.RepeatCount >= EncoderState.Long08 Then
+        If SignalBuffers.RepeatCount >= EncoderState.SampleCount Then
             SignalBuffers.RepeatCount = 1
         End If
         filenbr = FreeFile()
@@ -63,7 +63,7 @@ Public Class dlgSurfMan
             Exit Sub
         End If
         ' Converts nanoseconds to samples; e.g. 5 ns on a 50 ns range of 512 samples gives 51.2.
-        SignalBuffers.RepeatCount = prevs * EncoderState.Long08 / EncoderState.Factor05
+        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.Factor05
         If SignalBuffers.RepeatCount <= 0 Then
             SignalBuffers.RepeatCount = 0
         End If
@@ -154,13 +154,13 @@ Public Class dlgSurfMan
         ' calculate the trace depth for given range by skipping the necessary number of samples
         SignalBuffers.FileTitle = My.Computer.FileSystem.GetTempFileName
         Dim I, index, Sa As Long
-        ' Captured before Long08 is overwritten, because the range rescale below needs the old
+        ' Captured before SampleCount is overwritten, because the range rescale below needs the old
         ' sample count.
-        Dim NumSOut As Integer = EncoderState.Long08
-        Dim NumSOutBytIn1Ascan As Integer = EncoderState.Long08 - 1
+        Dim NumSOut As Integer = EncoderState.SampleCount
+        Dim NumSOutBytIn1Ascan As Integer = EncoderState.SampleCount - 1
         Dim az1(NumSOutBytIn1Ascan) As Single
-        Dim NumSBytIn1Ascan As Short = EncoderState.Long08 + 4 - 1
-        ' Sized to Long08 + 4 elements so that one FileGet reads exactly one trace record, trailer
+        Dim NumSBytIn1Ascan As Short = EncoderState.SampleCount + 4 - 1
+        ' Sized to SampleCount + 4 elements so that one FileGet reads exactly one trace record, trailer
         ' included.
         Dim traceData(NumSBytIn1Ascan) As Single
         ' assign temporary file used to store trace data without early trace time samples
@@ -170,7 +170,7 @@ Public Class dlgSurfMan
         Dim LengthFile As Long = LOF(filenbr)
         ' The trace count comes from the file size; e.g. 20640 bytes with 512 samples give 20640 /
         ' 4 / 516 = 10 traces.
-        EncoderState.Int07 = CInt(LengthFile / 4 / (EncoderState.Long08 + 4))
+        EncoderState.Int07 = CInt(LengthFile / 4 / (EncoderState.SampleCount + 4))
         If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
             PrBar.Minimum = 0
             PrBar.Maximum = EncoderState.Int07
@@ -178,7 +178,7 @@ Public Class dlgSurfMan
         End If
         Dim addS, R, J As Integer
         Dim y As Single
-        Dim NumSNew As Long = EncoderState.Long08 - SignalBuffers.RepeatCount
+        Dim NumSNew As Long = EncoderState.SampleCount - SignalBuffers.RepeatCount
 
         ' The new sample count is rounded up to a multiple of 4, and the skip shrinks to match;
         ' e.g. 512 samples with a 51-sample skip give 461, raised to 464, so only 48 samples are
@@ -188,7 +188,7 @@ Public Class dlgSurfMan
             Do
                 NumSNew = NumSNew + 1
                 If (NumSNew / 4) = Fix(NumSNew / 4) Then
-                    SignalBuffers.RepeatCount = EncoderState.Long08 - NumSNew
+                    SignalBuffers.RepeatCount = EncoderState.SampleCount - NumSNew
                     Exit Do
                 End If
                 Sa = Sa + 1
@@ -205,10 +205,10 @@ Public Class dlgSurfMan
 
             ' take next trace
             ReDim az1(NumSNew)
-            ' Each trace record is Long08 + 4 Singles of 4 bytes each; FileGet positions are
+            ' Each trace record is SampleCount + 4 Singles of 4 bytes each; FileGet positions are
             ' 1-based, hence the + 1.
-            index = I * (EncoderState.Long08 + 4) * 4 + 1
-            If index + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(filenbr) Then Exit For
+            index = I * (EncoderState.SampleCount + 4) * 4 + 1
+            If index + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(filenbr) Then Exit For
             FileGet(filenbr, traceData, index)
 
             ' The first three values of the trace are copied onto the first kept positions, so
@@ -220,7 +220,7 @@ Public Class dlgSurfMan
             Next addS
 
             ' store the data back to the temporary file
-            For addS = SignalBuffers.RepeatCount To EncoderState.Long08 - 1
+            For addS = SignalBuffers.RepeatCount To EncoderState.SampleCount - 1
                 y = traceData(addS)
                 buf = BitConverter.GetBytes(y)
                 For cc = 0 To 3
@@ -230,18 +230,18 @@ Public Class dlgSurfMan
 
             ' After the NumSNew kept samples come the three trailer values, and the fourth trailer
             ' slot is written as zero, keeping each record at NumSNew + 4 Singles.
-            y = traceData(EncoderState.Long08)
+            y = traceData(EncoderState.SampleCount)
             buf = BitConverter.GetBytes(y)
             For cc = 0 To 3
                 b.WriteByte(buf(cc))
             Next cc
-            R = EncoderState.Long08 + 1
+            R = EncoderState.SampleCount + 1
             y = traceData(R)
             buf = BitConverter.GetBytes(y)
             For cc = 0 To 3
                 b.WriteByte(buf(cc))
             Next cc
-            R = EncoderState.Long08 + 2
+            R = EncoderState.SampleCount + 2
             y = traceData(R)
             buf = BitConverter.GetBytes(y)
             For cc = 0 To 3
@@ -262,18 +262,18 @@ Public Class dlgSurfMan
         FileClose(filenbr)
         ReDim traceData(0)
         ReDim az1(0)
-        EncoderState.Long08 = NumSNew
+        EncoderState.SampleCount = NumSNew
         ' adjust time scale for the range obtained by skipping the early time samples
         Dim SampOk As Integer = 0
-        Dim HB As Integer = EncoderState.Long08
+        Dim HB As Integer = EncoderState.SampleCount
         Dim LB As Integer = HB - SampOk
 
         If Not ((LB / 4) = Fix(LB / 4)) Then
             Sa = 0
             Do
                 HB = HB + 1
-                If HB > EncoderState.Long08 Then
-                    HB = EncoderState.Long08
+                If HB > EncoderState.SampleCount Then
+                    HB = EncoderState.SampleCount
                     SampOk = SampOk - 1
                 End If
                 LB = HB - SampOk
@@ -291,11 +291,11 @@ Public Class dlgSurfMan
                 Dim mdichild As MainForm = EncoderState.Form03
                 If Not RunFlags.SuppressResult Then
                     EncoderState.Text12 = SignalBuffers.FileTitle
-                    EncoderState.Long08 = HB
-                    mdichild.lblSampl.Text = (EncoderState.Long08)
+                    EncoderState.SampleCount = HB
+                    mdichild.lblSampl.Text = (EncoderState.SampleCount)
                     ' The range scales with the sample count; e.g. keeping 464 of 512 samples on a
                     ' 50 ns range gives about 45.3 ns.
-                    EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+                    EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
                     mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
                     Me.Cursor = Cursors.Default
                     Me.Close()
@@ -311,11 +311,11 @@ Public Class dlgSurfMan
                 Dim mdichild As MainForm = EncoderState.Form03
                 SignalBuffers.IsValid = False
                 mdichild.Cursor = Cursors.Default
-                EncoderState.Long08 = HB
+                EncoderState.SampleCount = HB
                 mdichild.lblStart.Text = CStr(0)
                 mdichild.lblEnd.Text = CStr(HB)
-                mdichild.lblSampl.Text = (EncoderState.Long08)
-                EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+                mdichild.lblSampl.Text = (EncoderState.SampleCount)
+                EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
                 mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = "Surface"
@@ -324,7 +324,7 @@ Public Class dlgSurfMan
                 EncoderState.Long19 = LOF(fnum)
                 FileClose(fnum)
                 ' The trace count is recomputed from the new file using the reduced sample count.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4))
+                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = mdichild.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
                 mdichild.lblEnd.Text = CStr(NumSNew)
@@ -351,7 +351,7 @@ Public Class dlgSurfMan
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = SignalBuffers.FileTitle
-            EncoderState.Factor05 = (EncoderState.Long08) * EncoderState.Factor05 / NumSOut
+            EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
             RunFlags.IsCancelled = False
         End If

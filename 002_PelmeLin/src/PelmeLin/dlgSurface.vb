@@ -91,19 +91,19 @@ Nxt:
         Dim TekPosOld As Long
         Dim Razn, Pn As Long
         '========
-        Dim lSmp As Integer = CType(EncoderState.Long08, Integer)
+        Dim lSmp As Integer = CType(EncoderState.SampleCount, Integer)
         Dim ds = lSmp - 1
         ReDim fArrNew(ds)
-        bSizeBuf = CShort(EncoderState.Long08 + 3)
-        ' ReDim takes the upper bound, so fArr holds Long08 + 4 Singles, exactly one record.
+        bSizeBuf = CShort(EncoderState.SampleCount + 3)
+        ' ReDim takes the upper bound, so fArr holds SampleCount + 4 Singles, exactly one record.
         ReDim fArr(bSizeBuf)
         outfile = File.OpenWrite(SignalBuffers.FileTitle)
         EncoderState.Text59 = SignalBuffers.FileTitle
         '----------
         cr = LOF(NumF)
-        ' Trace count from the file length. Example: Long08 = 512 gives 2064-byte records, so a
+        ' Trace count from the file length. Example: SampleCount = 512 gives 2064-byte records, so a
         ' 206400-byte file holds 100 traces.
-        EncoderState.Int07 = CType(cr / 4 / (EncoderState.Long08 + 4), Integer)
+        EncoderState.Int07 = CType(cr / 4 / (EncoderState.SampleCount + 4), Integer)
 
         If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
             PrBar.Minimum = 0
@@ -123,29 +123,29 @@ Nxt:
             If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
                 PrBar.Value = CType(ik, Integer)
             End If
-            TekPos = (((ik - 1) * (EncoderState.Long08 + 4)) * 4) + 1
+            TekPos = (((ik - 1) * (EncoderState.SampleCount + 4)) * 4) + 1
             FileGet(NumF, fArr, TekPos)
             iPoZ = -1000
             iDal = 1000
-            For ie = 3 To EncoderState.Long08 - 1
+            For ie = 3 To EncoderState.SampleCount - 1
                 If fArr(ie) >= iPoZ Then iPoZ = CType(fArr(ie), Integer)
                 If fArr(ie) <= iDal Then iDal = CType(fArr(ie), Integer)
             Next ie
             A1 = CSng(iPoZ / 10)
             A2 = CSng(iDal / 10)
-            For ie = 1 To EncoderState.Long08 - 1
+            For ie = 1 To EncoderState.SampleCount - 1
                 If fArr(ie) >= A1 Or fArr(ie) <= A2 Then
                     Pn = ie
-                    Razn = EncoderState.Long08 - Pn
+                    Razn = EncoderState.SampleCount - Pn
                     TekPosOld = TekPosOld + Razn
                     Exit For
                 End If
             Next ie
         Next ik
-        ' Average crossing index over those traces. Example: Long08 = 512 and a summed Razn of
+        ' Average crossing index over those traces. Example: SampleCount = 512 and a summed Razn of
         ' 4720 give iSurfTop = 40.
-        iSurfTop = CShort(EncoderState.Long08 - (TekPosOld / 10))
-        lShift = EncoderState.Long08 - iSurfTop
+        iSurfTop = CShort(EncoderState.SampleCount - (TekPosOld / 10))
+        lShift = EncoderState.SampleCount - iSurfTop
         ' Rounds lShift down to a multiple of 4, e.g. 474 becomes 472.
         If Not (lShift / 4 = Fix(lShift / 4)) Then lShift = CLng(Fix(lShift / 4) * 4)
 
@@ -159,12 +159,12 @@ Nxt:
             ' Re-created for every trace so the tail past Razn is zero rather than left over from
             ' the previous trace.
             ReDim fArrNew(ds)
-            ' Each record is Long08 + 4 Singles of 4 bytes, and FileGet positions are 1-based,
+            ' Each record is SampleCount + 4 Singles of 4 bytes, and FileGet positions are 1-based,
             ' hence the + 1. The length check ends the loop before a read would pass the end of
             ' the file.
-            TekPos = ((km * (EncoderState.Long08 + 4)) * 4) + 1
+            TekPos = ((km * (EncoderState.SampleCount + 4)) * 4) + 1
             'Определим попадание заадидтм
-            If TekPos + ((EncoderState.Long08 + 4) * 4) - 1 > LOF(NumF) Then Exit For
+            If TekPos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(NumF) Then Exit For
 
             FileGet(NumF, fArr, TekPos)
             ' The seeds cap the extremes: if every sample is below -1000 the maximum stays -1000,
@@ -172,7 +172,7 @@ Nxt:
             iPoZ = -1000
             iDal = 1000
             'Определение минимального и максимального значения давления в трассе:
-            For ie = 3 To EncoderState.Long08 - 1
+            For ie = 3 To EncoderState.SampleCount - 1
                 If fArr(ie) >= iPoZ Then iPoZ = CType(fArr(ie), Integer)
                 If fArr(ie) <= iDal Then iDal = CType(fArr(ie), Integer)
             Next ie
@@ -181,24 +181,24 @@ Nxt:
             ' Определим в какую сторону имеем срабатывание функционала
             ' Здесь где минимум 
             'Определим номер первого нарушения функционала сверху
-            For ie = 3 To EncoderState.Long08 - 1
+            For ie = 3 To EncoderState.SampleCount - 1
                 ' Pn is the first sample from index 3 at or above a tenth of the rounded maximum,
                 ' or at or below a tenth of the rounded minimum. If no sample qualifies, Pn and
                 ' Razn keep the previous trace's values.
                 If fArr(ie) >= A1 Or fArr(ie) <= A2 Then
                     Pn = ie
-                    Razn = EncoderState.Long08 - Pn - 2
+                    Razn = EncoderState.SampleCount - Pn - 2
                     Exit For
                 End If
             Next ie
             ' Overwrites the first kept sample with the record's element 0, so the new trace
             ' starts with that value instead of the crossing sample.
             fArr(Pn) = fArr(0)
-            ' Shifts the trace up by Pn samples. Example: Long08 = 512 and Pn = 40 give Razn =
+            ' Shifts the trace up by Pn samples. Example: SampleCount = 512 and Pn = 40 give Razn =
             ' 470, so fArr(40..509) lands in fArrNew(0..469) and fArrNew(470..511) stay zero.
             Array.Copy(fArr, Pn, fArrNew, 0, Razn)
 
-            For iD As Integer = 0 To CInt(EncoderState.Long08 - 1)
+            For iD As Integer = 0 To CInt(EncoderState.SampleCount - 1)
                 cSurf = CType(fArrNew(iD), Single)
                 bFloatToByte = BitConverter.GetBytes(cSurf)
                 lB = 0
@@ -211,7 +211,7 @@ Nxt:
             'Сформироавали трассу
             'Здесь страшный вопрос однако с координатами маркеров
             'Копируем метки в груз
-            cSurf = fArr(EncoderState.Long08)
+            cSurf = fArr(EncoderState.SampleCount)
             ' The three marker values after the samples are carried over unchanged and the fourth
             ' trailing value is written as zero, so output records keep the input size.
             bFloatToByte = BitConverter.GetBytes(cSurf)
@@ -221,7 +221,7 @@ Nxt:
                 lB = lB + 1
             Loop While lB <= 3
 
-            iTmp = EncoderState.Long08 + 1
+            iTmp = EncoderState.SampleCount + 1
             cSurf = fArr(iTmp)
             bFloatToByte = BitConverter.GetBytes(cSurf)
             lB = 0
@@ -230,7 +230,7 @@ Nxt:
                 lB = lB + 1
             Loop While lB <= 3
 
-            iTmp = EncoderState.Long08 + 2
+            iTmp = EncoderState.SampleCount + 2
             cSurf = fArr(iTmp)
             bFloatToByte = BitConverter.GetBytes(cSurf)
             lB = 0
@@ -262,8 +262,8 @@ Nxt:
                 If TypeOf EncoderState.Form03 Is MainForm Then
                     Dim f As MainForm = CType(EncoderState.Form03, MainForm)
                     EncoderState.Text12 = SignalBuffers.FileTitle
-                    f.lblSampl.Text = CStr(EncoderState.Long08)
-                    EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / lSmp
+                    f.lblSampl.Text = CStr(EncoderState.SampleCount)
+                    EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / lSmp
                     f.lblRange.Text = Format(EncoderState.Factor05, "0000")
                     Me.Cursor = Cursors.Default
                     Me.Close()
@@ -275,7 +275,7 @@ Nxt:
         '=========================================
         If RunFlags.IsCancelled = True Then
             EncoderState.Text12 = SignalBuffers.FileTitle
-            EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / (lSmp)      'Здесь полная ширина трассы
+            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / (lSmp)      'Здесь полная ширина трассы
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         '=========================================
@@ -289,13 +289,13 @@ Nxt:
                 FileOpen(iFile, EncoderState.Text59, OpenMode.Binary)
                 EncoderState.Long19 = LOF(iFile)
                 FileClose(iFile)
-                ' Recounted from the written file, whose records keep the Long08 + 4 layout.
-                EncoderState.Int07 = CType(EncoderState.Long19 / 4 / (EncoderState.Long08 + 4), Integer)
+                ' Recounted from the written file, whose records keep the SampleCount + 4 layout.
+                EncoderState.Int07 = CType(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4), Integer)
                 EncoderState.Int04 = CInt(f.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
                 f.Cursor = Cursors.Default
-                f.lblSampl.Text = CStr(EncoderState.Long08)
-                EncoderState.Factor05 = EncoderState.Long08 * EncoderState.Factor05 / lSmp
+                f.lblSampl.Text = CStr(EncoderState.SampleCount)
+                EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / lSmp
                 f.lblRange.Text = Format(EncoderState.Factor05, "0000")
                 f.lblTempF.Text = SignalBuffers.FileTitle
                 f.lblSurf.Text = ""

@@ -218,9 +218,9 @@ Public Class dlgTimeDist
                 If NumTInc > 0 Then
                     Dim FileLength As Long
                     FileLength = LOF(Nlin)
-                    ' Each temp record is Long08 + 4 Singles of 4 bytes. With Long08 = 512, a
+                    ' Each temp record is SampleCount + 4 Singles of 4 bytes. With SampleCount = 512, a
                     ' 2,064,000-byte file gives 1000 traces.
-                    Int07 = CInt(FileLength / 4 / (Long08 + 4))
+                    Int07 = CInt(FileLength / 4 / (App.Globals.SampleCount + 4))
                     ' FlgTimeS is traces per distance unit, floored: 1005 traces over distance 10
                     ' gives 100. When CLng(Dist) is 0 (Dist below 0.5), neither Int07 nor FlgTimeS
                     ' is recomputed, and the previous values are used.
@@ -251,18 +251,18 @@ Public Class dlgTimeDist
                 StartM = Factor06
                 EndM = Factor06 * -1
                 retRec = 0
-                ValT = Long08 + 4
+                ValT = App.Globals.SampleCount + 4
 
                 ReDim ArrPr(ValT - 1)
 
                 For Rec = 0 To Int07 - 1
                     PrBar.Value = Rec
                     Application.DoEvents()
-                    ' FileGet and FilePut positions are 1-based. With Long08 = 512 a record is
+                    ' FileGet and FilePut positions are 1-based. With SampleCount = 512 a record is
                     ' 2064 bytes, and trace 1 starts at byte 2065.
-                    NLoc1 = Rec * (Long08 + 4) * 4 + 1
+                    NLoc1 = Rec * (App.Globals.SampleCount + 4) * 4 + 1
                     ' A trailing partial record is not copied.
-                    If NLoc1 + (Long08 + 4) * 4 - 1 > LOF(Nlin) Then Exit For
+                    If NLoc1 + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(Nlin) Then Exit For
 
                     FileGet(Nlin, ArrPr, NLoc1)
                     FilePut(NLin1, ArrPr, NLoc1)
@@ -273,7 +273,7 @@ Public Class dlgTimeDist
                     ' flagged 2. This must follow the record FilePut above, which would otherwise
                     ' overwrite the rewrite.
                     If frm.lblMarkerAm.Text > 0 Then
-                        NLoc1 = Rec * ((Long08 + 4) * 4) + 1
+                        NLoc1 = Rec * ((App.Globals.SampleCount + 4) * 4) + 1
                         FileGet(Nlin, ValP1, NLoc1)
                         If ValP1 = StartM Or ValP1 = EndM Then
                             FilePut(NLin1, EndM, NLoc1)
@@ -290,7 +290,7 @@ Public Class dlgTimeDist
                     For Rec = 0 To Int07 - 1 - retVal Step n
                         Application.DoEvents()
                         PrBar.Value = Rec
-                        NLoc1 = Rec * ((Long08 + 4) * 4) + 1
+                        NLoc1 = Rec * ((App.Globals.SampleCount + 4) * 4) + 1
 
                         FilePut(NLin1, StartM, NLoc1)
                         App.SignalBuffers.SegmentStarts(Rec) = 1
@@ -373,7 +373,7 @@ Public Class dlgTimeDist
 
         FileOpen(NLin1, Text12, OpenMode.Binary)
 
-        ValT = Long08 + 4
+        ValT = App.Globals.SampleCount + 4
 
         ReDim ArrPr(ValT - 1)
 
@@ -395,7 +395,7 @@ Public Class dlgTimeDist
         FilePut(Nlin, App.BinaryDataLoader.Tolerance, 5)
         FilePut(Nlin, App.BinaryDataLoader.DataTitle, 9)
 
-        App.BinaryDataLoader.ChannelMode = Long08
+        App.BinaryDataLoader.ChannelMode = App.Globals.SampleCount
         FilePut(Nlin, App.BinaryDataLoader.ChannelMode, 30)
         TmpData = FlgTimeS
         FilePut(Nlin, TmpData, 32)
@@ -458,7 +458,7 @@ Public Class dlgTimeDist
         NLin3 = FreeFile()
         FileOpen(NLin3, etxt, OpenMode.Binary)
 
-        nHead = CInt(Long08 + 20)
+        nHead = CInt(App.Globals.SampleCount + 20)
         ReDim ArrDataI(nHead)
 
         PrBar.Maximum = Int07 + 1
@@ -476,8 +476,8 @@ Public Class dlgTimeDist
         For Rec = 0 To Int07 - 1
             Application.DoEvents()
             PrBar.Value = Rec
-            NLoc = Rec * (Long08 + 4) * 4 + 1
-            If NLoc + (Long08 + 4) * 4 - 1 > LOF(NLin2) Then Exit For
+            NLoc = Rec * (App.Globals.SampleCount + 4) * 4 + 1
+            If NLoc + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(NLin2) Then Exit For
             ' Trims the output at Dist × FlgTimeS traces. With Int07 = 1005 and Dist = 10,
             ' FlgTimeS is 100, so the loop stops at Rec 1000 and the last 5 traces are dropped.
             ' ValDzt records that cut.
@@ -493,7 +493,7 @@ Public Class dlgTimeDist
                 ' Scales so that Factor06 maps to 32767. Every branch clamps to ±32767, so -32768
                 ' is never written.
                 x = Factor06 / 32767.0F
-                For n = 0 To (Long08 - 1)
+                For n = 0 To (App.Globals.SampleCount - 1)
 
                     NumR = CLng(ArrPr(n) / x)
                     If NumR > 32767 Then NumR = 32767
@@ -503,7 +503,7 @@ Public Class dlgTimeDist
             End If
             If Short05 = 16 Then
 
-                For n = 0 To (Long08 - 1)
+                For n = 0 To (App.Globals.SampleCount - 1)
 
                     NumR = CLng(ArrPr(n))
                     If NumR > 32767 Then NumR = 32767
@@ -512,7 +512,7 @@ Public Class dlgTimeDist
                 Next
             End If
             If Short05 = 8 Then
-                For n = 0 To (Long08 - 1)
+                For n = 0 To (App.Globals.SampleCount - 1)
 
                     ' 8-bit range: 127 maps to 32767.
                     NumR = CLng(ArrPr(n) * 32767.0F / 127.0F)
@@ -522,7 +522,7 @@ Public Class dlgTimeDist
                 Next
             End If
 
-            ' Output records follow a 1500-byte area with a stride of nHead × 2 bytes. With Long08
+            ' Output records follow a 1500-byte area with a stride of nHead × 2 bytes. With SampleCount
             ' = 512, trace 1 starts at byte 2564.
             NLoc = 1500 + Rec * (nHead * 2)
             FilePut(NLin3, ArrDataI, NLoc)
@@ -541,13 +541,13 @@ Public Class dlgTimeDist
                 ValRec = Rec
                 If App.SignalBuffers.SegmentStarts(ValRec) = 1 Then
                     'write command
-                    NumT = 1500 + (Long08 * 2 + 40) * Rec
+                    NumT = 1500 + (App.Globals.SampleCount * 2 + 40) * Rec
                     NLoc = NumT - 40
                     FilePut(NLin3, App.BinaryDataLoader.MarkerCodeA, NLoc)
                 End If
                 If App.SignalBuffers.SegmentStarts(ValRec) = 2 Then
                     'write command
-                    NumT = 1500 + (Long08 * 2 + 40) * Rec
+                    NumT = 1500 + (App.Globals.SampleCount * 2 + 40) * Rec
                     NLoc = NumT - 40
                     FilePut(NLin3, App.BinaryDataLoader.MarkerCodeB, NLoc)
 
@@ -564,22 +564,22 @@ Public Class dlgTimeDist
         For Rec = 0 To ValDzt - 1
             PrBar.Value = Rec
             Application.DoEvents()
-            NLoc = Rec * (Long08 + 4) * 4 + 1
-            If NLoc + (Long08 + 4) * 4 - 1 > LOF(NLin2) Then Exit For
+            NLoc = Rec * (App.Globals.SampleCount + 4) * 4 + 1
+            If NLoc + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(NLin2) Then Exit For
             FileGet(NLin2, ArrPr, NLoc)
-            NumT = 1500 + (Long08 * 2 + 40) * Rec
+            NumT = 1500 + (App.Globals.SampleCount * 2 + 40) * Rec
             NLoc = NumT - 38
-            NumSamp2 = CInt(Long08)
+            NumSamp2 = CInt(App.Globals.SampleCount)
             ' The three values after the samples in a temp record are widened to Double. Each
             ' takes 8 bytes, at NumT - 38, NumT - 30 and NumT - 22, inside that same 40-byte area.
             valNum = ArrPr(NumSamp2)
             FilePut(NLin3, valNum, NLoc)
             NLoc = NumT - 30
-            NumSamp2 = CInt(Long08 + 1)
+            NumSamp2 = CInt(App.Globals.SampleCount + 1)
             valNum = ArrPr(NumSamp2)
             FilePut(NLin3, valNum, NLoc)
             NLoc = NumT - 22
-            NumSamp2 = CInt(Long08 + 2)
+            NumSamp2 = CInt(App.Globals.SampleCount + 2)
             valNum = ArrPr(NumSamp2)
             FilePut(NLin3, valNum, NLoc)
         Next
