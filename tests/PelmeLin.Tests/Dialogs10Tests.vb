@@ -12,8 +12,8 @@ Public Class Dialogs10Tests
 
     Public Sub New()
         ResetRunFlags()
-        App.Globals.Factor05 = 100
-        App.Globals.Factor06 = 1000
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 1000
     End Sub
 
     Public Overrides Sub Dispose()
@@ -35,13 +35,13 @@ Public Class Dialogs10Tests
 
     <Fact>
     Public Sub DcRemovalSubtractsEachTraceMeanAndClips()
-        App.Globals.Factor06 = 2.5F
+        App.Globals.AmplitudeMax = 2.5F
         WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 5 + i + 10 * k)).ToArray())
 
         Call New PelmeLin.dlgSubDC().RunAsMacro()
 
         Dim result = ReadTraces(App.Globals.Text12, 8)
-        Assert.Equal(App.Globals.Int07, result.Length)
+        Assert.Equal(App.Globals.TotalTraceCount, result.Length)
         For Each t In result
             ' Samples 1..7 have the mean 9 + 10k, so sample 5 becomes 1 and sample 1 (-3) is clipped.
             Assert.Equal(1.0F, t(5), 4)
@@ -61,14 +61,14 @@ Public Class Dialogs10Tests
 
         Dim result = ReadTraces(App.Globals.Text12, 8)
         Assert.Equal(2, result.Length)
-        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal(2, App.Globals.TotalTraceCount)
         Assert.Equal(3.0F, result(0)(3), 4)
         Assert.Equal(7.0F, result(1)(3), 4)
     End Sub
 
     <Fact>
     Public Sub DewowTakesTheWindowMeanFromTheCentreSample()
-        App.Globals.Factor05 = 16
+        App.Globals.TimeRangeNs = 16
         WorkingFile(16, {MakeTrace(16, Function(i) 7), MakeTrace(16, Function(i) 7)})
         ' 5 ns of 16 ns over 16 samples: TL2 4, a window of samples 1..5 centred on sample 3.
         App.RunFlags.Dewow_Window = 5
@@ -131,7 +131,7 @@ Public Class Dialogs10Tests
 
         Dim ended = fit.Join(TimeSpan.FromSeconds(20))
         ' A fit that does not end is let out through its limit, so that it leaves the next tests alone.
-        If Not ended Then App.Globals.Factor06 = 0 : fit.Join()
+        If Not ended Then App.Globals.AmplitudeMax = 0 : fit.Join()
         Assert.True(ended, "the gain fit did not end")
     End Sub
 
@@ -167,7 +167,7 @@ Public Class Dialogs10Tests
         ' Trace numbers count from 1, so traces 2 and 3 hold the values 2 and 3.
         Dim result = ReadTraces(App.SignalBuffers.FileTitle, 8)
         Assert.Equal(2, result.Length)
-        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal(2, App.Globals.TotalTraceCount)
         Assert.Equal(2.0F, result(0)(3), 4)
         Assert.Equal(3.0F, result(1)(3), 4)
     End Sub
@@ -184,13 +184,13 @@ Public Class Dialogs10Tests
         ' Traces 1 to 4 are cut; trace 0 is kept, and it is the one trace counted.
         Dim result = ReadTraces(App.SignalBuffers.FileTitle, 8)
         Assert.Single(result)
-        Assert.Equal(1, App.Globals.Int07)
+        Assert.Equal(1, App.Globals.TotalTraceCount)
         Assert.Equal(1.0F, result(0)(3), 4)
     End Sub
 
     <Fact>
     Public Sub ManualSurfaceRemovalCutsTheShiftFromEachTrace()
-        App.Globals.Factor05 = 16
+        App.Globals.TimeRangeNs = 16
         WorkingFile(16, {MakeTrace(16, Function(i) CSng(i)), MakeTrace(16, Function(i) CSng(i)), MakeTrace(16, Function(i) CSng(i))})
         App.RunFlags.IsCancelled = True
         ' 4 ns of 16 ns over 16 samples: 4 samples are cut, leaving 12.
@@ -199,7 +199,7 @@ Public Class Dialogs10Tests
         Call New PelmeLin.dlgSurfMan().RefreshSample()
 
         Assert.Equal(12, App.Globals.SampleCount)
-        Assert.Equal(12.0F, App.Globals.Factor05, 4)
+        Assert.Equal(12.0F, App.Globals.TimeRangeNs, 4)
         Dim result = ReadTraces(App.Globals.Text12, 12)
         Assert.NotEmpty(result)
         Assert.Equal(9.0F, result(0)(5), 4)
@@ -215,7 +215,7 @@ Public Class Dialogs10Tests
 
         Dim output = CStr(GetType(PelmeLin.dlgSkip).GetField("TempF1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
         Dim result = ReadTraces(output, 8)
-        Assert.Equal(2, App.Globals.Int07)
+        Assert.Equal(2, App.Globals.TotalTraceCount)
         Assert.Equal({1.0F, 3.0F}, result.Select(Function(t) t(3)).ToArray())
     End Sub
 
@@ -227,7 +227,7 @@ Public Class Dialogs10Tests
         Dim closer As New MessageBoxCloser()
         Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
         Assert.Equal(1, closer.Texts.Count)
-        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
         Assert.Equal(source, App.Globals.Text12)
     End Sub
 
@@ -241,7 +241,7 @@ Public Class Dialogs10Tests
             Run(box.FindForm(), "OK_Button_Click", Nothing, EventArgs.Empty)
         Next
         Assert.Equal(3, closer.Texts.Count)
-        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
         Assert.Equal(source, App.Globals.Text12)
     End Sub
 
@@ -263,7 +263,7 @@ Public Class Dialogs10Tests
                 dialog.Form.BeginInvoke(New MethodInvoker(AddressOf dialog.OK.PerformClick))
                 dialog.Form.BeginInvoke(New MethodInvoker(AddressOf dialog.Cancel.PerformClick))
                 dialog.Form.ShowDialog()
-                Assert.Equal(6, App.Globals.Int07)
+                Assert.Equal(6, App.Globals.TotalTraceCount)
                 Assert.Equal(500, App.Globals.Long16)
                 Assert.Equal(source, App.Globals.Text12)
             Next
@@ -289,7 +289,7 @@ Public Class Dialogs10Tests
     <Fact>
     Public Sub FilterMacroRefusesALimitAboveTheSpectrum()
         App.Globals.SampleCount = 512
-        ' Factor05 100 ns gives a spectrum up to 2560 MHz.
+        ' TimeRangeNs 100 ns gives a spectrum up to 2560 MHz.
         App.RunFlags.Width2 = 5000
         App.RunFlags.Height2 = 100
         App.RunFlags.Style = 0
@@ -329,7 +329,7 @@ Public Class Dialogs10Tests
     <Fact>
     Public Sub RecordedMacroIsSavedListedAndReplays()
         App.RunFlags.MacroPath = _folder
-        App.Globals.Factor05 = 16
+        App.Globals.TimeRangeNs = 16
         Dim data = Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) CSng(i Mod 5 + k))).ToArray()
         DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Clear()
         App.RunFlags.Macro_Params = True
@@ -345,7 +345,7 @@ Public Class Dialogs10Tests
         App.RunFlags.Macro_Params = False
         Assert.Equal({Chr(34) & "waitall);", Chr(34) & "preparebarcode)5);"}, DefaultForm(Of PelmeLin.MDIParent1)().lstMacro.Items.Cast(Of String)().ToArray())
 
-        App.Globals.Form03 = New PelmeLin.MainForm()
+        App.Globals.ActiveScanForm = New PelmeLin.MainForm()
         Dim save As New PelmeLin.dlgSaveMacro()
         Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
         Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)

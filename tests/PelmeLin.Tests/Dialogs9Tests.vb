@@ -14,7 +14,7 @@ Public Class Dialogs9Tests
         RunFlags.SuppressResult = False
         RunFlags.CancelRequested = False
         RunFlags.Macro_Params = False
-        App.Globals.Form03 = Nothing
+        App.Globals.ActiveScanForm = Nothing
     End Sub
 
     ''' <summary>Writes traces of SampleCount samples, a sine scaled by the trace, as the working file.</summary>
@@ -49,9 +49,9 @@ Public Class Dialogs9Tests
     <Fact>
     Public Sub MigrationWritesANewFileOfTheSameTraces()
         Dim source = WriteTraces(20, 32)
-        App.Globals.Factor05 = 100
+        App.Globals.TimeRangeNs = 100
         App.Globals.Factor08 = 9
-        App.Globals.Factor09 = 1
+        App.Globals.ScansPerMeter = 1
         RunFlags.MigrationExpect = 0.1F
         RunFlags.MigrationAperture = 4
         RunFlags.MigrationGain = 0
@@ -65,8 +65,8 @@ Public Class Dialogs9Tests
     <Fact>
     Public Sub ResamplingDoublesTheSamplesOfABatchFile()
         WriteTraces(6, 64)
-        App.Globals.Factor05 = 100
-        App.Globals.Factor06 = 32767
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 32767
         RunFlags.IsCancelled = True
         RunFlags.Category = 0
         RunFlags.Subtype = 1
@@ -75,7 +75,7 @@ Public Class Dialogs9Tests
             f.ResR()
         End Using
         Assert.Equal(128L, App.Globals.SampleCount)
-        ' The writing pass takes records 0 to Int07 - 1, so all 6 traces come out.
+        ' The writing pass takes records 0 to TotalTraceCount - 1, so all 6 traces come out.
         Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
     End Sub
 
@@ -92,7 +92,7 @@ Public Class Dialogs9Tests
 
     <Fact>
     Public Sub CoordinateTableListsTheSegmentStartsOfATrack()
-        App.Globals.Int07 = 4
+        App.Globals.TotalTraceCount = 4
         AppSettings3.GridXValues = {0, 48.5, 48.6, 48.7}
         AppSettings3.GridYValues = {0, 11.25, 11.3, 11.35}
         AppSettings3.TimeValues = {0, 1, 2, 3}
@@ -108,7 +108,7 @@ Public Class Dialogs9Tests
     Public Sub CoordinateTableWritesNegativeDegreesFromTheWholeDegree()
         ' -12.5125 is 12 degrees 30 minutes 45 seconds south of the equator, not -13 degrees 29
         ' minutes.
-        App.Globals.Int07 = 2
+        App.Globals.TotalTraceCount = 2
         AppSettings3.GridXValues = {0, -12.5125}
         AppSettings3.GridYValues = {0, -11.2625}
         AppSettings3.TimeValues = {0, 1}
@@ -121,8 +121,8 @@ Public Class Dialogs9Tests
 
     ''' <summary>The report dialog's settings for line7.gsf, all 40 traces, at this resolution and paper size.</summary>
     Private Sub PdfSettings(resolution As Short, paper As Short)
-        App.Globals.Factor05 = 100
-        App.Globals.Factor06 = 32767
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 32767
         App.Globals.Short11 = 0
         App.Globals.Short47 = resolution
         TextSettings.ShowGrid = False
@@ -162,8 +162,8 @@ Public Class Dialogs9Tests
         WriteTraces(40, 32)
         PdfSettings(2640, 1)
         ' Distances in metres, one per trace.
-        App.Globals.Short15 = 0 : App.Globals.Short12 = 0 : App.Globals.Factor09 = 1 : GeneralSettings.WindowHeight = 1
-        App.Globals.Form03 = New MainForm()
+        App.Globals.Short15 = 0 : App.Globals.Short12 = 0 : App.Globals.ScansPerMeter = 1 : GeneralSettings.WindowHeight = 1
+        App.Globals.ActiveScanForm = New MainForm()
         Dim boxes As New MessageBoxCloser()
         Using f As New dlgPDF()
             f.Show()
@@ -261,7 +261,7 @@ Public Class Dialogs9Tests
 
     <Fact>
     Public Sub BatchWritesOneGsfFilePerWorkingFile()
-        App.Globals.Factor06 = 32767
+        App.Globals.AmplitudeMax = 32767
         App.Globals.Short05 = 16
         App.Globals.Int10 = 0
         AppSettings3.IsReady = False
@@ -297,7 +297,7 @@ Public Class Dialogs9Tests
             scan.lblDconst.Text = "9"
             scan.lblMarkerAm.Text = "0"
             scan.lblMetrMark.Text = "0"
-            App.Globals.Form03 = scan
+            App.Globals.ActiveScanForm = scan
             info.Show()
             Assert.Contains("Amount of scans 40", info.ListBox1.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
         End Using

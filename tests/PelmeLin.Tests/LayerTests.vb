@@ -48,7 +48,7 @@ Public Class LayerTests
         ' No resampling has run since the start (it sets SampleCount).
         App.Globals.SampleCount = 0
         Dim file = WorkingFile(8, {New Single() {1, 2, 3, 4, 5, 6, 7, 8, 50, 60, 70}, New Single() {9, 10, 11, 12, 13, 14, 15, 16, 51, 61, 71}})
-        App.Globals.Factor05 = 40
+        App.Globals.TimeRangeNs = 40
         Using scan As New PelmeLin.MainForm()
             scan.lblTempF.Text = file
             scan.lblSampl.Text = "8"
@@ -68,7 +68,7 @@ Public Class LayerTests
             scan.lblEnd_Samp.Text = "8"
             scan.lblRange_start.Text = "0"
             scan.lblRange_end.Text = "40"
-            App.Globals.Form03 = scan
+            App.Globals.ActiveScanForm = scan
             Using crop As New PelmeLin.dlgGorCrop()
                 crop.Show()
                 crop.txtTEnd.Text = "20"

@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace SampleCount
-''' Singles plus 4: latitude, longitude, elevation, spare; a marker is ±Factor06 in the first
+''' Singles plus 4: latitude, longitude, elevation, spare; a marker is ±AmplitudeMax in the first
 ''' sample). Each test writes a small file of the loader's format and calls the loader as
 ''' MDIParent1.OpenfileNow does once the extension has matched.
 ''' </summary>
@@ -37,13 +37,13 @@ Public Class LoadersTests
         Dim fileName = Path.Combine(_folder, "other.dat")
         File.WriteAllBytes(fileName, Enumerable.Repeat(CByte(65), 2000).ToArray())
         PrepareOpen(fileName)
-        App.Globals.Long06 = -1
+        App.Globals.LoadedFileLength = -1
 
         Dim closer As New MessageBoxCloser()
         App.DataConverter.LoadHeader()
         Assert.Equal(1, closer.Texts.Count)
 
-        Assert.Equal(-1L, CLng(App.Globals.Long06))
+        Assert.Equal(-1L, CLng(App.Globals.LoadedFileLength))
     End Sub
 
     ''' <summary>Profiles of a 128-byte header (Singles: columns at 9, bytes per sample at 21,
@@ -68,7 +68,7 @@ Public Class LoadersTests
     <Fact>
     Public Sub BinaryConverter_Convert_WritesProfilesAndTagMarker()
         PrepareOpen(WriteProfileFile(2.0F))
-        App.Globals.Int05 = 5
+        App.Globals.SourceFormatCode = 5
 
         App.BinaryConverter.Convert()
 
@@ -158,14 +158,14 @@ Public Class LoadersTests
         File.WriteAllBytes(fileName, data)
         PrepareOpen(fileName)
         App.Globals.Flag03 = True
-        App.Globals.Int05 = 6
+        App.Globals.SourceFormatCode = 6
 
         App.DataLoader.LoadDataFile()
 
         Assert.Equal(8L, CLng(App.Globals.SampleCount))
-        Assert.Equal(3, CInt(App.Globals.Int07))
-        Assert.Equal(1250000.0, CDbl(App.Globals.Factor05), 1)
-        Assert.Equal(4.0, CDbl(App.Globals.Factor09), 3)
+        Assert.Equal(3, CInt(App.Globals.TotalTraceCount))
+        Assert.Equal(1250000.0, CDbl(App.Globals.TimeRangeNs), 1)
+        Assert.Equal(4.0, CDbl(App.Globals.ScansPerMeter), 3)
         Dim traces = ReadWorkingFile()
         Assert.Equal({1.0F, 82.0F, 0.0F, 4.0F, 5.0F, 6.0F, 7.0F, 8.0F}, traces.Take(8).ToArray())
         Assert.Equal({21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F, 28.0F}, traces.Skip(24).Take(8).ToArray())
@@ -197,12 +197,12 @@ Public Class LoadersTests
     <Fact>
     Public Sub TrackFileProcessor_Execute_WritesTracesPositionsAndMarkers()
         PrepareOpen(WriteTrackFiles("50;6;4;0;0;8;16;", True))
-        App.Globals.Int05 = 12
+        App.Globals.SourceFormatCode = 12
 
         App.TrackFileProcessor.Execute()
 
         Assert.True(App.Globals.Flag19)
-        Assert.Equal(5, CInt(App.Globals.Int07))
+        Assert.Equal(5, CInt(App.Globals.TotalTraceCount))
         Assert.Equal(2, CInt(App.Globals.Int10))
         Dim traces = ReadWorkingFile()
         Assert.Equal(3 * 12, traces.Length)
@@ -304,9 +304,9 @@ Public Class LoadersTests
             form.lstEnd.Items.Add(99)
         Next
         form.UrLabel.Text = CStr(position)
-        App.Globals.Form03 = form
+        App.Globals.ActiveScanForm = form
         App.Globals.Text59 = Path.Combine(_folder, "new")
-        App.Globals.Factor09 = 2
+        App.Globals.ScansPerMeter = 2
         Return form
     End Function
 

@@ -13,7 +13,7 @@ Public Class MDIParent1Tests
     End Sub
 
     Private Shared Sub ClearRecentList()
-        App.Globals.Int27 = 0
+        App.Globals.RecentFileCount = 0
         App.Globals.Strings01 = New String(3) {}
         App.Globals.Strings02 = New String(3) {}
         App.Globals.Shorts02 = New Short(3) {}
@@ -31,13 +31,13 @@ Public Class MDIParent1Tests
             AddRecent(main, "a.gsf")
             AddRecent(main, "b.gsf")
             AddRecent(main, "a.gsf")
-            Assert.Equal(2, App.Globals.Int27)
+            Assert.Equal(2, App.Globals.RecentFileCount)
         End Using
 
         ClearRecentList()
         Using main As New PelmeLin.MDIParent1()
             main.ReadINI()
-            Assert.Equal(2, App.Globals.Int27)
+            Assert.Equal(2, App.Globals.RecentFileCount)
             Assert.Equal("a.gsf", main.mnuFile1.Text)
             Assert.Equal("b.gsf", main.mnuFile2.Text)
             Assert.Equal(Path.Combine(_folder, "b.gsf"), App.Globals.Strings02(1))

@@ -18,7 +18,7 @@ Public Class MainFormTests
         ' With the amplitude scale 1000, -scale maps to palette index 0, zero to 127, +scale to
         ' 254, and more than that is clamped to 255.
         WorkingFile(4, {New Single() {-1000, 0, 600, 2000}, New Single() {1000, -600, 0, -3000}})
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         ' A grey palette file (24-byte header, then R, G, B and a spare byte per entry), so a
         ' pixel's red value is its palette index.
         Dim palette = Path.Combine(_folder, "grey.pal")
@@ -150,7 +150,7 @@ Public Class MainFormTests
             f.picBscan_Zoom.Size = New Size(40, 30)
             f.GetImageBscan()
         End Using
-        App.Globals.Form01.Close()
+        App.Globals.LastOpenedChildForm.Close()
         Using saved = Image.FromFile(png)
             Assert.Equal(New Size(40, 30), saved.Size)
             Assert.Equal(Imaging.ImageFormat.Png, saved.RawFormat)
@@ -264,7 +264,7 @@ Public Class MainFormTests
         ' One trace of 8 samples, cosines of amplitude 1, 0.5 and 0.25 at bins 1, 2 and 3: the
         ' 8-point spectrum (twice each bin's magnitude over 8) gives them back, and 0 at bin 0.
         Dim file = WorkingFile(8, {New Single() {1.75, 0.5303301, -0.5, -0.5303301, -0.75, -0.5303301, -0.5, 0.5303301}})
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         App.SignalBuffers.StartSample = 1
         App.SignalBuffers.EndSample = 1
         App.SignalBuffers.IsNormalized = False

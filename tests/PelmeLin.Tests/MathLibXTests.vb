@@ -112,10 +112,10 @@ Public Class MathLibXTests
         End Using
         App.Globals.Text12 = source
         App.Globals.SampleCount = 64
-        App.Globals.Int07 = traces.Length + 1
-        App.Globals.Factor05 = 64
-        App.Globals.Factor06 = 10000
-        App.Globals.Form03 = Nothing
+        App.Globals.TotalTraceCount = traces.Length + 1
+        App.Globals.TimeRangeNs = 64
+        App.Globals.AmplitudeMax = 10000
+        App.Globals.ActiveScanForm = Nothing
         App.RunFlags.IsCancelled = False
         App.RunFlags.CancelRequested = False
         App.RunFlags.SuppressResult = False

@@ -19,7 +19,7 @@ Public Class OutputTests
         ' A B-scan of one colour: every sample is -1000 at the amplitude scale 1000, palette index
         ' 0, which this palette (24-byte header, then R, G, B and a spare byte) makes pure blue.
         WorkingFile(32, Enumerable.Range(0, 40).Select(Function(t) Enumerable.Repeat(-1000.0F, 32).ToArray()).ToArray())
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         Dim palette = Path.Combine(_folder, "blue.pal")
         Using w As New BinaryWriter(File.Create(palette))
             w.Write(New Byte(23) {})
@@ -70,9 +70,9 @@ Public Class OutputTests
         ' Three picked layers over 20 traces (unused layers are marked -100 at trace 0), as the
         ' layer tools leave them; the report shows the trace number, time and depth columns.
         WorkingFile(64, Enumerable.Range(0, 20).Select(Function(t) New Single(63) {}).ToArray())
-        App.Globals.Factor05 = 100
-        App.Globals.Factor09 = 1
-        App.Globals.Int30 = 0
+        App.Globals.TimeRangeNs = 100
+        App.Globals.ScansPerMeter = 1
+        App.Globals.ReportFormat = 0
         App.Globals.Short82 = 0 : App.Globals.Short83 = 0 : App.Globals.Short86 = 0 : App.Globals.Short88 = 0
         App.Globals.Short89 = 0 : App.Globals.Short90 = 0 : App.Globals.Short91 = 0 : App.Globals.Short93 = 0
         App.Globals.Short84 = 1 : App.Globals.Short85 = 1 : App.Globals.Short92 = 1
@@ -93,7 +93,7 @@ Public Class OutputTests
         RuntimeOptions.Offset = 3
         Dim scan As New PelmeLin.MainForm()
         scan.lblAmScans.Text = "20"
-        App.Globals.Form03 = scan
+        App.Globals.ActiveScanForm = scan
         Dim target = Path.Combine(_folder, "reports")
         Directory.CreateDirectory(target)
         Using report As New PelmeLin.CustomReport()
@@ -130,7 +130,7 @@ Public Class OutputTests
         ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
         ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,
         ' truncated (Channel 0).
-        App.Globals.Int07 = 2
+        App.Globals.TotalTraceCount = 2
         AppSettings3.GridXValues = {0, 1}
         AppSettings3.GridYValues = {0, 3}
         AppSettings3.TimeValues = {0, 5}

@@ -10,8 +10,8 @@ Public Class ProcessingTests
 
     Public Sub New()
         ResetRunFlags()
-        App.Globals.Factor05 = 100
-        App.Globals.Factor06 = 32767
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 32767
     End Sub
 
     ''' <summary>Traces whose sample s holds value(trace, s).</summary>
@@ -46,12 +46,12 @@ Public Class ProcessingTests
         Dim main = My.Forms.MDIParent1
         main.lstMacro.Items.Clear()
         main.lstMacro.Items.Add(Chr(34) & "waitall);")
-        App.Globals.Form03 = New PelmeLin.MainForm()
+        App.Globals.ActiveScanForm = New PelmeLin.MainForm()
         Dim save As New PelmeLin.dlgSaveMacro()
         Dim closer As New MessageBoxCloser()
         Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
         Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
-        App.Globals.Form03 = Nothing
+        App.Globals.ActiveScanForm = Nothing
 
         Dim output = Path.Combine(_folder, "out")
         Directory.CreateDirectory(output)
@@ -117,8 +117,8 @@ Public Class ProcessingTests
         ' 5 traces of 8 samples, trace t holding 30 t and the trailer 100 + t, 200 + t, 300 + t; at
         ' 0.29 m/ns the hyperbola is flat over one trace, so each trace becomes its neighbours' mean.
         Dim file = WorkingFile(8, MakeTraces(5, 12, Function(t, s) If(s < 8, 30 * t, 100 * (s - 7) + t)))
-        App.Globals.Factor05 = 40
-        App.Globals.Factor09 = 1000
+        App.Globals.TimeRangeNs = 40
+        App.Globals.ScansPerMeter = 1000
         Using main As New PelmeLin.MDIParent1()
             Dim scan = ChildScan(main)
             scan.lblTempF.Text = file

@@ -29,7 +29,7 @@ Public Class StartTests
                 list.Items.Add(1)
             Next
             scan.UrLabel.Text = "0"
-            App.Globals.Form03 = scan
+            App.Globals.ActiveScanForm = scan
             App.Globals.Text59 = Path.Combine(_folder, "step1")
             ' A processing step is kept as the next history entry, one Undo can go back to.
             App.ScanListUpdater.UpdateScanLists()

@@ -108,7 +108,7 @@ Public MustInherit Class FolderTest
         App.RunFlags.CancelRequested = False
         App.RunFlags.Aborted = False
         App.RunFlags.Macro_Params = False
-        App.Globals.Form03 = Nothing
+        App.Globals.ActiveScanForm = Nothing
     End Sub
 
     ''' <summary>Calls a form's own (private) method.</summary>
@@ -119,7 +119,7 @@ Public MustInherit Class FolderTest
     ''' <summary>
     ''' Writes the traces as the working file, as the loaders write it: per trace SampleCount Singles, then
     ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets
-    ''' Text12, SampleCount and Int07.
+    ''' Text12, SampleCount and TotalTraceCount.
     ''' </summary>
     Protected Function WorkingFile(samples As Integer, traces As Single()()) As String
         Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
@@ -132,7 +132,7 @@ Public MustInherit Class FolderTest
         End Using
         App.Globals.Text12 = name
         App.Globals.SampleCount = samples
-        App.Globals.Int07 = traces.Length
+        App.Globals.TotalTraceCount = traces.Length
         Return name
     End Function
 

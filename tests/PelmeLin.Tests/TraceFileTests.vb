@@ -47,7 +47,7 @@ Public Class TraceFileTests
         File.WriteAllBytes(fileName, data)
         App.Globals.Text22 = fileName
         App.Globals.Text23 = fileName
-        App.Globals.Long06 = data.Length
+        App.Globals.LoadedFileLength = data.Length
         App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
         App.Globals.Flag19 = True
         Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
@@ -63,16 +63,16 @@ Public Class TraceFileTests
         App.Globals.Text23 = saved
         App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
         App.Globals.Long04 = 1500
-        App.Globals.Long06 = New FileInfo(saved).Length
-        App.Globals.Int07 = CInt((App.Globals.Long06 - App.Globals.Long04) / (App.Globals.SampleCount * 2 + 40))
-        App.Globals.Factor06 = Short.MaxValue
+        App.Globals.LoadedFileLength = New FileInfo(saved).Length
+        App.Globals.TotalTraceCount = CInt((App.Globals.LoadedFileLength - App.Globals.Long04) / (App.Globals.SampleCount * 2 + 40))
+        App.Globals.AmplitudeMax = Short.MaxValue
         ReDim App.BinaryDataLoader.RawShortSamples(lastWord)
     End Sub
 
     <Fact>
     Public Sub FilterMacroKeepsEveryTrace()
-        App.Globals.Factor05 = 100
-        App.Globals.Factor06 = 1000
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 1000
         WorkingFile(16, Enumerable.Range(0, 8).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) CSng(Math.Sin(s + k) * 100)).ToArray()).ToArray())
         ' 16 samples over 100 ns: the spectrum reaches 80 MHz; a band of 10 to 50 MHz.
         App.RunFlags.Width2 = 10
@@ -83,7 +83,7 @@ Public Class TraceFileTests
 
         Assert.False(App.RunFlags.Aborted)
         Assert.Equal(8, ReadTraces(App.Globals.Text12, 16).Length)
-        Assert.Equal(8, App.Globals.Int07)
+        Assert.Equal(8, App.Globals.TotalTraceCount)
     End Sub
 
     ''' <summary>
@@ -105,7 +105,7 @@ Public Class TraceFileTests
         Next
         ConvertSampleFile(data, "line.dzt")
 
-        Assert.Equal(5, App.Globals.Int07)
+        Assert.Equal(5, App.Globals.TotalTraceCount)
         Dim traces = ReadTraces(App.Globals.Text12, 8)
         Assert.Equal(5, traces.Length)
         Assert.Equal({0.0F, 402.0F, 403.0F, 404.0F, 405.0F, 406.0F, 407.0F}, traces(4).Take(7).ToArray())
@@ -128,21 +128,21 @@ Public Class TraceFileTests
         Next
         ConvertSampleFile(data, "line32.dzt")
 
-        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
         Dim traces = ReadTraces(App.Globals.Text12, 4)
         Assert.Equal(3, traces.Length)
         Assert.Equal({0.0F, 201.0F, 202.0F, 203.0F}, traces(2).Take(4).ToArray())
     End Sub
 
     ''' <summary>
-    ''' Saves four traces, the second marked (+Factor06 in its first sample), in the program's own
+    ''' Saves four traces, the second marked (+AmplitudeMax in its first sample), in the program's own
     ''' format and reads the file back as BinaryDataLoader.LoadSampleFile does after its culture
     ''' (id 7128): records of SampleCount words behind a 40-byte head from byte 1500, the marker word
     ''' at the head's start.
     ''' </summary>
     <Fact>
     Public Sub SavedFileReopensWithItsTracesAndMarker()
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         App.Globals.Short05 = 16
         App.Globals.Int10 = 1
         Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
@@ -153,7 +153,7 @@ Public Class TraceFileTests
         Run(loader, Nothing, "ScanRecords")
         Run(loader, Nothing, "ExportTrackFile")
 
-        Assert.Equal(4, App.Globals.Int07)
+        Assert.Equal(4, App.Globals.TotalTraceCount)
         Dim traces = ReadTraces(App.Globals.Text12, 16)
         Assert.Equal(4, traces.Length)
         Assert.Equal({0.0F, 32767.0F, 0.0F, 0.0F}, traces.Select(Function(t) t(0)).ToArray())
@@ -164,13 +164,13 @@ Public Class TraceFileTests
 
     ''' <summary>
     ''' Save As 52992 (WriteDztFile) of 6 samples, padded to 8 (SegmentIndex 0), the second trace
-    ''' marked (+Factor06 in its first sample): as the 8-bit DZT reader reads it (SampleFileConverter,
+    ''' marked (+AmplitudeMax in its first sample): as the 8-bit DZT reader reads it (SampleFileConverter,
     ''' byte by byte from position 1025, the marker byte second), each trace lies 8 bytes apart right
     ''' behind the 1024-byte header, its marker in its first two bytes and its padding 128.
     ''' </summary>
     <Fact>
     Public Sub SavedAsDztPadsEachTraceInPlaceWithItsMarker()
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         App.Globals.Int10 = 1
         App.SignalBuffers.SegmentIndex = 0
         App.SignalBuffers.Label = ""
@@ -232,7 +232,7 @@ Public Class TraceFileTests
     ''' </summary>
     <Fact>
     Public Sub FileOpenedAfterAMarkedOneCarriesNoneOfItsMarkers()
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         App.Globals.Short05 = 16
         Dim marked = Path.Combine(_folder, "marked.gsf"), plain = Path.Combine(_folder, "plain.gsf")
         For Each saved In {marked, plain}
@@ -289,11 +289,11 @@ Public Class TraceFileTests
     ''' <summary>
     ''' Save As 11744 (SaveDataFile) of 20 traces, + on trace 5, − on trace 12 and on the last, read
     ''' back as DataConverter.LoadHeader does behind its signature (hidden text 21768): each marker
-    ''' comes back on its trace with its sign (±Factor06 in its first sample).
+    ''' comes back on its trace with its sign (±AmplitudeMax in its first sample).
     ''' </summary>
     <Fact>
     Public Sub SavedAs11744ReopensWithItsMarkersAndSigns()
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         App.Globals.Short05 = 16
         App.Globals.ReadStatus = 0
         Dim sign = Function(k As Integer) If(k = 4, 1, If(k = 11 Or k = 19, -1, 0))
@@ -335,7 +335,7 @@ Public Class TraceFileTests
         Dim dat = File.ReadAllBytes(App.Globals.Text09)
         Assert.Equal((8 + 9) * 2, dat.Length)
         Assert.Equal(15S, BitConverter.ToInt16(dat, (8 + 5) * 2))
-        Assert.Equal(3, App.Globals.Int07)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
     End Sub
 
     ''' <summary>
@@ -363,7 +363,7 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
-    ''' Format 15991: Int07 traces of SampleCount 16-bit samples. Its header (the same name with the
+    ''' Format 15991: TotalTraceCount traces of SampleCount 16-bit samples. Its header (the same name with the
     ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
     ''' sets what it would give.
     ''' </summary>
@@ -382,9 +382,9 @@ Public Class TraceFileTests
         File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
         App.Globals.Text22 = fileName
         App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
-        App.Globals.Int07 = 3
+        App.Globals.TotalTraceCount = 3
         App.Globals.SampleCount = 8
-        App.Globals.Factor05 = 50
+        App.Globals.TimeRangeNs = 50
         App.Globals.Flag19 = False
 
         App.ReportDataLoader.LoadReportData()

@@ -64,7 +64,7 @@ Public Class ViewToolsTests
     ''' </summary>
     <Fact>
     Public Sub AMarkerAddedAfterTheManagerReadTheScanJoinsItsList()
-        App.Globals.Factor06 = 1000
+        App.Globals.AmplitudeMax = 1000
         Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
         App.PlotSettings.LastDrawTicks = 1
         App.PlotSettings.StartTicks = 1
@@ -72,7 +72,7 @@ Public Class ViewToolsTests
             Dim scan = ChildScan(main)
             scan.lblTempF.Text = working
             ShowActive(main, scan)
-            App.Globals.Form03 = scan
+            App.Globals.ActiveScanForm = scan
             Using tools As New PelmeLin.MarkersTools()
                 tools.ReadMarkers()
                 App.PlotSettings.ElapsedTicks = 5
@@ -96,7 +96,7 @@ Public Class ViewToolsTests
         App.RunFlags.IsInteractive = False
         App.RunFlags.IsCancelled = False
         App.RunFlags.Macro_Params = False
-        App.Globals.Factor06 = 32768
+        App.Globals.AmplitudeMax = 32768
         Using main As New PelmeLin.MDIParent1()
             Dim scan = ChildScan(main)
             scan.lblTempF.Text = working

@@ -30,7 +30,7 @@ Module BinaryConverter
         Dim infile As Integer
         infile = FreeFile()
         FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        EncoderState.Long06 = LOF(infile)
+        EncoderState.LoadedFileLength = LOF(infile)
         FileClose(infile)
         EncoderState.ByteCode01 = 12
         ch = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
@@ -50,7 +50,7 @@ Module BinaryConverter
         ' leaves them at 0, which the check below rejects.
         EncoderState.SampleCount = 0
         bytesPerSample = 0
-        EncoderState.Factor05 = 0
+        EncoderState.TimeRangeNs = 0
         Dim lmult As Single
         If FileExists = True Then
             ' ReadParameterFile may set bytesPerSample from NAPERTURE, but the header value read
@@ -60,11 +60,11 @@ Module BinaryConverter
             FileGet(infile, lmult, 21)
             bytesPerSample = lmult
             If bytesPerSample = 1 Then
-                EncoderState.Factor06 = 128
+                EncoderState.AmplitudeMax = 128
                 EncoderState.Factor07 = 128
                 EncoderState.Short05 = 8
             Else
-                EncoderState.Factor06 = 32768
+                EncoderState.AmplitudeMax = 32768
                 EncoderState.Factor07 = 32768
                 EncoderState.Short05 = 16
             End If
@@ -75,7 +75,7 @@ Module BinaryConverter
 
         ' SampleCount is also 0 when the column count is below 4, because it is rounded down to a
         ' multiple of 4.
-        If bytesPerSample = 0 Or EncoderState.Factor05 = 0 Or EncoderState.SampleCount = 0 Then
+        If bytesPerSample = 0 Or EncoderState.TimeRangeNs = 0 Or EncoderState.SampleCount = 0 Then
 
             Dim res As MsgBoxResult
             res = MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
@@ -102,35 +102,35 @@ Module BinaryConverter
         lf = LOF(infile)
 
         ' Header fields are stored as Singles at 1-based byte positions: 9 holds the column count,
-        ' 21 the bytes per sample and 33 Factor05.
+        ' 21 the bytes per sample and 33 TimeRangeNs.
         FileGet(infile, ls, 9)
         ColumnCount = CShort(ls)
         ReDim traceBuffer(ColumnCount)
         RoundSampleCount()
         FileGet(infile, ls, 33)
-        EncoderState.Factor05 = CSng(ls)
+        EncoderState.TimeRangeNs = CSng(ls)
         FileGet(infile, ls, 21)
         bytesPerSample = ls
         If bytesPerSample = 1 Then
-            EncoderState.Factor06 = 128
+            EncoderState.AmplitudeMax = 128
             EncoderState.Factor07 = 128
         Else
-            EncoderState.Factor06 = 32768
+            EncoderState.AmplitudeMax = 32768
             EncoderState.Factor07 = 32768
         End If
         ' Each profile record is a 128-byte header followed by its samples. For example, 512
         ' columns of 2 bytes give 1152 bytes.
         recordLength = ColumnCount * bytesPerSample + 128
         ' CInt rounds, so a partial record at the end of the file can count as a whole profile.
-        EncoderState.Int07 = CInt(lf / recordLength)    'total profiles
+        EncoderState.TotalTraceCount = CInt(lf / recordLength)    'total profiles
         Dim l As Long
         ' This is byte 5 of the last profile's header, read as a Single and used as the divisor
-        ' for Factor09.
-        l = recordLength * (EncoderState.Int07 - 1) + 5
+        ' for ScansPerMeter.
+        l = recordLength * (EncoderState.TotalTraceCount - 1) + 5
         Dim c1 As Long
         FileGet(infile, ls, l)
         c1 = CLng(ls)
-        EncoderState.Factor09 = EncoderState.Int07 / c1
+        EncoderState.ScansPerMeter = EncoderState.TotalTraceCount / c1
         EncoderState.Short05 = If(bytesPerSample = 1, 8S, 16S)
         EncoderState.Factor08 = 6
         EncoderState.Short04 = 1
@@ -189,13 +189,13 @@ Module BinaryConverter
         ' callers see no output file.
         On Error GoTo ErrHand
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = "Applying"
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.TotalTraceCount)
         StatusMessages.StatusText = "Detected"
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int10)
@@ -212,8 +212,8 @@ Module BinaryConverter
         ReDim BinaryDataLoader.BlockFlags(0)
         PlotSettings.LastDrawTicks = 0
 
-        ' Converts profiles 0 to Int07-2, so Int07-1 profiles are written.
-        For n = 0 To (EncoderState.Int07 - 2)
+        ' Converts profiles 0 to TotalTraceCount-2, so TotalTraceCount-1 profiles are written.
+        For n = 0 To (EncoderState.TotalTraceCount - 2)
             Application.DoEvents()
             ' DoEvents lets the UI set Flag05; in that case Text12 is cleared and the loop stops
             ' early.
@@ -297,7 +297,7 @@ ErrHand:
 
     ''' <summary>
     ''' Collects 1-based numbers of profiles whose header tag equals 1.0 into BlockFlags. It then
-    ''' writes Factor06 into the output at each of those positions.
+    ''' writes AmplitudeMax into the output at each of those positions.
     ''' </summary>
     Private Sub MarkTrailingProfiles()
 
@@ -307,7 +307,7 @@ ErrHand:
         Dim ls As Single
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         On Error GoTo ErrHand
 
@@ -321,7 +321,7 @@ ErrHand:
         Dim c22 As Long
         c22 = ColumnCount * bytesPerSample + 128
         Dim c21 As Long
-        For n = 0 To (EncoderState.Int07 - 2)
+        For n = 0 To (EncoderState.TotalTraceCount - 2)
             Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = n + 1
             ' This is byte 97 of profile n's 128-byte header, which holds the tag as a Single.
@@ -354,7 +354,7 @@ ErrHand:
         FileOpen(outfile, EncoderState.Text12, OpenMode.Binary)
 
         ' The marker value is 128 for 1-byte samples and 32768 otherwise.
-        ls = EncoderState.Factor06
+        ls = EncoderState.AmplitudeMax
         Dim c24 As Long
         If EncoderState.Int10 <> 0 Then
             For n = 0 To (EncoderState.Int10 - 1)
@@ -423,7 +423,7 @@ ErrHand:
                             ch4 = CChar(l.Substring(c2, 1))
                             ch5 += (CStr(ch4))
                         Next c2
-                        EncoderState.Int07 = CInt(ch5)
+                        EncoderState.TotalTraceCount = CInt(ch5)
 
                     End If
                 End If
@@ -487,7 +487,7 @@ ErrHand:
                                 ch5 = stest
                             End If
                         End If
-                        EncoderState.Factor05 = CSng(ch5)
+                        EncoderState.TimeRangeNs = CSng(ch5)
                     End If
                 End If
             End If
@@ -555,11 +555,11 @@ ErrHand:
                             End If
                         End If
                         ltrailingwaterproofing = CLng(ch5)
-                        ' Factor09 is set only for a positive span. For example, 1000 profiles
+                        ' ScansPerMeter is set only for a positive span. For example, 1000 profiles
                         ' with a leading value of 300 and a trailing value of 100 give 1000 / 200
                         ' = 5.
                         If lapertures - ltrailingwaterproofing > 0 Then
-                            EncoderState.Factor09 = EncoderState.Int07 / (lapertures - ltrailingwaterproofing)
+                            EncoderState.ScansPerMeter = EncoderState.TotalTraceCount / (lapertures - ltrailingwaterproofing)
                         End If
                     End If
                 End If
@@ -606,11 +606,11 @@ ErrHand:
         If c8 <> 0 Then
             If (c8) > 128 Then
                 bytesPerSample = 2
-                EncoderState.Factor06 = 32768
+                EncoderState.AmplitudeMax = 32768
                 EncoderState.Factor07 = 32768
             Else
                 bytesPerSample = 1
-                EncoderState.Factor06 = 128
+                EncoderState.AmplitudeMax = 128
                 EncoderState.Factor07 = 128
             End If
         End If

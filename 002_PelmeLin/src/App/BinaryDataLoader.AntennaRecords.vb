@@ -21,7 +21,7 @@ Partial Module BinaryDataLoader
         For i = 0 To 14 : counters(i) = 0 : Next
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         ' The peak starts at 32768 and only rises when a sample is larger.
-        EncoderState.Factor06 = 2 ^ 15
+        EncoderState.AmplitudeMax = 2 ^ 15
         EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
         _dataStream = File.OpenWrite(EncoderState.Text12)
 
@@ -60,7 +60,7 @@ Partial Module BinaryDataLoader
             FileGet(fileNumber, RecordValues, dataPosition)
             For i = 0 To ValueCounts(antenna) - 1
                 sampleValue = RecordValues(i)
-                If sampleValue > EncoderState.Factor06 Then EncoderState.Factor06 = sampleValue
+                If sampleValue > EncoderState.AmplitudeMax Then EncoderState.AmplitudeMax = sampleValue
                 ByteBuffer = System.BitConverter.GetBytes(sampleValue)
                 For ByteCounter = 0 To 3
                     _dataStream.WriteByte(ByteBuffer(ByteCounter))
@@ -87,16 +87,16 @@ Partial Module BinaryDataLoader
         Dim tempFileNumber As Integer
         tempFileNumber = FreeFile()
         FileOpen(tempFileNumber, EncoderState.Text12, OpenMode.Binary)
-        EncoderState.Long06 = LOF(tempFileNumber)
-        EncoderState.Long19 = EncoderState.Long06
+        EncoderState.LoadedFileLength = LOF(tempFileNumber)
+        EncoderState.TraceFileLength = EncoderState.LoadedFileLength
         FileClose(tempFileNumber)
 
         Dim outFileNumber As Integer
         outFileNumber = FreeFile()
         ' The scan parameters come from channel 0 only.
-        EncoderState.Int07 = counters(0)
+        EncoderState.TotalTraceCount = counters(0)
         EncoderState.SampleCount = PeakLevels(0)
-        EncoderState.Factor05 = GainValues(0)
+        EncoderState.TimeRangeNs = GainValues(0)
         EncoderState.Long11 = OffsetsD(0)
         EncoderState.Long10 = OffsetsC(0)
         EncoderState.Factor11 = Flags2(0)

@@ -169,7 +169,7 @@ Partial Module BinaryDataLoader
             Envelope(x) = y
             pos = j + 77
             FileGet(f, y, pos)
-            EncoderState.Factor09 = CSng(Val(y))
+            EncoderState.ScansPerMeter = CSng(Val(y))
             pos = j + 81
             ' this starts the pids to be used on the screen
             FileGet(f, y, pos)

@@ -128,7 +128,7 @@ Partial Module BinaryDataLoader
             For o = 0 To PeakLevels(levelIndex) - 10
                 'converte cada elemento pt bytes
                 sample = RecordValues(o)
-                If (sample > EncoderState.Factor06) Then EncoderState.Factor06 = sample
+                If (sample > EncoderState.AmplitudeMax) Then EncoderState.AmplitudeMax = sample
                 ByteBuffer = BitConverter.GetBytes(sample)
                 ByteCounter = 0
                 Do While ByteCounter <= 3
@@ -175,16 +175,16 @@ Partial Module BinaryDataLoader
         _dataStream.Close()
         tmpFile = FreeFile()
         FileOpen(tmpFile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
-        ' Long06 is the temp file length in bytes.
-        EncoderState.Long06 = LOF(tmpFile)
-        EncoderState.Long19 = EncoderState.Long06
+        ' LoadedFileLength is the temp file length in bytes.
+        EncoderState.LoadedFileLength = LOF(tmpFile)
+        EncoderState.TraceFileLength = EncoderState.LoadedFileLength
         FileClose(tmpFile)
         AppState.IsLoaded = False
 
         outFile = FreeFile()
-        EncoderState.Int07 = CInt(traceCount)
+        EncoderState.TotalTraceCount = CInt(traceCount)
         EncoderState.SampleCount = PeakLevels(0)
-        EncoderState.Factor05 = GainValues(0)
+        EncoderState.TimeRangeNs = GainValues(0)
         EncoderState.Long11 = CLng(OffsetsD(0))
         EncoderState.Long10 = CLng(OffsetsC(0))
         EncoderState.Factor11 = Flags2(0)
@@ -192,13 +192,13 @@ Partial Module BinaryDataLoader
         EncoderState.Factor14 = BaseLevels(0)
         ' The running maximum gathered in the loop is replaced here, so flagged traces are filled
         ' with 32767.
-        EncoderState.Factor06 = 32767
+        EncoderState.AmplitudeMax = 32767
         FirstRecordValue = Envelope(0)
 
         FileOpen(outFile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
         Dim fillValue As Single = 0.0!
-        fillValue = EncoderState.Factor06
+        fillValue = EncoderState.AmplitudeMax
         If PlotSettings.LastDrawTicks > 0 Then
             For n = 0 To PlotSettings.LastDrawTicks - 1
                 ' Gives the 1-based byte position of a flagged trace's first sample. For example,
@@ -212,12 +212,12 @@ Partial Module BinaryDataLoader
         ' starts without it.
         If EncoderState.Flag40 Then
             EncoderState.Flag41 = True
-            EncoderState.Form01 = New PelmeLin.MainForm()
-            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-            EncoderState.Form01.Tag = EncoderState.Int33
-            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
-            EncoderState.Form01.Show()
-            EncoderState.Form01.Refresh()
+            EncoderState.LastOpenedChildForm = New PelmeLin.MainForm()
+            EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+            EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Show()
+            EncoderState.LastOpenedChildForm.Refresh()
             EncoderState.Flag40 = False
         End If
         FileClose(FN)

@@ -196,7 +196,7 @@ Partial Module BinaryDataLoader
 
             offset = position + 77
             FileGet(fileNumber, singleValue, offset)
-            EncoderState.Factor09 = Val(singleValue)       'Profile marker distance (mm)
+            EncoderState.ScansPerMeter = Val(singleValue)       'Profile marker distance (mm)
 
             offset = position + 81
             FileGet(fileNumber, singleValue, offset)

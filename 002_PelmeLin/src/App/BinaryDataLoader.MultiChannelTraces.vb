@@ -239,7 +239,7 @@ Partial Module BinaryDataLoader
                 For im As Int64 = 0 To PeakLevels(iFRQ) - 10
 
                     p = CSng(RecordValues(im))
-                    If p > EncoderState.Factor06 Then EncoderState.Factor06 = p
+                    If p > EncoderState.AmplitudeMax Then EncoderState.AmplitudeMax = p
                     ByteBuffer = BitConverter.GetBytes(p)
                     For ByteCounter = 0 To 4 - 1
                         _dataStream.WriteByte(ByteBuffer(ByteCounter))
@@ -313,9 +313,9 @@ next_itr:
 
             iFR = FreeFile()
             FileOpen(iFR, EncoderState.Text12, OpenMode.Binary)
-            ' Long06 and Long19 both receive the byte length of the trace file just written.
-            EncoderState.Long06 = LOF(iFR)
-            EncoderState.Long19 = EncoderState.Long06
+            ' LoadedFileLength and TraceFileLength both receive the byte length of the trace file just written.
+            EncoderState.LoadedFileLength = LOF(iFR)
+            EncoderState.TraceFileLength = EncoderState.LoadedFileLength
             FileClose(iFR)
 
 
@@ -344,9 +344,9 @@ next_itr:
 
 
             Dim iFP As Int32 = FreeFile()
-            EncoderState.Int07 = b_fl_rec
+            EncoderState.TotalTraceCount = b_fl_rec
             EncoderState.SampleCount = PeakLevels(iFRQ)
-            EncoderState.Factor05 = GainValues(iFRQ)
+            EncoderState.TimeRangeNs = GainValues(iFRQ)
             EncoderState.Long11 = CLng(OffsetsD(iFRQ))
             EncoderState.Long10 = CLng(OffsetsC(iFRQ))
             EncoderState.Factor11 = Flags2(iFRQ)
@@ -363,13 +363,13 @@ next_itr:
             EncoderState.Int10 = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
             EncoderState.Factor14 = BaseLevels(iFRQ)
 
-            EncoderState.Factor06 = 32767
+            EncoderState.AmplitudeMax = 32767
 
             FirstRecordValue = Envelope(iFRQ)
 
             FileOpen(iFP, EncoderState.Text12, OpenMode.Binary)
             p = 0
-            p = EncoderState.Factor06
+            p = EncoderState.AmplitudeMax
             If PlotSettings.LastDrawTicks > 0 Then
                 For n = 0 To PlotSettings.LastDrawTicks - 1
                     ' Each output trace is PeakLevels floats plus 4 trailing floats, 4 bytes each.
@@ -381,7 +381,7 @@ next_itr:
                 Next
             End If
 
-            p = EncoderState.Factor06 * -1
+            p = EncoderState.AmplitudeMax * -1
             If PlotSettings.StartTicks > 0 Then
                 For n = 0 To PlotSettings.StartTicks - 1
                     l_pos = ItemIds(n) * (PeakLevels(iFRQ) + 4) * 4 + 1
@@ -393,14 +393,14 @@ next_itr:
             ' Viewer windows open only when there is more than one channel. The title shows the
             ' 1-based channel number.
             If EncoderState.Short04 > 1 Then
-                EncoderState.Form01 = New PelmeLin.MainForm
-                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
+                EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
+                EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
 
-                EncoderState.Form01.Tag = EncoderState.Int33
-                EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(iFRQ + 1) & StringTable.DecodeString(66762)
+                EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(iFRQ + 1) & StringTable.DecodeString(66762)
 
-                EncoderState.Form01.Show()
-                EncoderState.Form01.Refresh()
+                EncoderState.LastOpenedChildForm.Show()
+                EncoderState.LastOpenedChildForm.Refresh()
 
             End If
 

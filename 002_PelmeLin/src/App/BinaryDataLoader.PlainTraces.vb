@@ -22,13 +22,13 @@ Partial Module BinaryDataLoader
         Dim tek_kanal_data_sayisi As Integer
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.TotalTraceCount)
 
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
@@ -46,13 +46,13 @@ Partial Module BinaryDataLoader
             InvertFactor = -1
         End If
         Dim okunan_temp(40) As Byte
-        ReDim AppSettings3.PowerValues(EncoderState.Int07)
-        ReDim AppSettings3.PowerSamples(EncoderState.Int07)
-        ReDim AppSettings3.ScratchValues(EncoderState.Int07)
+        ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.ScratchValues(EncoderState.TotalTraceCount)
 
         Dim inc_sinyal(2) As Double
 
-        If Not (EncoderState.Int07 > 0) Then
+        If Not (EncoderState.TotalTraceCount > 0) Then
             MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
             EncoderState.Flag19 = False
         Else
@@ -61,7 +61,7 @@ Partial Module BinaryDataLoader
                 EncoderState.Flag19 = False
             Else
                 line = ""
-                For ic0 = 0 To EncoderState.Int07 - 1
+                For ic0 = 0 To EncoderState.TotalTraceCount - 1
                     System.Windows.Forms.Application.DoEvents()
 
                     ' Cancellation is checked once per trace after DoEvents. Both files are
@@ -224,7 +224,7 @@ Partial Module BinaryDataLoader
                 FileOpen(file_num, EncoderState.Text12, OpenMode.Binary)
 
                 Dim Sinyal_ As Single = 0
-                Sinyal_ = EncoderState.Factor06
+                Sinyal_ = EncoderState.AmplitudeMax
                 If PlotSettings.LastDrawTicks <> 0 Then
                     For ii = 0 To PlotSettings.LastDrawTicks - 1
                         ' FilePut positions are 1-based, so this lands on the first float of trace
@@ -237,7 +237,7 @@ Partial Module BinaryDataLoader
 
                 ' The negated factor is written second, so a trace listed in both arrays ends up
                 ' with the negative mark.
-                Sinyal_ = EncoderState.Factor06 * -1
+                Sinyal_ = EncoderState.AmplitudeMax * -1
                 If PlotSettings.StartTicks <> 0 Then
                     For ii = 0 To PlotSettings.StartTicks - 1
                         pointer_okunan = ItemIds(ii) * (EncoderState.SampleCount + 4) * 4 + 1

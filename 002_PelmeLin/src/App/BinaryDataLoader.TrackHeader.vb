@@ -51,7 +51,7 @@ Partial Module BinaryDataLoader
         FileGet(fileNum, byteValue, 82)
         Flags = byteValue
         FileGet(fileNum, shortValue, 56)
-        EncoderState.Factor09 = shortValue
+        EncoderState.ScansPerMeter = shortValue
         FileGet(fileNum, byteValue, 344)
         CurrentFlag = byteValue
         If FileVersion2 >= 5.9F Then
@@ -106,7 +106,7 @@ Partial Module BinaryDataLoader
         Else
             PlotSettings.LastDrawTicks = 0
         End If
-        If Depth = 10 Then EncoderState.Factor09 = 0
+        If Depth = 10 Then EncoderState.ScansPerMeter = 0
         If Not (Depth = 10) Then EncoderState.Long07 = 0
         FileGet(fileNum, byteValue, 82)
         RecordMode = byteValue
@@ -208,7 +208,7 @@ Partial Module BinaryDataLoader
         Dim marker As Short
         Dim counter As Long = 0
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim fileNum As Integer = FreeFile()
@@ -217,7 +217,7 @@ Partial Module BinaryDataLoader
         PlotSettings.LastDrawTicks = 0
         ReDim ItemIds(0)
         PlotSettings.StartTicks = 0
-        For record = 0 To EncoderState.Int07 - 1
+        For record = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = CInt(record + 1)
             position = 1460 + (EncoderState.SampleCount * 2 + 40) * record

@@ -292,24 +292,24 @@ ReadSamples:
 
                 outputFile = FreeFile()
                 FileOpen(outputFile, EncoderState.Text12, OpenMode.Binary)
-                EncoderState.Long06 = LOF(outputFile)
+                EncoderState.LoadedFileLength = LOF(outputFile)
                 ' Binary file positions are 1-based, so LOF + 1 is the first byte past the last
                 ' record, and the position data is appended there.
-                writePosition = EncoderState.Long06 + 1
+                writePosition = EncoderState.LoadedFileLength + 1
                 Dim latIndex As Integer
                 For latIndex = 0 To AppSettings3.PowerValues.Length - 1
                     FilePut(outputFile, AppSettings3.PowerValues(latIndex), writePosition)
                     writePosition = writePosition + 9
                 Next
-                EncoderState.Long06 = LOF(outputFile)
-                ' Long06 and Long19 hold the length including the appended position data.
-                EncoderState.Long19 = EncoderState.Long06
+                EncoderState.LoadedFileLength = LOF(outputFile)
+                ' LoadedFileLength and TraceFileLength hold the length including the appended position data.
+                EncoderState.TraceFileLength = EncoderState.LoadedFileLength
                 FileClose(outputFile)
 
                 Dim markerFile As Integer = FreeFile()
-                EncoderState.Int07 = scanCount
+                EncoderState.TotalTraceCount = scanCount
                 EncoderState.SampleCount = PeakLevels(channelIndex)
-                EncoderState.Factor05 = GainValues(channelIndex)
+                EncoderState.TimeRangeNs = GainValues(channelIndex)
                 EncoderState.Long11 = CLng(OffsetsD(channelIndex))
                 EncoderState.Long10 = CLng(OffsetsC(channelIndex))
                 EncoderState.Factor11 = Flags2(channelIndex)
@@ -325,10 +325,10 @@ ReadSamples:
                 ' Int10 becomes the total number of start and end markers.
                 EncoderState.Int10 = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
                 EncoderState.Factor14 = BaseLevels(channelIndex)
-                EncoderState.Factor06 = 32767
+                EncoderState.AmplitudeMax = 32767
                 FileOpen(markerFile, EncoderState.Text12, OpenMode.Binary)
                 Dim markerValue As Single = 0
-                markerValue = EncoderState.Factor06
+                markerValue = EncoderState.AmplitudeMax
                 If PlotSettings.LastDrawTicks > 0 Then
                     For scanIndex = 0 To PlotSettings.LastDrawTicks - 1
                         ' Record n of the channel file starts at byte n * (PeakLevels + 4) * 4 +
@@ -341,7 +341,7 @@ ReadSamples:
 
                 ' Start markers are written after the others, so a record listed in both lists
                 ' ends up with -32767.
-                markerValue = EncoderState.Factor06 * -1
+                markerValue = EncoderState.AmplitudeMax * -1
                 If PlotSettings.StartTicks > 0 Then
                     For scanIndex = 0 To PlotSettings.StartTicks - 1
                         position = ItemIds(scanIndex) * (PeakLevels(channelIndex) + 4) * 4 + 1
@@ -382,12 +382,12 @@ ReadSamples:
                     ' with more than one channel.
                     If EncoderState.Short04 > 1 Then
                         ' create a new window for this channel
-                        EncoderState.Form01 = New PelmeLin.MainForm
-                        EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-                        EncoderState.Form01.Tag = EncoderState.Int33
-                        EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(channelIndex + 1) & StringTable.DecodeString(66762)
-                        EncoderState.Form01.Show()
-                        EncoderState.Form01.Refresh()
+                        EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
+                        EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+                        EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(channelIndex + 1) & StringTable.DecodeString(66762)
+                        EncoderState.LastOpenedChildForm.Show()
+                        EncoderState.LastOpenedChildForm.Refresh()
                     End If
                 End If
             Next

@@ -237,12 +237,12 @@ Partial Module BinaryDataLoader
                     Exit Sub
                 End If
             End If
-            EncoderState.Long06 = FileSystem.LOF(fileNumber)
+            EncoderState.LoadedFileLength = FileSystem.LOF(fileNumber)
             EncoderState.Short04 = 1
             EncoderState.Short05 = 16 'most are 16 bit, therefore binary file has 2 bytes per datum 
             ' A file shorter than the 1500-byte header is reported and closed, and none of its
             ' data is read.
-            If EncoderState.Long06 < 1500 Then
+            If EncoderState.LoadedFileLength < 1500 Then
                 MessageBox.Show(StringTable.DecodeString(66579))
                 EncoderState.Flag19 = False 'no header exists (Binary file starts with data)
                 FileSystem.FileClose(fileNumber)
@@ -258,11 +258,11 @@ Partial Module BinaryDataLoader
                 Bank = shortValue
                 EncoderState.SampleCount = shortValue
                 FileSystem.FileGet(fileNumber, shortValue, 32)
-                EncoderState.Factor09 = shortValue
+                EncoderState.ScansPerMeter = shortValue
                 FileSystem.FileGet(fileNumber, shortValue, 34)
                 EncoderState.Long07 = shortValue
                 FileSystem.FileGet(fileNumber, singleValue, 36)
-                EncoderState.Factor05 = singleValue
+                EncoderState.TimeRangeNs = singleValue
                 FileSystem.FileGet(fileNumber, singleValue, 40)
                 GainRight = singleValue
                 EncoderState.Factor14 = GainRight
@@ -348,15 +348,15 @@ Partial Module BinaryDataLoader
                 ' bytes. For example, a 41500-byte file with SampleCount = 500 gives 40000 / 1040 =
                 ' 38.46, which CInt rounds to 38. CInt uses banker's rounding, so a remainder of
                 ' exactly half rounds to the even count.
-                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
-                EncoderState.Int07 = CInt((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
+                EncoderState.TotalTraceCount = CInt((EncoderState.LoadedFileLength - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
+                EncoderState.TotalTraceCount = CInt((EncoderState.LoadedFileLength - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
 
-                ReDim AppSettings3.PowerValues(EncoderState.Int07)
-                ReDim AppSettings3.PowerSamples(EncoderState.Int07)
-                ReDim AppSettings3.ScratchValues(EncoderState.Int07)
+                ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+                ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
+                ReDim AppSettings3.ScratchValues(EncoderState.TotalTraceCount)
                 ' These are the largest positive magnitude (32767) and largest negative magnitude
                 ' (32768) of a signed 16-bit sample.
-                EncoderState.Factor06 = 32767
+                EncoderState.AmplitudeMax = 32767
                 EncoderState.Factor07 = 32768
                 EncoderState.Int08 = 2 ' Offset for record length
                 FileSystem.FileGet(fileNumber, byteValue, 359)

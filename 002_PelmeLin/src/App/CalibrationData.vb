@@ -29,9 +29,9 @@ Module CalibrationData
 		System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
 
 		AppSettings3.Gain = 0
-		' Long06 receives the length of the source file in bytes.
+		' LoadedFileLength receives the length of the source file in bytes.
 		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
-		EncoderState.Long06 = LOF(fileNumber)
+		EncoderState.LoadedFileLength = LOF(fileNumber)
 		FileClose(fileNumber)
 
 		parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
@@ -124,7 +124,7 @@ Module CalibrationData
 						End If
 					End If
 
-					EncoderState.Factor05 = CSng(token)
+					EncoderState.TimeRangeNs = CSng(token)
 				End If
 			End If
 		Loop
@@ -155,11 +155,11 @@ Module CalibrationData
 					End If
 
 					scaleValue = CSng(token)
-					If EncoderState.Factor05 = 0 Then
-						' Used only when the earlier key left Factor05 at zero, so that pass must
+					If EncoderState.TimeRangeNs = 0 Then
+						' Used only when the earlier key left TimeRangeNs at zero, so that pass must
 						' run first. With 512 samples and a value of 5 this gives 512 / 5 * 1000 =
 						' 102400.
-						EncoderState.Factor05 = CSng(samplesPerTrace / scaleValue * 1000.0) 'пересчет из мВ в В
+						EncoderState.TimeRangeNs = CSng(samplesPerTrace / scaleValue * 1000.0) 'пересчет из мВ в В
 					End If
 				End If
 			End If
@@ -249,7 +249,7 @@ Module CalibrationData
 						End If
 					End If
 
-					EncoderState.Int07 = CInt(token)
+					EncoderState.TotalTraceCount = CInt(token)
 				End If
 			End If
 		Loop
@@ -281,7 +281,7 @@ Module CalibrationData
 
 					timeStep = CSng(token)
 					If timeStep <> 0 Then
-						EncoderState.Factor09 = 1 / timeStep
+						EncoderState.ScansPerMeter = 1 / timeStep
 					Else
 						' rangeStart and rangeEnd are compared here, so their passes must come
 						' before this one.
@@ -294,11 +294,11 @@ Module CalibrationData
 		Loop
 		reader.Close()
 
-		' Factor05 is taken in nanoseconds. With 512 samples over 100 this gives 512 / 100e-9 =
+		' TimeRangeNs is taken in nanoseconds. With 512 samples over 100 this gives 512 / 100e-9 =
 		' 5.12e9.
-		EncoderState.Precision01 = samplesPerTrace / (EncoderState.Factor05 * 0.000000001) 'частота дискретизации
+		EncoderState.Precision01 = samplesPerTrace / (EncoderState.TimeRangeNs * 0.000000001) 'частота дискретизации
 		' These are the limits of a signed 16-bit sample.
-		EncoderState.Factor06 = 32767
+		EncoderState.AmplitudeMax = 32767
 		EncoderState.Factor07 = 32768
 		'вычисление длины спектра
 		ComputeSpectrumLength()
@@ -380,7 +380,7 @@ L0:
 						' Only positions strictly between 0 and the trace count are kept, so trace
 						' 0 and out-of-range values are never marked. The first kept event
 						' overwrites slot 0 that ReDim created.
-						If CDbl(token) < EncoderState.Int07 And CDbl(token) > 0 Then
+						If CDbl(token) < EncoderState.TotalTraceCount And CDbl(token) > 0 Then
 							eventCounter = eventCounter + 1
 							ReDim Preserve BinaryDataLoader.ItemIds(eventCounter)
 							BinaryDataLoader.ItemIds(eventCounter) = CLng(token)
@@ -410,18 +410,18 @@ L0:
 		Dim recordNumber As Long
 		On Error GoTo L0
 		' A missing step is derived from the range and the trace count. With a range of 0 to 100
-		' and 1000 traces the step is 0.1 and Factor09 is 10.
-		If timeStep = 0 Then timeStep = (rangeEnd - rangeStart) / EncoderState.Int07
-		EncoderState.Factor09 = 1 / timeStep
+		' and 1000 traces the step is 0.1 and ScansPerMeter is 10.
+		If timeStep = 0 Then timeStep = (rangeEnd - rangeStart) / EncoderState.TotalTraceCount
+		EncoderState.ScansPerMeter = 1 / timeStep
 
 		My.Forms.MDIParent1.PrBar.Minimum = 0
-		' Value runs from 1 to Int07, so the maximum needs one extra step.
-		My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+		' Value runs from 1 to TotalTraceCount, so the maximum needs one extra step.
+		My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
 		My.Forms.MDIParent1.PrBar.Value = 1
 		My.Forms.MDIParent1.PrBar.Visible = True
 		StatusMessages.StatusText = StringTable.DecodeString(16123)
 		StatusMessages.Show2()
-		My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int07)
+		My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.TotalTraceCount)
 
 		StatusMessages.StatusText = StringTable.DecodeString(22062)
 		StatusMessages.Show2()
@@ -435,7 +435,7 @@ L0:
 		recordNumber = 1
 		outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
-		For frameIndex = 0 To EncoderState.Int07 - 1
+		For frameIndex = 0 To EncoderState.TotalTraceCount - 1
 			' DoEvents lets a Stop click set Flag05. The flag is checked once per trace.
 			System.Windows.Forms.Application.DoEvents()
 
@@ -499,7 +499,7 @@ L0:
 			FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary) ' открытие tmp файла для записи уровня события
 
 			sampleValue = 0.0#
-			sampleValue = EncoderState.Factor06 * (-1)
+			sampleValue = EncoderState.AmplitudeMax * (-1)
 			If PlotSettings.StartTicks <> 0 Then
 
 				For frameIndex = 0 To PlotSettings.StartTicks - 1

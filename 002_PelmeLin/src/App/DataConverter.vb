@@ -36,7 +36,7 @@ Module DataConverter
             Exit Sub
         End If
 
-        EncoderState.Long06 = LOF(fileNumber)
+        EncoderState.LoadedFileLength = LOF(fileNumber)
 
         EncoderState.Short04 = 1
         EncoderState.Short05 = 16
@@ -55,14 +55,14 @@ Module DataConverter
             Exit Sub
         End If
         FileGet(fileNumber, shortValue, 32)
-        EncoderState.Factor09 = shortValue
+        EncoderState.ScansPerMeter = shortValue
         FileGet(fileNumber, shortValue, 34)
         EncoderState.Long07 = shortValue
 
         Dim singleValue As Single
 
         FileGet(fileNumber, singleValue, 36)
-        EncoderState.Factor05 = singleValue
+        EncoderState.TimeRangeNs = singleValue
         FileGet(fileNumber, singleValue, 40)
         BinaryDataLoader.GainRight = singleValue
         EncoderState.Factor14 = BinaryDataLoader.GainRight
@@ -139,15 +139,15 @@ Module DataConverter
         FileGet(fileNumber, Globals.ColumnCount, 534)
         FileGet(fileNumber, _tableOffset, 519)
 
-        If _tableOffset >= EncoderState.Long04 AndAlso _tableOffset <= EncoderState.Long06 Then
-            EncoderState.Int07 = ((_tableOffset - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
+        If _tableOffset >= EncoderState.Long04 AndAlso _tableOffset <= EncoderState.LoadedFileLength Then
+            EncoderState.TotalTraceCount = ((_tableOffset - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
         Else
-            EncoderState.Int07 = ((EncoderState.Long06 - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
+            EncoderState.TotalTraceCount = ((EncoderState.LoadedFileLength - EncoderState.Long04) / (EncoderState.SampleCount * 2 + 40))
         End If
-        ReDim AppSettings3.PowerValues(EncoderState.Int07)
-        ReDim AppSettings3.PowerSamples(EncoderState.Int07)
-        ReDim AppSettings3.ScratchValues(EncoderState.Int07)
-        EncoderState.Factor06 = Short.MaxValue
+        ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.ScratchValues(EncoderState.TotalTraceCount)
+        EncoderState.AmplitudeMax = Short.MaxValue
         EncoderState.Factor07 = Short.MaxValue + 1
         EncoderState.Int08 = 2
 
@@ -187,7 +187,7 @@ Module DataConverter
         Dim i, position As Long, marker As Short
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -200,7 +200,7 @@ Module DataConverter
         PlotSettings.StartTicks = 0
 
         ' 1st step
-        For i = 0 To EncoderState.Int07 - 1
+        For i = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = i + 1
@@ -257,13 +257,13 @@ Module DataConverter
 
         On Error Resume Next
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int07, String)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.TotalTraceCount, String)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int10, String)
@@ -279,9 +279,9 @@ Module DataConverter
         Dim i3 As Long, Jj As Long
         Dim AMP As Double
         Dim fMinEx As Single
-        fMinEx = EncoderState.Factor06
+        fMinEx = EncoderState.AmplitudeMax
         If AppSettings3.IsReady Then BinaryDataLoader.InvertFactor = -1
-        For i = 0 To EncoderState.Int07 - 1
+        For i = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
             If EncoderState.Flag05 = True Then
@@ -442,18 +442,18 @@ Module DataConverter
         chan4 = FreeFile()
         FileOpen(chan4, EncoderState.Text12, OpenMode.Binary)
         fMinEx = 0
-        For i = 0 To EncoderState.Int07 - 2
+        For i = 0 To EncoderState.TotalTraceCount - 2
             position = i * ((EncoderState.SampleCount + 4) * 4) + 1
             FilePut(chan4, fMinEx, position)
         Next i
-        fMinEx = EncoderState.Factor06
+        fMinEx = EncoderState.AmplitudeMax
         If PlotSettings.LastDrawTicks <> 0 Then
             For i = 0 To PlotSettings.LastDrawTicks - 1
                 position = BinaryDataLoader.BlockFlags(i) * (EncoderState.SampleCount + 4) * 4 + 1
                 FilePut(chan4, fMinEx, position)
             Next i
         End If
-        fMinEx = EncoderState.Factor06 * -1
+        fMinEx = EncoderState.AmplitudeMax * -1
         If PlotSettings.StartTicks <> 0 Then
             For i = 0 To PlotSettings.StartTicks - 1
                 position = BinaryDataLoader.ItemIds(i) * (EncoderState.SampleCount + 4) * 4 + 1

@@ -14,7 +14,7 @@ Module DataLoader
 
         'Открываем файлы
         FileOpen(FileInNum, EncoderState.Text22, OpenMode.Binary)
-        EncoderState.Long06 = LOF(FileInNum)
+        EncoderState.LoadedFileLength = LOF(FileInNum)
         FileClose(FileInNum)
 
         SearchTitle()
@@ -50,7 +50,7 @@ Module DataLoader
 
         ' VB file positions are 1-based. The loop stops on the header marker; if none is found, i
         ' ends one past the range.
-        For i = 100 To EncoderState.Long06 - 10
+        For i = 100 To EncoderState.LoadedFileLength - 10
             FileGet(File1Num, Bfr4, i)
             If Bfr4(0) = Asc(" ") And Bfr4(1) = Asc("H") And Bfr4(2) = 21 And Bfr4(3) = 4 Then Exit For
         Next i
@@ -63,7 +63,7 @@ Module DataLoader
         EncoderState.Short05 = 16
         j = Pos + 22
         Count = 0
-        For i = j To EncoderState.Long06 - 10
+        For i = j To EncoderState.LoadedFileLength - 10
             FileGet(File1Num, Bfr4, i)
             If Bfr4(0) = 69 Then
                 Count = Count + 1
@@ -83,7 +83,7 @@ Module DataLoader
 
         j = Pos + 22
         Count = 0
-        For i = j To EncoderState.Long06 - 10
+        For i = j To EncoderState.LoadedFileLength - 10
             FileGet(File1Num, Bfr4, i)
             If Bfr4(0) = 46 Then
                 Count = Count + 1
@@ -130,11 +130,11 @@ Module DataLoader
         ' 10^-3 * 1e9 = 1250000.
         Pstep = (Val(SS)) * Math.Pow(10, PStep1) * 1000000000
 
-        EncoderState.Factor05 = Pstep
+        EncoderState.TimeRangeNs = Pstep
 
         ' The data starts two bytes before a byte 82 that is followed by 0, 0, 0 or by '7', '8' or
         ' '9', then 0, 0.
-        For i = j To EncoderState.Long06 - 10
+        For i = j To EncoderState.LoadedFileLength - 10
             FileGet(File1Num, Bfr4, i)
             If Bfr4(0) = 82 And Bfr4(1) = 0 And Bfr4(2) = 0 And Bfr4(3) = 0 Then
                 PrefixLen = i - 2
@@ -155,7 +155,7 @@ Module DataLoader
 
         ' Each record holds BlockSize 16-bit samples plus 4 extra bytes, e.g. length 10100,
         ' PrefixLen 100, BlockSize 8 gives 10000 / 20 = 500 records.
-        EncoderState.Int07 = (EncoderState.Long06 - PrefixLen) / (BlockSize * 2 + 4)
+        EncoderState.TotalTraceCount = (EncoderState.LoadedFileLength - PrefixLen) / (BlockSize * 2 + 4)
 
         F = strCCall
         If Not EncoderState.Flag03 Then
@@ -165,10 +165,10 @@ Module DataLoader
         End If
 
         Value = CSng(F)
-        Pspan = EncoderState.Int07 * Value
+        Pspan = EncoderState.TotalTraceCount * Value
 
-        ' This equals 1 / Value when Int07 is not zero.
-        EncoderState.Factor09 = EncoderState.Int07 / (EncoderState.Int07 * Value)
+        ' This equals 1 / Value when TotalTraceCount is not zero.
+        EncoderState.ScansPerMeter = EncoderState.TotalTraceCount / (EncoderState.TotalTraceCount * Value)
         CompleteDecadePairs()
         ReadSignal()
     End Sub
@@ -193,7 +193,7 @@ Module DataLoader
 
         ReDim aSignal(BlockSize)
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim File1Num As Integer
@@ -205,7 +205,7 @@ Module DataLoader
         FileOpen(File2Num, EncoderState.Text12, OpenMode.Binary)
 
         PP = 1
-        For k = 0 To EncoderState.Int07 - 1
+        For k = 0 To EncoderState.TotalTraceCount - 1
             ' DoEvents lets a cancel click set Flag05 before it is checked.
             Application.DoEvents()
 
@@ -243,7 +243,7 @@ Module DataLoader
         FileClose(File1Num)
         FileClose(File2Num)
 
-        EncoderState.Factor06 = 32767
+        EncoderState.AmplitudeMax = 32767
         EncoderState.Factor07 = 32768
         EncoderState.Factor08 = 6
     End Sub

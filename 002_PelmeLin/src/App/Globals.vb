@@ -119,7 +119,7 @@ Module Globals
     ''' Form fields stay Nothing until a window is assigned, so callers need a Nothing check before
     ''' using them.
     ''' </summary>
-    Public Form01 As Form
+    Public LastOpenedChildForm As Form
     Public Flag21 As Boolean
     Public Long14 As Int64
     Public ScaleFactor As Int64
@@ -129,7 +129,7 @@ Module Globals
     Public Flag23 As Boolean
     Public Flag24 As Boolean
     Public Short10 As Int16
-    Public Long18 As Int64
+    Public RemainingScans As Int64
     Public FileLength2 As Int64
     Public Bytes02() As Byte
     Public SpectrumBuffer() As Single
@@ -139,21 +139,21 @@ Module Globals
     Public Mode As Int16
     Public Short13 As Int16
     Public Short14 As Int16
-    Public Int12 As Int32
-    Public Int13 As Int32
-    Public Int14 As Int32
+    Public RulerRed As Int32
+    Public RulerGreen As Int32
+    Public RulerBlue As Int32
     ''' <summary>
     ''' Colour fields start as Color.Empty, not Black, so IsEmpty tells an unset colour apart from a
     ''' chosen one.
     ''' </summary>
     Public Color01 As System.Drawing.Color
-    Public Int15 As Int32
-    Public Int16 As Int32
-    Public Int17 As Int32
+    Public TraceBackRed As Int32
+    Public TraceBackGreen As Int32
+    Public TraceBackBlue As Int32
     Public Color02 As System.Drawing.Color
-    Public Int18 As Int32
-    Public Int19 As Int32
-    Public Int20 As Int32
+    Public AverageLineRed As Int32
+    Public AverageLineGreen As Int32
+    Public AverageLineBlue As Int32
     Public Color03 As System.Drawing.Color
     Public Color04 As System.Drawing.Color
     Public Form02 As Form
@@ -197,13 +197,13 @@ Module Globals
     Public Short33 As Int16
     Public RedrawRequest As Int64
     Public Text40 As String
-    Public Int21 As Int32
-    Public Int22 As Int32
-    Public Int23 As Int32
+    Public WiggleBackRed As Int32
+    Public WiggleBackGreen As Int32
+    Public WiggleBackBlue As Int32
     Public Color05 As System.Drawing.Color
-    Public Int24 As Int32
-    Public Int25 As Int32
-    Public Int26 As Int32
+    Public WiggleLineRed As Int32
+    Public WiggleLineGreen As Int32
+    Public WiggleLineBlue As Int32
     Public Color06 As System.Drawing.Color
     Public Factors04() As Single
     Public Short34 As Int16
@@ -222,7 +222,7 @@ Module Globals
     Public Flag29 As Boolean
     Public Flag30 As Boolean
     Public Text45 As String
-    Public Int27 As Int32
+    Public RecentFileCount As Int32
     Public Text46 As String
     Public Text47 As String
     Public Text48 As String
@@ -340,7 +340,7 @@ Module Globals
     Public Text80 As String
     Public Flag36 As Boolean
     Public PaletteVertEnabled As Byte
-    Public Int30 As Int32
+    Public ReportFormat As Int32
     Public Flag37 As Boolean
     Public Short81 As Int16
     Public Short82 As Int16
@@ -390,7 +390,7 @@ Module Globals
     ''' SampleCount. It has to be assigned explicitly to reflect a loaded file.
     ''' </summary>
     Public Int32 As Int32 = CInt(SampleCount)
-    Public Int33 As Int32 = 0
+    Public OpenViewCount As Int32 = 0
     Public Flag45 As Boolean = False
     Public Short96 As Int16 = 0
     Public DefaultRate As Int16 = 45
@@ -430,10 +430,10 @@ Module Globals
     Public Bytes04(256) As Byte
     Public Bytes05(256) As Byte
     Public Factor03 As Single
-    Public Factor05 As Single
-    Public Factor06 As Single
+    Public TimeRangeNs As Single
+    Public AmplitudeMax As Single
     Public Factor08 As Single
-    Public Factor09 As Single
+    Public ScansPerMeter As Single
     Public Factor15 As Single
     Public Factor17 As Single
     Public Factor29 As Single
@@ -450,20 +450,20 @@ Module Globals
     Public Flag39 As Boolean
     Public Flag47 As Boolean
     Public Flag49 As Boolean
-    Public Form03 As Form
+    Public ActiveScanForm As Form
     Public Int01 As Int32
     Public Int03 As Int32
     Public Int04 As Int32
-    Public Int05 As Int32
-    Public Int07 As Int32
+    Public SourceFormatCode As Int32
+    Public TotalTraceCount As Int32
     Public Int10 As Int32
     Public Int29 As Int32
     Public Long04 As Int64
-    Public Long06 As Int64
-    Public Long09 As Int64
+    Public LoadedFileLength As Int64
+    Public WrittenTraceCount As Int64
     Public Long12 As Int64
     Public Long15 As Int64
-    Public Long19 As Int64
+    Public TraceFileLength As Int64
     Public Long20 As Int64
     Public Long23 As Int64
     Public Short04 As Int16

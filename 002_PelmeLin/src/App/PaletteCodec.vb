@@ -423,11 +423,11 @@ Module PaletteCodec
 
     Public Sub ShowPaletteName()
 
-        ' The name is shown only when Form03 is a MainForm; otherwise nothing happens. The label
+        ' The name is shown only when ActiveScanForm is a MainForm; otherwise nothing happens. The label
         ' must be set from the UI thread.
-        If TypeOf EncoderState.Form03 Is PelmeLin.MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is PelmeLin.MainForm Then
             Dim mainWindow As PelmeLin.MainForm
-            mainWindow = CType(EncoderState.Form03, PelmeLin.MainForm)
+            mainWindow = CType(EncoderState.ActiveScanForm, PelmeLin.MainForm)
             mainWindow.lblPalette.Text = PaletteText
         End If
 

@@ -598,18 +598,18 @@ Module PaletteLoader
     Private Sub ApplyPalette()
         ' Text25 receives the path of the file just written.
         Text25 = palFile
-        ' The redraw only happens when Form03 is the main window; otherwise only the path is
+        ' The redraw only happens when ActiveScanForm is the main window; otherwise only the path is
         ' updated.
-        If TypeOf Form03 Is MainForm Then
-            Dim FormMain As MainForm = Form03
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim FormMain As MainForm = ActiveScanForm
             FormMain.RedrawPalBMP()
             Dim p As Long
             p = Globals.SampleCount * Long15
             ' ReDim without Preserve discards the old contents. The upper bound is the product, so
             ' the array has one more element than SampleCount * Long15.
             ReDim Factors03(p)
-            ' Which builder runs depends on how Long15 compares with Int07.
-            If Long15 > Int07 Then FormMain.CreatBscan_Array_Cort() Else FormMain.CreatBscan_Array()
+            ' Which builder runs depends on how Long15 compares with TotalTraceCount.
+            If Long15 > TotalTraceCount Then FormMain.CreatBscan_Array_Cort() Else FormMain.CreatBscan_Array()
             FormMain.GorBMP()
             FormMain.DrawBMP_Paletter()
             FormMain.picPalette.Refresh()

@@ -64,7 +64,7 @@ Partial Module SampleFileConverter
     ''' <summary>
     ''' The readers run in a fixed order. ReadBitsPerSample sets bytesPerSample and Long05, and
     ''' ReadChannelCount sets Short04, before ReadSampleCount divides by them. ComputeSampleRate
-    ''' needs SampleCount from ReadSampleCount and Factor05 from ReadRange.
+    ''' needs SampleCount from ReadSampleCount and TimeRangeNs from ReadRange.
     ''' </summary>
     Sub RunConversion()
 
@@ -81,7 +81,7 @@ Partial Module SampleFileConverter
         Dim fileNumber As Integer = FreeFile()
         FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         ' File length in bytes, from which ReadSampleCount derives the trace count.
-        EncoderState.Long06 = LOF(fileNumber)
+        EncoderState.LoadedFileLength = LOF(fileNumber)
         FileGet(fileNumber, headerCode, 1)
         ' Reads 1026 bytes from position 1, so headerBuffer(n) holds file byte n + 1. Its first
         ' two bytes overlap headerCode.
@@ -151,11 +151,11 @@ Partial Module SampleFileConverter
                 ' Flag19 True means the channel finished without a cancel; only then is a window
                 ' opened for it.
                 If EncoderState.Flag19 = True Then
-                    EncoderState.Form01 = New PelmeLin.MainForm
-                    EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-                    EncoderState.Form01.Tag = EncoderState.Int33
-                    EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & channel + 1 & StringTable.DecodeString(66762)
-                    EncoderState.Form01.Show()
+                    EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
+                    EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+                    EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & channel + 1 & StringTable.DecodeString(66762)
+                    EncoderState.LastOpenedChildForm.Show()
                 End If
             Next
         End If
@@ -176,26 +176,26 @@ Partial Module SampleFileConverter
         wordIndex = 0
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
-        ' Factor06 sets the marker height and matches the largest magnitude of the centred samples
+        ' AmplitudeMax sets the marker height and matches the largest magnitude of the centred samples
         ' for the width.
         If EncoderState.Short05 = 16 Then
-            EncoderState.Factor06 = 32767
+            EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
         End If
         If EncoderState.Short05 = 8 Then
-            EncoderState.Factor06 = 128
+            EncoderState.AmplitudeMax = 128
             EncoderState.Factor07 = 128
         End If
 
@@ -241,7 +241,7 @@ Partial Module SampleFileConverter
                 blockSize = EncoderState.SampleCount * EncoderState.Short04
             End If
 
-            For sampleIndex = 0 To EncoderState.Int07 - 1
+            For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 ' Cancel deletes the partial temp file and clears Flag19, which makes the check
                 ' after the loop return.
@@ -297,10 +297,10 @@ Partial Module SampleFileConverter
             Exit Sub
         End If
 
-        ' 32-bit samples are written unchanged as floats. Factor06 starts at 65536 and only grows
+        ' 32-bit samples are written unchanged as floats. AmplitudeMax starts at 65536 and only grows
         ' to the largest sample, so markers are at least that tall.
         If EncoderState.Short05 = 32 Then
-            EncoderState.Factor06 = 65536
+            EncoderState.AmplitudeMax = 65536
             EncoderState.Factor07 = 32768
 
             LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
@@ -314,7 +314,7 @@ Partial Module SampleFileConverter
             EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
             blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
 
-            For sampleIndex = 0 To EncoderState.Int07 - 1
+            For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
                     outputStream.Close()
@@ -337,8 +337,8 @@ Partial Module SampleFileConverter
 
                 For wordIndex = 0 To EncoderState.SampleCount - 1
                     sampleFloat = intBuffer(wordIndex)
-                    If sampleFloat > EncoderState.Factor06 Then
-                        EncoderState.Factor06 = sampleFloat
+                    If sampleFloat > EncoderState.AmplitudeMax Then
+                        EncoderState.AmplitudeMax = sampleFloat
                     End If
                     floatBytes = BitConverter.GetBytes(sampleFloat)
                     For byteIndex = 0 To 3
@@ -378,7 +378,7 @@ Partial Module SampleFileConverter
         ' The marker scan runs only for 8- and 16-bit data. For 32-bit files only the clearing of
         ' first floats applies.
         If EncoderState.Short05 = 16 Then
-            ' UBound(Samples) is Int07, so traces 1 to Int07 - 1 are checked and trace 0 never is.
+            ' UBound(Samples) is TotalTraceCount, so traces 1 to TotalTraceCount - 1 are checked and trace 0 never is.
             For sampleIndex = 1 To UBound(Samples) - 1
                 ' These two values put the trace on the positive-marker list; the pair below puts
                 ' it on the negative-marker list.
@@ -422,13 +422,13 @@ Partial Module SampleFileConverter
         ' The first float of every trace is cleared before the markers are
         ' written, so only flagged traces carry a nonzero first value. With 512 samples, trace 7
         ' starts at 7 * 2064 + 1 = 14449.
-        For sampleIndex = 0 To EncoderState.Int07 - 1
+        For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
             filePosition = ((sampleIndex * ((EncoderState.SampleCount + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
-        ' Positive markers overwrite the first float of each flagged trace with Factor06, which is
+        ' Positive markers overwrite the first float of each flagged trace with AmplitudeMax, which is
         ' 32767 at 16 bits or 128 at 8 bits. This must follow the clearing loop.
-        markValue = EncoderState.Factor06
+        markValue = EncoderState.AmplitudeMax
         If PlotSettings.LastDrawTicks Then
 
             For sampleIndex = 0 To PlotSettings.LastDrawTicks - 1
@@ -438,8 +438,8 @@ Partial Module SampleFileConverter
         End If
 
 
-        ' Negative markers use -Factor06 at the same position within the trace.
-        markValue = EncoderState.Factor06 * -1
+        ' Negative markers use -AmplitudeMax at the same position within the trace.
+        markValue = EncoderState.AmplitudeMax * -1
         If PlotSettings.StartTicks Then
 
             For sampleIndex = 0 To PlotSettings.StartTicks - 1
@@ -480,7 +480,7 @@ L0:
         FileGet(fileNumber, singleValue, 15)
         FileClose(fileNumber)
 
-        EncoderState.Factor09 = singleValue
+        EncoderState.ScansPerMeter = singleValue
     End Sub
     Private Sub ReadLowerBound()
         Dim singleValue As Single
@@ -552,12 +552,12 @@ L0:
         ' Trace count is the data bytes after the 1024-byte header divided by the bytes per trace
         ' across all channels, truncated. For example, a length of 2098176 with 512 samples, 2 bytes
         ' and 2 channels gives 2097152 / 2048 = 1024 traces.
-        traceTotal = CSng((EncoderState.Long06 - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        traceTotal = CSng((EncoderState.LoadedFileLength - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
         ' 32-bit data starts at Long05, 1024 * 128.
-        If bytesPerSample = 4 Then traceTotal = CSng((EncoderState.Long06 - EncoderState.Long05 + 1) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
-        EncoderState.Int07 = CInt(Fix(traceTotal))
-        ' One Samples slot per trace plus one spare, 0 to Int07.
-        ReDim Samples(EncoderState.Int07)
+        If bytesPerSample = 4 Then traceTotal = CSng((EncoderState.LoadedFileLength - EncoderState.Long05 + 1) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        EncoderState.TotalTraceCount = CInt(Fix(traceTotal))
+        ' One Samples slot per trace plus one spare, 0 to TotalTraceCount.
+        ReDim Samples(EncoderState.TotalTraceCount)
     End Sub
     Private Sub ReadField55()
         Dim fileNumber As Integer = FreeFile()
@@ -585,15 +585,15 @@ L0:
         FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 27)
         FileClose(fileNumber)
-        EncoderState.Factor05 = singleValue
+        EncoderState.TimeRangeNs = singleValue
     End Sub
     ''' <summary>
-    ''' The interval is Factor05 * 1e-9 / SampleCount and the rate is its reciprocal. Factor05 = 50 with
+    ''' The interval is TimeRangeNs * 1e-9 / SampleCount and the rate is its reciprocal. TimeRangeNs = 50 with
     ''' 512 samples gives about 9.77e-11 and 1.024e10.
     ''' </summary>
     Private Sub ComputeSampleRate()
         Dim sampleInterval As Single
-        sampleInterval = CSng((((EncoderState.Factor05 * 0.000000001) / EncoderState.SampleCount)))
+        sampleInterval = CSng((((EncoderState.TimeRangeNs * 0.000000001) / EncoderState.SampleCount)))
         EncoderState.Precision01 = 1 / sampleInterval
     End Sub
     ''' <summary>
@@ -675,24 +675,24 @@ L0:
         wordIndex = 0
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         If EncoderState.Short05 = 16 Then
-            EncoderState.Factor06 = 32767
+            EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
         End If
         If EncoderState.Short05 = 8 Then
-            EncoderState.Factor06 = 128
+            EncoderState.AmplitudeMax = 128
             EncoderState.Factor07 = 128
         End If
 
@@ -722,7 +722,7 @@ L0:
 
 
         If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
-            For sampleIndex = 0 To EncoderState.Int07 - 1
+            For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
                     outputStream.Close()
@@ -768,7 +768,7 @@ L0:
         End If
 
         If EncoderState.Short05 = 32 Then
-            EncoderState.Factor06 = 65536
+            EncoderState.AmplitudeMax = 65536
             EncoderState.Factor07 = 32768
 
             LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
@@ -778,7 +778,7 @@ L0:
             EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
             blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
 
-            For sampleIndex = 0 To EncoderState.Int07 - 1
+            For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 If EncoderState.Flag05 = True Then
                     outputStream.Close()
@@ -801,8 +801,8 @@ L0:
 
                 For wordIndex = 0 To EncoderState.SampleCount - 1
                     sampleFloat = intBuffer(wordIndex)
-                    If sampleFloat > EncoderState.Factor06 Then
-                        EncoderState.Factor06 = sampleFloat
+                    If sampleFloat > EncoderState.AmplitudeMax Then
+                        EncoderState.AmplitudeMax = sampleFloat
                     End If
                     floatBytes = BitConverter.GetBytes(sampleFloat)
                     For byteIndex = 0 To 3
@@ -871,11 +871,11 @@ L0:
         End If
         EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
-        For sampleIndex = 0 To EncoderState.Int07 - 1
+        For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
             filePosition = ((sampleIndex * ((EncoderState.SampleCount + 4) * 4)) + 1)
             FilePut(outFileNumber, markValue, filePosition)
         Next
-        markValue = EncoderState.Factor06
+        markValue = EncoderState.AmplitudeMax
         If PlotSettings.LastDrawTicks Then
 
             For sampleIndex = 0 To PlotSettings.LastDrawTicks - 1
@@ -885,7 +885,7 @@ L0:
         End If
 
 
-        markValue = EncoderState.Factor06 * -1
+        markValue = EncoderState.AmplitudeMax * -1
         If PlotSettings.StartTicks Then
 
             For sampleIndex = 0 To PlotSettings.StartTicks - 1
@@ -1048,7 +1048,7 @@ L0:
         secondAttempt = False
         thirdAttempt = False
         sampleCount = EncoderState.SampleCount
-        rangeValue = EncoderState.Factor05
+        rangeValue = EncoderState.TimeRangeNs
         position = factorOffset
 
         Dim fileNumber As Integer

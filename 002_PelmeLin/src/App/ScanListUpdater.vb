@@ -6,10 +6,10 @@ Module ScanListUpdater
         ' Errors are skipped statement by statement, so a failure partway through does not stop
         ' the later lists from changing.
         On Error Resume Next
-        ' Nothing happens unless Form03 is a MainForm.
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        ' Nothing happens unless ActiveScanForm is a MainForm.
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim mdimain As MainForm
-            mdimain = EncoderState.Form03
+            mdimain = EncoderState.ActiveScanForm
             Dim c, i As Short, j As Long
 
             ' The seven lists run in parallel: index k in each describes the same processed file,
@@ -22,10 +22,10 @@ Module ScanListUpdater
                 If Val(mdimain.UrLabel.Text) = c - 1 Then
                     mdimain.lstPath.Items.Add(EncoderState.Text59)
                     mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
-                    mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
-                    mdimain.lstRange.Items.Add(EncoderState.Factor05)
+                    mdimain.ScaleMarkerList.Items.Add(EncoderState.ScansPerMeter)
+                    mdimain.lstRange.Items.Add(EncoderState.TimeRangeNs)
                     mdimain.lstScansB.Items.Add(EncoderState.Long16)
-                    mdimain.SpectraList.Items.Add(EncoderState.Int07)
+                    mdimain.SpectraList.Items.Add(EncoderState.TotalTraceCount)
                     mdimain.lstEnd.Items.Add(EncoderState.Int04)
 
                     ' Text + 1 adds numerically, so "3" becomes 4 and is stored back as "4".
@@ -66,10 +66,10 @@ Module ScanListUpdater
 
                 mdimain.lstPath.Items.Add(EncoderState.Text59)
                 mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
-                mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
-                mdimain.lstRange.Items.Add(EncoderState.Factor05)
+                mdimain.ScaleMarkerList.Items.Add(EncoderState.ScansPerMeter)
+                mdimain.lstRange.Items.Add(EncoderState.TimeRangeNs)
                 mdimain.lstScansB.Items.Add(EncoderState.Long16)
-                mdimain.SpectraList.Items.Add(EncoderState.Int07)
+                mdimain.SpectraList.Items.Add(EncoderState.TotalTraceCount)
                 mdimain.lstEnd.Items.Add(EncoderState.Int04)
                 mdimain.UrLabel.Text = mdimain.UrLabel.Text + 1
                 SignalBuffers.ChannelIndex = CType(mdimain.UrLabel.Text, Short)
@@ -115,10 +115,10 @@ Module ScanListUpdater
 
                     mdimain.lstPath.Items.Add(EncoderState.Text59)
                     mdimain.lstSampl.Items.Add(EncoderState.SampleCount)
-                    mdimain.ScaleMarkerList.Items.Add(EncoderState.Factor09)
-                    mdimain.lstRange.Items.Add(EncoderState.Factor05)
+                    mdimain.ScaleMarkerList.Items.Add(EncoderState.ScansPerMeter)
+                    mdimain.lstRange.Items.Add(EncoderState.TimeRangeNs)
                     mdimain.lstScansB.Items.Add(EncoderState.Long16)
-                    mdimain.SpectraList.Items.Add(EncoderState.Int07)
+                    mdimain.SpectraList.Items.Add(EncoderState.TotalTraceCount)
                     ' This branch takes lstEnd's value from lblEnd rather than Int04.
                     mdimain.lstEnd.Items.Add(mdimain.lblEnd.Text)
                 End If

@@ -81,8 +81,8 @@ Module SpectrumFileReader
         Dim fileNumber As Integer, charIndex As Integer, recordIndex As Integer
         fileNumber = FreeFile()
         FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        ' Long06 holds the input length and bounds every trace count and end-of-file check below.
-        EncoderState.Long06 = LOF(fileNumber)
+        ' LoadedFileLength holds the input length and bounds every trace count and end-of-file check below.
+        EncoderState.LoadedFileLength = LOF(fileNumber)
         Dim markerBytes(4) As Byte, markerText As String
         ' Checks 659 overlapping 5-byte windows starting at byte positions 1 to 659, so bytes up
         ' to position 663 are examined. The comparison uses the lowercased text.
@@ -207,15 +207,15 @@ Module SpectrumFileReader
             EncoderState.Precision01 = 1 / (timeWindow * 0.000000000001)
             Dim rangeValue As Single
             rangeValue = samplesPerTrace * (1 / EncoderState.Precision01) * 1000000000
-            EncoderState.Factor05 = Format(rangeValue, StringTable.DecodeString(20620))
+            EncoderState.TimeRangeNs = Format(rangeValue, StringTable.DecodeString(20620))
             FileClose(fileNumber)
 
 
             headerSize = 3841
 
-            ' Int07 is provisional here: ConvertExtendedByFormat and the converter it calls both
+            ' TotalTraceCount is provisional here: ConvertExtendedByFormat and the converter it calls both
             ' recompute it.
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
+            EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (EncoderState.SampleCount + 240)
 
             EncoderState.Factor08 = 6
             ' SampleRate is a Short, so this assignment overflows for sample counts above 32767.
@@ -239,21 +239,21 @@ Module SpectrumFileReader
             samplesPerTrace = hexValue
 
             ' This is the trace count from the file length, with 2 bytes per sample plus 240
-            ' header bytes per trace. Example: Long06 = 16240 with 500 samples gives (16240 -
+            ' header bytes per trace. Example: LoadedFileLength = 16240 with 500 samples gives (16240 -
             ' 3840) / 1240 = 10.
             If dataFormat = 3 Then  'imitation of 16bit
-                EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (samplesPerTrace * 2 + 240)
+                EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (samplesPerTrace * 2 + 240)
             End If
 
             ' Format 8 gets a trace count here, but ConvertByFormat has no branch for it, so it
             ' ends at the message there.
             If dataFormat = 8 Then  '8bit real number
-                EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (samplesPerTrace + 240)
+                EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (samplesPerTrace + 240)
             End If
 
             ' Every format other than 3 and 8 is counted at 4 bytes per sample.
             If dataFormat <> 3 And dataFormat <> 8 Then
-                EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (samplesPerTrace * 4 + 240)
+                EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (samplesPerTrace * 4 + 240)
             End If
 
             hexPair = ""
@@ -271,7 +271,7 @@ Module SpectrumFileReader
             Dim rangeValue As Single
             ' Example: 512 samples with timeWindow 100 give 51.2.
             rangeValue = samplesPerTrace * timeWindow * 0.001
-            EncoderState.Factor05 = Format(rangeValue, StringTable.DecodeString(20620))
+            EncoderState.TimeRangeNs = Format(rangeValue, StringTable.DecodeString(20620))
 
             EncoderState.Factor08 = 6
             FileClose(fileNumber)
@@ -279,15 +279,15 @@ Module SpectrumFileReader
             ComputeRecordCount()
 
             ' A value of 1000 or more selects the 16-bit scale, and 255 or less the 8-bit one.
-            ' Values from 256 to 999 leave Factor06, Factor07 and Short05 as they were.
-            If EncoderState.Factor06 >= 1000 Then
-                EncoderState.Factor06 = 32767
+            ' Values from 256 to 999 leave AmplitudeMax, Factor07 and Short05 as they were.
+            If EncoderState.AmplitudeMax >= 1000 Then
+                EncoderState.AmplitudeMax = 32767
                 EncoderState.Factor07 = 32767
                 EncoderState.Short05 = 16
             End If
-            If EncoderState.Factor06 <= 255 Then
+            If EncoderState.AmplitudeMax <= 255 Then
                 EncoderState.Short05 = 8
-                EncoderState.Factor06 = 128
+                EncoderState.AmplitudeMax = 128
                 EncoderState.Factor07 = 128
             End If
 
@@ -356,13 +356,13 @@ Module SpectrumFileReader
             Dim rangeValue As Single
             rangeValue = samplesPerTrace * (1 / EncoderState.Precision01) * 1000000000
 
-            EncoderState.Factor05 = Format(rangeValue, StringTable.DecodeString(20620))
+            EncoderState.TimeRangeNs = Format(rangeValue, StringTable.DecodeString(20620))
             FileClose(fileNumber)
 
             headerSize = 3841
 
 
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
+            EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (EncoderState.SampleCount + 240)
 
             SampleRate = samplesPerTrace
             ComputeRecordCount()
@@ -406,13 +406,13 @@ Module SpectrumFileReader
             Dim rangeValue As Single
             rangeValue = samplesPerTrace * (1 / EncoderState.Precision01) * 1000000000
 
-            EncoderState.Factor05 = Format(rangeValue, StringTable.DecodeString(20620))
+            EncoderState.TimeRangeNs = Format(rangeValue, StringTable.DecodeString(20620))
             FileClose(fileNumber)
 
             headerSize = 3841
 
 
-            EncoderState.Int07 = Fix(EncoderState.Long06 - 3600 - 240) / (EncoderState.SampleCount + 240)
+            EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - 3600 - 240) / (EncoderState.SampleCount + 240)
             EncoderState.Factor08 = 6
             SampleRate = samplesPerTrace
 
@@ -510,8 +510,8 @@ Module SpectrumFileReader
 
         headerSize = 3841
 
-        ' Each converter recomputes Int07 again from its own header offset.
-        EncoderState.Int07 = (EncoderState.Long06 - headerSize) / (EncoderState.SampleCount + 240)
+        ' Each converter recomputes TotalTraceCount again from its own header offset.
+        EncoderState.TotalTraceCount = (EncoderState.LoadedFileLength - headerSize) / (EncoderState.SampleCount + 240)
 
         If dataFormat = 3 Then
             ComputeRecordCount()
@@ -575,7 +575,7 @@ Module SpectrumFileReader
         ReDim shortSamples(samplesPerTrace)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -590,19 +590,19 @@ Module SpectrumFileReader
 
         writePosition = 1
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
+        EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - headerOffset) / (EncoderState.SampleCount + 240)
 
-        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
+        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.TotalTraceCount
         My.Forms.dlgImportFile.ImportProgressBar.Value = 0
 
-        EncoderState.Factor09 = 0
+        EncoderState.ScansPerMeter = 0
 
         Dim traceScale As Short
         Dim traceCountValue As Integer
         Dim traceCount As Long
         Dim divisor As Single
 
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
             ' DoEvents lets queued UI events run, which is how Flag05 can become True during the
             ' loop. The check right after then closes the files and stops.
             System.Windows.Forms.Application.DoEvents()
@@ -626,9 +626,9 @@ Module SpectrumFileReader
             ' stride of 1240, so trace 2 starts at 3841 + 2480 = 6321.
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex
             ' Stops before reading a trace whose samples would reach the end of the file, and
-            ' leaves Int07 at traceIndex + 1.
-            If traceOffset + samplesPerTrace * 2 >= EncoderState.Long06 Then
-                EncoderState.Int07 = traceIndex + 1
+            ' leaves TotalTraceCount at traceIndex + 1.
+            If traceOffset + samplesPerTrace * 2 >= EncoderState.LoadedFileLength Then
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -675,14 +675,14 @@ Module SpectrumFileReader
 
         If traceCount <> 0 Then
 
-            ' traceIndex is the value the loop left: Int07 after a full run, or the index where it
+            ' traceIndex is the value the loop left: TotalTraceCount after a full run, or the index where it
             ' exited early. The 2-byte value at header offset 70 is read relative to that index.
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
 
             ' A positive traceScale multiplies and a negative one divides. A traceScale of 0
-            ' leaves divisor at 0, which ends in Factor09 = 1. Example: traceCount 50 with
-            ' traceScale -10 gives |50 / -10| = 5, and with Int07 = 1000 Factor09 = 200.
+            ' leaves divisor at 0, which ends in ScansPerMeter = 1. Example: traceCount 50 with
+            ' traceScale -10 gives |50 / -10| = 5, and with TotalTraceCount = 1000 ScansPerMeter = 200.
             If traceScale > 0 Then
                 divisor = traceCount * traceScale
             End If
@@ -697,19 +697,19 @@ Module SpectrumFileReader
 
             If divisor <> 0 Then
                 ' Math.Round rounds halves to even, so 2.5 becomes 2.
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / divisor)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / divisor)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
 
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         FileClose(outputFile)
 
-        EncoderState.Factor06 = 32767
+        EncoderState.AmplitudeMax = 32767
         EncoderState.Factor07 = 32767
 
         If EncoderState.Flag05 = False Then
@@ -719,8 +719,8 @@ Module SpectrumFileReader
         Dim roundedFactor As Single
         ' Rounds through Format and converts back implicitly, so the formatted text has to parse
         ' as a number in the current culture.
-        roundedFactor = Format(EncoderState.Factor09, StringTable.DecodeString(21587))
-        EncoderState.Factor09 = roundedFactor
+        roundedFactor = Format(EncoderState.ScansPerMeter, StringTable.DecodeString(21587))
+        EncoderState.ScansPerMeter = roundedFactor
 
     End Sub
     Private Sub Convert32Bit()
@@ -743,7 +743,7 @@ Module SpectrumFileReader
         ReDim intSamples(samplesPerTrace)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -759,16 +759,16 @@ Module SpectrumFileReader
         writePosition = 1
 
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
+        EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - headerOffset) / (EncoderState.SampleCount + 240)
 
 
-        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.Int07
+        My.Forms.dlgImportFile.ImportProgressBar.Maximum = EncoderState.TotalTraceCount
         My.Forms.dlgImportFile.ImportProgressBar.Value = 0
 
-        EncoderState.Factor09 = 0
+        EncoderState.ScansPerMeter = 0
 
         Dim traceScale As Short, traceCountValue As Integer, traceCount As Long, divisor As Single
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
 
             If EncoderState.Flag05 = True Then
@@ -787,8 +787,8 @@ Module SpectrumFileReader
 
 
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex
-            If traceOffset + samplesPerTrace * 4 >= EncoderState.Long06 Then
-                EncoderState.Int07 = traceIndex + 1
+            If traceOffset + samplesPerTrace * 4 >= EncoderState.LoadedFileLength Then
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -839,12 +839,12 @@ Module SpectrumFileReader
             End If
 
             If divisor <> 0 Then
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / divisor)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / divisor)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
 
         My.Forms.MDIParent1.PrBar.Visible = False
@@ -853,12 +853,12 @@ Module SpectrumFileReader
         FileClose(outputFile)
 
         ' Only peaks of 33000 or more are capped to 32767. Factor07 always takes the same value as
-        ' Factor06.
-        EncoderState.Factor06 = Fix(peakMax)
+        ' AmplitudeMax.
+        EncoderState.AmplitudeMax = Fix(peakMax)
         EncoderState.Factor07 = Fix(peakMax)
 
-        If EncoderState.Factor06 >= 33000 Then
-            EncoderState.Factor06 = 32767
+        If EncoderState.AmplitudeMax >= 33000 Then
+            EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32767
         End If
 
@@ -906,10 +906,10 @@ Module SpectrumFileReader
         ' This is a first estimate of the trace count from the file length. Example: 227840 bytes
         ' with SampleCount = 500 gives (227840 - 3840) / 2240 = 100. The end-of-file check in the loops
         ' can lower it.
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
+        EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
@@ -928,7 +928,7 @@ Module SpectrumFileReader
             power = power - 1
         Next
 
-        traceOffset = headerOffset + (traceByteCount + 240) * (EncoderState.Int07 - 1) - 240 + 80
+        traceOffset = headerOffset + (traceByteCount + 240) * (EncoderState.TotalTraceCount - 1) - 240 + 80
         Dim initialCount As Integer
         FileGet(inputFile, initialCount, traceOffset)
 
@@ -937,7 +937,7 @@ Module SpectrumFileReader
         Dim traceCountValue As Integer
         Dim traceScale As Short
 
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
 
             My.Forms.MDIParent1.PrBar.Value = traceIndex
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
@@ -945,7 +945,7 @@ Module SpectrumFileReader
             writeIndex = 0
 
             If traceOffset + samplesPerTrace * 4 >= fileLength Then
-                EncoderState.Int07 = traceIndex + 1
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -975,7 +975,7 @@ Module SpectrumFileReader
 
         My.Forms.MDIParent1.PrBar.Value = 0
 
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
 
@@ -1000,7 +1000,7 @@ Module SpectrumFileReader
             writeIndex = 0
 
             If traceOffset + samplesPerTrace * 4 >= fileLength Then
-                EncoderState.Int07 = traceIndex + 1
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -1099,13 +1099,13 @@ Module SpectrumFileReader
             End If
 
             If sampleValue <> 0 Then
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / sampleValue)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / sampleValue)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
 
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
 
         My.Forms.MDIParent1.PrBar.Visible = False
@@ -1113,12 +1113,12 @@ Module SpectrumFileReader
         outputStream.Close()
 
 
-        ' Factor06 takes maxValue or minValue, whichever has the larger magnitude. minValue is
+        ' AmplitudeMax takes maxValue or minValue, whichever has the larger magnitude. minValue is
         ' first floored at -32767, and the result is capped at 32767.
         If minValue * -1 > 32767 Then minValue = -32767
-        If maxValue >= minValue * -1 Then EncoderState.Factor06 = CSng(maxValue)
-        If maxValue < minValue * -1 Then EncoderState.Factor06 = CSng(minValue)
-        If EncoderState.Factor06 >= 32767 Then EncoderState.Factor06 = 32767
+        If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
+        If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
+        If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
         If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
 
@@ -1159,10 +1159,10 @@ Module SpectrumFileReader
 
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
+        EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
@@ -1184,7 +1184,7 @@ Module SpectrumFileReader
         Dim traceScale As Short
         Dim traceCountValue As Integer
 
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
 
@@ -1207,7 +1207,7 @@ Module SpectrumFileReader
             writeIndex = 0
 
             If traceOffset + samplesPerTrace * 4 >= fileLength Then
-                EncoderState.Int07 = traceIndex + 1
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -1271,13 +1271,13 @@ Module SpectrumFileReader
             If sampleValue < 0 Then sampleValue = sampleValue * -1
 
             If sampleValue <> 0 Then
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / sampleValue)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / sampleValue)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
 
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
 
         My.Forms.MDIParent1.PrBar.Visible = False
@@ -1285,9 +1285,9 @@ Module SpectrumFileReader
         outputStream.Close()
 
         If minValue * -1 > 32767 Then minValue = -32767
-        If maxValue >= minValue * -1 Then EncoderState.Factor06 = CSng(maxValue)
-        If maxValue < minValue * -1 Then EncoderState.Factor06 = CSng(minValue)
-        If EncoderState.Factor06 >= 32767 Then EncoderState.Factor06 = 32767
+        If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
+        If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
+        If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
         If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
 
@@ -1324,10 +1324,10 @@ Module SpectrumFileReader
         outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
 
 
-        EncoderState.Int07 = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
+        EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         AppSettings3.IsReady = False
@@ -1346,13 +1346,13 @@ Module SpectrumFileReader
         Next
 
 
-        EncoderState.Factor09 = 0
+        EncoderState.ScansPerMeter = 0
         ReDim EncoderState.Factors01(EncoderState.SampleCount)
 
         Dim sampleValue As Single
         Dim traceCountValue As Integer, traceScale As Short
 
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
 
@@ -1375,7 +1375,7 @@ Module SpectrumFileReader
             writeIndex = 0
 
             If traceOffset + samplesPerTrace * 4 >= fileLength Then
-                EncoderState.Int07 = traceIndex + 1
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -1452,13 +1452,13 @@ Module SpectrumFileReader
             End If
 
             If sampleValue <> 0 Then
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / sampleValue)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / sampleValue)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
 
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
 
         My.Forms.MDIParent1.PrBar.Visible = False
@@ -1466,9 +1466,9 @@ Module SpectrumFileReader
         outputStream.Close()
 
         If minValue * -1 > 32767 Then minValue = -32767
-        If maxValue >= minValue * -1 Then EncoderState.Factor06 = CSng(maxValue)
-        If maxValue < minValue * -1 Then EncoderState.Factor06 = CSng(minValue)
-        If EncoderState.Factor06 >= 32767 Then EncoderState.Factor06 = 32767
+        If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
+        If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
+        If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
         If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
 
@@ -1512,7 +1512,7 @@ Module SpectrumFileReader
         ' Sized to exactly one trace of Shorts, so each FileGet reads samplesPerTrace values.
         ReDim shortSamples(lastSampleIndex)
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim inputFile As Integer
@@ -1522,15 +1522,15 @@ Module SpectrumFileReader
         Dim writePosition As Long
         writePosition = 1
 
-        EncoderState.Int07 = Fix(EncoderState.Long06 - headerOffset) / (EncoderState.SampleCount + 240)
+        EncoderState.TotalTraceCount = Fix(EncoderState.LoadedFileLength - headerOffset) / (EncoderState.SampleCount + 240)
 
-        EncoderState.Factor09 = 0
+        EncoderState.ScansPerMeter = 0
         AppSettings3.IsReady = False
         Dim traceIndex As Long, sampleIndex As Long, traceOffset As Long
         Dim traceCountValue As Integer, traceScale As Short
         Dim traceCount As Long
         Dim sampleValue As Single 'for sti file
-        For traceIndex = 0 To EncoderState.Int07 - 1
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
             If EncoderState.Flag05 = True Then
                 EncoderState.Text12 = ""
@@ -1547,8 +1547,8 @@ Module SpectrumFileReader
             End If
 
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
-            If traceOffset + samplesPerTrace * 2 >= EncoderState.Long06 Then
-                EncoderState.Int07 = traceIndex + 1
+            If traceOffset + samplesPerTrace * 2 >= EncoderState.LoadedFileLength Then
+                EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
 
@@ -1624,22 +1624,22 @@ Module SpectrumFileReader
                 sampleValue = sampleValue * -1
             End If
             If sampleValue <> 0 Then
-                EncoderState.Factor09 = Math.Round(EncoderState.Int07 / sampleValue)
+                EncoderState.ScansPerMeter = Math.Round(EncoderState.TotalTraceCount / sampleValue)
             Else
-                EncoderState.Factor09 = 1
+                EncoderState.ScansPerMeter = 1
             End If
         Else
-            EncoderState.Factor09 = 1
+            EncoderState.ScansPerMeter = 1
         End If
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(inputFile)
         outputStream.Close()
 
-        EncoderState.Factor06 = Fix(peakMax)
+        EncoderState.AmplitudeMax = Fix(peakMax)
         EncoderState.Factor07 = Fix(peakMax)
 
-        If EncoderState.Factor06 >= 33000 Then
-            EncoderState.Factor06 = 32767
+        If EncoderState.AmplitudeMax >= 33000 Then
+            EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32767
         End If
         If EncoderState.Flag05 = False Then EncoderState.Flag19 = True

@@ -153,9 +153,9 @@ Module TrackFileProcessor
             Loop
 
 
-            ReDim AppSettings3.PowerValues(EncoderState.Int07)
-            ReDim AppSettings3.PowerSamples(EncoderState.Int07)
-            ReDim AppSettings3.ScratchValues(EncoderState.Int07)
+            ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+            ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
+            ReDim AppSettings3.ScratchValues(EncoderState.TotalTraceCount)
 
             Dim index As Integer
             ' Traces up to and including the first marker take the first fix.
@@ -169,9 +169,9 @@ Module TrackFileProcessor
             Dim fillIndex As Integer
             For index = 0 To UBound(traceIndices)
                 traceIndex = traceIndices(index)
-                ' Markers outside 0 to Int07 - 1 are skipped. The k-th marker line takes the k-th
+                ' Markers outside 0 to TotalTraceCount - 1 are skipped. The k-th marker line takes the k-th
                 ' GPS fix, so the LQL and LQH files must list them in the same order.
-                If traceIndex >= 0 And traceIndex < EncoderState.Int07 Then
+                If traceIndex >= 0 And traceIndex < EncoderState.TotalTraceCount Then
                     AppSettings3.PowerValues(traceIndex) = latitudes(index)
                     AppSettings3.PowerSamples(traceIndex) = longitudes(index)
                     AppSettings3.ScratchValues(traceIndex) = altitudes(index)
@@ -179,7 +179,7 @@ Module TrackFileProcessor
             Next
             ' After the loop traceIndex holds the last marker's trace, so every later trace
             ' repeats its position.
-            For fillIndex = traceIndex + 1 To EncoderState.Int07 - 1
+            For fillIndex = traceIndex + 1 To EncoderState.TotalTraceCount - 1
                 AppSettings3.PowerValues(fillIndex) = AppSettings3.PowerValues(traceIndex)
                 AppSettings3.PowerSamples(fillIndex) = AppSettings3.PowerSamples(traceIndex)
                 AppSettings3.ScratchValues(fillIndex) = AppSettings3.ScratchValues(traceIndex)
@@ -190,13 +190,13 @@ Module TrackFileProcessor
         End If
 
         If EncoderState.Short05 = 16 Then
-            EncoderState.Factor06 = 32767
+            EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
             Convert16BitData()
         End If
 
         If EncoderState.Short05 = 32 Then
-            EncoderState.Factor06 = 0.0
+            EncoderState.AmplitudeMax = 0.0
             Convert32BitData()
         End If
     End Sub
@@ -367,12 +367,12 @@ Module TrackFileProcessor
 
         On Error Resume Next
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         StatusMessages.StatusText = ("Scan10")
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.TotalTraceCount
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
@@ -391,8 +391,8 @@ Module TrackFileProcessor
         Dim valueIndex As Integer
 
         Dim traceIndex As Long
-        ' Only traces 0 to Int07 - 3 are converted, so the output holds Int07 - 2 traces.
-        For traceIndex = 0 To EncoderState.Int07 - 3
+        ' Only traces 0 to TotalTraceCount - 3 are converted, so the output holds TotalTraceCount - 2 traces.
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 3
             ' DoEvents lets the window repaint and register a cancel, which is checked once per
             ' trace on the next line.
             Application.DoEvents()
@@ -420,9 +420,9 @@ Module TrackFileProcessor
             FileGet(dataFileNumber, traceSamples, readPosition)
             ' The peak is searched only while it is still zero, so it ends up as the largest
             ' positive sample of the first trace that has one, not of the whole file.
-            If EncoderState.Factor06 = 0.0 Then
+            If EncoderState.AmplitudeMax = 0.0 Then
                 For valueIndex = 0 To samplesPerTrace - 1
-                    If traceSamples(valueIndex) > EncoderState.Factor06 Then EncoderState.Factor06 = traceSamples(valueIndex)
+                    If traceSamples(valueIndex) > EncoderState.AmplitudeMax Then EncoderState.AmplitudeMax = traceSamples(valueIndex)
                 Next
             End If
             For sampleIndex = 0 To EncoderState.SampleCount - 1
@@ -468,7 +468,7 @@ Module TrackFileProcessor
             Dim outputFileNumber As Integer = FreeFile()
             FileOpen(outputFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0
-            markerValue = EncoderState.Factor06 * -1
+            markerValue = EncoderState.AmplitudeMax * -1
             If PlotSettings.StartTicks <> 0 Then
                 For traceIndex = 0 To PlotSettings.StartTicks - 1
                     ' Each output trace is SampleCount samples plus four values, four bytes each, so a
@@ -496,12 +496,12 @@ Module TrackFileProcessor
 
         On Error Resume Next
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int07 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         StatusMessages.StatusText = ("Scan10")
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int07
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.TotalTraceCount
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
@@ -516,10 +516,10 @@ Module TrackFileProcessor
         samplesPerTrace = EncoderState.SampleCount
         Dim traceSamples() As Short
         ReDim traceSamples(samplesPerTrace)
-        EncoderState.Factor06 = 0.0
+        EncoderState.AmplitudeMax = 0.0
         Dim valueIndex As Integer
         Dim traceIndex As Long
-        For traceIndex = 0 To EncoderState.Int07 - 3
+        For traceIndex = 0 To EncoderState.TotalTraceCount - 3
             Application.DoEvents()
             If EncoderState.Flag05 Then
                 EncoderState.Text12 = ""
@@ -544,11 +544,11 @@ Module TrackFileProcessor
             ' Here the peak covers every written trace, first by raw value and then by absolute
             ' value, so a sample of -30000 can set it to 30000.
             For valueIndex = 0 To samplesPerTrace - 1
-                If traceSamples(valueIndex) > EncoderState.Factor06 Then EncoderState.Factor06 = traceSamples(valueIndex)
+                If traceSamples(valueIndex) > EncoderState.AmplitudeMax Then EncoderState.AmplitudeMax = traceSamples(valueIndex)
             Next
             For sampleIndex = 0 To EncoderState.SampleCount - 1
                 sampleValue = traceSamples(sampleIndex)
-                If Math.Abs(sampleValue) > EncoderState.Factor06 Then EncoderState.Factor06 = Math.Abs(sampleValue)
+                If Math.Abs(sampleValue) > EncoderState.AmplitudeMax Then EncoderState.AmplitudeMax = Math.Abs(sampleValue)
 
                 valueBytes = BitConverter.GetBytes(sampleValue)
                 For byteIndex = 0 To 3
@@ -586,7 +586,7 @@ Module TrackFileProcessor
             Dim outputFileNumber As Integer = FreeFile()
             FileOpen(outputFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0
-            markerValue = EncoderState.Factor06 * -1
+            markerValue = EncoderState.AmplitudeMax * -1
             If PlotSettings.StartTicks <> 0 Then
                 For traceIndex = 0 To PlotSettings.StartTicks - 1
                     readPosition = BinaryDataLoader.ItemIds(traceIndex) * (EncoderState.SampleCount + 4) * 4 + 1
@@ -652,14 +652,14 @@ Module TrackFileProcessor
                             ' By position: 0 and 1 must be nonzero for the header to pass, 2 is an
                             ' interval in milliseconds, 3 and 4 are skipped, 5 is samples per
                             ' trace and 6 is bits per sample.
-                            If fieldNumber = 0 Then EncoderState.Factor05 = CSng(numberText)
+                            If fieldNumber = 0 Then EncoderState.TimeRangeNs = CSng(numberText)
                             If fieldNumber = 1 Then EncoderState.Factor08 = CSng(numberText)
                             If fieldNumber = 2 Then
                                 Dim intervalValue As Integer
                                 intervalValue = Val(numberText)
                                 ' The interval becomes a rate per second: 4 gives 1 / 0.004 = 250.
-                                ' A value that rounds to zero leaves Factor09 unchanged.
-                                If intervalValue > 0 Then EncoderState.Factor09 = 1.0 / (intervalValue / 1000.0)
+                                ' A value that rounds to zero leaves ScansPerMeter unchanged.
+                                If intervalValue > 0 Then EncoderState.ScansPerMeter = 1.0 / (intervalValue / 1000.0)
                             End If
                             If fieldNumber = 5 Then
                                 If CDbl(numberText) = 0.0 Or numberText = "" Then
@@ -689,18 +689,18 @@ Module TrackFileProcessor
             End If
             ' The header passes only with a sample count no larger than the data file's size in
             ' bytes and nonzero values in fields 0 and 1.
-            If EncoderState.SampleCount > 0 AndAlso EncoderState.SampleCount <= FileLen(gprDataFilePath) AndAlso EncoderState.Factor05 <> 0.0 And EncoderState.Factor08 <> 0.0 Then
+            If EncoderState.SampleCount > 0 AndAlso EncoderState.SampleCount <= FileLen(gprDataFilePath) AndAlso EncoderState.TimeRangeNs <> 0.0 And EncoderState.Factor08 <> 0.0 Then
                 headerValid = True
                 Dim dataFileNumber As Integer = FreeFile()
                 FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Default)
                 ' 16-bit traces take SampleCount two-byte words. A 1,024,000-byte file with 512 samples
                 ' gives 1024000 / 2 / 512 - 1 = 999. CInt rounds rather than truncates when the
                 ' size is not an exact multiple.
-                If EncoderState.Short05 = 16 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.SampleCount) - 1)
-                ' 32-bit traces take SampleCount + 2 four-byte words, and Int07 ends one below the
+                If EncoderState.Short05 = 16 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.SampleCount) - 1)
+                ' 32-bit traces take SampleCount + 2 four-byte words, and TotalTraceCount ends one below the
                 ' number of whole traces. A 520,000-byte file with 128 samples gives 520000 / 4 /
                 ' 130 - 1 = 999.
-                If EncoderState.Short05 = 32 Then EncoderState.Int07 = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.SampleCount + 2) - 1)
+                If EncoderState.Short05 = 32 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.SampleCount + 2) - 1)
                 FileClose(dataFileNumber)
             Else
                 headerValid = False

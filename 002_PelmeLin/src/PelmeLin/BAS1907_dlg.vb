@@ -67,7 +67,7 @@ Public Class BAS1907_dlg
                     Flag14 = False
                     Flag15 = False
                     Flag16 = False
-                    Int05 = 0
+                    SourceFormatCode = 0
 
                     AppState.IsLoaded = False
                     Flag40 = True

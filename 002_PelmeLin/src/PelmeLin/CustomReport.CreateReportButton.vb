@@ -16,7 +16,7 @@ Partial Public Class CustomReport
         Dim Vv As String = TextBox4.Text
         RuntimeOptions.Damping = Vv
         ProgressBar.Visible = True
-        ProgressBar.Maximum = App.Globals.Int07
+        ProgressBar.Maximum = App.Globals.TotalTraceCount
         ProgressBar.Value = 0
 
         RuntimeOptions.Muted = False
@@ -55,11 +55,11 @@ Partial Public Class CustomReport
                 AppState.RangeEnd = Fix(Val(txtTo.Text))
 
 
-                ' The range is clamped to 0 and Int07 only for this option. The other
+                ' The range is clamped to 0 and TotalTraceCount only for this option. The other
                 ' options store the typed values unchanged.
                 If AppState.RangeStart < 0 Then AppState.RangeStart = 0
-                If AppState.RangeEnd > App.Globals.Int07 Then
-                    AppState.RangeEnd = App.Globals.Int07
+                If AppState.RangeEnd > App.Globals.TotalTraceCount Then
+                    AppState.RangeEnd = App.Globals.TotalTraceCount
                 End If
 
 
@@ -109,13 +109,13 @@ Partial Public Class CustomReport
             App.Globals.CmmEnabled = 0
         End If
 
-        ' Only these two combo entries set Int30. Any other text leaves the previous value.
+        ' Only these two combo entries set ReportFormat. Any other text leaves the previous value.
         If SfasCombo.Text = StringTable.GetString2(15173) Then
-            App.Globals.Int30 = 0
+            App.Globals.ReportFormat = 0
             ProgressBar.Value = 5
         End If
         If SfasCombo.Text = StringTable.GetString2(15182) Then
-            App.Globals.Int30 = 1
+            App.Globals.ReportFormat = 1
             ProgressBar.Value = 5
         End If
 
@@ -196,18 +196,18 @@ Partial Public Class CustomReport
                 End If
             End If
 
-            ProgressBar.Maximum = App.Globals.Int07
+            ProgressBar.Maximum = App.Globals.TotalTraceCount
             ProgressBar.Minimum = 0
             ProgressBar.Value = 0
             ProgressBar.Visible = True
-            ' ReDim Preserve on arrays just shrunk to one element gives upper bound Int07,
-            ' so Int07 + 1 slots. The loop fills only 0 to Int07 - 1, and the last
+            ' ReDim Preserve on arrays just shrunk to one element gives upper bound TotalTraceCount,
+            ' so TotalTraceCount + 1 slots. The loop fills only 0 to TotalTraceCount - 1, and the last
             ' slot keeps its default.
-            ReDim Preserve AppSettings3.BaseValues(App.Globals.Int07)
-            ReDim Preserve AppSettings3.OffsetValues(App.Globals.Int07)
+            ReDim Preserve AppSettings3.BaseValues(App.Globals.TotalTraceCount)
+            ReDim Preserve AppSettings3.OffsetValues(App.Globals.TotalTraceCount)
             ProgressBar.Value = 0
 
-            For i = 0 To App.Globals.Int07 - 1
+            For i = 0 To App.Globals.TotalTraceCount - 1
                 ProgressBar.Value = i
                 ' Records are projected only when both grid ids are nonzero. Otherwise their slots
                 ' keep the default value.

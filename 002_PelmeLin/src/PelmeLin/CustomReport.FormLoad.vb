@@ -26,7 +26,7 @@ Partial Public Class CustomReport
         SfasCombo.Items.Add(App.StringTable.DecodeString(15173))
         SfasCombo.Items.Add(App.StringTable.DecodeString(15182))
 
-        If App.Globals.Int30 = 0 Then
+        If App.Globals.ReportFormat = 0 Then
 
             SfasCombo.Text = App.StringTable.DecodeString(15173)
 
@@ -91,15 +91,15 @@ Partial Public Class CustomReport
             TransCheck.Checked = False
         End If
         chDist.Checked = (App.Globals.Short93 = 1)
-        ' The GPS-dependent controls, folder and range boxes are set only when Form03 is a
+        ' The GPS-dependent controls, folder and range boxes are set only when ActiveScanForm is a
         ' MainForm; otherwise they keep their designer state.
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim frm As MainForm
-            frm = App.Globals.Form03
+            frm = App.Globals.ActiveScanForm
             lstColor.Items.Clear()
             TextBox4.Text = App.Globals.Factor08
             txtF.Text = 1
-            txtTo.Text = App.Globals.Int07 - 1
+            txtTo.Text = App.Globals.TotalTraceCount - 1
 
             If App.TextSettings.ShowGrid = True Then
                 TargetDirectory.Text = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.ReportsFolder & App.StringTable.DecodeString(11907)

@@ -59,13 +59,13 @@ Partial Public Class CustomReport
             End If
         End If
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim form As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim form As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
 
             My.Forms.MDIParent1.DonTDraw()
-            ReDim RuntimeOptions.Ramp(EncoderState.Int07)
-            ReDim RuntimeOptions.Curve(EncoderState.Int07)
+            ReDim RuntimeOptions.Ramp(EncoderState.TotalTraceCount)
+            ReDim RuntimeOptions.Curve(EncoderState.TotalTraceCount)
             iTempLayer = LengthCombo.Items.Count - 1
             ReDim EncoderState.Shorts01(iTempLayer)
             ' Names has 100 slots. jj is still 0 here, so only the first element of Shorts01 is
@@ -105,9 +105,9 @@ Partial Public Class CustomReport
             Next i
             iCountLayerLinesGoogle = CShort(lstColor.Items.Count - 1)
             piCountLayerLinesGoogle = TextSettings.TextMarginTop - TextSettings.TextMarginLeft - 1
-            ReDim RuntimeOptions.Zs(EncoderState.Int07)
-            ReDim RuntimeOptions.Xs(EncoderState.Int07)
-            ReDim RuntimeOptions.Ys(EncoderState.Int07)
+            ReDim RuntimeOptions.Zs(EncoderState.TotalTraceCount)
+            ReDim RuntimeOptions.Xs(EncoderState.TotalTraceCount)
+            ReDim RuntimeOptions.Ys(EncoderState.TotalTraceCount)
             fl = FreeFile()
             FileOpen(fl, EncoderState.Text12, OpenMode.Binary)
             ProgressBar.Visible = True
@@ -155,8 +155,8 @@ Partial Public Class CustomReport
             ProgressBar.Visible = False
             FileClose(fl)
             ' Val reads only a leading number, so a blank or non-numeric TextBox4 counts as 0. For
-            ' example, Factor05 = 10 and TextBox4 = 9 give 3 / 6 = 0.5.
-            RuntimeOptions.Scale = CSng((EncoderState.Factor05 * 0.3) / (2 * (Val(TextBox4.Text) ^ 0.5)))
+            ' example, TimeRangeNs = 10 and TextBox4 = 9 give 3 / 6 = 0.5.
+            RuntimeOptions.Scale = CSng((EncoderState.TimeRangeNs * 0.3) / (2 * (Val(TextBox4.Text) ^ 0.5)))
             ' Gain stays -1 while the first layer is built and is raised after each layer.
             RuntimeOptions.Gain = -1
             RuntimeOptions.Channel = RuntimeOptions.Pans(0)
@@ -164,7 +164,7 @@ Partial Public Class CustomReport
                 str = EncoderState.Text02
             End If
             ' ReDim without Preserve resets Volumes to zeros before the per-layer loop.
-            ReDim RuntimeOptions.Volumes(EncoderState.Int07)
+            ReDim RuntimeOptions.Volumes(EncoderState.TotalTraceCount)
             ProgressBar.Visible = True
             ProgressBar.Maximum = RuntimeOptions.Offset + 2
             ProgressBar.Minimum = 0
@@ -178,9 +178,9 @@ Partial Public Class CustomReport
                 ProgressBar.Value = ProgressBar.Value + 1
                 EncoderState.Short77 = CShort(k1)
                 My.Forms.MDIParent1.CreatereportNoText()
-                ' Only indices 0 to Int07 - 1 are copied, so the last element of Ramp and Curve is
+                ' Only indices 0 to TotalTraceCount - 1 are copied, so the last element of Ramp and Curve is
                 ' left as is.
-                For n = 0 To EncoderState.Int07 - 1 Step 1
+                For n = 0 To EncoderState.TotalTraceCount - 1 Step 1
                     RuntimeOptions.Ramp(n) = RuntimeOptions.Rates(n)
                     RuntimeOptions.Curve(n) = RuntimeOptions.Volumes(n)
 
@@ -210,8 +210,8 @@ Partial Public Class CustomReport
     End Sub
 
     Private Sub ColorFirstChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim form As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim form As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Short12 = CShort(form.lblUn_dp.Text)
             ' Values 0 and 1 share one message and 2 and 3 another. Other values show nothing.
             If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
@@ -230,8 +230,8 @@ Partial Public Class CustomReport
 
 
     Private Sub ColorSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim form As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim form As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Short12 = CShort(form.lblUn_dp.Text)
             If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
                 StatusMessages.StatusText = StringTable.DecodeString(15411)

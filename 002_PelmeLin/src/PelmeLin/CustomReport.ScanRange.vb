@@ -43,13 +43,13 @@ Partial Public Class CustomReport
     Private Sub ResetColorSelection()
         lstColor.Items.Clear()
 
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             My.Forms.MDIParent1.DonTDraw()
             Dim vf As MainForm
-            vf = App.Globals.Form03
+            vf = App.Globals.ActiveScanForm
             ' The scan-count label text converts to a number here and later bounds the To value.
             ' Non-numeric text raises.
-            App.Globals.Int07 = vf.lblAmScans.Text
+            App.Globals.TotalTraceCount = vf.lblAmScans.Text
             lstColor.Items.Clear()
         End If
         ReDim App.RuntimeOptions.Gains(0)
@@ -95,16 +95,16 @@ Partial Public Class CustomReport
 
         lstColor.Items.Clear()
 
-        ' When Form03 is not a MainForm, nothing is validated or stored, and the colour list is
+        ' When ActiveScanForm is not a MainForm, nothing is validated or stored, and the colour list is
         ' left cleared.
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
 
             My.Forms.MDIParent1.DonTDraw()
             Dim vf As MainForm
             Dim i As Long
             Dim lv, tindex As Long
-            vf = App.Globals.Form03
-            App.Globals.Int07 = vf.lblAmScans.Text
+            vf = App.Globals.ActiveScanForm
+            App.Globals.TotalTraceCount = vf.lblAmScans.Text
             lstColor.Items.Clear()
 
             Dim f, t As String
@@ -143,8 +143,8 @@ Partial Public Class CustomReport
                     Else
                         ' To is capped at the scan count: From 10, To 500 with 300 scans stores 10
                         ' and 300.
-                        If Val(txtTo.Text) > App.Globals.Int07 Then
-                            txtTo.Text = App.Globals.Int07
+                        If Val(txtTo.Text) > App.Globals.TotalTraceCount Then
+                            txtTo.Text = App.Globals.TotalTraceCount
                         End If
                         App.TextSettings.TextMarginLeft = Val(txtF.Text)
                         App.TextSettings.TextMarginTop = Val(txtTo.Text)

@@ -21,11 +21,11 @@ Partial Public Class CustomReport
         Dim nRange As Long = TextSettings.TextMarginTop - TextSettings.TextMarginLeft - 1
         Dim i As Long
         Dim J As Long
-        ReDim RuntimeOptions.Xs(EncoderState.Int07)
-        ReDim RuntimeOptions.Ys(EncoderState.Int07)
-        ReDim RuntimeOptions.Zs(EncoderState.Int07)
-        ReDim AppSettings3.GridXValues(EncoderState.Int07)
-        ReDim AppSettings3.GridYValues(EncoderState.Int07)
+        ReDim RuntimeOptions.Xs(EncoderState.TotalTraceCount)
+        ReDim RuntimeOptions.Ys(EncoderState.TotalTraceCount)
+        ReDim RuntimeOptions.Zs(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.GridXValues(EncoderState.TotalTraceCount)
+        ReDim AppSettings3.GridYValues(EncoderState.TotalTraceCount)
 
         Dim fn As Int32
         fn = FreeFile()
@@ -157,12 +157,12 @@ Partial Public Class CustomReport
         ProgressBar.Value = 0
         ProgressBar.Maximum = 8
 
-        ' All report work happens only when Form03 is a MainForm; otherwise only the focus is
+        ' All report work happens only when ActiveScanForm is a MainForm; otherwise only the focus is
         ' restored.
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Dim p1 As Long
-            Dim Frm1 As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim Frm1 As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             My.Forms.MDIParent1.DonTDraw()
             ProgressBar.Value = 1
 
@@ -178,8 +178,8 @@ Partial Public Class CustomReport
                 End If
             End If
 
-            ReDim RuntimeOptions.Ramp(EncoderState.Int07)
-            ReDim RuntimeOptions.Curve(EncoderState.Int07)
+            ReDim RuntimeOptions.Ramp(EncoderState.TotalTraceCount)
+            ReDim RuntimeOptions.Curve(EncoderState.TotalTraceCount)
             ProgressBar.Value = 2
 
             p1 = ReportLevelComboBox.Items.Count - 1 'Get indice
@@ -220,14 +220,14 @@ Partial Public Class CustomReport
             R1 = txtReportName.Text
             EncoderState.Short77 = EncoderState.Shorts01(0)
 
-            ' Int30 chooses the report file ending. Any other value leaves Header as it was
+            ' ReportFormat chooses the report file ending. Any other value leaves Header as it was
             ' before.
-            If EncoderState.Int30 = 0 Then
+            If EncoderState.ReportFormat = 0 Then
                 RuntimeOptions.Header = Tp1 & StringTable.DecodeString(11907) & R1 & StringTable.DecodeString(15173)
                 ProgressBar.Value = 5
             End If
 
-            If EncoderState.Int30 = 1 Then
+            If EncoderState.ReportFormat = 1 Then
                 RuntimeOptions.Header = Tp1 & StringTable.DecodeString(11907) & R1 & StringTable.DecodeString(15182)
                 ProgressBar.Value = 5
             End If
@@ -286,13 +286,13 @@ Partial Public Class CustomReport
             '************************************
             '********  Main loop creating graph*****
             '************************************
-            RuntimeOptions.Scale = EncoderState.Factor05 * 0.3 / (2 * Val(TextBox4.Text) ^ 0.5)
+            RuntimeOptions.Scale = EncoderState.TimeRangeNs * 0.3 / (2 * Val(TextBox4.Text) ^ 0.5)
             RuntimeOptions.Gain = -1
             RuntimeOptions.Channel = RuntimeOptions.Pans(0)
 
 
             If Tp1 = "" Then Tp1 = EncoderState.Text02
-            ReDim RuntimeOptions.Volumes(EncoderState.Int07)
+            ReDim RuntimeOptions.Volumes(EncoderState.TotalTraceCount)
             ProgressBar.Visible = True
 
             ' The maximum must cover one step for each row reported in the loop below.
@@ -327,8 +327,8 @@ Partial Public Class CustomReport
                     EncoderState.Short77 = icol
                     My.Forms.MDIParent1.Createreport()
 
-                    ' Only indexes 0 to Int07 - 1 are copied.
-                    For I = 0 To EncoderState.Int07 - 1
+                    ' Only indexes 0 to TotalTraceCount - 1 are copied.
+                    For I = 0 To EncoderState.TotalTraceCount - 1
                         RuntimeOptions.Ramp(I) = RuntimeOptions.Rates(I)
                         RuntimeOptions.Curve(I) = RuntimeOptions.Volumes(I)
                     Next I

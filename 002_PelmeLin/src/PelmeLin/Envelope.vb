@@ -31,25 +31,25 @@ Public Class Envelope
         If Not UserCancel Then DoEnvelope()
         If RunFlags.Macro_Params Then My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & StringTable.DecodeString(17654) & ");")
         If Not UserCancel Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text59 = PathSettings.LogFolder
                     RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                     Dim fnum As Integer = FreeFile()
                     FileOpen(fnum, EncoderState.Text59, OpenMode.Binary)
-                    EncoderState.Long19 = LOF(fnum)
+                    EncoderState.TraceFileLength = LOF(fnum)
                     FileClose(fnum)
                     ' This is the trace count from the file length. 2,064,000 bytes with SampleCount =
-                    ' 512 gives 2,064,000 / 4 / 516 = 1000. The count DoEnvelope stored in Long09
+                    ' 512 gives 2,064,000 / 4 / 516 = 1000. The count DoEnvelope stored in WrittenTraceCount
                     ' replaces it below.
-                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                    EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
                     EncoderState.Int04 = CInt(.lblEnd.Text)
                     ScanListUpdater.UpdateScanLists()
 
                     .lblSampl.Text = EncoderState.SampleCount
-                    .lblRange.Text = Format(EncoderState.Factor05, "##,##0")
-                    .lblAmScans.Text = EncoderState.Long09
-                    EncoderState.Int07 = CInt(EncoderState.Long09)
+                    .lblRange.Text = Format(EncoderState.TimeRangeNs, "##,##0")
+                    .lblAmScans.Text = EncoderState.WrittenTraceCount
+                    EncoderState.TotalTraceCount = CInt(EncoderState.WrittenTraceCount)
                     .lblTempF.Text = PathSettings.LogFolder
                     .GetValue()
                     EncoderState.Text12 = PathSettings.LogFolder
@@ -91,8 +91,8 @@ Public Class Envelope
         Dim InputfX(LastSample) As Single
         Me.Cursor = Cursors.WaitCursor
 
-        MaxAmp = -EncoderState.Factor06
-        MinAmp = EncoderState.Factor06
+        MaxAmp = -EncoderState.AmplitudeMax
+        MinAmp = EncoderState.AmplitudeMax
 
         Dim Ex, IIR_Filter1 As Double
         Dim IndexP, IndexQ As Integer
@@ -102,7 +102,7 @@ Public Class Envelope
         Dim pow As Long, NLvl As Long, NSwt As Long
         ' With fewer than 12 traces only a message is shown, no file is written and Text12 is left
         ' unchanged.
-        If EncoderState.Int07 < 12 Then
+        If EncoderState.TotalTraceCount < 12 Then
             StatusMessages.StatusText = StringTable.DecodeString(18408)
             StatusMessages.Show2()
             MsgBox(StatusMessages.Value2, MsgBoxStyle.OkOnly)
@@ -112,7 +112,7 @@ Public Class Envelope
             If SignalBuffers.StartSample <= 0 Then SignalBuffers.StartSample = 1
             ' These defaults apply only when the values are unset. The values persist in
             ' SignalBuffers into the second pass.
-            If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.Int07 - 2
+            If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.TotalTraceCount - 2
             SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
             ' WindowType becomes the FFT length. It is SampleCount itself when that is a power of two
             ' from 4 to 65536, otherwise the next power of two above it, so 500 gives 512.
@@ -155,10 +155,10 @@ Public Class Envelope
             SignalBuffers.TotalSamples = 0
 
             Dim VDel As Long
-            If EncoderState.Int07 > 600 Then
-                ' This caps the spectrum average at roughly 600 traces. With Int07 = 1500, VDel =
+            If EncoderState.TotalTraceCount > 600 Then
+                ' This caps the spectrum average at roughly 600 traces. With TotalTraceCount = 1500, VDel =
                 ' Fix(2.5) + 1 = 3, so every third trace is used.
-                VDel = Fix(EncoderState.Int07 / 600) + 1
+                VDel = Fix(EncoderState.TotalTraceCount / 600) + 1
             Else
                 VDel = 1
             End If
@@ -223,8 +223,8 @@ Public Class Envelope
             Next
             For HDel = 3 To CLng(SignalBuffers.WindowType / 2)
                 Application.DoEvents()
-                M = SignalBuffers.DecibelValues(HDel - 1) / EncoderState.Factor06
-                ' This gives decibels relative to Factor06. An amplitude of Factor06/10 gives -20
+                M = SignalBuffers.DecibelValues(HDel - 1) / EncoderState.AmplitudeMax
+                ' This gives decibels relative to AmplitudeMax. An amplitude of AmplitudeMax/10 gives -20
                 ' dB, and a zero bin gives negative infinity.
                 SignalBuffers.SmoothedValues(HDel - 1) = CSng(20 * Math.Log10(M))
                 If SignalBuffers.DecibelValues(HDel - 1) > MaxAmp Then
@@ -236,32 +236,32 @@ Public Class Envelope
             For HDel = 2 To CLng(SignalBuffers.WindowType / 2 - 1)
                 If SignalBuffers.DecibelValues(HDel) < MinAmp Then
                     MinAmp = SignalBuffers.DecibelValues(HDel)
-                    ' MinIndex stays 0 when no bin falls below Factor06.
+                    ' MinIndex stays 0 when no bin falls below AmplitudeMax.
                     MinIndex = HDel
                 End If
             Next
-            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.GainDb = CSng(20 * Math.Log10(M))
 
             FileClose(fnu2)
-            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.HighCutHz = CSng(20 * Math.Log10(M))
 
-            M = SignalBuffers.DecibelValues(MinIndex) / EncoderState.Factor06
+            M = SignalBuffers.DecibelValues(MinIndex) / EncoderState.AmplitudeMax
             SignalBuffers.LowCutHz = CSng(20 * Math.Log10(M))
 
             ' This is the dB span between the weakest and the strongest bin, plus 5. A peak of -6
             ' dB and a minimum of -60 dB give 60 - 6 + 5 = 59.
             SignalBuffers.FilterOrder = CInt(SignalBuffers.LowCutHz * -1 - SignalBuffers.HighCutHz * -1 + 5)
 
-            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            M = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.MaxValue = CSng(20 * Math.Log10(M))
 
-            SignalBuffers.Offset = CSng(1 / (EncoderState.Factor05 * 0.000000001))
+            SignalBuffers.Offset = CSng(1 / (EncoderState.TimeRangeNs * 0.000000001))
 
             SignalBuffers.RmsValue = CSng(SignalBuffers.SampleRate * SignalBuffers.Offset * 0.000001)
 
-            ' With SampleCount = 512 and Factor05 = 100, Offset is 1e7 and MeanValue is 254.5 × 10 =
+            ' With SampleCount = 512 and TimeRangeNs = 100, Offset is 1e7 and MeanValue is 254.5 × 10 =
             ' 2545.
             SignalBuffers.MeanValue = CSng((EncoderState.SampleCount - 3) / 2 * SignalBuffers.Offset * 0.000001)
 
@@ -317,9 +317,9 @@ Public Class Envelope
             System.GC.WaitForPendingFinalizers()
             Dim IIR_Signal_In(), IIR_Signal_Out() As Double
             ReDim IIR_Signal_In(SignalBuffers.WindowType), IIR_Signal_Out(SignalBuffers.WindowType)
-            ' This divides the samples per trace by Factor05 × 1e-9, so 512 samples with Factor05
+            ' This divides the samples per trace by TimeRangeNs × 1e-9, so 512 samples with TimeRangeNs
             ' = 100 give 5.12e9.
-            Dim SAM_RATE As Double = EncoderState.SampleCount / (EncoderState.Factor05 * 0.000000001)
+            Dim SAM_RATE As Double = EncoderState.SampleCount / (EncoderState.TimeRangeNs * 0.000000001)
 
             Dim linX As Integer = FreeFile()
             FileOpen(linX, EncoderState.Text12, OpenMode.Binary)
@@ -338,15 +338,15 @@ Public Class Envelope
             Cur_Fc0 = SampRange
             Cur_FcM = 0
 
-            SigFc0 = (Cur_Fc0 * EncoderState.Factor05) / 1024 * 0.001
-            SigFcM = (Cur_FcM * EncoderState.Factor05) / 1024 * 0.001
+            SigFc0 = (Cur_Fc0 * EncoderState.TimeRangeNs) / 1024 * 0.001
+            SigFcM = (Cur_FcM * EncoderState.TimeRangeNs) / 1024 * 0.001
             SigFc0X = Cur_Fc0 * 1000000
             SigFcMX = Cur_FcM * 1000000
             Me.Cursor = Cursors.Default
             ProgressIndicator.Minimum = 0
-            ProgressIndicator.Maximum = EncoderState.Int07
+            ProgressIndicator.Maximum = EncoderState.TotalTraceCount
             ProgressIndicator.Value = 0
-            For RecCount1 As Long = 0 To EncoderState.Int07
+            For RecCount1 As Long = 0 To EncoderState.TotalTraceCount
                 Application.DoEvents()
                 ' Cancel_Button_Click can only run inside the DoEvents call above, so the cancel
                 ' is seen once per trace.
@@ -355,8 +355,8 @@ Public Class Envelope
 
                 Pos = (RecCount1 * (EncoderState.SampleCount + 4) * 4) + 1
                 If Pos + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(linX) Then
-                    ' The main window later shows Long09 as the scan count: the RecCount1 traces written.
-                    EncoderState.Long09 = RecCount1
+                    ' The main window later shows WrittenTraceCount as the scan count: the RecCount1 traces written.
+                    EncoderState.WrittenTraceCount = RecCount1
                     Exit For
                 End If
 
@@ -386,10 +386,10 @@ Public Class Envelope
                         re = mySIG.IIR_Filter(False, IIR_Signal_Out(iX), SigFcMX, SAM_RATE, Ex, IIR_Filter1)
                     End If
                     Dim Ex1 As Single
-                    ' 1.41 approximates √2, and the result is clipped to ±Factor06.
+                    ' 1.41 approximates √2, and the result is clipped to ±AmplitudeMax.
                     Ex1 = IIR_Filter1 * 1.41
-                    If Ex1 > EncoderState.Factor06 Then Ex1 = EncoderState.Factor06
-                    If Ex1 < -EncoderState.Factor06 Then Ex1 = -EncoderState.Factor06
+                    If Ex1 > EncoderState.AmplitudeMax Then Ex1 = EncoderState.AmplitudeMax
+                    If Ex1 < -EncoderState.AmplitudeMax Then Ex1 = -EncoderState.AmplitudeMax
 
                     InputfX(iX) = Ex1
                     ' Sample 0 is copied unchanged from the input record.
@@ -457,7 +457,7 @@ Public Class Envelope
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = fLoadCulture
         AbortEnvelope = False
         ProgressIndicator.Minimum = 0
-        ProgressIndicator.Maximum = EncoderState.Int07
+        ProgressIndicator.Maximum = EncoderState.TotalTraceCount
         ProgressIndicator.Value = 0
         lblFileName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
     End Sub

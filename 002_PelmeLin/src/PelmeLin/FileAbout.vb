@@ -146,10 +146,10 @@ skip:
 
         Me.Text = StatusMessages.Value2
 
-        ' Everything below needs Form03 to be a MainForm. Otherwise the labels and the list stay
+        ' Everything below needs ActiveScanForm to be a MainForm. Otherwise the labels and the list stay
         ' empty and ShowGeneral is not called.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            frm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
 
             lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
             lblFD.Text = My.Computer.FileSystem.GetParentPath(EncoderState.Text23)
@@ -158,9 +158,9 @@ skip:
             StatusMessages.Show2()
             ' Load has no error handler, so lblTempSize must hold a whole number and lblYear a
             ' value that fits in a Short, or CLng and CShort throw here.
-            EncoderState.Long06 = CLng(frm.lblTempSize.Text)
+            EncoderState.LoadedFileLength = CLng(frm.lblTempSize.Text)
 
-            lblFS.Text = EncoderState.Long06 & " " & StatusMessages.Value2
+            lblFS.Text = EncoderState.LoadedFileLength & " " & StatusMessages.Value2
 
             EncoderState.Text14 = frm.lblDay.Text
             EncoderState.Text13 = frm.lblMonth.Text
@@ -205,7 +205,7 @@ skip:
             ' The label text is converted implicitly. Factor08, taken from lblDconst, is the
             ' constant shown in DepthTextBox and written back by CalculateValues.
             BinaryDataLoader.RecordCount2 = frm.lblMarkerAm.Text
-            EncoderState.Int07 = frm.lblAmScans.Text
+            EncoderState.TotalTraceCount = frm.lblAmScans.Text
             SampleFileConverter.LowerBound = frm.lblMetrMark.Text
             EncoderState.Short05 = frm.lblBits.Text
             EncoderState.Factor08 = frm.lblDconst.Text
@@ -280,22 +280,22 @@ skip:
 
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Int07))
-        Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount))
+        Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
         StatusMessages.StatusText = "Horizontal scale, metr"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.Factor05, "#0.00") & " m")
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
-        ' Together the two tests mean Factor09 must exceed 1; at 1 or below, "No data" is listed
+        ' Together the two tests mean ScansPerMeter must exceed 1; at 1 or below, "No data" is listed
         ' instead.
-        If EncoderState.Factor09 > 0 And EncoderState.Factor09 > 1 Then
+        If EncoderState.ScansPerMeter > 0 And EncoderState.ScansPerMeter > 1 Then
             StatusMessages.StatusText = "System voltage (V)"
             StatusMessages.Show2()
             ' The "/" operator converts both Longs to Double, so a zero in Long15 or Long16 gives
-            ' Infinity, 0 or NaN instead of an exception. For example, Factor09 24, Long16 4 and
+            ' Infinity, 0 or NaN instead of an exception. For example, ScansPerMeter 24, Long16 4 and
             ' Long15 2 give 12.
-            Dim SystemVoltage As Single = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
+            Dim SystemVoltage As Single = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
             ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(SystemVoltage, "#0.0#"))
         Else
             ListBox1.Items.Add("No data")
@@ -314,18 +314,18 @@ skip:
 
         On Error Resume Next
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim y As Byte
             Dim SoftRev As String
             Dim frm As MainForm
-            frm = CType(EncoderState.Form03, MainForm)
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
 
             BinaryDataLoader.RecordCount2 = frm.lblMarkerAm.Text
-            EncoderState.Int07 = frm.lblAmScans.Text
+            EncoderState.TotalTraceCount = frm.lblAmScans.Text
             EncoderState.SampleCount = frm.lblSampl.Text
-            EncoderState.Factor05 = frm.lblRange.Text
+            EncoderState.TimeRangeNs = frm.lblRange.Text
             EncoderState.Factor14 = frm.lblPos.Text
-            EncoderState.Factor09 = frm.lblScMet.Text
+            EncoderState.ScansPerMeter = frm.lblScMet.Text
             EncoderState.Long07 = frm.lblScanSec.Text
             BinaryDataLoader.Speed = frm.lblGStart.Text
             BinaryDataLoader.DriftRate = frm.lblGEnd.Text
@@ -447,20 +447,20 @@ skip:
 
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " = " & Format(EncoderState.Factor05, "#0.00") & " m")
+            ListBox1.Items.Add(StatusMessages.Value2 & " = " & Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
             StatusMessages.StatusText = "Scans"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Int07))
+            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount))
 
             StatusMessages.StatusText = "Scanns per second"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Factor14))
 
-            SystemVoltage = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
+            SystemVoltage = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
 
             If y = 0 Then
-                If EncoderState.Factor09 <> 0 Then
+                If EncoderState.ScansPerMeter <> 0 Then
                     StatusMessages.StatusText = "System voltage (V)"
                     StatusMessages.Show2()
                     ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(SystemVoltage, "#.##0"))
@@ -506,7 +506,7 @@ skip:
 
             StatusMessages.StatusText = "Scans"
             StatusMessages.Show2()
-            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
             DepthTextBox.Text = Format(EncoderState.Factor08, "##0")
 
@@ -587,17 +587,17 @@ skip:
         StatusMessages.StatusText = "Horizontal scale, metr"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & " = " & _
-                            Format(EncoderState.Factor05, "#0.00") & " m")
+                            Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
         StatusMessages.StatusText = "Scans"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                            CStr(EncoderState.Int07))
+                            CStr(EncoderState.TotalTraceCount))
 
         Dim i As Short
         Dim SystemVoltage As Single
 
-        SystemVoltage = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
+        SystemVoltage = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
 
         StatusMessages.StatusText = "System voltage (V)"
         StatusMessages.Show2()
@@ -616,7 +616,7 @@ skip:
         StatusMessages.StatusText = "Horizontal scale, metr"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                            Format(EncoderState.Factor05, "#0.00") & " m")
+                            Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
         StatusMessages.StatusText = "Frequency"
         StatusMessages.Show2()
@@ -625,9 +625,9 @@ skip:
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                            CStr(EncoderState.Int07))
+                            CStr(EncoderState.TotalTraceCount))
         Label8.Text = _
-            StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+            StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
         StatusMessages.StatusText = "Step"
         StatusMessages.Show2()
@@ -659,15 +659,15 @@ skip:
     Private Sub ShowGprFile3()
         On Error Resume Next
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim frm As MainForm
-            frm = CType(EncoderState.Form03, MainForm)
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
 
-            EncoderState.Int07 = CInt(frm.lblAmScans.Text)
+            EncoderState.TotalTraceCount = CInt(frm.lblAmScans.Text)
             EncoderState.SampleCount = CLng(frm.lblSampl.Text)
-            EncoderState.Factor05 = CSng(frm.lblRange.Text)
+            EncoderState.TimeRangeNs = CSng(frm.lblRange.Text)
             EncoderState.Factor14 = CSng(frm.lblPos.Text)
-            EncoderState.Factor09 = CSng(frm.lblScMet.Text)
+            EncoderState.ScansPerMeter = CSng(frm.lblScMet.Text)
             EncoderState.Long07 = CLng(frm.lblScanSec.Text)
 
             ListBox1.Items.Clear()
@@ -695,19 +695,19 @@ skip:
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                Format(EncoderState.Factor05, "#0.00") & " m")
+                                Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
             StatusMessages.StatusText = "Amount of scans"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                CStr(EncoderState.Int07))
+                                CStr(EncoderState.TotalTraceCount))
             Label8.Text = _
-                StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+                StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
             Dim SystemVoltage As Single
 
-            SystemVoltage = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
-            If EncoderState.Factor09 <> 0 Then
+            SystemVoltage = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
+            If EncoderState.ScansPerMeter <> 0 Then
                 StatusMessages.StatusText = "System voltage (V)"
                 StatusMessages.Show2()
                 ListBox1.Items.Add(StatusMessages.Value2 & " " & _
@@ -767,21 +767,21 @@ skip:
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                Format(EncoderState.Factor05, "#0.00") & " m")
+                                Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
             StatusMessages.StatusText = "Amount of scans"
             StatusMessages.Show2()
             ListBox1.Items.Add(StatusMessages.Value2 & " " & _
-                                CStr(EncoderState.Int07))
+                                CStr(EncoderState.TotalTraceCount))
             Label8.Text = _
-                StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+                StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
         End If
         reader.Close()
 
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()
         Label8.Text = _
-        StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+        StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
     End Sub
     ''' <summary>
@@ -806,12 +806,12 @@ skip:
 
             StatusMessages.StatusText = "Horizontal scale, metr"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.Factor05, "#0.00") & " m")
+            ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
             StatusMessages.StatusText = "Amount of scans"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Int07))
-            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount))
+            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
         End If
 
         If BinaryConverter.FileExists Then
@@ -846,9 +846,9 @@ skip:
         Label6.Visible = True
         DepthTextBox.Visible = True
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim frm As MainForm
-            frm = CType(EncoderState.Form03, MainForm)
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
 
             StatusMessages.StatusText = "Record lenght, mks"
             StatusMessages.Show2()
@@ -860,14 +860,14 @@ skip:
 
             StatusMessages.StatusText = "Amount of scans"
             StatusMessages.Show2()
-            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Int07))
-            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+            ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount))
+            Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
-            EncoderState.Factor09 = frm.lblScMet.Text
+            EncoderState.ScansPerMeter = frm.lblScMet.Text
 
             Dim SystemVoltage As Single
-            SystemVoltage = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
-            If EncoderState.Factor09 <> 0 Then
+            SystemVoltage = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
+            If EncoderState.ScansPerMeter <> 0 Then
                 StatusMessages.StatusText = "System voltage (V)"
                 StatusMessages.Show2()
                 ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(Fix(SystemVoltage)))
@@ -876,7 +876,7 @@ skip:
             If EncoderState.Flag17 Then
                 StatusMessages.StatusText = "Horizontal scale, metr"
                 StatusMessages.Show2()
-                ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.Factor05, "#0.000") & " m")
+                ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.TimeRangeNs, "#0.000") & " m")
 
                 StatusMessages.StatusText = "Range auto"
                 StatusMessages.Show2()
@@ -884,7 +884,7 @@ skip:
             Else
                 StatusMessages.StatusText = "Horizontal scale, metr"
                 StatusMessages.Show2()
-                ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.Factor05, "#0.000") & " m")
+                ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.TimeRangeNs, "#0.000") & " m")
             End If
         End If
 
@@ -906,17 +906,17 @@ skip:
 
         StatusMessages.StatusText = "Amount of scans"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.Int07))
-        Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.Int07)
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount))
+        Label8.Text = StatusMessages.Value2 & " " & CStr(EncoderState.TotalTraceCount)
 
         StatusMessages.StatusText = "Horizontal scale, metr"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.Factor05, "#0.00") & " m")
+        ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(EncoderState.TimeRangeNs, "#0.00") & " m")
 
-        If EncoderState.Factor09 > 0 And EncoderState.Factor09 > 1 Then
+        If EncoderState.ScansPerMeter > 0 And EncoderState.ScansPerMeter > 1 Then
             StatusMessages.StatusText = "System voltage (V)"
             StatusMessages.Show2()
-            Dim SystemVoltage As Single = EncoderState.Factor09 / (EncoderState.Long16 / EncoderState.Long15)
+            Dim SystemVoltage As Single = EncoderState.ScansPerMeter / (EncoderState.Long16 / EncoderState.Long15)
             ListBox1.Items.Add(StatusMessages.Value2 & " " & Format(SystemVoltage, "#0.0#"))
         Else
             ListBox1.Items.Add("No data")
@@ -936,9 +936,9 @@ skip:
     ''' </summary>
     Private Sub CalculateValues()
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim frm As MainForm
-            frm = CType(EncoderState.Form03, MainForm)
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
 
             frm.lblDconst.Text = EncoderState.Factor08
 
@@ -1007,8 +1007,8 @@ skip:
             SampleFileConverter.TextLength = 0
         End If
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            frm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
             My.Forms.MDIParent1.TextBox1.Text = TextBox1.Text
             frm.SaveGlobalToMe()
         End If
@@ -1030,9 +1030,9 @@ skip:
         longleercut = Trim(TextBox1.Text)
 
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim frm As MainForm
-            frm = CType(EncoderState.Form03, MainForm)
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
             My.Forms.MDIParent1.TextBox1.Text = TextBox1.Text
             frm.SaveGlobalToMe()
         End If

@@ -28,8 +28,8 @@ Partial Public Class GPSPos
         App.AppSettings3.ScaleFactor = 0
         Dim D3 As Double, D4 As Double
         Dim WF As MainForm
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            WF = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            WF = CType(App.Globals.ActiveScanForm, MainForm)
             If CDbl(lblMinV.Text) = 0 Then
                 WF.FindMin_stepDist()
                 If (CDbl(WF.lblDrawGPS_Markers.Text) = 0) Then Apply.Enabled = True : OK_Button.Enabled = True : Exit Sub
@@ -62,8 +62,8 @@ Partial Public Class GPSPos
         ' Without both grid ids the projection cannot run, so the grid option is forced off; the
         ' checkbox read further down then keeps ChannelMode at 0.
         If App.AppSettings3.SampleCount = 0 Or App.AppSettings3.DataIndexValue = 0 Then IncludeGridCheckBox.Checked = False : App.AppSettings3.ChannelMode = 0 : App.AppSettings3.ModeCode = 0
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            WF = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            WF = CType(App.Globals.ActiveScanForm, MainForm)
             If UpDirectionRadio.Checked = True Then
                 App.AppSettings3.Range = 0
             Else
@@ -106,12 +106,12 @@ Partial Public Class GPSPos
                 End If
 
                 LoadBinaryData()
-                ProgressBar.Maximum = App.Globals.Int07 : ProgressBar.Minimum = 0 : ProgressBar.Value = 0 : ProgressBar.Visible = True
+                ProgressBar.Maximum = App.Globals.TotalTraceCount : ProgressBar.Minimum = 0 : ProgressBar.Value = 0 : ProgressBar.Visible = True
                 Dim Rg As Double = 6371
                 If App.AppSettings3.ChannelMode = 1 Then
                     ' Each pass pairs fix f with fix f+1, stopping before f2 reaches the last
                     ' array element.
-                    For f = 1 To App.Globals.Int07 - 2
+                    For f = 1 To App.Globals.TotalTraceCount - 2
                         ProgressBar.Value = CInt(f) : f2 = f + 1 : If f2 > UBound(App.AppSettings3.PowerValues) - 1 Then Exit For
                         ' Rounds coordinates to six decimals through a string round trip, e.g.
                         ' 12.3456789 becomes 12.345679.
@@ -156,22 +156,22 @@ Partial Public Class GPSPos
                 ' Guards the division when no pair contributed, e.g. 1000 traces over a distance
                 ' of 250 gives 4.
                 If App.AppSettings3.ScaleFactor <> 0 Then
-                    App.AppSettings3.LineWidth = App.Globals.Int07 / App.AppSettings3.ScaleFactor
+                    App.AppSettings3.LineWidth = App.Globals.TotalTraceCount / App.AppSettings3.ScaleFactor
                 End If
                 If optGPS.Checked = True Then
                     ' With no usable GPS distance, the scale already shown on the main window is
                     ' kept.
                     If App.AppSettings3.ScaleFactor = 0 Then
-                        App.Globals.Factor09 = CSng(WF.lblScMet.Text) : App.AppSettings3.LineWidth = App.Globals.Factor09 : WF.lblScMet.Text = CStr(App.Globals.Factor09)
+                        App.Globals.ScansPerMeter = CSng(WF.lblScMet.Text) : App.AppSettings3.LineWidth = App.Globals.ScansPerMeter : WF.lblScMet.Text = CStr(App.Globals.ScansPerMeter)
                     End If
                     If App.AppSettings3.ScaleFactor <> 0 Then
                         ' The label shows the value rounded up, e.g. 4.2 shows as 5, while
-                        ' Factor09 keeps the unrounded value.
-                        App.Globals.Factor09 = App.AppSettings3.LineWidth : WF.lblScMet.Text = CStr(Math.Ceiling(App.AppSettings3.LineWidth))
+                        ' ScansPerMeter keeps the unrounded value.
+                        App.Globals.ScansPerMeter = App.AppSettings3.LineWidth : WF.lblScMet.Text = CStr(Math.Ceiling(App.AppSettings3.LineWidth))
                     End If
                 End If
                 If optSW.Checked = True Then
-                    App.Globals.Factor09 = CSng(WF.lblScanM_clon.Text) : WF.lblScMet.Text = CStr(App.Globals.Factor09)
+                    App.Globals.ScansPerMeter = CSng(WF.lblScanM_clon.Text) : WF.lblScMet.Text = CStr(App.Globals.ScansPerMeter)
                 End If
                 WF.lbluseRed_MGP.Text = CStr(App.AppSettings3.StartIndex)
                 WF.lbluseGreen_MGP.Text = CStr(App.AppSettings3.EndIndex)
@@ -208,8 +208,8 @@ Partial Public Class GPSPos
     ''' RecalculateGpsDistances enables them again when it finishes or shows a missing-GPS message.
     ''' </summary>
     Private Sub BeginApply()
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim WF As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim WF As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             Apply.Enabled = False
             OK_Button.Enabled = False
             RecalculateGpsDistances()
@@ -220,8 +220,8 @@ Partial Public Class GPSPos
     ''' the dialog writes when GPS logging is off.
     ''' </summary>
     Private Sub OnOkClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Apply.Click
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim WF As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim WF As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If lblGPS.Text = SS(MY_Strings(30)) Then
                 App.StatusMessages.StatusText = "No GPS in Panel, please repeat.."
                 App.StatusMessages.Show2()

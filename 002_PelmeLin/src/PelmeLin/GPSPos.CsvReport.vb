@@ -167,13 +167,13 @@ fine:       Next
 
         ' Above 32600 points, the bar maximum is halved and the bar moves every second point. For
         ' example, 40000 points give a maximum of 20000.
-        If EncoderState.Int07 > 32600 Then
+        If EncoderState.TotalTraceCount > 32600 Then
 
-            ProgressBar.Maximum = Math.Ceiling(EncoderState.Int07 / 2)
+            ProgressBar.Maximum = Math.Ceiling(EncoderState.TotalTraceCount / 2)
             SceltaBig = True
 
         Else
-            ProgressBar.Maximum = EncoderState.Int07
+            ProgressBar.Maximum = EncoderState.TotalTraceCount
             SceltaBig = False
 
         End If
@@ -184,7 +184,7 @@ fine:       Next
 
         ' Only points with SegmentStarts equal to 1 become rows, but every point still advances
         ' the progress bar.
-        For k = 1 To EncoderState.Int07 - 1
+        For k = 1 To EncoderState.TotalTraceCount - 1
 
             Application.DoEvents()
             If SignalBuffers.SegmentStarts(k) = 1 Then
@@ -336,7 +336,7 @@ fine:       Next
             End If
             If SceltaBig = True Then
                 ' Two half steps make one bar step. The last value stays at or below the halved
-                ' maximum because the loop stops at Int07 - 1.
+                ' maximum because the loop stops at TotalTraceCount - 1.
                 LocSearch = LocSearch + 0.5
                 If LocSearch >= 1 Then
                     LocSearch = 0

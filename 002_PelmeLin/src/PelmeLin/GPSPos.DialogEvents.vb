@@ -11,8 +11,8 @@ Partial Public Class GPSPos
     ''' keeps it open and re-enables its buttons.
     ''' </summary>
     Private Sub OnOkClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OK_Button.Click
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With DirectCast(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With DirectCast(EncoderState.ActiveScanForm, MainForm)
                 If lblGPS.Text = StringTable.DecodeString(12172) Then
 
                     StatusMessages.StatusText = StringTable.DecodeString(27165)
@@ -26,13 +26,13 @@ Partial Public Class GPSPos
 
                 .lblUSEGPS.Text = StringTable.DecodeString(9950)
                 BeginApply()
-                ' An empty output path skips the report; Int30 of 0 writes text, 1 writes CSV, and
+                ' An empty output path skips the report; ReportFormat of 0 writes text, 1 writes CSV, and
                 ' any other value writes nothing.
                 If _outputPath <> "" Then
-                    If EncoderState.Int30 = 0 Then
+                    If EncoderState.ReportFormat = 0 Then
                         CreateReport_txt()
                     End If
-                    If EncoderState.Int30 = 1 Then
+                    If EncoderState.ReportFormat = 1 Then
 
                         CreateReport_csv()
 
@@ -252,8 +252,8 @@ Partial Public Class GPSPos
     ''' Any edit to txtMarkersD clears the pending-apply flag and sets lblDrawGPS to 0.
     ''' </summary>
     Private Sub OnGpsDisabled(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMarkersD.TextChanged
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With DirectCast(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With DirectCast(EncoderState.ActiveScanForm, MainForm)
                 _applyPending = False
                 .lblDrawGPS.Text = 0
             End With
@@ -348,8 +348,8 @@ L1:
     Private Sub OnRbUpChecked(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles UpDirectionRadio.CheckedChanged
         On Error GoTo L1
         Dim f As MainForm
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            f = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            f = EncoderState.ActiveScanForm
             If UpDirectionRadio.Checked = True Then
 
                 ' Same string ID that OnOkClick compares lblGPS against.
@@ -367,8 +367,8 @@ L1:
     Private Sub OnRbDownChecked(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rbDown.CheckedChanged
         On Error GoTo L1
         Dim f As MainForm
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            f = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            f = EncoderState.ActiveScanForm
             If rbDown.Checked = True Then
 
                 f.lblUpD.Text = StringTable.DecodeString(9950)
@@ -393,7 +393,7 @@ L1:
 
     Private Sub OnShowDialogClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button1.Click
 
-        EncoderState.Form02 = EncoderState.Form03
+        EncoderState.Form02 = EncoderState.ActiveScanForm
 
 
         My.Forms.ImportGPS.txtScSek.Text = Label11.Text

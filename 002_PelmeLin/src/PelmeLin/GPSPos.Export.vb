@@ -31,10 +31,10 @@ Partial Public Class GPSPos
                                     Kill(SaveDialog.FileName)
                                 End If
                             End If
-                            ' The report methods take no arguments, so the path and Int30 are
-                            ' assigned just before each call. Only format 0 sets Int30 to 0.
+                            ' The report methods take no arguments, so the path and ReportFormat are
+                            ' assigned just before each call. Only format 0 sets ReportFormat to 0.
                             _outputPath = SaveDialog.FileName
-                            App.Globals.Int30 = 1
+                            App.Globals.ReportFormat = 1
                             CreateReport_txt()
                         End If
                     End If
@@ -61,7 +61,7 @@ Partial Public Class GPSPos
                                         End If
                                     End If
                                     _outputPath = SaveDialog.FileName
-                                    App.Globals.Int30 = 1
+                                    App.Globals.ReportFormat = 1
                                     CreateReport_csv()
                                 End If
                             End If
@@ -72,23 +72,23 @@ Partial Public Class GPSPos
         Else
             ProgressBar.Minimum = 0
             ' The upper bound matches the last loop index, so ProgressBar.Value stays in range.
-            ProgressBar.Maximum = App.Globals.Int07 - 1
+            ProgressBar.Maximum = App.Globals.TotalTraceCount - 1
             ProgressBar.Visible = True
             Dim f = FreeFile()
             FileOpen(f, App.Globals.Text12, OpenMode.Binary)
 
 
-            ' VB array bounds are inclusive, so these hold Int07 + 1 entries (0 to Int07). The
-            ' loop fills only 1 to Int07 - 1, so entries 0 and Int07 stay 0.
-            App.AppSettings3.GridXValues = New Double(App.Globals.Int07) {}
-            App.AppSettings3.GridYValues = New Double(App.Globals.Int07) {}
-            App.SignalBuffers.SegmentStarts = New Long(App.Globals.Int07) {}
-            App.AppSettings3.TimeValues = New Double(App.Globals.Int07) {}
+            ' VB array bounds are inclusive, so these hold TotalTraceCount + 1 entries (0 to TotalTraceCount). The
+            ' loop fills only 1 to TotalTraceCount - 1, so entries 0 and TotalTraceCount stay 0.
+            App.AppSettings3.GridXValues = New Double(App.Globals.TotalTraceCount) {}
+            App.AppSettings3.GridYValues = New Double(App.Globals.TotalTraceCount) {}
+            App.SignalBuffers.SegmentStarts = New Long(App.Globals.TotalTraceCount) {}
+            App.AppSettings3.TimeValues = New Double(App.Globals.TotalTraceCount) {}
 
             Dim x As Single
 
             ' The loop starts at 1, so trace 0 is never read.
-            For i As Long = 1 To App.Globals.Int07 - 1
+            For i As Long = 1 To App.Globals.TotalTraceCount - 1
                 ' DoEvents lets the progress bar repaint during the read loop.
                 Application.DoEvents()
                 ' Each trace record is (SampleCount + 4) * 4 bytes: SampleCount four-byte fields, then four
@@ -142,7 +142,7 @@ Partial Public Class GPSPos
                             End If
                         End If
                         _outputPath = SaveDialog.FileName
-                        App.Globals.Int30 = 0
+                        App.Globals.ReportFormat = 0
                         CreateReport_txt()
                     End If
                 End If
@@ -164,7 +164,7 @@ Partial Public Class GPSPos
                             End If
                         End If
                         _outputPath = SaveDialog.FileName
-                        App.Globals.Int30 = 1
+                        App.Globals.ReportFormat = 1
                         CreateReport_csv()
                     End If
                 End If

@@ -99,7 +99,7 @@ Partial Public Class GPSPos
         OK_Button.Enabled = True
 
         CheckBox1.Checked = True
-        _displayMode = EncoderState.Int30
+        _displayMode = EncoderState.ReportFormat
         _outputPath = ""
 
         ' DefaultThreadCurrentCulture applies only to threads created later that have no explicit
@@ -107,8 +107,8 @@ Partial Public Class GPSPos
         Dim oInf As New System.Globalization.CultureInfo(StringTable.DecodeString(7128))
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = oInf
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            oMForm = DirectCast(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            oMForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             If oMForm.lblUSEGPS.Text = StringTable.DecodeString(12172) Then
                 lblGPS.Text = StringTable.DecodeString(12172)
                 AppSettings3.IsReady = False
@@ -183,15 +183,15 @@ Partial Public Class GPSPos
             AppSettings3.ModeCode = 0
         End If
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            oMForm = DirectCast(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            oMForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Text12 = oMForm.lblTempF.Text
             Dim iFF0 As Int16 = oMForm.lblIsFile.Text
             EncoderState.SampleCount = oMForm.lblSampl.Text
-            ' ReDim takes an upper bound, so each array gets Int07 + 1 elements and any earlier
+            ' ReDim takes an upper bound, so each array gets TotalTraceCount + 1 elements and any earlier
             ' contents are cleared.
-            ReDim _gridXValues(EncoderState.Int07)
-            ReDim _gridYValues(EncoderState.Int07)
+            ReDim _gridXValues(EncoderState.TotalTraceCount)
+            ReDim _gridYValues(EncoderState.TotalTraceCount)
 
             AppSettings3.Offset1 = oMForm.lblMarkV.Text
             txtMarkersD.Text = AppSettings3.Offset1
@@ -225,9 +225,9 @@ Partial Public Class GPSPos
             If iFF0 = 1 Then EncoderState.Flag09 = True
             If iFF0 = 2 Then EncoderState.Flag10 = True
             If iFF0 = 5 Then EncoderState.Flag13 = True
-            EncoderState.Factor09 = oMForm.lblScMet.Text
+            EncoderState.ScansPerMeter = oMForm.lblScMet.Text
             Label11.Text = oMForm.lblScanSec.Text
-            If EncoderState.Factor09 = 0.00 Then
+            If EncoderState.ScansPerMeter = 0.00 Then
                 optSW.Enabled = False
             Else
                 optSW.Enabled = True

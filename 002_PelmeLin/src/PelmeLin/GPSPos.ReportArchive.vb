@@ -19,8 +19,8 @@ Partial Public Class GPSPos
 
             ' TypeOf is False for Nothing or for another form, and then the main view is left
             ' untouched.
-            If TypeOf (App.Globals.Form03) Is MainForm Then
-                Dim MainFormInstance As MainForm = DirectCast(App.Globals.Form03, MainForm)
+            If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
+                Dim MainFormInstance As MainForm = DirectCast(App.Globals.ActiveScanForm, MainForm)
                 MainFormInstance.lbluseRed_MGP.Text = App.AppSettings3.StartIndex
                 MainFormInstance.lbluseGreen_MGP.Text = App.AppSettings3.EndIndex
                 MainFormInstance.lbluseBlue_MGP.Text = App.AppSettings3.StepCount
@@ -28,7 +28,7 @@ Partial Public Class GPSPos
                 MainFormInstance.picWattefall.Refresh()
             End If
 
-            App.Globals.Int30 = _displayMode
+            App.Globals.ReportFormat = _displayMode
             ' This runs only on OK, so cancelling leaves the stored colour unchanged.
             My.Forms.MDIParent1.SaveToINI()
         End If

@@ -69,11 +69,11 @@ Namespace PelmeLin
                     ProgressBar.Minimum = 0
                     ' The bar maximum is halved above 32600. The loop then adds 0.5 per step and
                     ' moves the bar every second step. For 50000 the maximum is 25000.
-                    If EncoderState.Int07 > 32600 Then
-                        ProgressBar.Maximum = CInt(Math.Ceiling(EncoderState.Int07 / 2))
+                    If EncoderState.TotalTraceCount > 32600 Then
+                        ProgressBar.Maximum = CInt(Math.Ceiling(EncoderState.TotalTraceCount / 2))
                         MaxProgress = True
                     Else
-                        ProgressBar.Maximum = EncoderState.Int07
+                        ProgressBar.Maximum = EncoderState.TotalTraceCount
                         MaxProgress = False
                     End If
 
@@ -197,15 +197,15 @@ Namespace PelmeLin
                     count2 = 0
                     ' The bar moves only for rows that are written, so it can stop short of its
                     ' maximum.
-                    If EncoderState.Int07 > 32600 Then
-                        ProgressBar.Maximum = CInt(Math.Ceiling(EncoderState.Int07 / 2))
+                    If EncoderState.TotalTraceCount > 32600 Then
+                        ProgressBar.Maximum = CInt(Math.Ceiling(EncoderState.TotalTraceCount / 2))
                         MaxProgress = True
                     Else
-                        ProgressBar.Maximum = EncoderState.Int07
+                        ProgressBar.Maximum = EncoderState.TotalTraceCount
                         MaxProgress = False
                     End If
-                    ' Indexes 0 and Int07 are never visited.
-                    For i = 1 To EncoderState.Int07 - 1
+                    ' Indexes 0 and TotalTraceCount are never visited.
+                    For i = 1 To EncoderState.TotalTraceCount - 1
                         ' This lets the form repaint the progress bar during a long loop.
                         Application.DoEvents()
                         ' Rows with both coordinates at 0 are skipped before the segment test.

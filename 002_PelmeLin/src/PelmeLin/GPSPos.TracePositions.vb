@@ -13,8 +13,8 @@ Namespace PelmeLin
             ' conversion, such as the text in txtMarkersD, does not stop the report.
             On Error Resume Next
 
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
                     .GetGlobalSettings()
                 End With
             End If
@@ -66,7 +66,7 @@ Namespace PelmeLin
             Dim lnt As Single = 0
             Dim lct As Single = 0
             dpoint = 0
-            For point = 1 To EncoderState.Int07 - 1
+            For point = 1 To EncoderState.TotalTraceCount - 1
                 If SignalBuffers.SegmentStarts(point) = 1 Then
                     ' Distance is summed only over traces that start a segment, which are the same
                     ' traces that get a row.
@@ -158,18 +158,18 @@ Namespace PelmeLin
             FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
 
             With Me.ProgressBar
-                .Maximum = EncoderState.Int07
+                .Maximum = EncoderState.TotalTraceCount
                 .Minimum = 0
                 .Value = 0
                 .Visible = True
             End With
 
-            ' Both arrays are sized Int07 + 1 and refilled from the file on every call.
-            ReDim AppSettings3.PowerValues(EncoderState.Int07)
-            ReDim AppSettings3.PowerSamples(EncoderState.Int07)
+            ' Both arrays are sized TotalTraceCount + 1 and refilled from the file on every call.
+            ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+            ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
 
             Dim point As Long
-            For point = 0 To EncoderState.Int07 - 1
+            For point = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 ' Each record is SampleCount + 4 singles of 4 bytes, and FileGet positions start at 1.
                 ' With SampleCount = 512 a record is 2064 bytes, so record 2 starts at byte 4129.
@@ -200,20 +200,20 @@ Namespace PelmeLin
                 ' the two columns.
                 If _isInitialized = False Then
                     With Me.ProgressBar
-                        .Maximum = EncoderState.Int07
+                        .Maximum = EncoderState.TotalTraceCount
                         .Minimum = 0
                         .Value = 0
                         .Visible = True
                     End With
                     Me.Label3.Text = StringTable.DecodeString(27069)
                     Me.Label3.Visible = True
-                    For point = 1 To EncoderState.Int07 - 2
+                    For point = 1 To EncoderState.TotalTraceCount - 2
                         Me.ProgressBar.Value = point 'progressbar
                         ' A zero means no known value at this trace, so it never starts a ramp.
                         If AppSettings3.PowerValues(point) <> 0 Then
                             z = AppSettings3.PowerValues(point)
                             dist = 0
-                            For point1 = point + 1 To EncoderState.Int07 - 2
+                            For point1 = point + 1 To EncoderState.TotalTraceCount - 2
                                 z1 = AppSettings3.PowerValues(point1)
                                 If z1 <> z Then
                                     dist = point1
@@ -244,17 +244,17 @@ Namespace PelmeLin
                     'end of the first column
                     'interpolation of the second column
                     With Me.ProgressBar
-                        .Maximum = EncoderState.Int07
+                        .Maximum = EncoderState.TotalTraceCount
                         .Minimum = 0
                         .Value = 0
                         .Visible = True
                     End With
-                    For point = 1 To EncoderState.Int07 - 2
+                    For point = 1 To EncoderState.TotalTraceCount - 2
                         Me.ProgressBar.Value = point 'progressbar
                         If AppSettings3.PowerSamples(point) <> 0 Then
                             z = AppSettings3.PowerSamples(point)
                             dist = 0
-                            For point1 = point + 1 To EncoderState.Int07 - 2
+                            For point1 = point + 1 To EncoderState.TotalTraceCount - 2
                                 z1 = AppSettings3.PowerSamples(point1)
                                 If z1 <> z Then
                                     dist = point1
@@ -304,7 +304,7 @@ Namespace PelmeLin
             Dim bs As Long = EncoderState.SampleCount + 4
             Dim fl(bs - 1) As Single
             With Me.ProgressBar
-                .Maximum = EncoderState.Int07
+                .Maximum = EncoderState.TotalTraceCount
                 .Minimum = 0
                 .Value = 0
                 .Visible = True
@@ -313,7 +313,7 @@ Namespace PelmeLin
             Me.Label3.Visible = True
 
             Dim index2 As Long
-            For point = 1 To EncoderState.Int07 - 1
+            For point = 1 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
 
                 Me.ProgressBar.Value = point 'progressbar
@@ -383,23 +383,23 @@ Namespace PelmeLin
             FileClose(fnum2)
 
 
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text59 = TmpCDIntFileLine
                     RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                     Dim fl2 As Integer = FreeFile()
                     FileOpen(fl2, EncoderState.Text59, OpenMode.Binary)
-                    EncoderState.Long19 = LOF(fl2)
+                    EncoderState.TraceFileLength = LOF(fl2)
                     FileClose(fl2)
                     ' The trace count now comes from the rebuilt file. With SampleCount = 512, a
                     ' 2,064,000-byte file gives 1000 traces.
-                    EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                    EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
 
                     EncoderState.Int04 = CInt(.lblEnd.Text)
 
                     ScanListUpdater.UpdateScanLists()
                     .lblSampl.Text = CStr(EncoderState.SampleCount)
-                    .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+                    .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                     .lblTempF.Text = TmpCDIntFileLine
                     .GetValue()
                     ' Later reads, including LoadBinaryData, now use the rebuilt temporary file.

@@ -46,14 +46,14 @@ Public Class ImportGPS
         ' The three position arrays are re-created zeroed here, and only the optTrac path fills
         ' them. With any other option, calculate_dMatr writes zero positions into the rows.
         If Not start_point_and_D_matr And Not (optTrac.Checked And (txtGPSUp.Text = "" Or tempGPSPos_Laenge Is Nothing)) Then
-            ReDim AppSettings3.PowerValues(EncoderState.Int07)
-            ReDim AppSettings3.PowerSamples(EncoderState.Int07)
-            ReDim AppSettings3.ScratchValues(EncoderState.Int07)
+            ReDim AppSettings3.PowerValues(EncoderState.TotalTraceCount)
+            ReDim AppSettings3.PowerSamples(EncoderState.TotalTraceCount)
+            ReDim AppSettings3.ScratchValues(EncoderState.TotalTraceCount)
             If optTrac.Checked Then
 
                 LastMapPos = 0
-                MapPosMax = EncoderState.Int07
-                MapPosCount = EncoderState.Int07
+                MapPosMax = EncoderState.TotalTraceCount
+                MapPosCount = EncoderState.TotalTraceCount
                 fill_con_mapDist()
 
             End If
@@ -76,7 +76,7 @@ Public Class ImportGPS
 
         FileOpen(F_Int, EncoderState.Text12, OpenMode.Binary)
 
-        For File_Integor = 0 To EncoderState.Int07 - 1
+        For File_Integor = 0 To EncoderState.TotalTraceCount - 1
 
             ' Each trace row is SampleCount + 4 singles of 4 bytes, and FileGet positions start at 1.
             ' For example, with SampleCount = 512 a row is 2064 bytes and row 2 starts at byte 4129.
@@ -85,9 +85,9 @@ Public Class ImportGPS
             If delt_D_int_pos + 4 < LOF(F_Int) Then
                 FileGet(F_Int, tmp_f, delt_D_int_pos)
 
-                ' Any row whose first sample equals the negated Factor06 has its row index
+                ' Any row whose first sample equals the negated AmplitudeMax has its row index
                 ' recorded in tempMapPos.
-                If tmp_f = EncoderState.Factor06 * -1 Then
+                If tmp_f = EncoderState.AmplitudeMax * -1 Then
                     minMapPosCount += 1
 
                     ReDim Preserve tempMapPos(minMapPosCount)
@@ -121,7 +121,7 @@ Public Class ImportGPS
         Dim LOF_0 As Long = LOF(F_Int)
         outPos = 0
         pb.Minimum = 0
-        pb.Maximum = EncoderState.Int07 + 1
+        pb.Maximum = EncoderState.TotalTraceCount + 1
         pb.Value = 1
         pb.Visible = True
         Dim lastCol16 As Short = EncoderState.SampleCount - 1
@@ -129,7 +129,7 @@ Public Class ImportGPS
         Dim lastCol As Integer = EncoderState.SampleCount - 1
         Dim restCount As Long
         Dim Mess_fFrm As MainForm
-        For rowIdx = 1 To EncoderState.Int07
+        For rowIdx = 1 To EncoderState.TotalTraceCount
             System.Windows.Forms.Application.DoEvents()
             pb.Value = rowIdx
             readPos = (rowIdx - 1) * (EncoderState.SampleCount + 4) * 4 + 1
@@ -294,15 +294,15 @@ Public Class ImportGPS
                 Next
             End If
 
-            If MapPosMax < EncoderState.Int07 - 1 Then
-                For i = MapPosMax + 1 To EncoderState.Int07 - 1
+            If MapPosMax < EncoderState.TotalTraceCount - 1 Then
+                For i = MapPosMax + 1 To EncoderState.TotalTraceCount - 1
                     AppSettings3.PowerValues(i) = tempGPSPos_Laenge(i_p)
                     AppSettings3.PowerSamples(i) = tempGPSPos_Breite(i_p)
                     AppSettings3.ScratchValues(i) = tempGPSPos_meter(i_p)
                 Next
             End If
 
-            pb.Maximum = EncoderState.Int07 - MapPosMax
+            pb.Maximum = EncoderState.TotalTraceCount - MapPosMax
             pb.Minimum = 0
             pb.Value = 0
 
@@ -363,11 +363,11 @@ Public Class ImportGPS
         Next
 
         ' Traces after the last filled segment's end anchor (the trace after the last interpolated
-        ' one) copy its fix up to index Int07. That index exists because the arrays were sized
-        ' with ReDim (Int07).
+        ' one) copy its fix up to index TotalTraceCount. That index exists because the arrays were sized
+        ' with ReDim (TotalTraceCount).
         i_pv2 = i_pv2 + 1
-        If i_pv2 < EncoderState.Int07 Then
-            For i = i_pv2 To EncoderState.Int07
+        If i_pv2 < EncoderState.TotalTraceCount Then
+            For i = i_pv2 To EncoderState.TotalTraceCount
 
                 AppSettings3.PowerValues(i) = AppSettings3.PowerValues(i_pv2)
                 AppSettings3.PowerSamples(i) = AppSettings3.PowerSamples(i_pv2)
@@ -672,12 +672,12 @@ Public Class ImportGPS
         Dim rowLen As Short = EncoderState.SampleCount + 4
         Dim tempInf(rowLen - 1) As Single
 
-        pb.Maximum = EncoderState.Int07
+        pb.Maximum = EncoderState.TotalTraceCount
         pb.Minimum = 0
         pb.Value = 0
 
         Dim is_i As Long
-        For is_i = 0 To EncoderState.Int07 - 1
+        For is_i = 0 To EncoderState.TotalTraceCount - 1
 
             pb.Value = is_i
             System.Windows.Forms.Application.DoEvents()

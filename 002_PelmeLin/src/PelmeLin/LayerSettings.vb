@@ -91,8 +91,8 @@ NextObj:
             StatusMessages.StatusText = "DlgLayerSettingsBtnvel"
             StatusMessages.Show2()
             My.Forms.MDIParent1.VelocityLabel.Text = StatusMessages.Value2 & " : " & RuntimeOptions.Levels(RuntimeOptions.Height)
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                Dim formMain As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                Dim formMain As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 formMain.picWattefall.Refresh()
                 ' picLayers is redrawn only while RuntimeOptions.Closed is set.
                 If RuntimeOptions.Closed Then formMain.picLayers.Refresh()
@@ -109,8 +109,8 @@ NextObj:
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' The chosen colour goes into RuntimeOptions at once, so Cancel does not undo it.
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim formMain As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim formMain As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If ColorSelector.ShowDialog() = DialogResult.OK Then
                 RuntimeOptions.Lookup(RuntimeOptions.Height) = ColorSelector.Color.R
                 RuntimeOptions.Table(RuntimeOptions.Height) = ColorSelector.Color.G

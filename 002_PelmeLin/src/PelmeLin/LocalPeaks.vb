@@ -60,7 +60,7 @@ Public Class LocalPeaks
 
     ''' <summary>
     ''' Reads every trace from Text12, runs the selected peak routine, and writes the result to a
-    ''' new temp file. Int07 must hold the trace count and SampleCount the samples per trace.
+    ''' new temp file. TotalTraceCount must hold the trace count and SampleCount the samples per trace.
     ''' </summary>
     Private Sub CalcLocMaxMin()
         ' A runtime error here skips to the next statement of this procedure. An error raised
@@ -80,7 +80,7 @@ Public Class LocalPeaks
         ' A percent value such as 20 sets the threshold to 20% of the trace extreme.
         Dim SC As Short = CShort(Val(cmbTr.Text))
         Dim MDI As MainForm
-        For step1 = 0 To EncoderState.Int07 - 1
+        For step1 = 0 To EncoderState.TotalTraceCount - 1
             ReDim aNN(traceLen)
             ' Candidate arrays are reset for each trace. NN starts at -1 so that after the
             ' crossing search Amp(NN) is the last crossing found.
@@ -230,24 +230,24 @@ Public Class LocalPeaks
         End If
 
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                MDI = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                MDI = CType(EncoderState.ActiveScanForm, MainForm)
 
                 EncoderState.Text59 = FileTemp
                 RuntimeState.CurrentSampleName = "Файл обробки"
                 Dim F As Integer = FreeFile() ' Get unused file number.
                 FileOpen(F, EncoderState.Text59, OpenMode.Binary)
-                EncoderState.Long19 = LOF(F)
+                EncoderState.TraceFileLength = LOF(F)
                 FileClose(F)
                 ' The trace count is recomputed from the written file. 100 traces of 2064 bytes
                 ' give 206400 / 4 / 516 = 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = CInt(MDI.lblEnd.Text)
 
                 ScanListUpdater.UpdateScanLists()
 
                 MDI.lblSampl.Text = CStr(EncoderState.SampleCount)
-                MDI.lblRange.Text = Format(EncoderState.Factor05, "#")
+                MDI.lblRange.Text = Format(EncoderState.TimeRangeNs, "#")
                 MDI.lblTempF.Text = FileTemp
 
                 MDI.GetValue()
@@ -303,10 +303,10 @@ Public Class LocalPeaks
 L0:
         ReDim aN(0)
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                MDI = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                MDI = CType(EncoderState.ActiveScanForm, MainForm)
                 MDI.lblSampl.Text = CStr(EncoderState.SampleCount)
-                MDI.lblRange.Text = Format(EncoderState.Factor05, "#")
+                MDI.lblRange.Text = Format(EncoderState.TimeRangeNs, "#")
                 MDI.GetValue()
                 EncoderState.Text12 = MDI.lblTempF.Text
                 Application.DoEvents()
@@ -317,7 +317,7 @@ L0:
                 MDI.RedrawAscan_Processing()
             End If
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 1
             Cursor = Cursors.Default
         End If
@@ -841,7 +841,7 @@ L0:
         lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
         cmbTr.Text = "885"
 
@@ -853,7 +853,7 @@ L0:
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If rbTime.Checked Then
             txtStart.Text = 0
-            txtEnd.Text = Format(EncoderState.Factor05, "0.00")
+            txtEnd.Text = Format(EncoderState.TimeRangeNs, "0.00")
         End If
 
     End Sub
@@ -953,13 +953,13 @@ L0:
 
         If rbSamp.Checked = False Then
 
-            If CDbl(txtStart.Text) < 0 Or CDbl(txtStart.Text) > EncoderState.Factor05 Then
+            If CDbl(txtStart.Text) < 0 Or CDbl(txtStart.Text) > EncoderState.TimeRangeNs Then
                 MsgBox(strTrNum, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
             End If
 
-            If CDbl(txtEnd.Text) < Val(txtStart.Text) Or CDbl(txtEnd.Text) > EncoderState.Factor05 Then
+            If CDbl(txtEnd.Text) < Val(txtStart.Text) Or CDbl(txtEnd.Text) > EncoderState.TimeRangeNs Then
                 Dim resp4 As MsgBoxResult = MsgBox(strNum, vbCritical, "Error")
                 OK_Button.Enabled = True
                 Exit Sub
@@ -1019,10 +1019,10 @@ L0:
         End If
 
         If rbTime.Checked = True Then
-            ' Time converts to samples as SampleCount samples over the full range Factor05. With 512
+            ' Time converts to samples as SampleCount samples over the full range TimeRangeNs. With 512
             ' samples over 100, a start of 25 gives sample 128 and an end of 50 gives 255.
-            iCh1 = CInt(Val(txtStart.Text) * EncoderState.SampleCount / EncoderState.Factor05)
-            iCh2 = CInt(Val(txtEnd.Text) * EncoderState.SampleCount / EncoderState.Factor05 - 1)
+            iCh1 = CInt(Val(txtStart.Text) * EncoderState.SampleCount / EncoderState.TimeRangeNs)
+            iCh2 = CInt(Val(txtEnd.Text) * EncoderState.SampleCount / EncoderState.TimeRangeNs - 1)
 
             ' A time outside the trace falls back to the full range.
             If iCh1 <= 0 Or iCh1 >= EncoderState.SampleCount Then
@@ -1031,7 +1031,7 @@ L0:
             End If
             If iCh2 >= EncoderState.SampleCount Or iCh2 <= 0 Then
                 iCh2 = CInt(EncoderState.SampleCount)
-                txtEnd.Text = CStr(EncoderState.Factor05)
+                txtEnd.Text = CStr(EncoderState.TimeRangeNs)
             End If
 
         End If
@@ -1060,7 +1060,7 @@ L0:
     Private Sub rbTime_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbTime.CheckedChanged
         If rbTime.Checked Then
             txtStart.Text = 0
-            txtEnd.Text = Format(EncoderState.Factor05, "0.00")
+            txtEnd.Text = Format(EncoderState.TimeRangeNs, "0.00")
         End If
 
     End Sub

@@ -149,14 +149,14 @@ Partial Public Class MDIParent1
                 EncoderState.Text12 = ""
                 EncoderState.Text23 = ""
 
-                EncoderState.Long06 = 0
+                EncoderState.LoadedFileLength = 0
                 EncoderState.SampleCount = 0
                 EncoderState.Short05 = 0
-                EncoderState.Int07 = 0
+                EncoderState.TotalTraceCount = 0
 
-                EncoderState.Factor06 = 0
+                EncoderState.AmplitudeMax = 0
                 EncoderState.Factor07 = 0
-                EncoderState.Factor05 = 0
+                EncoderState.TimeRangeNs = 0
 
                 tbStop.Visible = True
 
@@ -225,9 +225,9 @@ Partial Public Class MDIParent1
 
                 Dim objFile_in As FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
 
-                ' Each extension branch sets exactly one of Flag07 to Flag15 True and sets Int05
+                ' Each extension branch sets exactly one of Flag07 to Flag15 True and sets SourceFormatCode
                 ' to that type's code. The branches are separate Ifs. A file whose extension
-                ' matches none of them keeps the flags and Int05 left by the previous file.
+                ' matches none of them keeps the flags and SourceFormatCode left by the previous file.
                 If LCase(objExtension) = StringTable.DecodeString(11735) Then
                     EncoderState.Flag07 = True
                     EncoderState.Flag08 = False
@@ -239,7 +239,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag14 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 0
+                    EncoderState.SourceFormatCode = 0
                     BinaryDataLoader.LoadSampleFile()
                 End If
 
@@ -264,7 +264,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag15 = False
                     EncoderState.Flag14 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 0
+                    EncoderState.SourceFormatCode = 0
 
                     Call DataConverter.LoadHeader()
                     ' _isBusy is set only after LoadHeader has returned.
@@ -284,9 +284,9 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 1
+                    EncoderState.SourceFormatCode = 1
 
-                    ' Int05 = 1 for this type.
+                    ' SourceFormatCode = 1 for this type.
                     Call SampleFileConverter.RunConversion()
                 End If
 
@@ -302,12 +302,12 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 2
+                    EncoderState.SourceFormatCode = 2
 
                     Call CalibrationData.Initialize()
                 End If
 
-                ' Two extensions share one loader and the same code, Int05 = 3.
+                ' Two extensions share one loader and the same code, SourceFormatCode = 3.
                 If LCase(objExtension) = StringTable.DecodeString(11771) Or LCase(objExtension) = StringTable.DecodeString(11780) Then
                     EncoderState.Flag09 = False
                     EncoderState.Flag08 = False
@@ -319,13 +319,13 @@ Partial Public Class MDIParent1
                     EncoderState.Flag07 = False
                     EncoderState.Flag08 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 3
+                    EncoderState.SourceFormatCode = 3
                     EncoderState.Flag15 = False
 
                     Call SpectrumFileReader.Initialize()
                 End If
 
-                ' This type only sets its flag and Int05 = 4. No loader is called before the file
+                ' This type only sets its flag and SourceFormatCode = 4. No loader is called before the file
                 ' is copied and shown.
                 If LCase(objExtension) = StringTable.DecodeString(11791) Then
                     EncoderState.Flag09 = False
@@ -339,7 +339,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 4
+                    EncoderState.SourceFormatCode = 4
                 End If
 
                 If LCase(objExtension) = StringTable.DecodeString(11800) Then
@@ -353,7 +353,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 5
+                    EncoderState.SourceFormatCode = 5
                     BinaryConverter.Convert()
                 End If
 
@@ -368,7 +368,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 6
+                    EncoderState.SourceFormatCode = 6
                     DataLoader.LoadDataFile()
                 End If
 
@@ -383,7 +383,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = True
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 12
+                    EncoderState.SourceFormatCode = 12
                     TrackFileProcessor.Execute()
                 End If
 
@@ -407,15 +407,15 @@ Partial Public Class MDIParent1
                     EncoderState.Text23 = newFileName
                     FileCopy(OriginalFileName, newFileName)
 
-                    ' A new MainForm is created for every file. Form01 keeps only the most recent
+                    ' A new MainForm is created for every file. LastOpenedChildForm keeps only the most recent
                     ' one.
-                    EncoderState.Form01 = New MainForm
-                    EncoderState.Form01.MdiParent = Me
-                    ' The window's Tag takes whatever Int33 holds after this file's loader ran.
-                    EncoderState.Form01.Tag = EncoderState.Int33
-                    EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                    EncoderState.LastOpenedChildForm = New MainForm
+                    EncoderState.LastOpenedChildForm.MdiParent = Me
+                    ' The window's Tag takes whatever OpenViewCount holds after this file's loader ran.
+                    EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
-                    EncoderState.Form01.Show()
+                    EncoderState.LastOpenedChildForm.Show()
 
                     Me.Cursor = Cursors.Default
                     ' CallNodes runs before treeFiles.Refresh, so the refresh draws the nodes just

@@ -4,11 +4,11 @@ Partial Public Class MDIParent1
 
     Private Sub ShowWaterfallZoom(sender As System.Object, e As System.EventArgs) Handles ZoomToolStripMenuItem.Click, btZoom.Click
 
-        ' Each handler records the active child in Form03 first; the rest runs only when a
+        ' Each handler records the active child in ActiveScanForm first; the rest runs only when a
         ' MainForm is active, so with no child open nothing changes.
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
 
             ' The image is copied only while the waterfall is visible; otherwise the zoom view
             ' keeps whatever image it last had.
@@ -41,9 +41,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub RestoreWaterfallView(sender As System.Object, e As System.EventArgs) Handles btnPointInfo.Click, PointInfoToolStripMenuItem1.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If child.picBscan_Zoom.Visible = True Then
                 child.picWattefall.Visible = True
                 child.picBscan_Zoom.Visible = False
@@ -67,12 +67,12 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub RunFftDialog(sender As System.Object, e As System.EventArgs) Handles FullToolStripMenuItem.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             App.Globals.Text12 = child.lblTempF.Text
             App.SignalBuffers.StartSample = 1
-            App.SignalBuffers.EndSample = App.Globals.Int07
+            App.SignalBuffers.EndSample = App.Globals.TotalTraceCount
             App.SignalBuffers.LowCutIndex = 1
             ' CShort throws OverflowException when SampleCount is above 32767.
             App.SignalBuffers.HighCutIndex = CShort(App.Globals.SampleCount)
@@ -82,11 +82,11 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub MarkChildActivated(sender As System.Object, e As System.EventArgs) Handles PartialToolStripMenuItem.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
         ' The flag is set even when the active child is not a MainForm.
         App.SignalBuffers.IsNormalized = True
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
 
         End If
     End Sub
@@ -120,9 +120,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OpenSettingsDialog2(sender As System.Object, e As System.EventArgs) Handles tsCoordinats.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim child As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             child.GetGlobalSettings()
             ' CShort throws if the label text is not a number or is outside the Short range.
             App.AppSettings3.Range = CShort(child.lblUpD.Text)

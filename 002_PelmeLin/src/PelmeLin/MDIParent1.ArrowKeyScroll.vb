@@ -5,12 +5,12 @@ Partial Public Class MDIParent1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' This handler does not reload Form03 from ActiveMdiChild. It acts on whichever child was last
+    ''' This handler does not reload ActiveScanForm from ActiveMdiChild. It acts on whichever child was last
     ''' stored there.
     ''' </summary>
     Private Sub SelectLayerColor(sender As Object, e As System.EventArgs) Handles btnLayerColor.Click
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             ' The layer index is refreshed before the colour dialog opens and before the R, G and
             ' B arrays are indexed by RuntimeOptions.Height.
             Call GetSelectedLayer_Index()
@@ -36,16 +36,16 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OpenSettingsDialog(sender As Object, e As System.EventArgs) Handles btnReporter.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
         Dim drs As System.Windows.Forms.DialogResult
         drs = My.Forms.CustomReport.ShowDialog
     End Sub
 
     Private Sub BeginTraceDrag(sender As Object, e As System.EventArgs) Handles RemoveSection_b.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             DonTDraw()
             ' When Closed is set, the layer panels are hidden before drag mode starts. The
             ' waterfall height is set before ResizeMe so the resize uses the new height.
@@ -96,9 +96,9 @@ Partial Public Class MDIParent1
         ' Any runtime error in this handler is skipped and execution continues, so a bad layer
         ' index still reaches the focus reset at the end.
         On Error Resume Next
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             Call GetSelectedLayer_Index()
             ChildMN.picWattefall.Refresh()
             ' Pending window messages are processed here, so other queued events can run before
@@ -123,10 +123,10 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub HandleArrowKeyNavigation(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtM.KeyDown
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
 
             If e.KeyCode = Keys.Right Then
 
@@ -220,7 +220,7 @@ Partial Public Class MDIParent1
 
         ' RealMulti children scroll through the My.Forms.RealMultiView default instance. The step
         ' is AppSettings.nn / 4.
-        If TypeOf (EncoderState.Form03) Is RealMulti Then
+        If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then
             If e.KeyCode = Keys.Right Then
                 If My.Forms.RealMultiView.HS.Enabled = False Then Exit Sub
 
@@ -252,7 +252,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ToggleHorizontalCrop(sender As Object, e As System.EventArgs) Handles HorCropToolStripMenuItem.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         ' btnCut is unchecked so only one crop mode is shown as checked.
         If Me.btnCut.Checked = True Then Me.btnCut.Checked = False
         Me.HorizontalCropButton.Checked = True
@@ -265,9 +265,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ShowAmplitudeDialog(sender As Object, e As System.EventArgs)
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             ' Both dialog fields start from the child's lblAmScans text.
             My.Forms.SaveAsDat.lblSpAm.Text = ChildMN.lblAmScans.Text
             My.Forms.SaveAsDat.txtAmTr.Text = ChildMN.lblAmScans.Text
@@ -303,14 +303,14 @@ Partial Public Class MDIParent1
         If EncoderState.Flag19 = True Then
 
             EncoderState.Short04 = 1
-            EncoderState.Form01 = New MainForm
+            EncoderState.LastOpenedChildForm = New MainForm
 
-            EncoderState.Form01.MdiParent = Me
+            EncoderState.LastOpenedChildForm.MdiParent = Me
 
             ' The window title is the file name without its folder.
-            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
-            EncoderState.Form01.Show()
+            EncoderState.LastOpenedChildForm.Show()
             Me.BringToFront()
 
             ' Kill raises an error if the named file no longer exists.
@@ -330,9 +330,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Sub EnterZoom()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
 
             ' When lblZoom shows this string, every toolbar item is disabled. Only opening a file,
             ' zoom and the scan display are turned back on.
@@ -364,9 +364,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Sub BScanAScan_BScanView()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             If ChildMN.lblWigg.Text = StringTable.DecodeString(12172) Then
 
                 For Each tool As ToolStripItem In ToolStrip.Items
@@ -429,9 +429,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Sub ToolView_Wiggl()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ChildMN As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ChildMN As MainForm = EncoderState.ActiveScanForm
             ' In this state only the listed buttons stay usable, and the editing menus are
             ' switched off. ToolStrip2 is left as it was.
             If ChildMN.lblWigg.Text = StringTable.DecodeString(9950) Then

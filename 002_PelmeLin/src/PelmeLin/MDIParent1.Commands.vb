@@ -7,9 +7,9 @@ Partial Public Class MDIParent1
 #Region "Dialogs of the processing menu and tool strip"
 
     Private Function ActiveScan() As MainForm
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.GetGlobalSettings()
             EncoderState.Text12 = frm.lblTempF.Text
             frm.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -103,21 +103,21 @@ Partial Public Class MDIParent1
 #Region "Edit modes on the active scan"
 
     Private Sub CallCrop()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then CType(EncoderState.Form03, MainForm).GetCrop()
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then CType(EncoderState.ActiveScanForm, MainForm).GetCrop()
     End Sub
 
     Private Sub CallGorCrop()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then CType(EncoderState.Form03, MainForm).GetCropGor()
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then CType(EncoderState.ActiveScanForm, MainForm).GetCropGor()
     End Sub
 
     Private Sub ActivateCutMode()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             btnCrop.Checked = False
             btnCut.Checked = True
-            CType(EncoderState.Form03, MainForm).LeftCrop()
+            CType(EncoderState.ActiveScanForm, MainForm).LeftCrop()
             SignalBuffers.IsSmoothed = True
         End If
     End Sub
@@ -127,9 +127,9 @@ Partial Public Class MDIParent1
 #Region "Views of the active scan"
 
     Private Sub SetView(wiggle As String, ascan As String)
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.lblWigg.Text = wiggle
             frm.lblShowAscan.Text = ascan
             frm.ChangeView()
@@ -168,9 +168,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Public Sub UpdateStatusBar()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             FileNa.Text = My.Computer.FileSystem.GetName(frm.lblTempF.Text)
             SampleAmount.Text = frm.lblSampl.Text
             MaxAmount.Text = frm.lblAmScans.Text
@@ -233,9 +233,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ResetLineClick(sender As Object, e As EventArgs) Handles UltraButton3.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             LeftDataGrid.Rows.Clear()
             X1ListBox.Items.Clear() : lstY1.Items.Clear() : lstX2.Items.Clear() : lstY2.Items.Clear()
             lstSpeedL.Items.Clear() : DcLimitList.Items.Clear()
@@ -249,9 +249,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ResetSpeedClick(sender As Object, e As EventArgs) Handles UltraButton8.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.lblTempF.Text = Label1.Text
             frm.REDRAW_B()
         End If
@@ -266,8 +266,8 @@ Partial Public Class MDIParent1
         RuntimeOptions.Dirty = False
         toolLayers.Visible = False
         NoLayersNoHypView()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then CType(EncoderState.Form03, MainForm).picWattefall.Refresh()
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then CType(EncoderState.ActiveScanForm, MainForm).picWattefall.Refresh()
     End Sub
 
     Private Sub SetDrawMode(mode As Integer)
@@ -284,9 +284,9 @@ Partial Public Class MDIParent1
 
     ''' <summary>Switches object mode on for the active scan, or off when it is on.</summary>
     Public Sub CallObject()
-        EncoderState.Form03 = ActiveMdiChild
-        If Not TypeOf EncoderState.Form03 Is MainForm Then Exit Sub
-        Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If Not TypeOf EncoderState.ActiveScanForm Is MainForm Then Exit Sub
+        Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
         If DrawState.IsDrawingMode Then
             DrawState.IsDrawingMode = False
             frm.lblDrawing.Text = StringTable.DecodeString(12172)
@@ -446,8 +446,8 @@ Partial Public Class MDIParent1
     Private Sub SetLineWidth(width As Integer)
         If RuntimeOptions.Dirty Then DisactLayers()
         If HyperbolaState.IsDrawing Then DoneHyperbola()
-        EncoderState.Form03 = ActiveMdiChild
-        If Not TypeOf EncoderState.Form03 Is MainForm Then Exit Sub
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If Not TypeOf EncoderState.ActiveScanForm Is MainForm Then Exit Sub
         If DrawState.DrawMode = 7 And EncoderState.TabStop = -1 Then
             MsgBox(StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
             Exit Sub
@@ -455,7 +455,7 @@ Partial Public Class MDIParent1
         DrawState.lw = width
         CallLineWidth()
         If EncoderState.IsPrinting Then
-            Dim n As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim n As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Grid(EncoderState.TabStop, 5) = CStr(DrawState.LineWidth)
             n.SaveObjChanges()
             EncoderState.RecordCount = -1
@@ -508,9 +508,9 @@ Partial Public Class MDIParent1
 
     ''' <summary>Deletes the selected object: its line in the objects file goes, as SaveObjChanges removes it.</summary>
     Private Sub OnDeleteObjectClick(sender As Object, e As EventArgs) Handles tsDeletObject.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If Not TypeOf EncoderState.Form03 Is MainForm Then Exit Sub
-        Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If Not TypeOf EncoderState.ActiveScanForm Is MainForm Then Exit Sub
+        Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
         If EncoderState.IsPrinting And EncoderState.TabStop >= 0 And File.Exists(EncoderState.FileName) Then
             Dim lines As New List(Of String)(File.ReadAllLines(EncoderState.FileName))
             If EncoderState.TabStop < lines.Count Then lines.RemoveAt(EncoderState.TabStop)

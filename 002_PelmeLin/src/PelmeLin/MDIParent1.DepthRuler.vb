@@ -10,10 +10,10 @@ Partial Public Class MDIParent1
         On Error GoTo errhand
         ' Publishes the active child in shared state before anything else runs. With no active
         ' child, or one that is not a MainForm, the handler does nothing.
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             DrawState.cFont = cboFont.SelectedIndex
             If RuntimeOptions.Dirty Then DisactLayers()
             If HyperbolaState.Hperbola_done Then
@@ -44,10 +44,10 @@ errhand:
     End Sub
 
     Private Sub ShowGpsSettings(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbGooglE.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             ' Settings are refreshed first so that lblUSEGPS reflects them. If the label matches
             ' neither value checked below, IsReady keeps whatever it held before.
             W.GetGlobalSettings()
@@ -73,10 +73,10 @@ errhand:
     End Sub
 
     Private Sub ShowScaleDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsTime2Dist.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             W.GetGlobalSettings()
             ' The label text is converted to a number for this comparison, so it must hold numeric
             ' text.
@@ -99,10 +99,10 @@ errhand:
     End Sub
 
     Private Sub ConfirmScaleAndShow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SdfgsToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             If W.lblScMet.Text > 1 Then
 
                 StatusMessages.StatusText = StringTable.DecodeString(56701)
@@ -121,10 +121,10 @@ errhand:
     End Sub
 
     Private Sub ShowGoogleEarthForm(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             W.lblShowGoogl.Text = StringTable.DecodeString(9950)
             UserGoogle.Show(Me)
 
@@ -132,10 +132,10 @@ errhand:
     End Sub
 
     Private Sub ShowGoogleEarthView(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoogleEarthToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             W.lblShowGoogl.Text = StringTable.DecodeString(9950)
             UserGoogle.Show(Me)
 
@@ -148,7 +148,7 @@ errhand:
 
     Private Sub CheckDrawingForms(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim nWnds As Integer = My.Application.OpenForms.Count
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         Dim Wf As MainForm
         Dim n As Integer
 
@@ -157,9 +157,9 @@ errhand:
         For n = My.Application.OpenForms.Count - 1 To 0 Step -1
             If My.Application.OpenForms(n).IsMdiChild Then
 
-                EncoderState.Form03 = My.Application.OpenForms(n)
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    Wf = EncoderState.Form03
+                EncoderState.ActiveScanForm = My.Application.OpenForms(n)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    Wf = EncoderState.ActiveScanForm
                     If Wf.lblDrawing.Text = StringTable.DecodeString(9950) Then
                         Dim RW As MsgBoxResult = MsgBox(Wf.Text)
                     End If
@@ -314,10 +314,10 @@ errorhandler:
     End Sub
 
     Private Sub OpenFileSettings(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CoordinatesToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             ' CShort requires numeric text within Short range. Otherwise the conversion throws,
             ' and there is no handler here.
             AppSettings3.Range = CShort(W.lblUpD.Text)
@@ -333,10 +333,10 @@ errorhandler:
     ''' Suffix. If the text matches neither, only the Closed reset can happen.
     ''' </summary>
     Private Sub ToggleRemoveSection(ByVal sender As Object, ByVal e As System.EventArgs)
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim W As MainForm
-            W = EncoderState.Form03
+            W = EncoderState.ActiveScanForm
             DonTDraw()
             ' A closed layer view is reset and the layer panels are hidden before the mode
             ' toggles.

@@ -16,9 +16,9 @@ Partial Public Class MDIParent1
     ''' Settings are reloaded from the child before the dialog so it shows current values.
     ''' </summary>
     Private Sub OpenMarkerDialog()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.GetGlobalSettings()
             frm.GetMarkersSettings()
             frm.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -34,9 +34,9 @@ Partial Public Class MDIParent1
     ''' The pending text is saved before StartOutline re-reads the active child.
     ''' </summary>
     Private Sub SaveAndStartOutline(sender As Object, e As EventArgs) Handles tsCallOutLine.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.SaveLastText()
         End If
         StartOutline()
@@ -46,9 +46,9 @@ Partial Public Class MDIParent1
     ''' Does nothing unless the active child is a MainForm.
     ''' </summary>
     Public Sub StartOutline()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             ' Layers, an active hyperbola and the string timer are closed before the outline tool
             ' starts.
             If RuntimeOptions.Dirty Then DisactLayers()
@@ -56,7 +56,7 @@ Partial Public Class MDIParent1
             If frm.tmrString.Enabled Then frm.tmrString.Enabled = False
             CallOutlines()
             tsObjectsOutlineType.Enabled = True
-            EncoderState.Form03 = ActiveMdiChild
+            EncoderState.ActiveScanForm = ActiveMdiChild
             Globals.IsPrinting = False
             frm.lblDistCalc.Text = StringTable.DecodeString(12172)
             frm.tmrString.Enabled = False
@@ -94,10 +94,10 @@ Partial Public Class MDIParent1
     End Sub
 
     Public Sub CallText()
-        ' Acts on the window stored in Form03 by an earlier handler; it is not re-read from
+        ' Acts on the window stored in ActiveScanForm by an earlier handler; it is not re-read from
         ' ActiveMdiChild here.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If RuntimeOptions.Dirty Then DisactLayers()
             If HyperbolaState.Active Then DoneHyperbola()
             cboFont.Visible = True
@@ -147,8 +147,8 @@ Partial Public Class MDIParent1
     ''' resetting HeaderLabels.
     ''' </summary>
     Public Sub ShowSelectedText()
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             cboFont.Visible = True
             txtFSize.Visible = True
             btnBold.Visible = True
@@ -183,8 +183,8 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnShapesClick(sender As Object, e As EventArgs) Handles tsCallShaps.Click
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If RuntimeOptions.Dirty Then DisactLayers()
             If HyperbolaState.Active Then DoneHyperbola()
             ' Pending text is saved before switching tools so an unfinished entry is not lost.
@@ -194,7 +194,7 @@ Partial Public Class MDIParent1
             frm.lblShOut.Text = StringTable.DecodeString(9950)
             frm.NothingSelected()
             TransparencyDropDownButton.Enabled = True
-            EncoderState.Form03 = ActiveMdiChild
+            EncoderState.ActiveScanForm = ActiveMdiChild
             Globals.IsPrinting = False
             frm.tmrString.Enabled = False
             frm.picWattefall.Refresh()
@@ -230,9 +230,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnNoneClick(sender As Object, e As EventArgs) Handles tbnNone.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.SaveLastText()
             frm.picWattefall.Refresh()
         End If
@@ -272,9 +272,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub PickObjectColor(sender As Object, e As EventArgs) Handles btnObjColor.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If RuntimeOptions.Dirty Then
                 DisactLayers()
             End If

@@ -63,11 +63,11 @@ Partial Public Class MDIParent1
         ' MaxAmp starts at minus full scale and MinAmp at full scale. A peak or floor is only
         ' recorded for bins strictly inside that range, and otherwise SampleRate and FFTStartPt
         ' keep their earlier values.
-        MaxAmp = -1 * EncoderState.Factor06
-        MinAmp = EncoderState.Factor06
+        MaxAmp = -1 * EncoderState.AmplitudeMax
+        MinAmp = EncoderState.AmplitudeMax
 
         ' With fewer than 12 sweeps nothing is processed and Text12 is left unchanged.
-        If EncoderState.Int07 < 12 Then
+        If EncoderState.TotalTraceCount < 12 Then
             StatusMessages.StatusText = StringTable.DecodeString(18408)
             StatusMessages.Show2()
             StatusMessages.SelectedFolderDescription = StatusMessages.Value2
@@ -79,8 +79,8 @@ Partial Public Class MDIParent1
                 SignalBuffers.StartSample = 1
             End If
             If SignalBuffers.EndSample <= 0 Then
-                ' EndSample defaults to two sweeps before Int07.
-                SignalBuffers.EndSample = EncoderState.Int07 - 2
+                ' EndSample defaults to two sweeps before TotalTraceCount.
+                SignalBuffers.EndSample = EncoderState.TotalTraceCount - 2
             End If
             SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
             SignalBuffers.WindowType = 0
@@ -128,8 +128,8 @@ Partial Public Class MDIParent1
 
             ' This decimates so that about 600 sweeps at most are averaged. For example, 1500
             ' sweeps give Fix(2.5) + 1 = 3, so every third sweep is copied.
-            If EncoderState.Int07 > 600 Then
-                BuffQty = CLng(VB.Fix(EncoderState.Int07 / 600) + 1)
+            If EncoderState.TotalTraceCount > 600 Then
+                BuffQty = CLng(VB.Fix(EncoderState.TotalTraceCount / 600) + 1)
             Else : BuffQty = 1
             End If
 
@@ -197,8 +197,8 @@ Partial Public Class MDIParent1
             Next i
             For i = 2 To SignalBuffers.WindowType / 2
                 System.Windows.Forms.Application.DoEvents()
-                tempa = SignalBuffers.DecibelValues(i - 1) / EncoderState.Factor06
-                ' This is dB relative to Factor06 as full scale. A zero magnitude gives negative
+                tempa = SignalBuffers.DecibelValues(i - 1) / EncoderState.AmplitudeMax
+                ' This is dB relative to AmplitudeMax as full scale. A zero magnitude gives negative
                 ' infinity.
                 SignalBuffers.SmoothedValues(i - 1) = 20 * Log10(tempa)
                 If SignalBuffers.DecibelValues(i - 1) > MaxAmp Then
@@ -212,30 +212,30 @@ Partial Public Class MDIParent1
                     FFTStartPt = i
                 End If
             Next i
-            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.GainDb = 20 * Log10(tempa)
             FileClose(filenum1)
 
 
-            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.HighCutHz = 20 * Log10(tempa)
 
-            tempa = SignalBuffers.DecibelValues(FFTStartPt) / EncoderState.Factor06
+            tempa = SignalBuffers.DecibelValues(FFTStartPt) / EncoderState.AmplitudeMax
             SignalBuffers.LowCutHz = 20 * Log10(tempa)
 
             ' This is the peak-to-floor span in dB plus 5. A peak at -6 dB over a floor at -66 dB
             ' gives 65.
             SignalBuffers.FilterOrder = CInt(SignalBuffers.LowCutHz * -1 - SignalBuffers.HighCutHz * -1 + 5)
-            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+            tempa = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
             SignalBuffers.MaxValue = 20 * Log10(tempa)
 
-            ' For example, Factor05 = 100 gives an Offset of 1e7.
-            SignalBuffers.Offset = 1 / (EncoderState.Factor05 * 1.0E-9)
+            ' For example, TimeRangeNs = 100 gives an Offset of 1e7.
+            SignalBuffers.Offset = 1 / (EncoderState.TimeRangeNs * 1.0E-9)
             SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.Offset * 1.0E-6
 
             SignalBuffers.MeanValue = (EncoderState.SampleCount - 3) / 2 * SignalBuffers.Offset * 1.0E-6
             ' This scales the peak bin so that bin OverlapCount - 1 maps to MeanValue. SampleCount =
-            ' 512 and Factor05 = 100 give a MeanValue of 2545, and a peak at bin 51 then gives
+            ' 512 and TimeRangeNs = 100 give a MeanValue of 2545, and a peak at bin 51 then gives
             ' 509.
             SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)
             Call EoFFTNative.EoFFTClose(Er)
@@ -286,8 +286,8 @@ Partial Public Class MDIParent1
 
             ReDim Y1(SignalBuffers.WindowType)
             ReDim Y2(SignalBuffers.WindowType)
-            ' This is SampleCount divided by Factor05 scaled by 1e-9, so 512 and 100 give 5.12e9.
-            FSBPFNew = EncoderState.SampleCount / (EncoderState.Factor05 * 1.0E-9)
+            ' This is SampleCount divided by TimeRangeNs scaled by 1e-9, so 512 and 100 give 5.12e9.
+            FSBPFNew = EncoderState.SampleCount / (EncoderState.TimeRangeNs * 1.0E-9)
 
             filenum3 = FreeFile()
             FileOpen(filenum3, EncoderState.Text12, OpenMode.Binary)
@@ -301,17 +301,17 @@ Partial Public Class MDIParent1
             Pt1 = 0
             StopBand1 = fcBPF
             StopBand2 = 0
-            dt = StopBand1 * EncoderState.Factor05 / 1024 * 0.001
-            dblAmp1 = StopBand2 * EncoderState.Factor05 / 1024 * 0.001
+            dt = StopBand1 * EncoderState.TimeRangeNs / 1024 * 0.001
+            dblAmp1 = StopBand2 * EncoderState.TimeRangeNs / 1024 * 0.001
             ' The first filter pass gets fcBPF times 1e6. The second pass gets StopBand2 times
             ' 1e6, which is 0 here.
             dblAmp2 = StopBand1 * 1000000.0
             dblAmp = StopBand2 * 1000000.0
 
             Me.Cursor = Cursors.Default
-            ' Filtering covers every sweep of the source file up to Int07 - 1, not only the
+            ' Filtering covers every sweep of the source file up to TotalTraceCount - 1, not only the
             ' decimated sweeps or the StartSample to EndSample range.
-            For cntr = 1 To (EncoderState.Int07 - 1)
+            For cntr = 1 To (EncoderState.TotalTraceCount - 1)
                 System.Windows.Forms.Application.DoEvents()
                 Pt = ((cntr - 1) * (EncoderState.SampleCount + 4) * 4 + 1)
                 If Pt + ((EncoderState.SampleCount + 4) * 4) - 1 > LOF(filenum3) Then
@@ -340,11 +340,11 @@ Partial Public Class MDIParent1
                     Else
                         BPFilter = _signalProcessor.IIR_Filter(False, Y2(i), dblAmp, FSBPFNew, B0, B1)
                     End If
-                    ' The output is clamped to plus or minus Factor06, the same full scale that
+                    ' The output is clamped to plus or minus AmplitudeMax, the same full scale that
                     ' the dB values use.
                     Amp = B1 * 1.41
-                    If Amp > EncoderState.Factor06 Then Amp = EncoderState.Factor06
-                    If Amp < -1 * EncoderState.Factor06 Then Amp = -1 * EncoderState.Factor06
+                    If Amp > EncoderState.AmplitudeMax Then Amp = EncoderState.AmplitudeMax
+                    If Amp < -1 * EncoderState.AmplitudeMax Then Amp = -1 * EncoderState.AmplitudeMax
                     bufy(i) = Amp
 
                     ' Slot 0 of each output record holds the unfiltered first value of the input

@@ -14,9 +14,9 @@ Partial Public Class MDIParent1
 
         Dim mform As MainForm
 
-        App.Globals.Form03 = ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            mform = App.Globals.Form03
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            mform = App.Globals.ActiveScanForm
 
             Dim sbFileH
             Dim bnrH
@@ -90,7 +90,7 @@ Partial Public Class MDIParent1
                     bnrH.Write(Value8)
                     pos% = posto + 1
                     sbFileH.Seek(pos, SeekOrigin.Begin)
-                    bnrH.Write(App.Globals.Factor05)
+                    bnrH.Write(App.Globals.TimeRangeNs)
                     pos% = posto + 5
                     sbFileH.Seek(pos, SeekOrigin.Begin)
                     bnrH.Write(App.Globals.SampleCount)
@@ -145,16 +145,16 @@ Partial Public Class MDIParent1
 
             ' The trace count is the file length over the trace size. For example, 20640 / 2064 =
             ' 10. CInt rounds, so a partial last trace can be counted.
-            App.Globals.Int07 = CInt(loc / ((App.Globals.SampleCount + 4) * 4))
+            App.Globals.TotalTraceCount = CInt(loc / ((App.Globals.SampleCount + 4) * 4))
 
             Dim fl2 As Integer
             fl2 = FreeFile()
             FileOpen(fl2, _textS, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
             ' There is one flag per trace, at index ir - 1.
-            ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
+            ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
 
-            pbSave.Maximum = App.Globals.Int07 + 1
+            pbSave.Maximum = App.Globals.TotalTraceCount + 1
             pbSave.Minimum = 0
             pbSave.Value = 0
             pbSave.Visible = True
@@ -172,7 +172,7 @@ Partial Public Class MDIParent1
             Dim K%
 
             ' FileGet and FilePut positions are 1-based.
-            For ir = 1 To App.Globals.Int07
+            For ir = 1 To App.Globals.TotalTraceCount
                 Application.DoEvents()
                 pbSave.Value = CInt(ir - 1)
                 UltraLabel8.Text = CStr(ir)
@@ -184,13 +184,13 @@ Partial Public Class MDIParent1
                     ReDim _floatsC(CInt(posl_dat))
                 End If
                 FileGet(Fl, _floatsC, posTrace, False, False)
-                ' A trace is marked only when its first float exactly equals Factor06 (flag 1) or
+                ' A trace is marked only when its first float exactly equals AmplitudeMax (flag 1) or
                 ' its negative (flag 2).
                 If App.Globals.Int10 > 0 Then
-                    If _floatsC(0) = App.Globals.Factor06 Then
+                    If _floatsC(0) = App.Globals.AmplitudeMax Then
                         App.SignalBuffers.SegmentStarts(ir - 1) = 1
                     End If
-                    If _floatsC(0) = App.Globals.Factor06 * -1 Then
+                    If _floatsC(0) = App.Globals.AmplitudeMax * -1 Then
                         App.SignalBuffers.SegmentStarts(ir - 1) = 2
                     End If
                 End If
@@ -214,7 +214,7 @@ Partial Public Class MDIParent1
             Next
 
             ' The trace count is written as a 4-byte Integer at position 1049.
-            FilePut(fl2, App.Globals.Int07, 1049)
+            FilePut(fl2, App.Globals.TotalTraceCount, 1049)
 
             pbSave.Visible = False
             lblPS.Visible = False

@@ -79,7 +79,7 @@ Partial Public Class MDIParent1
 
         ' Converts the typed value into sample units. For example, Pitch 10, Range 50 and
         ' SampleCount 512 give a Threshold of 102.4.
-        RuntimeOptions.Threshold = RuntimeOptions.Pitch / EncoderState.Factor05 * EncoderState.SampleCount
+        RuntimeOptions.Threshold = RuntimeOptions.Pitch / EncoderState.TimeRangeNs * EncoderState.SampleCount
 
         cmdFindL.Visible = False
         ' Running False lets FindLayer run. The stop button sets it to True.
@@ -181,7 +181,7 @@ Partial Public Class MDIParent1
 
             MyLayerI = FreeFile()
 
-            ProgressBar2.Maximum = EncoderState.Int07
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
@@ -218,14 +218,14 @@ Partial Public Class MDIParent1
 
             Print(FreeFileH, FileData & StringTable.GetString2(6616))
 
-            ProgressBar2.Maximum = EncoderState.Int07
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
             Dim I_Am As Long
 
-            ' Trace 0 is never written. Rows start at trace 1 and end at Int07 - 1.
-            For I_Am = 1 To EncoderState.Int07 - 1
+            ' Trace 0 is never written. Rows start at trace 1 and end at TotalTraceCount - 1.
+            For I_Am = 1 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 ProgressBar2.Value = I_Am
 
@@ -266,7 +266,7 @@ Partial Public Class MDIParent1
 
                         ' Reverses the scaling used for Threshold. For example, 102.4 * 50 / 512
                         ' gives 10.
-                        mydi = RuntimeOptions.Matrix(I_RL, I_Am) * EncoderState.Factor05 / EncoderState.SampleCount
+                        mydi = RuntimeOptions.Matrix(I_RL, I_Am) * EncoderState.TimeRangeNs / EncoderState.SampleCount
 
                         V = Format(mydi, StringTable.GetString2(57049))
 

@@ -34,9 +34,9 @@ Partial Public Class MDIParent1
         Dim msMax As Single
         Dim ns As Single
 
-        ' Factor05 is taken as nanoseconds and split over SampleCount samples. msMax is the resulting
+        ' TimeRangeNs is taken as nanoseconds and split over SampleCount samples. msMax is the resulting
         ' rate in MHz: 100 ns over 512 samples gives 5120.
-        ns = EncoderState.Factor05 * 0.000000001 / EncoderState.SampleCount
+        ns = EncoderState.TimeRangeNs * 0.000000001 / EncoderState.SampleCount
         msMax = 1 / ns * 0.000001
 
         ' This changes the shared EncoderState value as well as the value written to the header.
@@ -44,11 +44,11 @@ Partial Public Class MDIParent1
             EncoderState.Factor11 = 1
         End If
 
-        ' Non-positive Factor09 falls back to 0.02 instead of dividing by it.
-        If EncoderState.Factor09 <= 0 Then
+        ' Non-positive ScansPerMeter falls back to 0.02 instead of dividing by it.
+        If EncoderState.ScansPerMeter <= 0 Then
             PulseWidth = 0.02
         Else
-            PulseWidth = 1 / EncoderState.Factor09
+            PulseWidth = 1 / EncoderState.ScansPerMeter
         End If
 
         Print(ff1, StringTable.DecodeString(53189) & EncoderState.SampleCount & StringTable.DecodeString(6616))
@@ -69,12 +69,12 @@ Partial Public Class MDIParent1
         Print(ff1, StringTable.DecodeString(53658))
         Print(ff1, StringTable.DecodeString(53703))
         Print(ff1, StringTable.DecodeString(53758))
-        Print(ff1, StringTable.DecodeString(53801) & EncoderState.Factor05 & StringTable.DecodeString(6616))
+        Print(ff1, StringTable.DecodeString(53801) & EncoderState.TimeRangeNs & StringTable.DecodeString(6616))
         Print(ff1, StringTable.DecodeString(53824) & EncoderState.Factor11 & StringTable.DecodeString(6616))
         Print(ff1, StringTable.DecodeString(53841))
         Print(ff1, StringTable.DecodeString(53880))
-        Print(ff1, StringTable.DecodeString(53917) & EncoderState.Int07 & StringTable.DecodeString(6616))
-        Print(ff1, StringTable.DecodeString(53942) & EncoderState.Factor05 & StringTable.DecodeString(6616))
+        Print(ff1, StringTable.DecodeString(53917) & EncoderState.TotalTraceCount & StringTable.DecodeString(6616))
+        Print(ff1, StringTable.DecodeString(53942) & EncoderState.TimeRangeNs & StringTable.DecodeString(6616))
         Print(ff1, StringTable.DecodeString(53973))
         Print(ff1, StringTable.DecodeString(54020))
 
@@ -96,12 +96,12 @@ Partial Public Class MDIParent1
         Dim arrAvg(ArrLen) As Single
         Dim arrInt16(ArrLen) As Int16
 
-        ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
-        pbSave.Maximum = EncoderState.Int07 + 1
+        ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
+        pbSave.Maximum = EncoderState.TotalTraceCount + 1
         pbSave.Minimum = 0
         pbSave.Value = 0
         pbSave.Visible = True
-        For tot = 0 To EncoderState.Int07 - 1
+        For tot = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             pbSave.Value = tot
             Application.DoEvents()

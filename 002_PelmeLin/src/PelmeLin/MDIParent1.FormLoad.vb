@@ -258,8 +258,8 @@ Namespace PelmeLin
             RuntimeOptions.FrameRate = 50
             tsTanspProz.Text = Transparency50MenuItem.Text
             txtTraces.Text = 100
-            ' ReDim gives Int07 + 1 elements, at indices 0 to Int07.
-            ReDim RuntimeOptions.Buffer(EncoderState.Int07)
+            ' ReDim gives TotalTraceCount + 1 elements, at indices 0 to TotalTraceCount.
+            ReDim RuntimeOptions.Buffer(EncoderState.TotalTraceCount)
             RuntimeOptions.Locked = True
 
             DrawState.linetype = 7

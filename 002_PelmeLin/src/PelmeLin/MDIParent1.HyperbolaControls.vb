@@ -23,7 +23,7 @@ Partial Public Class MDIParent1
     Private Sub OpenDataFile()
 
         EncoderState.Flag39 = False
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         Dim txt As String
 
         Dim txt1 As String = StringTable.DecodeString(54310)
@@ -40,8 +40,8 @@ Partial Public Class MDIParent1
                              txt3 + StringTable.DecodeString(11732) +
                              txt4 + StringTable.DecodeString(11732) +
                              txt5
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim F3 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             ' FilterIndex counts from 1, so 2 preselects the second filter entry. Only the
             ' MainForm branch sets it.
             FileSaveDialog.FilterIndex = 2
@@ -69,7 +69,7 @@ Partial Public Class MDIParent1
             End If
         End If
 
-        If TypeOf EncoderState.Form03 Is RealMulti Then
+        If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
             If FileSaveDialog.ShowDialog() = DialogResult.OK Then
                 txt = FileSaveDialog.FileName
                 Dim Extension As String = IO.Path.GetExtension(txt)
@@ -88,17 +88,17 @@ Partial Public Class MDIParent1
 
     Private Sub GetImageClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
         Handles Timer2.Tick
-        ' Form03 is read again from the active child at tick time, so a window switch during the
-        ' save changes the target. Timer3 uses the stored Form03 instead.
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frmvP As MainForm = EncoderState.Form03
+        ' ActiveScanForm is read again from the active child at tick time, so a window switch during the
+        ' save changes the target. Timer3 uses the stored ActiveScanForm instead.
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frmvP As MainForm = EncoderState.ActiveScanForm
             frmvP.GetImage()
             Timer2.Enabled = False
             Me.Cursor = Cursors.Default
         End If
-        If TypeOf EncoderState.Form03 Is RealMulti Then
-            ' This uses the default RealMulti instance, not the Form03 reference.
+        If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
+            ' This uses the default RealMulti instance, not the ActiveScanForm reference.
             My.Forms.RealMulti.GetImage()
             Timer2.Enabled = False
             Me.Cursor = Cursors.Default
@@ -107,8 +107,8 @@ Partial Public Class MDIParent1
 
     Private Sub GetBscanImageClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
         Handles Timer3.Tick
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim F3 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             F3.GetImageBscan()
             Timer3.Enabled = False
             Me.Cursor = Cursors.Default
@@ -153,9 +153,9 @@ Partial Public Class MDIParent1
             End If
         End If
         HyperbolaState.CurrentMode = 0
-        ' Form03 is whatever was last stored, not necessarily the current active child.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim F3 As MainForm = EncoderState.Form03
+        ' ActiveScanForm is whatever was last stored, not necessarily the current active child.
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             If Val(txtR.Text) < 0 Then txtR.Text = 0
             DonTDraw()
             ' In every handler here, CalculateHyperbola runs before FillCoff_array and the
@@ -193,11 +193,11 @@ Partial Public Class MDIParent1
         i = CType(txtR.Text, Single)
 
         HyperbolaState.CurrentMode = 0
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             ' Amplitude edits always apply to the most recently added hyperbola.
             HyperbolaState.ActiveIndex = HyperbolaState.LastIndex
-            Dim F3 As MainForm = EncoderState.Form03
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             ' Value maps to Scale at a ratio of 100:1, e.g. 250 gives 2.5.
             HyperbolaState.Scale = AmplitudeTrackBar.Value * 0.01
             DonTDraw()
@@ -248,8 +248,8 @@ Err_:
             End If
         End If
         HyperbolaState.CurrentMode = 0
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim F3 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             DonTDraw()
             ' Width goes straight into state and is followed only by a repaint. Coefficients and
             ' the grid are not recomputed here.
@@ -260,8 +260,8 @@ Err_:
     End Sub
 
     Private Sub AddHyperbolaEntry(eventSender As Object, eventArgs As EventArgs) Handles btnSet.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             DonTDraw()
             HyperbolaState.CurrentMode = 0
@@ -270,7 +270,7 @@ Err_:
             HyperbolaState.HyperbolaCount = lsthepval_A.Items.Count + 1
             HyperbolaState.LastIndex = HyperbolaState.HyperbolaCount - 1
             HyperbolaState.ActiveIndex = HyperbolaState.LastIndex
-            Dim XMax As MainForm = EncoderState.Form03
+            Dim XMax As MainForm = EncoderState.ActiveScanForm
 
             ' Example: width 502 and skip 10 give (100.4 × 10) / 500 = 2.008, plus the scroll
             ' offset. Val returns 0 for non-numeric label text.
@@ -320,8 +320,8 @@ Err_:
         ' With -1, no entry is active. AmplitudeScrolled sets ActiveIndex back to LastIndex.
         HyperbolaState.ActiveIndex = -1
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim F3 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim F3 As MainForm = EncoderState.ActiveScanForm
             F3.picWattefall.Refresh()
         End If
         txtM.Focus()

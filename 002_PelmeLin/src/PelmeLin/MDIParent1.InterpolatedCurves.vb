@@ -10,12 +10,12 @@ Namespace PelmeLin
             On Error Resume Next
             Dim StreamRead1 As Integer = FreeFile()
             FileOpen(StreamRead1, App.Globals.Text12, OpenMode.Binary)
-            ' ReDim without Preserve clears the contents. All four arrays get Int07 + 1 zeroed
+            ' ReDim without Preserve clears the contents. All four arrays get TotalTraceCount + 1 zeroed
             ' entries, so they share one upper bound.
-            ReDim App.AppSettings2.Weights(App.Globals.Int07)
-            ReDim App.AppSettings2.Prices(App.Globals.Int07)
-            ReDim App.AppSettings2.Thresholds(App.Globals.Int07)
-            ReDim App.AppSettings2.Ratios(App.Globals.Int07)
+            ReDim App.AppSettings2.Weights(App.Globals.TotalTraceCount)
+            ReDim App.AppSettings2.Prices(App.Globals.TotalTraceCount)
+            ReDim App.AppSettings2.Thresholds(App.Globals.TotalTraceCount)
+            ReDim App.AppSettings2.Ratios(App.Globals.TotalTraceCount)
             Dim j, Cpt2 As Long
             Dim Cmp2 As Double
             Dim EndValue2 As Double = 0
@@ -289,12 +289,12 @@ Namespace PelmeLin
                 ' Any error, including a slider value outside 1 to 3000, ends the handler
                 ' silently.
                 On Error GoTo L0
-                App.Globals.Form03 = Me.ActiveMdiChild
-                If TypeOf App.Globals.Form03 Is MainForm Then
+                App.Globals.ActiveScanForm = Me.ActiveMdiChild
+                If TypeOf App.Globals.ActiveScanForm Is MainForm Then
                     Dim c As MainForm
                     Dim s As String
                     Dim x As String
-                    c = CType(App.Globals.Form03, MainForm)
+                    c = CType(App.Globals.ActiveScanForm, MainForm)
                     c.lblTempF.Text = Label1.Text
                     App.Globals.Text12 = c.lblTempF.Text
                     App.HyperbolaState.CurrentMode = 2
@@ -347,11 +347,11 @@ L0:
         End Sub
 
         Private Sub PickLineColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLineColor.Click
-            App.Globals.Form03 = Me.ActiveMdiChild
+            App.Globals.ActiveScanForm = Me.ActiveMdiChild
             ' Acts only when the active MDI child is a MainForm.
-            If TypeOf App.Globals.Form03 Is MainForm Then
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
                 Dim c As MainForm
-                c = CType(App.Globals.Form03, MainForm)
+                c = CType(App.Globals.ActiveScanForm, MainForm)
                 DonTDraw()
                 If ColorSelector.ShowDialog() = DialogResult.OK Then
                     App.HyperbolaState.LineRed = ColorSelector.Color.R

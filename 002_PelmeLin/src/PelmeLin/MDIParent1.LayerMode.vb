@@ -10,7 +10,7 @@ Partial Public Class MDIParent1
 
     Public Sub CallLayers()
         Dim filenum As FileStream = Nothing
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         RuntimeOptions.Sequence = 1
         RuntimeOptions.Closed = False
         RuntimeOptions.Dropped = False
@@ -18,8 +18,8 @@ Partial Public Class MDIParent1
 
         ' Only a MainForm child is handled; any other active child leaves the window unchanged
         ' apart from the flags set above.
-        If TypeOf EncoderState.Form03 Is MainForm Then  ' umwandlung in Unterform
-            Dim MForm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then  ' umwandlung in Unterform
+            Dim MForm As MainForm = EncoderState.ActiveScanForm
             MForm.GetGlobalSettings()
             MForm.lblDistCalc.Text = StringTable.DecodeString(12172)
             ' Dirty True means layer mode is on, so this call switches it off and returns.
@@ -87,7 +87,7 @@ Partial Public Class MDIParent1
                     RuntimeOptions.Ready = False
                     tsHyperbola.Enabled = False
                     RuntimeOptions.Offset = 1
-                    Dim MaxTraces As Long = EncoderState.Int07
+                    Dim MaxTraces As Long = EncoderState.TotalTraceCount
                     ' This gives 100 layer rows and MaxTraces + 1 trace columns.
                     ReDim RuntimeOptions.Matrix(99, MaxTraces)
                     Dim Cz As Short
@@ -196,11 +196,11 @@ Partial Public Class MDIParent1
 
         Dim filenum As Integer = FreeFile()
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         ' GetLayer runs only for a MainForm child, after its labels hold the current signal and
         ' trace settings.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim MForm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim MForm As MainForm = EncoderState.ActiveScanForm
             MForm.lblSBrD.Text = RuntimeOptions.Threshold
             MForm.lblProz.Text = RuntimeOptions.FrameRate
             ' Timestamp is set by implicit conversion from the trace field, which must hold a

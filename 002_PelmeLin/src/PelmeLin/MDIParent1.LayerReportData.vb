@@ -35,7 +35,7 @@ Partial Public Class MDIParent1
         Dim maxRates As Single, minRates As Single, maxVol As Single, minVol As Single, maxProv As Single, minProv As Single
         Dim indexofperiods As Integer = 0
         Dim deltaTau As Single = 0, Dvg As Single = 0, STau0 As Single = 0, STaud As Single = 0
-        Dim VpsrTP As Single = EncoderState.Factor05 / EncoderState.SampleCount
+        Dim VpsrTP As Single = EncoderState.TimeRangeNs / EncoderState.SampleCount
         Dim reas_sh70 As Single, pogint As Single, prv As Single, tmp As Single, reas_sh70znam As Single, pogintznam As Single
         Dim slref As String = Nothing
         Dim i As Long
@@ -52,13 +52,13 @@ Partial Public Class MDIParent1
         End If
         RuntimeOptions.Levels(EncoderState.Short77) = CSng(ElemInARowStr)
         Dim Vpsrad As Single = HyperbolaState.Wavelength * 0.000000001 / ((RuntimeOptions.Damping) ^ 0.5)
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         Dim fr As MainForm
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            fr = CType(EncoderState.Form03, MainForm)
-            ' Factor09 is refreshed only when the active child is a MainForm; otherwise the
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            fr = CType(EncoderState.ActiveScanForm, MainForm)
+            ' ScansPerMeter is refreshed only when the active child is a MainForm; otherwise the
             ' previous value is kept.
-            EncoderState.Factor09 = CSng(fr.lblScMet.Text)
+            EncoderState.ScansPerMeter = CSng(fr.lblScMet.Text)
         End If
         ' Squaring then taking the root drops the sign, so pogint = 0.15 * |level| / (Wavelength *
         ' 1e-9). Example: Wavelength 10 and level 1e-8 give reas_sh70 = 1 and pogint = 0.15.
@@ -76,21 +76,21 @@ Partial Public Class MDIParent1
             End If
             If RuntimeOptions.Paused = True Then
                 If RuntimeOptions.Armed = True Then
-                    RuntimeOptions.Decay = CLng(RuntimeOptions.Gamma * EncoderState.Factor09)
+                    RuntimeOptions.Decay = CLng(RuntimeOptions.Gamma * EncoderState.ScansPerMeter)
                 End If
             End If
         End If
 
         ' pb.Value is set to each sample index, so the indices are expected to lie within
-        ' 0..Int07.
-        My.Forms.CustomReport.ProgressBar.Maximum = EncoderState.Int07
+        ' 0..TotalTraceCount.
+        My.Forms.CustomReport.ProgressBar.Maximum = EncoderState.TotalTraceCount
         My.Forms.CustomReport.ProgressBar.Minimum = 0
         My.Forms.CustomReport.ProgressBar.Value = 0
 
         ' Prov and Rates are indexed by the sample index i. The ReDim Preserve arrays are indexed
         ' by NumTau, the position counted from the first sample.
-        ReDim Prov(EncoderState.Int07)
-        ReDim RuntimeOptions.Rates(EncoderState.Int07)
+        ReDim Prov(EncoderState.TotalTraceCount)
+        ReDim RuntimeOptions.Rates(EncoderState.TotalTraceCount)
         Dim bbVR As Boolean
 
         For i = TextSettings.TextMarginLeft To TextSettings.TextMarginTop - 1
@@ -108,7 +108,7 @@ Partial Public Class MDIParent1
             ReDim Preserve Scan(NumTau)
 
             freg(NumTau) = i
-            tmp = i / EncoderState.Factor09
+            tmp = i / EncoderState.ScansPerMeter
             ss0 = Format(tmp, StringTable.DecodeString(55272))
             Scan(NumTau) = CSng(ss0)
             tmp = RuntimeOptions.Matrix(EncoderState.Short77, i) * VpsrTP

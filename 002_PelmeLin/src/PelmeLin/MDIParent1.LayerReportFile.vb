@@ -39,7 +39,7 @@ Partial Public Class MDIParent1
         Dim sag As Single = 0.0#
         Dim sah, sai, SAMC As Single
 
-        SAMC = App.Globals.Factor05 / App.Globals.SampleCount
+        SAMC = App.Globals.TimeRangeNs / App.Globals.SampleCount
 
         Dim mSW As StreamWriter
         ' AppendText creates the file if it is missing and otherwise adds after its current
@@ -102,16 +102,16 @@ Partial Public Class MDIParent1
 
             ttext = Nothing
             ' Columns follow a fixed order that the data rows repeat: 92, 93, 83, 84, 85, 86, 88,
-            ' 90 (three), 91 (two). With Int30 = 0 each column is 3 spaces plus 15 padded
-            ' characters. With Int30 = 1 columns are joined by the delimiter with none in front of
-            ' the first. Any other Int30 value omits the column.
+            ' 90 (three), 91 (two). With ReportFormat = 0 each column is 3 spaces plus 15 padded
+            ' characters. With ReportFormat = 1 columns are joined by the delimiter with none in front of
+            ' the first. Any other ReportFormat value omits the column.
             If App.Globals.Short92 = 1 Then
                 V = App.StringTable.DecodeString(55283)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     ' In VB, Nothing compares equal to "", so the first column starts the line
                     ' without a leading delimiter.
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
@@ -119,124 +119,124 @@ Partial Public Class MDIParent1
             End If
             If App.Globals.Short93 = 1 Then
                 V = App.StringTable.DecodeString(55300) & Ftxtout
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
             If App.Globals.Short83 = 1 Then
                 V = App.StringTable.DecodeString(55319)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short84 = 1 Then
                 V = App.StringTable.DecodeString(55340)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short85 = 1 Then
                 V = thks & App.StringTable.DecodeString(3773) & Ftxtout
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short86 = 1 Then
                 V = thks2 & App.StringTable.DecodeString(3773) & Ftxtout
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short88 = 1 Then
                 V = App.StringTable.DecodeString(55361)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short90 = 1 Then
                 V = App.StringTable.DecodeString(55390)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55407)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55426)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             If App.Globals.Short91 = 1 Then
                 V = App.StringTable.DecodeString(55443)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
                 V = App.StringTable.DecodeString(55456)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     ttext += Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
             mSW.WriteLine(ttext)
         End If
 
-        ' Factor09 is the divisor for trace depth below. It is refreshed only when the active MDI
+        ' ScansPerMeter is the divisor for trace depth below. It is refreshed only when the active MDI
         ' child is a MainForm and otherwise keeps its previous value.
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim nf As MainForm
-            nf = DirectCast(App.Globals.Form03, MainForm)
-            App.Globals.Factor09 = nf.lblScMet.Text
+            nf = DirectCast(App.Globals.ActiveScanForm, MainForm)
+            App.Globals.ScansPerMeter = nf.lblScMet.Text
         End If
 
         Dim sw, f, do1, dd, V0, dg As Single
@@ -248,14 +248,14 @@ Partial Public Class MDIParent1
         'For Test Only:
         V0 = ((App.HyperbolaState.Wavelength * 1.0E-9) / App.RuntimeOptions.Levels(App.Globals.Short77)) ^ 2
         dd = 0.3 / (2 * (V0) ^ 0.5)
-        My.Forms.CustomReport.ProgressBar.Maximum = App.Globals.Int07
+        My.Forms.CustomReport.ProgressBar.Maximum = App.Globals.TotalTraceCount
         My.Forms.CustomReport.ProgressBar.Minimum = 0
         My.Forms.CustomReport.ProgressBar.Value = 0
         ' VWD_1 and Rates are indexed by trace number i, not by row counter, so every i visited by
-        ' the loop must lie in 0 to Int07. The ReDim also clears any rates left from an earlier
+        ' the loop must lie in 0 to TotalTraceCount. The ReDim also clears any rates left from an earlier
         ' report.
-        ReDim VWD_1(App.Globals.Int07)
-        ReDim App.RuntimeOptions.Rates(App.Globals.Int07)
+        ReDim VWD_1(App.Globals.TotalTraceCount)
+        ReDim App.RuntimeOptions.Rates(App.Globals.TotalTraceCount)
 
         ' Decay is the step between traces. A zero step never ends the loop, and a step with the
         ' wrong sign for the two margins runs no iterations.
@@ -276,38 +276,38 @@ Partial Public Class MDIParent1
             RTM(ctr) = i
             If App.Globals.Short92 = 1 Then
                 V = CStr(i)
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
 
             ' Depth is the trace index divided by the scale read from the MainForm label.
-            do1 = i / App.Globals.Factor09
+            do1 = i / App.Globals.ScansPerMeter
             V = Format(do1, App.StringTable.DecodeString(55272))
             ' Storing the parsed formatted text keeps the saved depth equal to the printed one,
             ' rounding included. Rates, VWD_1, MUU, MUW and MU follow the same rule.
             DP(ctr) = CSng(V)
             If App.Globals.Short93 = 1 Then
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
             If App.Globals.Short83 = 1 Then
                 If Not App.Globals.Short77 = -1 Then
                     V = App.RuntimeOptions.Grid(App.Globals.Short77, i)
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -324,11 +324,11 @@ Partial Public Class MDIParent1
             ' skipped. The flag is reset after each trace.
             If V = App.StringTable.DecodeString(29280) Or do1 = 0.0 Then DISCHARGE_his = True
             If App.Globals.Short84 = 1 Then
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -342,11 +342,11 @@ Partial Public Class MDIParent1
             End If
             If V = App.StringTable.DecodeString(29280) Then DISCHARGE = True
             If App.Globals.Short85 = 1 Then
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -367,11 +367,11 @@ Partial Public Class MDIParent1
                 VWD_1(i) = CSng(V)
             End If
             If App.Globals.Short86 = 1 Then
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -383,11 +383,11 @@ Partial Public Class MDIParent1
             V = Format(do1, App.StringTable.DecodeString(55469))
 
             If App.Globals.Short88 = 1 Then
-                If App.Globals.Int30 = 0 Then
+                If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
                 End If
-                If App.Globals.Int30 = 1 Then
+                If App.Globals.ReportFormat = 1 Then
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
@@ -400,11 +400,11 @@ Partial Public Class MDIParent1
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUU(ctr) = CDbl(V)
                 If App.Globals.Short90 = 1 Then
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -413,11 +413,11 @@ Partial Public Class MDIParent1
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUW(ctr) = CDbl(V)
                 If App.Globals.Short90 = 1 Then
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If
@@ -426,11 +426,11 @@ Partial Public Class MDIParent1
                 V = Format(do2, App.StringTable.DecodeString(55507))
                 MU(ctr) = CDbl(V)
                 If App.Globals.Short90 = 1 Then
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(17908) & V
                     End If
                 End If
@@ -442,22 +442,22 @@ Partial Public Class MDIParent1
                     VWD(ctr) = do2D
 
                     V = do2D.ToString
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                     V = App.StringTable.DecodeString(29280)
                     Dim DFD As Double = App.AppSettings3.OffsetValues(i)
                     VPGF(ctr) = DFD
                     V = DFD.ToString
-                    If App.Globals.Int30 = 0 Then
+                    If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
                     End If
-                    If App.Globals.Int30 = 1 Then
+                    If App.Globals.ReportFormat = 1 Then
                         If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                     End If
                 End If

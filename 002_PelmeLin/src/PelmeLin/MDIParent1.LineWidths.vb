@@ -28,9 +28,9 @@ Partial Public Class MDIParent1
         End If
         ' Only the active MDI child is affected. When there is none, or it is not a MainForm,
         ' nothing below runs, but DisactLayers and DoneHyperbola above have already taken effect.
-        App.Globals.Form03 = ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             ' With ToolMode 7 and TabStop -1 the handler stops before the width is touched, so the
             ' width, menu and button keep their old state. DisactLayers and DoneHyperbola have
             ' already run by then. And does not short-circuit, so both sides are always evaluated.
@@ -83,17 +83,17 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth5Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         On Error GoTo L0
-        ' Here Form03 is taken before DisactLayers and DoneHyperbola run; the width 4, 9 and 10
+        ' Here ActiveScanForm is taken before DisactLayers and DoneHyperbola run; the width 4, 9 and 10
         ' handlers take it after them.
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -130,15 +130,15 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth6Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem7.Click
         On Error GoTo L0
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -175,15 +175,15 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth7Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem8.Click
         On Error GoTo L0
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -220,15 +220,15 @@ L0:
     ''' </summary>
     Private Sub OnLineWidth8Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem9.Click
         On Error GoTo L0
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         If App.RuntimeOptions.Dirty Then
             DisactLayers()
         End If
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -271,9 +271,9 @@ L0:
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        App.Globals.Form03 = ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
                 MsgBox(App.StringTable.DecodeString(56604), MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -317,9 +317,9 @@ L0:
         If App.HyperbolaState.IsDrawing Then
             DoneHyperbola()
         End If
-        App.Globals.Form03 = ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim n As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim n As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             App.DrawState.LineWidth = 10
             btnLineW.Text = CStr(App.DrawState.LineWidth) & App.StringTable.DecodeString(50151)
             ToolStripMenuItem2.Checked = False

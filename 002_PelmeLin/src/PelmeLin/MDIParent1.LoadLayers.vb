@@ -19,8 +19,8 @@ Partial Public Class MDIParent1
         Dim DUMPARRAY(1, 1) As String
         Dim c As MainForm
 
-        Form03 = Me.ActiveMdiChild
-        If (TypeOf (Form03) Is MainForm) Then c = Form03 Else Exit Sub
+        ActiveScanForm = Me.ActiveMdiChild
+        If (TypeOf (ActiveScanForm) Is MainForm) Then c = ActiveScanForm Else Exit Sub
 
         DonTDraw()
 
@@ -128,7 +128,7 @@ Partial Public Class MDIParent1
                 End If
 
                 ' Fix truncates toward zero. For example, 2.5 * 10 / 4 = 6.25 is stored as 6.
-                Matrix(cPos, CInt(Pos1)) = Fix((tmp * Globals.SampleCount / Factor05))
+                Matrix(cPos, CInt(Pos1)) = Fix((tmp * Globals.SampleCount / TimeRangeNs))
                 Matrix(cPos, 0) = cPos
                 cPos = cPos + 1
 
@@ -229,10 +229,10 @@ Partial Public Class MDIParent1
     Private Sub RemoveSelectedLayer(sender As Object, e As EventArgs) Handles btnDeletelayer.Click
         Dim c As MainForm
 
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         ' From here on any runtime error is skipped and the next statement runs.
         On Error Resume Next
-        If (TypeOf (Form03) Is MainForm) Then c = Form03 Else Exit Sub
+        If (TypeOf (ActiveScanForm) Is MainForm) Then c = ActiveScanForm Else Exit Sub
 
         DonTDraw()
 
@@ -260,7 +260,7 @@ Partial Public Class MDIParent1
         Dim j As Int64
         GetSelectedLayer_Index()
 
-        For j = 0 To Int07 - 1
+        For j = 0 To TotalTraceCount - 1
             ' The same -100 empty marker used when loading.
             Matrix(RuntimeOptions.Height, j) = -100
         Next
@@ -293,8 +293,8 @@ Partial Public Class MDIParent1
     Private Sub ShowLayersView(sender As Object, e As EventArgs) Handles btnAddLayer.Click
         Dim c As MainForm
 
-        Form03 = Me.ActiveMdiChild
-        If (TypeOf (Form03) Is MainForm) Then c = Form03 Else Exit Sub
+        ActiveScanForm = Me.ActiveMdiChild
+        If (TypeOf (ActiveScanForm) Is MainForm) Then c = ActiveScanForm Else Exit Sub
 
         DonTDraw()
 
@@ -332,10 +332,10 @@ Partial Public Class MDIParent1
         ShowProfileT.Checked = True
         OnlyLayersT.Checked = False
         SplitWindowT.Checked = False
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (Form03) Is MainForm Then
-            Dim CC As MainForm = Form03
+        If TypeOf (ActiveScanForm) Is MainForm Then
+            Dim CC As MainForm = ActiveScanForm
             Flag33 = True
             Locked = True
             If RuntimeOptions.Closed Then

@@ -34,11 +34,11 @@ Partial Public Class MDIParent1
 
     Private Sub OnActiveChildChangedVelocity(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VelocityAnalysisToolStripMenuItem1.Click
 
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Dim objV = CType(EncoderState.Form03, MainForm)
+            Dim objV = CType(EncoderState.ActiveScanForm, MainForm)
 
             CallVelocityAnalysis()
 
@@ -60,11 +60,11 @@ Partial Public Class MDIParent1
 
         Else
 
-            EncoderState.Form03 = Me.ActiveMdiChild
+            EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-            If TypeOf (EncoderState.Form03) Is MainForm Then
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
-                Dim M As MainForm = CType(EncoderState.Form03, MainForm)
+                Dim M As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
                 ' Each list is emptied and then seeded with one entry holding the current setting.
                 lstMacro.Items.Clear()
@@ -85,15 +85,15 @@ Partial Public Class MDIParent1
 
                 I = M.lstSampl.Items.Add(EncoderState.SampleCount)
 
-                M.ScaleMarkerList.Items.Add(EncoderState.Factor09)
+                M.ScaleMarkerList.Items.Add(EncoderState.ScansPerMeter)
 
-                I = M.lstRange.Items.Add(EncoderState.Factor05)
+                I = M.lstRange.Items.Add(EncoderState.TimeRangeNs)
 
 
                 I = M.lstScansB.Items.Add(EncoderState.Long15)
 
 
-                I = M.SpectraList.Items.Add(EncoderState.Int07)
+                I = M.SpectraList.Items.Add(EncoderState.TotalTraceCount)
 
                 M.UrLabel.Text = "Stop Recording Macro!"
                 ' The channel count in use is kept before it is forced to 2.
@@ -149,18 +149,18 @@ Partial Public Class MDIParent1
 
     Private Sub ShowCalibrationDialog()
 
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
-            Dim M As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim M As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             M.GetGlobalSettings()
 
             ' The FFT uses the full sample range and the full cut range. Text12 is taken from the
             ' child so GetFFT_Data reads its current file.
             SignalBuffers.StartSample = 1
-            SignalBuffers.EndSample = EncoderState.Int07
+            SignalBuffers.EndSample = EncoderState.TotalTraceCount
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = CShort(EncoderState.SampleCount)
             EncoderState.Text12 = M.lblTempF.Text
@@ -228,13 +228,13 @@ Partial Public Class MDIParent1
 
             x = CShort(s)
 
-            ' This is x times Factor05·1e-9/SampleCount. With Factor05 = 50, SampleCount = 512 and x = 100
+            ' This is x times TimeRangeNs·1e-9/SampleCount. With TimeRangeNs = 50, SampleCount = 512 and x = 100
             ' it is about 9.77e-9.
-            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.SampleCount
+            CoreValues.Ratio = x * (EncoderState.TimeRangeNs * 1.0E-9) / EncoderState.SampleCount
 
             theta = CSng(CoreValues.Ratio * _
                     _halfWidth * _
-                    EncoderState.Factor09)
+                    EncoderState.ScansPerMeter)
 
             y = 0
 
@@ -265,11 +265,11 @@ Partial Public Class MDIParent1
 
             x = CShort(s)
 
-            CoreValues.Ratio = x * (EncoderState.Factor05 * 1.0E-9) / EncoderState.SampleCount
+            CoreValues.Ratio = x * (EncoderState.TimeRangeNs * 1.0E-9) / EncoderState.SampleCount
 
             theta = CSng(CoreValues.Ratio * _
                     _halfWidth * _
-                    EncoderState.Factor09)
+                    EncoderState.ScansPerMeter)
 
             y = 0
 
@@ -295,11 +295,11 @@ Partial Public Class MDIParent1
 
     Private Sub ExportAscanData()
 
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
-            Dim M As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim M As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
 
             Dim HSL As Long
@@ -432,12 +432,12 @@ Partial Public Class MDIParent1
                 For y = 0 To (EncoderState.SampleCount - 1)
 
 
-                    ' Samples are scaled and then clamped to ±Factor06 before being stored as
+                    ' Samples are scaled and then clamped to ±AmplitudeMax before being stored as
                     ' singles.
                     shVal = CInt(echoMig(y) * _amplitudeScale)
 
-                    If shVal > EncoderState.Factor06 Then shVal = CInt(EncoderState.Factor06)
-                    If shVal < -EncoderState.Factor06 Then shVal = CInt(-EncoderState.Factor06)
+                    If shVal > EncoderState.AmplitudeMax Then shVal = CInt(EncoderState.AmplitudeMax)
+                    If shVal < -EncoderState.AmplitudeMax Then shVal = CInt(-EncoderState.AmplitudeMax)
 
                     fSingVal = shVal
 
@@ -579,11 +579,11 @@ Partial Public Class MDIParent1
         End If
 
 
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
-            Dim M As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim M As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             ' Label1's file becomes the current scan file before the redraw.
             M.lblTempF.Text = Label1.Text

@@ -80,10 +80,10 @@ Partial Public Class MDIParent1
 
             For scount = My.Application.OpenForms.Count - 1 To 0 Step -1
                 If My.Application.OpenForms.Item(scount).IsMdiChild Then
-                    EncoderState.Form03 = My.Application.OpenForms.Item(scount)
+                    EncoderState.ActiveScanForm = My.Application.OpenForms.Item(scount)
 
-                    If TypeOf EncoderState.Form03 Is MainForm Then
-                        tform = EncoderState.Form03
+                    If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                        tform = EncoderState.ActiveScanForm
 
                         ' Only profiles whose lblWigg reads 0 are collected.
                         If Not (tform.lblWigg.Text = 2) And tform.lblWigg.Text = 0 Then
@@ -158,10 +158,10 @@ Partial Public Class MDIParent1
         My.Forms.SaveBatch.ShowDialog()
     End Sub
     Private Sub ApplySettingsToActiveChild(sender As Object, e As EventArgs) Handles tstMultiview.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             tform.GetGlobalSettings()
 
@@ -195,10 +195,10 @@ Partial Public Class MDIParent1
     Private Sub ApplyTempLabel(sender As Object, e As System.EventArgs) Handles SpeedTrackBar.GotFocus
         ' Any error, including one from the redraw, jumps straight to the end with no message.
         On Error GoTo ExitLined
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             tform.lblTempF.Text = Label1.Text
             EncoderState.Text12 = tform.lblTempF.Text
@@ -211,10 +211,10 @@ ExitLined:
     Private Sub UpdateSpeedAndRdp(sender As System.Object, e As System.EventArgs) Handles SpeedTrackBar.ValueChanged
         ' The flag stays True only while this handler runs and is reset at the end.
         _isFftEnabled = True
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Dim tform As MainForm = EncoderState.Form03
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             tform.lblTempF.Text = Label1.Text
             EncoderState.Text12 = tform.lblTempF.Text
@@ -270,9 +270,9 @@ ExitLined:
     End Sub
 
     Private Sub ShowProfileView3(sender As Object, e As System.EventArgs)
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             EncoderState.Flag33 = True
             ShowProfileT.Checked = True
@@ -313,9 +313,9 @@ ExitLined:
     End Sub
 
     Private Sub ShowOnlyLayersView(sender As Object, e As System.EventArgs)
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             EncoderState.Flag33 = False
             ShowProfileT.Checked = False
@@ -363,10 +363,10 @@ ExitLined:
 
         ShowOnlyBscan()
 
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         EncoderState.Flag33 = True
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
             tform.ResizeMe()
 
             tform.SplitContainer1.Refresh()
@@ -393,11 +393,11 @@ ExitLined:
     Private Sub UpdateRangeLabels()
         On Error GoTo ExitLined
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
 
             ' UrLabel.Text is used as the item index. A bad index is caught by On Error and leaves
-            ' the labels only partly updated. This uses whatever Form03 the caller last set.
+            ' the labels only partly updated. This uses whatever ActiveScanForm the caller last set.
             tform.lblEnd.Text = tform.lstEnd.Items(tform.UrLabel.Text)
             tform.lblStart.Text = 0
             tform.lblRange_start.Text = 0
@@ -420,10 +420,10 @@ ExitLined:
     End Sub
 
     Private Sub ShowMultiviewForActive(sender As Object, e As EventArgs) Handles MultiviewToolStripMenuItem.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim tform As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim tform As MainForm = EncoderState.ActiveScanForm
             CallMultiview()
         End If
     End Sub
@@ -433,7 +433,7 @@ ExitLined:
     End Sub
 
     Private Sub ApplyActiveChildChanges(sender As Object, e As EventArgs) Handles TopographyToolStripMenuItem.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         ShowChildSettingsDialog()
     End Sub
 

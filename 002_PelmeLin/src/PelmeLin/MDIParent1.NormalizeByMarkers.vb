@@ -7,11 +7,11 @@ Partial Public Class MDIParent1
     Inherits System.Windows.Forms.Form
 
     Private Sub ValidateMarkerState()
-        Form03 = ActiveMdiChild
+        ActiveScanForm = ActiveMdiChild
         Dim WasMarkerMade As Boolean = False
         Dim WasGPSmake As Boolean = False
-        If TypeOf Form03 Is MainForm Then
-            With CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            With CType(ActiveScanForm, MainForm)
                 Call .GetGlobalSettings()
                 .lblDistCalc.Text = StringTable.GetString2(57) ' "0" 
                 Text12 = .lblTempF.Text
@@ -121,9 +121,9 @@ Partial Public Class MDIParent1
             ' Closing the pane resets all velocity state: both grids, the labels, Member_F and
             ' LastIndex.
             Me.ToolB.Visible = False
-            If TypeOf Form03 Is MainForm Then
+            If TypeOf ActiveScanForm Is MainForm Then
                 Dim rid As Short = 0
-                With CType(Form03, MainForm)
+                With CType(ActiveScanForm, MainForm)
                     Me.LeftDataGrid.Rows.Clear()
                     Me.DataGrid.Rows.Clear()
                     .DeleteLabels()
@@ -178,9 +178,9 @@ Partial Public Class MDIParent1
         ' Any runtime error, such as label text that is not a number, jumps to err_ and leaves the
         ' sub with the arrays possibly half updated.
         On Error GoTo err_
-        Form03 = ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            With CType(Form03, MainForm)
+        ActiveScanForm = ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            With CType(ActiveScanForm, MainForm)
                 Dim LPU As Long = .HorizontalScroll.Value
                 ' A negative scroll value is clamped to 1, not to 0.
                 If LPU < 0 Then LPU = 1
@@ -238,9 +238,9 @@ err_:
         Dim fs As System.IO.FileStream
         Dim strDtFileName As String = Text44 & StringTable.GetString2(239)  ' "\intpdata.int"
 
-        Form03 = ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            With CType(Form03, MainForm)
+        ActiveScanForm = ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            With CType(ActiveScanForm, MainForm)
                 If HyperbolaState.ShowHyperbolas Then
                     ' Member_F is turned off for the first refresh, so the labels are cleared. It
                     ' is turned back on for the second refresh.
@@ -284,9 +284,9 @@ err_:
     Private Sub OnSettingsClick()
 
         ' Display settings form
-        Form03 = ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            With CType(Form03, MainForm)
+        ActiveScanForm = ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            With CType(ActiveScanForm, MainForm)
                 .GetGlobalSettings()
                 .lblDistCalc.Text = "0"
                 ' Loop is a keyword, so the form name is bracketed.
@@ -298,9 +298,9 @@ err_:
     End Sub
 
     Private Sub OnDConstDialogClick()
-        Form03 = ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            With CType(Form03, MainForm)
+        ActiveScanForm = ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            With CType(ActiveScanForm, MainForm)
                 .GetGlobalSettings()
                 ' Factor08 is taken from lblDconst before the dialog opens. It throws if the text
                 ' is not numeric.
@@ -331,7 +331,7 @@ err_:
     End Sub
 
     Private Sub OnCropButtonClick(sender As Object, e As EventArgs) Handles CropToolStripMenuItem.Click
-        Form03 = ActiveMdiChild
+        ActiveScanForm = ActiveMdiChild
         ' Cut and crop are exclusive, so cut is unchecked before crop is checked.
         If btnCut.Checked Then btnCut.Checked = False
         btnCrop.Checked = True

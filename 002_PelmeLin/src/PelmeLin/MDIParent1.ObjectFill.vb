@@ -6,9 +6,9 @@ Partial Public Class MDIParent1
     Private Sub OnRenderButtonClick(sender As System.Object, e As System.EventArgs) Handles tsRender.Click
         ' Every action needs a MainForm as active child. With no child, or another form, the click
         ' does nothing.
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim f As MainForm = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim f As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             ' Object 7 with TabStop -1 gets a message and no changes, since TabStop is used as the
             ' grid row further down.
             If App.DrawState.DrawMode = 7 And App.Globals.TabStop = -1 Then
@@ -243,9 +243,9 @@ errorL:
         ' The level is stored in DrawState even when no mark is being edited and nothing is saved
         ' below.
         App.DrawState.varTranspProz = 10
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            F = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            F = CType(App.Globals.ActiveScanForm, MainForm)
             If App.Globals.IsPrinting Then
                 ' Column 4 of the edited row holds the transparency percentage, here 10.
                 App.Globals.Grid(App.Globals.TabStop, 4) = App.DrawState.varTranspProz
@@ -280,9 +280,9 @@ errorL:
         Transparency80MenuItem.Checked = False
         Transparency90MenuItem.Checked = False
         App.DrawState.varTranspProz = 20
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            F = CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            F = CType(App.Globals.ActiveScanForm, MainForm)
             If App.Globals.IsPrinting Then
                 ' Column 4 holds the transparency percentage, here 20. The save and reset then
                 ' follow as in the 10 percent handler.

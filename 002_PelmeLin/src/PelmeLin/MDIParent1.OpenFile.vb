@@ -95,17 +95,17 @@ Partial Public Class MDIParent1
             For Each CurPath In OpenDialog.FileNames
 
                 ' Clear the values a reader fills in, so the check at 312 sees only this file's
-                ' Int07 and SampleCount and not the previous file's.
+                ' TotalTraceCount and SampleCount and not the previous file's.
                 EncoderState.Text21 = ""
                 EncoderState.Text12 = ""
                 EncoderState.Text23 = ""
-                EncoderState.Long06 = 0
+                EncoderState.LoadedFileLength = 0
                 EncoderState.SampleCount = 0
                 EncoderState.Short05 = 0
-                EncoderState.Int07 = 0
-                EncoderState.Factor06 = 0
+                EncoderState.TotalTraceCount = 0
+                EncoderState.AmplitudeMax = 0
                 EncoderState.Factor07 = 0
-                EncoderState.Factor05 = 0
+                EncoderState.TimeRangeNs = 0
                 AppSettings3.Gain = 0
                 AppSettings3.Bias = 10000
 
@@ -138,12 +138,12 @@ Partial Public Class MDIParent1
                 DataConverter._isBusy = False
 
                 ' The extension includes the leading dot and is lower-cased, so matching ignores
-                ' case. An extension that matches no branch runs no reader. Int07 and SampleCount then
+                ' case. An extension that matches no branch runs no reader. TotalTraceCount and SampleCount then
                 ' stay 0, and the file is not shown.
                 If LCase(FileExt) = StringTable.DecodeString(11735) Then
 
                     ' Each branch sets exactly one of Flag07..Flag16 True and the rest False, then
-                    ' sets Int05 to a format code. The later code uses these to know which reader
+                    ' sets SourceFormatCode to a format code. The later code uses these to know which reader
                     ' filled the state.
                     EncoderState.Flag07 = True
                     EncoderState.Flag08 = False
@@ -155,7 +155,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag14 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 0
+                    EncoderState.SourceFormatCode = 0
                     AppState.IsLoaded = False
 
                     BinaryDataLoader.LoadSampleFile()
@@ -184,7 +184,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag15 = False
                     EncoderState.Flag14 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 0
+                    EncoderState.SourceFormatCode = 0
                     ' Only this branch sets AppState.IsLoaded True. The branch at 121 sets it
                     ' False, and the other branches leave it as it was.
                     AppState.IsLoaded = True
@@ -206,7 +206,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 1
+                    EncoderState.SourceFormatCode = 1
 
                     SampleFileConverter.RunConversion()
 
@@ -225,7 +225,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 2
+                    EncoderState.SourceFormatCode = 2
 
                     CalibrationData.Initialize()
 
@@ -243,7 +243,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag07 = False
                     EncoderState.Flag08 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 3
+                    EncoderState.SourceFormatCode = 3
                     EncoderState.Flag15 = False
 
                     SpectrumFileReader.Initialize()
@@ -263,9 +263,9 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    ' This branch calls no reader. Int07 and SampleCount stay at the 0 set at 90-92, so
+                    ' This branch calls no reader. TotalTraceCount and SampleCount stay at the 0 set at 90-92, so
                     ' such a file always clears Flag19 at 313 and gets no window.
-                    EncoderState.Int05 = 4
+                    EncoderState.SourceFormatCode = 4
 
                 End If
 
@@ -281,7 +281,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 5
+                    EncoderState.SourceFormatCode = 5
 
                     BinaryConverter.Convert()
 
@@ -299,7 +299,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 6
+                    EncoderState.SourceFormatCode = 6
 
                     DataLoader.LoadDataFile()
 
@@ -317,7 +317,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag08 = False
                     EncoderState.Flag15 = True
                     EncoderState.Flag16 = False
-                    EncoderState.Int05 = 12
+                    EncoderState.SourceFormatCode = 12
 
                     TrackFileProcessor.Execute()
 
@@ -335,15 +335,15 @@ Partial Public Class MDIParent1
                     EncoderState.Flag14 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = True
-                    EncoderState.Int05 = 13
+                    EncoderState.SourceFormatCode = 13
 
                     ReportDataLoader.LoadReportData()
 
                 End If
 
-                ' A file counts as holding data only when both Int07 and SampleCount are positive. For
-                ' example, Int07 = 3 with SampleCount = 0 clears Flag19.
-                If EncoderState.Int07 <= 0 Or EncoderState.SampleCount <= 0 Then
+                ' A file counts as holding data only when both TotalTraceCount and SampleCount are positive. For
+                ' example, TotalTraceCount = 3 with SampleCount = 0 clears Flag19.
+                If EncoderState.TotalTraceCount <= 0 Or EncoderState.SampleCount <= 0 Then
                     EncoderState.Flag19 = False
                 End If
 
@@ -355,16 +355,16 @@ Partial Public Class MDIParent1
 
                     If EncoderState.Short04 = 1 Then
 
-                        ' Form01 is replaced for each file. Windows from earlier files stay open
+                        ' LastOpenedChildForm is replaced for each file. Windows from earlier files stay open
                         ' as MDI children of this form.
-                        EncoderState.Form01 = New MainForm
-                        EncoderState.Form01.MdiParent = Me
+                        EncoderState.LastOpenedChildForm = New MainForm
+                        EncoderState.LastOpenedChildForm.MdiParent = Me
 
 
                         ' The window title and Text43 are the file name without its folder.
-                        EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
                         EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
-                        EncoderState.Form01.Show()
+                        EncoderState.LastOpenedChildForm.Show()
                         ' The parent form is brought back in front after the child window is
                         ' shown.
                         Me.BringToFront()

@@ -44,14 +44,14 @@ Partial Public Class MDIParent1
         EncoderState.Text23 = ""
 
         BinaryDataLoader.Depth = 0
-        EncoderState.Long06 = 0
+        EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
-        EncoderState.Int07 = 0
+        EncoderState.TotalTraceCount = 0
 
-        EncoderState.Factor06 = 0.0!
+        EncoderState.AmplitudeMax = 0.0!
         EncoderState.Factor07 = 0.0!
-        EncoderState.Factor05 = 0.0!
+        EncoderState.TimeRangeNs = 0.0!
         AppSettings3.Gain = 0.0!
 
         AppSettings3.Bias = 10000
@@ -78,13 +78,13 @@ Partial Public Class MDIParent1
         EncoderState.Text21 = ""
         EncoderState.Text12 = ""
         EncoderState.Text23 = ""
-        EncoderState.Long06 = 0
+        EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
-        EncoderState.Int07 = 0
-        EncoderState.Factor06 = 0.0!
+        EncoderState.TotalTraceCount = 0
+        EncoderState.AmplitudeMax = 0.0!
         EncoderState.Factor07 = 0.0!
-        EncoderState.Factor05 = 0.0!
+        EncoderState.TimeRangeNs = 0.0!
 
         ' Pending UI messages are processed first, then the menus and toolbars are disabled so
         ' nothing else can be started while a reader runs.
@@ -111,7 +111,7 @@ Partial Public Class MDIParent1
         ' Only the branch that calls DataConverter.LoadHeader sets this back to True.
         DataConverter._isBusy = False
         ' These are separate Ifs, not ElseIf, so every test is evaluated. Each matching branch
-        ' sets its own flag True, clears the others and stores a reader number in Int05. Both this
+        ' sets its own flag True, clears the others and stores a reader number in SourceFormatCode. Both this
         ' branch and the next store 0.
         If LCase(strExtension) = StringTable.DecodeString(11735) Then
             EncoderState.Flag07 = True
@@ -124,7 +124,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag14 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 0
+            EncoderState.SourceFormatCode = 0
             BinaryDataLoader.LoadSampleFile()
         End If
 
@@ -147,7 +147,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag15 = False
             EncoderState.Flag14 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 0
+            EncoderState.SourceFormatCode = 0
             DataConverter.LoadHeader()
             DataConverter._isBusy = True
         End If
@@ -165,7 +165,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 1
+            EncoderState.SourceFormatCode = 1
             SampleFileConverter.RunConversion()
         End If
 
@@ -182,7 +182,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 2
+            EncoderState.SourceFormatCode = 2
             CalibrationData.Initialize()
         End If
 
@@ -199,14 +199,14 @@ Partial Public Class MDIParent1
             EncoderState.Flag07 = False
             EncoderState.Flag08 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 3
+            EncoderState.SourceFormatCode = 3
             EncoderState.Flag15 = False
             SpectrumFileReader.Initialize()
 
         End If
 
 
-        ' This branch only sets flags and Int05; it calls no reader.
+        ' This branch only sets flags and SourceFormatCode; it calls no reader.
         If LCase(strExtension) = StringTable.DecodeString(11791) Then
             EncoderState.Flag09 = False
             EncoderState.Flag08 = False
@@ -219,7 +219,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 4
+            EncoderState.SourceFormatCode = 4
         End If
 
 
@@ -234,7 +234,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 5
+            EncoderState.SourceFormatCode = 5
             BinaryConverter.Convert()
 
         End If
@@ -251,7 +251,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 6
+            EncoderState.SourceFormatCode = 6
             DataLoader.LoadDataFile()
 
         End If
@@ -268,7 +268,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = True
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 12
+            EncoderState.SourceFormatCode = 12
             TrackFileProcessor.Execute()
 
         End If
@@ -284,7 +284,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag14 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = True
-            EncoderState.Int05 = 13
+            EncoderState.SourceFormatCode = 13
             ReportDataLoader.LoadReportData()
         End If
 
@@ -297,12 +297,12 @@ Partial Public Class MDIParent1
             End If
 
             If EncoderState.Short04 = 1 Then
-                EncoderState.Form01 = New MainForm()
-                EncoderState.Form01.MdiParent = Me
+                EncoderState.LastOpenedChildForm = New MainForm()
+                EncoderState.LastOpenedChildForm.MdiParent = Me
 
-                EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
-                EncoderState.Form01.Show()
+                EncoderState.LastOpenedChildForm.Show()
 
                 Me.BringToFront()
 
@@ -316,11 +316,11 @@ Partial Public Class MDIParent1
                 ToolStrip.Enabled = True
                 ToolStrip2.Enabled = True
 
-                ' Int27 counts files added to the list. Once four slots are filled, the oldest
+                ' RecentFileCount counts files added to the list. Once four slots are filled, the oldest
                 ' entry at index 0 is dropped and the new one goes in slot 3. For example, A,B,C,D
                 ' becomes B,C,D,new. Strings02, Strings01 and Shorts02 must each have at least 4
                 ' elements.
-                If EncoderState.Int27 > 3 Then
+                If EncoderState.RecentFileCount > 3 Then
                     'danh sachMRU
                     Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
                     EncoderState.Strings02(3) = EncoderState.Text23
@@ -339,9 +339,9 @@ Partial Public Class MDIParent1
                     Me.mnuFile3.Text = EncoderState.Strings01(2)
                     Me.mnuFile4.Text = EncoderState.Strings01(3)
 
-                    ' Int27 stays above 3 (the save caps it at 4). Only its comparison with 3
+                    ' RecentFileCount stays above 3 (the save caps it at 4). Only its comparison with 3
                     ' matters, so the block below does not also run in this call.
-                    EncoderState.Int27 += 1
+                    EncoderState.RecentFileCount += 1
                     Me.SaveResentlyINI()
                     Me.txtM.Focus()
 
@@ -350,39 +350,39 @@ Partial Public Class MDIParent1
                 ' While fewer than four entries exist, the new file goes into the next free slot
                 ' and that slot's menu item is made visible. Strings02 holds the path and
                 ' Strings01 the menu text.
-                If EncoderState.Int27 <= 3 Then
+                If EncoderState.RecentFileCount <= 3 Then
 
-                    EncoderState.Strings02(EncoderState.Int27) = EncoderState.Text23
-                    EncoderState.Strings01(EncoderState.Int27) = EncoderState.Text43
+                    EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
+                    EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
 
                     If isCreatTemp = 1 Then
-                        EncoderState.Shorts02(EncoderState.Int27) = 1
+                        EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
                     Else
-                        EncoderState.Shorts02(EncoderState.Int27) = 0
+                        EncoderState.Shorts02(EncoderState.RecentFileCount) = 0
                     End If
 
-                    If EncoderState.Int27 = 0 Then
-                        Me.mnuFile1.Text = EncoderState.Strings01(EncoderState.Int27)
+                    If EncoderState.RecentFileCount = 0 Then
+                        Me.mnuFile1.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                         Me.mnuFile1.Visible = True
 
                     End If
 
-                    If EncoderState.Int27 = 1 Then
-                        Me.mnuFile2.Text = EncoderState.Strings01(EncoderState.Int27)
+                    If EncoderState.RecentFileCount = 1 Then
+                        Me.mnuFile2.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                         Me.mnuFile2.Visible = True
 
                     End If
 
-                    If EncoderState.Int27 = 2 Then
-                        Me.mnuFile3.Text = EncoderState.Strings01(EncoderState.Int27)
+                    If EncoderState.RecentFileCount = 2 Then
+                        Me.mnuFile3.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                         Me.mnuFile3.Visible = True
                     End If
 
-                    If EncoderState.Int27 = 3 Then
-                        Me.mnuFile4.Text = EncoderState.Strings01(EncoderState.Int27)
+                    If EncoderState.RecentFileCount = 3 Then
+                        Me.mnuFile4.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                         Me.mnuFile4.Visible = True
                     End If
-                    EncoderState.Int27 += 1
+                    EncoderState.RecentFileCount += 1
 
                     Me.SaveResentlyINI()
 

@@ -30,13 +30,13 @@ Partial Public Class MDIParent1
         EncoderState.Text12 = ""
         ' Clearing Text21 here means the later Kill only deletes a file named during this load.
         EncoderState.Text23 = ""
-        EncoderState.Long06 = 0
+        EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
-        EncoderState.Int07 = 0
-        EncoderState.Factor06 = 0.0
+        EncoderState.TotalTraceCount = 0
+        EncoderState.AmplitudeMax = 0.0
         EncoderState.Factor07 = 0.0
-        EncoderState.Factor05 = 0.0
+        EncoderState.TimeRangeNs = 0.0
         tbStop.Visible = True
         ' Lets the stop button paint before the long, blocking load starts.
         Application.DoEvents()
@@ -75,7 +75,7 @@ Partial Public Class MDIParent1
         ' never match. The checks are separate Ifs, so each must decode to a distinct extension.
         If LCase(extName) = StringTable.DecodeString(11735) Then
 
-            ' Each branch sets exactly one of Flag07 to Flag16 and gives Int05 its own value, so
+            ' Each branch sets exactly one of Flag07 to Flag16 and gives SourceFormatCode its own value, so
             ' later code can tell which loader ran.
             EncoderState.Flag07 = True
             EncoderState.Flag08 = False
@@ -87,7 +87,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag14 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 0
+            EncoderState.SourceFormatCode = 0
             BinaryDataLoader.LoadSampleFile()
 
         End If
@@ -114,7 +114,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag15 = False
             EncoderState.Flag14 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 0
+            EncoderState.SourceFormatCode = 0
             DataConverter.LoadHeader()
             DataConverter._isBusy = True
 
@@ -135,7 +135,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 1
+            EncoderState.SourceFormatCode = 1
             SampleFileConverter.RunConversion()
 
         End If
@@ -154,12 +154,12 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 2
+            EncoderState.SourceFormatCode = 2
             CalibrationData.Initialize()
 
         End If
 
-        ' Two extensions share this loader and Int05 value 3.
+        ' Two extensions share this loader and SourceFormatCode value 3.
         If LCase(extName) = StringTable.DecodeString(11771) Or LCase(extName) = StringTable.DecodeString(11780) Then
 
 
@@ -172,7 +172,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag14 = False
             EncoderState.Flag07 = False
             EncoderState.Flag08 = False
-            EncoderState.Int05 = 3
+            EncoderState.SourceFormatCode = 3
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
             SpectrumFileReader.Initialize()
@@ -193,7 +193,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 4
+            EncoderState.SourceFormatCode = 4
 
         End If
 
@@ -210,7 +210,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 5
+            EncoderState.SourceFormatCode = 5
             BinaryConverter.Convert()
 
         End If
@@ -228,7 +228,7 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = False
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 6
+            EncoderState.SourceFormatCode = 6
             DataLoader.LoadDataFile()
 
         End If
@@ -246,17 +246,17 @@ Partial Public Class MDIParent1
             EncoderState.Flag08 = False
             EncoderState.Flag15 = True
             EncoderState.Flag16 = False
-            EncoderState.Int05 = 12
+            EncoderState.SourceFormatCode = 12
             TrackFileProcessor.Execute()
 
         End If
 
         If EncoderState.Flag19 Then
 
-            EncoderState.Form01 = New MainForm
-            EncoderState.Form01.MdiParent = Me
-            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
-            EncoderState.Form01.Show()
+            EncoderState.LastOpenedChildForm = New MainForm
+            EncoderState.LastOpenedChildForm.MdiParent = Me
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Show()
             ' A loader may put an intermediate file path in Text21; it is removed once the window
             ' is shown.
             If EncoderState.Text21 <> "" Then
@@ -267,9 +267,9 @@ Partial Public Class MDIParent1
             ToolStrip.Enabled = True
             ToolStrip2.Enabled = True
 
-            ' This block must come before the Int27 <= 3 block. Otherwise a fourth file would move
-            ' Int27 from 3 to 4 and be added a second time in the same call.
-            If EncoderState.Int27 > 3 Then
+            ' This block must come before the RecentFileCount <= 3 block. Otherwise a fourth file would move
+            ' RecentFileCount from 3 to 4 and be added a second time in the same call.
+            If EncoderState.RecentFileCount > 3 Then
 
                 ' Shift the four slots left, dropping the oldest. For example, [a,b,c,d] becomes
                 ' [b,c,d,new].
@@ -293,54 +293,54 @@ Partial Public Class MDIParent1
                 Me.mnuFile2.Text = EncoderState.Strings01(1)
                 Me.mnuFile3.Text = EncoderState.Strings01(2)
                 Me.mnuFile4.Text = EncoderState.Strings01(3)
-                ' Int27 stays above 3 (the save caps it at 4), so this shifting branch runs for
+                ' RecentFileCount stays above 3 (the save caps it at 4), so this shifting branch runs for
                 ' every later file.
-                EncoderState.Int27 = EncoderState.Int27 + 1
+                EncoderState.RecentFileCount = EncoderState.RecentFileCount + 1
                 SaveResentlyINI()
                 txtM.Focus()
 
             End If
 
-            If EncoderState.Int27 <= 3 Then
+            If EncoderState.RecentFileCount <= 3 Then
 
-                ' While fewer than four files are listed, Int27 is the next free slot (0 to 3),
+                ' While fewer than four files are listed, RecentFileCount is the next free slot (0 to 3),
                 ' and only that slot's menu item is shown.
-                EncoderState.Strings02(EncoderState.Int27) = EncoderState.Text23
-                EncoderState.Strings01(EncoderState.Int27) = EncoderState.Text43
+                EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
+                EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
                 If ndValue = 1 Then
 
-                    EncoderState.Shorts02(EncoderState.Int27) = 1
+                    EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
 
                 Else
 
-                    EncoderState.Shorts02(EncoderState.Int27) = 0
+                    EncoderState.Shorts02(EncoderState.RecentFileCount) = 0
 
                 End If
-                If EncoderState.Int27 = 0 Then
+                If EncoderState.RecentFileCount = 0 Then
 
-                    Me.mnuFile1.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile1.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                     Me.mnuFile1.Visible = True
 
                 End If
-                If EncoderState.Int27 = 1 Then
+                If EncoderState.RecentFileCount = 1 Then
 
-                    Me.mnuFile2.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile2.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                     Me.mnuFile2.Visible = True
 
                 End If
-                If EncoderState.Int27 = 2 Then
+                If EncoderState.RecentFileCount = 2 Then
 
-                    Me.mnuFile3.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile3.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                     Me.mnuFile3.Visible = True
 
                 End If
-                If EncoderState.Int27 = 3 Then
+                If EncoderState.RecentFileCount = 3 Then
 
-                    Me.mnuFile4.Text = EncoderState.Strings01(EncoderState.Int27)
+                    Me.mnuFile4.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                     Me.mnuFile4.Visible = True
 
                 End If
-                EncoderState.Int27 = EncoderState.Int27 + 1
+                EncoderState.RecentFileCount = EncoderState.RecentFileCount + 1
                 SaveResentlyINI()
 
             End If

@@ -50,7 +50,7 @@ Partial Public Class MDIParent1
         App.DataConverter._isBusy = False
         ' The extension is compared in lower case, so its case in the file name does not matter.
         ' GetExtension includes the leading dot. Each branch raises one format flag, clears the
-        ' others and sets Int05 to that format's number.
+        ' others and sets SourceFormatCode to that format's number.
         If LCase(extF) = App.StringTable.DecodeString(11735) Then
             App.Globals.Flag07 = True
             App.Globals.Flag08 = False
@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag14 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 0
+            App.Globals.SourceFormatCode = 0
             App.BinaryDataLoader.LoadSampleFile()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11744) Then
@@ -91,7 +91,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag15 = False
             App.Globals.Flag14 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 0
+            App.Globals.SourceFormatCode = 0
             App.DataConverter.LoadHeader()
             ' _isBusy is True only after this format's header is loaded. It was reset to False
             ' above for every other format.
@@ -109,7 +109,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 1
+            App.Globals.SourceFormatCode = 1
             App.SampleFileConverter.RunConversion()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11762) Then
@@ -124,7 +124,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 2
+            App.Globals.SourceFormatCode = 2
             App.CalibrationData.Initialize()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11771) Or LCase(extF) = App.StringTable.DecodeString(11780) Then
@@ -138,7 +138,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 3
+            App.Globals.SourceFormatCode = 3
             App.Globals.Flag15 = False
             App.SpectrumFileReader.Initialize()
         End If
@@ -154,7 +154,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 4
+            App.Globals.SourceFormatCode = 4
         End If
         If LCase(extF) = App.StringTable.DecodeString(11800) Then
             App.Globals.Flag09 = False
@@ -167,7 +167,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 5
+            App.Globals.SourceFormatCode = 5
             App.BinaryConverter.Convert()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11809) Then
@@ -181,7 +181,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 6
+            App.Globals.SourceFormatCode = 6
             App.DataLoader.LoadDataFile()
         End If
         If LCase(extF) = App.StringTable.DecodeString(11816) Then
@@ -195,7 +195,7 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = True
             App.Globals.Flag16 = False
-            App.Globals.Int05 = 12
+            App.Globals.SourceFormatCode = 12
             App.TrackFileProcessor.Execute()
         End If
         If LCase(extF) = App.StringTable.DecodeString(15991) Then
@@ -209,17 +209,17 @@ Partial Public Class MDIParent1
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
             App.Globals.Flag16 = True
-            App.Globals.Int05 = 13
+            App.Globals.SourceFormatCode = 13
             App.ReportDataLoader.LoadReportData()
         End If
         ' The child window opens only if Flag19 is still True and Short04 is 1. The temporary copy
         ' is deleted only on this path. Text21 is empty when no copy was made, so Kill is skipped.
         If App.Globals.Flag19 = True Then
             If App.Globals.Short04 = 1 Then
-                App.Globals.Form01 = New MainForm
-                App.Globals.Form01.MdiParent = Me
-                App.Globals.Form01.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
-                App.Globals.Form01.Show()
+                App.Globals.LastOpenedChildForm = New MainForm
+                App.Globals.LastOpenedChildForm.MdiParent = Me
+                App.Globals.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
+                App.Globals.LastOpenedChildForm.Show()
                 If App.Globals.Text21 <> "" Then
                     Kill(App.Globals.Text21)
                 End If

@@ -18,11 +18,11 @@ Partial Public Class MDIParent1
         Dim upfile As String = App.Globals.Text01
         Dim sSectionName As String = App.StringTable.DecodeString(50190)
         Dim sKeyName As String = App.StringTable.DecodeString(51040)
-        Dim sVariable As String = CStr(System.Math.Min(App.Globals.Int27, 4))
+        Dim sVariable As String = CStr(System.Math.Min(App.Globals.RecentFileCount, 4))
         ' The count is capped at four, as the entries saved below are, so ReadINI loads the fourth.
         Dim sResult As String = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         Dim tempFileName As String
-        If App.Globals.Int27 >= 1 Then
+        If App.Globals.RecentFileCount >= 1 Then
             sKeyName = App.StringTable.DecodeString(51063)
             tempFileName = App.Globals.Strings02(0)
             ' An empty name is replaced by a table string, so no name key is ever written empty.
@@ -37,7 +37,7 @@ Partial Public Class MDIParent1
             sVariable = CStr(App.Globals.Shorts02(0))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.Globals.Int27 >= 2 Then
+        If App.Globals.RecentFileCount >= 2 Then
             sKeyName = App.StringTable.DecodeString(51084)
             tempFileName = App.Globals.Strings02(1)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
@@ -50,7 +50,7 @@ Partial Public Class MDIParent1
             sVariable = CStr(App.Globals.Shorts02(1))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.Globals.Int27 >= 3 Then
+        If App.Globals.RecentFileCount >= 3 Then
             sKeyName = App.StringTable.DecodeString(51105)
             tempFileName = App.Globals.Strings02(2)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
@@ -63,9 +63,9 @@ Partial Public Class MDIParent1
             sVariable = CStr(App.Globals.Shorts02(2))
             sResult = CStr(App.IniFile.WriteIniString(sSectionName, sKeyName, sVariable, upfile))
         End If
-        If App.Globals.Int27 >= 4 Then
+        If App.Globals.RecentFileCount >= 4 Then
             ' Caps the in-memory count at four; entries beyond the fourth are never saved.
-            App.Globals.Int27 = 4
+            App.Globals.RecentFileCount = 4
             sKeyName = App.StringTable.DecodeString(51126)
             tempFileName = App.Globals.Strings02(3)
             If tempFileName = "" Then sVariable = App.StringTable.DecodeString(11825) Else sVariable = tempFileName
@@ -83,12 +83,12 @@ Partial Public Class MDIParent1
     Private Sub ShowCalcSettingsDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbFileInfo.Click, HeaderToolStripMenuItem.Click
         ' Any error skips to the label and the handler simply ends, with no message.
         On Error GoTo ErrorHandler
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
         ' Only single-channel windows have file information; for any other active child, or none,
         ' nothing happens.
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
-            child = CType(App.Globals.Form03, MainForm)
+            child = CType(App.Globals.ActiveScanForm, MainForm)
             ' Settings are refreshed before the modal dialog opens.
             child.GetGlobalSettings()
             child.lblDistCalc.Text = App.StringTable.DecodeString(12172)
@@ -98,29 +98,29 @@ ErrorHandler:
     End Sub
 
     Private Sub StartScanPlayback(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbFramG.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
-            child = CType(App.Globals.Form03, MainForm)
+            child = CType(App.Globals.ActiveScanForm, MainForm)
             ' Forward play takes its step value from Short98, while single step and continuous
             ' play take it from Short97.
             App.Globals.Short10 = App.Globals.Short98
             ' CInt throws if the label is not numeric, and this handler has no error handling.
-            App.Globals.Int07 = CInt(child.lblAmScans.Text)
+            App.Globals.TotalTraceCount = CInt(child.lblAmScans.Text)
             ' Remaining scans from the current position, for example 500 total minus Long15 of 120
-            ' gives Long18 = 380.
-            App.Globals.Long18 = App.Globals.Int07 - App.Globals.Long15
+            ' gives RemainingScans = 380.
+            App.Globals.RemainingScans = App.Globals.TotalTraceCount - App.Globals.Long15
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             PlayForward()
         End If
-        If TypeOf App.Globals.Form03 Is RealMulti Then
+        If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
             App.Globals.Short10 = App.Globals.Short98
             ' Multi-channel windows take the total from the application settings instead of a
             ' label.
-            App.Globals.Int07 = CInt(App.AppSettings.ScanTotal)
-            App.Globals.Long18 = App.Globals.Int07 - App.Globals.Long15
+            App.Globals.TotalTraceCount = CInt(App.AppSettings.ScanTotal)
+            App.Globals.RemainingScans = App.Globals.TotalTraceCount - App.Globals.Long15
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -129,21 +129,21 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Unlike forward play, this does not set Int07 or Long18, so RunPlayback sees whatever values
+    ''' Unlike forward play, this does not set TotalTraceCount or RemainingScans, so RunPlayback sees whatever values
     ''' they already hold.
     ''' </summary>
     Private Sub StartAutoPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbBackG.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
-            child = CType(App.Globals.Form03, MainForm)
+            child = CType(App.Globals.ActiveScanForm, MainForm)
             App.Globals.Short10 = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
-        If TypeOf App.Globals.Form03 Is RealMulti Then
+        If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
             App.Globals.Short10 = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
@@ -165,10 +165,10 @@ ErrorHandler:
     ''' Flag27 is true only while PlayForward runs, and is cleared as soon as it returns.
     ''' </summary>
     Private Sub RunSingleStep(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFastEndG.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
-            child = CType(App.Globals.Form03, MainForm)
+            child = CType(App.Globals.ActiveScanForm, MainForm)
             App.Globals.Flag27 = True
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
@@ -179,7 +179,7 @@ ErrorHandler:
             PlayForward()
             App.Globals.Flag27 = False
         End If
-        If TypeOf App.Globals.Form03 Is RealMulti Then
+        If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
             App.Globals.Flag27 = True
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
@@ -194,17 +194,17 @@ ErrorHandler:
     ''' Matches StartAutoPlay except that the step value comes from Short97 instead of Short98.
     ''' </summary>
     Private Sub ResumeContinuousPlay(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFastBackG.Click
-        App.Globals.Form03 = Me.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
-            child = CType(App.Globals.Form03, MainForm)
+            child = CType(App.Globals.ActiveScanForm, MainForm)
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
-        If TypeOf App.Globals.Form03 Is RealMulti Then
+        If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False

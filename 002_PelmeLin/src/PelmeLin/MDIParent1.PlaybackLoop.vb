@@ -110,9 +110,9 @@ Partial Public Class MDIParent1
 
 
             End If
-        ' This check tests Form03, which this method does not set: its callers, StartAutoPlay and
+        ' This check tests ActiveScanForm, which this method does not set: its callers, StartAutoPlay and
         ' ResumeContinuousPlay, set it to the active child just before the call.
-        If TypeOf (EncoderState.Form03) Is RealMulti Then
+        If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then
 
             EncoderState.Text12 = AppSettings.TempF
             If RealMulti.HS.Enabled = False Then Return
@@ -169,7 +169,7 @@ Partial Public Class MDIParent1
                 Return
             End If
 
-            ' No Return follows WigglStart, so control goes on to the Form03 check below.
+            ' No Return follows WigglStart, so control goes on to the ActiveScanForm check below.
             If EncoderState.Short11 = 1 Then MP.WigglStart()
 
             If EncoderState.Short11 = 2 Then
@@ -179,7 +179,7 @@ Partial Public Class MDIParent1
 
         End If
 
-        If TypeOf (EncoderState.Form03) Is RealMulti AndAlso Not TypeOf (ActiveMdiChild) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is RealMulti AndAlso Not TypeOf (ActiveMdiChild) Is MainForm Then
             EncoderState.Flag27 = True
             RealMulti.HS.Value = RealMulti.HS.Minimum
             ' The multi-channel buffer size comes from AppSettings, not from SampleCount and Long15.
@@ -200,10 +200,10 @@ Partial Public Class MDIParent1
     Private Sub PlayForward()
 
         EncoderState.Flag21 = False
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim MP As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim MP As MainForm = EncoderState.ActiveScanForm
             ' SampleCount is set only here and for the multi-channel case, so RunPlayback uses the
             ' sample count from the last forward play.
             EncoderState.SampleCount = MP.lblSampl.Text
@@ -283,7 +283,7 @@ Partial Public Class MDIParent1
             End If
         End If
 
-        If TypeOf (EncoderState.Form03) Is RealMulti Then
+        If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then
             EncoderState.SampleCount = AppSettings.NsmpX
             EncoderState.Text12 = AppSettings.TempF
 
@@ -323,11 +323,11 @@ Partial Public Class MDIParent1
     End Sub
 
     ''' <summary>
-    ''' Jumps to the last trace of the active view. Form03 is updated here as well.
+    ''' Jumps to the last trace of the active view. ActiveScanForm is updated here as well.
     ''' </summary>
     Private Sub SeekEnd(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLastG.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim MP As MainForm = ActiveMdiChild
             If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
             If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
@@ -348,7 +348,7 @@ Partial Public Class MDIParent1
 
         ' This check is separate from the MainForm branch, which returns early only in modes 0 and
         ' 2.
-        If TypeOf (EncoderState.Form03) Is RealMulti Then RealMulti.EndFile()
+        If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then RealMulti.EndFile()
     End Sub
 
     Private Sub OnEmptyHandler(sender As Object, e As EventArgs)

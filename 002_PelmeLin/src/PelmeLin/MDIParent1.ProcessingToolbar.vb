@@ -71,9 +71,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnActiveChildCheck(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BgrButton.Click, BackgroundToolStripMenuItem.Click
-        Form03 = Me.ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            Dim Frm As MainForm = DirectCast(Form03, MainForm)
+        ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim Frm As MainForm = DirectCast(ActiveScanForm, MainForm)
             RemoveBackground()
         End If
     End Sub
@@ -91,26 +91,26 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnChildSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbSurface.Click, SurfaceToolStripMenuItem.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         GetSurface()
     End Sub
     Private Sub OnVelocityAnalysisClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsHyperbola.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         ' The command runs only when the active child is a MainForm; otherwise the click does
         ' nothing.
-        If TypeOf Form03 Is MainForm Then
-            Dim Frm As MainForm = DirectCast(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim Frm As MainForm = DirectCast(ActiveScanForm, MainForm)
             CallVelocityAnalysis()
         End If
     End Sub
 
     Private Sub OnCommandSixClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbStack.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         ShowInfoDialog()
     End Sub
 
     Private Sub OnCommandSevenClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btLockP.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         OnSettingsClick()
     End Sub
 
@@ -119,7 +119,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnCommandNineClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbBath.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         ConfirmOrShowDialog()
     End Sub
 
@@ -127,7 +127,7 @@ Partial Public Class MDIParent1
         CallLayers()
     End Sub
     Private Sub OnShowDialogClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbMacro.Click
-        Form03 = Me.ActiveMdiChild
+        ActiveScanForm = Me.ActiveMdiChild
         Dim ival As DialogResult
         ival = dlgOpenMacro.ShowDialog()
     End Sub
@@ -140,17 +140,17 @@ Partial Public Class MDIParent1
 
     End Sub
     Private Sub OnOpenChildReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Form03 = Me.ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            Dim Frm As MainForm = DirectCast(Form03, MainForm)
+        ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim Frm As MainForm = DirectCast(ActiveScanForm, MainForm)
             ' CLng and CSng throw when the label text is not numeric, so the report form opens
             ' only if both labels hold numbers.
             Globals.SampleCount = CLng(Frm.lblSampl.Text)
             Text12 = Frm.lblTempF.Text
-            Factor05 = CSng(Frm.lblRange.Text)
-            Form01 = New TestCh
-            Form01.MdiParent = Me
-            Form01.Show()
+            TimeRangeNs = CSng(Frm.lblRange.Text)
+            LastOpenedChildForm = New TestCh
+            LastOpenedChildForm.MdiParent = Me
+            LastOpenedChildForm.Show()
         End If
     End Sub
 
@@ -256,9 +256,9 @@ EndIt:
     End Sub
 
     Private Sub OnSettingsDialogClick()
-        Form03 = Me.ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            Dim Frm As MainForm = DirectCast(Form03, MainForm)
+        ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim Frm As MainForm = DirectCast(ActiveScanForm, MainForm)
             Frm.GetGlobalSettings()
             Dim ival As DialogResult
             ival = Envelope.ShowDialog()

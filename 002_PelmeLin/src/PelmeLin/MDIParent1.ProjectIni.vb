@@ -106,11 +106,11 @@ Partial Public Class MDIParent1
         ' after GetGlobalSettings or a label read has failed.
         On Error Resume Next
 
-        App.Globals.Form03 = ActiveMdiChild
-        ' With no active child, Form03 is Nothing and fails this test. The dialog opens only when
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        ' With no active child, ActiveScanForm is Nothing and fails this test. The dialog opens only when
         ' the active child is a MainForm.
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            With CType(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            With CType(App.Globals.ActiveScanForm, MainForm)
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)
                 App.Globals.Text12 = .lblTempF.Text
                 .GetGlobalSettings()
@@ -124,7 +124,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub SettingsMenu_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tbTopogCorr.Click
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         ShowChildSettingsDialog()
     End Sub
 
@@ -133,14 +133,14 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub FftToolbar_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ResamplingToolStripMenuItem.Click
-        App.Globals.Form03 = ActiveMdiChild
+        App.Globals.ActiveScanForm = ActiveMdiChild
         RunFftAndShowSamples()
     End Sub
 
     Private Sub RunFftAndShowSamples()
-        App.Globals.Form03 = ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            With CType(App.Globals.Form03, MainForm)
+        App.Globals.ActiveScanForm = ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            With CType(App.Globals.ActiveScanForm, MainForm)
                 ' The child is prepared with the same three steps, in the same order, as in
                 ' ShowChildSettingsDialog.
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)

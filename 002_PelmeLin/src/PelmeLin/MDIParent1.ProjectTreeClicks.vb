@@ -167,16 +167,16 @@ Partial Public Class MDIParent1
 
         If LCase(fexte) = App.StringTable.DecodeString(54449) Or LCase(fexte) = App.StringTable.DecodeString(54476) Or LCase(fexte) = App.StringTable.DecodeString(54485) Or LCase(fexte) = App.StringTable.DecodeString(54467) Or LCase(fexte) = App.StringTable.DecodeString(54458) Then
             ' This value reaches the image window only through its Tag.
-            App.Globals.Int33 = 1
+            App.Globals.OpenViewCount = 1
 
-            ' Form01 is overwritten on each open, so it refers only to the most recently opened
+            ' LastOpenedChildForm is overwritten on each open, so it refers only to the most recently opened
             ' image window.
-            App.Globals.Form01 = New ShowImage
-            App.Globals.Form01.MdiParent = Me
-            App.Globals.Form01.Tag = App.Globals.Int33
-            App.Globals.Form01.Text = App.TextSettings.DisplayFontName
+            App.Globals.LastOpenedChildForm = New ShowImage
+            App.Globals.LastOpenedChildForm.MdiParent = Me
+            App.Globals.LastOpenedChildForm.Tag = App.Globals.OpenViewCount
+            App.Globals.LastOpenedChildForm.Text = App.TextSettings.DisplayFontName
 
-            App.Globals.Form01.Show()
+            App.Globals.LastOpenedChildForm.Show()
         End If
 
     End Sub

@@ -12,7 +12,7 @@ Partial Public Class MDIParent1
         ' runs.
         On Error Resume Next
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
         DonTDraw()
 
@@ -28,9 +28,9 @@ Partial Public Class MDIParent1
 
         End If
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim RF As MainForm
-            RF = CType(EncoderState.Form03, MainForm)
+            RF = CType(EncoderState.ActiveScanForm, MainForm)
 
             ' If the split layer view is open, collapse back to the plain profile before the data
             ' is rewritten and the layers are cleared.
@@ -86,7 +86,7 @@ Partial Public Class MDIParent1
             _outputStream = IO.File.OpenWrite(SignalBuffers.FileTitle)
 
             ProgressBar2.Minimum = 0
-            ProgressBar2.Maximum = EncoderState.Int07 + 1
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount + 1
             ProgressBar2.Value = 0
             ProgressBar2.Visible = True
 
@@ -122,10 +122,10 @@ Partial Public Class MDIParent1
             ' Writing samples 0..InpLen gives En samples, which matches the new SampleCount.
             InpLen = En - 1
 
-            ProgressBar2.Maximum = EncoderState.Int07 + 2
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount + 2
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
-            For i = 1 To EncoderState.Int07 - 1
+            For i = 1 To EncoderState.TotalTraceCount - 1
                 ProgressBar2.Value = i
                 Application.DoEvents()
 
@@ -232,11 +232,11 @@ Partial Public Class MDIParent1
             RF.lblSampl.Text = CStr(EncoderState.SampleCount)
 
             ' The range scales with the sample count. For example, 100 × 504 / 512 = 98.4375.
-            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / _counterB
+            EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / _counterB
 
 
 
-            RF.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+            RF.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
 
             EncoderState.Text59 = SignalBuffers.FileTitle
 
@@ -247,17 +247,17 @@ Partial Public Class MDIParent1
 
             Jg = FreeFile()
             FileOpen(Jg, EncoderState.Text59, OpenMode.Binary)
-            EncoderState.Long19 = LOF(Jg)
+            EncoderState.TraceFileLength = LOF(Jg)
 
             FileClose(Jg)
             ' Trace count is recomputed from the new file size: bytes / 4 / (samples + 4).
-            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+            EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
 
 
             ScanListUpdater.UpdateScanLists()
 
             RF.lblEnd.Text = CStr(EncoderState.SampleCount)
-            RF.lblRange_end.Text = CStr(EncoderState.Factor05)
+            RF.lblRange_end.Text = CStr(EncoderState.TimeRangeNs)
 
             ' From here on the form reads the rewritten temp file.
             RF.lblTempF.Text = SignalBuffers.FileTitle
@@ -293,13 +293,13 @@ Partial Public Class MDIParent1
 
 
             ' Clear layers array
-            ReDim RuntimeOptions.Matrix(99, EncoderState.Int07)
+            ReDim RuntimeOptions.Matrix(99, EncoderState.TotalTraceCount)
 
             For k = 0 To 99
                 RuntimeOptions.Matrix(k, 0) = -100
             Next
 
-            ReDim RuntimeOptions.Grid(99, EncoderState.Int07)
+            ReDim RuntimeOptions.Grid(99, EncoderState.TotalTraceCount)
             ReDim RuntimeOptions.Levels(99), RuntimeOptions.Durations(99)
 
             RuntimeOptions.Anchor = -100
@@ -344,10 +344,10 @@ Partial Public Class MDIParent1
         OnlyLayersT.Checked = True
         SplitWindowT.Checked = False
 
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim RF As MainForm
-            RF = CType(EncoderState.Form03, MainForm)
+            RF = CType(EncoderState.ActiveScanForm, MainForm)
 
             ' Flag33 is false only in the layers-only view. The split and profile views set it
             ' true.
@@ -396,13 +396,13 @@ Partial Public Class MDIParent1
         RuntimeOptions.Locked = True
         ShowOnlyBscan()
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
         EncoderState.Flag33 = True
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim RF As MainForm
-            RF = CType(EncoderState.Form03, MainForm)
+            RF = CType(EncoderState.ActiveScanForm, MainForm)
 
             RF.ResizeMe()
             RF.SplitContainer1.Refresh()
@@ -433,11 +433,11 @@ Partial Public Class MDIParent1
 
     Private Sub ShowProfileView(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowProfileT.Click
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim RF As MainForm
-            RF = CType(EncoderState.Form03, MainForm)
+            RF = CType(EncoderState.ActiveScanForm, MainForm)
 
             EncoderState.Flag33 = True
 
@@ -477,12 +477,12 @@ Partial Public Class MDIParent1
 
     Private Sub ShowSettingsDialog2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayersSettings_b.Click
 
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim RF As MainForm
 
             DonTDraw()
-            RF = CType(EncoderState.Form03, MainForm)
+            RF = CType(EncoderState.ActiveScanForm, MainForm)
             Dim DR As DialogResult
             DR = My.Forms.LayerSettings.ShowDialog()
 

@@ -45,13 +45,13 @@ Partial Public Class MDIParent1
         If EncoderState.Short12 < 0 Or EncoderState.Short12 > 3 Then EncoderState.Short12 = 0
 
         sz3 = StringTable.DecodeString(50270)
-        EncoderState.Int12 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.RulerRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50283)
-        EncoderState.Int13 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.RulerGreen = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50300)
-        EncoderState.Int14 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.RulerBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50315)
         EncoderState.Short13 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -151,32 +151,32 @@ Partial Public Class MDIParent1
         EncoderState.Short32 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50717)
-        EncoderState.Int15 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.TraceBackRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50738)
-        EncoderState.Int16 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.TraceBackGreen = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50763)
-        EncoderState.Int17 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.TraceBackBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50786)
-        EncoderState.Int18 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.AverageLineRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50807)
-        EncoderState.Int19 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.AverageLineGreen = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50832)
-        EncoderState.Int20 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.AverageLineBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50855)
-        EncoderState.Int21 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleBackRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50876)
-        EncoderState.Int22 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleBackGreen = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50901)
-        EncoderState.Int23 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleBackBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50924)
-        EncoderState.Int24 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleLineRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50945)
-        EncoderState.Int25 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleLineGreen = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(50970)
-        EncoderState.Int26 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleLineBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50993)
         EncoderState.Short33 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -201,23 +201,23 @@ Partial Public Class MDIParent1
         ' Each colour takes the three integers read above as red, green and blue, so those reads
         ' must come before this point. A component outside 0 to 255 makes Color.FromArgb throw,
         ' and the colour keeps its previous value.
-        EncoderState.Color02 = Color.FromArgb(EncoderState.Int15, EncoderState.Int16, EncoderState.Int17)
-        EncoderState.Color03 = Color.FromArgb(EncoderState.Int18, EncoderState.Int19, EncoderState.Int20)
-        EncoderState.Color05 = Color.FromArgb(EncoderState.Int21, EncoderState.Int22, EncoderState.Int23)
-        EncoderState.Color06 = Color.FromArgb(EncoderState.Int24, EncoderState.Int25, EncoderState.Int26)
-        EncoderState.Color01 = Color.FromArgb(EncoderState.Int12, EncoderState.Int13, EncoderState.Int14)
+        EncoderState.Color02 = Color.FromArgb(EncoderState.TraceBackRed, EncoderState.TraceBackGreen, EncoderState.TraceBackBlue)
+        EncoderState.Color03 = Color.FromArgb(EncoderState.AverageLineRed, EncoderState.AverageLineGreen, EncoderState.AverageLineBlue)
+        EncoderState.Color05 = Color.FromArgb(EncoderState.WiggleBackRed, EncoderState.WiggleBackGreen, EncoderState.WiggleBackBlue)
+        EncoderState.Color06 = Color.FromArgb(EncoderState.WiggleLineRed, EncoderState.WiggleLineGreen, EncoderState.WiggleLineBlue)
+        EncoderState.Color01 = Color.FromArgb(EncoderState.RulerRed, EncoderState.RulerGreen, EncoderState.RulerBlue)
 
-        ' Int05 copies Int03 as it stands here, after the read above. Moving this copy earlier
+        ' SourceFormatCode copies Int03 as it stands here, after the read above. Moving this copy earlier
         ' would copy the old value.
-        EncoderState.Int05 = EncoderState.Int03
+        EncoderState.SourceFormatCode = EncoderState.Int03
 
         sz3 = StringTable.DecodeString(51040)
-        EncoderState.Int27 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        ' Int27 is the number of stored recent-file entries. Each slot reads three keys, fills
+        EncoderState.RecentFileCount = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        ' RecentFileCount is the number of stored recent-file entries. Each slot reads three keys, fills
         ' index 0 to 3 of Strings02, Strings01 and Shorts02, and shows the matching menu item. A
         ' slot whose first value equals the decoded string 11825 is skipped, so its arrays and
         ' menu item keep their previous state.
-        If EncoderState.Int27 >= 1 Then
+        If EncoderState.RecentFileCount >= 1 Then
             sz3 = StringTable.DecodeString(51063)
             EncoderState.Text46 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
             If EncoderState.Text46 <> StringTable.DecodeString(11825) Then
@@ -230,7 +230,7 @@ Partial Public Class MDIParent1
                 mnuFile1.Visible = True
             End If
         End If
-        If EncoderState.Int27 >= 2 Then
+        If EncoderState.RecentFileCount >= 2 Then
             sz3 = StringTable.DecodeString(51084)
             EncoderState.Text47 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
             If EncoderState.Text47 <> StringTable.DecodeString(11825) Then
@@ -243,7 +243,7 @@ Partial Public Class MDIParent1
                 mnuFile2.Visible = True
             End If
         End If
-        If EncoderState.Int27 >= 3 Then
+        If EncoderState.RecentFileCount >= 3 Then
             sz3 = StringTable.DecodeString(51105)
             sz3 = StringTable.DecodeString(51105)
             EncoderState.Text48 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -259,7 +259,7 @@ Partial Public Class MDIParent1
         End If
         ' The fourth slot requires a count of exactly 4. A stored count of 5 or more loads slots
         ' one to three only, while the three slots above use ">=" tests.
-        If EncoderState.Int27 = 4 Then
+        If EncoderState.RecentFileCount = 4 Then
             sz3 = StringTable.DecodeString(51126)
             EncoderState.Text49 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
             If EncoderState.Text49 <> StringTable.DecodeString(11825) Then
@@ -701,7 +701,7 @@ Partial Public Class MDIParent1
         If EncoderState.Text61 = StringTable.DecodeString(21039) Then EncoderState.Text61 = _documentsPath & StringTable.DecodeString(49071)
 
         sz3 = StringTable.DecodeString(52625)
-        EncoderState.Int30 = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportFormat = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(52634)
         EncoderState.Short81 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))

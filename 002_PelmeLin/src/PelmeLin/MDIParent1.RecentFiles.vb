@@ -20,9 +20,9 @@ Partial Public Class MDIParent1
             End If
         Next i
         If AlreadyOnList = True Then Exit Sub
-        ' Int27 counts the entries added. Above 3, all four slots are full, so slot 0 is dropped
+        ' RecentFileCount counts the entries added. Above 3, all four slots are full, so slot 0 is dropped
         ' and the new entry goes into slot 3. With A, B, C, D stored, adding E gives B, C, D, E.
-        If EncoderState.Int27 > 3 Then
+        If EncoderState.RecentFileCount > 3 Then
             Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
             EncoderState.Strings02(3) = EncoderState.Text23
             ' Strings01 is shifted the same way as Strings02, so each menu text stays paired with
@@ -40,40 +40,40 @@ Partial Public Class MDIParent1
             mnuFile2.Text = EncoderState.Strings01(1)
             mnuFile3.Text = EncoderState.Strings01(2)
             mnuFile4.Text = EncoderState.Strings01(3)
-            ' Int27 stays above 3 after this increment, so the append block below is skipped for a
+            ' RecentFileCount stays above 3 after this increment, so the append block below is skipped for a
             ' full list.
-            EncoderState.Int27 = EncoderState.Int27 + 1
+            EncoderState.RecentFileCount = EncoderState.RecentFileCount + 1
             SaveResentlyINI()
             txtM.Focus()
         End If
 
-        ' With fewer than four entries, the new one is appended at index Int27. Only the matching
+        ' With fewer than four entries, the new one is appended at index RecentFileCount. Only the matching
         ' menu item is filled and made visible.
-        If Not EncoderState.Int27 > 3 Then
-            EncoderState.Strings02(EncoderState.Int27) = EncoderState.Text23
-            EncoderState.Strings01(EncoderState.Int27) = EncoderState.Text43
+        If Not EncoderState.RecentFileCount > 3 Then
+            EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
+            EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
             If _currentIndex = 1 Then
-                EncoderState.Shorts02(EncoderState.Int27) = 1
+                EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
             Else
-                EncoderState.Shorts02(EncoderState.Int27) = 0
+                EncoderState.Shorts02(EncoderState.RecentFileCount) = 0
             End If
-            If EncoderState.Int27 = 0 Then
-                mnuFile1.Text = EncoderState.Strings01(EncoderState.Int27)
+            If EncoderState.RecentFileCount = 0 Then
+                mnuFile1.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                 mnuFile1.Visible = True
             End If
-            If EncoderState.Int27 = 1 Then
-                mnuFile2.Text = EncoderState.Strings01(EncoderState.Int27)
+            If EncoderState.RecentFileCount = 1 Then
+                mnuFile2.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                 mnuFile2.Visible = True
             End If
-            If EncoderState.Int27 = 2 Then
-                mnuFile3.Text = EncoderState.Strings01(EncoderState.Int27)
+            If EncoderState.RecentFileCount = 2 Then
+                mnuFile3.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                 mnuFile3.Visible = True
             End If
-            If EncoderState.Int27 = 3 Then
-                mnuFile4.Text = EncoderState.Strings01(EncoderState.Int27)
+            If EncoderState.RecentFileCount = 3 Then
+                mnuFile4.Text = EncoderState.Strings01(EncoderState.RecentFileCount)
                 mnuFile4.Visible = True
             End If
-            EncoderState.Int27 = EncoderState.Int27 + 1
+            EncoderState.RecentFileCount = EncoderState.RecentFileCount + 1
             SaveResentlyINI()
         End If
     End Sub
@@ -91,29 +91,29 @@ Partial Public Class MDIParent1
     End Sub
     Private Sub OnCascadeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CascadeToolStripMenuItem.Click
         Me.LayoutMdi(System.Windows.Forms.MdiLayout.Cascade)
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         ' ActiveMdiChild is Nothing when no child is open. TypeOf then yields False, so AktivateMe
         ' runs only for a MainForm.
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
-            Dim MainF As MainForm = DirectCast(EncoderState.Form03, MainForm)
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
+            Dim MainF As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             MainF.AktivateMe()
         End If
     End Sub
 
     Private Sub OnTileVerticalClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TileVerticalToolStripMenuItem.Click
         Me.LayoutMdi(System.Windows.Forms.MdiLayout.TileVertical)
-        EncoderState.Form03 = ActiveMdiChild
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
-            Dim MainF As MainForm = DirectCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
+            Dim MainF As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             MainF.AktivateMe()
         End If
     End Sub
 
     Private Sub OnTileHorizontalClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TileHorizontalToolStripMenuItem.Click
         Me.LayoutMdi(System.Windows.Forms.MdiLayout.TileHorizontal)
-        EncoderState.Form03 = ActiveMdiChild
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
-            Dim MainF As MainForm = DirectCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
+            Dim MainF As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             MainF.AktivateMe()
         End If
     End Sub

@@ -9,15 +9,15 @@ Partial Public Class MDIParent1
     ''' range label does not hold a number.
     ''' </summary>
     Private Sub RefreshChildStatus()
-        EncoderState.Form03 = ActiveMdiChild
-If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
     Dim frm As MainForm
-    frm = EncoderState.Form03
+    frm = EncoderState.ActiveScanForm
 
     frm.GetGlobalSettings()
     EncoderState.SampleCount = CLng(frm.lblSampl.Text)
     EncoderState.Text12 = frm.lblTempF.Text
-    EncoderState.Factor05 = CSng(frm.lblRange.Text)
+    EncoderState.TimeRangeNs = CSng(frm.lblRange.Text)
 
     frm.lblDistCalc.Text = StringTable.DecodeString(12172)
     frm.lblShowGain.Text = StringTable.DecodeString(9950)
@@ -31,12 +31,12 @@ End If
     ''' </summary>
     Public Sub ResaveGSF(path As String)
 
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim frm As MainForm
-            frm = EncoderState.Form03
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                frm = EncoderState.Form03
+            frm = EncoderState.ActiveScanForm
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                frm = EncoderState.ActiveScanForm
 
                 SignalBuffers.Label = ""
                 SignalBuffers.Label = frm.txtText.Text
@@ -53,12 +53,12 @@ End If
     ''' Сохранение файла с указанием пути
     ''' </summary>
     Public Sub SaveAs()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim frm As MainForm
-            frm = EncoderState.Form03
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                frm = EncoderState.Form03
+            frm = EncoderState.ActiveScanForm
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                frm = EncoderState.ActiveScanForm
 
                 SignalBuffers.Label = ""
                 SignalBuffers.Label = frm.txtText.Text

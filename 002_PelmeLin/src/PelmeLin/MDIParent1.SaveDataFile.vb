@@ -45,13 +45,13 @@ Partial Class MDIParent1
 
         tk = 1
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
         ' The header is written only when the active child is a MainForm. Otherwise the trace copy
         ' below still runs, using whatever Text12 already held.
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Main = EncoderState.Form03
+            Main = EncoderState.ActiveScanForm
             Text = Main.txtText.Text
             fileGPR = FreeFile()
 
@@ -190,7 +190,7 @@ Partial Class MDIParent1
         fis = LOF(fileGPR)
         ' This is the number of whole source records, and CInt rounds it. A short trailing record
         ' is handled by shrinking data in the loop below.
-        EncoderState.Int07 = CInt(fis / ((EncoderState.SampleCount + 4) * 4))
+        EncoderState.TotalTraceCount = CInt(fis / ((EncoderState.SampleCount + 4) * 4))
 
         ii = FreeFile()
         FileOpen(ii, _outputFilePath, OpenMode.Binary)
@@ -200,14 +200,14 @@ Partial Class MDIParent1
         uBound = CInt(EncoderState.SampleCount + 20)
         ReDim idata(uBound - 1)
 
-        ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
+        ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
 
-        pbSave.Maximum = EncoderState.Int07 + 1
+        pbSave.Maximum = EncoderState.TotalTraceCount + 1
         pbSave.Minimum = 0
         pbSave.Value = 0
         pbSave.Visible = True
 
-        For z = 1 To EncoderState.Int07
+        For z = 1 To EncoderState.TotalTraceCount
 
             ' This lets the window repaint the progress bar and handle input while the save runs
             ' on the UI thread.
@@ -226,22 +226,22 @@ Partial Class MDIParent1
             End If
 
             FileGet(fileGPR, data, firstN, False)
-            ' A record is a marker when its first value equals +Factor06 (flag 1) or -Factor06
+            ' A record is a marker when its first value equals +AmplitudeMax (flag 1) or -AmplitudeMax
             ' (flag 2). Markers are detected only when the marker count from lblMarkerAm is
             ' positive.
             If EncoderState.Int10 > 0 Then
-                If data(0) = EncoderState.Factor06 Then
+                If data(0) = EncoderState.AmplitudeMax Then
                     SignalBuffers.SegmentStarts(z - 1) = 1
                 End If
-                If data(0) = EncoderState.Factor06 * -1 Then
+                If data(0) = EncoderState.AmplitudeMax * -1 Then
                     SignalBuffers.SegmentStarts(z - 1) = 2
                 End If
             End If
             ' Short05 gives the source sample width. In each branch, values are scaled to 16 bits
-            ' and clamped to ±32767. In the 32 branch, a sample equal to Factor06 becomes 32767.
+            ' and clamped to ±32767. In the 32 branch, a sample equal to AmplitudeMax becomes 32767.
             ' In the 8 branch, 127 becomes 32767.
             If EncoderState.Short05 = 32 Then
-                Dim sc As Single = EncoderState.Factor06 / 32767
+                Dim sc As Single = EncoderState.AmplitudeMax / 32767
                 For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j) / sc)
                     If fil > 32767 Then fil = 32767
@@ -285,7 +285,7 @@ Partial Class MDIParent1
         ' Marker tags go into the 40-byte gap in front of each trace slot: MarkerCodeA for flag 1,
         ' MarkerCodeB (-16500) for flag 2.
         If EncoderState.Int10 <> 0 Then
-            For z = 0 To EncoderState.Int07 - 1
+            For z = 0 To EncoderState.TotalTraceCount - 1
                 i = z
                 If SignalBuffers.SegmentStarts(i) = 1 Then
                     newBufsize = 1500 + (EncoderState.SampleCount * 2 + 40) * z
@@ -302,7 +302,7 @@ Partial Class MDIParent1
             Next
         End If
 
-        pbSave.Maximum = EncoderState.Int07 + 1
+        pbSave.Maximum = EncoderState.TotalTraceCount + 1
         pbSave.Minimum = 0
         pbSave.Value = 0
         pbSave.Visible = True
@@ -312,7 +312,7 @@ Partial Class MDIParent1
         ' bytes of the gap.
         If AppSettings3.IsReady Then
 
-            For d = 0 To EncoderState.Int07 - 1
+            For d = 0 To EncoderState.TotalTraceCount - 1
                 pbSave.Value = d
                 Application.DoEvents()
 
@@ -396,9 +396,9 @@ Partial Class MDIParent1
     ''' refreshed from that child before the modal dialog opens.
     ''' </summary>
     Private Sub ShowSettingsDialog2()
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = EncoderState.ActiveScanForm
             child.GetGlobalSettings()
             EncoderState.Text12 = child.lblTempF.Text
             child.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -411,9 +411,9 @@ Partial Class MDIParent1
     End Sub
 
     Private Sub ShowAnalysisDialog()
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim child As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim child As MainForm = EncoderState.ActiveScanForm
             child.GetGlobalSettings()
             EncoderState.Text12 = child.lblTempF.Text
             Dim result As DialogResult = My.Forms.dlgSurface.ShowDialog()
@@ -422,7 +422,7 @@ Partial Class MDIParent1
 
 
     Private Sub OnCropButtonClick2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCrop.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         ' Cut and crop modes exclude each other, so the cut button is cleared before cropping
         ' starts.
         If Not btnCut.Checked = False Then btnCut.Checked = False
@@ -433,7 +433,7 @@ Partial Class MDIParent1
 
 
     Private Sub OnHorizontalCropButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HorizontalCropButton.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         If Not btnCut.Checked = False Then btnCut.Checked = False
         HorizontalCropButton.Checked = True
         Call CallGorCrop()

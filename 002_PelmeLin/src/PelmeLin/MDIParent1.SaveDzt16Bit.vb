@@ -8,13 +8,13 @@ Partial Public Class MDIParent1
         ' Any runtime error, including a failed conversion of a label's text, jumps to Err_Hand.
         ' The user then gets a message and the cursor and progress bar are reset.
         On Error GoTo Err_Hand
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim ActiveForm As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim ActiveForm As MainForm = EncoderState.ActiveScanForm
             Dim lpt As Long
             Dim IDT As Short = 16
             Dim SF As Short = EncoderState.SampleCount
-            Dim dZ As Single = EncoderState.Factor05
+            Dim dZ As Single = EncoderState.TimeRangeNs
             Dim gpsta As Single = EncoderState.Factor08
             Dim TravUnit As Single
             Dim TravUnit1 As Single
@@ -63,7 +63,7 @@ Partial Public Class MDIParent1
             SF = SPT
 
 
-            pbSave.Maximum = EncoderState.Int07 + 1
+            pbSave.Maximum = EncoderState.TotalTraceCount + 1
             pbSave.Minimum = 0
             pbSave.Value = 0
             pbSave.Visible = True
@@ -158,8 +158,8 @@ Partial Public Class MDIParent1
 
 
                 bl = 0
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    ActiveForm = EncoderState.Form03
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    ActiveForm = EncoderState.ActiveScanForm
                     ' With TextFlag set, SegmentCount bytes starting at that offset are zeroed,
                     ' and the label is written there instead of at byte 650.
                     If SampleFileConverter.TextFlag > 0 Then
@@ -200,8 +200,8 @@ Partial Public Class MDIParent1
             DtE = LOF(fn2)
             ' Trace count = file bytes / 4 / (SampleCount + 4). For example, 206400 bytes with SampleCount =
             ' 512 gives 206400 / 4 / 516 = 100 traces.
-            EncoderState.Int07 = DtE \ 4 \ (EncoderState.SampleCount + 4)
-            _bufferLength = EncoderState.Int07 * (EncoderState.SampleCount + 4) - 1
+            EncoderState.TotalTraceCount = DtE \ 4 \ (EncoderState.SampleCount + 4)
+            _bufferLength = EncoderState.TotalTraceCount * (EncoderState.SampleCount + 4) - 1
 
             ' SP1 is the upper bound that lets Buf1 hold one whole record.
             SP1 = EncoderState.SampleCount + 4 - 1
@@ -212,16 +212,16 @@ Partial Public Class MDIParent1
 
             Me.Cursor = Cursors.WaitCursor
 
-            ' SegmentStarts gets one slot per trace (upper bound Int07). Every slot starts at 0
+            ' SegmentStarts gets one slot per trace (upper bound TotalTraceCount). Every slot starts at 0
             ' unless the marker scan below sets it.
-            ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
+            ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
             If ActiveForm.lblDrawGPS_Markers.Text = StringTable.DecodeString(9950) Then
                 ActiveForm.SaveGPSMarc_DZT()
             End If
             If ActiveForm.lblDrawGPS_Markers.Text = StringTable.DecodeString(12172) Then
                 If EncoderState.Int10 > 0 Then
-                    Dim jn As Long = EncoderState.Int07 - 1
-                    ' The first Single of each record is compared with Factor06. Equal gives 1,
+                    Dim jn As Long = EncoderState.TotalTraceCount - 1
+                    ' The first Single of each record is compared with AmplitudeMax. Equal gives 1,
                     ' its negation gives 2, and anything else leaves 0.
                     For i = 0 To jn
                         Dt0 = i * (EncoderState.SampleCount + 4)
@@ -230,10 +230,10 @@ Partial Public Class MDIParent1
                         ' SampleCount = 512, record 3 starts at byte 6193.
                         lpt = i * ((EncoderState.SampleCount + 4) * 4) + 1
                         FileGet(fn2, Val1, lpt)
-                        If Val1 = EncoderState.Factor06 Then
+                        If Val1 = EncoderState.AmplitudeMax Then
                             SignalBuffers.SegmentStarts(i) = 1
                         End If
-                        If Val1 = EncoderState.Factor06 * -1 Then
+                        If Val1 = EncoderState.AmplitudeMax * -1 Then
                             SignalBuffers.SegmentStarts(i) = 2
                         End If
                     Next
@@ -241,7 +241,7 @@ Partial Public Class MDIParent1
             End If
 
             If EncoderState.Short05 = 8 Then
-                pbSave.Maximum = EncoderState.Int07 + 1
+                pbSave.Maximum = EncoderState.TotalTraceCount + 1
                 pbSave.Minimum = 0
                 pbSave.Value = 0
                 pbSave.Visible = True
@@ -254,7 +254,7 @@ Partial Public Class MDIParent1
                 If EncoderState.SampleCount = SPT Then
                     _bufferLength = SPT
                     ReDim Mb1(_bufferLength)
-                    Dim jn As Long = EncoderState.Int07 - 1
+                    Dim jn As Long = EncoderState.TotalTraceCount - 1
                     For i = 0 To jn
                         Application.DoEvents()
                         pbSave.Value = i
@@ -295,23 +295,23 @@ Partial Public Class MDIParent1
                 If EncoderState.SampleCount <> SPT Then
                     _bufferLength = SPT
                     ReDim Mb1(_bufferLength)
-                    pbSave.Maximum = EncoderState.Int07 + 1
+                    pbSave.Maximum = EncoderState.TotalTraceCount + 1
                     pbSave.Minimum = 0
                     pbSave.Value = 0
                     pbSave.Visible = True
                     If SignalBuffers.SegmentIndex = 0 Then
-                        ' Mb1 is prefilled with -Factor06, clamped to 255, with negatives mapped
+                        ' Mb1 is prefilled with -AmplitudeMax, clamped to 255, with negatives mapped
                         ' to 128. Only the first SampleCount bytes are overwritten per trace, so bytes
                         ' SampleCount..SPT-1 keep this fill on every trace. For example, with SampleCount =
                         ' 500 and SPT = 512, bytes 500–511 hold the fill.
                         lx = SPT - 1
                         For i = 0 To lx
-                            ival = (EncoderState.Factor06 * -1)
+                            ival = (EncoderState.AmplitudeMax * -1)
                             If ival >= 255 Then ival = 255
                             If ival < 0 Then ival = 128
                             Mb1(i) = ival
                         Next
-                        Dim join As Long = EncoderState.Int07 - 1
+                        Dim join As Long = EncoderState.TotalTraceCount - 1
                         For i = 0 To join
 
                             Application.DoEvents()
@@ -343,19 +343,19 @@ Partial Public Class MDIParent1
                             FilePut(fn1, Mb1, lpt)
                         Next
                         ' The range is scaled by the change in sample count and written to byte
-                        ' 27, replacing the earlier dZ. For example, Factor05 = 50 with 500 -> 512
+                        ' 27, replacing the earlier dZ. For example, TimeRangeNs = 50 with 500 -> 512
                         ' gives 51.2, and with 500 -> 256 gives 25.6.
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
+                        dZ = (SPT * EncoderState.TimeRangeNs) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                         pbSave.Visible = False
                         lblPS.Visible = False
                     End If
                     If SignalBuffers.SegmentIndex = 1 Then
-                        pbSave.Maximum = EncoderState.Int07 + 1
+                        pbSave.Maximum = EncoderState.TotalTraceCount + 1
                         pbSave.Minimum = 0
                         pbSave.Value = 0
                         pbSave.Visible = True
-                        Dim jn As Long = EncoderState.Int07 - 1
+                        Dim jn As Long = EncoderState.TotalTraceCount - 1
                         For i = 0 To jn
 
                             Application.DoEvents()
@@ -385,7 +385,7 @@ Partial Public Class MDIParent1
                         Next
                         pbSave.Visible = False
                         lblPS.Visible = False
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
+                        dZ = (SPT * EncoderState.TimeRangeNs) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                     End If
                 End If
@@ -419,7 +419,7 @@ Partial Public Class MDIParent1
                     ' per-record extra the source carries.
                     _bufferLength = (EncoderState.SampleCount + 4) * 2
                     ReDim Mb1(_bufferLength)
-                    pbSave.Maximum = EncoderState.Int07 + 1
+                    pbSave.Maximum = EncoderState.TotalTraceCount + 1
                     pbSave.Minimum = 0
                     pbSave.Value = 0
                     pbSave.Visible = True
@@ -428,7 +428,7 @@ Partial Public Class MDIParent1
                     StatusMessages.Show2()
                     StatusMessages.SelectedFolderDescription = StatusMessages.Value2
                     lblPS.Text = StatusMessages.SelectedFolderDescription
-                    jn1 = EncoderState.Int07 - 1
+                    jn1 = EncoderState.TotalTraceCount - 1
                     For i = 0 To jn1
 
                         ' Samples are packed from byte 4 of Mb1. The 4-byte marker tag is copied
@@ -494,7 +494,7 @@ Partial Public Class MDIParent1
                     Next
 
                     If SignalBuffers.SegmentIndex = 0 Then
-                        pbSave.Maximum = EncoderState.Int07 + 1
+                        pbSave.Maximum = EncoderState.TotalTraceCount + 1
                         pbSave.Minimum = 0
                         pbSave.Value = 0
                         pbSave.Visible = True
@@ -506,7 +506,7 @@ Partial Public Class MDIParent1
                         _bufferLength = (SPT + 4) * 2
                         ReDim Mb1(_bufferLength)
                         traceshort = &H7FFE
-                        Dim jn2 As Long = EncoderState.Int07 - 1
+                        Dim jn2 As Long = EncoderState.TotalTraceCount - 1
                         For i = 0 To jn2
                             Application.DoEvents()
                             TS = 4
@@ -562,7 +562,7 @@ Partial Public Class MDIParent1
                             lpt = 1023 + (i * (SPT * 2))
                             FilePut(fn1, Mb1, lpt)
                         Next
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
+                        dZ = (SPT * EncoderState.TimeRangeNs) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                         pbSave.Visible = False
                         lblPS.Visible = False
@@ -570,7 +570,7 @@ Partial Public Class MDIParent1
                     If SignalBuffers.SegmentIndex = 1 Then
                         _bufferLength = (SPT + 4) * 2
                         ReDim Mb1(_bufferLength)
-                        pbSave.Maximum = EncoderState.Int07 + 1
+                        pbSave.Maximum = EncoderState.TotalTraceCount + 1
                         pbSave.Minimum = 0
                         pbSave.Value = 0
                         pbSave.Visible = True
@@ -579,7 +579,7 @@ Partial Public Class MDIParent1
                         StatusMessages.Show2()
                         StatusMessages.SelectedFolderDescription = StatusMessages.Value2
                         lblPS.Text = StatusMessages.SelectedFolderDescription
-                        Dim jn2 As Long = EncoderState.Int07 - 1
+                        Dim jn2 As Long = EncoderState.TotalTraceCount - 1
                         For i = 0 To jn2
                             TS = 4
 
@@ -622,7 +622,7 @@ Partial Public Class MDIParent1
                             lpt = 1023 + (i * (SPT * 2))
                             FilePut(fn1, Mb1, lpt)
                         Next
-                        dZ = (SPT * EncoderState.Factor05) / EncoderState.SampleCount
+                        dZ = (SPT * EncoderState.TimeRangeNs) / EncoderState.SampleCount
                         FilePut(fn1, dZ, 27)
                     End If
                     pbSave.Visible = False

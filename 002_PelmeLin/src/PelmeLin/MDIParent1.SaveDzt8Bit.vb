@@ -13,10 +13,10 @@ Namespace PelmeLin
             ' Any runtime error jumps to the handler, which shows a message and hides the progress
             ' display.
             On Error GoTo ErrHandler
-            EncoderState.Form03 = ActiveMdiChild
+            EncoderState.ActiveScanForm = ActiveMdiChild
 
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim M1 As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim M1 As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 EncoderState.Short05 = CShort(M1.lblBits.Text)
                 ' Data that is already 8-bit is saved as it is, and none of the conversion below
                 ' runs.
@@ -29,7 +29,7 @@ Namespace PelmeLin
                 Dim Pow As Short
                 Dim rhf_hdr_bps As Short = 8
                 Dim rhf_hdr_spt As Short = CShort(EncoderState.SampleCount)
-                Dim rhf_hdr_range As Single = EncoderState.Factor05
+                Dim rhf_hdr_range As Single = EncoderState.TimeRangeNs
                 Dim rhf_hdr_rhf_lat As Single = EncoderState.Factor08
                 Dim rhf_hdr_dzdt As Single
                 Dim rhf_hdr_padd1 As Single
@@ -65,7 +65,7 @@ Namespace PelmeLin
                 ' The header's samples per trace must match the padded length that is written, not
                 ' the source length.
                 rhf_hdr_spt = rhf_hdr_data_offset    'chech DZT file with no parity
-                pbSave.Maximum = EncoderState.Int07 + 1
+                pbSave.Maximum = EncoderState.TotalTraceCount + 1
                 pbSave.Minimum = 0
                 pbSave.Value = 0
                 pbSave.Visible = True
@@ -133,8 +133,8 @@ Namespace PelmeLin
                     FilePut(FileN, rhf_hdr_rhf_lat, 55)   'OFFSET 56  (filrstGPS header) 
                     Dim i As Long
                     ByteK1 = 0
-                    If TypeOf EncoderState.Form03 Is MainForm Then
-                        M1 = CType(EncoderState.Form03, MainForm)
+                    If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                        M1 = CType(EncoderState.ActiveScanForm, MainForm)
                         ' With a text offset in the source, one zero byte per segment is written
                         ' from that position, and the label then goes there instead of at 650.
                         If SampleFileConverter.TextFlag > 0 Then
@@ -173,14 +173,14 @@ Namespace PelmeLin
                 Count2 = LOF(FNin1)
                 ' Each input trace is SampleCount data Singles plus 4 more, 4 bytes each. For example,
                 ' with 512 samples a 2,113,536-byte file gives 2,113,536 / 4 / 516 = 1024 traces.
-                EncoderState.Int07 = Count2 \ 4 \ (EncoderState.SampleCount + 4)  'SWS_M
-                _bufferLength = CInt((EncoderState.Int07 * (EncoderState.SampleCount + 4)) - 1)
+                EncoderState.TotalTraceCount = Count2 \ 4 \ (EncoderState.SampleCount + 4)  'SWS_M
+                _bufferLength = CInt((EncoderState.TotalTraceCount * (EncoderState.SampleCount + 4)) - 1)
                 Dim DZFTraceByte As Long
                 DZFTraceByte = (EncoderState.SampleCount + 4) - 1
                 Dim DZF(DZFTraceByte) As Single
-                ' The array has Int07+1 zeroed entries, so every trace that is not tagged below
+                ' The array has TotalTraceCount+1 zeroed entries, so every trace that is not tagged below
                 ' keeps 0 and gets the 255,255 marker.
-                ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
+                ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
                 'check the Mark at end of MODEL trace
 
                 If M1.lblDrawGPS_Markers.Text = "SAVE" Then
@@ -192,23 +192,23 @@ Namespace PelmeLin
                     ' Traces are tagged only when Int10 is positive; otherwise all stay untagged.
                     If EncoderState.Int10 > 0 Then
                         Dim TrNu As Long
-                        For TrNu = 0 To EncoderState.Int07 - 1
+                        For TrNu = 0 To EncoderState.TotalTraceCount - 1
                             SignalBuffers.SegmentStarts(TrNu) = 0
                             Dim Whe As Long
                             ' This is the 1-based position of the first Single in the trace
-                            ' record. A value equal to Factor06 tags the trace 1, and its negation
+                            ' record. A value equal to AmplitudeMax tags the trace 1, and its negation
                             ' tags it 2.
                             Whe = (TrNu * ((EncoderState.SampleCount + 4) * 4)) + 1
                             'check the Mark at end of MODEL trace
                             Dim WhereNM As Single
                             FileGet(FNin1, WhereNM, Whe)
-                            If WhereNM = EncoderState.Factor06 Then SignalBuffers.SegmentStarts(TrNu) = 1
-                            If WhereNM = EncoderState.Factor06 * -1 Then SignalBuffers.SegmentStarts(TrNu) = 2
+                            If WhereNM = EncoderState.AmplitudeMax Then SignalBuffers.SegmentStarts(TrNu) = 1
+                            If WhereNM = EncoderState.AmplitudeMax * -1 Then SignalBuffers.SegmentStarts(TrNu) = 2
                         Next
                     End If
                 End If
                 FileClose(FNin1)
-                pbSave.Maximum = EncoderState.Int07 + 1
+                pbSave.Maximum = EncoderState.TotalTraceCount + 1
                 pbSave.Minimum = 0
                 pbSave.Value = 0
                 pbSave.Visible = True
@@ -224,7 +224,7 @@ Namespace PelmeLin
                     Dim BOS(_bufferLength) As Byte
                     FNin1 = FreeFile() 'INPUT PROCESS SAVED FILE
                     FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
-                    For counter = 0 To (EncoderState.Int07 - 1) 'process traces
+                    For counter = 0 To (EncoderState.TotalTraceCount - 1) 'process traces
                         ' DoEvents lets the progress bar repaint, but other UI events can also run
                         ' while files are open.
                         System.Windows.Forms.Application.DoEvents()
@@ -260,7 +260,7 @@ Namespace PelmeLin
                 If EncoderState.SampleCount <> rhf_hdr_data_offset Then ''file needed 
                     _bufferLength = rhf_hdr_data_offset
                     Dim BOS(_bufferLength) As Byte
-                    pbSave.Maximum = EncoderState.Int07 + 1
+                    pbSave.Maximum = EncoderState.TotalTraceCount + 1
                     pbSave.Minimum = 0
                     pbSave.Value = 0
                     pbSave.Visible = True
@@ -276,7 +276,7 @@ Namespace PelmeLin
                     Else
                         DZF_HDR_SPT16 = CInt(EncoderState.SampleCount - 1)
                     End If
-                    pbSave.Maximum = EncoderState.Int07 + 1
+                    pbSave.Maximum = EncoderState.TotalTraceCount + 1
                     pbSave.Minimum = 0
                     pbSave.Value = 0
                     pbSave.Visible = True
@@ -287,7 +287,7 @@ Namespace PelmeLin
                     lblPS.Text = StatusMessages.LastMessage
                     FNin1 = FreeFile() 'INPUT PROCESS SAVED FILE
                     FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
-                    For counter = 0 To (EncoderState.Int07 - 1) 'process traces
+                    For counter = 0 To (EncoderState.TotalTraceCount - 1) 'process traces
                         System.Windows.Forms.Application.DoEvents()
                         pbSave.Value = CInt(counter)
                         System.Windows.Forms.Application.DoEvents()
@@ -315,7 +315,7 @@ Namespace PelmeLin
                     lblPS.Visible = False
                     ' The range grows or shrinks in step with the stored length. For example, a
                     ' range of 50 with 500 samples stored as 512 becomes 51.2.
-                    rhf_hdr_range = (rhf_hdr_data_offset * EncoderState.Factor05) / EncoderState.SampleCount  '14/07/2011 range
+                    rhf_hdr_range = (rhf_hdr_data_offset * EncoderState.TimeRangeNs) / EncoderState.SampleCount  '14/07/2011 range
                     FilePut(FileN, rhf_hdr_range, 27) 'offset 4 float
 
                 End If

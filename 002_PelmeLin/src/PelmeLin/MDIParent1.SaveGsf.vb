@@ -36,9 +36,9 @@ Partial Public Class MDIParent1
         Dim DTHStart As Long = 1
         fd1 = FreeFile()
 
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With DirectCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With DirectCast(EncoderState.ActiveScanForm, MainForm)
                 d = .txtText.Text
                 FileOpen(fd1, _outputFilePath, OpenMode.Binary)
                 EncoderState.Text12 = .lblTempF.Text
@@ -202,7 +202,7 @@ Partial Public Class MDIParent1
 
         f = LOF(fd11w)   'byte
         ' Trace count is the source length divided by the record size, e.g. 20640 / 2064 = 10.
-        EncoderState.Int07 = f / ((EncoderState.SampleCount + 4) * 4)
+        EncoderState.TotalTraceCount = f / ((EncoderState.SampleCount + 4) * 4)
 
         fd11 = FreeFile()
 
@@ -212,13 +212,13 @@ Partial Public Class MDIParent1
         ReDim t(b - 1)
 
         ' One flag per trace, counted from 0 as the slots the marker loop writes.
-        ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
-        pbSave.Maximum = EncoderState.Int07 + 1
+        ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
+        pbSave.Maximum = EncoderState.TotalTraceCount + 1
         pbSave.Minimum = 0
         pbSave.Value = 0
         pbSave.Visible = True
 
-        For i = 1 To EncoderState.Int07
+        For i = 1 To EncoderState.TotalTraceCount
             Application.DoEvents()
 
             pbSave.Value = i - 1
@@ -234,20 +234,20 @@ Partial Public Class MDIParent1
             FileGet(fd11w, c, j)
 
             If EncoderState.Int10 > 0 Then
-                ' A first sample equal to +Factor06 flags the trace as 1, and -Factor06 flags it
+                ' A first sample equal to +AmplitudeMax flags the trace as 1, and -AmplitudeMax flags it
                 ' as 2.
-                If c(0) = EncoderState.Factor06 Then
+                If c(0) = EncoderState.AmplitudeMax Then
                     SignalBuffers.SegmentStarts(i - 1) = 1
                 End If
-                If c(0) = EncoderState.Factor06 * -1 Then
+                If c(0) = EncoderState.AmplitudeMax * -1 Then
                     SignalBuffers.SegmentStarts(i - 1) = 2
                 End If
             End If
 
-            ' Short05 picks the scaling to 16 bits: 32 scales Factor06 to 32767, 16 copies, and 8
+            ' Short05 picks the scaling to 16 bits: 32 scales AmplitudeMax to 32767, 16 copies, and 8
             ' maps 127 to 32767 (64 gives about 16512). All results are clamped to ±32767.
             If EncoderState.Short05 = 32 Then
-                Dim h As Single = EncoderState.Factor06 / 32767
+                Dim h As Single = EncoderState.AmplitudeMax / 32767
                 For k = 0 To EncoderState.SampleCount - 1
                     q = c(k) / h
                     If q > 32767 Then
@@ -298,7 +298,7 @@ Partial Public Class MDIParent1
         w = 1500
         ' Nothing compares as zero, so markers are placed only when the marker amount is nonzero.
         If EncoderState.Int10 <> Nothing Then
-            For g = 0 To EncoderState.Int07 - 1
+            For g = 0 To EncoderState.TotalTraceCount - 1
                 l = g
                 If SignalBuffers.SegmentStarts(l) = 1 Then
                     w = 1500 + (EncoderState.SampleCount * 2 + 40) * g
@@ -313,14 +313,14 @@ Partial Public Class MDIParent1
             Next
         End If
 
-        pbSave.Maximum = EncoderState.Int07 + 1
+        pbSave.Maximum = EncoderState.TotalTraceCount + 1
         pbSave.Minimum = 0
         pbSave.Value = 0
         pbSave.Visible = True
 
 
         If EncoderState.Flag41 = True Then
-            For i = 0 To EncoderState.Int07 - 1
+            For i = 0 To EncoderState.TotalTraceCount - 1
                 pbSave.Value = i
                 Application.DoEvents()
                 j = i * ((EncoderState.SampleCount + 4) * 4) + 1
@@ -336,7 +336,7 @@ Partial Public Class MDIParent1
         End If
 
         If AppSettings3.IsReady = True Then
-            For i = 0 To EncoderState.Int07 - 1
+            For i = 0 To EncoderState.TotalTraceCount - 1
                 pbSave.Value = i
                 Application.DoEvents()
                 j = i * ((EncoderState.SampleCount + 4) * 4) + 1

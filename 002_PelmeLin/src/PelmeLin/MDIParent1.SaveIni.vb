@@ -4,7 +4,7 @@ Namespace PelmeLin
 
         ''' <summary>
         ''' Writes every persisted setting to one INI file under one section, one key per value, in
-        ''' the order below. It reads the in-memory state and changes it in two places: Int27 is
+        ''' the order below. It reads the in-memory state and changes it in two places: RecentFileCount is
         ''' capped at 4 and Short43 is recomputed from IsInverted, so calling it has effects beyond
         ''' the file.
         ''' </summary>
@@ -35,15 +35,15 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50270)
-            iniDatadata = CStr(App.Globals.Int12)
+            iniDatadata = CStr(App.Globals.RulerRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50283)
-            iniDatadata = CStr(App.Globals.Int13)
+            iniDatadata = CStr(App.Globals.RulerGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50300)
-            iniDatadata = CStr(App.Globals.Int14)
+            iniDatadata = CStr(App.Globals.RulerBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50315)
@@ -157,57 +157,57 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50717)
-            iniDatadata = CStr(App.Globals.Int15)
+            iniDatadata = CStr(App.Globals.TraceBackRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50738)
-            iniDatadata = CStr(App.Globals.Int16)
+            iniDatadata = CStr(App.Globals.TraceBackGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50763)
-            iniDatadata = CStr(App.Globals.Int17)
+            iniDatadata = CStr(App.Globals.TraceBackBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50786)
-            iniDatadata = CStr(App.Globals.Int18)
+            iniDatadata = CStr(App.Globals.AverageLineRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50807)
-            iniDatadata = CStr(App.Globals.Int19)
+            iniDatadata = CStr(App.Globals.AverageLineGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50832)
-            iniDatadata = CStr(App.Globals.Int20)
+            iniDatadata = CStr(App.Globals.AverageLineBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short33 sits between Int20 and Int21. Its key id is taken out of sequence, so moving
+            ' Short33 sits between AverageLineBlue and WiggleBackRed. Its key id is taken out of sequence, so moving
             ' this block does not change the key it writes.
             iniDatakey = App.StringTable.DecodeString(50993)
             iniDatadata = CStr(App.Globals.Short33)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50855)
-            iniDatadata = CStr(App.Globals.Int21)
+            iniDatadata = CStr(App.Globals.WiggleBackRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50876)
-            iniDatadata = CStr(App.Globals.Int22)
+            iniDatadata = CStr(App.Globals.WiggleBackGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50901)
-            iniDatadata = CStr(App.Globals.Int23)
+            iniDatadata = CStr(App.Globals.WiggleBackBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50924)
-            iniDatadata = CStr(App.Globals.Int24)
+            iniDatadata = CStr(App.Globals.WiggleLineRed)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50945)
-            iniDatadata = CStr(App.Globals.Int25)
+            iniDatadata = CStr(App.Globals.WiggleLineGreen)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50970)
-            iniDatadata = CStr(App.Globals.Int26)
+            iniDatadata = CStr(App.Globals.WiggleLineBlue)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50998)
@@ -230,15 +230,15 @@ Namespace PelmeLin
             iniDatadata = CStr(App.Globals.Short37)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Slot block: the count Int27 decides how many of slots 0 to 3 are written. Each slot
+            ' Slot block: the count RecentFileCount decides how many of slots 0 to 3 are written. Each slot
             ' writes three keys: a text from Strings02, a text from Strings01 and a number from
-            ' Shorts02. Slots add up, so Int27 = 2 writes slots 0 and 1 (six keys) and Int27 = 0
+            ' Shorts02. Slots add up, so RecentFileCount = 2 writes slots 0 and 1 (six keys) and RecentFileCount = 0
             ' or less writes none. No key is written for a slot at or above the count, and nothing
             ' in this method removes those keys.
             Dim strText As String
-            ' Only read if Int27 >= 1, so Strings02, Strings01 and Shorts02 need an element 0 only
+            ' Only read if RecentFileCount >= 1, so Strings02, Strings01 and Shorts02 need an element 0 only
             ' in that case.
-            If App.Globals.Int27 >= 1 Then
+            If App.Globals.RecentFileCount >= 1 Then
                 iniDatakey = App.StringTable.DecodeString(51063)
                 strText = App.Globals.Strings02(0)
                 ' An empty slot text is swapped for string table entry 11825 before writing. Slot
@@ -267,7 +267,7 @@ Namespace PelmeLin
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 1 needs index 1 in all three arrays; its keys use the ids right after slot 0's.
-            If App.Globals.Int27 >= 2 Then
+            If App.Globals.RecentFileCount >= 2 Then
                 iniDatakey = App.StringTable.DecodeString(51084)
                 strText = App.Globals.Strings02(1)
                 If strText = "" Then
@@ -289,7 +289,7 @@ Namespace PelmeLin
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 2 needs index 2 in all three arrays.
-            If App.Globals.Int27 >= 3 Then
+            If App.Globals.RecentFileCount >= 3 Then
                 iniDatakey = App.StringTable.DecodeString(51105)
                 strText = App.Globals.Strings02(2)
                 If strText = "" Then
@@ -311,12 +311,12 @@ Namespace PelmeLin
                 strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
             End If
             ' Slot 3 is the last slot this method writes, whatever the count.
-            If App.Globals.Int27 >= 4 Then
-                ' The count is capped at 4 in memory as well as for the file. For example, Int27 =
-                ' 7 writes slots 0 to 3, then saves 4 below, and Int27 stays 4 after the method
-                ' returns. The cap has to run before Int27 is written at the count key further
+            If App.Globals.RecentFileCount >= 4 Then
+                ' The count is capped at 4 in memory as well as for the file. For example, RecentFileCount =
+                ' 7 writes slots 0 to 3, then saves 4 below, and RecentFileCount stays 4 after the method
+                ' returns. The cap has to run before RecentFileCount is written at the count key further
                 ' down, or the saved count could name slots that were never written.
-                App.Globals.Int27 = 4
+                App.Globals.RecentFileCount = 4
                 iniDatakey = App.StringTable.DecodeString(51126)
                 strText = App.Globals.Strings02(3)
                 If strText = "" Then
@@ -368,7 +368,7 @@ Namespace PelmeLin
             ' reader can rely on the saved count never being above 4, while values of 0 or below
             ' are saved unchanged.
             iniDatakey = App.StringTable.DecodeString(51040)
-            iniDatadata = CStr(App.Globals.Int27)
+            iniDatadata = CStr(App.Globals.RecentFileCount)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Folder and file name are plain strings written as they stand, with no empty check;
@@ -900,9 +900,9 @@ Namespace PelmeLin
             iniDatadata = App.Globals.Text61
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Int30 and Short81 to Short93 are saved one key each, with ids mostly 11 apart.
+            ' ReportFormat and Short81 to Short93 are saved one key each, with ids mostly 11 apart.
             iniDatakey = App.StringTable.DecodeString(52625)
-            iniDatadata = CStr(App.Globals.Int30)
+            iniDatadata = CStr(App.Globals.ReportFormat)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52634)

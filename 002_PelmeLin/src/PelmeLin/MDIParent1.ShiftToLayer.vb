@@ -18,10 +18,10 @@ Partial Public Class MDIParent1
         Dim fV As Integer
         Dim ii1 As Short
         Dim Xt, TStep, Nt, TSt As Integer
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim FORM1 As MainForm
-            FORM1 = EncoderState.Form03
+            FORM1 = EncoderState.ActiveScanForm
             ' Assigning the label text converts it implicitly, so non-numeric text throws here.
             _counterB = FORM1.lblSampl.Text
             EncoderState.SampleCount = FORM1.lblSampl.Text
@@ -41,7 +41,7 @@ Partial Public Class MDIParent1
             _outputStream = System.IO.File.OpenWrite(SignalBuffers.FileTitle)
 
             ProgressBar2.Minimum = 0
-            ProgressBar2.Maximum = EncoderState.Int07 + 1
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount + 1
             ProgressBar2.Value = 0
             ProgressBar2.Visible = True
 
@@ -68,11 +68,11 @@ Partial Public Class MDIParent1
             EncoderState.SampleCount = Nt
 
             Xt = Nt - 1
-            ProgressBar2.Maximum = EncoderState.Int07 + 2
+            ProgressBar2.Maximum = EncoderState.TotalTraceCount + 2
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
-            For i = 1 To EncoderState.Int07 - 1
+            For i = 1 To EncoderState.TotalTraceCount - 1
                 ProgressBar2.Value = i
                 Application.DoEvents()
                 ProgressBar2.Value = i
@@ -166,24 +166,24 @@ Partial Public Class MDIParent1
             FORM1.lblSampl.Text = EncoderState.SampleCount
 
             ' The range scales by new over old sample count, e.g. 50 * 496 / 500 = 49.6.
-            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / _counterB
-            FORM1.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+            EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / _counterB
+            FORM1.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
 
             EncoderState.Text59 = SignalBuffers.FileTitle
             RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
 
             fV = FreeFile()
             FileOpen(fV, EncoderState.Text59, OpenMode.Binary)
-            EncoderState.Long19 = LOF(fV)
+            EncoderState.TraceFileLength = LOF(fV)
             FileClose(fV)
             ' Trace count = bytes / 4 / floats per record, e.g. 200000 / 4 / 500 = 100.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+            EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
 
             ScanListUpdater.UpdateScanLists()
 
 
             FORM1.lblEnd.Text = EncoderState.SampleCount
-            FORM1.lblRange_end.Text = EncoderState.Factor05
+            FORM1.lblRange_end.Text = EncoderState.TimeRangeNs
             FORM1.lblTempF.Text = SignalBuffers.FileTitle
 
             FORM1.GetValue()
@@ -207,9 +207,9 @@ Partial Public Class MDIParent1
             FORM1.Ruler_Left.Invalidate()
             ' Every trace is marked as having no start sample, so the reloaded data is not shifted
             ' again.
-            ReDim RuntimeOptions.Buffer(EncoderState.Int07)
+            ReDim RuntimeOptions.Buffer(EncoderState.TotalTraceCount)
 
-            For t = 0 To EncoderState.Int07
+            For t = 0 To EncoderState.TotalTraceCount
                 RuntimeOptions.Buffer(t) = -100
             Next
             FORM1.picWattefall.Refresh()
@@ -284,7 +284,7 @@ Const1:
         cmbLayersN.Text = SelectLayer
         GetSelectedLayer_Index()
         ' The new layer starts with no pick on any trace.
-        For jj = 1 To EncoderState.Int07 - 1
+        For jj = 1 To EncoderState.TotalTraceCount - 1
             RuntimeOptions.Matrix(kL, jj) = -100
         Next
 
@@ -299,10 +299,10 @@ Const1:
         ' Any error, including FromArgb getting a value outside 0-255, jumps to the end and leaves
         ' the colour and label as they were.
         On Error GoTo Const1
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim FORM1 As MainForm
-            FORM1 = EncoderState.Form03
+            FORM1 = EncoderState.ActiveScanForm
 
             GetSelectedLayer_Index()
             FORM1.picWattefall.Refresh()

@@ -11,11 +11,11 @@ Partial Public Class MDIParent1
     Private Sub SaveTextStyleState()
         ' With no active child, or a child of another type, only the two pending-state calls below
         ' run.
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         If RuntimeOptions.Dirty = True Then DisactLayers()
         If HyperbolaState.isHypGivenParams = True Then DoneHyperbola()
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim ActiveChildF As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim ActiveChildF As MainForm = EncoderState.ActiveScanForm
             Dim FontStyleGr As FontStyle
             ' Exactly one of these four lines matches. The buttons map to FontNumber 0 Regular, 1
             ' Bold, 2 Italic, 3 Bold and Italic, and the fallback checks below use the same
@@ -127,11 +127,11 @@ Partial Public Class MDIParent1
     ''' </summary>
     Private Sub ApplyFontChanges()
         Dim FontStyleGr As FontStyle
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         If RuntimeOptions.Dirty = True Then DisactLayers()
         If HyperbolaState.isHypGivenParams = True Then DoneHyperbola()
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim ActiveChildF As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim ActiveChildF As MainForm = EncoderState.ActiveScanForm
             If btnBold.Checked = False And btnItalic.Checked = False Then DrawState.FontNumber = 0 : FontStyleGr = FontStyle.Regular
             If btnBold.Checked = True And btnItalic.Checked = False Then DrawState.FontNumber = 1 : FontStyleGr = FontStyle.Bold
             If btnBold.Checked = False And btnItalic.Checked = True Then DrawState.FontNumber = 2 : FontStyleGr = FontStyle.Italic
@@ -289,11 +289,11 @@ err7:
     ''' only when the active child is a MainForm.
     ''' </summary>
     Public Sub CallArrow()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             If RuntimeOptions.Dirty = True Then DisactLayers()
             If HyperbolaState.isHypGivenParams = True Then DoneHyperbola()
-            Dim ActiveChildF As MainForm = EncoderState.Form03
+            Dim ActiveChildF As MainForm = EncoderState.ActiveScanForm
             CurvesToolStripMenuItem.Checked = False
             DrawState.gTypesOfLines = 3
             DrawState.bPenCurves = True

@@ -13,10 +13,10 @@ Partial Public Class MDIParent1
 
 #Region " Auxiliary Functions/Subs "
     Public Sub BackFromZoom()
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
         ' Nothing is re-enabled while the active child still shows zoom as on.
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim acChildForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If acChildForm.lblZoom.Text = "OFF" Then
                 ' Every item on both tool strips is enabled, including any a mode method had
                 ' disabled.
@@ -209,19 +209,19 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub InitLayersAndColors(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelAll.Click
-        ' Form03 is not refreshed from ActiveMdiChild here, so this acts on whichever child the
+        ' ActiveScanForm is not refreshed from ActiveMdiChild here, so this acts on whichever child the
         ' last handler stored.
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim acChildForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             Dim i As Short
             Dim acActiveProfLen As Long
-            acActiveProfLen = EncoderState.Int07
+            acActiveProfLen = EncoderState.TotalTraceCount
             cmbLayersN.Items.Clear()
             Dim newItem As Integer = cmbLayersN.Items.Add(ParLayer & 1)
             cmbLayersN.Text = ParLayer & 1
             RuntimeOptions.Offset = 1
             ' ReDim without Preserve drops any earlier layer data. Rows run 0..99 and columns
-            ' 0..Int07 inclusive, so there is one more column than Int07.
+            ' 0..TotalTraceCount inclusive, so there is one more column than TotalTraceCount.
             ReDim RuntimeOptions.Matrix(99, acActiveProfLen)
             For i = 0 To 99
                 RuntimeOptions.Matrix(i, 0) = -100
@@ -273,9 +273,9 @@ Partial Public Class MDIParent1
 
     Private Sub OpenDistanceCalcDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton3.Click
 
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim Frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim Frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             Frm.lblDistCalc.Text = "OFF"
             ' The scan count must be copied before ShowDialog, because the modal call blocks until
             ' the dialog closes.
@@ -287,9 +287,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub SetDepthMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tspDepth.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim acChildForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             Call acChildForm.GetGlobalSettings()
             acChildForm.lblDistCalc.Text = "OFF"
             ' Assigning 1 to Text stores the string "1". Depth mode forces distance measurement
@@ -303,9 +303,9 @@ Partial Public Class MDIParent1
 
     Private Sub ToggleDistanceCalcWithButton(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click
 
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim Frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim Frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             Call Frm.GetGlobalSettings()
             ' lblDistCalc holds "1" for on and "OFF" for off. Any other text leaves both the label
             ' and the button unchanged.
@@ -337,10 +337,10 @@ Partial Public Class MDIParent1
     ''' untouched and skips GetGlobalSettings.
     ''' </summary>
     Private Sub ResetDistanceCalc(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        EncoderState.Form03 = Me.ActiveMdiChild
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim Frm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim Frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If Frm.lblDistCalc.Text = "1" Then
                 Frm.lblDistCalc.Text = "OFF"
                 Frm.picWattefall.Refresh()
@@ -359,9 +359,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ResetDistanceLabels(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DepthToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim acChildForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             acChildForm.lblDistCalc.Text = "OFF"
             acChildForm.lblDoDepth.Text = 1
@@ -370,9 +370,9 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ResetDistanceAndShowTrace(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeViewToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim acChildForm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim acChildForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             acChildForm.lblDistCalc.Text = "OFF"
             My.Forms.ViewNew.lblTr.Text = acChildForm.lblScansBscan.Text
             My.Forms.ViewNew.ShowDialog()
@@ -389,9 +389,9 @@ Partial Public Class MDIParent1
     ''' Same toggle as ToggleDistanceCalcWithButton, without reloading GetGlobalSettings first.
     ''' </summary>
     Private Sub ToggleDistanceCalcButton(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MeasureDistanceToolStripMenuItem.Click
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim Frm As MainForm = CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim Frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             If Frm.lblDistCalc.Text = "1" Then
                 Frm.lblDistCalc.Text = "OFF"
                 ToolStripButton5.Checked = False

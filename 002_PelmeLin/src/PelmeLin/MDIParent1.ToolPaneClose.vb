@@ -65,11 +65,11 @@ Partial Public Class MDIParent1
         If eventArgs.Button = Infragistics.Win.UltraWinDock.PaneButton.Close Then
             Me.ToolB.Visible = False
 
-            If TypeOf (App.Globals.Form03) Is MainForm Then
+            If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
                 Dim I As Short
                 Dim ACT1 As MainForm
 
-                ACT1 = CType(App.Globals.Form03, MainForm)
+                ACT1 = CType(App.Globals.ActiveScanForm, MainForm)
 
                 ' With Short52 = 0 this branch ends in Exit Sub, so the shared re-enable block
                 ' after End If runs only for other values of Short52, including 2.
@@ -192,15 +192,15 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnShowSettingsDialog(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        ' Form03 is overwritten with the active MDI child on every call. With no child, or a child
+        ' ActiveScanForm is overwritten with the active MDI child on every call. With no child, or a child
         ' of another type, TypeOf is False and nothing else happens.
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (App.Globals.Form03) Is MainForm Then
+        If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
             ' DonTDraw runs before the modal dialog opens.
             DonTDraw()
             Dim acTive1 As MainForm
-            acTive1 = CType(App.Globals.Form03, MainForm)
+            acTive1 = CType(App.Globals.ActiveScanForm, MainForm)
             Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.LayerSettings.ShowDialog()
             txtM.Focus()
 
@@ -209,10 +209,10 @@ Partial Public Class MDIParent1
 
     Private Sub OnPickColor(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHColor.Click
 
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (App.Globals.Form03) Is MainForm Then
-            Dim ACT1 As MainForm = CType(App.Globals.Form03, MainForm)
+        If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
+            Dim ACT1 As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
             DonTDraw()
 
             ' Cancelling the dialog leaves the stored colour, the button and the profile
@@ -306,11 +306,11 @@ Partial Public Class MDIParent1
 
     Private Sub OnShowProfileSelected(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (App.Globals.Form03) Is MainForm Then
+        If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
             Dim ACT1 As MainForm
-            ACT1 = CType(App.Globals.Form03, MainForm)
+            ACT1 = CType(App.Globals.ActiveScanForm, MainForm)
 
             App.Globals.Flag33 = True
             ShowProfileT.Checked = True
@@ -349,12 +349,12 @@ Partial Public Class MDIParent1
 
     Private Sub OnOnlyLayersSelected(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
 
-        If TypeOf (App.Globals.Form03) Is MainForm Then
+        If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
             Dim ACT1 As MainForm
 
-            ACT1 = CType(App.Globals.Form03, MainForm)
+            ACT1 = CType(App.Globals.ActiveScanForm, MainForm)
             ' Unlike the profile and split views, layer-only clears Flag33.
             App.Globals.Flag33 = False
             ShowProfileT.Checked = False
@@ -405,12 +405,12 @@ Partial Public Class MDIParent1
         SplitWindowT.Checked = True
         ' Runs before the active child is checked, so it also happens when no MainForm is active.
         ShowOnlyBscan()
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
         App.Globals.Flag33 = True
 
-        If TypeOf (App.Globals.Form03) Is MainForm Then
+        If TypeOf (App.Globals.ActiveScanForm) Is MainForm Then
             Dim ACT1 As MainForm
-            ACT1 = CType(App.Globals.Form03, MainForm)
+            ACT1 = CType(App.Globals.ActiveScanForm, MainForm)
             ACT1.ResizeMe()
             ACT1.SplitContainer1.Refresh()
             ACT1.Pal_Ruller.Visible = False
@@ -441,7 +441,7 @@ Partial Public Class MDIParent1
 
     Private Sub OnShowMainDialog(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MacroToolStripMenuItem.Click
 
-        App.Globals.Form03 = Me.ActiveMdiChild
+        App.Globals.ActiveScanForm = Me.ActiveMdiChild
         Dim RetVal As System.Windows.Forms.DialogResult = My.Forms.dlgOpenMacro.ShowDialog()
 
     End Sub

@@ -37,12 +37,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 30
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -88,13 +88,13 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 40
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
 
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -136,12 +136,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 50
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -183,12 +183,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 60
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
             Dim Fcv As MainForm
 
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -230,12 +230,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 70
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -277,12 +277,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 80
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
                 Globals.Grid(Globals.TabStop, 4) = DrawState.varTranspProz ' текущее значение прозрачности сохраняем в массиве файла
@@ -323,12 +323,12 @@ Partial Public Class MDIParent1
         ' установка прозрачности обьекта
         DrawState.varTranspProz = 90
 
-        Form03 = ActiveMdiChild ' получаем указатель на дочернее мдиокно
+        ActiveScanForm = ActiveMdiChild ' получаем указатель на дочернее мдиокно
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             If IsPrinting Then
 
@@ -385,12 +385,12 @@ Partial Public Class MDIParent1
             ' Any runtime error below jumps to lEx and ends the click with no message. The bold
             ' button stays toggled.
             On Error GoTo lEx
-            Form03 = ActiveMdiChild
+            ActiveScanForm = ActiveMdiChild
 
-            If TypeOf Form03 Is MainForm Then
+            If TypeOf ActiveScanForm Is MainForm Then
 
                 Dim Fcv As MainForm
-                Fcv = Form03
+                Fcv = ActiveScanForm
 
                 If Not IsPrinting And DrawState.DrawMode = 4 Then
                     ' Updatetext runs only in WorkMode 4 while HeaderLabels(17) holds
@@ -419,12 +419,12 @@ lEx:
 
     Private Sub OnFontSelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedIndexChanged
         On Error GoTo lEx
-        Form03 = ActiveMdiChild
+        ActiveScanForm = ActiveMdiChild
 
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
 
             Dim Fcv As MainForm
-            Fcv = Form03
+            Fcv = ActiveScanForm
 
             DrawState.cboFontNr = cboFont.SelectedIndex
 

@@ -16,9 +16,9 @@ Partial Public Class MDIParent1
     Private Sub UndoStep()
         'Do Undo
         On Error Resume Next
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
 
             ' The history position is kept as text in UrLabel, and undo steps one entry back. For
             ' example, a label of "3" gives ChannelIndex 2. Index 0 is the oldest entry.
@@ -54,19 +54,19 @@ Partial Public Class MDIParent1
             ' entry.
             EncoderState.Text12 = Ac.lstPath.Items(SignalBuffers.ChannelIndex)
             EncoderState.SampleCount = Ac.lstSampl.Items(SignalBuffers.ChannelIndex)
-            EncoderState.Factor09 = Ac.ScaleMarkerList.Items(SignalBuffers.ChannelIndex)
-            EncoderState.Factor05 = Ac.lstRange.Items(SignalBuffers.ChannelIndex)
-            EncoderState.Int07 = Ac.SpectraList.Items(SignalBuffers.ChannelIndex)
+            EncoderState.ScansPerMeter = Ac.ScaleMarkerList.Items(SignalBuffers.ChannelIndex)
+            EncoderState.TimeRangeNs = Ac.lstRange.Items(SignalBuffers.ChannelIndex)
+            EncoderState.TotalTraceCount = Ac.SpectraList.Items(SignalBuffers.ChannelIndex)
             EncoderState.Long16 = Ac.lstScansB.Items(SignalBuffers.ChannelIndex)
 
-            Ac.lblTsize.Text = EncoderState.Long06
-            Ac.lblAmScans.Text = EncoderState.Int07
+            Ac.lblTsize.Text = EncoderState.LoadedFileLength
+            Ac.lblAmScans.Text = EncoderState.TotalTraceCount
             Ac.lblScansBscanGSkip.Text = EncoderState.Long16
             Ac.lblSampl.Text = EncoderState.SampleCount
-            Ac.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
-            Ac.lblScMet.Text = EncoderState.Factor09
+            Ac.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
+            Ac.lblScMet.Text = EncoderState.ScansPerMeter
             Ac.lblEnd.Text = Ac.lstEnd.Items(SignalBuffers.ChannelIndex)
-            Ac.lblRange_end.Text = EncoderState.Factor05
+            Ac.lblRange_end.Text = EncoderState.TimeRangeNs
 
             EncoderState.Text25 = Ac.lblPalette.Text
             Ac.RedrawPalBMP()
@@ -94,7 +94,7 @@ Partial Public Class MDIParent1
             StatusMessages.StatusText = StringTable.DecodeString(21616)
             StatusMessages.Show2()
             StatusMessages.SelectedFolderDescription = StatusMessages.Value2
-            SampleAmount.Text = StatusMessages.SelectedFolderDescription & StringTable.DecodeString(3773) & EncoderState.Int07
+            SampleAmount.Text = StatusMessages.SelectedFolderDescription & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
 
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
@@ -102,7 +102,7 @@ Partial Public Class MDIParent1
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
-            tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Factor05
+            tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TimeRangeNs
             UndoButton.Enabled = True
 
             Ac.picWattefall.Refresh()
@@ -117,9 +117,9 @@ Partial Public Class MDIParent1
     Private Sub RedoStep()
         'Do Redo
         On Error Resume Next
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
 
             RedoButton.Enabled = False
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -154,20 +154,20 @@ Partial Public Class MDIParent1
             ' position.
             EncoderState.Text12 = Ac.lstPath.Items(Ac.UrLabel.Text)
             EncoderState.SampleCount = Ac.lstSampl.Items(Ac.UrLabel.Text)
-            EncoderState.Factor09 = Ac.ScaleMarkerList.Items(Ac.UrLabel.Text)
-            EncoderState.Factor05 = Ac.lstRange.Items(Ac.UrLabel.Text)
+            EncoderState.ScansPerMeter = Ac.ScaleMarkerList.Items(Ac.UrLabel.Text)
+            EncoderState.TimeRangeNs = Ac.lstRange.Items(Ac.UrLabel.Text)
             EncoderState.Long16 = Ac.lstScansB.Items(Ac.UrLabel.Text)
 
             Dim FILE_free As Integer = FreeFile()
 
-            EncoderState.Int07 = Ac.SpectraList.Items(Ac.UrLabel.Text)
-            Ac.lblAmScans.Text = EncoderState.Int07
+            EncoderState.TotalTraceCount = Ac.SpectraList.Items(Ac.UrLabel.Text)
+            Ac.lblAmScans.Text = EncoderState.TotalTraceCount
             Ac.lblScansBscanGSkip.Text = EncoderState.Long16
             Ac.lblSampl.Text = EncoderState.SampleCount
-            Ac.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
-            Ac.lblScMet.Text = EncoderState.Factor09
+            Ac.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
+            Ac.lblScMet.Text = EncoderState.ScansPerMeter
             Ac.lblEnd.Text = Ac.lstEnd.Items(Ac.UrLabel.Text)
-            Ac.lblRange_end.Text = EncoderState.Factor05
+            Ac.lblRange_end.Text = EncoderState.TimeRangeNs
             EncoderState.Text25 = Ac.lblPalette.Text
             Ac.RedrawPalBMP()
             Ac.lblTempF.Text = Ac.lstPath.Items(Ac.UrLabel.Text)
@@ -188,7 +188,7 @@ Partial Public Class MDIParent1
             StatusMessages.StatusText = StringTable.DecodeString(21616)
             StatusMessages.Show2()
             StatusMessages.SelectedFolderDescription = StatusMessages.Value2
-            SampleAmount.Text = StatusMessages.SelectedFolderDescription & StringTable.DecodeString(3773) & EncoderState.Int07
+            SampleAmount.Text = StatusMessages.SelectedFolderDescription & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
 
             StatusMessages.StatusText = StringTable.DecodeString(18714)
             StatusMessages.Show2()
@@ -196,7 +196,7 @@ Partial Public Class MDIParent1
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
-            tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Factor05
+            tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TimeRangeNs
 
             RedoButton.Enabled = True
 
@@ -205,9 +205,9 @@ Partial Public Class MDIParent1
 
     Private Sub OnScaleMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionsToolStripMenuItem.Click, bnSettings.Click
 
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
 
             ' Leaving the paused state restores LeftMargin from lblSma and unchecks tbSurface. The
             ' left ruler is invalidated only when ColorIndex is 1.
@@ -236,16 +236,16 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnFftMenuClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFFT.Click
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
 
             Ac.GetGlobalSettings()
 
-            ' The analysis range covers scans 1 to Int07 and samples 1 to SampleCount. Both must be set
+            ' The analysis range covers scans 1 to TotalTraceCount and samples 1 to SampleCount. Both must be set
             ' before GetFFT_Data.
             SignalBuffers.StartSample = 1
-            SignalBuffers.EndSample = EncoderState.Int07
+            SignalBuffers.EndSample = EncoderState.TotalTraceCount
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = EncoderState.SampleCount
             EncoderState.Text12 = Ac.lblTempF.Text
@@ -257,11 +257,11 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub OnLoadSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         ' IsNormalized is set before the window check, so it is set even with no MainForm active.
         SignalBuffers.IsNormalized = True
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
             Ac.GetGlobalSettings()
             EncoderState.Text12 = Ac.lblTempF.Text
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -271,12 +271,12 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ShowProgressDialog()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim Ac As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim Ac As MainForm = EncoderState.ActiveScanForm
             Ac.GetGlobalSettings()
             SignalBuffers.StartSample = 1
-            SignalBuffers.EndSample = EncoderState.Int07
+            SignalBuffers.EndSample = EncoderState.TotalTraceCount
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = EncoderState.SampleCount
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)

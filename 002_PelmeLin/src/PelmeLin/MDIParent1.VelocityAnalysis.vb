@@ -27,13 +27,13 @@ Partial Public Class MDIParent1
         Dim DockingFile As String
         DockingFile = EncoderState.Text44 & StringTable.DecodeString(47451)
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
         _selectedGroupText = Nothing
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Dim MyActiveForm As MainForm
-            MyActiveForm = CType(EncoderState.Form03, MainForm)
+            MyActiveForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             MyActiveForm.GetGlobalSettings()
 
@@ -344,17 +344,17 @@ Partial Public Class MDIParent1
     Public Sub FillLineCoff()
 
 
-        EncoderState.Form03 = ActiveMdiChild
+        EncoderState.ActiveScanForm = ActiveMdiChild
 
         ' Any failed conversion or list index below is skipped silently, so a short list box
         ' leaves zeros in the arrays instead of raising an error.
         On Error Resume Next
 
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim MyActiveForm As MainForm
             Dim i As Short
-            MyActiveForm = CType(EncoderState.Form03, MainForm)
+            MyActiveForm = CType(EncoderState.ActiveScanForm, MainForm)
             ' LineIndex is advanced before the arrays are rebuilt. The four coordinate list boxes
             ' must already hold the new line's endpoints, one item per index from 0 to LineIndex.
             HyperbolaState.LineIndex = HyperbolaState.LineIndex + 1

@@ -93,14 +93,14 @@ Partial Public Class MDIParent1
         Next
     End Sub
     Private Sub UpdateChartScale()
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Dim Start As Single
             Dim en As Single
             Dim y As Single
 
-            Dim currGPRForm As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim currGPRForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             Start = currGPRForm.lblStart.Text
             en = currGPRForm.lblEnd.Text
@@ -116,9 +116,9 @@ Partial Public Class MDIParent1
     Private Sub ComputeGridParameters()
         ' On any error AHep and BHep keep their previous values.
         On Error GoTo err_Renamed
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Dim currGPRForm As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim currGPRForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             ' The label texts are converted to numbers for the subtraction. CInt rounds the window
             ' to a whole number.
@@ -169,12 +169,12 @@ err_Renamed:
         Dim dcol As Single
         Dim R As Single = CType(txtR.Text, Single)
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Dim MainForm As MainForm
             Dim nsS As Single
 
-            MainForm = CType(EncoderState.Form03, MainForm)
+            MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             For cnt = 0 To HyperbolaState.LastIndex
 
                 HyperbolaState.HepValueA = CType(lsthepval_A.Items.Item(cnt), Single)

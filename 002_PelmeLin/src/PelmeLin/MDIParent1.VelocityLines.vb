@@ -19,8 +19,8 @@ Partial Public Class MDIParent1
         HyperbolaState.ActiveIndex = DataGrid.SelectedRows(0).Cells(0).Value()
 
         ' checking for nothingness is important when handling events in MDI forms
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = EncoderState.ActiveScanForm
             DonTDraw()
 
 
@@ -146,9 +146,9 @@ error_Renamed:
 
         ' Taken from the active MDI child here, so the value goes to the window the user is
         ' looking at.
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = EncoderState.ActiveScanForm
             Dim dcValue As Single
             ' Val returns 0 for text that does not start with a number.
             dcValue = Val(DcList.Items.Item(HyperbolaState.ActiveIndex))
@@ -208,9 +208,9 @@ error_Renamed:
                 Else
                     On Error GoTo ErrorMessage
                     HyperbolaState.CurrentMode = 1
-                    If TypeOf EncoderState.Form03 Is MainForm Then
+                    If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-                        Dim frm As MainForm = EncoderState.Form03
+                        Dim frm As MainForm = EncoderState.ActiveScanForm
                         Dim xOff As Long
 
                         DonTDraw()
@@ -235,10 +235,10 @@ ErrorMessage:
     End Sub
     Private Sub ShowVelocityLine(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLSet.Click
         HyperbolaState.CurrentMode = 1
-        EncoderState.Form03 = ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             DonTDraw()
-            Dim frm As MainForm = EncoderState.Form03
+            Dim frm As MainForm = EncoderState.ActiveScanForm
             frm.SetVelocityLine()
             txtM.Focus()
         End If
@@ -262,8 +262,8 @@ ErrorMessage:
         HyperbolaState.CurrentMode = 1
         HyperbolaState.NextLineIndex = LeftDataGrid.SelectedRows(0).Cells(0).Value()
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = EncoderState.ActiveScanForm
             Dim i As Short
             DonTDraw()
             X1ListBox.Items.RemoveAt(HyperbolaState.NextLineIndex)
@@ -329,8 +329,8 @@ error_Renamed:
     Private Sub CalculateAngleFromLine(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeftDataGrid.Click
         On Error GoTo error_Renamed
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim frm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim frm As MainForm = EncoderState.ActiveScanForm
 
             Dim x1 As Single
             Dim x2 As Single

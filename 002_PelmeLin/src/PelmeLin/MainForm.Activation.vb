@@ -19,7 +19,7 @@ Partial Public Class MainForm
         ' Everything else in this method runs only when Flag20 is true. The assignments above it
         ' always run.
         If EncoderState.Flag20 = True Then
-            EncoderState.Form01 = Me
+            EncoderState.LastOpenedChildForm = Me
             EncoderState.Short08 = lblIsFile.Text
             ' Only Short08 values 0 to 8 are mapped, and each sets exactly one of Flag07 to Flag15
             ' true and the rest false. Any other value leaves all nine flags as they were.
@@ -134,18 +134,18 @@ Partial Public Class MainForm
                 _isDrawing = False
             End If
             EncoderState.Short31 = lblTrN.Text
-            EncoderState.Long19 = lblTsize.Text
+            EncoderState.TraceFileLength = lblTsize.Text
             EncoderState.Text23 = lblOpenFile.Text
             EncoderState.Text25 = lblPalette.Text
-            EncoderState.Long06 = lblTempSize.Text
+            EncoderState.LoadedFileLength = lblTempSize.Text
             EncoderState.SampleCount = lblSampl.Text
             EncoderState.Short05 = lblBits.Text
-            EncoderState.Int07 = lblAmScans.Text
-            _sampleCount3 = EncoderState.Int07
-            EncoderState.Factor06 = lblMaxB_y.Text
+            EncoderState.TotalTraceCount = lblAmScans.Text
+            _sampleCount3 = EncoderState.TotalTraceCount
+            EncoderState.AmplitudeMax = lblMaxB_y.Text
             _amplitudeScale = lblMaxB_y.Text
             EncoderState.Factor07 = lblmin_y.Text
-            EncoderState.Factor05 = lblRange.Text
+            EncoderState.TimeRangeNs = lblRange.Text
             _channelWidth = lblRange.Text
             EncoderState.Factor10 = lbldistans.Text
             EncoderState.Short07 = MBiLabel.Text
@@ -227,12 +227,12 @@ Partial Public Class MainForm
             ReDim EncoderState.Bytes02(_pageIndex)
             ReDim EncoderState.Factors02(_sampleCount)
 
-            ' This reads Factor09 before it is reloaded from lblScMet below, so the button state
+            ' This reads ScansPerMeter before it is reloaded from lblScMet below, so the button state
             ' follows the value from before this activation.
-            If EncoderState.Factor09 = 0 Then My.Forms.MDIParent1.ToolStripButton5.Enabled = False Else My.Forms.MDIParent1.ToolStripButton5.Enabled = True
+            If EncoderState.ScansPerMeter = 0 Then My.Forms.MDIParent1.ToolStripButton5.Enabled = False Else My.Forms.MDIParent1.ToolStripButton5.Enabled = True
 
             EncoderState.Long07 = lblScanSec.Text
-            EncoderState.Factor09 = lblScMet.Text
+            EncoderState.ScansPerMeter = lblScMet.Text
 
             EncoderState.Precision01 = lblSampRate.Text
             EncoderState.Short04 = lblChan.Text
@@ -351,7 +351,7 @@ Partial Public Class MainForm
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()
-            My.Forms.MDIParent1.tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Factor05)
+            My.Forms.MDIParent1.tstRange.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.TimeRangeNs)
             StatusMessages.StatusText = StringTable.DecodeString(77740)
             StatusMessages.Show2()
             My.Forms.MDIParent1.tstTotDepth.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & Format(EncoderState.Factor15, StringTable.DecodeString(77755)) & StringTable.DecodeString(3768) & tmpMsgW

@@ -82,7 +82,7 @@ Partial Public Class MainForm
                 ' Pixel x maps linearly to a sample index, e.g. x = 150 on a 300-pixel box with
                 ' 1024 samples gives 512.
                 _selectedIndex = (iXpos * _sampleCount) / picAscan.Width
-                fSoilPos = (iXpos * App.Globals.Factor05) / picAscan.Width
+                fSoilPos = (iXpos * App.Globals.TimeRangeNs) / picAscan.Width
                 labCur1.Left = iXpos + picAscan.Left
                 If fSoilPos <> 0 Then
                     labCur1.Text = App.StatusMessages.Cursor1Prefix & App.StringTable.DecodeString(77902) & Format(fSoilPos, App.StringTable.DecodeString(24662)) & App.StringTable.DecodeString(77913) & _depth1
@@ -110,7 +110,7 @@ Partial Public Class MainForm
             End If
             If e.Button = MouseButtons.Right Then
                 _cursor2Index = (iXpos * _sampleCount) / picAscan.Width
-                fSoilPos = (iXpos * App.Globals.Factor05) / picAscan.Width
+                fSoilPos = (iXpos * App.Globals.TimeRangeNs) / picAscan.Width
                 _depth2 = _altitudeMeters
                 If fSoilPos <> 0 Then
                     labCur2.Text = App.StatusMessages.Cursor2Prefix & App.StringTable.DecodeString(77902) & Format(fSoilPos, App.StringTable.DecodeString(24662)) & App.StringTable.DecodeString(77913) & _depth2
@@ -172,7 +172,7 @@ Partial Public Class MainForm
             ' is skipped by the check below.
             _channelSpare = Fix(_markerX * _sampleCount / picAscan.Width)
             If _channelSpare > 0 Then
-                fReal = (_markerX * App.Globals.Factor05) / picAscan.Width
+                fReal = (_markerX * App.Globals.TimeRangeNs) / picAscan.Width
                 fDisp = Format(fReal, App.StringTable.DecodeString(24662))
                 My.Forms.MDIParent1.lbTraceInf.Text = _captionFirst & App.StringTable.DecodeString(3773) & fDisp & App.StringTable.DecodeString(77971) & _channelValues(_channelSpare)
                 ' The depth of the last hovered trace is what the next click stores in _depth1 or

@@ -246,13 +246,13 @@ Partial Public Class MainForm
                         ' _ruleIndexA.._endIndex are 1-based within a trace, hence the -1.
                         lngI = Fix(_ascanDirty - lngStartL) * (_sampleCount + 4) + lngX - 1
 
-                        ' This clamps the stored sample to ±Factor06 in place, so later draws and
+                        ' This clamps the stored sample to ±AmplitudeMax in place, so later draws and
                         ' other readers of _channelValues see the clipped value.
-                        If _channelValues(lngI) > App.Globals.Factor06 Then
-                            _channelValues(lngI) = App.Globals.Factor06
+                        If _channelValues(lngI) > App.Globals.AmplitudeMax Then
+                            _channelValues(lngI) = App.Globals.AmplitudeMax
                         End If
-                        If _channelValues(lngI) < -App.Globals.Factor06 Then
-                            _channelValues(lngI) = -App.Globals.Factor06
+                        If _channelValues(lngI) < -App.Globals.AmplitudeMax Then
+                            _channelValues(lngI) = -App.Globals.AmplitudeMax
                         End If
 
                         lngLevel = CLng((_channelValues(lngI) + _amplitudeScale) / _amplitudeScale * 127)
@@ -275,11 +275,11 @@ Partial Public Class MainForm
                     For lngX = _ruleIndexA To _endIndex
                         lngI = Fix(_ascanDirty - lngStartL) * (_sampleCount + 4) + lngX - 1
 
-                        If _channelValues(lngI) > App.Globals.Factor06 Then
-                            _channelValues(lngI) = App.Globals.Factor06
+                        If _channelValues(lngI) > App.Globals.AmplitudeMax Then
+                            _channelValues(lngI) = App.Globals.AmplitudeMax
                         End If
-                        If _channelValues(lngI) < -App.Globals.Factor06 Then
-                            _channelValues(lngI) = -App.Globals.Factor06
+                        If _channelValues(lngI) < -App.Globals.AmplitudeMax Then
+                            _channelValues(lngI) = -App.Globals.AmplitudeMax
                         End If
 
                         x = CInt(_channelValues(lngI) * _longitudeDegrees + _halfHeight)

@@ -102,7 +102,7 @@ Partial Public Class MainForm
 
                     If EncoderState.Short48 = 1 Then
                         ' The first word of each trace keeps its sign, so the marker comparison
-                        ' below still matches Factor06 or its negation.
+                        ' below still matches AmplitudeMax or its negation.
                         If II <> 0 Then
                             _channelValues(il) = _channelValues(il) * -1
                         End If
@@ -115,12 +115,12 @@ Partial Public Class MainForm
 
                 Next
 
-                ' A trace is flagged when its first word equals +Factor06 (marker) or -Factor06
+                ' A trace is flagged when its first word equals +AmplitudeMax (marker) or -AmplitudeMax
                 ' (negative peak).
                 If EncoderState.Int10 > 0 Then
                     I2 = yy * (_sampleCount + 4)
-                    If _channelValues(I2) = EncoderState.Factor06 Then _markerIndices(yy) = 1
-                    If _channelValues(I2) = EncoderState.Factor06 * -1 Then _negativePeaks(yy) = 1
+                    If _channelValues(I2) = EncoderState.AmplitudeMax Then _markerIndices(yy) = 1
+                    If _channelValues(I2) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(yy) = 1
                 End If
 
             Next
@@ -249,8 +249,8 @@ L0:
         For yy = 0 To _sampleCount3 - 3
             If EncoderState.Int10 > 0 Then
                 I2 = yy * (_sampleCount + 4)
-                If _channelValues(I2) = EncoderState.Factor06 Then _markerIndices(yy) = 1
-                If _channelValues(I2) = EncoderState.Factor06 * -1 Then _negativePeaks(yy) = 1
+                If _channelValues(I2) = EncoderState.AmplitudeMax Then _markerIndices(yy) = 1
+                If _channelValues(I2) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(yy) = 1
             End If
         Next
         If PlotSettings.ElapsedTicks <> 0 Then
@@ -291,8 +291,8 @@ L0:
         Dim st_1 As Integer = FreeFile()
         EncoderState.Flag22 = False
         _fileReadOffset = EncoderState.Long17 * _frameByteStride + 1
-        ' Long19 minus the next read offset must cover Int11 Singles (4 bytes each).
-        If (EncoderState.Long19 - (_fileReadOffset + (EncoderState.Int11 * 4))) < 0 Then
+        ' TraceFileLength minus the next read offset must cover Int11 Singles (4 bytes each).
+        If (EncoderState.TraceFileLength - (_fileReadOffset + (EncoderState.Int11 * 4))) < 0 Then
             Call EndFile()
             Exit Sub
         End If
@@ -307,8 +307,8 @@ L0:
 
             For I2 = 0 To EncoderState.Short10 - 1
                 il = I2 * EncoderState.SampleCount
-                If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
-                If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.AmplitudeMax Then _markerIndices(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(I2) = 1
             Next
         End If
 
@@ -364,8 +364,8 @@ L0:
 
             For I2 = 0 To EncoderState.Short10 - 1
                 il = I2 * EncoderState.SampleCount
-                If EncoderState.Factors03(il) = EncoderState.Factor06 Then _markerIndices(I2) = 1
-                If EncoderState.Factors03(il) = EncoderState.Factor06 * -1 Then _negativePeaks(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.AmplitudeMax Then _markerIndices(I2) = 1
+                If EncoderState.Factors03(il) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(I2) = 1
             Next
         End If
 

@@ -54,7 +54,7 @@ Partial Public Class MainForm
     ''' left button starts a new selection.
     ''' </summary>
     Private Sub HandleBscanMouseDown(sender As Object, e As MouseEventArgs) Handles picBscan_Zoom.MouseDown
-        EncoderState.Form03 = Me
+        EncoderState.ActiveScanForm = Me
         EncoderState.Short49 = e.Y
         EncoderState.Factor20 = e.X
         _savedLeft = Me.picBscan_Zoom.Left

@@ -67,10 +67,10 @@ Partial Public Class MainForm
                 My.Forms.MDIParent1.CallObject()
             End If
 
-            ' EncoderState.Int33 counts the open views. The main window's tools are restored only
+            ' EncoderState.OpenViewCount counts the open views. The main window's tools are restored only
             ' when the last one closes.
-            EncoderState.Int33 -= 1
-            If EncoderState.Int33 = 0 Then
+            EncoderState.OpenViewCount -= 1
+            If EncoderState.OpenViewCount = 0 Then
                 My.Forms.MDIParent1.ShowAllTools()
                 My.Forms.MDIParent1.tstTraceNr.Text = ""
                 My.Forms.MDIParent1.StatusBar.Update()
@@ -132,7 +132,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Marks every record whose first value equals EncoderState.Factor06 as a segment start in
+    ''' Marks every record whose first value equals EncoderState.AmplitudeMax as a segment start in
     ''' SignalBuffers.SegmentStarts. Nothing is read when EncoderState.Int10 is zero or less.
     ''' </summary>
     Public Sub GetMarkers()
@@ -170,7 +170,7 @@ Partial Public Class MainForm
             ' The flag is cleared before the read, so only a matching value sets it to 1.
             SignalBuffers.SegmentStarts(m) = 0
             FileGet(n3, r_Eingabe, l_pos)
-            If r_Eingabe = EncoderState.Factor06 Then
+            If r_Eingabe = EncoderState.AmplitudeMax Then
                 SignalBuffers.SegmentStarts(m) = 1
             End If
 
@@ -419,9 +419,9 @@ Partial Public Class MainForm
             HSTrace.Top = SplitContainer1.Panel2.Height - HSTrace.Height - 10
 
             HSTrace.Minimum = 1
-            ' Trace numbers run from 1 to EncoderState.Int07, and every new trace view starts at
+            ' Trace numbers run from 1 to EncoderState.TotalTraceCount, and every new trace view starts at
             ' trace 1.
-            HSTrace.Maximum = EncoderState.Int07
+            HSTrace.Maximum = EncoderState.TotalTraceCount
             HSTrace.SmallChange = 1
             HSTrace.Value = 1
             HSTrace.Visible = True
@@ -439,11 +439,11 @@ Partial Public Class MainForm
             GorBMPVertic()
 
             ' GET farb Basis Berechnung
-            _sampleIndexE = 255 - EncoderState.Int15
+            _sampleIndexE = 255 - EncoderState.TraceBackRed
             ' Like the line above, each colour channel is 255 minus its setting. A setting of 40
             ' gives 215.
-            _sampleIndexF = 255 - EncoderState.Int16
-            _sampleIndexG = 255 - EncoderState.Int17
+            _sampleIndexF = 255 - EncoderState.TraceBackGreen
+            _sampleIndexG = 255 - EncoderState.TraceBackBlue
             '
             _gridColor = Color.FromArgb(_sampleIndexE, _sampleIndexF, _sampleIndexG)
             '

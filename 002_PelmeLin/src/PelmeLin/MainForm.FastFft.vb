@@ -129,15 +129,15 @@ Partial Public Class MainForm
         fsource = FreeFile()
         FileOpen(fsource, EncoderState.Text12, OpenMode.Binary)
 
-        ' The file is opened only to record its length in Long19.
-        EncoderState.Long19 = LOF(fsource)
+        ' The file is opened only to record its length in TraceFileLength.
+        EncoderState.TraceFileLength = LOF(fsource)
         FileClose(fsource)
 
-        minGain = -EncoderState.Factor06
-        ss = EncoderState.Factor06
+        minGain = -EncoderState.AmplitudeMax
+        ss = EncoderState.AmplitudeMax
 
         If SignalBuffers.StartSample <= 0 Then SignalBuffers.StartSample = 1
-        If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.Int07 - 2
+        If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.TotalTraceCount - 2
         SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
         ' This throws an InvalidCastException if the label text is not numeric.
         _sampleCount = CType(lblSampl.Text, Long)
@@ -315,12 +315,12 @@ Partial Public Class MainForm
 
         For m = 2 To CType(SignalBuffers.WindowType / 2, Long)
             Application.DoEvents()
-            db_f = SignalBuffers.DecibelValues(m - 1) / EncoderState.Factor06
-            ' This is the level in dB relative to Factor06. A magnitude ten times Factor06 gives
+            db_f = SignalBuffers.DecibelValues(m - 1) / EncoderState.AmplitudeMax
+            ' This is the level in dB relative to AmplitudeMax. A magnitude ten times AmplitudeMax gives
             ' 20 dB, and a zero magnitude gives negative infinity.
             SignalBuffers.SmoothedValues(m - 1) = CType(20 * Math.Log10(db_f), Single)
 
-            ' minGain starts at -Factor06 and tracks the largest magnitude. SampleRate receives
+            ' minGain starts at -AmplitudeMax and tracks the largest magnitude. SampleRate receives
             ' the index of the first bin that holds it.
             If SignalBuffers.DecibelValues(m - 1) > minGain Then
                 minGain = SignalBuffers.DecibelValues(m - 1)
@@ -332,7 +332,7 @@ Partial Public Class MainForm
         FftProgressBar.Visible = False
         For uuu = 2 To CType(SignalBuffers.WindowType / 2 - 1, Long)
             ' Zero bins are skipped so blanked bins are never taken as the weakest. If no bin is
-            ' below Factor06, ST8 stays 0 and bin 0 is read below.
+            ' below AmplitudeMax, ST8 stays 0 and bin 0 is read below.
             If (SignalBuffers.DecibelValues(uuu) < ss) And (SignalBuffers.DecibelValues(uuu) <> 0) Then
                 ss = SignalBuffers.DecibelValues(uuu)
                 ST8 = uuu
@@ -340,17 +340,17 @@ Partial Public Class MainForm
         Next uuu
         ' GainDb, HighCutHz and MaxValue all hold the dB level of the peak bin. LowCutHz holds the
         ' level of the weakest non-zero bin.
-        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.Factor06
+        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.AmplitudeMax
         SignalBuffers.GainDb = CType(20 * Math.Log10(db_f), Single)
         FileClose(secondDest)
-        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.Factor06
+        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.AmplitudeMax
         SignalBuffers.HighCutHz = CType(20 * Math.Log10(db_f), Single)
-        db_f = SignalBuffers.DecibelValues(CType(ST8, Integer)) / EncoderState.Factor06
+        db_f = SignalBuffers.DecibelValues(CType(ST8, Integer)) / EncoderState.AmplitudeMax
         SignalBuffers.LowCutHz = CType(20 * Math.Log10(db_f), Single)
         ' This equals HighCutHz - LowCutHz + 5. A peak at -3 dB and a weakest bin at -43 dB give
         ' 45.
         SignalBuffers.FilterOrder = CType(SignalBuffers.LowCutHz * -1.0F - SignalBuffers.HighCutHz * -1.0F + 5, Integer)
-        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.Factor06
+        db_f = SignalBuffers.DecibelValues(CType(SignalBuffers.SampleRate, Integer)) / EncoderState.AmplitudeMax
         SignalBuffers.MaxValue = CType(20 * Math.Log10(db_f), Single)
         A = CType(_depthScale * 0.000000001, Single)
         SignalBuffers.Offset = CType(1 / (_depthScale * 0.000000001), Single)

@@ -29,8 +29,8 @@ Partial Public Class MainForm
         PlotSettings.IsDirty = False
         ' Flag02 stays False until the form has finished loading, where it is set True again.
         EncoderState.Flag02 = False
-        ' A zero factor is replaced with 1, so Factor09 is never 0 after this line.
-        If EncoderState.Factor09 = 0 Then EncoderState.Factor09 = 1
+        ' A zero factor is replaced with 1, so ScansPerMeter is never 0 after this line.
+        If EncoderState.ScansPerMeter = 0 Then EncoderState.ScansPerMeter = 1
         EncoderState.Flag20 = False
         EncoderState.Factor20 = -10
         EncoderState.Short49 = -10
@@ -44,22 +44,22 @@ Partial Public Class MainForm
         ReDim _sampleBufferC(0)
         ReDim _filterCoefficients(0)
         SaveGlobalToMe()
-        ' ReDim x(n) gives n + 1 elements, 0 to n. _sampleCount3 is only set from Int07 further
+        ' ReDim x(n) gives n + 1 elements, 0 to n. _sampleCount3 is only set from TotalTraceCount further
         ' down.
         ReDim AppSettings3.ShortBuffer(CInt(_sampleCount3))
         _isGridLocked = True
         EncoderState.Flag27 = False
         picAscan.BackColor = EncoderState.Color02
-        ' Long19 must be copied before it is overwritten below with the temp file length, so
+        ' TraceFileLength must be copied before it is overwritten below with the temp file length, so
         ' _frameTimestamp keeps the value from before this load.
-        _frameTimestamp = EncoderState.Long19
+        _frameTimestamp = EncoderState.TraceFileLength
         _gridPen2.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
         _lastOpenedPath = EncoderState.Text23
-        _startTicks = EncoderState.Long06
+        _startTicks = EncoderState.LoadedFileLength
         _sampleCount = EncoderState.SampleCount
         _bitsPerSample = EncoderState.Short05
         _lineSpacing = EncoderState.Factor07
-        _depthScale = EncoderState.Factor05
+        _depthScale = EncoderState.TimeRangeNs
         _aspectRatio = EncoderState.Factor08
         _windowSize = EncoderState.Long15
         lblEnd.Text = EncoderState.SampleCount
@@ -81,9 +81,9 @@ Partial Public Class MainForm
             EncoderState.Flag41 = True
             lblBAS_Model.Text = EncoderState.Text87
         End If
-        lblAmScans.Text = EncoderState.Int07
+        lblAmScans.Text = EncoderState.TotalTraceCount
         lblRange_start.Text = 0
-        lblRange_end.Text = EncoderState.Factor05
+        lblRange_end.Text = EncoderState.TimeRangeNs
         _rangeStart = CSng(lblRange_start.Text)
         _rangeEnd = CSng(lblRange_end.Text)
         EncoderState.Flag30 = False
@@ -96,13 +96,13 @@ Partial Public Class MainForm
         ' an error. The file is opened only to read its length with LOF and is closed straight
         ' after.
         FileOpen(startF, _tempFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
-        EncoderState.Long19 = LOF(startF)
-        lblTsize.Text = EncoderState.Long19
+        EncoderState.TraceFileLength = LOF(startF)
+        lblTsize.Text = EncoderState.TraceFileLength
         FileClose(startF)
-        _sampleCount3 = EncoderState.Int07
+        _sampleCount3 = EncoderState.TotalTraceCount
         StatusMessages.StatusText = StringTable.DecodeString(16123)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 + StringTable.DecodeString(3773) + CStr(EncoderState.Int07)
+        My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 + StringTable.DecodeString(3773) + CStr(EncoderState.TotalTraceCount)
         lblRecMarker.Text = PlotSettings.LastDrawTicks
         lblRecMarkerUser.Text = PlotSettings.StartTicks
         If PlotSettings.LeftMargin = 0 Then
@@ -142,7 +142,7 @@ Partial Public Class MainForm
         SignalBuffers.LeftChannel = 0
         SignalBuffers.RightChannel = 0
         lblRange_start.Text = 0
-        lblRange_end.Text = EncoderState.Factor05
+        lblRange_end.Text = EncoderState.TimeRangeNs
 
         ' The rulers reach 12 px above the picture and 10 px below it. For example, a picture at
         ' Top 100 with Height 400 gives a ruler at Top 88 with Height 422.
@@ -176,8 +176,8 @@ Partial Public Class MainForm
         SplitContainer1.Refresh()
 
         LoadScanIndex()
-        ' Tag gets Int33 before the increment below, so it holds the count from before this load.
-        Me.Tag = EncoderState.Int33
+        ' Tag gets OpenViewCount before the increment below, so it holds the count from before this load.
+        Me.Tag = EncoderState.OpenViewCount
         Me.Refresh()
 
         _zoomPoints = New List(Of Point)
@@ -199,7 +199,7 @@ Partial Public Class MainForm
         _cropEnabled = False
         DesactivateActivateDraw()
         EncoderState.Flag02 = True
-        EncoderState.Int33 = EncoderState.Int33 + 1
+        EncoderState.OpenViewCount = EncoderState.OpenViewCount + 1
         ChangeView()
         ' picWattefall's resizes lay its scroll bar and rulers out again from here on; while
         ' InitializeComponent sizes it, the labels this reads hold no numbers yet.
@@ -252,12 +252,12 @@ Partial Public Class MainForm
     ''' keeps them.
     ''' </summary>
     Public Sub Save_Wiggle_Settings()
-        lblW_l_c_R.Text = EncoderState.Int24
-        lblW_l_c_G.Text = EncoderState.Int25
-        lblW_l_c_B.Text = EncoderState.Int26
-        ScaleRatioLabel.Text = EncoderState.Int21
-        lblW_b_c_G.Text = EncoderState.Int22
-        lblW_b_c_B.Text = EncoderState.Int23
+        lblW_l_c_R.Text = EncoderState.WiggleLineRed
+        lblW_l_c_G.Text = EncoderState.WiggleLineGreen
+        lblW_l_c_B.Text = EncoderState.WiggleLineBlue
+        ScaleRatioLabel.Text = EncoderState.WiggleBackRed
+        lblW_b_c_G.Text = EncoderState.WiggleBackGreen
+        lblW_b_c_B.Text = EncoderState.WiggleBackBlue
         WidthLabel.Text = CInt(EncoderState.Short35)
         SpanLabel.Text = CInt(EncoderState.Short36)
         ChannelLabel.Text = CInt(EncoderState.Short37)

@@ -42,12 +42,12 @@ Partial Public Class MainForm
 
         ' Specify radius of the earth
         EarthRadius = 6371
-        ReDim _channelBuffer(EncoderState.Int07)
+        ReDim _channelBuffer(EncoderState.TotalTraceCount)
         Lat1 = _latitudes(_startIndex)
         Lon1 = _longitudes(_startIndex)
         ' Only the first trace from index 1 with a nonzero position is marked; it also becomes the
         ' distance reference.
-        For F = 1 To EncoderState.Int07 - 1
+        For F = 1 To EncoderState.TotalTraceCount - 1
             If (Not _latitudes(F) = 0) And (Not _longitudes(F) = 0) Then
                 Lat1 = _latitudes(F)
                 Lon1 = _longitudes(F)
@@ -66,7 +66,7 @@ Partial Public Class MainForm
         Next
 
         DistanceInMeters = 0
-        For F = _startIndex To EncoderState.Int07 - 1
+        For F = _startIndex To EncoderState.TotalTraceCount - 1
 
             If (Not _latitudes(F) = 0) And (Not _longitudes(F) = 0) Then
 
@@ -151,14 +151,14 @@ Partial Public Class MainForm
         _gridParams.LoadFromId(AppSettings3.DataIndexValue)
         _gridParametersSecondary.LoadFromId(AppSettings3.SampleCount)
 
-        ' Indexes run 0 to Int07, one more than the trace count if Int07 is the count.
-        ReDim _latitudes(EncoderState.Int07)
-        ReDim _longitudes(EncoderState.Int07)
-        ReDim _elevations(EncoderState.Int07)
+        ' Indexes run 0 to TotalTraceCount, one more than the trace count if TotalTraceCount is the count.
+        ReDim _latitudes(EncoderState.TotalTraceCount)
+        ReDim _longitudes(EncoderState.TotalTraceCount)
+        ReDim _elevations(EncoderState.TotalTraceCount)
         StepDistM = 1000
         StepDist = 2
 
-        My.Forms.MDIParent1.pbSave.Maximum = EncoderState.Int07
+        My.Forms.MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
         My.Forms.MDIParent1.pbSave.Minimum = 0
 
         My.Forms.MDIParent1.pbSave.Value = 0
@@ -178,7 +178,7 @@ Partial Public Class MainForm
         'получаем данные с файла в массив FResult
         lastDistInMeters = 0
         FileOpen(FPos, EncoderState.Text12, OpenMode.Binary) 'чтение бинарное
-        For F = 0 To EncoderState.Int07
+        For F = 0 To EncoderState.TotalTraceCount
             ' Each trace record holds _sampleCount + 4 Single values of 4 bytes, and FileGet
             ' positions are 1-based. For example, with _sampleCount = 512 a record is 516 values
             ' or 2064 bytes, so trace 2 starts at byte 4129.
@@ -229,7 +229,7 @@ Partial Public Class MainForm
         EarthRadius = 6371
         CalcDist = 0
 
-        For F = 2 To EncoderState.Int07 - 1
+        For F = 2 To EncoderState.TotalTraceCount - 1
 
             ' A trace counts only when both latitude and longitude differ from the last accepted
             ' point; a change in just one of them is skipped.

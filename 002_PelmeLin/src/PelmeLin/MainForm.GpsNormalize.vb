@@ -22,7 +22,7 @@ Partial Public Class MainForm
         If AppSettings3.IsReady = True Then
             If AppSettings3.IsRecording = True Then
                 ReDim RuntimeState.SampleTimes(0)
-                ' _channelBuffer has upper bound Int07, so this range covers traces 0 to Int07-1.
+                ' _channelBuffer has upper bound TotalTraceCount, so this range covers traces 0 to TotalTraceCount-1.
                 iUBound = UBound(_channelBuffer) - 1
                 For K = 0 To iUBound
                     If _channelBuffer(K) = 1 Then
@@ -45,7 +45,7 @@ Partial Public Class MainForm
         Dim GPSIndex As Integer
 
         ' ReDim discards the previous marks, so only the marks copied below remain.
-        ReDim _channelBuffer(EncoderState.Int07)
+        ReDim _channelBuffer(EncoderState.TotalTraceCount)
 
         Dim iFilee As Integer = FreeFile()
 
@@ -66,12 +66,12 @@ Partial Public Class MainForm
 
         EncoderState.Text12 = lblTempF.Text
 
-        MDIParent1.pbSave.Maximum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
         MDIParent1.pbSave.Visible = True
 
-        For k = 0 To EncoderState.Int07 - 1
+        For k = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             MDIParent1.pbSave.Value = k
             ' Only a value of exactly 1 marks a trace. Any other value leaves 0.
@@ -82,18 +82,18 @@ Partial Public Class MainForm
 
         FileOpen(iFilee, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
-        ReDim _latitudes(EncoderState.Int07)
-        ReDim _longitudes(EncoderState.Int07)
-        ReDim _elevations(EncoderState.Int07)
-        ReDim _auxValuesB(EncoderState.Int07)
-        ReDim _auxValuesA(EncoderState.Int07)
+        ReDim _latitudes(EncoderState.TotalTraceCount)
+        ReDim _longitudes(EncoderState.TotalTraceCount)
+        ReDim _elevations(EncoderState.TotalTraceCount)
+        ReDim _auxValuesB(EncoderState.TotalTraceCount)
+        ReDim _auxValuesA(EncoderState.TotalTraceCount)
 
-        MDIParent1.pbSave.Maximum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
         MDIParent1.pbSave.Visible = True
 
-        For k = 0 To EncoderState.Int07 - 1
+        For k = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             ' Each trace record is (SampleCount + 4) Singles of 4 bytes, and FileGet positions start at
             ' 1. For example, with SampleCount = 512 a record is 2064 bytes, so trace 2 starts at byte
@@ -115,7 +115,7 @@ Partial Public Class MainForm
         Next k
         FileClose(iFilee)
 
-        MDIParent1.pbSave.Maximum = EncoderState.Int07
+        MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
         MDIParent1.pbSave.Minimum = 0
         MDIParent1.pbSave.Value = 0
 
@@ -133,7 +133,7 @@ Partial Public Class MainForm
         ' no conversion runs and the grid arrays stay 0.
         If AppSettings3.SampleCount <> Nothing And AppSettings3.DataIndexValue <> Nothing Then
 
-            For k = 1 To EncoderState.Int07
+            For k = 1 To EncoderState.TotalTraceCount
                 Application.DoEvents()
                 MDIParent1.pbSave.Value = k
                 If AppSettings3.DataIndexValue = 4121 And AppSettings3.SampleCount = 3021 Then
@@ -194,18 +194,18 @@ Partial Public Class MainForm
         If AppSettings3.IsReady = True Then
             If AppSettings3.IsRecording = True Then
 
-                MDIParent1.pbSave.Maximum = EncoderState.Int07
+                MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
                 MDIParent1.pbSave.Visible = True
 
-                AppSettings3.ChannelA = New Single(EncoderState.Int07) {}
-                AppSettings3.ChannelB = New Single(EncoderState.Int07) {}
+                AppSettings3.ChannelA = New Single(EncoderState.TotalTraceCount) {}
+                AppSettings3.ChannelB = New Single(EncoderState.TotalTraceCount) {}
 
-                AppSettings3.ChannelC = New Single(EncoderState.Int07) {}
-                AppSettings3.ChannelD = New Single(EncoderState.Int07) {}
+                AppSettings3.ChannelC = New Single(EncoderState.TotalTraceCount) {}
+                AppSettings3.ChannelD = New Single(EncoderState.TotalTraceCount) {}
 
-                For k = 0 To EncoderState.Int07 - 1
+                For k = 0 To EncoderState.TotalTraceCount - 1
                     MDIParent1.pbSave.Value = k
                     Application.DoEvents()
                     ' Single holds about 7 significant digits. A northing of 5712345.678 is stored
@@ -218,8 +218,8 @@ Partial Public Class MainForm
 
                 MDIParent1.pbSave.Value = 0
 
-                AppSettings3.Timestamps = New Long(EncoderState.Int07) {}
-                For k = 0 To EncoderState.Int07 - 1
+                AppSettings3.Timestamps = New Long(EncoderState.TotalTraceCount) {}
+                For k = 0 To EncoderState.TotalTraceCount - 1
                     Application.DoEvents()
                     MDIParent1.pbSave.Value = k
                     ' Marked traces get 1, and all others stay 0.
@@ -252,7 +252,7 @@ Partial Public Class MainForm
 
     Public Sub SaveGPSMarc_DZT()
         Dim i As Long
-        ' SegmentStarts must not have more than Int07 + 1 elements, which is the size of
+        ' SegmentStarts must not have more than TotalTraceCount + 1 elements, which is the size of
         ' _channelBuffer.
         For i = 0 To UBound(SignalBuffers.SegmentStarts)
             SignalBuffers.SegmentStarts(i) = _channelBuffer(i)

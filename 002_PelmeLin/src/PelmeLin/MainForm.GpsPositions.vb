@@ -13,12 +13,12 @@ Partial Public Class MainForm
 		On Error Resume Next
 		' ReDim without Preserve zeroes these arrays on every call, even when the method exits
 		' early because recording is off.
-		ReDim AppSettings3.GridXValues(EncoderState.Int07)
-		ReDim AppSettings3.GridYValues(EncoderState.Int07)
-		ReDim AppSettings3.TimeValues(EncoderState.Int07)
-		ReDim AppSettings3.SpectrumValues(EncoderState.Int07)
-		ReDim AppSettings3.WindowValues(EncoderState.Int07)
-		ReDim AppSettings3.ResultValues(EncoderState.Int07)
+		ReDim AppSettings3.GridXValues(EncoderState.TotalTraceCount)
+		ReDim AppSettings3.GridYValues(EncoderState.TotalTraceCount)
+		ReDim AppSettings3.TimeValues(EncoderState.TotalTraceCount)
+		ReDim AppSettings3.SpectrumValues(EncoderState.TotalTraceCount)
+		ReDim AppSettings3.WindowValues(EncoderState.TotalTraceCount)
+		ReDim AppSettings3.ResultValues(EncoderState.TotalTraceCount)
 		If lblUSEGPS.Text = 1 Then
 			AppSettings3.IsReady = True
 		Else
@@ -44,16 +44,16 @@ Partial Public Class MainForm
 			fd = FreeFile()
 			FileOpen(fd, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
-			ReDim _auxValuesA(EncoderState.Int07)
-			ReDim _auxValuesB(EncoderState.Int07)
-			ReDim _latitudes(EncoderState.Int07)
-			ReDim _longitudes(EncoderState.Int07)
-			ReDim _elevations(EncoderState.Int07)
-			ReDim _elevations(EncoderState.Int07)
-			ReDim _channelBuffer(EncoderState.Int07)
-			ReDim SignalBuffers.SegmentStarts(EncoderState.Int07)
+			ReDim _auxValuesA(EncoderState.TotalTraceCount)
+			ReDim _auxValuesB(EncoderState.TotalTraceCount)
+			ReDim _latitudes(EncoderState.TotalTraceCount)
+			ReDim _longitudes(EncoderState.TotalTraceCount)
+			ReDim _elevations(EncoderState.TotalTraceCount)
+			ReDim _elevations(EncoderState.TotalTraceCount)
+			ReDim _channelBuffer(EncoderState.TotalTraceCount)
+			ReDim SignalBuffers.SegmentStarts(EncoderState.TotalTraceCount)
 
-			My.Forms.MDIParent1.pbSave.Maximum = EncoderState.Int07
+			My.Forms.MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
 			My.Forms.MDIParent1.pbSave.Minimum = 0
 			My.Forms.MDIParent1.pbSave.Value = 0
 			My.Forms.MDIParent1.pbSave.Visible = True
@@ -84,7 +84,7 @@ Partial Public Class MainForm
 				_gridParametersSecondary.LoadFromId(AppSettings3.SampleCount)
 			End If
 
-			For I = 0 To EncoderState.Int07 - 1
+			For I = 0 To EncoderState.TotalTraceCount - 1
 				' Each record holds _sampleCount + 4 four-byte Singles, and FileGet positions are
 				' 1-based. For example, with _sampleCount = 512 a record is 2064 bytes, so record
 				' 2 starts at byte 4129.
@@ -127,7 +127,7 @@ Partial Public Class MainForm
 
 				' The first and last records are never converted, so their northing and easting
 				' stay 0.
-				For I = 1 To EncoderState.Int07 - 2
+				For I = 1 To EncoderState.TotalTraceCount - 2
 					My.Forms.MDIParent1.pbSave.Value = I
 					If AppSettings3.DataIndexValue = 4326 And AppSettings3.SampleCount = 3031 Then
 						'Convert latlon84 to utm84
@@ -171,7 +171,7 @@ Partial Public Class MainForm
 			' From here an error jumps to L0, so any labels not yet set keep their old text.
 			On Error GoTo L0
 			' _firstIndex and _lastIndex index the position arrays, so they must lie within 0 to
-			' Int07.
+			' TotalTraceCount.
 			lblFirstM.Text = _firstIndex
 			lblLastM.Text = _lastIndex
 			lblStLon.Text = _longitudes(_firstIndex)
@@ -213,11 +213,11 @@ L0:
 		gps5.RegistrationCode = StringTable.DecodeString(15140)
 
 		' Clears the marks from any earlier run.
-		ReDim _channelBuffer(EncoderState.Int07)
+		ReDim _channelBuffer(EncoderState.TotalTraceCount)
 			Easting = _latitudes(_startIndex)
 			Northing = _longitudes(_startIndex)
 
-		For I = 1 To EncoderState.Int07 - 1
+		For I = 1 To EncoderState.TotalTraceCount - 1
 			If _latitudes(I) <> 0 And _longitudes(I) <> 0 Then
 					Easting = _latitudes(I)
 					Northing = _longitudes(I)
@@ -236,7 +236,7 @@ L0:
 		dDistance = 0
 		' A record is marked once its distance from the last marked point reaches Offset1.
 		' _lastIndex ends at the last marked record.
-		For I = _startIndex To EncoderState.Int07 - 1
+		For I = _startIndex To EncoderState.TotalTraceCount - 1
 			If _latitudes(I) <> 0 And _longitudes(I) <> 0 Then
 				dDistance = gps5.CalculateDistance(Easting, Northing, sn, se)
 				If dDistance >= AppSettings3.Offset1 Then

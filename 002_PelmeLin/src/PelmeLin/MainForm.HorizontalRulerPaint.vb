@@ -211,7 +211,7 @@ ISP:
     End Sub
 
     ''' <summary>
-    ''' Tests the first Single of each trace against Factor06. A trace whose value matches exactly
+    ''' Tests the first Single of each trace against AmplitudeMax. A trace whose value matches exactly
     ''' gets its own index stored in _ruleMarks; every other entry stays 0.
     ''' </summary>
     Private Sub LoadScanIndex()
@@ -240,7 +240,7 @@ ISP:
                 aPyann = s * (_sampleCount + 4) * 4 + 1
                 FileGet(FNo, nFF, aPyann)
 
-                If nFF = App.Globals.Factor06 Then _ruleMarks(s) = s
+                If nFF = App.Globals.AmplitudeMax Then _ruleMarks(s) = s
 
             Next
 

@@ -62,7 +62,7 @@ Partial Public Class MainForm
 
             If EncoderState.Int10 > 0 Then
                 idx = pos2 * (_sampleCount + 4)
-                If _channelValues(idx) = EncoderState.Factor06 Then
+                If _channelValues(idx) = EncoderState.AmplitudeMax Then
                     If FirstMarker = 0 Then 'Modified 3.18.04
                         ' The first marker is stored as pos2 + 1, while the last marker is stored
                         ' as pos2 itself.
@@ -79,7 +79,7 @@ Partial Public Class MainForm
 
             If EncoderState.Int10 > 0 Then
                 idx = pos2 * (_sampleCount + 4)
-                If _channelValues(idx) = EncoderState.Factor06 Then
+                If _channelValues(idx) = EncoderState.AmplitudeMax Then
                     If LastMarker = 0 Then
                         LastMarker = pos2
                         Exit For
@@ -111,9 +111,9 @@ Partial Public Class MainForm
         Dim B0, B1, B2 As Short
         Dim hB0, hB1, hB2 As String
 
-        ' Value is set once per record below, so Int07 must be at least the record count minus
+        ' Value is set once per record below, so TotalTraceCount must be at least the record count minus
         ' one, or the progress bar rejects the value.
-        UserGoogle.ProgressIndicator.Maximum = EncoderState.Int07
+        UserGoogle.ProgressIndicator.Maximum = EncoderState.TotalTraceCount
         UserGoogle.ProgressIndicator.Minimum = 0
         UserGoogle.ProgressIndicator.Value = 0
         UserGoogle.ProgressIndicator.Visible = True

@@ -44,20 +44,20 @@ Partial Public Class MainForm
                 My.Forms.MDIParent1.CallNodes()
                 My.Forms.MDIParent1.treeFiles.Refresh()
                 TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(FileNameStrBMP)
-                EncoderState.Int33 = 1
-                EncoderState.Form01 = New ShowImage
-                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-                EncoderState.Form01.Tag = EncoderState.Int33
-                EncoderState.Form01.Text = TextSettings.DisplayFontName
-                EncoderState.Form01.Show()
+                EncoderState.OpenViewCount = 1
+                EncoderState.LastOpenedChildForm = New ShowImage
+                EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+                EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                EncoderState.LastOpenedChildForm.Text = TextSettings.DisplayFontName
+                EncoderState.LastOpenedChildForm.Show()
             Else
                 EncoderState.Text67 = FileNameStrBMP
-                EncoderState.Int33 = 1
-                EncoderState.Form01 = New ShowImage
-                EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-                EncoderState.Form01.Tag = EncoderState.Int33
-                EncoderState.Form01.Text = My.Computer.FileSystem.GetName(FileNameStrBMP)
-                EncoderState.Form01.Show()
+                EncoderState.OpenViewCount = 1
+                EncoderState.LastOpenedChildForm = New ShowImage
+                EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+                EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(FileNameStrBMP)
+                EncoderState.LastOpenedChildForm.Show()
             End If
         End If
 
@@ -87,20 +87,20 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.CallNodes()
             My.Forms.MDIParent1.treeFiles.Refresh()
             TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(EncoderState.Text10)
-            EncoderState.Int33 = 1
-            EncoderState.Form01 = New ShowImage
-            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-            EncoderState.Form01.Tag = EncoderState.Int33
-            EncoderState.Form01.Text = TextSettings.DisplayFontName
-            EncoderState.Form01.Show()
+            EncoderState.OpenViewCount = 1
+            EncoderState.LastOpenedChildForm = New ShowImage
+            EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+            EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+            EncoderState.LastOpenedChildForm.Text = TextSettings.DisplayFontName
+            EncoderState.LastOpenedChildForm.Show()
         Else
             EncoderState.Text67 = EncoderState.Text10
-            EncoderState.Int33 = 1
-            EncoderState.Form01 = New ShowImage
-            EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-            EncoderState.Form01.Tag = EncoderState.Int33
-            EncoderState.Form01.Text = My.Computer.FileSystem.GetName(EncoderState.Text10)
-            EncoderState.Form01.Show()
+            EncoderState.OpenViewCount = 1
+            EncoderState.LastOpenedChildForm = New ShowImage
+            EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+            EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text10)
+            EncoderState.LastOpenedChildForm.Show()
         End If
     End Sub
 
@@ -142,8 +142,8 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub GetLayer()
-        Static _cachedSamplesA(EncoderState.Int07) As Double
-        Static _cachedSamplesB(EncoderState.Int07) As Double
+        Static _cachedSamplesA(EncoderState.TotalTraceCount) As Double
+        Static _cachedSamplesB(EncoderState.TotalTraceCount) As Double
         Dim i As Long
         Dim j As Long
         Dim bufferPosL As Long
@@ -183,7 +183,7 @@ Partial Public Class MainForm
             PosViewStart = newPosition * (EncoderState.Long16 / _windowSize)
         End If
 
-        tempA = EncoderState.Int07
+        tempA = EncoderState.TotalTraceCount
 
         ' From here on, a failed statement, including a failed file read, is skipped silently.
         On Error Resume Next
@@ -196,7 +196,7 @@ Partial Public Class MainForm
         RuntimeOptions.Index = 1
         RuntimeOptions.Capacity = 300
 
-        ReDim RuntimeOptions.Ticks(EncoderState.Int07)
+        ReDim RuntimeOptions.Ticks(EncoderState.TotalTraceCount)
         rw = RuntimeOptions.Elapsed + 1
 
         RuntimeOptions.MaxItems = _windowSize - RuntimeOptions.Elapsed - 1
@@ -208,25 +208,25 @@ Partial Public Class MainForm
         maxCh = _currentValue2
         Dim j1 As Int16 = 0
 
-        ' Mode 1 follows only Timestamp more traces after the last one done, capped at Int07, and
+        ' Mode 1 follows only Timestamp more traces after the last one done, capped at TotalTraceCount, and
         ' advances Elapsed. Mode 0 runs to the last trace and leaves Elapsed unchanged.
         If RuntimeOptions.Mode = 1 Then
             st = RuntimeOptions.Elapsed + 1
             If st < 1 Then st = 1
             en = st + RuntimeOptions.Timestamp
-            If en > EncoderState.Int07 Then en = EncoderState.Int07
+            If en > EncoderState.TotalTraceCount Then en = EncoderState.TotalTraceCount
             RuntimeOptions.Elapsed = en
         End If
 
         If RuntimeOptions.Mode = 0 Then
             st = RuntimeOptions.Elapsed + 1
             If st < 1 Then st = 1
-            en = EncoderState.Int07
+            en = EncoderState.TotalTraceCount
         End If
 
         ' begin of reading all new Layers Informations
         My.Forms.MDIParent1.ProgressBar2.Visible = True
-        My.Forms.MDIParent1.ProgressBar2.Maximum = EncoderState.Int07 + 2
+        My.Forms.MDIParent1.ProgressBar2.Maximum = EncoderState.TotalTraceCount + 2
         My.Forms.MDIParent1.ProgressBar2.Minimum = 0
         My.Forms.MDIParent1.ProgressBar2.Value = 0
         fileNumber2 = FreeFile()

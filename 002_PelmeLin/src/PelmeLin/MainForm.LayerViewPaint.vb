@@ -78,7 +78,7 @@ Partial Public Class MainForm
                     penz = New Pen(Lut, 2)
                     If (x1 <> App.RuntimeOptions.Height) Then
                         For i = Start To Start + _windowSize
-                            If (i < App.Globals.Int07) Then
+                            If (i < App.Globals.TotalTraceCount) Then
                                 If (App.RuntimeOptions.Matrix(x1, i) <> 0) Then
                                     ' The scan index maps linearly to pixels from
                                     ' HorizontalScroll.Value, e.g. width 800, window 400, scroll
@@ -96,7 +96,7 @@ Partial Public Class MainForm
                     ' own colour; every other layer is drawn as 2 px outline circles.
                     If (x1 = App.RuntimeOptions.Height) Then
                         For i = Start To Start + _windowSize
-                            If (i < App.Globals.Int07) Then
+                            If (i < App.Globals.TotalTraceCount) Then
                                 If (App.RuntimeOptions.Matrix(x1, i) <> 0) Then
                                     x = (i - HorizontalScroll.Value) * picLayers.Width / _windowSize
                                     _activeTrackIndex = CInt(x)

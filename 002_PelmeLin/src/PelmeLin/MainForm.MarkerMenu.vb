@@ -15,7 +15,7 @@ Partial Public Class MainForm
 #End Region
 
     ''' <summary>
-    ''' Looks for a marker value (Factor06 or its negative) in the records next to StartSample and
+    ''' Looks for a marker value (AmplitudeMax or its negative) in the records next to StartSample and
     ''' deletes markers on the first match. Records are tried in this order: StartSample - 1, - 2, -
     ''' 3, then StartSample and StartSample + 1. If none match, nothing is deleted.
     ''' </summary>
@@ -42,12 +42,12 @@ Partial Public Class MainForm
         FileClose(fileNo)
 
 
-        If Temp2 = EncoderState.Factor06 Then
+        If Temp2 = EncoderState.AmplitudeMax Then
             My.Forms.MarkersTools.DeleteMarkers()
             Exit Sub
         End If
 
-        If Temp2 = EncoderState.Factor06 * -1 Then
+        If Temp2 = EncoderState.AmplitudeMax * -1 Then
             My.Forms.MarkersTools.DeleteMarkers()
             Exit Sub
         End If
@@ -64,12 +64,12 @@ Partial Public Class MainForm
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
+            If Temp2 = EncoderState.AmplitudeMax Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
@@ -84,32 +84,32 @@ Partial Public Class MainForm
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
+            If Temp2 = EncoderState.AmplitudeMax Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
         End If
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample
-        ' Forward reads stop below Int07, so no record at or past that index is read.
-        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+        ' Forward reads stop below TotalTraceCount, so no record at or past that index is read.
+        If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
+            If Temp2 = EncoderState.AmplitudeMax Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
@@ -118,19 +118,19 @@ Partial Public Class MainForm
 
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample + 1
 
-        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+        If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
+            If Temp2 = EncoderState.AmplitudeMax Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
                 My.Forms.MarkersTools.DeleteMarkers()
                 Me.Cursor = Cursors.Default
 
@@ -166,18 +166,18 @@ Partial Public Class MainForm
             FileClose(fileNo)
         End Try
 
-        If Temp2 = EncoderState.Factor06 Then
+        If Temp2 = EncoderState.AmplitudeMax Then
             ' ZoomFactor gets the sign opposite to the stored value, and it is set before
-            ' ChangeType runs. A record holding Factor06 gives -Factor06, and a record holding
-            ' -Factor06 gives Factor06.
-            PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            ' ChangeType runs. A record holding AmplitudeMax gives -AmplitudeMax, and a record holding
+            ' -AmplitudeMax gives AmplitudeMax.
+            PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
             My.Forms.MarkersTools.ChangeType()
 
             Exit Sub
         End If
 
-        If Temp2 = EncoderState.Factor06 * -1 Then
-            PlotSettings.ZoomFactor = EncoderState.Factor06
+        If Temp2 = EncoderState.AmplitudeMax * -1 Then
+            PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
             My.Forms.MarkersTools.ChangeType()
             Exit Sub
         End If
@@ -193,13 +193,13 @@ Partial Public Class MainForm
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            If Temp2 = EncoderState.AmplitudeMax Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
@@ -213,33 +213,33 @@ Partial Public Class MainForm
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            If Temp2 = EncoderState.AmplitudeMax Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
         End If
 
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample
-        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+        If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            If Temp2 = EncoderState.AmplitudeMax Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
@@ -247,20 +247,20 @@ Partial Public Class MainForm
 
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample + 1
 
-        If PlotSettings.ElapsedTicks < EncoderState.Int07 Then
+        If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
             FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
-            If Temp2 = EncoderState.Factor06 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+            If Temp2 = EncoderState.AmplitudeMax Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If
-            If Temp2 = EncoderState.Factor06 * -1 Then
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+            If Temp2 = EncoderState.AmplitudeMax * -1 Then
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 My.Forms.MarkersTools.ChangeType()
                 Exit Sub
             End If

@@ -282,7 +282,7 @@ ShitStingLine:
 
     Private Sub AddMarkerClick(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
-        PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+        PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
         My.Forms.MarkersTools.AddMarker()
 
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -17,13 +17,13 @@ Partial Public Class MainForm
         ' settings are still copied.
         On Error Resume Next
         'saving settingd in to systemparam file
-        EncoderState.Long19 = lblTsize.Text
+        EncoderState.TraceFileLength = lblTsize.Text
         EncoderState.Text23 = lblOpenFile.Text
         EncoderState.Text12 = lblTempF.Text
-        EncoderState.Long06 = lblTempSize.Text
+        EncoderState.LoadedFileLength = lblTempSize.Text
         EncoderState.SampleCount = lblSampl.Text
         EncoderState.Short05 = lblBits.Text
-        EncoderState.Int07 = lblAmScans.Text
+        EncoderState.TotalTraceCount = lblAmScans.Text
 
         'Save Filename from the program
         BinaryDataLoader.StatusText = _exportPath
@@ -57,13 +57,13 @@ Partial Public Class MainForm
             End If
         End If
 
-        _sampleCount3 = EncoderState.Int07
+        _sampleCount3 = EncoderState.TotalTraceCount
 
 
         EncoderState.Factor07 = lblmin_y.Text
-        EncoderState.Factor05 = lblRange.Text
+        EncoderState.TimeRangeNs = lblRange.Text
 
-        EncoderState.Factor09 = lblScMet.Text
+        EncoderState.ScansPerMeter = lblScMet.Text
 
         AppSettings3.ChannelMode = lblNgr.Text
 
@@ -322,7 +322,7 @@ Partial Public Class MainForm
 
         PrepareRedraw()
 
-        EncoderState.Long19 = lblTsize.Text
+        EncoderState.TraceFileLength = lblTsize.Text
 
         Dim intFile As Integer
 

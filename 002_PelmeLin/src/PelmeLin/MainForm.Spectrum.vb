@@ -204,11 +204,11 @@ Partial Public Class MainForm
         ' From here on, any runtime error is skipped and execution continues with the next
         ' statement.
         On Error Resume Next
-        MaxValue = -App.Globals.Factor06
-        MinValue = App.Globals.Factor06
+        MaxValue = -App.Globals.AmplitudeMax
+        MinValue = App.Globals.AmplitudeMax
 
         If App.SignalBuffers.StartSample <= 0 Then App.SignalBuffers.StartSample = 1
-        If App.SignalBuffers.EndSample <= 0 Then App.SignalBuffers.EndSample = App.Globals.Int07 - 2
+        If App.SignalBuffers.EndSample <= 0 Then App.SignalBuffers.EndSample = App.Globals.TotalTraceCount - 2
         App.SignalBuffers.BlockSize = App.SignalBuffers.EndSample - App.SignalBuffers.StartSample
         App.SignalBuffers.WindowType = 0
         i = 2
@@ -310,8 +310,8 @@ Partial Public Class MainForm
 
         For i = 2 To CLng(App.SignalBuffers.WindowType / 2)
 
-            KTotal = App.SignalBuffers.DecibelValues(i - 1) / App.Globals.Factor06
-            ' This gives decibels relative to Factor06. A value of Factor06/10 gives -20, and a
+            KTotal = App.SignalBuffers.DecibelValues(i - 1) / App.Globals.AmplitudeMax
+            ' This gives decibels relative to AmplitudeMax. A value of AmplitudeMax/10 gives -20, and a
             ' zero value gives negative infinity.
             App.SignalBuffers.SmoothedValues(i - 1) = CSng(20 * Math.Log10(KTotal))
 
@@ -335,17 +335,17 @@ Partial Public Class MainForm
                 ApexFFT = i
             End If
         Next
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.AmplitudeMax
         App.SignalBuffers.GainDb = CSng(20 * Log10(KTotal))
         FileClose(TmpFileNum)
         FileClose(TmpFFTNum)
 
         'Apex Amplitude
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.AmplitudeMax
         App.SignalBuffers.HighCutHz = CSng(20 * Log10(KTotal))
 
         'Lower Amplitude
-        KTotal = App.SignalBuffers.DecibelValues(ApexFFT) / App.Globals.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(ApexFFT) / App.Globals.AmplitudeMax
         App.SignalBuffers.LowCutHz = CSng(20 * Log10(KTotal))
 
         'Calculate Spectral separation
@@ -353,7 +353,7 @@ Partial Public Class MainForm
         App.SignalBuffers.FilterOrder = CInt((App.SignalBuffers.LowCutHz * -1) - (App.SignalBuffers.HighCutHz * -1) + 5)
         'Calculate Amplitude Ratio
 
-        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.Factor06
+        KTotal = App.SignalBuffers.DecibelValues(CInt(App.SignalBuffers.SampleRate)) / App.Globals.AmplitudeMax
         App.SignalBuffers.MaxValue = CSng(20 * Math.Log10(KTotal))
 
         ' With _depthScale 0.1, Offset = 1e10. MeanValue with 512 samples is then 256 * 1e10 *

@@ -517,8 +517,8 @@ next_shape:
                     _selectionX2 = picWattefall.Width - 2
                     _cropSpan = e.Y - _cropTop
                     EncoderState.Factor22 = EncoderState.Short49 * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
-                    ' The depth marker is capped at Factor05.
-                    If EncoderState.Factor22 > EncoderState.Factor05 Then EncoderState.Factor22 = EncoderState.Factor05
+                    ' The depth marker is capped at TimeRangeNs.
+                    If EncoderState.Factor22 > EncoderState.TimeRangeNs Then EncoderState.Factor22 = EncoderState.TimeRangeNs
                     picWattefall.Refresh()
                     Exit Sub
                 End If

@@ -229,7 +229,7 @@ Partial Public Class MainForm
                                 _rubberBand.Finish()
                                 Me.Refresh()
                                 _selectionX2 = 0
-                                EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+                                EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
                                 My.Forms.Path_To_Pic.ShowDialog()
                                 Exit Sub
                             End If

@@ -1198,9 +1198,9 @@ L14:
 
                                 If Not ik = RuntimeOptions.Height Then
                                     ' Traces k through k + _windowSize inclusive, limited by
-                                    ' Int07. Only samples above 0 are drawn.
+                                    ' TotalTraceCount. Only samples above 0 are drawn.
                                     For pi2 = k To k + _windowSize
-                                        If pi2 < EncoderState.Int07 Then
+                                        If pi2 < EncoderState.TotalTraceCount Then
                                             If RuntimeOptions.Matrix(ik, pi2) > 0 Then
 
 
@@ -1218,7 +1218,7 @@ L14:
 
                                 If ik = RuntimeOptions.Height Then
                                     For pi2 = k To k + _windowSize
-                                        If pi2 < EncoderState.Int07 Then
+                                        If pi2 < EncoderState.TotalTraceCount Then
                                             If RuntimeOptions.Matrix(ik, pi2) > 0 Then
                                                 sx = ((pi2 - k) * picWattefall.Width) / _windowSize
 
@@ -1268,7 +1268,7 @@ L14:
 
                             ' Index i is the trace within the window: x = i * width / _windowSize.
                             For i = 0 To CI0 - 1
-                                If i <= EncoderState.Int07 - 2 Then
+                                If i <= EncoderState.TotalTraceCount - 2 Then
                                     If _negativePeaks(i) = 1 Then
                                         AAY1 = CSng(i * (picWattefall.Width / _windowSize))
                                         g.DrawLine(PlotSettings.GridPen, AAY1, 0, AAY1, ay2)
@@ -1312,7 +1312,7 @@ L14:
                     Else
                         ' At zoom, a full-height marker is drawn at the _scanIndex trace.
                         For i = 0 To _windowSize - 1
-                            If i <= EncoderState.Int07 - 2 Then
+                            If i <= EncoderState.TotalTraceCount - 2 Then
                                 If i = _scanIndex Then
                                     AAY1 = CSng(i * (picWattefall.Width / _windowSize))
                                     e.Graphics.DrawLine(PenMarker, AAY1, 0, AAY1, picWattefall.Height)

@@ -112,22 +112,22 @@ Partial Public Class MainForm
 	
 	Public Sub UppdateAscan()
 		
-		EncoderState.Color02 = Color.FromArgb(EncoderState.Int15, EncoderState.Int16, EncoderState.Int17)
+		EncoderState.Color02 = Color.FromArgb(EncoderState.TraceBackRed, EncoderState.TraceBackGreen, EncoderState.TraceBackBlue)
 		Dim C10 As Integer
 		Dim C11 As Integer
 		Dim C12 As Integer
 		
-		EncoderState.Color03 = Color.FromArgb(EncoderState.Int18, EncoderState.Int19, EncoderState.Int20)
+		EncoderState.Color03 = Color.FromArgb(EncoderState.AverageLineRed, EncoderState.AverageLineGreen, EncoderState.AverageLineBlue)
 		' Grid and cursor colours are the inverse of the background, for example (30,200,90)
 		' becomes (225,55,165).
-		C10 = 255 - EncoderState.Int15
-		C11 = 255 - EncoderState.Int16
-		C12 = 255 - EncoderState.Int17
+		C10 = 255 - EncoderState.TraceBackRed
+		C11 = 255 - EncoderState.TraceBackGreen
+		C12 = 255 - EncoderState.TraceBackBlue
 		_gridColor2 = Color.FromArgb(C10, C11, C12)
 		
-		_sampleIndexE = 255 - EncoderState.Int15
-		_sampleIndexF = 255 - EncoderState.Int16
-		_sampleIndexG = 255 - EncoderState.Int17
+		_sampleIndexE = 255 - EncoderState.TraceBackRed
+		_sampleIndexF = 255 - EncoderState.TraceBackGreen
+		_sampleIndexG = 255 - EncoderState.TraceBackBlue
 		
 		Dim sheer As Color = Color.FromArgb(_sampleIndexE, _sampleIndexF, _sampleIndexG)
 		_cursorPen2 = New Pen(sheer, 2)

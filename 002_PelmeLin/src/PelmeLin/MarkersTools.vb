@@ -3,7 +3,7 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Marker manager dialog. Markers are stored in the scan file itself: the marker slot of a trace
-''' holds Factor06 for a system marker and -Factor06 for a user marker. PlotSettings.TickMarks and
+''' holds AmplitudeMax for a system marker and -AmplitudeMax for a user marker. PlotSettings.TickMarks and
 ''' LabelTicks cache the trace index and type (0 system, 1 user) of each marker. CursorTime and
 ''' NoSelection count system and user markers minus one, so -1 means none and every display adds 1.
 ''' </summary>
@@ -180,7 +180,7 @@ Public Class MarkersTools
                 type_in_danger = 1
                 ' ChangeType writes ZoomFactor into the file, so it has to be set before that
                 ' call.
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
                 PlotSettings.LabelTicks(Mark_po) = 1
                 ChangeType()
                 search_inn = False
@@ -188,7 +188,7 @@ Public Class MarkersTools
                 Label3.Text = click_ref3
                 PlotSettings.LabelTicks(Mark_po) = 0
                 type_in_danger = 0
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 ChangeType()
                 search_inn = False
             End If
@@ -200,7 +200,7 @@ Public Class MarkersTools
             If Label3.Text = click_ref3 Then
                 Label3.Text = click_ref0
                 type_in_danger = 1
-                PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
 
                 Dim ft As Integer
                 For ft = 0 To UBound(PlotSettings.TickMarks)
@@ -225,7 +225,7 @@ Public Class MarkersTools
 
 
                 type_in_danger = 0
-                PlotSettings.ZoomFactor = EncoderState.Factor06
+                PlotSettings.ZoomFactor = EncoderState.AmplitudeMax
                 ChangeType()
                 search_inn = False
             End If
@@ -268,11 +268,11 @@ Public Class MarkersTools
         ' the settings are applied.
         search_inn = True
 
-        ' The other handlers act on Form03, so this refreshes it to the active MDI child. If the
+        ' The other handlers act on ActiveScanForm, so this refreshes it to the active MDI child. If the
         ' active child is not a MainForm, nothing is redrawn.
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
             ParentForm.RightRedLabel.Text = PlotSettings.PlotWidth
             ParentForm.RightGreenLabel.Text = PlotSettings.PlotHeight
@@ -331,8 +331,8 @@ Public Class MarkersTools
             R_b = PlotSettings.GridCount
             ColorR.BackColor = PlotSettings.AxisColor
 
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                Dim ParentForm As MainForm = EncoderState.Form03
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
                 ParentForm.RightRedLabel.Text = PlotSettings.PlotWidth
                 ParentForm.RightGreenLabel.Text = PlotSettings.PlotHeight
@@ -370,8 +370,8 @@ Public Class MarkersTools
             PlotSettings.GridColor = Drawing.Color.FromArgb(PlotSettings.MinX, PlotSettings.MaxX, PlotSettings.MinY)
             ColorU.BackColor = PlotSettings.GridColor
 
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                Dim ParentForm As MainForm = EncoderState.Form03
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
                 ParentForm.UpperRedLabel.Text = PlotSettings.MinX
                 ParentForm.UpperGreenLabel.Text = PlotSettings.MaxX
@@ -385,8 +385,8 @@ Public Class MarkersTools
 
     Public Sub DeleteMarkers()
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
             search_inn = False
             Dim be_no As Single = 0
@@ -462,9 +462,9 @@ Public Class MarkersTools
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        ' AddMarker writes ZoomFactor into the file, so setting it to -Factor06 here makes the
+        ' AddMarker writes ZoomFactor into the file, so setting it to -AmplitudeMax here makes the
         ' marker stored from this dialog a user marker.
-        PlotSettings.ZoomFactor = EncoderState.Factor06 * -1
+        PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * -1
         click_ref = False
         StatusMessages.StatusText = "Marker"
         StatusMessages.Show2()
@@ -481,8 +481,8 @@ Public Class MarkersTools
         search_inn = False
 
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
 
             search_inn = False
@@ -495,12 +495,12 @@ Public Class MarkersTools
 
             FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
             main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
-            ' be_no is ±Factor06 and sets the stored type directly. The counters move the same
+            ' be_no is ±AmplitudeMax and sets the stored type directly. The counters move the same
             ' way: becoming a system marker takes one from NoSelection and adds one to CursorTime.
             FilePut(fn_2, be_no, main_pos)
             FileClose(fn_2)
 
-            If PlotSettings.ZoomFactor = EncoderState.Factor06 Then
+            If PlotSettings.ZoomFactor = EncoderState.AmplitudeMax Then
                 PlotSettings.NoSelection = PlotSettings.NoSelection - 1
                 PlotSettings.CursorTime = PlotSettings.CursorTime + 1
 
@@ -551,8 +551,8 @@ Public Class MarkersTools
     Public Sub AddMarker()
         search_inn = False
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
             search_inn = False
             Dim be_no As Single = PlotSettings.ZoomFactor
@@ -705,7 +705,7 @@ Public Class MarkersTools
             FileOpen(fn_2000, EncoderState.Text12, OpenMode.Binary)
 
 
-            For lIndex = 0 To EncoderState.Int07 - 1
+            For lIndex = 0 To EncoderState.TotalTraceCount - 1
 
                 ' Same record layout as DeleteMarkers: trace lIndex starts at lIndex * record size
                 ' + 1. A slot is read only if it lies strictly before the end of the file, so a
@@ -715,9 +715,9 @@ Public Class MarkersTools
                 If lByte + 4 < LOF(fn_2000) Then
 
                     FileGet(fn_2000, marke, lByte)
-                    ' The exact value decides the type. Any value other than ±Factor06 counts as
+                    ' The exact value decides the type. Any value other than ±AmplitudeMax counts as
                     ' no marker, so nothing but these two values may be written to the slot.
-                    If marke = EncoderState.Factor06 Then
+                    If marke = EncoderState.AmplitudeMax Then
                         PlotSettings.CursorTime = PlotSettings.CursorTime + 1
                         Dim aao As Integer = mark_ant
 
@@ -731,7 +731,7 @@ Public Class MarkersTools
 
                     End If
 
-                    If marke = EncoderState.Factor06 * -1 Then
+                    If marke = EncoderState.AmplitudeMax * -1 Then
                         PlotSettings.NoSelection = PlotSettings.NoSelection + 1
                         Dim atr As Integer = mark_ant
                         mark_ant = mark_ant + 1
@@ -837,10 +837,10 @@ Public Class MarkersTools
             type_in_danger = 2
             If main_pos + 4 < FileSystem.LOF(fnm) Then
                 FileGet(fnm, idpk, main_pos)
-                If idpk = EncoderState.Factor06 Then
+                If idpk = EncoderState.AmplitudeMax Then
                     Label3.Text = click_ref3
                     type_in_danger = 0
-                ElseIf idpk = EncoderState.Factor06 * -1 Then
+                ElseIf idpk = EncoderState.AmplitudeMax * -1 Then
                     Label3.Text = click_ref0
                     type_in_danger = 1
                 Else
@@ -853,24 +853,24 @@ Public Class MarkersTools
 
             ' The clamp runs after the file read, so it affects only the scroll target, not which
             ' slot was inspected.
-            If PlotSettings.ElapsedTicks >= EncoderState.Int07 Then PlotSettings.ElapsedTicks = EncoderState.Int07 - 3
+            If PlotSettings.ElapsedTicks >= EncoderState.TotalTraceCount Then PlotSettings.ElapsedTicks = EncoderState.TotalTraceCount - 3
 
         End If
 
         ShowOnBscan()
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
 
 ' Error exit target for F_Sk; nothing is cleaned up here.
 L1:
     End Sub
     Public Sub ShowOnBscan()
         Dim pk As Single = 0
-        If Not TypeOf (EncoderState.Form03) Is MainForm Then Exit Sub
-        Dim ParentForm As MainForm = EncoderState.Form03
+        If Not TypeOf (EncoderState.ActiveScanForm) Is MainForm Then Exit Sub
+        Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
         ' When the B-scan shows more scans than the file has traces, there is nothing to scroll,
         ' so the view is only redrawn.
-        If CDbl(ParentForm.lblScansBscan.Text) > EncoderState.Int07 Then
+        If CDbl(ParentForm.lblScansBscan.Text) > EncoderState.TotalTraceCount Then
             ParentForm.REDRAW_B()
             ParentForm.picWattefall.Refresh()
             Exit Sub
@@ -897,8 +897,8 @@ L1:
         Else
 
 
-            ' Next stops below Int07 - 1 in single-trace mode.
-            If Val(txtSearch.Text) < EncoderState.Int07 - 1 Then txtSearch.Text = Val(txtSearch.Text) + 1
+            ' Next stops below TotalTraceCount - 1 in single-trace mode.
+            If Val(txtSearch.Text) < EncoderState.TotalTraceCount - 1 Then txtSearch.Text = Val(txtSearch.Text) + 1
         End If
 
         F_Sk()
@@ -917,11 +917,11 @@ L1:
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
 
             ' Hides the marker display through lblInMarker and closes. Nothing happens unless
-            ' Form03 is a MainForm.
+            ' ActiveScanForm is a MainForm.
             click_ref = True
             ParentForm.lblInMarker.Text = "0"
             Me.Close()
@@ -1055,8 +1055,8 @@ L1:
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         ' IsZoomed mirrors the checkbox, and the picture is repainted to show it.
         If CheckBox1.Checked = True Then PlotSettings.IsZoomed = True Else PlotSettings.IsZoomed = False
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim ParentForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim ParentForm As MainForm = EncoderState.ActiveScanForm
             ParentForm.picWattefall.Refresh()
         End If
     End Sub

@@ -167,7 +167,7 @@ Public Class Migration
 
         End If
         If Not rbSamp.Checked Then
-            If dblStart < 0 Or dblStart > EncoderState.Factor05 Then
+            If dblStart < 0 Or dblStart > EncoderState.TimeRangeNs Then
 
                 StatusMessages.StatusText = "46"
                 StatusMessages.Show2()
@@ -175,7 +175,7 @@ Public Class Migration
                 Exit Sub
             End If
 
-            If dblEnd < Val(txtStart.Text) Or dblEnd > EncoderState.Factor05 Then
+            If dblEnd < Val(txtStart.Text) Or dblEnd > EncoderState.TimeRangeNs Then
                 StatusMessages.StatusText = "46"
                 StatusMessages.Show2()
                 Dim msgRes As MsgBoxResult = MsgBox(StatusMessages.Value2, MsgBoxStyle.Critical, "")
@@ -197,17 +197,17 @@ Public Class Migration
         End If
         If rbTime.Checked Then
 
-            ' A time window is converted to samples as t*SampleCount/Factor05. With SampleCount = 512,
-            ' Factor05 = 100 and t = 25, the result is sample 128.
-            MinAm = CInt((dblStart * EncoderState.SampleCount) / EncoderState.Factor05)
-            MaxAm = CInt((dblEnd * EncoderState.SampleCount) / EncoderState.Factor05 - 1)
+            ' A time window is converted to samples as t*SampleCount/TimeRangeNs. With SampleCount = 512,
+            ' TimeRangeNs = 100 and t = 25, the result is sample 128.
+            MinAm = CInt((dblStart * EncoderState.SampleCount) / EncoderState.TimeRangeNs)
+            MaxAm = CInt((dblEnd * EncoderState.SampleCount) / EncoderState.TimeRangeNs - 1)
             If MinAm <= 0 Or MinAm >= EncoderState.SampleCount Then
                 MinAm = 0
                 dblStart = 0
             End If
             If MaxAm >= EncoderState.SampleCount Or MaxAm <= 0 Then
                 MaxAm = CInt(EncoderState.SampleCount)
-                dblEnd = EncoderState.Factor05
+                dblEnd = EncoderState.TimeRangeNs
             End If
         End If
         If MinAm < 3 Then MinAm = 3
@@ -273,7 +273,7 @@ Public Class Migration
         ' This dialog's own bar is used only outside interactive and cancelled runs. Those runs
         ' report progress through ScanViewHost or ProgressHost instead.
         If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
-            PrBar.Maximum = EncoderState.Int07
+            PrBar.Maximum = EncoderState.TotalTraceCount
             PrBar.Minimum = 0
             PrBar.Value = 0
         End If
@@ -292,7 +292,7 @@ Public Class Migration
         Dim buf(ilSample) As Single
         Dim blReset As Boolean = False
         Dim mainfrm As MainForm
-        For n = 0 To EncoderState.Int07 - 1
+        For n = 0 To EncoderState.TotalTraceCount - 1
             ' DoEvents lets Button1_Click set CancelRequested while the loop runs, and the flag is
             ' checked right after.
             System.Windows.Forms.Application.DoEvents()
@@ -386,11 +386,11 @@ Public Class Migration
                         iAmp = baTrace(lSmp) * fGain
                     End If
 
-                    ' Amplitudes are clipped to plus or minus Factor06. Because iAmp is an
+                    ' Amplitudes are clipped to plus or minus AmplitudeMax. Because iAmp is an
                     ' Integer, each value is also rounded to a whole number before it is written
                     ' as a Single.
-                    If iAmp > EncoderState.Factor06 Then iAmp = EncoderState.Factor06
-                    If iAmp < -EncoderState.Factor06 Then iAmp = -EncoderState.Factor06
+                    If iAmp > EncoderState.AmplitudeMax Then iAmp = EncoderState.AmplitudeMax
+                    If iAmp < -EncoderState.AmplitudeMax Then iAmp = -EncoderState.AmplitudeMax
                     iVal = iAmp
 
                     temp = BitConverter.GetBytes(iVal)
@@ -498,22 +498,22 @@ Public Class Migration
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                mainfrm = EncoderState.Form03
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                mainfrm = EncoderState.ActiveScanForm
                 EncoderState.Text59 = Fn
                 RuntimeState.CurrentSampleName = ""
                 Dim iFile2 As Integer = FreeFile()
                 FileOpen(iFile2, EncoderState.Text59, OpenMode.Binary)
-                EncoderState.Long19 = LOF(iFile2)
+                EncoderState.TraceFileLength = LOF(iFile2)
                 FileClose(iFile2)
                 ' The trace count comes from the file size: 4 bytes per Single and SampleCount+4
                 ' Singles per trace. With SampleCount = 512, a file of 2,113,536 bytes gives 1024
                 ' traces.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
                 EncoderState.Int04 = mainfrm.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
                 mainfrm.lblSampl.Text = EncoderState.SampleCount
-                mainfrm.lblRange.Text = Format(EncoderState.Factor05, "")
+                mainfrm.lblRange.Text = Format(EncoderState.TimeRangeNs, "")
                 mainfrm.lblTempF.Text = Fn
                 mainfrm.GetValue()
                 EncoderState.Text12 = mainfrm.lblTempF.Text
@@ -535,10 +535,10 @@ lblCancelled:
         ReDim baPool(0)
         lPos = 0
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                mainfrm = EncoderState.Form03
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                mainfrm = EncoderState.ActiveScanForm
                 mainfrm.lblSampl.Text = EncoderState.SampleCount
-                mainfrm.lblRange.Text = Format(EncoderState.Factor05, "")
+                mainfrm.lblRange.Text = Format(EncoderState.TimeRangeNs, "")
                 mainfrm.GetValue()
                 EncoderState.Text12 = mainfrm.lblTempF.Text
                 System.Windows.Forms.Application.DoEvents()
@@ -565,10 +565,10 @@ lblCancelled:
         On Error Resume Next
         For x8 = 4 To EncoderState.SampleCount - 1
             i = x8
-            ' Ratio maps sample i onto Factor05*1e-9 spread over SampleCount samples. With Factor05 =
+            ' Ratio maps sample i onto TimeRangeNs*1e-9 spread over SampleCount samples. With TimeRangeNs =
             ' 100 and SampleCount = 512, sample 256 maps to 5e-8.
-            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.SampleCount
-            Curv = CoreValues.Ratio * PExpect * EncoderState.Factor09
+            CoreValues.Ratio = i * (EncoderState.TimeRangeNs * 1.0E-09) / EncoderState.SampleCount
+            Curv = CoreValues.Ratio * PExpect * EncoderState.ScansPerMeter
             index = 0
             For x9 = -CoreValues.Level To CoreValues.Level
                 ' AperLen is i*sqrt(1 + x9^2/Curv^2), a hyperbola in x9. With i = 100, x9 = 3 and
@@ -590,8 +590,8 @@ lblCancelled:
         Next
         For x8 = 4 To EncoderState.SampleCount - 1
             i = x8
-            CoreValues.Ratio = i * (EncoderState.Factor05 * 1.0E-09) / EncoderState.SampleCount
-            Curv = CoreValues.Ratio * PExpect * EncoderState.Factor09
+            CoreValues.Ratio = i * (EncoderState.TimeRangeNs * 1.0E-09) / EncoderState.SampleCount
+            Curv = CoreValues.Ratio * PExpect * EncoderState.ScansPerMeter
             index = 0
             For x9 = 0 To CoreValues.Level
                 a1 = 1 + x9 ^ 2 / Curv ^ 2
@@ -645,7 +645,7 @@ lblCancelled:
         lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
         d1 = HyperbolaState.Wavelength / EncoderState.Factor08 ^ 0.5 * 1.0E-09
         TextBox1.Text = Format(d1, "0.00")
@@ -657,7 +657,7 @@ lblCancelled:
 
         If rbTime.Checked Then
             txtStart.Text = CInt(0)
-            txtEnd.Text = Format(EncoderState.Factor05, "0")
+            txtEnd.Text = Format(EncoderState.TimeRangeNs, "0")
 
         End If
         txtGain.Text = CInt(4)
@@ -675,7 +675,7 @@ lblCancelled:
     Private Sub rbTime_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbTime.CheckedChanged
         If rbTime.Checked Then
             txtStart.Text = CInt(0)
-            txtEnd.Text = Format(EncoderState.Factor05, "0")
+            txtEnd.Text = Format(EncoderState.TimeRangeNs, "0")
         End If
     End Sub
     Private Sub rbSamp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbSamp.CheckedChanged

@@ -5,7 +5,7 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Dialog that evens out trace spacing. A trace is (SampleCount + 4) Singles of 4 bytes each, and a
-''' marker trace has Factor06 in its first Single.
+''' marker trace has AmplitudeMax in its first Single.
 ''' </summary>
 Public Class Normal
 
@@ -76,12 +76,12 @@ Public Class Normal
         FileOpen(DataFil, Text12, OpenMode.Binary)
 
         MDIParent1.PrBar.Minimum = 0
-        MDIParent1.PrBar.Maximum = Int07
+        MDIParent1.PrBar.Maximum = TotalTraceCount
         MDIParent1.PrBar.Value = 0
         MDIParent1.PrBar.Visible = True
 
-        ' Only traces 0 to Int07 - 2 are checked.
-        For X = 0 To Int07 - 2
+        ' Only traces 0 to TotalTraceCount - 2 are checked.
+        For X = 0 To TotalTraceCount - 2
 
             ' Byte position for FileGet, which is 1-based. With SampleCount = 512 a trace is 2064
             ' bytes, so trace 3 starts at byte 6193.
@@ -93,8 +93,8 @@ Public Class Normal
 
                 FileGet(DataFil, _Float, Mstart)
 
-                ' A trace counts as a marker only when its first Single exactly equals Factor06.
-                If _Float = Factor06 Then
+                ' A trace counts as a marker only when its first Single exactly equals AmplitudeMax.
+                If _Float = AmplitudeMax Then
                     ReDim Preserve TimeFile(amountOfFiles)
                     TimeFile(amountOfFiles) = X
                     amountOfFiles = amountOfFiles + 1
@@ -224,12 +224,12 @@ Public Class Normal
             PrBar.Maximum = NewFileSize + 1
             PrBar.Value = 0
 
-            Form03 = MDIParent1.ActiveMdiChild
+            ActiveScanForm = MDIParent1.ActiveMdiChild
 
-            If TypeOf Form03 Is MainForm Then
-                Dim participant2 As MainForm = CType(Form03, MainForm)
+            If TypeOf ActiveScanForm Is MainForm Then
+                Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
-                Int07 = participant2.lblAmScans.Text
+                TotalTraceCount = participant2.lblAmScans.Text
                 lblStLat.Text = participant2.lblStLat.Text
                 lblStLon.Text = participant2.lblStLon.Text
                 lblPath.Text = participant2.lblTempF.Text
@@ -238,7 +238,7 @@ Public Class Normal
                 txtTr_u.Text = participant2.lblScMet.Text
 
                 TracePerMeter = participant2.lblScMet.Text
-                Factor06 = participant2.lblMaxB_y.Text
+                AmplitudeMax = participant2.lblMaxB_y.Text
                 txtMM.Text = participant2.SampleIntervalLabel.Text
                 Normalization = participant2.SampleIntervalLabel.Text
 
@@ -280,7 +280,7 @@ Public Class Normal
         Dim Mstart As Long
         Dim NewAmountOfSample As Long
 
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
         NewTempFile = My.Computer.FileSystem.GetTempFileName()
         NewFname = My.Computer.FileSystem.GetName(NewTempFile)
@@ -321,7 +321,7 @@ Public Class Normal
         End If
 
         PrBar.Minimum = 0
-        PrBar.Maximum = Int07 - 1
+        PrBar.Maximum = TotalTraceCount - 1
         PrBar.Value = 0
 
         Dim Counter_TR As Long = 0
@@ -336,7 +336,7 @@ Public Class Normal
         ' between Temp_TrStart and Temp_TrEnd are processed.
         If Label3.Text = StatusMessages.Value2 Then
             StartTrace = 0
-            EndTrace = Int07
+            EndTrace = TotalTraceCount
         Else
             StartTrace = Temp_TrStart + 1
             EndTrace = Temp_TrEnd - 1
@@ -405,9 +405,9 @@ Public Class Normal
 
         StreamDat.Close()
 
-        ' Int07 becomes the trace count of the new file, and SaveMarkers loops over exactly that
+        ' TotalTraceCount becomes the trace count of the new file, and SaveMarkers loops over exactly that
         ' many traces.
-        Int07 = TotalWritten
+        TotalTraceCount = TotalWritten
 
         ReDim ArrViewFile(0)
 
@@ -419,14 +419,14 @@ Public Class Normal
 
     ''' <summary>
     ''' Same skipping as SkipNewFileMulty, but the sizes come from the two unit labels scaled by
-    ''' Int07, and the dialog closes when it is done.
+    ''' TotalTraceCount, and the dialog closes when it is done.
     ''' </summary>
     Public Sub SkipFileNow_Multy()
         Dim X As Long
         Dim Mstart As Long
         Dim NewAmountOfSample As Long
 
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
         NewTempFile = My.Computer.FileSystem.GetTempFileName()
 
@@ -446,8 +446,8 @@ Public Class Normal
 
         On Error Resume Next
 
-        NewFileSize = CDbl(lblNewScan_Unit.Text) * Int07
-        OldFileSize = CDbl(lblScan_Unit.Text) * Int07
+        NewFileSize = CDbl(lblNewScan_Unit.Text) * TotalTraceCount
+        OldFileSize = CDbl(lblScan_Unit.Text) * TotalTraceCount
 
         Alll_W = NewFileSize - OldFileSize
         JumpAhead = Math.Ceiling(NewFileSize / Alll_W)
@@ -463,7 +463,7 @@ Public Class Normal
         End If
 
         PrBar.Minimum = 0
-        PrBar.Maximum = Int07 - 1
+        PrBar.Maximum = TotalTraceCount - 1
         PrBar.Value = 0
 
         Dim Counter_TR As Long = 0
@@ -476,7 +476,7 @@ Public Class Normal
 
         If Label3.Text = StatusMessages.Value2 Then
             StartTrace = 0
-            EndTrace = Int07
+            EndTrace = TotalTraceCount
         Else
             StartTrace = Temp_TrStart + 1
             EndTrace = Temp_TrEnd - 1
@@ -541,7 +541,7 @@ Public Class Normal
 
         StreamDat.Close()
 
-        Int07 = TotalWritten
+        TotalTraceCount = TotalWritten
 
         ReDim ArrViewFile(0)
 
@@ -563,7 +563,7 @@ Public Class Normal
         Dim Calibration As Single
         Dim NewAmountOfSample As Long
 
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
         NewTempFile = My.Computer.FileSystem.GetTempFileName()
         Text12 = lblPath.Text
@@ -592,14 +592,14 @@ Public Class Normal
         End If
 
         PrBar.Minimum = 0
-        PrBar.Maximum = Int07
+        PrBar.Maximum = TotalTraceCount
         PrBar.Value = 0
 
-        OldFileSize = Int07 * SkippStartRange
+        OldFileSize = TotalTraceCount * SkippStartRange
 
-        NewFileSize = Int07
+        NewFileSize = TotalTraceCount
 
-        For X = 0 To Int07 - 1
+        For X = 0 To TotalTraceCount - 1
 
             Count = Count + 1
             Counter_TR = Counter_TR + 1
@@ -642,9 +642,9 @@ Public Class Normal
         FileClose(DataFil)
         StreamDat.Close()
 
-        ' The counter covers the extra copies as well, so Int07 matches the number of traces in
+        ' The counter covers the extra copies as well, so TotalTraceCount matches the number of traces in
         ' the new file.
-        Int07 = Tr_w_temp
+        TotalTraceCount = Tr_w_temp
 
         SaveMarkers()
 
@@ -779,7 +779,7 @@ Public Class Normal
 
         flag = False
 
-        PrBar.Maximum = Int07
+        PrBar.Maximum = TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
 
@@ -793,7 +793,7 @@ Public Class Normal
             flag = True
             Value += 1
 
-            ' The pass count is capped at Int07 so that the progress value never exceeds Maximum.
+            ' The pass count is capped at TotalTraceCount so that the progress value never exceeds Maximum.
             If Value <= PrBar.Maximum Then
                 PrBar.Value = Value
             End If
@@ -830,10 +830,10 @@ Public Class Normal
         Dim t As Long
         Dim StreamData As Integer = FreeFile()
 
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
-        If TypeOf Form03 Is MainForm Then
-            Dim participant2 As MainForm = CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
             participant2.lblTempF.Text = NewTempFile
 
@@ -851,14 +851,14 @@ Public Class Normal
 
                 FileOpen(StreamData, NewTempFile, OpenMode.Binary)
 
-                MDIParent1.pbSave.Maximum = Int07
+                MDIParent1.pbSave.Maximum = TotalTraceCount
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
                 MDIParent1.pbSave.Visible = True
 
                 ' The marker words copied by NextTrace are at shifted positions after skipping or
                 ' repeating traces, so all of them are cleared first.
-                For t = 0 To Int07 - 1
+                For t = 0 To TotalTraceCount - 1
 
                     MDIParent1.pbSave.Value = CInt(t)
 
@@ -868,16 +868,16 @@ Public Class Normal
                 Next t
 
                 TrOffset = 0
-                _Float = Factor06
+                _Float = AmplitudeMax
 
-                MDIParent1.pbSave.Maximum = Int07
+                MDIParent1.pbSave.Maximum = TotalTraceCount
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
                 MDIParent1.pbSave.Visible = True
 
                 ' One marker every TrSkipp traces, starting at trace 0. TrOffset counts them for
                 ' the MaxAmount label.
-                For t = 0 To Int07 - 1 Step TrSkipp
+                For t = 0 To TotalTraceCount - 1 Step TrSkipp
 
                     MDIParent1.pbSave.Value = CInt(t)
 
@@ -898,7 +898,7 @@ Public Class Normal
             ' In this mode the copied marker words stay as they are, and only the window is
             ' refreshed.
             If Label3.Text = StatusMessages.Value2 Then
-                MDIParent1.pbSave.Maximum = Int07
+                MDIParent1.pbSave.Maximum = TotalTraceCount
                 MDIParent1.pbSave.Minimum = 0
                 MDIParent1.pbSave.Value = 0
 
@@ -919,7 +919,7 @@ Public Class Normal
             Show2()
             StatusMessages.LastMessage = StatusMessages.Value2
 
-            MDIParent1.SampleAmount.Text = PreviousMessage & " " & CStr(Int07)
+            MDIParent1.SampleAmount.Text = PreviousMessage & " " & CStr(TotalTraceCount)
             MDIParent1.MaxAmount.Text = StatusMessages.LastMessage & " " & CStr(TrOffset)
 
             Me.Close()
@@ -964,13 +964,13 @@ Public Class Normal
         Dim MedianVal As Integer = Val(Label4.Text)
 
         Temp_TrStart = 1
-        Temp_TrEnd = Int07
+        Temp_TrEnd = TotalTraceCount
 
         Tr_w_temp = 1
 
-        Tr_w = Int07
+        Tr_w = TotalTraceCount
 
-        NewFileSize = Int07
+        NewFileSize = TotalTraceCount
 
         If MedianVal <> 0 Then
             JumpAhead = Tr_w / MedianVal
@@ -982,11 +982,11 @@ Public Class Normal
 
         Multifac = normalize - 2
 
-        SamplGrans = Int07 * Val(Label4.Text)
+        SamplGrans = TotalTraceCount * Val(Label4.Text)
 
         Dim help As Integer = Val(txtTr_u.Text)
 
-        ' With Int07 = 1000, Label4 = 2 and txtTr_u = 3, OldFileSize is 6000, which is greater
+        ' With TotalTraceCount = 1000, Label4 = 2 and txtTr_u = 3, OldFileSize is 6000, which is greater
         ' than NewFileSize = 1000, so the file is stretched.
         OldFileSize = SamplGrans * help
         TrSkipp = Val(txtMM.Text) * help
@@ -1051,7 +1051,7 @@ Public Class Normal
         StatusMessages.StatusText = "100"
         Show2()
 
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
         StatusMessages.StatusText = "138"
         Show2()
@@ -1105,8 +1105,8 @@ Public Class Normal
             Exit Sub
         End If
 
-        If TypeOf Form03 Is MainForm Then
-            Dim participant2 As MainForm = CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
             If Label3.Text = StatusMessages.Value2 Then
 
@@ -1132,13 +1132,13 @@ Public Class Normal
     End Sub
 
     Private Sub UpdateScanMeter()
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
-        If TypeOf Form03 Is MainForm Then
-            Dim participant2 As MainForm = CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
-            Factor09 = Val(txtTr_u.Text)
-            participant2.lblScMet.Text = Factor09
+            ScansPerMeter = Val(txtTr_u.Text)
+            participant2.lblScMet.Text = ScansPerMeter
             participant2.REDRAW_B()
         End If
 
@@ -1152,7 +1152,7 @@ Public Class Normal
     ''' traces. It then updates and redraws the scan window.
     ''' </summary>
     Private Sub StretchFile()
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
         Dim x As Long
         Dim Mstart As Long
@@ -1164,8 +1164,8 @@ Public Class Normal
         Dim Helpex As Single
         Dim HelpStreTemp As Single
 
-        If TypeOf Form03 Is MainForm Then
-            Dim participant2 As MainForm = CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
             ' GetTempFileName creates an empty file, so OpenWrite starts writing at offset 0.
             NewTempFile = My.Computer.FileSystem.GetTempFileName()
@@ -1181,7 +1181,7 @@ Public Class Normal
             ReDim TempArray(4)
 
             PrBar.Minimum = 0
-            PrBar.Maximum = Int07 - 1
+            PrBar.Maximum = TotalTraceCount - 1
             PrBar.Value = 0
 
             Dim Counttex As Integer = 0
@@ -1330,26 +1330,26 @@ Public Class Normal
 
             DataFileRead = FreeFile()
             FileOpen(DataFileRead, Text59, OpenMode.Binary)
-            Long19 = LOF(DataFileRead)
+            TraceFileLength = LOF(DataFileRead)
             FileClose(DataFileRead)
 
             ' Trace count taken from the file length. 206400 bytes / 4 / 516 gives 100 when SampleCount
             ' is 512.
-            Int07 = Math.Round(Long19 / 4 / (Globals.SampleCount + 4))
+            TotalTraceCount = Math.Round(TraceFileLength / 4 / (Globals.SampleCount + 4))
 
-            ' Int07 has to be updated before this call, because SaveMarkers visits Int07 traces of
+            ' TotalTraceCount has to be updated before this call, because SaveMarkers visits TotalTraceCount traces of
             ' the new file.
             SaveMarkers()
 
             Int04 = participant2.lblEnd.Text
             participant2.lblScMet.Text = Val(txtTr_u.Text)
-            Factor09 = Val(txtTr_u.Text)
+            ScansPerMeter = Val(txtTr_u.Text)
             UpdateScanLists()
             participant2.SampleIntervalLabel.Text = txtMM.Text
             participant2.lblSampl.Text = Globals.SampleCount
-            participant2.lblRange.Text = Format(Factor05, "#,0.00")
+            participant2.lblRange.Text = Format(TimeRangeNs, "#,0.00")
             participant2.lblScansBscanGSkip.Text = Long16
-            participant2.lblAmScans.Text = Int07
+            participant2.lblAmScans.Text = TotalTraceCount
             participant2.lblTempF.Text = NewTempFile
 
             participant2.GetValue()
@@ -1401,10 +1401,10 @@ Public Class Normal
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Form03 = MDIParent1.ActiveMdiChild
+        ActiveScanForm = MDIParent1.ActiveMdiChild
 
-        If TypeOf Form03 Is MainForm Then
-            Dim participant2 As MainForm = CType(Form03, MainForm)
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim participant2 As MainForm = CType(ActiveScanForm, MainForm)
 
             ' The timer keeps ticking every 500 ms until the active child is a MainForm.
             ' SampleTimes is read by NormalizeTraceDistance below.

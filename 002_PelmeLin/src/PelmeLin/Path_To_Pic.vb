@@ -32,10 +32,10 @@ Public Class Path_To_Pic
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             RuntimeOptions.Interval = Math.Max(0, Math.Min(SignalBuffers.StartSample, SignalBuffers.EndSample))
             RuntimeOptions.Delay = Math.Min(Math.Max(SignalBuffers.StartSample, SignalBuffers.EndSample), UBound(RuntimeOptions.Matrix, 2))
-            CType(EncoderState.Form03, MainForm).ClearLayer()
+            CType(EncoderState.ActiveScanForm, MainForm).ClearLayer()
         End If
         Me.DialogResult = DialogResult.OK
         Me.Close()

@@ -98,8 +98,8 @@ Namespace PelmeLin
             ' Flag43 is cleared on every press over an image. Only a completed zoom in
             ' ApplySelectionToImage sets it back to True.
             EncoderState.Flag43 = False
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim mFm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 If e.Button = MouseButtons.Left Then
                     ' A drag can start only while lblZoom reads "null", which opening the zoom view and BackOriginal set.
                     ' While zoomed, a left press starts nothing.
@@ -203,8 +203,8 @@ Namespace PelmeLin
             If (Me.Image Is Nothing) Then
                 Return
             End If
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim mFm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 If (e.Button = MouseButtons.Left) Then
                     If Not rb_FirstPoint.IsEmpty AndAlso rb_SecondPoint.IsEmpty Then
 
@@ -239,11 +239,11 @@ Namespace PelmeLin
             ' True.
             Me.Image = m_Original_Image
 
-            ' Form03 is re-read from the active MDI child so the reset applies to the window now
+            ' ActiveScanForm is re-read from the active MDI child so the reset applies to the window now
             ' in front.
-            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim parentform As MainForm = CType(EncoderState.Form03, MainForm)
+            EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim parentform As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 ' A lblZoom of "null" is the state MouseDown checks before it allows a new
                 ' selection.
                 parentform.lblZoom.Text = "null"
@@ -277,8 +277,8 @@ Namespace PelmeLin
             End If
             ' Labels and rulers must be set up before CalculateForZoom, whose Factor17 decides
             ' whether the zoom goes ahead.
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim mFm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 mFm.lblZoom.Text = "All"
                 ' The window is worked out from the dragged rows (the cut indices).
                 mFm.lblDoZoom.Text = "No"
@@ -324,11 +324,11 @@ Namespace PelmeLin
             SelectionRectangle = Nothing
 
 
-            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-            If TypeOf EncoderState.Form03 Is MainForm Then
+            EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
 
-                Dim mFm As MainForm = CType(EncoderState.Form03, MainForm)
+                Dim mFm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 mFm.ZoomGRuller()
 
                 mFm.lblZoom.Text = "All"
@@ -386,8 +386,8 @@ Namespace PelmeLin
             ' The shadowed setter restores the original and makes _Original_Image_Displayed True
             ' again.
             Me.Image = m_Original_Image
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim parentform As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim parentform As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 parentform.lblZoom.Text = "null"
                 parentform.lblStartTime.Text = "null"
                 parentform.lblScan_Show.Text = "null"

@@ -176,11 +176,11 @@ Namespace PelmeLin
             Label3.Text = StatusMessages.Value2
             ReDim fieldIndex(0)
             TimingSettings.TimingTicks = 0
-            totalRowCount = EncoderState.Int07
+            totalRowCount = EncoderState.TotalTraceCount
             bFound = False
-            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim MF As MainForm = EncoderState.Form03
+            EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim MF As MainForm = EncoderState.ActiveScanForm
                 ' RowsPerPage is set only when the active MDI child is a MainForm; otherwise it
                 ' keeps its previous value.
                 RowsPerPage = 1

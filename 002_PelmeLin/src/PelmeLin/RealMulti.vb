@@ -1,6 +1,6 @@
 Namespace PelmeLin
 ''' <summary>
-''' The multi-file view that MDIParent1, dlgPalette, dlgCreatePalette and dlgPDF test Form03
+''' The multi-file view that MDIParent1, dlgPalette, dlgCreatePalette and dlgPDF test ActiveScanForm
 ''' against. Nothing in the program creates it, so it holds only the controls and members those
 ''' branches name.
 ''' </summary>

@@ -105,9 +105,9 @@ Public Class RemoveMarker
 
 
         xxxxx = 2
-        ' A tick at or past EncoderState.Int07 is pulled back to three below it. With Int07 =
+        ' A tick at or past EncoderState.TotalTraceCount is pulled back to three below it. With TotalTraceCount =
         ' 1000, the value becomes 997.
-        If PlotSettings.ElapsedTicks >= EncoderState.Int07 Then PlotSettings.ElapsedTicks = EncoderState.Int07 - 3
+        If PlotSettings.ElapsedTicks >= EncoderState.TotalTraceCount Then PlotSettings.ElapsedTicks = EncoderState.TotalTraceCount - 3
     End Sub
 
     Private Sub txtSearch_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged

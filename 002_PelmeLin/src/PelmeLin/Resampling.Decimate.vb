@@ -67,7 +67,7 @@ Partial Public Class Resampling
         ReDim App.SignalBuffers.RealParts(bufferUpper)
         lastSample = CInt(App.Globals.SampleCount - 1)
         taps = 4
-        App.SignalBuffers.SampleRate2 = CSng(1 / (App.Globals.Factor05 * 0.000000001))
+        App.SignalBuffers.SampleRate2 = CSng(1 / (App.Globals.TimeRangeNs * 0.000000001))
         App.SignalBuffers.FrequencyResolution = CSng(App.Globals.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001)
         ' This reduces to 0.5 / stride, for example 0.25 for stride 2.
         highCut = CSng(Val(App.SignalBuffers.FrequencyResolution / _stride) * 0.5 / App.SignalBuffers.FrequencyResolution)

@@ -93,7 +93,7 @@ Partial Public Class Resampling
 
     ' Each trace is SampleCount + 4 singles of 4 bytes, e.g. 100 traces of 512 samples take 206400
     ' bytes.
-    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
+    EncoderState.TotalTraceCount = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
     min = 0
 
 
@@ -124,10 +124,10 @@ Partial Public Class Resampling
 
 
     PrBar.Minimum = 0
-    PrBar.Maximum = EncoderState.Int07
+    PrBar.Maximum = EncoderState.TotalTraceCount
     PrBar.Value = 0
 
-    For ii = 1 To EncoderState.Int07
+    For ii = 1 To EncoderState.TotalTraceCount
 
       ' Lets the form repaint the progress bar and handle clicks during the loop.
       Application.DoEvents()
@@ -245,7 +245,7 @@ Partial Public Class Resampling
     FileOpen(fi, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
     xrl = LOF(fi)
 
-    EncoderState.Int07 = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
+    EncoderState.TotalTraceCount = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
     min = 0
     _sampleCount = AppSettings.newNsamples
 
@@ -271,10 +271,10 @@ Partial Public Class Resampling
 
 
     PrBar.Minimum = 0
-    PrBar.Maximum = EncoderState.Int07
+    PrBar.Maximum = EncoderState.TotalTraceCount
     PrBar.Value = 0
 
-    For ii = 1 To EncoderState.Int07
+    For ii = 1 To EncoderState.TotalTraceCount
 
       Application.DoEvents()
       PrBar.Value = CInt(ii)

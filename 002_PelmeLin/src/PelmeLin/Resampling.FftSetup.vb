@@ -69,7 +69,7 @@ Partial Public Class Resampling
     End Function
 
     Private Sub ComputeSamplingParameters()
-        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Factor05 * 0.000000001)
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.TimeRangeNs * 0.000000001)
         App.SignalBuffers.FrequencyResolution = App.Globals.SampleCount / 2 * App.SignalBuffers.SampleRate2 * 0.000001
 
         Dim scaleMHz As Single = 1
@@ -109,7 +109,7 @@ Partial Public Class Resampling
     End Sub
 
     Private Sub AllocateFftBuffers()
-        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.Factor05 * 0.000000001)
+        App.SignalBuffers.SampleRate2 = 1 / (App.Globals.TimeRangeNs * 0.000000001)
         App.SignalBuffers.WindowType = 0
 
         Dim scaleMHz, targetRes, lowFreq, highFreq As Single

@@ -36,7 +36,7 @@ Partial Public Class Resampling
         Dim nloft As Long = LOF(n_freep2)
         ' Each record holds SampleCount samples plus 4 trailing values, all 4-byte singles, so a
         ' 2064-byte record means SampleCount = 512.
-        App.Globals.Int07 = CInt(nloft / 4 / (App.Globals.SampleCount + 4))
+        App.Globals.TotalTraceCount = CInt(nloft / 4 / (App.Globals.SampleCount + 4))
         If _resampleMode = 0 Then _sampleCount = CInt(App.Globals.SampleCount * _stride)
         If _resampleMode = 1 Then _sampleCount = CInt(Val(TextBox1.Text))
         ' Rounds the target count up to the next multiple of 4, e.g. 1001 becomes 1004, then
@@ -63,7 +63,7 @@ Partial Public Class Resampling
         Dim Mbv As Long = 0
         Dim Mbm As Long = 0
         Dim IF2 As Short = 1
-        PrBar.Maximum = App.Globals.Int07
+        PrBar.Maximum = App.Globals.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         'Tableau contenant les valeurs de suppression de spikes
@@ -74,7 +74,7 @@ Partial Public Class Resampling
         Dim NbTest As Short
         ' The gain is calibrated on at most the first 12 traces. The length check below ends the
         ' loop early on short files.
-        If App.Globals.Int07 > 11 Then NbTest = 11 Else NbTest = CShort(App.Globals.Int07)
+        If App.Globals.TotalTraceCount > 11 Then NbTest = 11 Else NbTest = CShort(App.Globals.TotalTraceCount)
         For Ii = 0 To NbTest
             System.Windows.Forms.Application.DoEvents()
             Mbv = 0
@@ -145,10 +145,10 @@ Partial Public Class Resampling
                 CTL = CTL + 1
             Next
             Pcord = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
-            ' Clipping to ±Factor06 happens before the shift down by one slot.
+            ' Clipping to ±AmplitudeMax happens before the shift down by one slot.
             For u3 = 2 To _sampleCount - 1
-                If _realPart2(u3) > App.Globals.Factor06 Then _realPart2(u3) = App.Globals.Factor06
-                If _realPart2(u3) < (-App.Globals.Factor06) Then _realPart2(u3) = (-App.Globals.Factor06)
+                If _realPart2(u3) > App.Globals.AmplitudeMax Then _realPart2(u3) = App.Globals.AmplitudeMax
+                If _realPart2(u3) < (-App.Globals.AmplitudeMax) Then _realPart2(u3) = (-App.Globals.AmplitudeMax)
                 Tr2(u3 - 1) = CSng(_realPart2(u3))
                 If u3 > 4 And u3 < (_sampleCount - 1) Then If Math.Abs(Tr2(u3 - 1)) > Mbm Then Mbm = CLng(Math.Abs(Tr2(u3 - 1)))
             Next u3
@@ -170,11 +170,11 @@ Partial Public Class Resampling
         ' The average covers every entry but the last and divides by UBound. With only one
         ' calibration trace, UBound is 0 and the division cannot be converted to Short.
         IF2 = CShort(msv / UBound(_indexMap))
-        PrBar.Maximum = App.Globals.Int07
+        PrBar.Maximum = App.Globals.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         ' Record Ii-1 is read, so output trace k comes from input record k-1.
-        For Ii = 1 To App.Globals.Int07
+        For Ii = 1 To App.Globals.TotalTraceCount
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = CInt(Ii)
             I_Tracep2 = ((Ii - 1) * (App.Globals.SampleCount + 4) * 4) + 1
@@ -243,8 +243,8 @@ Partial Public Class Resampling
 
             Pcord = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
             For u3 = 1 To _sampleCount - 1
-                If _realPart2(u3) > App.Globals.Factor06 Then _realPart2(u3) = App.Globals.Factor06
-                If _realPart2(u3) < (-App.Globals.Factor06) Then _realPart2(u3) = (-App.Globals.Factor06)
+                If _realPart2(u3) > App.Globals.AmplitudeMax Then _realPart2(u3) = App.Globals.AmplitudeMax
+                If _realPart2(u3) < (-App.Globals.AmplitudeMax) Then _realPart2(u3) = (-App.Globals.AmplitudeMax)
                 Tr2(u3 - 1) = CSng(_realPart2(u3))
             Next u3
             Tr2(0) = CData(0)
@@ -253,8 +253,8 @@ Partial Public Class Resampling
                 ' clipped again.
                 If u3 = 0 Then Scale = Tr2(u3)
                 If u3 > 0 Then Scale = Tr2(u3) * IF2
-                If Scale > App.Globals.Factor06 Then Scale = App.Globals.Factor06
-                If Scale < (-App.Globals.Factor06) Then Scale = (-App.Globals.Factor06)
+                If Scale > App.Globals.AmplitudeMax Then Scale = App.Globals.AmplitudeMax
+                If Scale < (-App.Globals.AmplitudeMax) Then Scale = (-App.Globals.AmplitudeMax)
                 ' BitConverter writes in machine byte order, which matches how FileGet reads the
                 ' input.
                 _valueBytes = BitConverter.GetBytes(Scale)

@@ -14,7 +14,7 @@ Partial Public Class Resampling
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = CustomCulture
         ApplyTagTexts()
         OK_Button.Enabled = True
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         lblTepmF.Text = EncoderState.Text12
@@ -123,12 +123,12 @@ Partial Public Class Resampling
         Dim minIdx As Long
         Dim maxVal, minVal As Single
         Dim trace(upperIdx) As Single
-        maxVal = -EncoderState.Factor06
-        minVal = EncoderState.Factor06
+        maxVal = -EncoderState.AmplitudeMax
+        minVal = EncoderState.AmplitudeMax
         Dim ratio As Double
-        ' Unset bounds default to the whole profile: sample 1 through Int07 - 2.
+        ' Unset bounds default to the whole profile: sample 1 through TotalTraceCount - 2.
         If SignalBuffers.StartSample <= 0 Then SignalBuffers.StartSample = 1
-        If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.Int07 - 2
+        If SignalBuffers.EndSample <= 0 Then SignalBuffers.EndSample = EncoderState.TotalTraceCount - 2
         SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
         SignalBuffers.WindowType = 0
         ' WindowType becomes SampleCount when it is a power of two from 4 to 65536, otherwise the next
@@ -168,10 +168,10 @@ Partial Public Class Resampling
             ' reset to False at the end of this method.
             If Not SignalBuffers.IsNormalized Then
                 SignalBuffers.TotalSamples = 0
-                If EncoderState.Int07 > 600 Then
+                If EncoderState.TotalTraceCount > 600 Then
                     ' Copies at most about 600 traces. For 1500 traces the step is 3, so every
                     ' third trace is read.
-                    stepSize = CLng(Fix(EncoderState.Int07 / 600) + 1)
+                    stepSize = CLng(Fix(EncoderState.TotalTraceCount / 600) + 1)
                 Else
                     stepSize = 1
                 End If
@@ -253,9 +253,9 @@ Partial Public Class Resampling
         End If
         For i = 2 To CLng(SignalBuffers.WindowType / 2)
             Application.DoEvents()
-            ' Decibels relative to Factor06, so a magnitude of Factor06 / 10 gives -20 dB. A zero
+            ' Decibels relative to AmplitudeMax, so a magnitude of AmplitudeMax / 10 gives -20 dB. A zero
             ' magnitude gives negative infinity.
-            ratio = SignalBuffers.DecibelValues(i - 1) / EncoderState.Factor06
+            ratio = SignalBuffers.DecibelValues(i - 1) / EncoderState.AmplitudeMax
             SignalBuffers.SmoothedValues(i - 1) = CSng(20 * Math.Log10(ratio))
             If SignalBuffers.DecibelValues(i - 1) > maxVal Then
                 maxVal = SignalBuffers.DecibelValues(i - 1)
@@ -271,22 +271,22 @@ Partial Public Class Resampling
                 minIdx = i
             End If
         Next
-        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
         SignalBuffers.GainDb = CSng(20 * Math.Log10(ratio))
         FileClose(tmpFile)
-        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
         SignalBuffers.HighCutHz = CSng(20 * Math.Log10(ratio))
-        ratio = SignalBuffers.DecibelValues(minIdx) / EncoderState.Factor06
+        ratio = SignalBuffers.DecibelValues(minIdx) / EncoderState.AmplitudeMax
         SignalBuffers.LowCutHz = CSng(20 * Math.Log10(ratio))
         ' The span in dB between peak and minimum bin plus 5. A peak of -10 dB and a minimum of
         ' -50 dB give 45.
         SignalBuffers.FilterOrder = CInt(SignalBuffers.LowCutHz * -1 - SignalBuffers.HighCutHz * -1 + 5)
-        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+        ratio = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
         SignalBuffers.MaxValue = CSng(20 * Math.Log10(ratio))
-        ' Offset = 1 / (Factor05 × 1e-9) and MeanValue = SampleCount / 2 × Offset × 1e-6. With Factor05
+        ' Offset = 1 / (TimeRangeNs × 1e-9) and MeanValue = SampleCount / 2 × Offset × 1e-6. With TimeRangeNs
         ' = 0.5 and SampleCount = 512, Offset is 2e9 and MeanValue is 512000; RmsValue then scales the
         ' peak bin by MeanValue / (OverlapCount - 1), so bin 10 of 256 gives about 20078.
-        SignalBuffers.Offset = CSng(1 / (EncoderState.Factor05 * 0.000000001))
+        SignalBuffers.Offset = CSng(1 / (EncoderState.TimeRangeNs * 0.000000001))
         SignalBuffers.MeanValue = CSng(EncoderState.SampleCount / 2 * SignalBuffers.Offset * 0.000001)
         SignalBuffers.RmsValue = SignalBuffers.SampleRate * SignalBuffers.MeanValue / (SignalBuffers.OverlapCount - 1)
         SignalBuffers.IsInverted = True

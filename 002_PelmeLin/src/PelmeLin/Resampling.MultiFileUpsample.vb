@@ -29,12 +29,12 @@ Partial Public Class Resampling
         Dim lenghtX As Long = LOF(fhin)
         ' Each record holds SampleCount samples plus four trailer values, all 4-byte singles. For
         ' example, with SampleCount = 512, a file of 206400 bytes gives 206400 / 4 / 516 = 100 traces.
-        EncoderState.Int07 = lenghtX / 4 / (EncoderState.SampleCount + 4)
+        EncoderState.TotalTraceCount = lenghtX / 4 / (EncoderState.SampleCount + 4)
 
         'Setup the progress bar
         If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07
+            PrBar.Maximum = EncoderState.TotalTraceCount
             PrBar.Value = 0
         End If
 
@@ -75,7 +75,7 @@ Partial Public Class Resampling
         Dim n2 As Long = 0
         Dim mun As Short = 1
         ReDim _indexMap(0)
-        Dim MaxAmplifier As Short = If(EncoderState.Int07 > 11, 11, EncoderState.Int07)
+        Dim MaxAmplifier As Short = If(EncoderState.TotalTraceCount > 11, 11, EncoderState.TotalTraceCount)
         ' This first pass covers at most the first twelve traces. It only estimates the gain from
         ' the ratio of raw peak to filtered peak, and writes nothing.
         For trc = 0 To MaxAmplifier
@@ -98,9 +98,9 @@ Partial Public Class Resampling
                 y = y + _stride
                 If lop > 4 And lop < (EncoderState.SampleCount - 5) Then
                     ' The raw peak ignores the first five samples, the last few samples, and any
-                    ' value above Factor06, so saturated samples do not inflate the gain.
+                    ' value above AmplitudeMax, so saturated samples do not inflate the gain.
                     If Math.Abs(tr(lop)) > n1 Then
-                        If Math.Abs(tr(lop)) <= EncoderState.Factor06 Then
+                        If Math.Abs(tr(lop)) <= EncoderState.AmplitudeMax Then
                             n1 = Math.Abs(tr(lop))
                         End If
                     End If
@@ -152,8 +152,8 @@ Partial Public Class Resampling
             ns = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
             'Clip the reconstructed series and find its peak
             For ns = 2 To (_sampleCount - 1)
-                If _realPart2(ns) > EncoderState.Factor06 Then _realPart2(ns) = EncoderState.Factor06
-                If _realPart2(ns) < -EncoderState.Factor06 Then _realPart2(ns) = -EncoderState.Factor06
+                If _realPart2(ns) > EncoderState.AmplitudeMax Then _realPart2(ns) = EncoderState.AmplitudeMax
+                If _realPart2(ns) < -EncoderState.AmplitudeMax Then _realPart2(ns) = -EncoderState.AmplitudeMax
                 ab(ns - 1) = _realPart2(ns)
                 If ns > 4 And ns < (EncoderState.SampleCount - 5) Then
                     If Math.Abs(ab(ns - 1)) > n2 Then n2 = Math.Abs(ab(ns - 1))
@@ -172,11 +172,11 @@ Partial Public Class Resampling
         mun = _dataOffset
 
         ' Set up the progress bar
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         ' Go onto FFT stuff
-        For trc = 1 To EncoderState.Int07
+        For trc = 1 To EncoderState.TotalTraceCount
             Application.DoEvents()
             'Initialise
             n1 = 0 : n2 = 0
@@ -235,8 +235,8 @@ Partial Public Class Resampling
             ns = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
             'Save the reconstructed series to the data file
             For lop = 1 To (_sampleCount - 1)
-                If _realPart2(lop) > EncoderState.Factor06 Then _realPart2(lop) = EncoderState.Factor06
-                If _realPart2(lop) < -EncoderState.Factor06 Then _realPart2(lop) = -EncoderState.Factor06
+                If _realPart2(lop) > EncoderState.AmplitudeMax Then _realPart2(lop) = EncoderState.AmplitudeMax
+                If _realPart2(lop) < -EncoderState.AmplitudeMax Then _realPart2(lop) = -EncoderState.AmplitudeMax
                 ab(lop - 1) = _realPart2(lop)
             Next lop
             ' The first sample is copied from the raw trace unfiltered and is written without the
@@ -245,8 +245,8 @@ Partial Public Class Resampling
             For x = 0 To _sampleCount - 1
                 If x = 0 Then S1 = ab(x)
                 If x > 0 Then S1 = ab(x) * mun
-                If S1 > EncoderState.Factor06 Then S1 = EncoderState.Factor06
-                If S1 < -EncoderState.Factor06 Then S1 = -EncoderState.Factor06
+                If S1 > EncoderState.AmplitudeMax Then S1 = EncoderState.AmplitudeMax
+                If S1 < -EncoderState.AmplitudeMax Then S1 = -EncoderState.AmplitudeMax
                 ' Bytes are written in the machine's byte order, the same order BitConverter would
                 ' read them back.
                 _valueBytes = BitConverter.GetBytes(S1)

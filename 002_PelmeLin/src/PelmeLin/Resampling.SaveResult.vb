@@ -58,8 +58,8 @@ Namespace PelmeLin
                 End If
             End If
 
-            If TypeOf App.Globals.Form03 Is MainForm Then
-                Dim activeMain As MainForm = CType(App.Globals.Form03, MainForm)
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+                Dim activeMain As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
                 Space250 = activeMain.txtText.Text
 
                 ' The title is the current time in a fixed format. It goes into the header at byte
@@ -95,11 +95,11 @@ Namespace PelmeLin
                 FilePut(headerFile, App.BinaryDataLoader.DataTitle, 5 * 1 + 4, False)
                 App.BinaryDataLoader.ChannelMode = _sampleCount
                 FilePut(headerFile, App.BinaryDataLoader.ChannelMode, 5 * 1 + 4 + 1 * 21)
-                tmp = CInt(App.Globals.Factor09)
+                tmp = CInt(App.Globals.ScansPerMeter)
                 FilePut(headerFile, tmp, 5 * 1 + 4 + 1 * 23)
                 App.BinaryDataLoader.FrameCount = App.Globals.Long07
                 FilePut(headerFile, App.BinaryDataLoader.FrameCount, 5 * 1 + 4 + 1 * 25)
-                App.BinaryDataLoader.GainLeft = App.Globals.Factor05
+                App.BinaryDataLoader.GainLeft = App.Globals.TimeRangeNs
                 FilePut(headerFile, App.BinaryDataLoader.GainLeft, 5 * 1 + 4 + 1 * 27)
                 FilePut(headerFile, App.BinaryDataLoader.GainRight, 5 * 1 + 4 + 1 * 31)
                 FilePut(headerFile, App.BinaryDataLoader.MinLevel, 5 * 1 + 4 + 1 * 35)
@@ -171,13 +171,13 @@ Namespace PelmeLin
                 ReDim Sbf(tmp)
 
                 ' One entry a trace; the marker loop reads each trace's own.
-                ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
-                ' The maximum is Int07 + 1, so the largest value set, Int07 - 1, stays in range.
-                PrBar.Maximum = App.Globals.Int07 + 1
+                ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
+                ' The maximum is TotalTraceCount + 1, so the largest value set, TotalTraceCount - 1, stays in range.
+                PrBar.Maximum = App.Globals.TotalTraceCount + 1
                 PrBar.Minimum = 0
                 PrBar.Value = 0
                 PrBar.Visible = True
-                For times = 0 To App.Globals.Int07 - 1
+                For times = 0 To App.Globals.TotalTraceCount - 1
                     System.Windows.Forms.Application.DoEvents()
                     PrBar.Value = times
                     System.Windows.Forms.Application.DoEvents()
@@ -185,15 +185,15 @@ Namespace PelmeLin
                     ' trace 1 starts at byte 2017.
                     l = times * (_sampleCount + 4) * 4 + 1
 
-                    ' Stops early if the source file is shorter than Int07 traces. Later traces
+                    ' Stops early if the source file is shorter than TotalTraceCount traces. Later traces
                     ' are then left unwritten.
                     If l + (_sampleCount + 4) * 4 - 1 > LOF(sourceFile) Then Exit For
                     FileGet(sourceFile, Fbf, l, False)
                     If App.Globals.Int10 > 0 Then
-                        ' The first sample equal to plus or minus Factor06 flags a segment start
+                        ' The first sample equal to plus or minus AmplitudeMax flags a segment start
                         ' of type 1 or type 2.
-                        If Fbf(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(times) = 1
-                        If Fbf(0) = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(times) = 2
+                        If Fbf(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(times) = 1
+                        If Fbf(0) = App.Globals.AmplitudeMax * -1 Then App.SignalBuffers.SegmentStarts(times) = 2
                     End If
                     '16bit PCM: -32k to 32k, that is 65k levels
                     If App.Globals.Short05 = 16 Then
@@ -207,9 +207,9 @@ Namespace PelmeLin
                     If App.Globals.Short05 = 32 Then
                         Dim Factr As Single
 
-                        ' Scales so that Factor06 maps to 32767. For example, with Factor06 = 1.0,
+                        ' Scales so that AmplitudeMax maps to 32767. For example, with AmplitudeMax = 1.0,
                         ' a sample of 0.5 becomes 16384.
-                        Factr = App.Globals.Factor06 / 32767
+                        Factr = App.Globals.AmplitudeMax / 32767
 
                         For je = 0 To _sampleCount - 1
                             je2 = CLng(Fbf(je) / Factr)
@@ -237,7 +237,7 @@ Namespace PelmeLin
                 tmp = -32767
                 val1 = 1500
                 If App.Globals.Int10 Then
-                    For times = 0 To App.Globals.Int07 - 1
+                    For times = 0 To App.Globals.TotalTraceCount - 1
                         If App.SignalBuffers.SegmentStarts(times) = 1 Then
                             ' The marker goes 40 bytes before the computed trace start, in the
                             ' area between traces.
@@ -253,12 +253,12 @@ Namespace PelmeLin
                     Next
                 End If
 
-                PrBar.Maximum = App.Globals.Int07 + 1
+                PrBar.Maximum = App.Globals.TotalTraceCount + 1
                 PrBar.Minimum = 0
                 PrBar.Value = 0
                 PrBar.Visible = True
                 If App.AppSettings3.IsReady Then
-                    For times = 0 To App.Globals.Int07 - 1
+                    For times = 0 To App.Globals.TotalTraceCount - 1
                         PrBar.Value = times
                         System.Windows.Forms.Application.DoEvents()
                         l = times * (_sampleCount + 4) * 4 + 1

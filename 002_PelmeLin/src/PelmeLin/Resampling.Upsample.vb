@@ -24,10 +24,10 @@ Namespace PelmeLin
             Dim fileLen As Long = LOF(fileNo)
             ' This is the count of whole records. A file of 20640 bytes with SampleCount 512 holds 10
             ' traces.
-            App.Globals.Int07 = CInt(fileLen / 4 / (App.Globals.SampleCount + 4))
+            App.Globals.TotalTraceCount = CInt(fileLen / 4 / (App.Globals.SampleCount + 4))
             If Not App.RunFlags.IsInteractive And Not App.RunFlags.IsCancelled Then
                 PrBar.Minimum = 0
-                PrBar.Maximum = App.Globals.Int07
+                PrBar.Maximum = App.Globals.TotalTraceCount
                 PrBar.Value = 0
             End If
             Dim pos, k, tailIdx As Long
@@ -67,10 +67,10 @@ Namespace PelmeLin
             Dim probeCount As Short
             ' Caps probing at 11, but the loop below runs to probeCount inclusive, so up to 12
             ' traces are probed.
-            If App.Globals.Int07 > 11 Then
+            If App.Globals.TotalTraceCount > 11 Then
                 probeCount = 11
             Else
-                probeCount = CShort(App.Globals.Int07)
+                probeCount = CShort(App.Globals.TotalTraceCount)
             End If
             Dim gainSum As Long
 
@@ -94,12 +94,12 @@ Namespace PelmeLin
                     For j = 0 To App.Globals.SampleCount - 3
                         stretched(outIdx) = traceBuf(j)
                         outIdx = outIdx + _stride
-                        ' Samples near both ends and samples above Factor06 are skipped when
+                        ' Samples near both ends and samples above AmplitudeMax are skipped when
                         ' finding the input peak, so edge values and already clipped values do not
                         ' set the gain.
                         If j > 4 And j < App.Globals.SampleCount - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
-                                If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
+                                If Math.Abs(traceBuf(j)) <= App.Globals.AmplitudeMax Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
                                 End If
                             End If
@@ -123,7 +123,7 @@ Namespace PelmeLin
                         End If
                         If j > 4 And j < App.Globals.SampleCount - 5 Then
                             If Math.Abs(traceBuf(j)) > inMax Then
-                                If Math.Abs(traceBuf(j)) <= App.Globals.Factor06 Then
+                                If Math.Abs(traceBuf(j)) <= App.Globals.AmplitudeMax Then
                                     inMax = CLng(Math.Abs(traceBuf(j)))
                                 End If
                             End If
@@ -182,8 +182,8 @@ Namespace PelmeLin
                 pos = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
 
                 For pos = 2 To _sampleCount - 1
-                    If _realPart2(pos) > App.Globals.Factor06 Then _realPart2(pos) = App.Globals.Factor06
-                    If _realPart2(pos) < -App.Globals.Factor06 Then _realPart2(pos) = -App.Globals.Factor06
+                    If _realPart2(pos) > App.Globals.AmplitudeMax Then _realPart2(pos) = App.Globals.AmplitudeMax
+                    If _realPart2(pos) < -App.Globals.AmplitudeMax Then _realPart2(pos) = -App.Globals.AmplitudeMax
                     stretched(pos - 1) = CSng(_realPart2(pos))
                     If pos > 4 And pos < _sampleCount - 1 Then
                         If Math.Abs(stretched(pos - 1)) > outMax Then outMax = CLng(Math.Abs(stretched(pos - 1)))
@@ -210,17 +210,17 @@ Namespace PelmeLin
             Next
             gain = CShort(gainSum / UBound(_indexMap))
 
-            PrBar.Maximum = App.Globals.Int07
+            PrBar.Maximum = App.Globals.TotalTraceCount
             PrBar.Minimum = 0
             PrBar.Value = 0
 
             'Второй проход: обработка и запись всех трасс
-            For trace = 1 To App.Globals.Int07
+            For trace = 1 To App.Globals.TotalTraceCount
                 Application.DoEvents()
                 inMax = 0
                 outMax = 0
                 PrBar.Value = CInt(trace)
-                ' Records are read from trace - 1, so this pass processes records 0 to Int07 - 1.
+                ' Records are read from trace - 1, so this pass processes records 0 to TotalTraceCount - 1.
                 filePos = (trace - 1) * (App.Globals.SampleCount + 4) * 4 + 1
                 If filePos + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(fileNo) Then
                     Exit For
@@ -289,8 +289,8 @@ Namespace PelmeLin
                 pos = _fft.ICFFT(_realPart2, _imagPart, _fftLength)
 
                 For j = 1 To _sampleCount - 1
-                    If _realPart2(j) > App.Globals.Factor06 Then _realPart2(j) = App.Globals.Factor06
-                    If _realPart2(j) < -App.Globals.Factor06 Then _realPart2(j) = -App.Globals.Factor06
+                    If _realPart2(j) > App.Globals.AmplitudeMax Then _realPart2(j) = App.Globals.AmplitudeMax
+                    If _realPart2(j) < -App.Globals.AmplitudeMax Then _realPart2(j) = -App.Globals.AmplitudeMax
                     stretched(j) = CSng(_realPart2(j))
                 Next
 
@@ -302,8 +302,8 @@ Namespace PelmeLin
                 For k = 0 To _sampleCount - 1
                     If k = 0 Then sample = stretched(k)
                     If k > 0 Then sample = stretched(k) * gain
-                    If sample > App.Globals.Factor06 Then sample = App.Globals.Factor06
-                    If sample < -App.Globals.Factor06 Then sample = -App.Globals.Factor06
+                    If sample > App.Globals.AmplitudeMax Then sample = App.Globals.AmplitudeMax
+                    If sample < -App.Globals.AmplitudeMax Then sample = -App.Globals.AmplitudeMax
                     ' BitConverter uses machine byte order, which is little-endian on Windows and
                     ' is the layout FileGet reads back.
                     _valueBytes = BitConverter.GetBytes(sample)

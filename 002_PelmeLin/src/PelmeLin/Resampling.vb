@@ -30,11 +30,11 @@ Inherits System.Windows.Forms.Form
         If App.RunFlags.Subtype = 0 Then rbF.Checked = True Else rbT.Checked = True
         TextBox1.Text = App.RunFlags.Extra
 
-        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        App.Globals.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         If App.RunFlags.IsInteractive Then
             ' If the active child is not a MainForm, nothing is computed here.
-            If TypeOf App.Globals.Form03 Is MainForm Then
-                Dim MainForm As MainForm = CType(App.Globals.Form03, MainForm)
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+                Dim MainForm As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
 
                 App.Globals.Text12 = MainForm.lblTempF.Text
                 MainForm.GetGlobalSettings()

@@ -84,7 +84,7 @@ ExitFor:
         ' This sets the default for threads started later. Parsing on this thread still uses the
         ' thread's own current culture.
         CultureInfo.DefaultThreadCurrentCulture = cult
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         Call GetCaption()
         cmbL_mode.Items.Clear()
         ' Trailing "..." is stripped so the mode list shows bare captions. The item order (0, 1,
@@ -102,9 +102,9 @@ ExitFor:
         Dim e204 As Integer = cmbR_mode.Items.Add(thk_ed)
         cmbR_mode.Items.Add(thrs_ed)
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Dim f As MainForm = EncoderState.Form03
+            Dim f As MainForm = EncoderState.ActiveScanForm
             '
             EncoderState.Short15 = CType(f.GstLabel.Text, Short)
             EncoderState.Short14 = CType(f.RstLabel.Text, Short)
@@ -128,9 +128,9 @@ ExitFor:
             PictureBox1.BackColor = EncoderState.Color01
             ' Snapshot for Cancel, taken before any control below can raise a change event.
             OldUnitsMode = EncoderState.Short12
-            oldRed = EncoderState.Int12
-            oldGreen = EncoderState.Int13
-            oldBlue = EncoderState.Int14
+            oldRed = EncoderState.RulerRed
+            oldGreen = EncoderState.RulerGreen
+            oldBlue = EncoderState.RulerBlue
             oldR = EncoderState.Factor08
             old_L_Mode = EncoderState.Short13
             old_R_Mode = EncoderState.Short14
@@ -212,12 +212,12 @@ ExitFor:
 
     Private Sub btnChangeColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeColor.Click
         If ColorSelector.ShowDialog = Windows.Forms.DialogResult.OK Then
-            EncoderState.Int12 = ColorSelector.Color.R
-            EncoderState.Int13 = ColorSelector.Color.G
-            EncoderState.Int14 = ColorSelector.Color.B
+            EncoderState.RulerRed = ColorSelector.Color.R
+            EncoderState.RulerGreen = ColorSelector.Color.G
+            EncoderState.RulerBlue = ColorSelector.Color.B
             ' The three-argument FromArgb gives an opaque colour. The separate R, G and B values
             ' are what Cancel restores from.
-            EncoderState.Color01 = Color.FromArgb(EncoderState.Int12, EncoderState.Int13, EncoderState.Int14)
+            EncoderState.Color01 = Color.FromArgb(EncoderState.RulerRed, EncoderState.RulerGreen, EncoderState.RulerBlue)
             PictureBox1.BackColor = EncoderState.Color01
         End If
     End Sub
@@ -263,9 +263,9 @@ ExitFor:
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Short19 (captions) is not part of this restore. UpdateRulers redraws with the restored
         ' values.
-        EncoderState.Int12 = oldRed
-        EncoderState.Int13 = oldGreen
-        EncoderState.Int14 = oldBlue
+        EncoderState.RulerRed = oldRed
+        EncoderState.RulerGreen = oldGreen
+        EncoderState.RulerBlue = oldBlue
         EncoderState.Color01 = Color.FromArgb(oldRed, oldGreen, oldBlue)
         EncoderState.Short13 = old_L_Mode
         EncoderState.Short14 = old_R_Mode
@@ -274,8 +274,8 @@ ExitFor:
         EncoderState.Short17 = old_R_ShowMode
         EncoderState.Short18 = oldgrid
         EncoderState.Short12 = OldUnitsMode
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim f As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim f As MainForm = EncoderState.ActiveScanForm
             f.UpdateRulers()
         End If
         Me.Close()
@@ -316,9 +316,9 @@ ExitFor:
             If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.Short12 = 2
             If cmbImperial.Text = cmbImperial.Items(1) Then EncoderState.Short12 = 3
         End If
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
-            Dim f As MainForm = EncoderState.Form03
+            Dim f As MainForm = EncoderState.ActiveScanForm
             If ComboBox1.Text = man Then f.GstLabel.Text = CStr(1)
             If ComboBox1.Text = au Then f.GstLabel.Text = CStr(0)
             If G_Show.Checked = True Then EncoderState.Short18 = 0

@@ -12,18 +12,18 @@ Public Class SaveAsDat
         Dim s As String = Nothing
 
         ' A count above the recorded one, or one that is zero, negative or not numeric (Val gives
-        ' 0), falls back to Int07.
-        If Val(txtAmTr.Text) > EncoderState.Int07 Then
-            txtAmTr.Text = EncoderState.Int07
+        ' 0), falls back to TotalTraceCount.
+        If Val(txtAmTr.Text) > EncoderState.TotalTraceCount Then
+            txtAmTr.Text = EncoderState.TotalTraceCount
         End If
 
         If Val(txtAmTr.Text) <= 0 Then
-            txtAmTr.Text = EncoderState.Int07
+            txtAmTr.Text = EncoderState.TotalTraceCount
         End If
 
-        ' The header records the typed count. WriteDat writes as many traces and then takes Int07
+        ' The header records the typed count. WriteDat writes as many traces and then takes TotalTraceCount
         ' back from the working file.
-        EncoderState.Int07 = CInt(Val(txtAmTr.Text))
+        EncoderState.TotalTraceCount = CInt(Val(txtAmTr.Text))
 
         StrFullPath = EncoderState.Text09
         ' For example, "scan_USAGI.dat" gives the header file "scan.sgy".
@@ -33,15 +33,15 @@ Public Class SaveAsDat
         wf = File.AppendText(StrFullPathinitial)
         s = "FileName: " + lblFileName.Text
         wf.WriteLine(s)
-        s = "Nr Traces: " + EncoderState.Int07.ToString
+        s = "Nr Traces: " + EncoderState.TotalTraceCount.ToString
         wf.WriteLine(s)
         s = "Sample x Traces: " + EncoderState.SampleCount.ToString
         wf.WriteLine(s)
-        s = "Sample Rate: " + EncoderState.Factor05.ToString
+        s = "Sample Rate: " + EncoderState.TimeRangeNs.ToString
         wf.WriteLine(s)
         s = "Resol: " + EncoderState.Long07.ToString
         wf.WriteLine(s)
-        s = "Pulso Tx: " + EncoderState.Factor09.ToString
+        s = "Pulso Tx: " + EncoderState.ScansPerMeter.ToString
         wf.WriteLine(s)
         s = "Bit Resol: 32"
         wf.WriteLine(s)
@@ -73,7 +73,7 @@ Public Class SaveAsDat
         'name of the file to be opened was previously selected by a special dialog.
         Dim rifLungF As Long = LOF(riftemp)
         'This command returns the length of the file.
-        EncoderState.Int07 = CInt(rifLungF / ((EncoderState.SampleCount + 4) * 4))
+        EncoderState.TotalTraceCount = CInt(rifLungF / ((EncoderState.SampleCount + 4) * 4))
         'Retrieves the number of tracks that contains the file.
 
         Dim rifSEGY As Integer
@@ -86,7 +86,7 @@ Public Class SaveAsDat
         ReDim ValoreSc16(EncoderState.SampleCount)
 
         'Progressbar
-        PB.Maximum = EncoderState.Int07 + 1
+        PB.Maximum = EncoderState.TotalTraceCount + 1
         PB.Minimum = 0
         PB.Value = 0
         PB.Visible = True
@@ -104,7 +104,7 @@ Public Class SaveAsDat
         'The vector is resized aimed to consent a track start
 
         Dim SampleRealSegy As Long
-        SampleRealSegy = Math.Min(CInt(Val(txtAmTr.Text)), EncoderState.Int07)
+        SampleRealSegy = Math.Min(CInt(Val(txtAmTr.Text)), EncoderState.TotalTraceCount)
         'The number of track in segy file is the typed count, at most the number in raw file
 
 
@@ -138,9 +138,9 @@ Public Class SaveAsDat
 
                 Dim Maxampl As Single
                 Dim ValoreSc As Long
-                ' A sample equal to Factor06 maps to 32767; with Factor06 = 2.0, a sample of 1.0
+                ' A sample equal to AmplitudeMax maps to 32767; with AmplitudeMax = 2.0, a sample of 1.0
                 ' becomes about 16384.
-                Maxampl = EncoderState.Factor06 / 32767
+                Maxampl = EncoderState.AmplitudeMax / 32767
 
                 'Check that a value is reached Maxampl 32767 (32767)
                 'in order to normalize the trace that will be written

@@ -174,7 +174,7 @@ Public Class SaveBatch
 
     ''' <summary>
     ''' Picks a reader by the source extension, compared in lower case. Each branch sets one of
-    ''' Flag07 to Flag15 and a code in Int05, then calls the reader that fills the temp file named
+    ''' Flag07 to Flag15 and a code in SourceFormatCode, then calls the reader that fills the temp file named
     ''' in Text12 and the EncoderState fields the writers use. An extension not listed leaves all of
     ''' these as they were.
     ''' </summary>
@@ -192,7 +192,7 @@ Public Class SaveBatch
             App.Globals.Flag13 = False
             App.Globals.Flag14 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 0
+            App.Globals.SourceFormatCode = 0
             Call App.BinaryDataLoader.LoadSampleFile()
         End If
         If LCase(strExt) = ".gpr" Then
@@ -205,7 +205,7 @@ Public Class SaveBatch
             App.Globals.Flag13 = False
             App.Globals.Flag15 = False
             App.Globals.Flag14 = False
-            App.Globals.Int05 = 0
+            App.Globals.SourceFormatCode = 0
             Call App.DataConverter.LoadHeader()
             App.DataConverter._isBusy = True
         End If
@@ -220,7 +220,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 1
+            App.Globals.SourceFormatCode = 1
             Call App.SampleFileConverter.RunConversion()
         End If
         If LCase(strExt) = ".asc" Then
@@ -234,7 +234,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 2
+            App.Globals.SourceFormatCode = 2
             Call App.CalibrationData.Initialize()
         End If
         ' .cor and .al share one branch and code 3.
@@ -248,7 +248,7 @@ Public Class SaveBatch
             App.Globals.Flag14 = False
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
-            App.Globals.Int05 = 3
+            App.Globals.SourceFormatCode = 3
             App.Globals.Flag15 = False
             Call App.SpectrumFileReader.Initialize()
         End If
@@ -263,7 +263,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 4
+            App.Globals.SourceFormatCode = 4
         End If
         If LCase(strExt) = ".dzt" Then
             App.Globals.Flag09 = False
@@ -275,7 +275,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 5
+            App.Globals.SourceFormatCode = 5
             Call App.BinaryConverter.Convert()
         End If
         If LCase(strExt) = ".3ds" Then
@@ -288,7 +288,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = False
-            App.Globals.Int05 = 6
+            App.Globals.SourceFormatCode = 6
             Call App.DataLoader.LoadDataFile()
         End If
         If LCase(strExt) = ".bln" Then
@@ -301,7 +301,7 @@ Public Class SaveBatch
             App.Globals.Flag07 = False
             App.Globals.Flag08 = False
             App.Globals.Flag15 = True
-            App.Globals.Int05 = 12
+            App.Globals.SourceFormatCode = 12
             Call App.TrackFileProcessor.Execute()
         End If
     End Sub
@@ -451,7 +451,7 @@ Public Class SaveBatch
         Dim rec3rec As Long
         Dim bitsPerSample As Short = App.Globals.Short05
         Dim sp As Short = App.Globals.SampleCount
-        Dim dx As Single = App.Globals.Factor05
+        Dim dx As Single = App.Globals.TimeRangeNs
         Dim dt As Single = App.Globals.Factor08
         Dim fixedval As Single
         Dim temp2, temp1 As Short
@@ -514,8 +514,8 @@ Public Class SaveBatch
                 fixedval = App.Globals.Long07
                 FilePut(op, fixedval, 11)
             End If
-            FilePut(op, App.Globals.Factor09, 15)
-            dx = App.Globals.Factor05
+            FilePut(op, App.Globals.ScansPerMeter, 15)
+            dx = App.Globals.TimeRangeNs
             FilePut(op, dx, 27)
             temp2 = 650
             ' The label text goes at byte 650. Its offset and length are stored as shorts at 45
@@ -587,20 +587,20 @@ Public Class SaveBatch
 
         ' Each temp-file trace is SampleCount + 4 Singles. Example: SampleCount = 512 and a 206,400-byte
         ' file give 100 traces.
-        App.Globals.Int07 = N1Length / 4 / (App.Globals.SampleCount + 4)
+        App.Globals.TotalTraceCount = N1Length / 4 / (App.Globals.SampleCount + 4)
 
-        dzLength = App.Globals.Int07 * (App.Globals.SampleCount + 4) - 1
+        dzLength = App.Globals.TotalTraceCount * (App.Globals.SampleCount + 4) - 1
         N2Length = App.Globals.SampleCount + 4 - 1
         ReDim indexrec(N2Length)
 
         rec1rec = App.Globals.SampleCount - 1
         Me.Cursor = Cursors.WaitCursor
-        ' SegmentStarts has Int07 + 1 entries. Each is 0 for no marker, 1 when the trace's first
-        ' sample equals Factor06, and 2 when it equals -Factor06. Unless Int10 > 0, every entry
+        ' SegmentStarts has TotalTraceCount + 1 entries. Each is 0 for no marker, 1 when the trace's first
+        ' sample equals AmplitudeMax, and 2 when it equals -AmplitudeMax. Unless Int10 > 0, every entry
         ' stays 0.
-        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
         If App.Globals.Int10 > 0 Then
-            For cnt = 0 To App.Globals.Int07 - 1
+            For cnt = 0 To App.Globals.TotalTraceCount - 1
                 rec1rec = cnt * (App.Globals.SampleCount + 4)
                 App.SignalBuffers.SegmentStarts(cnt) = 0
                 ' Record positions are 1-based, so trace cnt starts at cnt * (SampleCount + 4) * 4 + 1,
@@ -608,8 +608,8 @@ Public Class SaveBatch
                 rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
                 FileGet(f1rec, N1, rec3rec)
 
-                If N1 = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(cnt) = 1
-                If N1 = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(cnt) = 2
+                If N1 = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(cnt) = 1
+                If N1 = App.Globals.AmplitudeMax * -1 Then App.SignalBuffers.SegmentStarts(cnt) = 2
             Next
         End If
 
@@ -618,7 +618,7 @@ Public Class SaveBatch
             If App.Globals.SampleCount = nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
-                For cnt = 0 To App.Globals.Int07 - 1
+                For cnt = 0 To App.Globals.TotalTraceCount - 1
                     Application.DoEvents()
                     Application.DoEvents()
                     rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
@@ -662,14 +662,14 @@ Public Class SaveBatch
             If App.Globals.SampleCount <> nextmult Then
                 dzLength = nextmult
                 ReDim bites(dzLength)
-                ' Rounding up: the buffer is filled once with CByte(-Factor06) before the loop.
+                ' Rounding up: the buffer is filled once with CByte(-AmplitudeMax) before the loop.
                 ' Each trace overwrites only its first SampleCount bytes, so the tail up to nextmult
                 ' keeps that fill.
                 If App.SignalBuffers.SegmentIndex = 0 Then
                     For cnt = 0 To nextmult - 1
-                        bites(cnt) = CByte(App.Globals.Factor06 * -1)
+                        bites(cnt) = CByte(App.Globals.AmplitudeMax * -1)
                     Next
-                    For cnt = 0 To App.Globals.Int07 - 1
+                    For cnt = 0 To App.Globals.TotalTraceCount - 1
                         Application.DoEvents()
                         Application.DoEvents()
                         rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
@@ -706,14 +706,14 @@ Public Class SaveBatch
                     Next
 
                     ' dx is scaled by nextmult / SampleCount and rewritten at byte 27. Example:
-                    ' Factor05 = 50, SampleCount = 500 and nextmult = 512 give 51.2.
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
+                    ' TimeRangeNs = 50, SampleCount = 500 and nextmult = 512 give 51.2.
+                    dx = nextmult * App.Globals.TimeRangeNs / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
                 ' Rounding down: only the first nextmult samples of each trace are kept. Example:
                 ' 500 samples become 256.
                 If App.SignalBuffers.SegmentIndex = 1 Then
-                    For cnt = 0 To App.Globals.Int07 - 1
+                    For cnt = 0 To App.Globals.TotalTraceCount - 1
                         Application.DoEvents()
                         Application.DoEvents()
                         rec3rec = cnt * ((App.Globals.SampleCount + 4) * 4) + 1
@@ -747,7 +747,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
+                    dx = nextmult * App.Globals.TimeRangeNs / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -781,7 +781,7 @@ Public Class SaveBatch
                 ReDim bites(dzLength)
                 Label2.Text = SavingText
 
-                For cnt = 0 To App.Globals.Int07 - 1
+                For cnt = 0 To App.Globals.TotalTraceCount - 1
                     ' Samples start at byte 4 of the buffer, after the marker prefix, and the loop
                     ' writes SampleCount - 3 of them. Example: SampleCount = 512 fills buffer bytes 4 to
                     ' 1021.
@@ -837,7 +837,7 @@ Public Class SaveBatch
                     dzLength = (nextmult + 4) * 2
                     ReDim bites(dzLength)
                     inVal = 32766
-                    For cnt = 0 To App.Globals.Int07 - 1
+                    For cnt = 0 To App.Globals.TotalTraceCount - 1
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
@@ -873,7 +873,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
+                    dx = nextmult * App.Globals.TimeRangeNs / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
                 If App.SignalBuffers.SegmentIndex = 1 Then
@@ -882,7 +882,7 @@ Public Class SaveBatch
                     App.StatusMessages.StatusText = "53156"
                     Call App.StatusMessages.Show2()
                     Label2.Text = App.StatusMessages.Value2
-                    For cnt = 0 To App.Globals.Int07 - 1
+                    For cnt = 0 To App.Globals.TotalTraceCount - 1
                         Application.DoEvents()
                         NewLength = 4
                         Application.DoEvents()
@@ -912,7 +912,7 @@ Public Class SaveBatch
                         FilePut(op, bites, rec2rec)
                     Next
 
-                    dx = nextmult * App.Globals.Factor05 / App.Globals.SampleCount
+                    dx = nextmult * App.Globals.TimeRangeNs / App.Globals.SampleCount
                     FilePut(op, dx, 27)
                 End If
             End If
@@ -972,11 +972,11 @@ Public Class SaveBatch
         FilePut(op1, App.BinaryDataLoader.DataTitle, 9, False)
         App.BinaryDataLoader.ChannelMode = App.Globals.SampleCount
         FilePut(op1, App.BinaryDataLoader.ChannelMode, 30)
-        dxin = App.Globals.Factor09
+        dxin = App.Globals.ScansPerMeter
         FilePut(op1, dxin, 32)
         App.BinaryDataLoader.FrameCount = App.Globals.Long07
         FilePut(op1, App.BinaryDataLoader.FrameCount, 34)
-        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.TimeRangeNs
         FilePut(op1, App.BinaryDataLoader.GainLeft, 36)
         FilePut(op1, App.BinaryDataLoader.GainRight, 40)
         FilePut(op1, App.BinaryDataLoader.MinLevel, 44)
@@ -1006,7 +1006,7 @@ Public Class SaveBatch
         Dim N1Length As Long = LOF(f1)
         ' The trace count is the temp file length divided by (SampleCount + 4) Singles of 4 bytes.
         ' Example: SampleCount = 512 gives 2064 bytes per trace, so 206,400 bytes hold 100 traces.
-        App.Globals.Int07 = N1Length / ((App.Globals.SampleCount + 4) * 4)
+        App.Globals.TotalTraceCount = N1Length / ((App.Globals.SampleCount + 4) * 4)
         Dim op2 As Integer = FreeFile()
         FileOpen(op2, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         ' Each output trace is written as recLength + 1 shorts: SampleCount samples, then zeros. The
@@ -1015,11 +1015,11 @@ Public Class SaveBatch
         ' SampleCount = 512 gives a stride of 1064 bytes.
         recLength = App.Globals.SampleCount + 20
         ReDim shortrec(recLength)
-        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
         Dim ExIndex As Long
         Dim ExValue As Short
         Dim ExPos As Integer
-        For cnt = 0 To App.Globals.Int07 - 1
+        For cnt = 0 To App.Globals.TotalTraceCount - 1
             Application.DoEvents()
             rec3rec = cnt * (App.Globals.SampleCount + 4) * 4 + 1
             If rec3rec + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(f1) Then
@@ -1027,17 +1027,17 @@ Public Class SaveBatch
             End If
             FileGet(f1, indexrec, rec3rec)
             If App.Globals.Int10 > 0 Then
-                If indexrec(0) = App.Globals.Factor06 Then
+                If indexrec(0) = App.Globals.AmplitudeMax Then
                     App.SignalBuffers.SegmentStarts(cnt) = 1
                 End If
-                If indexrec(0) = App.Globals.Factor06 * -1 Then
+                If indexrec(0) = App.Globals.AmplitudeMax * -1 Then
                     App.SignalBuffers.SegmentStarts(cnt) = 2
                 End If
             End If
             If App.Globals.Short05 = 32 Then
-                ' A sample equal to Factor06 maps to 32767. Example: Factor06 = 1000 gives -32767
+                ' A sample equal to AmplitudeMax maps to 32767. Example: AmplitudeMax = 1000 gives -32767
                 ' for a sample of -1000, and a sample of 2000 is clamped to 32767.
-                Dim fact As Single = App.Globals.Factor06 / 32767
+                Dim fact As Single = App.Globals.AmplitudeMax / 32767
                 For j1 = 0 To App.Globals.SampleCount - 1
                     val1 = indexrec(j1) / fact
                     If val1 > 32767 Then
@@ -1082,7 +1082,7 @@ Public Class SaveBatch
         ExValue = -32767
         ExPos = 1500
         If App.Globals.Int10 <> 0 Then
-            For cnt = 0 To App.Globals.Int07 - 1
+            For cnt = 0 To App.Globals.TotalTraceCount - 1
                 ExIndex = cnt
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 1 Then
                     ' The marker goes in the 40 bytes just before record cnt starts, using the
@@ -1102,7 +1102,7 @@ Public Class SaveBatch
         If App.AppSettings3.IsReady Then
             Dim extValue As Double
             Dim extIndex As Integer
-            For cnt = 0 To App.Globals.Int07 - 1
+            For cnt = 0 To App.Globals.TotalTraceCount - 1
                 Application.DoEvents()
                 rec3rec = cnt * (App.Globals.SampleCount + 4) * 4 + 1
                 If rec3rec + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(f1) Then
@@ -1149,7 +1149,7 @@ skiptofileDT1:
         Dim indexrec() As Single
         Dim bitsPerSample As Short = App.Globals.Short05
         Dim sp As Short = App.Globals.SampleCount
-        Dim dx As Single = App.Globals.Factor05
+        Dim dx As Single = App.Globals.TimeRangeNs
         Dim dt As Single = App.Globals.Factor08
         Dim cnt As Long
         Dim trhead(239) As Byte
@@ -1158,8 +1158,8 @@ skiptofileDT1:
         Dim traceNo As Integer
         Dim shrtx As Short
         Dim pos, rect, j1, val1 As Long
-        ' Example: Factor05 = 50 and sp = 512 give 97.66, stored as 98.
-        Dim sampleInt As Short = App.Globals.Factor05 * 1000 / sp
+        ' Example: TimeRangeNs = 50 and sp = 512 give 97.66, stored as 98.
+        Dim sampleInt As Short = App.Globals.TimeRangeNs * 1000 / sp
         Dim distVal As Integer
         Dim tempFile As String = My.Computer.FileSystem.GetTempFileName()
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
@@ -1177,16 +1177,16 @@ skiptofileDT1:
         FilePut(op1, shrtx, 3225)
         shrtx = 1
         FilePut(op1, shrtx, 3255)
-        ' Forcing Factor09 to 1 avoids division by zero below, and the change stays in the shared
+        ' Forcing ScansPerMeter to 1 avoids division by zero below, and the change stays in the shared
         ' EncoderState.
-        If App.Globals.Factor09 = 0 Then App.Globals.Factor09 = 1
+        If App.Globals.ScansPerMeter = 0 Then App.Globals.ScansPerMeter = 1
         Dim ExcludeValue As Short = -1000
-        ' ThresholdIntCnt works out to about 1000 / Factor09. Example: Int07 = 200 and Factor09 =
+        ' ThresholdIntCnt works out to about 1000 / ScansPerMeter. Example: TotalTraceCount = 200 and ScansPerMeter =
         ' 4 give 50,000 and then 250.
-        Dim ThresholdInt As Long = App.Globals.Int07 / App.Globals.Factor09 * 1000
-        Dim ThresholdIntCnt As Integer = ThresholdInt / App.Globals.Int07
+        Dim ThresholdInt As Long = App.Globals.TotalTraceCount / App.Globals.ScansPerMeter * 1000
+        Dim ThresholdIntCnt As Integer = ThresholdInt / App.Globals.TotalTraceCount
         Dim bytesz As Integer = sp * 2
-        For cnt = 0 To App.Globals.Int07 - 10
+        For cnt = 0 To App.Globals.TotalTraceCount - 10
             ' Example with sp = 512: the stride is 1264 bytes, trace 0 has its header at 3601 and
             ' samples at 3841, and trace 1 has its header at 4865 and samples at 5105.
             rec3rec = 3841 + (bytesz + 240) * cnt - 240
@@ -1216,7 +1216,7 @@ skiptofileDT1:
             End If
             FileGet(f2, indexrec, rec3rec)
             If App.Globals.Short05 = 32 Then
-                Dim fact As Single = App.Globals.Factor06 / 32767
+                Dim fact As Single = App.Globals.AmplitudeMax / 32767
                 For j1 = 0 To N3
                     val1 = indexrec(j1) / fact
                     If val1 > 32767 Then val1 = 32767

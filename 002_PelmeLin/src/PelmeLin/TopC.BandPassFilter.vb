@@ -11,9 +11,9 @@ Partial Public Class TopC
     ''' closes with Cancel.
     ''' </summary>
     Private Sub OnMdiChildActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
-            Dim m_mainForm As MainForm = DirectCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
+            Dim m_mainForm As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
             SignalBuffers.IsLooped = False
             m_mainForm.Ruler_Left.Invalidate()
             m_mainForm.picWattefall.Invalidate()
@@ -46,10 +46,10 @@ Partial Public Class TopC
         Dim rfft_l As Long = LOF(m_chan)
         ' Trace count is file length divided by the record size. For example, with SampleCount = 512 a
         ' record is 516 singles (2064 bytes), so a 20640-byte file gives 10 traces.
-        EncoderState.Int07 = rfft_l / 4 / (EncoderState.SampleCount + 4)
+        EncoderState.TotalTraceCount = rfft_l / 4 / (EncoderState.SampleCount + 4)
         If (Not RunFlags.IsInteractive And Not RunFlags.IsCancelled) Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07
+            PrBar.Maximum = EncoderState.TotalTraceCount
             PrBar.Value = 0
 
         End If
@@ -83,10 +83,10 @@ Partial Public Class TopC
         Dim ib As Short = 1
         ReDim _bandScales(0)
         Dim MaxSample As Short
-        If EncoderState.Int07 > 11 Then
+        If EncoderState.TotalTraceCount > 11 Then
             MaxSample = 11
         Else
-            MaxSample = EncoderState.Int07
+            MaxSample = EncoderState.TotalTraceCount
         End If
         ' The first pass reads at most 12 traces (indices 0 to 11) and only measures the gain;
         ' nothing is written to the output.
@@ -163,12 +163,12 @@ Partial Public Class TopC
             Next
             x = _fftEngine.ICFFT(_phases, _imagPart, _fftDirection)
             For x = 2 To _sampleCount - 1
-                ' Filtered samples are clipped to plus or minus Factor06.
-                If (_phases(x) > EncoderState.Factor06) Then
-                    _phases(x) = EncoderState.Factor06
+                ' Filtered samples are clipped to plus or minus AmplitudeMax.
+                If (_phases(x) > EncoderState.AmplitudeMax) Then
+                    _phases(x) = EncoderState.AmplitudeMax
                 End If
-                If (_phases(x) < -EncoderState.Factor06) Then
-                    _phases(x) = -EncoderState.Factor06
+                If (_phases(x) < -EncoderState.AmplitudeMax) Then
+                    _phases(x) = -EncoderState.AmplitudeMax
                 End If
                 ftr(x - 1) = _phases(x)
                 '----------------------------------------
@@ -197,11 +197,11 @@ Partial Public Class TopC
             sumgain = sumgain + _bandScales(k)
         Next
         ib = sumgain / UBound(_bandScales)
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
-        ' Offsets use i - 1, so this pass reads traces 0 to Int07 - 2.
-        For i = 1 To EncoderState.Int07 - 1
+        ' Offsets use i - 1, so this pass reads traces 0 to TotalTraceCount - 2.
+        For i = 1 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
             maxs0 = 0
             maxs1 = 0
@@ -254,11 +254,11 @@ Partial Public Class TopC
             x = _fftEngine.ICFFT(_phases, _imagPart, _fftDirection)
 
             For k = 1 To _sampleCount - 1
-                If _phases(k) > EncoderState.Factor06 Then
-                    _phases(k) = EncoderState.Factor06
+                If _phases(k) > EncoderState.AmplitudeMax Then
+                    _phases(k) = EncoderState.AmplitudeMax
                 End If
-                If (_phases(k) < -EncoderState.Factor06) Then
-                    _phases(k) = -EncoderState.Factor06
+                If (_phases(k) < -EncoderState.AmplitudeMax) Then
+                    _phases(k) = -EncoderState.AmplitudeMax
                 End If
 
                 ftr(k - 1) = _phases(k)
@@ -267,7 +267,7 @@ Partial Public Class TopC
             Next
             ftr(0) = rfft(0)
             ' Sample 0 is written unscaled. Every other sample is multiplied by the average gain
-            ' ib and clipped to plus or minus Factor06.
+            ' ib and clipped to plus or minus AmplitudeMax.
             For t2 = 0 To _sampleCount - 1
                 If t2 = 0 Then
                     temp_int = ftr(t2)
@@ -275,11 +275,11 @@ Partial Public Class TopC
                 If t2 > 0 Then
                     temp_int = ftr(t2) * ib
                 End If
-                If temp_int > EncoderState.Factor06 Then
-                    temp_int = EncoderState.Factor06
+                If temp_int > EncoderState.AmplitudeMax Then
+                    temp_int = EncoderState.AmplitudeMax
                 End If
-                If temp_int < -EncoderState.Factor06 Then
-                    temp_int = -EncoderState.Factor06
+                If temp_int < -EncoderState.AmplitudeMax Then
+                    temp_int = -EncoderState.AmplitudeMax
                 End If
 
 

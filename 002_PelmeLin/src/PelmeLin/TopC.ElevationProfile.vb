@@ -80,7 +80,7 @@ Partial Public Class TopC
                 Earlier = _levelValues(1)   'save the first elevation
 
                 If CheckBox1.Checked Then
-                    For J = 2 To App.Globals.Int07
+                    For J = 2 To App.Globals.TotalTraceCount
                         ' A value equal to the last kept elevation is set to 0, and from here on 0
                         ' means "no node". Earlier keeps the same value, so a whole run of repeats
                         ' is dropped: 10, 10, 10, 12 at indexes 1 to 4 keeps only indexes 1 and 4.
@@ -107,7 +107,7 @@ skip:
 
                 ' Without deduplication every index becomes a node.
                 If Not CheckBox1.Checked Then
-                    For J = 2 To App.Globals.Int07
+                    For J = 2 To App.Globals.TotalTraceCount
                         Earlier = _levelValues(J)
                         ReDim Preserve _sampleOffsets(0 To NewVal)
                         _sampleOffsets(NewVal) = J
@@ -118,7 +118,7 @@ skip:
 
                 ' The last trace index always closes the node list.
                 ReDim Preserve _sampleOffsets(0 To NewVal)
-                _sampleOffsets(NewVal) = App.Globals.Int07
+                _sampleOffsets(NewVal) = App.Globals.TotalTraceCount
 
                 ' "None" mode draws a straight-line fill in _dataSeries between consecutive nodes.
                 ' A node whose value is 0 first takes the previous node's value. Example: nodes 1
@@ -155,13 +155,13 @@ skip:
 
                 Nor = 0
                 NodCount = 0
-                PrBar.Maximum = App.Globals.Int07 '1st node makes the rest
+                PrBar.Maximum = App.Globals.TotalTraceCount '1st node makes the rest
                 PrBar.Minimum = 0
                 PrBar.Value = 0
 
                 ' Collects the non-zero elevations as index and value pairs for the interpolators;
                 ' Xa ends at the last such index.
-                For J = 0 To App.Globals.Int07 - 1
+                For J = 0 To App.Globals.TotalTraceCount - 1
                     If _levelValues(J) = 0 Then GoTo skip1
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
@@ -178,11 +178,11 @@ skip1:
 
                 ' Adds an end point at the last trace so interpolation reaches the full length;
                 ' its value is Lines.
-                If Xa < App.Globals.Int07 Then
+                If Xa < App.Globals.TotalTraceCount Then
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
-                    _spectrumValues(Nor) = App.Globals.Int07
-                    Xa = App.Globals.Int07
+                    _spectrumValues(Nor) = App.Globals.TotalTraceCount
+                    Xa = App.Globals.TotalTraceCount
                     If _levelValues(Xa) <> 0 Then Lines = _levelValues(Xa)
                     _powerValues(Nor) = Lines
                     Nor = Nor + 1
@@ -244,10 +244,10 @@ skip1:
                     Next
                 End If
 
-                ' Copies the filled series over the whole range 0 to Int07 and rebuilds the height
+                ' Copies the filled series over the whole range 0 to TotalTraceCount and rebuilds the height
                 ' range from it.
                 If IntervalCombo.Text = _inputFileName Then  'None
-                    For J = 0 To App.Globals.Int07
+                    For J = 0 To App.Globals.TotalTraceCount
                         _levelValues(J) = _dataSeries(J)
                         If _levelValues(J) > _currentLevel Then
                             _currentLevel = _levelValues(J)
@@ -308,9 +308,9 @@ skip1:
                 _isRunning = False
             End If
 
-            ' Starts a fresh, zeroed profile with one slot per trace index from 0 to Int07; the
+            ' Starts a fresh, zeroed profile with one slot per trace index from 0 to TotalTraceCount; the
             ' node arrays restart with one element.
-            ReDim _levelValues(0 To App.Globals.Int07)
+            ReDim _levelValues(0 To App.Globals.TotalTraceCount)
             ReDim _spectrumValues(0 To 0)
             ReDim _powerValues(0 To 0)
             ReDim _sampleOffsets(0 To 0)
@@ -331,10 +331,10 @@ skip1:
             _currentLevel = 0
 
             PrBar.Minimum = 0
-            PrBar.Maximum = App.Globals.Int07
+            PrBar.Maximum = App.Globals.TotalTraceCount
             PrBar.Value = 0
 
-            For J = 1 To App.Globals.Int07
+            For J = 1 To App.Globals.TotalTraceCount
                 ' FileGet positions start at 1 and J starts at 1, so the first record in the file
                 ' is never read. Example: SampleCount = 508 gives 512 Singles, or 2048 bytes per
                 ' record, and trace 1 starts at byte 2049.
@@ -375,7 +375,7 @@ skip1:
                 Earlier = _levelValues(1)   'save the first elevation
 
 
-                For J = 2 To App.Globals.Int07
+                For J = 2 To App.Globals.TotalTraceCount
                     ' Same rule as the surface path: repeats are zeroed, and 0 counts as a gap.
                     If _levelValues(J) = Earlier Then
                         Earlier = _levelValues(J)
@@ -396,7 +396,7 @@ skip2:
                 Next
 
                 ReDim Preserve _sampleOffsets(0 To K)
-                _sampleOffsets(K) = App.Globals.Int07 'last line
+                _sampleOffsets(K) = App.Globals.TotalTraceCount 'last line
                 If IntervalCombo.Text = _inputFileName Then
                     App.Globals.Short74 = 0
                     PrBar.Value = 0
@@ -426,7 +426,7 @@ skip2:
                 PrBar.Value = 0
 
 
-                For J = 0 To App.Globals.Int07 - 1
+                For J = 0 To App.Globals.TotalTraceCount - 1
                     If _levelValues(J) = 0 Then GoTo skip3
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
@@ -438,11 +438,11 @@ skip2:
 skip3:
                     PrBar.Value = J
                 Next
-                If Xa < App.Globals.Int07 Then
+                If Xa < App.Globals.TotalTraceCount Then
                     ReDim Preserve _spectrumValues(0 To Nor)
                     ReDim Preserve _powerValues(0 To Nor)
-                    _spectrumValues(Nor) = App.Globals.Int07
-                    Xa = App.Globals.Int07
+                    _spectrumValues(Nor) = App.Globals.TotalTraceCount
+                    Xa = App.Globals.TotalTraceCount
                     _powerValues(Nor) = Lines
                     Nor = Nor + 1
                 End If
@@ -509,7 +509,7 @@ skip3:
                 ' The height range here stays the one taken from the raw readings, not from the
                 ' filled series.
                 If IntervalCombo.Text = _inputFileName Then  'None
-                    For J = 0 To App.Globals.Int07
+                    For J = 0 To App.Globals.TotalTraceCount
                         _levelValues(J) = _dataSeries(J)
                     Next
                 End If

@@ -28,14 +28,14 @@ Partial Public Class TopC
 
             Dim a1 As ArrayList = New ArrayList
             If OpenDialog.FileName = Nothing Then Exit Sub
-            ' Gives indexes 0 to EncoderState.Int07, so the largest usable index is Int07.
-            ReDim _dataSeries(EncoderState.Int07)
+            ' Gives indexes 0 to EncoderState.TotalTraceCount, so the largest usable index is TotalTraceCount.
+            ReDim _dataSeries(EncoderState.TotalTraceCount)
 
             Dim file As System.IO.StreamReader
             file = New StreamReader(OpenDialog.FileName)
             Dim A2 As String = ""
             Dim Zeil As String
-            ReDim _levelValues(EncoderState.Int07)
+            ReDim _levelValues(EncoderState.TotalTraceCount)
             ReDim _spectrumValues(0)
             ReDim _powerValues(0)
             ReDim _sampleOffsets(0)
@@ -43,7 +43,7 @@ Partial Public Class TopC
             Dim LabA As String = ""
             Dim x As Long = 0
 
-            ReDim _levelValues(EncoderState.Int07)
+            ReDim _levelValues(EncoderState.TotalTraceCount)
 
             StatusMessages.StatusText = StringTable.DecodeString(69427)
             StatusMessages.Show2()
@@ -273,7 +273,7 @@ Partial Public Class TopC
         lLBound = LBound(VarArray)
         lUBound = UBound(VarArray)
         bChange = False
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         j = 0
@@ -318,7 +318,7 @@ Partial Public Class TopC
                 Exit Sub
             End If
         End If
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         OK_Button.Enabled = True

@@ -26,7 +26,7 @@ Partial Public Class TopC
         End If
         ' Repeat count scales the ratio by samples per unit of range, and CInt rounds to the
         ' nearest integer. For example, 0.5 * 512 / 100 = 2.56 becomes 3.
-        App.SignalBuffers.RepeatCount = CInt(jRWR * App.Globals.SampleCount / App.Globals.Factor05)
+        App.SignalBuffers.RepeatCount = CInt(jRWR * App.Globals.SampleCount / App.Globals.TimeRangeNs)
         If App.SignalBuffers.RepeatCount <= 0 Then App.SignalBuffers.RepeatCount = 0
         ' A count that reaches or exceeds the sample count drops to 1 rather than being capped
         ' near the top, so it always stays below SampleCount.

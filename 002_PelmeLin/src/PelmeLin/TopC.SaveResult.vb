@@ -81,14 +81,14 @@ Partial Public Class TopC
         App.BinaryDataLoader.ChannelMode = CShort(App.Globals.SampleCount)
         FilePut(FF1, App.BinaryDataLoader.ChannelMode, 30)
 
-        TV = CInt(App.Globals.Factor09)
+        TV = CInt(App.Globals.ScansPerMeter)
 
         FilePut(FF1, TV, 32)
 
         App.BinaryDataLoader.FrameCount = CShort(App.Globals.Long07)
         FilePut(FF1, App.BinaryDataLoader.FrameCount, 34)
 
-        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.TimeRangeNs
         FilePut(FF1, App.BinaryDataLoader.GainLeft, 36)
 
         FilePut(FF1, App.BinaryDataLoader.GainRight, 40)
@@ -166,15 +166,15 @@ Partial Public Class TopC
         ReDim z(TrHeadEnd)
 
         'scheck
-        App.SignalBuffers.SegmentStarts = New Int64(App.Globals.Int07) {}
+        App.SignalBuffers.SegmentStarts = New Int64(App.Globals.TotalTraceCount) {}
 
-        PrBar.Maximum = App.Globals.Int07 + 1
+        PrBar.Maximum = App.Globals.TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
 
 
-        For k = 0 To App.Globals.Int07 - 1
+        For k = 0 To App.Globals.TotalTraceCount - 1
 
             Application.DoEvents()
             PrBar.Value = k
@@ -193,10 +193,10 @@ Partial Public Class TopC
 
             If App.Globals.Int10 > 0 Then
 
-                ' A trace whose first sample equals +Factor06 is flagged 1, and one equal to
-                ' -Factor06 is flagged 2. All others stay 0.
-                If y(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(k) = 1
-                If y(0) = (App.Globals.Factor06 * -1) Then App.SignalBuffers.SegmentStarts(k) = 2
+                ' A trace whose first sample equals +AmplitudeMax is flagged 1, and one equal to
+                ' -AmplitudeMax is flagged 2. All others stay 0.
+                If y(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(k) = 1
+                If y(0) = (App.Globals.AmplitudeMax * -1) Then App.SignalBuffers.SegmentStarts(k) = 2
 
             End If
 
@@ -204,9 +204,9 @@ Partial Public Class TopC
 
 
             If App.Globals.Short05 = 32 Then
-                ' This maps ±Factor06 to ±32767. With Factor06 = 2, a sample of 1 becomes about
+                ' This maps ±AmplitudeMax to ±32767. With AmplitudeMax = 2, a sample of 1 becomes about
                 ' 16384.
-                Dim mu As Single = App.Globals.Factor06 / CInt((2 ^ 15) - 1)
+                Dim mu As Single = App.Globals.AmplitudeMax / CInt((2 ^ 15) - 1)
 
                 For i = 0 To App.Globals.SampleCount - 1
 
@@ -274,7 +274,7 @@ Partial Public Class TopC
         ' value writes no markers.
         If App.Globals.Int10 Then
 
-            For k = 0 To App.Globals.Int07 - 1
+            For k = 0 To App.Globals.TotalTraceCount - 1
                 TraceNo = k
                 If App.SignalBuffers.SegmentStarts(TraceNo) = 1 Then
                     ' This uses the same stride as the sample blocks. The marker goes 40 bytes
@@ -296,13 +296,13 @@ Partial Public Class TopC
         End If
 
 
-        PrBar.Maximum = App.Globals.Int07 + 1
+        PrBar.Maximum = App.Globals.TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
 
         'scheck
-        For k = 0 To App.Globals.Int07 - 1
+        For k = 0 To App.Globals.TotalTraceCount - 1
             PrBar.Value = k
             Application.DoEvents()
             j = k * (App.Globals.SampleCount + 4) * 4 + 1
@@ -350,11 +350,11 @@ Partial Public Class TopC
 
 
         My.Forms.MDIParent1.OpenfileNow()
-        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        App.Globals.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
 
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim p1 As MainForm
-            p1 = CType(App.Globals.Form03, MainForm)
+            p1 = CType(App.Globals.ActiveScanForm, MainForm)
             ' Altitude labels and the gain and bias settings change only when a nonzero maximum
             ' was set.
             If _maxAltitude <> 0 Then

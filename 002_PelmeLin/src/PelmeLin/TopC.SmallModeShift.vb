@@ -71,9 +71,9 @@ Partial Public Class TopC
 
         End If
 
-        delayInSnapshotsDbl = td * EncoderState.Factor05 / (EncoderState.Factor15 * 100)
+        delayInSnapshotsDbl = td * EncoderState.TimeRangeNs / (EncoderState.Factor15 * 100)
 
-        _currentTime = EncoderState.Factor05 + delayInSnapshotsDbl
+        _currentTime = EncoderState.TimeRangeNs + delayInSnapshotsDbl
 
         ' Stretches the record length by the level range, e.g. SampleCount=512, td=25, Factor15=100
         ' gives 640 samples.
@@ -117,7 +117,7 @@ Partial Public Class TopC
 
 
         PrBar.Minimum = 0 'the minimum value of the progress bar
-        PrBar.Maximum = EncoderState.Int07 'the maximum value of the progress bar
+        PrBar.Maximum = EncoderState.TotalTraceCount 'the maximum value of the progress bar
         PrBar.Value = 0 'the starting value of the progress bar (this setting control the progress of bar).
 
         StatusMessages.StatusText = StringTable.DecodeString(69584)
@@ -128,18 +128,18 @@ Partial Public Class TopC
 
         fileNumberInt = FreeFile()
         FileOpen(fileNumberInt, EncoderState.Text12, OpenMode.Binary)
-        EncoderState.Long19 = LOF(fileNumberInt)   ' СКОЛЬКО ВСЕГО
+        EncoderState.TraceFileLength = LOF(fileNumberInt)   ' СКОЛЬКО ВСЕГО
 
         FN = CInt(EncoderState.SampleCount - 5)
 
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
 
         ' *****************************************
 
-        For ll = 1 To EncoderState.Int07 - 1
+        For ll = 1 To EncoderState.TotalTraceCount - 1
 
             Application.DoEvents() 'дает выполниться другим потокам в Windows 
 
@@ -253,8 +253,8 @@ Partial Public Class TopC
     ' ***********************************************************************************************
     Private Sub CalculateDisplayScale()
 
-        ' Factor05 is scaled by 1e-9, e.g. Factor05=0.5 gives 2e9.
-        SignalBuffers.Offset = CSng(1 / (EncoderState.Factor05 * 0.000000001))
+        ' TimeRangeNs is scaled by 1e-9, e.g. TimeRangeNs=0.5 gives 2e9.
+        SignalBuffers.Offset = CSng(1 / (EncoderState.TimeRangeNs * 0.000000001))
         SignalBuffers.WindowType = 0
 
         Dim stepNsDbl As Single

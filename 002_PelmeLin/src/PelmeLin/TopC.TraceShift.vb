@@ -9,11 +9,11 @@ Partial Public Class TopC
 
     Private Sub OnMdiChildActivate(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
-        EncoderState.Form03 = Me.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        EncoderState.ActiveScanForm = Me.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             ' Any other label text leaves IsReady as it was.
-            If DirectCast(EncoderState.Form03, MainForm).lblUSEGPS.Text = "GPS STOPPED" Then AppSettings3.IsReady = False
-            If DirectCast(EncoderState.Form03, MainForm).lblUSEGPS.Text = "GPS RUNNING" Then AppSettings3.IsReady = True
+            If DirectCast(EncoderState.ActiveScanForm, MainForm).lblUSEGPS.Text = "GPS STOPPED" Then AppSettings3.IsReady = False
+            If DirectCast(EncoderState.ActiveScanForm, MainForm).lblUSEGPS.Text = "GPS RUNNING" Then AppSettings3.IsReady = True
         End If
         ' This sets the culture only for threads created afterwards, not for the current one.
         Dim newCulture As New System.Globalization.CultureInfo("it-IT")
@@ -60,7 +60,7 @@ Partial Public Class TopC
         End If
         Button1.Enabled = True
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 0
         Dim appoggio As Long
         appoggio = CLng(EncoderState.Factor15 * 100)
@@ -144,9 +144,9 @@ Partial Public Class TopC
                 Exit Sub
             End If
         End If
-        Dim DeltaMisD As Double = (sng * EncoderState.Factor05) / EncoderState.Factor15
+        Dim DeltaMisD As Double = (sng * EncoderState.TimeRangeNs) / EncoderState.Factor15
         '
-        _currentTime = EncoderState.Factor05 + DeltaMisD
+        _currentTime = EncoderState.TimeRangeNs + DeltaMisD
         ' The trace grows in proportion to the elevation difference. For example, 512 + 512 * 3 /
         ' 20 = 588.8, which becomes 589 when stored as Integer.
         _sampleCount = EncoderState.SampleCount + (EncoderState.SampleCount * sng) / EncoderState.Factor15
@@ -168,7 +168,7 @@ Partial Public Class TopC
         _outputStream = File.OpenWrite(_defaultFileName) 'Open a file for writing.
         EncoderState.Text59 = _defaultFileName
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 0
         StatusMessages.StatusText = "10531"
         StatusMessages.Show2()
@@ -176,14 +176,14 @@ Partial Public Class TopC
         'Apre il file in readmode su cui effettuare l'estrapolazione delle lunghezze
         Dim l As Integer = FreeFile()
         FileOpen(l, EncoderState.Text12, OpenMode.Binary)
-        EncoderState.Long19 = LOF(l)
+        EncoderState.TraceFileLength = LOF(l)
         ' calcolo il numero massimo possibile di ciclo esterno
         Dim intCicloEnterno As Integer = CInt(EncoderState.SampleCount - 5)
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
-        For j As Long = 1 To EncoderState.Int07 - 1
+        For j As Long = 1 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
             ' Clear the output buffer so that values from the previous trace do not remain in
@@ -256,8 +256,8 @@ Partial Public Class TopC
                 _byteIndex = _byteIndex + 1
             Loop
         Next j
-        ' The time window is scaled to the new trace length, for example Factor05 * 592 / 512.
-        EncoderState.Factor05 = _sampleCount * EncoderState.Factor05 / Col
+        ' The time window is scaled to the new trace length, for example TimeRangeNs * 592 / 512.
+        EncoderState.TimeRangeNs = _sampleCount * EncoderState.TimeRangeNs / Col
         _outputStream.Close()
         FileClose(l)
         Call SaveResults()

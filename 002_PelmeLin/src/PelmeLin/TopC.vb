@@ -74,9 +74,9 @@ Partial Public Class TopC
     Private _powerValues() As Double
     Private _sampleOffsets() As Long
     ''' <summary>
-    ''' VB array bounds are upper bounds, so this holds App.Globals.Int07 + 1 elements.
+    ''' VB array bounds are upper bounds, so this holds App.Globals.TotalTraceCount + 1 elements.
     ''' </summary>
-    Private _dataSeries() As Double = New Double(App.Globals.Int07) {}
+    Private _dataSeries() As Double = New Double(App.Globals.TotalTraceCount) {}
     Private _dataValid As Boolean = False
 
     Public Sub New()

@@ -52,10 +52,10 @@ Partial Public Class UserGoogle
                     ' and Priority is not counted. Priority is therefore a count, not a slot
                     ' index; with points 1 and 3 filled it is 2 while LabelNames(1) stays Nothing.
                     If Fix(txtL1.Text) <= 0 Then GoTo TXTD1
-                    ' Rows at or past the Int07 limit are pulled back to Int07 - 2 and written
-                    ' back to the box, so the lookup below always stays inside range. With Int07 =
+                    ' Rows at or past the TotalTraceCount limit are pulled back to TotalTraceCount - 2 and written
+                    ' back to the box, so the lookup below always stays inside range. With TotalTraceCount =
                     ' 1000, an entry of 1500 becomes 998.
-                    If Fix(txtL1.Text) >= EncoderState.Int07 Then txtL1.Text = EncoderState.Int07 - 2
+                    If Fix(txtL1.Text) >= EncoderState.TotalTraceCount Then txtL1.Text = EncoderState.TotalTraceCount - 2
 
                     AppSettings2.Priority = AppSettings2.Priority + 1
                     AppSettings2.LabelNames(0) = txtD1.Text
@@ -64,7 +64,7 @@ Partial Public Class UserGoogle
                     ' fraction, so "12.9" reads as row 12.
                     If _shortSetting = 0 = True Then
                         _longSetting = Fix(txtL1.Text)
-                        If _longSetting < EncoderState.Int07 Then
+                        If _longSetting < EncoderState.TotalTraceCount Then
                             AppSettings2.ItemKeys(0) = RuntimeOptions.Xs(_longSetting)
                             AppSettings2.ErrorMessages(0) = RuntimeOptions.Ys(_longSetting)
                         End If
@@ -97,13 +97,13 @@ TXTD1:
                 End If
                 If txtL2.Text <> "" Then
                     If Fix(txtL2.Text) <= 0 Then GoTo TXTD2
-                    If Fix(txtL2.Text) >= EncoderState.Int07 Then txtL2.Text = EncoderState.Int07 - 2
+                    If Fix(txtL2.Text) >= EncoderState.TotalTraceCount Then txtL2.Text = EncoderState.TotalTraceCount - 2
 
                     AppSettings2.Priority = AppSettings2.Priority + 1
                     AppSettings2.LabelNames(1) = txtD2.Text
                     If _shortSetting = 0 Then
                         _longSetting = Fix(txtL2.Text)
-                        If _longSetting < EncoderState.Int07 Then
+                        If _longSetting < EncoderState.TotalTraceCount Then
                             AppSettings2.ItemKeys(1) = RuntimeOptions.Xs(_longSetting)
                             AppSettings2.ErrorMessages(1) = RuntimeOptions.Ys(_longSetting)
                         End If
@@ -133,13 +133,13 @@ TXTD2:
                 End If
                 If txtL3.Text <> "" Then
                     If Fix(txtL3.Text) <= 0 Then GoTo TXTD3
-                    If Fix(txtL3.Text) >= EncoderState.Int07 Then txtL3.Text = EncoderState.Int07 - 2
+                    If Fix(txtL3.Text) >= EncoderState.TotalTraceCount Then txtL3.Text = EncoderState.TotalTraceCount - 2
 
                     AppSettings2.Priority = AppSettings2.Priority + 1
                     AppSettings2.LabelNames(2) = txtD3.Text
                     If _shortSetting = 0 Then
                         _longSetting = Fix(txtL3.Text)
-                        If _longSetting < EncoderState.Int07 Then
+                        If _longSetting < EncoderState.TotalTraceCount Then
                             AppSettings2.ItemKeys(2) = RuntimeOptions.Xs(_longSetting)
                             AppSettings2.ErrorMessages(2) = RuntimeOptions.Ys(_longSetting)
                         End If
@@ -167,13 +167,13 @@ TXTD3:
                 End If
                 If txtL4.Text <> "" Then
                     If Fix(txtL4.Text) <= 0 Then GoTo TXTD4
-                    If Fix(txtL4.Text) >= EncoderState.Int07 Then txtL4.Text = EncoderState.Int07 - 2
+                    If Fix(txtL4.Text) >= EncoderState.TotalTraceCount Then txtL4.Text = EncoderState.TotalTraceCount - 2
 
                     AppSettings2.Priority = AppSettings2.Priority + 1
                     AppSettings2.LabelNames(3) = txtD4.Text
                     If _shortSetting = 0 Then
                         _longSetting = Fix(txtL4.Text)
-                        If _longSetting < EncoderState.Int07 Then
+                        If _longSetting < EncoderState.TotalTraceCount Then
                             AppSettings2.ItemKeys(3) = RuntimeOptions.Xs(_longSetting)
                             AppSettings2.ErrorMessages(3) = RuntimeOptions.Ys(_longSetting)
                         End If
@@ -202,13 +202,13 @@ TXTD4:
                 End If
                 If txtL5.Text <> "" Then
                     If Fix(txtL5.Text) <= 0 Then GoTo TXTD5
-                    If Fix(txtL5.Text) >= EncoderState.Int07 Then txtL5.Text = EncoderState.Int07 - 2
+                    If Fix(txtL5.Text) >= EncoderState.TotalTraceCount Then txtL5.Text = EncoderState.TotalTraceCount - 2
 
                     AppSettings2.Priority = AppSettings2.Priority + 1
                     AppSettings2.LabelNames(4) = txtD5.Text
                     If _shortSetting = 0 Then
                         _longSetting = Fix(txtL5.Text)
-                        If _longSetting < EncoderState.Int07 Then
+                        If _longSetting < EncoderState.TotalTraceCount Then
                             AppSettings2.ItemKeys(4) = RuntimeOptions.Xs(_longSetting)
                             AppSettings2.ErrorMessages(4) = RuntimeOptions.Ys(_longSetting)
                         End If
@@ -228,11 +228,11 @@ TXTD5:
         End If
 
 
-        ' The export uses EncoderState.Form03 as it was last set; this method does not refresh it.
+        ' The export uses EncoderState.ActiveScanForm as it was last set; this method does not refresh it.
         ' The export also runs when CheckBox2 is unticked, and then sends whatever the tables
         ' already hold.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
                 If EncoderState.Flag49 = True Then
                     AppSettings2.IsReady = True
                     AppSettings2.SelectedIndex = 1
@@ -256,12 +256,12 @@ TXTD5:
 
     ''' <summary>
     ''' Closing always clears IsEnabled, but only when the active MDI child is a survey window.
-    ''' Form03 is reassigned here, so later code sees the window that was active at close.
+    ''' ActiveScanForm is reassigned here, so later code sees the window that was active at close.
     ''' </summary>
     Private Sub HandleFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
                 AppSettings2.IsEnabled = False
                 .lblShowGoogl.Text = StringTable.DecodeString(12172)
             End With

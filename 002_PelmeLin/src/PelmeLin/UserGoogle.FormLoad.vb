@@ -29,9 +29,9 @@ Partial Public Class UserGoogle
 
         ' Only a MainForm child supplies the labels and mode below. With any other child or none,
         ' those fields keep their previous values.
-        App.Globals.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim crntChild As MainForm = App.Globals.Form03
+        App.Globals.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim crntChild As MainForm = App.Globals.ActiveScanForm
             App.Globals.Text12 = crntChild.lblTempF.Text
             _floatSetting = crntChild.lblSoftR.Text
             ' The label text is compared to a number through implicit conversion. Text that is not
@@ -127,9 +127,9 @@ Partial Public Class UserGoogle
         Next
 
         ProgressIndicator.Minimum = 0
-        ' Value is set after Maximum, so Int07 must be at least 0 or the assignment of 0 falls
+        ' Value is set after Maximum, so TotalTraceCount must be at least 0 or the assignment of 0 falls
         ' outside the range.
-        ProgressIndicator.Maximum = App.Globals.Int07
+        ProgressIndicator.Maximum = App.Globals.TotalTraceCount
         ProgressIndicator.Value = 0
 
 

@@ -28,23 +28,23 @@ Partial Public Class UserGoogle
         If rbGall.Checked Then
             EncoderState.Long23 = 1
             TextSettings.TextMarginLeft = 1
-            TextSettings.TextMarginTop = EncoderState.Int07 - 1
+            TextSettings.TextMarginTop = EncoderState.TotalTraceCount - 1
         End If
 
         If rbGcstep.Checked = True Then
             If rbGDist.Checked = True Then
-                ' In distance mode the typed distance is turned into a trace step with Factor09.
+                ' In distance mode the typed distance is turned into a trace step with ScansPerMeter.
                 ' For example, 2.5 * 40 = 100 traces, rounded by CLng.
-                EncoderState.Long23 = CLng(Val(TextBox2.Text) * EncoderState.Factor09)
+                EncoderState.Long23 = CLng(Val(TextBox2.Text) * EncoderState.ScansPerMeter)
 
                 TextSettings.TextMarginLeft = 1
-                TextSettings.TextMarginTop = EncoderState.Int07 - 1
+                TextSettings.TextMarginTop = EncoderState.TotalTraceCount - 1
 
 
             Else
                 EncoderState.Long23 = CLng(Val(TextBox2.Text))
                 TextSettings.TextMarginLeft = 1
-                TextSettings.TextMarginTop = EncoderState.Int07 - 1
+                TextSettings.TextMarginTop = EncoderState.TotalTraceCount - 1
 
 
             End If
@@ -103,15 +103,15 @@ Partial Public Class UserGoogle
         Dim sampleValue As Single
         Dim outputFile As String
         Dim sourceName As String = My.Computer.FileSystem.GetName(EncoderState.Text23)
-        ' Positions are read only when Form03 is a MainForm.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim mainFrm As MainForm = CType(EncoderState.Form03, MainForm)
+        ' Positions are read only when ActiveScanForm is a MainForm.
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim mainFrm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             My.Forms.MDIParent1.DonTDraw()
             Dim lineCount As Long = TextSettings.TextMarginTop - TextSettings.TextMarginLeft - 1
-            ' These arrays are indexed by trace number, so TextMarginTop must not exceed Int07.
-            RuntimeOptions.Xs = New Double(EncoderState.Int07) {}
-            RuntimeOptions.Ys = New Double(EncoderState.Int07) {}
-            RuntimeOptions.Zs = New Double(EncoderState.Int07) {}
+            ' These arrays are indexed by trace number, so TextMarginTop must not exceed TotalTraceCount.
+            RuntimeOptions.Xs = New Double(EncoderState.TotalTraceCount) {}
+            RuntimeOptions.Ys = New Double(EncoderState.TotalTraceCount) {}
+            RuntimeOptions.Zs = New Double(EncoderState.TotalTraceCount) {}
             Dim fileNumber As Integer = FreeFile()
             FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary)
             ProgressIndicator.Visible = True

@@ -20,12 +20,12 @@ Partial Public Class UserGoogle
         fnum = FreeFile()
         FileOpen(fnum, App.Globals.Text12, OpenMode.Binary)
 
-        ReDim App.AppSettings2.Weights(App.Globals.Int07)
-        ReDim App.AppSettings2.Prices(App.Globals.Int07)
-        ReDim App.AppSettings2.Ratios(App.Globals.Int07)
-        ReDim App.AppSettings2.Thresholds(App.Globals.Int07)
+        ReDim App.AppSettings2.Weights(App.Globals.TotalTraceCount)
+        ReDim App.AppSettings2.Prices(App.Globals.TotalTraceCount)
+        ReDim App.AppSettings2.Ratios(App.Globals.TotalTraceCount)
+        ReDim App.AppSettings2.Thresholds(App.Globals.TotalTraceCount)
 
-        ProgressIndicator.Minimum = App.Globals.Int07
+        ProgressIndicator.Minimum = App.Globals.TotalTraceCount
         ProgressIndicator.Minimum = 0
         ProgressIndicator.Value = 0
         ProgressIndicator.Visible = True
@@ -38,7 +38,7 @@ Partial Public Class UserGoogle
 
         Dim i, kk As Long, Valor As Double
         Dim AvgCount As Integer = 4
-        For i = 0 To App.Globals.Int07 - 1
+        For i = 0 To App.Globals.TotalTraceCount - 1
             Application.DoEvents()
 
             ' FileGet offsets are 1-based and each value is 4 bytes. With SampleCount = 512, a record
@@ -82,7 +82,7 @@ Partial Public Class UserGoogle
 
         If App.AppSettings2.IsDirty Then
 
-            ProgressIndicator.Minimum = App.Globals.Int07
+            ProgressIndicator.Minimum = App.Globals.TotalTraceCount
             ProgressIndicator.Minimum = 0
             ProgressIndicator.Value = 0
 
@@ -98,7 +98,7 @@ Partial Public Class UserGoogle
             VLp = App.AppSettings2.Prices(1)
 
             Dim ii As Long
-            For ii = 2 To App.Globals.Int07 - 1
+            For ii = 2 To App.Globals.TotalTraceCount - 1
                 ProgressIndicator.Value = ii
 
                 If App.AppSettings2.Weights(ii) = Valp Then
@@ -120,12 +120,12 @@ Partial Public Class UserGoogle
             Dim LastIdx As Long
             ReDim Time(0), LON(0), LAt(0)
 
-            ProgressIndicator.Maximum = App.Globals.Int07
+            ProgressIndicator.Maximum = App.Globals.TotalTraceCount
             ProgressIndicator.Minimum = 0
             ProgressIndicator.Value = 0
 
             Dim jj As Integer
-            For ii = 0 To App.Globals.Int07 - 1
+            For ii = 0 To App.Globals.TotalTraceCount - 1
                 ProgressIndicator.Value = ii
                 ' Zero entries, both cleared repeats and traces recorded as zero, are left out.
                 ' Time keeps the trace index of each remaining fix.

@@ -16,9 +16,9 @@ Public Class ViewNew
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim mdiActive = TryCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim mdiActive = TryCast(EncoderState.ActiveScanForm, MainForm)
             Dim sample_S As Long
             If rbDist.Checked = True Then
                 Dim sfref As String
@@ -63,10 +63,10 @@ Public Class ViewNew
             d1 = Val(txtStart.Text)
 
             If rbTime.Checked = True Then
-                ' Nanoseconds become a sample index as ns × SampleCount / Factor05. With 512 samples
+                ' Nanoseconds become a sample index as ns × SampleCount / TimeRangeNs. With 512 samples
                 ' over 100 ns, 50 ns gives 256.
-                trcks = Val(txtStart.Text) * Globals.SampleCount / Factor05
-                trcke = CInt(Val(txtEnd.Text) * Globals.SampleCount / Factor05 - 1)
+                trcks = Val(txtStart.Text) * Globals.SampleCount / TimeRangeNs
+                trcke = CInt(Val(txtEnd.Text) * Globals.SampleCount / TimeRangeNs - 1)
 
                 ' A start outside the open range (0, SampleCount) falls back to the first sample. An
                 ' end outside it falls back to the whole window.
@@ -76,7 +76,7 @@ Public Class ViewNew
                 End If
                 If trcke >= Globals.SampleCount Or trcke <= 0 Then
                     trcke = Globals.SampleCount
-                    txtEnd.Text = Factor05
+                    txtEnd.Text = TimeRangeNs
                 End If
             End If
 
@@ -122,8 +122,8 @@ stps:
             mdiActive.lblDoZoom.Text = "0"
             mdiActive.picBscan_Zoom.Visible = False
             ' The clamped sample indices are turned back into nanoseconds for the range labels.
-            Dim RangeStart As Single = trcks * Factor05 / Globals.SampleCount
-            Dim RangeEnd As Single = trcke * Factor05 / Globals.SampleCount
+            Dim RangeStart As Single = trcks * TimeRangeNs / Globals.SampleCount
+            Dim RangeEnd As Single = trcke * TimeRangeNs / Globals.SampleCount
 
             mdiActive.lblStart.Text = trcks
             mdiActive.lblEnd.Text = trcke
@@ -155,11 +155,11 @@ stps:
 
         SMPLANGA()
 
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         Dim CInfo As System.Globalization.CultureInfo = New Globalization.CultureInfo("en-GB")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = CInfo
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim mdiActive = TryCast(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim mdiActive = TryCast(EncoderState.ActiveScanForm, MainForm)
             lblScM.Text = mdiActive.lblScMet.Text
             If mdiActive.GstLabel.Text = 1 Then
                 rbTraces.Checked = True
@@ -189,7 +189,7 @@ stps:
             ' These are read before the vertical fields are filled, because both unit conversions
             ' depend on them.
             Globals.SampleCount = (mdiActive.lblSampl.Text)
-            Factor05 = (mdiActive.lblRange.Text)
+            TimeRangeNs = (mdiActive.lblRange.Text)
 
             tmn = mdiActive.lblRange_start.Text
             tms = mdiActive.lblRange_end.Text
@@ -233,8 +233,8 @@ stps:
             d1 = txtStart.Text
             d2 = txtEnd.Text
             ' Nanoseconds become samples, with the result truncated toward zero.
-            trcks = d1 * Globals.SampleCount / Factor05
-            trcke = d2 * Globals.SampleCount / Factor05
+            trcks = d1 * Globals.SampleCount / TimeRangeNs
+            trcke = d2 * Globals.SampleCount / TimeRangeNs
             txtStart.Text = Fix(trcks)
             txtEnd.Text = Fix(trcke)
 
@@ -249,8 +249,8 @@ ErrorHandler:
             trcke = txtEnd.Text
             Dim d1, d2 As Single
             ' Samples become nanoseconds, shown with two decimals.
-            d1 = trcks * Factor05 / Globals.SampleCount
-            d2 = trcke * Factor05 / Globals.SampleCount
+            d1 = trcks * TimeRangeNs / Globals.SampleCount
+            d2 = trcke * TimeRangeNs / Globals.SampleCount
             txtStart.Text = Format(d1, "0.00")
             txtEnd.Text = Format(d2, "0.00")
         End If

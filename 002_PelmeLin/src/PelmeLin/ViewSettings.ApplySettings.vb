@@ -48,10 +48,10 @@ Partial Public Class ViewSettings
                     txtW_Ampl.Text = 1
                 End If
                 ' Color.FromArgb throws if any stored component lies outside 0..255.
-                EncoderState.Color02 = Color.FromArgb(EncoderState.Int15, EncoderState.Int16, EncoderState.Int17)
-                EncoderState.Color03 = Color.FromArgb(EncoderState.Int18, EncoderState.Int19, EncoderState.Int20)
-                EncoderState.Color05 = Color.FromArgb(EncoderState.Int21, EncoderState.Int22, EncoderState.Int23)
-                EncoderState.Color06 = Color.FromArgb(EncoderState.Int24, EncoderState.Int25, EncoderState.Int26)
+                EncoderState.Color02 = Color.FromArgb(EncoderState.TraceBackRed, EncoderState.TraceBackGreen, EncoderState.TraceBackBlue)
+                EncoderState.Color03 = Color.FromArgb(EncoderState.AverageLineRed, EncoderState.AverageLineGreen, EncoderState.AverageLineBlue)
+                EncoderState.Color05 = Color.FromArgb(EncoderState.WiggleBackRed, EncoderState.WiggleBackGreen, EncoderState.WiggleBackBlue)
+                EncoderState.Color06 = Color.FromArgb(EncoderState.WiggleLineRed, EncoderState.WiggleLineGreen, EncoderState.WiggleLineBlue)
 
                 SaveSettingsFile()
                 SignalBuffers.ChannelCount = Fix(Me.txtUndoRedo.Text)
@@ -188,7 +188,7 @@ Partial Public Class ViewSettings
                     StrFind = StatusMessages.DisplayText.Replace(StringTable.DecodeString(15333), "")
                     Me.Text = StrFind
 
-                    EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+                    EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
                     StatusMessages.MessageText = StringTable.DecodeString(76164)
                     StatusMessages.PrepareMessage()
                     MainTabs.TabPages(0).Text = StatusMessages.DisplayText
@@ -202,12 +202,12 @@ Partial Public Class ViewSettings
                     RefreshTaggedControls()
                     _fileName = StatusMessages.LanguageFile
                 End If
-                EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+                EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
 
                 ' Everything below needs a MainForm as the active MDI child. Otherwise only the
                 ' options stored above take effect.
-                If TypeOf (EncoderState.Form03) Is MainForm Then ' Check Window type
-                    Dim MainForm1 As MainForm = DirectCast(EncoderState.Form03, MainForm)
+                If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then ' Check Window type
+                    Dim MainForm1 As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
 
                     Dim StrBig As String
                     Dim StrFind2 As String
@@ -317,19 +317,19 @@ Partial Public Class ViewSettings
                         If rbTime.Checked = True Then
 
                             ' In time mode the typed start and end are scaled to sample indices by
-                            ' SampleCount / Factor05. With SampleCount = 512 and Factor05 = 50, a start of
+                            ' SampleCount / TimeRangeNs. With SampleCount = 512 and TimeRangeNs = 50, a start of
                             ' 10 gives 102.4. The end is taken one sample lower.
-                            _rowCount = (KStart * EncoderState.SampleCount) / EncoderState.Factor05
-                            _columnCount = (Val(txtEnd.Text) * EncoderState.SampleCount) / EncoderState.Factor05 - 1
+                            _rowCount = (KStart * EncoderState.SampleCount) / EncoderState.TimeRangeNs
+                            _columnCount = (Val(txtEnd.Text) * EncoderState.SampleCount) / EncoderState.TimeRangeNs - 1
                             ' A start at or below 0, or at or beyond SampleCount, resets to 0. A bad
-                            ' end resets to the full SampleCount samples, and its box shows Factor05.
+                            ' end resets to the full SampleCount samples, and its box shows TimeRangeNs.
                             If _rowCount <= 0 Or _rowCount >= EncoderState.SampleCount Then
                                 _rowCount = 0
                                 txtStart.Text = 0
                             End If
                             If _columnCount >= EncoderState.SampleCount Or _columnCount <= 0 Then
                                 _columnCount = EncoderState.SampleCount
-                                txtEnd.Text = EncoderState.Factor05
+                                txtEnd.Text = EncoderState.TimeRangeNs
                             End If
                         End If
 
@@ -379,8 +379,8 @@ Partial Public Class ViewSettings
                         Dim StarRangetF, EndRangetf As Single
                         ' The range labels turn the sample indices back into time with the inverse
                         ' of the scaling above.
-                        StarRangetF = _rowCount * EncoderState.Factor05 / EncoderState.SampleCount
-                        EndRangetf = _columnCount * EncoderState.Factor05 / EncoderState.SampleCount
+                        StarRangetF = _rowCount * EncoderState.TimeRangeNs / EncoderState.SampleCount
+                        EndRangetf = _columnCount * EncoderState.TimeRangeNs / EncoderState.SampleCount
 
                         MainForm1.lblStart.Text = _rowCount
                         MainForm1.lblEnd.Text = _columnCount

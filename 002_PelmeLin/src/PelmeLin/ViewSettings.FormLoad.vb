@@ -25,7 +25,7 @@ Partial Public Class ViewSettings
 
         ' This is Nothing when no MDI child is active. The TypeOf test further down is then False,
         ' so the whole MainForm block is skipped.
-        EncoderState.Form03 = MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = MDIParent1.ActiveMdiChild
 
         StatusMessages.StatusText = StringTable.DecodeString(76164)
         Call StatusMessages.Show2()
@@ -148,20 +148,20 @@ Partial Public Class ViewSettings
         _bscanValue = EncoderState.Short35
         _gskipValue = EncoderState.Short36
 
-        _firstRed = EncoderState.Int15
-        _firstGreen = EncoderState.Int16
-        _firstBlue = EncoderState.Int17
-        _secondRed = EncoderState.Int18
-        _endSample = EncoderState.Int19
+        _firstRed = EncoderState.TraceBackRed
+        _firstGreen = EncoderState.TraceBackGreen
+        _firstBlue = EncoderState.TraceBackBlue
+        _secondRed = EncoderState.AverageLineRed
+        _endSample = EncoderState.AverageLineGreen
 
-        _pageIndex = EncoderState.Int20
+        _pageIndex = EncoderState.AverageLineBlue
 
-        _widthPixels = EncoderState.Int21
-        _heightPixels = EncoderState.Int22
-        _offsetX = EncoderState.Int23
-        _fourthRed = EncoderState.Int24
-        _fourthGreen = EncoderState.Int25
-        _fourthBlue = EncoderState.Int26
+        _widthPixels = EncoderState.WiggleBackRed
+        _heightPixels = EncoderState.WiggleBackGreen
+        _offsetX = EncoderState.WiggleBackBlue
+        _fourthRed = EncoderState.WiggleLineRed
+        _fourthGreen = EncoderState.WiggleLineGreen
+        _fourthBlue = EncoderState.WiggleLineBlue
 
         _lineBase = EncoderState.Short75
         _cursorStyle = EncoderState.Short33
@@ -319,7 +319,7 @@ Partial Public Class ViewSettings
         DrawBMP_Paletter()
 
 
-        EncoderState.Form03 = MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = MDIParent1.ActiveMdiChild
         StatusMessages.StatusText = StringTable.DecodeString(73737)
         Call StatusMessages.Show2()
         _notesText = StatusMessages.Value2
@@ -329,8 +329,8 @@ Partial Public Class ViewSettings
         _titleText = StatusMessages.Value2
 
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim MFf As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim MFf As MainForm = EncoderState.ActiveScanForm
 
 
             ' CDbl throws on label text that is not a number. A zero or negative scale disables
@@ -354,7 +354,7 @@ Partial Public Class ViewSettings
 
 
             EncoderState.SampleCount = CLng(MFf.lblSampl.Text)
-            EncoderState.Factor05 = CSng(MFf.lblRange.Text)
+            EncoderState.TimeRangeNs = CSng(MFf.lblRange.Text)
             Label10.Text = _notesText
             TextBox1.Text = txtScansBscan.Text
             rbTraces.Checked = True

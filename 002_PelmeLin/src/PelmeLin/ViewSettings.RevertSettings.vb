@@ -45,10 +45,10 @@ Partial Public Class ViewSettings
                 CalcTemp = (Val(TextBox1.Text) / _scaleFactor) + Val(txtStart.Text)
                 If Me.rbTime.Checked = True Then 'Calc in time
                     txtEnd.Text = Format(CalcTemp, "##0.00")
-                    ' Time mode keeps two decimals and caps the end at EncoderState.Factor05;
+                    ' Time mode keeps two decimals and caps the end at EncoderState.TimeRangeNs;
                     ' trace mode below truncates and caps at EncoderState.SampleCount.
-                    If CDbl(txtEnd.Text) > EncoderState.Factor05 Then
-                        txtEnd.Text = CStr(EncoderState.Factor05)
+                    If CDbl(txtEnd.Text) > EncoderState.TimeRangeNs Then
+                        txtEnd.Text = CStr(EncoderState.TimeRangeNs)
                     End If
                 Else
                     txtEnd.Text = CStr(Fix(CalcTemp))
@@ -117,29 +117,29 @@ Partial Public Class ViewSettings
         ' closes whether or not anything was applied.
         If _hasLoadedData = True Then
 
-            EncoderState.Int15 = _firstRed
-            EncoderState.Int16 = _firstGreen
-            EncoderState.Int17 = _firstBlue
+            EncoderState.TraceBackRed = _firstRed
+            EncoderState.TraceBackGreen = _firstGreen
+            EncoderState.TraceBackBlue = _firstBlue
             ' Color.FromArgb raises ArgumentException when any component is outside 0 to 255, so
             ' each stored channel must stay in that range.
-            EncoderState.Color02 = Color.FromArgb(EncoderState.Int15, EncoderState.Int16, EncoderState.Int17)
-            EncoderState.Color02 = Color.FromArgb(EncoderState.Int15, EncoderState.Int16, EncoderState.Int17)
+            EncoderState.Color02 = Color.FromArgb(EncoderState.TraceBackRed, EncoderState.TraceBackGreen, EncoderState.TraceBackBlue)
+            EncoderState.Color02 = Color.FromArgb(EncoderState.TraceBackRed, EncoderState.TraceBackGreen, EncoderState.TraceBackBlue)
 
-            EncoderState.Int18 = _secondRed
-            EncoderState.Int19 = _endSample
-            EncoderState.Int20 = _pageIndex
-            EncoderState.Color03 = Color.FromArgb(EncoderState.Int18, EncoderState.Int19, EncoderState.Int20)
-            EncoderState.Color03 = Color.FromArgb(EncoderState.Int18, EncoderState.Int19, EncoderState.Int20)
+            EncoderState.AverageLineRed = _secondRed
+            EncoderState.AverageLineGreen = _endSample
+            EncoderState.AverageLineBlue = _pageIndex
+            EncoderState.Color03 = Color.FromArgb(EncoderState.AverageLineRed, EncoderState.AverageLineGreen, EncoderState.AverageLineBlue)
+            EncoderState.Color03 = Color.FromArgb(EncoderState.AverageLineRed, EncoderState.AverageLineGreen, EncoderState.AverageLineBlue)
 
-            EncoderState.Int21 = _widthPixels
-            EncoderState.Int22 = _heightPixels
-            EncoderState.Int23 = _offsetX
-            EncoderState.Color05 = Color.FromArgb(EncoderState.Int21, EncoderState.Int22, EncoderState.Int23)
+            EncoderState.WiggleBackRed = _widthPixels
+            EncoderState.WiggleBackGreen = _heightPixels
+            EncoderState.WiggleBackBlue = _offsetX
+            EncoderState.Color05 = Color.FromArgb(EncoderState.WiggleBackRed, EncoderState.WiggleBackGreen, EncoderState.WiggleBackBlue)
 
-            EncoderState.Int24 = _fourthRed
-            EncoderState.Int25 = _fourthGreen
-            EncoderState.Int26 = _fourthBlue
-            EncoderState.Color06 = Color.FromArgb(EncoderState.Int24, EncoderState.Int25, EncoderState.Int26)
+            EncoderState.WiggleLineRed = _fourthRed
+            EncoderState.WiggleLineGreen = _fourthGreen
+            EncoderState.WiggleLineBlue = _fourthBlue
+            EncoderState.Color06 = Color.FromArgb(EncoderState.WiggleLineRed, EncoderState.WiggleLineGreen, EncoderState.WiggleLineBlue)
 
             ' Runs after the four EncoderState colours are set and before the plot colour and the
             ' remaining values are assigned.
@@ -178,11 +178,11 @@ Partial Public Class ViewSettings
             EncoderState.ByteCode03 = _headerFlags
             EncoderState.Long15 = _exportPosition
 
-            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+            EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
             ' TypeOf is False for Nothing or any other child type; in that case no view is
             ' refreshed, but the flag is still cleared.
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim activeChild As MainForm = DirectCast(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim activeChild As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
                 activeChild.lblShowGrid.Text = CStr(_exportWidth)
                 activeChild.GstLabel.Text = CStr(EncoderState.Short15)
                 activeChild.lblScansBscanGSkip.Text = CStr(EncoderState.Long15)

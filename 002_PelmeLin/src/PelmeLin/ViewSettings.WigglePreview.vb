@@ -25,9 +25,9 @@ Partial Public Class ViewSettings
     ''' Short11 = 0 redraws the A-scan only when Short09 = 1.
     ''' </summary>
     Private Sub RefreshActiveMainForm()
-        Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf (Form03) Is MainForm Then
-            Dim MF As MainForm = CType(Form03, MainForm)
+        ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf (ActiveScanForm) Is MainForm Then
+            Dim MF As MainForm = CType(ActiveScanForm, MainForm)
             If Short11 = 0 And Short09 = 1 Then
                 MF.UppdateAscan()
             End If
@@ -39,7 +39,7 @@ Partial Public Class ViewSettings
 
     ''' <summary>
     ''' Lays out 257 four-byte entries at bytes 25 to 1052. Entry n starts at 25 + 4n, so the last
-    ''' one starts at 1049. Each entry holds Int24, Int25 and Int26, then a zero byte. Bytes before
+    ''' one starts at 1049. Each entry holds WiggleLineRed, WiggleLineGreen and WiggleLineBlue, then a zero byte. Bytes before
     ''' 25 are never written.
     ''' </summary>
     Private Sub SaveSettingsFile()
@@ -55,15 +55,15 @@ Partial Public Class ViewSettings
         Dim counter As Short
 
         For counter = 25 To 1052 Step 4
-            bin8Bit = Int24
+            bin8Bit = WiggleLineRed
             FilePut(55, bin8Bit, counter)
         Next
         For counter = 26 To 1052 Step 4
-            bin8Bit = Int25
+            bin8Bit = WiggleLineGreen
             FilePut(55, bin8Bit, counter)
         Next
         For counter = 27 To 1052 Step 4
-            bin8Bit = Int26
+            bin8Bit = WiggleLineBlue
             FilePut(55, bin8Bit, counter)
         Next
 
@@ -72,15 +72,15 @@ Partial Public Class ViewSettings
             FilePut(55, bin8Bit, counter)
         Next
 
-        ' The first entry is written after the loops, so Int21 to Int23 replace the line colour in
+        ' The first entry is written after the loops, so WiggleBackRed to WiggleBackBlue replace the line colour in
         ' that entry only.
-        bin8Bit = Int21
+        bin8Bit = WiggleBackRed
         FilePut(55, bin8Bit, _cropLeft)
         _cropLeft = _cropLeft + 1
-        bin8Bit = Int22
+        bin8Bit = WiggleBackGreen
         FilePut(55, bin8Bit, _cropLeft)
         _cropLeft = _cropLeft + 1
-        bin8Bit = Int23
+        bin8Bit = WiggleBackBlue
         FilePut(55, bin8Bit, _cropLeft)
         _cropLeft = _cropLeft + 1
 
@@ -128,10 +128,10 @@ Partial Public Class ViewSettings
             Dim F1A As Single
             Dim F2A As Single
 
-            ' Converts samples to time. With Factor05 = 50 and SampleCount = 512, sample 256 becomes
+            ' Converts samples to time. With TimeRangeNs = 50 and SampleCount = 512, sample 256 becomes
             ' 25.
-            F1A = F1 * Factor05 / Globals.SampleCount
-            F2A = F2 * Factor05 / Globals.SampleCount
+            F1A = F1 * TimeRangeNs / Globals.SampleCount
+            F2A = F2 * TimeRangeNs / Globals.SampleCount
 
             Me.txtStart.Text = Format(F1A, StringTable.DecodeString(20970))
             Me.txtEnd.Text = Format(F2A, StringTable.DecodeString(20970))
@@ -155,8 +155,8 @@ WW:
             F2 = CSng(txtEnd.Text)
 
             ' Converts time back to samples and rounds. With the same values, 25 becomes 256.
-            F1A = CInt(F1 * Globals.SampleCount / Factor05)
-            F2A = CInt(F2 * Globals.SampleCount / Factor05)
+            F1A = CInt(F1 * Globals.SampleCount / TimeRangeNs)
+            F2A = CInt(F2 * Globals.SampleCount / TimeRangeNs)
             txtStart.Text = Fix(F1A)
             txtEnd.Text = Fix(F2A)
         End If
@@ -199,9 +199,9 @@ WW:
         If cmbChop.Text = _depthLabel Then
             Short37 = 2
         End If
-        Color06 = Color.FromArgb(Int24, Int25, Int26)
+        Color06 = Color.FromArgb(WiggleLineRed, WiggleLineGreen, WiggleLineBlue)
 
-        Color05 = Color.FromArgb(Int21, Int22, Int23)
+        Color05 = Color.FromArgb(WiggleBackRed, WiggleBackGreen, WiggleBackBlue)
         Me._previewBox.BackColor = Color05
         Dim i As Int16
         Dim p1, p2 As Integer
@@ -264,10 +264,10 @@ eeww:
 
     Private Sub PickWBColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackWiggColor.Click
         If ColorSelector.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Int21 = ColorSelector.Color.R
-            Int22 = ColorSelector.Color.G
-            Int23 = ColorSelector.Color.B
-            Dim ColorW As Color = Color.FromArgb(Int21, Int22, Int23)
+            WiggleBackRed = ColorSelector.Color.R
+            WiggleBackGreen = ColorSelector.Color.G
+            WiggleBackBlue = ColorSelector.Color.B
+            Dim ColorW As Color = Color.FromArgb(WiggleBackRed, WiggleBackGreen, WiggleBackBlue)
             pbW_b.BackColor = ColorW
         End If
 
@@ -283,10 +283,10 @@ eeww:
     Private Sub PickWLineColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWl.Click
 
         If ColorSelector.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Int24 = ColorSelector.Color.R
-            Int25 = ColorSelector.Color.G
-            Int26 = ColorSelector.Color.B
-            Dim ColorW As Color = Color.FromArgb(Int24, Int25, Int26)
+            WiggleLineRed = ColorSelector.Color.R
+            WiggleLineGreen = ColorSelector.Color.G
+            WiggleLineBlue = ColorSelector.Color.B
+            Dim ColorW As Color = Color.FromArgb(WiggleLineRed, WiggleLineGreen, WiggleLineBlue)
             pbW_l.BackColor = ColorW
         End If
     End Sub
@@ -359,20 +359,20 @@ eeww:
 
     Private Sub PickLineColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLine.Click
         If ColorSelector.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Int18 = ColorSelector.Color.R
-            Int19 = ColorSelector.Color.G
-            Int20 = ColorSelector.Color.B
-            Dim ColorAvrageL As Color = Color.FromArgb(Int18, Int19, Int20)
+            AverageLineRed = ColorSelector.Color.R
+            AverageLineGreen = ColorSelector.Color.G
+            AverageLineBlue = ColorSelector.Color.B
+            Dim ColorAvrageL As Color = Color.FromArgb(AverageLineRed, AverageLineGreen, AverageLineBlue)
             pbLine.BackColor = ColorAvrageL
         End If
     End Sub
 
     Private Sub PickBackgroundColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTraceBackColor.Click
         If ColorSelector.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Int15 = ColorSelector.Color.R
-            Int16 = ColorSelector.Color.G
-            Int17 = ColorSelector.Color.B
-            Dim ColorBackGroundC As Color = Color.FromArgb(Int15, Int16, Int17)
+            TraceBackRed = ColorSelector.Color.R
+            TraceBackGreen = ColorSelector.Color.G
+            TraceBackBlue = ColorSelector.Color.B
+            Dim ColorBackGroundC As Color = Color.FromArgb(TraceBackRed, TraceBackGreen, TraceBackBlue)
             BackgroundColorBox.BackColor = ColorBackGroundC
         End If
     End Sub
@@ -392,7 +392,7 @@ eeww:
         _isNormalized = True
         If rbTime.Checked = True Then
             txtStart.Text = 0
-            txtEnd.Text = Factor05
+            txtEnd.Text = TimeRangeNs
         End If
         If rbSamp.Checked = True Then
             txtStart.Text = 0
@@ -410,9 +410,9 @@ eeww:
     End Sub
 
     Private Sub MarkMainFormDirty(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf (Form03) Is MainForm Then
-            Dim MF As MainForm = CType(Form03, MainForm)
+        ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf (ActiveScanForm) Is MainForm Then
+            Dim MF As MainForm = CType(ActiveScanForm, MainForm)
 
 
             _hasLoadedData = True

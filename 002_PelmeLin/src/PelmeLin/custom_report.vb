@@ -49,9 +49,9 @@ Partial Public Class CustomReport
 
         If rbGcstep.Checked = True Then
             If rbGDist.Checked Then
-                ' Distance mode turns a distance into a step count using Factor09 from the scan
+                ' Distance mode turns a distance into a step count using ScansPerMeter from the scan
                 ' header. For example, 2 * 50 gives 100.
-                Global.App.Globals.Long23 = Val(TextBox2.Text) * Global.App.Globals.Factor09
+                Global.App.Globals.Long23 = Val(TextBox2.Text) * Global.App.Globals.ScansPerMeter
 
                 Global.App.TextSettings.TextMarginLeft = CLng(Fix(Val(txtF.Text)))
                 Global.App.TextSettings.TextMarginTop = CLng(Fix(Val(txtTo.Text)))
@@ -206,7 +206,7 @@ Module ReportDataLoader
         ' The file is opened here only to record its length. ReadDhData opens it again for the
         ' data.
         FileOpen(handle, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        EncoderState.Long06 = LOF(handle)
+        EncoderState.LoadedFileLength = LOF(handle)
         FileClose(handle)
 
         ParentDir = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
@@ -221,8 +221,8 @@ Module ReportDataLoader
         ReadDistanceszz()
 
         ' Conversion runs only when the header supplied a nonzero trace count, sample count and
-        ' Factor05.
-        If EncoderState.Int07 <> 0 And EncoderState.SampleCount <> 0 And (EncoderState.Factor05 <> 0) Then
+        ' TimeRangeNs.
+        If EncoderState.TotalTraceCount <> 0 And EncoderState.SampleCount <> 0 And (EncoderState.TimeRangeNs <> 0) Then
             ' ReDim sets the upper bound, so Data has SampleCount elements: one trace.
             ReDim Data(EncoderState.SampleCount - 1)
             ReadDhData()
@@ -275,7 +275,7 @@ Module ReportDataLoader
                         txt = txt & u
                     Next
 
-                    EncoderState.Int07 = CInt(txt)
+                    EncoderState.TotalTraceCount = CInt(txt)
 
                 End If
 
@@ -301,7 +301,7 @@ Module ReportDataLoader
                         txt = txt & u
                     Next
 
-                    EncoderState.Factor05 = txt
+                    EncoderState.TimeRangeNs = txt
 
                 End If
 
@@ -327,7 +327,7 @@ Module ReportDataLoader
                         txt = txt & u
                     Next
 
-                    EncoderState.Factor09 = txt
+                    EncoderState.ScansPerMeter = txt
 
                 End If
 
@@ -341,7 +341,7 @@ Module ReportDataLoader
 
 
     ''' <summary>
-    ''' Converts Int07 traces of SampleCount 16-bit samples from Text22 into 4-byte Singles in Text12,
+    ''' Converts TotalTraceCount traces of SampleCount 16-bit samples from Text22 into 4-byte Singles in Text12,
     ''' and pads each trace with four zero floats. For example, 512 samples read 1024 bytes and
     ''' write 512 * 4 + 16 = 2064 bytes.
     ''' </summary>
@@ -353,11 +353,11 @@ Module ReportDataLoader
 
         FileOpen(handle, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
 
-        EncoderState.Long06 = LOF(handle)
+        EncoderState.LoadedFileLength = LOF(handle)
 
-        ' The input must hold Int07 * SampleCount * 2 bytes. For example, 100 traces of 512 samples
+        ' The input must hold TotalTraceCount * SampleCount * 2 bytes. For example, 100 traces of 512 samples
         ' need 102400 bytes. A shorter file shows the message, clears Flag19 and writes nothing.
-        If EncoderState.Long06 < EncoderState.Int07 * (EncoderState.SampleCount * 2) Then
+        If EncoderState.LoadedFileLength < EncoderState.TotalTraceCount * (EncoderState.SampleCount * 2) Then
 
             Dim rezult As MsgBoxResult = MsgBox(StringTable.DecodeString(16094), MsgBoxStyle.OkOnly)
             EncoderState.Flag19 = False
@@ -367,18 +367,18 @@ Module ReportDataLoader
         Else
 
             My.Forms.MDIParent1.PrBar.Minimum = 0
-            My.Forms.MDIParent1.PrBar.Maximum = (EncoderState.Int07 + 1)
+            My.Forms.MDIParent1.PrBar.Maximum = (EncoderState.TotalTraceCount + 1)
             My.Forms.MDIParent1.PrBar.Value = 1
             My.Forms.MDIParent1.PrBar.Visible = True
 
             StatusMessages.StatusText = StringTable.DecodeString(16123)
             StatusMessages.Show2()
 
-            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int07
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
 
             BinFileStreamDist = File.OpenWrite(EncoderState.Text12)
 
-            For ii = 0 To (EncoderState.Int07 - 1)
+            For ii = 0 To (EncoderState.TotalTraceCount - 1)
                 ' DoEvents lets UI events run during the loop, which is how Flag05 can become True
                 ' between traces.
                 Application.DoEvents()
@@ -445,8 +445,8 @@ Module ReportDataLoader
             EncoderState.Short05 = 16
             EncoderState.Factor08 = 9
             ' These bounds are symmetric at plus and minus 32767.
-            EncoderState.Factor06 = 32767
-            EncoderState.Factor07 = EncoderState.Factor06 * (-1)
+            EncoderState.AmplitudeMax = 32767
+            EncoderState.Factor07 = EncoderState.AmplitudeMax * (-1)
             SampleFileConverter.LowerBound = 0.0
             EncoderState.Int29 = EncoderState.SampleCount
             SampleFileConverter.TraceCount = 0

@@ -15,12 +15,12 @@ Public Class dlgAddMarker
             Call MsgBox(StatusMessages.Value2)
             Exit Sub
         Else
-            ' Values below 1 become 0; values of Int07 and above become Int07 - 1.
+            ' Values below 1 become 0; values of TotalTraceCount and above become TotalTraceCount - 1.
             If CDbl(txtTrace.Text) < 1 Then txtTrace.Text = "0"
-            If CDbl(txtTrace.Text) >= EncoderState.Int07 Then txtTrace.Text = EncoderState.Int07 - 1
+            If CDbl(txtTrace.Text) >= EncoderState.TotalTraceCount Then txtTrace.Text = EncoderState.TotalTraceCount - 1
             PlotSettings.ElapsedTicks = CDbl(txtTrace.Text)
-            ' Stored negated, so a Factor06 of 2.5 gives a ZoomFactor of -2.5.
-            PlotSettings.ZoomFactor = EncoderState.Factor06 * (-1.0F)
+            ' Stored negated, so a AmplitudeMax of 2.5 gives a ZoomFactor of -2.5.
+            PlotSettings.ZoomFactor = EncoderState.AmplitudeMax * (-1.0F)
             My.Forms.MarkersTools.AddMarker()
             StatusMessages.StatusText = "begin add new marker ..."
             StatusMessages.Show2()

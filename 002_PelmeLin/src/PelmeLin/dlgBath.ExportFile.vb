@@ -46,11 +46,11 @@ Partial Public Class dlgBath
         App.BinaryDataLoader.ChannelMode = CShort(App.Globals.SampleCount)
         FilePut(SFN, App.BinaryDataLoader.ChannelMode, 29 + 1)
 
-        Dim XC As Integer = CInt(App.Globals.Factor09)
+        Dim XC As Integer = CInt(App.Globals.ScansPerMeter)
         FilePut(SFN, XC, 31 + 1)
         App.BinaryDataLoader.FrameCount = CShort(App.Globals.Long07)
         FilePut(SFN, App.BinaryDataLoader.FrameCount, 33 + 1)
-        App.BinaryDataLoader.GainLeft = App.Globals.Factor05
+        App.BinaryDataLoader.GainLeft = App.Globals.TimeRangeNs
         FilePut(SFN, App.BinaryDataLoader.GainLeft, 35 + 1)
         FilePut(SFN, App.BinaryDataLoader.GainRight, 39 + 1)
         FilePut(SFN, App.BinaryDataLoader.MinLevel, 43 + 1)
@@ -85,10 +85,10 @@ Partial Public Class dlgBath
         Fmax = CInt(App.Globals.SampleCount + 20)
         ReDim mm(Fmax)
 
-        ReDim App.SignalBuffers.SegmentStarts(App.Globals.Int07)
+        ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
 
-        ' The maximum is Int07+1 while i reaches at most Int07-1, so Value stays in range.
-        pbFunction.Maximum = App.Globals.Int07 + 1
+        ' The maximum is TotalTraceCount+1 while i reaches at most TotalTraceCount-1, so Value stays in range.
+        pbFunction.Maximum = App.Globals.TotalTraceCount + 1
         pbFunction.Minimum = 0
         pbFunction.Value = 0
         App.StatusMessages.StatusText = App.StringTable.DecodeString(18462)
@@ -96,7 +96,7 @@ Partial Public Class dlgBath
         App.StatusMessages.PreviousMessage = App.StatusMessages.Value2
 
         FunctionLabel.Text = App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(3768) & App.AppState.LastMessage
-        For i = 0 To App.Globals.Int07 - 1
+        For i = 0 To App.Globals.TotalTraceCount - 1
             ' Lets the progress bar and label repaint during the long loop.
             Application.DoEvents()
             pbFunction.Value = i
@@ -108,15 +108,15 @@ Partial Public Class dlgBath
             If (FN + ((App.Globals.SampleCount + 4) * 4)) - 1 > LOF(ff) Then Exit For
             FileGet(ff, traces, FN)
             If App.Globals.Int10 > 0 Then
-                ' A trace whose first value equals +Factor06 is flagged 1, and one equal to
-                ' -Factor06 is flagged 2; all other traces keep 0.
-                If traces(0) = App.Globals.Factor06 Then App.SignalBuffers.SegmentStarts(i) = 1
-                If traces(0) = App.Globals.Factor06 * -1 Then App.SignalBuffers.SegmentStarts(i) = 2
+                ' A trace whose first value equals +AmplitudeMax is flagged 1, and one equal to
+                ' -AmplitudeMax is flagged 2; all other traces keep 0.
+                If traces(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(i) = 1
+                If traces(0) = App.Globals.AmplitudeMax * -1 Then App.SignalBuffers.SegmentStarts(i) = 2
             End If
             If App.Globals.Short05 = 32 Then
-                ' Factor06 maps to full scale 32767. For example, with Factor06=1.0 a sample of
+                ' AmplitudeMax maps to full scale 32767. For example, with AmplitudeMax=1.0 a sample of
                 ' 0.5 becomes 16384 after rounding to Long.
-                Dim v As Single = App.Globals.Factor06 / 32767
+                Dim v As Single = App.Globals.AmplitudeMax / 32767
                 For j = 0 To App.Globals.SampleCount - 1
                     h = traces(j) / v
                     ' The clamp is symmetric, so -32768 is never written.
@@ -153,7 +153,7 @@ Partial Public Class dlgBath
 
         Dim MV As Short = -32767, mp As Integer = 1500, jt As Long
         If App.Globals.Int10 Then ' add the moving markers
-            For i = 0 To App.Globals.Int07 - 1
+            For i = 0 To App.Globals.TotalTraceCount - 1
                 jt = i
                 If App.SignalBuffers.SegmentStarts(jt) = 1 Then
                     ' This uses the same stride as the record layout, SampleCount*2+40 = Fmax*2. The
@@ -172,7 +172,7 @@ Partial Public Class dlgBath
 
         'save gain
         If App.AppSettings3.IsReady Then
-            Dim ss As Long = App.Globals.Int07 - 1
+            Dim ss As Long = App.Globals.TotalTraceCount - 1
             Dim gg As Double
             Dim u As Integer
 

@@ -282,7 +282,7 @@ Partial Public Class dlgBath
                         End If
                         ' The bar is reused for the progress of each step, so the file progress
                         ' set above is lost.
-                        pbFunction.Maximum = App.Globals.Int07
+                        pbFunction.Maximum = App.Globals.TotalTraceCount
                         pbFunction.Minimum = 0
                         pbFunction.Value = 0
                         If _currentLine.IndexOf(App.StringTable.DecodeString(15330)) = 0 Then

@@ -29,9 +29,9 @@ Partial Public Class dlgBath
 			' set.
 			If AppState.HasMarkers Then Exit For
 
-			' Int07 is reread on every pass, so the new maximum stored by step 7 sizes the bar for
+			' TotalTraceCount is reread on every pass, so the new maximum stored by step 7 sizes the bar for
 			' later steps.
-			pbFunction.Maximum = EncoderState.Int07
+			pbFunction.Maximum = EncoderState.TotalTraceCount
 			pbFunction.Minimum = 0
 			pbFunction.Value = 0
 
@@ -104,7 +104,7 @@ Partial Public Class dlgBath
 				StatusMessages.PreviousMessage = StatusMessages.Value2
 				FunctionLabel.Text = StatusMessages.PreviousMessage
 				My.Forms.dlgStack.MStack()
-				_maximums(_currentIndex) = EncoderState.Int07
+				_maximums(_currentIndex) = EncoderState.TotalTraceCount
 			End If
 
 			If k = 8 Then
@@ -137,16 +137,16 @@ Partial Public Class dlgBath
 	Public Sub GetGlobalSettings()
 
 		EncoderState.Text12 = Label1.Text
-		EncoderState.Long06 = _fileTicks(_currentIndex)
+		EncoderState.LoadedFileLength = _fileTicks(_currentIndex)
 		EncoderState.SampleCount = _counters(_currentIndex)
 		EncoderState.Short05 = _byteBuffer(_currentIndex)
-		EncoderState.Int07 = CInt(_maximums(_currentIndex))
-		' Factor07 is the negative of Factor06. For example, index 5 gives Factor06 = 5 and
+		EncoderState.TotalTraceCount = CInt(_maximums(_currentIndex))
+		' Factor07 is the negative of AmplitudeMax. For example, index 5 gives AmplitudeMax = 5 and
 		' Factor07 = -5.
 		EncoderState.Factor07 = _indexList(_currentIndex) * -1
-		EncoderState.Factor06 = _indexList(_currentIndex)
-		EncoderState.Factor05 = _levels(_currentIndex)
-		EncoderState.Factor09 = _counts(_currentIndex)
+		EncoderState.AmplitudeMax = _indexList(_currentIndex)
+		EncoderState.TimeRangeNs = _levels(_currentIndex)
+		EncoderState.ScansPerMeter = _counts(_currentIndex)
 		SampleFileConverter.TraceCount = _codes(_currentIndex)
 	End Sub
 

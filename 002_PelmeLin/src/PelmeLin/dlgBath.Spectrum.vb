@@ -24,23 +24,23 @@ Partial Public Class dlgBath
 
     ' Errors fall through to the next statement, so the cleanup at the end still runs.
     On Error Resume Next
-    If EncoderState.Int07 < 12 Then
+    If EncoderState.TotalTraceCount < 12 Then
       StatusMessages.StatusText = StringTable.DecodeString(18408)
       StatusMessages.Show2()
       StatusMessages.SelectedFolderDescription = StatusMessages.Value2
       MsgBox(StatusMessages.SelectedFolderDescription)
       Exit Sub
     End If
-    ' Only bins within ±Factor06 can replace these start values. If none can, SampleRate and
+    ' Only bins within ±AmplitudeMax can replace these start values. If none can, SampleRate and
     ' m_FftScanEndIndex keep their earlier values.
-    maxValue = -EncoderState.Factor06
-    minValue = EncoderState.Factor06
+    maxValue = -EncoderState.AmplitudeMax
+    minValue = EncoderState.AmplitudeMax
 
     If SignalBuffers.StartSample <= 0 Then
       SignalBuffers.StartSample = 1
     End If
     If SignalBuffers.EndSample <= 0 Then
-      SignalBuffers.EndSample = EncoderState.Int07 - 2
+      SignalBuffers.EndSample = EncoderState.TotalTraceCount - 2
     End If
 
     SignalBuffers.BlockSize = SignalBuffers.EndSample - SignalBuffers.StartSample
@@ -88,12 +88,12 @@ Partial Public Class dlgBath
     SignalBuffers.TotalSamples = 0
 
     Dim FFTStep As Long
-    If EncoderState.Int07 <= 600 Then
+    If EncoderState.TotalTraceCount <= 600 Then
       FFTStep = 1
     Else
-      ' This limits the transform to about 600 traces. With Int07 = 1500 the step is Fix(2.5) + 1
+      ' This limits the transform to about 600 traces. With TotalTraceCount = 1500 the step is Fix(2.5) + 1
       ' = 3, which takes every third trace, about 500 in all.
-      FFTStep = Fix(EncoderState.Int07 / 600) + 1
+      FFTStep = Fix(EncoderState.TotalTraceCount / 600) + 1
     End If
 
     '    Start record
@@ -171,9 +171,9 @@ Partial Public Class dlgBath
     End If
     For i = 2 To SignalBuffers.WindowType / 2
       System.Windows.Forms.Application.DoEvents()
-      ' This is the level relative to Factor06. Ten times Factor06 gives 20 dB, and a zero bin
+      ' This is the level relative to AmplitudeMax. Ten times AmplitudeMax gives 20 dB, and a zero bin
       ' gives negative infinity.
-      srcValue_i = SignalBuffers.DecibelValues(i - 2) / EncoderState.Factor06
+      srcValue_i = SignalBuffers.DecibelValues(i - 2) / EncoderState.AmplitudeMax
       SignalBuffers.SmoothedValues(i - 2) = 20 * Math.Log10(srcValue_i)
 
       If SignalBuffers.DecibelValues(i - 1) > maxValue Then
@@ -189,22 +189,22 @@ Partial Public Class dlgBath
         m_FftScanEndIndex = i
       End If
     Next i
-    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
     SignalBuffers.GainDb = 20 * System.Math.Log10(srcValue_i)
 
     FileClose(nTempFile1Num)
 
-    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
     SignalBuffers.HighCutHz = 20 * System.Math.Log10(srcValue_i)
-    srcValue_i = SignalBuffers.DecibelValues(m_FftScanEndIndex) / EncoderState.Factor06
+    srcValue_i = SignalBuffers.DecibelValues(m_FftScanEndIndex) / EncoderState.AmplitudeMax
     SignalBuffers.LowCutHz = 20 * System.Math.Log10(srcValue_i)
 
     ' This is the peak level minus the minimum level, plus 5. Levels of -10 and -50 give 45.
     SignalBuffers.FilterOrder = (SignalBuffers.LowCutHz * -1 - SignalBuffers.HighCutHz * -1) + 5
-    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.Factor06
+    srcValue_i = SignalBuffers.DecibelValues(SignalBuffers.SampleRate) / EncoderState.AmplitudeMax
     SignalBuffers.MaxValue = 20 * System.Math.Log10(srcValue_i)
-    SignalBuffers.Offset = (1 / (EncoderState.Factor05 * 0.000000001))
-    ' With Factor05 = 0.2 and SampleCount = 512, Offset is 5e9 and MeanValue is 1,280,000.
+    SignalBuffers.Offset = (1 / (EncoderState.TimeRangeNs * 0.000000001))
+    ' With TimeRangeNs = 0.2 and SampleCount = 512, Offset is 5e9 and MeanValue is 1,280,000.
     SignalBuffers.MeanValue = (EncoderState.SampleCount / 2 * SignalBuffers.Offset * 0.000001)
 
     ' With SampleRate = 10 and OverlapCount = 256, this gives 10 × 1,280,000 / 255 ≈ 50,196.

@@ -191,7 +191,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag13 = False
 					EncoderState.Flag14 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 0
+					EncoderState.SourceFormatCode = 0
 					Call BinaryDataLoader.LoadSampleFile()
 				End If
 				If LCase(ext) = StringTable.DecodeString(11744) Then
@@ -204,7 +204,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag13 = False
 					EncoderState.Flag15 = False
 					EncoderState.Flag14 = False
-					EncoderState.Int05 = 0
+					EncoderState.SourceFormatCode = 0
 					Call DataConverter.LoadHeader()
 					DataConverter._isBusy = True
 				End If
@@ -219,7 +219,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 1
+					EncoderState.SourceFormatCode = 1
 					Call SampleFileConverter.RunConversion()
 				End If
 				If LCase(ext) = StringTable.DecodeString(11762) Then
@@ -233,7 +233,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 2
+					EncoderState.SourceFormatCode = 2
 					Call CalibrationData.Initialize()
 				End If
 				If LCase(ext) = StringTable.DecodeString(11771) Or LCase(ext) = StringTable.DecodeString(11780) Then
@@ -246,11 +246,11 @@ Partial Public Class dlgBath
 					EncoderState.Flag14 = False
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
-					EncoderState.Int05 = 3
+					EncoderState.SourceFormatCode = 3
 					EncoderState.Flag15 = False
 					Call SpectrumFileReader.Initialize()
 				End If
-				' This branch only sets the flags and Int05; it calls no reader.
+				' This branch only sets the flags and SourceFormatCode; it calls no reader.
 				If LCase(ext) = StringTable.DecodeString(11791) Then
 					EncoderState.Flag09 = False
 					EncoderState.Flag08 = False
@@ -262,7 +262,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 4
+					EncoderState.SourceFormatCode = 4
 				End If
 				If LCase(ext) = StringTable.DecodeString(11800) Then
 					EncoderState.Flag09 = False
@@ -274,7 +274,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 5
+					EncoderState.SourceFormatCode = 5
 					Call BinaryConverter.Convert()
 				End If
 				If LCase(ext) = StringTable.DecodeString(11809) Then
@@ -287,7 +287,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = False
-					EncoderState.Int05 = 6
+					EncoderState.SourceFormatCode = 6
 					Call DataLoader.LoadDataFile()
 				End If
 				If LCase(ext) = StringTable.DecodeString(11816) Then
@@ -300,7 +300,7 @@ Partial Public Class dlgBath
 					EncoderState.Flag07 = False
 					EncoderState.Flag08 = False
 					EncoderState.Flag15 = True
-					EncoderState.Int05 = 12
+					EncoderState.SourceFormatCode = 12
 					Call TrackFileProcessor.Execute()
 				End If
 
@@ -315,12 +315,12 @@ Partial Public Class dlgBath
 					' CByte throws OverflowException outside 0 to 255. The CInt and CShort
 					' conversions below likewise throw when a value does not fit.
 					_byteBuffer(i) = CByte(EncoderState.Short05)
-					_fileTicks(i) = EncoderState.Long06
-					_indexList(i) = CInt(EncoderState.Factor06)
-					_maximums(i) = EncoderState.Int07
-					_levels(i) = EncoderState.Factor05
+					_fileTicks(i) = EncoderState.LoadedFileLength
+					_indexList(i) = CInt(EncoderState.AmplitudeMax)
+					_maximums(i) = EncoderState.TotalTraceCount
+					_levels(i) = EncoderState.TimeRangeNs
 					_frameCounts(i) = CInt(EncoderState.Long07)
-					_counts(i) = CInt(EncoderState.Factor09)
+					_counts(i) = CInt(EncoderState.ScansPerMeter)
 					_lowLevels(i) = EncoderState.Factor08
 					_midLevels(i) = EncoderState.Long11
 					_highLevels(i) = EncoderState.Long10

@@ -5,7 +5,7 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Background-removal dialog. Each trace loses the average of a window of N traces and is clipped
-''' to ±Factor06. The output goes to a new temp file whose records keep the input layout of SampleCount +
+''' to ±AmplitudeMax. The output goes to a new temp file whose records keep the input layout of SampleCount +
 ''' 4 singles.
 ''' </summary>
 Public Class dlgBkGr
@@ -51,8 +51,8 @@ Public Class dlgBkGr
         TextBox1.Text = CStr(RunFlags.Macro_Count)
         SignalBuffers.SampleCount = RunFlags.Macro_Count
         ' N is kept below the trace count so the first window fits in the file.
-        If (EncoderState.Int07 <= SignalBuffers.SampleCount) Then
-            SignalBuffers.SampleCount = EncoderState.Int07 - 1
+        If (EncoderState.TotalTraceCount <= SignalBuffers.SampleCount) Then
+            SignalBuffers.SampleCount = EncoderState.TotalTraceCount - 1
             TextBox1.Text = CStr(SignalBuffers.SampleCount + 1)
         End If
         ' CapNumS skips its validation block when IsInteractive is True, so the stored values go
@@ -98,7 +98,7 @@ Public Class dlgBkGr
         sngNSum = 0
         If ((RunFlags.IsInteractive = False) And (RunFlags.IsCancelled = False)) Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 1
             PrBar.Visible = True
         End If
@@ -145,7 +145,7 @@ Public Class dlgBkGr
         ' From here any error jumps to SSS. SSS closes both files and carries on as a normal
         ' finish with whatever was written so far.
         On Error GoTo SSS
-        For i = 1 To EncoderState.Int07
+        For i = 1 To EncoderState.TotalTraceCount
             System.Windows.Forms.Application.DoEvents()
             If (RunFlags.IsInteractive = True) Then
                 My.Forms.dlgOpenMacro.pbFunction.Value = i   'Заполнение строки состояния
@@ -186,8 +186,8 @@ Public Class dlgBkGr
                 For j = 2 To EncoderState.SampleCount - 1
                     xdbl = a1(j) - yn(j)
                     EncoderState.Factors01(j) = xdbl
-                    If (EncoderState.Factors01(j) > EncoderState.Factor06) Then EncoderState.Factors01(j) = EncoderState.Factor06
-                    If (EncoderState.Factors01(j) < -EncoderState.Factor06) Then EncoderState.Factors01(j) = -EncoderState.Factor06
+                    If (EncoderState.Factors01(j) > EncoderState.AmplitudeMax) Then EncoderState.Factors01(j) = EncoderState.AmplitudeMax
+                    If (EncoderState.Factors01(j) < -EncoderState.AmplitudeMax) Then EncoderState.Factors01(j) = -EncoderState.AmplitudeMax
                 Next
             End If
             If (SignalBuffers.IsFiltered = False) Then
@@ -205,16 +205,16 @@ Public Class dlgBkGr
                 For j = p1 To pp1
                     xdbl = a1(j) - yn(j)
                     EncoderState.Factors01(j) = xdbl
-                    If (EncoderState.Factors01(j) > EncoderState.Factor06) Then EncoderState.Factors01(j) = EncoderState.Factor06
-                    If (EncoderState.Factors01(j) < -EncoderState.Factor06) Then EncoderState.Factors01(j) = -EncoderState.Factor06
+                    If (EncoderState.Factors01(j) > EncoderState.AmplitudeMax) Then EncoderState.Factors01(j) = EncoderState.AmplitudeMax
+                    If (EncoderState.Factors01(j) < -EncoderState.AmplitudeMax) Then EncoderState.Factors01(j) = -EncoderState.AmplitudeMax
                 Next
             End If
             ' Start of trace i + N, the trace that enters the window. With N = 5 and i = 1 it
             ' reads trace 6, so the window becomes traces 2 to 6.
             pos = (i + (SignalBuffers.SampleCount - 1)) * (EncoderState.SampleCount + 4) * 4 + 1  'Положение указателя    
-            ' Once i + N reaches Int07, the last record of the file is read instead. With 100
+            ' Once i + N reaches TotalTraceCount, the last record of the file is read instead. With 100
             ' traces and N = 5, this happens from i = 95 on.
-            brBk = EncoderState.Int07 - (i + SignalBuffers.SampleCount)
+            brBk = EncoderState.TotalTraceCount - (i + SignalBuffers.SampleCount)
             If brBk <= 0 Then
                 ' spEnd is one record length in bytes, so pos points at the start of the last
                 ' record.
@@ -304,8 +304,8 @@ SSS:    ReDim vResult(0)
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         If RunFlags.IsCancelled = False Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim i_MainForm As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim i_MainForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
                 EncoderState.Text59 = SignalBuffers.FileTitle
 
@@ -316,19 +316,19 @@ SSS:    ReDim vResult(0)
                 Dim fh As Integer = FreeFile()
                 FileOpen(fh, EncoderState.Text59, OpenMode.Binary)
                 ' The file size sets the trace count. For SampleCount = 512, 99 records of 2064 bytes
-                ' (204336 bytes) give Int07 = 99.
-                EncoderState.Long19 = LOF(fh)
+                ' (204336 bytes) give TotalTraceCount = 99.
+                EncoderState.TraceFileLength = LOF(fh)
                 FileClose(fh)
 
                 ' вычисляем число трасс в файле в зависимости от числа точек в трассе.
 
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
 
                 EncoderState.Int04 = CInt(i_MainForm.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
 
                 i_MainForm.lblSampl.Text = CStr(EncoderState.SampleCount)
-                i_MainForm.lblRange.Text = Format(EncoderState.Factor05, "0.0")
+                i_MainForm.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0")
                 i_MainForm.lblTempF.Text = SignalBuffers.FileTitle
 
                 i_MainForm.GetValue()
@@ -371,11 +371,11 @@ SSS2:
         ReDim vResult(0)
         pos = 0
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim i_MainForm As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim i_MainForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             i_MainForm.lblSampl.Text = CStr(EncoderState.SampleCount)
-            i_MainForm.lblRange.Text = Format(EncoderState.Factor05, "0.0")
+            i_MainForm.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0")
 
             EncoderState.Text12 = i_MainForm.lblTempF.Text
 
@@ -394,7 +394,7 @@ SSS2:
 
         With PrBar
             .Minimum = 0
-            .Maximum = EncoderState.Int07 + 1
+            .Maximum = EncoderState.TotalTraceCount + 1
             .Value = 1
         End With
 
@@ -447,7 +447,7 @@ SSS2:
                         OK_Button.Enabled = False
 
                         ' In time mode, bounds must be 0 or more and From must be below To. To is
-                        ' capped to Factor05.
+                        ' capped to TimeRangeNs.
                         If chbPartial.Checked = True Then
                             If rbTime.Checked = True Then
                                 If Val(txtFrom.Text) < 0 Then
@@ -478,11 +478,11 @@ SSS2:
                                     OK_Button.Enabled = True            'Нажатие клавиши "ДА" - доступно
                                     Exit Sub
                                 End If
-                                If Val(txtTo.Text) > EncoderState.Factor05 Then
-                                    txtTo.Text = CStr(EncoderState.Factor05)
+                                If Val(txtTo.Text) > EncoderState.TimeRangeNs Then
+                                    txtTo.Text = CStr(EncoderState.TimeRangeNs)
                                 End If
                                 If Val(txtTo.Text) <= 0 Then
-                                    txtTo.Text = CStr(EncoderState.Factor05)
+                                    txtTo.Text = CStr(EncoderState.TimeRangeNs)
                                 End If
                             End If
                             ' In sample mode, From is raised to at least 1 and To is capped to
@@ -518,10 +518,10 @@ SSS2:
                             TextBox1.Text = CStr(2)
                         End If
 
-                        ' N must stay below Int07, or the first window would run past the last
+                        ' N must stay below TotalTraceCount, or the first window would run past the last
                         ' trace.
-                        If EncoderState.Int07 <= SignalBuffers.SampleCount Then
-                            SignalBuffers.SampleCount = EncoderState.Int07 - 1
+                        If EncoderState.TotalTraceCount <= SignalBuffers.SampleCount Then
+                            SignalBuffers.SampleCount = EncoderState.TotalTraceCount - 1
                             TextBox1.Text = CStr(SignalBuffers.SampleCount + 1)
                         End If
                     End If
@@ -554,10 +554,10 @@ SSS2:
                     If (Not SignalBuffers.IsFiltered) Then
                         Dim xOrds As Single = xORD1
                         If (rbTime.Checked = True) Then
-                            ' Time to sample index. With SampleCount = 512 and Factor05 = 100, From 25
+                            ' Time to sample index. With SampleCount = 512 and TimeRangeNs = 100, From 25
                             ' gives xnew = 128 and To 50 gives xold = 255.
-                            xnew = xOrds * EncoderState.SampleCount / EncoderState.Factor05
-                            xold = xORD * EncoderState.SampleCount / EncoderState.Factor05 - 1
+                            xnew = xOrds * EncoderState.SampleCount / EncoderState.TimeRangeNs
+                            xold = xORD * EncoderState.SampleCount / EncoderState.TimeRangeNs - 1
                             ' A start out of range falls back to 0 and an end out of range to
                             ' SampleCount - 1, giving the whole trace.
                             If (xnew <= 0) Or (xnew >= EncoderState.SampleCount) Then
@@ -566,7 +566,7 @@ SSS2:
                             End If
                             If (xold >= EncoderState.SampleCount) Or (xold <= 0) Then
                                 xold = EncoderState.SampleCount - 1
-                                xORD = EncoderState.Factor05
+                                xORD = EncoderState.TimeRangeNs
                             End If
                         End If
                         If (rbSamp.Checked = True) Then
@@ -651,7 +651,7 @@ SSS2:
     ''' </summary>
     Private Sub rbTime_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbTime.Click
         txtFrom.Text = CStr(1)
-        txtTo.Text = CStr(Fix(EncoderState.Factor05))
+        txtTo.Text = CStr(Fix(EncoderState.TimeRangeNs))
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -665,11 +665,11 @@ SSS2:
         Me.Visible = False
         lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         txtFrom.Text = "1"
-        txtTo.Text = Format(EncoderState.Factor05, "000.00")
+        txtTo.Text = Format(EncoderState.TimeRangeNs, "000.00")
 
         With PrBar
             .Minimum = 0
-            .Maximum = EncoderState.Int07 + 1
+            .Maximum = EncoderState.TotalTraceCount + 1
             .Value = 0
         End With
 

@@ -144,7 +144,7 @@ Public Class dlgCompress
         PrBar.Minimum = 0
         ' The progress bar runs from 0 to the trace count + 1, matching the range the trace loop
         ' sets.
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
 
     End Sub
@@ -180,7 +180,7 @@ Public Class dlgCompress
         ReDim value(fLn - 1)
         ReDim value_comp(EncoderState.SampleCount)
 
-        FileArr = EncoderState.Int07 * EncoderState.SampleCount
+        FileArr = EncoderState.TotalTraceCount * EncoderState.SampleCount
 
         ReDim value_all(FileArr)
 
@@ -206,14 +206,14 @@ Public Class dlgCompress
         RowInUsefFile = 0
 
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 1
         Ncont = 0
 
         LastInd = EncoderState.SampleCount - 1
         NewSampl = Math.Floor(EncoderState.SampleCount / NewR)
 
-        For AcT = 0 To EncoderState.Int07 - 1
+        For AcT = 0 To EncoderState.TotalTraceCount - 1
 
             ' This lets the Stop button's click run inside the loop. That click is the only place
             ' Exit_flag is set.
@@ -359,10 +359,10 @@ Public Class dlgCompress
 
         'Showing the compressed file
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
 
-            With CType(EncoderState.Form03, MainForm)
+            With CType(EncoderState.ActiveScanForm, MainForm)
 
                 .Cursor = System.Windows.Forms.Cursors.Default
 
@@ -391,10 +391,10 @@ Public Class dlgCompress
 
                 NewSampl = EndInd
 
-                ' Factor05 is scaled by the ratio of new to old samples, so it must run before
+                ' TimeRangeNs is scaled by the ratio of new to old samples, so it must run before
                 ' SampleCount is overwritten below. With 100, 172 and 512 it gives 33.59.
-                EncoderState.Factor05 = NewSampl * EncoderState.Factor05 / EncoderState.SampleCount
-                .lblRange.Text = Format(EncoderState.Factor05, "#,###.##")
+                EncoderState.TimeRangeNs = NewSampl * EncoderState.TimeRangeNs / EncoderState.SampleCount
+                .lblRange.Text = Format(EncoderState.TimeRangeNs, "#,###.##")
                 EncoderState.Text59 = TempFile
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                 EncoderState.SampleCount = NewSampl
@@ -402,15 +402,15 @@ Public Class dlgCompress
                 filnumbDDD = FreeFile()
 
                 FileOpen(filnumbDDD, EncoderState.Text59, OpenMode.Binary, , , -1)
-                EncoderState.Long19 = LOF(filnumbDDD)
+                EncoderState.TraceFileLength = LOF(filnumbDDD)
                 FileClose(filnumbDDD)
                 ' The trace count is taken again from the temporary file's length: bytes / 4 /
                 ' (SampleCount + 4). It depends on the new SampleCount set just above.
-                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = ((EncoderState.TraceFileLength / 4) / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = NewSampl
                 ScanListUpdater.UpdateScanLists()
                 .lblEnd.Text = CStr(NewSampl)
-                .lblRange_end.Text = CStr(EncoderState.Factor05)
+                .lblRange_end.Text = CStr(EncoderState.TimeRangeNs)
                 .lblTempF.Text = TempFile
 
                 .UppdateLocalSettings()
@@ -453,11 +453,11 @@ ReadLoop:
         ReDim value_all(0)
         filnum = 0
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
                 EncoderState.SampleCount = uu
                 .lblSampl.Text = CStr(EncoderState.SampleCount)
-                .lblRange.Text = Format(EncoderState.Factor05, "#,###.##")
+                .lblRange.Text = Format(EncoderState.TimeRangeNs, "#,###.##")
                 EncoderState.Text12 = .lblTempF.Text
                 Application.DoEvents()
                 EncoderState.Text12 = EncoderState.Text12
@@ -476,7 +476,7 @@ ReadLoop:
 
         OK_Button.Enabled = True
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
         Exit_flag = False
 
@@ -541,8 +541,8 @@ ReadLoop:
 
         Dim NewFreq_FACTOR As Single
 
-        If EncoderState.Factor09 > 1 Then
-            NewFreq_FACTOR = EncoderState.Factor09 / NewR
+        If EncoderState.ScansPerMeter > 1 Then
+            NewFreq_FACTOR = EncoderState.ScansPerMeter / NewR
         End If
 
         TempFile = My.Computer.FileSystem.GetTempFileName()
@@ -564,7 +564,7 @@ ReadLoop:
 
         ' Traces left over after whole groups are dropped. For example, 1003 traces with NewR 4
         ' give 250 scans, and 3 are dropped.
-        NewScans = EncoderState.Int07 \ NewR
+        NewScans = EncoderState.TotalTraceCount \ NewR
         ReadArr = NewScans * EncoderState.SampleCount
         Dim TempData(EncoderState.SampleCount) As Single
 
@@ -597,7 +597,7 @@ ReadLoop:
         On Error GoTo ToSkip
         ReDim value_comp(LenVal)
 
-        For SCCont = 0 To EncoderState.Int07 - NewR Step NewR
+        For SCCont = 0 To EncoderState.TotalTraceCount - NewR Step NewR
 
             contTrue = False
             contFalse = False
@@ -636,14 +636,14 @@ ReadLoop:
                 uuCont = SCCont + arco
                 LenVal = (arco * (EncoderState.SampleCount + 4))
 
-                ' When the first sample of any trace in the group equals Factor06 or its negative,
+                ' When the first sample of any trace in the group equals AmplitudeMax or its negative,
                 ' that marker is put back into the averaged trace. If both occur, the negative is
                 ' the one kept.
-                If value_comp(LenVal) = EncoderState.Factor06 Then
+                If value_comp(LenVal) = EncoderState.AmplitudeMax Then
                     contTrue = True
 
                 End If
-                If value_comp(LenVal) = (EncoderState.Factor06 * -1) Then
+                If value_comp(LenVal) = (EncoderState.AmplitudeMax * -1) Then
                     contFalse = True
                 End If
 
@@ -678,11 +678,11 @@ ReadLoop:
             Next ColArr
 
             If contTrue = True Then
-                ArrV(0) = EncoderState.Factor06
+                ArrV(0) = EncoderState.AmplitudeMax
             End If
 
             If contFalse = True Then
-                ArrV(0) = EncoderState.Factor06 * -1
+                ArrV(0) = EncoderState.AmplitudeMax * -1
             End If
 
             For Sav = 0 To EncoderState.SampleCount - 1
@@ -760,14 +760,14 @@ ToSkip:
 
 
         ' This count is replaced further down by one derived from the new file's length.
-        EncoderState.Int07 = EncoderState.Int07 \ NewR
+        EncoderState.TotalTraceCount = EncoderState.TotalTraceCount \ NewR
         ' The scan-skip count grows by the same factor. For example, 1 with NewR 4 becomes 4.
         EncoderState.Long16 = EncoderState.Long16 * NewR
 
 
         ReDim value(0)
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
 
 
                 EncoderState.Text59 = TempFile
@@ -776,9 +776,9 @@ ToSkip:
                 EncoderState.Int04 = CInt(.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
                 .lblScansBscanGSkip.Text = CStr(EncoderState.Long16)
-                .lblAmScans.Text = CStr(EncoderState.Int07)
+                .lblAmScans.Text = CStr(EncoderState.TotalTraceCount)
                 .lblTempF.Text = TempFile
-                .lblScMet.Text = CStr(EncoderState.Factor09)
+                .lblScMet.Text = CStr(EncoderState.ScansPerMeter)
 
                 .GetValue()
 
@@ -804,12 +804,12 @@ ToSkip:
                 filnumb = FreeFile()
 
                 FileOpen(filnumb, EncoderState.Text12, OpenMode.Binary, , , -1)
-                EncoderState.Long19 = LOF(filnumb)
+                EncoderState.TraceFileLength = LOF(filnumb)
                 FileClose(filnumb)
 
-                EncoderState.Int07 = ((EncoderState.Long19 / 4) / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = ((EncoderState.TraceFileLength / 4) / (EncoderState.SampleCount + 4))
 
-                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.TotalTraceCount)
 
             End With
         End If
@@ -829,8 +829,8 @@ ReadLoop:
         ReDim value_all(0)
         filnum = 0
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
                 ' Text12 has not been reassigned at this point, so this puts the source file back
                 ' as the displayed one.
                 .lblTempF.Text = EncoderState.Text12
@@ -853,14 +853,14 @@ ReadLoop:
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
 
-                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & StringTable.DecodeString(21596) & CStr(EncoderState.TotalTraceCount)
             End With
 
         End If
 
         OK_Button.Enabled = True
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
         Exit_flag = False
 

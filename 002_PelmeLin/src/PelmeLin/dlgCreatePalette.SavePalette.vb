@@ -221,12 +221,12 @@ Partial Public Class dlgCreatePalette
     End Sub
 
     ''' <summary>
-    ''' The type of Form03 picks the window to update; if it is neither MainForm nor RealMulti, only
+    ''' The type of ActiveScanForm picks the window to update; if it is neither MainForm nor RealMulti, only
     ''' the cursor is reset.
     ''' </summary>
     Private Sub RefreshParentForms()
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim f = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim f = CType(EncoderState.ActiveScanForm, MainForm)
             f.lblPalette.Text = EncoderState.Text25
             ' The main window redraws its palette bitmap and B view before rebuilding and
             ' repainting the palette picture.
@@ -237,8 +237,8 @@ Partial Public Class dlgCreatePalette
             f.picPalette.Refresh()
         End If
 
-        If TypeOf EncoderState.Form03 Is RealMulti Then
-            ' This branch updates the default RealMultiView instance, not Form03 itself, and skips
+        If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
+            ' This branch updates the default RealMultiView instance, not ActiveScanForm itself, and skips
             ' GorBMP and DrawBMP_Paletter.
             My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
             My.Forms.RealMultiView.RedrawPalBMP()

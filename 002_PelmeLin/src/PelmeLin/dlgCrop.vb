@@ -61,8 +61,8 @@ Public Class dlgCrop
 
         My.Forms.MDIParent1.btnCrop.Checked = False
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim myMainForm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim myMainForm As MainForm = EncoderState.ActiveScanForm
 
             myMainForm.LeftCrop()
 
@@ -106,24 +106,24 @@ err_:
         '
         If EncoderState.Short75 = 1 Then
             ' When Short75 is 1, the range is seeded from Long02 and Long03. Otherwise it covers
-            ' the whole profile, from 1 to Int07.
+            ' the whole profile, from 1 to TotalTraceCount.
             txtTStart.Text = EncoderState.Long02
             txtTEnd.Text = EncoderState.Long03
         Else
             txtTStart.Text = 1
-            txtTEnd.Text = EncoderState.Int07
+            txtTEnd.Text = EncoderState.TotalTraceCount
         End If
 
-        ' The string is compared as a number. This keeps start no greater than Int07.
-        If txtTStart.Text >= EncoderState.Int07 Then
-            txtTStart.Text = EncoderState.Int07
+        ' The string is compared as a number. This keeps start no greater than TotalTraceCount.
+        If txtTStart.Text >= EncoderState.TotalTraceCount Then
+            txtTStart.Text = EncoderState.TotalTraceCount
         End If
 
-        ' When both values are zero, default to the first half. Int07 = 101 gives "50.5", which
+        ' When both values are zero, default to the first half. TotalTraceCount = 101 gives "50.5", which
         ' Fix later turns into 50.
         If txtTEnd.Text = 0 And txtTStart.Text = 0 Then
             txtTStart.Text = 1
-            txtTEnd.Text = EncoderState.Int07 / 2
+            txtTEnd.Text = EncoderState.TotalTraceCount / 2
         End If
     End Sub
 
@@ -186,13 +186,13 @@ err_:
 
                             ' Clamp end to the scan count and start to at least 1. Since end is at
                             ' least 1 here, LenR is always at least 1.
-                            If SignalBuffers.EndSample >= EncoderState.Int07 Then
-                                SignalBuffers.EndSample = EncoderState.Int07
+                            If SignalBuffers.EndSample >= EncoderState.TotalTraceCount Then
+                                SignalBuffers.EndSample = EncoderState.TotalTraceCount
                             End If
                             If SignalBuffers.StartSample <= 0 Then
                                 SignalBuffers.StartSample = 1
                             End If
-                            If SignalBuffers.StartSample < EncoderState.Int07 Then
+                            If SignalBuffers.StartSample < EncoderState.TotalTraceCount Then
 
                                 '----------------------------------------------------------------------------------------------------------------------------------------------
                                 '
@@ -327,27 +327,27 @@ Errorn:
         pData.Close()
         FileClose(Hl)
 
-        ' This value only stands if Form03 is not a MainForm. Otherwise it is replaced by the
+        ' This value only stands if ActiveScanForm is not a MainForm. Otherwise it is replaced by the
         ' size-based count below.
-        EncoderState.Int07 = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
+        EncoderState.TotalTraceCount = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
 
         Worksamp = New Single(0) {}
         My.Forms.MDIParent1.btnCrop.Checked = False
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             SignalBuffers.IsValid = False
-            Dim myMainForm As MainForm = EncoderState.Form03
+            Dim myMainForm As MainForm = EncoderState.ActiveScanForm
 
             EncoderState.Text59 = SignalBuffers.FileTitle
             RuntimeState.CurrentSampleName = "$CROP"
 
             Dim Hl1 = FreeFile()
             FileOpen(Hl1, EncoderState.Text59, OpenMode.Binary)
-            EncoderState.Long19 = LOF(Hl1)
+            EncoderState.TraceFileLength = LOF(Hl1)
             FileClose(Hl1)
 
             ' Recount the scans from the temp file's size. For example, 100 records with SampleCount =
             ' 512 give 206400 bytes, and 206400 / 4 / 516 = 100.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+            EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
 
             EncoderState.Int04 = CInt(myMainForm.lblEnd.Text)
 
@@ -357,7 +357,7 @@ Errorn:
 
 
             myMainForm.Cursor = Cursors.Default
-            myMainForm.lblAmScans.Text = EncoderState.Int07
+            myMainForm.lblAmScans.Text = EncoderState.TotalTraceCount
             myMainForm.lblTempF.Text = SignalBuffers.FileTitle
 
             myMainForm.GetValue()
@@ -380,7 +380,7 @@ Errorn:
             StatusMessages.StatusText = "Amount_of_"
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
-            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & " " & EncoderState.Int07
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage & " " & EncoderState.TotalTraceCount
         End If
 
         Me.Cursor = Cursors.Default
@@ -396,8 +396,8 @@ Errorn:
         SignalBuffers.IsValid = False
 
         My.Forms.MDIParent1.btnCrop.Checked = False
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim myMainForm As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim myMainForm As MainForm = EncoderState.ActiveScanForm
 
             SignalBuffers.IsValid = False
             myMainForm.LeftCrop()

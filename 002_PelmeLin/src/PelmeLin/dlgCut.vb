@@ -94,14 +94,14 @@ Public Class dlgCut
             MsgBox(StatusMessages.PreviousMessage + Chr(13) + StatusMessages.Code)
             Exit Sub
         End If
-        If SignalBuffers.EndSample >= EncoderState.Int07 Then
-            SignalBuffers.EndSample = EncoderState.Int07
+        If SignalBuffers.EndSample >= EncoderState.TotalTraceCount Then
+            SignalBuffers.EndSample = EncoderState.TotalTraceCount
         End If
         ' Start is raised to 1, so trace 0 is always kept.
         If SignalBuffers.StartSample <= 0 Then
             SignalBuffers.StartSample = 1
         End If
-        If SignalBuffers.StartSample >= EncoderState.Int07 Then
+        If SignalBuffers.StartSample >= EncoderState.TotalTraceCount Then
             MsgBox(StatusMessages.PreviousMessage + Chr(13) + StatusMessages.LastMessage)
             Exit Sub
         End If
@@ -118,8 +118,8 @@ Public Class dlgCut
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         SignalBuffers.IsSmoothed = False
         My.Forms.MDIParent1.btnCut.Checked = False
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim mForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim mForm As MainForm = EncoderState.ActiveScanForm
             SignalBuffers.IsSmoothed = False
             SignalBuffers.IsValid = False
             mForm.LeftCrop()
@@ -162,7 +162,7 @@ Public Class dlgCut
         ' Traces StartSample to EndSample - 1 are dropped, and trace EndSample is kept.
         IAmScans = SignalBuffers.EndSample - SignalBuffers.StartSample
 
-        lfnr = EncoderState.Int07 - IAmScans - 1
+        lfnr = EncoderState.TotalTraceCount - IAmScans - 1
         fChk = lfnr * EncoderState.SampleCount
         ReDim BuffN1(fChk)
 
@@ -240,7 +240,7 @@ Public Class dlgCut
         Next
         ' second part of the file
         On Error GoTo NoPart
-        For iCnt = SignalBuffers.EndSample To EncoderState.Int07 - 1
+        For iCnt = SignalBuffers.EndSample To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             PrBar.Value = indx
 
@@ -316,15 +316,15 @@ NoPart:
         FileClose(FL)
 
         hFilef.Close()
-        ' This count stays only when Form03 is not a MainForm; otherwise it is recomputed from the
+        ' This count stays only when ActiveScanForm is not a MainForm; otherwise it is recomputed from the
         ' file length below.
-        EncoderState.Int07 = CInt(indx)
+        EncoderState.TotalTraceCount = CInt(indx)
         ReDim bBuf(0)
 
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             SignalBuffers.IsSmoothed = False
             My.Forms.MDIParent1.btnCut.Checked = False
-            Dim mForm As MainForm = EncoderState.Form03
+            Dim mForm As MainForm = EncoderState.ActiveScanForm
 
 
             EncoderState.Text59 = SignalBuffers.FileTitle
@@ -333,17 +333,17 @@ NoPart:
             Dim lfn As Integer = FreeFile()
             FileOpen(lfn, EncoderState.Text59, OpenMode.Binary)
 
-            EncoderState.Long19 = LOF(lfn)
+            EncoderState.TraceFileLength = LOF(lfn)
 
             FileClose(lfn)
 
             ' The count comes from the new file length. With 206400 bytes and SampleCount = 512: 206400
             ' / 4 / 516 = 100 traces.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+            EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
             EncoderState.Int04 = mForm.lblEnd.Text
             ScanListUpdater.UpdateScanLists()
             mForm.Cursor = Cursors.Default
-            mForm.lblAmScans.Text = EncoderState.Int07
+            mForm.lblAmScans.Text = EncoderState.TotalTraceCount
             mForm.lblTempF.Text = SignalBuffers.FileTitle
             mForm.GetValue()
             ' Points the source at the temp file, so a later cut reads the already cut data.
@@ -359,7 +359,7 @@ NoPart:
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
 
-            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage + Chr(13) + CStr(EncoderState.Int07)
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.PreviousMessage + Chr(13) + CStr(EncoderState.TotalTraceCount)
         End If
 
 
@@ -375,8 +375,8 @@ NoPart:
         On Error GoTo NoForm
         SignalBuffers.IsSmoothed = False
         My.Forms.MDIParent1.btnCut.Checked = False
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            Dim mForm As MainForm = EncoderState.Form03
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            Dim mForm As MainForm = EncoderState.ActiveScanForm
             mForm.picWattefall.Refresh()
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -401,7 +401,7 @@ NoForm:
         txtTStart.Text = EncoderState.Long02
         txtTEnd.Text = EncoderState.Long03
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 0
 
     End Sub

@@ -1,11 +1,11 @@
 Namespace PelmeLin
 Public Class dlgEditText
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Unless Form03 is a MainForm, nothing is stored and the dialog stays open, also when
+        ' Unless ActiveScanForm is a MainForm, nothing is stored and the dialog stays open, also when
         ' Enter is pressed.
-        If TypeOf App.Globals.Form03 Is MainForm Then
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim w As MainForm
-            w = App.Globals.Form03
+            w = App.Globals.ActiveScanForm
             ' DispText is set before UpdateEditText and Refresh so the redraw shows the new text.
             App.DrawState.DispText = TextBox1.Text
             w.UpdateEditText()

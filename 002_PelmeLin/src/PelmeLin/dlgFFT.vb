@@ -772,8 +772,8 @@ PROC_ERR:
     Private Sub lblFREQUncHz()
         Dim MarkerFreq As Single
         On Error GoTo PROC_ERR
-        ' Example: Factor05 0.5 gives an Offset of 2e9, and Offset * 0.000001 = 2000.
-        SignalBuffers.Offset = 1 / (EncoderState.Factor05 * 0.000000001)
+        ' Example: TimeRangeNs 0.5 gives an Offset of 2e9, and Offset * 0.000001 = 2000.
+        SignalBuffers.Offset = 1 / (EncoderState.TimeRangeNs * 0.000000001)
         Dim MarkerLevel As Single
         Dim LevelValue As Single
         Dim FreqValue As Single

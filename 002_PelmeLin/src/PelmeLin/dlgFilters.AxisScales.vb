@@ -505,8 +505,8 @@ err_:
         On Error GoTo err_
 
         ' RecalculateScales and ComputeLogTicks read Offset too. They use whatever value was
-        ' last stored here. Factor05 1000 gives 1 / 1e-6 = 1e6.
-        SignalBuffers.Offset = 1 / (EncoderState.Factor05 * 10 ^ -9)
+        ' last stored here. TimeRangeNs 1000 gives 1 / 1e-6 = 1e6.
+        SignalBuffers.Offset = 1 / (EncoderState.TimeRangeNs * 10 ^ -9)
         Dim avmid As Single
         Dim volts As Single
         If SignalBuffers.IsInverted = True Then

@@ -59,8 +59,8 @@ Partial Public Class dlgFilters
         ReDim SignalBuffers.Phases(SignalBuffers.WindowType)
         ReDim SignalBuffers.PowerValues(SignalBuffers.WindowType)
 
-        EncoderState.Long09 = 0
-        For index = 0 To EncoderState.Int07 - 1
+        EncoderState.WrittenTraceCount = 0
+        For index = 0 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
             If RunFlags.IsInteractive Then
 
@@ -100,7 +100,7 @@ Partial Public Class dlgFilters
             ' Stops before a trace that would run past the end of the file, so a short tail is
             ' never read as a partial record.
             If offset + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(infile) Then
-                EncoderState.Long09 = index + 1
+                EncoderState.WrittenTraceCount = index + 1
                 Exit For
             End If
 
@@ -169,13 +169,13 @@ Partial Public Class dlgFilters
 
             Call EoFFTNative.EoFFT(temp, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
 
-            ' Filtered samples are clamped to the range minus Factor06 to plus Factor06.
+            ' Filtered samples are clamped to the range minus AmplitudeMax to plus AmplitudeMax.
             For j = 1 To EncoderState.SampleCount - 1
-                If SignalBuffers.InputSamples(j) > EncoderState.Factor06 Then
-                    SignalBuffers.InputSamples(j) = EncoderState.Factor06
+                If SignalBuffers.InputSamples(j) > EncoderState.AmplitudeMax Then
+                    SignalBuffers.InputSamples(j) = EncoderState.AmplitudeMax
                 End If
-                If SignalBuffers.InputSamples(j) < -EncoderState.Factor06 Then
-                    SignalBuffers.InputSamples(j) = -EncoderState.Factor06
+                If SignalBuffers.InputSamples(j) < -EncoderState.AmplitudeMax Then
+                    SignalBuffers.InputSamples(j) = -EncoderState.AmplitudeMax
                 End If
 
                 _copyBuffer(j) = SignalBuffers.InputSamples(j)
@@ -220,7 +220,7 @@ Partial Public Class dlgFilters
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next
 
-            EncoderState.Long09 = EncoderState.Long09 + 1
+            EncoderState.WrittenTraceCount = EncoderState.WrittenTraceCount + 1
         Next
 
         FileSystem.FileClose(infile)
@@ -245,27 +245,27 @@ Partial Public Class dlgFilters
 
         End If
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 Dim F As MainForm
-                F = EncoderState.Form03
+                F = EncoderState.ActiveScanForm
                 Dim filterHandle As Integer
 
                 EncoderState.Text59 = _tempFilePath
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                 filterHandle = FileSystem.FreeFile()
                 FileSystem.FileOpen(filterHandle, EncoderState.Text59, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-                EncoderState.Long19 = FileSystem.LOF(filterHandle)
+                EncoderState.TraceFileLength = FileSystem.LOF(filterHandle)
                 FileSystem.FileClose(filterHandle)
                 ' The record count comes from the output length. 206400 bytes with SampleCount = 512
-                ' gives 206400 / 4 / 516 = 100. It is then replaced by Long09 further down.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                ' gives 206400 / 4 / 516 = 100. It is then replaced by WrittenTraceCount further down.
+                EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
                 EncoderState.Int04 = F.lblEnd.Text
                 Call ScanListUpdater.UpdateScanLists()
                 F.lblSampl.Text = CStr(EncoderState.SampleCount)
-                F.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
-                F.lblAmScans.Text = CStr(EncoderState.Long09)
+                F.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
+                F.lblAmScans.Text = CStr(EncoderState.WrittenTraceCount)
 
-                EncoderState.Int07 = EncoderState.Long09
+                EncoderState.TotalTraceCount = EncoderState.WrittenTraceCount
                 F.lblTempF.Text = _tempFilePath
                 F.GetValue()
                 EncoderState.Text12 = F.lblTempF.Text
@@ -289,12 +289,12 @@ L0:
         ReDim _copyBuffer(0)
 
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 Dim F As MainForm
-                F = EncoderState.Form03
+                F = EncoderState.ActiveScanForm
 
                 F.lblSampl.Text = CStr(EncoderState.SampleCount)
-                F.lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+                F.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                 EncoderState.Text12 = F.lblTempF.Text
                 Application.DoEvents()
                 EncoderState.Text12 = EncoderState.Text12
@@ -308,9 +308,9 @@ L0:
             Button3.Enabled = True
 
             PrBar.Minimum = 0
-            ' The bar maximum is reset to Int07 + 1 so a later run can set Value up to the last
+            ' The bar maximum is reset to TotalTraceCount + 1 so a later run can set Value up to the last
             ' index.
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 1
             _hasError = False
         End If

@@ -54,9 +54,9 @@ Partial Public Class dlgFilters
         StopAT = Val(txtHP.Text) * 0.5 / App.SignalBuffers.MeanValue
 
         M = _tapCount * 2 - 1
-        App.Globals.Long09 = 0
+        App.Globals.WrittenTraceCount = 0
 
-        For i = 0 To App.Globals.Int07 - 1
+        For i = 0 To App.Globals.TotalTraceCount - 1
             Application.DoEvents()
             If App.RunFlags.IsInteractive = True Then
                 My.Forms.dlgOpenMacro.pbFunction.Value = i
@@ -97,7 +97,7 @@ Partial Public Class dlgFilters
             ' The loop ends at the first trace that would run past the end of the file, so a
             ' partial trailing record is never read.
             If L1 + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(FileNum) Then
-                App.Globals.Long09 = i + 1
+                App.Globals.WrittenTraceCount = i + 1
                 Exit For
             End If
 
@@ -129,8 +129,8 @@ Partial Public Class dlgFilters
                 End If
 
                 'limiter
-                If _filterOutput > App.Globals.Factor06 Then _filterOutput = App.Globals.Factor06
-                If _filterOutput < -App.Globals.Factor06 Then _filterOutput = -App.Globals.Factor06
+                If _filterOutput > App.Globals.AmplitudeMax Then _filterOutput = App.Globals.AmplitudeMax
+                If _filterOutput < -App.Globals.AmplitudeMax Then _filterOutput = -App.Globals.AmplitudeMax
 
                 _displayValues(K) = _filterOutput
             Next
@@ -190,7 +190,7 @@ Partial Public Class dlgFilters
                 _byteIndex = _byteIndex + 1
             Loop While _byteIndex <= 3
 
-            App.Globals.Long09 = App.Globals.Long09 + 1
+            App.Globals.WrittenTraceCount = App.Globals.WrittenTraceCount + 1
         Next
 
         Me.Cursor = Cursors.WaitCursor
@@ -220,24 +220,24 @@ Partial Public Class dlgFilters
         End If
 
         If App.RunFlags.IsCancelled = False Then
-            If TypeOf App.Globals.Form03 Is MainForm Then
-                fmM = CType(App.Globals.Form03, MainForm)
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+                fmM = CType(App.Globals.ActiveScanForm, MainForm)
                 App.Globals.Text59 = _tempFilePath
                 App.RuntimeState.CurrentSampleName = App.StringTable.DecodeString(18709)
                 Dim F1 As Integer = FreeFile()
                 FileOpen(F1, App.Globals.Text59, OpenMode.Binary)
-                App.Globals.Long19 = LOF(F1)
+                App.Globals.TraceFileLength = LOF(F1)
                 FileClose(F1)
                 ' The trace count comes from the file size: a 206400-byte file with SampleCount = 512
                 ' gives 206400 / 4 / 516 = 100.
-                App.Globals.Int07 = App.Globals.Long19 / 4 / (App.Globals.SampleCount + 4)
+                App.Globals.TotalTraceCount = App.Globals.TraceFileLength / 4 / (App.Globals.SampleCount + 4)
                 App.Globals.Int04 = fmM.lblEnd.Text
                 App.ScanListUpdater.UpdateScanLists()
                 fmM.lblSampl.Text = App.Globals.SampleCount
-                fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
+                fmM.lblRange.Text = Format(App.Globals.TimeRangeNs, App.StringTable.DecodeString(20620))
 
-                fmM.lblAmScans.Text = App.Globals.Long09
-                App.Globals.Int07 = App.Globals.Long09
+                fmM.lblAmScans.Text = App.Globals.WrittenTraceCount
+                App.Globals.TotalTraceCount = App.Globals.WrittenTraceCount
                 fmM.lblTempF.Text = _tempFilePath
                 fmM.GetValue()
                 App.Globals.Text12 = fmM.lblTempF.Text
@@ -268,11 +268,11 @@ Quit:
 
         If App.RunFlags.IsCancelled = False Then
 
-            If TypeOf App.Globals.Form03 Is MainForm Then
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
 
-                fmM = CType(App.Globals.Form03, MainForm)
+                fmM = CType(App.Globals.ActiveScanForm, MainForm)
                 fmM.lblSampl.Text = App.Globals.SampleCount
-                fmM.lblRange.Text = Format(App.Globals.Factor05, App.StringTable.DecodeString(20620))
+                fmM.lblRange.Text = Format(App.Globals.TimeRangeNs, App.StringTable.DecodeString(20620))
 
                 App.Globals.Text12 = fmM.lblTempF.Text
 
@@ -285,7 +285,7 @@ Quit:
             End If
 
             Button3.Enabled = True
-            PrBar.Minimum = 0 : PrBar.Maximum = App.Globals.Int07 + 1
+            PrBar.Minimum = 0 : PrBar.Maximum = App.Globals.TotalTraceCount + 1
 
             PrBar.Value = 1
             _hasError = False

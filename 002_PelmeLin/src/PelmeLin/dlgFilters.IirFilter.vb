@@ -40,15 +40,15 @@ Partial Public Class dlgFilters
         ' value.
         _bandwidth = Trim(txtLP.Text)
         _highPassValue = Trim(txtHP.Text)
-        _lowPassNormalized = _bandwidth * EncoderState.Factor05 / 1024 * 0.001
-        _averageValue = _highPassValue * EncoderState.Factor05 / 1024 * 0.001
+        _lowPassNormalized = _bandwidth * EncoderState.TimeRangeNs / 1024 * 0.001
+        _averageValue = _highPassValue * EncoderState.TimeRangeNs / 1024 * 0.001
         ' The entered values are scaled by 10^6 before they are passed to the filter. For example,
         ' 200 becomes 200000000.
         _endTime = _bandwidth * 1000000
         _centerFrequency = _highPassValue * 1000000
 
-        EncoderState.Long09 = 0
-        For ix = 0 To EncoderState.Int07 - 1
+        EncoderState.WrittenTraceCount = 0
+        For ix = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             If RunFlags.IsInteractive Then
                 My.Forms.dlgOpenMacro.pbFunction.Value = ix
@@ -84,7 +84,7 @@ Partial Public Class dlgFilters
             ' A partial record at the end of the file ends the loop, and no record is written for
             ' it.
             If (offset_ + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(FileStr) Then
-                EncoderState.Long09 = ix + 1
+                EncoderState.WrittenTraceCount = ix + 1
                 Exit For
             End If
             FileGet(FileStr, Temp, offset_)
@@ -113,8 +113,8 @@ Partial Public Class dlgFilters
                     kk = _signalProcessor.IIR_Filter(0, _doubleBuffer(jj), _centerFrequency, _filterCoefficient, _filterOutput, _filterLastOutput)
                 End If
                 ' limit output values
-                If _filterLastOutput > EncoderState.Factor06 Then _filterLastOutput = EncoderState.Factor06
-                If _filterLastOutput < -EncoderState.Factor06 Then _filterLastOutput = -EncoderState.Factor06
+                If _filterLastOutput > EncoderState.AmplitudeMax Then _filterLastOutput = EncoderState.AmplitudeMax
+                If _filterLastOutput < -EncoderState.AmplitudeMax Then _filterLastOutput = -EncoderState.AmplitudeMax
 
                 _copyBuffer(jj) = _filterLastOutput
                 ' Element 0 is copied through unfiltered, so the first filtered value is always
@@ -159,7 +159,7 @@ Partial Public Class dlgFilters
                 _outputStream.WriteByte(_valueBytes(_byteIndex))
             Next _byteIndex
 
-            EncoderState.Long09 = EncoderState.Long09 + 1
+            EncoderState.WrittenTraceCount = EncoderState.WrittenTraceCount + 1
         Next
 
         FileClose(FileStr)
@@ -182,25 +182,25 @@ Partial Public Class dlgFilters
 
 
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
 
                     EncoderState.Text59 = _tempFilePath
                     RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                     Dim FileStr2 As Integer
                     FileStr2 = FreeFile()
                     FileOpen(FileStr2, EncoderState.Text59, OpenMode.Binary)
-                    EncoderState.Long19 = LOF(FileStr2)
+                    EncoderState.TraceFileLength = LOF(FileStr2)
                     FileClose(FileStr2)
-                    ' Int07 is set from the file size while the scan lists update, and is then
-                    ' replaced by Long09. For example, 20640 bytes / 4 / 516 gives 10 traces.
-                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                    ' TotalTraceCount is set from the file size while the scan lists update, and is then
+                    ' replaced by WrittenTraceCount. For example, 20640 bytes / 4 / 516 gives 10 traces.
+                    EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
                     EncoderState.Int04 = .lblEnd.Text
                     ScanListUpdater.UpdateScanLists()
                     .lblSampl.Text = EncoderState.SampleCount
-                    .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
-                    .lblAmScans.Text = EncoderState.Long09
-                    EncoderState.Int07 = EncoderState.Long09
+                    .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
+                    .lblAmScans.Text = EncoderState.WrittenTraceCount
+                    EncoderState.TotalTraceCount = EncoderState.WrittenTraceCount
                     .lblTempF.Text = _tempFilePath
                     Call .GetValue()
                     EncoderState.Text12 = .lblTempF.Text
@@ -230,10 +230,10 @@ DONE:
         ReDim _inputSamples(0)
 
         offset_ = 0
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            With CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            With CType(EncoderState.ActiveScanForm, MainForm)
                 .lblSampl.Text = EncoderState.SampleCount
-                .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+                .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                 EncoderState.Text12 = .lblTempF.Text
                 Application.DoEvents()
                 EncoderState.Text12 = EncoderState.Text12
@@ -247,7 +247,7 @@ DONE:
 
         Button3.Enabled = True
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 1
         _hasError = False
 

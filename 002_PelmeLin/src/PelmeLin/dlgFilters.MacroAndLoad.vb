@@ -13,13 +13,13 @@ Partial Public Class dlgFilters
     ''' </summary>
     Public Sub FMacro()
         _hideGuides = False
-        ' Factor05 is scaled by 1e-9 before taking the reciprocal, so 0.1 gives 1e10.
-        App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
+        ' TimeRangeNs is scaled by 1e-9 before taking the reciprocal, so 0.1 gives 1e10.
+        App.SignalBuffers.Offset = 1 / (App.Globals.TimeRangeNs * 10 ^ -9)
         ' This is the upper limit both filter values must stay below. For example, SampleCount = 512
-        ' and Factor05 = 0.1 give Offset = 1e10 and MeanValue = 256 * 1e10 * 1e-6 = 2.56e6.
+        ' and TimeRangeNs = 0.1 give Offset = 1e10 and MeanValue = 256 * 1e10 * 1e-6 = 2.56e6.
         App.SignalBuffers.MeanValue = App.Globals.SampleCount / 2 * App.SignalBuffers.Offset * 10 ^ -6
 
-        _filterCoefficient = App.Globals.SampleCount / (App.Globals.Factor05 * 10 ^ -9)
+        _filterCoefficient = App.Globals.SampleCount / (App.Globals.TimeRangeNs * 10 ^ -9)
 
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
@@ -92,8 +92,8 @@ Partial Public Class dlgFilters
         ValidateAndApply()
 
         If App.RunFlags.IsCancelled = False Then
-            If TypeOf App.Globals.Form03 Is MainForm Then
-                Dim mfrm As MainForm = App.Globals.Form03
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+                Dim mfrm As MainForm = App.Globals.ActiveScanForm
                 mfrm.lblTempF.Text = App.Globals.Text12
             End If
         End If
@@ -121,8 +121,8 @@ Partial Public Class dlgFilters
             Button4.Enabled = False
         End If
         _hideGuides = False
-        App.SignalBuffers.Offset = 1 / (App.Globals.Factor05 * 10 ^ -9)
-        _filterCoefficient = App.Globals.SampleCount / (App.Globals.Factor05 * 10 ^ -9)
+        App.SignalBuffers.Offset = 1 / (App.Globals.TimeRangeNs * 10 ^ -9)
+        _filterCoefficient = App.Globals.SampleCount / (App.Globals.TimeRangeNs * 10 ^ -9)
         txtHP.Text = App.SignalBuffers.OutputFileName
         txtLP.Text = App.SignalBuffers.OutputFolder
 
@@ -161,7 +161,7 @@ Partial Public Class dlgFilters
         ReDim _doubleBuffer(App.SignalBuffers.WindowType)
 
         PrBar.Minimum = 0
-        PrBar.Maximum = App.Globals.Int07 + 1
+        PrBar.Maximum = App.Globals.TotalTraceCount + 1
 
         PrBar.Value = 0
         _isDragging = False

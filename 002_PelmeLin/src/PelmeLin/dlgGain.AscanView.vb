@@ -19,8 +19,8 @@ Partial Public Class dlgGain
         If e.Y < 0 Or e.Y > _ascanHeight Then GoTo fin
         If e.X < 0 Or e.X > picAscan.Width Then GoTo fin
         ' X is scaled over the width minus 2 pixels. With a width of 402 and X = 200, LastT is
-        ' half of Factor05.
-        Dim LastT As Single = EncoderState.Factor05 * e.X / (picAscan.Width - 2)
+        ' half of TimeRangeNs.
+        Dim LastT As Single = EncoderState.TimeRangeNs * e.X / (picAscan.Width - 2)
         Dim ts As String = LastT.ToString
 
         Dim ut As String = StringTable.DecodeString(18157)
@@ -145,8 +145,8 @@ fin:
 
         On Error Resume Next
         Me.BackColor = Color.White
-        ' k scales samples so that Factor06 maps to the distance from the top to the baseline.
-        k = _baselineY / EncoderState.Factor06
+        ' k scales samples so that AmplitudeMax maps to the distance from the top to the baseline.
+        k = _baselineY / EncoderState.AmplitudeMax
         ' The divisor is SampleCount - 4 because plotting starts at sample 2.
         dx = Width / (EncoderState.SampleCount - 4)
         lblTrace.Text = CStr(EncoderState.Long22 + 1)
@@ -280,8 +280,8 @@ fin:
         Dim xPos As Single
         Dim halfX As Single
         Dim rulerFont As System.Drawing.Font
-        ' Each major division on the ruler covers Factor05 / _rulerDivisions units.
-        Dim unitsPerDiv As Single = EncoderState.Factor05 / _rulerDivisions
+        ' Each major division on the ruler covers TimeRangeNs / _rulerDivisions units.
+        Dim unitsPerDiv As Single = EncoderState.TimeRangeNs / _rulerDivisions
         Dim labelLeft As Single = 0
         Dim labelWidth As Single = 0
         Dim baseY As Single = picGRuller.Height - 1

@@ -6,7 +6,7 @@ Partial Public Class dlgGain
 
     ''' <summary>
     ''' Fits the gain points, in dB, from the last point backwards so the gained trace (_gainValues
-    ''' times _echoWeights) peaks near ymax or ymin without reaching the Factor06 limit. Results go
+    ''' times _echoWeights) peaks near ymax or ymin without reaching the AmplitudeMax limit. Results go
     ''' to EncoderState.Factors10 and _gainValues.
     ''' </summary>
     Private Sub CalculateGainCurve()
@@ -46,10 +46,10 @@ Partial Public Class dlgGain
                 ymax = nCP
             End If
         Next k
-        ' A peak at or above Factor06 is pulled down to 80% of it, so the target stays below the
+        ' A peak at or above AmplitudeMax is pulled down to 80% of it, so the target stays below the
         ' limit.
-        If (ymax >= EncoderState.Factor06) Then
-            ymax = EncoderState.Factor06 * 0.8
+        If (ymax >= EncoderState.AmplitudeMax) Then
+            ymax = EncoderState.AmplitudeMax * 0.8
         End If
         ' ymin starts at 0, so it is never positive.
         ymin = 0
@@ -60,8 +60,8 @@ Partial Public Class dlgGain
                 ymin = nCP
             End If
         Next k
-        If (ymin * (-1) >= EncoderState.Factor06) Then
-            ymin = EncoderState.Factor06 * 0.8 * (-1)
+        If (ymin * (-1) >= EncoderState.AmplitudeMax) Then
+            ymin = EncoderState.AmplitudeMax * 0.8 * (-1)
         End If
 
         ' The trace counts as negative-dominant only when its negative peak is strictly larger in
@@ -122,8 +122,8 @@ Partial Public Class dlgGain
                 Next n
 
                 ' Stops when the segment holds no echo, as no gain can change its peak, or when any
-                ' sample's magnitude reaches 80% of Factor06, before the ymax test is reached.
-                If Not hasEcho Or (G_Tempn >= EncoderState.Factor06 * 0.8) Then
+                ' sample's magnitude reaches 80% of AmplitudeMax, before the ymax test is reached.
+                If Not hasEcho Or (G_Tempn >= EncoderState.AmplitudeMax * 0.8) Then
                     P = True
                     GUP = EncoderState.Factors10(EncoderState.Short53)
                     Exit Do
@@ -200,7 +200,7 @@ Partial Public Class dlgGain
                     If Not hasEcho Then Exit Do
                     ' Earlier points use a 90% limit on both neighbouring segments, looser than
                     ' the 80% used for the last point.
-                    If (G_Tempn >= EncoderState.Factor06 * 0.9) Then
+                    If (G_Tempn >= EncoderState.AmplitudeMax * 0.9) Then
                         P = True
                         Exit Do
 
@@ -248,7 +248,7 @@ Partial Public Class dlgGain
 
                 Next n
 
-                If Not hasEcho Or (G_Tempn >= EncoderState.Factor06 * 0.8) Then
+                If Not hasEcho Or (G_Tempn >= EncoderState.AmplitudeMax * 0.8) Then
                     P = True
                     GUP = EncoderState.Factors10(EncoderState.Short53)
                     Exit Do
@@ -316,7 +316,7 @@ Partial Public Class dlgGain
                     Next n
                     ' With no echo around this point, no gain can change the peak.
                     If Not hasEcho Then Exit Do
-                    If (G_Tempn >= EncoderState.Factor06 * 0.9) Then
+                    If (G_Tempn >= EncoderState.AmplitudeMax * 0.9) Then
                         P = True
                         Exit Do
 
@@ -414,13 +414,13 @@ ErrExit:
     Private Sub ResetGainCurve(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtWS.TextChanged
         On Error GoTo err_ex
 
-        ' ReDim without Preserve zero-fills the array, so entries above Int07 stay 0 and those up
-        ' to Int07 become unity.
+        ' ReDim without Preserve zero-fills the array, so entries above TotalTraceCount stay 0 and those up
+        ' to TotalTraceCount become unity.
         ReDim _gainValues(EncoderState.SampleCount)
 
         Dim n As Long
 
-        For n = 0 To EncoderState.Int07
+        For n = 0 To EncoderState.TotalTraceCount
             _gainValues(n) = 1
         Next
 

@@ -41,13 +41,13 @@ Partial Public Class dlgGain
 
         ' This is the vertical middle of the A-scan. For example, a height of 402 gives 200.
         _baselineY = (picAscan.Height - 2) / 2
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             _upperLimit = EncoderState.Short72
             _lowerLimit = -EncoderState.Short72
             EncoderState.Flag48 = True
             ' This uses the trace count from before it is recomputed from the file below. An
             ' out-of-range trace resets to 1 rather than clamping to the last trace.
-            If EncoderState.Long22 > EncoderState.Int07 Then
+            If EncoderState.Long22 > EncoderState.TotalTraceCount Then
                 EncoderState.Long22 = 1
             End If
             If EncoderState.Long22 <= 1 Then
@@ -56,17 +56,17 @@ Partial Public Class dlgGain
             Dim fn As Integer
             fn = FreeFile()
             FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
-            EncoderState.Long19 = LOF(fn)
+            EncoderState.TraceFileLength = LOF(fn)
             FileClose(fn)
             ' Each trace holds SampleCount + 4 four-byte values. For example, 1,040,000 bytes with
             ' SampleCount = 256 gives 1,040,000 / 4 / 260 = 1000 traces.
-            EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+            EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
 
             lblTrace.Text = EncoderState.Long22 + 1
             ' This scales the upper limit to half the picture height. For example, a baseline of
             ' 200 with a limit of 100 gives 2 pixels per unit.
             _dataScale = _baselineY / _upperLimit
-            Dim Mf As MainForm = EncoderState.Form03
+            Dim Mf As MainForm = EncoderState.ActiveScanForm
             _amountSteps = Mf.lblAmountSteps_Time.Text
             fileName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
             picLRuler.Left = picAscan.Left - picLRuler.Width
@@ -79,7 +79,7 @@ Partial Public Class dlgGain
             picGRuller.Top = picAscan.Top - picGRuller.Height
             picGRuller.Width = picAscan.Width + 16
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 10
+            PrBar.Maximum = EncoderState.TotalTraceCount + 10
             PrBar.Value = 0
             cmbGainPoints.Text = 2
             _ascanHeight = picAscan.Height
@@ -110,7 +110,7 @@ Partial Public Class dlgGain
             If EncoderState.Short73 = 3 Then cmbFunction.Text = _averageModeName
 
             _isEditing = False
-            r = EncoderState.Factor05 / 3
+            r = EncoderState.TimeRangeNs / 3
             txtWS.Text = Format(r, StringTable.DecodeString(24662))
 
             ' For example, SampleCount = 512 gives a window of 51 and a gain index of Floor(512 / 51) =

@@ -100,10 +100,10 @@ L0:
 
     Private Sub StepTraceForward(ByVal sender As Object, ByVal e As EventArgs) Handles Button6.Click
         ' The label shows nextTrace before the bound check; Long22 only moves while nextTrace is
-        ' at most Int07.
+        ' at most TotalTraceCount.
         Dim nextTrace As Long = App.Globals.Long22 + 1
         lblTrace.Text = CStr(nextTrace)
-        If Not (nextTrace > App.Globals.Int07) Then
+        If Not (nextTrace > App.Globals.TotalTraceCount) Then
             App.Globals.Long22 = nextTrace
             ' Average mode reloads through LoadAscanData instead of rebuilding and repainting
             ' here.
@@ -155,7 +155,7 @@ L0:
         _isEditing = False
         _dataScale = _baselineY / _upperLimit
         Dim i As Short
-        Dim windowSize As Single = App.Globals.Factor05 / 3.0F
+        Dim windowSize As Single = App.Globals.TimeRangeNs / 3.0F
         txtWS.Text = Format(windowSize, App.StringTable.DecodeString(24662))
         ' SampleCount 512 gives a window of 51 and a _gainIndex of 10, from 512/51 floored.
         _peakWindowSize = CInt(App.Globals.SampleCount / 10)
@@ -281,11 +281,11 @@ L0:
         ReDim _traceAverages(0)
         Dim ending As Integer
         Dim i As Long
-        For nByte = 1 To App.Globals.Int07 - 1
+        For nByte = 1 To App.Globals.TotalTraceCount - 1
             ' Each record spans (SampleCount+4)*4 bytes and FileGet positions are 1-based; with SampleCount
             ' 512 a record is 2068 bytes and record 3 starts at byte 4137.
             At = ((nByte - 1) * (App.Globals.SampleCount + 4) * 4) + 1
-            ' A trailing partial record ends the scan, so ByteRead can end below Int07-1.
+            ' A trailing partial record ends the scan, so ByteRead can end below TotalTraceCount-1.
             If At + ((App.Globals.SampleCount + 4) * 4) > Data_Len Then Exit For
             FileGet(intFile, _echoWeights, At)
             ' Looks for the first zero crossing, two samples of one sign followed by two of the
@@ -367,14 +367,14 @@ L0:
         Else
             _isPositiveDominant = True
         End If
-        ' Clamps peaks near Factor06: with Factor06 1000, a minimum of -850 becomes -600 and a
+        ' Clamps peaks near AmplitudeMax: with AmplitudeMax 1000, a minimum of -850 becomes -600 and a
         ' maximum of 900 becomes 700.
-        If _pointTotal * -1 >= App.Globals.Factor06 * 0.8 Then
-            _pointTotal = CInt(App.Globals.Factor06 * 0.6 * -1)
+        If _pointTotal * -1 >= App.Globals.AmplitudeMax * 0.8 Then
+            _pointTotal = CInt(App.Globals.AmplitudeMax * 0.6 * -1)
 
         End If
-        If _currentIndex >= App.Globals.Factor06 * 0.8 Then
-            _currentIndex = CInt(App.Globals.Factor06 * 0.7)
+        If _currentIndex >= App.Globals.AmplitudeMax * 0.8 Then
+            _currentIndex = CInt(App.Globals.AmplitudeMax * 0.7)
 
         End If
         ' Equality is checked again after clamping.

@@ -60,11 +60,11 @@ Partial Public Class dlgGain
                     _labelBounds = New Rectangle(-15, T - 10, 60, 20)
                 End If
 
-                If v_TickCount = 0 Then tVerCom = App.Globals.Factor06
-                If v_TickCount = 1 Then tVerCom = App.Globals.Factor06 / 2
+                If v_TickCount = 0 Then tVerCom = App.Globals.AmplitudeMax
+                If v_TickCount = 1 Then tVerCom = App.Globals.AmplitudeMax / 2
                 If v_TickCount = 2 Then tVerCom = 0
-                If v_TickCount = 3 Then tVerCom = -(App.Globals.Factor06 / 2)
-                If (v_TickCount = 4) Then tVerCom = -App.Globals.Factor06
+                If v_TickCount = 3 Then tVerCom = -(App.Globals.AmplitudeMax / 2)
+                If (v_TickCount = 4) Then tVerCom = -App.Globals.AmplitudeMax
 
             End If
             If App.Globals.Short05 = 16 Then

@@ -48,9 +48,9 @@ Namespace PelmeLin
 
             If RunFlags.IsInteractive = False Then
                 PrBar.Minimum = 0
-                ' The bar runs to Int07 + 1 while the loop sets values 0 to Int07 - 1, so it never
+                ' The bar runs to TotalTraceCount + 1 while the loop sets values 0 to TotalTraceCount - 1, so it never
                 ' reaches the maximum during the run.
-                PrBar.Maximum = EncoderState.Int07 + 1
+                PrBar.Maximum = EncoderState.TotalTraceCount + 1
                 PrBar.Value = 1
                 PrBar.Visible = True
             End If
@@ -65,12 +65,12 @@ Namespace PelmeLin
             If RunFlags.IsCancelled Then
                 With My.Forms.dlgBath
                     .pbFunction.Minimum = 0
-                    .pbFunction.Maximum = EncoderState.Int07
+                    .pbFunction.Maximum = EncoderState.TotalTraceCount
                     .pbFunction.Value = 0
                 End With
             End If
 
-            For P = 0 To EncoderState.Int07 - 1
+            For P = 0 To EncoderState.TotalTraceCount - 1
                 ' This lets button clicks set the cancel flags between traces. Cancel is checked
                 ' once per trace, so it only takes effect on a record boundary.
                 Application.DoEvents()
@@ -122,13 +122,13 @@ Namespace PelmeLin
                 For i1& = 3 To EncoderState.SampleCount - 1
                     m2! = _echoWeights(i1&) * _gainValues(i1& - 1)
 
-                    ' Clips to ±Factor06. Example: with Factor06 = 1000, a product of 1500 becomes
+                    ' Clips to ±AmplitudeMax. Example: with AmplitudeMax = 1000, a product of 1500 becomes
                     ' 1000 and one of -1200 becomes -1000.
-                    If m2! >= EncoderState.Factor06 Then
-                        m2! = EncoderState.Factor06
+                    If m2! >= EncoderState.AmplitudeMax Then
+                        m2! = EncoderState.AmplitudeMax
                     End If
-                    If m2! <= -EncoderState.Factor06 Then
-                        m2! = -EncoderState.Factor06
+                    If m2! <= -EncoderState.AmplitudeMax Then
+                        m2! = -EncoderState.AmplitudeMax
                     End If
 
                     _echoWeights(i1&) = m2!
@@ -199,23 +199,23 @@ Namespace PelmeLin
             End If
 
             If RunFlags.IsCancelled = False Then
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    MF = CType(EncoderState.Form03, MainForm)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    MF = CType(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text59 = SignalBuffers.FileTitle
                     RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                     Dim F1mf% = FreeFile()
                     FileOpen(F1mf%, EncoderState.Text59, OpenMode.Binary)
-                    EncoderState.Long19 = LOF(F1mf%)
+                    EncoderState.TraceFileLength = LOF(F1mf%)
                     FileClose(F1mf%)
                     ' The trace count is recomputed from the new file length. Example: 2,064,000
                     ' bytes / 4 / 516 = 1000 traces for SampleCount = 512.
-                    EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                    EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
                     EncoderState.Int04 = MF.lblEnd.Text
                     Call ScanListUpdater.UpdateScanLists()
                     With MF
                         .lblSampl.Text = EncoderState.SampleCount
-                        .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
-                        .lblAmScans.Text = EncoderState.Int07
+                        .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
+                        .lblAmScans.Text = EncoderState.TotalTraceCount
                         .lblTempF.Text = SignalBuffers.FileTitle
                         ' GetValue runs before Text12 is read back from lblTempF, so Text12
                         ' follows whatever the form holds after GetValue.
@@ -278,7 +278,7 @@ Namespace PelmeLin
                     RunFlags.DIV_WindowStartSec = CSng(tmpVal)
                 End If
 
-                RunFlags.DIV_WindowStartSec = EncoderState.Factor05 / 10
+                RunFlags.DIV_WindowStartSec = EncoderState.TimeRangeNs / 10
 
                 Dim S0 As String
                 Dim S1 As String
@@ -451,11 +451,11 @@ GainStopped:
             ' Redraws MainForm with its current lblTempF file, because the temp path was never
             ' handed to it on this path.
             If RunFlags.IsCancelled = False Then
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    MF = CType(EncoderState.Form03, MainForm)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    MF = CType(EncoderState.ActiveScanForm, MainForm)
                     With MF
                         .lblSampl.Text = EncoderState.SampleCount
-                        .lblRange.Text = Format(EncoderState.Factor05, StringTable.DecodeString(20620))
+                        .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                         .GetValue()
                         EncoderState.Text12 = .lblTempF.Text
                         Application.DoEvents()
@@ -470,7 +470,7 @@ GainStopped:
                     End With
                 End If
                 PrBar.Minimum = 0
-                PrBar.Maximum = EncoderState.Int07 + 1
+                PrBar.Maximum = EncoderState.TotalTraceCount + 1
                 PrBar.Value = 1
             End If
             Button2.Enabled = True

@@ -90,22 +90,22 @@ Partial Public Class dlgGain
     End Sub
 
     Private Sub ResetMainFormGainLabel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Only a MainForm in Form03 gets its gain label reset and Flag48 cleared; any other value
+        ' Only a MainForm in ActiveScanForm gets its gain label reset and Flag48 cleared; any other value
         ' leaves both unchanged.
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            CType(App.Globals.Form03, MainForm).lblShowGain.Text = App.StringTable.DecodeString(12172)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            CType(App.Globals.ActiveScanForm, MainForm).lblShowGain.Text = App.StringTable.DecodeString(12172)
             App.Globals.Flag48 = False
         End If
     End Sub
 
     ''' <summary>
     ''' Picks a ruler step in _gainValue and a division count in _rulerDivisions for the range in
-    ''' Factor05, trying fixed steps from smallest to largest and stopping at the first count of 4
+    ''' TimeRangeNs, trying fixed steps from smallest to largest and stopping at the first count of 4
     ''' to 10. A range of 3 gives 60, 30, 15 and 12, then 6 at step 0.5.
     ''' </summary>
     Public Sub CalculateTimeRange()
 
-        App.Globals.Factor17 = App.Globals.Factor05
+        App.Globals.Factor17 = App.Globals.TimeRangeNs
 
         Dim divisionsCount As Long
 

@@ -43,12 +43,12 @@ Public Class dlgGorCrop
         Dim ci As New System.Globalization.CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = ci
         lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            ' Start is clamped to 0 and end to the full range Factor05. The box is only prefilled
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            ' Start is clamped to 0 and end to the full range TimeRangeNs. The box is only prefilled
             ' when the end exceeds the start.
             If EncoderState.Factor21 < 0 Then EncoderState.Factor21 = 0
-            If EncoderState.Factor22 > EncoderState.Factor05 Then EncoderState.Factor22 = EncoderState.Factor05
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+            If EncoderState.Factor22 > EncoderState.TimeRangeNs Then EncoderState.Factor22 = EncoderState.TimeRangeNs
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             With frm
                 If EncoderState.Factor22 > EncoderState.Factor21 Then txtTEnd.Text = Format(EncoderState.Factor22, "")
                 fStart_Samp = CInt(.lblStart_samp.Text)
@@ -64,7 +64,7 @@ Public Class dlgGorCrop
 
     ''' <summary>
     ''' Fix truncates toward zero, so an entry below 1 becomes 0 and is rejected. Entries at or
-    ''' above Factor05 are clamped and written back, because CropGor_old rereads the text.
+    ''' above TimeRangeNs are clamped and written back, because CropGor_old rereads the text.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If txtTEnd.Text = "" Then Dim msgResult As MsgBoxResult = MsgBox("", MsgBoxStyle.OkOnly) : Exit Sub
@@ -74,8 +74,8 @@ Public Class dlgGorCrop
         Dim t As Single
         t = Fix(txtTEnd.Text)
         If t <= 0.0! Then Dim msgResult As MsgBoxResult = MsgBox("", MsgBoxStyle.OkOnly) : Exit Sub
-        If t >= EncoderState.Factor05 Then
-            t = EncoderState.Factor05
+        If t >= EncoderState.TimeRangeNs Then
+            t = EncoderState.TimeRangeNs
             txtTEnd.Text = CStr(t)
         End If
         ' Disabled before the crop because the trace loop calls Application.DoEvents, which would
@@ -109,9 +109,9 @@ Public Class dlgGorCrop
         slen = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
         EncoderState.Factor22 = CSng(txtTEnd.Text)
         Dim start As Integer = 0
-        ' The entered depth is scaled to a sample index: depth 5 with SampleCount = 512 and Factor05 =
+        ' The entered depth is scaled to a sample index: depth 5 with SampleCount = 512 and TimeRangeNs =
         ' 10 gives 256.
-        Dim end_ As Integer = CInt(EncoderState.Factor22 * EncoderState.SampleCount / (EncoderState.Factor05))
+        Dim end_ As Integer = CInt(EncoderState.Factor22 * EncoderState.SampleCount / (EncoderState.TimeRangeNs))
         Dim chlen As Integer = end_ - start
         ' The length is raised to the next multiple of 4, so 254 becomes 256. At most 11 extra
         ' steps are tried.
@@ -129,8 +129,8 @@ Public Class dlgGorCrop
         EncoderState.Factor22 = CSng(txtTEnd.Text)
         ' Start is set back to 0, so only the change the loop made to end_ is kept.
         start = 0
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            frm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
             CropRange.LineRedGrad = start
             CropRange.Grad0 = end_
             frm.RedrowGorizCrop()
@@ -140,14 +140,14 @@ Public Class dlgGorCrop
         If start < 0 Then start = 0
 
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 1
         ' On any error the loop stops and the code from aaa still runs, closing both files and
         ' adopting whatever traces were written.
         On Error GoTo aaa
         Dim ln As Long
         Dim tmp As Single
-        For ss = 0 To EncoderState.Int07 - 1
+        For ss = 0 To EncoderState.TotalTraceCount - 1
             Application.DoEvents()
             PrBar.Value = CInt(ss)
             ' FileGet positions are 1-based bytes: with SampleCount = 512, trace 2 starts at 2 * 516 *
@@ -198,8 +198,8 @@ aaa:
         fstr.Close()
         FileClose(ch)
         oHdr = New Single() {0}
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            frm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            frm = CType(EncoderState.ActiveScanForm, MainForm)
             With frm
                 .LeftCropGor()
                 EncoderState.Text59 = SignalBuffers.FileTitle
@@ -211,7 +211,7 @@ aaa:
 
                 .lblSampl.Text = CStr(end_ - start)
                 ' The cut depth becomes the new full range.
-                EncoderState.Factor05 = EncoderState.Factor22
+                EncoderState.TimeRangeNs = EncoderState.Factor22
                 .lblStart_samp.Text = CStr(0)
                 .lblEnd_Samp.Text = CStr(EncoderState.SampleCount)
                 .lblStart.Text = CStr(0)
@@ -222,14 +222,14 @@ aaa:
                 .lblTempF.Text = SignalBuffers.FileTitle
                 ch = FreeFile()
                 FileOpen(ch, EncoderState.Text59, OpenMode.Binary)
-                EncoderState.Long19 = LOF(ch)
+                EncoderState.TraceFileLength = LOF(ch)
                 FileClose(ch)
                 ' The scan count is recovered from the written file: 100 traces of 256 samples
                 ' take 100 * 260 * 4 = 104000 bytes, and 104000 / 4 / 260 = 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = CInt(.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
-                .lblAmScans.Text = CStr(EncoderState.Int07)
+                .lblAmScans.Text = CStr(EncoderState.TotalTraceCount)
                 .GetValue()
                 ' The temp file becomes the source, so a later crop reads the already cut traces.
                 EncoderState.Text12 = .lblTempF.Text
@@ -242,7 +242,7 @@ aaa:
                 .RedrawAscan_Processing()
                 StatusMessages.StatusText = "Number of scans"
                 StatusMessages.Show2()
-                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.Int07)
+                My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.TotalTraceCount)
                 StatusMessages.StatusText = "Start Trace/EndTrace"
                 StatusMessages.Show2()
                 My.Forms.MDIParent1.tstSamTrace.Text = StatusMessages.Value2 & ":" & CStr(EncoderState.SampleCount)
@@ -259,12 +259,12 @@ aaa:
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             ' Cancel clears the crop flag and button and calls LeftCropGor without writing any
             ' file.
             SignalBuffers.IsValid = False
             EncoderState.Flag36 = False
-            Dim frm As MainForm = CType(EncoderState.Form03, MainForm)
+            Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             My.Forms.MDIParent1.HorizontalCropButton.Checked = False
             With frm
                 .LeftCropGor()

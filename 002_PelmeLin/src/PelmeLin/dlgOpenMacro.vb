@@ -687,10 +687,10 @@ Public Class dlgOpenMacro
     End Sub
 
     Private Sub Actions7()
-        ' Without a MainForm in Form03 the step returns before parsing, so it adds no preview line
+        ' Without a MainForm in ActiveScanForm the step returns before parsing, so it adds no preview line
         ' either.
-        If Not (TypeOf EncoderState.Form03 Is MainForm) Then Exit Sub
-        Dim mForm As MainForm = CType(EncoderState.Form03, MainForm)
+        If Not (TypeOf EncoderState.ActiveScanForm Is MainForm) Then Exit Sub
+        Dim mForm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
@@ -784,9 +784,9 @@ Public Class dlgOpenMacro
         On Error Resume Next
         Dim mForm As MainForm
         Dim i As Int16
-        ' Without a MainForm in Form03 the click does nothing.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            mForm = CType(EncoderState.Form03, MainForm)
+        ' Without a MainForm in ActiveScanForm the click does nothing.
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            mForm = CType(EncoderState.ActiveScanForm, MainForm)
             ' Runs from fac itself, not from the temporary copy made for the preview.
             Dim objReader As New System.IO.StreamReader(fac)
             RunFlags.CancelRequested = False
@@ -820,8 +820,8 @@ Public Class dlgOpenMacro
                     End If
                     Me.pbAll.Value = i
 
-                    ' Each step resets pbFunction to the range 0 to Int07 before it runs.
-                    Me.pbFunction.Maximum = EncoderState.Int07
+                    ' Each step resets pbFunction to the range 0 to TotalTraceCount before it runs.
+                    Me.pbFunction.Maximum = EncoderState.TotalTraceCount
                     Me.pbFunction.Minimum = 0
                     Me.pbFunction.Value = 0
 

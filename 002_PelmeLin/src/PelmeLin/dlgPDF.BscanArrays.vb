@@ -203,13 +203,13 @@ Partial Public Class dlgPDF
                     byteIndex = byteIndex + 1
                 Next column
                 ' The first Single of each trace is the marker. It sets an upper mark when it
-                ' equals Factor06 and a lower mark when it equals -Factor06. Entries that are not
+                ' equals AmplitudeMax and a lower mark when it equals -AmplitudeMax. Entries that are not
                 ' set stay 0.
                 markIndex = row * (App.Globals.SampleCount + 4)
-                If Samples(markIndex) = App.Globals.Factor06 Then
+                If Samples(markIndex) = App.Globals.AmplitudeMax Then
                     UpperMarks(row) = 1
                 End If
-                If Samples(markIndex) = App.Globals.Factor06 * -1 Then
+                If Samples(markIndex) = App.Globals.AmplitudeMax * -1 Then
                     LowerMarks(row) = 1
                 End If
 
@@ -384,8 +384,8 @@ ErrorHandler:
 
 
                 markIndex = row * (App.Globals.SampleCount + 4)
-                If Samples(markIndex) = App.Globals.Factor06 Then UpperMarks(row) = 1
-                If Samples(markIndex) = App.Globals.Factor06 * -1 Then LowerMarks(row) = 1
+                If Samples(markIndex) = App.Globals.AmplitudeMax Then UpperMarks(row) = 1
+                If Samples(markIndex) = App.Globals.AmplitudeMax * -1 Then LowerMarks(row) = 1
             Next row
 
             BuildStrip()

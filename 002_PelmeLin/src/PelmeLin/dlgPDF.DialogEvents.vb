@@ -32,13 +32,13 @@ Partial Public Class dlgPDF
         UseAlternateSource = True
         DataFilePath = App.Globals.Text12
         PaletteFilePath = App.Globals.Text25
-        Scale = App.Globals.Factor06
+        Scale = App.Globals.AmplitudeMax
         _channelCount = CShort(App.Globals.SampleCount)
         _multiplier = 1
         FirstColumn = 0
         LastColumn = CInt(App.Globals.SampleCount)
-        If TypeOf App.Globals.Form03 Is MainForm Then
-            Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
+        If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+            Dim mainFrm As MainForm = DirectCast(App.Globals.ActiveScanForm, MainForm)
             FirstColumn = CInt(Val(mainFrm.lblStart.Text))
             LastColumn = CInt(Val(mainFrm.lblEnd.Text))
             DataFilePath = mainFrm.lblTempF.Text
@@ -50,7 +50,7 @@ Partial Public Class dlgPDF
         If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.SampleCount)
         DisplayWidth = LastColumn - FirstColumn
         txtFrom.Text = 0
-        txtTo.Text = App.Globals.Int07
+        txtTo.Text = App.Globals.TotalTraceCount
     End Sub
 
     Private Sub HandlePanelPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -120,11 +120,11 @@ Partial Public Class dlgPDF
 
                                 ' Every sample starts on the fill baseline. It moves out to the
                                 ' wiggle point only while its amplitude lies strictly between
-                                ' _scaleFactorF and Factor06, which closes the polygon back to the
+                                ' _scaleFactorF and AmplitudeMax, which closes the polygon back to the
                                 ' baseline between lobes.
                                 fillX = traceX + _scaleFactorF * _barHeight
                                 pointsarray(fillIndex) = New Point(fillX, yPos)
-                                If _zCoords(dataIndex) > _scaleFactorF And _zCoords(dataIndex) < App.Globals.Factor06 Then
+                                If _zCoords(dataIndex) > _scaleFactorF And _zCoords(dataIndex) < App.Globals.AmplitudeMax Then
 
                                     pointsarray(fillIndex) = New Point(xPos, yPos)
                                 End If
@@ -288,7 +288,7 @@ errorhandler:
         App.GeneralSettings.LanguageCode = TextBox3.Text
         _cancelRequested = False
         App.TimingSettings.TimingTicks = 1
-        RowTotal = App.Globals.Int07
+        RowTotal = App.Globals.TotalTraceCount
         If cmbO.Text = _savedValueTwo Then
             _gridStep = 1
         Else
@@ -361,10 +361,10 @@ errorhandler:
             txtFrom.Text = 0
             ' Counts above the Short range are shown as a fixed table string instead of the
             ' number.
-            If App.Globals.Int07 > 32767 Then
+            If App.Globals.TotalTraceCount > 32767 Then
                 txtTo.Text = App.StringTable.DecodeString(62845)
             Else
-                txtTo.Text = App.Globals.Int07
+                txtTo.Text = App.Globals.TotalTraceCount
             End If
             txtFrom.Enabled = False
             txtTo.Enabled = False
@@ -375,7 +375,7 @@ errorhandler:
         If rbAll.Checked = True Then
             txtTo.Enabled = False
             txtFrom.Enabled = False
-            txtTo.Text = App.Globals.Int07
+            txtTo.Text = App.Globals.TotalTraceCount
             txtFrom.Text = 0
             txtFrom.Enabled = False
             txtTo.Enabled = False

@@ -18,9 +18,9 @@ Partial Public Class dlgPDF
         EncoderState.Short47 = CShort(Val(cmbRes.Text))
         _pdfDocument.PageResolution = EncoderState.Short47
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f As MainForm
-            f = EncoderState.Form03
+            f = EncoderState.ActiveScanForm
             f.lblPDFFooter.Text = GeneralSettings.UserName
             f.lblPDFHeader.Text = GeneralSettings.LanguageCode
             f.lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
@@ -28,7 +28,7 @@ Partial Public Class dlgPDF
             f.lblDPI.Text = EncoderState.Short47
         End If
 
-        If TypeOf EncoderState.Form03 Is RealMulti Then
+        If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
             My.Forms.RealMultiView.lblPDFFooter.Text = GeneralSettings.UserName
             My.Forms.RealMultiView.lblPDFHeader.Text = GeneralSettings.LanguageCode
             My.Forms.RealMultiView.lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
@@ -127,7 +127,7 @@ Partial Public Class dlgPDF
             _pageImage = Image.FromFile(_imagePath)
 
             If RowTotal > 0 Then
-                If TypeOf EncoderState.Form03 Is RealMulti Then
+                If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
                     DrawReportPage()
                 Else
                     RenderPage()

@@ -14,8 +14,8 @@ Partial Public Class dlgPDF
             _fromPage = 0
             txtFrom.Text = CStr(_fromPage)
         End If
-        ' A start at or beyond Int07 shows a warning and generates nothing.
-        If _fromPage >= App.Globals.Int07 Then
+        ' A start at or beyond TotalTraceCount shows a warning and generates nothing.
+        If _fromPage >= App.Globals.TotalTraceCount Then
             App.StatusMessages.StatusText = App.StringTable.DecodeString(62462)
             App.StatusMessages.Show2()
             MsgBox(App.StatusMessages.Value2, MsgBoxStyle.Exclamation)
@@ -25,13 +25,13 @@ Partial Public Class dlgPDF
             If rbAll.Checked Then
                 _columnSpan = App.GeneralSettings.LastOpenTicks - App.GeneralSettings.LastSaveTicks
                 LineCount = CInt(_columnSpan)
-                ' For all pages, the page count is Int07 split into LineCount-sized pages and
+                ' For all pages, the page count is TotalTraceCount split into LineCount-sized pages and
                 ' rounded up; for example, 1000 with 300 gives 4. This count is the progress
                 ' maximum.
-                _bitsPerPixel = CInt(Ceiling(App.Globals.Int07 / LineCount))
-                _offsetSecond = App.Globals.Int07
+                _bitsPerPixel = CInt(Ceiling(App.Globals.TotalTraceCount / LineCount))
+                _offsetSecond = App.Globals.TotalTraceCount
                 _offsetFirst = 0
-                RowTotal = App.Globals.Int07
+                RowTotal = App.Globals.TotalTraceCount
             End If
             If rbCurrent.Checked Then _bitsPerPixel = 1
             If rbFomTo.Checked Then
@@ -46,8 +46,8 @@ Partial Public Class dlgPDF
                     MsgBox(App.StatusMessages.Value2, MsgBoxStyle.Critical)
                     Exit Sub
                 End If
-                ' An end value past Int07 is pulled back to Int07.
-                If CDbl(txtTo.Text) > App.Globals.Int07 Then txtTo.Text = CStr(App.Globals.Int07)
+                ' An end value past TotalTraceCount is pulled back to TotalTraceCount.
+                If CDbl(txtTo.Text) > App.Globals.TotalTraceCount Then txtTo.Text = CStr(App.Globals.TotalTraceCount)
                 _offsetSecond = CLng(Val(txtTo.Text))
                 LineCount = CInt(_offsetSecond - _offsetFirst)
                 _bytesWritten = (_offsetSecond - _offsetFirst) * _multiplier
@@ -65,7 +65,7 @@ Partial Public Class dlgPDF
                     MsgBox(App.StatusMessages.Value2, MsgBoxStyle.Critical)
                     Exit Sub
                 End If
-                If CDbl(txtTo.Text) > App.Globals.Int07 Then txtTo.Text = CStr(App.Globals.Int07)
+                If CDbl(txtTo.Text) > App.Globals.TotalTraceCount Then txtTo.Text = CStr(App.Globals.TotalTraceCount)
                 ' A banner spanning more than 32767 lines is refused, with a message joined from
                 ' two status texts.
                 If Val(txtTo.Text) - Val(txtFrom.Text) > 32767 Then
@@ -85,14 +85,14 @@ Partial Public Class dlgPDF
             End If
             ' This is recomputed after the mode branches, so it replaces the value set for all
             ' pages; for the current page, _offsetFirst keeps whatever it held before.
-            RowTotal = App.Globals.Int07 - _offsetFirst
+            RowTotal = App.Globals.TotalTraceCount - _offsetFirst
             PageProgress.Maximum = _bitsPerPixel
             PageProgress.Minimum = 0
             PageProgress.Value = 0
             PageProgress.Enabled = False
-            ' LatLonPrint is only called when Form03 is a MainForm.
-            If TypeOf App.Globals.Form03 Is MainForm Then
-                Dim mainFrm As MainForm = DirectCast(App.Globals.Form03, MainForm)
+            ' LatLonPrint is only called when ActiveScanForm is a MainForm.
+            If TypeOf App.Globals.ActiveScanForm Is MainForm Then
+                Dim mainFrm As MainForm = DirectCast(App.Globals.ActiveScanForm, MainForm)
                 mainFrm.LatLonPrint()
             End If
             GeneratePdf()
@@ -269,9 +269,9 @@ Partial Public Class dlgPDF
         End If
 
         lastY = App.Globals.Short35 + 1
-        ' The threshold is Factor06 reduced by Short44 percent; for example, 2000 with 25 gives
+        ' The threshold is AmplitudeMax reduced by Short44 percent; for example, 2000 with 25 gives
         ' 1500.
-        Med_mellan = App.Globals.Factor06 * (100 - App.Globals.Short44) / 100
+        Med_mellan = App.Globals.AmplitudeMax * (100 - App.Globals.Short44) / 100
         ' The progress bar counts traces here, not pages.
         PageProgress.Maximum = CInt(_bytesWritten)
         PageProgress.Minimum = 0
@@ -290,10 +290,10 @@ Partial Public Class dlgPDF
                 End If
                 ' The sample is scaled to a deflection in pixel rows; for example, 1000 * (2 * 20
                 ' + 1) / 2000 gives 20.5.
-                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.Globals.Short35 + 1) / App.Globals.Factor06
+                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.Globals.Short35 + 1) / App.Globals.AmplitudeMax
                 'Positiv del
                 If App.Globals.Short37 = 1 Then
-                    js = CShort(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1) / App.Globals.Factor06)
+                    js = CShort(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1) / App.Globals.AmplitudeMax)
                     If js < MedDelta_Temp Then
                         For m = js To MedDelta_Temp
                             StartY_SkanW_temp = CShort(Ysmp + m)
@@ -315,7 +315,7 @@ Partial Public Class dlgPDF
                 End If
 
                 If App.Globals.Short37 = 2 Then
-                    js = CShort(-(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1)) / App.Globals.Factor06)
+                    js = CShort(-(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1)) / App.Globals.AmplitudeMax)
 
                     If js > MedDelta_Temp Then
                         For m = MedDelta_Temp To js

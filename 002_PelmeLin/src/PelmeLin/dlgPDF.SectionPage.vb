@@ -10,7 +10,7 @@ Partial Public Class dlgPDF
     ''' <summary>
     ''' Draws one page into _pdfDocument: section image, logo, title, user shapes and notes, fitted
     ''' curves, four rulers, captions, marker lines, layer points and position marks. Nothing is
-    ''' drawn unless EncoderState.Form03 is a MainForm.
+    ''' drawn unless EncoderState.ActiveScanForm is a MainForm.
     ''' </summary>
     Private Sub RenderPage()
         Dim mainFrm As MainForm
@@ -59,8 +59,8 @@ Partial Public Class dlgPDF
         Dim halfWidth As Short
         Dim spanX, factor As Single
 
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            mainFrm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            mainFrm = CType(EncoderState.ActiveScanForm, MainForm)
             If _isBanner Then
                 If EncoderState.Short11 = 1 Then
                     ' A banner page is LineCount units wide, divided by _multiplier when Short11
@@ -979,14 +979,14 @@ Partial Public Class dlgPDF
                 End If
                 If EncoderState.Short15 = 1 Then
                 Else
-                    scaledValue = tickValue / EncoderState.Factor09
+                    scaledValue = tickValue / EncoderState.ScansPerMeter
                 End If
-                ' With Short15 = 0 the value becomes tick × WindowHeight / Factor09, then by
+                ' With Short15 = 0 the value becomes tick × WindowHeight / ScansPerMeter, then by
                 ' Short12: 0 as is; 1 × 100; 2 × 3.2808399 (metres to feet); 3 × 39.3700787 and ×
-                ' 3.2808399. Tick 500, Factor09 100 and WindowHeight 20 give 100, 10000 or 328.08
+                ' 3.2808399. Tick 500, ScansPerMeter 100 and WindowHeight 20 give 100, 10000 or 328.08
                 ' before formatting. A zero skips formatting.
                 If EncoderState.Short15 = 0 Then
-                    scaledValue = tickValue / (EncoderState.Factor09 / GeneralSettings.WindowHeight)
+                    scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight)
                     If EncoderState.Short12 = 0 Then
                         If scaledValue = 0 Then
                             tickValue = 0
@@ -995,7 +995,7 @@ Partial Public Class dlgPDF
                         End If
                     End If
                     If EncoderState.Short12 = 1 Then
-                        scaledValue = tickValue / (EncoderState.Factor09 / GeneralSettings.WindowHeight) * 100
+                        scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight) * 100
                         If scaledValue = 0 Then
                             tickValue = 0
                         Else
@@ -1011,7 +1011,7 @@ Partial Public Class dlgPDF
                         End If
                     End If
                     If EncoderState.Short12 = 3 Then
-                        scaledValue = tickValue / (EncoderState.Factor09 / GeneralSettings.WindowHeight) * 39.3700787
+                        scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight) * 39.3700787
                         If scaledValue = 0 Then
                             tickValue = 0
                         Else
@@ -1322,19 +1322,19 @@ Partial Public Class dlgPDF
                 For layer = 0 To RuntimeOptions.Offset - 1
                     ' A layer whose first cell is −100 is skipped. Each nonzero cell is a sample
                     ' depth at trace StartLine + i. It is drawn as a circle of radius resolution ×
-                    ' _contentHeight, rounded up. The loop stops past index Int07 − 1, and only
+                    ' _contentHeight, rounded up. The loop stops past index TotalTraceCount − 1, and only
                     ' points strictly between the side edges are drawn.
                     If Not (RuntimeOptions.Matrix(layer, 0) = -100) Then
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetColorFill(RuntimeOptions.Lookup(layer) / 255, RuntimeOptions.Table(layer) / 255, RuntimeOptions.Scratch(layer) / 255, 0)
                         For i = 1 To LineCount - 1
                             sampleIndex = TimingSettings.TimingTicks + i
-                            If sampleIndex > EncoderState.Int07 - 1 Then
+                            If sampleIndex > EncoderState.TotalTraceCount - 1 Then
                                 Exit For
                             End If
                             If Not (RuntimeOptions.Matrix(layer, CInt(sampleIndex)) = 0) Then
                                 cellValue = TimingSettings.TimingTicks + i
-                                If cellValue <= EncoderState.Int07 Then
+                                If cellValue <= EncoderState.TotalTraceCount Then
                                     posX = i * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
                                     If posX > _marginLeftPx And posX < _marginLeftPx + _tickMarkA Then
                                         coord = (RuntimeOptions.Matrix(layer, CInt(sampleIndex)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
@@ -1393,7 +1393,7 @@ Partial Public Class dlgPDF
                     _pdfDocument.SetLineDash(StringTable.DecodeString(62785))
                     For i = 1 To LineCount - 1
                         cellValue = i + StartLine
-                        If cellValue <= EncoderState.Int07 Then
+                        If cellValue <= EncoderState.TotalTraceCount Then
                             hasLabel = False
                             If AppSettings3.Timestamps(CInt(cellValue)) = 1 Then
                                 _pdfDocument.TextAngle = 90

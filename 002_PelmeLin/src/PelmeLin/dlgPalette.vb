@@ -123,10 +123,10 @@ Public Class dlgPalette
         ' always reset at the end.
         On Error Resume Next
         StatusLabel.Text = strT & " " & CStr(EncoderState.Short31)
-        ' Only MainForm and RealMulti owners are redrawn. For any other Form03, only the status
+        ' Only MainForm and RealMulti owners are redrawn. For any other ActiveScanForm, only the status
         ' label changes.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim f1 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim f1 As MainForm = EncoderState.ActiveScanForm
             ' A nonzero Short31 means the layer's palette file is regenerated through
             ' DecodeLayerFiles. With zero, the existing file in Text25 is only redrawn.
             If EncoderState.Short31 <> 0 Then
@@ -147,7 +147,7 @@ Public Class dlgPalette
                 f1.picPalette.Refresh()
             End If
         End If
-        If TypeOf EncoderState.Form03 Is RealMulti Then
+        If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
             If EncoderState.Short31 <> 0 Then
                 My.Forms.RealMultiView.lblTrN.Text = CStr(EncoderState.Short31)
                 My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
@@ -195,8 +195,8 @@ Public Class dlgPalette
 
             Dim LenghtBmp As Long
 
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim f1 As MainForm = EncoderState.Form03
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim f1 As MainForm = EncoderState.ActiveScanForm
 
                 f1.RedrawPalBMP()
 
@@ -204,7 +204,7 @@ Public Class dlgPalette
                 ' ReDim without Preserve discards the previous contents and gives LenghtBmp + 1
                 ' elements. For example, SampleCount = 100 and Long15 = 512 give 51201.
                 ReDim EncoderState.Factors03(LenghtBmp)
-                If EncoderState.Long15 > EncoderState.Int07 Then
+                If EncoderState.Long15 > EncoderState.TotalTraceCount Then
                     f1.CreatBscan_Array_Cort()
                 Else
                     f1.CreatBscan_Array()
@@ -215,7 +215,7 @@ Public Class dlgPalette
                 f1.picPalette.Refresh()
             End If
 
-            If TypeOf EncoderState.Form03 Is RealMulti Then
+            If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
 
                 My.Forms.RealMultiView.RedrawPalBMP()
 
@@ -758,8 +758,8 @@ Public Class dlgPalette
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
 
         ' Only a MainForm owner gets the label update; the dialog closes either way.
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim f1 As MainForm = EncoderState.Form03
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim f1 As MainForm = EncoderState.ActiveScanForm
 
             f1.lblPalette.Text = EncoderState.Text25
         End If

@@ -8,9 +8,9 @@ Public Class dlgPointInfo
     Private Sub dlgPointInfo_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Flags are reset only when the active MDI child is a MainForm; otherwise closing leaves
         ' them set.
-        Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf Form03 Is MainForm Then
-            Dim aradar As MainForm = Form03
+        ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf ActiveScanForm Is MainForm Then
+            Dim aradar As MainForm = ActiveScanForm
             UseDecibels = False
             ShowPeaks = False
             UseLogScale = False

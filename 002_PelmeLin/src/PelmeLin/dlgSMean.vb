@@ -78,10 +78,10 @@ Public Class dlgSMean
             End If
 
             TW = txtTW.Text
-            ' Converts the window to a sample count using SampleCount samples over the range Factor05.
-            ' Example: TW 5, SampleCount 512, Factor05 50 gives 512*5/50-1 = 50.2, stored as 50, so
+            ' Converts the window to a sample count using SampleCount samples over the range TimeRangeNs.
+            ' Example: TW 5, SampleCount 512, TimeRangeNs 50 gives 512*5/50-1 = 50.2, stored as 50, so
             ' MeanTrace is 25.
-            TL2 = (TW * EncoderState.SampleCount / EncoderState.Factor05 - 1)
+            TL2 = (TW * EncoderState.SampleCount / EncoderState.TimeRangeNs - 1)
             MeanTrace = (TL2 / 2)
             ' The loop calls DoEvents, so OK stays disabled to stop a second click from starting
             ' another run. Both finishing paths enable it again.
@@ -99,7 +99,7 @@ Public Class dlgSMean
         txtTW.Text = RunFlags.Dewow_Window
         If IsNumeric(txtTW.Text) Then TW = txtTW.Text
 
-        TL2 = (TW * EncoderState.SampleCount / EncoderState.Factor05 - 1)
+        TL2 = (TW * EncoderState.SampleCount / EncoderState.TimeRangeNs - 1)
         MeanTrace = (TL2 / 2)
         Me.Visible = False
         OKButtonClick()
@@ -114,26 +114,26 @@ Public Class dlgSMean
         Dim SGPRTime As Double = 0
         txtTW.Text = 0
         InitLanguage_DialogSMean()
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         Dim newCultureInfo As New CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = newCultureInfo
-        If TypeOf (EncoderState.Form03) Is MainForm Then
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim MFT0 As MainForm
-            MFT0 = TryCast(EncoderState.Form03, MainForm)
+            MFT0 = TryCast(EncoderState.ActiveScanForm, MainForm)
 
             With Me
                 Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
                 PrBar.Minimum = 0
-                PrBar.Maximum = EncoderState.Int07
+                PrBar.Maximum = EncoderState.TotalTraceCount
                 PrBar.Value = 0
                 EncoderState.Factor03 = MFT0.PFrLabel.Text
                 ' Gives the default window in ns as twice the period of the PFrLabel value taken
-                ' as MHz. Example: 250 gives 2/250e6 s = 8 ns. If that exceeds the range Factor05,
+                ' as MHz. Example: 250 gives 2/250e6 s = 8 ns. If that exceeds the range TimeRangeNs,
                 ' a tenth of it is used.
                 SGPRTime = ((1 / (EncoderState.Factor03 * 1000000)) * 2)
 
                 SGPRTime = SGPRTime * 1000000000
-                If SGPRTime > EncoderState.Factor05 Then
+                If SGPRTime > EncoderState.TimeRangeNs Then
                     SGPRTime = SGPRTime * 0.1
                 End If
                 txtTW.Text = Format(SGPRTime, "0.00")
@@ -168,7 +168,7 @@ Public Class dlgSMean
 
 
         fs = File.OpenWrite(SignalBuffers.FileTitle)
-        NTRR = (EncoderState.SampleCount * EncoderState.Int07)
+        NTRR = (EncoderState.SampleCount * EncoderState.TotalTraceCount)
         ReDim TempData(0 To (NTRR))
         Rg2 = 0
         'Open File and save the Mean data
@@ -178,7 +178,7 @@ Public Class dlgSMean
             PrBar.Minimum = 0
             ' The maximum is one above the last trace index, so the bar never reaches full during
             ' the loop.
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 0
             PrBar.Visible = True
         End If
@@ -188,7 +188,7 @@ Public Class dlgSMean
         ' had been processed.
         On Error GoTo NextDose
 
-        For i0 = 0 To EncoderState.Int07 - 1
+        For i0 = 0 To EncoderState.TotalTraceCount - 1
             Ttx = 0
             Work = 0
             Application.DoEvents()
@@ -238,7 +238,7 @@ Public Class dlgSMean
             P0 = 0
             ' Slides the window along the trace and writes the result only to the sample at its
             ' centre, so the first MeanTrace samples and sample 0 keep their values. Results are
-            ' clamped to plus or minus Factor06.
+            ' clamped to plus or minus AmplitudeMax.
             For Rg1 = 1 To EncoderState.SampleCount - TL2 - 1
                 Ttx = 0
                 Work = 0
@@ -250,8 +250,8 @@ Public Class dlgSMean
                 'Dewow
                 i = (Rg1 + MeanTrace)
                 GroundWave = (Trace(i) - Work)
-                If GroundWave > EncoderState.Factor06 Then GroundWave = EncoderState.Factor06
-                If GroundWave < -EncoderState.Factor06 Then GroundWave = -EncoderState.Factor06
+                If GroundWave > EncoderState.AmplitudeMax Then GroundWave = EncoderState.AmplitudeMax
+                If GroundWave < -EncoderState.AmplitudeMax Then GroundWave = -EncoderState.AmplitudeMax
                 Trace(i) = GroundWave
 
             Next Rg1
@@ -260,8 +260,8 @@ Public Class dlgSMean
             ' full window fits around them.
             For Rg1 = (EncoderState.SampleCount - TL2 + MeanTrace) To EncoderState.SampleCount - 1
                 GroundWave = (Trace(Rg1) - Work)
-                If GroundWave > EncoderState.Factor06 Then GroundWave = EncoderState.Factor06
-                If GroundWave < -EncoderState.Factor06 Then GroundWave = -EncoderState.Factor06
+                If GroundWave > EncoderState.AmplitudeMax Then GroundWave = EncoderState.AmplitudeMax
+                If GroundWave < -EncoderState.AmplitudeMax Then GroundWave = -EncoderState.AmplitudeMax
                 Trace(Rg1) = GroundWave
             Next Rg1
 
@@ -340,27 +340,27 @@ NextDose:
         If RunFlags.IsCancelled = False Then
 
 
-            If TypeOf (EncoderState.Form03) Is MainForm Then
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
                 Dim MFT1 As MainForm
-                MFT1 = TryCast(EncoderState.Form03, MainForm)
+                MFT1 = TryCast(EncoderState.ActiveScanForm, MainForm)
 
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
                 MFT1.lblSampl.Text = EncoderState.SampleCount
-                MFT1.lblRange.Text = Format(EncoderState.Factor05, "0.0000")
+                MFT1.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0000")
                 MFT1.lblTempF.Text = SignalBuffers.FileTitle
                 MFT1.GetValue()
                 EncoderState.Text12 = MFT1.lblTempF.Text
                 Dim fnum = FreeFile()
                 FileOpen(fnum, EncoderState.Text59, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-                EncoderState.Long19 = LOF(fnum)
+                EncoderState.TraceFileLength = LOF(fnum)
                 FileClose(fnum)
 
 
                 ' The trace count is recomputed from the output file length, which only holds
                 ' because each record keeps the 4 trailing values. Example: 2,064,000 bytes / 4 /
                 ' 516 = 1000 traces.
-                EncoderState.Int07 = EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4)
+                EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
                 TL2 = MFT1.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
 
@@ -411,12 +411,12 @@ StopDose:
 
         If RunFlags.IsCancelled = False Then
 
-            If TypeOf (EncoderState.Form03) Is MainForm Then
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
                 Dim MFT5 As MainForm
-                MFT5 = TryCast(EncoderState.Form03, MainForm)
+                MFT5 = TryCast(EncoderState.ActiveScanForm, MainForm)
 
                 MFT5.lblSampl.Text = CStr(EncoderState.SampleCount)
-                MFT5.lblRange.Text = Format(EncoderState.Factor05, "0.0000")
+                MFT5.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0000")
                 EncoderState.Text12 = MFT5.lblTempF.Text
                 Application.DoEvents()
 
@@ -435,7 +435,7 @@ StopDose:
 
             End If
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 1
             BLN = False
             OK_Button.Enabled = True

@@ -28,11 +28,11 @@ Public Class dlgSaveMacro
             Me.Close()
             Exit Sub
         End If
-        ' The save runs only when Form03 is a MainForm. Otherwise the click does nothing and the
+        ' The save runs only when ActiveScanForm is a MainForm. Otherwise the click does nothing and the
         ' dialog stays open.
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
 
-            Dim sForm = CType(EncoderState.Form03, MainForm)
+            Dim sForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             Dim totpath2 As String = RunFlags.MacroPath + "\" + Trim(TextBox1.Text) & ".Mac"
             If (System.IO.File.Exists(totpath2)) Then
@@ -312,10 +312,10 @@ Public Class dlgSaveMacro
     End Sub
 
     Private Sub DrawZoomOut()
-        If (TypeOf EncoderState.Form03 Is MainForm) Then
+        If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
 
 
-            Dim sForm = CType(EncoderState.Form03, MainForm)
+            Dim sForm = CType(EncoderState.ActiveScanForm, MainForm)
 
             Dim szub As Char
             Dim strTemp As String = Nothing

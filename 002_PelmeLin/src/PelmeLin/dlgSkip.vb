@@ -41,14 +41,14 @@ Public Class dlgSkip
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Only a number of one or more and below the trace count Int07 gets through.
+        ' Only a number of one or more and below the trace count TotalTraceCount gets through.
         If txtSkip.Text = "" Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
         ElseIf Not IsNumeric(txtSkip.Text) Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
-        ElseIf txtSkip.Text < 1 Or Val(txtSkip.Text) >= EncoderState.Int07 Then
+        ElseIf txtSkip.Text < 1 Or Val(txtSkip.Text) >= EncoderState.TotalTraceCount Then
             Dim A As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage, vbOKOnly, Nothing)
             Exit Sub
         End If
@@ -87,9 +87,9 @@ Public Class dlgSkip
 
         Try
         fs = System.IO.File.OpenWrite(TempF1)
-        ' Number of traces kept and the progress maximum. For example, Int07 = 1000 with Sk = 16
+        ' Number of traces kept and the progress maximum. For example, TotalTraceCount = 1000 with Sk = 16
         ' gives 62.
-        vt1 = EncoderState.Int07 \ Sk
+        vt1 = EncoderState.TotalTraceCount \ Sk
         TFSize = vt1 * EncoderState.SampleCount
         ReDim TmpVT1(TFSize)
         FPos_f1 = EncoderState.SampleCount + 4
@@ -99,8 +99,8 @@ Public Class dlgSkip
         PrBar.Maximum = vt1
         PrBar.Value = 1
 
-        ' Runs Int07 \ Sk times, so TraceNo stays below vt1 and PrBar.Value stays in range.
-        For TrPos = 0 To EncoderState.Int07 - Sk Step Sk
+        ' Runs TotalTraceCount \ Sk times, so TraceNo stays below vt1 and PrBar.Value stays in range.
+        For TrPos = 0 To EncoderState.TotalTraceCount - Sk Step Sk
             Dim loopf As Boolean = False
             Dim loopb As Boolean = False
             ' Lets the Button1 click run during the copy and set loop1. Without it, stop requests
@@ -119,8 +119,8 @@ Public Class dlgSkip
 
                 ReDim Data1(0)
                 ReDim TmpVT1(0)
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    Mdiform1 = CType(EncoderState.Form03, MainForm)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    Mdiform1 = CType(EncoderState.ActiveScanForm, MainForm)
                     Mdiform1.lblTempF.Text = EncoderState.Text12
                     Mdiform1.Cursor = Cursors.Default
                     Mdiform1.GetValue()
@@ -131,11 +131,11 @@ Public Class dlgSkip
                     Mdiform1.REDRAW_B()
                     StatusMessages.StatusText = "Traces"
                     StatusMessages.Show2()
-                    My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+                    My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.TotalTraceCount
                 End If
                 OK_Button.Enabled = True
                 PrBar.Minimum = 0
-                PrBar.Maximum = EncoderState.Int07 + 1
+                PrBar.Maximum = EncoderState.TotalTraceCount + 1
                 PrBar.Value = 0
                 loop1 = False
                 Me.Close()
@@ -153,16 +153,16 @@ Public Class dlgSkip
 
             FileGet(TempFF11, Data1, i, False, False)
 
-            If Data1(0) = EncoderState.Factor06 Then
+            If Data1(0) = EncoderState.AmplitudeMax Then
                 loopf = True
             End If
-            If Data1(0) = EncoderState.Factor06 * -1 Then
+            If Data1(0) = EncoderState.AmplitudeMax * -1 Then
                 loopb = True
             End If
 
             For jj = 0 To Sk - 1
-                If loopf Then Data1(0) = EncoderState.Factor06
-                If loopb Then Data1(0) = EncoderState.Factor06 * -1
+                If loopf Then Data1(0) = EncoderState.AmplitudeMax
+                If loopb Then Data1(0) = EncoderState.AmplitudeMax * -1
             Next jj
             ' J is Int16, so SampleCount must not exceed 32768.
             For J = 0 To EncoderState.SampleCount - 1
@@ -214,44 +214,44 @@ Public Class dlgSkip
         FileClose(TempFF11)
         fs.Close()
 
-        ' Replaced by the size-based count below when Form03 is a MainForm.
-        EncoderState.Int07 = EncoderState.Int07 \ Sk
+        ' Replaced by the size-based count below when ActiveScanForm is a MainForm.
+        EncoderState.TotalTraceCount = EncoderState.TotalTraceCount \ Sk
         EncoderState.Long16 = EncoderState.Long16 * Sk
 
         ReDim Data1(0)
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Mdiform1 = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Mdiform1 = CType(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Text59 = TempF1
             RuntimeState.CurrentSampleName = ""
 
             TempFF12 = FreeFile()
             FileOpen(TempFF12, EncoderState.Text59, OpenMode.Binary)
 
-            EncoderState.Long19 = LOF(TempFF12)
+            EncoderState.TraceFileLength = LOF(TempFF12)
 
             FileClose(TempFF12)
 
-            Mdiform1.lblTsize.Text = EncoderState.Long19
-            EncoderState.Long06 = EncoderState.Long19
+            Mdiform1.lblTsize.Text = EncoderState.TraceFileLength
+            EncoderState.LoadedFileLength = EncoderState.TraceFileLength
 
             ' Trace count comes back from the temp file's size. For example, 62 records of 512
             ' samples give 62*516*4 = 127968 bytes, and 127968/4/516 = 62.
-            EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+            EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
 
             EncoderState.Int04 = CInt(Mdiform1.lblEnd.Text)
 
             ScanListUpdater.UpdateScanLists()
 
             Mdiform1.lblSampl.Text = EncoderState.SampleCount
-            Mdiform1.lblRange.Text = Format(EncoderState.Factor05, "")
+            Mdiform1.lblRange.Text = Format(EncoderState.TimeRangeNs, "")
             Mdiform1.lblScansBscanGSkip.Text = EncoderState.Long16
-            Mdiform1.lblAmScans.Text = EncoderState.Int07
+            Mdiform1.lblAmScans.Text = EncoderState.TotalTraceCount
 
             ' From here, Text12 reads back from lblTempF, so later loads use the thinned file.
             Mdiform1.lblTempF.Text = TempF1
             StatusMessages.StatusText = "Traces"
             StatusMessages.Show2()
-            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+            My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.TotalTraceCount
             My.Forms.MDIParent1.UpdateStatusBar()
 
             Mdiform1.GetValue()
@@ -282,7 +282,7 @@ Public Class dlgSkip
         Label2.Text = ""
         LoadDialogDanguageStrings()
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07 + 1
+        PrBar.Maximum = EncoderState.TotalTraceCount + 1
         PrBar.Value = 0
         Dim c As New System.Globalization.CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = c

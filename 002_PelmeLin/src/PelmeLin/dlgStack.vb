@@ -51,10 +51,10 @@ Public Class dlgStack
 
         vIndex = Val(txtIndex.Text)
 
-        ' When Factor09 is above 1 and is not a whole multiple of vIndex, the user must confirm.
-        ' Factor09 10 with vIndex 4 gives 2.5 and asks; No returns without stacking.
-        If EncoderState.Factor09 > 1 Then
-            Dim a As Single = EncoderState.Factor09 / vIndex
+        ' When ScansPerMeter is above 1 and is not a whole multiple of vIndex, the user must confirm.
+        ' ScansPerMeter 10 with vIndex 4 gives 2.5 and asks; No returns without stacking.
+        If EncoderState.ScansPerMeter > 1 Then
+            Dim a As Single = EncoderState.ScansPerMeter / vIndex
 
 
             If a <> Fix(a) Then
@@ -116,7 +116,7 @@ Public Class dlgStack
         Is_Cncld = False
         With PrBar
             .Minimum = 0
-            .Maximum = EncoderState.Int07 + 1
+            .Maximum = EncoderState.TotalTraceCount + 1
             .Value = 0
         End With
 
@@ -178,7 +178,7 @@ Public Class dlgStack
 
         ' Integer division drops leftover scans. With 103 scans and vIndex 4, 25 scans are written
         ' and the last 3 are discarded.
-        stackedScans = EncoderState.Int07 \ vIndex
+        stackedScans = EncoderState.TotalTraceCount \ vIndex
         savedScans = stackedScans * EncoderState.SampleCount
 
         ReDim slice(EncoderState.SampleCount)
@@ -211,7 +211,7 @@ Public Class dlgStack
         ReDim Me.TffileArray((EncoderState.SampleCount + 4) * vIndex - 1)
 
         REM Stack
-        For j = 0 To CLng(EncoderState.Int07 - vIndex) Step vIndex
+        For j = 0 To CLng(EncoderState.TotalTraceCount - vIndex) Step vIndex
             FlagAddsc = False
             FlagRemsc = False
             ' Lets the Stop button's click run so Is_Cncld can be seen on this pass.
@@ -269,12 +269,12 @@ Public Class dlgStack
                 jj = j + k
                 Nsam = k * (EncoderState.SampleCount + 4)
                 ' Element 0 of each scan holds the marker. If any scan in the group carries
-                ' +Factor06 or -Factor06, the stacked scan keeps that marker, and the negative one
+                ' +AmplitudeMax or -AmplitudeMax, the stacked scan keeps that marker, and the negative one
                 ' wins because it is applied last.
-                If Me.TffileArray(Nsam) = EncoderState.Factor06 Then
+                If Me.TffileArray(Nsam) = EncoderState.AmplitudeMax Then
                     FlagAddsc = True
                 End If
-                If Me.TffileArray(Nsam) = EncoderState.Factor06 * -1 Then
+                If Me.TffileArray(Nsam) = EncoderState.AmplitudeMax * -1 Then
                     FlagRemsc = True
                 End If
                 ' Only elements 1 to SampleCount - 1 are summed. The three trailer values after the
@@ -300,11 +300,11 @@ Public Class dlgStack
             Next i
 
             If FlagAddsc Then
-                tempArray(0) = EncoderState.Factor06
+                tempArray(0) = EncoderState.AmplitudeMax
             End If
 
             If FlagRemsc Then
-                tempArray(0) = EncoderState.Factor06 * -1
+                tempArray(0) = EncoderState.AmplitudeMax * -1
             End If
             ' Each output scan is written as SampleCount + 4 Singles in the platform byte order, the
             ' same stride as the input. With SampleCount = 512 that is 2064 bytes per scan.
@@ -362,18 +362,18 @@ Public Class dlgStack
 
         ' The scan count is reduced only after the whole file is written, so the loop bounds above
         ' use the original count.
-        EncoderState.Int07 \= vIndex
+        EncoderState.TotalTraceCount \= vIndex
 
         ReDim Me.vData(0)
         ' In an interactive run the main form only gets the new file name and labels, and the
         ' dialog closes without a redraw or macro entry.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    With CType(EncoderState.Form03, MainForm)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    With CType(EncoderState.ActiveScanForm, MainForm)
                         EncoderState.Text12 = tempFileName
                         .lblScansBscanGSkip.Text = EncoderState.Long16
-                        .lblAmScans.Text = EncoderState.Int07
+                        .lblAmScans.Text = EncoderState.TotalTraceCount
                         Me.Cursor = Cursors.Default
                     End With
 
@@ -390,22 +390,22 @@ Public Class dlgStack
         End If
 
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text59 = tempFileName
                     RuntimeState.CurrentSampleName = "Stack"
                     lenFileIndex = FreeFile()
                     FileOpen(lenFileIndex, EncoderState.Text59, OpenMode.Binary)
-                    ' Long19 holds the byte length of the new file.
-                    EncoderState.Long19 = LOF(lenFileIndex)
+                    ' TraceFileLength holds the byte length of the new file.
+                    EncoderState.TraceFileLength = LOF(lenFileIndex)
                     FileClose(lenFileIndex)
                     Nsampl = CInt(.lblEnd.Text)
 
                     EncoderState.Int04 = Nsampl
                     ScanListUpdater.UpdateScanLists()
-                    .lblAmScans.Text = EncoderState.Int07
+                    .lblAmScans.Text = EncoderState.TotalTraceCount
                     .lblSampl.Text = EncoderState.SampleCount
-                    .lblRange.Text = Format(EncoderState.Factor05, "0.000")
+                    .lblRange.Text = Format(EncoderState.TimeRangeNs, "0.000")
                     .lblTempF.Text = tempFileName
                     .lblScansBscanGSkip.Text = EncoderState.Long16
                     .GetValue()
@@ -413,7 +413,7 @@ Public Class dlgStack
                     StatusMessages.StatusText = "siFileB_saveA"
                     StatusMessages.Show2()
 
-                    MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+                    MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.TotalTraceCount
                     MDIParent1.UpdateStatusBar()
 
                     EncoderState.Text12 = .lblTempF.Text
@@ -464,8 +464,8 @@ Quit:
         bytePosition = 0
 
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                With CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                With CType(EncoderState.ActiveScanForm, MainForm)
                     .lblTempF.Text = EncoderState.Text12
                     .Cursor = Cursors.Default
                     .GetValue()
@@ -477,13 +477,13 @@ Quit:
                     .RedrawAscan_Processing()
                     StatusMessages.StatusText = "siFileB_saveA"
                     StatusMessages.Show2()
-                    MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.Int07
+                    MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.TotalTraceCount
                 End With
             End If
 
             OK_Button.Enabled = True
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 0
 
             Is_Cncld = False

@@ -21,7 +21,7 @@ Public Class dlgStitch
 
     ''' <summary>
     ''' The open file's name, path and metrics must be copied here. Button2_Click clears Text12 and
-    ''' Text23, and loading the second file rewrites SampleCount, Factor05, Short05 and Int07.
+    ''' Text23, and loading the second file rewrites SampleCount, TimeRangeNs, Short05 and TotalTraceCount.
     ''' </summary>
     Private Sub dlgStitch_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         rtForm()
@@ -51,9 +51,9 @@ Public Class dlgStitch
         nameOriginal = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         samplesOriginal = CShort(EncoderState.SampleCount)
-        dzOriginal = EncoderState.Factor05
+        dzOriginal = EncoderState.TimeRangeNs
         ntracesOriginal = EncoderState.Short05
-        tracesOriginal = EncoderState.Int07
+        tracesOriginal = EncoderState.TotalTraceCount
 
     End Sub
 
@@ -183,7 +183,7 @@ Public Class dlgStitch
             Timer1.Enabled = True
 
             ' Extensions are compared lowercased, so matching ignores case. Each branch sets one
-            ' of Flag07–Flag15 True and a matching Int05 code before its loader runs.
+            ' of Flag07–Flag15 True and a matching SourceFormatCode code before its loader runs.
             If LCase(ext) = ".dz" Then
 
                 EncoderState.Flag07 = True
@@ -195,7 +195,7 @@ Public Class dlgStitch
                 EncoderState.Flag13 = False
                 EncoderState.Flag14 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 0
+                EncoderState.SourceFormatCode = 0
                 BinaryDataLoader.LoadSampleFile()
             End If
             If LCase(ext) = ".dt" Then
@@ -217,7 +217,7 @@ Public Class dlgStitch
                     EncoderState.Flag13 = False
                     EncoderState.Flag15 = False
                     EncoderState.Flag14 = False
-                    EncoderState.Int05 = 0
+                    EncoderState.SourceFormatCode = 0
                     DataConverter.LoadHeader()
                     DataConverter._isBusy = True
                 End If
@@ -234,7 +234,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 1
+                EncoderState.SourceFormatCode = 1
                 SampleFileConverter.RunConversion()
             End If
 
@@ -250,7 +250,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 2
+                EncoderState.SourceFormatCode = 2
                 CalibrationData.Initialize()
             End If
 
@@ -265,7 +265,7 @@ Public Class dlgStitch
                 EncoderState.Flag14 = False
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
-                EncoderState.Int05 = 3
+                EncoderState.SourceFormatCode = 3
                 EncoderState.Flag15 = False
                 SpectrumFileReader.Initialize()
             End If
@@ -282,7 +282,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 4
+                EncoderState.SourceFormatCode = 4
             End If
 
             If LCase(ext) = StringTable.DecodeString(11800) Then
@@ -296,7 +296,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 5
+                EncoderState.SourceFormatCode = 5
                 BinaryConverter.Convert()
             End If
 
@@ -311,7 +311,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = False
-                EncoderState.Int05 = 6
+                EncoderState.SourceFormatCode = 6
                 DataLoader.LoadDataFile()
             End If
 
@@ -326,7 +326,7 @@ Public Class dlgStitch
                 EncoderState.Flag07 = False
                 EncoderState.Flag08 = False
                 EncoderState.Flag15 = True
-                EncoderState.Int05 = 12
+                EncoderState.SourceFormatCode = 12
                 TrackFileProcessor.Execute()
             End If
 
@@ -336,9 +336,9 @@ Public Class dlgStitch
                 samplesTemp = CShort(EncoderState.SampleCount)
                 ' dz is rounded by a round-trip through text. Format and CSng both use the current
                 ' culture, so they agree on the decimal separator.
-                dzTemp = CSng(Format(EncoderState.Factor05, StringTable.DecodeString(20620)))
+                dzTemp = CSng(Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620)))
                 ntracesTemp = EncoderState.Short05
-                tracesTemp = EncoderState.Int07
+                tracesTemp = EncoderState.TotalTraceCount
 
                 ' Text21 is non-empty only when a read-only copy was made, so the copy is deleted
                 ' once its metrics are read.
@@ -597,17 +597,17 @@ Public Class dlgStitch
         Me.Cursor = Cursors.WaitCursor
         FileClose(iFile2)
         typeFile.Close()
-        ' lWritten counts records actually copied from both files, so Int07 can be smaller than
+        ' lWritten counts records actually copied from both files, so TotalTraceCount can be smaller than
         ' lTotalTraces when a file was short.
-        EncoderState.Int07 = CInt(lWritten)
+        EncoderState.TotalTraceCount = CInt(lWritten)
         ReDim sTrace(0)
         ' The stitched temp file becomes the data path (Text12) before the new MDI child is shown.
-        EncoderState.Form01 = New MainForm()
+        EncoderState.LastOpenedChildForm = New MainForm()
         EncoderState.Text12 = dirTemp2
-        EncoderState.Form01.MdiParent = My.Forms.MDIParent1
-        EncoderState.Form01.Tag = EncoderState.Int33
-        EncoderState.Form01.Text = strTitle
-        EncoderState.Form01.Show()
+        EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
+        EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
+        EncoderState.LastOpenedChildForm.Text = strTitle
+        EncoderState.LastOpenedChildForm.Show()
         Me.Cursor = Cursors.Default
         OK_Button.Enabled = True
         DialogResult = DialogResult.OK

@@ -34,7 +34,7 @@ Public Class dlgSubDC
 
         Me.Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
         Me.PrBar.Minimum = 0
-        Me.PrBar.Maximum = EncoderState.Int07
+        Me.PrBar.Maximum = EncoderState.TotalTraceCount
         Me.PrBar.Value = 0
 
         Dim nci As New System.Globalization.CultureInfo("en-US")
@@ -77,10 +77,10 @@ Public Class dlgSubDC
         FileNum = FreeFile()
         FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
         LenChrTrace = LOF(FileNum)
-        EncoderState.Long19 = LenChrTrace
+        EncoderState.TraceFileLength = LenChrTrace
         FileClose(FileNum)
-        ' Int07 is the record count; a 206400-byte file with SampleCount = 512 gives 100.
-        EncoderState.Int07 = CInt(EncoderState.Long19 / ((EncoderState.SampleCount + 4) * 4))
+        ' TotalTraceCount is the record count; a 206400-byte file with SampleCount = 512 gives 100.
+        EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / ((EncoderState.SampleCount + 4) * 4))
         FileNum = FreeFile()
         FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
         Dim LenChrArray As Short
@@ -90,19 +90,19 @@ Public Class dlgSubDC
         ReDim bufferDCTrace(LenChrArray)
         filereading = System.IO.File.OpenWrite(SignalBuffers.FileTitle)
         Dim dim2DC As Long
-        dim2DC = EncoderState.SampleCount * EncoderState.Int07
+        dim2DC = EncoderState.SampleCount * EncoderState.TotalTraceCount
 
         ReDim GSample(dim2DC)
         FLn = 0
         Dim b As Single
         If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07 + 1
+            PrBar.Maximum = EncoderState.TotalTraceCount + 1
             PrBar.Value = 0
             PrBar.Visible = True
         End If
         LPos = 1
-        For j = 0 To EncoderState.Int07 - 1
+        For j = 0 To EncoderState.TotalTraceCount - 1
             ' Lets a Stop click set StopLoad while this loop runs on the UI thread.
             Application.DoEvents()
             If RunFlags.IsInteractive Then
@@ -135,12 +135,12 @@ Public Class dlgSubDC
             FileGet(FileNum, bufferDCTrace, LPos)
             Call MeanVal() 'mv'>>mean
 
-            ' Sample 0 is neither shifted nor clipped. With Factor06 = 100 and a mean of 10, a
+            ' Sample 0 is neither shifted nor clipped. With AmplitudeMax = 100 and a mean of 10, a
             ' sample of 130 becomes 120 and is clipped to 100.
             For i = 1 To LenChr
                 b = bufferDCTrace(i) - MeanV
-                If b > EncoderState.Factor06 Then b = EncoderState.Factor06
-                If b < -EncoderState.Factor06 Then b = -EncoderState.Factor06
+                If b > EncoderState.AmplitudeMax Then b = EncoderState.AmplitudeMax
+                If b < -EncoderState.AmplitudeMax Then b = -EncoderState.AmplitudeMax
                 bufferDCTrace(i) = b
                 'end mean
             Next
@@ -219,8 +219,8 @@ Public Class dlgSubDC
 
         '>>in Page Mode
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim f As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 '>> change to DC Trace
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = "S129"
@@ -230,16 +230,16 @@ Public Class dlgSubDC
                 Dim LenChrTrace_OF As Long
                 LenChrTrace_OF = LOF(FileNumOF)  ' Length of file in bytes
 
-                EncoderState.Long19 = LenChrTrace_OF
+                EncoderState.TraceFileLength = LenChrTrace_OF
                 FileClose(FileNumOF)
-                ' Int07 is recounted from the output file: 206400 bytes with SampleCount = 512 gives
+                ' TotalTraceCount is recounted from the output file: 206400 bytes with SampleCount = 512 gives
                 ' 100.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
 
                 EncoderState.Int04 = CInt(f.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
                 f.lblSampl.Text = CStr(EncoderState.SampleCount)
-                f.lblRange.Text = Format(EncoderState.Factor05, "0.00")
+                f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.00")
                 '-- change to DC Trace
 
                 f.lblTempF.Text = SignalBuffers.FileTitle
@@ -268,10 +268,10 @@ EndSub:
         ReDim GSample(0)
         LPos = 0
         If Not RunFlags.IsCancelled Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
-                Dim f As MainForm = CType(EncoderState.Form03, MainForm)
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 f.lblSampl.Text = CStr(EncoderState.SampleCount)
-                f.lblRange.Text = Format(EncoderState.Factor05, "0.00")
+                f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.00")
 
                 EncoderState.Text12 = f.lblTempF.Text
                 Application.DoEvents()
@@ -286,7 +286,7 @@ EndSub:
             End If
             With Me.PrBar
                 .Minimum = 0
-                .Maximum = EncoderState.Int07 + 1
+                .Maximum = EncoderState.TotalTraceCount + 1
                 .Value = 0
             End With
             StopLoad = False

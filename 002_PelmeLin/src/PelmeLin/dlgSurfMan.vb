@@ -27,7 +27,7 @@ Public Class dlgSurfMan
             EncoderState.Flag34 = False
         End If
         TextBox1.Text = RunFlags.dWideScan
-        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.Factor05
+        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.TimeRangeNs
         If SignalBuffers.RepeatCount <= 0 Then
             SignalBuffers.RepeatCount = 0
         End If
@@ -58,19 +58,19 @@ Public Class dlgSurfMan
         End If
         prevs = TextBox1.Text
         ' Keeps the skip below the full time range, so part of each trace always remains.
-        If prevs >= EncoderState.Factor05 Or prevs < 0 Then
+        If prevs >= EncoderState.TimeRangeNs Or prevs < 0 Then
             MsgBox(StatusMessages.Value2)
             Exit Sub
         End If
         ' Converts nanoseconds to samples; e.g. 5 ns on a 50 ns range of 512 samples gives 51.2.
-        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.Factor05
+        SignalBuffers.RepeatCount = prevs * EncoderState.SampleCount / EncoderState.TimeRangeNs
         If SignalBuffers.RepeatCount <= 0 Then
             SignalBuffers.RepeatCount = 0
         End If
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         If Not RunFlags.IsCancelled Then
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                With DirectCast(EncoderState.Form03, MainForm)
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                With DirectCast(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text12 = .lblTempF.Text
                     filenbr = FreeFile()
                     FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
@@ -91,9 +91,9 @@ Public Class dlgSurfMan
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
 
-        EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-        If TypeOf (EncoderState.Form03) Is MainForm Then
-            With DirectCast(EncoderState.Form03, MainForm)
+        EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+        If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+            With DirectCast(EncoderState.ActiveScanForm, MainForm)
                 ' The cancel path only resets flags and repaints the ruler and waterfall; no file
                 ' is touched.
                 SignalBuffers.IsLooped = False
@@ -121,7 +121,7 @@ Public Class dlgSurfMan
         Translation()
         OK_Button.Enabled = True
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 0
         Dim ci As CultureInfo = New CultureInfo("en-US")
         CultureInfo.DefaultThreadCurrentCulture = ci
@@ -170,10 +170,10 @@ Public Class dlgSurfMan
         Dim LengthFile As Long = LOF(filenbr)
         ' The trace count comes from the file size; e.g. 20640 bytes with 512 samples give 20640 /
         ' 4 / 516 = 10 traces.
-        EncoderState.Int07 = CInt(LengthFile / 4 / (EncoderState.SampleCount + 4))
+        EncoderState.TotalTraceCount = CInt(LengthFile / 4 / (EncoderState.SampleCount + 4))
         If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07
+            PrBar.Maximum = EncoderState.TotalTraceCount
             PrBar.Value = 0
         End If
         Dim addS, R, J As Integer
@@ -195,7 +195,7 @@ Public Class dlgSurfMan
             Loop Until Sa > 20
         End If
 
-        For I = 0 To EncoderState.Int07
+        For I = 0 To EncoderState.TotalTraceCount
 
             Application.DoEvents()
 
@@ -286,17 +286,17 @@ Public Class dlgSurfMan
         End If
 
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
-            If TypeOf (EncoderState.Form03) Is MainForm Then
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
-                Dim mdichild As MainForm = EncoderState.Form03
+                Dim mdichild As MainForm = EncoderState.ActiveScanForm
                 If Not RunFlags.SuppressResult Then
                     EncoderState.Text12 = SignalBuffers.FileTitle
                     EncoderState.SampleCount = HB
                     mdichild.lblSampl.Text = (EncoderState.SampleCount)
                     ' The range scales with the sample count; e.g. keeping 464 of 512 samples on a
                     ' 50 ns range gives about 45.3 ns.
-                    EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
-                    mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
+                    EncoderState.TimeRangeNs = (EncoderState.SampleCount) * EncoderState.TimeRangeNs / NumSOut
+                    mdichild.lblRange.Text = Format(EncoderState.TimeRangeNs, "###0.#")
                     Me.Cursor = Cursors.Default
                     Me.Close()
                 End If
@@ -306,29 +306,29 @@ Public Class dlgSurfMan
         End If
 
         If Not RunFlags.IsCancelled Then
-            EncoderState.Form03 = My.Forms.MDIParent1.ActiveMdiChild
-            If TypeOf (EncoderState.Form03) Is MainForm Then
-                Dim mdichild As MainForm = EncoderState.Form03
+            EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
+            If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
+                Dim mdichild As MainForm = EncoderState.ActiveScanForm
                 SignalBuffers.IsValid = False
                 mdichild.Cursor = Cursors.Default
                 EncoderState.SampleCount = HB
                 mdichild.lblStart.Text = CStr(0)
                 mdichild.lblEnd.Text = CStr(HB)
                 mdichild.lblSampl.Text = (EncoderState.SampleCount)
-                EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
-                mdichild.lblRange.Text = Format(EncoderState.Factor05, "###0.#")
+                EncoderState.TimeRangeNs = (EncoderState.SampleCount) * EncoderState.TimeRangeNs / NumSOut
+                mdichild.lblRange.Text = Format(EncoderState.TimeRangeNs, "###0.#")
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = "Surface"
                 Dim fnum As Integer = FreeFile()
                 FileOpen(fnum, EncoderState.Text59, OpenMode.Binary)
-                EncoderState.Long19 = LOF(fnum)
+                EncoderState.TraceFileLength = LOF(fnum)
                 FileClose(fnum)
                 ' The trace count is recomputed from the new file using the reduced sample count.
-                EncoderState.Int07 = CInt(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4))
+                EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4))
                 EncoderState.Int04 = mdichild.lblEnd.Text
                 ScanListUpdater.UpdateScanLists()
                 mdichild.lblEnd.Text = CStr(NumSNew)
-                mdichild.lblRange_end.Text = CStr(EncoderState.Factor05)
+                mdichild.lblRange_end.Text = CStr(EncoderState.TimeRangeNs)
                 mdichild.lblTempF.Text = SignalBuffers.FileTitle
                 mdichild.GetValue()
                 EncoderState.Text12 = mdichild.lblTempF.Text
@@ -351,7 +351,7 @@ Public Class dlgSurfMan
 
         If RunFlags.IsCancelled Then
             EncoderState.Text12 = SignalBuffers.FileTitle
-            EncoderState.Factor05 = (EncoderState.SampleCount) * EncoderState.Factor05 / NumSOut
+            EncoderState.TimeRangeNs = (EncoderState.SampleCount) * EncoderState.TimeRangeNs / NumSOut
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
             RunFlags.IsCancelled = False
         End If

@@ -33,7 +33,7 @@ Nxt:
         Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
 
         PrBar.Minimum = 0
-        PrBar.Maximum = EncoderState.Int07
+        PrBar.Maximum = EncoderState.TotalTraceCount
 
         PrBar.Value = 0
         '----------------------------------
@@ -45,8 +45,8 @@ Nxt:
         ' This sets the default for threads created later; the running thread's culture is not
         ' changed here.
         CultureInfo.DefaultThreadCurrentCulture = ci
-        If TypeOf EncoderState.Form03 Is MainForm Then
-            Dim f As MainForm = CType(EncoderState.Form03, MainForm)
+        If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+            Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             EncoderState.Text12 = f.lblTempF.Text
             ' MA reads every trace from NumF and closes it when done.
             FileOpen(NumF, EncoderState.Text12, OpenMode.Binary)
@@ -103,11 +103,11 @@ Nxt:
         cr = LOF(NumF)
         ' Trace count from the file length. Example: SampleCount = 512 gives 2064-byte records, so a
         ' 206400-byte file holds 100 traces.
-        EncoderState.Int07 = CType(cr / 4 / (EncoderState.SampleCount + 4), Integer)
+        EncoderState.TotalTraceCount = CType(cr / 4 / (EncoderState.SampleCount + 4), Integer)
 
         If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
             PrBar.Minimum = 0
-            PrBar.Maximum = EncoderState.Int07
+            PrBar.Maximum = EncoderState.TotalTraceCount
             PrBar.Value = 0
         End If
 
@@ -117,7 +117,7 @@ Nxt:
 
         ' Estimates the surface from the first 10 traces only (all of a shorter file); this scan starts at sample 1, while
         ' the min/max search and the per-trace scan start at 3.
-        For ik = 1 To Math.Min(10, EncoderState.Int07)
+        For ik = 1 To Math.Min(10, EncoderState.TotalTraceCount)
             System.Windows.Forms.Application.DoEvents()
 
             If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
@@ -149,7 +149,7 @@ Nxt:
         ' Rounds lShift down to a multiple of 4, e.g. 474 becomes 472.
         If Not (lShift / 4 = Fix(lShift / 4)) Then lShift = CLng(Fix(lShift / 4) * 4)
 
-        For km = 0 To EncoderState.Int07
+        For km = 0 To EncoderState.TotalTraceCount
 
             System.Windows.Forms.Application.DoEvents()
             If RunFlags.IsInteractive = False And RunFlags.IsCancelled = False Then
@@ -259,12 +259,12 @@ Nxt:
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
                 'Рисуем поверхность рассчитанного файла сглаживания
-                If TypeOf EncoderState.Form03 Is MainForm Then
-                    Dim f As MainForm = CType(EncoderState.Form03, MainForm)
+                If TypeOf EncoderState.ActiveScanForm Is MainForm Then
+                    Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                     EncoderState.Text12 = SignalBuffers.FileTitle
                     f.lblSampl.Text = CStr(EncoderState.SampleCount)
-                    EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / lSmp
-                    f.lblRange.Text = Format(EncoderState.Factor05, "0000")
+                    EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / lSmp
+                    f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0000")
                     Me.Cursor = Cursors.Default
                     Me.Close()
                 End If
@@ -275,28 +275,28 @@ Nxt:
         '=========================================
         If RunFlags.IsCancelled = True Then
             EncoderState.Text12 = SignalBuffers.FileTitle
-            EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / (lSmp)      'Здесь полная ширина трассы
+            EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / (lSmp)      'Здесь полная ширина трассы
             My.Forms.dlgBath.Label1.Text = EncoderState.Text12
         End If
         '=========================================
         If RunFlags.IsCancelled = False Then
-            If TypeOf EncoderState.Form03 Is MainForm Then
+            If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 SignalBuffers.IsValid = False
-                Dim f As MainForm = CType(EncoderState.Form03, MainForm)
+                Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
                 EncoderState.Text59 = SignalBuffers.FileTitle
                 RuntimeState.CurrentSampleName = ""
                 Dim iFile As Integer = FreeFile()
                 FileOpen(iFile, EncoderState.Text59, OpenMode.Binary)
-                EncoderState.Long19 = LOF(iFile)
+                EncoderState.TraceFileLength = LOF(iFile)
                 FileClose(iFile)
                 ' Recounted from the written file, whose records keep the SampleCount + 4 layout.
-                EncoderState.Int07 = CType(EncoderState.Long19 / 4 / (EncoderState.SampleCount + 4), Integer)
+                EncoderState.TotalTraceCount = CType(EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4), Integer)
                 EncoderState.Int04 = CInt(f.lblEnd.Text)
                 ScanListUpdater.UpdateScanLists()
                 f.Cursor = Cursors.Default
                 f.lblSampl.Text = CStr(EncoderState.SampleCount)
-                EncoderState.Factor05 = EncoderState.SampleCount * EncoderState.Factor05 / lSmp
-                f.lblRange.Text = Format(EncoderState.Factor05, "0000")
+                EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / lSmp
+                f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0000")
                 f.lblTempF.Text = SignalBuffers.FileTitle
                 f.lblSurf.Text = ""
                 'Номер реализации поверхности f..................

@@ -30,7 +30,7 @@ Public Class dlgTimeDist
     End Sub
 
     Private Sub dlgTimeDist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        PrBar.Maximum = Int07
+        PrBar.Maximum = TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
 
@@ -129,10 +129,10 @@ Public Class dlgTimeDist
         Dim frm As MainForm
 
         formCorr = MDIParent1.ActiveMdiChild
-        Form03 = formCorr
+        ActiveScanForm = formCorr
 
         ' If the active MDI child is not a MainForm, the click does nothing.
-        If TypeOf Form03 Is MainForm Then
+        If TypeOf ActiveScanForm Is MainForm Then
             frm = DirectCast(formCorr, MainForm)
 
             If txtDist.Text = "" Or Val(txtDist.Text) < 0 Then
@@ -203,7 +203,7 @@ Public Class dlgTimeDist
                 End If
                 txtUM.Text = CStr(CType(dzt, Single))
 
-                ReDim App.SignalBuffers.SegmentStarts(Int07)
+                ReDim App.SignalBuffers.SegmentStarts(TotalTraceCount)
 
                 Dist = CType((txtDist.Text), Single)
 
@@ -220,17 +220,17 @@ Public Class dlgTimeDist
                     FileLength = LOF(Nlin)
                     ' Each temp record is SampleCount + 4 Singles of 4 bytes. With SampleCount = 512, a
                     ' 2,064,000-byte file gives 1000 traces.
-                    Int07 = CInt(FileLength / 4 / (App.Globals.SampleCount + 4))
+                    TotalTraceCount = CInt(FileLength / 4 / (App.Globals.SampleCount + 4))
                     ' FlgTimeS is traces per distance unit, floored: 1005 traces over distance 10
-                    ' gives 100. When CLng(Dist) is 0 (Dist below 0.5), neither Int07 nor FlgTimeS
+                    ' gives 100. When CLng(Dist) is 0 (Dist below 0.5), neither TotalTraceCount nor FlgTimeS
                     ' is recomputed, and the previous values are used.
-                    FlgTimeS = CShort(Math.Floor(Int07 / NumTInc))
+                    FlgTimeS = CShort(Math.Floor(TotalTraceCount / NumTInc))
                 End If
 
                 ' n is the marker step in traces: 100 traces per unit × time 0.1 gives 10. CInt
                 ' rounds, so a product under 0.5 gives 0 and no start markers are placed.
                 n = CInt(FlgTimeS * CSng(txtUM.Text))
-                PrBar.Maximum = Int07
+                PrBar.Maximum = TotalTraceCount
                 PrBar.Minimum = 0
                 PrBar.Value = 0
                 Dim Rec As Long
@@ -248,14 +248,14 @@ Public Class dlgTimeDist
                 Dim EndM As Single
                 Dim NLoc1 As Long
                 Dim ValT As Int16
-                StartM = Factor06
-                EndM = Factor06 * -1
+                StartM = AmplitudeMax
+                EndM = AmplitudeMax * -1
                 retRec = 0
                 ValT = App.Globals.SampleCount + 4
 
                 ReDim ArrPr(ValT - 1)
 
-                For Rec = 0 To Int07 - 1
+                For Rec = 0 To TotalTraceCount - 1
                     PrBar.Value = Rec
                     Application.DoEvents()
                     ' FileGet and FilePut positions are 1-based. With SampleCount = 512 a record is
@@ -269,7 +269,7 @@ Public Class dlgTimeDist
 
 
                     ' Existing markers are found by the first Single of a trace equalling
-                    ' +Factor06 or -Factor06 exactly. Both kinds are rewritten as end markers and
+                    ' +AmplitudeMax or -AmplitudeMax exactly. Both kinds are rewritten as end markers and
                     ' flagged 2. This must follow the record FilePut above, which would otherwise
                     ' overwrite the rewrite.
                     If frm.lblMarkerAm.Text > 0 Then
@@ -285,9 +285,9 @@ Public Class dlgTimeDist
                 If n > 0 Then
 
                     ' retVal is 0 here, and VB evaluates For bounds once, so start markers go on
-                    ' traces 0, n, 2n and so on up to Int07 - 1. A flag of 1 replaces any flag of 2
+                    ' traces 0, n, 2n and so on up to TotalTraceCount - 1. A flag of 1 replaces any flag of 2
                     ' already set on the same trace.
-                    For Rec = 0 To Int07 - 1 - retVal Step n
+                    For Rec = 0 To TotalTraceCount - 1 - retVal Step n
                         Application.DoEvents()
                         PrBar.Value = Rec
                         NLoc1 = Rec * ((App.Globals.SampleCount + 4) * 4) + 1
@@ -330,7 +330,7 @@ Public Class dlgTimeDist
 
             End If
         End If
-        PrBar.Maximum = Int07
+        PrBar.Maximum = TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
 
@@ -401,7 +401,7 @@ Public Class dlgTimeDist
         FilePut(Nlin, TmpData, 32)
         App.BinaryDataLoader.FrameCount = Long07
         FilePut(Nlin, App.BinaryDataLoader.FrameCount, 34)
-        App.BinaryDataLoader.GainLeft = Factor05
+        App.BinaryDataLoader.GainLeft = TimeRangeNs
         FilePut(Nlin, App.BinaryDataLoader.GainLeft, 36)
         FilePut(Nlin, App.BinaryDataLoader.GainRight, 40)
         FilePut(Nlin, App.BinaryDataLoader.MinLevel, 44)
@@ -461,7 +461,7 @@ Public Class dlgTimeDist
         nHead = CInt(App.Globals.SampleCount + 20)
         ReDim ArrDataI(nHead)
 
-        PrBar.Maximum = Int07 + 1
+        PrBar.Maximum = TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
@@ -473,12 +473,12 @@ Public Class dlgTimeDist
 
         Dim ValRec As Long = 0
         Dim ValDzt As Long = 0
-        For Rec = 0 To Int07 - 1
+        For Rec = 0 To TotalTraceCount - 1
             Application.DoEvents()
             PrBar.Value = Rec
             NLoc = Rec * (App.Globals.SampleCount + 4) * 4 + 1
             If NLoc + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(NLin2) Then Exit For
-            ' Trims the output at Dist × FlgTimeS traces. With Int07 = 1005 and Dist = 10,
+            ' Trims the output at Dist × FlgTimeS traces. With TotalTraceCount = 1005 and Dist = 10,
             ' FlgTimeS is 100, so the loop stops at Rec 1000 and the last 5 traces are dropped.
             ' ValDzt records that cut.
             If Rec / FlgTimeS >= CSng(txtDist.Text) Then
@@ -490,9 +490,9 @@ Public Class dlgTimeDist
             If Short05 = 32 Then
                 Dim x As Single
 
-                ' Scales so that Factor06 maps to 32767. Every branch clamps to ±32767, so -32768
+                ' Scales so that AmplitudeMax maps to 32767. Every branch clamps to ±32767, so -32768
                 ' is never written.
-                x = Factor06 / 32767.0F
+                x = AmplitudeMax / 32767.0F
                 For n = 0 To (App.Globals.SampleCount - 1)
 
                     NumR = CLng(ArrPr(n) / x)
@@ -530,8 +530,8 @@ Public Class dlgTimeDist
 
         Next
         ' ValDzt stays 0 when the distance limit is never reached, as on the end-of-file exit
-        ' above, so all Int07 traces are kept.
-        If ValDzt = 0 Then ValDzt = Int07
+        ' above, so all TotalTraceCount traces are kept.
+        If ValDzt = 0 Then ValDzt = TotalTraceCount
         Dim cmdInt As Int16
         cmdInt = -32767
         Dim NumT As Integer
@@ -556,7 +556,7 @@ Public Class dlgTimeDist
             Next
         End If
 
-        PrBar.Maximum = Int07 + 1
+        PrBar.Maximum = TotalTraceCount + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
