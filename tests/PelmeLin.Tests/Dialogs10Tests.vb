@@ -2,9 +2,9 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The processing dialogs of issue 10 on a small working file (Globals.Text12: per trace SampleCount
+''' The processing dialogs of issue 10 on a small working file (Globals.WorkFilePath: per trace SampleCount
 ''' Singles plus 4 trailer Singles). Macro entries run as dlgOpenMacro calls them
-''' (IsInteractive set, the result handed on in Text12); a batch run (IsCancelled) hands it on the
+''' (IsInteractive set, the result handed on in WorkFilePath); a batch run (IsCancelled) hands it on the
 ''' same way.
 ''' </summary>
 Public Class Dialogs10Tests
@@ -40,7 +40,7 @@ Public Class Dialogs10Tests
 
         Call New PelmeLin.dlgSubDC().RunAsMacro()
 
-        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.Equal(App.Globals.TotalTraceCount, result.Length)
         For Each t In result
             ' Samples 1..7 have the mean 9 + 10k, so sample 5 becomes 1 and sample 1 (-3) is clipped.
@@ -59,7 +59,7 @@ Public Class Dialogs10Tests
 
         Call New PelmeLin.dlgStack().MStack()
 
-        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.Equal(2, result.Length)
         Assert.Equal(2, App.Globals.TotalTraceCount)
         Assert.Equal(3.0F, result(0)(3), 4)
@@ -75,7 +75,7 @@ Public Class Dialogs10Tests
 
         Call New PelmeLin.dlgSMean().MDewow()
 
-        Dim result = ReadTraces(App.Globals.Text12, 16)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 16)
         Assert.Equal(2, result.Length)
         Assert.Equal(0.0F, result(0)(3), 4)
         Assert.Equal(7.0F, result(0)(1), 4)
@@ -91,7 +91,7 @@ Public Class Dialogs10Tests
 
         Call New PelmeLin.dlgBkGr().MBackG()
 
-        Dim result = ReadTraces(App.Globals.Text12, 8)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.NotEmpty(result)
         For Each t In result
             Assert.Equal(0.0F, t(5), 4)
@@ -110,7 +110,7 @@ Public Class Dialogs10Tests
         Call New PelmeLin.dlgGain().MGain()
 
         ' 0 dB to 20 dB is a factor 1 to 10 over 10 samples; sample 5 takes the factor of index 4.
-        Dim result = ReadTraces(App.Globals.Text12, 10)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 10)
         Assert.Equal(4.6F, result(1)(5), 3)
         Assert.Equal(1.0F, result(1)(2), 4)
     End Sub
@@ -150,7 +150,7 @@ Public Class Dialogs10Tests
 
         ' 0 dB to 20 dB is a factor 1 at index 0 to 10 at index 9, as 1 + 9 (k² - 1) / 99 for k = index + 1;
         ' sample i takes the factor of index i - 1.
-        Dim result = ReadTraces(App.Globals.Text12, 10)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 10)
         Assert.Equal(1 + 9 * (9 - 1) / 99.0F, result(1)(3), 3)
         Assert.Equal(1 + 9 * (81 - 1) / 99.0F, result(1)(9), 3)
     End Sub
@@ -200,7 +200,7 @@ Public Class Dialogs10Tests
 
         Assert.Equal(12, App.Globals.SampleCount)
         Assert.Equal(12.0F, App.Globals.TimeRangeNs, 4)
-        Dim result = ReadTraces(App.Globals.Text12, 12)
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 12)
         Assert.NotEmpty(result)
         Assert.Equal(9.0F, result(0)(5), 4)
     End Sub
@@ -228,7 +228,7 @@ Public Class Dialogs10Tests
         Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
         Assert.Equal(1, closer.Texts.Count)
         Assert.Equal(3, App.Globals.TotalTraceCount)
-        Assert.Equal(source, App.Globals.Text12)
+        Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
     <Fact>
@@ -242,7 +242,7 @@ Public Class Dialogs10Tests
         Next
         Assert.Equal(3, closer.Texts.Count)
         Assert.Equal(3, App.Globals.TotalTraceCount)
-        Assert.Equal(source, App.Globals.Text12)
+        Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
     ''' <summary>
@@ -252,7 +252,7 @@ Public Class Dialogs10Tests
     <Fact>
     Public Sub SkipAndCompressClosedWhileRunningKeepTheScan()
         Dim source = WorkingFile(8, Enumerable.Range(0, 6).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
-        App.Globals.Text23 = source
+        App.Globals.OpenedFilePath = source
         App.Globals.Long16 = 500
         Dim closer As New MessageBoxCloser()
         Using skip As New PelmeLin.dlgSkip(), compress As New PelmeLin.dlgCompress()
@@ -265,7 +265,7 @@ Public Class Dialogs10Tests
                 dialog.Form.ShowDialog()
                 Assert.Equal(6, App.Globals.TotalTraceCount)
                 Assert.Equal(500, App.Globals.Long16)
-                Assert.Equal(source, App.Globals.Text12)
+                Assert.Equal(source, App.Globals.WorkFilePath)
             Next
             Assert.False(File.Exists(CStr(GetType(PelmeLin.dlgSkip).GetField("TempF1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(skip))))
         End Using
@@ -277,7 +277,7 @@ Public Class Dialogs10Tests
         Using image As New Bitmap(20, 10)
             image.Save(picture, System.Drawing.Imaging.ImageFormat.Png)
         End Using
-        App.Globals.Text67 = picture
+        App.Globals.ShownImagePath = picture
         Dim viewer As New PelmeLin.ShowImage()
 
         viewer.LoadConfiguredImage()
@@ -307,7 +307,7 @@ Public Class Dialogs10Tests
         Dim closer As New MessageBoxCloser()
         Run(dialog, "OK_Button_Click", Nothing, EventArgs.Empty)
         Assert.Equal(1, closer.Texts.Count)
-        Assert.Equal(source, App.Globals.Text12)
+        Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
     <Fact>
@@ -337,7 +337,7 @@ Public Class Dialogs10Tests
         ' Recorded runs, as from the dialogs' own buttons; the next step reads the previous result.
         WorkingFile(16, data)
         Run(New PelmeLin.dlgSubDC(), "SubtractDC")
-        App.Globals.Text12 = App.SignalBuffers.FileTitle
+        App.Globals.WorkFilePath = App.SignalBuffers.FileTitle
         Dim dewow As New PelmeLin.dlgSMean()
         dewow.txtTW.Text = "5"
         Run(dewow, "OK_Button_Click", Nothing, EventArgs.Empty)

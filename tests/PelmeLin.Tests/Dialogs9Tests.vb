@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' The issue-9 dialogs: each test builds a small working file (per trace SampleCount Singles plus 4,
-''' as the loaders write App.Globals.Text12) or the lists a form fills, and drives the form through
+''' as the loaders write App.Globals.WorkFilePath) or the lists a form fills, and drives the form through
 ''' its own handlers and entry points.
 ''' </summary>
 Public Class Dialogs9Tests
@@ -58,8 +58,8 @@ Public Class Dialogs9Tests
         Using f As New Migration()
             f.ResetAndRun()
         End Using
-        Assert.NotEqual(source, App.Globals.Text12)
-        Assert.Equal(New FileInfo(source).Length, New FileInfo(App.Globals.Text12).Length)
+        Assert.NotEqual(source, App.Globals.WorkFilePath)
+        Assert.Equal(New FileInfo(source).Length, New FileInfo(App.Globals.WorkFilePath).Length)
     End Sub
 
     <Fact>
@@ -76,7 +76,7 @@ Public Class Dialogs9Tests
         End Using
         Assert.Equal(128L, App.Globals.SampleCount)
         ' The writing pass takes records 0 to TotalTraceCount - 1, so all 6 traces come out.
-        Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.Text12).Length)
+        Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.WorkFilePath).Length)
     End Sub
 
     ''' <summary>GPSPos's coordinate table of the positions set, without the grid columns: its non-blank lines.</summary>
@@ -130,10 +130,10 @@ Public Class Dialogs9Tests
         GeneralSettings.LastOpenTicks = 40
         TimingSettings.TimingFlagA = 1
         TimingSettings.TimingFlagB = paper
-        App.Globals.Text01 = Path.Combine(_folder, "settings.ini")
+        App.Globals.IniFilePath = Path.Combine(_folder, "settings.ini")
         ' The PDF is named folder & separator & name & extension (hidden strings): it lands in _folder.
-        App.Globals.Text56 = Path.Combine(_folder, "pdf")
-        App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+        App.Globals.PdfOutputFolder = Path.Combine(_folder, "pdf")
+        App.Globals.OpenedFilePath = Path.Combine(_folder, "line7.gsf")
     End Sub
 
     <Fact>
@@ -150,7 +150,7 @@ Public Class Dialogs9Tests
             f.OK_Button.PerformClick()
             Assert.Empty(boxes.Texts)
         End Using
-        Dim pdf = App.Globals.Text56 & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453)
+        Dim pdf = App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453)
         Dim content = File.ReadAllText(pdf, System.Text.Encoding.ASCII)
         Assert.StartsWith("%PDF", content)
         Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(content, "/Type\s*/Page[^s]").Count)
@@ -171,7 +171,7 @@ Public Class Dialogs9Tests
             f.OK_Button.PerformClick()
         End Using
         Assert.Empty(boxes.Texts)
-        Dim content = File.ReadAllText(App.Globals.Text56 & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
+        Dim content = File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
         ' The numbers shown on the line that holds the most of them, the ruler: each at its own x.
         Dim numbers = System.Text.RegularExpressions.Regex.Matches(content, "([-\d.]+) ([-\d.]+) Td\s*\(\d+\) Tj").Cast(Of System.Text.RegularExpressions.Match)()
         Dim ruler = numbers.GroupBy(Function(m) m.Groups(2).Value).OrderByDescending(Function(g) g.Count()).First()
@@ -181,12 +181,12 @@ Public Class Dialogs9Tests
     <Fact>
     Public Sub DialogsRefuseEmptyAndWrongFields()
         WriteTraces(40, 32)
-        Dim source = App.Globals.Text12
+        Dim source = App.Globals.WorkFilePath
         RuntimeOptions.Height = 0
         RuntimeOptions.Names = {"Layer 1"}
         RuntimeOptions.Levels = {0.1F}
-        App.Globals.Text56 = Path.Combine(_folder, "pdf")
-        App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+        App.Globals.PdfOutputFolder = Path.Combine(_folder, "pdf")
+        App.Globals.OpenedFilePath = Path.Combine(_folder, "line7.gsf")
         Dim boxes As New MessageBoxCloser()
         Using layer As New LayerSettings()
             layer.Show()
@@ -216,7 +216,7 @@ Public Class Dialogs9Tests
             Assert.Contains(StringTable.DecodeString(62462), boxes.Texts.Last())
         End Using
         Using topography As New TopC()
-            App.Globals.Text23 = Path.Combine(_folder, "line7.gsf")
+            App.Globals.OpenedFilePath = Path.Combine(_folder, "line7.gsf")
             topography.Show()
             topography.Visible = True
             AppSettings3.IsReady = False
@@ -230,7 +230,7 @@ Public Class Dialogs9Tests
             Assert.False(gps.Button1.Enabled)
         End Using
         Assert.Equal(5, boxes.Texts.Count)
-        Assert.Equal(source, App.Globals.Text12)
+        Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
     ''' <summary>
@@ -285,7 +285,7 @@ Public Class Dialogs9Tests
 
     <Fact>
     Public Sub FileInformationListsTheHeaderOfAConvertedFile()
-        App.Globals.Text23 = WriteTraces(40, 32)
+        App.Globals.OpenedFilePath = WriteTraces(40, 32)
         App.Globals.Flag07 = False : App.Globals.Flag09 = False : App.Globals.Flag10 = False : App.Globals.Flag11 = False
         App.Globals.Flag13 = False : App.Globals.Flag14 = False : App.Globals.Flag15 = False : App.Globals.Flag16 = False
         App.Globals.Flag08 = True
@@ -309,7 +309,7 @@ Public Class Dialogs9Tests
         For Each name In {"Pal1", "Pal2", "Pal3", "Pal4", "Pal5", "Pal6", "palefault.bmp", "paHigh.bmp", "paLow.bmp", "paVHigh.bmp", "paVLow.bmp", "paStandard.bmp"}
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(_folder, name))
         Next
-        App.Globals.Text44 = _folder & Path.DirectorySeparatorChar
+        App.Globals.InstallFolder = _folder & Path.DirectorySeparatorChar
         File.WriteAllBytes(Path.Combine(_folder, "Pal2"), New Byte(1047) {})
         Using palettes As New PelmeLin.GoogPalette_dl()
             palettes.Show()
@@ -325,9 +325,9 @@ Public Class Dialogs9Tests
     Public Sub ChosenReportPaletteColoursTheReportColourBar()
         ' The palette that GoogPalette_dl's OK hands to CustomReport.ChangePalette: a 24-byte header,
         ' then red, green, blue and a spare byte per entry; entry i is (i, 255 - i, 7).
-        App.Globals.Text44 = _folder & Path.DirectorySeparatorChar
+        App.Globals.InstallFolder = _folder & Path.DirectorySeparatorChar
         App.Globals.Text72 = "report.pal"
-        Using w As New BinaryWriter(File.Create(App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72))
+        Using w As New BinaryWriter(File.Create(App.Globals.InstallFolder & App.StringTable.DecodeString(15191) & App.Globals.Text72))
             w.Write(New Byte(23) {})
             For i = 0 To 255
                 w.Write(New Byte() {CByte(i), CByte(255 - i), 7, 0})

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The App loaders turn a data file into the working temp file (Globals.Text12: per trace SampleCount
+''' The App loaders turn a data file into the working temp file (Globals.WorkFilePath: per trace SampleCount
 ''' Singles plus 4: latitude, longitude, elevation, spare; a marker is ±AmplitudeMax in the first
 ''' sample). Each test writes a small file of the loader's format and calls the loader as
 ''' MDIParent1.OpenfileNow does once the extension has matched.
@@ -15,18 +15,18 @@ Public Class LoadersTests
     End Sub
 
     Private Shared Function ReadWorkingFile() As Single()
-        Dim bytes = File.ReadAllBytes(App.Globals.Text12)
+        Dim bytes = File.ReadAllBytes(App.Globals.WorkFilePath)
         Return Enumerable.Range(0, bytes.Length \ 4).Select(Function(i) BitConverter.ToSingle(bytes, i * 4)).ToArray()
     End Function
 
     ''' <summary>What OpenfileNow sets before it calls a reader.</summary>
     Private Sub PrepareOpen(fileName As String)
-        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
-        File.WriteAllBytes(App.Globals.Text12, {})
-        App.Globals.Flag19 = True
-        App.Globals.Text23 = fileName
-        App.Globals.Text22 = fileName
-        App.Globals.Flag05 = False
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
+        File.WriteAllBytes(App.Globals.WorkFilePath, {})
+        App.Globals.LoadSucceeded = True
+        App.Globals.OpenedFilePath = fileName
+        App.Globals.InputFilePath = fileName
+        App.Globals.StopRequested = False
         App.AppSettings3.IsReady = False
         App.PlotSettings.StartTicks = 0
         App.PlotSettings.LastDrawTicks = 0
@@ -72,7 +72,7 @@ Public Class LoadersTests
 
         App.BinaryConverter.Convert()
 
-        Assert.True(App.Globals.Flag19)
+        Assert.True(App.Globals.LoadSucceeded)
         Assert.Equal(8L, CLng(App.Globals.SampleCount))
         Assert.Equal(1, CInt(App.Globals.Int10))
         ' Profiles 0 and 1 are written; the tag of profile 0 marks its own record.
@@ -97,7 +97,7 @@ Public Class LoadersTests
 
         App.BinaryConverter.Convert()
 
-        Assert.True(App.Globals.Flag19)
+        Assert.True(App.Globals.LoadSucceeded)
         Assert.Equal(8, CInt(App.Globals.Short05))
         Assert.Equal({5.0F, 6.0F, 7.0F, 8.0F, -3.0F, -2.0F, -1.0F, 0.0F}, ReadWorkingFile().Take(8).ToArray())
     End Sub
@@ -128,8 +128,8 @@ Public Class LoadersTests
         App.BinaryConverter.Convert()
         Assert.Equal(1, closer.Texts.Count)
 
-        Assert.False(App.Globals.Flag19)
-        Assert.Equal("", App.Globals.Text12)
+        Assert.False(App.Globals.LoadSucceeded)
+        Assert.Equal("", App.Globals.WorkFilePath)
     End Sub
 
     <Fact>
@@ -157,7 +157,7 @@ Public Class LoadersTests
         Dim fileName = Path.Combine(_folder, "record.bin")
         File.WriteAllBytes(fileName, data)
         PrepareOpen(fileName)
-        App.Globals.Flag03 = True
+        App.Globals.UsesDecimalComma = True
         App.Globals.SourceFormatCode = 6
 
         App.DataLoader.LoadDataFile()
@@ -201,7 +201,7 @@ Public Class LoadersTests
 
         App.TrackFileProcessor.Execute()
 
-        Assert.True(App.Globals.Flag19)
+        Assert.True(App.Globals.LoadSucceeded)
         Assert.Equal(5, CInt(App.Globals.TotalTraceCount))
         Assert.Equal(2, CInt(App.Globals.Int10))
         Dim traces = ReadWorkingFile()
@@ -222,15 +222,15 @@ Public Class LoadersTests
         Dim closer As New MessageBoxCloser()
         App.TrackFileProcessor.Execute()
         Assert.Equal(1, closer.Texts.Count)
-        Assert.False(App.Globals.Flag19)
+        Assert.False(App.Globals.LoadSucceeded)
 
         WriteTrackFiles("0;6;4;0;0;8;16;", True)
         PrepareOpen(Path.Combine(_folder, "survey.LQG"))
         closer = New MessageBoxCloser()
         App.TrackFileProcessor.Execute()
         Assert.True(closer.Texts.Count >= 1)
-        Assert.False(App.Globals.Flag19)
-        Assert.Equal(0L, New FileInfo(App.Globals.Text12).Length)
+        Assert.False(App.Globals.LoadSucceeded)
+        Assert.Equal(0L, New FileInfo(App.Globals.WorkFilePath).Length)
     End Sub
 
     ''' <summary>
@@ -261,7 +261,7 @@ Public Class LoadersTests
         App.PaletteCodec.WriteChannelsToFile()
         Array.Clear(App.PaletteCodec.PrimaryValues, 0, 16)
         App.PaletteCodec.ReadPaletteData()
-        App.Globals.Text25 = paletteFile
+        App.Globals.ActivePaletteFilePath = paletteFile
         App.PaletteAssets.LoadPalette()
 
         Assert.Equal(paletteFile, App.PaletteCodec.LoadedFilePath)

@@ -8,7 +8,7 @@ Public Class MDIParent1Tests
     Inherits FolderTest
 
     Public Sub New()
-        App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
+        App.Globals.IniFilePath = Path.Combine(_folder, "PelmeLin.ini")
         ClearRecentList()
     End Sub
 
@@ -20,8 +20,8 @@ Public Class MDIParent1Tests
     End Sub
 
     Private Sub AddRecent(main As PelmeLin.MDIParent1, name As String)
-        App.Globals.Text23 = Path.Combine(_folder, name)
-        App.Globals.Text43 = name
+        App.Globals.OpenedFilePath = Path.Combine(_folder, name)
+        App.Globals.OpenedFileName = name
         main.AddToRecentFiles()
     End Sub
 

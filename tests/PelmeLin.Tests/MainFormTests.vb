@@ -142,9 +142,9 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub GetImageBscan_SavesTheBscanInTheChosenFileAndFormat()
-        ' The file the save dialog returned (Text10) and its format (Short50 2 = PNG).
+        ' The file the save dialog returned (ImageSavePath) and its format (Short50 2 = PNG).
         Dim png = Path.Combine(_folder, "bscan.png")
-        App.Globals.Text10 = png
+        App.Globals.ImageSavePath = png
         App.Globals.Short50 = 2
         Using f As New PelmeLin.MainForm()
             f.picBscan_Zoom.Size = New Size(40, 30)

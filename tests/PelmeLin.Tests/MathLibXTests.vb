@@ -110,7 +110,7 @@ Public Class MathLibXTests
                 Next
             Next
         End Using
-        App.Globals.Text12 = source
+        App.Globals.WorkFilePath = source
         App.Globals.SampleCount = 64
         App.Globals.TotalTraceCount = traces.Length + 1
         App.Globals.TimeRangeNs = 64
@@ -124,9 +124,9 @@ Public Class MathLibXTests
         App.RunFlags.Width2 = highPass
         App.RunFlags.Height2 = lowPass
         Call New PelmeLin.dlgFilters().FMacro()
-        Dim bytes = File.ReadAllBytes(App.Globals.Text12)
+        Dim bytes = File.ReadAllBytes(App.Globals.WorkFilePath)
         File.Delete(source)
-        File.Delete(App.Globals.Text12)
+        File.Delete(App.Globals.WorkFilePath)
         Return traces.Select(Function(t, k) Enumerable.Range(0, 64).Select(Function(i) BitConverter.ToSingle(bytes, (k * 68 + i) * 4)).ToArray()).ToArray()
     End Function
 

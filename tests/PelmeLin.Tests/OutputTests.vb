@@ -27,7 +27,7 @@ Public Class OutputTests
                 w.Write(New Byte() {CByte(i), 0, CByte(255 - i), 0})
             Next
         End Using
-        App.Globals.Text86 = Nothing
+        App.Globals.PrintCapturePath = Nothing
         App.RuntimeOptions.Locked = True
         Dim capture As Bitmap = Nothing
         Using main As New PelmeLin.MDIParent1()
@@ -36,7 +36,7 @@ Public Class OutputTests
             Dim scan = ChildScan(main)
             WithoutLoad(My.Forms.PrintB, "PrintB_Load")
             Dim shown As EventHandler = Sub()
-                                            If App.Globals.Text86 IsNot Nothing Then capture = New Bitmap(App.Globals.Text86)
+                                            If App.Globals.PrintCapturePath IsNot Nothing Then capture = New Bitmap(App.Globals.PrintCapturePath)
                                             My.Forms.PrintB.Close()
                                         End Sub
             AddHandler My.Forms.PrintB.Shown, shown
@@ -56,7 +56,7 @@ Public Class OutputTests
             main.PrintToolStripMenuItem.PerformClick()
             RemoveHandler My.Forms.PrintB.Shown, shown
 
-            Assert.True(App.Globals.Flag39)
+            Assert.True(App.Globals.CaptureForPrint)
             Assert.NotNull(capture)
             Assert.Equal(scan.SplitContainer1.Panel1.Size, capture.Size)
             Dim blue = Color.FromArgb(255, 0, 0, 255)

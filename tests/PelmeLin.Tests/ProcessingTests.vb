@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The processing jobs of issue 14 on small working files (Globals.Text12: per trace SampleCount
+''' The processing jobs of issue 14 on small working files (Globals.WorkFilePath: per trace SampleCount
 ''' Singles plus 4 trailer Singles): stacking, a batch run with a saved macro, and resampling.
 ''' </summary>
 Public Class ProcessingTests
@@ -28,7 +28,7 @@ Public Class ProcessingTests
         Call New PelmeLin.dlgStack().MStack()
 
         ' Traces 0 and 1 hold 10s and 10s + 2 at sample s: their mean is 10s + 1 there.
-        Dim first = ReadTraces(App.Globals.Text12, 8)(0)
+        Dim first = ReadTraces(App.Globals.WorkFilePath, 8)(0)
         For s = 1 To 7
             Assert.Equal(10.0F * s + 1, first(s), 3)
         Next
@@ -42,7 +42,7 @@ Public Class ProcessingTests
     <Fact>
     Public Sub BatchListsTheSavedMacroAndWritesAnOutputPerFile()
         App.RunFlags.MacroPath = _folder
-        App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
+        App.Globals.IniFilePath = Path.Combine(_folder, "PelmeLin.ini")
         Dim main = My.Forms.MDIParent1
         main.lstMacro.Items.Clear()
         main.lstMacro.Items.Add(Chr(34) & "waitall);")

@@ -12,7 +12,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub ANewProjectIsMadeWithItsEightFolders()
         ' The program's folder holds the first language file and the dock layout the project reloads.
-        App.Globals.Text44 = _installed
+        App.Globals.InstallFolder = _installed
         StatusMessages.LanguageIndex = 0
         File.WriteAllText(_installed & "49701", "")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Menu.xml"), _installed & "47451")

@@ -18,7 +18,7 @@ Public Class StartTests
     <Fact>
     Public Sub TheShippedSettingsFileGivesAnUndoDepthTheHistoryCanUse()
         ' The settings file as the build puts it beside the program, read as the start reads it.
-        App.Globals.Text01 = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, App.StringTable.DecodeString(49496))
+        App.Globals.IniFilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, App.StringTable.DecodeString(49496))
         App.SignalBuffers.ChannelCount = 0
         Using main As New PelmeLin.MDIParent1()
             main.ReadINI()

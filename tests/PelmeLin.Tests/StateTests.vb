@@ -34,7 +34,7 @@ Public Class StateTests
 
     <Fact>
     Public Sub SettingsSavedToTheIniAreReadBackUnderTheSameNames()
-        App.Globals.Text01 = Path.Combine(_folder, "PelmeLin.ini")
+        App.Globals.IniFilePath = Path.Combine(_folder, "PelmeLin.ini")
         Using main As New PelmeLin.MDIParent1()
             App.Globals.Int03 = 3
             App.Globals.Short37 = 7

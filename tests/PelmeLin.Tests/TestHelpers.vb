@@ -119,7 +119,7 @@ Public MustInherit Class FolderTest
     ''' <summary>
     ''' Writes the traces as the working file, as the loaders write it: per trace SampleCount Singles, then
     ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets
-    ''' Text12, SampleCount and TotalTraceCount.
+    ''' WorkFilePath, SampleCount and TotalTraceCount.
     ''' </summary>
     Protected Function WorkingFile(samples As Integer, traces As Single()()) As String
         Dim name = Path.Combine(_folder, Guid.NewGuid().ToString("N") & ".tmp")
@@ -130,7 +130,7 @@ Public MustInherit Class FolderTest
                 Next
             Next
         End Using
-        App.Globals.Text12 = name
+        App.Globals.WorkFilePath = name
         App.Globals.SampleCount = samples
         App.Globals.TotalTraceCount = traces.Length
         Return name

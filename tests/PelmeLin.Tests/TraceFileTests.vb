@@ -11,7 +11,7 @@ Public Class TraceFileTests
 
     Public Sub New()
         ResetRunFlags()
-        App.Globals.Flag05 = False
+        App.Globals.StopRequested = False
         App.Globals.Flag41 = False
         App.AppSettings3.IsReady = False
     End Sub
@@ -45,11 +45,11 @@ Public Class TraceFileTests
     Private Sub ConvertSampleFile(data As Byte(), name As String)
         Dim fileName = Path.Combine(_folder, name)
         File.WriteAllBytes(fileName, data)
-        App.Globals.Text22 = fileName
-        App.Globals.Text23 = fileName
+        App.Globals.InputFilePath = fileName
+        App.Globals.OpenedFilePath = fileName
         App.Globals.LoadedFileLength = data.Length
-        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
-        App.Globals.Flag19 = True
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
+        App.Globals.LoadSucceeded = True
         Dim converter = GetType(App.Globals).Assembly.GetType("App.SampleFileConverter")
         For Each reader In {"ReadBitsPerSample", "ReadChannelCount", "ReadSampleCount"}
             Run(converter, Nothing, reader)
@@ -59,9 +59,9 @@ Public Class TraceFileTests
 
     ''' <summary>What the program's format's readers set before they read a saved file: records of SampleCount words behind a 40-byte head from byte 1500.</summary>
     Private Sub Reopen(saved As String, lastWord As Integer)
-        App.Globals.Text22 = saved
-        App.Globals.Text23 = saved
-        App.Globals.Text12 = Path.Combine(_folder, "reopened.tmp")
+        App.Globals.InputFilePath = saved
+        App.Globals.OpenedFilePath = saved
+        App.Globals.WorkFilePath = Path.Combine(_folder, "reopened.tmp")
         App.Globals.Long04 = 1500
         App.Globals.LoadedFileLength = New FileInfo(saved).Length
         App.Globals.TotalTraceCount = CInt((App.Globals.LoadedFileLength - App.Globals.Long04) / (App.Globals.SampleCount * 2 + 40))
@@ -82,7 +82,7 @@ Public Class TraceFileTests
         Call New PelmeLin.dlgFilters().FMacro()
 
         Assert.False(App.RunFlags.Aborted)
-        Assert.Equal(8, ReadTraces(App.Globals.Text12, 16).Length)
+        Assert.Equal(8, ReadTraces(App.Globals.WorkFilePath, 16).Length)
         Assert.Equal(8, App.Globals.TotalTraceCount)
     End Sub
 
@@ -106,7 +106,7 @@ Public Class TraceFileTests
         ConvertSampleFile(data, "line.dzt")
 
         Assert.Equal(5, App.Globals.TotalTraceCount)
-        Dim traces = ReadTraces(App.Globals.Text12, 8)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.Equal(5, traces.Length)
         Assert.Equal({0.0F, 402.0F, 403.0F, 404.0F, 405.0F, 406.0F, 407.0F}, traces(4).Take(7).ToArray())
     End Sub
@@ -129,7 +129,7 @@ Public Class TraceFileTests
         ConvertSampleFile(data, "line32.dzt")
 
         Assert.Equal(3, App.Globals.TotalTraceCount)
-        Dim traces = ReadTraces(App.Globals.Text12, 4)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 4)
         Assert.Equal(3, traces.Length)
         Assert.Equal({0.0F, 201.0F, 202.0F, 203.0F}, traces(2).Take(4).ToArray())
     End Sub
@@ -154,7 +154,7 @@ Public Class TraceFileTests
         Run(loader, Nothing, "ExportTrackFile")
 
         Assert.Equal(4, App.Globals.TotalTraceCount)
-        Dim traces = ReadTraces(App.Globals.Text12, 16)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 16)
         Assert.Equal(4, traces.Length)
         Assert.Equal({0.0F, 32767.0F, 0.0F, 0.0F}, traces.Select(Function(t) t(0)).ToArray())
         For k = 0 To 3
@@ -174,7 +174,7 @@ Public Class TraceFileTests
         App.Globals.Int10 = 1
         App.SignalBuffers.SegmentIndex = 0
         App.SignalBuffers.Label = ""
-        App.Globals.Text23 = Path.Combine(_folder, "line.gsf")
+        App.Globals.OpenedFilePath = Path.Combine(_folder, "line.gsf")
         Dim working = WorkingFile(6, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 6).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng((10 * k + s) * 257))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.52992")
         SaveFromScan(working, "6", "1", Sub(main)
@@ -206,7 +206,7 @@ Public Class TraceFileTests
         App.Globals.Short05 = 16
         App.Globals.Int10 = 0
         App.SignalBuffers.Label = ""
-        App.Globals.Text23 = Path.Combine(_folder, "line.gsf")
+        App.Globals.OpenedFilePath = Path.Combine(_folder, "line.gsf")
         Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) If(k = 0 And s = 2, -40000.0F, CSng(100 * k + s))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.11753")
         SaveFromScan(working, "8", "0", Sub(main)
@@ -253,7 +253,7 @@ Public Class TraceFileTests
         App.Globals.SampleCount = 16
         Reopen(plain, 15)
         Run(loader, Nothing, "ExportTrackFile")
-        Dim traces = ReadTraces(App.Globals.Text12, 16)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 16)
         Assert.Equal(8, traces.Length)
         Assert.All(traces, Sub(t) Assert.Equal(0.0F, t(0)))
     End Sub
@@ -308,7 +308,7 @@ Public Class TraceFileTests
         Run(converter, Nothing, "ScanMarkers")
         Run(converter, Nothing, "ConvertTraces")
 
-        Dim traces = ReadTraces(App.Globals.Text12, 64)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 64)
         Assert.Equal(20, traces.Length)
         Assert.Equal(Enumerable.Range(0, 20).Select(Function(k) 32767.0F * sign(k)).ToArray(), traces.Select(Function(t) t(0)).ToArray())
         Assert.Equal(1906.0F, traces(19)(5))
@@ -324,7 +324,7 @@ Public Class TraceFileTests
         App.Globals.Short05 = 16
         WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) CSng(10 * k + s)).ToArray()).ToArray())
         App.Globals.Text09 = Path.Combine(_folder, "line_USAGI.dat")
-        App.Globals.Text23 = App.Globals.Text09
+        App.Globals.OpenedFilePath = App.Globals.Text09
         File.WriteAllBytes(App.Globals.Text09, New Byte(99) {})
         Using dialog As New PelmeLin.SaveAsDat()
             dialog.Show()
@@ -350,7 +350,7 @@ Public Class TraceFileTests
             f.SetLength(3 * 12 * 4 + 6 * 4)
         End Using
         App.Globals.Text09 = Path.Combine(_folder, "short_USAGI.dat")
-        App.Globals.Text23 = App.Globals.Text09
+        App.Globals.OpenedFilePath = App.Globals.Text09
         Using dialog As New PelmeLin.SaveAsDat()
             dialog.Show()
             dialog.txtAmTr.Text = "4"
@@ -380,17 +380,17 @@ Public Class TraceFileTests
             Next
         End Using
         File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
-        App.Globals.Text22 = fileName
-        App.Globals.Text12 = Path.Combine(_folder, "work.tmp")
+        App.Globals.InputFilePath = fileName
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
         App.Globals.TotalTraceCount = 3
         App.Globals.SampleCount = 8
         App.Globals.TimeRangeNs = 50
-        App.Globals.Flag19 = False
+        App.Globals.LoadSucceeded = False
 
         App.ReportDataLoader.LoadReportData()
 
-        Assert.True(App.Globals.Flag19)
-        Dim traces = ReadTraces(App.Globals.Text12, 8)
+        Assert.True(App.Globals.LoadSucceeded)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.Equal(3, traces.Length)
         Assert.Equal({20.0F, 21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F}, traces(2).Take(8).ToArray())
     End Sub

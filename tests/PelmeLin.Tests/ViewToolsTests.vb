@@ -112,8 +112,8 @@ Public Class ViewToolsTests
                 main.MigrationToolStripMenuItem.PerformClick()
             End Using
 
-            Assert.NotEqual(working, App.Globals.Text12)
-            Dim migrated = ReadTraces(App.Globals.Text12, 64)
+            Assert.NotEqual(working, App.Globals.WorkFilePath)
+            Dim migrated = ReadTraces(App.Globals.WorkFilePath, 64)
             Assert.Equal(30, migrated.Length)
             Assert.Contains(migrated, Function(t) t.Take(64).Any(Function(v) v <> 0))
             scan.Close()

@@ -29,12 +29,12 @@ Module BinaryConverter
         Dim ch As String
         Dim infile As Integer
         infile = FreeFile()
-        FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(infile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         EncoderState.LoadedFileLength = LOF(infile)
         FileClose(infile)
         EncoderState.ByteCode01 = 12
-        ch = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
-        sourceFileName = LCase(My.Computer.FileSystem.GetName(EncoderState.Text22))
+        ch = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
+        sourceFileName = LCase(My.Computer.FileSystem.GetName(EncoderState.InputFilePath))
         ' The parameter file sits beside the data file. Its name is the data file name,
         ' lowercased, with every dot turned into an underscore. For example, "survey.dat" becomes
         ' "survey_dat" in the same folder.
@@ -56,7 +56,7 @@ Module BinaryConverter
             ' ReadParameterFile may set bytesPerSample from NAPERTURE, but the header value read
             ' at byte 21 below replaces it.
             ReadParameterFile()
-            FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+            FileOpen(infile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
             FileGet(infile, lmult, 21)
             bytesPerSample = lmult
             If bytesPerSample = 1 Then
@@ -79,8 +79,8 @@ Module BinaryConverter
 
             Dim res As MsgBoxResult
             res = MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
-            EncoderState.Flag19 = False
-            EncoderState.Text12 = ""
+            EncoderState.LoadSucceeded = False
+            EncoderState.WorkFilePath = ""
         Else
             AppState.IsLoaded = False
             EncoderState.Factor08 = 6
@@ -98,7 +98,7 @@ Module BinaryConverter
         Dim ls As Single
         Dim lf As Long = 0
 
-        FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(infile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         lf = LOF(infile)
 
         ' Header fields are stored as Singles at 1-based byte positions: 9 holds the column count,
@@ -167,7 +167,7 @@ Module BinaryConverter
         Dim vbyte As Byte = 255
         Try
             markerFileNumber = FreeFile() + 10
-            FileOpen(markerFileNumber, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(markerFileNumber, EncoderState.WorkFilePath, OpenMode.Binary)
             FilePut(markerFileNumber, vbyte, 1)
             FileClose(markerFileNumber)
         Catch ex As Exception
@@ -185,7 +185,7 @@ Module BinaryConverter
         Dim c2 As Long
         Dim c4 As Long = 0
 
-        ' Any failure shows the message unless the user cancelled. It then clears Text12, so
+        ' Any failure shows the message unless the user cancelled. It then clears WorkFilePath, so
         ' callers see no output file.
         On Error GoTo ErrHand
         My.Forms.MDIParent1.PrBar.Minimum = 0
@@ -200,12 +200,12 @@ Module BinaryConverter
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int10)
 
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         Dim infile As Integer
         infile = FreeFile()
-        FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        outputStream = New FileStream(EncoderState.Text12, FileMode.Create, FileAccess.Write)
+        FileOpen(infile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
+        outputStream = New FileStream(EncoderState.WorkFilePath, FileMode.Create, FileAccess.Write)
         c1 = 1
 
         recordLength = ColumnCount * bytesPerSample + 128
@@ -215,14 +215,14 @@ Module BinaryConverter
         ' Converts profiles 0 to TotalTraceCount-2, so TotalTraceCount-1 profiles are written.
         For n = 0 To (EncoderState.TotalTraceCount - 2)
             Application.DoEvents()
-            ' DoEvents lets the UI set Flag05; in that case Text12 is cleared and the loop stops
+            ' DoEvents lets the UI set StopRequested; in that case WorkFilePath is cleared and the loop stops
             ' early.
-            If (EncoderState.Flag05 = True) Then
-                EncoderState.Text12 = ""
+            If (EncoderState.StopRequested = True) Then
+                EncoderState.WorkFilePath = ""
                 FileClose(infile)
                 outputStream.Close()
                 outputStream.Dispose()
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.PrBar.Visible = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
@@ -275,18 +275,18 @@ Module BinaryConverter
         FileClose(infile)
         outputStream.Close()
 
-        ' Flag19 reports success only when the run was not cancelled.
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        ' LoadSucceeded reports success only when the run was not cancelled.
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
         MarkTrailingProfiles()
         Exit Sub
 
 ErrHand:
-        If EncoderState.Flag05 = False Then
+        If EncoderState.StopRequested = False Then
             MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
         End If
 
-        EncoderState.Flag19 = False
-        EncoderState.Text12 = ""
+        EncoderState.LoadSucceeded = False
+        EncoderState.WorkFilePath = ""
         FileClose(infile)
         If outputStream IsNot Nothing Then
             outputStream.Close()
@@ -313,7 +313,7 @@ ErrHand:
 
         Dim infile As Integer
         infile = FreeFile()
-        FileOpen(infile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(infile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Dim outfile As Integer
         ReDim BinaryDataLoader.BlockFlags(0)
         PlotSettings.LastDrawTicks = 0
@@ -351,7 +351,7 @@ ErrHand:
         My.Forms.MDIParent1.PrBar.Visible = True
 
         outfile = FreeFile()
-        FileOpen(outfile, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(outfile, EncoderState.WorkFilePath, OpenMode.Binary)
 
         ' The marker value is 128 for 1-byte samples and 32768 otherwise.
         ls = EncoderState.AmplitudeMax
@@ -376,8 +376,8 @@ ErrHand:
         FileClose(infile)
         If outfile <> 0 Then FileClose(outfile)
         MsgBox("Lidar file Invalid:   Unable to apply Smoothing- or Er1.Dem Approach.", MsgBoxStyle.Critical, "Invalid file format")
-        EncoderState.Flag19 = False
-        EncoderState.Text12 = ""
+        EncoderState.LoadSucceeded = False
+        EncoderState.WorkFilePath = ""
 
     End Sub
 
@@ -478,8 +478,8 @@ ErrHand:
                             ch4 = l.Substring(c2, 1)
                             ch5 += (CStr(ch4))
                         Next c2
-                        If EncoderState.Flag03 = False Then
-                            ' When Flag03 is False, a decimal comma is turned into a point before
+                        If EncoderState.UsesDecimalComma = False Then
+                            ' When UsesDecimalComma is False, a decimal comma is turned into a point before
                             ' conversion.
                             If ch5.Contains(",") = True Then
                                 Dim stest As String
@@ -513,7 +513,7 @@ ErrHand:
                             ch4 = l.Substring(c2, 1)
                             ch5 += (CStr(ch4))
                         Next c2
-                        If EncoderState.Flag03 = False Then
+                        If EncoderState.UsesDecimalComma = False Then
                             If ch5.Contains(",") = True Then
                                 Dim stest As String
                                 stest = ch5.Replace(",", ".")
@@ -547,7 +547,7 @@ ErrHand:
                             ch4 = l.Substring(c2, 1)
                             ch5 += (CStr(ch4))
                         Next c2
-                        If EncoderState.Flag03 = False Then
+                        If EncoderState.UsesDecimalComma = False Then
                             If ch5.Contains(",") = True Then
                                 Dim stest As String
                                 stest = ch5.Replace(",", ".")
@@ -587,7 +587,7 @@ ErrHand:
                             ch4 = l.Substring(c2, 1)
                             ch5 += (CStr(ch4))
                         Next c2
-                        If EncoderState.Flag03 = False Then
+                        If EncoderState.UsesDecimalComma = False Then
                             If ch5.Contains(",") = True Then
                                 Dim stest As String
                                 stest = ch5.Replace(",", ".")

@@ -4,7 +4,7 @@ Partial Module BinaryDataLoader
 
     Public Sub ConvertFile()
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Dim position As Long
         Dim antennaByte As Byte
         Dim readStep As Long = 1
@@ -19,11 +19,11 @@ Partial Module BinaryDataLoader
         Dim fileLength As Integer
         On Error Resume Next
         For i = 0 To 14 : counters(i) = 0 : Next
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         ' The peak starts at 32768 and only rises when a sample is larger.
         EncoderState.AmplitudeMax = 2 ^ 15
-        EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
-        _dataStream = File.OpenWrite(EncoderState.Text12)
+        EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
+        _dataStream = File.OpenWrite(EncoderState.WorkFilePath)
 
         recordIndex = 0
         fileLength = LOF(fileNumber)
@@ -31,16 +31,16 @@ Partial Module BinaryDataLoader
         position = StartIndex + 1 'Skip file header
         'Process antenna # and data for each channel, record by record
         Do
-            ' DoEvents lets a cancel click set Flag05 while the conversion runs; the flag is
+            ' DoEvents lets a cancel click set StopRequested while the conversion runs; the flag is
             ' checked once per record.
             Application.DoEvents()
-            If EncoderState.Flag05 Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested Then
+                EncoderState.WorkFilePath = ""
                 FileClose(fileNumber)
                 _dataStream.Close()
                 _dataStream.Dispose()
                 My.Forms.MDIParent1.PrBar.Visible = False
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Do
             End If
@@ -81,12 +81,12 @@ Partial Module BinaryDataLoader
         Loop
         _dataStream.Close()
         FileClose(fileNumber)
-        EncoderState.Flag19 = True
+        EncoderState.LoadSucceeded = True
         AppState.IsLoaded = False
 
         Dim tempFileNumber As Integer
         tempFileNumber = FreeFile()
-        FileOpen(tempFileNumber, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(tempFileNumber, EncoderState.WorkFilePath, OpenMode.Binary)
         EncoderState.LoadedFileLength = LOF(tempFileNumber)
         EncoderState.TraceFileLength = EncoderState.LoadedFileLength
         FileClose(tempFileNumber)

@@ -7,7 +7,7 @@ Partial Module BinaryDataLoader
         Dim buffer As String
         Dim shortVal As Short, longVal As Long, intVal As Integer
         f = FreeFile()
-        FileOpen(f, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(f, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Try
         EncoderState.Short05 = 32
         Dim y As Single
@@ -35,11 +35,11 @@ Partial Module BinaryDataLoader
         Priority = z
         buffer = Space(19)
         FileGet(f, buffer, 28, False)
-        EncoderState.Text13 = buffer.Substring(6, 2)
+        EncoderState.RecordedMonth = buffer.Substring(6, 2)
         EncoderState.Short06 = CShort(buffer.Substring(1, 4))
-        EncoderState.Text14 = buffer.Substring(9, 2)
-        EncoderState.Text15 = buffer.Substring(12, 2)
-        EncoderState.Text16 = buffer.Substring(15, 2)
+        EncoderState.RecordedDay = buffer.Substring(9, 2)
+        EncoderState.RecordedHour = buffer.Substring(12, 2)
+        EncoderState.RecordedMinute = buffer.Substring(15, 2)
         FileGet(f, z, 49)                           ' Offset = 48 (Byte), length = 1
         Category = z
         FileGet(f, z, 50)                           ' Offset = 49 (Byte), length = 1

@@ -24,10 +24,10 @@ Partial Module BinaryDataLoader
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         'abre o arquivo
         FN = FreeFile()
-        FileOpen(FN, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(FN, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         addr = 1
         Dim tmpFile As Integer
         Dim position As Long
@@ -42,14 +42,14 @@ Partial Module BinaryDataLoader
             RecordCount = CLng((fileLength - EncoderState.Long04) / (ChannelCount * 4 + headerBytes))
         End If
         If RecordCount <= 0 Then
-            MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-            EncoderState.Flag19 = False
+            MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+            EncoderState.LoadSucceeded = False
             Exit Sub
         End If
         If EncoderState.Flag40 Then
             If EncoderState.Factors08.Length <= 5 Then
-                MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66667), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-                EncoderState.Flag19 = False
+                MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66667), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+                EncoderState.LoadSucceeded = False
                 Exit Sub
             End If
         End If
@@ -60,8 +60,8 @@ Partial Module BinaryDataLoader
         ' The read loop takes trace data from byte offset 1360 onward.
         EncoderState.Long04 = 1360
         Dim fileSize As Integer = CInt(LOF(FN))
-        EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
-        _dataStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
+        _dataStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
         startLine = 1
         My.Forms.MDIParent1.PrBar.Minimum = 0
         ' The maximum is RecordCount + 1, so the value n + 1 set in the loop never exceeds it.
@@ -82,21 +82,21 @@ Partial Module BinaryDataLoader
         Dim normalizedPos As Single
         Dim outFile As Integer
         For n = 0 To RecordCount - 1
-            ' DoEvents lets a cancel click set Flag05 and lets the progress bar repaint during the
+            ' DoEvents lets a cancel click set StopRequested and lets the progress bar repaint during the
             ' loop.
             Application.DoEvents()
             My.Forms.MDIParent1.PrBar.Value = n + 1
             'posição da leitura
             readPos = EncoderState.Long04 + ((ChannelCount * 4) + headerBytes) * n
-            ' On cancel, both files are closed and Text12 is cleared, so the partial temp file is
+            ' On cancel, both files are closed and WorkFilePath is cleared, so the partial temp file is
             ' not used as the result.
-            If EncoderState.Flag05 Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested Then
+                EncoderState.WorkFilePath = ""
                 FileClose(FN)
                 _dataStream.Close()
                 _dataStream.Dispose()
                 My.Forms.MDIParent1.PrBar.Visible = False
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -174,7 +174,7 @@ Partial Module BinaryDataLoader
         Next n
         _dataStream.Close()
         tmpFile = FreeFile()
-        FileOpen(tmpFile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+        FileOpen(tmpFile, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
         ' LoadedFileLength is the temp file length in bytes.
         EncoderState.LoadedFileLength = LOF(tmpFile)
         EncoderState.TraceFileLength = EncoderState.LoadedFileLength
@@ -195,7 +195,7 @@ Partial Module BinaryDataLoader
         EncoderState.AmplitudeMax = 32767
         FirstRecordValue = Envelope(0)
 
-        FileOpen(outFile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+        FileOpen(outFile, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
         Dim fillValue As Single = 0.0!
         fillValue = EncoderState.AmplitudeMax
@@ -215,7 +215,7 @@ Partial Module BinaryDataLoader
             EncoderState.LastOpenedChildForm = New PelmeLin.MainForm()
             EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
             EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             EncoderState.LastOpenedChildForm.Show()
             EncoderState.LastOpenedChildForm.Refresh()
             EncoderState.Flag40 = False

@@ -18,7 +18,7 @@ Partial Module BinaryDataLoader
         EncoderState.Flag01 = True
 
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Try
 
         EncoderState.Short05 = 32
@@ -42,11 +42,11 @@ Partial Module BinaryDataLoader
         Priority = byteValue
         text = Space(19)
         FileGet(fileNumber, text, 28)                       'file start time as a string
-        EncoderState.Text13 = StringTable.DecodeString(66752)
+        EncoderState.RecordedMonth = StringTable.DecodeString(66752)
         EncoderState.Short06 = CShort(StringTable.DecodeString(66757))
-        EncoderState.Text14 = StringTable.DecodeString(63293)
-        EncoderState.Text15 = StringTable.DecodeString(32520)
-        EncoderState.Text16 = StringTable.DecodeString(32520)
+        EncoderState.RecordedDay = StringTable.DecodeString(63293)
+        EncoderState.RecordedHour = StringTable.DecodeString(32520)
+        EncoderState.RecordedMinute = StringTable.DecodeString(32520)
         FileGet(fileNumber, byteValue, 49)                               '1.x is this ground to wall
         Category = byteValue
         FileGet(fileNumber, byteValue, 50)                               'trend data available

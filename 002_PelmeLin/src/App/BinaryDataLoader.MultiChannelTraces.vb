@@ -45,9 +45,9 @@ Partial Module BinaryDataLoader
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         Call StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         j = FreeFile()
-        FileOpen(j, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(j, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         k = 1
         Dim iFR As Int32
         Dim rr As Double
@@ -72,8 +72,8 @@ Partial Module BinaryDataLoader
         If RecordCount <= 0 Then
 
 
-            MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, StringTable.DecodeString(18968))
-            EncoderState.Flag19 = False
+            MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66600), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, StringTable.DecodeString(18968))
+            EncoderState.LoadSucceeded = False
             Exit Sub
         End If
 
@@ -105,19 +105,19 @@ Partial Module BinaryDataLoader
         ' Cancellation is checked before each channel and again for each record.
         For iFRQ As Int16 = 0 To EncoderState.Short04 - 1
             Application.DoEvents()
-            If EncoderState.Flag05 = True Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.WorkFilePath = ""
                 FileClose(j)
                 _dataStream.Close()
                 _dataStream.Dispose()
                 My.Forms.MDIParent1.PrBar.Visible = False
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             End If
-            EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
+            EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
 
-            _dataStream = File.OpenWrite(EncoderState.Text12)
+            _dataStream = File.OpenWrite(EncoderState.WorkFilePath)
 
             Str_len = 1
 
@@ -145,13 +145,13 @@ Partial Module BinaryDataLoader
                 L = EncoderState.Long04 + (ChannelCount * 4 + b_X) * i
 
                 Application.DoEvents()
-                If EncoderState.Flag05 = True Then
-                    EncoderState.Text12 = ""
+                If EncoderState.StopRequested = True Then
+                    EncoderState.WorkFilePath = ""
                     FileClose(j)
                     _dataStream.Close()
                     _dataStream.Dispose()
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
@@ -312,7 +312,7 @@ next_itr:
 
 
             iFR = FreeFile()
-            FileOpen(iFR, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(iFR, EncoderState.WorkFilePath, OpenMode.Binary)
             ' LoadedFileLength and TraceFileLength both receive the byte length of the trace file just written.
             EncoderState.LoadedFileLength = LOF(iFR)
             EncoderState.TraceFileLength = EncoderState.LoadedFileLength
@@ -367,7 +367,7 @@ next_itr:
 
             FirstRecordValue = Envelope(iFRQ)
 
-            FileOpen(iFP, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(iFP, EncoderState.WorkFilePath, OpenMode.Binary)
             p = 0
             p = EncoderState.AmplitudeMax
             If PlotSettings.LastDrawTicks > 0 Then
@@ -397,7 +397,7 @@ next_itr:
                 EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
 
                 EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(iFRQ + 1) & StringTable.DecodeString(66762)
+                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(4849) & CStr(iFRQ + 1) & StringTable.DecodeString(66762)
 
                 EncoderState.LastOpenedChildForm.Show()
                 EncoderState.LastOpenedChildForm.Refresh()
@@ -410,7 +410,7 @@ next_itr:
         ' The file is added to the recent list only in the multi-channel case.
         If EncoderState.Short04 > 1 Then
 
-            EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             My.Forms.MDIParent1.AddToRecentFiles()
 
         End If

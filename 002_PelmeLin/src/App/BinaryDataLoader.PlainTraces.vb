@@ -34,13 +34,13 @@ Partial Module BinaryDataLoader
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
 
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         file_num_main = FreeFile()
-        FileOpen(file_num_main, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(file_num_main, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         file_num_temp = FreeFile()
-        _dataStream = File.OpenWrite(EncoderState.Text12)
+        _dataStream = File.OpenWrite(EncoderState.WorkFilePath)
         ii = 1
         If AppSettings3.IsReady Then
             InvertFactor = -1
@@ -53,12 +53,12 @@ Partial Module BinaryDataLoader
         Dim inc_sinyal(2) As Double
 
         If Not (EncoderState.TotalTraceCount > 0) Then
-            MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-            EncoderState.Flag19 = False
+            MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+            EncoderState.LoadSucceeded = False
         Else
             If Not (EncoderState.SampleCount > 10) Then
-                MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66814), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-                EncoderState.Flag19 = False
+                MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66814), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+                EncoderState.LoadSucceeded = False
             Else
                 line = ""
                 For ic0 = 0 To EncoderState.TotalTraceCount - 1
@@ -66,13 +66,13 @@ Partial Module BinaryDataLoader
 
                     ' Cancellation is checked once per trace after DoEvents. Both files are
                     ' closed, and the partly written output stays on disk.
-                    If EncoderState.Flag05 Then
-                        EncoderState.Text12 = ""
+                    If EncoderState.StopRequested Then
+                        EncoderState.WorkFilePath = ""
                         FileClose(file_num_main)
                         _dataStream.Close()
                         _dataStream.Dispose()
                         My.Forms.MDIParent1.PrBar.Visible = False
-                        EncoderState.Flag19 = False
+                        EncoderState.LoadSucceeded = False
                         My.Forms.MDIParent1.Cursor = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     Else
@@ -221,7 +221,7 @@ Partial Module BinaryDataLoader
                 Dim file_num As Integer = FreeFile()
                 ' The output is reopened only after the stream is closed, so that marks can be
                 ' written at arbitrary positions.
-                FileOpen(file_num, EncoderState.Text12, OpenMode.Binary)
+                FileOpen(file_num, EncoderState.WorkFilePath, OpenMode.Binary)
 
                 Dim Sinyal_ As Single = 0
                 Sinyal_ = EncoderState.AmplitudeMax
@@ -249,8 +249,8 @@ Partial Module BinaryDataLoader
                 FileClose(file_num)
                 My.Forms.MDIParent1.PrBar.Visible = False
 
-                If Not (EncoderState.Flag05) Then
-                    EncoderState.Flag19 = True
+                If Not (EncoderState.StopRequested) Then
+                    EncoderState.LoadSucceeded = True
                 End If
             End If
         End If

@@ -6,7 +6,7 @@ Partial Module BinaryDataLoader
     Private Sub LoadDataFile()
         Dim channel As Integer
         Dim fileNum As Integer = FreeFile()
-        Dim fileName As String = EncoderState.Text22
+        Dim fileName As String = EncoderState.InputFilePath
         FileOpen(fileNum, fileName, OpenMode.Binary, OpenAccess.Read)
         EncoderState.Short05 = 16
         Dim singleValue As Single
@@ -24,11 +24,11 @@ Partial Module BinaryDataLoader
         Dim value14Text As String = byteValue.ToString()
         FileGet(fileNum, byteValue, 15)
         Dim value15Text As String = byteValue.ToString()
-        EncoderState.Text13 = value11Text
+        EncoderState.RecordedMonth = value11Text
         EncoderState.Short06 = CShort(value12Text)
-        EncoderState.Text14 = value10Text
-        EncoderState.Text15 = value14Text
-        EncoderState.Text16 = value15Text
+        EncoderState.RecordedDay = value10Text
+        EncoderState.RecordedHour = value14Text
+        EncoderState.RecordedMinute = value15Text
         EncoderState.Text19 = value10Text & StringTable.DecodeString(6501) & value11Text & StringTable.DecodeString(6501) & value12Text & StringTable.DecodeString(17908) & value14Text & StringTable.DecodeString(16000) & value15Text
         Dim fixedText As String = Space(5)
         FileGet(fileNum, fixedText, 16)
@@ -212,7 +212,7 @@ Partial Module BinaryDataLoader
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim fileNum As Integer = FreeFile()
-        FileOpen(fileNum, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNum, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         ReDim BlockFlags(0)
         PlotSettings.LastDrawTicks = 0
         ReDim ItemIds(0)

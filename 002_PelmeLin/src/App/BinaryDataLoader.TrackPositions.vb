@@ -38,8 +38,8 @@ Partial Module BinaryDataLoader
         ' An empty file, or one shorter than its header, gives a count of zero or less and is
         ' reported instead of read.
         If RecordCount <= 0 Then
-            MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-            EncoderState.Flag19 = False
+            MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+            EncoderState.LoadSucceeded = False
             FileSystem.FileClose(Fh)
         Else
             ReDim Latitudes(RecordCount)
@@ -58,7 +58,7 @@ Partial Module BinaryDataLoader
             cnt = 0
             pc = 0
             For n = 0 To RecordCount - 1
-                ' DoEvents lets a cancel click set Flag05 and lets the progress bar repaint before
+                ' DoEvents lets a cancel click set StopRequested and lets the progress bar repaint before
                 ' the check below.
                 Application.DoEvents()
                 My.Forms.MDIParent1.PrBar.Value = n + 1
@@ -67,13 +67,13 @@ Partial Module BinaryDataLoader
                 ' 100+48*2=196.
                 CurPos = EncoderState.Long04 + (ChannelCount * 2 + 40) * n
                 Application.DoEvents()
-                If EncoderState.Flag05 Then
-                    EncoderState.Text12 = ""
+                If EncoderState.StopRequested Then
+                    EncoderState.WorkFilePath = ""
                     FileSystem.FileClose(Fh)
                     _dataStream.Close()
                     _dataStream.Dispose()
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If

@@ -24,10 +24,10 @@ Partial Module BinaryDataLoader
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         Dim inputFile As Integer = FreeFile()
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         fileCount = 1
         If AppSettings3.IsReady = True Then InvertFactor = -1
 
@@ -48,10 +48,10 @@ Partial Module BinaryDataLoader
         If RecordCount = 0 Then
             RecordCount = CLng((LOF(inputFile) - EncoderState.Long04) / (ChannelCount * 2 + 40))
         End If
-        ' A non-positive count shows an error, clears Flag19 and writes nothing.
+        ' A non-positive count shows an error, clears LoadSucceeded and writes nothing.
         If RecordCount <= 0 Then
-            MsgBox(My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-            EncoderState.Flag19 = False
+            MsgBox(My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(66600), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
+            EncoderState.LoadSucceeded = False
         Else
             ' The arrays have RecordCount + 1 elements, and trackIndex never exceeds the number of
             ' scans, so it stays in range.
@@ -68,21 +68,21 @@ Partial Module BinaryDataLoader
                 Application.DoEvents()
                 ' Cancelling closes the input and the current temp stream and clears the temp
                 ' path.
-                If EncoderState.Flag05 = True Then
-                    EncoderState.Text12 = ""
+                If EncoderState.StopRequested = True Then
+                    EncoderState.WorkFilePath = ""
                     FileClose(inputFile)
                     _dataStream.Close()
                     _dataStream.Dispose()
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
 
-                EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
-                ' Each channel gets its own temp file, and Text12 carries its path to the viewer
+                EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
+                ' Each channel gets its own temp file, and WorkFilePath carries its path to the viewer
                 ' and export code.
-                _dataStream = System.IO.File.OpenWrite(EncoderState.Text12)
+                _dataStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
                 blockIndex = 1
 
                 My.Forms.MDIParent1.PrBar.Minimum = 0
@@ -106,13 +106,13 @@ Partial Module BinaryDataLoader
                     ' 512, Long04 1024 and scanIndex 3, the position is 1024 + 1064 * 3 = 4216.
                     position = EncoderState.Long04 + (ChannelCount * 2 + 40) * scanIndex
                     Application.DoEvents()
-                    If EncoderState.Flag05 = True Then
-                        EncoderState.Text12 = ""
+                    If EncoderState.StopRequested = True Then
+                        EncoderState.WorkFilePath = ""
                         FileClose(inputFile)
                         _dataStream.Close()
                         _dataStream.Dispose()
                         My.Forms.MDIParent1.PrBar.Visible = False
-                        EncoderState.Flag19 = False
+                        EncoderState.LoadSucceeded = False
                         My.Forms.MDIParent1.Cursor = Cursors.Default
                         Exit For
                     End If
@@ -291,7 +291,7 @@ ReadSamples:
                 AppState.IsLoaded = False
 
                 outputFile = FreeFile()
-                FileOpen(outputFile, EncoderState.Text12, OpenMode.Binary)
+                FileOpen(outputFile, EncoderState.WorkFilePath, OpenMode.Binary)
                 EncoderState.LoadedFileLength = LOF(outputFile)
                 ' Binary file positions are 1-based, so LOF + 1 is the first byte past the last
                 ' record, and the position data is appended there.
@@ -326,7 +326,7 @@ ReadSamples:
                 EncoderState.Int10 = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
                 EncoderState.Factor14 = BaseLevels(channelIndex)
                 EncoderState.AmplitudeMax = 32767
-                FileOpen(markerFile, EncoderState.Text12, OpenMode.Binary)
+                FileOpen(markerFile, EncoderState.WorkFilePath, OpenMode.Binary)
                 Dim markerValue As Single = 0
                 markerValue = EncoderState.AmplitudeMax
                 If PlotSettings.LastDrawTicks > 0 Then
@@ -353,7 +353,7 @@ ReadSamples:
                 Dim baseName As Object
 
                 If AppState.IsReady = True Then
-                    baseName = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                    baseName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                     ' CallByName invokes the named member on the file name string, and the decoded
                     ' text is removed only when that call returns True.
                     If CBool(CallByName(baseName, StringTable.DecodeString(66783), CallType.Get, StringTable.DecodeString(11735))) Then
@@ -366,13 +366,13 @@ ReadSamples:
                     If AppState.IsDirty = False Then
                         If AppState.ProjectFiles.Contains(channelText) Then
                             AppState.LastMessage = AppState.ExportFiles(channelIndex) & StringTable.DecodeString(11907) & baseName & StringTable.DecodeString(66800) & StringTable.DecodeString(66809) & channelText & StringTable.DecodeString(11735)
-                            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+                            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
                             My.Forms.dlgBath.CreateFileGSF()
                         End If
                     End If
                     If AppState.IsDirty = True Then
                         AppState.LastMessage = AppState.ExportFiles(channelIndex) & StringTable.DecodeString(11907) & baseName & StringTable.DecodeString(66800) & StringTable.DecodeString(66809) & channelText & StringTable.DecodeString(11735)
-                        My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+                        My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
                         My.Forms.dlgBath.CreateFileGSF()
                     End If
                 End If
@@ -385,7 +385,7 @@ ReadSamples:
                         EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
                         EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
                         EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & CStr(channelIndex + 1) & StringTable.DecodeString(66762)
+                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(4849) & CStr(channelIndex + 1) & StringTable.DecodeString(66762)
                         EncoderState.LastOpenedChildForm.Show()
                         EncoderState.LastOpenedChildForm.Refresh()
                     End If
@@ -396,7 +396,7 @@ ReadSamples:
             ' The file goes into the recent list only in the same case that opens channel windows.
             If AppState.IsReady = False Then
                 If EncoderState.Short04 > 1 Then
-                    EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                    EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                     My.Forms.MDIParent1.AddToRecentFiles()
                 End If
             End If

@@ -173,7 +173,7 @@ Partial Module BinaryDataLoader
         End If
     End Sub
     Public Sub LoadSampleFile()
-        Dim fileName As String = EncoderState.Text22
+        Dim fileName As String = EncoderState.InputFilePath
         Dim culture As CultureInfo = New CultureInfo(StringTable.DecodeString(7128))
 
         CultureInfo.DefaultThreadCurrentCulture = culture
@@ -244,7 +244,7 @@ Partial Module BinaryDataLoader
             ' data is read.
             If EncoderState.LoadedFileLength < 1500 Then
                 MessageBox.Show(StringTable.DecodeString(66579))
-                EncoderState.Flag19 = False 'no header exists (Binary file starts with data)
+                EncoderState.LoadSucceeded = False 'no header exists (Binary file starts with data)
                 FileSystem.FileClose(fileNumber)
             Else
                 Try

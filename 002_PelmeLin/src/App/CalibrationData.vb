@@ -30,12 +30,12 @@ Module CalibrationData
 
 		AppSettings3.Gain = 0
 		' LoadedFileLength receives the length of the source file in bytes.
-		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
+		FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
 		EncoderState.LoadedFileLength = LOF(fileNumber)
 		FileClose(fileNumber)
 
-		parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
-		sourceFileName = LCase(My.Computer.FileSystem.GetName(EncoderState.Text22))
+		parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
+		sourceFileName = LCase(My.Computer.FileSystem.GetName(EncoderState.InputFilePath))
 		' The events file and the header file both sit in the source file's folder. Their names
 		' come from the lowercased source name.
 		eventsFilePath = parentPath & StringTable.DecodeString(11907) & sourceFileName.Replace(StringTable.DecodeString(67029), StringTable.DecodeString(67036))
@@ -44,20 +44,20 @@ Module CalibrationData
 
 		_dataFilePath = BinaryConverter.DerivedFilePath
 		AppState.IsLoaded = False 'выключение видимости сигнала перед загрузкой файла
-		' Without the header file nothing is loaded and Flag19 stays False.
+		' Without the header file nothing is loaded and LoadSucceeded stays False.
 		If System.IO.File.Exists(_dataFilePath) Then
 			EncoderState.Short05 = 16
 			ReadIcsFile()
 		Else
 			Dim result As MsgBoxResult = MsgBox(StringTable.DecodeString(67050) & _dataFilePath, MsgBoxStyle.Critical)
-			EncoderState.Flag19 = False
+			EncoderState.LoadSucceeded = False
 		End If
 	End Sub
 
 
 	Private Sub ReadIcsFile() ' Чтение файла ICS
-		' Any failure while reading or converting a header value ends here. Flag19 and Text12 are
-		' then cleared, and the message is shown only if Flag05 is False.
+		' Any failure while reading or converting a header value ends here. LoadSucceeded and WorkFilePath are
+		' then cleared, and the message is shown only if StopRequested is False.
 		On Error GoTo L0
 		Dim scaleValue As Single
 		Dim line As String
@@ -114,10 +114,10 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					' When Flag03 is False, one separator string is swapped for another before
+					' When UsesDecimalComma is False, one separator string is swapped for another before
 					' CSng parses the value. The same swap is repeated in every numeric pass
 					' below.
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -147,7 +147,7 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -183,7 +183,7 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -213,7 +213,7 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -242,7 +242,7 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -272,7 +272,7 @@ Module CalibrationData
 						currentChar = line.Substring(charIndex, 1)
 						token = token & currentChar
 					Next charIndex
-					If EncoderState.Flag03 = False Then
+					If EncoderState.UsesDecimalComma = False Then
 						If token.Contains(StringTable.DecodeString(4852)) Then
 							replacedText = token.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
 							token = replacedText
@@ -313,11 +313,11 @@ Module CalibrationData
 
 		Exit Sub
 L0:
-		If EncoderState.Flag05 = False Then
+		If EncoderState.StopRequested = False Then
 			MsgBox(StringTable.DecodeString(22145), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
 		End If
-		EncoderState.Flag19 = False
-		EncoderState.Text12 = ""
+		EncoderState.LoadSucceeded = False
+		EncoderState.WorkFilePath = ""
 		Exit Sub
 	End Sub
 
@@ -327,7 +327,7 @@ L0:
 		Try
 			tmpFileNumber = FreeFile() + 10
 
-			FileOpen(tmpFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+			FileOpen(tmpFileNumber, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
 			' Writes a single 255 byte at position 1, which leaves a one-byte file. Errors close
 			' the file and are not reported.
@@ -427,25 +427,25 @@ L0:
 		StatusMessages.Show2()
 		My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
 
-		My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+		My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
 		fileNumber = FreeFile()
-		FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read) 'открытие ICS файла для чтения
+		FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read) 'открытие ICS файла для чтения
 
 		recordNumber = 1
-		outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+		outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 		For frameIndex = 0 To EncoderState.TotalTraceCount - 1
-			' DoEvents lets a Stop click set Flag05. The flag is checked once per trace.
+			' DoEvents lets a Stop click set StopRequested. The flag is checked once per trace.
 			System.Windows.Forms.Application.DoEvents()
 
-			If EncoderState.Flag05 = True Then
-				EncoderState.Text12 = ""
+			If EncoderState.StopRequested = True Then
+				EncoderState.WorkFilePath = ""
 				FileClose(fileNumber)
 				outputStream.Close()
 				outputStream.Dispose()
 
-				EncoderState.Flag19 = False
+				EncoderState.LoadSucceeded = False
 				My.Forms.MDIParent1.PrBar.Visible = False
 				My.Forms.MDIParent1.Cursor = Cursors.Default
 				Exit For
@@ -489,14 +489,14 @@ L0:
 		outputStream.Close()
 
 		' Event marks are written only when the conversion finished without Stop.
-		If EncoderState.Flag05 = False Then
+		If EncoderState.StopRequested = False Then
 			'При нажатии кнопки Stop сжатие прерывается, но тогда применяется ranee файл
-			EncoderState.Flag19 = True
+			EncoderState.LoadSucceeded = True
 			EncoderState.Int10 = CInt(PlotSettings.StartTicks)
 
 			fileNumber = FreeFile()
 
-			FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary) ' открытие tmp файла для записи уровня события
+			FileOpen(fileNumber, EncoderState.WorkFilePath, OpenMode.Binary) ' открытие tmp файла для записи уровня события
 
 			sampleValue = 0.0#
 			sampleValue = EncoderState.AmplitudeMax * (-1)
@@ -519,8 +519,8 @@ L0:
 		Exit Sub
 L0:
 		MsgBox(StringTable.DecodeString(22145), MsgBoxStyle.Critical, StringTable.DecodeString(18968))
-		EncoderState.Flag19 = False
-		EncoderState.Text12 = ""
+		EncoderState.LoadSucceeded = False
+		EncoderState.WorkFilePath = ""
 		FileClose(fileNumber)
 		Exit Sub
 	End Sub

@@ -96,8 +96,8 @@ Module CurveWriter
     ''' </summary>
     Public Sub GenerateAll()     'Стандартная база цветовых палитр
 
-        ' The source path is taken from EncoderState.Text25 at the moment of the call.
-        SourcePalettePath = EncoderState.Text25
+        ' The source path is taken from EncoderState.ActivePaletteFilePath at the moment of the call.
+        SourcePalettePath = EncoderState.ActivePaletteFilePath
 
         ' Must run before any preset, because WritePalette reads the colour arrays this fills.
         ReadDefaultPalette()

@@ -16,7 +16,7 @@ Module DataConverter
     Public Sub LoadHeader()
 
         Dim sourcePath, header As String
-        sourcePath = EncoderState.Text22
+        sourcePath = EncoderState.InputFilePath
 
         EncoderState.Long04 = 1500
         Dim headerLength As New Integer
@@ -193,7 +193,7 @@ Module DataConverter
 
         Dim chan3 As Integer
         chan3 = FreeFile()
-        FileOpen(chan3, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(chan3, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         ReDim BinaryDataLoader.BlockFlags(0)
         PlotSettings.LastDrawTicks = 0
         ReDim BinaryDataLoader.ItemIds(0)
@@ -239,7 +239,7 @@ Module DataConverter
 
             _markerFileNumber = FreeFile() + 10
 
-            FileOpen(_markerFileNumber, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(_markerFileNumber, EncoderState.WorkFilePath, OpenMode.Binary)
             FilePut(_markerFileNumber, flagByte, 1)
             FileClose(_markerFileNumber)
 
@@ -267,14 +267,14 @@ Module DataConverter
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int10, String)
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         _sourceFileNumber = FreeFile()
-        FileOpen(_sourceFileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(_sourceFileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim coun2 As Long
         coun2 = 0
-        _outputStream = IO.File.OpenWrite(EncoderState.Text12)
+        _outputStream = IO.File.OpenWrite(EncoderState.WorkFilePath)
 
         Dim i3 As Long, Jj As Long
         Dim AMP As Double
@@ -284,13 +284,13 @@ Module DataConverter
         For i = 0 To EncoderState.TotalTraceCount - 1
 
             System.Windows.Forms.Application.DoEvents()
-            If EncoderState.Flag05 = True Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.WorkFilePath = ""
                 FileClose(_sourceFileNumber)
                 _outputStream.Close()
                 _outputStream.Dispose()
                 My.Forms.MDIParent1.PrBar.Visible = False
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -440,7 +440,7 @@ Module DataConverter
 
         Dim chan4 As Integer
         chan4 = FreeFile()
-        FileOpen(chan4, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(chan4, EncoderState.WorkFilePath, OpenMode.Binary)
         fMinEx = 0
         For i = 0 To EncoderState.TotalTraceCount - 2
             position = i * ((EncoderState.SampleCount + 4) * 4) + 1
@@ -463,7 +463,7 @@ Module DataConverter
         FileClose(chan4)
 
         My.Forms.MDIParent1.PrBar.Visible = False
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
         Exit Sub
 
     End Sub

@@ -13,7 +13,7 @@ Module DataLoader
         Globalization.CultureInfo.DefaultThreadCurrentCulture = correctculture
 
         'Открываем файлы
-        FileOpen(FileInNum, EncoderState.Text22, OpenMode.Binary)
+        FileOpen(FileInNum, EncoderState.InputFilePath, OpenMode.Binary)
         EncoderState.LoadedFileLength = LOF(FileInNum)
         FileClose(FileInNum)
 
@@ -37,7 +37,7 @@ Module DataLoader
         Quotient = Dividend / Divisor
         Dim str = Quotient.ToString
         If str.Contains(",") Then
-            EncoderState.Flag03 = False
+            EncoderState.UsesDecimalComma = False
         End If
         Dim Value As Single
         Dim Pstep As Single
@@ -45,7 +45,7 @@ Module DataLoader
         Dim Bfr4(3) As Byte
         Dim File1Num As Integer
         File1Num = FreeFile()
-        FileOpen(File1Num, EncoderState.Text22, OpenMode.Binary)
+        FileOpen(File1Num, EncoderState.InputFilePath, OpenMode.Binary)
         Dim CCId As Integer
 
         ' VB file positions are 1-based. The loop stops on the header marker; if none is found, i
@@ -158,7 +158,7 @@ Module DataLoader
         EncoderState.TotalTraceCount = (EncoderState.LoadedFileLength - PrefixLen) / (BlockSize * 2 + 4)
 
         F = strCCall
-        If Not EncoderState.Flag03 Then
+        If Not EncoderState.UsesDecimalComma Then
             If strCCall.Contains(".") Then
                 F = strCCall.Replace(".", ",")
             End If
@@ -198,22 +198,22 @@ Module DataLoader
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim File1Num As Integer
         File1Num = FreeFile()
-        FileOpen(File1Num, EncoderState.Text22, OpenMode.Binary)
+        FileOpen(File1Num, EncoderState.InputFilePath, OpenMode.Binary)
 
         Dim File2Num As Integer
         File2Num = FreeFile()
-        FileOpen(File2Num, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(File2Num, EncoderState.WorkFilePath, OpenMode.Binary)
 
         PP = 1
         For k = 0 To EncoderState.TotalTraceCount - 1
-            ' DoEvents lets a cancel click set Flag05 before it is checked.
+            ' DoEvents lets a cancel click set StopRequested before it is checked.
             Application.DoEvents()
 
-            If EncoderState.Flag05 Then
+            If EncoderState.StopRequested Then
                 FileClose(File1Num)
                 FileClose(File2Num)
-                Kill(EncoderState.Text12)
-                EncoderState.Text12 = ""
+                Kill(EncoderState.WorkFilePath)
+                EncoderState.WorkFilePath = ""
                 My.Forms.MDIParent1.PrBar.Visible = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For

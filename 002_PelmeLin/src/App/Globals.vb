@@ -9,10 +9,10 @@ Module Globals
     Public Short01 As Int16
     Public FileType As Int32
     Public Long01 As Int64
-    Public Text01 As String
+    Public IniFilePath As String
     Public TargetFolderPath As String
-    Public Text03 As String
-    Public Text04 As String
+    Public OwnerName As String
+    Public OwnerOrganization As String
     Public Text05 As String
     Public Flag02 As Boolean
     Public IsReversed As Boolean
@@ -66,15 +66,15 @@ Module Globals
             Return Factor08
         End Get
     End Property
-    Public Text13 As String
+    Public RecordedMonth As String
     Public Short06 As Int16
-    Public Text14 As String
-    Public Text15 As String
-    Public Text16 As String
-    Public Text17 As String
+    Public RecordedDay As String
+    Public RecordedHour As String
+    Public RecordedMinute As String
+    Public RecordedSecond As String
     Public Int08 As Int32
     Public DistanceFactor As Single
-    Public Text18 As String
+    Public SelectedPaletteName As String
     Public Text19 As String
     Public Int09 As Int32
     Public FrameCount As Int32
@@ -106,7 +106,7 @@ Module Globals
     Public Flag18 As Boolean
     Public Text20 As String
     Public ExportCompleted As Boolean
-    Public Text21 As String
+    Public ReadOnlyCopyPath As String
     Public SourcePath As String
     Public SourcePath2 As String
     Public Text24 As String
@@ -120,7 +120,7 @@ Module Globals
     ''' using them.
     ''' </summary>
     Public LastOpenedChildForm As Form
-    Public Flag21 As Boolean
+    Public PlaybackStopRequested As Boolean
     Public Long14 As Int64
     Public ScaleFactor As Int64
     Public Long16 As Int64
@@ -168,14 +168,14 @@ Module Globals
     Public Short21 As Int16
     Public Flag25 As Boolean
     Public Palette2 As String
-    Public Text26 As String
-    Public Text27 As String
-    Public Text28 As String
-    Public Text29 As String
-    Public Text30 As String
-    Public Text31 As String
-    Public Text32 As String
-    Public Text33 As String
+    Public PaletteLayer1Name As String
+    Public PaletteLayer2Name As String
+    Public PaletteLayer3Name As String
+    Public PaletteLayer4Name As String
+    Public PaletteLayer5Name As String
+    Public PaletteLayer6Name As String
+    Public PaletteLayer7Name As String
+    Public PaletteLayer8Name As String
     Public Short22 As Int16
     Public Short23 As Int16
     Public Short24 As Int16
@@ -186,8 +186,8 @@ Module Globals
     Public Short29 As Int16
     Public Flag26 As Boolean
     Public Short30 As Int16
-    Public Text34 As String
-    Public Text35 As String
+    Public NewPaletteFilePath As String
+    Public NewPaletteFileName As String
     Public Text36 As String
     Public Short31 As Int16
     Public Text37 As String
@@ -211,22 +211,22 @@ Module Globals
     Public ScaleDivisor As Int16
     Public Short37 As Int16
     Public Text41 As String
-    Public Flag27 As Boolean
+    Public PlaybackRunning As Boolean
     Public Flag28 As Boolean
     Public Long21 As Int64
     Public Short38 As Int16
     Public Text42 As String
-    Public Text43 As String
+    Public OpenedFileName As String
     Public BasePath As String
     Public Factor16 As Single
     Public Flag29 As Boolean
     Public Flag30 As Boolean
-    Public Text45 As String
+    Public StartupFolder As String
     Public RecentFileCount As Int32
-    Public Text46 As String
-    Public Text47 As String
-    Public Text48 As String
-    Public Text49 As String
+    Public RecentFile1Path As String
+    Public RecentFile2Path As String
+    Public RecentFile3Path As String
+    Public RecentFile4Path As String
     Public Text50 As String
     Public Text51 As String
     Public Text52 As String
@@ -246,7 +246,7 @@ Module Globals
     ''' </summary>
     Public Palette01 As System.Drawing.Imaging.ColorPalette
     Public Short44 As Int16
-    Public Text56 As String
+    Public PdfOutputFolder As String
     Public Text57 As String
     Public Short45 As Int16
     Public ToolFlag As Boolean
@@ -264,7 +264,7 @@ Module Globals
     Public Short48 As Int16
     Public Factor20 As Single
     Public Short49 As Int16
-    Public Text61 As String
+    Public GoogleEarthFolder As String
     Public DefaultDirectory As String
     Public FileFormatIndex As Int16
     Public ActiveTimerIndex As Int16
@@ -301,7 +301,7 @@ Module Globals
     Public Factor23 As Single
     Public Short72 As Int16
     Public Short73 As Int16
-    Public Text67 As String
+    Public ShownImagePath As String
     Public Short74 As Int16
     Public Flag34 As Boolean
     Public Text68 As String
@@ -361,13 +361,13 @@ Module Globals
     Public Text81 As String
     Public Text82 As String
     Public Factor31 As Single
-    Public Text83 As String
-    Public Text84 As String
-    Public Text85 As String
+    Public MeasuredDistanceText As String
+    Public MeasuredDistanceXText As String
+    Public MeasuredDistanceYText As String
     Public ByteCode04 As Byte
     Public Flag38 As Boolean
     Public Loading As Boolean
-    Public Text86 As String
+    Public PrintCapturePath As String
     Public Ints01() As Int32
     Public Ints02() As Int32
     Public Text87 As String
@@ -440,15 +440,15 @@ Module Globals
     Public Factor30 As Single
     Public Factors03() As Single
     Public Factors10() As Single
-    Public Flag03 As Boolean
-    Public Flag05 As Boolean
+    Public UsesDecimalComma As Boolean
+    Public StopRequested As Boolean
     Public Flag07 As Boolean
     Public Flag16 As Boolean
-    Public Flag19 As Boolean
+    Public LoadSucceeded As Boolean
     Public Flag31 As Boolean
     Public Flag33 As Boolean
-    Public Flag39 As Boolean
-    Public Flag47 As Boolean
+    Public CaptureForPrint As Boolean
+    Public IsOpeningFiles As Boolean
     Public Flag49 As Boolean
     Public ActiveScanForm As Form
     Public Int01 As Int32
@@ -477,19 +477,19 @@ Module Globals
     Public Short78 As Int16
     Public Short94 As Int16
     Public Short97 As Int16
-    Public Text02 As String
+    Public LayerFolder As String
     Public Text06 As String
-    Public Text07 As String
+    Public FileToOpen As String
     Public Text09 As String
-    Public Text10 As String
+    Public ImageSavePath As String
     Public Text11 As String
-    Public Text12 As String
-    Public Text22 As String
-    Public Text23 As String
-    Public Text25 As String
-    Public Text44 As String
+    Public WorkFilePath As String
+    Public InputFilePath As String
+    Public OpenedFilePath As String
+    Public ActivePaletteFilePath As String
+    Public InstallFolder As String
     Public Text59 As String
-    Public Text62 As String
+    Public ImageSaveFolder As String
     Public Text71 As String
     Public Buffer(20) As String
     Public ColumnCount As Int32

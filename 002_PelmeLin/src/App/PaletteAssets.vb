@@ -31,8 +31,8 @@ Module PaletteAssets
         Dim fileNumber As Integer = FreeFile()
         ' Errors from here on are raised to the caller, so a missing or short file is reported.
         On Error GoTo 0
-        If EncoderState.Text25 <> "" Then
-            FileOpen(fileNumber, EncoderState.Text25, OpenMode.Binary)
+        If EncoderState.ActivePaletteFilePath <> "" Then
+            FileOpen(fileNumber, EncoderState.ActivePaletteFilePath, OpenMode.Binary)
             If LOF(fileNumber) < startOffset + 1022 Then
                 FileClose(fileNumber)
                 Throw New System.IO.InvalidDataException("Palette file is shorter than 256 entries.")

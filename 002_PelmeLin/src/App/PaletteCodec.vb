@@ -872,20 +872,20 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Maps Short30 values 1 to 8 to Text26 through Text33. Any other value leaves Text20
+    ''' Maps Short30 values 1 to 8 to PaletteLayer1Name through PaletteLayer8Name. Any other value leaves Text20
     ''' unchanged. This must run before ReadPaletteData or LoadPaletteTables for the choice to take
     ''' effect.
     ''' </summary>
     Public Sub SelectFilePath()
 
-        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.Text26
-        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.Text27
-        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.Text28
-        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.Text29
-        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.Text30
-        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.Text31
-        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.Text32
-        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.Text33
+        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
+        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
+        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
+        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
+        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
+        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
+        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
+        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
 
     End Sub
 

@@ -596,8 +596,8 @@ Module PaletteLoader
     End Sub
 
     Private Sub ApplyPalette()
-        ' Text25 receives the path of the file just written.
-        Text25 = palFile
+        ' ActivePaletteFilePath receives the path of the file just written.
+        ActivePaletteFilePath = palFile
         ' The redraw only happens when ActiveScanForm is the main window; otherwise only the path is
         ' updated.
         If TypeOf ActiveScanForm Is MainForm Then

@@ -79,7 +79,7 @@ Partial Module SampleFileConverter
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
 
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         ' File length in bytes, from which ReadSampleCount derives the trace count.
         EncoderState.LoadedFileLength = LOF(fileNumber)
         FileGet(fileNumber, headerCode, 1)
@@ -128,33 +128,33 @@ Partial Module SampleFileConverter
         AppState.IsLoaded = False
         '-------------------clear existing temp file------------------------------------------------------
         If EncoderState.Short04 <> 1 Then
-            If System.IO.File.Exists(EncoderState.Text12) = True Then Kill(EncoderState.Text12)
+            If System.IO.File.Exists(EncoderState.WorkFilePath) = True Then Kill(EncoderState.WorkFilePath)
         End If
         If EncoderState.Short04 = 1 Then
-            EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
+            EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
             ConvertWithProgress()
 
         End If
         If EncoderState.Short04 > 1 Then
 
-            EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             My.Forms.MDIParent1.AddToRecentFiles()
             Dim channel As Short
             For channel = 0 To EncoderState.Short04 - 1
 
                 channelIndex = channel
-                EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
+                EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
                 ' A cancel during one channel stops the loop before the next channel is converted.
-                If channel > 0 And EncoderState.Flag05 = True Then Exit For
+                If channel > 0 And EncoderState.StopRequested = True Then Exit For
 
                 ConvertChannel()
-                ' Flag19 True means the channel finished without a cancel; only then is a window
+                ' LoadSucceeded True means the channel finished without a cancel; only then is a window
                 ' opened for it.
-                If EncoderState.Flag19 = True Then
+                If EncoderState.LoadSucceeded = True Then
                     EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
                     EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
                     EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23) & StringTable.DecodeString(4849) & channel + 1 & StringTable.DecodeString(66762)
+                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath) & StringTable.DecodeString(4849) & channel + 1 & StringTable.DecodeString(66762)
                     EncoderState.LastOpenedChildForm.Show()
                 End If
             Next
@@ -186,7 +186,7 @@ Partial Module SampleFileConverter
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         ' AmplitudeMax sets the marker height and matches the largest magnitude of the centred samples
         ' for the width.
@@ -205,7 +205,7 @@ Partial Module SampleFileConverter
         writePosition = 0
         inFileNumber = FreeFile()
 
-        FileOpen(inFileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(inFileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
 
         If EncoderState.Short05 = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
@@ -222,7 +222,7 @@ Partial Module SampleFileConverter
 
         ' Holds one decoded trace, elements 0 to SampleCount.
         ReDim EncoderState.Factors01(EncoderState.SampleCount)
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
         If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
@@ -243,18 +243,18 @@ Partial Module SampleFileConverter
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
-                ' Cancel deletes the partial temp file and clears Flag19, which makes the check
+                ' Cancel deletes the partial temp file and clears LoadSucceeded, which makes the check
                 ' after the loop return.
-                If EncoderState.Flag05 = True Then
+                If EncoderState.StopRequested = True Then
                     outputStream.Close()
-                    Kill(EncoderState.Text12)
-                    EncoderState.Text12 = ""
+                    Kill(EncoderState.WorkFilePath)
+                    EncoderState.WorkFilePath = ""
 
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
@@ -291,9 +291,9 @@ Partial Module SampleFileConverter
             Next
         End If
 
-        ' Returns whenever Flag19 is False at this point, whether cancel cleared it or it was
+        ' Returns whenever LoadSucceeded is False at this point, whether cancel cleared it or it was
         ' already False on entry.
-        If EncoderState.Flag19 = False Then
+        If EncoderState.LoadSucceeded = False Then
             Exit Sub
         End If
 
@@ -316,16 +316,16 @@ Partial Module SampleFileConverter
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
-                If EncoderState.Flag05 = True Then
+                If EncoderState.StopRequested = True Then
                     outputStream.Close()
-                    Kill(EncoderState.Text12)
-                    EncoderState.Text12 = ""
+                    Kill(EncoderState.WorkFilePath)
+                    EncoderState.WorkFilePath = ""
 
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
@@ -355,7 +355,7 @@ Partial Module SampleFileConverter
 
             Next
 
-            If EncoderState.Flag19 = False Then
+            If EncoderState.LoadSucceeded = False Then
                 Exit Sub
             End If
         End If
@@ -367,7 +367,7 @@ Partial Module SampleFileConverter
 
         FileClose(inFileNumber)
         Dim markValue As Single = 0
-        FileOpen(outFileNumber, EncoderState.Text12, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(outFileNumber, EncoderState.WorkFilePath, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         ' BlockFlags and ItemIds collect trace indices, and LastDrawTicks and StartTicks count
         ' them. The arrays keep one element even when the count is 0.
         ReDim BinaryDataLoader.BlockFlags(0)
@@ -450,23 +450,23 @@ Partial Module SampleFileConverter
         End If
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(outFileNumber)
-        ' Flag19 stays False after a cancel, which keeps RunConversion from opening a window.
-        If EncoderState.Flag05 <> True Then EncoderState.Flag19 = True
+        ' LoadSucceeded stays False after a cancel, which keeps RunConversion from opening a window.
+        If EncoderState.StopRequested <> True Then EncoderState.LoadSucceeded = True
         Exit Sub
 L0:
-        If EncoderState.Flag05 <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
-        EncoderState.Flag19 = False
+        If EncoderState.StopRequested <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
+        EncoderState.LoadSucceeded = False
         FileClose(outFileNumber)
         FileClose(inFileNumber)
         If outputStream IsNot Nothing Then outputStream.Close()
-        Kill(EncoderState.Text12)
-        EncoderState.Text12 = ""
+        Kill(EncoderState.WorkFilePath)
+        EncoderState.WorkFilePath = ""
     End Sub
     Private Sub ReadField11()
         Dim singleValue As Single
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 11)
         FileClose(fileNumber)
 
@@ -476,7 +476,7 @@ L0:
         Dim singleValue As Single
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 15)
         FileClose(fileNumber)
 
@@ -486,7 +486,7 @@ L0:
         Dim singleValue As Single
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 19)
         FileClose(fileNumber)
 
@@ -496,7 +496,7 @@ L0:
         Dim singleValue As Single
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 23)
         FileClose(fileNumber)
 
@@ -509,7 +509,7 @@ L0:
     Private Sub ReadBitsPerSample()
         Dim shortValue As Short, fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 7)
         FileClose(fileNumber)
 
@@ -539,7 +539,7 @@ L0:
     Private Sub ReadSampleCount()
         Dim shortValue As Short, fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 5)
         FileClose(fileNumber)
 
@@ -561,7 +561,7 @@ L0:
     End Sub
     Private Sub ReadField55()
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         Dim singleValue As Single
         FileGet(fileNumber, singleValue, 55)
         EncoderState.Factor08 = CSng(Format(singleValue, StringTable.DecodeString(77552)))
@@ -573,7 +573,7 @@ L0:
     Private Sub ReadChannelCount()
         Dim shortValue As Short, fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 53)
         FileClose(fileNumber)
 
@@ -582,7 +582,7 @@ L0:
     Private Sub ReadRange()
         Dim singleValue As Single
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 27)
         FileClose(fileNumber)
         EncoderState.TimeRangeNs = singleValue
@@ -604,19 +604,19 @@ L0:
         Dim fileNumber As Integer
         Dim shortValue As Short, countOffset As Long
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 41)
         FileClose(fileNumber)
 
         IndexStartOffset = shortValue
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 43)
         FileClose(fileNumber)
 
         TraceSpacing = shortValue
         countOffset = IndexStartOffset + 1
         If countOffset > 1 Then
-            FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+            FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
             FileGet(fileNumber, shortValue, countOffset)
             FileClose(fileNumber)
 
@@ -634,7 +634,7 @@ L0:
         Dim index As Integer, position As Long, fileNumber As Integer
         Dim singleValue As Single
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         position = IndexStartOffset + 3
 
         For index = 1 To TraceCount
@@ -649,7 +649,7 @@ L0:
         markByte = 255
         Try
             markFileNumber = FreeFile() + 10
-            FileOpen(markFileNumber, EncoderState.Text12, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+            FileOpen(markFileNumber, EncoderState.WorkFilePath, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
             FilePut(markFileNumber, markByte, 1)
             FileClose(markFileNumber)
         Catch ex As Exception
@@ -685,7 +685,7 @@ L0:
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         If EncoderState.Short05 = 16 Then
             EncoderState.AmplitudeMax = 32767
@@ -702,7 +702,7 @@ L0:
         writePosition = 0
         inFileNumber = FreeFile()
 
-        FileOpen(inFileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(inFileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
 
         If EncoderState.Short05 = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
@@ -718,22 +718,22 @@ L0:
 
 
         ReDim EncoderState.Factors01(EncoderState.SampleCount)
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
         If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
-                If EncoderState.Flag05 = True Then
+                If EncoderState.StopRequested = True Then
                     outputStream.Close()
-                    Kill(EncoderState.Text12)
-                    EncoderState.Text12 = ""
+                    Kill(EncoderState.WorkFilePath)
+                    EncoderState.WorkFilePath = ""
 
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
@@ -762,7 +762,7 @@ L0:
                 Next
             Next
 
-            If EncoderState.Flag19 = False Then
+            If EncoderState.LoadSucceeded = False Then
                 Exit Sub
             End If
         End If
@@ -780,16 +780,16 @@ L0:
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
-                If EncoderState.Flag05 = True Then
+                If EncoderState.StopRequested = True Then
                     outputStream.Close()
-                    Kill(EncoderState.Text12)
-                    EncoderState.Text12 = ""
+                    Kill(EncoderState.WorkFilePath)
+                    EncoderState.WorkFilePath = ""
 
                     FileClose(outFileNumber)
                     FileClose(inFileNumber)
 
                     My.Forms.MDIParent1.PrBar.Visible = False
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
                     Exit For
                 End If
@@ -819,7 +819,7 @@ L0:
 
             Next
 
-            If EncoderState.Flag19 = False Then
+            If EncoderState.LoadSucceeded = False Then
                 Exit Sub
             End If
         End If
@@ -829,7 +829,7 @@ L0:
 
         FileClose(inFileNumber)
         Dim markValue As Single = 0
-        FileOpen(outFileNumber, EncoderState.Text12, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(outFileNumber, EncoderState.WorkFilePath, VB.OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         ReDim BinaryDataLoader.BlockFlags(0)
         PlotSettings.LastDrawTicks = 0
         ReDim BinaryDataLoader.ItemIds(0)
@@ -896,22 +896,22 @@ L0:
         End If
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(outFileNumber)
-        If EncoderState.Flag05 <> True Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested <> True Then EncoderState.LoadSucceeded = True
         Exit Sub
 L0:
-        If EncoderState.Flag05 <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
-        EncoderState.Flag19 = False
+        If EncoderState.StopRequested <> True Then MsgBox(StringTable.DecodeString(22145), vbCritical, StringTable.DecodeString(18968))
+        EncoderState.LoadSucceeded = False
         FileClose(outFileNumber)
         FileClose(inFileNumber)
         If outputStream IsNot Nothing Then outputStream.Close()
-        Kill(EncoderState.Text12)
-        EncoderState.Text12 = ""
+        Kill(EncoderState.WorkFilePath)
+        EncoderState.WorkFilePath = ""
     End Sub
     Private Sub ReloadField11()
         Dim singleValue As Single
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, singleValue, 11)
         FileClose(fileNumber)
 
@@ -998,7 +998,7 @@ L0:
         IndexStartOffset = 0
         ReDim TraceValues(TraceCount)
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, formatMarker, 129)
         If formatMarker = 59 Then
             IndexStartOffset = 132
@@ -1053,7 +1053,7 @@ L0:
 
         Dim fileNumber As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, factorValue, position)
         FileClose(fileNumber)
 
@@ -1063,7 +1063,7 @@ L0:
         ' L0.
         scaledValue = (rangeValue * factorValue) / sampleCount
         EncoderState.Long10 = threshold / scaledValue
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         position = factorOffset + 6
         FileGet(fileNumber, firstMarker, position)
         ' &H10D at factorOffset + 6 sets Long11 to 0. Otherwise the Single at that position is
@@ -1122,7 +1122,7 @@ L0:
         Dim thirdPosition As Long, fileNumber As Integer
         fileNumber = FreeFile()
         On Error GoTo L0
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         firstPosition = (EncoderState.Int08 * 4) + 131 + 2
         FileGet(fileNumber, factorValue, firstPosition)
         EncoderState.Long10 = CLng(factorValue)
@@ -1202,21 +1202,21 @@ L0:
         bits = DecimalToBinary(headerBuffer(35)) & DecimalToBinary(headerBuffer(34))
         EncoderState.Short06 = CShort(Val(BinaryToDecimal(Mid(bits, 1, 7))) + 1980)
         monthNumber = BinaryToDecimal(Mid(bits, 8, 4))
-        ' A month field of 0 or 13 to 15 leaves Text13 unchanged.
-        If monthNumber = 1 Then EncoderState.Text13 = StringTable.DecodeString(77565)
-        If monthNumber = 2 Then EncoderState.Text13 = StringTable.DecodeString(77580)
-        If monthNumber = 3 Then EncoderState.Text13 = StringTable.DecodeString(77597)
-        If monthNumber = 4 Then EncoderState.Text13 = StringTable.DecodeString(77608)
-        If monthNumber = 5 Then EncoderState.Text13 = StringTable.DecodeString(77619)
-        If monthNumber = 6 Then EncoderState.Text13 = StringTable.DecodeString(77626)
-        If monthNumber = 7 Then EncoderState.Text13 = StringTable.DecodeString(77635)
-        If monthNumber = 8 Then EncoderState.Text13 = StringTable.DecodeString(77644)
-        If monthNumber = 9 Then EncoderState.Text13 = StringTable.DecodeString(77657)
-        If monthNumber = 10 Then EncoderState.Text13 = StringTable.DecodeString(77676)
-        If monthNumber = 11 Then EncoderState.Text13 = StringTable.DecodeString(77691)
-        If monthNumber = 12 Then EncoderState.Text13 = StringTable.DecodeString(77708)
+        ' A month field of 0 or 13 to 15 leaves RecordedMonth unchanged.
+        If monthNumber = 1 Then EncoderState.RecordedMonth = StringTable.DecodeString(77565)
+        If monthNumber = 2 Then EncoderState.RecordedMonth = StringTable.DecodeString(77580)
+        If monthNumber = 3 Then EncoderState.RecordedMonth = StringTable.DecodeString(77597)
+        If monthNumber = 4 Then EncoderState.RecordedMonth = StringTable.DecodeString(77608)
+        If monthNumber = 5 Then EncoderState.RecordedMonth = StringTable.DecodeString(77619)
+        If monthNumber = 6 Then EncoderState.RecordedMonth = StringTable.DecodeString(77626)
+        If monthNumber = 7 Then EncoderState.RecordedMonth = StringTable.DecodeString(77635)
+        If monthNumber = 8 Then EncoderState.RecordedMonth = StringTable.DecodeString(77644)
+        If monthNumber = 9 Then EncoderState.RecordedMonth = StringTable.DecodeString(77657)
+        If monthNumber = 10 Then EncoderState.RecordedMonth = StringTable.DecodeString(77676)
+        If monthNumber = 11 Then EncoderState.RecordedMonth = StringTable.DecodeString(77691)
+        If monthNumber = 12 Then EncoderState.RecordedMonth = StringTable.DecodeString(77708)
         ' The day is stored without a leading zero.
-        EncoderState.Text14 = BinaryToDecimal(Mid(bits, 12, 5))
+        EncoderState.RecordedDay = BinaryToDecimal(Mid(bits, 12, 5))
     End Sub
     ''' <summary>
     ''' Header bytes 33 (high) and 32 (low) hold 5 bits of hour, 6 bits of minute and 5 bits of
@@ -1229,14 +1229,14 @@ L0:
         If hourValue < 10 Then
             ' Hours below 10 get a leading zero, so 9 becomes "09". Minutes and seconds are not
             ' padded.
-            EncoderState.Text15 = 0 & hourValue
+            EncoderState.RecordedHour = 0 & hourValue
         Else
-            EncoderState.Text15 = hourValue
+            EncoderState.RecordedHour = hourValue
         End If
-        EncoderState.Text16 = BinaryToDecimal(Mid(bits, 6, 6))
+        EncoderState.RecordedMinute = BinaryToDecimal(Mid(bits, 6, 6))
         ' The field counts two-second steps, so 29 becomes 58 and odd seconds cannot occur.
         secondsText = CStr(Val(BinaryToDecimal(Mid(bits, 12, 5))) * 2)
-        EncoderState.Text17 = secondsText
+        EncoderState.RecordedSecond = secondsText
     End Sub
     ''' <summary>
     ''' The Short at 45 is the note start position. A value of 0 means no notes and leaves
@@ -1246,7 +1246,7 @@ L0:
         Dim shortValue As Short, fileNumber As Integer, lengthValue As Short, index As Integer
         Dim oneByte As Byte
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, shortValue, 45)
         FileClose(fileNumber)
 
@@ -1254,7 +1254,7 @@ L0:
         If TextFlag = 0 Then Exit Sub
         TextLength = 0
 
-        FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         FileGet(fileNumber, lengthValue, 47)
         FileClose(fileNumber)
 
@@ -1266,7 +1266,7 @@ L0:
             ' TextLength + 1 bytes are read, but only the first TextLength are shown, appended to
             ' what TextBox1 already holds.
             ReDim EncoderState.Bytes01(TextLength)
-            FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+            FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
             FileGet(fileNumber, EncoderState.Bytes01, TextFlag)
             FileClose(fileNumber)
             For index = 0 To TextLength - 1
@@ -1279,7 +1279,7 @@ L0:
         ' collected, and TextBox1 is replaced rather than appended to. A negative length runs
         ' neither branch.
         If TextLength = 0 Then
-            FileOpen(fileNumber, EncoderState.Text22, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+            FileOpen(fileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
             Dim noteText As String = Nothing
             For index = shortValue To 1024
                 FileGet(fileNumber, oneByte, index)

@@ -76,11 +76,11 @@ Module SpectrumFileReader
         Dim ci As System.Globalization.CultureInfo = New System.Globalization.CultureInfo(StringTable.DecodeString(7128))
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = ci
 
-        sourceFileName = EncoderState.Text22
+        sourceFileName = EncoderState.InputFilePath
 
         Dim fileNumber As Integer, charIndex As Integer, recordIndex As Integer
         fileNumber = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         ' LoadedFileLength holds the input length and bounds every trace count and end-of-file check below.
         EncoderState.LoadedFileLength = LOF(fileNumber)
         Dim markerBytes(4) As Byte, markerText As String
@@ -128,7 +128,7 @@ Module SpectrumFileReader
 
         Dim hexPair As String
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim byteOrderValue As Short
         ' Reads a 2-byte value at 1-based position 3255 in machine byte order. Only 1 or 2 are
@@ -305,7 +305,7 @@ Module SpectrumFileReader
     Private Sub ReadExtendedHeader()
 
         Dim fileNumber As Integer = FreeFile()
-        FileOpen(fileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         headerHex = ""
         FileGet(fileNumber, headerByte, 3226)
@@ -466,7 +466,7 @@ Module SpectrumFileReader
 
     ''' <summary>
     ''' Dispatches on the header format code: 1 and 5 go to ConvertIbmFloat, 2 to Convert32Bit and 3
-    ''' to Convert16Bit. Any other code shows a message and clears Text12.
+    ''' to Convert16Bit. Any other code shows a message and clears WorkFilePath.
     ''' </summary>
     Private Sub ConvertByFormat()
 
@@ -497,7 +497,7 @@ Module SpectrumFileReader
             dataFormat <> 5 Then
             Dim response As MsgBoxResult
             response = MsgBox(StringTable.DecodeString(67707), MsgBoxStyle.Information, StringTable.DecodeString(18968))
-            EncoderState.Text12 = ""
+            EncoderState.WorkFilePath = ""
         End If
     End Sub
 
@@ -532,7 +532,7 @@ Module SpectrumFileReader
             dataFormat <> 3 And _
             dataFormat <> 5 Then
             MsgBox(StringTable.DecodeString(67707), MsgBoxStyle.Information, StringTable.DecodeString(18968))
-            EncoderState.Text12 = ""
+            EncoderState.WorkFilePath = ""
         End If
 
     End Sub
@@ -582,11 +582,11 @@ Module SpectrumFileReader
         Dim inputFile As Integer
         inputFile = FreeFile()
 
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim outputFile As Integer
         outputFile = FreeFile()
-        FileOpen(outputFile, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(outputFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
         writePosition = 1
 
@@ -603,18 +603,18 @@ Module SpectrumFileReader
         Dim divisor As Single
 
         For traceIndex = 0 To EncoderState.TotalTraceCount - 1
-            ' DoEvents lets queued UI events run, which is how Flag05 can become True during the
+            ' DoEvents lets queued UI events run, which is how StopRequested can become True during the
             ' loop. The check right after then closes the files and stops.
             System.Windows.Forms.Application.DoEvents()
 
-            If EncoderState.Flag05 = True Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
                 FileClose(outputFile)
                 My.Forms.dlgImportFile.Close()
                 outputStream.Dispose()
 
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
@@ -712,8 +712,8 @@ Module SpectrumFileReader
         EncoderState.AmplitudeMax = 32767
         EncoderState.Factor07 = 32767
 
-        If EncoderState.Flag05 = False Then
-            EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then
+            EncoderState.LoadSucceeded = True
         End If
 
         Dim roundedFactor As Single
@@ -750,11 +750,11 @@ Module SpectrumFileReader
         Dim inputFile As Integer
         inputFile = FreeFile()
 
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim outputFile As Integer
         outputFile = FreeFile()
-        FileOpen(outputFile, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(outputFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
         writePosition = 1
 
@@ -771,14 +771,14 @@ Module SpectrumFileReader
         For traceIndex = 0 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
 
-            If EncoderState.Flag05 = True Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
                 FileClose(outputFile)
                 My.Forms.dlgImportFile.Close()
                 outputStream.Dispose()
 
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             Else
@@ -862,16 +862,16 @@ Module SpectrumFileReader
             EncoderState.Factor07 = 32767
         End If
 
-        If EncoderState.Flag05 = False Then
-            EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then
+            EncoderState.LoadSucceeded = True
         End If
 
     End Sub
 
     Private Sub ConvertIbmFloat()
 
-        ' Flag19 stays False unless the conversion ends without Flag05 set.
-        EncoderState.Flag19 = False ' not save orginal data   if true = save data
+        ' LoadSucceeded stays False unless the conversion ends without StopRequested set.
+        EncoderState.LoadSucceeded = False ' not save orginal data   if true = save data
 
         Dim traceIndex As Long
         Dim sampleIndex As Long
@@ -893,14 +893,14 @@ Module SpectrumFileReader
 
         Dim inputFile As Integer
         inputFile = FreeFile()
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim fileLength As Long
         fileLength = LOF(inputFile)
 
         ' File.OpenWrite opens an existing file without truncating it and starts writing at offset
         ' 0, so bytes beyond the new data stay in place.
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
         ' This is a first estimate of the trace count from the file length. Example: 227840 bytes
@@ -980,10 +980,10 @@ Module SpectrumFileReader
             System.Windows.Forms.Application.DoEvents()
 
 
-            If EncoderState.Flag05 = True Then
+            If EncoderState.StopRequested = True Then
 
-                EncoderState.Flag19 = False
-                EncoderState.Text12 = ""
+                EncoderState.LoadSucceeded = False
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
 
                 outputStream.Close()
@@ -1120,7 +1120,7 @@ Module SpectrumFileReader
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
 
@@ -1130,7 +1130,7 @@ Module SpectrumFileReader
         ' unnoticed.
         On Error Resume Next
 
-        EncoderState.Flag19 = False ' not save orginal data   if true = save data
+        EncoderState.LoadSucceeded = False ' not save orginal data   if true = save data
 
         Dim traceIndex As Long
         Dim sampleIndex As Long
@@ -1152,12 +1152,12 @@ Module SpectrumFileReader
 
         Dim inputFile As Integer
         inputFile = FreeFile()
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         Dim fileLength As Long
         fileLength = LOF(inputFile)
 
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
         EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
@@ -1188,9 +1188,9 @@ Module SpectrumFileReader
 
             System.Windows.Forms.Application.DoEvents()
 
-            If EncoderState.Flag05 = True Then
-                EncoderState.Flag19 = False
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.LoadSucceeded = False
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
 
                 outputStream.Close()
@@ -1289,13 +1289,13 @@ Module SpectrumFileReader
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
 
     Private Sub ConvertIeeeFloat()
 
-        EncoderState.Flag19 = False ' not save orginal data   if true = save data
+        EncoderState.LoadSucceeded = False ' not save orginal data   if true = save data
 
         Dim traceIndex As Long
         Dim sampleIndex As Long
@@ -1317,11 +1317,11 @@ Module SpectrumFileReader
 
         Dim inputFile As Integer
         inputFile = FreeFile()
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Dim fileLength As Long
         fileLength = LOF(inputFile)
 
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
         EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
@@ -1356,9 +1356,9 @@ Module SpectrumFileReader
 
             System.Windows.Forms.Application.DoEvents()
 
-            If EncoderState.Flag05 = True Then
-                EncoderState.Flag19 = False
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.LoadSucceeded = False
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
 
                 outputStream.Close()
@@ -1470,7 +1470,7 @@ Module SpectrumFileReader
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
         EncoderState.Short05 = 16
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
 
@@ -1517,8 +1517,8 @@ Module SpectrumFileReader
         My.Forms.MDIParent1.PrBar.Visible = True
         Dim inputFile As Integer
         inputFile = FreeFile()
-        FileOpen(inputFile, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
-        outputStream = System.IO.File.OpenWrite(EncoderState.Text12)
+        FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
+        outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
         Dim writePosition As Long
         writePosition = 1
 
@@ -1532,13 +1532,13 @@ Module SpectrumFileReader
         Dim sampleValue As Single 'for sti file
         For traceIndex = 0 To EncoderState.TotalTraceCount - 1
             System.Windows.Forms.Application.DoEvents()
-            If EncoderState.Flag05 = True Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested = True Then
+                EncoderState.WorkFilePath = ""
                 FileClose(inputFile)
                 outputStream.Close()
                 outputStream.Dispose()
 
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.PrBar.Visible = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
@@ -1642,7 +1642,7 @@ Module SpectrumFileReader
             EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32767
         End If
-        If EncoderState.Flag05 = False Then EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
 

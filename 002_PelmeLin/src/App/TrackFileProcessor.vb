@@ -2,7 +2,7 @@ Imports System.IO
 
 Namespace App
 ''' <summary>
-''' Converts a survey's GPR data file into Single samples in Text12, adding positions and marker
+''' Converts a survey's GPR data file into Single samples in WorkFilePath, adding positions and marker
 ''' stamps, with state shared across the steps through module-level fields.
 ''' </summary>
 Module TrackFileProcessor
@@ -22,8 +22,8 @@ Module TrackFileProcessor
     Dim parentPath As String = Nothing
 
     ''' <summary>
-    ''' Derives the data, navigation and marker file names from the header file in Text22, loads the
-    ''' markers, reads the header and runs the conversion. Every failure shown here sets Flag19 to
+    ''' Derives the data, navigation and marker file names from the header file in InputFilePath, loads the
+    ''' markers, reads the header and runs the conversion. Every failure shown here sets LoadSucceeded to
     ''' False.
     ''' </summary>
     Public Sub Execute()
@@ -31,9 +31,9 @@ Module TrackFileProcessor
 
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
         EncoderState.Short04 = 1
-        parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+        parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
         folderPath = parentPath
-        sourceFileName = My.Computer.FileSystem.GetName(EncoderState.Text22)
+        sourceFileName = My.Computer.FileSystem.GetName(EncoderState.InputFilePath)
         If sourceFileName.Contains("_LQGData") Then
             ' "Survey_LQGData" names pair with "Survey_GPRData"; otherwise ".LQG" is swapped out,
             ' so "Survey.LQG" pairs with "Survey_GPRData".
@@ -46,7 +46,7 @@ Module TrackFileProcessor
 
         If File.Exists(gprDataFilePath) = Not True Then
             Dim answer = MsgBox("GPR file for analysis was not found! Please select if the file is an extension of the .LQG file or choose another .LQG file for analysis.")
-            EncoderState.Flag19 = False
+            EncoderState.LoadSucceeded = False
         Else
             If sourceFileName.Contains("_LQGData") Then
                 navigationFilePath = parentPath & "\" & sourceFileName.Replace("_LQGData", "_GPRData.LQH")
@@ -94,7 +94,7 @@ Module TrackFileProcessor
             ReadHeader()
             If headerValid = Not True Then
                 Dim answer = MsgBox("LQG file contained no suitable information! please make sure the LQG file specified was involved in this acquisition and if so, it must contain the metadata information CHANNPROP")
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
             Else
                 AppState.IsLoaded = False
                 ProcessTrackData()
@@ -376,12 +376,12 @@ Module TrackFileProcessor
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         Dim dataFileNumber As Integer = FreeFile()
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
-        outputStream = File.OpenWrite(EncoderState.Text12)
+        outputStream = File.OpenWrite(EncoderState.WorkFilePath)
         readPosition = EncoderState.SampleCount - 1
         SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
         samplesPerTrace = EncoderState.SampleCount
@@ -396,14 +396,14 @@ Module TrackFileProcessor
             ' DoEvents lets the window repaint and register a cancel, which is checked once per
             ' trace on the next line.
             Application.DoEvents()
-            ' On cancel the output is closed where it stands, Text12 is cleared, Flag19 reports
+            ' On cancel the output is closed where it stands, WorkFilePath is cleared, LoadSucceeded reports
             ' failure and the marker pass is skipped.
-            If EncoderState.Flag05 Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested Then
+                EncoderState.WorkFilePath = ""
                 FileClose(dataFileNumber)
                 outputStream.Close()
                 outputStream.Dispose()
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.PrBar.Visible = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
@@ -461,12 +461,12 @@ Module TrackFileProcessor
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(dataFileNumber)
         outputStream.Close()
-        ' Flag19 = True marks a finished conversion, and Int10 takes the number of markers read.
-        If EncoderState.Flag05 = False Then
-            EncoderState.Flag19 = True
+        ' LoadSucceeded = True marks a finished conversion, and Int10 takes the number of markers read.
+        If EncoderState.StopRequested = False Then
+            EncoderState.LoadSucceeded = True
             EncoderState.Int10 = PlotSettings.StartTicks
             Dim outputFileNumber As Integer = FreeFile()
-            FileOpen(outputFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default)
+            FileOpen(outputFileNumber, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0
             markerValue = EncoderState.AmplitudeMax * -1
             If PlotSettings.StartTicks <> 0 Then
@@ -506,11 +506,11 @@ Module TrackFileProcessor
         StatusMessages.Show2()
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
 
-        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim dataFileNumber As Integer = FreeFile()
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
-        outputStream = File.OpenWrite(EncoderState.Text12)
+        outputStream = File.OpenWrite(EncoderState.WorkFilePath)
         readPosition = EncoderState.SampleCount - 1
         SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
         samplesPerTrace = EncoderState.SampleCount
@@ -521,12 +521,12 @@ Module TrackFileProcessor
         Dim traceIndex As Long
         For traceIndex = 0 To EncoderState.TotalTraceCount - 3
             Application.DoEvents()
-            If EncoderState.Flag05 Then
-                EncoderState.Text12 = ""
+            If EncoderState.StopRequested Then
+                EncoderState.WorkFilePath = ""
                 FileClose(dataFileNumber)
                 outputStream.Close()
                 outputStream.Dispose()
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.PrBar.Visible = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit Sub
@@ -580,11 +580,11 @@ Module TrackFileProcessor
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(dataFileNumber)
         outputStream.Close()
-        If EncoderState.Flag05 = False Then
-            EncoderState.Flag19 = True
+        If EncoderState.StopRequested = False Then
+            EncoderState.LoadSucceeded = True
             EncoderState.Int10 = PlotSettings.StartTicks
             Dim outputFileNumber As Integer = FreeFile()
-            FileOpen(outputFileNumber, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default)
+            FileOpen(outputFileNumber, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0
             markerValue = EncoderState.AmplitudeMax * -1
             If PlotSettings.StartTicks <> 0 Then
@@ -606,7 +606,7 @@ Module TrackFileProcessor
     Private Sub ReadHeader()
         Dim charIndex As Short
         Dim headerFileNumber As Integer = FreeFile()
-        FileOpen(headerFileNumber, EncoderState.Text22, OpenMode.Binary, OpenAccess.Default)
+        FileOpen(headerFileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Default)
         Dim fileLength As Integer = LOF(headerFileNumber)
         Dim headerLength As Integer = fileLength - 145
         If headerLength > 0 Then
@@ -705,7 +705,7 @@ Module TrackFileProcessor
             Else
                 headerValid = False
                 Dim answer = MsgBox("LQG file contained no suitable information! please make sure the LQG file specified was involved in this acquisition and if so, it must contain the metadata information CHANNPROP")
-                EncoderState.Flag19 = False
+                EncoderState.LoadSucceeded = False
             End If
         Else
             FileClose(headerFileNumber)

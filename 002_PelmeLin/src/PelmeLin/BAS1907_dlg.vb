@@ -54,9 +54,9 @@ Public Class BAS1907_dlg
 
                     Call Me.Close()
 
-                    Text23 = pathGSF
-                    Text22 = pathGSF
-                    Text11 = My.Computer.FileSystem.GetParentPath(Text22)
+                    OpenedFilePath = pathGSF
+                    InputFilePath = pathGSF
+                    Text11 = My.Computer.FileSystem.GetParentPath(InputFilePath)
                     Flag07 = True
                     Flag08 = False
                     Flag09 = False

@@ -105,7 +105,7 @@ Partial Public Class CustomReport
                 TargetDirectory.Text = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.ReportsFolder & App.StringTable.DecodeString(11907)
 
             Else
-                TargetDirectory.Text = App.Globals.Text02
+                TargetDirectory.Text = App.Globals.LayerFolder
             End If
 
             ' If the label matches neither of the two strings, IsReady and these controls keep
@@ -147,7 +147,7 @@ Partial Public Class CustomReport
         TextBox1.Text = App.Globals.Factor28
 
         ' This is the same path LoadPaletteFromFile builds and opens.
-        App.Globals.Text71 = App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72
+        App.Globals.Text71 = App.Globals.InstallFolder & App.StringTable.DecodeString(15191) & App.Globals.Text72
 
         cmbBoxLL.Items.Clear()
         cmbBoxLL.Items.Add(App.StringTable.DecodeString(15234))
@@ -219,7 +219,7 @@ Partial Public Class CustomReport
         Dim value As Byte
         Dim j As Short
         On Error Resume Next
-        Dim rgbcolor As String = App.Globals.Text44 & App.StringTable.DecodeString(15191) & App.Globals.Text72
+        Dim rgbcolor As String = App.Globals.InstallFolder & App.StringTable.DecodeString(15191) & App.Globals.Text72
         ' FileGet positions in binary mode are 1-based, so starting at 25 skips the first 24
         ' bytes.
         Dim i As Integer = FreeFile()

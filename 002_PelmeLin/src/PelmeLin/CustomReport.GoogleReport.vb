@@ -21,7 +21,7 @@ Partial Public Class CustomReport
         Dim pp, piCountLayerLinesGoogle As Long
         Dim nname As String
 
-        nname = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        nname = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         str = ""
         str = TargetDirectory.Text
         ' When the folder is missing, the chosen folder is only stored and the export stops, so
@@ -33,7 +33,7 @@ Partial Public Class CustomReport
             FolderBrowserDialog2.Description = StatusMessages.Value2
             If FolderBrowserDialog2.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
-                EncoderState.Text02 = TargetDirectory.Text & StringTable.DecodeString(11907)
+                EncoderState.LayerFolder = TargetDirectory.Text & StringTable.DecodeString(11907)
             End If
             ' Every early exit re-enables Button5 and hides the progress bar.
             Button5.Enabled = True
@@ -109,7 +109,7 @@ Partial Public Class CustomReport
             ReDim RuntimeOptions.Xs(EncoderState.TotalTraceCount)
             ReDim RuntimeOptions.Ys(EncoderState.TotalTraceCount)
             fl = FreeFile()
-            FileOpen(fl, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fl, EncoderState.WorkFilePath, OpenMode.Binary)
             ProgressBar.Visible = True
             ' The maximum is TextMarginTop + 2, so setting Value to any q1 in the loop stays in
             ' range.
@@ -161,7 +161,7 @@ Partial Public Class CustomReport
             RuntimeOptions.Gain = -1
             RuntimeOptions.Channel = RuntimeOptions.Pans(0)
             If str = "" Then
-                str = EncoderState.Text02
+                str = EncoderState.LayerFolder
             End If
             ' ReDim without Preserve resets Volumes to zeros before the per-layer loop.
             ReDim RuntimeOptions.Volumes(EncoderState.TotalTraceCount)

@@ -29,7 +29,7 @@ Partial Public Class CustomReport
 
         Dim fn As Int32
         fn = FreeFile()
-        FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fn, EncoderState.WorkFilePath, OpenMode.Binary)
 
         ProgressBar.Visible = True
         ProgressBar.Maximum = TextSettings.TextMarginTop + 2
@@ -198,7 +198,7 @@ Partial Public Class CustomReport
             '************************************************************
 
             Dim s1, Tp1 As String
-            s1 = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            s1 = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             Tp1 = ""
             Tp1 = TargetDirectory.Text
             ' A missing folder only prompts for a new one and then returns, so the report must be
@@ -211,7 +211,7 @@ Partial Public Class CustomReport
                 FolderBrowserDialog2.Description = StatusMessages.Value2
                 If FolderBrowserDialog2.ShowDialog() = DialogResult.OK Then
                     TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
-                    EncoderState.Text02 = TargetDirectory.Text & StringTable.DecodeString(11907)
+                    EncoderState.LayerFolder = TargetDirectory.Text & StringTable.DecodeString(11907)
                 End If
                 Exit Sub
             End If
@@ -291,7 +291,7 @@ Partial Public Class CustomReport
             RuntimeOptions.Channel = RuntimeOptions.Pans(0)
 
 
-            If Tp1 = "" Then Tp1 = EncoderState.Text02
+            If Tp1 = "" Then Tp1 = EncoderState.LayerFolder
             ReDim RuntimeOptions.Volumes(EncoderState.TotalTraceCount)
             ProgressBar.Visible = True
 

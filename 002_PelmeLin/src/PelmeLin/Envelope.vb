@@ -24,7 +24,7 @@ Public Class Envelope
     Private Sub EnvelopeMemCon()
         ' Two passes run back to back. The first, with AbortEnvelope False, filters the original
         ' file. The second reads that output, because DoEnvelope ends by pointing
-        ' EncoderState.Text12 at its temp file. A cancel during the first pass skips both the
+        ' EncoderState.WorkFilePath at its temp file. A cancel during the first pass skips both the
         ' second pass and the window refresh.
         DoEnvelope()
         AbortEnvelope = True
@@ -52,10 +52,10 @@ Public Class Envelope
                     EncoderState.TotalTraceCount = CInt(EncoderState.WrittenTraceCount)
                     .lblTempF.Text = PathSettings.LogFolder
                     .GetValue()
-                    EncoderState.Text12 = PathSettings.LogFolder
+                    EncoderState.WorkFilePath = PathSettings.LogFolder
                     Application.DoEvents()
-                    EncoderState.Text12 = EncoderState.Text12
-                    EncoderState.Text25 = .lblPalette.Text
+                    EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                    EncoderState.ActivePaletteFilePath = .lblPalette.Text
                     .RedrawPalBMP()
                     .REDRAW_B()
                     .RedrawAscan_Processing()
@@ -100,7 +100,7 @@ Public Class Envelope
         Dim FftFlags As Integer
 
         Dim pow As Long, NLvl As Long, NSwt As Long
-        ' With fewer than 12 traces only a message is shown, no file is written and Text12 is left
+        ' With fewer than 12 traces only a message is shown, no file is written and WorkFilePath is left
         ' unchanged.
         If EncoderState.TotalTraceCount < 12 Then
             StatusMessages.StatusText = StringTable.DecodeString(18408)
@@ -148,7 +148,7 @@ Public Class Envelope
             Dim fnu As Integer = FreeFile()
             Dim fnu1 As Integer = FreeFile()
 
-            FileOpen(fnu1, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fnu1, EncoderState.WorkFilePath, OpenMode.Binary)
             Dim fnu2 As Integer = FreeFile()
             FileOpen(fnu2, PathSettings.LogFolder, OpenMode.Binary)
 
@@ -322,7 +322,7 @@ Public Class Envelope
             Dim SAM_RATE As Double = EncoderState.SampleCount / (EncoderState.TimeRangeNs * 0.000000001)
 
             Dim linX As Integer = FreeFile()
-            FileOpen(linX, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(linX, EncoderState.WorkFilePath, OpenMode.Binary)
             WriteBinFile = File.OpenWrite(PathSettings.LogFolder)
 
             Dim CG As Int16 = (EncoderState.SampleCount + 4) - 1
@@ -442,7 +442,7 @@ Public Class Envelope
             WriteBinFile.Close()
             linX = FreeFile()
 
-            EncoderState.Text12 = PathSettings.LogFolder
+            EncoderState.WorkFilePath = PathSettings.LogFolder
         End If
 
     End Sub
@@ -459,7 +459,7 @@ Public Class Envelope
         ProgressIndicator.Minimum = 0
         ProgressIndicator.Maximum = EncoderState.TotalTraceCount
         ProgressIndicator.Value = 0
-        lblFileName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFileName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
     End Sub
     Private Sub cLanguage()
         StatusMessages.StatusText = CStr(OK_Button.Tag)

@@ -151,8 +151,8 @@ skip:
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             frm = CType(EncoderState.ActiveScanForm, MainForm)
 
-            lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
-            lblFD.Text = My.Computer.FileSystem.GetParentPath(EncoderState.Text23)
+            lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
+            lblFD.Text = My.Computer.FileSystem.GetParentPath(EncoderState.OpenedFilePath)
 
             StatusMessages.StatusText = "Kb"
             StatusMessages.Show2()
@@ -162,13 +162,13 @@ skip:
 
             lblFS.Text = EncoderState.LoadedFileLength & " " & StatusMessages.Value2
 
-            EncoderState.Text14 = frm.lblDay.Text
-            EncoderState.Text13 = frm.lblMonth.Text
+            EncoderState.RecordedDay = frm.lblDay.Text
+            EncoderState.RecordedMonth = frm.lblMonth.Text
             EncoderState.Short06 = CShort(frm.lblYear.Text)
-            EncoderState.Text15 = frm.lblHour.Text
-            EncoderState.Text16 = frm.lblMin.Text
+            EncoderState.RecordedHour = frm.lblHour.Text
+            EncoderState.RecordedMinute = frm.lblMin.Text
 
-            lblCreated.Text = EncoderState.Text14 & " " & EncoderState.Text13 & " " & EncoderState.Short06
+            lblCreated.Text = EncoderState.RecordedDay & " " & EncoderState.RecordedMonth & " " & EncoderState.Short06
 
             ' Reset on every open; the sample-count checks in OK_Button_Click depend on this
             ' value.
@@ -221,9 +221,9 @@ skip:
             ItChanged = False
 
             Dim att1 As System.IO.FileAttributes
-            ' GetAttributes throws if Text23 does not name an existing file, and Load has no
+            ' GetAttributes throws if OpenedFilePath does not name an existing file, and Load has no
             ' handler.
-            att1 = System.IO.File.GetAttributes(EncoderState.Text23)
+            att1 = System.IO.File.GetAttributes(EncoderState.OpenedFilePath)
             If (att1 And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
                 StatusMessages.StatusText = "File is ReadOnly"
                 StatusMessages.Show2()
@@ -391,7 +391,7 @@ skip:
             ' hour:min.
             If BinaryDataLoader.FileKind = 1 Then
 
-                tt = EncoderState.Text14 & "." & EncoderState.Text13 & "." & CStr(EncoderState.Short06) + ", " + EncoderState.Text15 + ":" + EncoderState.Text16
+                tt = EncoderState.RecordedDay & "." & EncoderState.RecordedMonth & "." & CStr(EncoderState.Short06) + ", " + EncoderState.RecordedHour + ":" + EncoderState.RecordedMinute
 
             End If
 
@@ -972,7 +972,7 @@ skip:
 
         If EncoderState.Flag09 = True Then
             If SampleFileConverter.TextFlag <> 0 And SampleFileConverter.TextLength <> 0 Then
-                FileOpen(fnum, EncoderState.Text22, OpenMode.Binary)
+                FileOpen(fnum, EncoderState.InputFilePath, OpenMode.Binary)
                 location2 = ReadData3
                 For location1 = 0 To SampleFileConverter.TextLength - 1
                     FilePut(fnum, ReadData1, location2)

@@ -70,7 +70,7 @@ Partial Public Class GPSPos
                 App.AppSettings3.Range = 1
             End If
             WF.lblUpD.Text = CStr(App.AppSettings3.Range)
-            App.Globals.Text12 = WF.lblTempF.Text
+            App.Globals.WorkFilePath = WF.lblTempF.Text
             If IncludeGridCheckBox.Checked = False Then App.AppSettings3.ChannelMode = 0 Else App.AppSettings3.ChannelMode = 1
             If UseSmaCheckBox.Checked = True Then
                 App.PlotSettings.LeftMargin = 0

@@ -7,7 +7,7 @@ Partial Public Class GPSPos
 
     ''' <summary>
     ''' Index 2 writes from data already loaded, or from the file named in Description. Indices 0
-    ''' and 1 first read positions from Text12 and then write text or CSV.
+    ''' and 1 first read positions from WorkFilePath and then write text or CSV.
     ''' </summary>
     Private Sub ExportSelectedFormat(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If FormatComboBox.SelectedIndex = 2 Then
@@ -75,7 +75,7 @@ Partial Public Class GPSPos
             ProgressBar.Maximum = App.Globals.TotalTraceCount - 1
             ProgressBar.Visible = True
             Dim f = FreeFile()
-            FileOpen(f, App.Globals.Text12, OpenMode.Binary)
+            FileOpen(f, App.Globals.WorkFilePath, OpenMode.Binary)
 
 
             ' VB array bounds are inclusive, so these hold TotalTraceCount + 1 entries (0 to TotalTraceCount). The

@@ -152,7 +152,7 @@ Partial Public Class GPSPos
         ' check.
         FormatComboBox.Text = FormatComboBox.Items.Item(1)   'Default
 
-        lblGPSName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblGPSName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Button2.BackColor = AppSettings3.HighlightColor
         cmbDec.Items.Clear()
         Dim idc0 As Integer
@@ -185,7 +185,7 @@ Partial Public Class GPSPos
 
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             oMForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
-            EncoderState.Text12 = oMForm.lblTempF.Text
+            EncoderState.WorkFilePath = oMForm.lblTempF.Text
             Dim iFF0 As Int16 = oMForm.lblIsFile.Text
             EncoderState.SampleCount = oMForm.lblSampl.Text
             ' ReDim takes an upper bound, so each array gets TotalTraceCount + 1 elements and any earlier

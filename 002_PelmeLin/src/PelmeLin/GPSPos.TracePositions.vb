@@ -155,7 +155,7 @@ Namespace PelmeLin
             Dim Arr(DL - 1) As Single
             On Error Resume Next
 
-            FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn, EncoderState.WorkFilePath, OpenMode.Binary)
 
             With Me.ProgressBar
                 .Maximum = EncoderState.TotalTraceCount
@@ -292,11 +292,11 @@ Namespace PelmeLin
             Dim fLN As Single
 
             Dim fnum2 As Integer = FreeFile()
-            ' The rebuilt header file goes to a new temporary file, and the source named by Text12
+            ' The rebuilt header file goes to a new temporary file, and the source named by WorkFilePath
             ' is only read.
             Dim TmpCDIntFileLine As String = My.Computer.FileSystem.GetTempFileName
 
-            FileOpen(fnum2, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fnum2, EncoderState.WorkFilePath, OpenMode.Binary)
             _dataStream = IO.File.OpenWrite(TmpCDIntFileLine)
             EncoderState.Text59 = TmpCDIntFileLine
 
@@ -403,7 +403,7 @@ Namespace PelmeLin
                     .lblTempF.Text = TmpCDIntFileLine
                     .GetValue()
                     ' Later reads, including LoadBinaryData, now use the rebuilt temporary file.
-                    EncoderState.Text12 = .lblTempF.Text
+                    EncoderState.WorkFilePath = .lblTempF.Text
                 End With
             End If
 

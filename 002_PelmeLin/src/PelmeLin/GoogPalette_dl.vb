@@ -217,14 +217,14 @@ Public Class GoogPalette_dl
         For CurIdx = 1 To 6 ' Six palettes in the resource
 
             tt = 0
-            ' Text44 is joined without a separator, so if it names a folder it must already end
+            ' InstallFolder is joined without a separator, so if it names a folder it must already end
             ' with one.
-            If CurIdx = 1 Then txx = EncoderState.Text44 & "Pal1"
-            If CurIdx = 2 Then txx = EncoderState.Text44 & "Pal2"
-            If CurIdx = 3 Then txx = EncoderState.Text44 & "Pal3"
-            If CurIdx = 4 Then txx = EncoderState.Text44 & "Pal4"
-            If CurIdx = 5 Then txx = EncoderState.Text44 & "Pal5"
-            If CurIdx = 6 Then txx = EncoderState.Text44 & "Pal6"
+            If CurIdx = 1 Then txx = EncoderState.InstallFolder & "Pal1"
+            If CurIdx = 2 Then txx = EncoderState.InstallFolder & "Pal2"
+            If CurIdx = 3 Then txx = EncoderState.InstallFolder & "Pal3"
+            If CurIdx = 4 Then txx = EncoderState.InstallFolder & "Pal4"
+            If CurIdx = 5 Then txx = EncoderState.InstallFolder & "Pal5"
+            If CurIdx = 6 Then txx = EncoderState.InstallFolder & "Pal6"
 
             Dim f1 As Integer = FreeFile()
 
@@ -332,12 +332,12 @@ Public Class GoogPalette_dl
 
         tt = 0
         On Error Resume Next
-        If CurIdx = 1 Then txx = EncoderState.Text44 & "Pal1"
-        If CurIdx = 2 Then txx = EncoderState.Text44 & "Pal2"
-        If CurIdx = 3 Then txx = EncoderState.Text44 & "Pal3"
-        If CurIdx = 4 Then txx = EncoderState.Text44 & "Pal4"
-        If CurIdx = 5 Then txx = EncoderState.Text44 & "Pal5"
-        If CurIdx = 6 Then txx = EncoderState.Text44 & "Pal6"
+        If CurIdx = 1 Then txx = EncoderState.InstallFolder & "Pal1"
+        If CurIdx = 2 Then txx = EncoderState.InstallFolder & "Pal2"
+        If CurIdx = 3 Then txx = EncoderState.InstallFolder & "Pal3"
+        If CurIdx = 4 Then txx = EncoderState.InstallFolder & "Pal4"
+        If CurIdx = 5 Then txx = EncoderState.InstallFolder & "Pal5"
+        If CurIdx = 6 Then txx = EncoderState.InstallFolder & "Pal6"
 
 
         Dim f1 As Integer = FreeFile()
@@ -640,7 +640,7 @@ Public Class GoogPalette_dl
             End If
 
 
-            reloadPal = EncoderState.Text44 & "Pal"
+            reloadPal = EncoderState.InstallFolder & "Pal"
             ourPal = ""
 
 
@@ -689,35 +689,35 @@ Public Class GoogPalette_dl
     ''' strip. Each Kill needs its slot file to exist, or the run stops partway.
     ''' </summary>
     Private Sub buttonn3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim reloadPal As String = EncoderState.Text44 & "Pal"
+        Dim reloadPal As String = EncoderState.InstallFolder & "Pal"
         Dim ourPal As String = reloadPal & "1"
         Kill(ourPal)
-        Dim orgPal As String = EncoderState.Text44 & "palefault.bmp"
+        Dim orgPal As String = EncoderState.InstallFolder & "palefault.bmp"
 
         FileCopy(orgPal, ourPal)
 
         ourPal = reloadPal & "2"
         Kill(ourPal)
-        orgPal = EncoderState.Text44 & "paHigh.bmp"
+        orgPal = EncoderState.InstallFolder & "paHigh.bmp"
         FileCopy(orgPal, ourPal)
 
         ourPal = reloadPal & "3"
         Kill(ourPal)
-        orgPal = EncoderState.Text44 & "paLow.bmp"
+        orgPal = EncoderState.InstallFolder & "paLow.bmp"
         FileCopy(orgPal, ourPal)
 
         ourPal = reloadPal & "4"
         Kill(ourPal)
-        orgPal = EncoderState.Text44 & "paVHigh.bmp"
+        orgPal = EncoderState.InstallFolder & "paVHigh.bmp"
         FileCopy(orgPal, ourPal)
 
         ourPal = reloadPal & "5"
         Kill(ourPal)
-        orgPal = EncoderState.Text44 & "paVLow.bmp"
+        orgPal = EncoderState.InstallFolder & "paVLow.bmp"
         FileCopy(orgPal, ourPal)
         ourPal = reloadPal & "6"
         Kill(ourPal)
-        orgPal = EncoderState.Text44 & "paStandard.bmp"
+        orgPal = EncoderState.InstallFolder & "paStandard.bmp"
         FileCopy(orgPal, ourPal)
         ' Creates new bitmaps before setpals assigns their palettes.
         Call DisplayPaletteThings()

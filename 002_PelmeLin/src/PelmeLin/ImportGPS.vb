@@ -74,7 +74,7 @@ Public Class ImportGPS
 
         Dim F_Int As Integer = FreeFile()
 
-        FileOpen(F_Int, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(F_Int, EncoderState.WorkFilePath, OpenMode.Binary)
 
         For File_Integor = 0 To EncoderState.TotalTraceCount - 1
 
@@ -105,7 +105,7 @@ Public Class ImportGPS
     ''' <summary>
     ''' Copies the rows to a new temporary file. Each row's SampleCount samples are written unchanged,
     ''' and its four trailing values are replaced by the three position arrays and a zero. That file
-    ''' then becomes EncoderState.Text12.
+    ''' then becomes EncoderState.WorkFilePath.
     ''' </summary>
     Private Sub calculate_dMatr()
         Dim lastIdx As Long = EncoderState.SampleCount + 4 - 1
@@ -116,7 +116,7 @@ Public Class ImportGPS
         Dim sVal As Single
         Dim tmpName As String = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
         Dim F_Int As Integer = FreeFile()
-        FileOpen(F_Int, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(F_Int, EncoderState.WorkFilePath, OpenMode.Binary)
         ImportGPSfs = System.IO.File.OpenWrite(SignalBuffers.FileTitle)
         Dim LOF_0 As Long = LOF(F_Int)
         outPos = 0
@@ -174,7 +174,7 @@ Public Class ImportGPS
         If TypeOf EncoderState.Form02 Is MainForm Then
             Mess_fFrm = EncoderState.Form02
             RuntimeState.CurrentSampleName = "inFiles"
-            EncoderState.Text12 = SignalBuffers.FileTitle
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
             Mess_fFrm.lblTempF.Text = SignalBuffers.FileTitle
             Mess_fFrm.UppdateGPS_positions()
             Mess_fFrm.GetValue()
@@ -664,9 +664,9 @@ Public Class ImportGPS
         On Error Resume Next
         Dim FP As Integer = FreeFile()
 
-        FileOpen(FP, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FP, EncoderState.WorkFilePath, OpenMode.Binary)
 
-        Label5.Text = EncoderState.Text12
+        Label5.Text = EncoderState.WorkFilePath
         Dim StartPos As Long
         Dim q As Integer
         Dim rowLen As Short = EncoderState.SampleCount + 4

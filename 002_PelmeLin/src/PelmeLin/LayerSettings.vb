@@ -73,9 +73,9 @@ NextObj:
             ' Set new Velocity
             Dim myVelNew As String = txtVel.Text
             Dim myVelNewS As String = myVelNew
-            ' Unless Flag03 is set, a comma decimal is stored with a dot, e.g. "0,12" becomes
+            ' Unless UsesDecimalComma is set, a comma decimal is stored with a dot, e.g. "0,12" becomes
             ' "0.12".
-            If Not EncoderState.Flag03 Then
+            If Not EncoderState.UsesDecimalComma Then
                 If myVelNew.Contains(",") Then myVelNewS = myVelNew.Replace(",", ".")
             End If
             RuntimeOptions.Levels(RuntimeOptions.Height) = myVelNewS

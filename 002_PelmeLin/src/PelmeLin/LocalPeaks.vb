@@ -59,7 +59,7 @@ Public Class LocalPeaks
     End Sub
 
     ''' <summary>
-    ''' Reads every trace from Text12, runs the selected peak routine, and writes the result to a
+    ''' Reads every trace from WorkFilePath, runs the selected peak routine, and writes the result to a
     ''' new temp file. TotalTraceCount must hold the trace count and SampleCount the samples per trace.
     ''' </summary>
     Private Sub CalcLocMaxMin()
@@ -73,7 +73,7 @@ Public Class LocalPeaks
 
         Dim Ifc As Integer = FreeFile()  ' Get unused file number.
 
-        FileOpen(Ifc, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(Ifc, EncoderState.WorkFilePath, OpenMode.Binary)
         FSN = File.OpenWrite(FileTemp)
         traceLen = EncoderState.SampleCount + 4
         ReDim aN(traceLen - 1)
@@ -213,11 +213,11 @@ Public Class LocalPeaks
         FileClose(Ifc)
         FSN.Close()
 
-        ' In interactive runs the caller receives the result path through Text12 and does the
+        ' In interactive runs the caller receives the result path through WorkFilePath and does the
         ' refresh itself.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                EncoderState.Text12 = FileTemp
+                EncoderState.WorkFilePath = FileTemp
                 Cursor = Cursors.Default
                 Me.Close()
                 Exit Sub
@@ -225,8 +225,8 @@ Public Class LocalPeaks
         End If
 
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = FileTemp
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = FileTemp
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
 
         If Not RunFlags.IsCancelled Then
@@ -252,10 +252,10 @@ Public Class LocalPeaks
 
                 MDI.GetValue()
 
-                EncoderState.Text12 = MDI.lblTempF.Text
+                EncoderState.WorkFilePath = MDI.lblTempF.Text
                 Application.DoEvents()
 
-                EncoderState.Text25 = MDI.lblPalette.Text
+                EncoderState.ActivePaletteFilePath = MDI.lblPalette.Text
 
                 MDI.RedrawPalBMP()
                 MDI.REDRAW_B()
@@ -308,9 +308,9 @@ L0:
                 MDI.lblSampl.Text = CStr(EncoderState.SampleCount)
                 MDI.lblRange.Text = Format(EncoderState.TimeRangeNs, "#")
                 MDI.GetValue()
-                EncoderState.Text12 = MDI.lblTempF.Text
+                EncoderState.WorkFilePath = MDI.lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text25 = MDI.lblPalette.Text
+                EncoderState.ActivePaletteFilePath = MDI.lblPalette.Text
                 MDI.RedrawPalBMP()
                 MDI.REDRAW_B()
                 MDI.CalluppdateRuller()
@@ -838,7 +838,7 @@ L0:
 
         txtStart.Text = "1"
         txtEnd.Text = CStr(EncoderState.SampleCount)
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         PrBar.Minimum = 0
         PrBar.Maximum = EncoderState.TotalTraceCount + 1

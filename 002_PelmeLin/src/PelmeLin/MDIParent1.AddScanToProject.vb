@@ -42,10 +42,10 @@ Partial Public Class MDIParent1
 
         SampleFileConverter.TextFlag = 0
         AppSettings3.IsReady = False
-        EncoderState.Flag05 = False
-        ' Flag19 starts True here. The copy-and-show block inside the loop and the cleanup after
+        EncoderState.StopRequested = False
+        ' LoadSucceeded starts True here. The copy-and-show block inside the loop and the cleanup after
         ' the loop both depend on its value once the loaders have run.
-        EncoderState.Flag19 = True
+        EncoderState.LoadSucceeded = True
 
         ' Int03 picks which filter entry is listed first. The dialog opens on the first entry
         ' unless FilterIndex is set elsewhere. A value with no branch below keeps whatever Filter
@@ -136,18 +136,18 @@ Partial Public Class MDIParent1
         If OpenDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
 
 
-            ' Flag47 stays True while the selected files are processed and is cleared after the
+            ' IsOpeningFiles stays True while the selected files are processed and is cleared after the
             ' loop.
-            EncoderState.Flag47 = True
+            EncoderState.IsOpeningFiles = True
 
 
             For Each sfilename As String In OpenDialog.FileNames
 
                 ' Per-file values are reset so nothing from the previous file carries over into
                 ' the next load.
-                EncoderState.Text21 = ""
-                EncoderState.Text12 = ""
-                EncoderState.Text23 = ""
+                EncoderState.ReadOnlyCopyPath = ""
+                EncoderState.WorkFilePath = ""
+                EncoderState.OpenedFilePath = ""
 
                 EncoderState.LoadedFileLength = 0
                 EncoderState.SampleCount = 0
@@ -168,13 +168,13 @@ Partial Public Class MDIParent1
                 ToolStrip.Enabled = False
                 ToolStrip2.Enabled = False
 
-                ' Flag20 is cleared for each file and set True after the loop only when Flag19
+                ' Flag20 is cleared for each file and set True after the loop only when LoadSucceeded
                 ' ended False.
                 EncoderState.Flag20 = False
 
                 ' GetTempFileName creates an empty file on disk and returns its path, so a real
-                ' file exists at Text12 from this point on.
-                EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName 'temp file created
+                ' file exists at WorkFilePath from this point on.
+                EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName 'temp file created
                 OriginalFileName = sfilename
 
                 ' Holds the name and extension only. It is the last part of the project-folder
@@ -193,7 +193,7 @@ Partial Public Class MDIParent1
 
                 ' OK deletes the existing project copy so the copy below can take its place.
                 ' Cancel leaves the sub at once. The remaining selected files are not opened, and
-                ' the steps after the loop (Flag47 reset, enabling the toolbar buttons) do not
+                ' the steps after the loop (IsOpeningFiles reset, enabling the toolbar buttons) do not
                 ' run.
                 If _confirmOverwrite = True Then
                     Dim MsgText As String
@@ -217,13 +217,13 @@ Partial Public Class MDIParent1
                 ' name, so only table entries in lower case can ever match.
                 objExtension = Path.GetExtension(OriginalFileName)
 
-                EncoderState.Text23 = OriginalFileName
+                EncoderState.OpenedFilePath = OriginalFileName
 
-                EncoderState.Text22 = EncoderState.Text23
+                EncoderState.InputFilePath = EncoderState.OpenedFilePath
 
-                EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+                EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
 
-                Dim objFile_in As FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
+                Dim objFile_in As FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.OpenedFilePath)
 
                 ' Each extension branch sets exactly one of Flag07 to Flag15 True and sets SourceFormatCode
                 ' to that type's code. The branches are separate Ifs. A file whose extension
@@ -387,11 +387,11 @@ Partial Public Class MDIParent1
                     TrackFileProcessor.Execute()
                 End If
 
-                ' Text21 is cleared at the start of each file. Only a path set while loading this
+                ' ReadOnlyCopyPath is cleared at the start of each file. Only a path set while loading this
                 ' file is deleted here.
-                If EncoderState.Flag19 = True Then
-                    If EncoderState.Text21 <> "" Then
-                        Kill(EncoderState.Text21)
+                If EncoderState.LoadSucceeded = True Then
+                    If EncoderState.ReadOnlyCopyPath <> "" Then
+                        Kill(EncoderState.ReadOnlyCopyPath)
                     End If
 
                     MenuStrip.Enabled = True
@@ -402,9 +402,9 @@ Partial Public Class MDIParent1
                     Me.Cursor = Cursors.WaitCursor
                     Dim newFileName As String
                     newFileName = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.ScriptFolder & StringTable.DecodeString(11907) & _selectedFileName
-                    ' From here Text23 points at the project copy rather than the source file, so
-                    ' the window title and anything reading Text23 later refer to the copy.
-                    EncoderState.Text23 = newFileName
+                    ' From here OpenedFilePath points at the project copy rather than the source file, so
+                    ' the window title and anything reading OpenedFilePath later refer to the copy.
+                    EncoderState.OpenedFilePath = newFileName
                     FileCopy(OriginalFileName, newFileName)
 
                     ' A new MainForm is created for every file. LastOpenedChildForm keeps only the most recent
@@ -413,7 +413,7 @@ Partial Public Class MDIParent1
                     EncoderState.LastOpenedChildForm.MdiParent = Me
                     ' The window's Tag takes whatever OpenViewCount holds after this file's loader ran.
                     EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                    EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
                     EncoderState.LastOpenedChildForm.Show()
 
@@ -429,9 +429,9 @@ Partial Public Class MDIParent1
 
         End If
 
-        ' When Flag19 ends False the loop never re-enabled the menus and toolbars, so they are
+        ' When LoadSucceeded ends False the loop never re-enabled the menus and toolbars, so they are
         ' enabled here.
-        If EncoderState.Flag19 = False Then
+        If EncoderState.LoadSucceeded = False Then
             EncoderState.Flag20 = True
             MenuStrip.Enabled = True
             ToolStrip.Enabled = True
@@ -446,7 +446,7 @@ Partial Public Class MDIParent1
         btRulerSettings.Enabled = True
         btnPalette.Enabled = True
 
-        EncoderState.Flag47 = False
+        EncoderState.IsOpeningFiles = False
         Me.Cursor = Cursors.Default
     End Sub
 

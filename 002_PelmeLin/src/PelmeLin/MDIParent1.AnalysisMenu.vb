@@ -70,7 +70,7 @@ Partial Public Class MDIParent1
         App.Globals.ActiveScanForm = Me.ActiveMdiChild
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
-            App.Globals.Text12 = child.lblTempF.Text
+            App.Globals.WorkFilePath = child.lblTempF.Text
             App.SignalBuffers.StartSample = 1
             App.SignalBuffers.EndSample = App.Globals.TotalTraceCount
             App.SignalBuffers.LowCutIndex = 1

@@ -280,27 +280,27 @@ Partial Public Class MDIParent1
         OpenDialog.Filter = StringTable.DecodeString(57105)
         OpenDialog.FileName = ""
         OpenDialog.Multiselect = False
-        ' Flag19 is cleared before the dialog opens, so a cancelled or failed load never creates a
+        ' LoadSucceeded is cleared before the dialog opens, so a cancelled or failed load never creates a
         ' new window.
-        EncoderState.Flag19 = False
+        EncoderState.LoadSucceeded = False
         Dim dr = OpenDialog.ShowDialog
         If dr = Windows.Forms.DialogResult.OK Then
 
             If OpenDialog.FileName <> "" Then
                 Dim s As String
                 s = OpenDialog.FileName
-                EncoderState.Text23 = s
-                EncoderState.Text22 = s
+                EncoderState.OpenedFilePath = s
+                EncoderState.InputFilePath = s
                 ' GetTempFileName creates an empty file on disk and returns its path.
-                EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
+                EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
                 Call ReportDataLoader.LoadReportData()
 
             End If
 
         End If
 
-        ' A child window is created only when the load sets Flag19 to True.
-        If EncoderState.Flag19 = True Then
+        ' A child window is created only when the load sets LoadSucceeded to True.
+        If EncoderState.LoadSucceeded = True Then
 
             EncoderState.Short04 = 1
             EncoderState.LastOpenedChildForm = New MainForm
@@ -308,14 +308,14 @@ Partial Public Class MDIParent1
             EncoderState.LastOpenedChildForm.MdiParent = Me
 
             ' The window title is the file name without its folder.
-            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
             EncoderState.LastOpenedChildForm.Show()
             Me.BringToFront()
 
             ' Kill raises an error if the named file no longer exists.
-            If EncoderState.Text21 <> "" Then
-                Kill(EncoderState.Text21)
+            If EncoderState.ReadOnlyCopyPath <> "" Then
+                Kill(EncoderState.ReadOnlyCopyPath)
             End If
 
             ' The menus and both toolbars are enabled once a file has loaded.

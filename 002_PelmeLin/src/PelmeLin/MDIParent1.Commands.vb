@@ -11,7 +11,7 @@ Partial Public Class MDIParent1
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim frm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
             frm.GetGlobalSettings()
-            EncoderState.Text12 = frm.lblTempF.Text
+            EncoderState.WorkFilePath = frm.lblTempF.Text
             frm.lblDistCalc.Text = StringTable.DecodeString(12172)
             Return frm
         End If
@@ -49,7 +49,7 @@ Partial Public Class MDIParent1
         Me.Cursor = Cursors.WaitCursor
         EncoderState.SampleCount = CLng(frm.lblSampl.Text)
         Dim record As Integer = CInt((EncoderState.SampleCount + 4) * 4)
-        Dim data() As Byte = File.ReadAllBytes(EncoderState.Text12)
+        Dim data() As Byte = File.ReadAllBytes(EncoderState.WorkFilePath)
         Dim count As Integer = data.Length \ record
         Dim reversed(count * record - 1) As Byte
         For t As Integer = 0 To count - 1
@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
         ' As in the undo step, a redraw that fails leaves the new step in place.
         On Error Resume Next
         frm.GetValue()
-        EncoderState.Text12 = frm.lblTempF.Text
+        EncoderState.WorkFilePath = frm.lblTempF.Text
         frm.REDRAW_B()
         frm.picWattefall.Refresh()
         Me.Cursor = Cursors.Default
@@ -87,8 +87,8 @@ Partial Public Class MDIParent1
     Private Sub PrintActiveScan(sender As Object, e As EventArgs) Handles PrintToolStripButton.Click, PrintToolStripMenuItem.Click
         Dim scan As MainForm = ActiveScan()
         If scan Is Nothing Then Exit Sub
-        ' PrintB prints the capture that GetImage keeps in Text86 when Flag39 is set.
-        EncoderState.Flag39 = True
+        ' PrintB prints the capture that GetImage keeps in PrintCapturePath when CaptureForPrint is set.
+        EncoderState.CaptureForPrint = True
         scan.GetImage()
         PrintB.ShowDialog()
     End Sub
@@ -190,14 +190,14 @@ Partial Public Class MDIParent1
     ''' <summary>Opens the recent file of the clicked item: Strings02 holds its path and Strings01 its caption at the item's slot.</summary>
     Private Sub OpenRecentFile(sender As Object, e As EventArgs) Handles mnuFile1.Click, mnuFile2.Click, mnuFile3.Click, mnuFile4.Click
         Dim slot As Integer = Array.IndexOf(New Object() {mnuFile1, mnuFile2, mnuFile3, mnuFile4}, sender)
-        EncoderState.Text07 = EncoderState.Strings02(slot)
-        EncoderState.Text43 = EncoderState.Strings01(slot)
-        If File.Exists(EncoderState.Text07) Then OpenfileNow()
+        EncoderState.FileToOpen = EncoderState.Strings02(slot)
+        EncoderState.OpenedFileName = EncoderState.Strings01(slot)
+        If File.Exists(EncoderState.FileToOpen) Then OpenfileNow()
     End Sub
 
-    ''' <summary>Stops the file being read: the readers end their loop when Flag05 is set, as the import dialog's Cancel does.</summary>
+    ''' <summary>Stops the file being read: the readers end their loop when StopRequested is set, as the import dialog's Cancel does.</summary>
     Private Sub StopReading(sender As Object, e As EventArgs) Handles tbStop.Click
-        EncoderState.Flag05 = True
+        EncoderState.StopRequested = True
     End Sub
 
 #End Region

@@ -336,7 +336,7 @@ Partial Public Class MDIParent1
         Dim strpath As String
         Dim FS As FileStream = Nothing
 
-        strpath = EncoderState.Text44 & StringTable.DecodeString(47451)
+        strpath = EncoderState.InstallFolder & StringTable.DecodeString(47451)
 
         ' There is no Catch, so a missing or unreadable layout file propagates to the caller.
         ' Finally still closes the stream.

@@ -66,7 +66,7 @@ Partial Public Class MDIParent1
         MaxAmp = -1 * EncoderState.AmplitudeMax
         MinAmp = EncoderState.AmplitudeMax
 
-        ' With fewer than 12 sweeps nothing is processed and Text12 is left unchanged.
+        ' With fewer than 12 sweeps nothing is processed and WorkFilePath is left unchanged.
         If EncoderState.TotalTraceCount < 12 Then
             StatusMessages.StatusText = StringTable.DecodeString(18408)
             StatusMessages.Show2()
@@ -121,7 +121,7 @@ Partial Public Class MDIParent1
             PathSettings.LogFolder = My.Computer.FileSystem.GetTempFileName()
             filenum4 = FreeFile()
             filenum = FreeFile()
-            FileOpen(filenum, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(filenum, EncoderState.WorkFilePath, OpenMode.Binary)
             filenum1 = FreeFile()
             FileOpen(filenum1, PathSettings.LogFolder, OpenMode.Binary)
             SignalBuffers.TotalSamples = 0
@@ -290,7 +290,7 @@ Partial Public Class MDIParent1
             FSBPFNew = EncoderState.SampleCount / (EncoderState.TimeRangeNs * 1.0E-9)
 
             filenum3 = FreeFile()
-            FileOpen(filenum3, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(filenum3, EncoderState.WorkFilePath, OpenMode.Binary)
             _outputStream = System.IO.File.OpenWrite(PathSettings.LogFolder)
             ' Unlike bufy above, the full record of SampleCount + 4 Singles is read here, so SampleCount + 3
             ' must fit in a Short.
@@ -399,9 +399,9 @@ Partial Public Class MDIParent1
             FileClose(filenum3)
             _outputStream.Close()
             filenum3 = FreeFile()
-            ' From here Text12 names the filtered temp file, so later processing reads the
+            ' From here WorkFilePath names the filtered temp file, so later processing reads the
             ' filtered sweeps.
-            EncoderState.Text12 = PathSettings.LogFolder
+            EncoderState.WorkFilePath = PathSettings.LogFolder
         End If
     End Sub
 End Class

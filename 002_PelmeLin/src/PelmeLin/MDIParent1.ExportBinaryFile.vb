@@ -138,7 +138,7 @@ Partial Public Class MDIParent1
 
             Dim Fl As Integer
             Fl = FreeFile()
-            FileOpen(Fl, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+            FileOpen(Fl, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
             Dim loc As Long
             loc = LOF(Fl)

@@ -87,7 +87,7 @@ Partial Public Class MDIParent1
 
         Dim ff3 As Integer
         ff3 = FreeFile()
-        FileOpen(ff3, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(ff3, EncoderState.WorkFilePath, OpenMode.Binary)
 
         Dim tot As Long, v As Int16, avg As Single
         Dim ii As Long

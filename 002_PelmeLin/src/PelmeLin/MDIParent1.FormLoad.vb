@@ -117,14 +117,14 @@ Namespace PelmeLin
             ' Only -1 adds the suffix; every other value keeps the plain title from Text05.
             If EncoderState.Int01 = -1 Then Text = EncoderState.Text05 + " - ENGLISH"
             ' CType uses the culture this thread has at this point, which need not be the en-US
-            ' default set above. Example: 2.5 becomes "2.5" and leaves Flag03 False, while "2,5"
+            ' default set above. Example: 2.5 becomes "2.5" and leaves UsesDecimalComma False, while "2,5"
             ' sets it True.
             Dim ds As Single = 2.5
             Dim gg As String = CType(ds, String)
             If gg.Contains(".") = True Then
-                EncoderState.Flag03 = False
+                EncoderState.UsesDecimalComma = False
             Else
-                EncoderState.Flag03 = True
+                EncoderState.UsesDecimalComma = True
             End If
 
             TextSettings.ShowGrid = False
@@ -419,7 +419,7 @@ Namespace PelmeLin
 
             Dim strme As FileStream = Nothing
             Dim pathMenuXML As String
-            pathMenuXML = EncoderState.Text44 & "\Menu.xml"
+            pathMenuXML = EncoderState.InstallFolder & "\Menu.xml"
             ' There is no Catch here. If Menu.xml is missing or LoadFromXML fails, the stream is
             ' still closed, but the exception leaves the Load handler and the steps below never
             ' run.

@@ -22,7 +22,7 @@ Partial Public Class MDIParent1
 
     Private Sub OpenDataFile()
 
-        EncoderState.Flag39 = False
+        EncoderState.CaptureForPrint = False
         EncoderState.ActiveScanForm = ActiveMdiChild
         Dim txt As String
 
@@ -31,9 +31,9 @@ Partial Public Class MDIParent1
         Dim txt3 As String = StringTable.DecodeString(54364)
         Dim txt4 As String = StringTable.DecodeString(54391)
         Dim txt5 As String = StringTable.DecodeString(54418)
-        FileSaveDialog.InitialDirectory = EncoderState.Text62
+        FileSaveDialog.InitialDirectory = EncoderState.ImageSaveFolder
 
-        ' When ShowGrid is set, this path replaces the Text62 directory chosen just above.
+        ' When ShowGrid is set, this path replaces the ImageSaveFolder directory chosen just above.
         If TextSettings.ShowGrid Then FileSaveDialog.InitialDirectory = TextSettings.DisplayAuthor & StringTable.DecodeString(11907) & StatusMessages.SubFolder & StringTable.DecodeString(11907)
         FileSaveDialog.Filter = txt1 + StringTable.DecodeString(11732) +
                              txt2 + StringTable.DecodeString(11732) +
@@ -52,7 +52,7 @@ Partial Public Class MDIParent1
             ' starts neither, leaving the wait cursor on.
             If FileSaveDialog.ShowDialog() = DialogResult.OK Then
                 txt = FileSaveDialog.FileName
-                EncoderState.Text10 = FileSaveDialog.FileName
+                EncoderState.ImageSavePath = FileSaveDialog.FileName
                 Dim Extension As String = IO.Path.GetExtension(txt)
                 ' Short50 is set from the chosen extension, 0 to 4. An extension matching none of
                 ' the five leaves Short50 at its previous value. The comparison is an ordinary

@@ -9,7 +9,7 @@ Namespace PelmeLin
             ' leaves the arrays partly rewritten.
             On Error Resume Next
             Dim StreamRead1 As Integer = FreeFile()
-            FileOpen(StreamRead1, App.Globals.Text12, OpenMode.Binary)
+            FileOpen(StreamRead1, App.Globals.WorkFilePath, OpenMode.Binary)
             ' ReDim without Preserve clears the contents. All four arrays get TotalTraceCount + 1 zeroed
             ' entries, so they share one upper bound.
             ReDim App.AppSettings2.Weights(App.Globals.TotalTraceCount)
@@ -296,14 +296,14 @@ Namespace PelmeLin
                     Dim x As String
                     c = CType(App.Globals.ActiveScanForm, MainForm)
                     c.lblTempF.Text = Label1.Text
-                    App.Globals.Text12 = c.lblTempF.Text
+                    App.Globals.WorkFilePath = c.lblTempF.Text
                     App.HyperbolaState.CurrentMode = 2
                     SpeedTrackBar.MinValue = 1
                     ' A speed of x maps to slider position x × 10000. For example, 0.29 maps to
                     ' 2900, and anything above 0.3 is held at 3000.
                     SpeedTrackBar.MaxValue = 3000
                     Dim s1 As Single
-                    If App.Globals.Flag03 = False Then
+                    If App.Globals.UsesDecimalComma = False Then
                         s = txtSpeed.Text
                         If s.Contains(App.StringTable.DecodeString(4852)) Then
                             x = s.Replace(App.StringTable.DecodeString(4852), App.StringTable.DecodeString(6080))
@@ -312,7 +312,7 @@ Namespace PelmeLin
                             SpeedTrackBar.Value = s1
                         End If
                     End If
-                    If App.Globals.Flag03 = True Then
+                    If App.Globals.UsesDecimalComma = True Then
                         s1 = CDbl(txtSpeed.Text) * 10000
                         If s1 > SpeedTrackBar.MaxValue Then s1 = SpeedTrackBar.MaxValue
                         SpeedTrackBar.Value = s1

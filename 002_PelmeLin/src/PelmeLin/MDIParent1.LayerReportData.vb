@@ -41,10 +41,10 @@ Partial Public Class MDIParent1
         Dim i As Long
         Dim replStr As String, ElemInARowStr As String
         Dim bufstr As String = ""
-        ' The level goes through text so that, when Flag03 is False, one decoded string can be
+        ' The level goes through text so that, when UsesDecimalComma is False, one decoded string can be
         ' swapped for another before CSng parses it back.
         ElemInARowStr = CStr(RuntimeOptions.Levels(EncoderState.Short77))
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             If ElemInARowStr.Contains(StringTable.DecodeString(4852)) = True Then
                 replStr = ElemInARowStr.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
                 ElemInARowStr = replStr

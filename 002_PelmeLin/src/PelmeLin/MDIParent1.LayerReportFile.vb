@@ -74,14 +74,14 @@ Partial Public Class MDIParent1
 
 
         ss2 = App.RuntimeOptions.Levels(App.Globals.Short77)
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If ss2.Contains(App.StringTable.DecodeString(4852)) Then
                 ss1 = ss2.Replace(App.StringTable.DecodeString(4852), App.StringTable.DecodeString(6080))
                 ss2 = ss1
             End If
         End If
         ' Levels is stored back as a number. The separator replacement above is done on the text
-        ' first, so that CSng can parse it under the current culture when Flag03 is False.
+        ' first, so that CSng can parse it under the current culture when UsesDecimalComma is False.
         App.RuntimeOptions.Levels(App.Globals.Short77) = CSng(ss2)
 
         If App.Globals.Short76 = App.Globals.Short77 Then

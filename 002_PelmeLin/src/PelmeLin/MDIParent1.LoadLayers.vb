@@ -117,7 +117,7 @@ Partial Public Class MDIParent1
 
                 tmp = DUMPARRAY(k1, k)
 
-                If Not Flag03 Then
+                If Not UsesDecimalComma Then
                     Xdummy = DUMPARRAY(k1, k)
                     If InStr(Xdummy, DecodeString(4852)) > 0 Then
 

@@ -242,7 +242,7 @@ Partial Public Class MDIParent1
         Dim layoutStream As System.IO.FileStream = Nothing
         ' The folder text and the decoded file name are joined as they stand, with no path
         ' separator inserted between them.
-        Dim layoutPath As String = EncoderState.Text44 & StringTable.DecodeString(47451)
+        Dim layoutPath As String = EncoderState.InstallFolder & StringTable.DecodeString(47451)
         Try
             layoutStream = New System.IO.FileStream(layoutPath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             ToolB.LoadFromXML(layoutStream)

@@ -81,7 +81,7 @@ Partial Public Class MDIParent1
 
                 Dim I As Integer
 
-                I = M.lstPath.Items.Add(EncoderState.Text12)
+                I = M.lstPath.Items.Add(EncoderState.WorkFilePath)
 
                 I = M.lstSampl.Items.Add(EncoderState.SampleCount)
 
@@ -157,13 +157,13 @@ Partial Public Class MDIParent1
 
             M.GetGlobalSettings()
 
-            ' The FFT uses the full sample range and the full cut range. Text12 is taken from the
+            ' The FFT uses the full sample range and the full cut range. WorkFilePath is taken from the
             ' child so GetFFT_Data reads its current file.
             SignalBuffers.StartSample = 1
             SignalBuffers.EndSample = EncoderState.TotalTraceCount
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = CShort(EncoderState.SampleCount)
-            EncoderState.Text12 = M.lblTempF.Text
+            EncoderState.WorkFilePath = M.lblTempF.Text
 
             M.GetFFT_Data()
 
@@ -343,7 +343,7 @@ Partial Public Class MDIParent1
             FileN = My.Computer.FileSystem.GetName(fileTmp)
             FileNum = FreeFile()
 
-            FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(FileNum, EncoderState.WorkFilePath, OpenMode.Binary)
 
             strSegBin = File.OpenWrite(fileTmp)
 
@@ -507,17 +507,17 @@ Partial Public Class MDIParent1
 
             strSegBin.Close()
 
-            ' The temp file becomes the child's scan file before GetValue. EncoderState.Text12 is
+            ' The temp file becomes the child's scan file before GetValue. EncoderState.WorkFilePath is
             ' then pointed at it, so later steps read the migrated data.
             M.lblTempF.Text = fileTmp
 
             M.GetValue()
 
-            EncoderState.Text12 = M.lblTempF.Text
+            EncoderState.WorkFilePath = M.lblTempF.Text
 
             Application.DoEvents()
 
-            EncoderState.Text25 = M.lblPalette.Text
+            EncoderState.ActivePaletteFilePath = M.lblPalette.Text
 
             M.RedrawPalBMP()
 
@@ -543,7 +543,7 @@ Partial Public Class MDIParent1
 
         txtSpeed.Text = Format(n, "#0.0000")
 
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
 
             Dim EntryVel As String = txtSpeed.Text
 
@@ -564,7 +564,7 @@ Partial Public Class MDIParent1
         End If
 
 
-        If EncoderState.Flag03 = True Then
+        If EncoderState.UsesDecimalComma = True Then
 
             Dim NumerVelf As Single
 
@@ -587,7 +587,7 @@ Partial Public Class MDIParent1
 
             ' Label1's file becomes the current scan file before the redraw.
             M.lblTempF.Text = Label1.Text
-            EncoderState.Text12 = M.lblTempF.Text
+            EncoderState.WorkFilePath = M.lblTempF.Text
 
             M.REDRAW_B()
 

@@ -201,7 +201,7 @@ Partial Public Class MDIParent1
             Dim tform As MainForm = EncoderState.ActiveScanForm
 
             tform.lblTempF.Text = Label1.Text
-            EncoderState.Text12 = tform.lblTempF.Text
+            EncoderState.WorkFilePath = tform.lblTempF.Text
 
             tform.REDRAW_B()
         End If
@@ -217,7 +217,7 @@ ExitLined:
             Dim tform As MainForm = EncoderState.ActiveScanForm
 
             tform.lblTempF.Text = Label1.Text
-            EncoderState.Text12 = tform.lblTempF.Text
+            EncoderState.WorkFilePath = tform.lblTempF.Text
 
 
             HyperbolaState.CurrentMode = 2

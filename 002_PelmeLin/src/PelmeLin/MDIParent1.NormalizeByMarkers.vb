@@ -14,7 +14,7 @@ Partial Public Class MDIParent1
             With CType(ActiveScanForm, MainForm)
                 Call .GetGlobalSettings()
                 .lblDistCalc.Text = StringTable.GetString2(57) ' "0" 
-                Text12 = .lblTempF.Text
+                WorkFilePath = .lblTempF.Text
                 Normal.lblMinV.Text = .lblMinVal.Text
                 ' The label texts must parse as numbers, because CType throws here and this sub
                 ' has no error handler.
@@ -236,7 +236,7 @@ err_:
 
     Private Sub OnVelocityGroupChanging(ByVal sender As System.Object, ByVal e As UltraWinExplorerBar.CancelableGroupEventArgs)
         Dim fs As System.IO.FileStream
-        Dim strDtFileName As String = Text44 & StringTable.GetString2(239)  ' "\intpdata.int"
+        Dim strDtFileName As String = InstallFolder & StringTable.GetString2(239)  ' "\intpdata.int"
 
         ActiveScanForm = ActiveMdiChild
         If TypeOf ActiveScanForm Is MainForm Then
@@ -306,7 +306,7 @@ err_:
                 ' is not numeric.
                 Factor08 = CType(.lblDconst.Text, Single)
                 .lblDistCalc.Text = "0"
-                Text12 = .lblTempF.Text
+                WorkFilePath = .lblTempF.Text
                 Dim res As DialogResult = Migration.ShowDialog()
                 ' This copy lets closing the tool pane in mode 2 restore lblTempF.
                 Label1.Text = .lblTempF.Text

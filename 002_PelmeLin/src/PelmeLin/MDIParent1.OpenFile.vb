@@ -38,10 +38,10 @@ Partial Public Class MDIParent1
         TextBox1.Text = ""
         SampleFileConverter.TextFlag = 0
         AppSettings3.IsReady = False
-        EncoderState.Flag05 = False
-        ' Flag19 is set True only here, before the loop. Once any file clears it at 313, it stays
+        EncoderState.StopRequested = False
+        ' LoadSucceeded is set True only here, before the loop. Once any file clears it at 313, it stays
         ' False for the rest of the selection, so later files are read but never shown.
-        EncoderState.Flag19 = True
+        EncoderState.LoadSucceeded = True
 
         ' When Int01 is 1 or 32, filterType9 is left out of every filter list, and an Int03 of 9
         ' is remapped to 10 so it picks the single-entry filter below.
@@ -86,19 +86,19 @@ Partial Public Class MDIParent1
         ' With Multiselect on, FileNames holds every picked path. A single pick gives one entry.
         OpenDialog.Multiselect = True
 
-        ' On Cancel the loop is skipped and Flag19 stays True. The block at 341 is then skipped,
+        ' On Cancel the loop is skipped and LoadSucceeded stays True. The block at 341 is then skipped,
         ' but 350-361 still restore the menus and the cursor.
         If OpenDialog.ShowDialog = DialogResult.OK Then
             Dim CurPath As String
-            ' Flag47 stays True for the whole batch and is cleared at 359.
-            EncoderState.Flag47 = True
+            ' IsOpeningFiles stays True for the whole batch and is cleared at 359.
+            EncoderState.IsOpeningFiles = True
             For Each CurPath In OpenDialog.FileNames
 
                 ' Clear the values a reader fills in, so the check at 312 sees only this file's
                 ' TotalTraceCount and SampleCount and not the previous file's.
-                EncoderState.Text21 = ""
-                EncoderState.Text12 = ""
-                EncoderState.Text23 = ""
+                EncoderState.ReadOnlyCopyPath = ""
+                EncoderState.WorkFilePath = ""
+                EncoderState.OpenedFilePath = ""
                 EncoderState.LoadedFileLength = 0
                 EncoderState.SampleCount = 0
                 EncoderState.Short05 = 0
@@ -124,14 +124,14 @@ Partial Public Class MDIParent1
                 EncoderState.Flag20 = False
 
                 ' GetTempFileName creates an empty temp file and returns its path.
-                EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
+                EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
                 Dim FileExt As String = System.IO.Path.GetExtension(CurPath)
 
-                EncoderState.Text23 = CurPath
-                EncoderState.Text22 = EncoderState.Text23
-                EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+                EncoderState.OpenedFilePath = CurPath
+                EncoderState.InputFilePath = EncoderState.OpenedFilePath
+                EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
 
-                Dim objFileInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
+                Dim objFileInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.OpenedFilePath)
 
                 ' _isBusy starts False for every file. Only the branch at 139 sets it True, after
                 ' its header is read.
@@ -264,7 +264,7 @@ Partial Public Class MDIParent1
                     EncoderState.Flag15 = False
                     EncoderState.Flag16 = False
                     ' This branch calls no reader. TotalTraceCount and SampleCount stay at the 0 set at 90-92, so
-                    ' such a file always clears Flag19 at 313 and gets no window.
+                    ' such a file always clears LoadSucceeded at 313 and gets no window.
                     EncoderState.SourceFormatCode = 4
 
                 End If
@@ -342,12 +342,12 @@ Partial Public Class MDIParent1
                 End If
 
                 ' A file counts as holding data only when both TotalTraceCount and SampleCount are positive. For
-                ' example, TotalTraceCount = 3 with SampleCount = 0 clears Flag19.
+                ' example, TotalTraceCount = 3 with SampleCount = 0 clears LoadSucceeded.
                 If EncoderState.TotalTraceCount <= 0 Or EncoderState.SampleCount <= 0 Then
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                 End If
 
-                If EncoderState.Flag19 Then
+                If EncoderState.LoadSucceeded Then
 
                     ' A Short04 of 0 is treated as 1. Any other value besides 1 opens no window,
                     ' and the menus stay off until 350.
@@ -361,16 +361,16 @@ Partial Public Class MDIParent1
                         EncoderState.LastOpenedChildForm.MdiParent = Me
 
 
-                        ' The window title and Text43 are the file name without its folder.
-                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
-                        EncoderState.Text43 = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                        ' The window title and OpenedFileName are the file name without its folder.
+                        EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
+                        EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                         EncoderState.LastOpenedChildForm.Show()
                         ' The parent form is brought back in front after the child window is
                         ' shown.
                         Me.BringToFront()
-                        ' Text21 was cleared at 86, so this deletes only a file that this file's
+                        ' ReadOnlyCopyPath was cleared at 86, so this deletes only a file that this file's
                         ' reader named.
-                        If Not EncoderState.Text21 = "" Then Kill(EncoderState.Text21)
+                        If Not EncoderState.ReadOnlyCopyPath = "" Then Kill(EncoderState.ReadOnlyCopyPath)
                         MenuStrip.Enabled = True
                         ToolStrip.Enabled = True
                         ToolStrip2.Enabled = True
@@ -382,9 +382,9 @@ Partial Public Class MDIParent1
             Next
         End If
 
-        ' Flag19 is False here when the last file it was checked for had no data. Flag20 then
+        ' LoadSucceeded is False here when the last file it was checked for had no data. Flag20 then
         ' marks that state.
-        If Not EncoderState.Flag19 Then
+        If Not EncoderState.LoadSucceeded Then
             EncoderState.Flag20 = True
             MenuStrip.Enabled = True
             ToolStrip.Enabled = True
@@ -404,7 +404,7 @@ Partial Public Class MDIParent1
         btRulerSettings.Enabled = True
         btnPalette.Enabled = True
 
-        EncoderState.Flag47 = False
+        EncoderState.IsOpeningFiles = False
 
         Me.Cursor = Cursors.Default
 

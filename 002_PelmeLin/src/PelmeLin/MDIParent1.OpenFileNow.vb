@@ -34,14 +34,14 @@ Partial Public Class MDIParent1
         End If
         ' An empty path returns before any state is reset, so the previously loaded file's state
         ' stays as it was.
-        If EncoderState.Text07 = "" Then Exit Sub
+        If EncoderState.FileToOpen = "" Then Exit Sub
 
         Dim fileName, strExtension As String
 
-        fileName = EncoderState.Text07
-        EncoderState.Text21 = ""
-        EncoderState.Text12 = ""
-        EncoderState.Text23 = ""
+        fileName = EncoderState.FileToOpen
+        EncoderState.ReadOnlyCopyPath = ""
+        EncoderState.WorkFilePath = ""
+        EncoderState.OpenedFilePath = ""
 
         BinaryDataLoader.Depth = 0
         EncoderState.LoadedFileLength = 0
@@ -72,12 +72,12 @@ Partial Public Class MDIParent1
 
         AppSettings3.IsReady = False
 
-        EncoderState.Flag05 = False
-        EncoderState.Flag19 = True
+        EncoderState.StopRequested = False
+        EncoderState.LoadSucceeded = True
 
-        EncoderState.Text21 = ""
-        EncoderState.Text12 = ""
-        EncoderState.Text23 = ""
+        EncoderState.ReadOnlyCopyPath = ""
+        EncoderState.WorkFilePath = ""
+        EncoderState.OpenedFilePath = ""
         EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
@@ -96,17 +96,17 @@ Partial Public Class MDIParent1
         Me.ToolStrip2.Enabled = False
         EncoderState.Flag20 = False
         ' GetTempFileName creates a zero-byte file on disk and returns its path.
-        EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
-        ' Flag19 enters the reader stage as True. If a reader clears it, the window and
+        EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
+        ' LoadSucceeded enters the reader stage as True. If a reader clears it, the window and
         ' recent-files steps are skipped.
-        EncoderState.Flag19 = True
+        EncoderState.LoadSucceeded = True
         strExtension = Path.GetExtension(fileName)
         EncoderState.Flag45 = False
-        EncoderState.Text23 = fileName
-        EncoderState.Text22 = EncoderState.Text23
+        EncoderState.OpenedFilePath = fileName
+        EncoderState.InputFilePath = EncoderState.OpenedFilePath
         Dim f As IO.FileInfo
-        f = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
-        EncoderState.Flag05 = False
+        f = My.Computer.FileSystem.GetFileInfo(EncoderState.OpenedFilePath)
+        EncoderState.StopRequested = False
 
         ' Only the branch that calls DataConverter.LoadHeader sets this back to True.
         DataConverter._isBusy = False
@@ -289,7 +289,7 @@ Partial Public Class MDIParent1
         End If
 
 
-        If EncoderState.Flag19 = True Then
+        If EncoderState.LoadSucceeded = True Then
             ' A value of 0 is promoted to 1 so the first open still shows a window. Any other
             ' value skips the window and the recent-files update.
             If EncoderState.Short04 = 0 Then
@@ -300,16 +300,16 @@ Partial Public Class MDIParent1
                 EncoderState.LastOpenedChildForm = New MainForm()
                 EncoderState.LastOpenedChildForm.MdiParent = Me
 
-                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
                 EncoderState.LastOpenedChildForm.Show()
 
                 Me.BringToFront()
 
-                ' Text21 was cleared before the readers ran, so it is non-empty only if a reader
+                ' ReadOnlyCopyPath was cleared before the readers ran, so it is non-empty only if a reader
                 ' set it. That file is deleted once the window is shown.
-                If (EncoderState.Text21 <> "") Then
-                    Kill(EncoderState.Text21)
+                If (EncoderState.ReadOnlyCopyPath <> "") Then
+                    Kill(EncoderState.ReadOnlyCopyPath)
                 End If
 
                 MenuStrip.Enabled = True
@@ -323,9 +323,9 @@ Partial Public Class MDIParent1
                 If EncoderState.RecentFileCount > 3 Then
                     'danh sachMRU
                     Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
-                    EncoderState.Strings02(3) = EncoderState.Text23
+                    EncoderState.Strings02(3) = EncoderState.OpenedFilePath
                     Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
-                    EncoderState.Strings01(3) = EncoderState.Text43
+                    EncoderState.Strings01(3) = EncoderState.OpenedFileName
                     Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
 
                     If isCreatTemp = 1 Then
@@ -352,8 +352,8 @@ Partial Public Class MDIParent1
                 ' Strings01 the menu text.
                 If EncoderState.RecentFileCount <= 3 Then
 
-                    EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
-                    EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
+                    EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.OpenedFilePath
+                    EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.OpenedFileName
 
                     If isCreatTemp = 1 Then
                         EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
@@ -391,14 +391,14 @@ Partial Public Class MDIParent1
 
 
         End If
-        ' If a reader cleared Flag19, control falls through into OpenErr. That block then serves
+        ' If a reader cleared LoadSucceeded, control falls through into OpenErr. That block then serves
         ' as both the error handler and the failed-open path.
-        If EncoderState.Flag19 = True Then
+        If EncoderState.LoadSucceeded = True Then
 
             Me.tbFileInfo.Enabled = True
             Me.btRulerSettings.Enabled = True
             Me.btnPalette.Enabled = True
-            EncoderState.Flag47 = False
+            EncoderState.IsOpeningFiles = False
             Me.Cursor = Cursors.Default
             EncoderState.Short96 = 0
             MenuStrip.Enabled = True
@@ -407,7 +407,7 @@ Partial Public Class MDIParent1
             Me.tbFileInfo.Enabled = True
             Me.btRulerSettings.Enabled = True
             Me.btnPalette.Enabled = True
-            EncoderState.Flag47 = False
+            EncoderState.IsOpeningFiles = False
             Me.Cursor = Cursors.Default
 
             Exit Sub
@@ -422,7 +422,7 @@ OpenErr:
         Me.btRulerSettings.Enabled = True
         Me.btnPalette.Enabled = True
 
-        EncoderState.Flag47 = False
+        EncoderState.IsOpeningFiles = False
         Me.Cursor = Cursors.Default
 
     End Sub

@@ -20,16 +20,16 @@ Partial Public Class MDIParent1
         TextBox1.Text = ""
         SampleFileConverter.TextFlag = 0
         AppSettings3.IsReady = False
-        EncoderState.Flag05 = False
-        ' Flag19 starts True and stays True unless a loader clears it; it decides at the end
+        EncoderState.StopRequested = False
+        ' LoadSucceeded starts True and stays True unless a loader clears it; it decides at the end
         ' whether a child window is opened.
-        EncoderState.Flag19 = True
-        ' Flag47 stays True for the whole load and is cleared only at the end of this method.
-        EncoderState.Flag47 = True
-        EncoderState.Text21 = ""
-        EncoderState.Text12 = ""
-        ' Clearing Text21 here means the later Kill only deletes a file named during this load.
-        EncoderState.Text23 = ""
+        EncoderState.LoadSucceeded = True
+        ' IsOpeningFiles stays True for the whole load and is cleared only at the end of this method.
+        EncoderState.IsOpeningFiles = True
+        EncoderState.ReadOnlyCopyPath = ""
+        EncoderState.WorkFilePath = ""
+        ' Clearing ReadOnlyCopyPath here means the later Kill only deletes a file named during this load.
+        EncoderState.OpenedFilePath = ""
         EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
         EncoderState.Short05 = 0
@@ -44,15 +44,15 @@ Partial Public Class MDIParent1
         Dim ndValue As Integer
 
         Cursor = Cursors.WaitCursor
-        ' Menus and toolbars stay disabled during the load; both the Flag19 and the Not Flag19
+        ' Menus and toolbars stay disabled during the load; both the LoadSucceeded and the Not LoadSucceeded
         ' branch enable them again.
         MenuStrip.Enabled = False
         ToolStrip.Enabled = False
         ToolStrip2.Enabled = False
         '获取文件类型
         EncoderState.Flag20 = False
-        ' Text12 gets a new temporary file name on every open.
-        EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
+        ' WorkFilePath gets a new temporary file name on every open.
+        EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
         Dim strFilePath As String
         ' The path is three settings joined by the same decoded separator.
         strFilePath = TextSettings.DisplayAuthor & _
@@ -60,15 +60,15 @@ Partial Public Class MDIParent1
                       StringTable.DecodeString(11907) & TextSettings.DisplayUnits
         Dim extName As String '扩展名
         extName = System.IO.Path.GetExtension(strFilePath)
-        EncoderState.Text23 = strFilePath
-        EncoderState.Text22 = EncoderState.Text23
+        EncoderState.OpenedFilePath = strFilePath
+        EncoderState.InputFilePath = EncoderState.OpenedFilePath
 
 
-        EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+        EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
 
         Dim myFI As FileInfo
 
-        myFI = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
+        myFI = My.Computer.FileSystem.GetFileInfo(EncoderState.OpenedFilePath)
 
 
         ' The extension is lowercased before comparing, so a decoded string with capitals would
@@ -251,16 +251,16 @@ Partial Public Class MDIParent1
 
         End If
 
-        If EncoderState.Flag19 Then
+        If EncoderState.LoadSucceeded Then
 
             EncoderState.LastOpenedChildForm = New MainForm
             EncoderState.LastOpenedChildForm.MdiParent = Me
-            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             EncoderState.LastOpenedChildForm.Show()
-            ' A loader may put an intermediate file path in Text21; it is removed once the window
+            ' A loader may put an intermediate file path in ReadOnlyCopyPath; it is removed once the window
             ' is shown.
-            If EncoderState.Text21 <> "" Then
-                Kill(EncoderState.Text21)
+            If EncoderState.ReadOnlyCopyPath <> "" Then
+                Kill(EncoderState.ReadOnlyCopyPath)
             End If
 
             MenuStrip.Enabled = True
@@ -274,11 +274,11 @@ Partial Public Class MDIParent1
                 ' Shift the four slots left, dropping the oldest. For example, [a,b,c,d] becomes
                 ' [b,c,d,new].
                 Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
-                EncoderState.Strings02(3) = EncoderState.Text23
+                EncoderState.Strings02(3) = EncoderState.OpenedFilePath
                 Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
                 ' Strings02 holds full paths, and Strings01 holds the menu captions taken from
-                ' Text43.
-                EncoderState.Strings01(3) = EncoderState.Text43
+                ' OpenedFileName.
+                EncoderState.Strings01(3) = EncoderState.OpenedFileName
                 Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
                 If ndValue = 1 Then
 
@@ -305,8 +305,8 @@ Partial Public Class MDIParent1
 
                 ' While fewer than four files are listed, RecentFileCount is the next free slot (0 to 3),
                 ' and only that slot's menu item is shown.
-                EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
-                EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
+                EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.OpenedFilePath
+                EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.OpenedFileName
                 If ndValue = 1 Then
 
                     EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
@@ -347,7 +347,7 @@ Partial Public Class MDIParent1
 
         End If
 
-        If Not EncoderState.Flag19 Then
+        If Not EncoderState.LoadSucceeded Then
 
             ' Flag20 is set only when no child window was opened.
             EncoderState.Flag20 = True
@@ -362,7 +362,7 @@ Partial Public Class MDIParent1
         tbFileInfo.Enabled = True
         btRulerSettings.Enabled = True
         btnPalette.Enabled = True
-        EncoderState.Flag47 = False
+        EncoderState.IsOpeningFiles = False
         Cursor = Cursors.Default
 
     End Sub

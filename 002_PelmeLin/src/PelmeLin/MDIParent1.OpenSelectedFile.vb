@@ -12,12 +12,12 @@ Partial Public Class MDIParent1
     Private Sub OpenSelectedFile()
         TextBox1.Text = ""
         App.SampleFileConverter.TextFlag = 0
-        App.Globals.Text21 = ""
-        App.Globals.Text12 = ""
-        App.Globals.Text23 = ""
-        App.Globals.Flag05 = False
-        App.Globals.Flag19 = True
-        App.Globals.Text43 = My.Computer.FileSystem.GetName(App.Globals.Text54)
+        App.Globals.ReadOnlyCopyPath = ""
+        App.Globals.WorkFilePath = ""
+        App.Globals.OpenedFilePath = ""
+        App.Globals.StopRequested = False
+        App.Globals.LoadSucceeded = True
+        App.Globals.OpenedFileName = My.Computer.FileSystem.GetName(App.Globals.Text54)
         Dim extF As String = System.IO.Path.GetExtension(App.Globals.Text54)
         ' Pending messages run before the long load, so the cleared text box repaints.
         Application.DoEvents()
@@ -27,25 +27,25 @@ Partial Public Class MDIParent1
         ToolStrip.Enabled = False
         ToolStrip2.Enabled = False
         App.Globals.Flag20 = False
-        App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
-        App.Globals.Text23 = App.Globals.Text54
-        App.Globals.Text22 = App.Globals.Text23
+        App.Globals.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
+        App.Globals.OpenedFilePath = App.Globals.Text54
+        App.Globals.InputFilePath = App.Globals.OpenedFilePath
         App.BinaryDataLoader.Depth = 0
-        Dim fi As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.Text23)
-        ' A read-only file is copied so the readers work on a writable copy. Text22 is the path
+        Dim fi As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.OpenedFilePath)
+        ' A read-only file is copied so the readers work on a writable copy. InputFilePath is the path
         ' they use: the original (set above) or the copy.
         If fi.IsReadOnly = True Then
             ' Overwrite is True, so a copy left from an earlier open is replaced.
-            App.Globals.Text21 = App.Globals.Text45 & App.StringTable.DecodeString(47591)
+            App.Globals.ReadOnlyCopyPath = App.Globals.StartupFolder & App.StringTable.DecodeString(47591)
             Try
-                IO.File.Copy(App.Globals.Text23, App.Globals.Text21, True)
+                IO.File.Copy(App.Globals.OpenedFilePath, App.Globals.ReadOnlyCopyPath, True)
             Catch ex As Exception
             End Try
-            Dim fit As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.Text21)
+            Dim fit As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(App.Globals.ReadOnlyCopyPath)
             ' File.Copy carries the source's read-only attribute over to the copy, so it is
             ' cleared here.
             fit.IsReadOnly = False
-            App.Globals.Text22 = App.Globals.Text21
+            App.Globals.InputFilePath = App.Globals.ReadOnlyCopyPath
         End If
         App.DataConverter._isBusy = False
         ' The extension is compared in lower case, so its case in the file name does not matter.
@@ -212,23 +212,23 @@ Partial Public Class MDIParent1
             App.Globals.SourceFormatCode = 13
             App.ReportDataLoader.LoadReportData()
         End If
-        ' The child window opens only if Flag19 is still True and Short04 is 1. The temporary copy
-        ' is deleted only on this path. Text21 is empty when no copy was made, so Kill is skipped.
-        If App.Globals.Flag19 = True Then
+        ' The child window opens only if LoadSucceeded is still True and Short04 is 1. The temporary copy
+        ' is deleted only on this path. ReadOnlyCopyPath is empty when no copy was made, so Kill is skipped.
+        If App.Globals.LoadSucceeded = True Then
             If App.Globals.Short04 = 1 Then
                 App.Globals.LastOpenedChildForm = New MainForm
                 App.Globals.LastOpenedChildForm.MdiParent = Me
-                App.Globals.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
+                App.Globals.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(App.Globals.OpenedFilePath)
                 App.Globals.LastOpenedChildForm.Show()
-                If App.Globals.Text21 <> "" Then
-                    Kill(App.Globals.Text21)
+                If App.Globals.ReadOnlyCopyPath <> "" Then
+                    Kill(App.Globals.ReadOnlyCopyPath)
                 End If
                 MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
             End If
         End If
-        ' Flag19 was set True at the start, so it is False here only if the reader cleared it.
+        ' LoadSucceeded was set True at the start, so it is False here only if the reader cleared it.
         ' Flag20 then records that.
-        If Not App.Globals.Flag19 = True Then
+        If Not App.Globals.LoadSucceeded = True Then
             App.Globals.Flag20 = True
             MenuStrip.Enabled = True : ToolStrip.Enabled = True : ToolStrip2.Enabled = True
         End If
@@ -243,10 +243,10 @@ Partial Public Class MDIParent1
     ''' </summary>
     Public Sub FileAssociation()
         On Error GoTo L0
-        App.Globals.Text07 = Replace(Command(), App.StringTable.DecodeString(47766), Nothing)
-        If App.Globals.Text07 <> Nothing Then
+        App.Globals.FileToOpen = Replace(Command(), App.StringTable.DecodeString(47766), Nothing)
+        If App.Globals.FileToOpen <> Nothing Then
             ' Dir returns nothing for a missing file, so only an existing path is opened.
-            If Dir(App.Globals.Text07, vbNormal) <> Nothing Then
+            If Dir(App.Globals.FileToOpen, vbNormal) <> Nothing Then
                 OpenfileNow()
                 Me.WindowState = FormWindowState.Maximized
             End If

@@ -15,7 +15,7 @@ Partial Public Class MDIParent1
     ''' a short) for at most four entries.
     ''' </summary>
     Public Sub SaveResentlyINI()
-        Dim upfile As String = App.Globals.Text01
+        Dim upfile As String = App.Globals.IniFilePath
         Dim sSectionName As String = App.StringTable.DecodeString(50190)
         Dim sKeyName As String = App.StringTable.DecodeString(51040)
         Dim sVariable As String = CStr(System.Math.Min(App.Globals.RecentFileCount, 4))
@@ -155,21 +155,21 @@ ErrorHandler:
     Private Sub ResetPlaybackControls(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbStopG.Click
         ' Stop does not check which child is active, so the buttons come back even if the window
         ' has closed. tbStopG is left enabled.
-        App.Globals.Flag27 = False : App.Globals.Flag21 = True
+        App.Globals.PlaybackRunning = False : App.Globals.PlaybackStopRequested = True
         tbBackG.Enabled = True : btnFastBackG.Enabled = True : btnFastEndG.Enabled = True
         tbFramG.Enabled = True : btnFirstG.Enabled = True : btnLastG.Enabled = True
         App.Globals.Flag18 = False
     End Sub
 
     ''' <summary>
-    ''' Flag27 is true only while PlayForward runs, and is cleared as soon as it returns.
+    ''' PlaybackRunning is true only while PlayForward runs, and is cleared as soon as it returns.
     ''' </summary>
     Private Sub RunSingleStep(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFastEndG.Click
         App.Globals.ActiveScanForm = Me.ActiveMdiChild
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
             child = CType(App.Globals.ActiveScanForm, MainForm)
-            App.Globals.Flag27 = True
+            App.Globals.PlaybackRunning = True
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
@@ -177,16 +177,16 @@ ErrorHandler:
             ' The transport buttons stay disabled after this returns unless PlayForward re-enables
             ' them, because only the stop handler does so here.
             PlayForward()
-            App.Globals.Flag27 = False
+            App.Globals.PlaybackRunning = False
         End If
         If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
-            App.Globals.Flag27 = True
+            App.Globals.PlaybackRunning = True
             App.Globals.Short10 = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             PlayForward()
-            App.Globals.Flag27 = False
+            App.Globals.PlaybackRunning = False
         End If
     End Sub
 

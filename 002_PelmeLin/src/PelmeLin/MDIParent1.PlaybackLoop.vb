@@ -17,41 +17,41 @@ Partial Public Class MDIParent1
     Private Sub RunPlayback()
 
         Dim ActiveForm1 = Me.ActiveMdiChild
-        EncoderState.Flag21 = False
+        EncoderState.PlaybackStopRequested = False
         Dim Num As Long
         If Not ActiveForm1 Is Nothing Then
 
             If TypeOf (ActiveMdiChild) Is MainForm Then
                 Dim MP As MainForm = ActiveMdiChild
-                EncoderState.Text12 = MP.lblTempF.Text
+                EncoderState.WorkFilePath = MP.lblTempF.Text
                 ' Any lblWigg value other than 0, 1 or 2 leaves Short11 as an earlier call set it.
                 If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
                 If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
                 If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
                 If EncoderState.Short11 = 2 Then
-                    While EncoderState.Flag21 = False
+                    While EncoderState.PlaybackStopRequested = False
                         ' DoEvents lets the window repaint and other handlers run while this loop
                         ' holds the UI thread.
                         Application.DoEvents()
                         Num = MP.HSTrace.Value - 1
                         If (Num < MP.HSTrace.Minimum) Then
                             Num = MP.HSTrace.Minimum
-                            EncoderState.Flag21 = True
+                            EncoderState.PlaybackStopRequested = True
                         End If
                         MP.HSTrace.Value = Num
                     End While
                 End If
 
                 If EncoderState.Short11 = 0 Then
-                    ' This Return comes before Flag27 is set, so an early exit never leaves it
+                    ' This Return comes before PlaybackRunning is set, so an early exit never leaves it
                     ' True.
                     If MP.HorizontalScroll.Enabled = False Then Return
-                    EncoderState.Flag27 = True
+                    EncoderState.PlaybackRunning = True
                     ' Each tick moves back Long15 traces. With Value 100 and Long15 30, the
                     ' positions are 70, 40 and 10, and then -20 is clamped to Minimum.
                     EncoderState.Long17 = MP.HorizontalScroll.Value - EncoderState.Long15
                     MP.lblPlayBack.Text = 1
-                    EncoderState.Flag21 = False
+                    EncoderState.PlaybackStopRequested = False
                     ' Int11 is the upper bound, so Factors03 has Short10*SampleCount elements. With
                     ' Short10 2 and SampleCount 512, that is Int11 1023 and 1024 elements.
                     EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
@@ -59,13 +59,13 @@ Partial Public Class MDIParent1
                     ' A VB array upper bound makes Bytes02 one byte longer than SampleCount*Long15.
                     EncoderState.Bytes02 = New Byte(_bufferLength) {}
                     EncoderState.Factors03 = New Single(EncoderState.Int11) {}
-                    While EncoderState.Flag21 = False
+                    While EncoderState.PlaybackStopRequested = False
                         Application.DoEvents()
                         ' The clamp comes before the assignment, so Value never goes below
                         ' Minimum. The position at Minimum is still drawn before the loop ends.
                         If (EncoderState.Long17 < MP.HorizontalScroll.Minimum) Then
                             EncoderState.Long17 = MP.HorizontalScroll.Minimum
-                            EncoderState.Flag21 = True
+                            EncoderState.PlaybackStopRequested = True
                         End If
                         MP.HorizontalScroll.Value = EncoderState.Long17
                         MP.HS_Change()
@@ -73,7 +73,7 @@ Partial Public Class MDIParent1
                         ' Long17.
                         EncoderState.Long17 = MP.HorizontalScroll.Value - EncoderState.Long15
                     End While
-                    EncoderState.Flag27 = False
+                    EncoderState.PlaybackRunning = False
                     ' The buttons are re-enabled only once the loop ends. An early Return leaves
                     ' them as they were.
                     tbBackG.Enabled = True
@@ -88,13 +88,13 @@ Partial Public Class MDIParent1
                     If MP.HS_Wigg.Enabled = False Then Return
                     Dim CountA As Long
                     CountA = MP.HS_Wigg.Value
-                    EncoderState.Flag21 = False
+                    EncoderState.PlaybackStopRequested = False
                     CountA = MP.HS_Wigg.Value
-                    EncoderState.Flag21 = False
+                    EncoderState.PlaybackStopRequested = False
                     EncoderState.Flag18 = True
-                    ' Nothing in this loop sets Flag21. It ends only when MoveWiggleBack, or a
+                    ' Nothing in this loop sets PlaybackStopRequested. It ends only when MoveWiggleBack, or a
                     ' handler run by DoEvents, sets it.
-                    While EncoderState.Flag21 = False
+                    While EncoderState.PlaybackStopRequested = False
                         Application.DoEvents()
                         MP.MoveWiggleBack()
                     End While
@@ -114,27 +114,27 @@ Partial Public Class MDIParent1
         ' ResumeContinuousPlay, set it to the active child just before the call.
         If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then
 
-            EncoderState.Text12 = AppSettings.TempF
+            EncoderState.WorkFilePath = AppSettings.TempF
             If RealMulti.HS.Enabled = False Then Return
-            EncoderState.Flag27 = True
+            EncoderState.PlaybackRunning = True
             EncoderState.Long17 = RealMulti.HS.Value - EncoderState.Long15
             RealMulti.lblPlayBack.Text = 1
-            EncoderState.Flag21 = False
+            EncoderState.PlaybackStopRequested = False
             EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
             _bufferLength = EncoderState.SampleCount * EncoderState.Long15
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
-            While EncoderState.Flag21 = False
+            While EncoderState.PlaybackStopRequested = False
                 Application.DoEvents()
                 If (EncoderState.Long17 < RealMulti.HS.Minimum) Then
                     EncoderState.Long17 = RealMulti.HS.Minimum
-                    EncoderState.Flag21 = True
+                    EncoderState.PlaybackStopRequested = True
                 End If
                 RealMulti.HS.Value = EncoderState.Long17
                 RealMulti.HS_Change()
                 EncoderState.Long17 = RealMulti.HS.Value - EncoderState.Long15
             End While
-            EncoderState.Flag27 = False
+            EncoderState.PlaybackRunning = False
             tbBackG.Enabled = True
             btnFastBackG.Enabled = True
             btnFastEndG.Enabled = True
@@ -156,7 +156,7 @@ Partial Public Class MDIParent1
             If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
 
             If EncoderState.Short11 = 0 Then
-                EncoderState.Flag27 = True
+                EncoderState.PlaybackRunning = True
                 MP.HorizontalScroll.Value = MP.HorizontalScroll.Minimum
                 _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                 ' Long17 is recomputed from the scroll value before playback uses it.
@@ -165,7 +165,7 @@ Partial Public Class MDIParent1
                 ' Short10*SampleCount.
                 EncoderState.Factors03 = New Single(_bufferLength) {}
                 MP.CreatBscan_Array()
-                EncoderState.Flag27 = False
+                EncoderState.PlaybackRunning = False
                 Return
             End If
 
@@ -180,14 +180,14 @@ Partial Public Class MDIParent1
         End If
 
         If TypeOf (EncoderState.ActiveScanForm) Is RealMulti AndAlso Not TypeOf (ActiveMdiChild) Is MainForm Then
-            EncoderState.Flag27 = True
+            EncoderState.PlaybackRunning = True
             RealMulti.HS.Value = RealMulti.HS.Minimum
             ' The multi-channel buffer size comes from AppSettings, not from SampleCount and Long15.
             _bufferLength = (AppSettings.NsmpX * AppSettings.NavgX)
             EncoderState.Long17 = EncoderState.Long15
             EncoderState.Factors03 = New Single(_bufferLength) {}
             RealMulti.CreateBscan()
-            EncoderState.Flag27 = False
+            EncoderState.PlaybackRunning = False
 
 
         End If
@@ -199,7 +199,7 @@ Partial Public Class MDIParent1
     ''' </summary>
     Private Sub PlayForward()
 
-        EncoderState.Flag21 = False
+        EncoderState.PlaybackStopRequested = False
         EncoderState.ActiveScanForm = Me.ActiveMdiChild
 
         If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
@@ -207,13 +207,13 @@ Partial Public Class MDIParent1
             ' SampleCount is set only here and for the multi-channel case, so RunPlayback uses the
             ' sample count from the last forward play.
             EncoderState.SampleCount = MP.lblSampl.Text
-            EncoderState.Text12 = MP.lblTempF.Text
+            EncoderState.WorkFilePath = MP.lblTempF.Text
             If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
             If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
             If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
             If EncoderState.Short11 = 0 Then
                 If MP.HorizontalScroll.Enabled = False Then Return
-                EncoderState.Flag27 = True
+                EncoderState.PlaybackRunning = True
 
                 If EncoderState.Flag22 = True Then EncoderState.Long17 = EncoderState.Long17 + (EncoderState.Long15 - 1)
 
@@ -225,41 +225,41 @@ Partial Public Class MDIParent1
                 EncoderState.Bytes02 = New Byte(_bufferLength) {}
                 EncoderState.Factors03 = New Single(EncoderState.Int11) {}
                 MP.lblPlayBack.Text = 0
-                While EncoderState.Flag21 = False
+                While EncoderState.PlaybackStopRequested = False
                     Application.DoEvents()
                     ' The value is clamped to Maximum before the assignment, so the last position
                     ' is drawn once and the loop then stops.
                     If (EncoderState.Long17 > MP.HorizontalScroll.Maximum) Then
                         EncoderState.Long17 = MP.HorizontalScroll.Maximum
-                        EncoderState.Flag21 = True
+                        EncoderState.PlaybackStopRequested = True
                     End If
                     MP.HorizontalScroll.Value = EncoderState.Long17
                     MP.HS_Change()
                     EncoderState.Long17 = EncoderState.Long15 + MP.HorizontalScroll.Value
                 End While
-                EncoderState.Flag21 = True
+                EncoderState.PlaybackStopRequested = True
                 tbBackG.Enabled = True
                 btnFastBackG.Enabled = True
                 btnFastEndG.Enabled = True
                 tbFramG.Enabled = True
                 btnFirstG.Enabled = True
                 btnLastG.Enabled = True
-                EncoderState.Flag27 = False
+                EncoderState.PlaybackRunning = False
             End If
 
             If EncoderState.Short11 = 1 Then
                 If MP.HS_Wigg.Enabled = False Then Return
                 Dim num As Long
                 num = MP.HS_Wigg.Value
-                EncoderState.Flag21 = False
+                EncoderState.PlaybackStopRequested = False
                 EncoderState.Flag18 = True
                 ' The loop ends only when MoveWiggleFram, or a handler run by DoEvents, sets
-                ' Flag21.
-                While EncoderState.Flag21 = False
+                ' PlaybackStopRequested.
+                While EncoderState.PlaybackStopRequested = False
                     Application.DoEvents()
                     MP.MoveWiggleFram()
                 End While
-                EncoderState.Flag21 = True
+                EncoderState.PlaybackStopRequested = True
                 tbBackG.Enabled = True
                 btnFastBackG.Enabled = True
                 btnFastEndG.Enabled = True
@@ -270,13 +270,13 @@ Partial Public Class MDIParent1
             End If
             If EncoderState.Short11 = 2 Then
                 Dim Num As Long
-                While EncoderState.Flag21 = False
+                While EncoderState.PlaybackStopRequested = False
                     Application.DoEvents()
                     ' HSTrace moves one trace per tick.
                     Num = MP.HSTrace.Value + 1
                     If (Num > MP.HSTrace.Maximum) Then
                         Num = MP.HSTrace.Maximum
-                        EncoderState.Flag21 = True
+                        EncoderState.PlaybackStopRequested = True
                     End If
                     MP.HSTrace.Value = Num
                 End While
@@ -285,11 +285,11 @@ Partial Public Class MDIParent1
 
         If TypeOf (EncoderState.ActiveScanForm) Is RealMulti Then
             EncoderState.SampleCount = AppSettings.NsmpX
-            EncoderState.Text12 = AppSettings.TempF
+            EncoderState.WorkFilePath = AppSettings.TempF
 
 
             If RealMulti.HS.Enabled = False Then Return
-            EncoderState.Flag27 = True
+            EncoderState.PlaybackRunning = True
 
             If EncoderState.Flag22 = True Then EncoderState.Long17 = EncoderState.Long17 + (EncoderState.Long15 - 1)
 
@@ -300,24 +300,24 @@ Partial Public Class MDIParent1
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
             RealMulti.lblPlayBack.Text = 0
-            While EncoderState.Flag21 = False
+            While EncoderState.PlaybackStopRequested = False
                 Application.DoEvents()
                 If (EncoderState.Long17 > RealMulti.HS.Maximum) Then
                     EncoderState.Long17 = RealMulti.HS.Maximum
-                    EncoderState.Flag21 = True
+                    EncoderState.PlaybackStopRequested = True
                 End If
                 RealMulti.HS.Value = EncoderState.Long17
                 RealMulti.HS_Change()
                 EncoderState.Long17 = EncoderState.Long15 + RealMulti.HS.Value
             End While
-            EncoderState.Flag21 = True
+            EncoderState.PlaybackStopRequested = True
             tbBackG.Enabled = True
             btnFastBackG.Enabled = True
             btnFastEndG.Enabled = True
             tbFramG.Enabled = True
             btnFirstG.Enabled = True
             btnLastG.Enabled = True
-            EncoderState.Flag27 = False
+            EncoderState.PlaybackRunning = False
 
         End If
     End Sub

@@ -18,7 +18,7 @@ Partial Public Class MDIParent1
         s1 = DecodeString(11947)
         dlg.Filter = DecodeString(55653)
         If (dlg.ShowDialog(Me) = DialogResult.OK) Then
-            Dim PelmeLin As String = Text44 & DecodeString(55720)
+            Dim PelmeLin As String = InstallFolder & DecodeString(55720)
             Dim str As String = PelmeLin
             s1 = DecodeString(50190)
             s2 = DecodeString(55769)
@@ -39,7 +39,7 @@ Partial Public Class MDIParent1
     ''' </summary>
     Sub ShowTreeView()
         Dim Doc As FileStream = Nothing
-        Dim s As String = Text44 & DecodeString(47451)
+        Dim s As String = InstallFolder & DecodeString(47451)
         Dim ugp1 As Infragistics.Win.UltraWinDock.DockableControlPane = New Infragistics.Win.UltraWinDock.DockableControlPane
         Try
             Doc = New FileStream(s, FileMode.Open, FileAccess.Read)
@@ -146,7 +146,7 @@ Partial Public Class MDIParent1
             ' CLng and CSng throw when the label text is not numeric, so the report form opens
             ' only if both labels hold numbers.
             Globals.SampleCount = CLng(Frm.lblSampl.Text)
-            Text12 = Frm.lblTempF.Text
+            WorkFilePath = Frm.lblTempF.Text
             TimeRangeNs = CSng(Frm.lblRange.Text)
             LastOpenedChildForm = New TestCh
             LastOpenedChildForm.MdiParent = Me
@@ -277,7 +277,7 @@ EndIt:
         DoEnvelope()
         _envelopePass = True
         DoEnvelope()
-        LogFolder = Text12
+        LogFolder = WorkFilePath
     End Sub
 End Class
 End Namespace

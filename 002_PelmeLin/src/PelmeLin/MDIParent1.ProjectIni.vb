@@ -112,7 +112,7 @@ Partial Public Class MDIParent1
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             With CType(App.Globals.ActiveScanForm, MainForm)
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)
-                App.Globals.Text12 = .lblTempF.Text
+                App.Globals.WorkFilePath = .lblTempF.Text
                 .GetGlobalSettings()
                 ' IsReady changes only when the label matches one of these two strings. Any other
                 ' text leaves its previous value in place.
@@ -144,7 +144,7 @@ Partial Public Class MDIParent1
                 ' The child is prepared with the same three steps, in the same order, as in
                 ' ShowChildSettingsDialog.
                 .lblDistCalc.Text = App.StringTable.DecodeString(12172)
-                App.Globals.Text12 = .lblTempF.Text
+                App.Globals.WorkFilePath = .lblTempF.Text
                 .GetGlobalSettings()
                 .DoFastFFT()
                 ' This path has no error handler. A PFrLabel text that isn't a number throws out

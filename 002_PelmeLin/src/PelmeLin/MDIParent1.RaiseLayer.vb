@@ -78,9 +78,9 @@ Partial Public Class MDIParent1
 
             ij = FreeFile()
 
-            EncoderState.Text12 = RF.lblTempF.Text
+            EncoderState.WorkFilePath = RF.lblTempF.Text
 
-            FileOpen(ij, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(ij, EncoderState.WorkFilePath, OpenMode.Binary)
 
 
             _outputStream = IO.File.OpenWrite(SignalBuffers.FileTitle)
@@ -264,11 +264,11 @@ Partial Public Class MDIParent1
 
             RF.GetValue()
 
-            EncoderState.Text12 = RF.lblTempF.Text
+            EncoderState.WorkFilePath = RF.lblTempF.Text
 
-            EncoderState.Text12 = EncoderState.Text12
+            EncoderState.WorkFilePath = EncoderState.WorkFilePath
 
-            EncoderState.Text25 = RF.lblPalette.Text
+            EncoderState.ActivePaletteFilePath = RF.lblPalette.Text
             RF.RedrawPalBMP()
 
             RF.REDRAW_B()

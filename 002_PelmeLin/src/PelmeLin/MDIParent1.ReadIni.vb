@@ -18,10 +18,10 @@ Partial Public Class MDIParent1
         ' left unchanged rather than stopping the rest of the settings from loading.
         On Error Resume Next
         Dim sz2, sz3 As String
-        ' Every read uses the file named by Text01 and the single section in sz2, so Text01 must
+        ' Every read uses the file named by IniFilePath and the single section in sz2, so IniFilePath must
         ' be set before this routine runs. sz3 is reassigned before each read to hold the decoded
         ' key name.
-        Dim sz1 As String = EncoderState.Text01
+        Dim sz1 As String = EncoderState.IniFilePath
         sz2 = StringTable.DecodeString(50190)
         sz3 = StringTable.DecodeString(50197)
         Dim bmp As Bitmap
@@ -78,42 +78,42 @@ Partial Public Class MDIParent1
         EncoderState.Short31 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50391)
-        EncoderState.Text18 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.SelectedPaletteName = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
         ' The built-in default is used only when the stored text converts to the number zero, such
         ' as "0" or "0.00". Any other numeric text is kept exactly as stored.
-        If CDbl(EncoderState.Text18) = 0 Then EncoderState.Text18 = StringTable.DecodeString(50398)
+        If CDbl(EncoderState.SelectedPaletteName) = 0 Then EncoderState.SelectedPaletteName = StringTable.DecodeString(50398)
 
         sz3 = StringTable.DecodeString(50415)
-        EncoderState.Text26 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text26) = 0 Then EncoderState.Text26 = StringTable.DecodeString(50398)
+        EncoderState.PaletteLayer1Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer1Name) = 0 Then EncoderState.PaletteLayer1Name = StringTable.DecodeString(50398)
 
         sz3 = StringTable.DecodeString(50426)
-        EncoderState.Text27 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text27) = 0 Then EncoderState.Text27 = StringTable.DecodeString(50437)
+        EncoderState.PaletteLayer2Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer2Name) = 0 Then EncoderState.PaletteLayer2Name = StringTable.DecodeString(50437)
 
         sz3 = StringTable.DecodeString(50454)
-        EncoderState.Text28 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text28) = 0 Then EncoderState.Text28 = StringTable.DecodeString(50465)
+        EncoderState.PaletteLayer3Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer3Name) = 0 Then EncoderState.PaletteLayer3Name = StringTable.DecodeString(50465)
 
         sz3 = StringTable.DecodeString(50482)
-        EncoderState.Text29 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text29) = 0 Then EncoderState.Text29 = StringTable.DecodeString(50493)
+        EncoderState.PaletteLayer4Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer4Name) = 0 Then EncoderState.PaletteLayer4Name = StringTable.DecodeString(50493)
 
         sz3 = StringTable.DecodeString(50510)
-        EncoderState.Text30 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text30) = 0 Then EncoderState.Text30 = StringTable.DecodeString(50521)
+        EncoderState.PaletteLayer5Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer5Name) = 0 Then EncoderState.PaletteLayer5Name = StringTable.DecodeString(50521)
 
         sz3 = StringTable.DecodeString(50538)
-        EncoderState.Text31 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text31) = 0 Then EncoderState.Text31 = StringTable.DecodeString(50549)
+        EncoderState.PaletteLayer6Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer6Name) = 0 Then EncoderState.PaletteLayer6Name = StringTable.DecodeString(50549)
 
         sz3 = StringTable.DecodeString(50566)
-        EncoderState.Text32 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text32) = 0 Then EncoderState.Text32 = StringTable.DecodeString(50577)
+        EncoderState.PaletteLayer7Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer7Name) = 0 Then EncoderState.PaletteLayer7Name = StringTable.DecodeString(50577)
 
         sz3 = StringTable.DecodeString(50594)
-        EncoderState.Text33 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If CDbl(EncoderState.Text33) = 0 Then EncoderState.Text33 = StringTable.DecodeString(50605)
+        EncoderState.PaletteLayer8Name = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If CDbl(EncoderState.PaletteLayer8Name) = 0 Then EncoderState.PaletteLayer8Name = StringTable.DecodeString(50605)
 
         sz3 = StringTable.DecodeString(50622)
         EncoderState.Short22 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -219,9 +219,9 @@ Partial Public Class MDIParent1
         ' menu item keep their previous state.
         If EncoderState.RecentFileCount >= 1 Then
             sz3 = StringTable.DecodeString(51063)
-            EncoderState.Text46 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-            If EncoderState.Text46 <> StringTable.DecodeString(11825) Then
-                EncoderState.Strings02(0) = EncoderState.Text46
+            EncoderState.RecentFile1Path = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+            If EncoderState.RecentFile1Path <> StringTable.DecodeString(11825) Then
+                EncoderState.Strings02(0) = EncoderState.RecentFile1Path
                 sz3 = StringTable.DecodeString(51070)
                 EncoderState.Strings01(0) = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
                 sz3 = StringTable.DecodeString(51077)
@@ -232,9 +232,9 @@ Partial Public Class MDIParent1
         End If
         If EncoderState.RecentFileCount >= 2 Then
             sz3 = StringTable.DecodeString(51084)
-            EncoderState.Text47 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-            If EncoderState.Text47 <> StringTable.DecodeString(11825) Then
-                EncoderState.Strings02(1) = EncoderState.Text47
+            EncoderState.RecentFile2Path = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+            If EncoderState.RecentFile2Path <> StringTable.DecodeString(11825) Then
+                EncoderState.Strings02(1) = EncoderState.RecentFile2Path
                 sz3 = StringTable.DecodeString(51091)
                 EncoderState.Strings01(1) = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
                 sz3 = StringTable.DecodeString(51098)
@@ -246,9 +246,9 @@ Partial Public Class MDIParent1
         If EncoderState.RecentFileCount >= 3 Then
             sz3 = StringTable.DecodeString(51105)
             sz3 = StringTable.DecodeString(51105)
-            EncoderState.Text48 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-            If EncoderState.Text48 <> StringTable.DecodeString(11825) Then
-                EncoderState.Strings02(2) = EncoderState.Text48
+            EncoderState.RecentFile3Path = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+            If EncoderState.RecentFile3Path <> StringTable.DecodeString(11825) Then
+                EncoderState.Strings02(2) = EncoderState.RecentFile3Path
                 sz3 = StringTable.DecodeString(51112)
                 EncoderState.Strings01(2) = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
                 sz3 = StringTable.DecodeString(51119)
@@ -261,9 +261,9 @@ Partial Public Class MDIParent1
         ' one to three only, while the three slots above use ">=" tests.
         If EncoderState.RecentFileCount = 4 Then
             sz3 = StringTable.DecodeString(51126)
-            EncoderState.Text49 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-            If EncoderState.Text49 <> StringTable.DecodeString(11825) Then
-                EncoderState.Strings02(3) = EncoderState.Text49
+            EncoderState.RecentFile4Path = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+            If EncoderState.RecentFile4Path <> StringTable.DecodeString(11825) Then
+                EncoderState.Strings02(3) = EncoderState.RecentFile4Path
                 sz3 = StringTable.DecodeString(51133)
                 EncoderState.Strings01(3) = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
                 sz3 = StringTable.DecodeString(51140)
@@ -578,27 +578,27 @@ Partial Public Class MDIParent1
         PlotSettings.Precision = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(52200)
-        EncoderState.Text03 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.OwnerName = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52205)
-        EncoderState.Text04 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.OwnerOrganization = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         ' The owner file is read only when both name settings came back empty. After reading, it
         ' is deleted with Kill, so it can fill the names only once. The next start reads the names
         ' from the INI file instead, as long as they have been saved there.
-        If EncoderState.Text03 = "" And EncoderState.Text04 = "" Then
-            ' The owner file sits in the folder held by Text44, so Text44 must be set before this
+        If EncoderState.OwnerName = "" And EncoderState.OwnerOrganization = "" Then
+            ' The owner file sits in the folder held by InstallFolder, so InstallFolder must be set before this
             ' point.
-            Dim szFile As String = EncoderState.Text44 & StringTable.DecodeString(52210)
+            Dim szFile As String = EncoderState.InstallFolder & StringTable.DecodeString(52210)
             If File.Exists(szFile) Then
                 Dim sr As New StreamReader(szFile)
                 Do While sr.Peek() <> -1
                     Dim szLine As String = sr.ReadLine()
-                    ' Text03 takes the first non-empty line and Text04 the next non-empty line.
-                    ' A file with a single line leaves Text04 empty, and later lines are ignored.
-                    If EncoderState.Text03 = "" Then
-                        EncoderState.Text03 = szLine
-                    ElseIf EncoderState.Text04 = "" Then
-                        EncoderState.Text04 = szLine
+                    ' OwnerName takes the first non-empty line and OwnerOrganization the next non-empty line.
+                    ' A file with a single line leaves OwnerOrganization empty, and later lines are ignored.
+                    If EncoderState.OwnerName = "" Then
+                        EncoderState.OwnerName = szLine
+                    ElseIf EncoderState.OwnerOrganization = "" Then
+                        EncoderState.OwnerOrganization = szLine
                     End If
                 Loop
                 sr.Close()
@@ -608,10 +608,10 @@ Partial Public Class MDIParent1
 
         ' This runs when the owner file was missing or empty, or when it held only empty lines.
         ' The names are then taken from WinOwnervb.
-        If EncoderState.Text03 = "" And EncoderState.Text04 = "" Then
+        If EncoderState.OwnerName = "" And EncoderState.OwnerOrganization = "" Then
             Dim wo As New WinOwnervb()
-            EncoderState.Text03 = wo.GetOwnerData(WinOwnervb.OwnerDataType_Enum.User)
-            EncoderState.Text04 = wo.GetOwnerData(WinOwnervb.OwnerDataType_Enum.Organization)
+            EncoderState.OwnerName = wo.GetOwnerData(WinOwnervb.OwnerDataType_Enum.User)
+            EncoderState.OwnerOrganization = wo.GetOwnerData(WinOwnervb.OwnerDataType_Enum.Organization)
         End If
 
         sz3 = StringTable.DecodeString(52227)
@@ -644,9 +644,9 @@ Partial Public Class MDIParent1
 
         sz3 = StringTable.DecodeString(52373)
         GeneralSettings.ThemeName = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        ' ProfileName is always rebuilt from Text44 and ThemeName. An empty ThemeName leaves a
+        ' ProfileName is always rebuilt from InstallFolder and ThemeName. An empty ThemeName leaves a
         ' path that ends with the decoded part in the middle.
-        GeneralSettings.ProfileName = EncoderState.Text44 & StringTable.DecodeString(52382) & GeneralSettings.ThemeName
+        GeneralSettings.ProfileName = EncoderState.InstallFolder & StringTable.DecodeString(52382) & GeneralSettings.ThemeName
 
         sz3 = StringTable.DecodeString(52429)
         EncoderState.Text72 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -678,27 +678,27 @@ Partial Public Class MDIParent1
         RuntimeOptions.Priority = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(52536)
-        EncoderState.Text62 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ImageSaveFolder = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
         ' A stored value equal to the decoded string 21039 is replaced by a folder under
         ' _documentsPath, with a different suffix for each setting. Any other value, including an
         ' empty one, is kept as stored.
-        If EncoderState.Text62 = StringTable.DecodeString(21039) Then EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
+        If EncoderState.ImageSaveFolder = StringTable.DecodeString(21039) Then EncoderState.ImageSaveFolder = _documentsPath & StringTable.DecodeString(48661)
 
         sz3 = StringTable.DecodeString(52555)
-        EncoderState.Text56 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Text56 = StringTable.DecodeString(21039) Then EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
+        EncoderState.PdfOutputFolder = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.PdfOutputFolder = StringTable.DecodeString(21039) Then EncoderState.PdfOutputFolder = _documentsPath & StringTable.DecodeString(48879)
 
         sz3 = StringTable.DecodeString(52570)
-        EncoderState.Text02 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Text02 = StringTable.DecodeString(21039) Then EncoderState.Text02 = _documentsPath & StringTable.DecodeString(48989)
+        EncoderState.LayerFolder = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.LayerFolder = StringTable.DecodeString(21039) Then EncoderState.LayerFolder = _documentsPath & StringTable.DecodeString(48989)
 
         sz3 = StringTable.DecodeString(52589)
         RunFlags.MacroPath = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
         If RunFlags.MacroPath = StringTable.DecodeString(21039) Then RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
 
         sz3 = StringTable.DecodeString(52612)
-        EncoderState.Text61 = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Text61 = StringTable.DecodeString(21039) Then EncoderState.Text61 = _documentsPath & StringTable.DecodeString(49071)
+        EncoderState.GoogleEarthFolder = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.GoogleEarthFolder = StringTable.DecodeString(21039) Then EncoderState.GoogleEarthFolder = _documentsPath & StringTable.DecodeString(49071)
 
         sz3 = StringTable.DecodeString(52625)
         EncoderState.ReportFormat = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))

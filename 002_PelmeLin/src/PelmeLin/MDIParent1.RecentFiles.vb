@@ -14,7 +14,7 @@ Partial Public Class MDIParent1
         ' Strings02 holds the key that is checked for duplicates. A match in any of the four slots
         ' leaves the list, the menu and the saved file unchanged.
         For i = 0 To 3
-            If EncoderState.Text23 = EncoderState.Strings02(i) Then
+            If EncoderState.OpenedFilePath = EncoderState.Strings02(i) Then
                 AlreadyOnList = True
                 Exit For
             End If
@@ -24,11 +24,11 @@ Partial Public Class MDIParent1
         ' and the new entry goes into slot 3. With A, B, C, D stored, adding E gives B, C, D, E.
         If EncoderState.RecentFileCount > 3 Then
             Array.Copy(EncoderState.Strings02, 1, EncoderState.Strings02, 0, 3)
-            EncoderState.Strings02(3) = EncoderState.Text23
+            EncoderState.Strings02(3) = EncoderState.OpenedFilePath
             ' Strings01 is shifted the same way as Strings02, so each menu text stays paired with
             ' its key at the same index.
             Array.Copy(EncoderState.Strings01, 1, EncoderState.Strings01, 0, 3)
-            EncoderState.Strings01(3) = EncoderState.Text43
+            EncoderState.Strings01(3) = EncoderState.OpenedFileName
             Array.Copy(EncoderState.Shorts02, 1, EncoderState.Shorts02, 0, 3)
             ' Shorts02 is also paired by index and records 1 only when _currentIndex is 1.
             If _currentIndex = 1 Then
@@ -50,8 +50,8 @@ Partial Public Class MDIParent1
         ' With fewer than four entries, the new one is appended at index RecentFileCount. Only the matching
         ' menu item is filled and made visible.
         If Not EncoderState.RecentFileCount > 3 Then
-            EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.Text23
-            EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.Text43
+            EncoderState.Strings02(EncoderState.RecentFileCount) = EncoderState.OpenedFilePath
+            EncoderState.Strings01(EncoderState.RecentFileCount) = EncoderState.OpenedFileName
             If _currentIndex = 1 Then
                 EncoderState.Shorts02(EncoderState.RecentFileCount) = 1
             Else
@@ -146,11 +146,11 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub EnsureRecentDirectory()
-        If Not My.Computer.FileSystem.DirectoryExists(EncoderState.Text56) Then
+        If Not My.Computer.FileSystem.DirectoryExists(EncoderState.PdfOutputFolder) Then
             ' As with the data folder, a failure here is ignored and the folder may not exist
             ' afterwards.
             Try
-                My.Computer.FileSystem.CreateDirectory(EncoderState.Text56)
+                My.Computer.FileSystem.CreateDirectory(EncoderState.PdfOutputFolder)
             Catch ex As Exception
             End Try
         End If

@@ -16,7 +16,7 @@ If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
 
     frm.GetGlobalSettings()
     EncoderState.SampleCount = CLng(frm.lblSampl.Text)
-    EncoderState.Text12 = frm.lblTempF.Text
+    EncoderState.WorkFilePath = frm.lblTempF.Text
     EncoderState.TimeRangeNs = CSng(frm.lblRange.Text)
 
     frm.lblDistCalc.Text = StringTable.DecodeString(12172)
@@ -95,7 +95,7 @@ End If
                 ' writes nothing.
                 If LCase(newStr) = StringTable.DecodeString(11735) Then
                     _outputFilePath = saveF.FileName
-                    Dim newS As String = Path.GetExtension(EncoderState.Text23) 'формат выбранного файла
+                    Dim newS As String = Path.GetExtension(EncoderState.OpenedFilePath) 'формат выбранного файла
                     ' ByteCode01 comes from the source file's extension, compared without
                     ' lowercasing. If none matches, it keeps its previous value.
                     If newS = StringTable.DecodeString(11735) Then EncoderState.ByteCode01 = 255
@@ -113,7 +113,7 @@ End If
                     Else
                         _outputFilePath = saveF.FileName
                         _outputFilePath = saveF.FileName 'зачем здесь второй раз?
-                        Dim newS As String = Path.GetExtension(EncoderState.Text23) 'формат выбранного файла
+                        Dim newS As String = Path.GetExtension(EncoderState.OpenedFilePath) 'формат выбранного файла
                         SaveDataFile()
                     End If
                 End If

@@ -48,7 +48,7 @@ Partial Class MDIParent1
         EncoderState.ActiveScanForm = ActiveMdiChild
 
         ' The header is written only when the active child is a MainForm. Otherwise the trace copy
-        ' below still runs, using whatever Text12 already held.
+        ' below still runs, using whatever WorkFilePath already held.
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Main = EncoderState.ActiveScanForm
@@ -56,12 +56,12 @@ Partial Class MDIParent1
             fileGPR = FreeFile()
 
             FileOpen(fileGPR, _outputFilePath, OpenMode.Binary)
-            EncoderState.Text12 = Main.lblTempF.Text
+            EncoderState.WorkFilePath = Main.lblTempF.Text
             EncoderState.ByteCode01 = Main.lblSystem.Text
             BinaryDataLoader.ChannelMode = CShort(Main.lblSampl.Text)
 
             shFile = FreeFile()
-            FileOpen(shFile, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(shFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
             ' Each source record is SampleCount samples plus 4 extra Singles. For example, SampleCount = 512
             ' gives 516 Singles, which is 2064 bytes per record.
@@ -186,7 +186,7 @@ Partial Class MDIParent1
         Cursor = Cursors.WaitCursor
 
         fileGPR = FreeFile()
-        FileOpen(fileGPR, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileGPR, EncoderState.WorkFilePath, OpenMode.Binary)
         fis = LOF(fileGPR)
         ' This is the number of whole source records, and CInt rounds it. A short trailing record
         ' is handled by shrinking data in the loop below.
@@ -392,7 +392,7 @@ Partial Class MDIParent1
     End Sub
 
     ''' <summary>
-    ''' This does nothing unless the active child is a MainForm. Global settings and Text12 are
+    ''' This does nothing unless the active child is a MainForm. Global settings and WorkFilePath are
     ''' refreshed from that child before the modal dialog opens.
     ''' </summary>
     Private Sub ShowSettingsDialog2()
@@ -400,7 +400,7 @@ Partial Class MDIParent1
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim child As MainForm = EncoderState.ActiveScanForm
             child.GetGlobalSettings()
-            EncoderState.Text12 = child.lblTempF.Text
+            EncoderState.WorkFilePath = child.lblTempF.Text
             child.lblDistCalc.Text = StringTable.DecodeString(12172)
             Dim result As DialogResult = My.Forms.dlgSkip.ShowDialog()
         End If
@@ -415,7 +415,7 @@ Partial Class MDIParent1
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim child As MainForm = EncoderState.ActiveScanForm
             child.GetGlobalSettings()
-            EncoderState.Text12 = child.lblTempF.Text
+            EncoderState.WorkFilePath = child.lblTempF.Text
             Dim result As DialogResult = My.Forms.dlgSurface.ShowDialog()
         End If
     End Sub

@@ -76,7 +76,7 @@ Partial Public Class MDIParent1
 
             ' The source extension decides the header path. A matching extension copies the source
             ' header; any other builds a new one.
-            np = LCase(Path.GetExtension(EncoderState.Text23))
+            np = LCase(Path.GetExtension(EncoderState.OpenedFilePath))
 
             Dim fn1 As Integer = FreeFile()
             Dim fn3 As Integer
@@ -140,7 +140,7 @@ Partial Public Class MDIParent1
                 fn3 = FreeFile()
                 ' Vr has 1026 elements, so this reads the first 1026 source bytes. The two bytes
                 ' past the 1024-byte header are later overwritten by trace data.
-                FileOpen(fn3, EncoderState.Text23, OpenMode.Binary, OpenAccess.Read)
+                FileOpen(fn3, EncoderState.OpenedFilePath, OpenMode.Binary, OpenAccess.Read)
                 FileGet(fn3, Vr, 1)
                 FileClose(fn3)
 
@@ -188,9 +188,9 @@ Partial Public Class MDIParent1
             End If
 
             fn2 = FreeFile()
-            ' Text12 holds the trace records as Singles. Each record is SampleCount + 4 values, which
+            ' WorkFilePath holds the trace records as Singles. Each record is SampleCount + 4 values, which
             ' is (SampleCount + 4) * 4 bytes.
-            FileOpen(fn2, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn2, EncoderState.WorkFilePath, OpenMode.Binary)
 
             fn1 = FreeFile()
             FileOpen(fn1, _outputFilePath, OpenMode.Binary)

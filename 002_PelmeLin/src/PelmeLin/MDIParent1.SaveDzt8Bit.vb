@@ -74,7 +74,7 @@ Namespace PelmeLin
                 ' The output keeps the .dzt extension in place of the .nnndzt form.
                 _outputFilePath = _outputFilePath.Replace(".nnndzt", ".dzt")
                 Dim ext As String
-                ext = LCase(Path.GetExtension(EncoderState.Text23))
+                ext = LCase(Path.GetExtension(EncoderState.OpenedFilePath))
                 Dim FileN As Integer = FreeFile()
                 If ext <> ".dzt" Then
                     ' FilePut positions are 1-based, so position N is byte offset N-1 in the file.
@@ -121,7 +121,7 @@ Namespace PelmeLin
                 If ext = ".dzt" Then
                     Dim FNin As Integer
                     FNin = FreeFile()
-                    FileOpen(FNin, EncoderState.Text23, OpenMode.Binary, OpenAccess.Read)
+                    FileOpen(FNin, EncoderState.OpenedFilePath, OpenMode.Binary, OpenAccess.Read)
                     FileGet(FNin, DZT_HEADER, 1) 'read 1st 1024 bytes
                     FileClose(FNin)
                     FileOpen(FileN, _outputFilePath, OpenMode.Binary)
@@ -161,7 +161,7 @@ Namespace PelmeLin
                 '=================================================
                 Dim FNin1 As Integer
                 FNin1 = FreeFile()
-                FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
+                FileOpen(FNin1, EncoderState.WorkFilePath, OpenMode.Binary)
                 FileN = FreeFile()
                 FileOpen(FileN, _outputFilePath, OpenMode.Binary)
 
@@ -223,7 +223,7 @@ Namespace PelmeLin
                     _bufferLength = rhf_hdr_data_offset
                     Dim BOS(_bufferLength) As Byte
                     FNin1 = FreeFile() 'INPUT PROCESS SAVED FILE
-                    FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
+                    FileOpen(FNin1, EncoderState.WorkFilePath, OpenMode.Binary)
                     For counter = 0 To (EncoderState.TotalTraceCount - 1) 'process traces
                         ' DoEvents lets the progress bar repaint, but other UI events can also run
                         ' while files are open.
@@ -286,7 +286,7 @@ Namespace PelmeLin
                     StatusMessages.LastMessage = StatusMessages.Msg1
                     lblPS.Text = StatusMessages.LastMessage
                     FNin1 = FreeFile() 'INPUT PROCESS SAVED FILE
-                    FileOpen(FNin1, EncoderState.Text12, OpenMode.Binary)
+                    FileOpen(FNin1, EncoderState.WorkFilePath, OpenMode.Binary)
                     For counter = 0 To (EncoderState.TotalTraceCount - 1) 'process traces
                         System.Windows.Forms.Application.DoEvents()
                         pbSave.Value = CInt(counter)

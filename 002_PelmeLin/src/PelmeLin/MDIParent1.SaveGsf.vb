@@ -41,12 +41,12 @@ Partial Public Class MDIParent1
             With DirectCast(EncoderState.ActiveScanForm, MainForm)
                 d = .txtText.Text
                 FileOpen(fd1, _outputFilePath, OpenMode.Binary)
-                EncoderState.Text12 = .lblTempF.Text
+                EncoderState.WorkFilePath = .lblTempF.Text
                 EncoderState.ByteCode01 = .lblSystem.Text
                 BinaryDataLoader.ChannelMode = .lblSampl.Text
 
                 fd2 = FreeFile()
-                FileOpen(fd2, EncoderState.Text12, OpenMode.Binary)
+                FileOpen(fd2, EncoderState.WorkFilePath, OpenMode.Binary)
 
                 ' One stored trace record is SampleCount samples plus 4 extra Singles, so (SampleCount+4)*4
                 ' bytes, e.g. 2064 bytes for 512 samples.
@@ -198,7 +198,7 @@ Partial Public Class MDIParent1
         Dim BitMS As Short
         Dim dVal As Double
         fd11w = FreeFile()
-        FileOpen(fd11w, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fd11w, EncoderState.WorkFilePath, OpenMode.Binary)
 
         f = LOF(fd11w)   'byte
         ' Trace count is the source length divided by the record size, e.g. 20640 / 2064 = 10.

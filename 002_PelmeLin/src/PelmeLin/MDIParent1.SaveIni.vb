@@ -9,9 +9,9 @@ Namespace PelmeLin
         ''' the file.
         ''' </summary>
         Public Sub SaveToINI()
-            ' The target file path comes from EncoderState.Text01, and every write in this method
+            ' The target file path comes from EncoderState.IniFilePath, and every write in this method
             ' goes to that same file.
-            Dim strINIfile As String = App.Globals.Text01
+            Dim strINIfile As String = App.Globals.IniFilePath
             ' Every key in this method is written under this one section. A key name only has to
             ' be unique within this section.
             Dim strSection As String = App.StringTable.DecodeString(50190)
@@ -74,42 +74,42 @@ Namespace PelmeLin
             iniDatadata = CStr(App.Globals.Short19)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' The Text fields from here to Text33 are written as they stand. Unlike the slot texts
+            ' The Text fields from here to PaletteLayer8Name are written as they stand. Unlike the slot texts
             ' further down, an empty one is not replaced before writing.
             iniDatakey = App.StringTable.DecodeString(50391)
-            iniDatadata = App.Globals.Text18
+            iniDatadata = App.Globals.SelectedPaletteName
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50415)
-            iniDatadata = App.Globals.Text26
+            iniDatadata = App.Globals.PaletteLayer1Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50426)
-            iniDatadata = App.Globals.Text27
+            iniDatadata = App.Globals.PaletteLayer2Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50454)
-            iniDatadata = App.Globals.Text28
+            iniDatadata = App.Globals.PaletteLayer3Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50482)
-            iniDatadata = App.Globals.Text29
+            iniDatadata = App.Globals.PaletteLayer4Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50510)
-            iniDatadata = App.Globals.Text30
+            iniDatadata = App.Globals.PaletteLayer5Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50538)
-            iniDatadata = App.Globals.Text31
+            iniDatadata = App.Globals.PaletteLayer6Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50566)
-            iniDatadata = App.Globals.Text32
+            iniDatadata = App.Globals.PaletteLayer7Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50594)
-            iniDatadata = App.Globals.Text33
+            iniDatadata = App.Globals.PaletteLayer8Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Short22 through Short29 use ids that step by 11, as the earlier Short block does.
@@ -764,13 +764,13 @@ Namespace PelmeLin
             iniDatadata = CStr(App.DrawState.BorderMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Text03 and Text04 are written as they stand, with no empty check.
+            ' OwnerName and OwnerOrganization are written as they stand, with no empty check.
             iniDatakey = App.StringTable.DecodeString(52200)
-            iniDatadata = App.Globals.Text03
+            iniDatadata = App.Globals.OwnerName
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52205)
-            iniDatadata = App.Globals.Text04
+            iniDatadata = App.Globals.OwnerOrganization
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' AppSettings Option01 to Option08 are written here; Option09 and Option10 follow
@@ -881,15 +881,15 @@ Namespace PelmeLin
             ' These strings from EncoderState and RunFlags are written as they stand and may be
             ' saved empty.
             iniDatakey = App.StringTable.DecodeString(52536)
-            iniDatadata = App.Globals.Text62
+            iniDatadata = App.Globals.ImageSaveFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52555)
-            iniDatadata = App.Globals.Text56
+            iniDatadata = App.Globals.PdfOutputFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52570)
-            iniDatadata = App.Globals.Text02
+            iniDatadata = App.Globals.LayerFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52589)
@@ -897,7 +897,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52612)
-            iniDatadata = App.Globals.Text61
+            iniDatadata = App.Globals.GoogleEarthFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' ReportFormat and Short81 to Short93 are saved one key each, with ids mostly 11 apart.

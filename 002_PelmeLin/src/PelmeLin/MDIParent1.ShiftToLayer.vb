@@ -36,8 +36,8 @@ Partial Public Class MDIParent1
             Name_of_real_file = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
             fV = FreeFile()
             'read Data to Array
-            EncoderState.Text12 = FORM1.lblTempF.Text
-            FileOpen(fV, EncoderState.Text12, OpenMode.Binary)
+            EncoderState.WorkFilePath = FORM1.lblTempF.Text
+            FileOpen(fV, EncoderState.WorkFilePath, OpenMode.Binary)
             _outputStream = System.IO.File.OpenWrite(SignalBuffers.FileTitle)
 
             ProgressBar2.Minimum = 0
@@ -153,11 +153,11 @@ Partial Public Class MDIParent1
 
             FileClose(fV)
 
-            ' In this mode the temp file path is handed back in Text12 and the form closes without
+            ' In this mode the temp file path is handed back in WorkFilePath and the form closes without
             ' reloading the view.
             If RunFlags.IsInteractive = True And RunFlags.SuppressResult = False Then
                 If RunFlags.SuppressResult = False Then
-                    EncoderState.Text12 = SignalBuffers.FileTitle
+                    EncoderState.WorkFilePath = SignalBuffers.FileTitle
                     Me.Cursor = Cursors.Default
                     Close()
                     Exit Sub
@@ -187,9 +187,9 @@ Partial Public Class MDIParent1
             FORM1.lblTempF.Text = SignalBuffers.FileTitle
 
             FORM1.GetValue()
-            EncoderState.Text12 = FORM1.lblTempF.Text
-            EncoderState.Text12 = EncoderState.Text12
-            EncoderState.Text25 = FORM1.lblPalette.Text
+            EncoderState.WorkFilePath = FORM1.lblTempF.Text
+            EncoderState.WorkFilePath = EncoderState.WorkFilePath
+            EncoderState.ActivePaletteFilePath = FORM1.lblPalette.Text
 
 
             FORM1.RedrawPalBMP()

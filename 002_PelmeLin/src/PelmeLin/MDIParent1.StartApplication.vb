@@ -81,8 +81,8 @@ Namespace PelmeLin
             End If
 
             If Not Directory.Exists(_documentsPath & StringTable.DecodeString(48539)) Then
-                If EncoderState.Text56 = "" Then
-                    EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
+                If EncoderState.PdfOutputFolder = "" Then
+                    EncoderState.PdfOutputFolder = _documentsPath & StringTable.DecodeString(48879)
                 End If
 
                 EnsureRecentDirectory()
@@ -97,10 +97,10 @@ Namespace PelmeLin
                 EnsureDataDirectory()
                 RunFlags.MacroPath = _currentPath
 
-                EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
-                _currentPath = EncoderState.Text62
+                EncoderState.ImageSaveFolder = _documentsPath & StringTable.DecodeString(48661)
+                _currentPath = EncoderState.ImageSaveFolder
                 EnsureDataDirectory()
-                EncoderState.Text62 = _currentPath
+                EncoderState.ImageSaveFolder = _currentPath
 
                 _currentPath = _documentsPath & StringTable.DecodeString(48989)
                 EnsureDataDirectory()
@@ -114,11 +114,11 @@ Namespace PelmeLin
                 ' On a first run the block above has just created the folder, so this block also
                 ' runs. It creates only missing folders, including the 49071 folder that the block
                 ' above does not create.
-                If EncoderState.Text56 = "" Then
-                    EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
+                If EncoderState.PdfOutputFolder = "" Then
+                    EncoderState.PdfOutputFolder = _documentsPath & StringTable.DecodeString(48879)
                 End If
 
-                If Not Directory.Exists(EncoderState.Text56) Then
+                If Not Directory.Exists(EncoderState.PdfOutputFolder) Then
                     EnsureRecentDirectory()
                 End If
 
@@ -153,8 +153,8 @@ Namespace PelmeLin
 
             End If
 
-            ' After ReadINI, a missing Text02 falls back to a different folder than this default.
-            EncoderState.Text02 = _documentsPath & StringTable.DecodeString(49136)
+            ' After ReadINI, a missing LayerFolder falls back to a different folder than this default.
+            EncoderState.LayerFolder = _documentsPath & StringTable.DecodeString(49136)
 
             ' se creaza fisierele temp
             PaletteCodec.LoadedFilePath = My.Computer.FileSystem.GetTempFileName
@@ -171,15 +171,15 @@ Namespace PelmeLin
             SignalBuffers.IsPaused = False
             SignalBuffers.UseDecibels = False
             ' CreateSubKey opens the key under HKEY_CURRENT_USER or creates it. A missing value
-            ' only shows a message, and Text44 keeps its earlier value, so every path below built
-            ' from Text44 is based on that value.
+            ' only shows a message, and InstallFolder keeps its earlier value, so every path below built
+            ' from InstallFolder is based on that value.
             Dim rkey_read As Microsoft.Win32.RegistryKey = Registry.CurrentUser.CreateSubKey(StringTable.DecodeString(23309))
             ' The installer registers the program's folder; a copy that was not installed registers it here.
             If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then rkey_read.SetValue(StringTable.DecodeString(23350), Application.StartupPath & Path.DirectorySeparatorChar)
             If rkey_read.GetValue(StringTable.DecodeString(23350)) Is Nothing Then
                 MessageBox.Show(StringTable.DecodeString(23365), StringTable.DecodeString(5326), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                EncoderState.Text44 = CStr(rkey_read.GetValue(StringTable.DecodeString(23350)))
+                EncoderState.InstallFolder = CStr(rkey_read.GetValue(StringTable.DecodeString(23350)))
             End If
 
             Dim layoutFile As String
@@ -189,31 +189,31 @@ Namespace PelmeLin
 
             Else
                 Dim interpDest As String = _documentsPath & StringTable.DecodeString(49199)
-                Dim interpSource As String = EncoderState.Text44 & StringTable.DecodeString(49276)
-                My.Computer.FileSystem.CopyFile(EncoderState.Text44 & StringTable.DecodeString(49276), _documentsPath & StringTable.DecodeString(49199))
+                Dim interpSource As String = EncoderState.InstallFolder & StringTable.DecodeString(49276)
+                My.Computer.FileSystem.CopyFile(EncoderState.InstallFolder & StringTable.DecodeString(49276), _documentsPath & StringTable.DecodeString(49199))
             End If
 
-            PaletteAssets.TempFileName = EncoderState.Text44 & StringTable.DecodeString(49329)
-            EncoderState.Text39 = EncoderState.Text44 & StringTable.DecodeString(12877)
-            EncoderState.Text57 = EncoderState.Text44 & StringTable.DecodeString(49392)
-            EncoderState.Text41 = EncoderState.Text44 & StringTable.DecodeString(49465)
-            EncoderState.Text01 = EncoderState.Text44 & StringTable.DecodeString(49496)
-            EncoderState.Text45 = Application.StartupPath
-            AppSettings3.NameText = EncoderState.Text44 & StringTable.DecodeString(49537)
-            AppSettings3.UnitText = EncoderState.Text44 & StringTable.DecodeString(49580)
-            EncoderState.Text69 = EncoderState.Text44 & StringTable.DecodeString(23442)
+            PaletteAssets.TempFileName = EncoderState.InstallFolder & StringTable.DecodeString(49329)
+            EncoderState.Text39 = EncoderState.InstallFolder & StringTable.DecodeString(12877)
+            EncoderState.Text57 = EncoderState.InstallFolder & StringTable.DecodeString(49392)
+            EncoderState.Text41 = EncoderState.InstallFolder & StringTable.DecodeString(49465)
+            EncoderState.IniFilePath = EncoderState.InstallFolder & StringTable.DecodeString(49496)
+            EncoderState.StartupFolder = Application.StartupPath
+            AppSettings3.NameText = EncoderState.InstallFolder & StringTable.DecodeString(49537)
+            AppSettings3.UnitText = EncoderState.InstallFolder & StringTable.DecodeString(49580)
+            EncoderState.Text69 = EncoderState.InstallFolder & StringTable.DecodeString(23442)
 
             ' These reset the folder fields to their Documents defaults before ReadINI can
             ' override them.
             _currentPath = _documentsPath & StringTable.DecodeString(48781)
             RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
             TextSettings.DisplayTitle = _documentsPath & StringTable.DecodeString(48539)
-            EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
+            EncoderState.PdfOutputFolder = _documentsPath & StringTable.DecodeString(48879)
 
-            AppSettings3.Title = EncoderState.Text44 & StringTable.DecodeString(49623)
-            AppSettings3.Comment = EncoderState.Text44 & StringTable.DecodeString(49664)
+            AppSettings3.Title = EncoderState.InstallFolder & StringTable.DecodeString(49623)
+            AppSettings3.Comment = EncoderState.InstallFolder & StringTable.DecodeString(49664)
 
-            layoutFile = EncoderState.Text44 & StringTable.DecodeString(47451)
+            layoutFile = EncoderState.InstallFolder & StringTable.DecodeString(47451)
 
             'salvam Custom Layout-ul cu toolbar-ul
             ToolB.SaveAsXML(layoutFile)
@@ -227,67 +227,67 @@ Namespace PelmeLin
             If StatusMessages.LanguageIndex = 0 Then
                 ' Only LanguageIndex 0 to 8 sets a file. Any other value leaves LanguageFile
                 ' unchanged. The index is the one ReadINI has just read.
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49701)
             End If
             If StatusMessages.LanguageIndex = 1 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49744)
             End If
             If StatusMessages.LanguageIndex = 2 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49787)
             End If
             If StatusMessages.LanguageIndex = 3 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49830)
             End If
             If StatusMessages.LanguageIndex = 4 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49871)
             End If
             If StatusMessages.LanguageIndex = 5 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49914)
             End If
             If StatusMessages.LanguageIndex = 6 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49957)
             End If
             If StatusMessages.LanguageIndex = 7 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50000)
             End If
             If StatusMessages.LanguageIndex = 8 Then
-                StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
+                StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50043)
             End If
 
             ' ReadINI runs after the defaults are set. The checks that follow replace any folder
             ' it supplies that does not exist with the Documents default.
-            If Not Directory.Exists(EncoderState.Text62) Then
-                EncoderState.Text62 = _documentsPath & StringTable.DecodeString(48661)
+            If Not Directory.Exists(EncoderState.ImageSaveFolder) Then
+                EncoderState.ImageSaveFolder = _documentsPath & StringTable.DecodeString(48661)
             End If
 
-            If Not Directory.Exists(EncoderState.Text56) Then
-                EncoderState.Text56 = _documentsPath & StringTable.DecodeString(48879)
+            If Not Directory.Exists(EncoderState.PdfOutputFolder) Then
+                EncoderState.PdfOutputFolder = _documentsPath & StringTable.DecodeString(48879)
             End If
 
-            If Not Directory.Exists(EncoderState.Text02) Then
-                EncoderState.Text02 = _documentsPath & StringTable.DecodeString(48989)
+            If Not Directory.Exists(EncoderState.LayerFolder) Then
+                EncoderState.LayerFolder = _documentsPath & StringTable.DecodeString(48989)
             End If
 
             If Not Directory.Exists(RunFlags.MacroPath) Then
                 RunFlags.MacroPath = _documentsPath & StringTable.DecodeString(48728)
             End If
 
-            If Not Directory.Exists(EncoderState.Text61) Then
-                EncoderState.Text61 = _documentsPath & StringTable.DecodeString(49071)
+            If Not Directory.Exists(EncoderState.GoogleEarthFolder) Then
+                EncoderState.GoogleEarthFolder = _documentsPath & StringTable.DecodeString(49071)
             End If
 
             EncoderState.Text11 = String.Empty
 
-            ' A nonzero Short31 is appended to the path as text. For example, 3 gives Text44, the
-            ' decoded part, then "3", then Text18.
+            ' A nonzero Short31 is appended to the path as text. For example, 3 gives InstallFolder, the
+            ' decoded part, then "3", then SelectedPaletteName.
             If EncoderState.Short31 = 0 Then
-                EncoderState.Text25 = PaletteAssets.TempFileName & StringTable.DecodeString(11907) & EncoderState.Text18
+                EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & StringTable.DecodeString(11907) & EncoderState.SelectedPaletteName
             Else
-                EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & EncoderState.Short31 & EncoderState.Text18
+                EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & EncoderState.Short31 & EncoderState.SelectedPaletteName
             End If
 
-            If EncoderState.Text25 = "" Then
-                EncoderState.Text25 = PaletteAssets.TempFileName & StringTable.DecodeString(11907) & EncoderState.Text18
+            If EncoderState.ActivePaletteFilePath = "" Then
+                EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & StringTable.DecodeString(11907) & EncoderState.SelectedPaletteName
             End If
 
             EncoderState.Flag33 = True

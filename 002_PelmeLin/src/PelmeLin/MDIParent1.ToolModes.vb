@@ -118,7 +118,7 @@ Partial Public Class MDIParent1
         My.Forms.RulersSettings.cmbMetrik.Enabled = False
         Dim acControlPane As DockableControlPane
         Dim acStream As FileStream = Nothing
-        Dim toolsFile As String = EncoderState.Text44 + "\Tools.xml"
+        Dim toolsFile As String = EncoderState.InstallFolder + "\Tools.xml"
         ' Without Tools.xml the tools above stay disabled, but no dock layout loads and Velocity
         ' is not enabled.
         If Not File.Exists(toolsFile) Then Exit Sub
@@ -134,7 +134,7 @@ Partial Public Class MDIParent1
             ToolB.PinAll()
 
             Velocity.Enabled = True
-            lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Finally
             If Not (acStream Is Nothing) Then
                 acStream.Close()

@@ -58,7 +58,7 @@ Partial Public Class MDIParent1
     Private Sub OnToolPaneButtonClicked2(ByVal eventSender As System.Object, ByVal eventArgs As Infragistics.Win.UltraWinDock.PaneButtonEventArgs) Handles ToolB.AfterPaneButtonClick
         Dim IniFile As System.IO.FileStream = Nothing
         Dim sIniFile As String
-        sIniFile = App.Globals.Text44 & App.StringTable.DecodeString(47451)
+        sIniFile = App.Globals.InstallFolder & App.StringTable.DecodeString(47451)
 
         ' Only the pane's Close button is handled; every other pane button leaves the window
         ' unchanged.
@@ -454,7 +454,7 @@ Partial Public Class MDIParent1
         sI = App.StringTable.DecodeString(54626)
         Dim IniFile As System.IO.FileStream = Nothing
         Dim sIniFile As String
-        sIniFile = App.Globals.Text44 & App.StringTable.DecodeString(47451)
+        sIniFile = App.Globals.InstallFolder & App.StringTable.DecodeString(47451)
         OFiles.InitialDirectory = App.TextSettings.DisplayTitle
 
         OFiles.Filter = App.StringTable.DecodeString(54643)

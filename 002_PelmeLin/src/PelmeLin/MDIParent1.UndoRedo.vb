@@ -52,7 +52,7 @@ Partial Public Class MDIParent1
             ' lstPath, lstSampl, ScaleMarkerList, lstRange, SpectraList, lstScansB and lstEnd are
             ' parallel lists read at the same index. All of them must hold one item per history
             ' entry.
-            EncoderState.Text12 = Ac.lstPath.Items(SignalBuffers.ChannelIndex)
+            EncoderState.WorkFilePath = Ac.lstPath.Items(SignalBuffers.ChannelIndex)
             EncoderState.SampleCount = Ac.lstSampl.Items(SignalBuffers.ChannelIndex)
             EncoderState.ScansPerMeter = Ac.ScaleMarkerList.Items(SignalBuffers.ChannelIndex)
             EncoderState.TimeRangeNs = Ac.lstRange.Items(SignalBuffers.ChannelIndex)
@@ -68,15 +68,15 @@ Partial Public Class MDIParent1
             Ac.lblEnd.Text = Ac.lstEnd.Items(SignalBuffers.ChannelIndex)
             Ac.lblRange_end.Text = EncoderState.TimeRangeNs
 
-            EncoderState.Text25 = Ac.lblPalette.Text
+            EncoderState.ActivePaletteFilePath = Ac.lblPalette.Text
             Ac.RedrawPalBMP()
 
             Ac.lblTempF.Text = Ac.lstPath.Items(SignalBuffers.ChannelIndex)
             RuntimeState.CurrentSampleName = Ac.lblPathName.Text
             Ac.GetValue()
-            ' Text12 is taken again from lblTempF after GetValue instead of keeping the value read
+            ' WorkFilePath is taken again from lblTempF after GetValue instead of keeping the value read
             ' from lstPath.
-            EncoderState.Text12 = Ac.lblTempF.Text
+            EncoderState.WorkFilePath = Ac.lblTempF.Text
             If AppSettings3.IsReady Then
                 ' GPS markers are refreshed only when AppSettings3 is ready and the sample name
                 ' differs from the fixed string. Otherwise the marker label is set to 0.
@@ -152,7 +152,7 @@ Partial Public Class MDIParent1
 
             ' From here the lists are indexed by UrLabel's text, which VB converts to the integer
             ' position.
-            EncoderState.Text12 = Ac.lstPath.Items(Ac.UrLabel.Text)
+            EncoderState.WorkFilePath = Ac.lstPath.Items(Ac.UrLabel.Text)
             EncoderState.SampleCount = Ac.lstSampl.Items(Ac.UrLabel.Text)
             EncoderState.ScansPerMeter = Ac.ScaleMarkerList.Items(Ac.UrLabel.Text)
             EncoderState.TimeRangeNs = Ac.lstRange.Items(Ac.UrLabel.Text)
@@ -168,12 +168,12 @@ Partial Public Class MDIParent1
             Ac.lblScMet.Text = EncoderState.ScansPerMeter
             Ac.lblEnd.Text = Ac.lstEnd.Items(Ac.UrLabel.Text)
             Ac.lblRange_end.Text = EncoderState.TimeRangeNs
-            EncoderState.Text25 = Ac.lblPalette.Text
+            EncoderState.ActivePaletteFilePath = Ac.lblPalette.Text
             Ac.RedrawPalBMP()
             Ac.lblTempF.Text = Ac.lstPath.Items(Ac.UrLabel.Text)
             RuntimeState.CurrentSampleName = Ac.lblPathName.Text
             Ac.GetValue()
-            EncoderState.Text12 = Ac.lblTempF.Text
+            EncoderState.WorkFilePath = Ac.lblTempF.Text
             If AppSettings3.IsReady Then
                 If RuntimeState.CurrentSampleName <> StringTable.DecodeString(32300) Then
                     Ac.UppdateGPS_positions()
@@ -248,7 +248,7 @@ Partial Public Class MDIParent1
             SignalBuffers.EndSample = EncoderState.TotalTraceCount
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = EncoderState.SampleCount
-            EncoderState.Text12 = Ac.lblTempF.Text
+            EncoderState.WorkFilePath = Ac.lblTempF.Text
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
             Ac.GetFFT_Data()
             dlgFFT.ShowDialog()
@@ -263,7 +263,7 @@ Partial Public Class MDIParent1
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim Ac As MainForm = EncoderState.ActiveScanForm
             Ac.GetGlobalSettings()
-            EncoderState.Text12 = Ac.lblTempF.Text
+            EncoderState.WorkFilePath = Ac.lblTempF.Text
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
             ToolStripButton1.Checked = True
 
@@ -280,7 +280,7 @@ Partial Public Class MDIParent1
             SignalBuffers.LowCutIndex = 1
             SignalBuffers.HighCutIndex = EncoderState.SampleCount
             Ac.lblDistCalc.Text = StringTable.DecodeString(12172)
-            EncoderState.Text12 = Ac.lblTempF.Text
+            EncoderState.WorkFilePath = Ac.lblTempF.Text
             ' The progress range is 0 to the sample count per trace. The bar stays hidden while
             ' GetFFT_Data runs.
             ProgressBar.Maximum = EncoderState.SampleCount

@@ -25,7 +25,7 @@ Partial Public Class MDIParent1
 
         Dim fs As FileStream = Nothing
         Dim DockingFile As String
-        DockingFile = EncoderState.Text44 & StringTable.DecodeString(47451)
+        DockingFile = EncoderState.InstallFolder & StringTable.DecodeString(47451)
 
         EncoderState.ActiveScanForm = ActiveMdiChild
         _selectedGroupText = Nothing
@@ -269,9 +269,9 @@ Partial Public Class MDIParent1
 
 
 
-                ' Without Flag03, the trackbar moves only when the text holds a "."; with a comma
+                ' Without UsesDecimalComma, the trackbar moves only when the text holds a "."; with a comma
                 ' decimal separator it keeps its old value.
-                If Not EncoderState.Flag03 Then
+                If Not EncoderState.UsesDecimalComma Then
                     dcdist = txtSpeed.Text
                     If dcdist.Contains(".") Then
                         Dim FixedCoff As String
@@ -290,7 +290,7 @@ Partial Public Class MDIParent1
 
                 End If
 
-                If EncoderState.Flag03 Then
+                If EncoderState.UsesDecimalComma Then
                     Dim ONlyFOrNegatives As Single
                     ONlyFOrNegatives = CDbl(txtSpeed.Text) * 10000
                     If ONlyFOrNegatives > SpeedTrackBar.MaxValue Then
@@ -309,7 +309,7 @@ Partial Public Class MDIParent1
 
                 ToolB.Visible = True
                 btnHColor.BackColor = HyperbolaState.iHyp
-                lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                lblFN.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
                 MyActiveForm.HypLabel.Text = "NO VELOCITY PICKED"
 

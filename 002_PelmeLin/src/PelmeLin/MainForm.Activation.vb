@@ -135,8 +135,8 @@ Partial Public Class MainForm
             End If
             EncoderState.Short31 = lblTrN.Text
             EncoderState.TraceFileLength = lblTsize.Text
-            EncoderState.Text23 = lblOpenFile.Text
-            EncoderState.Text25 = lblPalette.Text
+            EncoderState.OpenedFilePath = lblOpenFile.Text
+            EncoderState.ActivePaletteFilePath = lblPalette.Text
             EncoderState.LoadedFileLength = lblTempSize.Text
             EncoderState.SampleCount = lblSampl.Text
             EncoderState.Short05 = lblBits.Text
@@ -160,7 +160,7 @@ Partial Public Class MainForm
             _frameTimestamp = lblTsize.Text
             _lastOpenedPath = lblOpenFile.Text
             _tempFilePath = lblTempF.Text
-            EncoderState.Text12 = _tempFilePath
+            EncoderState.WorkFilePath = _tempFilePath
             _lastExportedPath = lblPalette.Text
             _startTicks = lblTempSize.Text
             _sampleCount = lblSampl.Text
@@ -237,12 +237,12 @@ Partial Public Class MainForm
             EncoderState.Precision01 = lblSampRate.Text
             EncoderState.Short04 = lblChan.Text
             EncoderState.Factor08 = lblDconst.Text
-            EncoderState.Text13 = lblMonth.Text
+            EncoderState.RecordedMonth = lblMonth.Text
             EncoderState.Short06 = lblYear.Text
-            EncoderState.Text14 = lblDay.Text
-            EncoderState.Text15 = lblHour.Text
-            EncoderState.Text16 = lblMin.Text
-            EncoderState.Text17 = lblSec.Text
+            EncoderState.RecordedDay = lblDay.Text
+            EncoderState.RecordedHour = lblHour.Text
+            EncoderState.RecordedMinute = lblMin.Text
+            EncoderState.RecordedSecond = lblSec.Text
             EncoderState.Factor03 = PFrLabel.Text
             ' Cleared first so that an empty text box does not keep the previous note.
             EncoderState.Text24 = ""
@@ -314,7 +314,7 @@ Partial Public Class MainForm
             _baseRange = DepthLabel.Text
 
             On Error Resume Next
-            EncoderState.Text43 = lblNoPath.Text
+            EncoderState.OpenedFileName = lblNoPath.Text
             _rulerColor = lblSelColor.BackColor
             AppSettings3.Offset1 = lblMarkV.Text
             ' This runs after the earlier IsRecording assignment, so it decides the final value.

@@ -411,10 +411,10 @@ Partial Public Class MainForm
 
         picWattefall.Refresh()
         Me.lblPlayBack.Text() = 0
-        ' Reaching the end of the scroll range ends the file and sets Flag21.
+        ' Reaching the end of the scroll range ends the file and sets PlaybackStopRequested.
         If HorizontalScroll.Value = HorizontalScroll.Maximum Then
             EndFile()
-            App.Globals.Flag21 = True
+            App.Globals.PlaybackStopRequested = True
         End If
 
         If App.RuntimeOptions.Closed Then picLayers.Refresh()

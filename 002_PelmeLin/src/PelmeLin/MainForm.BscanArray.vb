@@ -273,7 +273,7 @@ L0:
         HorizontalScroll.Value = HorizontalScroll.Maximum
         EncoderState.Flag22 = False
         EncoderState.Long17 = _sampleCount3
-        EncoderState.Flag21 = True
+        EncoderState.PlaybackStopRequested = True
         _pageIndex = (_sampleCount + 4) * _windowSize
         ReDim EncoderState.Factors03(_pageIndex)
         CreatBscan_Array()
@@ -346,7 +346,7 @@ L0:
         ' If less than a full page lies before the new position, or the scroll bar is at its
         ' minimum, the view restarts at the first trace through CreatBscan_Array.
         If EncoderState.Long17 < EncoderState.Short10 Or HorizontalScroll.Value <= HorizontalScroll.Minimum Then
-            EncoderState.Flag21 = True
+            EncoderState.PlaybackStopRequested = True
             HorizontalScroll.Value = 1
             Dim SS1 As Long = ((_sampleCount + 4) * _windowSize)
             EncoderState.Long17 = 0

@@ -280,7 +280,7 @@ Partial Public Class MainForm
         ' at Maximum.
         HS_Wigg.Value = HS_Wigg.Maximum
         UppdateWiggle()
-        EncoderState.Flag21 = True
+        EncoderState.PlaybackStopRequested = True
     End Sub
 
 
@@ -291,7 +291,7 @@ Partial Public Class MainForm
 
         HS_Wigg.Value = 0
         UppdateWiggle()
-        EncoderState.Flag21 = True
+        EncoderState.PlaybackStopRequested = True
     End Sub
 
     Private Sub HandleWiggleTimer(sender As Object, e As EventArgs) _

@@ -106,7 +106,7 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Writes the byte 255 at position 1 of the file named in EncoderState.Text12. The catch closes
+    ''' Writes the byte 255 at position 1 of the file named in EncoderState.WorkFilePath. The catch closes
     ''' the handle so a failed write leaves no file open.
     ''' </summary>
     Private Sub WriteSentinelByte()
@@ -119,7 +119,7 @@ Partial Public Class MainForm
             ' The handle number is offset by 10 from the next free one.
             _fileHandle = FreeFile() + 10
 
-            FileOpen(_fileHandle, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(_fileHandle, EncoderState.WorkFilePath, OpenMode.Binary)
             FilePut(_fileHandle, y, 1)
             FileClose(_fileHandle)
 
@@ -243,7 +243,7 @@ Partial Public Class MainForm
 
             _isDrawing = False
 
-            s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77764)
+            s_TitlBar = EncoderState.InstallFolder & StringTable.DecodeString(77764)
             Me.Icon = New Drawing.Icon(s_TitlBar)
 
 
@@ -294,7 +294,7 @@ Partial Public Class MainForm
 
                 _ascanVisible = True
 
-                s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77793)
+                s_TitlBar = EncoderState.InstallFolder & StringTable.DecodeString(77793)
                 Me.Icon = New Drawing.Icon(s_TitlBar)
 
                 REDRAW_B()
@@ -336,7 +336,7 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.lbTraceInf.Visible = False
             _isDrawing = True
 
-            s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77824)
+            s_TitlBar = EncoderState.InstallFolder & StringTable.DecodeString(77824)
             Me.Icon = New Drawing.Icon(s_TitlBar)
 
             My.Forms.MDIParent1.ToolStripButton4.Enabled = True
@@ -374,7 +374,7 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.tspDepth.Enabled = False
             picPalette.Visible = False
 
-            s_TitlBar = EncoderState.Text44 & StringTable.DecodeString(77853)
+            s_TitlBar = EncoderState.InstallFolder & StringTable.DecodeString(77853)
             Me.Icon = New Drawing.Icon(s_TitlBar)
 
             SplitContainer1.Panel1MinSize = 0

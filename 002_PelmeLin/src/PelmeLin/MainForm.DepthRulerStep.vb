@@ -372,19 +372,19 @@ L0:
 
     ''' <summary>
     ''' One step of the wiggle playback loops in MDIParent1 (PlayForward / PlayBack): moves the
-    ''' wiggle view one screen of _gridMargin traces and sets Flag21, which ends the loop, at the
+    ''' wiggle view one screen of _gridMargin traces and sets PlaybackStopRequested, which ends the loop, at the
     ''' last or first position.
     ''' </summary>
     Public Sub MoveWiggleFram()
         Dim SL As Long = HS_Wigg.Value + _gridMargin
-        If Not (SL < HS_Wigg.Maximum) Then SL = HS_Wigg.Maximum : EncoderState.Flag21 = True
+        If Not (SL < HS_Wigg.Maximum) Then SL = HS_Wigg.Maximum : EncoderState.PlaybackStopRequested = True
         HS_Wigg.Value = CInt(SL)
         UppdateWiggle()
     End Sub
 
     Public Sub MoveWiggleBack()
         Dim SL As Long = HS_Wigg.Value - _gridMargin
-        If Not (SL > HS_Wigg.Minimum) Then SL = HS_Wigg.Minimum : EncoderState.Flag21 = True
+        If Not (SL > HS_Wigg.Minimum) Then SL = HS_Wigg.Minimum : EncoderState.PlaybackStopRequested = True
         HS_Wigg.Value = CInt(SL)
         UppdateWiggle()
     End Sub

@@ -127,7 +127,7 @@ Partial Public Class MainForm
         ReDim fTempBuffer(0 To iNumChan)
 
         fsource = FreeFile()
-        FileOpen(fsource, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fsource, EncoderState.WorkFilePath, OpenMode.Binary)
 
         ' The file is opened only to record its length in TraceFileLength.
         EncoderState.TraceFileLength = LOF(fsource)

@@ -66,16 +66,16 @@ Partial Public Class MainForm
         ' A zero or negative Factor08 becomes 4 before it is shown and copied to _aspectRatio
         ' below.
         If EncoderState.Factor08 <= 0 Then EncoderState.Factor08 = 4
-        lblOpenFile.Text = EncoderState.Text23
+        lblOpenFile.Text = EncoderState.OpenedFilePath
         lblIsFile.Text = CStr(EncoderState.Short08)
-        lblTempF.Text = EncoderState.Text12
+        lblTempF.Text = EncoderState.WorkFilePath
         lblMaxSamplAmount.Text = CStr(BinaryDataLoader.ChannelCount)
         ' In all other cases lblMulty keeps the text it already had.
         If (EncoderState.Flag07 Or EncoderState.Flag08) Then
             lblMulty.Text = CStr(BinaryDataLoader.FileKind)
         End If
         lblTrN.Text = CStr(EncoderState.Short31)
-        lblPalette.Text = EncoderState.Text25
+        lblPalette.Text = EncoderState.ActivePaletteFilePath
         lblTempSize.Text = CStr(EncoderState.LoadedFileLength)
         lblSampl.Text = CStr(EncoderState.SampleCount)
         lblBits.Text = CStr(EncoderState.Short05)
@@ -89,7 +89,7 @@ Partial Public Class MainForm
         ' The value is parsed back from the label text, so it goes through a CStr/CSng round trip
         ' in the current culture.
         _amplitudeScale = CSng(lblMaxB_y.Text)
-        lblNoPath.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblNoPath.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         lblBackGr.Text = CStr(EncoderState.Int09)
         lblPos.Text = CStr(EncoderState.Factor14)
         GpsLabel.Text = CStr(EncoderState.ByteCode02)
@@ -172,12 +172,12 @@ Partial Public Class MainForm
         lblChan.Text = CStr(EncoderState.Short04)
         lblDconst.Text = CStr(EncoderState.Factor08)
         _aspectRatio = EncoderState.Factor08
-        lblMonth.Text = EncoderState.Text13
+        lblMonth.Text = EncoderState.RecordedMonth
         lblYear.Text = CStr(EncoderState.Short06)
-        lblDay.Text = EncoderState.Text14
-        lblHour.Text = EncoderState.Text15
-        lblMin.Text = EncoderState.Text16
-        lblSec.Text = EncoderState.Text17
+        lblDay.Text = EncoderState.RecordedDay
+        lblHour.Text = EncoderState.RecordedHour
+        lblMin.Text = EncoderState.RecordedMinute
+        lblSec.Text = EncoderState.RecordedSecond
         If EncoderState.Flag15 = True Then
             If TrackFileProcessor.ExtractedName <> "" Then
                 lblCretedU.Text = TrackFileProcessor.ExtractedName
@@ -249,7 +249,7 @@ Partial Public Class MainForm
         lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
         PdfFileLabel.Text = CStr(TimingSettings.TimingFlagB)
         lblDPI.Text = CStr(EncoderState.Short47)
-        lblPDFFooter.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblPDFFooter.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         StatusMessages.StatusText = StringTable.DecodeString(63213)
         StatusMessages.Show2()
         ' The header is read only after Show2 has run with the new status text.
@@ -262,7 +262,7 @@ Partial Public Class MainForm
         OffsetGreenLabel.Text = CStr(DrawState.OGBase)
         ObjectLabel.Text = CStr(DrawState.ok_Base)
 
-        lstPath.Items.Add(EncoderState.Text12)
+        lstPath.Items.Add(EncoderState.WorkFilePath)
         lstSampl.Items.Add(lblSampl.Text)
         ScaleMarkerList.Items.Add(EncoderState.ScansPerMeter)
         lstRange.Items.Add(EncoderState.TimeRangeNs)

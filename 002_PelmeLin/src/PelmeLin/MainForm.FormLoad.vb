@@ -48,13 +48,13 @@ Partial Public Class MainForm
         ' down.
         ReDim AppSettings3.ShortBuffer(CInt(_sampleCount3))
         _isGridLocked = True
-        EncoderState.Flag27 = False
+        EncoderState.PlaybackRunning = False
         picAscan.BackColor = EncoderState.Color02
         ' TraceFileLength must be copied before it is overwritten below with the temp file length, so
         ' _frameTimestamp keeps the value from before this load.
         _frameTimestamp = EncoderState.TraceFileLength
         _gridPen2.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
-        _lastOpenedPath = EncoderState.Text23
+        _lastOpenedPath = EncoderState.OpenedFilePath
         _startTicks = EncoderState.LoadedFileLength
         _sampleCount = EncoderState.SampleCount
         _bitsPerSample = EncoderState.Short05
@@ -125,7 +125,7 @@ Partial Public Class MainForm
         ObjectLabel.Text = My.Forms.MDIParent1.BlueObjectLabel.Text
         Save_Wiggle_Settings()
         ReDim _markerValues(CInt(_sampleCount3))
-        EncoderState.Text43 = lblNoPath.Text
+        EncoderState.OpenedFileName = lblNoPath.Text
         picWattefall.Refresh()
 
         ReDim EncoderState.Factors02(CInt(_sampleCount))

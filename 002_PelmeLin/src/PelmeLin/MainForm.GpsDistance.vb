@@ -177,7 +177,7 @@ Partial Public Class MainForm
         Dim TempVal As Double 'temp
         'получаем данные с файла в массив FResult
         lastDistInMeters = 0
-        FileOpen(FPos, EncoderState.Text12, OpenMode.Binary) 'чтение бинарное
+        FileOpen(FPos, EncoderState.WorkFilePath, OpenMode.Binary) 'чтение бинарное
         For F = 0 To EncoderState.TotalTraceCount
             ' Each trace record holds _sampleCount + 4 Single values of 4 bytes, and FileGet
             ' positions are 1-based. For example, with _sampleCount = 512 a record is 516 values

@@ -64,7 +64,7 @@ Partial Public Class MainForm
         _gridParams.LoadFromId(AppSettings3.DataIndexValue)
         _gridParametersSecondary.LoadFromId(AppSettings3.SampleCount)
 
-        EncoderState.Text12 = lblTempF.Text
+        EncoderState.WorkFilePath = lblTempF.Text
 
         MDIParent1.pbSave.Maximum = EncoderState.TotalTraceCount
         MDIParent1.pbSave.Minimum = 0
@@ -80,7 +80,7 @@ Partial Public Class MainForm
             End If
         Next
 
-        FileOpen(iFilee, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+        FileOpen(iFilee, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
         ReDim _latitudes(EncoderState.TotalTraceCount)
         ReDim _longitudes(EncoderState.TotalTraceCount)

@@ -42,7 +42,7 @@ Partial Public Class MainForm
 			Dim fd As Integer
 
 			fd = FreeFile()
-			FileOpen(fd, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+			FileOpen(fd, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
 
 			ReDim _auxValuesA(EncoderState.TotalTraceCount)
 			ReDim _auxValuesB(EncoderState.TotalTraceCount)

@@ -175,7 +175,7 @@ L0:
         End If
         Dim bufferSize As Short = EncoderState.SampleCount + 4
         ReDim _sweepValues(bufferSize)
-        FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileNumber, EncoderState.WorkFilePath, OpenMode.Binary)
         For lineIndex = startTrace To endTrace
             span = endTrace - startTrace
             ' A layer is traced only when the span covers more than one trace. Otherwise nothing

@@ -17,20 +17,20 @@ Partial Public Class MainForm
 
         hImg2 = Me.CapturePanelBitmap
         Dim FileNameStrBMP As String
-        ' With Flag39 set, the capture goes to a temp BMP whose path is kept in Text86, and no
+        ' With CaptureForPrint set, the capture goes to a temp BMP whose path is kept in PrintCapturePath, and no
         ' viewer window opens.
-        If EncoderState.Flag39 = False Then
-            FileNameStrBMP = EncoderState.Text10
+        If EncoderState.CaptureForPrint = False Then
+            FileNameStrBMP = EncoderState.ImageSavePath
         Else
             FileNameStrBMP = My.Computer.FileSystem.GetTempFileName
             hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Bmp)
-            EncoderState.Text86 = FileNameStrBMP
+            EncoderState.PrintCapturePath = FileNameStrBMP
 
         End If
 
         ' Short50 selects the format: 0 BMP, 1 GIF, 2 PNG, 3 JPEG, 4 TIFF. Any other value saves
         ' nothing, but the viewer still opens.
-        If EncoderState.Flag39 = False Then
+        If EncoderState.CaptureForPrint = False Then
             If EncoderState.Short50 = 0 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Bmp)
             If EncoderState.Short50 = 1 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Gif)
             If EncoderState.Short50 = 2 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Png)
@@ -39,7 +39,7 @@ Partial Public Class MainForm
 
             Beep()
             ' With ShowGrid the file tree is refreshed and the viewer gets only the file name;
-            ' otherwise the full path is passed through Text67.
+            ' otherwise the full path is passed through ShownImagePath.
             If TextSettings.ShowGrid = True Then
                 My.Forms.MDIParent1.CallNodes()
                 My.Forms.MDIParent1.treeFiles.Refresh()
@@ -51,7 +51,7 @@ Partial Public Class MainForm
                 EncoderState.LastOpenedChildForm.Text = TextSettings.DisplayFontName
                 EncoderState.LastOpenedChildForm.Show()
             Else
-                EncoderState.Text67 = FileNameStrBMP
+                EncoderState.ShownImagePath = FileNameStrBMP
                 EncoderState.OpenViewCount = 1
                 EncoderState.LastOpenedChildForm = New ShowImage
                 EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
@@ -76,17 +76,17 @@ Partial Public Class MainForm
             picBscan_Zoom.DrawToBitmap(hImg2, New Rectangle(0, 0, hImg2.Width, hImg2.Height))
         End If
 
-        If EncoderState.Short50 = 0 Then hImg2.Save(EncoderState.Text10, ImageFormat.Bmp)
-        If EncoderState.Short50 = 1 Then hImg2.Save(EncoderState.Text10, ImageFormat.Gif)
-        If EncoderState.Short50 = 2 Then hImg2.Save(EncoderState.Text10, ImageFormat.Png)
-        If EncoderState.Short50 = 3 Then hImg2.Save(EncoderState.Text10, ImageFormat.Jpeg)
-        If EncoderState.Short50 = 4 Then hImg2.Save(EncoderState.Text10, ImageFormat.Tiff)
+        If EncoderState.Short50 = 0 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Bmp)
+        If EncoderState.Short50 = 1 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Gif)
+        If EncoderState.Short50 = 2 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Png)
+        If EncoderState.Short50 = 3 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Jpeg)
+        If EncoderState.Short50 = 4 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Tiff)
 
         Beep()
         If TextSettings.ShowGrid = True Then
             My.Forms.MDIParent1.CallNodes()
             My.Forms.MDIParent1.treeFiles.Refresh()
-            TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(EncoderState.Text10)
+            TextSettings.DisplayFontName = My.Computer.FileSystem.GetName(EncoderState.ImageSavePath)
             EncoderState.OpenViewCount = 1
             EncoderState.LastOpenedChildForm = New ShowImage
             EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
@@ -94,12 +94,12 @@ Partial Public Class MainForm
             EncoderState.LastOpenedChildForm.Text = TextSettings.DisplayFontName
             EncoderState.LastOpenedChildForm.Show()
         Else
-            EncoderState.Text67 = EncoderState.Text10
+            EncoderState.ShownImagePath = EncoderState.ImageSavePath
             EncoderState.OpenViewCount = 1
             EncoderState.LastOpenedChildForm = New ShowImage
             EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
             EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
-            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.Text10)
+            EncoderState.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(EncoderState.ImageSavePath)
             EncoderState.LastOpenedChildForm.Show()
         End If
     End Sub

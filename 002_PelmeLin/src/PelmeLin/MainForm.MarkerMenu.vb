@@ -21,7 +21,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ScanTempFileForMarkers(sender As Object, e As EventArgs) Handles DeleteMarkerToolStripMenuItem.Click
 
-        EncoderState.Text12 = lblTempF.Text
+        EncoderState.WorkFilePath = lblTempF.Text
         ' Any run-time error jumps to label 1 at the end of the sub, so a failed open or read ends
         ' the action with no message.
         On Error GoTo 1
@@ -32,7 +32,7 @@ Partial Public Class MainForm
         Dim fileNo As Integer = FreeFile()
         Dim iPos As Long
         If PlotSettings.ElapsedTicks >= 0 Then
-        FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
         ' Each record is (SampleCount + 4) four-byte Singles, and FileGet positions start at 1. With
         ' SampleCount = 512 a record is 516 * 4 = 2064 bytes, so record 10 starts at byte 10 * 2064 + 1
@@ -59,7 +59,7 @@ Partial Public Class MainForm
         If PlotSettings.ElapsedTicks > 0 Then
 
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -80,7 +80,7 @@ Partial Public Class MainForm
         If PlotSettings.ElapsedTicks > 0 Then
 
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
             FileClose(fileNo)
@@ -99,7 +99,7 @@ Partial Public Class MainForm
         ' Forward reads stop below TotalTraceCount, so no record at or past that index is read.
         If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -120,7 +120,7 @@ Partial Public Class MainForm
 
         If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -147,7 +147,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub ProcessTempFileValues(sender As Object, e As EventArgs) Handles ChangeTypeToolStripMenuItem.Click
 
-        EncoderState.Text12 = lblTempF.Text
+        EncoderState.WorkFilePath = lblTempF.Text
 
 
         Dim iPos As Long
@@ -156,7 +156,7 @@ Partial Public Class MainForm
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 1
         Dim fileNo As Integer = FreeFile()
         If PlotSettings.ElapsedTicks >= 0 Then
-        FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
         iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
 
@@ -188,7 +188,7 @@ Partial Public Class MainForm
 
 
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -208,7 +208,7 @@ Partial Public Class MainForm
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample - 3
         If PlotSettings.ElapsedTicks > 0 Then
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -228,7 +228,7 @@ Partial Public Class MainForm
         PlotSettings.ElapsedTicks = SignalBuffers.StartSample
         If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -249,7 +249,7 @@ Partial Public Class MainForm
 
         If PlotSettings.ElapsedTicks < EncoderState.TotalTraceCount Then
             fileNo = FreeFile()
-            FileOpen(fileNo, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNo, EncoderState.WorkFilePath, OpenMode.Binary)
 
             iPos = PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4) + 1
             FileGet(fileNo, Temp2, (iPos))
@@ -297,20 +297,20 @@ Partial Public Class MainForm
 
         ' Only LanguageIndex values 0 to 8 pick a file. Any other value leaves LanguageFile as it
         ' was, and that path still goes through the existence check below.
-        If StatusMessages.LanguageIndex = 0 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
-        If StatusMessages.LanguageIndex = 1 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
-        If StatusMessages.LanguageIndex = 2 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
-        If StatusMessages.LanguageIndex = 3 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
-        If StatusMessages.LanguageIndex = 4 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
-        If StatusMessages.LanguageIndex = 5 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
-        If StatusMessages.LanguageIndex = 6 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
-        If StatusMessages.LanguageIndex = 7 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
-        If StatusMessages.LanguageIndex = 8 Then StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
+        If StatusMessages.LanguageIndex = 0 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49701)
+        If StatusMessages.LanguageIndex = 1 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49744)
+        If StatusMessages.LanguageIndex = 2 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49787)
+        If StatusMessages.LanguageIndex = 3 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49830)
+        If StatusMessages.LanguageIndex = 4 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49871)
+        If StatusMessages.LanguageIndex = 5 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49914)
+        If StatusMessages.LanguageIndex = 6 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49957)
+        If StatusMessages.LanguageIndex = 7 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50000)
+        If StatusMessages.LanguageIndex = 8 Then StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50043)
         ' A missing language file is reported, then the path falls back to the file used for
         ' LanguageIndex 0.
         If Not File.Exists(StatusMessages.LanguageFile) Then
             Dim r As MsgBoxResult = MsgBox(StringTable.DecodeString(78363))
-            StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+            StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49701)
         End If
         ' Captions are read from the chosen file before ApplyLanguage runs.
         GetCaptions()

@@ -18,8 +18,8 @@ Partial Public Class MainForm
         On Error Resume Next
         'saving settingd in to systemparam file
         EncoderState.TraceFileLength = lblTsize.Text
-        EncoderState.Text23 = lblOpenFile.Text
-        EncoderState.Text12 = lblTempF.Text
+        EncoderState.OpenedFilePath = lblOpenFile.Text
+        EncoderState.WorkFilePath = lblTempF.Text
         EncoderState.LoadedFileLength = lblTempSize.Text
         EncoderState.SampleCount = lblSampl.Text
         EncoderState.Short05 = lblBits.Text
@@ -205,7 +205,7 @@ Partial Public Class MainForm
         Else
 
             RedrawPalBMP()
-            EncoderState.Text25 = lblPalette.Text
+            EncoderState.ActivePaletteFilePath = lblPalette.Text
             GorBMP()
             DrawBMP_Paletter()
 
@@ -479,7 +479,7 @@ Partial Public Class MainForm
     ''' before GorBMP.
     ''' </summary>
     Private Sub PrepareRedraw()
-        EncoderState.Text25 = lblPalette.Text
+        EncoderState.ActivePaletteFilePath = lblPalette.Text
     End Sub
 
 

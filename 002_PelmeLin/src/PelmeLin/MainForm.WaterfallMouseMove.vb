@@ -70,8 +70,8 @@ Partial Public Class MainForm
             If Me.lblSurf.Text = StringTable.DecodeString(9950) Then picWattefall.Refresh() : _markerY = EncoderState.Short49 + 12 : Ruler_Left.Refresh()
         End If
 
-        ' When Flag47 is set, nothing below runs, including the readouts.
-        If EncoderState.Flag47 = True Then Exit Sub
+        ' When IsOpeningFiles is set, nothing below runs, including the readouts.
+        If EncoderState.IsOpeningFiles = True Then Exit Sub
 
         EncoderState.Flag30 = True
         If Me.lblInMarker.Text = StringTable.DecodeString(9950) Then

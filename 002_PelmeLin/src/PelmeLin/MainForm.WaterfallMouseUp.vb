@@ -111,9 +111,9 @@ Partial Public Class MainForm
                     strLog = StringTable.DecodeString(78026)
                 End If
 
-                ' Text83 has to be built before dt is reused for the separate X and Y readouts
+                ' MeasuredDistanceText has to be built before dt is reused for the separate X and Y readouts
                 ' below.
-                EncoderState.Text83 = StringTable.DecodeString(78128) & Format(dt, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
+                EncoderState.MeasuredDistanceText = StringTable.DecodeString(78128) & Format(dt, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
 
                 If _unitMode = 0 Then
                     dt = d_x
@@ -139,8 +139,8 @@ Partial Public Class MainForm
                     strLog = StringTable.DecodeString(78026)
                 End If
 
-                EncoderState.Text84 = StringTable.DecodeString(78145) & Format(dt, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
-                EncoderState.Text85 = StringTable.DecodeString(78154) & Format(dt_y, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
+                EncoderState.MeasuredDistanceXText = StringTable.DecodeString(78145) & Format(dt, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
+                EncoderState.MeasuredDistanceYText = StringTable.DecodeString(78154) & Format(dt_y, StringTable.DecodeString(55469)) & StringTable.DecodeString(16334) & strLog & StringTable.DecodeString(17291)
 
                 Me.tmrDoDist.Enabled = True
                 ' ByteCode04 is set to 2 before the modal dialog opens. If it is still nonzero

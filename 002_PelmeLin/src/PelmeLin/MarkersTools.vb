@@ -392,13 +392,13 @@ Public Class MarkersTools
             Dim be_no As Single = 0
 
 
-            EncoderState.Text12 = ParentForm.lblTempF.Text
+            EncoderState.WorkFilePath = ParentForm.lblTempF.Text
             Dim main_pos As Long
             Dim fn_2 As Integer
             fn_2 = FreeFile()
 
 
-            FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn_2, EncoderState.WorkFilePath, OpenMode.Binary)
             ' Each trace record is (SampleCount + 4) * 4 bytes, and its first four bytes hold a Single
             ' marker slot. FilePut positions are 1-based, hence the + 1. With SampleCount = 508 a
             ' record is 2048 bytes, so trace 10 starts at byte 20481. Writing 0 there clears the
@@ -487,13 +487,13 @@ Public Class MarkersTools
 
             search_inn = False
             Dim be_no As Single = PlotSettings.ZoomFactor
-            EncoderState.Text12 = ParentForm.lblTempF.Text
+            EncoderState.WorkFilePath = ParentForm.lblTempF.Text
             Dim main_pos As Long
             Dim fn_2 As Integer
             fn_2 = FreeFile()
 
 
-            FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn_2, EncoderState.WorkFilePath, OpenMode.Binary)
             main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
             ' be_no is ±AmplitudeMax and sets the stored type directly. The counters move the same
             ' way: becoming a system marker takes one from NoSelection and adds one to CursorTime.
@@ -556,13 +556,13 @@ Public Class MarkersTools
 
             search_inn = False
             Dim be_no As Single = PlotSettings.ZoomFactor
-            EncoderState.Text12 = ParentForm.lblTempF.Text
+            EncoderState.WorkFilePath = ParentForm.lblTempF.Text
             Dim main_pos As Long
             Dim fn_2 As Integer
             fn_2 = FreeFile()
 
 
-            FileOpen(fn_2, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn_2, EncoderState.WorkFilePath, OpenMode.Binary)
             main_pos = ((EncoderState.SampleCount + 4) * 4) * (PlotSettings.ElapsedTicks) + 1
 
             FilePut(fn_2, be_no, main_pos)
@@ -701,8 +701,8 @@ Public Class MarkersTools
             rbsM.Enabled = True
             Dim fn_2000 As Integer
             fn_2000 = FreeFile()
-            ' Uses the path last stored in EncoderState.Text12; this method does not set it.
-            FileOpen(fn_2000, EncoderState.Text12, OpenMode.Binary)
+            ' Uses the path last stored in EncoderState.WorkFilePath; this method does not set it.
+            FileOpen(fn_2000, EncoderState.WorkFilePath, OpenMode.Binary)
 
 
             For lIndex = 0 To EncoderState.TotalTraceCount - 1
@@ -828,7 +828,7 @@ Public Class MarkersTools
             Dim main_pos As Long
             Dim fnm As Integer
             fnm = FreeFile()
-            FileOpen(fnm, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fnm, EncoderState.WorkFilePath, OpenMode.Binary)
 
 
             main_pos = (PlotSettings.ElapsedTicks * ((EncoderState.SampleCount + 4) * 4)) + 1

@@ -244,14 +244,14 @@ Public Class Migration
         ' From here on, any failing statement is skipped and execution carries on with the next
         ' one.
         On Error Resume Next
-        ' Output goes to a new temp file. The input at Text12 is left untouched until Text12 is
+        ' Output goes to a new temp file. The input at WorkFilePath is left untouched until WorkFilePath is
         ' pointed at Fn.
         Fn = My.Computer.FileSystem.GetTempFileName()
         Dim n, lPos, lTrLen, iPos, lSmp As Long
         Dim iVal As Single
         Dim sTmpName As String = My.Computer.FileSystem.GetName(Fn)
         Dim iFile As Integer = FreeFile()
-        FileOpen(iFile, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(iFile, EncoderState.WorkFilePath, OpenMode.Binary)
         fsOut = System.IO.File.OpenWrite(Fn)
         lTrLen = EncoderState.SampleCount + 4
         ReDim baTrace(lTrLen)
@@ -482,11 +482,11 @@ Public Class Migration
             ' in the macro line.
             My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "acquire)" & StrfrmExprExpect & "," & StrApert & "," & strGain & ");")
         End If
-        ' Interactive runs only hand the new path back through Text12 and close. The main view is
+        ' Interactive runs only hand the new path back through WorkFilePath and close. The main view is
         ' not redrawn here.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                EncoderState.Text12 = Fn
+                EncoderState.WorkFilePath = Fn
                 Me.Cursor = Cursors.Default
                 Close()
                 Exit Sub
@@ -494,8 +494,8 @@ Public Class Migration
         End If
 
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = Fn
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = Fn
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
@@ -516,10 +516,10 @@ Public Class Migration
                 mainfrm.lblRange.Text = Format(EncoderState.TimeRangeNs, "")
                 mainfrm.lblTempF.Text = Fn
                 mainfrm.GetValue()
-                EncoderState.Text12 = mainfrm.lblTempF.Text
+                EncoderState.WorkFilePath = mainfrm.lblTempF.Text
                 System.Windows.Forms.Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = mainfrm.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = mainfrm.lblPalette.Text
                 mainfrm.RedrawPalBMP()
                 mainfrm.REDRAW_B()
                 mainfrm.RedrawAscan_Processing()
@@ -540,10 +540,10 @@ lblCancelled:
                 mainfrm.lblSampl.Text = EncoderState.SampleCount
                 mainfrm.lblRange.Text = Format(EncoderState.TimeRangeNs, "")
                 mainfrm.GetValue()
-                EncoderState.Text12 = mainfrm.lblTempF.Text
+                EncoderState.WorkFilePath = mainfrm.lblTempF.Text
                 System.Windows.Forms.Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = mainfrm.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = mainfrm.lblPalette.Text
                 mainfrm.RedrawPalBMP()
                 mainfrm.REDRAW_B()
                 mainfrm.CalluppdateRuller()
@@ -642,7 +642,7 @@ lblCancelled:
         Dim Amer = New System.Globalization.CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = Amer
         Cursor = Cursors.Default
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         PrBar.Minimum = 0
         PrBar.Maximum = EncoderState.TotalTraceCount + 1

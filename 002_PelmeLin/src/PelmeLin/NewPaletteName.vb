@@ -43,9 +43,9 @@ ENDN:
                 Exit Sub
             End If
         End If
-        ' Name only, e.g. C:\Pal\warm.pal gives warm.pal; Text34 keeps the full path.
-        EncoderState.Text35 = My.Computer.FileSystem.GetName(FN)
-        EncoderState.Text34 = FN
+        ' Name only, e.g. C:\Pal\warm.pal gives warm.pal; NewPaletteFilePath keeps the full path.
+        EncoderState.NewPaletteFileName = My.Computer.FileSystem.GetName(FN)
+        EncoderState.NewPaletteFilePath = FN
         My.Forms.dlgCreatePalette.SaveNewPalette()
         Me.Close()
     End Sub

@@ -73,7 +73,7 @@ Public Class Normal
         Dim _Float As Single
         Dim DataFil As Integer = FreeFile()
 
-        FileOpen(DataFil, Text12, OpenMode.Binary)
+        FileOpen(DataFil, WorkFilePath, OpenMode.Binary)
 
         MDIParent1.PrBar.Minimum = 0
         MDIParent1.PrBar.Maximum = TotalTraceCount
@@ -218,7 +218,7 @@ Public Class Normal
 
         If Stopp_Load_DIAGRAM = False Then
 
-            lblFname.Text = My.Computer.FileSystem.GetName(Text23)
+            lblFname.Text = My.Computer.FileSystem.GetName(OpenedFilePath)
 
             PrBar.Minimum = 0
             PrBar.Maximum = NewFileSize + 1
@@ -286,7 +286,7 @@ Public Class Normal
         NewFname = My.Computer.FileSystem.GetName(NewTempFile)
 
         Dim DataFil As Integer = FreeFile()
-        FileOpen(DataFil, Text12, OpenMode.Binary)
+        FileOpen(DataFil, WorkFilePath, OpenMode.Binary)
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
@@ -431,7 +431,7 @@ Public Class Normal
         NewTempFile = My.Computer.FileSystem.GetTempFileName()
 
         Dim DataFil As Integer = FreeFile()
-        FileOpen(DataFil, Text12, OpenMode.Binary)
+        FileOpen(DataFil, WorkFilePath, OpenMode.Binary)
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
@@ -566,10 +566,10 @@ Public Class Normal
         ActiveScanForm = MDIParent1.ActiveMdiChild
 
         NewTempFile = My.Computer.FileSystem.GetTempFileName()
-        Text12 = lblPath.Text
+        WorkFilePath = lblPath.Text
 
         Dim DataFil As Integer = FreeFile()
-        FileOpen(DataFil, Text12, OpenMode.Binary)
+        FileOpen(DataFil, WorkFilePath, OpenMode.Binary)
 
         StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
@@ -1171,7 +1171,7 @@ Public Class Normal
             NewTempFile = My.Computer.FileSystem.GetTempFileName()
 
             Dim DataFil As Integer = FreeFile()
-            FileOpen(DataFil, Text12, OpenMode.Binary)
+            FileOpen(DataFil, WorkFilePath, OpenMode.Binary)
 
             StreamDat = System.IO.File.OpenWrite(NewTempFile)
 
@@ -1357,13 +1357,13 @@ Public Class Normal
             participant2.lblMinVal.Text = 0
 
             ' Later reads of the data file use the new temporary file.
-            Text12 = participant2.lblTempF.Text
+            WorkFilePath = participant2.lblTempF.Text
             Application.DoEvents()
 
             participant2.lblRecMarker.Text = amountOfFiles
             participant2.UppdateMarkerInformation()
 
-            Text25 = participant2.lblPalette.Text
+            ActivePaletteFilePath = participant2.lblPalette.Text
 
             participant2.lblTempF.Text = NewTempFile
 

@@ -5,7 +5,7 @@ Imports App
 Namespace PelmeLin
     ''' <summary>
     ''' Dialog that takes a title (TextBox3) and a caption (TextBox4) and prints the image at
-    ''' EncoderState.Text86 on a landscape page, with the title above it and the caption and page
+    ''' EncoderState.PrintCapturePath on a landscape page, with the title above it and the caption and page
     ''' label below.
     ''' </summary>
     Public Class PrintB
@@ -165,8 +165,8 @@ Namespace PelmeLin
             StatusMessages.Show2()
             Dim s = StatusMessages.Value2.Replace(StringTable.DecodeString(15333), "")
             Me.Text = s
-            ' The caption defaults to the file-name part of the path in EncoderState.Text23.
-            TextBox4.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            ' The caption defaults to the file-name part of the path in EncoderState.OpenedFilePath.
+            TextBox4.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             StatusMessages.StatusText = StringTable.DecodeString(63213)
             StatusMessages.Show2()
             TextBox3.Text = StatusMessages.Value2
@@ -265,7 +265,7 @@ Namespace PelmeLin
             End If
 
             ' The image is reloaded from its path on every page.
-            Dim cHistSheet As New Bitmap(EncoderState.Text86)
+            Dim cHistSheet As New Bitmap(EncoderState.PrintCapturePath)
 
             e.Graphics.DrawImage(cHistSheet, tMarginx, tMarginy, ppHeight, ppWidth)
             cHistSheet.Dispose()

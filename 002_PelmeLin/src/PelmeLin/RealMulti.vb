@@ -31,7 +31,7 @@ Public Class RealMulti
     End Sub
 
     Public Sub RedrawPalBMP()
-        EncoderState.Text25 = lblPalette.Text
+        EncoderState.ActivePaletteFilePath = lblPalette.Text
     End Sub
 
     Public Sub REDRAW_B()

@@ -88,7 +88,7 @@ Partial Public Class Resampling
 
     Dim fi As Integer
     fi = FreeFile()
-    FileOpen(fi, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+    FileOpen(fi, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
     xrl = LOF(fi)
 
     ' Each trace is SampleCount + 4 singles of 4 bytes, e.g. 100 traces of 512 samples take 206400
@@ -242,7 +242,7 @@ Partial Public Class Resampling
 
     Dim fi As Integer
     fi = FreeFile()
-    FileOpen(fi, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+    FileOpen(fi, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
     xrl = LOF(fi)
 
     EncoderState.TotalTraceCount = CInt(xrl / RecLen / (EncoderState.SampleCount + 4)) 'traces
@@ -347,7 +347,7 @@ Partial Public Class Resampling
 
     _outputStream.Close()
     FileClose(fi)
-    EncoderState.Text12 = SignalBuffers.FileTitle
+    EncoderState.WorkFilePath = SignalBuffers.FileTitle
 
     ' Later reads take the resampled file as input with traces of _sampleCount + 4 values.
     EncoderState.SampleCount = _sampleCount

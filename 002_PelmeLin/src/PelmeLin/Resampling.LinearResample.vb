@@ -32,7 +32,7 @@ Partial Public Class Resampling
         _outputStream = File.OpenWrite(App.SignalBuffers.FileTitle)
         App.Globals.Text59 = App.SignalBuffers.FileTitle
         n_freep2 = FreeFile()
-        FileOpen(n_freep2, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(n_freep2, App.Globals.WorkFilePath, OpenMode.Binary)
         Dim nloft As Long = LOF(n_freep2)
         ' Each record holds SampleCount samples plus 4 trailing values, all 4-byte singles, so a
         ' 2064-byte record means SampleCount = 512.
@@ -304,10 +304,10 @@ Partial Public Class Resampling
         'Writing INFO  File settings for output TEMP File 
         If App.RunFlags.IsCancelled Then
 
-            App.Globals.Text12 = App.SignalBuffers.FileTitle
+            App.Globals.WorkFilePath = App.SignalBuffers.FileTitle
             ' SampleCount must follow the file switch, since record size is derived from it.
             App.Globals.SampleCount = _sampleCount
-            My.Forms.dlgBath.Label1.Text = App.Globals.Text12
+            My.Forms.dlgBath.Label1.Text = App.Globals.WorkFilePath
 
         End If
 

@@ -17,7 +17,7 @@ Partial Public Class Resampling
         PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
-        lblTepmF.Text = EncoderState.Text12
+        lblTepmF.Text = EncoderState.WorkFilePath
         ' Same rule as UpdateLabelText, so the label matches the radio state before any change
         ' event fires.
         If rbF.Checked Then
@@ -32,7 +32,7 @@ Partial Public Class Resampling
         ' Removes the first matching suffix pair from the file name. Later matches overwrite
         ' c_nam1, so the last matching pair decides. With no match the proposed name is only the
         ' appended suffix.
-        Dim c_nam As String = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Dim c_nam As String = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim c_nam1 As String = ""
         If c_nam.Contains(StringTable.DecodeString(11735)) Then
             c_nam1 = c_nam.Replace(StringTable.DecodeString(11735), "")
@@ -159,7 +159,7 @@ Partial Public Class Resampling
         ReDim SignalBuffers.FilterCoefficients(SignalBuffers.OverlapCount)
         SignalBuffers.SourceFileName = My.Computer.FileSystem.GetTempFileName()
         Dim srcFile As Integer = FreeFile()
-        FileOpen(srcFile, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(srcFile, EncoderState.WorkFilePath, OpenMode.Binary)
         Dim tmpFile As Integer = FreeFile()
         FileOpen(tmpFile, SignalBuffers.SourceFileName, OpenMode.Binary)
         Dim stepSize, fftLen As Long

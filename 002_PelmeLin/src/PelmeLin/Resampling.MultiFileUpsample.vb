@@ -24,7 +24,7 @@ Partial Public Class Resampling
         EncoderState.Text59 = SignalBuffers.FileTitle
         'Open the input file
         Dim fhin As Integer = FreeFile()
-        FileOpen(fhin, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fhin, EncoderState.WorkFilePath, OpenMode.Binary)
         'Determine the number of traces to be processed
         Dim lenghtX As Long = LOF(fhin)
         ' Each record holds SampleCount samples plus four trailer values, all 4-byte singles. For
@@ -298,7 +298,7 @@ Partial Public Class Resampling
 
         ' Later steps read the resampled file. SampleCount must match its new record length, or every
         ' record position above would be wrong.
-        EncoderState.Text12 = SignalBuffers.FileTitle
+        EncoderState.WorkFilePath = SignalBuffers.FileTitle
         EncoderState.SampleCount = _sampleCount
         EncoderState.SampleCount = _sampleCount
 

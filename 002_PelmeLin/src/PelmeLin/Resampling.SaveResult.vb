@@ -287,8 +287,8 @@ Namespace PelmeLin
                 FileClose(targetFile)
                 FileClose(sourceFile)
 
-                App.Globals.Text07 = MyNewFilename
-                ' Text07 must be set before OpenfileNow so the main window loads the new file.
+                App.Globals.FileToOpen = MyNewFilename
+                ' FileToOpen must be set before OpenfileNow so the main window loads the new file.
                 My.Forms.MDIParent1.OpenfileNow()
             End If
 

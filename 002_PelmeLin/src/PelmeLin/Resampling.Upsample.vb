@@ -20,7 +20,7 @@ Namespace PelmeLin
             _outputStream = IO.File.OpenWrite(App.SignalBuffers.FileTitle)
             App.Globals.Text59 = App.SignalBuffers.FileTitle
             Dim fileNo As Integer = FreeFile()
-            FileOpen(fileNo, App.Globals.Text12, OpenMode.Binary)
+            FileOpen(fileNo, App.Globals.WorkFilePath, OpenMode.Binary)
             Dim fileLen As Long = LOF(fileNo)
             ' This is the count of whole records. A file of 20640 bytes with SampleCount 512 holds 10
             ' traces.
@@ -344,11 +344,11 @@ Namespace PelmeLin
             FileClose(fileNo)
 
             If App.RunFlags.IsCancelled Then
-                App.Globals.Text12 = App.SignalBuffers.FileTitle
+                App.Globals.WorkFilePath = App.SignalBuffers.FileTitle
                 ' Later reads of the temp file must use the new record length, so SampleCount takes the
                 ' resampled count.
                 App.Globals.SampleCount = _sampleCount
-                My.Forms.dlgBath.Label1.Text = App.Globals.Text12
+                My.Forms.dlgBath.Label1.Text = App.Globals.WorkFilePath
             End If
             ' When IsCancelled is not set, the user picks where to save unless AutoSave is on.
             If Not App.RunFlags.IsCancelled And Not App.AppSettings.AutoSave Then SelectOutputFile()

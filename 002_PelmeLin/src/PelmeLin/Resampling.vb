@@ -36,13 +36,13 @@ Inherits System.Windows.Forms.Form
             If TypeOf App.Globals.ActiveScanForm Is MainForm Then
                 Dim MainForm As MainForm = CType(App.Globals.ActiveScanForm, MainForm)
 
-                App.Globals.Text12 = MainForm.lblTempF.Text
+                App.Globals.WorkFilePath = MainForm.lblTempF.Text
                 MainForm.GetGlobalSettings()
                 MainForm.DoFastFFT()
                 ' This conversion throws if the label text is not numeric.
                 App.Globals.Factor03 = CType(MainForm.PFrLabel.Text, Single)
                 lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
-                lblTepmF.Text = App.Globals.Text12
+                lblTepmF.Text = App.Globals.WorkFilePath
                 RunResampling()
             End If
         End If
@@ -51,7 +51,7 @@ Inherits System.Windows.Forms.Form
         If App.RunFlags.IsCancelled Then
             DoFastFFT()
             lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
-            lblTepmF.Text = App.Globals.Text12
+            lblTepmF.Text = App.Globals.WorkFilePath
             RunResampling()
         End If
     End Sub
@@ -59,12 +59,12 @@ Inherits System.Windows.Forms.Form
     Public Sub CallFromMultyFiles()
         DoFastFFT()
         lblSp_Samples.Text = CType(App.Globals.SampleCount, String)
-        lblTepmF.Text = App.Globals.Text12
+        lblTepmF.Text = App.Globals.WorkFilePath
         OK_Button.Enabled = False 'грем заблокируем кнопку чтобы не могли нажать сейчас
         ' Val reads the leading number of the label, so "1024" gives 1024 and non-numeric text
         ' gives 0.
         App.Globals.SampleCount = CType(Val(lblSp_Samples.Text), Long)
-        App.Globals.Text12 = CType(lblTepmF.Text, String)
+        App.Globals.WorkFilePath = CType(lblTepmF.Text, String)
         _headerBitsPerSample = 0
         ResampleRecording()
     End Sub

@@ -122,7 +122,7 @@ ExitFor:
             '
             StatusMessages.StatusText = "trupdscrool"
             StatusMessages.Show2()
-            Me.Text = StatusMessages.Value2 & " - " & EncoderState.Text43
+            Me.Text = StatusMessages.Value2 & " - " & EncoderState.OpenedFileName
 
             ' Rulers
             PictureBox1.BackColor = EncoderState.Color01

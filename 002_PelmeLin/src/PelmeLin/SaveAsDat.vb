@@ -68,8 +68,8 @@ Public Class SaveAsDat
         indicetrace = 1
 
         Dim riftemp As Integer = FreeFile()
-        FileOpen(riftemp, EncoderState.Text12, OpenMode.Binary)
-        'The file "riftemp" is opened in binary mode, "Text12" is the 
+        FileOpen(riftemp, EncoderState.WorkFilePath, OpenMode.Binary)
+        'The file "riftemp" is opened in binary mode, "WorkFilePath" is the 
         'name of the file to be opened was previously selected by a special dialog.
         Dim rifLungF As Long = LOF(riftemp)
         'This command returns the length of the file.
@@ -214,7 +214,7 @@ Public Class SaveAsDat
     End Sub
 
     Private Sub SaveAsDat_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        lblFileName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFileName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim ci As CultureInfo = New CultureInfo("en-US")
         CultureInfo.DefaultThreadCurrentCulture = ci
 

@@ -120,8 +120,8 @@ Public Class SaveBatch
             App.StatusMessages.StatusText = "60981"
             Call App.StatusMessages.Show2()
             Label2.Text = App.StatusMessages.Value2
-            App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
-            App.Globals.Text22 = NewGPRFileDim
+            App.Globals.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
+            App.Globals.InputFilePath = NewGPRFileDim
 
             ' ConvertFile must run first: it fills the temp file and the EncoderState values the
             ' writers read.
@@ -143,7 +143,7 @@ Public Class SaveBatch
                 Call ConvertGSSI3200()
             End If
             ' The temp file is removed once the writer returns.
-            If IO.File.Exists(App.Globals.Text12) Then Kill(App.Globals.Text12)
+            If IO.File.Exists(App.Globals.WorkFilePath) Then Kill(App.Globals.WorkFilePath)
         Next
 
         ' Only an output on disk for every entry closes the dialog; otherwise it stays open after
@@ -175,13 +175,13 @@ Public Class SaveBatch
     ''' <summary>
     ''' Picks a reader by the source extension, compared in lower case. Each branch sets one of
     ''' Flag07 to Flag15 and a code in SourceFormatCode, then calls the reader that fills the temp file named
-    ''' in Text12 and the EncoderState fields the writers use. An extension not listed leaves all of
+    ''' in WorkFilePath and the EncoderState fields the writers use. An extension not listed leaves all of
     ''' these as they were.
     ''' </summary>
     Private Sub ConvertFile()
         ' A fresh temp name is taken on each call. The writers read the decoded traces back from
         ' this file, and the loop deletes it afterwards.
-        App.Globals.Text12 = My.Computer.FileSystem.GetTempFileName()
+        App.Globals.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
         If LCase(strExt) = ".sgy" Then
             App.Globals.Flag07 = True
             App.Globals.Flag08 = False
@@ -578,7 +578,7 @@ Public Class SaveBatch
         FileClose(op)
 
         f1rec = FreeFile()
-        FileOpen(f1rec, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(f1rec, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         op = FreeFile()
         FileOpen(op, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
@@ -949,7 +949,7 @@ Public Class SaveBatch
         Dim op1 As Integer = FreeFile()
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
-        FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(f2, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim N3 As Short = App.Globals.SampleCount + 4 - 1
         ReDim indexrec(N3)
         recLength = App.BinaryDataLoader.ChannelMode + 20
@@ -1002,7 +1002,7 @@ Public Class SaveBatch
         FileClose(f2)
         Me.Cursor = Cursors.WaitCursor
         Dim f1 As Integer = FreeFile()
-        FileOpen(f1, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(f1, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim N1Length As Long = LOF(f1)
         ' The trace count is the temp file length divided by (SampleCount + 4) Singles of 4 bytes.
         ' Example: SampleCount = 512 gives 2064 bytes per trace, so 206,400 bytes hold 100 traces.
@@ -1164,7 +1164,7 @@ skiptofileDT1:
         Dim tempFile As String = My.Computer.FileSystem.GetTempFileName()
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
-        FileOpen(f2, App.Globals.Text12, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+        FileOpen(f2, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
         Dim N2 As Short = App.Globals.SampleCount + 4
         ReDim indexrec(N2)
         Dim N3 As Short = sp - 1

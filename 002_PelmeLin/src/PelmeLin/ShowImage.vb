@@ -24,8 +24,8 @@ Public Class ShowImage
     ''' Процедура загрузки изображения по сохранённому пути.
     ''' </summary>
     Public Sub LoadConfiguredImage()
-        Me.Text = App.Globals.Text67
-        Dim imagePath As String = App.Globals.Text67
+        Me.Text = App.Globals.ShownImagePath
+        Dim imagePath As String = App.Globals.ShownImagePath
         Dim ii As Bitmap = New Bitmap(imagePath)
 
         Dim originX, originY As Single

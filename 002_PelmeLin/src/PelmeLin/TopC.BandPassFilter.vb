@@ -42,7 +42,7 @@ Partial Public Class TopC
         _outputStream = File.OpenWrite(SignalBuffers.FileTitle)
         EncoderState.Text59 = SignalBuffers.FileTitle
         Dim m_chan As Integer = FreeFile()
-        FileOpen(m_chan, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(m_chan, EncoderState.WorkFilePath, OpenMode.Binary)
         Dim rfft_l As Long = LOF(m_chan)
         ' Trace count is file length divided by the record size. For example, with SampleCount = 512 a
         ' record is 516 singles (2064 bytes), so a 20640-byte file gives 10 traces.
@@ -325,7 +325,7 @@ Partial Public Class TopC
         EncoderState.SampleCount = _sampleCount
 
 
-        EncoderState.Text12 = SignalBuffers.FileTitle
+        EncoderState.WorkFilePath = SignalBuffers.FileTitle
     End Sub
 
 End Class

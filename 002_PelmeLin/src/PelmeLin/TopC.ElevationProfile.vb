@@ -326,7 +326,7 @@ skip1:
             ' in a Short.
             Bytes = App.Globals.SampleCount + 4
             ReDim Gdata(0 To Bytes - 1)
-            FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+            FileOpen(ff, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
             _minAltitude = 1000000
             _currentLevel = 0
 

@@ -98,8 +98,8 @@ Partial Public Class TopC
                         'Ok, hier liegt was vor:
                         If x < UBound(_dataSeries) Then
                             'Hier nur so roh was machen:
-                            If EncoderState.Flag03 = True Then
-                                ' Flag03 chooses which decimal mark the value keeps. True turns
+                            If EncoderState.UsesDecimalComma = True Then
+                                ' UsesDecimalComma chooses which decimal mark the value keeps. True turns
                                 ' the first mark into the second, and False does the reverse, so
                                 ' CDbl sees a single form.
                                 Dim s As String = SScut
@@ -108,7 +108,7 @@ Partial Public Class TopC
                                     SScut = xv
                                 End If
                             End If
-                            If EncoderState.Flag03 = False Then
+                            If EncoderState.UsesDecimalComma = False Then
                                 Dim s As String = SScut
                                 If s.Contains(StringTable.DecodeString(4852)) = True Then
                                     xv = s.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
@@ -306,7 +306,7 @@ Partial Public Class TopC
     Private Sub SaveResults()
         ' These values are set before the dialog, so they change even if the save is cancelled.
         EncoderState.SampleCount = _sampleCount
-        EncoderState.Text12 = _defaultFileName
+        EncoderState.WorkFilePath = _defaultFileName
         EncoderState.Short05 = 16
         SaveDialog.Filter = StringTable.DecodeString(10841)
         SaveDialog.FileName = TextBox2.Text

@@ -56,7 +56,7 @@ Partial Public Class TopC
         ' FreeFile is called after FF1 is open, so it returns a different number.
         FF2 = FreeFile()
 
-        FileOpen(FF2, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(FF2, App.Globals.WorkFilePath, OpenMode.Binary)
 
         DataStrLen = (App.Globals.SampleCount + 4)
 
@@ -153,7 +153,7 @@ Partial Public Class TopC
         FF3 = FreeFile()
 
 
-        FileOpen(FF3, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(FF3, App.Globals.WorkFilePath, OpenMode.Binary)
 
         Dim FF0 As Integer
         FF0 = FreeFile()
@@ -346,7 +346,7 @@ Partial Public Class TopC
         FileClose(FF3)
 
 
-        App.Globals.Text07 = SEGYFName
+        App.Globals.FileToOpen = SEGYFName
 
 
         My.Forms.MDIParent1.OpenfileNow()

@@ -127,7 +127,7 @@ Partial Public Class TopC
         ' *****************************************
 
         fileNumberInt = FreeFile()
-        FileOpen(fileNumberInt, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(fileNumberInt, EncoderState.WorkFilePath, OpenMode.Binary)
         EncoderState.TraceFileLength = LOF(fileNumberInt)   ' СКОЛЬКО ВСЕГО
 
         FN = CInt(EncoderState.SampleCount - 5)

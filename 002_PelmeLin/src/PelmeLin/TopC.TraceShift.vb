@@ -26,7 +26,7 @@ Partial Public Class TopC
         StatusMessages.Show2()
         Text = StatusMessages.Value2
         UpdateControlTexts()
-        lblFName.Text = "\" + My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = "\" + My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         If EncoderState.Flag07 = True Then
             If AppSettings3.IsReady = True Then
                 RadioButton2.Enabled = True
@@ -70,7 +70,7 @@ Partial Public Class TopC
         ' For example, Factor15 = 20 and SampleCount = 512 give 2000 / 512 = 3.906, which becomes 4 + 1
         ' = 5.
         _channelCount = CShort(Ceiling(sngval / 1) + 1)
-        Dim ss As String = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Dim ss As String = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim newstr As String = ss
         ' Replace is case-sensitive here, so only uppercase B and C are removed.
         If ss.Contains("B") Then
@@ -175,7 +175,7 @@ Partial Public Class TopC
         Label1.Text = StatusMessages.Value2
         'Apre il file in readmode su cui effettuare l'estrapolazione delle lunghezze
         Dim l As Integer = FreeFile()
-        FileOpen(l, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(l, EncoderState.WorkFilePath, OpenMode.Binary)
         EncoderState.TraceFileLength = LOF(l)
         ' calcolo il numero massimo possibile di ciclo esterno
         Dim intCicloEnterno As Integer = CInt(EncoderState.SampleCount - 5)

@@ -21,9 +21,9 @@ Partial Public Class UserGoogle
 
         Dim fname, extension As String
         Dim Fstr As String = Nothing
-        fname = My.Computer.FileSystem.GetName(App.Globals.Text23)
+        fname = My.Computer.FileSystem.GetName(App.Globals.OpenedFilePath)
         extension = IO.Path.GetExtension(fname)
-        fileName.Text = My.Computer.FileSystem.GetName(App.Globals.Text23)
+        fileName.Text = My.Computer.FileSystem.GetName(App.Globals.OpenedFilePath)
         Dim MyDoc As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         TargetDirectory.Text = MyDoc & App.StringTable.DecodeString(49071)
 
@@ -32,7 +32,7 @@ Partial Public Class UserGoogle
         App.Globals.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim crntChild As MainForm = App.Globals.ActiveScanForm
-            App.Globals.Text12 = crntChild.lblTempF.Text
+            App.Globals.WorkFilePath = crntChild.lblTempF.Text
             _floatSetting = crntChild.lblSoftR.Text
             ' The label text is compared to a number through implicit conversion. Text that is not
             ' numeric throws. A value other than 0 or 1 leaves _shortSetting and the control

@@ -60,7 +60,7 @@ Partial Public Class UserGoogle
 
         EncoderState.Flag49 = True
         SaveDialog.Filter = StringTable.DecodeString(73461)
-        SaveDialog.InitialDirectory = EncoderState.Text61
+        SaveDialog.InitialDirectory = EncoderState.GoogleEarthFolder
         SaveDialog.ShowDialog()
         ' A cancelled dialog returns an empty name, so the previous output path is kept.
         If SaveDialog.FileName <> "" Then AppSettings2.OverrideText = SaveDialog.FileName
@@ -102,7 +102,7 @@ Partial Public Class UserGoogle
         Dim recordPos, lineIndex As Long
         Dim sampleValue As Single
         Dim outputFile As String
-        Dim sourceName As String = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Dim sourceName As String = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         ' Positions are read only when ActiveScanForm is a MainForm.
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim mainFrm As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
@@ -113,7 +113,7 @@ Partial Public Class UserGoogle
             RuntimeOptions.Ys = New Double(EncoderState.TotalTraceCount) {}
             RuntimeOptions.Zs = New Double(EncoderState.TotalTraceCount) {}
             Dim fileNumber As Integer = FreeFile()
-            FileOpen(fileNumber, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fileNumber, EncoderState.WorkFilePath, OpenMode.Binary)
             ProgressIndicator.Visible = True
             ProgressIndicator.Maximum = CInt(TextSettings.TextMarginTop + 2)
             ProgressIndicator.Minimum = 0

@@ -18,7 +18,7 @@ Partial Public Class UserGoogle
 
 
         fnum = FreeFile()
-        FileOpen(fnum, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(fnum, App.Globals.WorkFilePath, OpenMode.Binary)
 
         ReDim App.AppSettings2.Weights(App.Globals.TotalTraceCount)
         ReDim App.AppSettings2.Prices(App.Globals.TotalTraceCount)

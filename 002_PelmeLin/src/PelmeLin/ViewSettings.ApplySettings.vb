@@ -129,51 +129,51 @@ Partial Public Class ViewSettings
 
                 If ConnectNearestCheck.Checked = True Then EncoderState.Short75 = 1 Else EncoderState.Short75 = 0
 
-                ' The language index and file name are built from the Text44 prefix. Unmatched
+                ' The language index and file name are built from the InstallFolder prefix. Unmatched
                 ' text keeps the current language.
                 If cmbLang.Text = _scanFolder Then
                     StatusMessages.LanguageIndex = 0
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49701)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49701)
                 End If
 
                 If cmbLang.Text = _macroFile Then
                     StatusMessages.LanguageIndex = 1
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49744)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49744)
                 End If
 
                 If cmbLang.Text = _layerFile Then
                     StatusMessages.LanguageIndex = 2
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49787)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49787)
                 End If
 
                 If cmbLang.Text = _imageFile Then
                     StatusMessages.LanguageIndex = 3
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49830)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49830)
                 End If
 
                 If cmbLang.Text = _lastSavedPath Then
                     StatusMessages.LanguageIndex = 4
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49871)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49871)
                 End If
 
                 If cmbLang.Text = _pdfFile Then
                     StatusMessages.LanguageIndex = 5
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49914)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49914)
                 End If
 
                 If cmbLang.Text = _colorSchemeName Then
                     StatusMessages.LanguageIndex = 6
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(49957)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(49957)
                 End If
 
                 If cmbLang.Text = _colorName Then
                     StatusMessages.LanguageIndex = 7
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50000)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50000)
                 End If
 
                 If cmbLang.Text = _languageName Then
                     StatusMessages.LanguageIndex = 8
-                    StatusMessages.LanguageFile = EncoderState.Text44 & StringTable.DecodeString(50043)
+                    StatusMessages.LanguageFile = EncoderState.InstallFolder & StringTable.DecodeString(50043)
                 End If
 
                 ' _fileName holds the language file last loaded, so the reload and relabelling run

@@ -222,34 +222,34 @@ Partial Public Class ViewSettings
     ''' <summary>
     ''' Cancelling leaves both the text box and the stored setting unchanged. On OK the text box is
     ''' set first and the setting is copied from it, so both hold the same path. The image folder is
-    ''' stored in EncoderState.Text62.
+    ''' stored in EncoderState.ImageSaveFolder.
     ''' </summary>
     Private Sub BrowseImageFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button11.Click
         ' All five browse handlers set the same Description, since they share one dialog.
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtImagePath.Text = FolderBrowserDialog1.SelectedPath()
-            App.Globals.Text62 = txtImagePath.Text
+            App.Globals.ImageSaveFolder = txtImagePath.Text
         End If
     End Sub
     ''' <summary>
-    ''' The PDF folder is stored in EncoderState.Text56.
+    ''' The PDF folder is stored in EncoderState.PdfOutputFolder.
     ''' </summary>
     Private Sub BrowsePdfFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button13.Click
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtPDFPath.Text = FolderBrowserDialog1.SelectedPath()
-            App.Globals.Text56 = txtPDFPath.Text
+            App.Globals.PdfOutputFolder = txtPDFPath.Text
         End If
     End Sub
     ''' <summary>
-    ''' The layer folder is stored in EncoderState.Text02.
+    ''' The layer folder is stored in EncoderState.LayerFolder.
     ''' </summary>
     Private Sub BrowseLayerFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button14.Click
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtLayerPath.Text = FolderBrowserDialog1.SelectedPath()
-            App.Globals.Text02 = txtLayerPath.Text
+            App.Globals.LayerFolder = txtLayerPath.Text
         End If
     End Sub
     ''' <summary>
@@ -264,13 +264,13 @@ Partial Public Class ViewSettings
         End If
     End Sub
     ''' <summary>
-    ''' The GEarth folder is stored in EncoderState.Text61.
+    ''' The GEarth folder is stored in EncoderState.GoogleEarthFolder.
     ''' </summary>
     Private Sub BrowseGEarthFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button15.Click
         FolderBrowserDialog1.Description = App.StringTable.DecodeString(15920)
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtGEarth.Text = FolderBrowserDialog1.SelectedPath()
-            App.Globals.Text61 = txtGEarth.Text
+            App.Globals.GoogleEarthFolder = txtGEarth.Text
         End If
     End Sub
 

@@ -458,11 +458,11 @@ Partial Public Class ViewSettings
 
 
         txtMacroPath.Text = RunFlags.MacroPath
-        txtPDFPath.Text = EncoderState.Text56
+        txtPDFPath.Text = EncoderState.PdfOutputFolder
 
-        txtLayerPath.Text = EncoderState.Text02
-        txtImagePath.Text = EncoderState.Text62
-        txtGEarth.Text = EncoderState.Text61
+        txtLayerPath.Text = EncoderState.LayerFolder
+        txtImagePath.Text = EncoderState.ImageSaveFolder
+        txtGEarth.Text = EncoderState.GoogleEarthFolder
 
 
         ' This runs after the view buttons were set from Short11, so it overrides that choice.

@@ -114,7 +114,7 @@ Partial Public Class CustomReport
         Dim PathDirectory As String = TargetDirectory.Text
 
         ' A missing folder only prompts for one and returns, so the user has to click again to
-        ' export. Cancelling the dialog leaves Text02 unchanged.
+        ' export. Cancelling the dialog leaves LayerFolder unchanged.
         If My.Computer.FileSystem.DirectoryExists(PathDirectory) = False Then
 
             Global.App.StatusMessages.StatusText = Global.App.StringTable.DecodeString(11862)
@@ -124,7 +124,7 @@ Partial Public Class CustomReport
 
             If FolderBrowserDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
-                Global.App.Globals.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
+                Global.App.Globals.LayerFolder = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
 
             End If
 
@@ -161,8 +161,8 @@ Partial Public Class CustomReport
         FolderBrowserDialog2.Description = Global.App.StringTable.DecodeString(15920)
         If FolderBrowserDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TargetDirectory.Text = FolderBrowserDialog2.SelectedPath
-            ' Text02 is built the same way as in RunReport, so keep the two in step.
-            Global.App.Globals.Text02 = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
+            ' LayerFolder is built the same way as in RunReport, so keep the two in step.
+            Global.App.Globals.LayerFolder = TargetDirectory.Text & Global.App.StringTable.DecodeString(11907)
 
         End If
     End Sub
@@ -205,14 +205,14 @@ Module ReportDataLoader
 
         ' The file is opened here only to record its length. ReadDhData opens it again for the
         ' data.
-        FileOpen(handle, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(handle, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         EncoderState.LoadedFileLength = LOF(handle)
         FileClose(handle)
 
-        ParentDir = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+        ParentDir = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
         ' String.Replace is case-sensitive, so the header name is built from the lowercased file
         ' name.
-        filen1 = LCase(My.Computer.FileSystem.GetName(EncoderState.Text22))
+        filen1 = LCase(My.Computer.FileSystem.GetName(EncoderState.InputFilePath))
         filen3 = ParentDir & StringTable.DecodeString(11907) & filen1.Replace(StringTable.DecodeString(15991), StringTable.DecodeString(11816))
 
         EncoderState.Short05 = 16
@@ -341,7 +341,7 @@ Module ReportDataLoader
 
 
     ''' <summary>
-    ''' Converts TotalTraceCount traces of SampleCount 16-bit samples from Text22 into 4-byte Singles in Text12,
+    ''' Converts TotalTraceCount traces of SampleCount 16-bit samples from InputFilePath into 4-byte Singles in WorkFilePath,
     ''' and pads each trace with four zero floats. For example, 512 samples read 1024 bytes and
     ''' write 512 * 4 + 16 = 2064 bytes.
     ''' </summary>
@@ -351,16 +351,16 @@ Module ReportDataLoader
 
         handle = FreeFile()
 
-        FileOpen(handle, EncoderState.Text22, OpenMode.Binary, OpenAccess.Read)
+        FileOpen(handle, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
 
         EncoderState.LoadedFileLength = LOF(handle)
 
         ' The input must hold TotalTraceCount * SampleCount * 2 bytes. For example, 100 traces of 512 samples
-        ' need 102400 bytes. A shorter file shows the message, clears Flag19 and writes nothing.
+        ' need 102400 bytes. A shorter file shows the message, clears LoadSucceeded and writes nothing.
         If EncoderState.LoadedFileLength < EncoderState.TotalTraceCount * (EncoderState.SampleCount * 2) Then
 
             Dim rezult As MsgBoxResult = MsgBox(StringTable.DecodeString(16094), MsgBoxStyle.OkOnly)
-            EncoderState.Flag19 = False
+            EncoderState.LoadSucceeded = False
 
             FileClose(handle)
 
@@ -376,21 +376,21 @@ Module ReportDataLoader
 
             My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
 
-            BinFileStreamDist = File.OpenWrite(EncoderState.Text12)
+            BinFileStreamDist = File.OpenWrite(EncoderState.WorkFilePath)
 
             For ii = 0 To (EncoderState.TotalTraceCount - 1)
-                ' DoEvents lets UI events run during the loop, which is how Flag05 can become True
+                ' DoEvents lets UI events run during the loop, which is how StopRequested can become True
                 ' between traces.
                 Application.DoEvents()
 
-                If EncoderState.Flag05 = True Then
+                If EncoderState.StopRequested = True Then
 
-                    EncoderState.Text12 = ""
+                    EncoderState.WorkFilePath = ""
                     FileClose(handle)
                     BinFileStreamDist.Close()
                     BinFileStreamDist.Dispose()
 
-                    EncoderState.Flag19 = False
+                    EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.PrBar.Visible = False
                     My.Forms.MDIParent1.Cursor = System.Windows.Forms.Cursors.Default
                     Exit For
@@ -424,7 +424,7 @@ Module ReportDataLoader
 
             Next
 
-            EncoderState.Flag19 = True
+            EncoderState.LoadSucceeded = True
             My.Forms.MDIParent1.PrBar.Visible = False
 
             FileClose(handle)

@@ -22,10 +22,10 @@ Partial Public Class dlgBath
         Dim LLL As Long = 1
         Dim SFN As Integer = FreeFile() 'output file
         FileOpen(SFN, App.AppState.LastMessage, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
-        App.Globals.Text12 = Label1.Text
+        App.Globals.WorkFilePath = Label1.Text
         App.Globals.ByteCode01 = 0
         Dim ff As Integer = FreeFile()
-        FileOpen(ff, App.Globals.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(ff, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
         Dim TraceLen As Short = CShort(App.Globals.SampleCount + 4)
         ReDim traces(TraceLen - 1)

@@ -59,9 +59,9 @@ Partial Public Class dlgBath
                     ReDim Preserve ArrayGuardaLargosLineas(VarEntLag)
                     ArrayGuardaLargosLineas(VarEntLag) = App.Globals.Short04
 
-                    App.Globals.Text22 = VarStr1
+                    App.Globals.InputFilePath = VarStr1
                     pbFunction.Value += 1
-                    App.Globals.Text23 = VarStr1
+                    App.Globals.OpenedFilePath = VarStr1
                     App.BinaryDataLoader.LoadSampleFile()
                     ' lstFiles is read at the same index as lstFilePathReal, so the two lists must
                     ' match in order and lstFiles must be at least as long. Exit For ends only
@@ -143,9 +143,9 @@ Partial Public Class dlgBath
             For i = 0 To lstFilePathReal.Items.Count - 1
                 VarStr1 = lstFilePathReal.Items(i)
                 If File.Exists(VarStr1) Then
-                    App.Globals.Text22 = VarStr1
+                    App.Globals.InputFilePath = VarStr1
                     pbFunction.Value = pbFunction.Value + 1
-                    App.Globals.Text23 = VarStr1
+                    App.Globals.OpenedFilePath = VarStr1
                     App.BinaryDataLoader.LoadSampleFile()
                 End If
 
@@ -240,13 +240,13 @@ Partial Public Class dlgBath
 
                 ' lstTempP is indexed like lstFiles, so it needs at least as many items. A missing
                 ' temp file is skipped and gets no output.
-                App.Globals.Text12 = lstTempP.Items(i)
-                If Not File.Exists(App.Globals.Text12) Then
+                App.Globals.WorkFilePath = lstTempP.Items(i)
+                If Not File.Exists(App.Globals.WorkFilePath) Then
                     Continue For
                 End If
 
                 lblFileN.Text = lstFiles.Items(i)
-                Label1.Text = App.Globals.Text12
+                Label1.Text = App.Globals.WorkFilePath
                 ' DoEvents lets a Cancel click run here, so HasMarkers is checked right after it.
                 Application.DoEvents()
                 If App.AppState.HasMarkers Then

@@ -36,9 +36,9 @@ Partial Public Class dlgBath
 			pbFunction.Value = 0
 
 			k = RunFlags.StepCodes(i)
-			' Label1.Text goes through Text12 and is written back after the step, so a step can
+			' Label1.Text goes through WorkFilePath and is written back after the step, so a step can
 			' change the label.
-			EncoderState.Text12 = Label1.Text
+			EncoderState.WorkFilePath = Label1.Text
 			If k = 1 Then
 				StatusMessages.StatusText = StringTable.DecodeString(17913)
 				StatusMessages.Show2()
@@ -123,7 +123,7 @@ Partial Public Class dlgBath
 				My.Forms.Migration.ResetAndRun()
 			End If
 
-			Label1.Text = EncoderState.Text12
+			Label1.Text = EncoderState.WorkFilePath
 			' DoEvents lets a cancel request set Aborted. Abort is only checked between steps, so
 			' the current step always finishes.
 			Application.DoEvents()
@@ -136,7 +136,7 @@ Partial Public Class dlgBath
 	''' </summary>
 	Public Sub GetGlobalSettings()
 
-		EncoderState.Text12 = Label1.Text
+		EncoderState.WorkFilePath = Label1.Text
 		EncoderState.LoadedFileLength = _fileTicks(_currentIndex)
 		EncoderState.SampleCount = _counters(_currentIndex)
 		EncoderState.Short05 = _byteBuffer(_currentIndex)

@@ -78,7 +78,7 @@ Partial Public Class dlgBath
     SignalBuffers.SourceFileName = My.Computer.FileSystem.GetTempFileName
     Dim nTempFileNum As Integer
     nTempFileNum = FreeFile()
-    FileOpen(nTempFileNum, EncoderState.Text12,
+    FileOpen(nTempFileNum, EncoderState.WorkFilePath,
              OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
     Dim nTempFile1Num As Integer

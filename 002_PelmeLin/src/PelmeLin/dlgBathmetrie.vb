@@ -85,12 +85,12 @@ Partial Public Class dlgBath
 
 		If OP.ShowDialog = DialogResult.OK Then
 
-			EncoderState.Flag47 = True
+			EncoderState.IsOpeningFiles = True
 			Dim strFileN As String, i As Integer
 
 			For Each strFileN In OP.FileNames
 
-				EncoderState.Text22 = strFileN
+				EncoderState.InputFilePath = strFileN
 				' Only lstFilePathReal is filled here, so lstFiles and the count in Label3 stay
 				' unchanged.
 				i = lstFilePathReal.Items.Add(strFileN)
@@ -170,15 +170,15 @@ Partial Public Class dlgBath
 			' A path that no longer exists is skipped, so its array slots keep their zero defaults
 			' and the progress bar does not advance for it.
 			If File.Exists(strFile) Then
-				EncoderState.Text22 = strFile
+				EncoderState.InputFilePath = strFile
 				pbFunction.Value = pbFunction.Value + 1
-				EncoderState.Text23 = strFile
+				EncoderState.OpenedFilePath = strFile
 				'figure out the type of the data from file extension
 				ext = Path.GetExtension(strFile)
-				EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
-				' The per-file values below are stored only if Flag19 is still set after the
+				EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
+				' The per-file values below are stored only if LoadSucceeded is still set after the
 				' matching reader has run.
-				EncoderState.Flag19 = True
+				EncoderState.LoadSucceeded = True
 				' Each extension test is a separate If, not ElseIf. If none matches, no reader
 				' runs and the slot below is filled from whatever EncoderState already holds.
 				If LCase(ext) = StringTable.DecodeString(11735) Then
@@ -305,11 +305,11 @@ Partial Public Class dlgBath
 				End If
 
 
-				If EncoderState.Flag19 Then
+				If EncoderState.LoadSucceeded Then
 
-					' lstTempP gains an entry only for files that exist and still have Flag19 set,
+					' lstTempP gains an entry only for files that exist and still have LoadSucceeded set,
 					' so its indices match the per-file arrays only when no file was skipped.
-					Dim a As Integer = lstTempP.Items.Add(EncoderState.Text12)
+					Dim a As Integer = lstTempP.Items.Add(EncoderState.WorkFilePath)
 
 					_counters(i) = CInt(EncoderState.SampleCount)
 					' CByte throws OverflowException outside 0 to 255. The CInt and CShort
@@ -375,7 +375,7 @@ Partial Public Class dlgBath
 
 		If OP.ShowDialog = DialogResult.OK Then
 
-			EncoderState.Flag47 = True
+			EncoderState.IsOpeningFiles = True
 			i = 0
 			OK_Button.Enabled = False
 			' i is still 0, so Maximum is 0 and the bar stays empty during listing.
@@ -390,12 +390,12 @@ Partial Public Class dlgBath
 			' Lists are not cleared here, so repeated picks append, and duplicate paths are kept.
 			For Each strFileN In OP.FileNames
 
-				EncoderState.Text22 = strFileN
+				EncoderState.InputFilePath = strFileN
 				Dim idx As Integer = lstFilePathReal.Items.Add(strFileN)
 				ext = Path.GetExtension(strFileN)
 				' A fresh temp file name is taken per picked file, but only the last one stays in
-				' Text12.
-				EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName()
+				' WorkFilePath.
+				EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName()
 				fName = My.Computer.FileSystem.GetName(strFileN)
 				' String.Replace removes every occurrence of the extension, not only the trailing
 				' one, so "line.dat.dat" with ext ".dat" gives "line". A file without an extension

@@ -91,7 +91,7 @@ Public Class dlgBkGr
         ' Errors while opening files and in the summing pass are skipped silently.
         On Error Resume Next
         Dim ix As Integer = FreeFile()
-        FileOpen(ix, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(ix, EncoderState.WorkFilePath, OpenMode.Binary)
         BkrFile = File.OpenWrite(SignalBuffers.FileTitle)
         nSampl = (LOF(ix) - 1) / 4
         ReDim vResult(nSampl)
@@ -289,19 +289,19 @@ SSS:    ReDim vResult(0)
         BkrFile.Close()
         FileClose(ix)
 
-        ' On a macro run the view is not redrawn. Text12 becomes the output file, which is the
+        ' On a macro run the view is not redrawn. WorkFilePath becomes the output file, which is the
         ' file Calcul opens as input next time.
         If ((RunFlags.IsInteractive = True) And (RunFlags.SuppressResult = False)) Then
             If (RunFlags.SuppressResult = False) Then
-                EncoderState.Text12 = SignalBuffers.FileTitle
+                EncoderState.WorkFilePath = SignalBuffers.FileTitle
                 Cursor = System.Windows.Forms.Cursors.Default        'Курсор - в виде стрелки.
                 Me.Close()
                 Exit Sub
             End If
         End If
         If RunFlags.IsCancelled = True Then
-            EncoderState.Text12 = SignalBuffers.FileTitle
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
         If RunFlags.IsCancelled = False Then
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
@@ -335,11 +335,11 @@ SSS:    ReDim vResult(0)
 
                 i_MainForm.UppdateLocalSettings()
 
-                EncoderState.Text12 = i_MainForm.lblTempF.Text
+                EncoderState.WorkFilePath = i_MainForm.lblTempF.Text
 
                 System.Windows.Forms.Application.DoEvents()
 
-                EncoderState.Text25 = i_MainForm.lblPalette.Text
+                EncoderState.ActivePaletteFilePath = i_MainForm.lblPalette.Text
 
                 i_MainForm.RedrawPalBMP()
                 i_MainForm.REDRAW_B()
@@ -377,11 +377,11 @@ SSS2:
             i_MainForm.lblSampl.Text = CStr(EncoderState.SampleCount)
             i_MainForm.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0")
 
-            EncoderState.Text12 = i_MainForm.lblTempF.Text
+            EncoderState.WorkFilePath = i_MainForm.lblTempF.Text
 
             System.Windows.Forms.Application.DoEvents()
 
-            EncoderState.Text25 = i_MainForm.lblPalette.Text
+            EncoderState.ActivePaletteFilePath = i_MainForm.lblPalette.Text
 
             i_MainForm.RedrawPalBMP()
             i_MainForm.REDRAW_B()
@@ -663,7 +663,7 @@ SSS2:
     Private Sub dlgBkGr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Visible = False
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         txtFrom.Text = "1"
         txtTo.Text = Format(EncoderState.TimeRangeNs, "000.00")
 

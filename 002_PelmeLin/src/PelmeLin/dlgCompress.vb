@@ -93,7 +93,7 @@ Public Class dlgCompress
 
     Private Sub dlgCompress_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        lblFname.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFname.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         StatusMessages.StatusText = "64851"
         StatusMessages.Show2()
@@ -171,7 +171,7 @@ Public Class dlgCompress
         Dim FileArr, AcT, kli, ser, filnum, fLn, NewColumns, RowInUsefFile As Long
         Dim QuarterInd, LastInd As Integer
 
-        FileOpen(FileNumb, EncoderState.Text12, OpenMode.Binary, , , -1)
+        FileOpen(FileNumb, EncoderState.WorkFilePath, OpenMode.Binary, , , -1)
 
         localStream = File.OpenWrite(TempFile)
 
@@ -416,10 +416,10 @@ Public Class dlgCompress
                 .UppdateLocalSettings()
 
 
-                EncoderState.Text12 = .lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
+                EncoderState.WorkFilePath = .lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
 
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
 
                 .RedrawPalBMP()
@@ -458,11 +458,11 @@ ReadLoop:
                 EncoderState.SampleCount = uu
                 .lblSampl.Text = CStr(EncoderState.SampleCount)
                 .lblRange.Text = Format(EncoderState.TimeRangeNs, "#,###.##")
-                EncoderState.Text12 = .lblTempF.Text
+                EncoderState.WorkFilePath = .lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
 
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                 .RedrawPalBMP()
                 .UppdateGPS_positions()
@@ -496,7 +496,7 @@ ReadLoop:
 
             FreeFile_ind = FreeFile() + 10
 
-            FileOpen(FreeFile_ind, EncoderState.Text12, OpenMode.Binary, , , -1)
+            FileOpen(FreeFile_ind, EncoderState.WorkFilePath, OpenMode.Binary, , , -1)
             FilePut(FreeFile_ind, zero_val, 1)
 
 
@@ -557,9 +557,9 @@ ReadLoop:
         LastInd = EncoderState.SampleCount - 1
 
         ' CreatePassfile sets FreeFile_ind, and the next line reuses that number. It also writes
-        ' byte 255 at position 1 of Text12.
+        ' byte 255 at position 1 of WorkFilePath.
         CreatePassfile()
-        FileOpen(FreeFile_ind, EncoderState.Text12, OpenMode.Binary, , , -1)
+        FileOpen(FreeFile_ind, EncoderState.WorkFilePath, OpenMode.Binary, , , -1)
         localStream = File.OpenWrite(TempFile)
 
         ' Traces left over after whole groups are dropped. For example, 1003 traces with NewR 4
@@ -782,10 +782,10 @@ ToSkip:
 
                 .GetValue()
 
-                EncoderState.Text12 = .lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
+                EncoderState.WorkFilePath = .lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
 
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                 .RedrawPalBMP()
                 .UppdateGPS_positions()
@@ -803,7 +803,7 @@ ToSkip:
                 Dim filnumb As Integer
                 filnumb = FreeFile()
 
-                FileOpen(filnumb, EncoderState.Text12, OpenMode.Binary, , , -1)
+                FileOpen(filnumb, EncoderState.WorkFilePath, OpenMode.Binary, , , -1)
                 EncoderState.TraceFileLength = LOF(filnumb)
                 FileClose(filnumb)
 
@@ -831,15 +831,15 @@ ReadLoop:
 
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             With CType(EncoderState.ActiveScanForm, MainForm)
-                ' Text12 has not been reassigned at this point, so this puts the source file back
+                ' WorkFilePath has not been reassigned at this point, so this puts the source file back
                 ' as the displayed one.
-                .lblTempF.Text = EncoderState.Text12
+                .lblTempF.Text = EncoderState.WorkFilePath
                 .Cursor = System.Windows.Forms.Cursors.Default
                 .GetValue()
-                EncoderState.Text12 = .lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
+                EncoderState.WorkFilePath = .lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
 
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
 
                 .RedrawPalBMP()

@@ -18,8 +18,8 @@ Partial Public Class dlgCreatePalette
 
         ' File.Copy without overwrite fails on an existing target, so the old file is deleted
         ' first.
-        Kill(App.Globals.Text25)
-        System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.Globals.Text25)
+        Kill(App.Globals.ActivePaletteFilePath)
+        System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.Globals.ActivePaletteFilePath)
         RefreshParentForms()
 
         ' Only schemes 1 to 8 redraw the palette view; any other value skips it.
@@ -40,7 +40,7 @@ Partial Public Class dlgCreatePalette
         ' Zero means no numbered slot, so no copy is stored.
         If App.Globals.Short31 <> 0 Then
 
-            Dim tmpFileName As String = App.Globals.Text44 & App.StringTable.DecodeString(12877) & CInt(App.Globals.Short31) & App.Globals.Text18
+            Dim tmpFileName As String = App.Globals.InstallFolder & App.StringTable.DecodeString(12877) & CInt(App.Globals.Short31) & App.Globals.SelectedPaletteName
 
             If System.IO.File.Exists(tmpFileName) Then Kill(tmpFileName)
             System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, tmpFileName)

@@ -41,20 +41,20 @@ Partial Public Class dlgCreatePalette
 
 
         _bitsPerEntry = EncoderState.Short32
-        _outputFilePath = EncoderState.Text25
+        _outputFilePath = EncoderState.ActivePaletteFilePath
 
         _paletteFilePath = PaletteAssets.TempFileName + "\temp.bmp"
         ' File.Copy without overwrite throws if the target exists, so any earlier temp copy is
         ' deleted first.
         If File.Exists(_paletteFilePath) Then Kill(_paletteFilePath)
-        File.Copy(EncoderState.Text25, _paletteFilePath)
+        File.Copy(EncoderState.ActivePaletteFilePath, _paletteFilePath)
 
         _colorIndex = EncoderState.Short31
 
 
         If EncoderState.Flag26 Then
 
-            _outputFilePath = EncoderState.Text25
+            _outputFilePath = EncoderState.ActivePaletteFilePath
 
             Me.Text = My.Resources.Resource.ID_126
 

@@ -157,24 +157,24 @@ Partial Public Class dlgCreatePalette
     End Sub
 
     ''' <summary>
-    ''' Slots 1 to 8 map to Text26 through Text33; any other Short30 leaves Text20 unchanged.
+    ''' Slots 1 to 8 map to PaletteLayer1Name through PaletteLayer8Name; any other Short30 leaves Text20 unchanged.
     ''' </summary>
     Private Sub SelectPaletteByIndex()
-        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.Text26
-        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.Text27
-        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.Text28
-        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.Text29
-        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.Text30
-        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.Text31
-        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.Text32
-        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.Text33
+        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
+        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
+        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
+        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
+        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
+        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
+        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
+        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
     End Sub
 
     Private Sub LoadPaletteState()
         PaletteCodec.SelectFilePath()
-        ' Text25 and Text36 both take the new output path before the drawer and the parent windows
+        ' ActivePaletteFilePath and Text36 both take the new output path before the drawer and the parent windows
         ' are redrawn.
-        EncoderState.Text25 = PaletteCodec.OutputFilePath
+        EncoderState.ActivePaletteFilePath = PaletteCodec.OutputFilePath
         EncoderState.Text36 = PaletteCodec.OutputFilePath
         My.Forms.dlgPalette.GorBMPNew()
         RefreshParentForms()
@@ -182,39 +182,39 @@ Partial Public Class dlgCreatePalette
 
     Public Sub SaveNewPalette()
         ' File.Copy without overwrite fails on an existing target, so the seed copy is made only
-        ' when Text34 is absent; FileCopy below then overwrites it with the loaded palette.
-        If Not File.Exists(EncoderState.Text34) Then File.Copy(PaletteCodec.ReservedText, EncoderState.Text34)
-        EncoderState.Text25 = EncoderState.Text34
-        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.Text34)
-        ' For slots 1 to 8, the slot name becomes Text35 and Text18 mirrors it; outside that range
-        ' no slot changes and Text25 stays Text34.
-        If EncoderState.Short30 = 1 Then EncoderState.Text26 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text26
-        If EncoderState.Short30 = 2 Then EncoderState.Text27 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text27
-        If EncoderState.Short30 = 3 Then EncoderState.Text28 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text28
-        If EncoderState.Short30 = 4 Then EncoderState.Text29 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text29
-        If EncoderState.Short30 = 5 Then EncoderState.Text30 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text30
-        If EncoderState.Short30 = 6 Then EncoderState.Text31 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text31
-        If EncoderState.Short30 = 7 Then EncoderState.Text32 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text32
-        If EncoderState.Short30 = 8 Then EncoderState.Text33 = EncoderState.Text35 : EncoderState.Text25 = EncoderState.Text34 : EncoderState.Text18 = EncoderState.Text33
+        ' when NewPaletteFilePath is absent; FileCopy below then overwrites it with the loaded palette.
+        If Not File.Exists(EncoderState.NewPaletteFilePath) Then File.Copy(PaletteCodec.ReservedText, EncoderState.NewPaletteFilePath)
+        EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath
+        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.NewPaletteFilePath)
+        ' For slots 1 to 8, the slot name becomes NewPaletteFileName and SelectedPaletteName mirrors it; outside that range
+        ' no slot changes and ActivePaletteFilePath stays NewPaletteFilePath.
+        If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
+        If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
+        If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
+        If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
+        If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
+        If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
+        If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
+        If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
     End Sub
 
     Public Sub SaveEditPalette()
-        If Not File.Exists(EncoderState.Text34) Then File.Copy(PaletteCodec.ReservedText, EncoderState.Text34)
-        EncoderState.Text25 = EncoderState.Text34
-        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.Text34)
+        If Not File.Exists(EncoderState.NewPaletteFilePath) Then File.Copy(PaletteCodec.ReservedText, EncoderState.NewPaletteFilePath)
+        EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath
+        FileCopy(PaletteCodec.LoadedFilePath, EncoderState.NewPaletteFilePath)
         ' Text36 is set before GorBMPNew so the drawer works from the saved copy.
-        EncoderState.Text36 = EncoderState.Text34
+        EncoderState.Text36 = EncoderState.NewPaletteFilePath
         My.Forms.dlgPalette.GorBMPNew()
-        ' After the redraw, Text25 becomes TempFileName plus the slot name, for example
-        ' TempFileName + Text28 for slot 3, and RefreshParentForms shows that text in lblPalette.
-        If EncoderState.Short30 = 1 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text26
-        If EncoderState.Short30 = 2 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text27
-        If EncoderState.Short30 = 3 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text28
-        If EncoderState.Short30 = 4 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text29
-        If EncoderState.Short30 = 5 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text30
-        If EncoderState.Short30 = 6 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text31
-        If EncoderState.Short30 = 7 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text32
-        If EncoderState.Short30 = 8 Then EncoderState.Text25 = PaletteAssets.TempFileName + EncoderState.Text33
+        ' After the redraw, ActivePaletteFilePath becomes TempFileName plus the slot name, for example
+        ' TempFileName + PaletteLayer3Name for slot 3, and RefreshParentForms shows that text in lblPalette.
+        If EncoderState.Short30 = 1 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer1Name
+        If EncoderState.Short30 = 2 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer2Name
+        If EncoderState.Short30 = 3 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer3Name
+        If EncoderState.Short30 = 4 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer4Name
+        If EncoderState.Short30 = 5 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer5Name
+        If EncoderState.Short30 = 6 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer6Name
+        If EncoderState.Short30 = 7 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer7Name
+        If EncoderState.Short30 = 8 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer8Name
         RefreshParentForms()
         DialogResult = DialogResult.OK
         Close()
@@ -227,7 +227,7 @@ Partial Public Class dlgCreatePalette
     Private Sub RefreshParentForms()
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f = CType(EncoderState.ActiveScanForm, MainForm)
-            f.lblPalette.Text = EncoderState.Text25
+            f.lblPalette.Text = EncoderState.ActivePaletteFilePath
             ' The main window redraws its palette bitmap and B view before rebuilding and
             ' repainting the palette picture.
             f.RedrawPalBMP()
@@ -240,7 +240,7 @@ Partial Public Class dlgCreatePalette
         If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
             ' This branch updates the default RealMultiView instance, not ActiveScanForm itself, and skips
             ' GorBMP and DrawBMP_Paletter.
-            My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
+            My.Forms.RealMultiView.lblPalette.Text = EncoderState.ActivePaletteFilePath
             My.Forms.RealMultiView.RedrawPalBMP()
             My.Forms.RealMultiView.REDRAW_B()
 

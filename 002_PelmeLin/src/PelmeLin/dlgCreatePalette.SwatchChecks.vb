@@ -24,9 +24,9 @@ Partial Public Class dlgCreatePalette
 
         If IO.File.Exists(_paletteFilePath) Then
             ' IO.File.Copy without an overwrite flag throws an IOException when the target exists,
-            ' so any file already at Text25 is deleted first.
-            If IO.File.Exists(EncoderState.Text25) Then Kill(EncoderState.Text25)
-            IO.File.Copy(_paletteFilePath, EncoderState.Text25)
+            ' so any file already at ActivePaletteFilePath is deleted first.
+            If IO.File.Exists(EncoderState.ActivePaletteFilePath) Then Kill(EncoderState.ActivePaletteFilePath)
+            IO.File.Copy(_paletteFilePath, EncoderState.ActivePaletteFilePath)
             ' Deleting the source after the copy turns the copy into a move, so after this block
             ' no file remains at _paletteFilePath. If the file is missing, the copy is skipped but
             ' the EncoderState values below are still written.
@@ -35,46 +35,46 @@ Partial Public Class dlgCreatePalette
         ' Short32 receives _bitsPerEntry here. Any 16 or 256 that an export left in Short32
         ' earlier is overwritten.
         EncoderState.Short31 = _colorIndex
-        ' This must stay after the copy above, which still uses the previous value of Text25 as
+        ' This must stay after the copy above, which still uses the previous value of ActivePaletteFilePath as
         ' its target; assigning earlier would copy the palette file onto _outputFilePath instead.
-        EncoderState.Text25 = _outputFilePath
+        EncoderState.ActivePaletteFilePath = _outputFilePath
         EncoderState.Short32 = _bitsPerEntry
 
         RefreshParentForms()
 
-        ' Only the branch equal to Short30 runs; each one sets Text18 from its own field before
-        ' drawing. For a value outside 1 to 8, no view is redrawn and Text18 keeps its previous
+        ' Only the branch equal to Short30 runs; each one sets SelectedPaletteName from its own field before
+        ' drawing. For a value outside 1 to 8, no view is redrawn and SelectedPaletteName keeps its previous
         ' value.
         If EncoderState.Short30 = 1 Then
-            EncoderState.Text18 = EncoderState.Text26
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
             My.Forms.dlgPalette.DrawBMP_Paletter_1()
         End If
         If EncoderState.Short30 = 2 Then
-            EncoderState.Text18 = EncoderState.Text27
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
             My.Forms.dlgPalette.DrawBMP_Paletter_2()
         End If
         If EncoderState.Short30 = 3 Then
-            EncoderState.Text18 = EncoderState.Text28
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
             My.Forms.dlgPalette.DrawBMP_Paletter_3()
         End If
         If EncoderState.Short30 = 4 Then
-            EncoderState.Text18 = EncoderState.Text29
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
             My.Forms.dlgPalette.DrawBMP_Paletter_4()
         End If
         If EncoderState.Short30 = 5 Then
-            EncoderState.Text18 = EncoderState.Text30
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
             My.Forms.dlgPalette.DrawBMP_Paletter_5()
         End If
         If EncoderState.Short30 = 6 Then
-            EncoderState.Text18 = EncoderState.Text31
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
             My.Forms.dlgPalette.DrawBMP_Paletter_6()
         End If
         If EncoderState.Short30 = 7 Then
-            EncoderState.Text18 = EncoderState.Text32
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
             My.Forms.dlgPalette.DrawBMP_Paletter_7()
         End If
         If EncoderState.Short30 = 8 Then
-            EncoderState.Text18 = EncoderState.Text33
+            EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
             My.Forms.dlgPalette.DrawBMP_Paletter_8()
         End If
 
@@ -406,8 +406,8 @@ Partial Public Class dlgCreatePalette
 
     Private Sub OpenPaletteEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        EncoderState.Text34 = ""
-        EncoderState.Text35 = ""
+        EncoderState.NewPaletteFilePath = ""
+        EncoderState.NewPaletteFileName = ""
         My.Forms.dlgCreatePalette.ShowDialog()
 
     End Sub
@@ -433,9 +433,9 @@ Partial Public Class dlgCreatePalette
                 ProcessChannelsWithPrompt()
             End If
 
-            ' This copies whatever file Text25 names after the processing call above, so the
+            ' This copies whatever file ActivePaletteFilePath names after the processing call above, so the
             ' processing must run before the copy.
-            FileCopy(EncoderState.Text25, SaveDialog.FileName)
+            FileCopy(EncoderState.ActivePaletteFilePath, SaveDialog.FileName)
         End If
 
     End Sub

@@ -91,7 +91,7 @@ err_:
 
         UpdateLanguage()
 
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim culture As New System.Globalization.CultureInfo("en-GB")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
         '----------------------------------------------------------------------------------------------------------------------------------------------
@@ -242,7 +242,7 @@ err_:
 
         a1 = EncoderState.SampleCount - 1
         Dim Hl = FreeFile()
-        FileOpen(Hl, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(Hl, EncoderState.WorkFilePath, OpenMode.Binary)
 
         pData = File.OpenWrite(SignalBuffers.FileTitle)
 
@@ -363,9 +363,9 @@ Errorn:
             myMainForm.GetValue()
             ' Later reads use the cropped temp file as the source. A second crop therefore indexes
             ' into the already shortened profile.
-            EncoderState.Text12 = myMainForm.lblTempF.Text
-            EncoderState.Text12 = EncoderState.Text12
-            EncoderState.Text25 = myMainForm.lblPalette.Text
+            EncoderState.WorkFilePath = myMainForm.lblTempF.Text
+            EncoderState.WorkFilePath = EncoderState.WorkFilePath
+            EncoderState.ActivePaletteFilePath = myMainForm.lblPalette.Text
 
             myMainForm.RedrawPalBMP()
             myMainForm.UppdateGPS_positions()

@@ -155,7 +155,7 @@ Public Class dlgCut
 
 
         Dim FL As Integer = FreeFile()
-        FileOpen(FL, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FL, EncoderState.WorkFilePath, OpenMode.Binary)
         On Error GoTo NoPart
         hFilef = File.OpenWrite(SignalBuffers.FileTitle)
 
@@ -347,9 +347,9 @@ NoPart:
             mForm.lblTempF.Text = SignalBuffers.FileTitle
             mForm.GetValue()
             ' Points the source at the temp file, so a later cut reads the already cut data.
-            EncoderState.Text12 = mForm.lblTempF.Text
-            EncoderState.Text12 = EncoderState.Text12
-            EncoderState.Text25 = mForm.lblPalette.Text
+            EncoderState.WorkFilePath = mForm.lblTempF.Text
+            EncoderState.WorkFilePath = EncoderState.WorkFilePath
+            EncoderState.ActivePaletteFilePath = mForm.lblPalette.Text
             mForm.RedrawPalBMP()
             mForm.UppdateGPS_positions()
             mForm.REDRAW_B()
@@ -387,7 +387,7 @@ NoForm:
 
     Private Sub dlgCut_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        lblFname.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFname.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         StatusMessages.StatusText = "Filedlg"
         StatusMessages.Show2()
         Me.Text = StatusMessages.Value2

@@ -762,7 +762,7 @@ PROC_ERR:
         Call picGRuller_Set()
         picGRuller.Invalidate()
         picFFT.Invalidate()
-        Me.Text = StringTable.DecodeString(66322) & My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Me.Text = StringTable.DecodeString(66322) & My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
     End Sub
 
     ''' <summary>
@@ -977,7 +977,7 @@ PROC_ERR:
         FooterX = PageLeft + GraphWidth / 2
         FooterY = PageTop + GraphHeight + 33
         e.Graphics.DrawString(FooterText, New Font(StringTable.DecodeString(66240), 10, FontStyle.Regular), Brushes.Black, FooterX, FooterY)
-        lblPRINT.Text = EncoderState.Text43
+        lblPRINT.Text = EncoderState.OpenedFileName
         FooterText = lblPRINT.Text
         ' lblPRINT only measures this line so it can be centred on the graph's midpoint.
         FooterX = FooterX - lblPRINT.Width / 2
@@ -1053,8 +1053,8 @@ PROC_ERR:
         SF.Filter = filter & "|" & filter1 & "|" & filter2 & "|" & filter3 & "|" & filter4
         Dim SaveResult As DialogResult = SF.ShowDialog()
         If (SaveResult = DialogResult.OK) And (SF.FileName <> "") Then
-            EncoderState.Text62 = SF.FileName
-            Select Case System.IO.Path.GetExtension(EncoderState.Text62)
+            EncoderState.ImageSaveFolder = SF.FileName
+            Select Case System.IO.Path.GetExtension(EncoderState.ImageSaveFolder)
                 ' Short50 indexes formats in the order GetImage checks them: Bmp, Gif, Png, Jpeg,
                 ' Tiff. An extension that matches none keeps the previous Short50.
                 Case StringTable.DecodeString(54449) : EncoderState.Short50 = 0
@@ -1087,11 +1087,11 @@ PROC_ERR:
         bmp = SaveBMP()
 
 
-        If EncoderState.Short50 = 0 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Bmp)
-        If EncoderState.Short50 = 1 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Gif)
-        If EncoderState.Short50 = 2 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Png)
-        If EncoderState.Short50 = 3 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Jpeg)
-        If EncoderState.Short50 = 4 Then bmp.Save(EncoderState.Text62, System.Drawing.Imaging.ImageFormat.Tiff)
+        If EncoderState.Short50 = 0 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Bmp)
+        If EncoderState.Short50 = 1 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Gif)
+        If EncoderState.Short50 = 2 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Png)
+        If EncoderState.Short50 = 3 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Jpeg)
+        If EncoderState.Short50 = 4 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Tiff)
         bmp.Dispose()
 
         Beep()

@@ -47,7 +47,7 @@ Partial Public Class dlgFilters
         Dim toInt As Short
         infile = FreeFile
 
-        FileSystem.FileOpen(infile, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileSystem.FileOpen(infile, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         _outputStream = File.OpenWrite(_tempFilePath)
 
         toInt = EncoderState.SampleCount + 4 - 1
@@ -228,11 +228,11 @@ Partial Public Class dlgFilters
         _outputStream.Close()
         ReDim _copyBuffer(0)
 
-        ' In interactive runs the temp path is handed back through Text12 and the dialog closes
+        ' In interactive runs the temp path is handed back through WorkFilePath and the dialog closes
         ' without refreshing the main view.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                EncoderState.Text12 = _tempFilePath
+                EncoderState.WorkFilePath = _tempFilePath
                 Me.Cursor = Cursors.Default
                 Me.Close()
                 Exit Sub
@@ -240,8 +240,8 @@ Partial Public Class dlgFilters
         End If
 
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = _tempFilePath
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = _tempFilePath
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
 
         End If
         If Not RunFlags.IsCancelled Then
@@ -268,10 +268,10 @@ Partial Public Class dlgFilters
                 EncoderState.TotalTraceCount = EncoderState.WrittenTraceCount
                 F.lblTempF.Text = _tempFilePath
                 F.GetValue()
-                EncoderState.Text12 = F.lblTempF.Text
+                EncoderState.WorkFilePath = F.lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = F.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = F.lblPalette.Text
                 F.RedrawPalBMP()
 
                 F.REDRAW_B()
@@ -295,10 +295,10 @@ L0:
 
                 F.lblSampl.Text = CStr(EncoderState.SampleCount)
                 F.lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
-                EncoderState.Text12 = F.lblTempF.Text
+                EncoderState.WorkFilePath = F.lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = F.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = F.lblPalette.Text
                 F.RedrawPalBMP()
 
                 F.REDRAW_B()

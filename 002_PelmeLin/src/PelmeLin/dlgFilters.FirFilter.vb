@@ -35,7 +35,7 @@ Partial Public Class dlgFilters
         _tapCount = 4
 
         FileNum = FreeFile()
-        FileOpen(FileNum, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(FileNum, App.Globals.WorkFilePath, OpenMode.Binary)
 
         _outputStream = File.OpenWrite(_tempFilePath)
         fn = App.Globals.SampleCount + 4 - 1
@@ -206,7 +206,7 @@ Partial Public Class dlgFilters
         ' refreshing the main window or setting DialogResult.
         If App.RunFlags.IsInteractive = True And App.RunFlags.SuppressResult = False Then
             If App.RunFlags.SuppressResult = False Then
-                App.Globals.Text12 = _tempFilePath
+                App.Globals.WorkFilePath = _tempFilePath
 
                 Me.Cursor = Cursors.Default
                 Me.Close()
@@ -215,8 +215,8 @@ Partial Public Class dlgFilters
         End If
 
         If App.RunFlags.IsCancelled = True Then
-            App.Globals.Text12 = _tempFilePath
-            My.Forms.dlgBath.Label1.Text = App.Globals.Text12
+            App.Globals.WorkFilePath = _tempFilePath
+            My.Forms.dlgBath.Label1.Text = App.Globals.WorkFilePath
         End If
 
         If App.RunFlags.IsCancelled = False Then
@@ -240,10 +240,10 @@ Partial Public Class dlgFilters
                 App.Globals.TotalTraceCount = App.Globals.WrittenTraceCount
                 fmM.lblTempF.Text = _tempFilePath
                 fmM.GetValue()
-                App.Globals.Text12 = fmM.lblTempF.Text
+                App.Globals.WorkFilePath = fmM.lblTempF.Text
                 Application.DoEvents()
-                App.Globals.Text12 = App.Globals.Text12
-                App.Globals.Text25 = fmM.lblPalette.Text
+                App.Globals.WorkFilePath = App.Globals.WorkFilePath
+                App.Globals.ActivePaletteFilePath = fmM.lblPalette.Text
 
                 fmM.RedrawPalBMP() : fmM.REDRAW_B() : fmM.RedrawAscan_Processing()
             End If
@@ -274,11 +274,11 @@ Quit:
                 fmM.lblSampl.Text = App.Globals.SampleCount
                 fmM.lblRange.Text = Format(App.Globals.TimeRangeNs, App.StringTable.DecodeString(20620))
 
-                App.Globals.Text12 = fmM.lblTempF.Text
+                App.Globals.WorkFilePath = fmM.lblTempF.Text
 
                 Application.DoEvents()
-                App.Globals.Text12 = App.Globals.Text12
-                App.Globals.Text25 = fmM.lblPalette.Text
+                App.Globals.WorkFilePath = App.Globals.WorkFilePath
+                App.Globals.ActivePaletteFilePath = fmM.lblPalette.Text
 
                 fmM.RedrawPalBMP() : fmM.REDRAW_B()
                 fmM.RedrawAscan_Processing()

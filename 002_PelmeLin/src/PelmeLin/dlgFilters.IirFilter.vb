@@ -19,7 +19,7 @@ Partial Public Class dlgFilters
 
         Dim FileStr As Integer
         FileStr = FreeFile()
-        FileOpen(FileStr, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FileStr, EncoderState.WorkFilePath, OpenMode.Binary)
         _outputStream = File.OpenWrite(_tempFilePath)
 
         Dim ii As Int16
@@ -169,15 +169,15 @@ Partial Public Class dlgFilters
         ' DialogResult is never set.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                EncoderState.Text12 = _tempFilePath
+                EncoderState.WorkFilePath = _tempFilePath
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 Exit Sub
             End If
         End If
 
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = _tempFilePath
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = _tempFilePath
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
 
 
@@ -203,8 +203,8 @@ Partial Public Class dlgFilters
                     EncoderState.TotalTraceCount = EncoderState.WrittenTraceCount
                     .lblTempF.Text = _tempFilePath
                     Call .GetValue()
-                    EncoderState.Text12 = .lblTempF.Text
-                    EncoderState.Text25 = .lblPalette.Text
+                    EncoderState.WorkFilePath = .lblTempF.Text
+                    EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                     Call .REDRAW_B()
                     Call .RedrawAscan_Processing()
@@ -234,10 +234,10 @@ DONE:
             With CType(EncoderState.ActiveScanForm, MainForm)
                 .lblSampl.Text = EncoderState.SampleCount
                 .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
-                EncoderState.Text12 = .lblTempF.Text
+                EncoderState.WorkFilePath = .lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
                 Call .RedrawPalBMP()
                 Call .REDRAW_B()
                 Call .RedrawAscan_Processing()

@@ -94,7 +94,7 @@ Partial Public Class dlgFilters
         If App.RunFlags.IsCancelled = False Then
             If TypeOf App.Globals.ActiveScanForm Is MainForm Then
                 Dim mfrm As MainForm = App.Globals.ActiveScanForm
-                mfrm.lblTempF.Text = App.Globals.Text12
+                mfrm.lblTempF.Text = App.Globals.WorkFilePath
             End If
         End If
 
@@ -106,7 +106,7 @@ Partial Public Class dlgFilters
 
         App.StatusMessages.StatusText = App.StringTable.DecodeString(17913)
         App.StatusMessages.Show2()
-        Me.Text = App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + My.Computer.FileSystem.GetName(App.Globals.Text23)
+        Me.Text = App.StatusMessages.Value2 + App.StringTable.DecodeString(3773) + My.Computer.FileSystem.GetName(App.Globals.OpenedFilePath)
 
         Dim cCulture As CultureInfo
         cCulture = New CultureInfo(App.StringTable.DecodeString(7128))

@@ -167,7 +167,7 @@ Partial Public Class dlgFilters
 
         e.Graphics.DrawString(trimmedTitle, New Font(App.StringTable.DecodeString(66240), 10, FontStyle.Regular), Brushes.Black, xTile, trimmedY)
 
-        lblPRINT.Text = App.Globals.Text43
+        lblPRINT.Text = App.Globals.OpenedFileName
         trimmedTitle = lblPRINT.Text
 
         ' Shifted left by half of lblPRINT's width so the text sits near the plot centre.

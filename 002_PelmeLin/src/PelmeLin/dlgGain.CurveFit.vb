@@ -359,7 +359,7 @@ Partial Public Class dlgGain
 
         GText = GainPoint10.Text
 
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             ' Assigning Text raises this handler again. The nested call sees text without the
             ' replaced string, so it runs the update once and does not recurse further.
             If GText.Contains(StringTable.DecodeString(4852)) Then
@@ -458,7 +458,7 @@ err_ex:
 
         GText = GainPoint9.Text
 
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             If GText.Contains(StringTable.DecodeString(4852)) Then
                 GText = GText.Replace(StringTable.DecodeString(4852), StringTable.DecodeString(6080))
                 GainPoint9.Text = GText

@@ -55,7 +55,7 @@ Partial Public Class dlgGain
             End If
             Dim fn As Integer
             fn = FreeFile()
-            FileOpen(fn, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(fn, EncoderState.WorkFilePath, OpenMode.Binary)
             EncoderState.TraceFileLength = LOF(fn)
             FileClose(fn)
             ' Each trace holds SampleCount + 4 four-byte values. For example, 1,040,000 bytes with
@@ -68,7 +68,7 @@ Partial Public Class dlgGain
             _dataScale = _baselineY / _upperLimit
             Dim Mf As MainForm = EncoderState.ActiveScanForm
             _amountSteps = Mf.lblAmountSteps_Time.Text
-            fileName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+            fileName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             picLRuler.Left = picAscan.Left - picLRuler.Width
             picLRuler.Top = picAscan.Top - _rulerMargin
             picLRuler.Height = picAscan.Height + _rulerMargin * 2

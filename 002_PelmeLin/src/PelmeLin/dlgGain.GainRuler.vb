@@ -17,12 +17,12 @@ Partial Public Class dlgGain
             Dim i As Short
             Dim inputText As String = GainPoint7.Text
             _currentText = inputText
-            If Not App.Globals.Flag03 Then
+            If Not App.Globals.UsesDecimalComma Then
                 If inputText.Contains(App.StringTable.DecodeString(4852)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            If App.Globals.Flag03 Then
+            If App.Globals.UsesDecimalComma Then
                 If inputText.Contains(App.StringTable.DecodeString(6080)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
@@ -65,12 +65,12 @@ L0:
             Dim i As Short
             Dim inputText As String = GainPoint8.Text
             _currentText = inputText
-            If Not App.Globals.Flag03 Then
+            If Not App.Globals.UsesDecimalComma Then
                 If inputText.Contains(App.StringTable.DecodeString(4852)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
             End If
-            If App.Globals.Flag03 Then
+            If App.Globals.UsesDecimalComma Then
                 If inputText.Contains(App.StringTable.DecodeString(6080)) Then
                     _currentText = inputText.Replace(App.StringTable.DecodeString(6080), App.StringTable.DecodeString(4852))
                 End If
@@ -272,7 +272,7 @@ L0:
         intFile = FreeFile()
         Dim ByteRead, nByte, At As Long
         Dim Point1, Point2, Point3, Point4 As Single
-        FileOpen(intFile, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(intFile, App.Globals.WorkFilePath, OpenMode.Binary)
         Dim Lens = LOF(intFile)
         Dim Data_Len = Lens
         _peakWindowSize = CInt(App.Globals.SampleCount / 10)

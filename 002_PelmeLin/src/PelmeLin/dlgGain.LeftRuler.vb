@@ -315,7 +315,7 @@ L0:
         ' trace.
         ReDim _echoWeights(upperBound)
         fileNumber = FreeFile()
-        FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(fileNumber, App.Globals.WorkFilePath, OpenMode.Binary)
         ' Each trace record holds SampleCount + 4 Singles of 4 bytes, and FileGet positions are
         ' 1-based, hence the + 1. For example, SampleCount = 512 gives 2064-byte records, so trace
         ' Long22 = 3 starts at byte 6193.

@@ -32,16 +32,16 @@ Partial Public Class dlgGain
         Array.Copy(_ascanData, _ascanBackup, App.Globals.SampleCount)
 
         _currentText = GainPoint1.Text
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
-                ' With Flag03 clear, dots become commas only when a comma is already present.
+                ' With UsesDecimalComma clear, dots become commas only when a comma is already present.
                 ' "1.5" stays as typed, while "1,2.5" becomes "1,2,5".
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        ' With Flag03 set, every dot becomes a comma, so "1.5" is parsed as "1,5". CSng reads the
+        ' With UsesDecimalComma set, every dot becomes a comma, so "1.5" is parsed as "1,5". CSng reads the
         ' result using the current culture.
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
@@ -107,12 +107,12 @@ Err_:
 
         _currentText = GainPoint2.Text
 
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
@@ -171,12 +171,12 @@ Err_:
         Dim GainPoint As Int16
 
         _currentText = GainPoint3.Text
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
@@ -230,12 +230,12 @@ Err_:
         Dim GainPoint As Int16
 
         _currentText = GainPoint4.Text
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
@@ -288,12 +288,12 @@ Err_:
         Dim i As Int16 = 4
         Dim GainPoint As Int16
         _currentText = GainPoint5.Text
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
@@ -347,12 +347,12 @@ Err_:
         Dim i As Int16 = 5
         Dim GainPoint As Int16
         _currentText = GainPoint6.Text
-        If App.Globals.Flag03 = False Then
+        If App.Globals.UsesDecimalComma = False Then
             If _currentText.Contains(",") Then
                 _currentText = _currentText.Replace(".", ",")
             End If
         End If
-        If App.Globals.Flag03 Then
+        If App.Globals.UsesDecimalComma Then
             If _currentText.Contains(".") Then
                 _currentText = _currentText.Replace(".", ",")
             End If

@@ -6,7 +6,7 @@ Namespace PelmeLin
         Inherits System.Windows.Forms.Form
 
         ''' <summary>
-        ''' Applies the gain curve to every trace of the file named by Text12 and writes the result
+        ''' Applies the gain curve to every trace of the file named by WorkFilePath and writes the result
         ''' to a new temp file. The result then goes to the caller, to ScanViewHost or to MainForm,
         ''' and the settings may be added as a macro line. On Error Resume Next below makes any
         ''' failing statement fall through to the next one.
@@ -31,7 +31,7 @@ Namespace PelmeLin
             Dim Str$ = My.Computer.FileSystem.GetName(SignalBuffers.FileTitle)
 
             Dim F1% = FreeFile()
-            FileOpen(F1%, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(F1%, EncoderState.WorkFilePath, OpenMode.Binary)
             _dataStream = File.OpenWrite(SignalBuffers.FileTitle)
 
             Dim FLen&
@@ -185,17 +185,17 @@ Namespace PelmeLin
 
             If RunFlags.IsInteractive = True And RunFlags.SuppressResult = False Then
                 If RunFlags.SuppressResult = False Then
-                    ' The interactive caller receives the temp file path through Text12, and the
+                    ' The interactive caller receives the temp file path through WorkFilePath, and the
                     ' dialog closes without touching MainForm or the macro list.
-                    EncoderState.Text12 = SignalBuffers.FileTitle
+                    EncoderState.WorkFilePath = SignalBuffers.FileTitle
                     Me.Close()
                     Exit Sub
                 End If
             End If
 
             If RunFlags.IsCancelled = True Then
-                EncoderState.Text12 = SignalBuffers.FileTitle
-                My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+                EncoderState.WorkFilePath = SignalBuffers.FileTitle
+                My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
             End If
 
             If RunFlags.IsCancelled = False Then
@@ -217,14 +217,14 @@ Namespace PelmeLin
                         .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                         .lblAmScans.Text = EncoderState.TotalTraceCount
                         .lblTempF.Text = SignalBuffers.FileTitle
-                        ' GetValue runs before Text12 is read back from lblTempF, so Text12
+                        ' GetValue runs before WorkFilePath is read back from lblTempF, so WorkFilePath
                         ' follows whatever the form holds after GetValue.
                         .GetValue()
-                        EncoderState.Text12 = .lblTempF.Text
+                        EncoderState.WorkFilePath = .lblTempF.Text
                         Application.DoEvents()
 
-                        EncoderState.Text12 = EncoderState.Text12
-                        EncoderState.Text25 = .lblPalette.Text
+                        EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                        EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                         .RedrawPalBMP()
                         .REDRAW_B()
@@ -457,11 +457,11 @@ GainStopped:
                         .lblSampl.Text = EncoderState.SampleCount
                         .lblRange.Text = Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620))
                         .GetValue()
-                        EncoderState.Text12 = .lblTempF.Text
+                        EncoderState.WorkFilePath = .lblTempF.Text
                         Application.DoEvents()
 
-                        EncoderState.Text12 = EncoderState.Text12
-                        EncoderState.Text25 = .lblPalette.Text
+                        EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                        EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                         .RedrawPalBMP()
                         .REDRAW_B()

@@ -157,13 +157,13 @@ Partial Public Class dlgGain
     End Sub
 
     ''' <summary>
-    ''' Loads trace Long22 of the working file Text12 into _ascanData for the preview. A record is
+    ''' Loads trace Long22 of the working file WorkFilePath into _ascanData for the preview. A record is
     ''' SampleCount samples plus 4 trailer Singles, and FileGet positions are 1-based.
     ''' </summary>
     Private Sub CreatAscan_Array()
         Dim fileNumber As Integer = FreeFile()
         ReDim _ascanData(CInt(App.Globals.SampleCount + 3))
-        FileOpen(fileNumber, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(fileNumber, App.Globals.WorkFilePath, OpenMode.Binary)
         FileGet(fileNumber, _ascanData, App.Globals.Long22 * ((App.Globals.SampleCount + 4) * 4) + 1)
         FileClose(fileNumber)
     End Sub

@@ -42,7 +42,7 @@ Public Class dlgGorCrop
         ' culture of the thread running this dialog is not changed.
         Dim ci As New System.Globalization.CultureInfo("en-US")
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = ci
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             ' Start is clamped to 0 and end to the full range TimeRangeNs. The box is only prefilled
             ' when the end exceeds the start.
@@ -103,7 +103,7 @@ Public Class dlgGorCrop
         chEND_L = EncoderState.SampleCount - 1
 
         ch = FreeFile()
-        FileOpen(ch, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(ch, EncoderState.WorkFilePath, OpenMode.Binary)
 
         fstr = File.OpenWrite(SignalBuffers.FileTitle)
         slen = SignalBuffers.EndSample - SignalBuffers.StartSample + 1
@@ -232,9 +232,9 @@ aaa:
                 .lblAmScans.Text = CStr(EncoderState.TotalTraceCount)
                 .GetValue()
                 ' The temp file becomes the source, so a later crop reads the already cut traces.
-                EncoderState.Text12 = .lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = .lblPalette.Text
+                EncoderState.WorkFilePath = .lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = .lblPalette.Text
                 .RedrawPalBMP()
                 .UppdateGPS_positions()
                 .REDRAW_B()

@@ -5,17 +5,17 @@ Public Class dlgImportFile
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        Flag05 = True
+        StopRequested = True
         ' Cancel re-enables the main window's menu and toolbar.
         MDIParent1.MenuStrip.Enabled = True
         MDIParent1.ToolStrip.Enabled = True
-        Flag19 = False
+        LoadSucceeded = False
 
     End Sub
 
     Private Sub dlgImportFile_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Text43 = My.Computer.FileSystem.GetName(Text23)
+        OpenedFileName = My.Computer.FileSystem.GetName(OpenedFilePath)
 
         StatusMessages.StatusText = "VAR_dlgImportFile"
         StatusMessages.Show2()
@@ -26,7 +26,7 @@ Public Class dlgImportFile
         StatusMessages.Show2()
         Button1.Text = StatusMessages.Value2
 
-        Me.Text = sTitle & ": " & Text43
+        Me.Text = sTitle & ": " & OpenedFileName
 
         Me.WindowState = FormWindowState.Normal
 

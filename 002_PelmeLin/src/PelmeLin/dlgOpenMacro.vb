@@ -328,10 +328,10 @@ Public Class dlgOpenMacro
         Next so
         param = sp.Split(","c)
         RunFlags.Style = CByte(param(0))
-        If Not EncoderState.Flag03 Then
+        If Not EncoderState.UsesDecimalComma Then
             p = param(1)
             q = p
-            ' When Flag03 is False, a trailing "f" float suffix is removed before conversion, so
+            ' When UsesDecimalComma is False, a trailing "f" float suffix is removed before conversion, so
             ' "2.5f" reads as 2.5.
             If p.Contains("f") Then
                 q = p.Replace("f", "")
@@ -413,7 +413,7 @@ Public Class dlgOpenMacro
             k = so + 3
             vals(so) = par(k)
         Next
-        If Not EncoderState.Flag03 Then
+        If Not EncoderState.UsesDecimalComma Then
             For so = 0 To RunFlags.SelectedGainPoints - 1
                 p = vals(so)
                 q = p
@@ -503,7 +503,7 @@ Public Class dlgOpenMacro
             c = str.Substring(so, 1)
             sp &= c
         Next so
-        If Not EncoderState.Flag03 Then
+        If Not EncoderState.UsesDecimalComma Then
             p = sp
             q = sp
             If p.Contains("f") Then
@@ -634,7 +634,7 @@ Public Class dlgOpenMacro
         Next so
         Dim param As String()
         param = sp.Split(","c)
-        If Not EncoderState.Flag03 Then
+        If Not EncoderState.UsesDecimalComma Then
             For i = 0 To 2
                 If i = 0 Then
                     Dim p As String = param(0)
@@ -722,7 +722,7 @@ Public Class dlgOpenMacro
             StatusMessages.Show2()
             StatusMessages.PreviousMessage = StatusMessages.Value2
             lblFun.Text = StatusMessages.PreviousMessage
-            If Not EncoderState.Flag03 Then
+            If Not EncoderState.UsesDecimalComma Then
                 Dim p As String = f(1)
                 Dim q As String = f(1)
                 If p.Contains("f") Then

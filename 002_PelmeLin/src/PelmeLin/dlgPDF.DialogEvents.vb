@@ -22,16 +22,16 @@ Partial Public Class dlgPDF
         Next
         If cmbF.SelectedIndex < 0 Then cmbF.SelectedIndex = 1
         cmbRes.SelectedIndex = Math.Max(0, cmbRes.Items.IndexOf(CStr(App.Globals.Short47)))
-        txtPath.Text = App.Globals.Text56
+        txtPath.Text = App.Globals.PdfOutputFolder
         TextBox4.Text = App.GeneralSettings.UserName
         TextBox3.Text = App.GeneralSettings.LanguageCode
-        txtPDFName.Text = System.IO.Path.GetFileNameWithoutExtension(App.Globals.Text23)
+        txtPDFName.Text = System.IO.Path.GetFileNameWithoutExtension(App.Globals.OpenedFilePath)
         _caption = txtPDFName.Text
         ' The working file (SampleCount + 4 Singles per trace) and the sample window shown in the main
         ' form are printed with its palette and amplitude scale; one trace per unit.
         UseAlternateSource = True
-        DataFilePath = App.Globals.Text12
-        PaletteFilePath = App.Globals.Text25
+        DataFilePath = App.Globals.WorkFilePath
+        PaletteFilePath = App.Globals.ActivePaletteFilePath
         Scale = App.Globals.AmplitudeMax
         _channelCount = CShort(App.Globals.SampleCount)
         _multiplier = 1
@@ -263,7 +263,7 @@ errorhandler:
         If App.TextSettings.ShowGrid = True Then
             output = App.TextSettings.DisplayAuthor & App.StringTable.DecodeString(11907) & App.StatusMessages.PdfFolderName & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
         Else
-            output = App.Globals.Text56 & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
+            output = App.Globals.PdfOutputFolder & App.StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & App.StringTable.DecodeString(62453)
         End If
 
         If (My.Computer.FileSystem.FileExists(output)) Then
@@ -388,23 +388,23 @@ errorhandler:
         DirectoryBrowser.Description = App.StatusMessages.Value2
         If DirectoryBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then
             txtPath.Text = DirectoryBrowser.SelectedPath
-            App.Globals.Text56 = txtPath.Text
+            App.Globals.PdfOutputFolder = txtPath.Text
             RefreshOutputName()
         End If
     End Sub
     Private Sub RefreshOutputName()
-        Dim Source As String = App.Globals.Text01
+        Dim Source As String = App.Globals.IniFilePath
         Dim Dest As String = App.StringTable.DecodeString(50190)
         Dim Name As String = App.StringTable.DecodeString(51350)
         Dim s As String = CStr(CInt(App.TimingSettings.TimingFlagA))
-        ' Three keys go into the same section of the file named by Text01: both timing flags as
+        ' Three keys go into the same section of the file named by IniFilePath: both timing flags as
         ' whole numbers and the output folder. The return values are not checked.
         Dim ss As String = CStr(App.IniFile.WriteIniString(Dest, Name, s, Source))
         Name = App.StringTable.DecodeString(51359)
         s = CStr(CInt(App.TimingSettings.TimingFlagB))
         ss = CStr(App.IniFile.WriteIniString(Dest, Name, s, Source))
         Name = App.StringTable.DecodeString(62856)
-        s = App.Globals.Text56
+        s = App.Globals.PdfOutputFolder
         ss = CStr(App.IniFile.WriteIniString(Dest, Name, s, Source))
     End Sub
     Private Sub ConfigurePens()

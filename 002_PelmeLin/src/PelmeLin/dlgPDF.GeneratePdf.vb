@@ -167,7 +167,7 @@ Partial Public Class dlgPDF
                 My.Forms.MDIParent1.treeFiles.Refresh()
                 ShowPdfChild(tmpPDFName)
             Else
-                tmpPDFName = EncoderState.Text56 & StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & StringTable.DecodeString(62453)
+                tmpPDFName = EncoderState.PdfOutputFolder & StringTable.DecodeString(11907) & Trim(txtPDFName.Text) & StringTable.DecodeString(62453)
                 _pdfDocument.SaveToFile(tmpPDFName, True)
             End If
 

@@ -64,7 +64,7 @@ Partial Public Class dlgPDF
         ' nothing is copied or shown.
         If PdfOpenDialog.FileName <> "" Then
             GeneralSettings.ThemeName = My.Computer.FileSystem.GetName(PdfOpenDialog.FileName)
-            Dim xml As String = EncoderState.Text44 & StringTable.DecodeString(52382) & My.Computer.FileSystem.GetName(PdfOpenDialog.FileName)
+            Dim xml As String = EncoderState.InstallFolder & StringTable.DecodeString(52382) & My.Computer.FileSystem.GetName(PdfOpenDialog.FileName)
             FileCopy(PdfOpenDialog.FileName, xml)
             GeneralSettings.ProfileName = xml
             ' Image.FromFile keeps the file open until the image is disposed, so the loaded logo

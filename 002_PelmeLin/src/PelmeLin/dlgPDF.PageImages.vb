@@ -244,7 +244,7 @@ Partial Public Class dlgPDF
             startByte = 1
         End If
         fileHandle_temp = FreeFile()
-        FileOpen(fileHandle_temp, App.Globals.Text12, OpenMode.Binary)
+        FileOpen(fileHandle_temp, App.Globals.WorkFilePath, OpenMode.Binary)
         ' If the buffer is larger than the file, it is cut down to the number of whole Singles the
         ' file holds, minus one for the VB upper bound.
         If _sampleBuffer.Length * 4 > LOF(fileHandle_temp) Then

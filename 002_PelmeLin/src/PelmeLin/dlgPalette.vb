@@ -6,8 +6,8 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Dialog showing one palette preview for each of eight layers. Selection state lives in shared
-''' EncoderState fields: Short30 is the selected layer (1 to 8), Text26 to Text33 are the layers'
-''' file names, Short22 to Short29 are their per-layer numbers, and Text25 is the full path of the
+''' EncoderState fields: Short30 is the selected layer (1 to 8), PaletteLayer1Name to PaletteLayer8Name are the layers'
+''' file names, Short22 to Short29 are their per-layer numbers, and ActivePaletteFilePath is the full path of the
 ''' selected file.
 ''' </summary>
 Public Class dlgPalette
@@ -96,25 +96,25 @@ Public Class dlgPalette
         ' For example, Palette1Box at (19, 22), 142 × 20, gives a frame at (17, 20), 146 × 24.
         PictureBox1.Height = Palette1Box.Height + 4
         PictureBox1.Width = Palette1Box.Width + 4
-        ' Short30 is set from whichever layer's file name equals Text18, and if several match, the
+        ' Short30 is set from whichever layer's file name equals SelectedPaletteName, and if several match, the
         ' last one wins. If none matches, Short30 keeps its old value and the frame stays where
         ' the designer placed it, near the eighth box.
-        If EncoderState.Text18 = EncoderState.Text26 Then EncoderState.Short30 = 1 : PictureBox1.Top = Palette1Box.Top - 2 : PictureBox1.Left = Palette1Box.Left - 2
-        If EncoderState.Text18 = EncoderState.Text27 Then EncoderState.Short30 = 2 : PictureBox1.Top = Palette2Box.Top - 2 : PictureBox1.Left = Palette2Box.Left - 2
-        If EncoderState.Text18 = EncoderState.Text28 Then EncoderState.Short30 = 3 : PictureBox1.Top = Palette3Box.Top - 2 : PictureBox1.Left = Palette3Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short24)
-        If EncoderState.Text18 = EncoderState.Text29 Then EncoderState.Short30 = 4 : PictureBox1.Top = Palette4Box.Top - 2 : PictureBox1.Left = Palette4Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short25)
-        If EncoderState.Text18 = EncoderState.Text30 Then EncoderState.Short30 = 5 : PictureBox1.Top = Palette5Box.Top - 2 : PictureBox1.Left = Palette5Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short26)
-        If EncoderState.Text18 = EncoderState.Text31 Then EncoderState.Short30 = 6 : PictureBox1.Top = Palette6Box.Top - 2 : PictureBox1.Left = Palette6Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short27)
-        If EncoderState.Text18 = EncoderState.Text32 Then EncoderState.Short30 = 7 : PictureBox1.Top = Palette7Box.Top - 2 : PictureBox1.Left = Palette7Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short28)
-        If EncoderState.Text18 = EncoderState.Text33 Then EncoderState.Short30 = 8 : PictureBox1.Top = Palette8Box.Top - 2 : PictureBox1.Left = Palette8Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short29)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name Then EncoderState.Short30 = 1 : PictureBox1.Top = Palette1Box.Top - 2 : PictureBox1.Left = Palette1Box.Left - 2
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name Then EncoderState.Short30 = 2 : PictureBox1.Top = Palette2Box.Top - 2 : PictureBox1.Left = Palette2Box.Left - 2
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name Then EncoderState.Short30 = 3 : PictureBox1.Top = Palette3Box.Top - 2 : PictureBox1.Left = Palette3Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short24)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name Then EncoderState.Short30 = 4 : PictureBox1.Top = Palette4Box.Top - 2 : PictureBox1.Left = Palette4Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short25)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name Then EncoderState.Short30 = 5 : PictureBox1.Top = Palette5Box.Top - 2 : PictureBox1.Left = Palette5Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short26)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name Then EncoderState.Short30 = 6 : PictureBox1.Top = Palette6Box.Top - 2 : PictureBox1.Left = Palette6Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short27)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name Then EncoderState.Short30 = 7 : PictureBox1.Top = Palette7Box.Top - 2 : PictureBox1.Left = Palette7Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short28)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name Then EncoderState.Short30 = 8 : PictureBox1.Top = Palette8Box.Top - 2 : PictureBox1.Left = Palette8Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short29)
         ' Layers 1 and 2 set no status text above, so for them, or when nothing matched, the label
         ' falls back to Short31.
         If StatusLabel.Text = "" Then StatusLabel.Text = strT & " " & CStr(EncoderState.Short31)
 
-        ' This must stay after the eight DrawBMP_Paletter calls, which each overwrite Text25. It
-        ' puts Text25 back to the currently selected palette.
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text18
-        EncoderState.Text20 = EncoderState.Text25
+        ' This must stay after the eight DrawBMP_Paletter calls, which each overwrite ActivePaletteFilePath. It
+        ' puts ActivePaletteFilePath back to the currently selected palette.
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.SelectedPaletteName
+        EncoderState.Text20 = EncoderState.ActivePaletteFilePath
         Me.Visible = True
     End Sub
 
@@ -128,10 +128,10 @@ Public Class dlgPalette
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f1 As MainForm = EncoderState.ActiveScanForm
             ' A nonzero Short31 means the layer's palette file is regenerated through
-            ' DecodeLayerFiles. With zero, the existing file in Text25 is only redrawn.
+            ' DecodeLayerFiles. With zero, the existing file in ActivePaletteFilePath is only redrawn.
             If EncoderState.Short31 <> 0 Then
                 f1.lblTrN.Text = CStr(EncoderState.Short31)
-                f1.lblPalette.Text = EncoderState.Text25
+                f1.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 Call DecodeLayerFiles() 'Новая Прорисовка палитры
                 f1.RedrawPalBMP()
                 f1.GorBMP()
@@ -139,7 +139,7 @@ Public Class dlgPalette
                 f1.picPalette.Refresh()
             Else
                 Me.Cursor = Cursors.WaitCursor
-                f1.lblPalette.Text = EncoderState.Text25
+                f1.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 f1.RedrawPalBMP()
                 f1.REDRAW_B()
                 f1.GorBMP()
@@ -150,12 +150,12 @@ Public Class dlgPalette
         If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
             If EncoderState.Short31 <> 0 Then
                 My.Forms.RealMultiView.lblTrN.Text = CStr(EncoderState.Short31)
-                My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
+                My.Forms.RealMultiView.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 Call DecodeLayerFiles() 'Новая Прорисовка палитры
             Else
                 Me.Cursor = Cursors.WaitCursor
 
-                My.Forms.RealMultiView.lblPalette.Text = EncoderState.Text25
+                My.Forms.RealMultiView.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 My.Forms.RealMultiView.RedrawPalBMP()
                 My.Forms.RealMultiView.REDRAW_B()
             End If
@@ -183,7 +183,7 @@ Public Class dlgPalette
         Call PaletteCodec.SelectFilePath()
         Call PaletteCodec.ReadPaletteData()
         If EncoderState.Short31 <> 0 Then
-            PaletteCodec.LoadedFilePath = EncoderState.Text25
+            PaletteCodec.LoadedFilePath = EncoderState.ActivePaletteFilePath
             Call PaletteCodec.BuildRowTables()
 
             ' The target file is removed before the header block and channels are written. Those
@@ -281,17 +281,17 @@ Public Class dlgPalette
 
     ''' <summary>
     ''' Short31 is set before ApplyChanges, which branches on it. With zero the file is taken from
-    ''' the palette folder by name; otherwise the path is built from Text44, the decoded string and
+    ''' the palette folder by name; otherwise the path is built from InstallFolder, the decoded string and
     ''' that number. The other seven click handlers follow the same pattern.
     ''' </summary>
     Private Sub Palette1Box_Click(sender As Object, e As EventArgs) Handles Palette1Box.Click
         EncoderState.Short30 = 1
-        EncoderState.Text18 = EncoderState.Text26
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
         EncoderState.Short31 = EncoderState.Short22
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text26
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text26
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer1Name
         End If
         PictureBox1.Top = Palette1Box.Top - 2
         PictureBox1.Left = Palette1Box.Left - 2
@@ -300,12 +300,12 @@ Public Class dlgPalette
 
     Private Sub Palette2Box_Click(sender As Object, e As EventArgs) Handles Palette2Box.Click
         EncoderState.Short30 = 2
-        EncoderState.Text18 = EncoderState.Text27
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
         EncoderState.Short31 = EncoderState.Short23
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text27
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text27
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer2Name
         End If
         PictureBox1.Top = Palette2Box.Top - 2
         PictureBox1.Left = Palette2Box.Left - 2
@@ -314,12 +314,12 @@ Public Class dlgPalette
 
     Private Sub Palette3Box_Click(sender As Object, e As EventArgs) Handles Palette3Box.Click
         EncoderState.Short30 = 3
-        EncoderState.Text18 = EncoderState.Text28
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
         EncoderState.Short31 = EncoderState.Short24
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text28
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text28
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer3Name
         End If
         PictureBox1.Top = Palette3Box.Top - 2
         PictureBox1.Left = Palette3Box.Left - 2
@@ -328,12 +328,12 @@ Public Class dlgPalette
 
     Private Sub Palette4Box_Click(sender As Object, e As EventArgs) Handles Palette4Box.Click
         EncoderState.Short30 = 4
-        EncoderState.Text18 = EncoderState.Text29
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
         EncoderState.Short31 = EncoderState.Short25
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text29
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text29
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer4Name
         End If
         PictureBox1.Top = Palette4Box.Top - 2
         PictureBox1.Left = Palette4Box.Left - 2
@@ -342,12 +342,12 @@ Public Class dlgPalette
 
     Private Sub Palette5Box_Click(sender As Object, e As EventArgs) Handles Palette5Box.Click
         EncoderState.Short30 = 5
-        EncoderState.Text18 = EncoderState.Text30
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
         EncoderState.Short31 = EncoderState.Short26
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text30
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text30
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer5Name
         End If
         PictureBox1.Top = Palette5Box.Top - 2
         PictureBox1.Left = Palette5Box.Left - 2
@@ -356,12 +356,12 @@ Public Class dlgPalette
 
     Private Sub Palette6Box_Click(sender As Object, e As EventArgs) Handles Palette6Box.Click
         EncoderState.Short30 = 6
-        EncoderState.Text18 = EncoderState.Text31
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
         EncoderState.Short31 = EncoderState.Short27
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text31
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text31
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer6Name
         End If
         PictureBox1.Top = Palette6Box.Top - 2
         PictureBox1.Left = Palette6Box.Left - 2
@@ -370,12 +370,12 @@ Public Class dlgPalette
 
     Private Sub Palette7Box_Click(sender As Object, e As EventArgs) Handles Palette7Box.Click
         EncoderState.Short30 = 7
-        EncoderState.Text18 = EncoderState.Text32
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
         EncoderState.Short31 = EncoderState.Short28
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text32
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text32
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer7Name
         End If
         PictureBox1.Top = Palette7Box.Top - 2
         PictureBox1.Left = Palette7Box.Left - 2
@@ -384,12 +384,12 @@ Public Class dlgPalette
 
     Private Sub Palette8Box_Click(sender As Object, e As EventArgs) Handles Palette8Box.Click
         EncoderState.Short30 = 8
-        EncoderState.Text18 = EncoderState.Text33
+        EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
         EncoderState.Short31 = EncoderState.Short29
         If EncoderState.Short31 = 0 Then
-            EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text33
+            EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
         Else
-            EncoderState.Text25 = EncoderState.Text44 & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.Text33
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer8Name
         End If
         PictureBox1.Top = Palette8Box.Top - 2
         PictureBox1.Left = Palette8Box.Left - 2
@@ -520,7 +520,7 @@ Public Class dlgPalette
     End Sub
 
     ''' <summary>
-    ''' Rebuilds all eight previews. Like Load, it leaves Text25 on the eighth layer's file.
+    ''' Rebuilds all eight previews. Like Load, it leaves ActivePaletteFilePath on the eighth layer's file.
     ''' </summary>
     Public Sub UpdatePalette()
         Call GorBMP()
@@ -544,7 +544,7 @@ Public Class dlgPalette
             ' This leaves MyP set, and btnRestore_Click reuses the number for its own FileOpen
             ' right after this call.
             MyP = FreeFile() + 10
-            FileOpen(MyP, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(MyP, EncoderState.WorkFilePath, OpenMode.Binary)
             FileGet(MyP, bt, 1)
             FileClose(MyP)
         Catch ex As Exception
@@ -586,7 +586,7 @@ Public Class dlgPalette
     Private Sub btnEdit_Click(sender As System.Object, e As System.EventArgs) Handles btnEdit.Click
 
         ' The editor works on the currently selected file, which is passed through Text20.
-        EncoderState.Text20 = EncoderState.Text25
+        EncoderState.Text20 = EncoderState.ActivePaletteFilePath
         EncoderState.Flag26 = False
         Dim result As System.Windows.Forms.DialogResult = My.Forms.dlgCreatePalette.ShowDialog()
 
@@ -678,19 +678,19 @@ Public Class dlgPalette
                 End If
             End If
         End If
-        EncoderState.Text25 = strN
-        EncoderState.Text18 = My.Computer.FileSystem.GetName(strN)
+        EncoderState.ActivePaletteFilePath = strN
+        EncoderState.SelectedPaletteName = My.Computer.FileSystem.GetName(strN)
 
         ' Only the selected layer's name slot takes the new file. Its per-layer number (Short22 to
         ' Short29) is not changed here.
-        If EncoderState.Short30 = 1 Then EncoderState.Text26 = dlgDirectory
-        If EncoderState.Short30 = 2 Then EncoderState.Text27 = dlgDirectory
-        If EncoderState.Short30 = 3 Then EncoderState.Text28 = dlgDirectory
-        If EncoderState.Short30 = 4 Then EncoderState.Text29 = dlgDirectory
-        If EncoderState.Short30 = 5 Then EncoderState.Text30 = dlgDirectory
-        If EncoderState.Short30 = 6 Then EncoderState.Text31 = dlgDirectory
-        If EncoderState.Short30 = 7 Then EncoderState.Text32 = dlgDirectory
-        If EncoderState.Short30 = 8 Then EncoderState.Text33 = dlgDirectory
+        If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory
+        If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory
+        If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory
+        If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory
+        If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory
+        If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory
+        If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory
+        If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory
 
         ' GorBMPNew reads EncoderState.Text36, which is the file as picked, not the copy in the
         ' palette folder.
@@ -709,7 +709,7 @@ Public Class dlgPalette
         For PallNu As Short = 1 To 8 Step 1
 
             EncoderState.Short30 = PallNu
-            namber = EncoderState.Text44 & StringTable.DecodeString(77070) & CStr(PallNu) & ".RIFF"
+            namber = EncoderState.InstallFolder & StringTable.DecodeString(77070) & CStr(PallNu) & ".RIFF"
             EncoderState.Text36 = namber
 
             ReadPalletInPriv()
@@ -730,25 +730,25 @@ Public Class dlgPalette
             ' This overwrites any palette of the same name already in the palette folder.
             System.IO.File.Copy(strF, strN, True)
 
-            EncoderState.Text25 = strN
+            EncoderState.ActivePaletteFilePath = strN
 
             ' Restoring also zeroes each layer's number, so a later click on that box takes its
             ' file from the palette folder by name rather than building the numbered path.
-            If EncoderState.Short30 = 1 Then EncoderState.Text26 = dlgDirectory : EncoderState.Short22 = 0
-            If EncoderState.Short30 = 2 Then EncoderState.Text27 = dlgDirectory : EncoderState.Short23 = 0
-            If EncoderState.Short30 = 3 Then EncoderState.Text28 = dlgDirectory : EncoderState.Short24 = 0
-            If EncoderState.Short30 = 4 Then EncoderState.Text29 = dlgDirectory : EncoderState.Short25 = 0
-            If EncoderState.Short30 = 5 Then EncoderState.Text30 = dlgDirectory : EncoderState.Short26 = 0
-            If EncoderState.Short30 = 6 Then EncoderState.Text31 = dlgDirectory : EncoderState.Short27 = 0
-            If EncoderState.Short30 = 7 Then EncoderState.Text32 = dlgDirectory : EncoderState.Short28 = 0
-            If EncoderState.Short30 = 8 Then EncoderState.Text33 = dlgDirectory : EncoderState.Short29 = 0
+            If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory : EncoderState.Short22 = 0
+            If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory : EncoderState.Short23 = 0
+            If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory : EncoderState.Short24 = 0
+            If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory : EncoderState.Short25 = 0
+            If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory : EncoderState.Short26 = 0
+            If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory : EncoderState.Short27 = 0
+            If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory : EncoderState.Short28 = 0
+            If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory : EncoderState.Short29 = 0
 
             Call GorBMPNew()
 
         Next
 
-        EncoderState.Text18 = StringTable.DecodeString(77136) & CStr(PalNum) & ".RIFF"
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text18
+        EncoderState.SelectedPaletteName = StringTable.DecodeString(77136) & CStr(PalNum) & ".RIFF"
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.SelectedPaletteName
         ' Shows 0 to match the layer numbers just zeroed.
         StatusLabel.Text = strT & " " & 0
         Call ApplyChanges()
@@ -761,7 +761,7 @@ Public Class dlgPalette
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f1 As MainForm = EncoderState.ActiveScanForm
 
-            f1.lblPalette.Text = EncoderState.Text25
+            f1.lblPalette.Text = EncoderState.ActivePaletteFilePath
         End If
 
         Me.Close()
@@ -787,13 +787,13 @@ Public Class dlgPalette
 
         Ki = 0
 
-        ' This overwrites the shared EncoderState.Text25 with this layer's file. Each
-        ' DrawBMP_Paletter_N does the same for its own layer, so after a full redraw Text25 points
+        ' This overwrites the shared EncoderState.ActivePaletteFilePath with this layer's file. Each
+        ' DrawBMP_Paletter_N does the same for its own layer, so after a full redraw ActivePaletteFilePath points
         ' at the eighth layer's file until a caller resets it.
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text26
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         ' Positions are 1-based byte offsets. The colour table starts after a 24-byte header and
         ' takes 4 bytes per entry, in red, green, blue, flag order. Entry k's red is therefore at
         ' 25 + 4k (entry 10 at 65), with green and blue at +1 and +2. A 1048-byte file (24 + 256 ×
@@ -853,10 +853,10 @@ Public Class dlgPalette
 
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text27
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -907,10 +907,10 @@ Public Class dlgPalette
         idx = 25
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text28
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -961,10 +961,10 @@ Public Class dlgPalette
         idx = 25
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text29
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -1015,10 +1015,10 @@ Public Class dlgPalette
         idx = 25
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text30
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -1069,10 +1069,10 @@ Public Class dlgPalette
         idx = 25
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text31
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -1124,10 +1124,10 @@ Public Class dlgPalette
         Ki = 0
 
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text32
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -1178,10 +1178,10 @@ Public Class dlgPalette
         idx = 25
         Ki = 0
 
-        EncoderState.Text25 = PaletteAssets.TempFileName & EncoderState.Text33
+        EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
 
         Dim MyB = FreeFile()
-        FileOpen(MyB, EncoderState.Text25, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
+        FileOpen(MyB, EncoderState.ActivePaletteFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
         For idx = 25 To LOF(MyB) Step 4
             FileGet(MyB, gbrush, idx)
             Rb(Ki) = gbrush
@@ -1309,14 +1309,14 @@ Public Class dlgPalette
 
         ' Short30 selects the single layer whose box and file are replaced, and a value outside 1
         ' to 8 changes nothing.
-        If EncoderState.Short30 = 1 Then Palette1Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text26
-        If EncoderState.Short30 = 2 Then Palette2Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text27
-        If EncoderState.Short30 = 3 Then Palette3Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text28
-        If EncoderState.Short30 = 4 Then Palette4Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text29
-        If EncoderState.Short30 = 5 Then Palette5Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text30
-        If EncoderState.Short30 = 6 Then Palette6Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text31
-        If EncoderState.Short30 = 7 Then Palette7Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text32
-        If EncoderState.Short30 = 8 Then Palette8Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.Text33
+        If EncoderState.Short30 = 1 Then Palette1Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
+        If EncoderState.Short30 = 2 Then Palette2Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
+        If EncoderState.Short30 = 3 Then Palette3Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
+        If EncoderState.Short30 = 4 Then Palette4Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
+        If EncoderState.Short30 = 5 Then Palette5Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
+        If EncoderState.Short30 = 6 Then Palette6Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
+        If EncoderState.Short30 = 7 Then Palette7Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
+        If EncoderState.Short30 = 8 Then Palette8Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
         ' The layer's file takes the palette itself, in the layout its readers take (24-byte header,
         ' then red, green, blue and a spare byte per entry), which a saved preview image would not
         ' keep. A palette drawn from that very file stays as it is.

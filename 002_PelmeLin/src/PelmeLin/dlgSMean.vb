@@ -122,7 +122,7 @@ Public Class dlgSMean
             MFT0 = TryCast(EncoderState.ActiveScanForm, MainForm)
 
             With Me
-                Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                Label1.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                 PrBar.Minimum = 0
                 PrBar.Maximum = EncoderState.TotalTraceCount
                 PrBar.Value = 0
@@ -164,7 +164,7 @@ Public Class dlgSMean
 
         Dim iSingle As Single
         Dim Fnumb = FreeFile()
-        FileOpen(Fnumb, EncoderState.Text12, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(Fnumb, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
 
 
         fs = File.OpenWrite(SignalBuffers.FileTitle)
@@ -319,7 +319,7 @@ NextDose:
             If RunFlags.SuppressResult = False Then
                 'ReName Temp file
 
-                EncoderState.Text12 = SignalBuffers.FileTitle
+                EncoderState.WorkFilePath = SignalBuffers.FileTitle
                 Me.Cursor = Cursors.Default
                 Me.Close()
                 Exit Sub
@@ -331,8 +331,8 @@ NextDose:
 
         If RunFlags.IsCancelled = True Then
 
-            EncoderState.Text12 = SignalBuffers.FileTitle
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
 
         End If
 
@@ -350,7 +350,7 @@ NextDose:
                 MFT1.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0000")
                 MFT1.lblTempF.Text = SignalBuffers.FileTitle
                 MFT1.GetValue()
-                EncoderState.Text12 = MFT1.lblTempF.Text
+                EncoderState.WorkFilePath = MFT1.lblTempF.Text
                 Dim fnum = FreeFile()
                 FileOpen(fnum, EncoderState.Text59, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
                 EncoderState.TraceFileLength = LOF(fnum)
@@ -365,8 +365,8 @@ NextDose:
                 ScanListUpdater.UpdateScanLists()
 
                 Call Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = MFT1.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = MFT1.lblPalette.Text
                 MFT1.RedrawPalBMP()
 
                 MFT1.UppdateGPS_positions()
@@ -417,11 +417,11 @@ StopDose:
 
                 MFT5.lblSampl.Text = CStr(EncoderState.SampleCount)
                 MFT5.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.0000")
-                EncoderState.Text12 = MFT5.lblTempF.Text
+                EncoderState.WorkFilePath = MFT5.lblTempF.Text
                 Application.DoEvents()
 
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = MFT5.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = MFT5.lblPalette.Text
                 MFT5.RedrawPalBMP()
 
                 MFT5.UppdateGPS_positions()

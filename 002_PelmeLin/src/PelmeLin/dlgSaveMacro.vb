@@ -337,9 +337,9 @@ Public Class dlgSaveMacro
             If CDbl(arr(0)) = 0 Then ListBox1.Items.Add("")
             If CDbl(arr(0)) = 1 Then
 
-                ' When Flag03 is False, dots become commas before CSng, which parses with the
+                ' When UsesDecimalComma is False, dots become commas before CSng, which parses with the
                 ' current culture. When True, the text is converted as written.
-                If EncoderState.Flag03 = False Then
+                If EncoderState.UsesDecimalComma = False Then
                     Dim strPart As String = arr(1)
                     Dim strPart1 As String = arr(1)
                     If strPart.Contains(".") Then
@@ -375,7 +375,7 @@ Public Class dlgSaveMacro
 
         ' Expects three values: pan factor, X and Y.
         arr = strTemp.Split(New Char() {","c})
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             For cntr1 = 0 To 2
                 strPart = arr(cntr1)
                 strPart1 = strPart
@@ -476,7 +476,7 @@ Public Class dlgSaveMacro
             strTemp += szub
         Next
 
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
 
             strPart = strTemp
             strPart1 = strTemp
@@ -528,7 +528,7 @@ Public Class dlgSaveMacro
             arrValues(cntr1) = arr(idx2)
         Next
 
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             For cntr1 = 0 To RunFlags.FreehandCount - 1
                 strPart = arrValues(cntr1)
                 strPart1 = strPart
@@ -584,7 +584,7 @@ Public Class dlgSaveMacro
         ' other decimal arguments.
         arr = strTemp.Split(New Char() {","c})
         RunFlags.Style = CByte(arr(0))
-        If EncoderState.Flag03 = False Then
+        If EncoderState.UsesDecimalComma = False Then
             strPart = arr(1)
             strPart1 = strPart
             If strPart.Contains(".") Then strPart1 = strPart.Replace(".", ",")

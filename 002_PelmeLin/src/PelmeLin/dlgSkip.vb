@@ -66,7 +66,7 @@ Public Class dlgSkip
         If Not OK_Button.Enabled Then loop1 = True
     End Sub
     ''' <summary>
-    ''' Copies every Sk-th trace of Text12 to a new temp file, then loads that file into the main
+    ''' Copies every Sk-th trace of WorkFilePath to a new temp file, then loads that file into the main
     ''' form.
     ''' </summary>
     Private Sub Button1_Click1()
@@ -83,7 +83,7 @@ Public Class dlgSkip
         TempFF11 = FreeFile()
 
 
-        FileOpen(TempFF11, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(TempFF11, EncoderState.WorkFilePath, OpenMode.Binary)
 
         Try
         fs = System.IO.File.OpenWrite(TempF1)
@@ -108,7 +108,7 @@ Public Class dlgSkip
             System.Windows.Forms.Application.DoEvents()
             PrBar.Value = TraceNo
             ' Stop path: closes both files and deletes the partial temp file. It points the main
-            ' view back at Text12 and closes without DialogResult.OK.
+            ' view back at WorkFilePath and closes without DialogResult.OK.
             If loop1 Then
                 StatusMessages.StatusText = "fSaveInter"
                 StatusMessages.Show2()
@@ -121,12 +121,12 @@ Public Class dlgSkip
                 ReDim TmpVT1(0)
                 If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                     Mdiform1 = CType(EncoderState.ActiveScanForm, MainForm)
-                    Mdiform1.lblTempF.Text = EncoderState.Text12
+                    Mdiform1.lblTempF.Text = EncoderState.WorkFilePath
                     Mdiform1.Cursor = Cursors.Default
                     Mdiform1.GetValue()
-                    EncoderState.Text12 = Mdiform1.lblTempF.Text
-                    EncoderState.Text12 = EncoderState.Text12
-                    EncoderState.Text25 = Mdiform1.lblPalette.Text
+                    EncoderState.WorkFilePath = Mdiform1.lblTempF.Text
+                    EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                    EncoderState.ActivePaletteFilePath = Mdiform1.lblPalette.Text
                     Mdiform1.RedrawPalBMP()
                     Mdiform1.REDRAW_B()
                     StatusMessages.StatusText = "Traces"
@@ -247,7 +247,7 @@ Public Class dlgSkip
             Mdiform1.lblScansBscanGSkip.Text = EncoderState.Long16
             Mdiform1.lblAmScans.Text = EncoderState.TotalTraceCount
 
-            ' From here, Text12 reads back from lblTempF, so later loads use the thinned file.
+            ' From here, WorkFilePath reads back from lblTempF, so later loads use the thinned file.
             Mdiform1.lblTempF.Text = TempF1
             StatusMessages.StatusText = "Traces"
             StatusMessages.Show2()
@@ -256,12 +256,12 @@ Public Class dlgSkip
 
             Mdiform1.GetValue()
 
-            EncoderState.Text12 = Mdiform1.lblTempF.Text
+            EncoderState.WorkFilePath = Mdiform1.lblTempF.Text
 
             System.Windows.Forms.Application.DoEvents()
 
-            EncoderState.Text12 = EncoderState.Text12
-            EncoderState.Text25 = Mdiform1.lblPalette.Text
+            EncoderState.WorkFilePath = EncoderState.WorkFilePath
+            EncoderState.ActivePaletteFilePath = Mdiform1.lblPalette.Text
             Mdiform1.RedrawPalBMP()
             Mdiform1.UppdateGPS_positions()
 
@@ -278,7 +278,7 @@ Public Class dlgSkip
     End Sub
 
     Private Sub dlgSkip_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Label2.Text = ""
         LoadDialogDanguageStrings()
         PrBar.Minimum = 0

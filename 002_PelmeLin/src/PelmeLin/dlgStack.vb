@@ -104,7 +104,7 @@ Public Class dlgStack
 
     Private Sub OpenBinaryFiles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         StatusMessages.StatusText = "siGeneral1"
         StatusMessages.Show2()
@@ -129,7 +129,7 @@ Public Class dlgStack
             ' The file number is kept in FileIndex and reused when Stack reopens the source after
             ' this sub closes it.
             FileIndex = FreeFile() + 10
-            FileOpen(FileIndex, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(FileIndex, EncoderState.WorkFilePath, OpenMode.Binary)
             ' Writes byte 255 at position 1, the first byte of the source file.
             FilePut(FileIndex, bVal, 1)
             FileClose(FileIndex)
@@ -172,7 +172,7 @@ Public Class dlgStack
 
         MarkSourceFile()
 
-        FileOpen(FileIndex, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FileIndex, EncoderState.WorkFilePath, OpenMode.Binary)
 
         Me.swBDFile = IO.File.OpenWrite(tempFileName)
 
@@ -238,7 +238,7 @@ Public Class dlgStack
                     swBDFile.Close()
                     Kill(tempFileName)
                     ' The temporary file is already deleted here, so Quit redraws from the
-                    ' unchanged Text12.
+                    ' unchanged WorkFilePath.
                     GoTo Quit
                 End If
             End If
@@ -371,7 +371,7 @@ Public Class dlgStack
             If Not RunFlags.SuppressResult Then
                 If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                     With CType(EncoderState.ActiveScanForm, MainForm)
-                        EncoderState.Text12 = tempFileName
+                        EncoderState.WorkFilePath = tempFileName
                         .lblScansBscanGSkip.Text = EncoderState.Long16
                         .lblAmScans.Text = EncoderState.TotalTraceCount
                         Me.Cursor = Cursors.Default
@@ -385,8 +385,8 @@ Public Class dlgStack
         End If
         ' Batch runs hand the result file to DlgBath instead of the main form.
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = tempFileName
-            DlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = tempFileName
+            DlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
 
         If Not RunFlags.IsCancelled Then
@@ -416,11 +416,11 @@ Public Class dlgStack
                     MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " " & EncoderState.TotalTraceCount
                     MDIParent1.UpdateStatusBar()
 
-                    EncoderState.Text12 = .lblTempF.Text
+                    EncoderState.WorkFilePath = .lblTempF.Text
                     System.Windows.Forms.Application.DoEvents()
 
-                    EncoderState.Text12 = EncoderState.Text12
-                    EncoderState.Text25 = .lblPalette.Text
+                    EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                    EncoderState.ActivePaletteFilePath = .lblPalette.Text
 
                     .RedrawPalBMP()
                     .REDRAW_B()
@@ -466,11 +466,11 @@ Quit:
         If Not RunFlags.IsCancelled Then
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 With CType(EncoderState.ActiveScanForm, MainForm)
-                    .lblTempF.Text = EncoderState.Text12
+                    .lblTempF.Text = EncoderState.WorkFilePath
                     .Cursor = Cursors.Default
                     .GetValue()
-                    EncoderState.Text12 = .lblTempF.Text
-                    EncoderState.Text25 = .lblPalette.Text
+                    EncoderState.WorkFilePath = .lblTempF.Text
+                    EncoderState.ActivePaletteFilePath = .lblPalette.Text
                     .RedrawPalBMP()
                     .REDRAW_B()
                     .CalluppdateRuller()

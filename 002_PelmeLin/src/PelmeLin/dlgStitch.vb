@@ -20,8 +20,8 @@ Public Class dlgStitch
     Dim dirTemp2 As String
 
     ''' <summary>
-    ''' The open file's name, path and metrics must be copied here. Button2_Click clears Text12 and
-    ''' Text23, and loading the second file rewrites SampleCount, TimeRangeNs, Short05 and TotalTraceCount.
+    ''' The open file's name, path and metrics must be copied here. Button2_Click clears WorkFilePath and
+    ''' OpenedFilePath, and loading the second file rewrites SampleCount, TimeRangeNs, Short05 and TotalTraceCount.
     ''' </summary>
     Private Sub dlgStitch_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         rtForm()
@@ -45,10 +45,10 @@ Public Class dlgStitch
 
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = myCulture
 
-        DirOriginal = EncoderState.Text12
-        Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        DirOriginal = EncoderState.WorkFilePath
+        Label1.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
-        nameOriginal = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        nameOriginal = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         samplesOriginal = CShort(EncoderState.SampleCount)
         dzOriginal = EncoderState.TimeRangeNs
@@ -81,11 +81,11 @@ Public Class dlgStitch
         ' file are not reused for the second file.
         My.Forms.MDIParent1.TextBox1.Text = ""
         SampleFileConverter.TextFlag = 0
-        EncoderState.Text21 = ""
-        EncoderState.Text12 = ""
-        EncoderState.Text23 = ""
-        EncoderState.Flag05 = False
-        EncoderState.Flag19 = True
+        EncoderState.ReadOnlyCopyPath = ""
+        EncoderState.WorkFilePath = ""
+        EncoderState.OpenedFilePath = ""
+        EncoderState.StopRequested = False
+        EncoderState.LoadSucceeded = True
         Dim ext As String
 
 
@@ -136,34 +136,34 @@ Public Class dlgStitch
 
             EncoderState.Flag20 = False
 
-            ' A fresh temp path is put in Text12 before the loader runs. Whatever Text12 holds
+            ' A fresh temp path is put in WorkFilePath before the loader runs. Whatever WorkFilePath holds
             ' after loading becomes DirTemp, which StitchFiles reads as the second file's trace
             ' data.
-            EncoderState.Text12 = My.Computer.FileSystem.GetTempFileName
-            Dim tmFileN = My.Computer.FileSystem.GetName(EncoderState.Text12)
+            EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
+            Dim tmFileN = My.Computer.FileSystem.GetName(EncoderState.WorkFilePath)
 
             ext = System.IO.Path.GetExtension(openDz.FileName)
-            EncoderState.Text23 = openDz.FileName
-            EncoderState.Text22 = EncoderState.Text23
-            EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.Text22)
+            EncoderState.OpenedFilePath = openDz.FileName
+            EncoderState.InputFilePath = EncoderState.OpenedFilePath
+            EncoderState.Text11 = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
 
             ' Check if the file is Read-Only
-            Dim fooInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.Text23)
+            Dim fooInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.OpenedFilePath)
 
             ' A read-only pick is copied to a fixed temp path, and the copy's ReadOnly is cleared.
-            ' Text22 then points to the copy, while Text23 keeps the picked path whose name is
+            ' InputFilePath then points to the copy, while OpenedFilePath keeps the picked path whose name is
             ' shown. A failed copy is ignored.
             If fooInfo.IsReadOnly Then
-                EncoderState.Text21 = EncoderState.Text45 & "\temp\tmpSelectedFile.dz"
+                EncoderState.ReadOnlyCopyPath = EncoderState.StartupFolder & "\temp\tmpSelectedFile.dz"
                 Try
-                    System.IO.File.Copy(EncoderState.Text23, EncoderState.Text21, True)
+                    System.IO.File.Copy(EncoderState.OpenedFilePath, EncoderState.ReadOnlyCopyPath, True)
 
                 Catch ex As Exception
 
                 End Try
-                Dim newfooInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.Text21)
+                Dim newfooInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(EncoderState.ReadOnlyCopyPath)
                 newfooInfo.IsReadOnly = False
-                EncoderState.Text22 = EncoderState.Text21
+                EncoderState.InputFilePath = EncoderState.ReadOnlyCopyPath
 
             End If
 
@@ -330,9 +330,9 @@ Public Class dlgStitch
                 TrackFileProcessor.Execute()
             End If
 
-            ' Flag19 is set True before loading. Only if it is still True are the second file's
+            ' LoadSucceeded is set True before loading. Only if it is still True are the second file's
             ' metrics taken and OK enabled.
-            If EncoderState.Flag19 = True Then
+            If EncoderState.LoadSucceeded = True Then
                 samplesTemp = CShort(EncoderState.SampleCount)
                 ' dz is rounded by a round-trip through text. Format and CSng both use the current
                 ' culture, so they agree on the decimal separator.
@@ -340,17 +340,17 @@ Public Class dlgStitch
                 ntracesTemp = EncoderState.Short05
                 tracesTemp = EncoderState.TotalTraceCount
 
-                ' Text21 is non-empty only when a read-only copy was made, so the copy is deleted
+                ' ReadOnlyCopyPath is non-empty only when a read-only copy was made, so the copy is deleted
                 ' once its metrics are read.
-                If EncoderState.Text21 <> "" Then FileSystem.Kill(EncoderState.Text21)
+                If EncoderState.ReadOnlyCopyPath <> "" Then FileSystem.Kill(EncoderState.ReadOnlyCopyPath)
 
                 My.Forms.MDIParent1.MenuStrip.Enabled = True
                 My.Forms.MDIParent1.ToolStrip.Enabled = True
 
-                DirTemp = EncoderState.Text12
-                Label2.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                DirTemp = EncoderState.WorkFilePath
+                Label2.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                 ' Obtener Nombre archivo cargado
-                nameTemp = My.Computer.FileSystem.GetName(EncoderState.Text23)
+                nameTemp = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
                 Panel1.Left = 13
                 Panel1.Top = 133
@@ -366,9 +366,9 @@ Public Class dlgStitch
 
             End If
         End If
-        ' If Flag19 is False, the panel stays hidden and Button2 and OK stay disabled. Only the
+        ' If LoadSucceeded is False, the panel stays hidden and Button2 and OK stay disabled. Only the
         ' main window's menus are restored.
-        If EncoderState.Flag19 = False Then
+        If EncoderState.LoadSucceeded = False Then
             EncoderState.Flag20 = True
             My.Forms.MDIParent1.MenuStrip.Enabled = True
             My.Forms.MDIParent1.ToolStrip.Enabled = True
@@ -601,9 +601,9 @@ Public Class dlgStitch
         ' lTotalTraces when a file was short.
         EncoderState.TotalTraceCount = CInt(lWritten)
         ReDim sTrace(0)
-        ' The stitched temp file becomes the data path (Text12) before the new MDI child is shown.
+        ' The stitched temp file becomes the data path (WorkFilePath) before the new MDI child is shown.
         EncoderState.LastOpenedChildForm = New MainForm()
-        EncoderState.Text12 = dirTemp2
+        EncoderState.WorkFilePath = dirTemp2
         EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
         EncoderState.LastOpenedChildForm.Tag = EncoderState.OpenViewCount
         EncoderState.LastOpenedChildForm.Text = strTitle

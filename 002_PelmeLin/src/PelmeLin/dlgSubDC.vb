@@ -32,7 +32,7 @@ Public Class dlgSubDC
         StatusMessages.Show2()
         Button1.Text = StatusMessages.Value2
 
-        Me.Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Me.Label1.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Me.PrBar.Minimum = 0
         Me.PrBar.Maximum = EncoderState.TotalTraceCount
         Me.PrBar.Value = 0
@@ -75,14 +75,14 @@ Public Class dlgSubDC
         LenChr = CInt(EncoderState.SampleCount - 1)
         Dim FileNum As Integer
         FileNum = FreeFile()
-        FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FileNum, EncoderState.WorkFilePath, OpenMode.Binary)
         LenChrTrace = LOF(FileNum)
         EncoderState.TraceFileLength = LenChrTrace
         FileClose(FileNum)
         ' TotalTraceCount is the record count; a 206400-byte file with SampleCount = 512 gives 100.
         EncoderState.TotalTraceCount = CInt(EncoderState.TraceFileLength / ((EncoderState.SampleCount + 4) * 4))
         FileNum = FreeFile()
-        FileOpen(FileNum, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(FileNum, EncoderState.WorkFilePath, OpenMode.Binary)
         Dim LenChrArray As Short
         ' The buffer holds exactly one record (indices 0 to SampleCount + 3), so FileGet fills it with
         ' one whole trace.
@@ -201,7 +201,7 @@ Public Class dlgSubDC
         ' redrawing the views.
         If RunFlags.IsInteractive And Not RunFlags.SuppressResult Then
             If Not RunFlags.SuppressResult Then
-                EncoderState.Text12 = SignalBuffers.FileTitle
+                EncoderState.WorkFilePath = SignalBuffers.FileTitle
                 Me.Cursor = Cursors.Default
                 Me.Close()
                 Exit Sub
@@ -211,8 +211,8 @@ Public Class dlgSubDC
 
         '
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = SignalBuffers.FileTitle
-            My.Forms.DlgBath.Label1.Text = EncoderState.Text12
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
+            My.Forms.DlgBath.Label1.Text = EncoderState.WorkFilePath
 
         End If
         ' end> change to DC Trace
@@ -244,12 +244,12 @@ Public Class dlgSubDC
 
                 f.lblTempF.Text = SignalBuffers.FileTitle
                 f.GetValue()
-                ' Text12 is read back from lblTempF after GetValue, so it follows whatever
+                ' WorkFilePath is read back from lblTempF after GetValue, so it follows whatever
                 ' GetValue leaves there.
-                EncoderState.Text12 = f.lblTempF.Text
+                EncoderState.WorkFilePath = f.lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = f.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = f.lblPalette.Text
                 f.RedrawPalBMP()
                 f.REDRAW_B()
                 f.RedrawAscan_Processing()
@@ -273,10 +273,10 @@ EndSub:
                 f.lblSampl.Text = CStr(EncoderState.SampleCount)
                 f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0.00")
 
-                EncoderState.Text12 = f.lblTempF.Text
+                EncoderState.WorkFilePath = f.lblTempF.Text
                 Application.DoEvents()
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = f.lblPalette.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = f.lblPalette.Text
                 f.RedrawPalBMP()
                 f.REDRAW_B()
 

@@ -16,7 +16,7 @@ Public Class dlgSurfMan
 
     ''' <summary>
     ''' Entry point that takes the shift from RunFlags.dWideScan instead of the text box and
-    ''' processes the file named in Text12.
+    ''' processes the file named in WorkFilePath.
     ''' </summary>
     Public Sub RefreshSample()
         Dim prevs As Single = RunFlags.dWideScan
@@ -36,7 +36,7 @@ Public Class dlgSurfMan
             SignalBuffers.RepeatCount = 1
         End If
         filenbr = FreeFile()
-        FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
+        FileOpen(filenbr, EncoderState.WorkFilePath, OpenMode.Binary)
         calc_nieww()
 
     End Sub
@@ -71,9 +71,9 @@ Public Class dlgSurfMan
         If Not RunFlags.IsCancelled Then
             If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
                 With DirectCast(EncoderState.ActiveScanForm, MainForm)
-                    EncoderState.Text12 = .lblTempF.Text
+                    EncoderState.WorkFilePath = .lblTempF.Text
                     filenbr = FreeFile()
-                    FileOpen(filenbr, EncoderState.Text12, OpenMode.Binary)
+                    FileOpen(filenbr, EncoderState.WorkFilePath, OpenMode.Binary)
                     My.Forms.MDIParent1.tbSurface.Checked = False
                     ' calc_nieww calls DoEvents on every trace, so OK stays disabled to keep a
                     ' second click from starting another pass over the same files.
@@ -114,7 +114,7 @@ Public Class dlgSurfMan
 
     Private Sub dlgSurfMan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Me.lblFName.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         StatusMessages.StatusText = "idMainTitShortc5"
         StatusMessages.Show2()
         Me.Text = StatusMessages.Value2
@@ -290,7 +290,7 @@ Public Class dlgSurfMan
 
                 Dim mdichild As MainForm = EncoderState.ActiveScanForm
                 If Not RunFlags.SuppressResult Then
-                    EncoderState.Text12 = SignalBuffers.FileTitle
+                    EncoderState.WorkFilePath = SignalBuffers.FileTitle
                     EncoderState.SampleCount = HB
                     mdichild.lblSampl.Text = (EncoderState.SampleCount)
                     ' The range scales with the sample count; e.g. keeping 464 of 512 samples on a
@@ -331,9 +331,9 @@ Public Class dlgSurfMan
                 mdichild.lblRange_end.Text = CStr(EncoderState.TimeRangeNs)
                 mdichild.lblTempF.Text = SignalBuffers.FileTitle
                 mdichild.GetValue()
-                EncoderState.Text12 = mdichild.lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = mdichild.lblPalette.Text
+                EncoderState.WorkFilePath = mdichild.lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = mdichild.lblPalette.Text
 
                 mdichild.RedrawPalBMP()
                 mdichild.lblSurf.Text = "Yes"
@@ -350,9 +350,9 @@ Public Class dlgSurfMan
         End If
 
         If RunFlags.IsCancelled Then
-            EncoderState.Text12 = SignalBuffers.FileTitle
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
             EncoderState.TimeRangeNs = (EncoderState.SampleCount) * EncoderState.TimeRangeNs / NumSOut
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
             RunFlags.IsCancelled = False
         End If
 

@@ -30,7 +30,7 @@ Nxt:
 
 
     Private Sub dlgMA_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Label1.Text = My.Computer.FileSystem.GetName(EncoderState.Text23)
+        Label1.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         PrBar.Minimum = 0
         PrBar.Maximum = EncoderState.TotalTraceCount
@@ -47,9 +47,9 @@ Nxt:
         CultureInfo.DefaultThreadCurrentCulture = ci
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
-            EncoderState.Text12 = f.lblTempF.Text
+            EncoderState.WorkFilePath = f.lblTempF.Text
             ' MA reads every trace from NumF and closes it when done.
-            FileOpen(NumF, EncoderState.Text12, OpenMode.Binary)
+            FileOpen(NumF, EncoderState.WorkFilePath, OpenMode.Binary)
             ' MA runs from the timer tick, after the dialog has been shown, so the progress bar is
             ' visible while it works.
             Timer1.Enabled = True
@@ -261,7 +261,7 @@ Nxt:
                 'Рисуем поверхность рассчитанного файла сглаживания
                 If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                     Dim f As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
-                    EncoderState.Text12 = SignalBuffers.FileTitle
+                    EncoderState.WorkFilePath = SignalBuffers.FileTitle
                     f.lblSampl.Text = CStr(EncoderState.SampleCount)
                     EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / lSmp
                     f.lblRange.Text = Format(EncoderState.TimeRangeNs, "0000")
@@ -274,9 +274,9 @@ Nxt:
 
         '=========================================
         If RunFlags.IsCancelled = True Then
-            EncoderState.Text12 = SignalBuffers.FileTitle
+            EncoderState.WorkFilePath = SignalBuffers.FileTitle
             EncoderState.TimeRangeNs = EncoderState.SampleCount * EncoderState.TimeRangeNs / (lSmp)      'Здесь полная ширина трассы
-            My.Forms.dlgBath.Label1.Text = EncoderState.Text12
+            My.Forms.dlgBath.Label1.Text = EncoderState.WorkFilePath
         End If
         '=========================================
         If RunFlags.IsCancelled = False Then
@@ -303,9 +303,9 @@ Nxt:
                 f.GetValue()
 
                 '-----------------------------------------
-                EncoderState.Text12 = f.lblTempF.Text
-                EncoderState.Text12 = EncoderState.Text12
-                EncoderState.Text25 = f.lblPalette.Text
+                EncoderState.WorkFilePath = f.lblTempF.Text
+                EncoderState.WorkFilePath = EncoderState.WorkFilePath
+                EncoderState.ActivePaletteFilePath = f.lblPalette.Text
                 f.RedrawPalBMP()
                 f.REDRAW_B()
                 f.RedrawAscan_Processing()

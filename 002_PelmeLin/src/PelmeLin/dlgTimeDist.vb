@@ -65,7 +65,7 @@ Public Class dlgTimeDist
         End If
         Call StatusMessages.Show2()
         Label1.Text = Label1.Text & vbCrLf & StatusMessages.Value2 & ""
-        lblFname.Text = My.Computer.FileSystem.GetName(Text23)
+        lblFname.Text = My.Computer.FileSystem.GetName(OpenedFilePath)
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
@@ -179,24 +179,24 @@ Public Class dlgTimeDist
                 Exit Sub
             Else
                 dzt = CStr(txtDist.Text)
-                If Flag03 = False Then
+                If UsesDecimalComma = False Then
                     If dzt.Contains(",") Then
                         dzt = dzt.Replace(",", ".")
                     End If
                 End If
-                If Flag03 = True Then
+                If UsesDecimalComma = True Then
                     If dzt.Contains(".") Then
                         dzt = dzt.Replace(".", ",")
                     End If
                 End If
                 txtDist.Text = CStr(CType(dzt, Single))
                 dzt = CStr(txtUM.Text)
-                If Flag03 = False Then
+                If UsesDecimalComma = False Then
                     If dzt.Contains(",") Then
                         dzt = dzt.Replace(",", ".")
                     End If
                 End If
-                If Flag03 = True Then
+                If UsesDecimalComma = True Then
                     If dzt.Contains(".") Then
                         dzt = dzt.Replace(".", ",")
                     End If
@@ -211,9 +211,9 @@ Public Class dlgTimeDist
                 NumTInc = CLng(Dist)
 
                 Nlin = FreeFile()
-                Text12 = frm.lblTempF.Text
+                WorkFilePath = frm.lblTempF.Text
 
-                FileOpen(Nlin, Text12, OpenMode.Binary)
+                FileOpen(Nlin, WorkFilePath, OpenMode.Binary)
 
                 If NumTInc > 0 Then
                     Dim FileLength As Long
@@ -368,10 +368,10 @@ Public Class dlgTimeDist
         TmpArr = 1
         Nlin = FreeFile()
         FileOpen(Nlin, etxt, OpenMode.Binary)
-        Text12 = TmpFilter
+        WorkFilePath = TmpFilter
         NLin1 = FreeFile()
 
-        FileOpen(NLin1, Text12, OpenMode.Binary)
+        FileOpen(NLin1, WorkFilePath, OpenMode.Binary)
 
         ValT = App.Globals.SampleCount + 4
 
@@ -453,7 +453,7 @@ Public Class dlgTimeDist
         Dim NLin2 As Integer
         Dim NLin3 As Integer
         NLin2 = FreeFile()
-        FileOpen(NLin2, Text12, OpenMode.Binary)
+        FileOpen(NLin2, WorkFilePath, OpenMode.Binary)
 
         NLin3 = FreeFile()
         FileOpen(NLin3, etxt, OpenMode.Binary)
@@ -589,7 +589,7 @@ Public Class dlgTimeDist
 
         FileClose(NLin3)
         FileClose(NLin2)
-        Text07 = etxt
+        FileToOpen = etxt
         MDIParent1.OpenfileNow()
         Me.Cursor = Cursors.Default
         Me.DialogResult = DialogResult.OK

@@ -1,8 +1,8 @@
 Namespace PelmeLin
 ''' <summary>
 ''' Shows the distance measured with the waterfall's distance tool (MainForm.WaterfallMouseUp):
-''' the straight-line distance in Text83 and its horizontal and vertical parts in Text84 and
-''' Text85. OK keeps the tool on (ByteCode04 = 0); Close ends it (ByteCode04 = 1, which
+''' the straight-line distance in MeasuredDistanceText and its horizontal and vertical parts in MeasuredDistanceXText and
+''' MeasuredDistanceYText. OK keeps the tool on (ByteCode04 = 0); Close ends it (ByteCode04 = 1, which
 ''' MainForm.tmrDoDist_Tick turns into lblDistCalc = 0).
 ''' </summary>
 Public Class frmCalcDist
@@ -32,9 +32,9 @@ Public Class frmCalcDist
     End Sub
 
     Private Sub frmCalcDist_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        lblDistance.Text = EncoderState.Text83
-        lblDistanceX.Text = EncoderState.Text84
-        lblDistanceY.Text = EncoderState.Text85
+        lblDistance.Text = EncoderState.MeasuredDistanceText
+        lblDistanceX.Text = EncoderState.MeasuredDistanceXText
+        lblDistanceY.Text = EncoderState.MeasuredDistanceYText
         ' Closing the window without a button keeps the tool on, as OK does.
         EncoderState.ByteCode04 = 0
     End Sub
