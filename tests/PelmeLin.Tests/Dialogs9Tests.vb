@@ -123,8 +123,8 @@ Public Class Dialogs9Tests
     Private Sub PdfSettings(resolution As Short, paper As Short)
         App.Globals.TimeRangeNs = 100
         App.Globals.AmplitudeMax = 32767
-        App.Globals.Short11 = 0
-        App.Globals.Short47 = resolution
+        App.Globals.ScanViewMode = 0
+        App.Globals.PdfResolutionDpi = resolution
         TextSettings.ShowGrid = False
         GeneralSettings.LastSaveTicks = 0
         GeneralSettings.LastOpenTicks = 40
@@ -162,7 +162,7 @@ Public Class Dialogs9Tests
         WriteTraces(40, 32)
         PdfSettings(2640, 1)
         ' Distances in metres, one per trace.
-        App.Globals.Short15 = 0 : App.Globals.Short12 = 0 : App.Globals.ScansPerMeter = 1 : GeneralSettings.WindowHeight = 1
+        App.Globals.HorizontalScaleMode = 0 : App.Globals.LengthUnitCode = 0 : App.Globals.ScansPerMeter = 1 : GeneralSettings.WindowHeight = 1
         App.Globals.ActiveScanForm = New MainForm()
         Dim boxes As New MessageBoxCloser()
         Using f As New dlgPDF()
@@ -262,7 +262,7 @@ Public Class Dialogs9Tests
     <Fact>
     Public Sub BatchWritesOneGsfFilePerWorkingFile()
         App.Globals.AmplitudeMax = 32767
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.Int10 = 0
         AppSettings3.IsReady = False
         Dim boxes As New MessageBoxCloser()

@@ -98,7 +98,7 @@ Public Class LoadersTests
         App.BinaryConverter.Convert()
 
         Assert.True(App.Globals.LoadSucceeded)
-        Assert.Equal(8, CInt(App.Globals.Short05))
+        Assert.Equal(8, CInt(App.Globals.SampleBitDepth))
         Assert.Equal({5.0F, 6.0F, 7.0F, 8.0F, -3.0F, -2.0F, -1.0F, 0.0F}, ReadWorkingFile().Take(8).ToArray())
     End Sub
 
@@ -255,7 +255,7 @@ Public Class LoadersTests
             App.PaletteCodec.SecondaryValues(i) = CByte(255 - i * 17)
             App.PaletteCodec.TertiaryValues(i) = 60
         Next
-        App.Globals.Short31 = 0
+        App.Globals.PaletteTransform = 0
         App.PaletteCodec.BuildRowTables()
 
         App.PaletteCodec.WriteChannelsToFile()
@@ -279,7 +279,7 @@ Public Class LoadersTests
         For i = 0 To 15
             App.PaletteCodec.PrimaryValues(i) = CByte(i * 17)
         Next
-        App.Globals.Short31 = 1
+        App.Globals.PaletteTransform = 1
         App.PaletteCodec.BuildRowTables()
 
         App.PaletteCodec.WriteChannelsToFile()

@@ -8,7 +8,7 @@ Public Class MainFormTests
     Inherits FolderTest
 
     Public Sub New()
-        App.Globals.Short48 = 0
+        App.Globals.ReversePolarity = 0
         App.Globals.Int10 = 0
         App.TextSettings.ShowGrid = False
     End Sub
@@ -142,10 +142,10 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub GetImageBscan_SavesTheBscanInTheChosenFileAndFormat()
-        ' The file the save dialog returned (ImageSavePath) and its format (Short50 2 = PNG).
+        ' The file the save dialog returned (ImageSavePath) and its format (ImageExportFormat 2 = PNG).
         Dim png = Path.Combine(_folder, "bscan.png")
         App.Globals.ImageSavePath = png
-        App.Globals.Short50 = 2
+        App.Globals.ImageExportFormat = 2
         Using f As New PelmeLin.MainForm()
             f.picBscan_Zoom.Size = New Size(40, 30)
             f.GetImageBscan()

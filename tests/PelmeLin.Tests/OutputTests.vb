@@ -9,7 +9,7 @@ Public Class OutputTests
     Inherits FolderTest
 
     Public Sub New()
-        App.Globals.Short48 = 0
+        App.Globals.ReversePolarity = 0
         App.Globals.Int10 = 0
         App.TextSettings.ShowGrid = False
     End Sub
@@ -73,9 +73,9 @@ Public Class OutputTests
         App.Globals.TimeRangeNs = 100
         App.Globals.ScansPerMeter = 1
         App.Globals.ReportFormat = 0
-        App.Globals.Short82 = 0 : App.Globals.Short83 = 0 : App.Globals.Short86 = 0 : App.Globals.Short88 = 0
-        App.Globals.Short89 = 0 : App.Globals.Short90 = 0 : App.Globals.Short91 = 0 : App.Globals.Short93 = 0
-        App.Globals.Short84 = 1 : App.Globals.Short85 = 1 : App.Globals.Short92 = 1
+        App.Globals.Short82 = 0 : App.Globals.ReportIncludeAmplitude = 0 : App.Globals.ReportIncludeThickness = 0 : App.Globals.ReportIncludeTimeInterval = 0
+        App.Globals.ReportIncludeMinMax = 0 : App.Globals.ReportIncludeLatLon = 0 : App.Globals.ReportIncludeXY = 0 : App.Globals.ReportIncludeDistance = 0
+        App.Globals.ReportIncludeTravelTime = 1 : App.Globals.ReportIncludeDepth = 1 : App.Globals.Short92 = 1
         ReDim RuntimeOptions.Matrix(99, 20)
         ReDim RuntimeOptions.Grid(99, 20)
         ReDim RuntimeOptions.Levels(99)

@@ -55,7 +55,7 @@ Public Class ProcessingTests
 
         Dim output = Path.Combine(_folder, "out")
         Directory.CreateDirectory(output)
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.Int10 = 0
         App.AppState.IsBusy = False
         App.AppSettings3.IsReady = False

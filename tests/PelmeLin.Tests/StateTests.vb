@@ -37,7 +37,7 @@ Public Class StateTests
         App.Globals.IniFilePath = Path.Combine(_folder, "PelmeLin.ini")
         Using main As New PelmeLin.MDIParent1()
             App.Globals.Int03 = 3
-            App.Globals.Short37 = 7
+            App.Globals.WiggleFillMode = 7
             App.RuntimeOptions.Lookup(2) = 9
             App.DrawState.ObjectRed = 200
             App.HyperbolaState.ColorR1 = 12
@@ -46,7 +46,7 @@ Public Class StateTests
             main.SaveToINI()
 
             App.Globals.Int03 = 0
-            App.Globals.Short37 = 0
+            App.Globals.WiggleFillMode = 0
             App.RuntimeOptions.Lookup(2) = 0
             App.DrawState.ObjectRed = 0
             App.HyperbolaState.ColorR1 = 0
@@ -56,7 +56,7 @@ Public Class StateTests
         End Using
 
         Assert.Equal(3, App.Globals.Int03)
-        Assert.Equal(7S, App.Globals.Short37)
+        Assert.Equal(7S, App.Globals.WiggleFillMode)
         Assert.Equal(9S, App.RuntimeOptions.Lookup(2))
         Assert.Equal(200, App.DrawState.ObjectRed)
         Assert.Equal(12, App.HyperbolaState.ColorR1)

@@ -143,7 +143,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub SavedFileReopensWithItsTracesAndMarker()
         App.Globals.AmplitudeMax = 1000
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.Int10 = 1
         Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.gsf")
@@ -203,7 +203,7 @@ Public Class TraceFileTests
     ''' </summary>
     <Fact>
     Public Sub SavedAt16BitsKeepsTheTracesAfterASampleBelowTheRange()
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.Int10 = 0
         App.SignalBuffers.Label = ""
         App.Globals.OpenedFilePath = Path.Combine(_folder, "line.gsf")
@@ -233,7 +233,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub FileOpenedAfterAMarkedOneCarriesNoneOfItsMarkers()
         App.Globals.AmplitudeMax = 1000
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         Dim marked = Path.Combine(_folder, "marked.gsf"), plain = Path.Combine(_folder, "plain.gsf")
         For Each saved In {marked, plain}
             Dim mark = If(saved = marked, 1000.0F, 0.0F)
@@ -264,7 +264,7 @@ Public Class TraceFileTests
     ''' </summary>
     <Fact>
     Public Sub TimeDistSaveWritesEachMarkerAtItsTrace()
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.Int10 = 2
         App.SignalBuffers.SegmentStarts = {1, 0, 0, 2, 0, 0, 0}
         Dim working = WorkingFile(16, Enumerable.Range(0, 6).Select(Function(k) New Single() {0, k}).ToArray())
@@ -294,7 +294,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub SavedAs11744ReopensWithItsMarkersAndSigns()
         App.Globals.AmplitudeMax = 1000
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         App.Globals.ReadStatus = 0
         Dim sign = Function(k As Integer) If(k = 4, 1, If(k = 11 Or k = 19, -1, 0))
         Dim working = WorkingFile(64, Enumerable.Range(0, 20).Select(Function(k) Enumerable.Range(0, 64).Select(Function(s) If(s = 0 And sign(k) <> 0, 1000.0F * sign(k), CSng(100 * k + s + 1))).ToArray()).ToArray())
@@ -321,7 +321,7 @@ Public Class TraceFileTests
     ''' </summary>
     <Fact>
     Public Sub SavedAsDatHoldsTheTypedTraces()
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) CSng(10 * k + s)).ToArray()).ToArray())
         App.Globals.Text09 = Path.Combine(_folder, "line_USAGI.dat")
         App.Globals.OpenedFilePath = App.Globals.Text09
@@ -344,7 +344,7 @@ Public Class TraceFileTests
     ''' </summary>
     <Fact>
     Public Sub SavedAsDatKeepsAShortLastTrace()
-        App.Globals.Short05 = 16
+        App.Globals.SampleBitDepth = 16
         Dim working = WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) CSng(10 * k + s)).ToArray()).ToArray())
         Using f As New FileStream(working, FileMode.Open)
             f.SetLength(3 * 12 * 4 + 6 * 4)

@@ -62,11 +62,11 @@ Module BinaryConverter
             If bytesPerSample = 1 Then
                 EncoderState.AmplitudeMax = 128
                 EncoderState.Factor07 = 128
-                EncoderState.Short05 = 8
+                EncoderState.SampleBitDepth = 8
             Else
                 EncoderState.AmplitudeMax = 32768
                 EncoderState.Factor07 = 32768
-                EncoderState.Short05 = 16
+                EncoderState.SampleBitDepth = 16
             End If
             FileClose(infile)
         Else
@@ -84,7 +84,7 @@ Module BinaryConverter
         Else
             AppState.IsLoaded = False
             EncoderState.Factor08 = 6
-            EncoderState.Short04 = 1
+            EncoderState.FileChannelCount = 1
             ConvertTraces()
         End If
 
@@ -131,9 +131,9 @@ Module BinaryConverter
         FileGet(infile, ls, l)
         c1 = CLng(ls)
         EncoderState.ScansPerMeter = EncoderState.TotalTraceCount / c1
-        EncoderState.Short05 = If(bytesPerSample = 1, 8S, 16S)
+        EncoderState.SampleBitDepth = If(bytesPerSample = 1, 8S, 16S)
         EncoderState.Factor08 = 6
-        EncoderState.Short04 = 1
+        EncoderState.FileChannelCount = 1
         FileClose(infile)
 
     End Sub

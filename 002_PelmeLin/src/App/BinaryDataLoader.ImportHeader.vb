@@ -9,7 +9,7 @@ Partial Module BinaryDataLoader
         f = FreeFile()
         FileOpen(f, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Try
-        EncoderState.Short05 = 32
+        EncoderState.SampleBitDepth = 32
         Dim y As Single
         FileGet(f, y, 5)                            ' Offset = 4 (single), length = 4
         Baseline = y
@@ -28,7 +28,7 @@ Partial Module BinaryDataLoader
         FileGet(f, buffer, 121, False)               ' Offset = 120 (String), length = 10
         EncoderState.Text88 = buffer.Replace(StringTable.DecodeString(4669), "")
         FileGet(f, z, 25)                           ' Offset = 24 (Byte), length = 1
-        EncoderState.Short04 = z
+        EncoderState.FileChannelCount = z
         FileGet(f, z, 26)
         FileGet(f, z, 27)                           ' Offset = 26 (Byte), length = 1
         Depth = z
@@ -36,7 +36,7 @@ Partial Module BinaryDataLoader
         buffer = Space(19)
         FileGet(f, buffer, 28, False)
         EncoderState.RecordedMonth = buffer.Substring(6, 2)
-        EncoderState.Short06 = CShort(buffer.Substring(1, 4))
+        EncoderState.CreationYear = CShort(buffer.Substring(1, 4))
         EncoderState.RecordedDay = buffer.Substring(9, 2)
         EncoderState.RecordedHour = buffer.Substring(12, 2)
         EncoderState.RecordedMinute = buffer.Substring(15, 2)
@@ -75,7 +75,7 @@ Partial Module BinaryDataLoader
         Dim pos As Integer
         RecordCount = 0
         Dim j As Integer
-        For x = 0 To EncoderState.Short04 - 1
+        For x = 0 To EncoderState.FileChannelCount - 1
             j = baseOffset + x * 100
             pos = j
             FileGet(f, z, pos)
@@ -188,11 +188,11 @@ Partial Module BinaryDataLoader
             FileClose(f)
         End Try
         ChannelCount = 0
-        For x = 0 To EncoderState.Short04 - 1
+        For x = 0 To EncoderState.FileChannelCount - 1
             If PeakLevels(x) > ChannelCount Then ChannelCount = PeakLevels(x)
         Next
         ChannelCount = ChannelCount + 10
-        EncoderState.Short04 = 1
+        EncoderState.FileChannelCount = 1
         FileKind = 1
 
         Call ImportDataFile()

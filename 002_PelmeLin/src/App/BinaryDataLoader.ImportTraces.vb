@@ -54,7 +54,7 @@ Partial Module BinaryDataLoader
             End If
         End If
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = CInt(CDbl(RecordCount) / CDbl(EncoderState.Short04))
+        My.Forms.MDIParent1.PrBar.Maximum = CInt(CDbl(RecordCount) / CDbl(EncoderState.FileChannelCount))
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
         ' The read loop takes trace data from byte offset 1360 onward.

@@ -21,7 +21,7 @@ Partial Module BinaryDataLoader
         FileOpen(fileNumber, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         Try
 
-        EncoderState.Short05 = 32
+        EncoderState.SampleBitDepth = 32
 
         Dim singleValue As Single
         FileGet(fileNumber, singleValue, 5)                                'GPR version number
@@ -35,7 +35,7 @@ Partial Module BinaryDataLoader
         FileGet(fileNumber, text, 15)                               'GPR file type string
         Title = text
         FileGet(fileNumber, byteValue, 25)
-        EncoderState.Short04 = byteValue
+        EncoderState.FileChannelCount = byteValue
         FileGet(fileNumber, byteValue, 26)                 'max bin number: write and read bins
         FileGet(fileNumber, byteValue, 27)
         Depth = byteValue
@@ -43,7 +43,7 @@ Partial Module BinaryDataLoader
         text = Space(19)
         FileGet(fileNumber, text, 28)                       'file start time as a string
         EncoderState.RecordedMonth = StringTable.DecodeString(66752)
-        EncoderState.Short06 = CShort(StringTable.DecodeString(66757))
+        EncoderState.CreationYear = CShort(StringTable.DecodeString(66757))
         EncoderState.RecordedDay = StringTable.DecodeString(63293)
         EncoderState.RecordedHour = StringTable.DecodeString(32520)
         EncoderState.RecordedMinute = StringTable.DecodeString(32520)
@@ -86,7 +86,7 @@ Partial Module BinaryDataLoader
         Const RecordSize As Integer = 100
         firstRecord = 962
         RecordCount = 0
-        For i = 0 To EncoderState.Short04 - 1
+        For i = 0 To EncoderState.FileChannelCount - 1
             position = firstRecord + i * RecordSize
 
             Dim offset As Long = position
@@ -218,7 +218,7 @@ Partial Module BinaryDataLoader
 
         'Get highest bin number in file
         ChannelCount = 0
-        For i = 0 To EncoderState.Short04 - 1
+        For i = 0 To EncoderState.FileChannelCount - 1
             If PeakLevels(i) > ChannelCount Then
                 ChannelCount = PeakLevels(i)
             End If
@@ -238,14 +238,14 @@ Partial Module BinaryDataLoader
 
         Dim byteValue As Byte
         FileGet(fileNumber, byteValue, 25)
-        EncoderState.Short04 = byteValue
+        EncoderState.FileChannelCount = byteValue
 
         Dim position As Long
         FileGet(fileNumber, position, 345)  'use for number of data samples - SAS only
         RecordCount = position
 
-        If EncoderState.Short04 < 1 Then
-            EncoderState.Short04 = 0
+        If EncoderState.FileChannelCount < 1 Then
+            EncoderState.FileChannelCount = 0
         End If
 
         Dim maxSamplesIndex As Short

@@ -94,7 +94,7 @@ Partial Module BinaryDataLoader
         End If
         PlotSettings.LastDrawTicks = 0 : PlotSettings.StartTicks = 0
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = RecordCount / EncoderState.Short04
+        My.Forms.MDIParent1.PrBar.Maximum = RecordCount / EncoderState.FileChannelCount
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -103,7 +103,7 @@ Partial Module BinaryDataLoader
         Dim FILE_LENG As Int32 = LOF(j)
 
         ' Cancellation is checked before each channel and again for each record.
-        For iFRQ As Int16 = 0 To EncoderState.Short04 - 1
+        For iFRQ As Int16 = 0 To EncoderState.FileChannelCount - 1
             Application.DoEvents()
             If EncoderState.StopRequested = True Then
                 EncoderState.WorkFilePath = ""
@@ -392,7 +392,7 @@ next_itr:
             FileClose(iFP)
             ' Viewer windows open only when there is more than one channel. The title shows the
             ' 1-based channel number.
-            If EncoderState.Short04 > 1 Then
+            If EncoderState.FileChannelCount > 1 Then
                 EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
                 EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
 
@@ -408,7 +408,7 @@ next_itr:
 
         FileClose(j)
         ' The file is added to the recent list only in the multi-channel case.
-        If EncoderState.Short04 > 1 Then
+        If EncoderState.FileChannelCount > 1 Then
 
             EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             My.Forms.MDIParent1.AddToRecentFiles()

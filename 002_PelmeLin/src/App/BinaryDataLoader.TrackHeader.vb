@@ -8,7 +8,7 @@ Partial Module BinaryDataLoader
         Dim fileNum As Integer = FreeFile()
         Dim fileName As String = EncoderState.InputFilePath
         FileOpen(fileNum, fileName, OpenMode.Binary, OpenAccess.Read)
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         Dim singleValue As Single
         FileGet(fileNum, singleValue, 6)
         FileVersion2 = singleValue
@@ -25,7 +25,7 @@ Partial Module BinaryDataLoader
         FileGet(fileNum, byteValue, 15)
         Dim value15Text As String = byteValue.ToString()
         EncoderState.RecordedMonth = value11Text
-        EncoderState.Short06 = CShort(value12Text)
+        EncoderState.CreationYear = CShort(value12Text)
         EncoderState.RecordedDay = value10Text
         EncoderState.RecordedHour = value14Text
         EncoderState.RecordedMinute = value15Text
@@ -34,7 +34,7 @@ Partial Module BinaryDataLoader
         FileGet(fileNum, fixedText, 16)
         Comment = fixedText
         FileGet(fileNum, byteValue, 25)
-        EncoderState.Short04 = byteValue
+        EncoderState.FileChannelCount = byteValue
         If AppState.IsBusy Then
             If AppState.IsLocked Then
                 FileClose(fileNum)
@@ -68,15 +68,15 @@ Partial Module BinaryDataLoader
         FileGet(fileNum, longValue, 345)
         RecordCount = longValue
         FileGet(fileNum, shortValue, 58)
-        EncoderState.Long07 = If(EncoderState.Short04 > 0, CLng(shortValue / EncoderState.Short04), 0L)
-        If EncoderState.Short04 < 1 Then EncoderState.Short04 = 0
+        EncoderState.Long07 = If(EncoderState.FileChannelCount > 0, CLng(shortValue / EncoderState.FileChannelCount), 0L)
+        If EncoderState.FileChannelCount < 1 Then EncoderState.FileChannelCount = 0
         Dim intValue As Integer
         FileGet(fileNum, intValue, 69)
         Dim arrayOffset As Integer
         Dim commentText As String
         Dim channelBase, channelOffset, position As Integer
         Dim runningTotal As Long
-        If intValue < RecordCount / EncoderState.Short04 And intValue > 0 AndAlso (CLng(intValue) + 1) * 8 <= LOF(fileNum) Then
+        If intValue < RecordCount / EncoderState.FileChannelCount And intValue > 0 AndAlso (CLng(intValue) + 1) * 8 <= LOF(fileNum) Then
             Dim itemCount As Integer = intValue
             FileGet(fileNum, intValue, 60)
             arrayOffset = intValue
@@ -126,7 +126,7 @@ Partial Module BinaryDataLoader
         EncoderState.Long04 = shortValue
         channelBase = 362
         runningTotal = 0
-        For channel = 0 To EncoderState.Short04 - 1
+        For channel = 0 To EncoderState.FileChannelCount - 1
             channelOffset = channel * 57 + 1 + 362
             byteValue = CByte(channel + 1)
             position = channelOffset
@@ -185,7 +185,7 @@ Partial Module BinaryDataLoader
             PeakLevels(channel) = shortValue
         Next
         ChannelCount = 0
-        For channel = 0 To EncoderState.Short04 - 1
+        For channel = 0 To EncoderState.FileChannelCount - 1
             If PeakLevels(channel) > ChannelCount Then ChannelCount = PeakLevels(channel)
         Next
         ChannelCount = CShort(ChannelCount + 10)

@@ -60,11 +60,11 @@ Partial Module BinaryDataLoader
             ReDim AppSettings3.ScratchValues(RecordCount)
 
             My.Forms.MDIParent1.PrBar.Minimum = 0
-            My.Forms.MDIParent1.PrBar.Maximum = CInt(RecordCount / EncoderState.Short04)
+            My.Forms.MDIParent1.PrBar.Maximum = CInt(RecordCount / EncoderState.FileChannelCount)
             My.Forms.MDIParent1.PrBar.Value = 1
             My.Forms.MDIParent1.PrBar.Visible = True
 
-            For channelIndex = 0 To EncoderState.Short04 - 1
+            For channelIndex = 0 To EncoderState.FileChannelCount - 1
                 Application.DoEvents()
                 ' Cancelling closes the input and the current temp stream and clears the temp
                 ' path.
@@ -380,7 +380,7 @@ ReadSamples:
                 If AppState.IsReady = False Then
                     ' A separate window is opened only outside export mode and only for recordings
                     ' with more than one channel.
-                    If EncoderState.Short04 > 1 Then
+                    If EncoderState.FileChannelCount > 1 Then
                         ' create a new window for this channel
                         EncoderState.LastOpenedChildForm = New PelmeLin.MainForm
                         EncoderState.LastOpenedChildForm.MdiParent = My.Forms.MDIParent1
@@ -395,7 +395,7 @@ ReadSamples:
 
             ' The file goes into the recent list only in the same case that opens channel windows.
             If AppState.IsReady = False Then
-                If EncoderState.Short04 > 1 Then
+                If EncoderState.FileChannelCount > 1 Then
                     EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
                     My.Forms.MDIParent1.AddToRecentFiles()
                 End If

@@ -238,8 +238,8 @@ Partial Module BinaryDataLoader
                 End If
             End If
             EncoderState.LoadedFileLength = FileSystem.LOF(fileNumber)
-            EncoderState.Short04 = 1
-            EncoderState.Short05 = 16 'most are 16 bit, therefore binary file has 2 bytes per datum 
+            EncoderState.FileChannelCount = 1
+            EncoderState.SampleBitDepth = 16 'most are 16 bit, therefore binary file has 2 bytes per datum 
             ' A file shorter than the 1500-byte header is reported and closed, and none of its
             ' data is read.
             If EncoderState.LoadedFileLength < 1500 Then
@@ -290,7 +290,7 @@ Partial Module BinaryDataLoader
                     FileSystem.FileGet(fileNumber, titleText, 336)
                     Title = titleText
                     EncoderState.Flag41 = True 'data is 32 bit
-                    EncoderState.Short05 = 32 'file packed with datum any awg, 32-bit 
+                    EncoderState.SampleBitDepth = 32 'file packed with datum any awg, 32-bit 
                 End If
                 FileSystem.FileGet(fileNumber, byteValue, 58)
                 DisplayMode = byteValue

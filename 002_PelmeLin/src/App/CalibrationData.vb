@@ -46,7 +46,7 @@ Module CalibrationData
 		AppState.IsLoaded = False 'выключение видимости сигнала перед загрузкой файла
 		' Without the header file nothing is loaded and LoadSucceeded stays False.
 		If System.IO.File.Exists(_dataFilePath) Then
-			EncoderState.Short05 = 16
+			EncoderState.SampleBitDepth = 16
 			ReadIcsFile()
 		Else
 			Dim result As MsgBoxResult = MsgBox(StringTable.DecodeString(67050) & _dataFilePath, MsgBoxStyle.Critical)
@@ -309,7 +309,7 @@ Module CalibrationData
 		CompressData()
 
 		EncoderState.Factor08 = 6 + 0 'смещение от начала  файла до формы сигнала в столбиках
-		EncoderState.Short04 = 1 'номер канала открываемого файла
+		EncoderState.FileChannelCount = 1 'номер канала открываемого файла
 
 		Exit Sub
 L0:

@@ -38,8 +38,8 @@ Module DataConverter
 
         EncoderState.LoadedFileLength = LOF(fileNumber)
 
-        EncoderState.Short04 = 1
-        EncoderState.Short05 = 16
+        EncoderState.FileChannelCount = 1
+        EncoderState.SampleBitDepth = 16
 
         FileGet(fileNumber, BinaryDataLoader.Tolerance, 5)
 

@@ -60,7 +60,7 @@ Module DataLoader
         ' NChan is an Integer, so four bytes are read here.
         FileGet(File1Num, NChan, Pos)
         BlockSize = NChan
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         j = Pos + 22
         Count = 0
         For i = j To EncoderState.LoadedFileLength - 10

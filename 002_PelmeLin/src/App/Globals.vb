@@ -67,7 +67,7 @@ Module Globals
         End Get
     End Property
     Public RecordedMonth As String
-    Public Short06 As Int16
+    Public CreationYear As Int16
     Public RecordedDay As String
     Public RecordedHour As String
     Public RecordedMinute As String
@@ -111,7 +111,7 @@ Module Globals
     Public SourcePath2 As String
     Public Text24 As String
     Public Flag20 As Boolean
-    Public Short09 As Int16
+    Public AscanVisible As Int16
     Public Factors02() As Single
     Public DataOffset2 As Int64
     Public Long13 As Int64
@@ -128,7 +128,7 @@ Module Globals
     Public Flag22 As Boolean
     Public Flag23 As Boolean
     Public Flag24 As Boolean
-    Public Short10 As Int16
+    Public PlaybackStep As Int16
     Public RemainingScans As Int64
     Public FileLength2 As Int64
     Public Bytes02() As Byte
@@ -137,8 +137,8 @@ Module Globals
     Public ScaleEnabled As Int16
     Public DepthValue As Single
     Public Mode As Int16
-    Public Short13 As Int16
-    Public Short14 As Int16
+    Public LeftRulerMode As Int16
+    Public RightRulerMode As Int16
     Public RulerRed As Int32
     Public RulerGreen As Int32
     Public RulerBlue As Int32
@@ -159,10 +159,10 @@ Module Globals
     Public Form02 As Form
     Public ActiveChild As Form
     Public Form04 As Form
-    Public Short15 As Int16
-    Public Short16 As Int16
-    Public Short17 As Int16
-    Public Short18 As Int16
+    Public HorizontalScaleMode As Int16
+    Public LeftRulerHidden As Int16
+    Public RightRulerHidden As Int16
+    Public GridHidden As Int16
     Public Short19 As Int16
     Public Short20 As Int16
     Public Short21 As Int16
@@ -176,22 +176,22 @@ Module Globals
     Public PaletteLayer6Name As String
     Public PaletteLayer7Name As String
     Public PaletteLayer8Name As String
-    Public Short22 As Int16
-    Public Short23 As Int16
-    Public Short24 As Int16
-    Public Short25 As Int16
-    Public Short26 As Int16
-    Public Short27 As Int16
-    Public Short28 As Int16
-    Public Short29 As Int16
+    Public Palette1Transform As Int16
+    Public Palette2Transform As Int16
+    Public Palette3Transform As Int16
+    Public Palette4Transform As Int16
+    Public Palette5Transform As Int16
+    Public Palette6Transform As Int16
+    Public Palette7Transform As Int16
+    Public Palette8Transform As Int16
     Public Flag26 As Boolean
-    Public Short30 As Int16
+    Public SelectedPaletteSlot As Int16
     Public NewPaletteFilePath As String
     Public NewPaletteFileName As String
     Public Text36 As String
-    Public Short31 As Int16
+    Public PaletteTransform As Int16
     Public Text37 As String
-    Public Short32 As Int16
+    Public PaletteColorCount As Int16
     Public Text38 As String
     Public Text39 As String
     Public Short33 As Int16
@@ -207,9 +207,9 @@ Module Globals
     Public Color06 As System.Drawing.Color
     Public Factors04() As Single
     Public Short34 As Int16
-    Public Short35 As Int16
+    Public WiggleAmplitude As Int16
     Public ScaleDivisor As Int16
-    Public Short37 As Int16
+    Public WiggleFillMode As Int16
     Public Text41 As String
     Public PlaybackRunning As Boolean
     Public Flag28 As Boolean
@@ -245,7 +245,7 @@ Module Globals
     ''' bitmap for edits to show.
     ''' </summary>
     Public Palette01 As System.Drawing.Imaging.ColorPalette
-    Public Short44 As Int16
+    Public WiggleFillThreshold As Int16
     Public PdfOutputFolder As String
     Public Text57 As String
     Public Short45 As Int16
@@ -260,10 +260,10 @@ Module Globals
     Public Short46 As Int16
     Public Text60 As String
     Public Flag32 As Boolean
-    Public Short47 As Int16
-    Public Short48 As Int16
+    Public PdfResolutionDpi As Int16
+    Public ReversePolarity As Int16
     Public Factor20 As Single
-    Public Short49 As Int16
+    Public WaterfallMouseY As Int16
     Public GoogleEarthFolder As String
     Public DefaultDirectory As String
     Public FileFormatIndex As Int16
@@ -300,7 +300,7 @@ Module Globals
     Public Text66 As String
     Public Factor23 As Single
     Public Short72 As Int16
-    Public Short73 As Int16
+    Public GainFunctionMode As Int16
     Public ShownImagePath As String
     Public Short74 As Int16
     Public Flag34 As Boolean
@@ -344,17 +344,17 @@ Module Globals
     Public Flag37 As Boolean
     Public Short81 As Int16
     Public Short82 As Int16
-    Public Short83 As Int16
-    Public Short84 As Int16
-    Public Short85 As Int16
-    Public Short86 As Int16
+    Public ReportIncludeAmplitude As Int16
+    Public ReportIncludeTravelTime As Int16
+    Public ReportIncludeDepth As Int16
+    Public ReportIncludeThickness As Int16
     Public Short87 As Int16
-    Public Short88 As Int16
-    Public Short89 As Int16
-    Public Short90 As Int16
-    Public Short91 As Int16
+    Public ReportIncludeTimeInterval As Int16
+    Public ReportIncludeMinMax As Int16
+    Public ReportIncludeLatLon As Int16
+    Public ReportIncludeXY As Int16
     Public Short92 As Int16
-    Public Short93 As Int16
+    Public ReportIncludeDistance As Int16
     Public CmmEnabled As Int16
     Public MaxCmm As Single
     Public MinCmm As Single
@@ -466,14 +466,14 @@ Module Globals
     Public TraceFileLength As Int64
     Public Long20 As Int64
     Public Long23 As Int64
-    Public Short04 As Int16
-    Public Short05 As Int16
-    Public Short11 As Int16
-    Public Short12 As Int16
-    Public Short36 As Int16
-    Public Short50 As Int16
+    Public FileChannelCount As Int16
+    Public SampleBitDepth As Int16
+    Public ScanViewMode As Int16
+    Public LengthUnitCode As Int16
+    Public WiggleTraceSpacing As Int16
+    Public ImageExportFormat As Int16
     Public Short51 As Int16
-    Public Short53 As Int16
+    Public GainSetPointCount As Int16
     Public Short78 As Int16
     Public Short94 As Int16
     Public Short97 As Int16

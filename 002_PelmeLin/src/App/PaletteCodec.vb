@@ -203,14 +203,14 @@ Module PaletteCodec
     End Sub
 
     ''' <summary>
-    ''' Fills ColumnBoundaries for the profile chosen by EncoderState.Short31, then derives the band
+    ''' Fills ColumnBoundaries for the profile chosen by EncoderState.PaletteTransform, then derives the band
     ''' widths, band start positions and mid-band offsets from them.
     ''' </summary>
     Public Sub BuildRowTables()
 
         ' Only the values 0 to 7 set the edges. Any other value leaves ColumnBoundaries as it was:
         ' all zeros before the first call, which gives zero-width bands.
-        If EncoderState.Short31 = 0 Then
+        If EncoderState.PaletteTransform = 0 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 16
             ColumnBoundaries(2) = 32
@@ -230,7 +230,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 1 Then
+        If EncoderState.PaletteTransform = 1 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 30
             ColumnBoundaries(2) = 56
@@ -250,7 +250,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 2 Then
+        If EncoderState.PaletteTransform = 2 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 58
             ColumnBoundaries(2) = 90
@@ -270,7 +270,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 3 Then
+        If EncoderState.PaletteTransform = 3 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 8
             ColumnBoundaries(2) = 18
@@ -290,7 +290,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 4 Then
+        If EncoderState.PaletteTransform = 4 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 4
             ColumnBoundaries(2) = 8
@@ -310,7 +310,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 5 Then
+        If EncoderState.PaletteTransform = 5 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 64
             ColumnBoundaries(2) = 80
@@ -330,7 +330,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 6 Then
+        If EncoderState.PaletteTransform = 6 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 128
             ColumnBoundaries(2) = 136
@@ -350,7 +350,7 @@ Module PaletteCodec
             ColumnBoundaries(16) = 296
         End If
 
-        If EncoderState.Short31 = 7 Then
+        If EncoderState.PaletteTransform = 7 Then
             ColumnBoundaries(0) = 0
             ColumnBoundaries(1) = 10
             ColumnBoundaries(2) = 16
@@ -499,12 +499,12 @@ Module PaletteCodec
 
         FileClose(fileNumber)
 
-        ' Only a Short32 value of 256 rewrites the file. For 16 or any other value, the file is
+        ' Only a PaletteColorCount value of 256 rewrites the file. For 16 or any other value, the file is
         ' only read.
-        If EncoderState.Short32 = 16 Then
+        If EncoderState.PaletteColorCount = 16 Then
         End If
 
-        If EncoderState.Short32 = 256 Then
+        If EncoderState.PaletteColorCount = 256 Then
 
             FileOpen(fileNumber, SourcePath, OpenMode.Binary)
             OutputFileNumber = fileNumber
@@ -872,20 +872,20 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Maps Short30 values 1 to 8 to PaletteLayer1Name through PaletteLayer8Name. Any other value leaves Text20
+    ''' Maps SelectedPaletteSlot values 1 to 8 to PaletteLayer1Name through PaletteLayer8Name. Any other value leaves Text20
     ''' unchanged. This must run before ReadPaletteData or LoadPaletteTables for the choice to take
     ''' effect.
     ''' </summary>
     Public Sub SelectFilePath()
 
-        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
-        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
-        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
-        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
-        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
-        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
-        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
-        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
 
     End Sub
 

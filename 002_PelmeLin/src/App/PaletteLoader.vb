@@ -98,13 +98,13 @@ Module PaletteLoader
     End Sub
 
     ''' <summary>
-    ''' Short31 picks one of eight distributions. Each table runs from 0 to 256, so the 16 widths
+    ''' PaletteTransform picks one of eight distributions. Each table runs from 0 to 256, so the 16 widths
     ''' always sum to 256, the palette size. Any other value leaves the previous table in place.
     ''' </summary>
     Public Sub BuildBoundaryTables()
         Dim point As Short
         Dim A As Short = 0
-        If Short31 = 0 Then
+        If PaletteTransform = 0 Then
             boundaries(0) = 0
             boundaries(1) = 16
             boundaries(2) = 32
@@ -123,7 +123,7 @@ Module PaletteLoader
             boundaries(15) = 240
             boundaries(16) = 256
         End If
-        If Short31 = 1 Then
+        If PaletteTransform = 1 Then
             ' The widths here are 30, 26, 22, 18, 14, 10, 6, 2, then 4, 6, 10, 14, 18, 20, 26, 30.
             ' Points crowd around entry 128 and the ends get wide bands.
             boundaries(0) = 0
@@ -144,7 +144,7 @@ Module PaletteLoader
             boundaries(15) = 226
             boundaries(16) = 256
         End If
-        If Short31 = 2 Then
+        If PaletteTransform = 2 Then
             boundaries(0) = 0
             boundaries(1) = 58
             boundaries(2) = 90
@@ -163,7 +163,7 @@ Module PaletteLoader
             boundaries(15) = 198
             boundaries(16) = 256
         End If
-        If Short31 = 3 Then
+        If PaletteTransform = 3 Then
             boundaries(0) = 0
             boundaries(1) = 8
             boundaries(2) = 18
@@ -182,7 +182,7 @@ Module PaletteLoader
             boundaries(15) = 246
             boundaries(16) = 256
         End If
-        If Short31 = 4 Then
+        If PaletteTransform = 4 Then
             boundaries(0) = 0
             boundaries(1) = 4
             boundaries(2) = 8
@@ -201,7 +201,7 @@ Module PaletteLoader
             boundaries(15) = 254
             boundaries(16) = 256
         End If
-        If Short31 = 5 Then
+        If PaletteTransform = 5 Then
             boundaries(0) = 0
             boundaries(1) = 64
             boundaries(2) = 80
@@ -220,7 +220,7 @@ Module PaletteLoader
             boundaries(15) = 192
             boundaries(16) = 256
         End If
-        If Short31 = 6 Then
+        If PaletteTransform = 6 Then
             boundaries(0) = 0
             boundaries(1) = 128
             boundaries(2) = 136
@@ -239,7 +239,7 @@ Module PaletteLoader
             boundaries(15) = 248
             boundaries(16) = 256
         End If
-        If Short31 = 7 Then
+        If PaletteTransform = 7 Then
             boundaries(0) = 0
             boundaries(1) = 10
             boundaries(2) = 16
@@ -285,8 +285,8 @@ Module PaletteLoader
     End Sub
 
     Private Sub BuildPalette()
-        ' A Short32 of 16 selects flat bands; any other value selects blended ramps.
-        If Short32 = 16 Then
+        ' A PaletteColorCount of 16 selects flat bands; any other value selects blended ramps.
+        If PaletteColorCount = 16 Then
             BuildStepPalette()
         Else
             BuildGradientPalette()

@@ -63,7 +63,7 @@ Partial Module SampleFileConverter
 
     ''' <summary>
     ''' The readers run in a fixed order. ReadBitsPerSample sets bytesPerSample and Long05, and
-    ''' ReadChannelCount sets Short04, before ReadSampleCount divides by them. ComputeSampleRate
+    ''' ReadChannelCount sets FileChannelCount, before ReadSampleCount divides by them. ComputeSampleRate
     ''' needs SampleCount from ReadSampleCount and TimeRangeNs from ReadRange.
     ''' </summary>
     Sub RunConversion()
@@ -127,20 +127,20 @@ Partial Module SampleFileConverter
 
         AppState.IsLoaded = False
         '-------------------clear existing temp file------------------------------------------------------
-        If EncoderState.Short04 <> 1 Then
+        If EncoderState.FileChannelCount <> 1 Then
             If System.IO.File.Exists(EncoderState.WorkFilePath) = True Then Kill(EncoderState.WorkFilePath)
         End If
-        If EncoderState.Short04 = 1 Then
+        If EncoderState.FileChannelCount = 1 Then
             EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
             ConvertWithProgress()
 
         End If
-        If EncoderState.Short04 > 1 Then
+        If EncoderState.FileChannelCount > 1 Then
 
             EncoderState.OpenedFileName = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
             My.Forms.MDIParent1.AddToRecentFiles()
             Dim channel As Short
-            For channel = 0 To EncoderState.Short04 - 1
+            For channel = 0 To EncoderState.FileChannelCount - 1
 
                 channelIndex = channel
                 EncoderState.WorkFilePath = My.Computer.FileSystem.GetTempFileName
@@ -190,11 +190,11 @@ Partial Module SampleFileConverter
 
         ' AmplitudeMax sets the marker height and matches the largest magnitude of the centred samples
         ' for the width.
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             EncoderState.AmplitudeMax = 128
             EncoderState.Factor07 = 128
         End If
@@ -207,13 +207,13 @@ Partial Module SampleFileConverter
 
         FileOpen(inFileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
 
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
             ' The read starts 2 bytes into the trace (Long05 1027), so it takes the trace's other bytes.
             ReDim RawBuffer(LastByteIndex - 2)
             blockSize = samplesPerTrace * bytesPerSample
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             LastByteIndex = samplesPerTrace - 1
             ReDim RawBuffer(LastByteIndex)
             blockSize = samplesPerTrace
@@ -225,20 +225,20 @@ Partial Module SampleFileConverter
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
-        If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
-            If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Or EncoderState.SampleBitDepth = 8 Then
+            If EncoderState.SampleBitDepth = 16 Then
                 ' Channels are interleaved inside each trace: all SampleCount samples of one channel,
                 ' then the next channel's. With SampleCount = 512 at 16 bits, channel 1 starts at 1027
                 ' + 1024 = 2051.
                 EncoderState.Long05 = 1024 + 3 + (channelIndex * (EncoderState.SampleCount * 2))
                 ' One step spans every channel of a trace and replaces the single-channel size set
                 ' above. With 512 samples and 2 channels the reader advances 2048 bytes per trace.
-                blockSize = EncoderState.SampleCount * 2 * EncoderState.Short04
+                blockSize = EncoderState.SampleCount * 2 * EncoderState.FileChannelCount
 
             End If
-            If EncoderState.Short05 = 8 Then
+            If EncoderState.SampleBitDepth = 8 Then
                 EncoderState.Long05 = 1024 + 1 + (channelIndex * EncoderState.SampleCount)
-                blockSize = EncoderState.SampleCount * EncoderState.Short04
+                blockSize = EncoderState.SampleCount * EncoderState.FileChannelCount
             End If
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
@@ -268,12 +268,12 @@ Partial Module SampleFileConverter
                 ' Only one value per trace is kept in Samples: the second byte at 8 bits, the
                 ' first word at 16 bits. The marker scan below looks only at these.
                 WriteSamples()
-                If EncoderState.Short05 = 8 Then
+                If EncoderState.SampleBitDepth = 8 Then
                     Samples(sampleIndex) = EncoderState.Factors01(1)
                     EncoderState.Factors01(0) = 0
                     EncoderState.Factors01(1) = 0
                 End If
-                If EncoderState.Short05 = 16 Then
+                If EncoderState.SampleBitDepth = 16 Then
                     Samples(sampleIndex) = EncoderState.Factors01(0)
                     EncoderState.Factors01(1) = 0
                 End If
@@ -299,20 +299,20 @@ Partial Module SampleFileConverter
 
         ' 32-bit samples are written unchanged as floats. AmplitudeMax starts at 65536 and only grows
         ' to the largest sample, so markers are at least that tall.
-        If EncoderState.Short05 = 32 Then
+        If EncoderState.SampleBitDepth = 32 Then
             EncoderState.AmplitudeMax = 65536
             EncoderState.Factor07 = 32768
 
-            LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
+            LastByteIndex = EncoderState.SampleCount * EncoderState.FileChannelCount
 
-            ' Holds every channel of a trace, SampleCount * Short04 integers. Only the first
+            ' Holds every channel of a trace, SampleCount * FileChannelCount integers. Only the first
             ' SampleCount, this channel's, are written.
             ReDim intBuffer(LastByteIndex - 1)
 
             ' The 32-bit layout uses a base position of 1024 * 128 = 131072, plus SampleCount * 4 bytes
             ' for each earlier channel.
             EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
-            blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
+            blockSize = EncoderState.SampleCount * 4 * EncoderState.FileChannelCount
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
@@ -377,7 +377,7 @@ Partial Module SampleFileConverter
 
         ' The marker scan runs only for 8- and 16-bit data. For 32-bit files only the clearing of
         ' first floats applies.
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             ' UBound(Samples) is TotalTraceCount, so traces 1 to TotalTraceCount - 1 are checked and trace 0 never is.
             For sampleIndex = 1 To UBound(Samples) - 1
                 ' These two values put the trace on the positive-marker list; the pair below puts
@@ -397,7 +397,7 @@ Partial Module SampleFileConverter
                 End If
             Next
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             For sampleIndex = 1 To UBound(Samples) - 1
                 If Samples(sampleIndex) = -28 Then
                     ReDim Preserve BinaryDataLoader.BlockFlags(PlotSettings.LastDrawTicks)
@@ -513,7 +513,7 @@ L0:
         FileGet(fileNumber, shortValue, 7)
         FileClose(fileNumber)
 
-        EncoderState.Short05 = shortValue
+        EncoderState.SampleBitDepth = shortValue
         If shortValue = 8 Then
             bytesPerSample = 1
             LastByteIndex = samplesPerTrace - 1
@@ -547,14 +547,14 @@ L0:
         samplesPerTrace = CLng(EncoderState.SampleCount)
         ' A channel count of 0 is treated as one channel, keeping the channel term of the division
         ' below nonzero.
-        If EncoderState.Short04 = 0 Then EncoderState.Short04 = 1
+        If EncoderState.FileChannelCount = 0 Then EncoderState.FileChannelCount = 1
         Dim traceTotal As Single
         ' Trace count is the data bytes after the 1024-byte header divided by the bytes per trace
         ' across all channels, truncated. For example, a length of 2098176 with 512 samples, 2 bytes
         ' and 2 channels gives 2097152 / 2048 = 1024 traces.
-        traceTotal = CSng((EncoderState.LoadedFileLength - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        traceTotal = CSng((EncoderState.LoadedFileLength - 1024) / (samplesPerTrace * bytesPerSample * EncoderState.FileChannelCount))
         ' 32-bit data starts at Long05, 1024 * 128.
-        If bytesPerSample = 4 Then traceTotal = CSng((EncoderState.LoadedFileLength - EncoderState.Long05 + 1) / (samplesPerTrace * bytesPerSample * EncoderState.Short04))
+        If bytesPerSample = 4 Then traceTotal = CSng((EncoderState.LoadedFileLength - EncoderState.Long05 + 1) / (samplesPerTrace * bytesPerSample * EncoderState.FileChannelCount))
         EncoderState.TotalTraceCount = CInt(Fix(traceTotal))
         ' One Samples slot per trace plus one spare, 0 to TotalTraceCount.
         ReDim Samples(EncoderState.TotalTraceCount)
@@ -577,7 +577,7 @@ L0:
         FileGet(fileNumber, shortValue, 53)
         FileClose(fileNumber)
 
-        EncoderState.Short04 = shortValue
+        EncoderState.FileChannelCount = shortValue
     End Sub
     Private Sub ReadRange()
         Dim singleValue As Single
@@ -687,11 +687,11 @@ L0:
         My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             EncoderState.AmplitudeMax = 128
             EncoderState.Factor07 = 128
         End If
@@ -704,13 +704,13 @@ L0:
 
         FileOpen(inFileNumber, EncoderState.InputFilePath, VB.OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
 
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             LastByteIndex = (samplesPerTrace * 2) - 1
             ' The read starts 2 bytes into the trace (Long05 1027), so it takes the trace's other bytes.
             ReDim RawBuffer(LastByteIndex - 2)
             blockSize = samplesPerTrace * bytesPerSample
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             LastByteIndex = samplesPerTrace - 1
             ReDim RawBuffer(LastByteIndex)
             blockSize = samplesPerTrace
@@ -721,7 +721,7 @@ L0:
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
 
 
-        If EncoderState.Short05 = 16 Or EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 16 Or EncoderState.SampleBitDepth = 8 Then
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
                 If EncoderState.StopRequested = True Then
@@ -743,12 +743,12 @@ L0:
 
                 FileGet(inFileNumber, RawBuffer, EncoderState.Long04)
                 WriteSamples()
-                If EncoderState.Short05 = 8 Then
+                If EncoderState.SampleBitDepth = 8 Then
                     Samples(sampleIndex) = EncoderState.Factors01(1)
                     EncoderState.Factors01(0) = 0
                     EncoderState.Factors01(1) = 0
                 End If
-                If EncoderState.Short05 = 16 Then
+                If EncoderState.SampleBitDepth = 16 Then
                     Samples(sampleIndex) = EncoderState.Factors01(0)
                     EncoderState.Factors01(1) = 0
                 End If
@@ -767,16 +767,16 @@ L0:
             End If
         End If
 
-        If EncoderState.Short05 = 32 Then
+        If EncoderState.SampleBitDepth = 32 Then
             EncoderState.AmplitudeMax = 65536
             EncoderState.Factor07 = 32768
 
-            LastByteIndex = EncoderState.SampleCount * EncoderState.Short04
+            LastByteIndex = EncoderState.SampleCount * EncoderState.FileChannelCount
 
             ReDim intBuffer(LastByteIndex - 1)
 
             EncoderState.Long05 = 1024 * 128 + (channelIndex * (EncoderState.SampleCount * 4))
-            blockSize = EncoderState.SampleCount * 4 * EncoderState.Short04
+            blockSize = EncoderState.SampleCount * 4 * EncoderState.FileChannelCount
 
             For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
                 Application.DoEvents()
@@ -835,7 +835,7 @@ L0:
         ReDim BinaryDataLoader.ItemIds(0)
         PlotSettings.StartTicks = 0
 
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             For sampleIndex = 1 To UBound(Samples) - 1
                 If Samples(sampleIndex) = -7168 Or Samples(sampleIndex) = -6913 Then
                     ReDim Preserve BinaryDataLoader.BlockFlags(PlotSettings.LastDrawTicks)
@@ -852,7 +852,7 @@ L0:
                 End If
             Next
         End If
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             For sampleIndex = 1 To UBound(Samples) - 1
                 If Samples(sampleIndex) = -28 Then
                     ReDim Preserve BinaryDataLoader.BlockFlags(PlotSettings.LastDrawTicks)
@@ -919,9 +919,9 @@ L0:
 
     End Sub
     Private Sub WriteSamples()
-        If EncoderState.Short05 = 8 Then WriteSamples8()
-        If EncoderState.Short05 = 16 Then WriteSamples16()
-        If EncoderState.Short05 = 32 Then WriteSamples32()
+        If EncoderState.SampleBitDepth = 8 Then WriteSamples8()
+        If EncoderState.SampleBitDepth = 16 Then WriteSamples16()
+        If EncoderState.SampleBitDepth = 32 Then WriteSamples32()
     End Sub
     ''' <summary>
     ''' Writes SampleCount floats per trace: bytes 1 to SampleCount - 1, then byte SampleCount - 1 again, so byte 0
@@ -1200,7 +1200,7 @@ L0:
         Dim monthNumber As Object
         Dim bits As String
         bits = DecimalToBinary(headerBuffer(35)) & DecimalToBinary(headerBuffer(34))
-        EncoderState.Short06 = CShort(Val(BinaryToDecimal(Mid(bits, 1, 7))) + 1980)
+        EncoderState.CreationYear = CShort(Val(BinaryToDecimal(Mid(bits, 1, 7))) + 1980)
         monthNumber = BinaryToDecimal(Mid(bits, 8, 4))
         ' A month field of 0 or 13 to 15 leaves RecordedMonth unchanged.
         If monthNumber = 1 Then EncoderState.RecordedMonth = StringTable.DecodeString(77565)

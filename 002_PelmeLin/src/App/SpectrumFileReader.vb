@@ -106,15 +106,15 @@ Module SpectrumFileReader
         peakMax = 0
         peakMin = 0
 
-        ' ReadHeader also runs the conversion, so the output file is complete before Short12 is
+        ' ReadHeader also runs the conversion, so the output file is complete before LengthUnitCode is
         ' set below.
         ReadHeader()
 
 
         If byteOrder = 1 Then
-            EncoderState.Short12 = 0
+            EncoderState.LengthUnitCode = 0
         Else
-            EncoderState.Short12 = 2
+            EncoderState.LengthUnitCode = 2
         End If
 
     End Sub
@@ -140,7 +140,7 @@ Module SpectrumFileReader
             byteOrder = 1
         End If
 
-        EncoderState.Short04 = 1
+        EncoderState.FileChannelCount = 1
 
         ' FileGet positions are 1-based, so 3225 and 3226 are the bytes at zero-based offsets 3224
         ' and 3225 of the 3600-byte file header. Here the byte at 3226 supplies the high-order hex
@@ -279,14 +279,14 @@ Module SpectrumFileReader
             ComputeRecordCount()
 
             ' A value of 1000 or more selects the 16-bit scale, and 255 or less the 8-bit one.
-            ' Values from 256 to 999 leave AmplitudeMax, Factor07 and Short05 as they were.
+            ' Values from 256 to 999 leave AmplitudeMax, Factor07 and SampleBitDepth as they were.
             If EncoderState.AmplitudeMax >= 1000 Then
                 EncoderState.AmplitudeMax = 32767
                 EncoderState.Factor07 = 32767
-                EncoderState.Short05 = 16
+                EncoderState.SampleBitDepth = 16
             End If
             If EncoderState.AmplitudeMax <= 255 Then
-                EncoderState.Short05 = 8
+                EncoderState.SampleBitDepth = 8
                 EncoderState.AmplitudeMax = 128
                 EncoderState.Factor07 = 128
             End If
@@ -1119,7 +1119,7 @@ Module SpectrumFileReader
         If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
@@ -1288,7 +1288,7 @@ Module SpectrumFileReader
         If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub
@@ -1469,7 +1469,7 @@ Module SpectrumFileReader
         If maxValue >= minValue * -1 Then EncoderState.AmplitudeMax = CSng(maxValue)
         If maxValue < minValue * -1 Then EncoderState.AmplitudeMax = CSng(minValue)
         If EncoderState.AmplitudeMax >= 32767 Then EncoderState.AmplitudeMax = 32767
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         If EncoderState.StopRequested = False Then EncoderState.LoadSucceeded = True
 
     End Sub

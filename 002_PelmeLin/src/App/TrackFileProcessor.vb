@@ -30,7 +30,7 @@ Module TrackFileProcessor
         Dim culture As New System.Globalization.CultureInfo("en-US")
 
         System.Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
-        EncoderState.Short04 = 1
+        EncoderState.FileChannelCount = 1
         parentPath = My.Computer.FileSystem.GetParentPath(EncoderState.InputFilePath)
         folderPath = parentPath
         sourceFileName = My.Computer.FileSystem.GetName(EncoderState.InputFilePath)
@@ -189,13 +189,13 @@ Module TrackFileProcessor
 
         End If
 
-        If EncoderState.Short05 = 16 Then
+        If EncoderState.SampleBitDepth = 16 Then
             EncoderState.AmplitudeMax = 32767
             EncoderState.Factor07 = 32768
             Convert16BitData()
         End If
 
-        If EncoderState.Short05 = 32 Then
+        If EncoderState.SampleBitDepth = 32 Then
             EncoderState.AmplitudeMax = 0.0
             Convert32BitData()
         End If
@@ -673,7 +673,7 @@ Module TrackFileProcessor
                             If fieldNumber = 6 Then
                                 ' Zero bits falls back to 16; only 16 and 32 lead to a conversion.
                                 If CDbl(numberText) = 0.0 Then numberText = 16
-                                EncoderState.Short05 = CShort(numberText)
+                                EncoderState.SampleBitDepth = CShort(numberText)
                             End If
                             numberText = ""
                             fieldNumber = fieldNumber + 1
@@ -685,7 +685,7 @@ Module TrackFileProcessor
             ' 16 bits are assumed.
             If fieldNumber = 5 Then
                 EncoderState.SampleCount = 256
-                EncoderState.Short05 = 16
+                EncoderState.SampleBitDepth = 16
             End If
             ' The header passes only with a sample count no larger than the data file's size in
             ' bytes and nonzero values in fields 0 and 1.
@@ -696,11 +696,11 @@ Module TrackFileProcessor
                 ' 16-bit traces take SampleCount two-byte words. A 1,024,000-byte file with 512 samples
                 ' gives 1024000 / 2 / 512 - 1 = 999. CInt rounds rather than truncates when the
                 ' size is not an exact multiple.
-                If EncoderState.Short05 = 16 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.SampleCount) - 1)
+                If EncoderState.SampleBitDepth = 16 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 2.0) / (EncoderState.SampleCount) - 1)
                 ' 32-bit traces take SampleCount + 2 four-byte words, and TotalTraceCount ends one below the
                 ' number of whole traces. A 520,000-byte file with 128 samples gives 520000 / 4 /
                 ' 130 - 1 = 999.
-                If EncoderState.Short05 = 32 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.SampleCount + 2) - 1)
+                If EncoderState.SampleBitDepth = 32 Then EncoderState.TotalTraceCount = CInt((LOF(dataFileNumber) / 4.0) / (EncoderState.SampleCount + 2) - 1)
                 FileClose(dataFileNumber)
             Else
                 headerValid = False

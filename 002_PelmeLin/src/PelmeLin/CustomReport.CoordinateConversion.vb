@@ -107,14 +107,14 @@ Pointer_Dans_le_vide7:
             ' PreviousMessage keeps the last produced text for later use.
             StatusMessages.PreviousMessage = StatusMessages.Value2
         Else
-            ' When Short12 is outside 0 to 3, no message is requested and Value2 keeps whatever it
+            ' When LengthUnitCode is outside 0 to 3, no message is requested and Value2 keeps whatever it
             ' held before.
-            If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                 StatusMessages.StatusText = "224♣×704♠270♠198♠194♠1094♠225♠×704♠270♠198♠194♠3782♣224♣×1487♠1094♠3782♣"
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
             End If
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 StatusMessages.StatusText = "224♣×724♠383♠384♠3043♠225♠×704♠270♠198♠194♠3782♣224♣×2767♠3043♠3782♣"
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2

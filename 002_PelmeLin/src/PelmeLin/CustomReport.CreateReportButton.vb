@@ -122,7 +122,7 @@ Partial Public Class CustomReport
         App.Globals.Flag37 = True
         sYYY = TargetDirectory.Text
         If XYCheck.Checked Then
-            ' Without extended fields, XY output is unchecked here. The Short91 flag set further
+            ' Without extended fields, XY output is unchecked here. The ReportIncludeXY flag set further
             ' down then records 0 for it.
             If AppSettings3.HasExtendedFields = False Then
                 StatusMessages.StatusText = StringTable.GetString2(14243)
@@ -141,16 +141,16 @@ Partial Public Class CustomReport
 
         ' Each output checkbox maps to a 0 or 1 flag.
         If VelocityCheck.Checked = True Then App.Globals.Short82 = 1 Else App.Globals.Short82 = 0
-        If AmplitudeCheck.Checked = True Then App.Globals.Short83 = 1 Else App.Globals.Short83 = 0
-        If TwtCheck.Checked = True Then App.Globals.Short84 = 1 Else App.Globals.Short84 = 0
-        If chDepth.Checked Then App.Globals.Short85 = 1 Else App.Globals.Short85 = 0
-        If chThick.Checked = True Then App.Globals.Short86 = 1 Else App.Globals.Short86 = 0
-        If chTdif.Checked = True Then App.Globals.Short88 = 1 Else App.Globals.Short88 = 0
-        If chMax.Checked Then App.Globals.Short89 = 1 Else App.Globals.Short89 = 0
-        If LatLonCheck.Checked = True Then App.Globals.Short90 = 1 Else App.Globals.Short90 = 0
-        If XYCheck.Checked = True Then App.Globals.Short91 = 1 Else App.Globals.Short91 = 0
+        If AmplitudeCheck.Checked = True Then App.Globals.ReportIncludeAmplitude = 1 Else App.Globals.ReportIncludeAmplitude = 0
+        If TwtCheck.Checked = True Then App.Globals.ReportIncludeTravelTime = 1 Else App.Globals.ReportIncludeTravelTime = 0
+        If chDepth.Checked Then App.Globals.ReportIncludeDepth = 1 Else App.Globals.ReportIncludeDepth = 0
+        If chThick.Checked = True Then App.Globals.ReportIncludeThickness = 1 Else App.Globals.ReportIncludeThickness = 0
+        If chTdif.Checked = True Then App.Globals.ReportIncludeTimeInterval = 1 Else App.Globals.ReportIncludeTimeInterval = 0
+        If chMax.Checked Then App.Globals.ReportIncludeMinMax = 1 Else App.Globals.ReportIncludeMinMax = 0
+        If LatLonCheck.Checked = True Then App.Globals.ReportIncludeLatLon = 1 Else App.Globals.ReportIncludeLatLon = 0
+        If XYCheck.Checked = True Then App.Globals.ReportIncludeXY = 1 Else App.Globals.ReportIncludeXY = 0
         If TransCheck.Checked = True Then App.Globals.Short92 = 1 Else App.Globals.Short92 = 0
-        If chDist.Checked = True Then App.Globals.Short93 = 1 Else App.Globals.Short93 = 0
+        If chDist.Checked = True Then App.Globals.ReportIncludeDistance = 1 Else App.Globals.ReportIncludeDistance = 0
         ProgressBar.Value = 7
         If XYCheck.Checked Or LatLonCheck.Checked Then
             ' Binary data is loaded only when XY or latitude and longitude output is chosen,
@@ -160,7 +160,7 @@ Partial Public Class CustomReport
         If XYCheck.Checked Then
             AppSettings2.TrackName = cbWidth.Text
             ProgressBar.Value = 8
-            App.Globals.Short91 = 1
+            App.Globals.ReportIncludeXY = 1
             ' Shrinking without Preserve drops the values from an earlier run before the arrays
             ' are regrown below.
             ReDim AppSettings3.BaseValues(0)

@@ -41,46 +41,46 @@ Partial Public Class CustomReport
         Else
             VelocityCheck.Checked = False
         End If
-        If App.Globals.Short83 = 1 Then
+        If App.Globals.ReportIncludeAmplitude = 1 Then
             AmplitudeCheck.Checked = True
         Else
             AmplitudeCheck.Checked = False
         End If
-        If App.Globals.Short84 = 1 Then
+        If App.Globals.ReportIncludeTravelTime = 1 Then
             TwtCheck.Checked = True
         Else
             TwtCheck.Checked = False
         End If
-        If App.Globals.Short85 = 1 Then
+        If App.Globals.ReportIncludeDepth = 1 Then
             chDepth.Checked = True
         Else
             chDepth.Checked = False
         End If
-        If App.Globals.Short86 = 1 Then
+        If App.Globals.ReportIncludeThickness = 1 Then
             chThick.Checked = True
         Else
             chThick.Checked = False
         End If
-        If App.Globals.Short88 = 1 Then
+        If App.Globals.ReportIncludeTimeInterval = 1 Then
             chTdif.Checked = True
         Else
             chTdif.Checked = False
         End If
 
-        If App.Globals.Short89 = 1 Then
+        If App.Globals.ReportIncludeMinMax = 1 Then
             chMax.Checked = True
         Else
             chMax.Checked = False
         End If
 
 
-        If App.Globals.Short90 = 1 Then
+        If App.Globals.ReportIncludeLatLon = 1 Then
             LatLonCheck.Checked = True
         Else
             LatLonCheck.Checked = False
         End If
 
-        If App.Globals.Short91 = 1 Then
+        If App.Globals.ReportIncludeXY = 1 Then
             XYCheck.Checked = True
         Else
             XYCheck.Checked = False
@@ -90,7 +90,7 @@ Partial Public Class CustomReport
         Else
             TransCheck.Checked = False
         End If
-        chDist.Checked = (App.Globals.Short93 = 1)
+        chDist.Checked = (App.Globals.ReportIncludeDistance = 1)
         ' The GPS-dependent controls, folder and range boxes are set only when ActiveScanForm is a
         ' MainForm; otherwise they keep their designer state.
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then

@@ -212,14 +212,14 @@ Partial Public Class CustomReport
     Private Sub ColorFirstChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim form As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
-            EncoderState.Short12 = CShort(form.lblUn_dp.Text)
+            EncoderState.LengthUnitCode = CShort(form.lblUn_dp.Text)
             ' Values 0 and 1 share one message and 2 and 3 another. Other values show nothing.
-            If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                 StatusMessages.StatusText = StringTable.DecodeString(15411)
                 StatusMessages.Show2()
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
             End If
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 StatusMessages.StatusText = StringTable.DecodeString(15426)
                 StatusMessages.Show2()
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
@@ -232,13 +232,13 @@ Partial Public Class CustomReport
     Private Sub ColorSecondChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim form As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
-            EncoderState.Short12 = CShort(form.lblUn_dp.Text)
-            If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+            EncoderState.LengthUnitCode = CShort(form.lblUn_dp.Text)
+            If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                 StatusMessages.StatusText = StringTable.DecodeString(15411)
                 StatusMessages.Show2()
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2
             End If
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 StatusMessages.StatusText = StringTable.DecodeString(15426)
                 StatusMessages.Show2()
                 StatusMessages.SelectedFolderDescription = StatusMessages.Value2

@@ -164,11 +164,11 @@ skip:
 
             EncoderState.RecordedDay = frm.lblDay.Text
             EncoderState.RecordedMonth = frm.lblMonth.Text
-            EncoderState.Short06 = CShort(frm.lblYear.Text)
+            EncoderState.CreationYear = CShort(frm.lblYear.Text)
             EncoderState.RecordedHour = frm.lblHour.Text
             EncoderState.RecordedMinute = frm.lblMin.Text
 
-            lblCreated.Text = EncoderState.RecordedDay & " " & EncoderState.RecordedMonth & " " & EncoderState.Short06
+            lblCreated.Text = EncoderState.RecordedDay & " " & EncoderState.RecordedMonth & " " & EncoderState.CreationYear
 
             ' Reset on every open; the sample-count checks in OK_Button_Click depend on this
             ' value.
@@ -207,7 +207,7 @@ skip:
             BinaryDataLoader.RecordCount2 = frm.lblMarkerAm.Text
             EncoderState.TotalTraceCount = frm.lblAmScans.Text
             SampleFileConverter.LowerBound = frm.lblMetrMark.Text
-            EncoderState.Short05 = frm.lblBits.Text
+            EncoderState.SampleBitDepth = frm.lblBits.Text
             EncoderState.Factor08 = frm.lblDconst.Text
 
             If EncoderState.Flag15 = True Then lblCreated.Text = frm.lblCretedU.Text
@@ -272,7 +272,7 @@ skip:
 
         StatusMessages.StatusText = "Sample size, bytes"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & ": " & CStr(EncoderState.Short05))
+        ListBox1.Items.Add(StatusMessages.Value2 & ": " & CStr(EncoderState.SampleBitDepth))
 
         StatusMessages.StatusText = "Record lenght, mks"
         StatusMessages.Show2()
@@ -391,7 +391,7 @@ skip:
             ' hour:min.
             If BinaryDataLoader.FileKind = 1 Then
 
-                tt = EncoderState.RecordedDay & "." & EncoderState.RecordedMonth & "." & CStr(EncoderState.Short06) + ", " + EncoderState.RecordedHour + ":" + EncoderState.RecordedMinute
+                tt = EncoderState.RecordedDay & "." & EncoderState.RecordedMonth & "." & CStr(EncoderState.CreationYear) + ", " + EncoderState.RecordedHour + ":" + EncoderState.RecordedMinute
 
             End If
 
@@ -582,7 +582,7 @@ skip:
         StatusMessages.StatusText = "Sample size, bytes"
         StatusMessages.Show2()
         ListBox1.Items.Add(StatusMessages.Value2 & ": " & _
-                            CStr(EncoderState.Short05))
+                            CStr(EncoderState.SampleBitDepth))
 
         StatusMessages.StatusText = "Horizontal scale, metr"
         StatusMessages.Show2()
@@ -898,7 +898,7 @@ skip:
 
         StatusMessages.StatusText = "Sample size, bytes"
         StatusMessages.Show2()
-        ListBox1.Items.Add(StatusMessages.Value2 & ": " & CStr(EncoderState.Short05))
+        ListBox1.Items.Add(StatusMessages.Value2 & ": " & CStr(EncoderState.SampleBitDepth))
 
         StatusMessages.StatusText = "Record lenght, mks"
         StatusMessages.Show2()

@@ -130,9 +130,9 @@ Partial Public Class MDIParent1
 
             If e.KeyCode = Keys.Right Then
 
-                ' Short11 picks the control the arrows drive: 0 is HorizontalScroll, 1 is HS_Wigg
+                ' ScanViewMode picks the control the arrows drive: 0 is HorizontalScroll, 1 is HS_Wigg
                 ' and 2 is HSTrace.
-                If EncoderState.Short11 = 0 Then
+                If EncoderState.ScanViewMode = 0 Then
                     If ChildMN.HorizontalScroll.Enabled = False Then Exit Sub
                     ' Each Right press moves a quarter of the scan count shown in lblScansBscan.
                     ' For example, with 400 scans and a value of 950 on a maximum of 1000, 950 +
@@ -147,7 +147,7 @@ Partial Public Class MDIParent1
                     ChildMN.HS_Change()
 
                 End If
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
 
                     If ChildMN.HS_Wigg.Enabled = False Then Exit Sub
                     Dim NewPos As Long = ChildMN.HS_Wigg.Value + 1
@@ -160,7 +160,7 @@ Partial Public Class MDIParent1
                     ChildMN.UppdateWiggle()
 
                 End If
-                If EncoderState.Short11 = 2 Then
+                If EncoderState.ScanViewMode = 2 Then
                     ' HSTrace has no Enabled check, and no redraw is called after the value
                     ' changes.
                     Dim NewPos As Long = ChildMN.HSTrace.Value + 1
@@ -175,7 +175,7 @@ Partial Public Class MDIParent1
             End If
 
             If e.KeyCode = Keys.Left Then
-                If EncoderState.Short11 = 0 Then
+                If EncoderState.ScanViewMode = 0 Then
                     If ChildMN.HorizontalScroll.Enabled = False Then Exit Sub
 
                     ' Any result of zero or below snaps to the scrollbar Minimum rather than to
@@ -190,7 +190,7 @@ Partial Public Class MDIParent1
                     ChildMN.HS_Change()
 
                 End If
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
                     If ChildMN.HS_Wigg.Enabled = False Then Exit Sub
 
                     ' On HS_Wigg, Left steps back ten positions while Right steps forward one.
@@ -204,7 +204,7 @@ Partial Public Class MDIParent1
                     ChildMN.UppdateWiggle()
 
                 End If
-                If EncoderState.Short11 = 2 Then
+                If EncoderState.ScanViewMode = 2 Then
                     Dim NewPos As Long = ChildMN.HSTrace.Value - 1
                     If NewPos > 0 Then
                     Else
@@ -302,7 +302,7 @@ Partial Public Class MDIParent1
         ' A child window is created only when the load sets LoadSucceeded to True.
         If EncoderState.LoadSucceeded = True Then
 
-            EncoderState.Short04 = 1
+            EncoderState.FileChannelCount = 1
             EncoderState.LastOpenedChildForm = New MainForm
 
             EncoderState.LastOpenedChildForm.MdiParent = Me

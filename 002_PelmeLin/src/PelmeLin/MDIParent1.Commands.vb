@@ -223,7 +223,7 @@ Partial Public Class MDIParent1
         On Error Resume Next
         Dim i As Integer = HyperbolaState.NextLineIndex
         Dim speed As Single = CSng(Val(lstSpeedL.Items(i)))
-        If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then speed = CSng(speed * 3.2808399)
+        If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then speed = CSng(speed * 3.2808399)
         LeftDataGrid.Rows(i).Cells(1).Value = Format(CSng(Val(DcLimitList.Items(i))), StringTable.DecodeString(18673))
         LeftDataGrid.Rows(i).Cells(2).Value = Format(speed, StringTable.DecodeString(54205))
     End Sub

@@ -122,7 +122,7 @@ Partial Public Class MDIParent1
 
             For ii = 1 To ArrLen
                 avg = arrAvg(ii)
-                If EncoderState.Short05 = 8 Then
+                If EncoderState.SampleBitDepth = 8 Then
                     ' 8-bit samples are scaled so 127 maps to 32767. For example, 64 becomes
                     ' 16511.5, which Int floors to 16511.
                     avg = (avg * 32767) / 127

@@ -133,7 +133,7 @@ Namespace PelmeLin
 
             StartAplicationX()
 
-            EncoderState.Short47 = 72
+            EncoderState.PdfResolutionDpi = 72
             DataGrid.ColumnCount = 6
             DataGrid.ReadOnly = True
             ' The range is set before Value so that 1 falls inside 1–3000.

@@ -54,14 +54,14 @@ Partial Public Class MDIParent1
                 txt = FileSaveDialog.FileName
                 EncoderState.ImageSavePath = FileSaveDialog.FileName
                 Dim Extension As String = IO.Path.GetExtension(txt)
-                ' Short50 is set from the chosen extension, 0 to 4. An extension matching none of
-                ' the five leaves Short50 at its previous value. The comparison is an ordinary
+                ' ImageExportFormat is set from the chosen extension, 0 to 4. An extension matching none of
+                ' the five leaves ImageExportFormat at its previous value. The comparison is an ordinary
                 ' string equality.
-                If Extension = StringTable.DecodeString(54449) Then EncoderState.Short50 = 0
-                If Extension = StringTable.DecodeString(54458) Then EncoderState.Short50 = 1
-                If Extension = StringTable.DecodeString(54467) Then EncoderState.Short50 = 2
-                If Extension = StringTable.DecodeString(54476) Then EncoderState.Short50 = 3
-                If Extension = StringTable.DecodeString(54485) Then EncoderState.Short50 = 4
+                If Extension = StringTable.DecodeString(54449) Then EncoderState.ImageExportFormat = 0
+                If Extension = StringTable.DecodeString(54458) Then EncoderState.ImageExportFormat = 1
+                If Extension = StringTable.DecodeString(54467) Then EncoderState.ImageExportFormat = 2
+                If Extension = StringTable.DecodeString(54476) Then EncoderState.ImageExportFormat = 3
+                If Extension = StringTable.DecodeString(54485) Then EncoderState.ImageExportFormat = 4
                 FileSaveDialog.Dispose()
                 Me.Cursor = Cursors.WaitCursor
                 If EncoderState.Short51 = 0 Then Timer2.Enabled = True
@@ -73,11 +73,11 @@ Partial Public Class MDIParent1
             If FileSaveDialog.ShowDialog() = DialogResult.OK Then
                 txt = FileSaveDialog.FileName
                 Dim Extension As String = IO.Path.GetExtension(txt)
-                If Extension = StringTable.DecodeString(54449) Then EncoderState.Short50 = 0
-                If Extension = StringTable.DecodeString(54458) Then EncoderState.Short50 = 1
-                If Extension = StringTable.DecodeString(54467) Then EncoderState.Short50 = 2
-                If Extension = StringTable.DecodeString(54476) Then EncoderState.Short50 = 3
-                If Extension = StringTable.DecodeString(54485) Then EncoderState.Short50 = 4
+                If Extension = StringTable.DecodeString(54449) Then EncoderState.ImageExportFormat = 0
+                If Extension = StringTable.DecodeString(54458) Then EncoderState.ImageExportFormat = 1
+                If Extension = StringTable.DecodeString(54467) Then EncoderState.ImageExportFormat = 2
+                If Extension = StringTable.DecodeString(54476) Then EncoderState.ImageExportFormat = 3
+                If Extension = StringTable.DecodeString(54485) Then EncoderState.ImageExportFormat = 4
                 FileSaveDialog.Dispose()
                 Me.Cursor = Cursors.WaitCursor
                 If EncoderState.Short51 = 0 Then Timer2.Enabled = True

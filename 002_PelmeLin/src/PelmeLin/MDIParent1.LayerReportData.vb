@@ -153,7 +153,7 @@ Partial Public Class MDIParent1
                 ShT(NumTau) = CSng(ss0)
             End If
 
-            If EncoderState.Short91 = 1 Then
+            If EncoderState.ReportIncludeXY = 1 Then
                 If AppSettings3.IsReady Then
                     dVal = AppSettings3.BaseValues(i)
                     Sreg(NumTau) = dVal

@@ -62,15 +62,15 @@ Partial Public Class MDIParent1
         v3 = App.StatusMessages.Value2
         App.StatusMessages.StatusText = App.StringTable.DecodeString(47484)
         App.StatusMessages.Show2()
-        ' thks and thks2 become the header text of the Short85 and Short86 columns.
+        ' thks and thks2 become the header text of the ReportIncludeDepth and ReportIncludeThickness columns.
         thks = App.StatusMessages.Value2
         App.StatusMessages.StatusText = App.StringTable.DecodeString(13382)
         App.StatusMessages.Show2()
         thks2 = App.StatusMessages.Value2
-        ' Short12 values 0 and 1 pick one unit suffix, and 2 and 3 pick the other. Any other value
+        ' LengthUnitCode values 0 and 1 pick one unit suffix, and 2 and 3 pick the other. Any other value
         ' leaves the suffix empty in every header.
-        If App.Globals.Short12 = 0 Or App.Globals.Short12 = 1 Then Ftxtout = App.StringTable.DecodeString(55207)
-        If App.Globals.Short12 = 2 Or App.Globals.Short12 = 3 Then Ftxtout = App.StringTable.DecodeString(55210)
+        If App.Globals.LengthUnitCode = 0 Or App.Globals.LengthUnitCode = 1 Then Ftxtout = App.StringTable.DecodeString(55207)
+        If App.Globals.LengthUnitCode = 2 Or App.Globals.LengthUnitCode = 3 Then Ftxtout = App.StringTable.DecodeString(55210)
 
 
         ss2 = App.RuntimeOptions.Levels(App.Globals.Short77)
@@ -117,7 +117,7 @@ Partial Public Class MDIParent1
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.Globals.Short93 = 1 Then
+            If App.Globals.ReportIncludeDistance = 1 Then
                 V = App.StringTable.DecodeString(55300) & Ftxtout
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -127,7 +127,7 @@ Partial Public Class MDIParent1
                     If ttext = "" Then ttext = V Else ttext += App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.Globals.Short83 = 1 Then
+            If App.Globals.ReportIncludeAmplitude = 1 Then
                 V = App.StringTable.DecodeString(55319)
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -138,7 +138,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short84 = 1 Then
+            If App.Globals.ReportIncludeTravelTime = 1 Then
                 V = App.StringTable.DecodeString(55340)
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -149,7 +149,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short85 = 1 Then
+            If App.Globals.ReportIncludeDepth = 1 Then
                 V = thks & App.StringTable.DecodeString(3773) & Ftxtout
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -160,7 +160,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short86 = 1 Then
+            If App.Globals.ReportIncludeThickness = 1 Then
                 V = thks2 & App.StringTable.DecodeString(3773) & Ftxtout
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -171,7 +171,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short88 = 1 Then
+            If App.Globals.ReportIncludeTimeInterval = 1 Then
                 V = App.StringTable.DecodeString(55361)
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -182,7 +182,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short90 = 1 Then
+            If App.Globals.ReportIncludeLatLon = 1 Then
                 V = App.StringTable.DecodeString(55390)
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -209,7 +209,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If App.Globals.Short91 = 1 Then
+            If App.Globals.ReportIncludeXY = 1 Then
                 V = App.StringTable.DecodeString(55443)
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
@@ -291,7 +291,7 @@ Partial Public Class MDIParent1
             ' Storing the parsed formatted text keeps the saved depth equal to the printed one,
             ' rounding included. Rates, VWD_1, MUU, MUW and MU follow the same rule.
             DP(ctr) = CSng(V)
-            If App.Globals.Short93 = 1 Then
+            If App.Globals.ReportIncludeDistance = 1 Then
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
@@ -300,7 +300,7 @@ Partial Public Class MDIParent1
                     If S = "" Then S = V Else S = S & App.StringTable.DecodeString(6080) & V
                 End If
             End If
-            If App.Globals.Short83 = 1 Then
+            If App.Globals.ReportIncludeAmplitude = 1 Then
                 If Not App.Globals.Short77 = -1 Then
                     V = App.RuntimeOptions.Grid(App.Globals.Short77, i)
                     If App.Globals.ReportFormat = 0 Then
@@ -323,7 +323,7 @@ Partial Public Class MDIParent1
             ' Both the placeholder string and an exact zero flag this trace so that its row is
             ' skipped. The flag is reset after each trace.
             If V = App.StringTable.DecodeString(29280) Or do1 = 0.0 Then DISCHARGE_his = True
-            If App.Globals.Short84 = 1 Then
+            If App.Globals.ReportIncludeTravelTime = 1 Then
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
@@ -341,7 +341,7 @@ Partial Public Class MDIParent1
                 App.RuntimeOptions.Rates(i) = CSng(V)
             End If
             If V = App.StringTable.DecodeString(29280) Then DISCHARGE = True
-            If App.Globals.Short85 = 1 Then
+            If App.Globals.ReportIncludeDepth = 1 Then
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
@@ -366,7 +366,7 @@ Partial Public Class MDIParent1
                 V = Format(dg, App.StringTable.DecodeString(55272))
                 VWD_1(i) = CSng(V)
             End If
-            If App.Globals.Short86 = 1 Then
+            If App.Globals.ReportIncludeThickness = 1 Then
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
@@ -382,7 +382,7 @@ Partial Public Class MDIParent1
             End If
             V = Format(do1, App.StringTable.DecodeString(55469))
 
-            If App.Globals.Short88 = 1 Then
+            If App.Globals.ReportIncludeTimeInterval = 1 Then
                 If App.Globals.ReportFormat = 0 Then
                     V = V.PadRight(15)
                     S = S & Space(3) & V
@@ -392,14 +392,14 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            ' The X, Y and Z columns and the two columns of Short91 have values only while
+            ' The X, Y and Z columns and the two columns of ReportIncludeXY have values only while
             ' AppSettings3 is ready. Otherwise their per-row arrays keep 0.
             If App.AppSettings3.IsReady = True Then
                 V = App.StringTable.DecodeString(29280)
                 Dim do2 As Double = App.RuntimeOptions.Xs(i)
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUU(ctr) = CDbl(V)
-                If App.Globals.Short90 = 1 Then
+                If App.Globals.ReportIncludeLatLon = 1 Then
                     If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
@@ -412,7 +412,7 @@ Partial Public Class MDIParent1
                 do2 = App.RuntimeOptions.Ys(i)
                 V = Format(do2, App.StringTable.DecodeString(55478))
                 MUW(ctr) = CDbl(V)
-                If App.Globals.Short90 = 1 Then
+                If App.Globals.ReportIncludeLatLon = 1 Then
                     If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
@@ -425,7 +425,7 @@ Partial Public Class MDIParent1
                 do2 = App.RuntimeOptions.Zs(i)
                 V = Format(do2, App.StringTable.DecodeString(55507))
                 MU(ctr) = CDbl(V)
-                If App.Globals.Short90 = 1 Then
+                If App.Globals.ReportIncludeLatLon = 1 Then
                     If App.Globals.ReportFormat = 0 Then
                         V = V.PadRight(15)
                         S = S & Space(3) & V
@@ -435,7 +435,7 @@ Partial Public Class MDIParent1
                     End If
                 End If
             End If
-            If App.Globals.Short91 = 1 Then
+            If App.Globals.ReportIncludeXY = 1 Then
                 If App.AppSettings3.IsReady = True Then
                     V = App.StringTable.DecodeString(29280)
                     Dim do2D As Double = App.AppSettings3.BaseValues(i)
@@ -480,7 +480,7 @@ Partial Public Class MDIParent1
 
         ' act, acv and acg collect the sums of the positive values. K, mist, annu, stsl, kgam and
         ' mgam record the trace index of each extreme.
-        If App.Globals.Short89 = 1 Then
+        If App.Globals.ReportIncludeMinMax = 1 Then
             sao = 0.0
             sap = 3200.0
             saf = 0.0
@@ -533,10 +533,10 @@ Partial Public Class MDIParent1
 
 
         ' Summary blocks appear in the order volume (84), difference (86), rate (85), each needing
-        ' both Short89 and its own column flag.
+        ' both ReportIncludeMinMax and its own column flag.
         If App.Globals.Short76 = App.Globals.Short77 Then
-            If App.Globals.Short89 = 1 Then
-                If App.Globals.Short84 = 1 Then
+            If App.Globals.ReportIncludeMinMax = 1 Then
+                If App.Globals.ReportIncludeTravelTime = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(55530)
                     ttext = V & App.StringTable.DecodeString(6616)
@@ -567,7 +567,7 @@ Partial Public Class MDIParent1
                     ttext = S & App.StringTable.DecodeString(6616)
                     mSW.WriteLine(ttext)
                 End If
-                If App.Globals.Short86 = 1 Then
+                If App.Globals.ReportIncludeThickness = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(55584)
                     ttext = V & App.StringTable.DecodeString(6616)
@@ -595,7 +595,7 @@ Partial Public Class MDIParent1
                     ttext = S & App.StringTable.DecodeString(6616)
                     mSW.WriteLine(ttext)
                 End If
-                If App.Globals.Short85 = 1 Then
+                If App.Globals.ReportIncludeDepth = 1 Then
                     S = ""
                     V = App.StringTable.DecodeString(13446)
                     ttext = V & App.StringTable.DecodeString(6616)

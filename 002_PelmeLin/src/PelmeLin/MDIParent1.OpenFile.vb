@@ -101,7 +101,7 @@ Partial Public Class MDIParent1
                 EncoderState.OpenedFilePath = ""
                 EncoderState.LoadedFileLength = 0
                 EncoderState.SampleCount = 0
-                EncoderState.Short05 = 0
+                EncoderState.SampleBitDepth = 0
                 EncoderState.TotalTraceCount = 0
                 EncoderState.AmplitudeMax = 0
                 EncoderState.Factor07 = 0
@@ -349,11 +349,11 @@ Partial Public Class MDIParent1
 
                 If EncoderState.LoadSucceeded Then
 
-                    ' A Short04 of 0 is treated as 1. Any other value besides 1 opens no window,
+                    ' A FileChannelCount of 0 is treated as 1. Any other value besides 1 opens no window,
                     ' and the menus stay off until 350.
-                    If EncoderState.Short04 = 0 Then EncoderState.Short04 = 1
+                    If EncoderState.FileChannelCount = 0 Then EncoderState.FileChannelCount = 1
 
-                    If EncoderState.Short04 = 1 Then
+                    If EncoderState.FileChannelCount = 1 Then
 
                         ' LastOpenedChildForm is replaced for each file. Windows from earlier files stay open
                         ' as MDI children of this form.

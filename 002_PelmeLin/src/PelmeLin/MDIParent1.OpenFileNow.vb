@@ -46,7 +46,7 @@ Partial Public Class MDIParent1
         BinaryDataLoader.Depth = 0
         EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
-        EncoderState.Short05 = 0
+        EncoderState.SampleBitDepth = 0
         EncoderState.TotalTraceCount = 0
 
         EncoderState.AmplitudeMax = 0.0!
@@ -80,7 +80,7 @@ Partial Public Class MDIParent1
         EncoderState.OpenedFilePath = ""
         EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
-        EncoderState.Short05 = 0
+        EncoderState.SampleBitDepth = 0
         EncoderState.TotalTraceCount = 0
         EncoderState.AmplitudeMax = 0.0!
         EncoderState.Factor07 = 0.0!
@@ -292,11 +292,11 @@ Partial Public Class MDIParent1
         If EncoderState.LoadSucceeded = True Then
             ' A value of 0 is promoted to 1 so the first open still shows a window. Any other
             ' value skips the window and the recent-files update.
-            If EncoderState.Short04 = 0 Then
-                EncoderState.Short04 = 1
+            If EncoderState.FileChannelCount = 0 Then
+                EncoderState.FileChannelCount = 1
             End If
 
-            If EncoderState.Short04 = 1 Then
+            If EncoderState.FileChannelCount = 1 Then
                 EncoderState.LastOpenedChildForm = New MainForm()
                 EncoderState.LastOpenedChildForm.MdiParent = Me
 

@@ -32,7 +32,7 @@ Partial Public Class MDIParent1
         EncoderState.OpenedFilePath = ""
         EncoderState.LoadedFileLength = 0
         EncoderState.SampleCount = 0
-        EncoderState.Short05 = 0
+        EncoderState.SampleBitDepth = 0
         EncoderState.TotalTraceCount = 0
         EncoderState.AmplitudeMax = 0.0
         EncoderState.Factor07 = 0.0

@@ -212,10 +212,10 @@ Partial Public Class MDIParent1
             App.Globals.SourceFormatCode = 13
             App.ReportDataLoader.LoadReportData()
         End If
-        ' The child window opens only if LoadSucceeded is still True and Short04 is 1. The temporary copy
+        ' The child window opens only if LoadSucceeded is still True and FileChannelCount is 1. The temporary copy
         ' is deleted only on this path. ReadOnlyCopyPath is empty when no copy was made, so Kill is skipped.
         If App.Globals.LoadSucceeded = True Then
-            If App.Globals.Short04 = 1 Then
+            If App.Globals.FileChannelCount = 1 Then
                 App.Globals.LastOpenedChildForm = New MainForm
                 App.Globals.LastOpenedChildForm.MdiParent = Me
                 App.Globals.LastOpenedChildForm.Text = My.Computer.FileSystem.GetName(App.Globals.OpenedFilePath)

@@ -104,7 +104,7 @@ ErrorHandler:
             child = CType(App.Globals.ActiveScanForm, MainForm)
             ' Forward play takes its step value from Short98, while single step and continuous
             ' play take it from Short97.
-            App.Globals.Short10 = App.Globals.Short98
+            App.Globals.PlaybackStep = App.Globals.Short98
             ' CInt throws if the label is not numeric, and this handler has no error handling.
             App.Globals.TotalTraceCount = CInt(child.lblAmScans.Text)
             ' Remaining scans from the current position, for example 500 total minus Long15 of 120
@@ -116,7 +116,7 @@ ErrorHandler:
             PlayForward()
         End If
         If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
-            App.Globals.Short10 = App.Globals.Short98
+            App.Globals.PlaybackStep = App.Globals.Short98
             ' Multi-channel windows take the total from the application settings instead of a
             ' label.
             App.Globals.TotalTraceCount = CInt(App.AppSettings.ScanTotal)
@@ -137,14 +137,14 @@ ErrorHandler:
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
             child = CType(App.Globals.ActiveScanForm, MainForm)
-            App.Globals.Short10 = App.Globals.Short98
+            App.Globals.PlaybackStep = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
         If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
-            App.Globals.Short10 = App.Globals.Short98
+            App.Globals.PlaybackStep = App.Globals.Short98
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -170,7 +170,7 @@ ErrorHandler:
             Dim child As MainForm
             child = CType(App.Globals.ActiveScanForm, MainForm)
             App.Globals.PlaybackRunning = True
-            App.Globals.Short10 = App.Globals.Short97
+            App.Globals.PlaybackStep = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -181,7 +181,7 @@ ErrorHandler:
         End If
         If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
             App.Globals.PlaybackRunning = True
-            App.Globals.Short10 = App.Globals.Short97
+            App.Globals.PlaybackStep = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
@@ -198,14 +198,14 @@ ErrorHandler:
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm
             child = CType(App.Globals.ActiveScanForm, MainForm)
-            App.Globals.Short10 = App.Globals.Short97
+            App.Globals.PlaybackStep = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True
             RunPlayback()
         End If
         If TypeOf App.Globals.ActiveScanForm Is RealMulti Then
-            App.Globals.Short10 = App.Globals.Short97
+            App.Globals.PlaybackStep = App.Globals.Short97
             tbBackG.Enabled = False : tbFramG.Enabled = False : btnFastBackG.Enabled = False
             btnFastEndG.Enabled = False : btnFirstG.Enabled = False : btnLastG.Enabled = False
             tbStopG.Enabled = True

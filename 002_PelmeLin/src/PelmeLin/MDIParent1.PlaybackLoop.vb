@@ -24,11 +24,11 @@ Partial Public Class MDIParent1
             If TypeOf (ActiveMdiChild) Is MainForm Then
                 Dim MP As MainForm = ActiveMdiChild
                 EncoderState.WorkFilePath = MP.lblTempF.Text
-                ' Any lblWigg value other than 0, 1 or 2 leaves Short11 as an earlier call set it.
-                If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
-                If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
-                If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
-                If EncoderState.Short11 = 2 Then
+                ' Any lblWigg value other than 0, 1 or 2 leaves ScanViewMode as an earlier call set it.
+                If MP.lblWigg.Text = 0 Then EncoderState.ScanViewMode = 0
+                If MP.lblWigg.Text = 1 Then EncoderState.ScanViewMode = 1
+                If MP.lblWigg.Text = 2 Then EncoderState.ScanViewMode = 2
+                If EncoderState.ScanViewMode = 2 Then
                     While EncoderState.PlaybackStopRequested = False
                         ' DoEvents lets the window repaint and other handlers run while this loop
                         ' holds the UI thread.
@@ -42,7 +42,7 @@ Partial Public Class MDIParent1
                     End While
                 End If
 
-                If EncoderState.Short11 = 0 Then
+                If EncoderState.ScanViewMode = 0 Then
                     ' This Return comes before PlaybackRunning is set, so an early exit never leaves it
                     ' True.
                     If MP.HorizontalScroll.Enabled = False Then Return
@@ -52,9 +52,9 @@ Partial Public Class MDIParent1
                     EncoderState.Long17 = MP.HorizontalScroll.Value - EncoderState.Long15
                     MP.lblPlayBack.Text = 1
                     EncoderState.PlaybackStopRequested = False
-                    ' Int11 is the upper bound, so Factors03 has Short10*SampleCount elements. With
-                    ' Short10 2 and SampleCount 512, that is Int11 1023 and 1024 elements.
-                    EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+                    ' Int11 is the upper bound, so Factors03 has PlaybackStep*SampleCount elements. With
+                    ' PlaybackStep 2 and SampleCount 512, that is Int11 1023 and 1024 elements.
+                    EncoderState.Int11 = EncoderState.PlaybackStep * EncoderState.SampleCount - 1
                     _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                     ' A VB array upper bound makes Bytes02 one byte longer than SampleCount*Long15.
                     EncoderState.Bytes02 = New Byte(_bufferLength) {}
@@ -84,7 +84,7 @@ Partial Public Class MDIParent1
                     btnLastG.Enabled = True
                 End If
 
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
                     If MP.HS_Wigg.Enabled = False Then Return
                     Dim CountA As Long
                     CountA = MP.HS_Wigg.Value
@@ -120,7 +120,7 @@ Partial Public Class MDIParent1
             EncoderState.Long17 = RealMulti.HS.Value - EncoderState.Long15
             RealMulti.lblPlayBack.Text = 1
             EncoderState.PlaybackStopRequested = False
-            EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+            EncoderState.Int11 = EncoderState.PlaybackStep * EncoderState.SampleCount - 1
             _bufferLength = EncoderState.SampleCount * EncoderState.Long15
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
@@ -151,18 +151,18 @@ Partial Public Class MDIParent1
         Dim ActiveForm1 = Me.ActiveMdiChild
         If TypeOf (ActiveMdiChild) Is MainForm Then
             Dim MP As MainForm = ActiveMdiChild
-            If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
-            If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
-            If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
+            If MP.lblWigg.Text = 0 Then EncoderState.ScanViewMode = 0
+            If MP.lblWigg.Text = 1 Then EncoderState.ScanViewMode = 1
+            If MP.lblWigg.Text = 2 Then EncoderState.ScanViewMode = 2
 
-            If EncoderState.Short11 = 0 Then
+            If EncoderState.ScanViewMode = 0 Then
                 EncoderState.PlaybackRunning = True
                 MP.HorizontalScroll.Value = MP.HorizontalScroll.Minimum
                 _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                 ' Long17 is recomputed from the scroll value before playback uses it.
                 EncoderState.Long17 = EncoderState.Long15
                 ' Factors03 gets SampleCount*Long15+1 elements here, while playback reallocates it from
-                ' Short10*SampleCount.
+                ' PlaybackStep*SampleCount.
                 EncoderState.Factors03 = New Single(_bufferLength) {}
                 MP.CreatBscan_Array()
                 EncoderState.PlaybackRunning = False
@@ -170,9 +170,9 @@ Partial Public Class MDIParent1
             End If
 
             ' No Return follows WigglStart, so control goes on to the ActiveScanForm check below.
-            If EncoderState.Short11 = 1 Then MP.WigglStart()
+            If EncoderState.ScanViewMode = 1 Then MP.WigglStart()
 
-            If EncoderState.Short11 = 2 Then
+            If EncoderState.ScanViewMode = 2 Then
                 MP.HSTrace.Value = MP.HSTrace.Minimum
                 Return
             End If
@@ -208,10 +208,10 @@ Partial Public Class MDIParent1
             ' sample count from the last forward play.
             EncoderState.SampleCount = MP.lblSampl.Text
             EncoderState.WorkFilePath = MP.lblTempF.Text
-            If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
-            If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
-            If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
-            If EncoderState.Short11 = 0 Then
+            If MP.lblWigg.Text = 0 Then EncoderState.ScanViewMode = 0
+            If MP.lblWigg.Text = 1 Then EncoderState.ScanViewMode = 1
+            If MP.lblWigg.Text = 2 Then EncoderState.ScanViewMode = 2
+            If EncoderState.ScanViewMode = 0 Then
                 If MP.HorizontalScroll.Enabled = False Then Return
                 EncoderState.PlaybackRunning = True
 
@@ -220,7 +220,7 @@ Partial Public Class MDIParent1
                 ' Each tick moves forward Long15 traces from the current scroll value.
                 EncoderState.Long17 = EncoderState.Long15 + MP.HorizontalScroll.Value
 
-                EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+                EncoderState.Int11 = EncoderState.PlaybackStep * EncoderState.SampleCount - 1
                 _bufferLength = EncoderState.SampleCount * EncoderState.Long15
                 EncoderState.Bytes02 = New Byte(_bufferLength) {}
                 EncoderState.Factors03 = New Single(EncoderState.Int11) {}
@@ -247,7 +247,7 @@ Partial Public Class MDIParent1
                 EncoderState.PlaybackRunning = False
             End If
 
-            If EncoderState.Short11 = 1 Then
+            If EncoderState.ScanViewMode = 1 Then
                 If MP.HS_Wigg.Enabled = False Then Return
                 Dim num As Long
                 num = MP.HS_Wigg.Value
@@ -268,7 +268,7 @@ Partial Public Class MDIParent1
                 btnLastG.Enabled = True
                 Return
             End If
-            If EncoderState.Short11 = 2 Then
+            If EncoderState.ScanViewMode = 2 Then
                 Dim Num As Long
                 While EncoderState.PlaybackStopRequested = False
                     Application.DoEvents()
@@ -295,7 +295,7 @@ Partial Public Class MDIParent1
 
             EncoderState.Long17 = EncoderState.Long15 + RealMulti.HS.Value
 
-            EncoderState.Int11 = EncoderState.Short10 * EncoderState.SampleCount - 1
+            EncoderState.Int11 = EncoderState.PlaybackStep * EncoderState.SampleCount - 1
             _bufferLength = EncoderState.SampleCount * EncoderState.Long15
             EncoderState.Bytes02 = New Byte(_bufferLength) {}
             EncoderState.Factors03 = New Single(EncoderState.Int11) {}
@@ -329,21 +329,21 @@ Partial Public Class MDIParent1
         EncoderState.ActiveScanForm = Me.ActiveMdiChild
         If TypeOf (EncoderState.ActiveScanForm) Is MainForm Then
             Dim MP As MainForm = ActiveMdiChild
-            If MP.lblWigg.Text = 0 Then EncoderState.Short11 = 0
-            If MP.lblWigg.Text = 1 Then EncoderState.Short11 = 1
-            If MP.lblWigg.Text = 2 Then EncoderState.Short11 = 2
+            If MP.lblWigg.Text = 0 Then EncoderState.ScanViewMode = 0
+            If MP.lblWigg.Text = 1 Then EncoderState.ScanViewMode = 1
+            If MP.lblWigg.Text = 2 Then EncoderState.ScanViewMode = 2
 
-            If EncoderState.Short11 = 0 Then
+            If EncoderState.ScanViewMode = 0 Then
                 MP.EndFile()
                 Return
             End If
 
-            If EncoderState.Short11 = 2 Then
+            If EncoderState.ScanViewMode = 2 Then
                 MP.HSTrace.Value = MP.HSTrace.Maximum
                 Return
             End If
 
-            If EncoderState.Short11 = 1 Then MP.WigglEnd()
+            If EncoderState.ScanViewMode = 1 Then MP.WigglEnd()
         End If
 
         ' This check is separate from the MainForm branch, which returns early only in modes 0 and

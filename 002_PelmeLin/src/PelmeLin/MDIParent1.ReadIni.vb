@@ -36,13 +36,13 @@ Partial Public Class MDIParent1
         ' 500, so Long15 is always positive after this line.
         If EncoderState.Long15 <= 0 Then EncoderState.Long15 = 500
         sz3 = StringTable.DecodeString(50240)
-        EncoderState.Short09 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        ' Short09 is limited to 0 or 1, and any other value becomes 0.
-        If EncoderState.Short09 < 0 Or EncoderState.Short09 > 1 Then EncoderState.Short09 = 0
+        EncoderState.AscanVisible = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        ' AscanVisible is limited to 0 or 1, and any other value becomes 0.
+        If EncoderState.AscanVisible < 0 Or EncoderState.AscanVisible > 1 Then EncoderState.AscanVisible = 0
         sz3 = StringTable.DecodeString(50259)
-        EncoderState.Short12 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        ' Short12 is limited to 0 to 3, and any other value becomes 0.
-        If EncoderState.Short12 < 0 Or EncoderState.Short12 > 3 Then EncoderState.Short12 = 0
+        EncoderState.LengthUnitCode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        ' LengthUnitCode is limited to 0 to 3, and any other value becomes 0.
+        If EncoderState.LengthUnitCode < 0 Or EncoderState.LengthUnitCode > 3 Then EncoderState.LengthUnitCode = 0
 
         sz3 = StringTable.DecodeString(50270)
         EncoderState.RulerRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -54,28 +54,28 @@ Partial Public Class MDIParent1
         EncoderState.RulerBlue = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50315)
-        EncoderState.Short13 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.LeftRulerMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50324)
-        EncoderState.Short14 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.RightRulerMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50333)
-        EncoderState.Short15 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.HorizontalScaleMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50342)
-        EncoderState.Short16 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.LeftRulerHidden = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50353)
-        EncoderState.Short17 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.RightRulerHidden = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50364)
-        EncoderState.Short18 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.GridHidden = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50375)
         EncoderState.Short19 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50384)
-        EncoderState.Short31 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.PaletteTransform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50391)
         EncoderState.SelectedPaletteName = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -116,39 +116,39 @@ Partial Public Class MDIParent1
         If CDbl(EncoderState.PaletteLayer8Name) = 0 Then EncoderState.PaletteLayer8Name = StringTable.DecodeString(50605)
 
         sz3 = StringTable.DecodeString(50622)
-        EncoderState.Short22 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short22 = 0 Then EncoderState.Short22 = 0
+        EncoderState.Palette1Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette1Transform = 0 Then EncoderState.Palette1Transform = 0
 
         sz3 = StringTable.DecodeString(50633)
-        EncoderState.Short23 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short23 = 0 Then EncoderState.Short23 = 0
+        EncoderState.Palette2Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette2Transform = 0 Then EncoderState.Palette2Transform = 0
 
         sz3 = StringTable.DecodeString(50644)
-        EncoderState.Short24 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short24 = 0 Then EncoderState.Short24 = 0
+        EncoderState.Palette3Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette3Transform = 0 Then EncoderState.Palette3Transform = 0
 
         sz3 = StringTable.DecodeString(50655)
-        EncoderState.Short25 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short25 = 0 Then EncoderState.Short25 = 0
+        EncoderState.Palette4Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette4Transform = 0 Then EncoderState.Palette4Transform = 0
 
         sz3 = StringTable.DecodeString(50666)
-        EncoderState.Short26 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short26 = 0 Then EncoderState.Short26 = 0
+        EncoderState.Palette5Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette5Transform = 0 Then EncoderState.Palette5Transform = 0
 
         sz3 = StringTable.DecodeString(50677)
-        EncoderState.Short27 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short27 = 0 Then EncoderState.Short27 = 0
+        EncoderState.Palette6Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette6Transform = 0 Then EncoderState.Palette6Transform = 0
 
         sz3 = StringTable.DecodeString(50688)
-        EncoderState.Short28 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short28 = 0 Then EncoderState.Short28 = 0
+        EncoderState.Palette7Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette7Transform = 0 Then EncoderState.Palette7Transform = 0
 
         sz3 = StringTable.DecodeString(50699)
-        EncoderState.Short29 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
-        If EncoderState.Short29 = 0 Then EncoderState.Short29 = 0
+        EncoderState.Palette8Transform = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        If EncoderState.Palette8Transform = 0 Then EncoderState.Palette8Transform = 0
 
         sz3 = StringTable.DecodeString(50710)
-        EncoderState.Short32 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.PaletteColorCount = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50717)
         EncoderState.TraceBackRed = CInt(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -182,21 +182,21 @@ Partial Public Class MDIParent1
         EncoderState.Short33 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(50998)
-        EncoderState.Short11 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ScanViewMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
-        ' This reads the same key as Short09 above a second time and assigns it without the 0-to-1
+        ' This reads the same key as AscanVisible above a second time and assigns it without the 0-to-1
         ' range check.
         sz3 = StringTable.DecodeString(50240)
-        EncoderState.Short09 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.AscanVisible = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(51013)
-        EncoderState.Short35 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleAmplitude = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(51020)
-        EncoderState.Short36 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleTraceSpacing = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(51031)
-        EncoderState.Short37 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleFillMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         ' Each colour takes the three integers read above as red, green and blue, so those reads
         ' must come before this point. A component outside 0 to 255 makes Color.FromArgb throw,
@@ -334,7 +334,7 @@ Partial Public Class MDIParent1
         If TimingSettings.TimingFlagB = 0 Then TimingSettings.TimingFlagB = 2
 
         sz3 = StringTable.DecodeString(8786)
-        EncoderState.Short44 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.WiggleFillThreshold = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(51368)
         SerialShieldNative.LicenseCount = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
@@ -497,7 +497,7 @@ Partial Public Class MDIParent1
         sz3 = StringTable.DecodeString(51933)
         EncoderState.Short72 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(51942)
-        EncoderState.Short73 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.GainFunctionMode = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(51949)
         EncoderState.Short74 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(51968)
@@ -708,27 +708,27 @@ Partial Public Class MDIParent1
         sz3 = StringTable.DecodeString(52645)
         EncoderState.Short82 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52656)
-        EncoderState.Short83 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeAmplitude = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52667)
-        EncoderState.Short84 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeTravelTime = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52678)
-        EncoderState.Short85 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeDepth = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52689)
-        EncoderState.Short86 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeThickness = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52704)
         EncoderState.Short87 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52717)
-        EncoderState.Short88 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeTimeInterval = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52730)
-        EncoderState.Short89 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeMinMax = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52741)
-        EncoderState.Short90 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeLatLon = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52750)
-        EncoderState.Short91 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeXY = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52759)
         EncoderState.Short92 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
         sz3 = StringTable.DecodeString(52770)
-        EncoderState.Short93 = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
+        EncoderState.ReportIncludeDistance = CShort(IniFile.ReadIniString(sz2, sz3, "", sz1))
 
         sz3 = StringTable.DecodeString(52783)
         szValue = CStr(IniFile.ReadIniString(sz2, sz3, "", sz1))

@@ -237,10 +237,10 @@ Partial Class MDIParent1
                     SignalBuffers.SegmentStarts(z - 1) = 2
                 End If
             End If
-            ' Short05 gives the source sample width. In each branch, values are scaled to 16 bits
+            ' SampleBitDepth gives the source sample width. In each branch, values are scaled to 16 bits
             ' and clamped to ±32767. In the 32 branch, a sample equal to AmplitudeMax becomes 32767.
             ' In the 8 branch, 127 becomes 32767.
-            If EncoderState.Short05 = 32 Then
+            If EncoderState.SampleBitDepth = 32 Then
                 Dim sc As Single = EncoderState.AmplitudeMax / 32767
                 For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j) / sc)
@@ -249,7 +249,7 @@ Partial Class MDIParent1
                     idata(j) = fil
                 Next
             End If
-            If EncoderState.Short05 = 16 Then
+            If EncoderState.SampleBitDepth = 16 Then
                 For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j))
                     If fil > 32767 Then fil = 32767
@@ -257,7 +257,7 @@ Partial Class MDIParent1
                     idata(j) = fil
                 Next
             End If
-            If EncoderState.Short05 = 8 Then
+            If EncoderState.SampleBitDepth = 8 Then
                 For j As Long = 0 To EncoderState.SampleCount - 1
                     fil = CLng(data(j) * 32767 / 127)
                     If fil > 32767 Then fil = 32767

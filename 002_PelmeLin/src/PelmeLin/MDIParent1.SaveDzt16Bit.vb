@@ -240,7 +240,7 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            If EncoderState.Short05 = 8 Then
+            If EncoderState.SampleBitDepth = 8 Then
                 pbSave.Maximum = EncoderState.TotalTraceCount + 1
                 pbSave.Minimum = 0
                 pbSave.Value = 0
@@ -393,7 +393,7 @@ Partial Public Class MDIParent1
 
             ' In 16-bit output each sample takes two bytes from BitConverter, which are
             ' little-endian on Windows.
-            If EncoderState.Short05 = 16 Then
+            If EncoderState.SampleBitDepth = 16 Then
                 Dim traceint As Integer
                 Dim traceshort As UShort
                 Dim tracebytes() As Byte

@@ -17,10 +17,10 @@ Namespace PelmeLin
 
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 Dim M1 As MainForm = CType(EncoderState.ActiveScanForm, MainForm)
-                EncoderState.Short05 = CShort(M1.lblBits.Text)
+                EncoderState.SampleBitDepth = CShort(M1.lblBits.Text)
                 ' Data that is already 8-bit is saved as it is, and none of the conversion below
                 ' runs.
-                If EncoderState.Short05 = 8 Then
+                If EncoderState.SampleBitDepth = 8 Then
                     _outputFilePath = _outputFilePath.ToString
                     SaveScanToFile()
                     Exit Sub

@@ -244,9 +244,9 @@ Partial Public Class MDIParent1
                 End If
             End If
 
-            ' Short05 picks the scaling to 16 bits: 32 scales AmplitudeMax to 32767, 16 copies, and 8
+            ' SampleBitDepth picks the scaling to 16 bits: 32 scales AmplitudeMax to 32767, 16 copies, and 8
             ' maps 127 to 32767 (64 gives about 16512). All results are clamped to ±32767.
-            If EncoderState.Short05 = 32 Then
+            If EncoderState.SampleBitDepth = 32 Then
                 Dim h As Single = EncoderState.AmplitudeMax / 32767
                 For k = 0 To EncoderState.SampleCount - 1
                     q = c(k) / h
@@ -260,7 +260,7 @@ Partial Public Class MDIParent1
                 Next
             End If
 
-            If EncoderState.Short05 = 16 Then
+            If EncoderState.SampleBitDepth = 16 Then
                 For k = 0 To EncoderState.SampleCount - 1
                     q = c(k)
                     If q > 32767 Then
@@ -273,7 +273,7 @@ Partial Public Class MDIParent1
                 Next
             End If
 
-            If EncoderState.Short05 = 8 Then
+            If EncoderState.SampleBitDepth = 8 Then
                 For k = 0 To EncoderState.SampleCount - 1
                     q = c(k) * 32767 / 127
                     If q > 32767 Then

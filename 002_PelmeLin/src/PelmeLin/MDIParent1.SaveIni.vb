@@ -31,7 +31,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50259)
-            iniDatadata = CStr(App.Globals.Short12)
+            iniDatadata = CStr(App.Globals.LengthUnitCode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50270)
@@ -47,27 +47,27 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50315)
-            iniDatadata = CStr(App.Globals.Short13)
+            iniDatadata = CStr(App.Globals.LeftRulerMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50324)
-            iniDatadata = CStr(App.Globals.Short14)
+            iniDatadata = CStr(App.Globals.RightRulerMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50333)
-            iniDatadata = CStr(App.Globals.Short15)
+            iniDatadata = CStr(App.Globals.HorizontalScaleMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50342)
-            iniDatadata = CStr(App.Globals.Short16)
+            iniDatadata = CStr(App.Globals.LeftRulerHidden)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50353)
-            iniDatadata = CStr(App.Globals.Short17)
+            iniDatadata = CStr(App.Globals.RightRulerHidden)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50364)
-            iniDatadata = CStr(App.Globals.Short18)
+            iniDatadata = CStr(App.Globals.GridHidden)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50375)
@@ -112,48 +112,48 @@ Namespace PelmeLin
             iniDatadata = App.Globals.PaletteLayer8Name
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short22 through Short29 use ids that step by 11, as the earlier Short block does.
+            ' Palette1Transform through Palette8Transform use ids that step by 11, as the earlier Short block does.
             iniDatakey = App.StringTable.DecodeString(50622)
-            iniDatadata = CStr(App.Globals.Short22)
+            iniDatadata = CStr(App.Globals.Palette1Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50633)
-            iniDatadata = CStr(App.Globals.Short23)
+            iniDatadata = CStr(App.Globals.Palette2Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50644)
-            iniDatadata = CStr(App.Globals.Short24)
+            iniDatadata = CStr(App.Globals.Palette3Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50655)
-            iniDatadata = CStr(App.Globals.Short25)
+            iniDatadata = CStr(App.Globals.Palette4Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50666)
-            iniDatadata = CStr(App.Globals.Short26)
+            iniDatadata = CStr(App.Globals.Palette5Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50677)
-            iniDatadata = CStr(App.Globals.Short27)
+            iniDatadata = CStr(App.Globals.Palette6Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50688)
-            iniDatadata = CStr(App.Globals.Short28)
+            iniDatadata = CStr(App.Globals.Palette7Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50699)
-            iniDatadata = CStr(App.Globals.Short29)
+            iniDatadata = CStr(App.Globals.Palette8Transform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' From here the ids no longer rise with the write order, as with 50384, 50993 and
             ' 50240. Only the id paired with each value matters; nothing here depends on the order
             ' of the ids.
             iniDatakey = App.StringTable.DecodeString(50384)
-            iniDatadata = CStr(App.Globals.Short31)
+            iniDatadata = CStr(App.Globals.PaletteTransform)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50710)
-            iniDatadata = CStr(App.Globals.Short32)
+            iniDatadata = CStr(App.Globals.PaletteColorCount)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50717)
@@ -211,23 +211,23 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50998)
-            iniDatadata = CStr(App.Globals.Short11)
+            iniDatadata = CStr(App.Globals.ScanViewMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(50240)
-            iniDatadata = CStr(App.Globals.Short09)
+            iniDatadata = CStr(App.Globals.AscanVisible)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51013)
-            iniDatadata = CStr(App.Globals.Short35)
+            iniDatadata = CStr(App.Globals.WiggleAmplitude)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51020)
-            iniDatadata = CStr(App.Globals.Short36)
+            iniDatadata = CStr(App.Globals.WiggleTraceSpacing)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51031)
-            iniDatadata = CStr(App.Globals.Short37)
+            iniDatadata = CStr(App.Globals.WiggleFillMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' Slot block: the count RecentFileCount decides how many of slots 0 to 3 are written. Each slot
@@ -432,10 +432,10 @@ Namespace PelmeLin
             iniDatadata = CStr(App.TimingSettings.TimingFlagB)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short44 uses a low id outside the 5xxxx range; it is still a key in the same
+            ' WiggleFillThreshold uses a low id outside the 5xxxx range; it is still a key in the same
             ' section.
             iniDatakey = App.StringTable.DecodeString(8786)
-            iniDatadata = CStr(App.Globals.Short44)
+            iniDatadata = CStr(App.Globals.WiggleFillThreshold)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' The count read from SerialShieldNative is only copied into the file here; this
@@ -672,7 +672,7 @@ Namespace PelmeLin
             iniDatadata = App.PathSettings.DataFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short70 to Short75 are saved as separate keys; Short72 and Short73 are 9 ids apart
+            ' Short70 to Short75 are saved as separate keys; Short72 and GainFunctionMode are 9 ids apart
             ' rather than 7, which makes no difference to the write.
             iniDatakey = App.StringTable.DecodeString(51919)
             iniDatadata = CStr(App.Globals.Short70)
@@ -687,7 +687,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51942)
-            iniDatadata = CStr(App.Globals.Short73)
+            iniDatadata = CStr(App.Globals.GainFunctionMode)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(51949)
@@ -900,7 +900,7 @@ Namespace PelmeLin
             iniDatadata = App.Globals.GoogleEarthFolder
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' ReportFormat and Short81 to Short93 are saved one key each, with ids mostly 11 apart.
+            ' ReportFormat and Short81 to ReportIncludeDistance are saved one key each, with ids mostly 11 apart.
             iniDatakey = App.StringTable.DecodeString(52625)
             iniDatadata = CStr(App.Globals.ReportFormat)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
@@ -914,19 +914,19 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52656)
-            iniDatadata = CStr(App.Globals.Short83)
+            iniDatadata = CStr(App.Globals.ReportIncludeAmplitude)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52667)
-            iniDatadata = CStr(App.Globals.Short84)
+            iniDatadata = CStr(App.Globals.ReportIncludeTravelTime)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52678)
-            iniDatadata = CStr(App.Globals.Short85)
+            iniDatadata = CStr(App.Globals.ReportIncludeDepth)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52689)
-            iniDatadata = CStr(App.Globals.Short86)
+            iniDatadata = CStr(App.Globals.ReportIncludeThickness)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52704)
@@ -934,19 +934,19 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52717)
-            iniDatadata = CStr(App.Globals.Short88)
+            iniDatadata = CStr(App.Globals.ReportIncludeTimeInterval)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52730)
-            iniDatadata = CStr(App.Globals.Short89)
+            iniDatadata = CStr(App.Globals.ReportIncludeMinMax)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52741)
-            iniDatadata = CStr(App.Globals.Short90)
+            iniDatadata = CStr(App.Globals.ReportIncludeLatLon)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52750)
-            iniDatadata = CStr(App.Globals.Short91)
+            iniDatadata = CStr(App.Globals.ReportIncludeXY)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52759)
@@ -954,7 +954,7 @@ Namespace PelmeLin
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             iniDatakey = App.StringTable.DecodeString(52770)
-            iniDatadata = CStr(App.Globals.Short93)
+            iniDatadata = CStr(App.Globals.ReportIncludeDistance)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
             ' These two values are turned into text with ToString() instead of CStr, so the saved
@@ -969,7 +969,7 @@ Namespace PelmeLin
             iniDatadata = strValue
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))
 
-            ' Short79 and Short80 are the last keys written; their ids come just before Short37's.
+            ' Short79 and Short80 are the last keys written; their ids come just before WiggleFillMode's.
             iniDatakey = App.StringTable.DecodeString(52803)
             iniDatadata = CStr(App.Globals.Short79)
             strResult = CStr(App.IniFile.WriteIniString(strSection, iniDatakey, iniDatadata, strINIfile))

@@ -278,12 +278,12 @@ Namespace PelmeLin
 
             EncoderState.Text11 = String.Empty
 
-            ' A nonzero Short31 is appended to the path as text. For example, 3 gives InstallFolder, the
+            ' A nonzero PaletteTransform is appended to the path as text. For example, 3 gives InstallFolder, the
             ' decoded part, then "3", then SelectedPaletteName.
-            If EncoderState.Short31 = 0 Then
+            If EncoderState.PaletteTransform = 0 Then
                 EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & StringTable.DecodeString(11907) & EncoderState.SelectedPaletteName
             Else
-                EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & EncoderState.Short31 & EncoderState.SelectedPaletteName
+                EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & EncoderState.PaletteTransform & EncoderState.SelectedPaletteName
             End If
 
             If EncoderState.ActivePaletteFilePath = "" Then

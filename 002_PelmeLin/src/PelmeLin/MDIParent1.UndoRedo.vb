@@ -221,11 +221,11 @@ Partial Public Class MDIParent1
                 tbSurface.Checked = False
             End If
 
-            EncoderState.Short11 = Ac.lblWigg.Text
-            ' In mode 1, Long15 is the waterfall width divided by Short36 and converted with CLng.
-            ' For example, 800 / 200 gives 4. Short36 must not be zero here.
-            If EncoderState.Short11 = 1 Then
-                Dim f As Single = Ac.picWattefall.Width / EncoderState.Short36
+            EncoderState.ScanViewMode = Ac.lblWigg.Text
+            ' In mode 1, Long15 is the waterfall width divided by WiggleTraceSpacing and converted with CLng.
+            ' For example, 800 / 200 gives 4. WiggleTraceSpacing must not be zero here.
+            If EncoderState.ScanViewMode = 1 Then
+                Dim f As Single = Ac.picWattefall.Width / EncoderState.WiggleTraceSpacing
                 EncoderState.Long15 = CLng(Format(f, StringTable.DecodeString(12845)))
             End If
         End If

@@ -199,9 +199,9 @@ Partial Public Class MDIParent1
 
                 ' The label text must parse as a Short. Values 0 and 1 take the metric suffix, 2
                 ' and 3 the imperial one, and any other value leaves the labels unchanged.
-                EncoderState.Short12 = CType(MyActiveForm.lblUn_dp.Text, Short)
+                EncoderState.LengthUnitCode = CType(MyActiveForm.lblUn_dp.Text, Short)
 
-                If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+                If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                     StatusMessages.StatusText = UltraLabel3.Tag
                     StatusMessages.Show2()
 
@@ -219,7 +219,7 @@ Partial Public Class MDIParent1
                     UltraLabel10.Text = StatusMessages.Value2
 
                 End If
-                If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+                If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                     StatusMessages.StatusText = UltraLabel3.Tag
                     StatusMessages.Show2()
                     UltraLabel3.Text = StatusMessages.Value2 & My.Resources.IDS_STRING54190
@@ -259,7 +259,7 @@ Partial Public Class MDIParent1
                 ' Example: with Wavelength = 0.3e9 and Factor08 = 9, speed = 0.3e9 / 3 * 10^-9 =
                 ' 0.1. Unit settings 2 and 3 then scale it by 3.2808399 into feet.
                 speed = HyperbolaState.Wavelength / EncoderState.Factor08 ^ 0.5 * 10 ^ -9
-                If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+                If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                     speed = speed * 3.2808399 'ft/sek
 
 

@@ -30,7 +30,7 @@ Partial Public Class MDIParent1
             SpeedLh = tnsecs * ralstn
             ' Modes 2 and 3 show feet (3.2808399 ft per m). Velocity and depth are converted;
             ' dielectric and time are not.
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 SpeedL = SpeedL * 3.2808399
                 SpeedLh = SpeedLh * 3.2808399
             Else
@@ -75,7 +75,7 @@ Partial Public Class MDIParent1
             step_r = Val(DcLimitList.Items(T))
             SpeedL = Val(lstSpeedL.Items(T))
             vmetersS = Format(step_r, StringTable.DecodeString(18673))
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 SpeedL = SpeedL * 3.2808399
             Else
             End If

@@ -133,13 +133,13 @@ Partial Public Class MainForm
                 _displayMode = 0
                 _isDrawing = False
             End If
-            EncoderState.Short31 = lblTrN.Text
+            EncoderState.PaletteTransform = lblTrN.Text
             EncoderState.TraceFileLength = lblTsize.Text
             EncoderState.OpenedFilePath = lblOpenFile.Text
             EncoderState.ActivePaletteFilePath = lblPalette.Text
             EncoderState.LoadedFileLength = lblTempSize.Text
             EncoderState.SampleCount = lblSampl.Text
-            EncoderState.Short05 = lblBits.Text
+            EncoderState.SampleBitDepth = lblBits.Text
             EncoderState.TotalTraceCount = lblAmScans.Text
             _sampleCount3 = EncoderState.TotalTraceCount
             EncoderState.AmplitudeMax = lblMaxB_y.Text
@@ -235,10 +235,10 @@ Partial Public Class MainForm
             EncoderState.ScansPerMeter = lblScMet.Text
 
             EncoderState.Precision01 = lblSampRate.Text
-            EncoderState.Short04 = lblChan.Text
+            EncoderState.FileChannelCount = lblChan.Text
             EncoderState.Factor08 = lblDconst.Text
             EncoderState.RecordedMonth = lblMonth.Text
-            EncoderState.Short06 = lblYear.Text
+            EncoderState.CreationYear = lblYear.Text
             EncoderState.RecordedDay = lblDay.Text
             EncoderState.RecordedHour = lblHour.Text
             EncoderState.RecordedMinute = lblMin.Text
@@ -255,7 +255,7 @@ Partial Public Class MainForm
             EncoderState.Int08 = lblAmountP.Text
 
             EncoderState.Int09 = lblBackGr.Text
-            EncoderState.Short48 = lblRev.Text
+            EncoderState.ReversePolarity = lblRev.Text
 
             ' The gain list is rebuilt from scratch as a 1-based array, and element 0 stays at its
             ' default. If lstGain holds fewer items than TraceCount, the failing reads are skipped
@@ -297,8 +297,8 @@ Partial Public Class MainForm
             _endIndex = lblEnd_Samp.Text
             _ruleIndexA = lblStart_samp.Text
             AppSettings3.Gain = CDbl(lblMaxAltitValue.Text)
-            EncoderState.Short37 = lblChop.Text
-            EncoderState.Short44 = ProVLabel.Text
+            EncoderState.WiggleFillMode = lblChop.Text
+            EncoderState.WiggleFillThreshold = ProVLabel.Text
             _tempFilePath = lblTempF.Text
 
             picAscan.Invalidate()
@@ -327,11 +327,11 @@ Partial Public Class MainForm
 
             Dim tmpMsgW As String = ""
 
-            ' For Short12 outside 0 to 3, the unit suffix stays empty.
-            If EncoderState.Short12 = 0 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName0 & StringTable.DecodeString(17291)
-            If EncoderState.Short12 = 1 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName1 & StringTable.DecodeString(17291)
-            If EncoderState.Short12 = 2 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName2 & StringTable.DecodeString(17291)
-            If EncoderState.Short12 = 3 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName3 & StringTable.DecodeString(17291)
+            ' For LengthUnitCode outside 0 to 3, the unit suffix stays empty.
+            If EncoderState.LengthUnitCode = 0 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName0 & StringTable.DecodeString(17291)
+            If EncoderState.LengthUnitCode = 1 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName1 & StringTable.DecodeString(17291)
+            If EncoderState.LengthUnitCode = 2 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName2 & StringTable.DecodeString(17291)
+            If EncoderState.LengthUnitCode = 3 Then tmpMsgW = StringTable.DecodeString(17071) & StatusMessages.UnitName3 & StringTable.DecodeString(17291)
 
             ' Flag07 is set true only in the Short08 = 0 branch above. Otherwise it keeps the
             ' value it had before.

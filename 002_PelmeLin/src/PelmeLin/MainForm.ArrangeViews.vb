@@ -226,7 +226,7 @@ Namespace PelmeLin
         Private Sub ArrangeScanViews()
             On Error Resume Next
             EncoderState.Factor20 = -10.0F
-            EncoderState.Short49 = -10
+            EncoderState.WaterfallMouseY = -10
 
             ' Val gives 0 for non-numeric text; a value outside 0 to 255 makes CByte fail, and
             ' under On Error Resume Next the assignment is then skipped, keeping the previous

@@ -160,7 +160,7 @@ Partial Public Class MainForm
 
             If App.Globals.Flag30 Then
                 ' Grid GuideLine
-                gfx.DrawLine(pen2, 1, App.Globals.Short49, _ascanWidth, App.Globals.Short49)
+                gfx.DrawLine(pen2, 1, App.Globals.WaterfallMouseY, _ascanWidth, App.Globals.WaterfallMouseY)
             End If
 
             If _displayMode = 2 Then Exit Sub

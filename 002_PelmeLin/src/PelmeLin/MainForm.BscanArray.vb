@@ -100,7 +100,7 @@ Partial Public Class MainForm
                 For II = MinIndex To MaxIndex - 1
                     il = yy * (_sampleCount + 4) + II
 
-                    If EncoderState.Short48 = 1 Then
+                    If EncoderState.ReversePolarity = 1 Then
                         ' The first word of each trace keeps its sign, so the marker comparison
                         ' below still matches AmplitudeMax or its negation.
                         If II <> 0 Then
@@ -232,7 +232,7 @@ L0:
                 If il > UBound(_channelValues, 1) - 1 Then
                     Exit For
                 End If
-                If EncoderState.Short48 = 1 Then
+                If EncoderState.ReversePolarity = 1 Then
                     If II <> 0 Then
                         _channelValues(il) = _channelValues(il) * -1
                     End If
@@ -279,7 +279,7 @@ L0:
         CreatBscan_Array()
     End Sub
     ''' <summary>
-    ''' Pages forward by EncoderState.Short10 traces. When too few bytes remain, it shows the end of
+    ''' Pages forward by EncoderState.PlaybackStep traces. When too few bytes remain, it shows the end of
     ''' the file instead.
     ''' </summary>
     Public Sub CreatBscan_Array_Small_Fram()
@@ -305,7 +305,7 @@ L0:
             ReDim _markerIndices(_sampleCount3)
             ReDim _negativePeaks(_sampleCount3)
 
-            For I2 = 0 To EncoderState.Short10 - 1
+            For I2 = 0 To EncoderState.PlaybackStep - 1
                 il = I2 * EncoderState.SampleCount
                 If EncoderState.Factors03(il) = EncoderState.AmplitudeMax Then _markerIndices(I2) = 1
                 If EncoderState.Factors03(il) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(I2) = 1
@@ -321,8 +321,8 @@ L0:
             EncoderState.Bytes02(I2) = Y
         Next
         ' The trace counter and the scroll bar move together so later offsets stay aligned.
-        EncoderState.Long17 = EncoderState.Long17 + EncoderState.Short10
-        HorizontalScroll.Value = HorizontalScroll.Value + EncoderState.Short10
+        EncoderState.Long17 = EncoderState.Long17 + EncoderState.PlaybackStep
+        HorizontalScroll.Value = HorizontalScroll.Value + EncoderState.PlaybackStep
 
         Call RewindWaterfall()
 ' Reached on both success and error, so the file number is closed either way.
@@ -330,7 +330,7 @@ L0:
         FileClose(st_1)
     End Sub
     ''' <summary>
-    ''' Pages backward by EncoderState.Short10 traces.
+    ''' Pages backward by EncoderState.PlaybackStep traces.
     ''' </summary>
     Public Sub CreatBscan_Array_Small_Back()
         On Error GoTo L0
@@ -340,12 +340,12 @@ L0:
         Dim Y As Single
         Dim st_1 As Integer = FreeFile()
         EncoderState.Flag22 = True
-        EncoderState.Long17 = EncoderState.Long17 - EncoderState.Short10
-        HorizontalScroll.Value = Math.Max(HorizontalScroll.Minimum, HorizontalScroll.Value - EncoderState.Short10)
+        EncoderState.Long17 = EncoderState.Long17 - EncoderState.PlaybackStep
+        HorizontalScroll.Value = Math.Max(HorizontalScroll.Minimum, HorizontalScroll.Value - EncoderState.PlaybackStep)
         _fileReadOffset = EncoderState.Long17 * _frameByteStride + 1
         ' If less than a full page lies before the new position, or the scroll bar is at its
         ' minimum, the view restarts at the first trace through CreatBscan_Array.
-        If EncoderState.Long17 < EncoderState.Short10 Or HorizontalScroll.Value <= HorizontalScroll.Minimum Then
+        If EncoderState.Long17 < EncoderState.PlaybackStep Or HorizontalScroll.Value <= HorizontalScroll.Minimum Then
             EncoderState.PlaybackStopRequested = True
             HorizontalScroll.Value = 1
             Dim SS1 As Long = ((_sampleCount + 4) * _windowSize)
@@ -362,7 +362,7 @@ L0:
             ReDim _markerIndices(_sampleCount3)
             ReDim _negativePeaks(_sampleCount3)
 
-            For I2 = 0 To EncoderState.Short10 - 1
+            For I2 = 0 To EncoderState.PlaybackStep - 1
                 il = I2 * EncoderState.SampleCount
                 If EncoderState.Factors03(il) = EncoderState.AmplitudeMax Then _markerIndices(I2) = 1
                 If EncoderState.Factors03(il) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(I2) = 1

@@ -55,7 +55,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub HandleBscanMouseDown(sender As Object, e As MouseEventArgs) Handles picBscan_Zoom.MouseDown
         EncoderState.ActiveScanForm = Me
-        EncoderState.Short49 = e.Y
+        EncoderState.WaterfallMouseY = e.Y
         EncoderState.Factor20 = e.X
         _savedLeft = Me.picBscan_Zoom.Left
         _savedTop = Me.picBscan_Zoom.Top
@@ -129,7 +129,7 @@ Partial Public Class MainForm
 
         If HorizontalScroll.Value < 0 Then tmpScanStart = 0 Else tmpScanStart = HorizontalScroll.Value
 
-        EncoderState.Short49 = e.Y
+        EncoderState.WaterfallMouseY = e.Y
         EncoderState.Factor20 = e.X
         _ampMin = e.X
         _ampMax = e.Y
@@ -222,7 +222,7 @@ Partial Public Class MainForm
 
         ' -10 puts the stored cursor position outside the picture before the repaint.
         EncoderState.Factor20 = -10
-        EncoderState.Short49 = -10
+        EncoderState.WaterfallMouseY = -10
         picBscan_Zoom.Refresh()
 
         ' MouseMove only shows the hover depth readout while this is True, and a mouse press

@@ -198,7 +198,7 @@ Partial Public Class MainForm
         _tempFilePath = lblTempF.Text
 
         EncoderState.Factor20 = -10.0
-        EncoderState.Short49 = -10
+        EncoderState.WaterfallMouseY = -10
 
         _imageWidth = _windowSize
         _chunkIndex = _windowSize

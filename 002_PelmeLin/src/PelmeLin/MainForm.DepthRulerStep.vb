@@ -294,11 +294,11 @@ L0:
                 ' Positions above the 12-pixel offset are ignored, so (_markerY - 12) is never
                 ' negative. Any mouse move updates Gain, with or without a button held.
                 If e.Y < 12 Then Exit Sub
-                EncoderState.Short49 = CShort(e.Y)
+                EncoderState.WaterfallMouseY = CShort(e.Y)
                 _markerY = e.Y
                 SignalBuffers.Gain = (_markerY - 12) * _depthScale / Vys
                 Ruler_Left.Invalidate()
-                EncoderState.Short49 = CShort(_markerY - 12)
+                EncoderState.WaterfallMouseY = CShort(_markerY - 12)
                 picAscan.Invalidate()
                 picWattefall.Invalidate()
             End If
@@ -423,7 +423,7 @@ L0:
         _sliderLimit = CShort(GstLabel.Text)
 
         If EncoderState.Short19 = 0 Then
-            If EncoderState.Short17 = 0 Then
+            If EncoderState.RightRulerHidden = 0 Then
                 Dim XR As Single
                 Dim YR As Single
 
@@ -455,7 +455,7 @@ L0:
             Dim YD As Single
             YD = 0
             lblDRF.Text = _statusText
-            If EncoderState.Short18 = 0 Then
+            If EncoderState.GridHidden = 0 Then
                 Dim X1 As Single
                 ' Centres the status text on Panel1 using lblDRF's width.
                 X1 = CSng(SplitContainer1.Panel1.Width / 2 - lblDRF.Width / 2)
@@ -465,7 +465,7 @@ L0:
 
             End If
 
-            If EncoderState.Short16 = 0 Then
+            If EncoderState.LeftRulerHidden = 0 Then
                 YD = -(picWattefall.Height / 2 + picWattefall.Top * 1.5)
                 e.Graphics.TranslateTransform(0, 0)
                 ' After the -90 degree rotation a drawing point (x, y) lands at (y, -x) on the
@@ -481,7 +481,7 @@ L0:
             If RuntimeOptions.Closed Then
                 YD = -(picLayers.Height / 2 + picLayers.Top)
                 e.Graphics.TranslateTransform(0, 0)
-                If EncoderState.Short16 <> 0 Then e.Graphics.RotateTransform(-90.0)
+                If EncoderState.LeftRulerHidden <> 0 Then e.Graphics.RotateTransform(-90.0)
                 e.Graphics.DrawString(_headerText, f, br, YD, 6.0)
 
             End If

@@ -74,11 +74,11 @@ Partial Public Class MainForm
         If (EncoderState.Flag07 Or EncoderState.Flag08) Then
             lblMulty.Text = CStr(BinaryDataLoader.FileKind)
         End If
-        lblTrN.Text = CStr(EncoderState.Short31)
+        lblTrN.Text = CStr(EncoderState.PaletteTransform)
         lblPalette.Text = EncoderState.ActivePaletteFilePath
         lblTempSize.Text = CStr(EncoderState.LoadedFileLength)
         lblSampl.Text = CStr(EncoderState.SampleCount)
-        lblBits.Text = CStr(EncoderState.Short05)
+        lblBits.Text = CStr(EncoderState.SampleBitDepth)
         lblAmScans.Text = CStr(EncoderState.TotalTraceCount)
         lblMaxB_y.Text = CStr(EncoderState.AmplitudeMax)
         lblmin_y.Text = CStr(EncoderState.Factor07)
@@ -101,8 +101,8 @@ Partial Public Class MainForm
         ScaleRatioLabel.Text = CStr(EncoderState.WiggleBackRed)
         lblW_b_c_G.Text = CStr(EncoderState.WiggleBackGreen)
         lblW_b_c_B.Text = CStr(EncoderState.WiggleBackBlue)
-        lblWigg.Text = CStr(EncoderState.Short11)
-        lblShowAscan.Text = CStr(EncoderState.Short09)
+        lblWigg.Text = CStr(EncoderState.ScanViewMode)
+        lblShowAscan.Text = CStr(EncoderState.AscanVisible)
         If BinaryDataLoader.Comment <> "" Then
             ReverseNameLabel.Text = BinaryDataLoader.Comment
         End If
@@ -147,33 +147,33 @@ Partial Public Class MainForm
         _tracePointCount = PlotSettings.MinY
         lblUpD.Text = CStr(AppSettings3.Range)
         _markerLimit = CShort(lblUpD.Text)
-        ' Setting 2 falls back to 1 while _latitudeDegrees is 0. Short14 below follows the same
+        ' Setting 2 falls back to 1 while _latitudeDegrees is 0. RightRulerMode below follows the same
         ' rule.
-        If EncoderState.Short13 = 2 Then
+        If EncoderState.LeftRulerMode = 2 Then
             If _latitudeDegrees = 0 Then
-                EncoderState.Short13 = 1
+                EncoderState.LeftRulerMode = 1
             End If
         End If
-        If EncoderState.Short14 = 2 Then
+        If EncoderState.RightRulerMode = 2 Then
             If _latitudeDegrees = 0 Then
-                EncoderState.Short14 = 1
+                EncoderState.RightRulerMode = 1
             End If
         End If
-        LstLabel.Text = CStr(EncoderState.Short13)
-        RstLabel.Text = CStr(EncoderState.Short14)
-        GstLabel.Text = CStr(EncoderState.Short15)
+        LstLabel.Text = CStr(EncoderState.LeftRulerMode)
+        RstLabel.Text = CStr(EncoderState.RightRulerMode)
+        GstLabel.Text = CStr(EncoderState.HorizontalScaleMode)
         lblSelColor.BackColor = EncoderState.Color01
-        lblUn_dp.Text = CStr(EncoderState.Short12)
+        lblUn_dp.Text = CStr(EncoderState.LengthUnitCode)
         lblScanSec.Text = CStr(EncoderState.Long07)
         lblScMet.Text = CStr(EncoderState.ScansPerMeter)
         _frameWidth = CSng(lblScMet.Text)
         lblScanM_clon.Text = CStr(EncoderState.ScansPerMeter)
         lblSampRate.Text = CStr(EncoderState.Precision01)
-        lblChan.Text = CStr(EncoderState.Short04)
+        lblChan.Text = CStr(EncoderState.FileChannelCount)
         lblDconst.Text = CStr(EncoderState.Factor08)
         _aspectRatio = EncoderState.Factor08
         lblMonth.Text = EncoderState.RecordedMonth
-        lblYear.Text = CStr(EncoderState.Short06)
+        lblYear.Text = CStr(EncoderState.CreationYear)
         lblDay.Text = EncoderState.RecordedDay
         lblHour.Text = EncoderState.RecordedHour
         lblMin.Text = EncoderState.RecordedMinute
@@ -223,13 +223,13 @@ Partial Public Class MainForm
         DepthLabel.Text = CStr(EncoderState.Factor15)
         _tempFilePath = lblTempF.Text
         lblDMo.Text = CStr(AppSettings3.ModeCode)
-        lblChop.Text = CStr(EncoderState.Short37)
-        ProVLabel.Text = CStr(EncoderState.Short44)
+        lblChop.Text = CStr(EncoderState.WiggleFillMode)
+        ProVLabel.Text = CStr(EncoderState.WiggleFillThreshold)
         lblMaxAltitValue.Text = CStr(AppSettings3.Gain)
         lbluseRed_MGP.Text = CStr(AppSettings3.StartIndex)
         lbluseGreen_MGP.Text = CStr(AppSettings3.EndIndex)
         lbluseBlue_MGP.Text = CStr(AppSettings3.StepCount)
-        lblTrN.Text = CStr(EncoderState.Short31)
+        lblTrN.Text = CStr(EncoderState.PaletteTransform)
         _frameCounter = CInt(lbluseRed_MGP.Text)
         _frameLimit = CInt(lbluseGreen_MGP.Text)
         _frameSpare = CInt(lbluseBlue_MGP.Text)
@@ -248,7 +248,7 @@ Partial Public Class MainForm
         End If
         lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
         PdfFileLabel.Text = CStr(TimingSettings.TimingFlagB)
-        lblDPI.Text = CStr(EncoderState.Short47)
+        lblDPI.Text = CStr(EncoderState.PdfResolutionDpi)
         lblPDFFooter.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         StatusMessages.StatusText = StringTable.DecodeString(63213)
         StatusMessages.Show2()

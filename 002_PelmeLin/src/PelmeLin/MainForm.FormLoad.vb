@@ -33,7 +33,7 @@ Partial Public Class MainForm
         If EncoderState.ScansPerMeter = 0 Then EncoderState.ScansPerMeter = 1
         EncoderState.Flag20 = False
         EncoderState.Factor20 = -10
-        EncoderState.Short49 = -10
+        EncoderState.WaterfallMouseY = -10
         UrLabel.Text = 0
         EncoderState.Flag18 = False
         _isAmpLocked = False
@@ -57,7 +57,7 @@ Partial Public Class MainForm
         _lastOpenedPath = EncoderState.OpenedFilePath
         _startTicks = EncoderState.LoadedFileLength
         _sampleCount = EncoderState.SampleCount
-        _bitsPerSample = EncoderState.Short05
+        _bitsPerSample = EncoderState.SampleBitDepth
         _lineSpacing = EncoderState.Factor07
         _depthScale = EncoderState.TimeRangeNs
         _aspectRatio = EncoderState.Factor08
@@ -258,9 +258,9 @@ Partial Public Class MainForm
         ScaleRatioLabel.Text = EncoderState.WiggleBackRed
         lblW_b_c_G.Text = EncoderState.WiggleBackGreen
         lblW_b_c_B.Text = EncoderState.WiggleBackBlue
-        WidthLabel.Text = CInt(EncoderState.Short35)
-        SpanLabel.Text = CInt(EncoderState.Short36)
-        ChannelLabel.Text = CInt(EncoderState.Short37)
+        WidthLabel.Text = CInt(EncoderState.WiggleAmplitude)
+        SpanLabel.Text = CInt(EncoderState.WiggleTraceSpacing)
+        ChannelLabel.Text = CInt(EncoderState.WiggleFillMode)
     End Sub
     ''' <summary>
     ''' Resizes every buffer for the current _windowSize and rebuilds the B-scan and scroll range.

@@ -59,7 +59,7 @@ Partial Public Class MainForm
 
         ' Exits after the ruler has already been resized and repositioned, so the layout stays in
         ' step with the waterfall.
-        If App.Globals.Short18 = 1 Then Exit Sub
+        If App.Globals.GridHidden = 1 Then Exit Sub
         _rulerFontStyle = FontStyle.Regular
 
         _labelFont = New Drawing.Font(App.StringTable.DecodeString(3078), 8, _rulerFontStyle)
@@ -205,7 +205,7 @@ ISP:
             _frameStep = CShort(picWattefall.Height)
             _endFrame = CShort(picWattefall.Width)
             yG.DrawLine(gZoom, App.Globals.Factor20, 0, App.Globals.Factor20, CSng(_frameStep))
-            yG.DrawLine(gZoom, 0, App.Globals.Short49, _endFrame, App.Globals.Short49)
+            yG.DrawLine(gZoom, 0, App.Globals.WaterfallMouseY, _endFrame, App.Globals.WaterfallMouseY)
         End If
 
     End Sub

@@ -30,7 +30,7 @@ Partial Public Class MainForm
         ' This maps the picked pixel row to a sample index across the visible range. For example,
         ' row 100 with a range of 400 on an 800-pixel picture gives sample 50. The Double result
         ' is rounded when it is stored in the Integer.
-        _channelSpare = EncoderState.Short49 * (MaxIndex - MinIndex) / Me.picWattefall.Height
+        _channelSpare = EncoderState.WaterfallMouseY * (MaxIndex - MinIndex) / Me.picWattefall.Height
 
         _currentValue2 = _sweepValues(_channelSpare)
         RuntimeOptions.Retries = _channelSpare
@@ -108,7 +108,7 @@ Partial Public Class MainForm
         lblSelectedSamp.Text = _channelHead
         _markerAlpha = _currentValue2
         ' 8-bit data is rescaled by _amplitudeScale over 127.
-        If EncoderState.Short05 = 8 Then
+        If EncoderState.SampleBitDepth = 8 Then
             d = _currentValue2 * _amplitudeScale / 127
         Else
             d = _currentValue2

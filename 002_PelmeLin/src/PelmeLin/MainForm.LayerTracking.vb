@@ -28,14 +28,14 @@ Partial Public Class MainForm
 
         End If
 
-        ' Short50 selects the format: 0 BMP, 1 GIF, 2 PNG, 3 JPEG, 4 TIFF. Any other value saves
+        ' ImageExportFormat selects the format: 0 BMP, 1 GIF, 2 PNG, 3 JPEG, 4 TIFF. Any other value saves
         ' nothing, but the viewer still opens.
         If EncoderState.CaptureForPrint = False Then
-            If EncoderState.Short50 = 0 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Bmp)
-            If EncoderState.Short50 = 1 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Gif)
-            If EncoderState.Short50 = 2 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Png)
-            If EncoderState.Short50 = 3 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Jpeg)
-            If EncoderState.Short50 = 4 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Tiff)
+            If EncoderState.ImageExportFormat = 0 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Bmp)
+            If EncoderState.ImageExportFormat = 1 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Gif)
+            If EncoderState.ImageExportFormat = 2 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Png)
+            If EncoderState.ImageExportFormat = 3 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Jpeg)
+            If EncoderState.ImageExportFormat = 4 Then hImg2.Save(FileNameStrBMP, Imaging.ImageFormat.Tiff)
 
             Beep()
             ' With ShowGrid the file tree is refreshed and the viewer gets only the file name;
@@ -76,11 +76,11 @@ Partial Public Class MainForm
             picBscan_Zoom.DrawToBitmap(hImg2, New Rectangle(0, 0, hImg2.Width, hImg2.Height))
         End If
 
-        If EncoderState.Short50 = 0 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Bmp)
-        If EncoderState.Short50 = 1 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Gif)
-        If EncoderState.Short50 = 2 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Png)
-        If EncoderState.Short50 = 3 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Jpeg)
-        If EncoderState.Short50 = 4 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Tiff)
+        If EncoderState.ImageExportFormat = 0 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Bmp)
+        If EncoderState.ImageExportFormat = 1 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Gif)
+        If EncoderState.ImageExportFormat = 2 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Png)
+        If EncoderState.ImageExportFormat = 3 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Jpeg)
+        If EncoderState.ImageExportFormat = 4 Then hImg2.Save(EncoderState.ImageSavePath, ImageFormat.Tiff)
 
         Beep()
         If TextSettings.ShowGrid = True Then

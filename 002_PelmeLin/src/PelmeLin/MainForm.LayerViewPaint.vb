@@ -220,8 +220,8 @@ MyFunctionError:
         Dim strDistance() As String
         Dim ScanTmp, ScanOut As Single
 
-        ' When Short18 is 1 nothing is drawn and _coefficientsE keeps its previous positions.
-        If (App.Globals.Short18 = 1) Then
+        ' When GridHidden is 1 nothing is drawn and _coefficientsE keeps its previous positions.
+        If (App.Globals.GridHidden = 1) Then
             Exit Sub
         End If
 

@@ -136,18 +136,18 @@ ShitStingLine:
     Public Sub RecalculateDC_Depth()
         '--New Recalculation
         Dim sngZeroDapth As Single
-        ' Short12 picks the unit, and each case converts to metres: 1 divides by 100, 2 by feet
+        ' LengthUnitCode picks the unit, and each case converts to metres: 1 divides by 100, 2 by feet
         ' per metre, 3 by inches per metre. Any other code leaves the depth at 0.
-        If EncoderState.Short12 = 0 Then
+        If EncoderState.LengthUnitCode = 0 Then
             sngZeroDapth = EncoderState.Factor31
         End If
-        If EncoderState.Short12 = 1 Then
+        If EncoderState.LengthUnitCode = 1 Then
             sngZeroDapth = EncoderState.Factor31 / 100
         End If
-        If EncoderState.Short12 = 2 Then
+        If EncoderState.LengthUnitCode = 2 Then
             sngZeroDapth = EncoderState.Factor31 / 3.2808399
         End If
-        If EncoderState.Short12 = 3 Then
+        If EncoderState.LengthUnitCode = 3 Then
             sngZeroDapth = EncoderState.Factor31 / 39.3700787
         End If
         Dim sngSmpleLeanght As Single

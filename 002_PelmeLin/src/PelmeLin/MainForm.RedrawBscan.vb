@@ -22,7 +22,7 @@ Partial Public Class MainForm
         EncoderState.WorkFilePath = lblTempF.Text
         EncoderState.LoadedFileLength = lblTempSize.Text
         EncoderState.SampleCount = lblSampl.Text
-        EncoderState.Short05 = lblBits.Text
+        EncoderState.SampleBitDepth = lblBits.Text
         EncoderState.TotalTraceCount = lblAmScans.Text
 
         'Save Filename from the program
@@ -73,7 +73,7 @@ Partial Public Class MainForm
         AppSettings3.EndIndex = lbluseGreen_MGP.Text
         AppSettings3.StepCount = lbluseBlue_MGP.Text
 
-        EncoderState.Short48 = lblRev.Text
+        EncoderState.ReversePolarity = lblRev.Text
 
         'Asign new colur
         AppSettings3.HighlightColor = Color.FromArgb(_frameCounter, _frameLimit, _frameSpare)
@@ -84,10 +84,10 @@ Partial Public Class MainForm
             AppSettings3.IsRecording = False
         End If
 
-        EncoderState.Short13 = LstLabel.Text
-        EncoderState.Short14 = RstLabel.Text
-        EncoderState.Short15 = GstLabel.Text
-        EncoderState.Short12 = lblUn_dp.Text
+        EncoderState.LeftRulerMode = LstLabel.Text
+        EncoderState.RightRulerMode = RstLabel.Text
+        EncoderState.HorizontalScaleMode = GstLabel.Text
+        EncoderState.LengthUnitCode = lblUn_dp.Text
 
 
         ' The two checks are separate; text matching neither leaves IsReady as it was.
@@ -288,7 +288,7 @@ Partial Public Class MainForm
         _sampleCount3 = lblAmScans.Text
 
         EncoderState.Factor20 = -10
-        EncoderState.Short49 = -10
+        EncoderState.WaterfallMouseY = -10
         _sampleCount = lblSampl.Text
 
 

@@ -174,10 +174,10 @@ Partial Public Class MainForm
 
         End If
 
-        If EncoderState.Short11 = 1 Then
+        If EncoderState.ScanViewMode = 1 Then
           ' The pixels-per-unit ratio passes through two-decimal text before it is stored. For
           ' example, a width of 800 over 400 gives "2.00".
-          Dim s As Single = picWattefall.Width / EncoderState.Short36
+          Dim s As Single = picWattefall.Width / EncoderState.WiggleTraceSpacing
             EncoderState.Long15 = Format(s, "##,##0.00")
             _gridMargin = EncoderState.Long15
             G_Ruler.Update()

@@ -67,7 +67,7 @@ mHS:
 
 	Private Sub OnWattefallMouseDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles picWattefall.MouseDown
 		' The click is recorded in picture coordinates for every button, not only the left one.
-		App.Globals.Short49 = eventArgs.Y
+		App.Globals.WaterfallMouseY = eventArgs.Y
 		App.Globals.Factor20 = eventArgs.X
 
 		_lastMousePoint.X = 0
@@ -177,7 +177,7 @@ mHS:
 			' Horizontal crop: a band over the full width from the clicked depth.
 			_cropLeft = 0
 			_cropTop = eventArgs.Y
-			App.Globals.Factor21 = App.Globals.Short49 * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
+			App.Globals.Factor21 = App.Globals.WaterfallMouseY * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
 			_rubberBand.Stretch(picWattefall.Left, CInt(eventArgs.Y + _selectionY1))
 		ElseIf App.SignalBuffers.IsSmoothed Or (_cropEnabled And App.Globals.Short75 = 1) Or (App.RuntimeOptions.Dirty And App.RuntimeOptions.Ready And LayerLabel.Text = App.StringTable.DecodeString(9950)) Then
 			' Cut, crop and a layer section: a band over the full height from the clicked trace;
@@ -306,16 +306,16 @@ mHS:
 		' Option Strict Off converts the label text to a number; text that isn't numeric throws.
 		_latitudeDegrees = lblMaxAltitValue.Text
 
-		If App.Globals.Short13 = 2 Then
-			If _latitudeDegrees = 0 Then App.Globals.Short13 = 1
+		If App.Globals.LeftRulerMode = 2 Then
+			If _latitudeDegrees = 0 Then App.Globals.LeftRulerMode = 1
 		End If
 
-		If App.Globals.Short14 = 2 Then
-			If _latitudeDegrees = 0 Then App.Globals.Short14 = 1
+		If App.Globals.RightRulerMode = 2 Then
+			If _latitudeDegrees = 0 Then App.Globals.RightRulerMode = 1
 		End If
 
-		LstLabel.Text = App.Globals.Short13
-		RstLabel.Text = App.Globals.Short14
+		LstLabel.Text = App.Globals.LeftRulerMode
+		RstLabel.Text = App.Globals.RightRulerMode
 		_labelFontStyle = System.Drawing.FontStyle.Regular
 
 		CalculateDapthValue()
@@ -466,19 +466,19 @@ mHS:
 		lblStrText_Right_Lng.Text = _footerText
 
 		' Values other than 0 and 1 leave visibility as it was.
-		If App.Globals.Short16 = 1 Then
+		If App.Globals.LeftRulerHidden = 1 Then
 			Ruler_Left.Visible = False
 		End If
 
-		If App.Globals.Short17 = 1 Then
+		If App.Globals.RightRulerHidden = 1 Then
 			Ruler_Right.Visible = False
 		End If
 
-		If App.Globals.Short16 = 0 Then
+		If App.Globals.LeftRulerHidden = 0 Then
 			Ruler_Left.Visible = True
 		End If
 
-		If App.Globals.Short17 = 0 Then
+		If App.Globals.RightRulerHidden = 0 Then
 			Ruler_Right.Visible = True
 		End If
 

@@ -36,21 +36,21 @@ Partial Public Class MainForm
         Marshal.Copy(App.Globals.Bytes02, 0, hBuffer, App.Globals.Bytes02.Length)
 
         ' Each row of Bytes02 is _bitmapWidth bytes, because the stride equals _bitmapWidth, and
-        ' there are Short10 rows. GDI+ requires the stride to be a multiple of four. The bitmap
+        ' there are PlaybackStep rows. GDI+ requires the stride to be a multiple of four. The bitmap
         ' reads hBuffer directly, so the buffer must stay allocated until both DrawImage calls
         ' finish.
-        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.Short10), _bitmapWidth, _pixelFormat, hBuffer)
+        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.PlaybackStep), _bitmapWidth, _pixelFormat, hBuffer)
         _overlayBitmap.Palette = _palette
 
-        ' Rotating turns each buffered row into a column, so the Short10 new traces become
-        ' vertical strips. The rotated image is Short10 wide and _bitmapWidth tall.
+        ' Rotating turns each buffered row into a column, so the PlaybackStep new traces become
+        ' vertical strips. The rotated image is PlaybackStep wide and _bitmapWidth tall.
         _overlayBitmap.RotateFlip(RotateFlipType.Rotate90FlipX)
         _previewImage = _overlayBitmap
 
         _previousImage = picWattefall.Image
 
-        ' The old image shifts right by Short10 pixels, freeing the left edge for the new strip.
-        g.DrawImage(_previousImage, CInt(App.Globals.Short10), 0)
+        ' The old image shifts right by PlaybackStep pixels, freeing the left edge for the new strip.
+        g.DrawImage(_previousImage, CInt(App.Globals.PlaybackStep), 0)
         g.DrawImage(_previewImage, 0, -1)
 
         picWattefall.Image = bm
@@ -76,7 +76,7 @@ Partial Public Class MainForm
         hBuffer = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(Byte)) * App.Globals.Bytes02.Length)
         Marshal.Copy(App.Globals.Bytes02, 0, hBuffer, App.Globals.Bytes02.Length)
 
-        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.Short10), _bitmapWidth, _pixelFormat, hBuffer)
+        _overlayBitmap = New Bitmap(_bitmapWidth, CInt(App.Globals.PlaybackStep), _bitmapWidth, _pixelFormat, hBuffer)
         _overlayBitmap.Palette = _palette
 
 
@@ -85,10 +85,10 @@ Partial Public Class MainForm
 
         _previousImage = picWattefall.Image
 
-        ' The old image shifts left by Short10 pixels. The new strip is drawn flush against the
-        ' right edge at _imageWidth - Short10.
-        g.DrawImage(_previousImage, CInt(-App.Globals.Short10), 0)
-        g.DrawImage(_previewImage, _imageWidth - App.Globals.Short10, 0)
+        ' The old image shifts left by PlaybackStep pixels. The new strip is drawn flush against the
+        ' right edge at _imageWidth - PlaybackStep.
+        g.DrawImage(_previousImage, CInt(-App.Globals.PlaybackStep), 0)
+        g.DrawImage(_previewImage, _imageWidth - App.Globals.PlaybackStep, 0)
 
         picWattefall.Image = bm
         picWattefall.Refresh()

@@ -18,9 +18,9 @@ Partial Public Class MainForm
         End If
         HyperbolaState.IsVelocityEnabled = False
         HyperbolaState.CenterX = EncoderState.Factor20
-        HyperbolaState.BottomY = EncoderState.Short49
+        HyperbolaState.BottomY = EncoderState.WaterfallMouseY
         x1 = EncoderState.Factor20
-        y1 = EncoderState.Short49
+        y1 = EncoderState.WaterfallMouseY
         HyperbolaState.LineAngle = 180 - My.Forms.MDIParent1.utAngle.Value
         ' Screen Y grows downward, so the top end is found by subtracting. For example, LineLength
         ' 100 at 150 degrees gives sin 0.5, so TopY = y1 - 50 and MidX = x1 - 86.6.
@@ -371,12 +371,12 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RefreshDisplay()
-        ' This scales Short49 from picture pixels to depth units. For example, 150 px, _depthScale
+        ' This scales WaterfallMouseY from picture pixels to depth units. For example, 150 px, _depthScale
         ' 10 and height 300 give 5.
-        SignalBuffers.Gain = EncoderState.Short49 * _depthScale / picWattefall.Height
+        SignalBuffers.Gain = EncoderState.WaterfallMouseY * _depthScale / picWattefall.Height
         picWattefall.Invalidate()
-        ' The marker sits 12 px below Short49.
-        _markerY = EncoderState.Short49 + 12
+        ' The marker sits 12 px below WaterfallMouseY.
+        _markerY = EncoderState.WaterfallMouseY + 12
         Ruler_Left.Invalidate()
         picAscan.Invalidate()
     End Sub

@@ -46,7 +46,7 @@ Partial Public Class MainForm
         _ampMax = e.Y
 
         ' The last cursor position is kept here for the rubber band and depth code further down.
-        EncoderState.Short49 = CShort(e.Y)
+        EncoderState.WaterfallMouseY = CShort(e.Y)
         EncoderState.Factor20 = e.X
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -67,7 +67,7 @@ Partial Public Class MainForm
         EncoderState.Text58 = StringTable.DecodeString(11825)
         EncoderState.Flag32 = False
         If SignalBuffers.IsLooped = True Then
-            If Me.lblSurf.Text = StringTable.DecodeString(9950) Then picWattefall.Refresh() : _markerY = EncoderState.Short49 + 12 : Ruler_Left.Refresh()
+            If Me.lblSurf.Text = StringTable.DecodeString(9950) Then picWattefall.Refresh() : _markerY = EncoderState.WaterfallMouseY + 12 : Ruler_Left.Refresh()
         End If
 
         ' When IsOpeningFiles is set, nothing below runs, including the readouts.
@@ -94,7 +94,7 @@ Partial Public Class MainForm
                 EncoderState.Text40 = Format((Math.Ceiling(e.X * EncoderState.Long16 / PixelScale) + FromCountN) / _frameWidth, StringTable.DecodeString(20970))
                 ' The y position is scaled over Height - 2 across the start-to-end range. For
                 ' example, height 402, range 0 to 100 and y = 200 give 50.
-                EncoderState.Factor16 = CDbl(Format(EncoderState.Short49 * (_rangeEnd - _rangeStart) / (picWattefall.Height - 2), StringTable.DecodeString(21587))) + _rangeStart
+                EncoderState.Factor16 = CDbl(Format(EncoderState.WaterfallMouseY * (_rangeEnd - _rangeStart) / (picWattefall.Height - 2), StringTable.DecodeString(21587))) + _rangeStart
                 ' For example, an _aspectRatio of 9 gives 0.3 / (2 * 3) = 0.05, so a depth value
                 ' of 40 becomes 2.
                 _depthCoefficient = 0.3 / (2 * _aspectRatio ^ 0.5)
@@ -473,9 +473,9 @@ next_shape:
                 If e.Button = Windows.Forms.MouseButtons.Left Then
                     ' The band is stretched from the stored cursor position, so it matches the
                     ' readouts.
-                    _rubberBand.Stretch(CInt(EncoderState.Factor20 + _selectionX1), CInt(EncoderState.Short49 + _selectionY1))
+                    _rubberBand.Stretch(CInt(EncoderState.Factor20 + _selectionX1), CInt(EncoderState.WaterfallMouseY + _selectionY1))
                     _selectionX2 = EncoderState.Factor20 - _cropLeft
-                    _cropSpan = EncoderState.Short49 - _cropTop
+                    _cropSpan = EncoderState.WaterfallMouseY - _cropTop
                     SignalBuffers.EndSample = CLng(e.X * _windowSize / PixelScale + DepOff)
                     SignalBuffers.HighCutIndex = CShort(e.Y * (MaxIndex - MinIndex) / _fontSizeIndex)
                     ' A cut index past the recorded sample count is replaced by SampleCount.
@@ -516,7 +516,7 @@ next_shape:
                     _rubberBand.Stretch(picWattefall.Width + picWattefall.Left, CInt(e.Y + _selectionY1))
                     _selectionX2 = picWattefall.Width - 2
                     _cropSpan = e.Y - _cropTop
-                    EncoderState.Factor22 = EncoderState.Short49 * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
+                    EncoderState.Factor22 = EncoderState.WaterfallMouseY * (_rangeEnd - _rangeStart) / picWattefall.Height + _rangeStart
                     ' The depth marker is capped at TimeRangeNs.
                     If EncoderState.Factor22 > EncoderState.TimeRangeNs Then EncoderState.Factor22 = EncoderState.TimeRangeNs
                     picWattefall.Refresh()
@@ -609,7 +609,7 @@ next_shape:
 
         ' This uses the same scaling as the left-button readout, so both give the same value for
         ' the same y.
-        depthValue = EncoderState.Short49 * (_rangeEnd - _rangeStart) / (picWattefall.Height - 2) + _rangeStart
+        depthValue = EncoderState.WaterfallMouseY * (_rangeEnd - _rangeStart) / (picWattefall.Height - 2) + _rangeStart
         EncoderState.Factor16 = CSng(Format(depthValue, StringTable.DecodeString(21587)))
         EncoderState.Flag30 = True
         If Not _isDrawing Then

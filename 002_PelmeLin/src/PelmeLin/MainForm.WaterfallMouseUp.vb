@@ -43,7 +43,7 @@ Partial Public Class MainForm
         ' Drag state is cleared, with -1 meaning no drag point, before any dialog opens, so the
         ' image repaints without the drag overlay.
         EncoderState.Factor20 = 0
-        EncoderState.Short49 = 0
+        EncoderState.WaterfallMouseY = 0
         Application.DoEvents()
         EncoderState.Flag30 = False
         EncoderState.Flag31 = False

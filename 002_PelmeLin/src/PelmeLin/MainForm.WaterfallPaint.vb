@@ -126,7 +126,7 @@ Namespace PelmeLin
 
             End If
             '******************************************************
-            If SignalBuffers.IsLooped = True Then If lblSurf.Text = StringTable.DecodeString(9950) Then g.DrawLine(Pens.Red, 0, CInt(EncoderState.Short49), picWattefall.Width, CInt(EncoderState.Short49))
+            If SignalBuffers.IsLooped = True Then If lblSurf.Text = StringTable.DecodeString(9950) Then g.DrawLine(Pens.Red, 0, CInt(EncoderState.WaterfallMouseY), picWattefall.Width, CInt(EncoderState.WaterfallMouseY))
             '****************************
             If SignalBuffers.IsNormalized Then
 
@@ -141,7 +141,7 @@ Namespace PelmeLin
                 Dim hlp2 As Object
 
                 ' Wi is used for both the horizontal and vertical half-arms of the cross. An 800
-                ' px wide box gives an 80 by 80 cross centred on (Factor20, Short49).
+                ' px wide box gives an 80 by 80 cross centred on (Factor20, WaterfallMouseY).
                 Wi = picWattefall.Width / 20 ' size ellipse
                 Hi = picWattefall.Height / 10
 
@@ -156,8 +156,8 @@ Namespace PelmeLin
                 ' hlp2 is declared Object, so its property is set late-bound through CallByName;
                 ' Option Strict Off allows this.
                 CallByName(hlp2, StringTable.DecodeString(78163), CallType.Let, Drawing2D.DashStyle.Dash)
-                g.DrawLine(hlp2, EncoderState.Factor20 - Wi, EncoderState.Short49, EncoderState.Factor20 + Wi, EncoderState.Short49)
-                g.DrawLine(hlp2, EncoderState.Factor20, EncoderState.Short49 + Wi, EncoderState.Factor20, EncoderState.Short49 - Wi)
+                g.DrawLine(hlp2, EncoderState.Factor20 - Wi, EncoderState.WaterfallMouseY, EncoderState.Factor20 + Wi, EncoderState.WaterfallMouseY)
+                g.DrawLine(hlp2, EncoderState.Factor20, EncoderState.WaterfallMouseY + Wi, EncoderState.Factor20, EncoderState.WaterfallMouseY - Wi)
 
 
             End If
@@ -1003,8 +1003,8 @@ L14:
 
             If SignalBuffers.UseLogScale Then
 
-                ' A 4 px circle centred on (Factor20, Short49).
-                g.DrawEllipse(PenX, EncoderState.Factor20 - 2, CInt(EncoderState.Short49) - 2, 4, 4)
+                ' A 4 px circle centred on (Factor20, WaterfallMouseY).
+                g.DrawEllipse(PenX, EncoderState.Factor20 - 2, CInt(EncoderState.WaterfallMouseY) - 2, 4, 4)
 
             End If
 

@@ -268,7 +268,7 @@ L0:
 		
 		addr_point = 0
 		Dim amount_lines_max As Long
-		also = Short35 + 1
+		also = WiggleAmplitude + 1
 		Dim uiioi As Short
 		Dim sunMe As Single
 		ff = FreeFile()
@@ -300,44 +300,44 @@ L0:
 		
 		' Bytes02 is row-major with one column per sample in MinIndex to MaxIndex-1, and row
 		' indexes are 1-based (see k-1 below).
-		ch_Ra = (also * 2 + (_gridMargin - 1) * Short36 + 1) * (MaxIndex - MinIndex)
+		ch_Ra = (also * 2 + (_gridMargin - 1) * WiggleTraceSpacing + 1) * (MaxIndex - MinIndex)
 		ReDim Bytes02(ch_Ra)
 		
-		_ruleEndTicks = also * 2 + (_gridMargin - 1) * Short36 + 1
+		_ruleEndTicks = also * 2 + (_gridMargin - 1) * WiggleTraceSpacing + 1
 		
-		numLine = Short35 + 1
+		numLine = WiggleAmplitude + 1
 		
-		' Fill threshold, for example scale 1000 and Short44 30 give 700.
-		a_amplitude_diap = _amplitudeScale * (100 - Short44) / 100
+		' Fill threshold, for example scale 1000 and WiggleFillThreshold 30 give 700.
+		a_amplitude_diap = _amplitudeScale * (100 - WiggleFillThreshold) / 100
 		
 		If _gridMargin > _sampleCount3 Then _gridMargin = _sampleCount3 - 1
 		
 		For m1 = 0 To _gridMargin - 1
 			
-			' Each trace is centred on its own row, Short36 rows apart, and its deflection is
-			' clamped to plus or minus Short35 rows.
-			numLine = also + m1 * Short36
+			' Each trace is centred on its own row, WiggleTraceSpacing rows apart, and its deflection is
+			' clamped to plus or minus WiggleAmplitude rows.
+			numLine = also + m1 * WiggleTraceSpacing
 			
 			For j = MinIndex To MaxIndex - 1
 				
-				addr_point = also + m1 * Short36
+				addr_point = also + m1 * WiggleTraceSpacing
 				
 				addr = (_sampleCount + 4) * m1 + j
 				
-				' The sample is scaled to plus or minus (2*Short35+1) rows relative to
+				' The sample is scaled to plus or minus (2*WiggleAmplitude+1) rows relative to
 				' _amplitudeScale.
-				sunMe = ((_ruleValues(addr) * (2 * Short35 + 1)) / _amplitudeScale)
+				sunMe = ((_ruleValues(addr) * (2 * WiggleAmplitude + 1)) / _amplitudeScale)
 				
 				' Mode 1 shades the positive lobe beyond the threshold and mode 2 shades the
 				' negative lobe.
-				If Short37 = 1 Then
-					a_amplitude_W = Fix(a_amplitude_diap) * (2 * Short35 + 1) / _amplitudeScale
+				If WiggleFillMode = 1 Then
+					a_amplitude_W = Fix(a_amplitude_diap) * (2 * WiggleAmplitude + 1) / _amplitudeScale
 					If a_amplitude_W < sunMe Then
 						
 						For k = a_amplitude_W To CDbl(sunMe)
 							uiioi = addr_point + k
-							If uiioi > addr_point + Short35 Then uiioi = addr_point + Short35
-							If uiioi < addr_point - Short35 Then uiioi = addr_point - Short35
+							If uiioi > addr_point + WiggleAmplitude Then uiioi = addr_point + WiggleAmplitude
+							If uiioi < addr_point - WiggleAmplitude Then uiioi = addr_point - WiggleAmplitude
 							
 							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j
 							Bytes02(k_pixel) = 128
@@ -345,14 +345,14 @@ L0:
 					End If
 				End If
 				
-				If Short37 = 2 Then
-					a_amplitude_W = -(Fix(a_amplitude_diap) * (2 * Short35 + 1)) / _amplitudeScale
+				If WiggleFillMode = 2 Then
+					a_amplitude_W = -(Fix(a_amplitude_diap) * (2 * WiggleAmplitude + 1)) / _amplitudeScale
 					If a_amplitude_W > sunMe Then
 						
 						For k = CLng(sunMe) To a_amplitude_W
 							uiioi = addr_point + k
-							If uiioi > addr_point + Short35 Then uiioi = addr_point + Short35
-							If uiioi < addr_point - Short35 Then uiioi = addr_point - Short35
+							If uiioi > addr_point + WiggleAmplitude Then uiioi = addr_point + WiggleAmplitude
+							If uiioi < addr_point - WiggleAmplitude Then uiioi = addr_point - WiggleAmplitude
 							
 							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j
 							Bytes02(k_pixel) = 128
@@ -362,9 +362,9 @@ L0:
 				
 				sample_cor = addr_point + Math.Ceiling(sunMe)
 				
-				If sample_cor > addr_point + Short35 Then sample_cor = addr_point + Short35
+				If sample_cor > addr_point + WiggleAmplitude Then sample_cor = addr_point + WiggleAmplitude
 				
-				If sample_cor < addr_point - Short35 Then sample_cor = addr_point - Short35
+				If sample_cor < addr_point - WiggleAmplitude Then sample_cor = addr_point - WiggleAmplitude
 				
 				' The rows between the previous and current sample are filled so the wiggle stays
 				' continuous.

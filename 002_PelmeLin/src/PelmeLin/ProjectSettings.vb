@@ -91,9 +91,9 @@ Public Class ProjectSettings
         w_col01 = App.ColorSettings.TextArgb
         w_col20 = App.ColorSettings.PlotArgb
         w_col21 = App.ColorSettings.SignalArgb
-        hide_col = App.Globals.Short35
-        hide_col2 = App.Globals.Short36
-        hide_col3 = App.Globals.Short37
+        hide_col = App.Globals.WiggleAmplitude
+        hide_col2 = App.Globals.WiggleTraceSpacing
+        hide_col3 = App.Globals.WiggleFillMode
         lin_col = App.Globals.TraceBackRed
         enc_i16 = App.Globals.TraceBackGreen
         enc_i17 = App.Globals.TraceBackBlue

@@ -196,7 +196,7 @@ Namespace PelmeLin
                         If Fbf(0) = App.Globals.AmplitudeMax * -1 Then App.SignalBuffers.SegmentStarts(times) = 2
                     End If
                     '16bit PCM: -32k to 32k, that is 65k levels
-                    If App.Globals.Short05 = 16 Then
+                    If App.Globals.SampleBitDepth = 16 Then
                         For je = 0 To _sampleCount - 1
                             je2 = CLng(Fbf(je))
                             If je2 > 32767 Then je2 = 32767
@@ -204,7 +204,7 @@ Namespace PelmeLin
                             Sbf(je) = CShort(je2)
                         Next je
                     End If
-                    If App.Globals.Short05 = 32 Then
+                    If App.Globals.SampleBitDepth = 32 Then
                         Dim Factr As Single
 
                         ' Scales so that AmplitudeMax maps to 32767. For example, with AmplitudeMax = 1.0,
@@ -218,7 +218,7 @@ Namespace PelmeLin
                             Sbf(je) = CShort(je2)
                         Next je
                     End If
-                    If App.Globals.Short05 = 8 Then
+                    If App.Globals.SampleBitDepth = 8 Then
                         For je = 0 To _sampleCount - 1
                             ' Maps the 8-bit range to 16 bits: 127 becomes 32767 and -127 becomes
                             ' -32767.

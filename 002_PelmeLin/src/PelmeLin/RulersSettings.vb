@@ -88,7 +88,7 @@ ExitFor:
         Call GetCaption()
         cmbL_mode.Items.Clear()
         ' Trailing "..." is stripped so the mode list shows bare captions. The item order (0, 1,
-        ' 2) must match the values stored in Short13 and Short14.
+        ' 2) must match the values stored in LeftRulerMode and RightRulerMode.
         If dist_ed.Contains("...") Then dist_ed = dist_ed.Replace("...", "")
         Dim e201 As Integer = cmbL_mode.Items.Add(dist_ed)
         If thk_ed.Contains("...") Then thk_ed = thk_ed.Replace("...", "")
@@ -106,18 +106,18 @@ ExitFor:
 
             Dim f As MainForm = EncoderState.ActiveScanForm
             '
-            EncoderState.Short15 = CType(f.GstLabel.Text, Short)
-            EncoderState.Short14 = CType(f.RstLabel.Text, Short)
-            EncoderState.Short13 = CType(f.LstLabel.Text, Short)
-            EncoderState.Short12 = CType(f.lblUn_dp.Text, Short)
+            EncoderState.HorizontalScaleMode = CType(f.GstLabel.Text, Short)
+            EncoderState.RightRulerMode = CType(f.RstLabel.Text, Short)
+            EncoderState.LeftRulerMode = CType(f.LstLabel.Text, Short)
+            EncoderState.LengthUnitCode = CType(f.lblUn_dp.Text, Short)
             oldMaxAltitValue = CType(f.lblMaxAltitValue.Text, Double)
             ' Mode 2 needs a non-zero maximum altitude. With 0, both scales fall back to mode 1
             ' before the snapshot is taken, so Cancel restores 1, not 2.
-            If EncoderState.Short13 = 2 Then
-                If oldMaxAltitValue = 0 Then EncoderState.Short13 = 1
+            If EncoderState.LeftRulerMode = 2 Then
+                If oldMaxAltitValue = 0 Then EncoderState.LeftRulerMode = 1
             End If
-            If EncoderState.Short14 = 2 Then
-                If oldMaxAltitValue = 0 Then EncoderState.Short14 = 1
+            If EncoderState.RightRulerMode = 2 Then
+                If oldMaxAltitValue = 0 Then EncoderState.RightRulerMode = 1
             End If
             '
             StatusMessages.StatusText = "trupdscrool"
@@ -127,45 +127,45 @@ ExitFor:
             ' Rulers
             PictureBox1.BackColor = EncoderState.Color01
             ' Snapshot for Cancel, taken before any control below can raise a change event.
-            OldUnitsMode = EncoderState.Short12
+            OldUnitsMode = EncoderState.LengthUnitCode
             oldRed = EncoderState.RulerRed
             oldGreen = EncoderState.RulerGreen
             oldBlue = EncoderState.RulerBlue
             oldR = EncoderState.Factor08
-            old_L_Mode = EncoderState.Short13
-            old_R_Mode = EncoderState.Short14
+            old_L_Mode = EncoderState.LeftRulerMode
+            old_R_Mode = EncoderState.RightRulerMode
 
-            old_L_ShowMode = EncoderState.Short16
-            old_R_ShowMode = EncoderState.Short17
-            oldgrid = EncoderState.Short18
+            old_L_ShowMode = EncoderState.LeftRulerHidden
+            old_R_ShowMode = EncoderState.RightRulerHidden
+            oldgrid = EncoderState.GridHidden
             old_ShowLebel = EncoderState.Short19
-            old_G_Mode = EncoderState.Short15
+            old_G_Mode = EncoderState.HorizontalScaleMode
             cmbUnits.Items.Clear()
             Dim ee000 As Integer = cmbUnits.Items.Add(metr)
             Dim eee01 As Integer = cmbUnits.Items.Add(ft_ed)
-            OldUnitsMode = EncoderState.Short12
+            OldUnitsMode = EncoderState.LengthUnitCode
             ' Unit codes are 0 Metric, 1 Nautical, 2 US, 3 UK. cmbMetrik and cmbImperial sit at
             ' the same spot, so only one is visible at a time. Any other code leaves both
             ' unselected.
-            If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                 cmbUnits.Text = metr
                 cmbMetrik.Visible = True
                 cmbImperial.Visible = False
-                cmbMetrik.Text = cmbMetrik.Items(EncoderState.Short12)
+                cmbMetrik.Text = cmbMetrik.Items(EncoderState.LengthUnitCode)
             End If
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 cmbUnits.Text = cmbUnits.Items(1)
                 cmbMetrik.Visible = False
                 cmbImperial.Visible = True
-                If EncoderState.Short12 = 2 Then cmbImperial.Text = cmbImperial.Items(0)
-                If EncoderState.Short12 = 3 Then cmbImperial.Text = cmbImperial.Items(1)
+                If EncoderState.LengthUnitCode = 2 Then cmbImperial.Text = cmbImperial.Items(0)
+                If EncoderState.LengthUnitCode = 3 Then cmbImperial.Text = cmbImperial.Items(1)
             End If
-            ' Short13 and Short14 must be 0 to 2, or indexing Items throws.
-            cmbL_mode.Text = cmbL_mode.Items(CType(EncoderState.Short13, Integer))
-            cmbR_mode.Text = cmbR_mode.Items(CType(EncoderState.Short14, Integer))
+            ' LeftRulerMode and RightRulerMode must be 0 to 2, or indexing Items throws.
+            cmbL_mode.Text = cmbL_mode.Items(CType(EncoderState.LeftRulerMode, Integer))
+            cmbR_mode.Text = cmbR_mode.Items(CType(EncoderState.RightRulerMode, Integer))
             ' Show flags are inverted: 0 means shown and checked, 1 means hidden.
-            If EncoderState.Short16 = 0 Then L_show.Checked = True Else L_show.Checked = False
-            If EncoderState.Short17 = 0 Then R_show.Checked = True Else R_show.Checked = False
+            If EncoderState.LeftRulerHidden = 0 Then L_show.Checked = True Else L_show.Checked = False
+            If EncoderState.RightRulerHidden = 0 Then R_show.Checked = True Else R_show.Checked = False
             If EncoderState.Short19 = 0 Then ShowLeb.Checked = True Else ShowLeb.Checked = False
             ' Grid
             ComboBox1.Items.Clear()
@@ -173,10 +173,10 @@ ExitFor:
             Dim cbi01 As Integer = ComboBox1.Items.Add(man)
             ' Grid code 1 selects the man caption and 0 the au caption. Any other value leaves the
             ' list blank.
-            If EncoderState.Short15 = 1 Then ComboBox1.Text = man
-            If EncoderState.Short15 = 0 Then ComboBox1.Text = au
+            If EncoderState.HorizontalScaleMode = 1 Then ComboBox1.Text = man
+            If EncoderState.HorizontalScaleMode = 0 Then ComboBox1.Text = au
 
-            If EncoderState.Short18 = 0 Then G_Show.Checked = True Else G_Show.Checked = False
+            If EncoderState.GridHidden = 0 Then G_Show.Checked = True Else G_Show.Checked = False
 
             Me.Visible = False
         End If
@@ -201,13 +201,13 @@ ExitFor:
     End Sub
 
     Private Sub cmbImperial_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.Short12 = 0
-        If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.Short12 = 1
+        If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.LengthUnitCode = 0
+        If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.LengthUnitCode = 1
     End Sub
 
     Private Sub cmbMetrik_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If cmbMetrik.Text = cmbMetrik.Items(0) Then EncoderState.Short12 = 2
-        If cmbMetrik.Text = cmbMetrik.Items(1) Then EncoderState.Short12 = 3
+        If cmbMetrik.Text = cmbMetrik.Items(0) Then EncoderState.LengthUnitCode = 2
+        If cmbMetrik.Text = cmbMetrik.Items(1) Then EncoderState.LengthUnitCode = 3
     End Sub
 
     Private Sub btnChangeColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeColor.Click
@@ -227,7 +227,7 @@ ExitFor:
 
     Private Sub cmbL_mode_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbL_mode.SelectedIndexChanged
         ' Setting SelectedIndex to 1 raises this handler again with index 1. That second call
-        ' stores Short13 = 1, so the early exit here does not lose the update.
+        ' stores LeftRulerMode = 1, so the early exit here does not lose the update.
         If cmbL_mode.SelectedIndex = 2 Then
             If oldMaxAltitValue = 0 Then
                 StatusMessages.StatusText = "mess15"
@@ -238,14 +238,14 @@ ExitFor:
                 Exit Sub
             End If
         End If
-        EncoderState.Short13 = CType(cmbL_mode.SelectedIndex, Short)
+        EncoderState.LeftRulerMode = CType(cmbL_mode.SelectedIndex, Short)
     End Sub
 
     Private Sub cmbR_mode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbR_mode.Click
     End Sub
 
     Private Sub cmbR_mode_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbR_mode.SelectedIndexChanged
-        ' Same rejection as the left scale. The re-entered call stores Short14 = 1.
+        ' Same rejection as the left scale. The re-entered call stores RightRulerMode = 1.
         If cmbR_mode.SelectedIndex = 2 Then
             If oldMaxAltitValue = 0 Then
                 StatusMessages.StatusText = "mess15"
@@ -256,7 +256,7 @@ ExitFor:
                 Exit Sub
             End If
         End If
-        EncoderState.Short14 = CType(cmbR_mode.SelectedIndex, Short)
+        EncoderState.RightRulerMode = CType(cmbR_mode.SelectedIndex, Short)
 
     End Sub
 
@@ -267,13 +267,13 @@ ExitFor:
         EncoderState.RulerGreen = oldGreen
         EncoderState.RulerBlue = oldBlue
         EncoderState.Color01 = Color.FromArgb(oldRed, oldGreen, oldBlue)
-        EncoderState.Short13 = old_L_Mode
-        EncoderState.Short14 = old_R_Mode
-        EncoderState.Short15 = old_G_Mode
-        EncoderState.Short16 = old_L_ShowMode
-        EncoderState.Short17 = old_R_ShowMode
-        EncoderState.Short18 = oldgrid
-        EncoderState.Short12 = OldUnitsMode
+        EncoderState.LeftRulerMode = old_L_Mode
+        EncoderState.RightRulerMode = old_R_Mode
+        EncoderState.HorizontalScaleMode = old_G_Mode
+        EncoderState.LeftRulerHidden = old_L_ShowMode
+        EncoderState.RightRulerHidden = old_R_ShowMode
+        EncoderState.GridHidden = oldgrid
+        EncoderState.LengthUnitCode = OldUnitsMode
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f As MainForm = EncoderState.ActiveScanForm
             f.UpdateRulers()
@@ -298,31 +298,31 @@ ExitFor:
     ''' which Load reads back next time.
     ''' </summary>
     Private Sub BtnApply()
-        If L_show.Checked = True Then EncoderState.Short16 = 0 Else EncoderState.Short16 = 1
-        If R_show.Checked = True Then EncoderState.Short17 = 0 Else EncoderState.Short17 = 1
+        If L_show.Checked = True Then EncoderState.LeftRulerHidden = 0 Else EncoderState.LeftRulerHidden = 1
+        If R_show.Checked = True Then EncoderState.RightRulerHidden = 0 Else EncoderState.RightRulerHidden = 1
         If ShowLeb.Checked = True Then EncoderState.Short19 = 0 Else EncoderState.Short19 = 1
-        If ComboBox1.Text = man Then EncoderState.Short15 = 1
-        If ComboBox1.Text = au Then EncoderState.Short15 = 0
-        If G_Show.Checked = True Then EncoderState.Short18 = 0
-        If G_Show.Checked = False Then EncoderState.Short18 = 1
+        If ComboBox1.Text = man Then EncoderState.HorizontalScaleMode = 1
+        If ComboBox1.Text = au Then EncoderState.HorizontalScaleMode = 0
+        If G_Show.Checked = True Then EncoderState.GridHidden = 0
+        If G_Show.Checked = False Then EncoderState.GridHidden = 1
 
         ' These branches match the localized caption text, not the index. If the text matches
-        ' neither caption, Short12 keeps its previous value.
+        ' neither caption, LengthUnitCode keeps its previous value.
         If cmbUnits.Text = metr Then
-            If cmbMetrik.Text = cmbMetrik.Items(0) Then EncoderState.Short12 = 0
-            If cmbMetrik.Text = cmbMetrik.Items(1) Then EncoderState.Short12 = 1
+            If cmbMetrik.Text = cmbMetrik.Items(0) Then EncoderState.LengthUnitCode = 0
+            If cmbMetrik.Text = cmbMetrik.Items(1) Then EncoderState.LengthUnitCode = 1
         End If
         If cmbUnits.Text = ft_ed Then
-            If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.Short12 = 2
-            If cmbImperial.Text = cmbImperial.Items(1) Then EncoderState.Short12 = 3
+            If cmbImperial.Text = cmbImperial.Items(0) Then EncoderState.LengthUnitCode = 2
+            If cmbImperial.Text = cmbImperial.Items(1) Then EncoderState.LengthUnitCode = 3
         End If
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
 
             Dim f As MainForm = EncoderState.ActiveScanForm
             If ComboBox1.Text = man Then f.GstLabel.Text = CStr(1)
             If ComboBox1.Text = au Then f.GstLabel.Text = CStr(0)
-            If G_Show.Checked = True Then EncoderState.Short18 = 0
-            If G_Show.Checked = False Then EncoderState.Short18 = 1
+            If G_Show.Checked = True Then EncoderState.GridHidden = 0
+            If G_Show.Checked = False Then EncoderState.GridHidden = 1
             If cmbUnits.Text = metr Then
                 If cmbMetrik.Text = cmbMetrik.Items(0) Then f.lblUn_dp.Text = CStr(0)
                 If cmbMetrik.Text = cmbMetrik.Items(1) Then f.lblUn_dp.Text = CStr(1)
@@ -333,22 +333,22 @@ ExitFor:
             End If
 
             f.lblSelColor.BackColor = EncoderState.Color01
-            f.RstLabel.Text = CStr(EncoderState.Short14)
-            f.LstLabel.Text = CStr(EncoderState.Short13)
+            f.RstLabel.Text = CStr(EncoderState.RightRulerMode)
+            f.LstLabel.Text = CStr(EncoderState.LeftRulerMode)
             ' This overwrites the lblUn_dp text set just above with the same code, now taken from
-            ' Short12.
-            f.lblUn_dp.Text = CStr(EncoderState.Short12)
+            ' LengthUnitCode.
+            f.lblUn_dp.Text = CStr(EncoderState.LengthUnitCode)
             ' Val returns 0 for empty or non-numeric text, so a missing scale value also forces
             ' grid code 1 and ends the wiggle mode.
             If Val(f.lblScMet.Text) = 0 Then
-                EncoderState.Short15 = 1
+                EncoderState.HorizontalScaleMode = 1
                 ComboBox1.Text = man
                 f.WigglEnd()
             End If
             ' Grid code 0 with a loaded path and GPS markers on (label value 1) needs
             ' confirmation. OK clears the path name and keeps code 0, while Cancel reverts to code
             ' 1.
-            If EncoderState.Short15 = 0 Then
+            If EncoderState.HorizontalScaleMode = 0 Then
                 If f.lblPathName.Text <> "" Then
                     If AppSettings3.IsReady = True Then
                         If CType(f.lblDrawGPS_Markers.Text, Double) = 1 Then
@@ -374,9 +374,9 @@ ExitFor:
                             Dim dres As MsgBoxResult = MsgBox(StatusMessages.PreviousMessage & ", " & StatusMessages.LastMessage & ", " & StatusMessages.Code & ", " & StatusMessages.Amount & ", " & StatusMessages.Unit, MsgBoxStyle.OkCancel)
                             If dres = MsgBoxResult.Ok Then
                                 f.lblPathName.Text = ""
-                                EncoderState.Short15 = 0
+                                EncoderState.HorizontalScaleMode = 0
                             Else
-                                EncoderState.Short15 = 1
+                                EncoderState.HorizontalScaleMode = 1
                                 ComboBox1.Text = man
                             End If
                         End If
@@ -385,12 +385,12 @@ ExitFor:
             End If
 
             ' Written after both overrides above, so the label always carries the final grid code.
-            f.GstLabel.Text = CStr(EncoderState.Short15)
+            f.GstLabel.Text = CStr(EncoderState.HorizontalScaleMode)
             f.GetCaptions()
             f.UpdateRulers()
             ' The main-window distance captions follow the unit family: codes 0 and 1 use the
             ' metric strings, and codes 2 and 3 use the feet strings.
-            If EncoderState.Short12 = 0 Or EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 0 Or EncoderState.LengthUnitCode = 1 Then
                 StatusMessages.StatusText = "mess89"
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2
@@ -401,7 +401,7 @@ ExitFor:
                 My.Forms.MDIParent1.UltraLabel9.Text = StatusMessages.LastMessage
                 My.Forms.MDIParent1.UltraLabel10.Text = StatusMessages.LastMessage
             End If
-            If EncoderState.Short12 = 2 Or EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 2 Or EncoderState.LengthUnitCode = 3 Then
                 StatusMessages.StatusText = "mess90"
                 StatusMessages.Show2()
                 StatusMessages.PreviousMessage = StatusMessages.Value2

@@ -134,7 +134,7 @@ Public Class SaveAsDat
 
 
             'Convert the data according to the bit of the oscilloscope
-            If EncoderState.Short05 = 32 Then
+            If EncoderState.SampleBitDepth = 32 Then
 
                 Dim Maxampl As Single
                 Dim ValoreSc As Long
@@ -156,7 +156,7 @@ Public Class SaveAsDat
 
             End If
 
-            If EncoderState.Short05 = 16 Then
+            If EncoderState.SampleBitDepth = 16 Then
                 Dim ValoreSc As Long
                 For indicecur = 1 To EncoderState.SampleCount
 
@@ -172,7 +172,7 @@ Public Class SaveAsDat
 
             End If
 
-            If EncoderState.Short05 = 8 Then
+            If EncoderState.SampleBitDepth = 8 Then
 
                 Dim ValoreSc As Long
 

@@ -449,7 +449,7 @@ Public Class SaveBatch
     ''' </summary>
     Private Sub ConvertSEGRAW()
         Dim rec3rec As Long
-        Dim bitsPerSample As Short = App.Globals.Short05
+        Dim bitsPerSample As Short = App.Globals.SampleBitDepth
         Dim sp As Short = App.Globals.SampleCount
         Dim dx As Single = App.Globals.TimeRangeNs
         Dim dt As Single = App.Globals.Factor08
@@ -613,7 +613,7 @@ Public Class SaveBatch
             Next
         End If
 
-        If App.Globals.Short05 = 8 Then
+        If App.Globals.SampleBitDepth = 8 Then
             Label2.Text = SavingText
             If App.Globals.SampleCount = nextmult Then
                 dzLength = nextmult
@@ -756,7 +756,7 @@ Public Class SaveBatch
 
         ' The 4-byte prefixes carry the trace marker: bytek2 for state 0, bytek1 (last byte 100)
         ' for state 1 and bytek3 (last byte 104) for state 2.
-        If App.Globals.Short05 = 16 Then
+        If App.Globals.SampleBitDepth = 16 Then
             Dim val1 As Integer
             Dim inVal As UShort
             Dim By() As Byte
@@ -1034,7 +1034,7 @@ Public Class SaveBatch
                     App.SignalBuffers.SegmentStarts(cnt) = 2
                 End If
             End If
-            If App.Globals.Short05 = 32 Then
+            If App.Globals.SampleBitDepth = 32 Then
                 ' A sample equal to AmplitudeMax maps to 32767. Example: AmplitudeMax = 1000 gives -32767
                 ' for a sample of -1000, and a sample of 2000 is clamped to 32767.
                 Dim fact As Single = App.Globals.AmplitudeMax / 32767
@@ -1049,7 +1049,7 @@ Public Class SaveBatch
                     shortrec(j1) = val1
                 Next
             End If
-            If App.Globals.Short05 = 16 Then
+            If App.Globals.SampleBitDepth = 16 Then
                 For j1 = 0 To App.Globals.SampleCount - 1
                     val1 = indexrec(j1)
                     If val1 > 32767 Then
@@ -1061,7 +1061,7 @@ Public Class SaveBatch
                     shortrec(j1) = val1
                 Next
             End If
-            If App.Globals.Short05 = 8 Then
+            If App.Globals.SampleBitDepth = 8 Then
                 For j1 = 0 To App.Globals.SampleCount - 1
                     ' 8-bit values are scaled by 32767 / 127, so ±127 becomes ±32767. All three
                     ' branches clamp to ±32767, so -32768 is never written.
@@ -1147,7 +1147,7 @@ skiptofileDT1:
     Private Sub ConvertGSSI3200()
         Dim rec3rec As Long
         Dim indexrec() As Single
-        Dim bitsPerSample As Short = App.Globals.Short05
+        Dim bitsPerSample As Short = App.Globals.SampleBitDepth
         Dim sp As Short = App.Globals.SampleCount
         Dim dx As Single = App.Globals.TimeRangeNs
         Dim dt As Single = App.Globals.Factor08
@@ -1215,7 +1215,7 @@ skiptofileDT1:
                 Exit For
             End If
             FileGet(f2, indexrec, rec3rec)
-            If App.Globals.Short05 = 32 Then
+            If App.Globals.SampleBitDepth = 32 Then
                 Dim fact As Single = App.Globals.AmplitudeMax / 32767
                 For j1 = 0 To N3
                     val1 = indexrec(j1) / fact
@@ -1225,7 +1225,7 @@ skiptofileDT1:
                 Next
             End If
 
-            If App.Globals.Short05 = 16 Then
+            If App.Globals.SampleBitDepth = 16 Then
                 For j1 = 0 To N3
                     val1 = indexrec(j1)
                     If val1 > 32767 Then val1 = 32767
@@ -1234,7 +1234,7 @@ skiptofileDT1:
                 Next
             End If
 
-            If App.Globals.Short05 = 8 Then
+            If App.Globals.SampleBitDepth = 8 Then
                 For j1 = 0 To N3
                     val1 = indexrec(j1) * 32767 / 127
                     If val1 > 32767 Then val1 = 32767

@@ -307,7 +307,7 @@ Partial Public Class TopC
         ' These values are set before the dialog, so they change even if the save is cancelled.
         EncoderState.SampleCount = _sampleCount
         EncoderState.WorkFilePath = _defaultFileName
-        EncoderState.Short05 = 16
+        EncoderState.SampleBitDepth = 16
         SaveDialog.Filter = StringTable.DecodeString(10841)
         SaveDialog.FileName = TextBox2.Text
         If SaveDialog.ShowDialog = Windows.Forms.DialogResult.OK Then

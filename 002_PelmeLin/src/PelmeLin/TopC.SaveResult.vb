@@ -203,7 +203,7 @@ Partial Public Class TopC
             'endcheck
 
 
-            If App.Globals.Short05 = 32 Then
+            If App.Globals.SampleBitDepth = 32 Then
                 ' This maps ±AmplitudeMax to ±32767. With AmplitudeMax = 2, a sample of 1 becomes about
                 ' 16384.
                 Dim mu As Single = App.Globals.AmplitudeMax / CInt((2 ^ 15) - 1)
@@ -223,7 +223,7 @@ Partial Public Class TopC
             End If
 
 
-            If App.Globals.Short05 = 16 Then
+            If App.Globals.SampleBitDepth = 16 Then
 
                 For i = 0 To App.Globals.SampleCount - 1
 
@@ -238,7 +238,7 @@ Partial Public Class TopC
             End If
 
 
-            If App.Globals.Short05 = 8 Then
+            If App.Globals.SampleBitDepth = 8 Then
 
                 For i = 0 To App.Globals.SampleCount - 1
 
@@ -258,7 +258,7 @@ Partial Public Class TopC
             ' byte 2564. Only z(0) to z(SampleCount - 1) are filled, so the trailing shorts stay 0.
             j = 1500 + k * (TrHeadEnd * 2)
 
-            ' For any Short05 other than 32, 16 or 8, z still holds the previous trace's samples,
+            ' For any SampleBitDepth other than 32, 16 or 8, z still holds the previous trace's samples,
             ' or zeros for the first trace.
             FilePut(FF0, z, j)
             DataStrIndex = DataStrIndex + TrHeadEnd

@@ -72,14 +72,14 @@ Partial Public Class UserGoogle
             App.StatusMessages.StatusText = App.StringTable.DecodeString(73508)
             App.StatusMessages.Show2()
             App.StatusMessages.PreviousMessage = Trim(App.StatusMessages.Value2)
-            ' Short12 values outside 0 to 3 leave LastMessage unchanged.
+            ' LengthUnitCode values outside 0 to 3 leave LastMessage unchanged.
             If _shortSetting = 1 Then
-                If App.Globals.Short12 = 0 Or App.Globals.Short12 = 1 Then
+                If App.Globals.LengthUnitCode = 0 Or App.Globals.LengthUnitCode = 1 Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(15339)
                     App.StatusMessages.Show2()
                     App.StatusMessages.LastMessage = App.StatusMessages.Value2
                 End If
-                If App.Globals.Short12 = 2 Or App.Globals.Short12 = 3 Then
+                If App.Globals.LengthUnitCode = 2 Or App.Globals.LengthUnitCode = 3 Then
                     App.StatusMessages.StatusText = App.StringTable.DecodeString(15354)
                     App.StatusMessages.Show2()
                     App.StatusMessages.LastMessage = App.StatusMessages.Value2

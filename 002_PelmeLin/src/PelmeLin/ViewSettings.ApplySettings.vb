@@ -30,21 +30,21 @@ Partial Public Class ViewSettings
             StatusMessages.PrepareMessage()
             MsgBox(StatusMessages.DisplayText)
         Else
-            EncoderState.Short35 = txtW_Ampl.Text
+            EncoderState.WiggleAmplitude = txtW_Ampl.Text
             StrFind = txtW_Separation.Text
             If Not IsNumeric(StrFind) Then
                 StatusMessages.MessageText = StringTable.DecodeString(76422)
                 StatusMessages.PrepareMessage()
                 Dim Result As MsgBoxResult = MsgBox(StatusMessages.DisplayText)
             Else
-                EncoderState.Short36 = txtW_Separation.Text
-                If EncoderState.Short36 <= 0 Then
-                    EncoderState.Short36 = 1
+                EncoderState.WiggleTraceSpacing = txtW_Separation.Text
+                If EncoderState.WiggleTraceSpacing <= 0 Then
+                    EncoderState.WiggleTraceSpacing = 1
                     txtW_Separation.Text = 1
                 End If
 
-                If EncoderState.Short35 <= 0 Then
-                    EncoderState.Short35 = 1
+                If EncoderState.WiggleAmplitude <= 0 Then
+                    EncoderState.WiggleAmplitude = 1
                     txtW_Ampl.Text = 1
                 End If
                 ' Color.FromArgb throws if any stored component lies outside 0..255.
@@ -212,9 +212,9 @@ Partial Public Class ViewSettings
                     Dim StrBig As String
                     Dim StrFind2 As String
 
-                    If cmbChop.Text = _dateText Then EncoderState.Short37 = 0
-                    If cmbChop.Text = _unitLabel Then EncoderState.Short37 = 1
-                    If cmbChop.Text = _depthLabel Then EncoderState.Short37 = 2
+                    If cmbChop.Text = _dateText Then EncoderState.WiggleFillMode = 0
+                    If cmbChop.Text = _unitLabel Then EncoderState.WiggleFillMode = 1
+                    If cmbChop.Text = _depthLabel Then EncoderState.WiggleFillMode = 2
 
                     If ShowMarkerRangeCheck.Checked = True Then
                         PlotSettings.MarkerSize = 1
@@ -236,7 +236,7 @@ Partial Public Class ViewSettings
                         MainForm1.lblSma.Text = 0
                         PlotSettings.LeftMargin = 0
                     End If
-                    MainForm1.lblChop.Text = EncoderState.Short37
+                    MainForm1.lblChop.Text = EncoderState.WiggleFillMode
 
                     StrFind = Me.txtPr.Text
                     MainForm1.RightRedLabel.Text = PlotSettings.PlotWidth
@@ -268,8 +268,8 @@ Partial Public Class ViewSettings
                         txtPr.Text = 100
                     End If
 
-                    EncoderState.Short44 = Val(txtPr.Text)
-                    MainForm1.ProVLabel.Text = EncoderState.Short44
+                    EncoderState.WiggleFillThreshold = Val(txtPr.Text)
+                    MainForm1.ProVLabel.Text = EncoderState.WiggleFillThreshold
 
                     If rbDist.Checked = True Then
 
@@ -289,22 +289,22 @@ Partial Public Class ViewSettings
                         ' example, 2.5 with lblScM = 40 gives 100 scans. This replaces the value
                         ' taken from txtScansBscan above.
                         EncoderState.Long15 = Val(TextBox1.Text) * (Val(lblScM.Text))
-                        EncoderState.Short15 = 0
-                        MainForm1.GstLabel.Text = EncoderState.Short15
+                        EncoderState.HorizontalScaleMode = 0
+                        MainForm1.GstLabel.Text = EncoderState.HorizontalScaleMode
                     End If
                     If rbTraces.Checked Then
                         EncoderState.Long15 = Val(TextBox1.Text)
-                        EncoderState.Short15 = 1
-                        MainForm1.GstLabel.Text = EncoderState.Short15
+                        EncoderState.HorizontalScaleMode = 1
+                        MainForm1.GstLabel.Text = EncoderState.HorizontalScaleMode
                     End If
-                    ' In wiggle mode (Short11 = 1), when the separation still equals _gainStep, it
+                    ' In wiggle mode (ScanViewMode = 1), when the separation still equals _gainStep, it
                     ' is recomputed as the picture width divided by the scan count. For example,
                     ' 800 / 100 gives 8.
-                    If EncoderState.Short11 = 1 And EncoderState.Short36 = _gainStep Then
+                    If EncoderState.ScanViewMode = 1 And EncoderState.WiggleTraceSpacing = _gainStep Then
 
                         Dim KWsepF As Single = MainForm1.picWattefall.Width / EncoderState.Long15
                         txtW_Separation.Text = Format(KWsepF, StringTable.DecodeString(12845))
-                        EncoderState.Short36 = txtW_Separation.Text
+                        EncoderState.WiggleTraceSpacing = txtW_Separation.Text
                     End If
                     MainForm1.lblScansBscanGSkip.Text = EncoderState.Long15
                     MainForm1.lblScansBscan.Text = EncoderState.Long15
@@ -392,28 +392,28 @@ Partial Public Class ViewSettings
 
 
                     If ReverseCheck.Checked = False Then
-                        EncoderState.Short48 = 0
+                        EncoderState.ReversePolarity = 0
                         MainForm1.lblRev.Text = StringTable.DecodeString(12172)
                     End If
                     If ReverseCheck.Checked = True Then
-                        EncoderState.Short48 = 1
+                        EncoderState.ReversePolarity = 1
                         MainForm1.lblRev.Text = StringTable.DecodeString(9950)
                     End If
-                    ' Short11 and Short09 encode the layout: wiggle is 1/any, B+A scans is 0/1,
+                    ' ScanViewMode and AscanVisible encode the layout: wiggle is 1/any, B+A scans is 0/1,
                     ' B-scan only is 0/0. The trace-only view leaves both unchanged.
                     If btnView4.Checked = True Then
                         My.Forms.MDIParent1.ShowTraceViewOnly()
                     End If
                     If btnView3.Checked = True Then
-                        EncoderState.Short11 = 1
+                        EncoderState.ScanViewMode = 1
                         MainForm1.Save_Wiggle_Settings()
                         My.Forms.MDIParent1.ShowWiggle()
 
                     End If
                     If btnView1.Checked = True Then
 
-                        EncoderState.Short11 = 0
-                        EncoderState.Short09 = 1
+                        EncoderState.ScanViewMode = 0
+                        EncoderState.AscanVisible = 1
                         My.Forms.MDIParent1.ShowB_AScans()
                     End If
                     MainForm1.UppdateLocalSettings()
@@ -423,13 +423,13 @@ Partial Public Class ViewSettings
                         StartInt = EncoderState.SampleCount * EncoderState.Long15
 
 
-                        EncoderState.Short11 = 0
-                        EncoderState.Short09 = 0
+                        EncoderState.ScanViewMode = 0
+                        EncoderState.AscanVisible = 0
                         My.Forms.MDIParent1.ShowOnlyBscan()
                     End If
 
                     ' The waterfall and A-scan are refreshed only in the combined B+A layout.
-                    If EncoderState.Short11 = 0 And EncoderState.Short09 = 1 Then
+                    If EncoderState.ScanViewMode = 0 And EncoderState.AscanVisible = 1 Then
                         StartInt = EncoderState.SampleCount * EncoderState.Long15
                         MainForm1.picWattefall.Refresh()
                         MainForm1.UppdateAscan()

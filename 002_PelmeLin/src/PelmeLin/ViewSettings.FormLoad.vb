@@ -141,12 +141,12 @@ Partial Public Class ViewSettings
 
         If EncoderState.Short33 = 0 Then RadioScanZero.Checked = True Else RadioScanZero.Checked = False
 
-        txtW_Ampl.Text = EncoderState.Short35
-        txtW_Separation.Text = EncoderState.Short36
+        txtW_Ampl.Text = EncoderState.WiggleAmplitude
+        txtW_Separation.Text = EncoderState.WiggleTraceSpacing
 
 
-        _bscanValue = EncoderState.Short35
-        _gskipValue = EncoderState.Short36
+        _bscanValue = EncoderState.WiggleAmplitude
+        _gskipValue = EncoderState.WiggleTraceSpacing
 
         _firstRed = EncoderState.TraceBackRed
         _firstGreen = EncoderState.TraceBackGreen
@@ -171,10 +171,10 @@ Partial Public Class ViewSettings
         pbMarker_color.BackColor = PlotSettings.AxisColor
 
 
-        _maxGain = EncoderState.Short35
-        _gainStep = EncoderState.Short36
+        _maxGain = EncoderState.WiggleAmplitude
+        _gainStep = EncoderState.WiggleTraceSpacing
 
-        _lowerCutoff = EncoderState.Short37
+        _lowerCutoff = EncoderState.WiggleFillMode
         _headerFlags = EncoderState.ByteCode03
 
         txtUndoRedo.Text = CType(SignalBuffers.ChannelCount, String)
@@ -268,20 +268,20 @@ Partial Public Class ViewSettings
 
 
 
-        ' Short11 = 1 gives view 3 and Short11 = 2 gives view 4. Only Short11 = 0 uses Short09: 1
+        ' ScanViewMode = 1 gives view 3 and ScanViewMode = 2 gives view 4. Only ScanViewMode = 0 uses AscanVisible: 1
         ' gives view 1 and 0 gives view 2. Any other combination checks no view button.
-        If EncoderState.Short11 = 1 Then btnView3.Checked = True
+        If EncoderState.ScanViewMode = 1 Then btnView3.Checked = True
 
 
-        If EncoderState.Short11 = 0 And EncoderState.Short09 = 1 Then btnView1.Checked = True
+        If EncoderState.ScanViewMode = 0 And EncoderState.AscanVisible = 1 Then btnView1.Checked = True
 
 
-        If EncoderState.Short11 = 0 And EncoderState.Short09 = 0 Then btnView2.Checked = True
+        If EncoderState.ScanViewMode = 0 And EncoderState.AscanVisible = 0 Then btnView2.Checked = True
 
 
-        If EncoderState.Short11 = 2 Then btnView4.Checked = True
-        _gridSpacing = EncoderState.Short11
-        _ascanEnabled = EncoderState.Short09
+        If EncoderState.ScanViewMode = 2 Then btnView4.Checked = True
+        _gridSpacing = EncoderState.ScanViewMode
+        _ascanEnabled = EncoderState.AscanVisible
 
 
         StatusMessages.StatusText = StringTable.DecodeString(26452)
@@ -296,11 +296,11 @@ Partial Public Class ViewSettings
         Call StatusMessages.Show2()
         _dateText = StatusMessages.Value2
 
-        If EncoderState.Short37 = 0 Then cmbChop.Text = _dateText
-        If EncoderState.Short37 = 1 Then cmbChop.Text = _unitLabel
-        If EncoderState.Short37 = 2 Then cmbChop.Text = _depthLabel
+        If EncoderState.WiggleFillMode = 0 Then cmbChop.Text = _dateText
+        If EncoderState.WiggleFillMode = 1 Then cmbChop.Text = _unitLabel
+        If EncoderState.WiggleFillMode = 2 Then cmbChop.Text = _depthLabel
 
-        _chopValue = EncoderState.Short37
+        _chopValue = EncoderState.WiggleFillMode
 
         ' File number 99 must not be open anywhere else when this runs. FileGet reads from byte
         ' position 1, the first byte, into _amplitudeValues.
@@ -310,9 +310,9 @@ Partial Public Class ViewSettings
 
         FileClose(99)
 
-        txtPr.Text = CType(EncoderState.Short44, String)
+        txtPr.Text = CType(EncoderState.WiggleFillThreshold, String)
 
-        _gstValue = EncoderState.Short44
+        _gstValue = EncoderState.WiggleFillThreshold
 
         _previewBox.Invalidate()
         BuildGradientBitmap()
@@ -403,15 +403,15 @@ Partial Public Class ViewSettings
 
             If CDbl(MFf.GstLabel.Text) = 1 Then
                 rbTraces.Checked = True
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
 
                     Dim ScansBscan_VB As Object = EncoderState.Long15
                     TextBox1.Text = Format(ScansBscan_VB, "0.00000")
                 End If
 
-                ' When Short11 is 1, this replaces the formatted value set just above. TextBox1
+                ' When ScanViewMode is 1, this replaces the formatted value set just above. TextBox1
                 ' therefore ends up holding txtScansBscan.Text in either case.
-                If EncoderState.Short11 = 1 Then TextBox1.Text = txtScansBscan.Text
+                If EncoderState.ScanViewMode = 1 Then TextBox1.Text = txtScansBscan.Text
 
             End If
 
@@ -439,10 +439,10 @@ Partial Public Class ViewSettings
 
         End If
 
-        If EncoderState.Short48 = 0 Then ReverseCheck.Checked = False Else ReverseCheck.Checked = True
+        If EncoderState.ReversePolarity = 0 Then ReverseCheck.Checked = False Else ReverseCheck.Checked = True
 
 
-        _exportHeight = EncoderState.Short48
+        _exportHeight = EncoderState.ReversePolarity
 
 
         If EncoderState.Short51 = 0 Then WidthRangeRadio.Checked = True Else WidthRadio.Checked = True
@@ -465,8 +465,8 @@ Partial Public Class ViewSettings
         txtGEarth.Text = EncoderState.GoogleEarthFolder
 
 
-        ' This runs after the view buttons were set from Short11, so it overrides that choice.
-        ' With Short11 at 1 or 2, no view button remains checked.
+        ' This runs after the view buttons were set from ScanViewMode, so it overrides that choice.
+        ' With ScanViewMode at 1 or 2, no view button remains checked.
         If EncoderState.Int01 = 1 Or EncoderState.Int01 = 32 Then
             PictureBox13.Visible = False
             PictureBox3.Visible = False

@@ -164,15 +164,15 @@ Partial Public Class ViewSettings
             SignalBuffers.SegmentIndex = _pixelScale
 
             EncoderState.Short51 = _markerWidth
-            EncoderState.Short09 = _ascanEnabled
-            EncoderState.Short11 = _gridSpacing
+            EncoderState.AscanVisible = _ascanEnabled
+            EncoderState.ScanViewMode = _gridSpacing
             PlotSettings.LeftMargin = _smaValue
             PlotSettings.TopMargin = _labelSpacing
-            EncoderState.Short44 = _gstValue
-            EncoderState.Short37 = _chopValue
-            EncoderState.Short35 = _bscanValue
-            EncoderState.Short36 = _gskipValue
-            EncoderState.Short48 = _exportHeight
+            EncoderState.WiggleFillThreshold = _gstValue
+            EncoderState.WiggleFillMode = _chopValue
+            EncoderState.WiggleAmplitude = _bscanValue
+            EncoderState.WiggleTraceSpacing = _gskipValue
+            EncoderState.ReversePolarity = _exportHeight
             EncoderState.Int03 = _exportDpi
             EncoderState.Short75 = _lineBase
             EncoderState.ByteCode03 = _headerFlags
@@ -184,10 +184,10 @@ Partial Public Class ViewSettings
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 Dim activeChild As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)
                 activeChild.lblShowGrid.Text = CStr(_exportWidth)
-                activeChild.GstLabel.Text = CStr(EncoderState.Short15)
+                activeChild.GstLabel.Text = CStr(EncoderState.HorizontalScaleMode)
                 activeChild.lblScansBscanGSkip.Text = CStr(EncoderState.Long15)
                 activeChild.lblScansBscan.Text = CStr(EncoderState.Long15)
-                activeChild.ProVLabel.Text = CStr(EncoderState.Short44)
+                activeChild.ProVLabel.Text = CStr(EncoderState.WiggleFillThreshold)
                 activeChild.UppdateMarkerInformation()
 
                 ' Only 1 is shown as on; any other value shows 0.
@@ -197,7 +197,7 @@ Partial Public Class ViewSettings
                     activeChild.lblShowGrid.Text = CStr(0)
                 End If
 
-                activeChild.lblChop.Text = CStr(EncoderState.Short37)
+                activeChild.lblChop.Text = CStr(EncoderState.WiggleFillMode)
                 activeChild.lblSma.Text = CStr(PlotSettings.LeftMargin)
                 activeChild.lblStart.Text = CStr(_previewWidth)
                 activeChild.lblEnd.Text = CStr(_endIndex)
@@ -205,22 +205,22 @@ Partial Public Class ViewSettings
                 _columnCount = _endIndex
                 activeChild.lblRange_start.Text = CStr(_rangeStart)
                 activeChild.lblRange_end.Text = CStr(_rangeEnd)
-                activeChild.lblRev.Text = CStr(EncoderState.Short48)
-                activeChild.lblWigg.Text = CStr(EncoderState.Short11)
+                activeChild.lblRev.Text = CStr(EncoderState.ReversePolarity)
+                activeChild.lblWigg.Text = CStr(EncoderState.ScanViewMode)
                 activeChild.UppdateLocalSettings()
 
-                If EncoderState.Short11 = 0 Then
+                If EncoderState.ScanViewMode = 0 Then
                     ' ReDim without Preserve drops the old contents; the product is the upper
                     ' bound, so e.g. 512 by 100 gives 51201 elements.
                     Dim percen As Long = EncoderState.SampleCount * EncoderState.Long15
                     ReDim EncoderState.Factors03(percen)
                     activeChild.lblWigg.Text = "Wait..."
-                    If EncoderState.Short09 = 1 Then
+                    If EncoderState.AscanVisible = 1 Then
                         activeChild.UppdateAscan()
                     End If
                 End If
 
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
                     activeChild.Save_Wiggle_Settings()
                     activeChild.lblWigg.Text = "Done..."
                     activeChild.ChangeView()

@@ -21,17 +21,17 @@ Partial Public Class ViewSettings
 
 
     ''' <summary>
-    ''' Acts only when the active MDI child is a MainForm. Short11 = 1 redraws the wiggle view;
-    ''' Short11 = 0 redraws the A-scan only when Short09 = 1.
+    ''' Acts only when the active MDI child is a MainForm. ScanViewMode = 1 redraws the wiggle view;
+    ''' ScanViewMode = 0 redraws the A-scan only when AscanVisible = 1.
     ''' </summary>
     Private Sub RefreshActiveMainForm()
         ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         If TypeOf (ActiveScanForm) Is MainForm Then
             Dim MF As MainForm = CType(ActiveScanForm, MainForm)
-            If Short11 = 0 And Short09 = 1 Then
+            If ScanViewMode = 0 And AscanVisible = 1 Then
                 MF.UppdateAscan()
             End If
-            If Short11 = 1 Then
+            If ScanViewMode = 1 Then
                 MF.UppdateWiggle()
             End If
         End If
@@ -188,16 +188,16 @@ WW:
     Private Sub DrawWaveformPreview(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles _previewBox.Paint
         Dim g As Graphics = e.Graphics
         On Error GoTo eeww
-        ' Short37 = 0 draws the line only. 1 fills the part above the threshold, and 2 fills the
+        ' WiggleFillMode = 0 draws the line only. 1 fills the part above the threshold, and 2 fills the
         ' part below its negative.
         If cmbChop.Text = _dateText Then
-            Short37 = 0
+            WiggleFillMode = 0
         End If
         If cmbChop.Text = _unitLabel Then
-            Short37 = 1
+            WiggleFillMode = 1
         End If
         If cmbChop.Text = _depthLabel Then
-            Short37 = 2
+            WiggleFillMode = 2
         End If
         Color06 = Color.FromArgb(WiggleLineRed, WiggleLineGreen, WiggleLineBlue)
 
@@ -219,14 +219,14 @@ WW:
         Dim ptsx As Single
         _pickedPoints.Clear()
 
-        ' The threshold is Short44 percent below full scale. Short44 = 20 gives 26213.6.
-        Dim MAt As Single = 32767 * (100 - Short44) / 100
+        ' The threshold is WiggleFillThreshold percent below full scale. WiggleFillThreshold = 20 gives 26213.6.
+        Dim MAt As Single = 32767 * (100 - WiggleFillThreshold) / 100
         For i = 0 To 511
             p1 = wdc + _amplitudeValues(i) * FReconFactor
             p2 = HFK * i
             ' Samples inside the threshold are pinned to the threshold line, so the polygon covers
             ' only the excursions beyond it.
-            If Short37 = 1 Then
+            If WiggleFillMode = 1 Then
                 ptsx = wdc + MAt * FReconFactor
                 curvePoints(iCounter) = New Point(ptsx, p2)
                 If _amplitudeValues(i) > MAt Then
@@ -235,7 +235,7 @@ WW:
 
 
             End If
-            If Short37 = 2 Then
+            If WiggleFillMode = 2 Then
                 ptsx = wdc + MAt * -1 * FReconFactor
                 curvePoints(iCounter) = New Point(ptsx, p2)
                 If _amplitudeValues(i) < -MAt Then
@@ -249,7 +249,7 @@ WW:
 
         ' The third argument is the curve tension.
         g.DrawCurve(pnWiggleLine, _pickedPoints.ToArray(), _offset)
-        If Short37 > 0 Then
+        If WiggleFillMode > 0 Then
             g.FillPolygon(myBrush, curvePoints, System.Drawing.Drawing2D.FillMode.Alternate)
         End If
 
@@ -297,13 +297,13 @@ eeww:
 
     Private Sub ApplyWiggleSettings(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If cmbChop.Text = _dateText Then
-            Short37 = 0
+            WiggleFillMode = 0
         End If
         If cmbChop.Text = _unitLabel Then
-            Short37 = 1
+            WiggleFillMode = 1
         End If
         If cmbChop.Text = _depthLabel Then
-            Short37 = 2
+            WiggleFillMode = 2
         End If
         Dim dva As String
         dva = txtPr.Text
@@ -322,7 +322,7 @@ eeww:
         End If
 
         ' Val then CShort rounds, so 12.7 becomes 13.
-        Short44 = CShort(Val(txtPr.Text))
+        WiggleFillThreshold = CShort(Val(txtPr.Text))
 
         dva = txtW_Ampl.Text
         If IsNumeric(dva) = False Then
@@ -330,14 +330,14 @@ eeww:
             StatusMessages.Show2()
             MsgBox(StatusMessages.Value2) : Exit Sub
         End If
-        Short35 = CShort(txtW_Ampl.Text)
+        WiggleAmplitude = CShort(txtW_Ampl.Text)
         dva = txtW_Separation.Text
         If IsNumeric(dva) = False Then
             StatusMessages.StatusText = StringTable.DecodeString(76422)
             StatusMessages.Show2()
             MsgBox(StatusMessages.Value2) : Exit Sub
         End If
-        Short36 = CShort(txtW_Separation.Text)
+        WiggleTraceSpacing = CShort(txtW_Separation.Text)
 
 
         _previewBox.Invalidate()

@@ -215,8 +215,8 @@ Module ReportDataLoader
         filen1 = LCase(My.Computer.FileSystem.GetName(EncoderState.InputFilePath))
         filen3 = ParentDir & StringTable.DecodeString(11907) & filen1.Replace(StringTable.DecodeString(15991), StringTable.DecodeString(11816))
 
-        EncoderState.Short05 = 16
-        EncoderState.Short04 = 1
+        EncoderState.SampleBitDepth = 16
+        EncoderState.FileChannelCount = 1
 
         ReadDistanceszz()
 
@@ -442,7 +442,7 @@ Module ReportDataLoader
             EncoderState.Flag16 = True
             AppSettings3.IsReady = False
 
-            EncoderState.Short05 = 16
+            EncoderState.SampleBitDepth = 16
             EncoderState.Factor08 = 9
             ' These bounds are symmetric at plus and minus 32767.
             EncoderState.AmplitudeMax = 32767

@@ -113,7 +113,7 @@ Partial Public Class dlgBath
                 If traces(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(i) = 1
                 If traces(0) = App.Globals.AmplitudeMax * -1 Then App.SignalBuffers.SegmentStarts(i) = 2
             End If
-            If App.Globals.Short05 = 32 Then
+            If App.Globals.SampleBitDepth = 32 Then
                 ' AmplitudeMax maps to full scale 32767. For example, with AmplitudeMax=1.0 a sample of
                 ' 0.5 becomes 16384 after rounding to Long.
                 Dim v As Single = App.Globals.AmplitudeMax / 32767
@@ -125,7 +125,7 @@ Partial Public Class dlgBath
                     mm(j) = h
                 Next
             End If
-            If App.Globals.Short05 = 16 Then
+            If App.Globals.SampleBitDepth = 16 Then
                 For j = 0 To App.Globals.SampleCount - 1
                     h = traces(j)
                     If h > 32767 Then h = 32767
@@ -134,7 +134,7 @@ Partial Public Class dlgBath
                 Next
             End If
 
-            If App.Globals.Short05 = 8 Then
+            If App.Globals.SampleBitDepth = 8 Then
                 For j = 0 To App.Globals.SampleCount - 1
                     ' 8-bit samples are stretched so 127 becomes 32767. For example, -64 becomes
                     ' -16512.

@@ -50,14 +50,14 @@ Partial Public Class dlgBath
 
             Dim lpp As Integer
 
-            ' First pass. Short04 is recorded before LoadSampleFile runs for the file, so each
+            ' First pass. FileChannelCount is recorded before LoadSampleFile runs for the file, so each
             ' entry holds the value left over from the previous load.
             For i = 0 To lstFilePathReal.Items.Count - 1
                 VarStr1 = lstFilePathReal.Items(i)
                 If File.Exists(VarStr1) Then
                     VarEntLag += 1
                     ReDim Preserve ArrayGuardaLargosLineas(VarEntLag)
-                    ArrayGuardaLargosLineas(VarEntLag) = App.Globals.Short04
+                    ArrayGuardaLargosLineas(VarEntLag) = App.Globals.FileChannelCount
 
                     App.Globals.InputFilePath = VarStr1
                     pbFunction.Value += 1

@@ -139,7 +139,7 @@ Partial Public Class dlgBath
 		EncoderState.WorkFilePath = Label1.Text
 		EncoderState.LoadedFileLength = _fileTicks(_currentIndex)
 		EncoderState.SampleCount = _counters(_currentIndex)
-		EncoderState.Short05 = _byteBuffer(_currentIndex)
+		EncoderState.SampleBitDepth = _byteBuffer(_currentIndex)
 		EncoderState.TotalTraceCount = CInt(_maximums(_currentIndex))
 		' Factor07 is the negative of AmplitudeMax. For example, index 5 gives AmplitudeMax = 5 and
 		' Factor07 = -5.

@@ -314,7 +314,7 @@ Partial Public Class dlgBath
 					_counters(i) = CInt(EncoderState.SampleCount)
 					' CByte throws OverflowException outside 0 to 255. The CInt and CShort
 					' conversions below likewise throw when a value does not fit.
-					_byteBuffer(i) = CByte(EncoderState.Short05)
+					_byteBuffer(i) = CByte(EncoderState.SampleBitDepth)
 					_fileTicks(i) = EncoderState.LoadedFileLength
 					_indexList(i) = CInt(EncoderState.AmplitudeMax)
 					_maximums(i) = EncoderState.TotalTraceCount

@@ -23,14 +23,14 @@ Partial Public Class dlgCreatePalette
         RefreshParentForms()
 
         ' Only schemes 1 to 8 redraw the palette view; any other value skips it.
-        If App.Globals.Short30 = 1 Then My.Forms.dlgPalette.DrawBMP_Paletter_1()
-        If App.Globals.Short30 = 2 Then My.Forms.dlgPalette.DrawBMP_Paletter_2()
-        If App.Globals.Short30 = 3 Then My.Forms.dlgPalette.DrawBMP_Paletter_3()
-        If App.Globals.Short30 = 4 Then My.Forms.dlgPalette.DrawBMP_Paletter_4()
-        If App.Globals.Short30 = 5 Then My.Forms.dlgPalette.DrawBMP_Paletter_5()
-        If App.Globals.Short30 = 6 Then My.Forms.dlgPalette.DrawBMP_Paletter_6()
-        If App.Globals.Short30 = 7 Then My.Forms.dlgPalette.DrawBMP_Paletter_7()
-        If App.Globals.Short30 = 8 Then My.Forms.dlgPalette.DrawBMP_Paletter_8()
+        If App.Globals.SelectedPaletteSlot = 1 Then My.Forms.dlgPalette.DrawBMP_Paletter_1()
+        If App.Globals.SelectedPaletteSlot = 2 Then My.Forms.dlgPalette.DrawBMP_Paletter_2()
+        If App.Globals.SelectedPaletteSlot = 3 Then My.Forms.dlgPalette.DrawBMP_Paletter_3()
+        If App.Globals.SelectedPaletteSlot = 4 Then My.Forms.dlgPalette.DrawBMP_Paletter_4()
+        If App.Globals.SelectedPaletteSlot = 5 Then My.Forms.dlgPalette.DrawBMP_Paletter_5()
+        If App.Globals.SelectedPaletteSlot = 6 Then My.Forms.dlgPalette.DrawBMP_Paletter_6()
+        If App.Globals.SelectedPaletteSlot = 7 Then My.Forms.dlgPalette.DrawBMP_Paletter_7()
+        If App.Globals.SelectedPaletteSlot = 8 Then My.Forms.dlgPalette.DrawBMP_Paletter_8()
 
         CreateGradientBitmap()
         DrawBMP_Paletter()
@@ -38,9 +38,9 @@ Partial Public Class dlgCreatePalette
         Me.picTransform.Invalidate()
 
         ' Zero means no numbered slot, so no copy is stored.
-        If App.Globals.Short31 <> 0 Then
+        If App.Globals.PaletteTransform <> 0 Then
 
-            Dim tmpFileName As String = App.Globals.InstallFolder & App.StringTable.DecodeString(12877) & CInt(App.Globals.Short31) & App.Globals.SelectedPaletteName
+            Dim tmpFileName As String = App.Globals.InstallFolder & App.StringTable.DecodeString(12877) & CInt(App.Globals.PaletteTransform) & App.Globals.SelectedPaletteName
 
             If System.IO.File.Exists(tmpFileName) Then Kill(tmpFileName)
             System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, tmpFileName)

@@ -24,15 +24,15 @@ Partial Public Class dlgCreatePalette
         Button1.Enabled = False
 
 
-        ' Short30 values 1 to 8 pick Short22 to Short29. Any other value leaves Short31 as it was.
-        If EncoderState.Short30 = 1 Then EncoderState.Short31 = EncoderState.Short22
-        If EncoderState.Short30 = 2 Then EncoderState.Short31 = EncoderState.Short23
-        If EncoderState.Short30 = 3 Then EncoderState.Short31 = EncoderState.Short24
-        If EncoderState.Short30 = 4 Then EncoderState.Short31 = EncoderState.Short25
-        If EncoderState.Short30 = 5 Then EncoderState.Short31 = EncoderState.Short26
-        If EncoderState.Short30 = 6 Then EncoderState.Short31 = EncoderState.Short27
-        If EncoderState.Short30 = 7 Then EncoderState.Short31 = EncoderState.Short28
-        If EncoderState.Short30 = 8 Then EncoderState.Short31 = EncoderState.Short29
+        ' SelectedPaletteSlot values 1 to 8 pick Palette1Transform to Palette8Transform. Any other value leaves PaletteTransform as it was.
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.PaletteTransform = EncoderState.Palette1Transform
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.PaletteTransform = EncoderState.Palette2Transform
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.PaletteTransform = EncoderState.Palette3Transform
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.PaletteTransform = EncoderState.Palette4Transform
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.PaletteTransform = EncoderState.Palette5Transform
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.PaletteTransform = EncoderState.Palette6Transform
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.PaletteTransform = EncoderState.Palette7Transform
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.PaletteTransform = EncoderState.Palette8Transform
 
         Call ApplyTaggedControlText()
 
@@ -40,7 +40,7 @@ Partial Public Class dlgCreatePalette
         Call PaletteCodec.WriteHeaderFile()
 
 
-        _bitsPerEntry = EncoderState.Short32
+        _bitsPerEntry = EncoderState.PaletteColorCount
         _outputFilePath = EncoderState.ActivePaletteFilePath
 
         _paletteFilePath = PaletteAssets.TempFileName + "\temp.bmp"
@@ -49,7 +49,7 @@ Partial Public Class dlgCreatePalette
         If File.Exists(_paletteFilePath) Then Kill(_paletteFilePath)
         File.Copy(EncoderState.ActivePaletteFilePath, _paletteFilePath)
 
-        _colorIndex = EncoderState.Short31
+        _colorIndex = EncoderState.PaletteTransform
 
 
         If EncoderState.Flag26 Then
@@ -167,7 +167,7 @@ Partial Public Class dlgCreatePalette
         Label5.Text = Panel1.Width
         cmbColorsAm.Text = 256
 
-        cmbTransform.Text = EncoderState.Short31
+        cmbTransform.Text = EncoderState.PaletteTransform
 
 
         If Not EncoderState.Flag26 Then
@@ -178,9 +178,9 @@ Partial Public Class dlgCreatePalette
 
             Call LoadPaletteColors()
 
-            If EncoderState.Short31 <> 0 Then
+            If EncoderState.PaletteTransform <> 0 Then
 
-                cmbTransform.Text = EncoderState.Short31
+                cmbTransform.Text = EncoderState.PaletteTransform
 
                 PaletteCodec.LoadedFilePath = PaletteCodec.OutputFilePath
 

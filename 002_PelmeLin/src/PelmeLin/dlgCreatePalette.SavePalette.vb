@@ -14,15 +14,15 @@ Partial Public Class dlgCreatePalette
                                       ByVal e As System.EventArgs) _
          Handles cmbTransform.SelectedIndexChanged
         ' Each transform name must match the combo item text exactly and maps to a code from 0 to
-        ' 7; text matching none of them leaves Short31 at its previous value.
-        If cmbTransform.Text = "Качество" Then EncoderState.Short31 = 0
-        If cmbTransform.Text = "Яркость" Then EncoderState.Short31 = 1
-        If cmbTransform.Text = "Насыщенность" Then EncoderState.Short31 = 2
-        If cmbTransform.Text = "Тон" Then EncoderState.Short31 = 3
-        If cmbTransform.Text = "Интенс. красного" Then EncoderState.Short31 = 4
-        If cmbTransform.Text = "Интенс. зеленого" Then EncoderState.Short31 = 5
-        If cmbTransform.Text = "Интенс. синего" Then EncoderState.Short31 = 6
-        If cmbTransform.Text = "Определение границ" Then EncoderState.Short31 = 7
+        ' 7; text matching none of them leaves PaletteTransform at its previous value.
+        If cmbTransform.Text = "Качество" Then EncoderState.PaletteTransform = 0
+        If cmbTransform.Text = "Яркость" Then EncoderState.PaletteTransform = 1
+        If cmbTransform.Text = "Насыщенность" Then EncoderState.PaletteTransform = 2
+        If cmbTransform.Text = "Тон" Then EncoderState.PaletteTransform = 3
+        If cmbTransform.Text = "Интенс. красного" Then EncoderState.PaletteTransform = 4
+        If cmbTransform.Text = "Интенс. зеленого" Then EncoderState.PaletteTransform = 5
+        If cmbTransform.Text = "Интенс. синего" Then EncoderState.PaletteTransform = 6
+        If cmbTransform.Text = "Определение границ" Then EncoderState.PaletteTransform = 7
     End Sub
 
     Private Sub OnEmptyEventA(
@@ -46,15 +46,15 @@ Partial Public Class dlgCreatePalette
                                             ByVal Sender As System.Object,
                                             ByVal e As System.EventArgs) _
             Handles cmbColorsAm.SelectedIndexChanged
-        ' Until _anyChecked is True, picking a count neither sets Short32 nor reprocesses the
+        ' Until _anyChecked is True, picking a count neither sets PaletteColorCount nor reprocesses the
         ' channels.
         If _anyChecked = False Then Exit Sub
         ' Any text other than "16 цветов" is treated as 256 colours.
         If cmbColorsAm.Text = "16 цветов" Then
-            EncoderState.Short32 = 16
+            EncoderState.PaletteColorCount = 16
             ProcessSelectedChannels()
         Else
-            EncoderState.Short32 = 256
+            EncoderState.PaletteColorCount = 256
             ProcessChannelsWithPrompt()
         End If
     End Sub
@@ -151,23 +151,23 @@ Partial Public Class dlgCreatePalette
         PaletteCodec.WriteChannelsToFile()
         ' The label shows the numeric transform code, for example "Трансформировать =3" for "Тон",
         ' not the transform name.
-        My.Forms.dlgPalette.StatusLabel.Text = "Трансформировать =" & CInt(EncoderState.Short31)
+        My.Forms.dlgPalette.StatusLabel.Text = "Трансформировать =" & CInt(EncoderState.PaletteTransform)
         DialogResult = DialogResult.OK
         Close()
     End Sub
 
     ''' <summary>
-    ''' Slots 1 to 8 map to PaletteLayer1Name through PaletteLayer8Name; any other Short30 leaves Text20 unchanged.
+    ''' Slots 1 to 8 map to PaletteLayer1Name through PaletteLayer8Name; any other SelectedPaletteSlot leaves Text20 unchanged.
     ''' </summary>
     Private Sub SelectPaletteByIndex()
-        If EncoderState.Short30 = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
-        If EncoderState.Short30 = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
-        If EncoderState.Short30 = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
-        If EncoderState.Short30 = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
-        If EncoderState.Short30 = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
-        If EncoderState.Short30 = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
-        If EncoderState.Short30 = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
-        If EncoderState.Short30 = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.Text20 = EncoderState.PaletteLayer1Name
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.Text20 = EncoderState.PaletteLayer2Name
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.Text20 = EncoderState.PaletteLayer3Name
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.Text20 = EncoderState.PaletteLayer4Name
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.Text20 = EncoderState.PaletteLayer5Name
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.Text20 = EncoderState.PaletteLayer6Name
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.Text20 = EncoderState.PaletteLayer7Name
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.Text20 = EncoderState.PaletteLayer8Name
     End Sub
 
     Private Sub LoadPaletteState()
@@ -188,14 +188,14 @@ Partial Public Class dlgCreatePalette
         FileCopy(PaletteCodec.LoadedFilePath, EncoderState.NewPaletteFilePath)
         ' For slots 1 to 8, the slot name becomes NewPaletteFileName and SelectedPaletteName mirrors it; outside that range
         ' no slot changes and ActivePaletteFilePath stays NewPaletteFilePath.
-        If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
-        If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
-        If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
-        If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
-        If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
-        If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
-        If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
-        If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.PaletteLayer1Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.PaletteLayer2Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.PaletteLayer3Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.PaletteLayer4Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.PaletteLayer5Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.PaletteLayer6Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.PaletteLayer7Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.PaletteLayer8Name = EncoderState.NewPaletteFileName : EncoderState.ActivePaletteFilePath = EncoderState.NewPaletteFilePath : EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
     End Sub
 
     Public Sub SaveEditPalette()
@@ -207,14 +207,14 @@ Partial Public Class dlgCreatePalette
         My.Forms.dlgPalette.GorBMPNew()
         ' After the redraw, ActivePaletteFilePath becomes TempFileName plus the slot name, for example
         ' TempFileName + PaletteLayer3Name for slot 3, and RefreshParentForms shows that text in lblPalette.
-        If EncoderState.Short30 = 1 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer1Name
-        If EncoderState.Short30 = 2 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer2Name
-        If EncoderState.Short30 = 3 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer3Name
-        If EncoderState.Short30 = 4 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer4Name
-        If EncoderState.Short30 = 5 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer5Name
-        If EncoderState.Short30 = 6 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer6Name
-        If EncoderState.Short30 = 7 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer7Name
-        If EncoderState.Short30 = 8 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer8Name
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer1Name
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer2Name
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer3Name
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer4Name
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer5Name
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer6Name
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer7Name
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName + EncoderState.PaletteLayer8Name
         RefreshParentForms()
         DialogResult = DialogResult.OK
         Close()

@@ -32,48 +32,48 @@ Partial Public Class dlgCreatePalette
             ' the EncoderState values below are still written.
             Kill(_paletteFilePath)
         End If
-        ' Short32 receives _bitsPerEntry here. Any 16 or 256 that an export left in Short32
+        ' PaletteColorCount receives _bitsPerEntry here. Any 16 or 256 that an export left in PaletteColorCount
         ' earlier is overwritten.
-        EncoderState.Short31 = _colorIndex
+        EncoderState.PaletteTransform = _colorIndex
         ' This must stay after the copy above, which still uses the previous value of ActivePaletteFilePath as
         ' its target; assigning earlier would copy the palette file onto _outputFilePath instead.
         EncoderState.ActivePaletteFilePath = _outputFilePath
-        EncoderState.Short32 = _bitsPerEntry
+        EncoderState.PaletteColorCount = _bitsPerEntry
 
         RefreshParentForms()
 
-        ' Only the branch equal to Short30 runs; each one sets SelectedPaletteName from its own field before
+        ' Only the branch equal to SelectedPaletteSlot runs; each one sets SelectedPaletteName from its own field before
         ' drawing. For a value outside 1 to 8, no view is redrawn and SelectedPaletteName keeps its previous
         ' value.
-        If EncoderState.Short30 = 1 Then
+        If EncoderState.SelectedPaletteSlot = 1 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
             My.Forms.dlgPalette.DrawBMP_Paletter_1()
         End If
-        If EncoderState.Short30 = 2 Then
+        If EncoderState.SelectedPaletteSlot = 2 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
             My.Forms.dlgPalette.DrawBMP_Paletter_2()
         End If
-        If EncoderState.Short30 = 3 Then
+        If EncoderState.SelectedPaletteSlot = 3 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
             My.Forms.dlgPalette.DrawBMP_Paletter_3()
         End If
-        If EncoderState.Short30 = 4 Then
+        If EncoderState.SelectedPaletteSlot = 4 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
             My.Forms.dlgPalette.DrawBMP_Paletter_4()
         End If
-        If EncoderState.Short30 = 5 Then
+        If EncoderState.SelectedPaletteSlot = 5 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
             My.Forms.dlgPalette.DrawBMP_Paletter_5()
         End If
-        If EncoderState.Short30 = 6 Then
+        If EncoderState.SelectedPaletteSlot = 6 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
             My.Forms.dlgPalette.DrawBMP_Paletter_6()
         End If
-        If EncoderState.Short30 = 7 Then
+        If EncoderState.SelectedPaletteSlot = 7 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
             My.Forms.dlgPalette.DrawBMP_Paletter_7()
         End If
-        If EncoderState.Short30 = 8 Then
+        If EncoderState.SelectedPaletteSlot = 8 Then
             EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
             My.Forms.dlgPalette.DrawBMP_Paletter_8()
         End If
@@ -426,10 +426,10 @@ Partial Public Class dlgCreatePalette
             ' The match includes the trailing space. Any other text, including an empty box, takes
             ' the 256-entry path.
             If cmbColorsAm.Text = "16 " Then
-                EncoderState.Short32 = 16
+                EncoderState.PaletteColorCount = 16
                 ProcessSelectedChannels()
             Else
-                EncoderState.Short32 = 256
+                EncoderState.PaletteColorCount = 256
                 ProcessChannelsWithPrompt()
             End If
 

@@ -1055,13 +1055,13 @@ PROC_ERR:
         If (SaveResult = DialogResult.OK) And (SF.FileName <> "") Then
             EncoderState.ImageSaveFolder = SF.FileName
             Select Case System.IO.Path.GetExtension(EncoderState.ImageSaveFolder)
-                ' Short50 indexes formats in the order GetImage checks them: Bmp, Gif, Png, Jpeg,
-                ' Tiff. An extension that matches none keeps the previous Short50.
-                Case StringTable.DecodeString(54449) : EncoderState.Short50 = 0
-                Case StringTable.DecodeString(54458) : EncoderState.Short50 = 1
-                Case StringTable.DecodeString(54467) : EncoderState.Short50 = 2
-                Case StringTable.DecodeString(54476) : EncoderState.Short50 = 3
-                Case StringTable.DecodeString(54485) : EncoderState.Short50 = 4
+                ' ImageExportFormat indexes formats in the order GetImage checks them: Bmp, Gif, Png, Jpeg,
+                ' Tiff. An extension that matches none keeps the previous ImageExportFormat.
+                Case StringTable.DecodeString(54449) : EncoderState.ImageExportFormat = 0
+                Case StringTable.DecodeString(54458) : EncoderState.ImageExportFormat = 1
+                Case StringTable.DecodeString(54467) : EncoderState.ImageExportFormat = 2
+                Case StringTable.DecodeString(54476) : EncoderState.ImageExportFormat = 3
+                Case StringTable.DecodeString(54485) : EncoderState.ImageExportFormat = 4
             End Select
             SF.Dispose()
             Cursor = Cursors.WaitCursor
@@ -1087,11 +1087,11 @@ PROC_ERR:
         bmp = SaveBMP()
 
 
-        If EncoderState.Short50 = 0 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Bmp)
-        If EncoderState.Short50 = 1 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Gif)
-        If EncoderState.Short50 = 2 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Png)
-        If EncoderState.Short50 = 3 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Jpeg)
-        If EncoderState.Short50 = 4 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Tiff)
+        If EncoderState.ImageExportFormat = 0 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Bmp)
+        If EncoderState.ImageExportFormat = 1 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Gif)
+        If EncoderState.ImageExportFormat = 2 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Png)
+        If EncoderState.ImageExportFormat = 3 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Jpeg)
+        If EncoderState.ImageExportFormat = 4 Then bmp.Save(EncoderState.ImageSaveFolder, System.Drawing.Imaging.ImageFormat.Tiff)
         bmp.Dispose()
 
         Beep()

@@ -42,7 +42,7 @@ Partial Public Class dlgGain
             ' These two functions hit-test against _ascanYPositions. Every other function uses
             ' _altPointScreenY.
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
-                For i = 0 To EncoderState.Short53 - 1
+                For i = 0 To EncoderState.GainSetPointCount - 1
                     If e.X < _ascanXPositions(i) + 5 And e.X > _ascanXPositions(i) - 5 Then
                         If e.Y > _ascanYPositions(i) - 5 And e.Y < _ascanYPositions(i) + 5 Then
                             Me.Cursor = Cursors.Hand
@@ -52,7 +52,7 @@ Partial Public Class dlgGain
                     End If
                 Next
             Else
-                For i = 0 To EncoderState.Short53 - 1
+                For i = 0 To EncoderState.GainSetPointCount - 1
                     If e.X < _ascanXPositions(i) + 5 And e.X > _ascanXPositions(i) - 5 Then
                         If e.Y > _altPointScreenY(i) - 5 And e.Y < _altPointScreenY(i) + 5 Then
                             Me.Cursor = Cursors.Hand
@@ -94,7 +94,7 @@ Partial Public Class dlgGain
             Array.Copy(_ascanData, _ascanBackup, EncoderState.SampleCount)
             If cmbFunction.Text = _firstFunctionName Or cmbFunction.Text = _secondFunctionName Then
                 BuildGainTable()
-                For i = 0 To EncoderState.Short53 - 1
+                For i = 0 To EncoderState.GainSetPointCount - 1
                     ' This inverts the mapping above, but uses picAscan.Height rather than
                     ' _ascanHeight.
                     _ascanYPositions(i) = picAscan.Height - (EncoderState.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
@@ -198,7 +198,7 @@ fin:
             lastyp = _ascanYPositions(0)
             ' The combo text is compared as a number by implicit conversion.
             If cmbGainPoints.Text > 1 Then
-                For i = 1 To EncoderState.Short53 - 1
+                For i = 1 To EncoderState.GainSetPointCount - 1
                     x = _ascanXPositions(i)
                     y = _ascanYPositions(i)
                     grfx.DrawLine(System.Drawing.Pens.Red, lastxp, lastyp, x, y)
@@ -206,7 +206,7 @@ fin:
                     lastyp = y
                 Next
 
-                For i = 0 To EncoderState.Short53 - 1
+                For i = 0 To EncoderState.GainSetPointCount - 1
                     x = _ascanXPositions(i) - 5
                     ' Markers are clamped so they never extend past the right edge.
                     If x + 10 > Width Then
@@ -218,9 +218,9 @@ fin:
             End If
             If cmbGainPoints.Text = 1 Then
                 x = CSng(picAscan.Width / 2)
-                ' Painting in single-point mode sets Short53 to 1. This also limits hit-testing to
+                ' Painting in single-point mode sets GainSetPointCount to 1. This also limits hit-testing to
                 ' one point.
-                EncoderState.Short53 = 1
+                EncoderState.GainSetPointCount = 1
                 y = _ascanYPositions(0)
                 lastyp = _ascanYPositions(0)
                 grfx.DrawLine(System.Drawing.Pens.Red, 0, lastyp, picAscan.Width, y)

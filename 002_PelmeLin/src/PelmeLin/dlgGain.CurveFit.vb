@@ -33,8 +33,8 @@ Partial Public Class dlgGain
 
         ' Every point starts at 1 before fitting. Points 0 and 1 are never refitted below, so they
         ' keep this value.
-        ReDim EncoderState.Factors10(EncoderState.Short53)
-        For n = 0 To EncoderState.Short53
+        ReDim EncoderState.Factors10(EncoderState.GainSetPointCount)
+        For n = 0 To EncoderState.GainSetPointCount
             EncoderState.Factors10(n) = 1
         Next n
         ' ymax starts at 0, so it is never negative even when every weight in samples
@@ -80,8 +80,8 @@ Partial Public Class dlgGain
 
             P = False
             ' The last two points start at 0 dB, and only the last one is raised here.
-            EncoderState.Factors10(EncoderState.Short53 - 1) = 0
-            EncoderState.Factors10(EncoderState.Short53) = 0
+            EncoderState.Factors10(EncoderState.GainSetPointCount - 1) = 0
+            EncoderState.Factors10(EncoderState.GainSetPointCount) = 0
 
             stepIn = 0
             stepIn = 0
@@ -91,17 +91,17 @@ Partial Public Class dlgGain
                 ' The last point rises in 0.01 dB steps until a stop condition holds.
                 stepIn = stepIn + 0.01
 
-                EncoderState.Factors10(EncoderState.Short53) = (stepIn)
+                EncoderState.Factors10(EncoderState.GainSetPointCount) = (stepIn)
 
                 ' Converts dB to a linear factor: 10^(dB/20), so 6 dB gives about 1.995 and 0 dB
                 ' gives 1.
-                EncoderState.Precision02 = Math.Pow(10, EncoderState.Factors10(EncoderState.Short53 - 1) / 20)
-                EncoderState.Precision03 = Math.Pow(10, EncoderState.Factors10(EncoderState.Short53) / 20)
+                EncoderState.Precision02 = Math.Pow(10, EncoderState.Factors10(EncoderState.GainSetPointCount - 1) / 20)
+                EncoderState.Precision03 = Math.Pow(10, EncoderState.Factors10(EncoderState.GainSetPointCount) / 20)
 
                 i = 0
                 GT = 0
                 G_Tempn = 0
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 4)
+                For n = (_averageWindow * (EncoderState.GainSetPointCount - 1)) To (EncoderState.SampleCount - 4)
                     ' Straight-line interpolation across the segment. With _averageWindow = 50,
                     ' P02 = 1 and P03 = 2, sample i = 25 gets 1.5.
                     Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
@@ -111,7 +111,7 @@ Partial Public Class dlgGain
 
 
                 hasEcho = False
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 6)
+                For n = (_averageWindow * (EncoderState.GainSetPointCount - 1)) To (EncoderState.SampleCount - 6)
                     ' The product is stored in a Long, so peaks are compared as rounded whole
                     ' numbers.
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
@@ -125,26 +125,26 @@ Partial Public Class dlgGain
                 ' sample's magnitude reaches 80% of AmplitudeMax, before the ymax test is reached.
                 If Not hasEcho Or (G_Tempn >= EncoderState.AmplitudeMax * 0.8) Then
                     P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                     Exit Do
                 End If
 
                 If (GT > ymax) Then
                     P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                 End If
 
             Loop
 
-            GUP = EncoderState.Factors10(EncoderState.Short53)
+            GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
             ' Walks back one point at a time. Each point is raised in 0.1 dB steps while the point
             ' after it stays fixed.
-            For j = EncoderState.Short53 - 1 To 2 Step -1
+            For j = EncoderState.GainSetPointCount - 1 To 2 Step -1
                 stepIn = 0
                 P = False
                 GUP = EncoderState.Factors10(j + 1)
-                If (j = EncoderState.Short53 - 1) Then
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                If (j = EncoderState.GainSetPointCount - 1) Then
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                 End If
                 Do While P = False
 
@@ -215,8 +215,8 @@ Partial Public Class dlgGain
         ' reaches ymin.
         If _isPositiveDominant = False Then
             P = False
-            EncoderState.Factors10(EncoderState.Short53 - 1) = 0
-            EncoderState.Factors10(EncoderState.Short53) = 0
+            EncoderState.Factors10(EncoderState.GainSetPointCount - 1) = 0
+            EncoderState.Factors10(EncoderState.GainSetPointCount) = 0
 
             stepIn = 0
             stepIn = 0
@@ -225,22 +225,22 @@ Partial Public Class dlgGain
 
                 stepIn = stepIn + 0.01
 
-                EncoderState.Factors10(EncoderState.Short53) = (stepIn)
+                EncoderState.Factors10(EncoderState.GainSetPointCount) = (stepIn)
 
-                EncoderState.Precision02 = Math.Pow(10, EncoderState.Factors10(EncoderState.Short53 - 1) / 20)
-                EncoderState.Precision03 = Math.Pow(10, EncoderState.Factors10(EncoderState.Short53) / 20)
+                EncoderState.Precision02 = Math.Pow(10, EncoderState.Factors10(EncoderState.GainSetPointCount - 1) / 20)
+                EncoderState.Precision03 = Math.Pow(10, EncoderState.Factors10(EncoderState.GainSetPointCount) / 20)
 
                 i = 0
                 GT = 0
                 G_Tempn = 0
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 4)
+                For n = (_averageWindow * (EncoderState.GainSetPointCount - 1)) To (EncoderState.SampleCount - 4)
                     Val = (((EncoderState.Precision03 - EncoderState.Precision02) / _averageWindow) * i) + EncoderState.Precision02
                     _gainValues(n) = Val
                     i = i + 1
                 Next n
 
                 hasEcho = False
-                For n = (_averageWindow * (EncoderState.Short53 - 1)) To (EncoderState.SampleCount - 6)
+                For n = (_averageWindow * (EncoderState.GainSetPointCount - 1)) To (EncoderState.SampleCount - 6)
                     G_TempCEU = (_gainValues(n) * _echoWeights(n))
                     If _echoWeights(n) <> 0 Then hasEcho = True
                     If G_TempCEU < GT Then GT = G_TempCEU
@@ -250,24 +250,24 @@ Partial Public Class dlgGain
 
                 If Not hasEcho Or (G_Tempn >= EncoderState.AmplitudeMax * 0.8) Then
                     P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                     Exit Do
                 End If
 
                 If (GT <= ymin) Then
                     P = True
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                 End If
 
             Loop
 
-            GUP = EncoderState.Factors10(EncoderState.Short53)
-            For j = EncoderState.Short53 - 1 To 2 Step -1
+            GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
+            For j = EncoderState.GainSetPointCount - 1 To 2 Step -1
                 stepIn = 0
                 P = False
                 GUP = EncoderState.Factors10(j + 1)
-                If (j = EncoderState.Short53 - 1) Then
-                    GUP = EncoderState.Factors10(EncoderState.Short53)
+                If (j = EncoderState.GainSetPointCount - 1) Then
+                    GUP = EncoderState.Factors10(EncoderState.GainSetPointCount)
                 End If
                 Do While P = False
 
@@ -351,7 +351,7 @@ Partial Public Class dlgGain
 
         ' The point count comes from the combo text. Non-numeric text jumps to ErrExit with no
         ' refresh.
-        EncoderState.Short53 = cmbGainPoints.Text
+        EncoderState.GainSetPointCount = cmbGainPoints.Text
 
         Dim GCount As Short = 9
         Dim n As Short
@@ -385,7 +385,7 @@ Partial Public Class dlgGain
             ComputeGainCurve()
         End If
 
-        For n = 0 To EncoderState.Short53 - 1
+        For n = 0 To EncoderState.GainSetPointCount - 1
             ' Maps dB to a pixel row, with the upper limit at the top. With Height 200, lower -20,
             ' upper 40 and 10 dB, the row is 200 - 30*200/60 = 100.
             _ascanYPositions(n) = picAscan.Height - (EncoderState.Factors10(n) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
@@ -450,7 +450,7 @@ err_ex:
 
         If _isLoading = True Then Exit Sub
 
-        EncoderState.Short53 = cmbGainPoints.Text
+        EncoderState.GainSetPointCount = cmbGainPoints.Text
 
         Dim GCount As Short = 8
         Dim n As Short
@@ -478,7 +478,7 @@ err_ex:
             ComputeGainCurve()
         End If
 
-        For n = 0 To EncoderState.Short53 - 1
+        For n = 0 To EncoderState.GainSetPointCount - 1
             _ascanYPositions(n) = picAscan.Height - (EncoderState.Factors10(n) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
         For i = 0 To EncoderState.SampleCount - 1

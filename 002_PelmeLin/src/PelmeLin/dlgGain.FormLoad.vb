@@ -83,10 +83,10 @@ Partial Public Class dlgGain
             PrBar.Value = 0
             cmbGainPoints.Text = 2
             _ascanHeight = picAscan.Height
-            EncoderState.Short53 = 2
-            ' Spacing divides the width among Short53 - 1 gaps, so at least two points are needed.
+            EncoderState.GainSetPointCount = 2
+            ' Spacing divides the width among GainSetPointCount - 1 gaps, so at least two points are needed.
             ' With two points, the spacing is the full width.
-            _pointSpacing = picAscan.Width / (EncoderState.Short53 - 1)
+            _pointSpacing = picAscan.Width / (EncoderState.GainSetPointCount - 1)
             If (Mf.lblRev.Text = StringTable.DecodeString(9950)) Then _isInitialized = True Else _isInitialized = False
             Call CalculateTimeRange()
             ' ReDim zeroes every gain value, so in interactive mode entries past index 9 stay 0.
@@ -103,11 +103,11 @@ Partial Public Class dlgGain
                     _gainValues(i) = 1
                 Next i
             End If
-            If EncoderState.Short73 = 0 Then cmbFunction.Text = _firstFunctionName
-            If EncoderState.Short73 = 1 Then cmbFunction.Text = _dacFunctionName
-            If EncoderState.Short73 = 2 Then cmbFunction.Text = _dacFunctionAltName
-            If EncoderState.Short73 = 4 Then cmbFunction.Text = _secondFunctionName
-            If EncoderState.Short73 = 3 Then cmbFunction.Text = _averageModeName
+            If EncoderState.GainFunctionMode = 0 Then cmbFunction.Text = _firstFunctionName
+            If EncoderState.GainFunctionMode = 1 Then cmbFunction.Text = _dacFunctionName
+            If EncoderState.GainFunctionMode = 2 Then cmbFunction.Text = _dacFunctionAltName
+            If EncoderState.GainFunctionMode = 4 Then cmbFunction.Text = _secondFunctionName
+            If EncoderState.GainFunctionMode = 3 Then cmbFunction.Text = _averageModeName
 
             _isEditing = False
             r = EncoderState.TimeRangeNs / 3
@@ -154,9 +154,9 @@ Partial Public Class dlgGain
     End Sub
 
     Private Sub OnGainPointsChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' The text must convert to a number, and Short53 must be set before the table is rebuilt
+        ' The text must convert to a number, and GainSetPointCount must be set before the table is rebuilt
         ' and applied.
-        EncoderState.Short53 = cmbGainPoints.Text
+        EncoderState.GainSetPointCount = cmbGainPoints.Text
         Call BuildGainTable()
         Call ApplyGainCurve()
     End Sub

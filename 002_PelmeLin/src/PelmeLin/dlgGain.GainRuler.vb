@@ -12,7 +12,7 @@ Partial Public Class dlgGain
         ' While _isLoading is set, text changes made by code only reset the colour and recompute
         ' nothing.
         If Not _isLoading Then
-            App.Globals.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
             Dim pointIndex As Short = 6
             Dim i As Short
             Dim inputText As String = GainPoint7.Text
@@ -40,7 +40,7 @@ Partial Public Class dlgGain
             End If
             Dim j As Integer
             Dim value As Single
-            For i = 0 To App.Globals.Short53 - 1
+            For i = 0 To App.Globals.GainSetPointCount - 1
                 ' Maps a gain value to a pixel row with the upper limit at the top. Height 200,
                 ' limits -20 and 20, gain 1 gives 200 - 21*200/40 = 95.
                 _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
@@ -60,7 +60,7 @@ L0:
         On Error GoTo L0
         GainPoint8.BackColor = Color.White
         If Not _isLoading Then
-            App.Globals.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
             Dim pointIndex As Short = 7
             Dim i As Short
             Dim inputText As String = GainPoint8.Text
@@ -86,7 +86,7 @@ L0:
             End If
             Dim j As Integer
             Dim value As Single
-            For i = 0 To App.Globals.Short53 - 1
+            For i = 0 To App.Globals.GainSetPointCount - 1
                 _ascanYPositions(i) = picAscan.Height - (App.Globals.Factors10(i) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
             For j = 0 To CInt(App.Globals.SampleCount - 1)
@@ -324,9 +324,9 @@ L0:
     Private Sub NormalizeScanData()
         Dim index As Integer
         Dim saveBytesValue As Integer
-        ' All Short53+1 factors start at 1.
-        ReDim App.Globals.Factors10(App.Globals.Short53)
-        For index = 0 To App.Globals.Short53
+        ' All GainSetPointCount+1 factors start at 1.
+        ReDim App.Globals.Factors10(App.Globals.GainSetPointCount)
+        For index = 0 To App.Globals.GainSetPointCount
             App.Globals.Factors10(index) = 1
         Next
         Dim sa As Long

@@ -127,24 +127,24 @@ System.EventArgs) Handles Button2.Click
         ' Reached only when every enabled box is numeric. Button1 is disabled before the gain file
         ' is processed.
         Button1.Enabled = False
-        ' Each combo text maps to a Short73 code: first 0, DAC 1, DAC alternate 2, averaging 3,
-        ' second 4. If the text matches none of the names, Short73 keeps its earlier value.
+        ' Each combo text maps to a GainFunctionMode code: first 0, DAC 1, DAC alternate 2, averaging 3,
+        ' second 4. If the text matches none of the names, GainFunctionMode keeps its earlier value.
         If (Me.cmbFunction.Text = _firstFunctionName) Then
-            App.Globals.Short73 = 0
+            App.Globals.GainFunctionMode = 0
         End If
         If (Me.cmbFunction.Text = _dacFunctionName) Then
-            App.Globals.Short73 = 1
+            App.Globals.GainFunctionMode = 1
         End If
         If (Me.cmbFunction.Text = _dacFunctionAltName) Then
-            App.Globals.Short73 = 2
+            App.Globals.GainFunctionMode = 2
         End If
         If (Me.cmbFunction.Text = _secondFunctionName) Then
-            App.Globals.Short73 = 4
+            App.Globals.GainFunctionMode = 4
         End If
         ' Only averaging mode sets _averageSelected and loads A-scan data before ProcessGainFile.
         If (Me.cmbFunction.Text = _averageModeName) Then
             _averageSelected = True
-            App.Globals.Short73 = 3
+            App.Globals.GainFunctionMode = 3
             LoadAscanData()
 
         End If
@@ -168,8 +168,8 @@ System.EventArgs) Handles Button1.Click
     End Sub
 
     ''' <summary>
-    ''' Fills _gainValues with a piecewise linear gain curve over SampleCount samples. The Short53 set
-    ''' points in Factors10 are in decibels and are split into Short53 - 1 equal ranges.
+    ''' Fills _gainValues with a piecewise linear gain curve over SampleCount samples. The GainSetPointCount set
+    ''' points in Factors10 are in decibels and are split into GainSetPointCount - 1 equal ranges.
     ''' </summary>
     Private Sub BuildGainTable()
         Dim idx As Int16
@@ -184,10 +184,10 @@ System.EventArgs) Handles Button1.Click
         ' The upper bound is SampleCount, so the array holds SampleCount + 1 entries, indices 0 to SampleCount.
         ReDim _gainValues(App.Globals.SampleCount)
 
-        NumRanges = App.Globals.Short53 - 1
+        NumRanges = App.Globals.GainSetPointCount - 1
         ' With one range, the ramp runs from Precision02 to Precision03 as they already stand,
         ' with no decibel conversion. Indices 0 to SampleCount - 1 are filled.
-        If App.Globals.Short53 = 1 Then
+        If App.Globals.GainSetPointCount = 1 Then
             For idx = 0 To App.Globals.SampleCount - 1
                 If idx > App.Globals.SampleCount Then Exit For
                 r = (App.Globals.Precision03 - App.Globals.Precision02) / App.Globals.SampleCount * idx + App.Globals.Precision02
@@ -195,18 +195,18 @@ System.EventArgs) Handles Button1.Click
             Next
         End If
         ' A single gain point becomes two equal points, giving a flat curve. This must stay before
-        ' the Short53 >= 2 block so that block runs. The string-to-number comparison relies on
+        ' the GainSetPointCount >= 2 block so that block runs. The string-to-number comparison relies on
         ' implicit conversion.
         If cmbGainPoints.Text = 1 Then
-            App.Globals.Short53 = 2
+            App.Globals.GainSetPointCount = 2
             App.Globals.Factors10(1) = App.Globals.Factors10(0)
 
         End If
-        If App.Globals.Short53 >= 2 Then
+        If App.Globals.GainSetPointCount >= 2 Then
             ' Samples per range are rounded up, so the ranges cover every sample. Example: SampleCount
-            ' = 512 and Short53 = 4 give Ceiling(512 / 3) = 171, so the ranges are 0-171, 171-342
+            ' = 512 and GainSetPointCount = 4 give Ceiling(512 / 3) = 171, so the ranges are 0-171, 171-342
             ' and 342-513, cut off at 512.
-            gainsPerRange = Math.Ceiling(App.Globals.SampleCount / (App.Globals.Short53 - 1))
+            gainsPerRange = Math.Ceiling(App.Globals.SampleCount / (App.Globals.GainSetPointCount - 1))
             ' Converts decibels to a linear amplitude factor: 10^(dB/20). For example, 20 dB gives
             ' 10 and 0 dB gives 1. These results are written back into EncoderState. After the
             ' method, Precision02 and Precision03 hold the ends of the last range built.
@@ -222,7 +222,7 @@ System.EventArgs) Handles Button1.Click
             Next
         End If
 
-        If App.Globals.Short53 >= 3 Then
+        If App.Globals.GainSetPointCount >= 3 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(2) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(1) / 20)
@@ -237,7 +237,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 4 Then
+        If App.Globals.GainSetPointCount >= 4 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(3) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(2) / 20)
@@ -249,7 +249,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 5 Then
+        If App.Globals.GainSetPointCount >= 5 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(4) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(3) / 20)
@@ -261,7 +261,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 6 Then
+        If App.Globals.GainSetPointCount >= 6 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(5) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(4) / 20)
@@ -273,7 +273,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 7 Then
+        If App.Globals.GainSetPointCount >= 7 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(6) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(5) / 20)
@@ -285,7 +285,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 8 Then
+        If App.Globals.GainSetPointCount >= 8 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(7) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(6) / 20)
@@ -297,7 +297,7 @@ System.EventArgs) Handles Button1.Click
                 innerIdx = innerIdx + 1
             Next
         End If
-        If App.Globals.Short53 >= 9 Then
+        If App.Globals.GainSetPointCount >= 9 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(8) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(7) / 20)
@@ -311,7 +311,7 @@ System.EventArgs) Handles Button1.Click
                 If (idx + 1) > App.Globals.SampleCount - 1 Then Exit For
             Next
         End If
-        If App.Globals.Short53 >= 10 Then
+        If App.Globals.GainSetPointCount >= 10 Then
 
             App.Globals.Precision03 = 10 ^ (App.Globals.Factors10(9) / 20)
             App.Globals.Precision02 = 10 ^ (App.Globals.Factors10(8) / 20)

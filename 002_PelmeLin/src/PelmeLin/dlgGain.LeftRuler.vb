@@ -39,7 +39,7 @@ Partial Public Class dlgGain
             ' px interval.
             _fitCurve(v_TickCount) = T - _rulerMargin
             c.DrawLine(Pens.DarkBlue, lLeftClipX, T, lLeftClipX - 10, T)
-            If App.Globals.Short05 = 8 Then
+            If App.Globals.SampleBitDepth = 8 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
@@ -53,7 +53,7 @@ Partial Public Class dlgGain
                 If (v_TickCount = 4) Then tVerCom = -256
 
             End If
-            If App.Globals.Short05 = 32 Then
+            If App.Globals.SampleBitDepth = 32 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
@@ -67,7 +67,7 @@ Partial Public Class dlgGain
                 If (v_TickCount = 4) Then tVerCom = -App.Globals.AmplitudeMax
 
             End If
-            If App.Globals.Short05 = 16 Then
+            If App.Globals.SampleBitDepth = 16 Then
                 If v_TickCount = 2 Then
                     _labelBounds = New Rectangle(0, T - 10, 60, 20)
                 Else
@@ -80,7 +80,7 @@ Partial Public Class dlgGain
                 If (v_TickCount = 4) Then tVerCom = -32767
 
             End If
-            ' With Short05 of 8, 16 or 32, the zero label is always tick 2. For any other value
+            ' With SampleBitDepth of 8, 16 or 32, the zero label is always tick 2. For any other value
             ' tVerCom stays 0, so every tick sets this and it ends at 4.
             If tVerCom = 0 Then _selectedFunction = v_TickCount
             e.Graphics.DrawString(CStr(tVerCom), drawFont, Brushes.DarkBlue, _labelBounds, _rulerStringFormat)
@@ -158,7 +158,7 @@ Partial Public Class dlgGain
             Me.cmbGainPoints.Enabled = True
             Me.cmbGainPoints.Items.Clear()
             cmbGainPoints.Items.Add(App.StringTable.DecodeString(12175))
-            App.Globals.Short53 = 2
+            App.Globals.GainSetPointCount = 2
             cmbGainPoints.Text = 2
             GroupBox3.Visible = True
             GroupBox2.Visible = False
@@ -172,12 +172,12 @@ Partial Public Class dlgGain
             GroupBox3.Visible = False
         End If
         Dim hh As Short
-        hh = App.Globals.Short53 - 1
+        hh = App.Globals.GainSetPointCount - 1
         ReDim _ascanXPositions(hh)
         ReDim _ascanYPositions(hh)
 
         Dim i As Short
-        For i = 0 To App.Globals.Short53 - 1
+        For i = 0 To App.Globals.GainSetPointCount - 1
             ' Factors10 is cleared first, so every point starts on the _lowerLimit line at the
             ' bottom of picAscan.
             App.Globals.Factors10(i) = 0
@@ -197,7 +197,7 @@ Partial Public Class dlgGain
 
 
         If App.RunFlags.IsInteractive = False Then
-            For i = 0 To App.Globals.Short53 - 1
+            For i = 0 To App.Globals.GainSetPointCount - 1
                 App.Globals.Factors10(i) = 0
             Next i
             ' The bound is inclusive, so SampleCount + 1 gain values are reset to unity.
@@ -303,13 +303,13 @@ L0:
 
     Public Sub LoadAscanData()
         ' The point count is always 10 here, so the position arrays below hold 11 entries (0..10).
-        App.Globals.Short53 = 10
+        App.Globals.GainSetPointCount = 10
         Dim pointIndex, upperBound As Long
         Dim fileNumber As Integer
-        If App.Globals.Short53 > 10 Then App.Globals.Short53 = 10
-        ReDim _peakIndices(App.Globals.Short53)
+        If App.Globals.GainSetPointCount > 10 Then App.Globals.GainSetPointCount = 10
+        ReDim _peakIndices(App.Globals.GainSetPointCount)
         ' One averaging window per gain point. CInt rounds, for example 512 / 10 gives 51.
-        _averageWindow = CInt(App.Globals.SampleCount / App.Globals.Short53)
+        _averageWindow = CInt(App.Globals.SampleCount / App.Globals.GainSetPointCount)
         upperBound = App.Globals.SampleCount + 4 - 1
         ' Sized to exactly one record (SampleCount + 4 elements), so the FileGet below reads one whole
         ' trace.
@@ -327,14 +327,14 @@ L0:
         NormalizeScanData()
         CalculateGainCurve()
 
-        pointIndex = App.Globals.Short53
+        pointIndex = App.Globals.GainSetPointCount
         ReDim _ascanXPositions(pointIndex)
         ReDim _ascanYPositions(pointIndex)
         ' Width / 10 puts point 10 exactly at Width, and the clamp below then pulls it in to Width
         ' - 8 so it stays visible.
-        _pointSpacing = picAscan.Width / App.Globals.Short53
+        _pointSpacing = picAscan.Width / App.Globals.GainSetPointCount
 
-        For pointIndex = 0 To App.Globals.Short53
+        For pointIndex = 0 To App.Globals.GainSetPointCount
             _ascanYPositions(pointIndex) = picAscan.Height - (App.Globals.Factors10(pointIndex) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             If (_pointSpacing * pointIndex >= picAscan.Width) Then
                 _ascanXPositions(pointIndex) = (picAscan.Width - 8)
@@ -370,7 +370,7 @@ L0:
         If _isEditing = False Then Exit Sub
         If _isLoading = False Then
             ' CShort throws if the combo text is not a number.
-            App.Globals.Short53 = CShort(cmbGainPoints.Text)
+            App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
 
             Dim tmpAddr As Short
             tmpAddr = _maxPointIndex - 1
@@ -385,9 +385,9 @@ L0:
 
 
             Dim iout As Short
-            ' Only the first Short53 positions are rebuilt, so _ascanYPositions must already hold
+            ' Only the first GainSetPointCount positions are rebuilt, so _ascanYPositions must already hold
             ' at least that many entries.
-            For iout = 0 To App.Globals.Short53 - 1
+            For iout = 0 To App.Globals.GainSetPointCount - 1
                 _ascanYPositions(iout) = picAscan.Height - (App.Globals.Factors10(iout) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next iout
         End If

@@ -17,7 +17,7 @@ Partial Public Class dlgGain
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
 
         Dim i As Int16 = 0
         Dim GainPoint As Int16
@@ -57,16 +57,16 @@ Partial Public Class dlgGain
 
         ' Both branches give the same result for one point. A count of zero or less leaves the
         ' positions unchanged.
-        If App.Globals.Short53 > 1 Then
-            ' _ascanYPositions and Factors10 need at least Short53 entries. Every point is
+        If App.Globals.GainSetPointCount > 1 Then
+            ' _ascanYPositions and Factors10 need at least GainSetPointCount entries. Every point is
             ' re-mapped, not only the edited one.
-            For GainPoint = 0 To CInt(App.Globals.Short53) - 1
+            For GainPoint = 0 To CInt(App.Globals.GainSetPointCount) - 1
                 ' Maps a gain onto the preview with Y growing downward. A gain at _lowerLimit sits
                 ' at the bottom and one at _upperLimit sits at the top. With height 200, limits 0
                 ' and 40 and gain 10, Y = 200 - 10 * 200 / 40 = 150.
                 _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
             Next
-        ElseIf App.Globals.Short53 = 1 Then
+        ElseIf App.Globals.GainSetPointCount = 1 Then
             _ascanYPositions(0) = picAscan.Height - (App.Globals.Factors10(0) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         End If
 
@@ -101,7 +101,7 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 1
         Dim GainPoint As Int16
 
@@ -135,7 +135,7 @@ Err_:
 
 
         ' A count of zero runs no iterations.
-        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+        For GainPoint = 0 To CInt(App.Globals.GainSetPointCount - 1)
             _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
@@ -166,7 +166,7 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 2
         Dim GainPoint As Int16
 
@@ -196,7 +196,7 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+        For GainPoint = 0 To CInt(App.Globals.GainSetPointCount - 1)
             _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
@@ -225,7 +225,7 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 3
         Dim GainPoint As Int16
 
@@ -255,7 +255,7 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+        For GainPoint = 0 To CInt(App.Globals.GainSetPointCount - 1)
             _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
@@ -284,7 +284,7 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 4
         Dim GainPoint As Int16
         _currentText = GainPoint5.Text
@@ -313,7 +313,7 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+        For GainPoint = 0 To CInt(App.Globals.GainSetPointCount - 1)
             _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 
@@ -343,7 +343,7 @@ Err_:
         End If
 
         'Set the number of gain points
-        App.Globals.Short53 = CShort(cmbGainPoints.Text)
+        App.Globals.GainSetPointCount = CShort(cmbGainPoints.Text)
         Dim i As Int16 = 5
         Dim GainPoint As Int16
         _currentText = GainPoint6.Text
@@ -372,7 +372,7 @@ Err_:
             ComputeGainCurve()
         End If
 
-        For GainPoint = 0 To CInt(App.Globals.Short53 - 1)
+        For GainPoint = 0 To CInt(App.Globals.GainSetPointCount - 1)
             _ascanYPositions(GainPoint) = picAscan.Height - (App.Globals.Factors10(GainPoint) - _lowerLimit) * picAscan.Height / (_upperLimit - _lowerLimit)
         Next
 

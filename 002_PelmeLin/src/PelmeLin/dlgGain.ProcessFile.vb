@@ -253,8 +253,8 @@ Namespace PelmeLin
                 End If
                 If cmbFunction.Text = _averageModeName Then
                     RunFlags.Macro_Function = 3
-                    ' In average mode the point count comes from Short53 instead of the combo box.
-                    RunFlags.DIV_NGains = CByte(EncoderState.Short53)
+                    ' In average mode the point count comes from GainSetPointCount instead of the combo box.
+                    RunFlags.DIV_NGains = CByte(EncoderState.GainSetPointCount)
                 End If
                 If cmbFunction.Text = _secondFunctionName Then
                     RunFlags.Macro_Function = 4

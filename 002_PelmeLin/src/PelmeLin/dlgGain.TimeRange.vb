@@ -8,7 +8,7 @@ Partial Public Class dlgGain
 
     ''' <summary>
     ''' Shows the function and point count for GainFunctionIndex, copies the point count into
-    ''' Short53, hides the dialog, then builds or computes the gain and processes the file.
+    ''' GainSetPointCount, hides the dialog, then builds or computes the gain and processes the file.
     ''' </summary>
     Public Sub MGain()
 
@@ -31,7 +31,7 @@ Partial Public Class dlgGain
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
 
             '... Update Gain Points
-            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.GainSetPointCount = App.RunFlags.SelectedGainPoints
 
         End If
 
@@ -43,7 +43,7 @@ Partial Public Class dlgGain
             ' the array; the other paths keep whatever size it had.
             ReDim _gainValues(CInt(App.Globals.SampleCount))
             '... Update Gain Points
-            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.GainSetPointCount = App.RunFlags.SelectedGainPoints
 
         End If
 
@@ -52,7 +52,7 @@ Partial Public Class dlgGain
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
             ReDim _gainValues(CInt(App.Globals.SampleCount))
             '... Update Gain Points
-            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.GainSetPointCount = App.RunFlags.SelectedGainPoints
 
         End If
 
@@ -68,13 +68,13 @@ Partial Public Class dlgGain
             cmbFunction.Text = _secondFunctionName
             cmbGainPoints.Text = CStr(App.RunFlags.SelectedGainPoints)
             '... Update Gain Points
-            App.Globals.Short53 = App.RunFlags.SelectedGainPoints
+            App.Globals.GainSetPointCount = App.RunFlags.SelectedGainPoints
         End If
 
-        ' Short53 is set again outside the branches, so it follows SelectedGainPoints even when
+        ' GainSetPointCount is set again outside the branches, so it follows SelectedGainPoints even when
         ' GainFunctionIndex is outside 0 to 4. In that case cmbFunction keeps its previous text,
         ' and that text alone picks the gain path below.
-        App.Globals.Short53 = App.RunFlags.SelectedGainPoints
+        App.Globals.GainSetPointCount = App.RunFlags.SelectedGainPoints
 
         Me.Visible = False
 

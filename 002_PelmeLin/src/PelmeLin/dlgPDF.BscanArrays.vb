@@ -178,7 +178,7 @@ Partial Public Class dlgPDF
 
                     sampleIndex = row * (App.Globals.SampleCount + 4) + column
 
-                    If App.Globals.Short48 = 1 Then
+                    If App.Globals.ReversePolarity = 1 Then
                         ' Any nonzero column counts as True, so every sample except the first of
                         ' each trace is negated. The first sample is left as stored, so the marker
                         ' test below still sees its recorded sign. The negation is written back
@@ -252,7 +252,7 @@ Partial Public Class dlgPDF
 
                     sampleIndex = row * App.AppSettings.SamplesPerTrace + column
 
-                    If App.Globals.Short48 = 1 Then
+                    If App.Globals.ReversePolarity = 1 Then
                         If column Then
                             Samples(sampleIndex) = Samples(sampleIndex) * -1
                         End If
@@ -355,7 +355,7 @@ ErrorHandler:
                     ' Samples at or past the last index produce no byte, and byteIndex does not
                     ' advance for them.
                     If sampleIndex <= UBound(Samples) - 1 Then
-                        If App.Globals.Short48 = 1 Then
+                        If App.Globals.ReversePolarity = 1 Then
                             If column Then
                                 Samples(sampleIndex) = Samples(sampleIndex) * -1
                             End If
@@ -426,7 +426,7 @@ ErrorHandler:
 
                     traceSampleIndex = row * App.AppSettings.SamplesPerTrace + sampleColumn
 
-                    If App.Globals.Short48 = 1 Then
+                    If App.Globals.ReversePolarity = 1 Then
                         If sampleColumn Then
                             Samples(traceSampleIndex) = Samples(traceSampleIndex) * -1
                         End If

@@ -21,7 +21,7 @@ Partial Public Class dlgPDF
             If flags(i) = App.TimingSettings.TimingFlagB Then cmbF.SelectedIndex = i
         Next
         If cmbF.SelectedIndex < 0 Then cmbF.SelectedIndex = 1
-        cmbRes.SelectedIndex = Math.Max(0, cmbRes.Items.IndexOf(CStr(App.Globals.Short47)))
+        cmbRes.SelectedIndex = Math.Max(0, cmbRes.Items.IndexOf(CStr(App.Globals.PdfResolutionDpi)))
         txtPath.Text = App.Globals.PdfOutputFolder
         TextBox4.Text = App.GeneralSettings.UserName
         TextBox3.Text = App.GeneralSettings.LanguageCode
@@ -58,7 +58,7 @@ Partial Public Class dlgPDF
     End Sub
 
     ''' <summary>
-    ''' Runs only when _isAscending is set. Short37 selects the style: 0 draws plain curves, 1 also
+    ''' Runs only when _isAscending is set. WiggleFillMode selects the style: 0 draws plain curves, 1 also
     ''' fills positive lobes, 2 also fills negative lobes, and any other value draws nothing.
     ''' </summary>
     Private Sub PaintWiggleCurves(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -77,7 +77,7 @@ Partial Public Class dlgPDF
             ' for each trace, so the array is reused and never resized.
             Dim pointsarray(_channelCount - 1) As Point, fillIndex As Short = 0
 
-            If App.Globals.Short37 = 0 Then
+            If App.Globals.WiggleFillMode = 0 Then
 
                 For traceIndex = 1 To _bytesWritten
                     'Store x position of trace
@@ -102,7 +102,7 @@ Partial Public Class dlgPDF
                 Next
                 gr = Nothing
             Else
-                If App.Globals.Short37 > 0 Then
+                If App.Globals.WiggleFillMode > 0 Then
                     ' Loop through each trace
                     For traceIndex = 1 To _bytesWritten
                         'Store x position of trace
@@ -116,7 +116,7 @@ Partial Public Class dlgPDF
                             yPos = _barWidth * sampleIndex
 
                             'check for Positive wiggles
-                            If App.Globals.Short37 = 1 Then
+                            If App.Globals.WiggleFillMode = 1 Then
 
                                 ' Every sample starts on the fill baseline. It moves out to the
                                 ' wiggle point only while its amplitude lies strictly between
@@ -129,7 +129,7 @@ Partial Public Class dlgPDF
                                     pointsarray(fillIndex) = New Point(xPos, yPos)
                                 End If
                             End If
-                            If App.Globals.Short37 = 2 Then
+                            If App.Globals.WiggleFillMode = 2 Then
 
                                 ' Mirror of the positive case. The baseline sits at -_scaleFactorF
                                 ' and has no outer limit.

@@ -15,8 +15,8 @@ Partial Public Class dlgPDF
 
         ' Val gives 0 for text that is not a number. A value above the Short range raises an error
         ' and jumps to the handler.
-        EncoderState.Short47 = CShort(Val(cmbRes.Text))
-        _pdfDocument.PageResolution = EncoderState.Short47
+        EncoderState.PdfResolutionDpi = CShort(Val(cmbRes.Text))
+        _pdfDocument.PageResolution = EncoderState.PdfResolutionDpi
 
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f As MainForm
@@ -25,7 +25,7 @@ Partial Public Class dlgPDF
             f.lblPDFHeader.Text = GeneralSettings.LanguageCode
             f.lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
             f.PdfFileLabel.Text = CStr(TimingSettings.TimingFlagB)
-            f.lblDPI.Text = EncoderState.Short47
+            f.lblDPI.Text = EncoderState.PdfResolutionDpi
         End If
 
         If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
@@ -33,7 +33,7 @@ Partial Public Class dlgPDF
             My.Forms.RealMultiView.lblPDFHeader.Text = GeneralSettings.LanguageCode
             My.Forms.RealMultiView.lblPDFO.Text = CStr(TimingSettings.TimingFlagA)
             My.Forms.RealMultiView.lblPDFF.Text = CStr(TimingSettings.TimingFlagB)
-            My.Forms.RealMultiView.lblDPI.Text = EncoderState.Short47
+            My.Forms.RealMultiView.lblDPI.Text = EncoderState.PdfResolutionDpi
         End If
 
 
@@ -41,9 +41,9 @@ Partial Public Class dlgPDF
         _rulerValue = (_pdfDocument.PageResolution / 72)
         _isBanner = False
         If rbBanner.Checked Then
-            ' When Short11 is 1, the width is LineCount divided by _multiplier. For example, 4000
+            ' When ScanViewMode is 1, the width is LineCount divided by _multiplier. For example, 4000
             ' lines with a multiplier of 4 give 1000.
-            If EncoderState.Short11 = 1 Then
+            If EncoderState.ScanViewMode = 1 Then
                 _pdfDocument.PageWidth = CInt(LineCount / _multiplier)
             Else
                 _pdfDocument.PageWidth = LineCount

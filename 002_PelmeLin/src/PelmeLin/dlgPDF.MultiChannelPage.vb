@@ -17,11 +17,11 @@ Namespace PelmeLin
             StatusMessages.Show2()
             Dim strPrefix As String = StatusMessages.Value2
 
-            ' A banner page is as wide as LineCount, or LineCount / _multiplier when Short11 is 1,
+            ' A banner page is as wide as LineCount, or LineCount / _multiplier when ScanViewMode is 1,
             ' and always 500 high. Other pages take their orientation and size from
             ' TimingSettings.
             If _isBanner Then
-                If EncoderState.Short11 = 1 Then
+                If EncoderState.ScanViewMode = 1 Then
                     _pdfDocument.PageWidth = CInt(LineCount / _multiplier)
                 Else
                     _pdfDocument.PageWidth = LineCount
@@ -32,13 +32,13 @@ Namespace PelmeLin
                 _pdfDocument.PageSize = TimingSettings.TimingFlagB
             End If
 
-            _pdfDocument.PageResolution = EncoderState.Short47
+            _pdfDocument.PageResolution = EncoderState.PdfResolutionDpi
 
             ' This converts PDF points (72 per inch) to page units. A resolution of 300 gives
             ' about 4.17.
             _rulerValue = _pdfDocument.PageResolution / 72
 
-            My.Forms.RealMultiView.lblDPI.Text = CStr(EncoderState.Short47)
+            My.Forms.RealMultiView.lblDPI.Text = CStr(EncoderState.PdfResolutionDpi)
 
             ' The image area starts at 80% of the page width and 70% of its height. The width is
             ' replaced further down; the height stays.
@@ -138,7 +138,7 @@ Namespace PelmeLin
             ' 700 give a top margin of 150.
             _marginTopPx = CInt(_pdfDocument.PageHeight / 2 - _loadEndTicks / 2)
 
-            _marginLeftPx = CInt(EncoderState.Short47 * _pageBottom * 4)
+            _marginLeftPx = CInt(EncoderState.PdfResolutionDpi * _pageBottom * 4)
 
             ' This replaces the 80% width with one that leaves equal margins of _marginLeftPx on
             ' both sides. The top margin computed above still rests on the 70% height.
@@ -157,21 +157,21 @@ Namespace PelmeLin
 
             _tickMarkD = _tickMarkB + _marginTopPx
 
-            ' The image origin sits up and left of the margins by Short47 * _contentHeight and
-            ' Short47 * _contentWidth. The scales and rulers use the same x offset.
-            vintXValueX = CInt(_marginLeftPx - EncoderState.Short47 * _contentHeight)
-            vintYValueX = CInt(_marginTopPx - EncoderState.Short47 * _contentWidth)
+            ' The image origin sits up and left of the margins by PdfResolutionDpi * _contentHeight and
+            ' PdfResolutionDpi * _contentWidth. The scales and rulers use the same x offset.
+            vintXValueX = CInt(_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
+            vintYValueX = CInt(_marginTopPx - EncoderState.PdfResolutionDpi * _contentWidth)
 
             ' With at least as many rows as lines, the image fills the whole area.
             If Not (RowTotal < LineCount) Then
-                _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, _loadStartTicks, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, _loadStartTicks, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
             End If
 
-            If EncoderState.Short11 = 0 Then
+            If EncoderState.ScanViewMode = 0 Then
                 If RowTotal < LineCount Then
                     If Not _isBanner Then
 
-                        If EncoderState.Short11 = 0 Then
+                        If EncoderState.ScanViewMode = 0 Then
                             ' Only the part of the image that has rows is drawn, at the same units
                             ' per line as the full width. For example, 500 of 1000 rows on an
                             ' 800-unit area gives 400.
@@ -184,12 +184,12 @@ Namespace PelmeLin
                         ' are fewer than lines.
                         vsngImageWidth = vlngImageWidth
 
-                        _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, vlngImageWidth, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                        _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, vlngImageWidth, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
                     End If
                 End If
             Else
-                ' When Short11 is not 0, the full width is drawn whatever RowTotal is.
-                _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, _loadStartTicks, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                ' When ScanViewMode is not 0, the full width is drawn whatever RowTotal is.
+                _pdfDocument.DrawImage(CInt(vintBitMapHandle), vintXValueX, vintYValueX, _loadStartTicks, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
                 ' The markers still take RowTotal's share of the width, at the ruler's units per line.
                 vsngImageWidth = CLng(RowTotal * _loadStartTicks / LineCount)
             End If
@@ -212,7 +212,7 @@ Namespace PelmeLin
                 vsngNewTinggi = vintYValueX / 3
 
                 vsngNewLebar = vsngNewTinggi * vsngRatio
-                vsngLogoPos = EncoderState.Short47 * _pageBottom
+                vsngLogoPos = EncoderState.PdfResolutionDpi * _pageBottom
 
                 _pdfDocument.DrawImage(CInt(vintBmpLogo), vsngLogoPos, vsngLogoPos, vsngNewLebar, vsngNewTinggi, 0)
             End If
@@ -238,7 +238,7 @@ Namespace PelmeLin
 
             '************ PRINT RECTANGLE CHART ***********************
 
-            vsngBoxWidth = _tickMarkA - EncoderState.Short47 * _contentHeight
+            vsngBoxWidth = _tickMarkA - EncoderState.PdfResolutionDpi * _contentHeight
             vsngBoxHeight = _tickMarkB
             vsngBoxX = _marginLeftPx
             vsngBoxY = _marginTopPx
@@ -249,7 +249,7 @@ Namespace PelmeLin
             _pdfDocument.SetColorFill(0, 0, 0, 0)
 
             vsngDepthRatio = _copyCount * _tickMarkB / SignalBuffers.FilterOrder
-            vsngLeftX = _marginLeftPx - EncoderState.Short47 * _contentHeight
+            vsngLeftX = _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight
             vsngRowHeight = _tickMarkB / AppSettings.GridDivisions
 
             ' The grid colour settings run from 0 to 255 and are divided by 255 for the stroke
@@ -258,7 +258,7 @@ Namespace PelmeLin
 
             _pdfDocument.SetLineDash(StringTable.DecodeString(62653))
 
-            vsngRightX = _marginLeftPx - EncoderState.Short47 * _contentHeight + _loadStartTicks
+            vsngRightX = _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight + _loadStartTicks
             vsngYPos = _marginTopPx
 
             '******** DRAW DOTTED CHANNEL LINES
@@ -303,7 +303,7 @@ Namespace PelmeLin
 
             vshtCounter = 0
             vsngLastTextY = 0
-            vsngSectionBottom = _marginTopPx - EncoderState.Short47 * _contentHeight
+            vsngSectionBottom = _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight
             vshtLabelIndex = 0
 
             For intLoop = 0 To AppSettings.ChannelCount - 1
@@ -344,7 +344,7 @@ Namespace PelmeLin
 
                     If vsngYPos <= _marginTopPx + _tickMarkB Then
                         _pdfDocument.MoveTo(vsngLeftX, vsngYPos)
-                        _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.Short47 * _pageScale, vsngYPos)
+                        _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.PdfResolutionDpi * _pageScale, vsngYPos)
                         _pdfDocument.Stroke()
                     End If
 
@@ -359,9 +359,9 @@ Namespace PelmeLin
                     ' A label is printed only inside its own band and only when its top clears the
                     ' end of the previous label. After a skipped label the marker resets to 0, so
                     ' the next label is tested against the band alone.
-                    If vsngYPos < vsngSectionBottom And vsngYPos - EncoderState.Short47 * _pageWidth > vsngLastTextY Then
-                        _pdfDocument.ShowTextAt(vsngLeftX - EncoderState.Short47 * _previewPanX, vsngYPos - EncoderState.Short47 * _pageWidth, strTitle)
-                        vsngLastTextY = vsngYPos + EncoderState.Short47 * _pageWidth
+                    If vsngYPos < vsngSectionBottom And vsngYPos - EncoderState.PdfResolutionDpi * _pageWidth > vsngLastTextY Then
+                        _pdfDocument.ShowTextAt(vsngLeftX - EncoderState.PdfResolutionDpi * _previewPanX, vsngYPos - EncoderState.PdfResolutionDpi * _pageWidth, strTitle)
+                        vsngLastTextY = vsngYPos + EncoderState.PdfResolutionDpi * _pageWidth
                     Else
                         vsngLastTextY = 0
                     End If
@@ -372,7 +372,7 @@ Namespace PelmeLin
                             _pdfDocument.SetColorStroke(0, 0, 0, 0)
                             _pdfDocument.SetLineWidth(1)
                             _pdfDocument.MoveTo(vsngLeftX, vsngTickY)
-                            _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.Short47 * _contentOffsetY, vsngTickY)
+                            _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.PdfResolutionDpi * _contentOffsetY, vsngTickY)
                             _pdfDocument.Stroke()
                         End If
                     Next
@@ -382,7 +382,7 @@ Namespace PelmeLin
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(vsngLeftX, vsngTickY)
-                        _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.Short47 * _pageWidth, vsngTickY)
+                        _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.PdfResolutionDpi * _pageWidth, vsngTickY)
                         _pdfDocument.Stroke()
                     End If
 
@@ -392,7 +392,7 @@ Namespace PelmeLin
                             _pdfDocument.SetColorStroke(0, 0, 0, 0)
                             _pdfDocument.SetLineWidth(1)
                             _pdfDocument.MoveTo(vsngLeftX, vsngTickY)
-                            _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.Short47 * _contentOffsetY, vsngTickY)
+                            _pdfDocument.DrawLineTo(vsngLeftX - EncoderState.PdfResolutionDpi * _contentOffsetY, vsngTickY)
                             _pdfDocument.Stroke()
                         End If
                     Next
@@ -403,8 +403,8 @@ Namespace PelmeLin
 
             '*************** RIGHT DEPTH SCALE
 
-            vsngRightX = _marginLeftPx - EncoderState.Short47 * _contentHeight + _loadStartTicks
-            vsngSectionBottom = _marginTopPx - EncoderState.Short47 * _contentHeight
+            vsngRightX = _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight + _loadStartTicks
+            vsngSectionBottom = _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight
             vshtLabelIndex = 0
             vsngLastTextY = 0
 
@@ -415,9 +415,9 @@ Namespace PelmeLin
             For intLoop = 0 To AppSettings.ChannelCount - 1
 
                 If intLoop = 0 Then
-                    ' The right scale's first band starts at the top margin less Short47 *
+                    ' The right scale's first band starts at the top margin less PdfResolutionDpi *
                     ' _contentHeight, and all its tick positions follow from that.
-                    vsngSectionTop = radJangkaMarkingStart(intLoop) + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                    vsngSectionTop = radJangkaMarkingStart(intLoop) + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                 Else
                     vsngSectionTop = radJangkaMarkingStart(intLoop)
                 End If
@@ -443,7 +443,7 @@ Namespace PelmeLin
 
                     If vsngYPos < _marginTopPx + _tickMarkB Then
                         _pdfDocument.MoveTo(vsngRightX, vsngYPos)
-                        _pdfDocument.DrawLineTo(vsngRightX + EncoderState.Short47 * _pageScale, vsngYPos)
+                        _pdfDocument.DrawLineTo(vsngRightX + EncoderState.PdfResolutionDpi * _pageScale, vsngYPos)
                         _pdfDocument.Stroke()
                     End If
 
@@ -454,9 +454,9 @@ Namespace PelmeLin
 
                     ' This follows the same spacing rule as the left labels. vsngLastTextY is
                     ' cleared before this scale, so it starts from 0.
-                    If vsngYPos < vsngSectionBottom And vsngYPos - EncoderState.Short47 * _pageWidth > vsngLastTextY Then
-                        _pdfDocument.ShowTextAt(vsngRightX + EncoderState.Short47 * _pageBottom, vsngYPos - EncoderState.Short47 * _pageWidth, strTitle)
-                        vsngLastTextY = vsngYPos + EncoderState.Short47 * _pageWidth
+                    If vsngYPos < vsngSectionBottom And vsngYPos - EncoderState.PdfResolutionDpi * _pageWidth > vsngLastTextY Then
+                        _pdfDocument.ShowTextAt(vsngRightX + EncoderState.PdfResolutionDpi * _pageBottom, vsngYPos - EncoderState.PdfResolutionDpi * _pageWidth, strTitle)
+                        vsngLastTextY = vsngYPos + EncoderState.PdfResolutionDpi * _pageWidth
                     Else
                         vsngLastTextY = 0
                     End If
@@ -467,7 +467,7 @@ Namespace PelmeLin
                             _pdfDocument.SetColorStroke(0, 0, 0, 0)
                             _pdfDocument.SetLineWidth(1)
                             _pdfDocument.MoveTo(vsngRightX, vsngTickY)
-                            _pdfDocument.DrawLineTo(vsngRightX + EncoderState.Short47 * _contentOffsetY, vsngTickY)
+                            _pdfDocument.DrawLineTo(vsngRightX + EncoderState.PdfResolutionDpi * _contentOffsetY, vsngTickY)
                             _pdfDocument.Stroke()
                         End If
                     Next
@@ -477,7 +477,7 @@ Namespace PelmeLin
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(vsngRightX, vsngTickY)
-                        _pdfDocument.DrawLineTo(vsngRightX + EncoderState.Short47 * _pageWidth, vsngTickY)
+                        _pdfDocument.DrawLineTo(vsngRightX + EncoderState.PdfResolutionDpi * _pageWidth, vsngTickY)
                         _pdfDocument.Stroke()
                     End If
 
@@ -487,7 +487,7 @@ Namespace PelmeLin
                             _pdfDocument.SetColorStroke(0, 0, 0, 0)
                             _pdfDocument.SetLineWidth(1)
                             _pdfDocument.MoveTo(vsngRightX, vsngTickY)
-                            _pdfDocument.DrawLineTo(vsngRightX + EncoderState.Short47 * _contentOffsetY, vsngTickY)
+                            _pdfDocument.DrawLineTo(vsngRightX + EncoderState.PdfResolutionDpi * _contentOffsetY, vsngTickY)
                             _pdfDocument.Stroke()
                         End If
                     Next
@@ -541,7 +541,7 @@ Namespace PelmeLin
                     If AppSettings.MarkerFlagsA(intLoop2, intLoop) = 1 Then
 
                         If intLoop2 = 0 Then
-                            vsngYPos = radJangkaMarkingStart(intLoop2) + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                            vsngYPos = radJangkaMarkingStart(intLoop2) + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         Else
                             vsngYPos = radJangkaMarkingStart(intLoop2)
                         End If
@@ -550,22 +550,22 @@ Namespace PelmeLin
                         ' This maps a trace to x. For example, StartLine 100, trace 150, LineCount
                         ' 1000 and an 800-wide area put the marker 40 units right of the image's
                         ' left edge.
-                        vsngXPos = (vsngTrace - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                        vsngXPos = (vsngTrace - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
 
                         If RowTotal < LineCount Then
-                            ' Short47 / 72 here and the later division by _rulerValue
-                            ' (PageResolution / 72, with PageResolution taken from Short47) cancel
+                            ' PdfResolutionDpi / 72 here and the later division by _rulerValue
+                            ' (PageResolution / 72, with PageResolution taken from PdfResolutionDpi) cancel
                             ' out. The factor is therefore vsngImageWidth rounded to a whole
                             ' number, and the marker sits at its share of the partly drawn image.
                             ' For example, a width of 400, RowTotal 500 and a trace 250 past
                             ' StartLine give 200 units from the left edge.
-                            vlngImageWidth = CLng(1 / (72 / vsngImageWidth) * EncoderState.Short47)
-                            vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            vlngImageWidth = CLng(1 / (72 / vsngImageWidth) * EncoderState.PdfResolutionDpi)
+                            vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         End If
 
                         ' Markers left of the image's left edge are skipped, but Stroke runs
                         ' either way.
-                        If vsngXPos >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
+                        If vsngXPos >= _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight Then
                             _pdfDocument.MoveTo(vsngXPos, vsngYPos)
                             ' Each marker is a third of a band long. It uses the band height of
                             ' its own channel.
@@ -628,23 +628,23 @@ Namespace PelmeLin
                         If AppSettings.MarkerFlagsB(intLoop2, intLoop) = 1 Then
 
                             If intLoop2 = 0 Then
-                                vsngYPos = radJangkaMarkingStart(intLoop2) + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                                vsngYPos = radJangkaMarkingStart(intLoop2) + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             Else
                                 vsngYPos = radJangkaMarkingStart(intLoop2)
                             End If
 
                             vsngTrace = intLoop
-                            vsngXPos = (vsngTrace - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            vsngXPos = (vsngTrace - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
 
                             If RowTotal < LineCount Then
                                 ' This uses the same cancellation as the first marker set. The x
                                 ' position scales by the drawn image width over RowTotal instead
                                 ' of the full width over LineCount.
-                                vlngImageWidth = CLng(1 / (72 / vsngImageWidth) * EncoderState.Short47)
-                                vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                vlngImageWidth = CLng(1 / (72 / vsngImageWidth) * EncoderState.PdfResolutionDpi)
+                                vsngXPos = (vsngTrace - StartLine) * (vlngImageWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             End If
 
-                            If vsngXPos >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
+                            If vsngXPos >= _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight Then
                                 _pdfDocument.MoveTo(vsngXPos, vsngYPos)
                                 vsngTickY = vsngYPos + AppSettings.Samples(AppSettings.ChannelIndex(intLoop2)) * _tickMarkB / AppSettings.SampleTotal / 3
                                 _pdfDocument.DrawLineTo(vsngXPos, vsngTickY)
@@ -665,20 +665,20 @@ Namespace PelmeLin
 
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
             _pdfDocument.SetLineWidth(1)
-            _pdfDocument.MoveTo(vsngLeftX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-            _pdfDocument.DrawLineTo(vsngRightX, _tickMarkD + EncoderState.Short47 * _contentHeight)
+            _pdfDocument.MoveTo(vsngLeftX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+            _pdfDocument.DrawLineTo(vsngRightX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
             _pdfDocument.Stroke()
 
             ' There are 21 major ticks, 0 to 20 inclusive. Minor ticks are drawn only for the
             ' first 20, so none pass the right end.
             For intLoop = 0 To vshtDivisions
 
-                vsngXPos = intLoop * vsngColumnWidth + _marginLeftPx - EncoderState.Short47 * _contentHeight
+                vsngXPos = intLoop * vsngColumnWidth + _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight
 
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
                 _pdfDocument.SetLineWidth(1)
-                _pdfDocument.MoveTo(vsngXPos, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                _pdfDocument.DrawLineTo(vsngXPos, _tickMarkD + EncoderState.Short47 * _pageScale)
+                _pdfDocument.MoveTo(vsngXPos, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                _pdfDocument.DrawLineTo(vsngXPos, _tickMarkD + EncoderState.PdfResolutionDpi * _pageScale)
                 _pdfDocument.Stroke()
 
                 If _pageOrientationCode = 1 Then
@@ -686,7 +686,7 @@ Namespace PelmeLin
                     ' vsngStartY keeps its default of 0, so this line runs from y 0 down to the
                     ' ruler baseline.
                     _pdfDocument.MoveTo(vsngXPos, vsngStartY)
-                    _pdfDocument.DrawLineTo(vsngXPos, _tickMarkD + EncoderState.Short47 * _contentHeight)
+                    _pdfDocument.DrawLineTo(vsngXPos, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
                     _pdfDocument.Stroke()
                 End If
 
@@ -696,24 +696,24 @@ Namespace PelmeLin
                         vsngTickX = vsngMinorWidth * vshtTick + vsngXPos
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
 
                     vsngTickX = vsngMinorWidth * 5 + vsngXPos
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
-                    _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                    _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _pageHeight)
+                    _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                    _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageHeight)
                     _pdfDocument.Stroke()
 
                     For vshtTick = 6 To 10
                         vsngTickX = vsngMinorWidth * vshtTick + vsngXPos
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(vsngTickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
 
@@ -737,7 +737,7 @@ Namespace PelmeLin
             ' Only 20 labels are drawn, 0 to 19, so the tick at the right end has none.
             For intLoop = 0 To 19
 
-                vsngXPos = intLoop * vsngColumnWidth + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                vsngXPos = intLoop * vsngColumnWidth + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
 
                 vsngDistance = Fix(vsngTraceStep * intLoop + TimingSettings.TimingTicks)
 
@@ -754,10 +754,10 @@ Namespace PelmeLin
                 If AppSettings.DistanceUnit = 1 Then
 
                     ' With DistanceUnit 1, the value becomes distance * WindowHeight /
-                    ' DistanceScale, then Short12 picks the unit.
+                    ' DistanceScale, then LengthUnitCode picks the unit.
                     vsngConverted = vsngDistance / (AppSettings.DistanceScale / GeneralSettings.WindowHeight)
 
-                    If EncoderState.Short12 = 0 Then
+                    If EncoderState.LengthUnitCode = 0 Then
                         If vsngConverted = 0 Then
                             vsngDistance = 0
                         Else
@@ -768,10 +768,10 @@ Namespace PelmeLin
                         End If
                     End If
 
-                    ' Short12 values 1, 2 and 3 multiply by 100, 3.2808399 and 39.3700787, the
+                    ' LengthUnitCode values 1, 2 and 3 multiply by 100, 3.2808399 and 39.3700787, the
                     ' metre-to-centimetre, foot and inch factors. These match the unit names
                     ' chosen for the axis titles.
-                    If EncoderState.Short12 = 1 Then
+                    If EncoderState.LengthUnitCode = 1 Then
                         vsngConverted *= 100
                         If vsngConverted = 0 Then
                             vsngDistance = 0
@@ -780,7 +780,7 @@ Namespace PelmeLin
                         End If
                     End If
 
-                    If EncoderState.Short12 = 2 Then
+                    If EncoderState.LengthUnitCode = 2 Then
                         vsngConverted = vsngConverted * 3.2808399
                         If vsngConverted = 0 Then
                             vsngDistance = 0
@@ -789,7 +789,7 @@ Namespace PelmeLin
                         End If
                     End If
 
-                    If EncoderState.Short12 = 3 Then
+                    If EncoderState.LengthUnitCode = 3 Then
                         vsngConverted = vsngConverted * 39.3700787
                         If vsngConverted = 0 Then
                             vsngDistance = 0
@@ -812,15 +812,15 @@ Namespace PelmeLin
                 End If
 
                 ' vsngLastTextX is reset on the first pass only, so a label is printed when its x
-                ' exceeds the previous label's x by Short47 * _pageTop.
+                ' exceeds the previous label's x by PdfResolutionDpi * _pageTop.
                 If intLoop = 0 Then vsngLastTextX = 0
                 lblGRuller.Text = CStr(vsngDistance)
                 vsngLabelWidth = lblGRuller.Width
 
-                If vsngXPos > vsngLastTextX + EncoderState.Short47 * _pageTop Then
+                If vsngXPos > vsngLastTextX + EncoderState.PdfResolutionDpi * _pageTop Then
                     ' The x position is rounded to an Integer before drawing.
                     vshtTextX = CInt(vsngXPos)
-                    _pdfDocument.ShowTextAt(vshtTextX, _tickMarkD + EncoderState.Short47 * _pageLeft, CStr(vsngDistance))
+                    _pdfDocument.ShowTextAt(vshtTextX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageLeft, CStr(vsngDistance))
                     vsngLastTextX = vshtTextX
                 End If
 
@@ -832,18 +832,18 @@ Namespace PelmeLin
             _pdfDocument.SetLineWidth(1)
             ' The top ruler repeats the bottom one's ticks along the plot's top edge, without
             ' labels.
-            _pdfDocument.MoveTo(vsngLeftX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-            _pdfDocument.DrawLineTo(vsngRightX, _marginTopPx - EncoderState.Short47 * _contentHeight)
+            _pdfDocument.MoveTo(vsngLeftX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+            _pdfDocument.DrawLineTo(vsngRightX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
             _pdfDocument.Stroke()
 
             For intLoop = 0 To vshtDivisions
 
-                vsngXPos = intLoop * vsngColumnWidth + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                vsngXPos = intLoop * vsngColumnWidth + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
 
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
                 _pdfDocument.SetLineWidth(1)
-                _pdfDocument.MoveTo(vsngXPos, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                _pdfDocument.DrawLineTo(vsngXPos, _marginTopPx - EncoderState.Short47 * _pageScale)
+                _pdfDocument.MoveTo(vsngXPos, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                _pdfDocument.DrawLineTo(vsngXPos, _marginTopPx - EncoderState.PdfResolutionDpi * _pageScale)
                 _pdfDocument.Stroke()
 
                 If intLoop < vshtDivisions Then
@@ -852,24 +852,24 @@ Namespace PelmeLin
                         vsngTickX = vsngMinorWidth * vshtTick + vsngXPos
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
 
                     vsngTickX = vsngMinorWidth * 5 + vsngXPos
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
-                    _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                    _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _pageHeight)
+                    _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                    _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageHeight)
                     _pdfDocument.Stroke()
 
                     For vshtTick = 6 To 10
                         vsngTickX = vsngMinorWidth * vshtTick + vsngXPos
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(vsngTickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
 
@@ -882,20 +882,20 @@ Namespace PelmeLin
             vintFontID = _pdfDocument.AddFont(StringTable.DecodeString(3078), False, False, False, False, fontCharset.fcANSI)
             _pdfDocument.UseFont(vintFontID, 10)
 
-            ' Short12 values 0 to 3 pick the unit name; any other value leaves the text empty.
-            If EncoderState.Short12 = 0 Then
+            ' LengthUnitCode values 0 to 3 pick the unit name; any other value leaves the text empty.
+            If EncoderState.LengthUnitCode = 0 Then
                 vstrUnitText = StringTable.DecodeString(17071) & StatusMessages.UnitMeters & StringTable.DecodeString(17291)
             End If
 
-            If EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 1 Then
                 vstrUnitText = StringTable.DecodeString(17071) & StatusMessages.UnitCentimeters & StringTable.DecodeString(17291)
             End If
 
-            If EncoderState.Short12 = 2 Then
+            If EncoderState.LengthUnitCode = 2 Then
                 vstrUnitText = StringTable.DecodeString(17071) & StatusMessages.UnitFeet & StringTable.DecodeString(17291)
             End If
 
-            If EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 3 Then
                 vstrUnitText = StringTable.DecodeString(17071) & StatusMessages.UnitInches & StringTable.DecodeString(17291)
             End If
 
@@ -937,14 +937,14 @@ Namespace PelmeLin
 
             vshtChannel = AppSettings.ChannelIndex(0)
             vstrLabel = strPrefix & StringTable.DecodeString(31846) & AppSettings.Titles(vshtChannel)
-            vsngTextY = _pdfDocument.PageHeight - EncoderState.Short47 * _printAreaWidth
+            vsngTextY = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _printAreaWidth
             vsngTextX = _marginLeftPx
             _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrLabel)
 
             If AppSettings.ChannelCount > 1 Then
                 vshtChannel = AppSettings.ChannelIndex(1)
                 vstrLabel = strPrefix & StringTable.DecodeString(31855) & AppSettings.Titles(vshtChannel)
-                vsngTextY = _pdfDocument.PageHeight - EncoderState.Short47 * _pageBottom
+                vsngTextY = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _pageBottom
                 vsngTextX = _marginLeftPx
                 _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrLabel)
             End If
@@ -952,16 +952,16 @@ Namespace PelmeLin
             If AppSettings.ChannelCount > 2 Then
                 vshtChannel = AppSettings.ChannelIndex(2)
                 vstrLabel = strPrefix & StringTable.DecodeString(59868) & AppSettings.Titles(vshtChannel)
-                vsngTextY = _pdfDocument.PageHeight - EncoderState.Short47 * _printAreaWidth
-                vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _rulerStep
+                vsngTextY = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _printAreaWidth
+                vsngTextX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _rulerStep
                 _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrLabel)
             End If
 
             If AppSettings.ChannelCount > 3 Then
                 vshtChannel = AppSettings.ChannelIndex(3)
                 vstrLabel = strPrefix & StringTable.DecodeString(59877) & AppSettings.Titles(vshtChannel)
-                vsngTextY = _pdfDocument.PageHeight - EncoderState.Short47 * _pageBottom
-                vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _rulerStep
+                vsngTextY = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _pageBottom
+                vsngTextX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _rulerStep
                 _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrLabel)
             End If
 
@@ -970,7 +970,7 @@ Namespace PelmeLin
             strTitle = CStr(_currentPage)
             ' The page number text ends at the right margin.
             vsngXPos = _pdfDocument.PageWidth - _marginLeftPx - _pdfDocument.GetUnicodeTextWidth(strTitle)
-            vsngYPos = _pdfDocument.PageHeight - EncoderState.Short47 * _pageLeft
+            vsngYPos = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _pageLeft
             _pdfDocument.ShowTextAt(vsngXPos, vsngYPos, strTitle)
 
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
@@ -979,12 +979,12 @@ Namespace PelmeLin
             _pdfDocument.UseFont(vintFontID, 10)
 
             vsngMiddleY = _marginTopPx + _tickMarkB / 2
-            vsngMarginX = EncoderState.Short47 * _pageBottom
+            vsngMarginX = EncoderState.PdfResolutionDpi * _pageBottom
 
             Label7.Text = vstrLeftTitle
-            ' Label7 measures the text on screen, and its pixel width is scaled by Short47 / 72.
+            ' Label7 measures the text on screen, and its pixel width is scaled by PdfResolutionDpi / 72.
             ' For example, 60 pixels at 300 gives 250 units.
-            vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
+            vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.PdfResolutionDpi)
             vsngMiddleY = vsngMiddleY
 
             ' TextAngle stays in force for every later ShowTextAt. After the change to -90 further
@@ -993,22 +993,22 @@ Namespace PelmeLin
             _pdfDocument.ShowTextAt(vsngMarginX, vsngMiddleY + vlngLabelWidth / 2, vstrLeftTitle)
 
             vsngTextY = vsngMiddleY
-            vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageScale
+            vsngTextX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _pageScale
 
             Label7.Text = vstrRightTitle
-            vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
+            vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.PdfResolutionDpi)
             ' This centres the right title on the plot's middle by moving it back half its
             ' measured length.
             vsngTextY = vsngTextY - vlngLabelWidth / 2
 
             _pdfDocument.TextAngle = -90
-            vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageLeft
+            vsngTextX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _pageLeft
             _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrRightTitle)
 
             For intLoop = 0 To AppSettings.ChannelCount - 1
 
                 If intLoop = 0 Then
-                    vsngSectionTop = radJangkaMarkingStart(intLoop) + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                    vsngSectionTop = radJangkaMarkingStart(intLoop) + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                 Else
                     vsngSectionTop = radJangkaMarkingStart(intLoop)
                 End If
@@ -1019,12 +1019,12 @@ Namespace PelmeLin
 
                 vstrLabel = strPrefix & StringTable.DecodeString(3773) & CStr(intLoop + 1)
                 Label7.Text = vstrLabel
-                vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
+                vlngLabelWidth = CLng(1 / (72 / Label7.Width) * EncoderState.PdfResolutionDpi)
 
                 ' This centres each channel label in its band. For example, top 150, bottom 350
                 ' and width 40 give 230.
                 vsngTextY = (vsngSectionBottom - vsngSectionTop) / 2 - vlngLabelWidth / 2 + vsngSectionTop
-                vsngTextX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageWidth
+                vsngTextX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _pageWidth
                 _pdfDocument.ShowTextAt(vsngTextX, vsngTextY, vstrLabel)
 
             Next intLoop

@@ -190,8 +190,8 @@ Partial Public Class dlgPDF
     End Sub
 
     Private Sub PrepareScan()
-        ' Short11 selects the output: 0 builds a B-scan byte image, 1 draws wiggle traces.
-        If App.Globals.Short11 = 0 Then
+        ' ScanViewMode selects the output: 0 builds a B-scan byte image, 1 draws wiggle traces.
+        If App.Globals.ScanViewMode = 0 Then
             DisplayRows = LineCount
             ScanCount = LineCount
             DisplayHeight = LastColumn - FirstColumn
@@ -201,7 +201,7 @@ Partial Public Class dlgPDF
             If LineCount < RowTotal Then CreatBscan_Array()
             If LineCount >= RowTotal Then CreatBscan_Array_Cort()
         End If
-        If App.Globals.Short11 = 1 Then UppdateWiggle()
+        If App.Globals.ScanViewMode = 1 Then UppdateWiggle()
     End Sub
 
     Public Sub UppdateWiggle()
@@ -228,7 +228,7 @@ Partial Public Class dlgPDF
         ' till arrayen
         '------------------------------------------------------
 
-        Ystart = App.Globals.Short35 + 1
+        Ystart = App.Globals.WiggleAmplitude + 1
         arrSize = _bytesWritten * (_channelCount + 4)
         ReDim _sampleBuffer(arrSize)
         startTrace = App.TimingSettings.TimingTicks - 1
@@ -258,20 +258,20 @@ Partial Public Class dlgPDF
         ' Main part of the procedure.
         '***********************************************
 
-        arrSize = (Ystart * 2 + (_bytesWritten - 1) * App.Globals.Short36 + 1) * (LastColumn - FirstColumn)
+        arrSize = (Ystart * 2 + (_bytesWritten - 1) * App.Globals.WiggleTraceSpacing + 1) * (LastColumn - FirstColumn)
         ReDim App.Globals.Bytes02(arrSize)
         If _isBanner = False Then
-            _offsetValue = Ystart * 2 + (_bytesWritten - 1) * App.Globals.Short36 + 1
+            _offsetValue = Ystart * 2 + (_bytesWritten - 1) * App.Globals.WiggleTraceSpacing + 1
         Else
 
             _offsetValue = CLng(_marginTop * _multiplier)
 
         End If
 
-        lastY = App.Globals.Short35 + 1
-        ' The threshold is AmplitudeMax reduced by Short44 percent; for example, 2000 with 25 gives
+        lastY = App.Globals.WiggleAmplitude + 1
+        ' The threshold is AmplitudeMax reduced by WiggleFillThreshold percent; for example, 2000 with 25 gives
         ' 1500.
-        Med_mellan = App.Globals.AmplitudeMax * (100 - App.Globals.Short44) / 100
+        Med_mellan = App.Globals.AmplitudeMax * (100 - App.Globals.WiggleFillThreshold) / 100
         ' The progress bar counts traces here, not pages.
         PageProgress.Maximum = CInt(_bytesWritten)
         PageProgress.Minimum = 0
@@ -279,10 +279,10 @@ Partial Public Class dlgPDF
         For j = 0 To _bytesWritten - 1
             ' lastY is reset to this trace's centre line, so each trace starts from its own
             ' baseline.
-            lastY = Ystart + j * App.Globals.Short36
+            lastY = Ystart + j * App.Globals.WiggleTraceSpacing
             PageProgress.Value = CInt(j)
             For h_temp = FirstColumn To LastColumn - 1
-                Ysmp = Ystart + j * App.Globals.Short36
+                Ysmp = Ystart + j * App.Globals.WiggleTraceSpacing
                 Pos = (_channelCount + 4) * j + h_temp
                 ' This sample row stops once the index reaches the last element of the buffer.
                 If Pos >= UBound(_sampleBuffer) Then
@@ -290,20 +290,20 @@ Partial Public Class dlgPDF
                 End If
                 ' The sample is scaled to a deflection in pixel rows; for example, 1000 * (2 * 20
                 ' + 1) / 2000 gives 20.5.
-                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.Globals.Short35 + 1) / App.Globals.AmplitudeMax
+                MedDelta_Temp = _sampleBuffer(Pos) * (2 * App.Globals.WiggleAmplitude + 1) / App.Globals.AmplitudeMax
                 'Positiv del
-                If App.Globals.Short37 = 1 Then
-                    js = CShort(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1) / App.Globals.AmplitudeMax)
+                If App.Globals.WiggleFillMode = 1 Then
+                    js = CShort(Fix(Med_mellan) * (2 * App.Globals.WiggleAmplitude + 1) / App.Globals.AmplitudeMax)
                     If js < MedDelta_Temp Then
                         For m = js To MedDelta_Temp
                             StartY_SkanW_temp = CShort(Ysmp + m)
-                            ' Filled rows are clamped to within Short35 rows of the trace centre
+                            ' Filled rows are clamped to within WiggleAmplitude rows of the trace centre
                             ' Ysmp.
-                            If StartY_SkanW_temp > Ysmp + App.Globals.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.Short35)
+                            If StartY_SkanW_temp > Ysmp + App.Globals.WiggleAmplitude Then
+                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.WiggleAmplitude)
                             End If
-                            If StartY_SkanW_temp < Ysmp - App.Globals.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.Short35)
+                            If StartY_SkanW_temp < Ysmp - App.Globals.WiggleAmplitude Then
+                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.WiggleAmplitude)
                             End If
 
                             ' Bytes02 is row-major with rows LastColumn - FirstColumn wide, and
@@ -314,17 +314,17 @@ Partial Public Class dlgPDF
                     End If
                 End If
 
-                If App.Globals.Short37 = 2 Then
-                    js = CShort(-(Fix(Med_mellan) * (2 * App.Globals.Short35 + 1)) / App.Globals.AmplitudeMax)
+                If App.Globals.WiggleFillMode = 2 Then
+                    js = CShort(-(Fix(Med_mellan) * (2 * App.Globals.WiggleAmplitude + 1)) / App.Globals.AmplitudeMax)
 
                     If js > MedDelta_Temp Then
                         For m = MedDelta_Temp To js
                             StartY_SkanW_temp = CShort(Ysmp + m)
-                            If StartY_SkanW_temp > Ysmp + App.Globals.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.Short35)
+                            If StartY_SkanW_temp > Ysmp + App.Globals.WiggleAmplitude Then
+                                StartY_SkanW_temp = CShort(Ysmp + App.Globals.WiggleAmplitude)
                             End If
-                            If StartY_SkanW_temp < Ysmp - App.Globals.Short35 Then
-                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.Short35)
+                            If StartY_SkanW_temp < Ysmp - App.Globals.WiggleAmplitude Then
+                                StartY_SkanW_temp = CShort(Ysmp - App.Globals.WiggleAmplitude)
                             End If
                             ii_temp = (StartY_SkanW_temp - 1) * (LastColumn - FirstColumn) + h_temp
                             App.Globals.Bytes02(ii_temp) = 128
@@ -333,11 +333,11 @@ Partial Public Class dlgPDF
                 End If
 
                 StartY_SkanW = CLng(Ysmp + Ceiling(MedDelta_Temp))
-                If StartY_SkanW > Ysmp + App.Globals.Short35 Then
-                    StartY_SkanW = Ysmp + App.Globals.Short35
+                If StartY_SkanW > Ysmp + App.Globals.WiggleAmplitude Then
+                    StartY_SkanW = Ysmp + App.Globals.WiggleAmplitude
                 End If
-                If StartY_SkanW < Ysmp - App.Globals.Short35 Then
-                    StartY_SkanW = Ysmp - App.Globals.Short35
+                If StartY_SkanW < Ysmp - App.Globals.WiggleAmplitude Then
+                    StartY_SkanW = Ysmp - App.Globals.WiggleAmplitude
                 End If
                 ' The rows between the previous point and this one are filled, so the wiggle line
                 ' stays continuous when the deflection jumps.

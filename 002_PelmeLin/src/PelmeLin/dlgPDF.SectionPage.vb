@@ -62,8 +62,8 @@ Partial Public Class dlgPDF
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             mainFrm = CType(EncoderState.ActiveScanForm, MainForm)
             If _isBanner Then
-                If EncoderState.Short11 = 1 Then
-                    ' A banner page is LineCount units wide, divided by _multiplier when Short11
+                If EncoderState.ScanViewMode = 1 Then
+                    ' A banner page is LineCount units wide, divided by _multiplier when ScanViewMode
                     ' is 1, and a fixed 500 high. Other pages take orientation and paper size from
                     ' the timing settings.
                     _pdfDocument.PageWidth = CInt(LineCount / _multiplier)
@@ -75,13 +75,13 @@ Partial Public Class dlgPDF
                 _pdfDocument.PageOrientation = CType(TimingSettings.TimingFlagA, PDFCreatorPilotLib.PaperOrientation)
                 _pdfDocument.PageSize = CType(TimingSettings.TimingFlagB, PDFCreatorPilotLib.PaperFormat)
             End If
-            ' Resolution comes from EncoderState.Short47. Every offset written below as Short47 ×
+            ' Resolution comes from EncoderState.PdfResolutionDpi. Every offset written below as PdfResolutionDpi ×
             ' a field scales with it.
-            _pdfDocument.PageResolution = EncoderState.Short47
+            _pdfDocument.PageResolution = EncoderState.PdfResolutionDpi
             ' Page units per PDF point; at 300 dpi this is 4.1667. Dividing a page length by it
             ' gives points.
             _rulerValue = _pdfDocument.PageResolution / 72.0
-            mainFrm.lblDPI.Text = CStr(EncoderState.Short47)
+            mainFrm.lblDPI.Text = CStr(EncoderState.PdfResolutionDpi)
             ' Starting image box: 80 % of page width and 70 % of page height, e.g. 1984 × 2456 on
             ' a 2480 × 3508 page. The height is kept; the width is replaced once the margin is
             ' known.
@@ -156,7 +156,7 @@ Partial Public Class dlgPDF
             ' Centres the image vertically at (page height − image height) / 2. A 3508 page with a
             ' 2456 image gives a top margin of 526.
             _marginTopPx = CInt(_pdfDocument.PageHeight / 2 - _loadEndTicks / 2)
-            _marginLeftPx = CInt(EncoderState.Short47 * _pageBottom * 4)
+            _marginLeftPx = CInt(EncoderState.PdfResolutionDpi * _pageBottom * 4)
             ' Plot width is recomputed as the page width minus two left margins, replacing the 80
             ' % value. With _pageBottom 0.25 at 300 dpi the margin is 300, so a 2480-unit page
             ' leaves 1880.
@@ -169,8 +169,8 @@ Partial Public Class dlgPDF
             _tickMarkD = _tickMarkB + _marginTopPx
             ' The image corner is shifted resolution × _contentHeight left and resolution ×
             ' _contentWidth up from the frame. The rulers start from the same shifted left edge.
-            leftX = CInt(_marginLeftPx - EncoderState.Short47 * _contentHeight)
-            topY = CInt(_marginTopPx - EncoderState.Short47 * _contentWidth)
+            leftX = CInt(_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
+            topY = CInt(_marginTopPx - EncoderState.PdfResolutionDpi * _contentWidth)
             If chShowLogo.Checked Then
                 logoHandle = _pdfDocument.AddImageFromFile(GeneralSettings.ProfileName)
                 logoPixHeight = picRealLogo.Height
@@ -181,17 +181,17 @@ Partial Public Class dlgPDF
                 ' the same offset from the left and top page edges.
                 logoHeight = topY / 3
                 logoWidth = logoHeight * logoRatio
-                logoPos = EncoderState.Short47 * _pageBottom
+                logoPos = EncoderState.PdfResolutionDpi * _pageBottom
                 _pdfDocument.DrawImage(CInt(logoHandle), logoPos, logoPos, logoWidth, logoHeight, 0)
             End If
             ' The image is drawn full width when the section has at least LineCount rows.
             If Not (RowTotal < LineCount) Then
-                _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, _loadStartTicks, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, _loadStartTicks, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
             End If
-            If EncoderState.Short11 = 0 Then
+            If EncoderState.ScanViewMode = 0 Then
                 If RowTotal < LineCount Then
                     If Not _isBanner Then
-                        If EncoderState.Short11 = 0 Then
+                        If EncoderState.ScanViewMode = 0 Then
                             ' For fewer rows the image is drawn only in proportion, so traces keep
                             ' their spacing. 500 of 1000 rows on an 1880 plot gives 940.
                             scaledWidth = CLng(RowTotal * _loadStartTicks / LineCount)
@@ -202,12 +202,12 @@ Partial Public Class dlgPDF
                         ' (RowTotal < LineCount) for shapes, markers and position marks reads it,
                         ' so those must stay after this step.
                         videoWidth = scaledWidth
-                        _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, scaledWidth, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                        _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, scaledWidth, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
                     End If
                 End If
             Else
-                ' When Short11 is not 0, the image always fills the full plot width.
-                _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, _loadStartTicks, _loadEndTicks + EncoderState.Short47 * _contentHeight, 0)
+                ' When ScanViewMode is not 0, the image always fills the full plot width.
+                _pdfDocument.DrawImage(CInt(imageHandle), leftX, topY, _loadStartTicks, _loadEndTicks + EncoderState.PdfResolutionDpi * _contentHeight, 0)
             End If
             fontId = _pdfDocument.AddFont(StringTable.DecodeString(3078), True, False, False, False, PDFCreatorPilotLib.fontCharset.fcDefault)
             If HyperbolaState.Visible Then
@@ -230,7 +230,7 @@ Partial Public Class dlgPDF
             ' page units. At 300 dpi that is 125 × 42 (CShort rounds 41.67 up).
             textWidth = CShort(30 * _rulerValue)
             textHeight = CShort(10 * _rulerValue)
-            clipWidth = _tickMarkA - EncoderState.Short47 * _contentHeight
+            clipWidth = _tickMarkA - EncoderState.PdfResolutionDpi * _contentHeight
             clipHeight = _tickMarkB
             clipLeft = _marginLeftPx
             clipTop = _marginTopPx
@@ -275,7 +275,7 @@ Partial Public Class dlgPDF
                             _offsetValue2 = _bottomOffset / CDbl(Globals.Grid(i, 5))
                             ' Column 5 is a width in points, converted to page units. 3 pt at 300
                             ' dpi is 12.5, which CShort rounds to 12.
-                            lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.Short47 / 72)
+                            lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.PdfResolutionDpi / 72)
                             _pdfDocument.SetLineWidth(lineWidth)
                         End If
                         If shapeType = 10 Or shapeType = 11 Then
@@ -300,14 +300,14 @@ Partial Public Class dlgPDF
                         ' resolution × _contentHeight, the same shifted edge the image starts at.
                         ' Trace 600 with StartLine 100, an 1880-unit plot and LineCount 1000 lands
                         ' 940 units right of that edge.
-                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         ' With fewer rows than LineCount the image was drawn only videoWidth wide,
                         ' so points are spread over that width. scaledWidth / _rulerValue comes
                         ' back to videoWidth, up to CLng rounding, which places the trace at trace
                         ' × videoWidth / RowTotal. This form does not subtract StartLine.
                         If RowTotal < LineCount Then
-                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                            coord = CDbl(Globals.Grid(i, 6)) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                            coord = CDbl(Globals.Grid(i, 6)) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         End If
                         DrawState.X1 = coord
                         ' This vertical mapping is shared by shapes, notes, curves and layer
@@ -316,20 +316,20 @@ Partial Public Class dlgPDF
                         ' back to page units and measures down from the top margin. Example: a
                         ' 2456-unit plot at 300 dpi is 589.4 pt; sample 256 of a 512 span with no
                         ' offset gives 294.7 pt, which is 1228 units, half the plot height.
-                        coord = (CDbl(Globals.Grid(i, 7)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
+                        coord = (CDbl(Globals.Grid(i, 7)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
                         ' 1 / (72 / coord) × resolution equals coord × resolution / 72 in Double
                         ' arithmetic. For a coord of 0, 72 / 0 is infinity and the result is 0, so
                         ' the point sits on the top margin and no error is raised.
-                        DrawState.Y1 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                        DrawState.Y1 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                         cellValue = CSng(Globals.Grid(i, 8))
-                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         If RowTotal < LineCount Then
-                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                            coord = CDbl(Globals.Grid(i, 8)) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                            coord = CDbl(Globals.Grid(i, 8)) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         End If
                         DrawState.X2 = coord
-                        coord = (CDbl(Globals.Grid(i, 9)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        DrawState.Y2 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                        coord = (CDbl(Globals.Grid(i, 9)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        DrawState.Y2 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                         ' Left edge and width compare DrawState.ScreenX1 and ScreenX2, while top
                         ' and height compare the mapped Y values.
                         If DrawState.ScreenX2 > DrawState.ScreenX1 Then
@@ -453,22 +453,22 @@ Partial Public Class dlgPDF
                             headY2 = arrowY2 - (arrowY2 - arrowY1 - slope * (arrowX2 - arrowX1)) / Math.Sqrt(1 + slope ^ 2) * (headLength / arrowLength)
                             ' Barb ends are mapped like shape corners. The short-section branch
                             ' here subtracts TimingSettings.TimingTicks.
-                            coord = (headX1 - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            coord = (headX1 - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             If RowTotal < LineCount Then
-                                arrowScale = 1 / (72 / videoWidth) * EncoderState.Short47
-                                coord = (headX1 - TimingSettings.TimingTicks) * (arrowScale / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                arrowScale = 1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi
+                                coord = (headX1 - TimingSettings.TimingTicks) * (arrowScale / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             End If
                             headX1 = coord
-                            coord = (headY1 * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                            headY1 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
-                            coord = (headX2 - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            coord = (headY1 * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                            headY1 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
+                            coord = (headX2 - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             If RowTotal < LineCount Then
-                                arrowScale = 1 / (72 / videoWidth) * EncoderState.Short47
-                                coord = (headX2 - TimingSettings.TimingTicks) * (arrowScale / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                arrowScale = 1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi
+                                coord = (headX2 - TimingSettings.TimingTicks) * (arrowScale / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             End If
                             headX2 = coord
-                            coord = (headY2 * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                            headY2 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                            coord = (headY2 * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                            headY2 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                             ' Barbs always use the style 0 dash pattern, whatever style the shaft
                             ' had.
                             _pdfDocument.SetLineDash(StringTable.DecodeString(62653))
@@ -487,7 +487,7 @@ Partial Public Class dlgPDF
                         ' at 300 dpi gives 8.75, rounded to 9.
                         _offsetValue2 = _bottomOffset / CDbl(Globals.Grid(i, 5))
                         _offsetValue2 = _bottomOffset / CDbl(Globals.Grid(i, 5))
-                        lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.Short47 / 72 * 0.7)
+                        lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.PdfResolutionDpi / 72 * 0.7)
                         _pdfDocument.SetLineWidth(lineWidth)
                         _pdfDocument.SetLineDash(StringTable.DecodeString(62653))
                         ' Twice column 6 is the last column index the vertex loop may read.
@@ -496,14 +496,14 @@ Partial Public Class dlgPDF
                         _pdfDocument.SetColorFill(_colorRed / 255, _colorGreen / 255, _colorBlue / 255, 0)
                         _pdfDocument.SetColorStroke(_colorRed / 255, _colorGreen / 255, _colorBlue / 255, 0)
                         cellValue = CSng(Globals.Grid(i, 11))
-                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         If RowTotal < LineCount Then
-                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                            coord = (CDbl(Globals.Grid(i, 11)) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                            coord = (CDbl(Globals.Grid(i, 11)) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         End If
                         posX = coord
-                        coord = (CDbl(Globals.Grid(i, 12)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        posY = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                        coord = (CDbl(Globals.Grid(i, 12)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        posY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                         lastX = posX
                         lastY = posY
                         ' The loop variable is a Single used as a column index, stepping 11, 15,
@@ -515,23 +515,23 @@ Partial Public Class dlgPDF
                                 prevX = lastX
                                 prevY = lastY
                                 pointValue = CLng(Globals.Grid(i, CInt(cellValue)))
-                                coord = (pointValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                coord = (pointValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 If RowTotal < LineCount Then
-                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                                    coord = (CDbl(Globals.Grid(i, CInt(cellValue))) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                                    coord = (CDbl(Globals.Grid(i, CInt(cellValue))) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 End If
                                 posX = coord
-                                coord = (CDbl(Globals.Grid(i, CInt(cellValue + 1))) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                                posY = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                                coord = (CDbl(Globals.Grid(i, CInt(cellValue + 1))) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                                posY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                                 pointValue = CLng(Globals.Grid(i, CInt(cellValue + 2)))
-                                coord = (pointValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                coord = (pointValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 If RowTotal < LineCount Then
-                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                                    coord = (CDbl(Globals.Grid(i, CInt(cellValue + 2))) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                                    coord = (CDbl(Globals.Grid(i, CInt(cellValue + 2))) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 End If
                                 segX2 = coord
-                                coord = (CDbl(Globals.Grid(i, CInt(cellValue + 3))) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                                segY2 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
+                                coord = (CDbl(Globals.Grid(i, CInt(cellValue + 3))) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                                segY2 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
                                 If CDbl(Globals.Grid(i, CInt(cellValue + 2))) = 0 And CDbl(Globals.Grid(i, CInt(cellValue + 3))) = 0 Then
                                     Exit For
                                 End If
@@ -551,7 +551,7 @@ Partial Public Class dlgPDF
                         Next
                         ' Width goes back to the full value for the shapes that follow.
                         _offsetValue2 = _bottomOffset / CDbl(Globals.Grid(i, 5))
-                        lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.Short47 / 72)
+                        lineWidth = CShort(CDbl(Globals.Grid(i, 5)) * EncoderState.PdfResolutionDpi / 72)
                         _pdfDocument.SetLineWidth(lineWidth)
                     End If
                     ' Text notes
@@ -600,16 +600,16 @@ Partial Public Class dlgPDF
                         _colorMode = CByte(Globals.Grid(i, 13))
                         _pdfDocument.SetColorStroke(_colorAlpha / 255, _colorIndex / 255, _colorMode / 255, 0)
                         cellValue = CSng(Globals.Grid(i, 7))
-                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                        coord = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         If RowTotal < LineCount Then
-                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                            coord = (CDbl(Globals.Grid(i, 7)) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                            coord = (CDbl(Globals.Grid(i, 7)) - TimingSettings.TimingTicks) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                         End If
                         posX = coord
-                        coord = (CDbl(Globals.Grid(i, 8)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
+                        coord = (CDbl(Globals.Grid(i, 8)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
                         ' Notes sit a further resolution × _contentOffsetX lower than shapes
                         ' mapped from the same sample.
-                        posY = 1 / (72 / coord) * EncoderState.Short47 + (_marginTopPx + EncoderState.Short47 * _contentOffsetX)
+                        posY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + (_marginTopPx + EncoderState.PdfResolutionDpi * _contentOffsetX)
                         noteWidth = CShort(_pdfDocument.GetUnicodeTextWidth(noteText))
                         noteHeight = CShort(_pdfDocument.GetUnicodeTextHeight(noteText))
                         ' Column 9 = 1 draws the note twice, as fill-and-stroke and then
@@ -649,7 +649,7 @@ Partial Public Class dlgPDF
                     ' points. 50 traces of 1000 over a 451.2-point plot is 22.56, stored as 23,
                     ' which spanX turns into 95.8 page units at 300 dpi.
                     halfWidth = CShort(Val(HyperbolaState.WidthValue) * Val(_tickMarkA / _rulerValue) / Val(LineCount))
-                    spanX = 1 / (72 / halfWidth) * EncoderState.Short47
+                    spanX = 1 / (72 / halfWidth) * EncoderState.PdfResolutionDpi
                     If RowTotal < LineCount Then
                         traceLimit = RowTotal
                     Else
@@ -666,7 +666,7 @@ Partial Public Class dlgPDF
                         coord = (HyperbolaState.PositionsX(i) - TimingSettings.TimingTicks) * (_tickMarkA / _rulerValue) / LineCount
                         ' posX starts spanX left of the apex and moves one page unit per step, so
                         ' it tracks the loop offset.
-                        posX = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx - spanX
+                        posX = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx - spanX
                         cellWidth = _cellWidths(i)
                         cellHeight = _cellHeights(i)
                         For imageHandle = -spanX To spanX
@@ -685,7 +685,7 @@ Partial Public Class dlgPDF
                             End If
                         Next
                         If _isHighlighted Then
-                            posX = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx - spanX
+                            posX = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx - spanX
                             For imageHandle = -spanX To spanX
                                 posX += 1
                                 factor = 1 + imageHandle ^ 2 / cellWidth ^ 2
@@ -705,14 +705,14 @@ Partial Public Class dlgPDF
                     ' readable over the image.
                     For i = 0 To HyperbolaState.LastIndex
                         coord = (HyperbolaState.PositionsX(i) - TimingSettings.TimingTicks) * (_tickMarkA / _rulerValue) / LineCount
-                        labelX = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx
-                        coord = (HyperbolaState.PositionsY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        labelY = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx - EncoderState.Short47 * _pageScale
+                        labelX = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx
+                        coord = (HyperbolaState.PositionsY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        labelY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx - EncoderState.PdfResolutionDpi * _pageScale
                         If labelY <= _marginTopPx Then
-                            labelY = _marginTopPx + textHeight + EncoderState.Short47 * _pageScale
+                            labelY = _marginTopPx + textHeight + EncoderState.PdfResolutionDpi * _pageScale
                         End If
                         If labelX + textWidth >= _marginLeftPx + _tickMarkA Then
-                            labelX = _marginLeftPx + _tickMarkA - textWidth - EncoderState.Short47 * _pageScale
+                            labelX = _marginLeftPx + _tickMarkA - textWidth - EncoderState.PdfResolutionDpi * _pageScale
                         End If
                         _pdfDocument.UseFont(fontId, 8)
                         _pdfDocument.SetColorFill(1, 1, 1, 0)
@@ -730,9 +730,9 @@ Partial Public Class dlgPDF
                 If HyperbolaState.CurrentMode = 1 Then
                     For i = 0 To HyperbolaState.LineIndex
                         coord = (HyperbolaState.LineStartX(i) - TimingSettings.TimingTicks) * (_loadStartTicks / _rulerValue) / LineCount
-                        labelX = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx
-                        coord = (HyperbolaState.LineStartY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        labelY = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx - EncoderState.Short47 * _pageLeft
+                        labelX = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx
+                        coord = (HyperbolaState.LineStartY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        labelY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx - EncoderState.PdfResolutionDpi * _pageLeft
                         _pdfDocument.UseFont(fontId, 8)
                         _pdfDocument.SetColorFill(1, 1, 1, 0)
                         _pdfDocument.DrawRectangle(labelX, labelY, textWidth, textHeight, 0)
@@ -748,13 +748,13 @@ Partial Public Class dlgPDF
                     ' while the labels are raised by _pageLeft.
                     For i = 0 To HyperbolaState.LineIndex
                         coord = (HyperbolaState.LineStartX(i) - TimingSettings.TimingTicks) * (_loadStartTicks / _rulerValue) / LineCount
-                        lineX1 = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx
-                        coord = (HyperbolaState.LineStartY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        lineY1 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx - EncoderState.Short47 * _pageScale
+                        lineX1 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx
+                        coord = (HyperbolaState.LineStartY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        lineY1 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx - EncoderState.PdfResolutionDpi * _pageScale
                         coord = (HyperbolaState.LineEndX(i) - TimingSettings.TimingTicks) * (_loadStartTicks / _rulerValue) / LineCount
-                        lineX2 = 1 / (72 / coord) * EncoderState.Short47 + _marginLeftPx
-                        coord = (HyperbolaState.LineEndY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                        lineY2 = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx - EncoderState.Short47 * _pageScale
+                        lineX2 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginLeftPx
+                        coord = (HyperbolaState.LineEndY(i) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                        lineY2 = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx - EncoderState.PdfResolutionDpi * _pageScale
                         _pdfDocument.MoveTo(lineX1, lineY1)
                         _pdfDocument.DrawLineTo(lineX2, lineY2)
                         _pdfDocument.Stroke()
@@ -769,7 +769,7 @@ Partial Public Class dlgPDF
             timeScale = _copyCount * _tickMarkB / SignalBuffers.FilterOrder
 
             ' Left ruler
-            leftAxisX = _marginLeftPx - EncoderState.Short47 * _contentHeight
+            leftAxisX = _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
             _pdfDocument.SetLineWidth(1)
             _pdfDocument.MoveTo(leftAxisX, _marginTopPx - 1)
@@ -790,55 +790,55 @@ Partial Public Class dlgPDF
                 ' Major ticks start resolution × _contentHeight above the plot top and are drawn
                 ' only to 2 units below the bottom edge. Labels stop once they would fall below
                 ' the bottom plus that offset.
-                posY = majorStep * i + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                posY = majorStep * i + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                 labelText = tickValue.ToString()
                 If posY <= _tickMarkD + 2 Then
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
                     _pdfDocument.MoveTo(leftAxisX, posY)
-                    _pdfDocument.DrawLineTo(leftAxisX - EncoderState.Short47 * _pageScale, posY)
+                    _pdfDocument.DrawLineTo(leftAxisX - EncoderState.PdfResolutionDpi * _pageScale, posY)
                     _pdfDocument.Stroke()
                     ' _pageOrientationCode = 1 adds a white grid line across the plot at each
                     ' major tick.
                     If _pageOrientationCode = 1 Then
                         _pdfDocument.SetColorStroke(1, 1, 1, 0)
-                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.Short47 * _pageScale, posY)
+                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.PdfResolutionDpi * _pageScale, posY)
                         _pdfDocument.MoveTo(leftAxisX, posY)
                         _pdfDocument.DrawLineTo(leftAxisX + _tickMarkA, posY)
                         _pdfDocument.Stroke()
                     End If
                 End If
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
-                If posY - EncoderState.Short47 * _pageWidth <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
-                    _pdfDocument.ShowTextAt(leftAxisX - EncoderState.Short47 * _previewPanX, posY - EncoderState.Short47 * _pageWidth, labelText)
+                If posY - EncoderState.PdfResolutionDpi * _pageWidth <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
+                    _pdfDocument.ShowTextAt(leftAxisX - EncoderState.PdfResolutionDpi * _previewPanX, posY - EncoderState.PdfResolutionDpi * _pageWidth, labelText)
                 End If
                 ' Minor ticks 1–4 and 6–10 are short (_contentOffsetY), and the fifth is longer
                 ' (_pageWidth). The tenth lands where the next major tick goes.
                 For tick = 1 To 4
                     tickY = minorStep * tick + posY
-                    If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                    If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(leftAxisX, tickY)
-                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.Short47 * _contentOffsetY, tickY)
+                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.PdfResolutionDpi * _contentOffsetY, tickY)
                         _pdfDocument.Stroke()
                     End If
                 Next
                 tickY = minorStep * 5 + posY
-                If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
                     _pdfDocument.MoveTo(leftAxisX, tickY)
-                    _pdfDocument.DrawLineTo(leftAxisX - EncoderState.Short47 * _pageWidth, tickY)
+                    _pdfDocument.DrawLineTo(leftAxisX - EncoderState.PdfResolutionDpi * _pageWidth, tickY)
                     _pdfDocument.Stroke()
                 End If
                 For tick = 6 To 10
                     tickY = minorStep * tick + posY
-                    If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                    If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(leftAxisX, tickY)
-                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.Short47 * _contentOffsetY, tickY)
+                        _pdfDocument.DrawLineTo(leftAxisX - EncoderState.PdfResolutionDpi * _contentOffsetY, tickY)
                         _pdfDocument.Stroke()
                     End If
                 Next
@@ -851,7 +851,7 @@ Partial Public Class dlgPDF
             ' one plot width right of the left axis.
             rightMajorStep = EncoderState.Factor18 * _tickMarkB / TimingSettings.TimingDrift
             minorStep = rightMajorStep / 10
-            rightAxisX = _marginLeftPx - EncoderState.Short47 * _contentHeight + _loadStartTicks
+            rightAxisX = _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight + _loadStartTicks
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
             _pdfDocument.SetLineWidth(1)
             _pdfDocument.MoveTo(rightAxisX, _marginTopPx - 1)
@@ -859,7 +859,7 @@ Partial Public Class dlgPDF
             _pdfDocument.Stroke()
             TimingSettings.TimingStartMonth = CShort(UBound(EncoderState.Factors06, 1))
             For i = 0 To TimingSettings.TimingStartMonth
-                posY = rightMajorStep * i + (_marginTopPx - EncoderState.Short47 * _contentHeight)
+                posY = rightMajorStep * i + (_marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                 tickValue = EncoderState.Factors06(i)
                 labelText = tickValue.ToString()
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
@@ -867,38 +867,38 @@ Partial Public Class dlgPDF
                 _pdfDocument.MoveTo(rightAxisX, posY)
                 ' The major tick is drawn only while it stays within the bottom edge plus offset;
                 ' the path is stroked either way.
-                If posY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
-                    _pdfDocument.DrawLineTo(rightAxisX + EncoderState.Short47 * _pageScale, posY)
+                If posY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
+                    _pdfDocument.DrawLineTo(rightAxisX + EncoderState.PdfResolutionDpi * _pageScale, posY)
                 End If
                 _pdfDocument.Stroke()
-                If posY - EncoderState.Short47 * _pageWidth <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
-                    _pdfDocument.ShowTextAt(rightAxisX + EncoderState.Short47 * _pageLeft, posY - EncoderState.Short47 * _pageWidth, labelText)
+                If posY - EncoderState.PdfResolutionDpi * _pageWidth <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
+                    _pdfDocument.ShowTextAt(rightAxisX + EncoderState.PdfResolutionDpi * _pageLeft, posY - EncoderState.PdfResolutionDpi * _pageWidth, labelText)
                 End If
                 For tick = 1 To 4
                     tickY = minorStep * tick + posY
-                    If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                    If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(rightAxisX, tickY)
-                        _pdfDocument.DrawLineTo(rightAxisX + EncoderState.Short47 * _contentOffsetY, tickY)
+                        _pdfDocument.DrawLineTo(rightAxisX + EncoderState.PdfResolutionDpi * _contentOffsetY, tickY)
                         _pdfDocument.Stroke()
                     End If
                 Next
                 tickY = minorStep * 5 + posY
-                If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
                     _pdfDocument.MoveTo(rightAxisX, tickY)
-                    _pdfDocument.DrawLineTo(rightAxisX + EncoderState.Short47 * _pageWidth, tickY)
+                    _pdfDocument.DrawLineTo(rightAxisX + EncoderState.PdfResolutionDpi * _pageWidth, tickY)
                     _pdfDocument.Stroke()
                 End If
                 For tick = 6 To 10
                     tickY = minorStep * tick + posY
-                    If tickY <= _tickMarkD + EncoderState.Short47 * _contentHeight Then
+                    If tickY <= _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight Then
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
                         _pdfDocument.MoveTo(rightAxisX, tickY)
-                        _pdfDocument.DrawLineTo(rightAxisX + EncoderState.Short47 * _contentOffsetY, tickY)
+                        _pdfDocument.DrawLineTo(rightAxisX + EncoderState.PdfResolutionDpi * _contentOffsetY, tickY)
                         _pdfDocument.Stroke()
                     End If
                 Next
@@ -919,20 +919,20 @@ Partial Public Class dlgPDF
             timeStep = (GeneralSettings.LastOpenTicks - GeneralSettings.LastSaveTicks) * (EncoderState.Long16 / LineCount) / 10
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
             _pdfDocument.SetLineWidth(1)
-            _pdfDocument.MoveTo(leftAxisX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-            _pdfDocument.DrawLineTo(rightAxisX, _tickMarkD + EncoderState.Short47 * _contentHeight)
+            _pdfDocument.MoveTo(leftAxisX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+            _pdfDocument.DrawLineTo(rightAxisX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
             _pdfDocument.Stroke()
             For i = 0 To 10
-                posX = i * xStep + _marginLeftPx - EncoderState.Short47 * _contentHeight
+                posX = i * xStep + _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
                 _pdfDocument.SetLineWidth(1)
-                _pdfDocument.MoveTo(posX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                _pdfDocument.DrawLineTo(posX, _tickMarkD + EncoderState.Short47 * _pageScale)
+                _pdfDocument.MoveTo(posX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                _pdfDocument.DrawLineTo(posX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageScale)
                 _pdfDocument.Stroke()
                 If _pageOrientationCode = 1 Then
                     _pdfDocument.SetColorStroke(1, 1, 1, 0)
                     _pdfDocument.MoveTo(posX, _marginTopPx)
-                    _pdfDocument.DrawLineTo(posX, _tickMarkD + EncoderState.Short47 * _contentHeight)
+                    _pdfDocument.DrawLineTo(posX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
                     _pdfDocument.Stroke()
                 End If
                 If i < 10 Then
@@ -940,34 +940,34 @@ Partial Public Class dlgPDF
                         tickX = xMinorStep * tick + posX
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
                     tickX = xMinorStep * 5 + posX
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
-                    _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                    _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.Short47 * _pageHeight)
+                    _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                    _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageHeight)
                     _pdfDocument.Stroke()
                     For tick = 6 To 10
                         tickX = xMinorStep * tick + posX
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(tickX, _tickMarkD + EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
                 End If
             Next
             lastLabelPos = 0
             TimingSettings.TimingTicks = StartLine
-            ' With Short11 = 0, labels are StartLine + i × LineCount / 10, truncated: 100, 200 …
+            ' With ScanViewMode = 0, labels are StartLine + i × LineCount / 10, truncated: 100, 200 …
             ' 1100 for StartLine 100 and 1000 traces. Otherwise they step by WindowWidth. A
             ' banner's last label is _offsetSecond.
             For i = 0 To 10
-                posX = i * xStep + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
-                If EncoderState.Short11 = 0 Then
+                posX = i * xStep + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                If EncoderState.ScanViewMode = 0 Then
                     tickValue = Fix(traceStep * i + TimingSettings.TimingTicks)
                 Else
                     tickValue = Fix(GeneralSettings.WindowWidth * i + TimingSettings.TimingTicks)
@@ -977,24 +977,24 @@ Partial Public Class dlgPDF
                         tickValue = _offsetSecond
                     End If
                 End If
-                If EncoderState.Short15 = 1 Then
+                If EncoderState.HorizontalScaleMode = 1 Then
                 Else
                     scaledValue = tickValue / EncoderState.ScansPerMeter
                 End If
-                ' With Short15 = 0 the value becomes tick × WindowHeight / ScansPerMeter, then by
-                ' Short12: 0 as is; 1 × 100; 2 × 3.2808399 (metres to feet); 3 × 39.3700787 and ×
+                ' With HorizontalScaleMode = 0 the value becomes tick × WindowHeight / ScansPerMeter, then by
+                ' LengthUnitCode: 0 as is; 1 × 100; 2 × 3.2808399 (metres to feet); 3 × 39.3700787 and ×
                 ' 3.2808399. Tick 500, ScansPerMeter 100 and WindowHeight 20 give 100, 10000 or 328.08
                 ' before formatting. A zero skips formatting.
-                If EncoderState.Short15 = 0 Then
+                If EncoderState.HorizontalScaleMode = 0 Then
                     scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight)
-                    If EncoderState.Short12 = 0 Then
+                    If EncoderState.LengthUnitCode = 0 Then
                         If scaledValue = 0 Then
                             tickValue = 0
                         Else
                             tickValue = CSng(Format(scaledValue, StringTable.DecodeString(18673)))
                         End If
                     End If
-                    If EncoderState.Short12 = 1 Then
+                    If EncoderState.LengthUnitCode = 1 Then
                         scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight) * 100
                         If scaledValue = 0 Then
                             tickValue = 0
@@ -1002,7 +1002,7 @@ Partial Public Class dlgPDF
                             tickValue = CSng(Format(scaledValue, StringTable.DecodeString(18673)))
                         End If
                     End If
-                    If EncoderState.Short12 = 2 Then
+                    If EncoderState.LengthUnitCode = 2 Then
                         If scaledValue = 0 Then
                             tickValue = 0
                         Else
@@ -1010,7 +1010,7 @@ Partial Public Class dlgPDF
                             tickValue = CSng(Format(feetValue, StringTable.DecodeString(18673)))
                         End If
                     End If
-                    If EncoderState.Short12 = 3 Then
+                    If EncoderState.LengthUnitCode = 3 Then
                         scaledValue = tickValue / (EncoderState.ScansPerMeter / GeneralSettings.WindowHeight) * 39.3700787
                         If scaledValue = 0 Then
                             tickValue = 0
@@ -1029,9 +1029,9 @@ Partial Public Class dlgPDF
                 ' A label prints only when it starts more than resolution × _pageTop past the last
                 ' printed one, so crowded labels are dropped rather than overlapping. lastLabelPos
                 ' starts at 0, so a first label nearer than that to the page edge is dropped too.
-                If posX > lastLabelPos + EncoderState.Short47 * _pageTop Then
+                If posX > lastLabelPos + EncoderState.PdfResolutionDpi * _pageTop Then
                     labelPos = CInt(posX)
-                    _pdfDocument.ShowTextAt(labelPos, _tickMarkD + EncoderState.Short47 * _pageLeft, CStr(tickValue))
+                    _pdfDocument.ShowTextAt(labelPos, _tickMarkD + EncoderState.PdfResolutionDpi * _pageLeft, CStr(tickValue))
                     lastLabelPos = labelPos
                 End If
             Next
@@ -1040,37 +1040,37 @@ Partial Public Class dlgPDF
             _pdfDocument.SetColorStroke(0, 0, 0, 0)
             ' The top ruler repeats the bottom ticks without labels.
             _pdfDocument.SetLineWidth(1)
-            _pdfDocument.MoveTo(leftAxisX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-            _pdfDocument.DrawLineTo(rightAxisX, _marginTopPx - EncoderState.Short47 * _contentHeight)
+            _pdfDocument.MoveTo(leftAxisX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+            _pdfDocument.DrawLineTo(rightAxisX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
             _pdfDocument.Stroke()
             For i = 0 To 10
-                posX = i * xStep + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                posX = i * xStep + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                 _pdfDocument.SetColorStroke(0, 0, 0, 0)
                 _pdfDocument.SetLineWidth(1)
-                _pdfDocument.MoveTo(posX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                _pdfDocument.DrawLineTo(posX, _marginTopPx - EncoderState.Short47 * _pageScale)
+                _pdfDocument.MoveTo(posX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                _pdfDocument.DrawLineTo(posX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageScale)
                 _pdfDocument.Stroke()
                 If i < 10 Then
                     For tick = 1 To 4
                         tickX = xMinorStep * tick + posX
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
                     tickX = xMinorStep * 5 + posX
                     _pdfDocument.SetColorStroke(0, 0, 0, 0)
                     _pdfDocument.SetLineWidth(1)
-                    _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                    _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.Short47 * _pageHeight)
+                    _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                    _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageHeight)
                     _pdfDocument.Stroke()
                     For tick = 6 To 10
                         tickX = xMinorStep * tick + posX
                         _pdfDocument.SetColorStroke(0, 0, 0, 0)
                         _pdfDocument.SetLineWidth(1)
-                        _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.Short47 * _contentHeight)
-                        _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.Short47 * _pageWidth)
+                        _pdfDocument.MoveTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
+                        _pdfDocument.DrawLineTo(tickX, _marginTopPx - EncoderState.PdfResolutionDpi * _pageWidth)
                         _pdfDocument.Stroke()
                     Next
                 End If
@@ -1078,15 +1078,15 @@ Partial Public Class dlgPDF
 
             ' Axis titles and captions
             axisTitle = ""
-            ' The axis title follows the same Short15/Short12 choice as the labels; any other
+            ' The axis title follows the same HorizontalScaleMode/LengthUnitCode choice as the labels; any other
             ' combination leaves it empty.
-            If EncoderState.Short15 = 0 Then
-                If EncoderState.Short12 = 0 Then
+            If EncoderState.HorizontalScaleMode = 0 Then
+                If EncoderState.LengthUnitCode = 0 Then
                     StatusMessages.StatusText = StringTable.DecodeString(15411)
                     StatusMessages.Show2()
                     axisTitle = StatusMessages.Value2
                 End If
-                If EncoderState.Short12 = 1 Then
+                If EncoderState.LengthUnitCode = 1 Then
                     StatusMessages.StatusText = StringTable.DecodeString(26968)
                     StatusMessages.Show2()
                     StatusMessages.PreviousMessage = StatusMessages.Value2
@@ -1095,12 +1095,12 @@ Partial Public Class dlgPDF
                     StatusMessages.LastMessage = StatusMessages.Value2
                     axisTitle = StatusMessages.PreviousMessage & StringTable.DecodeString(17071) & StatusMessages.LastMessage & StringTable.DecodeString(17291)
                 End If
-                If EncoderState.Short12 = 2 Then
+                If EncoderState.LengthUnitCode = 2 Then
                     StatusMessages.StatusText = StringTable.DecodeString(15426)
                     StatusMessages.Show2()
                     axisTitle = StatusMessages.Value2
                 End If
-                If EncoderState.Short12 = 3 Then
+                If EncoderState.LengthUnitCode = 3 Then
                     StatusMessages.StatusText = StringTable.DecodeString(26968)
                     StatusMessages.Show2()
                     StatusMessages.PreviousMessage = StatusMessages.Value2
@@ -1110,14 +1110,14 @@ Partial Public Class dlgPDF
                     axisTitle = StatusMessages.PreviousMessage & StringTable.DecodeString(17071) & StatusMessages.LastMessage & StringTable.DecodeString(17291)
                 End If
             End If
-            If EncoderState.Short15 = 1 Then
+            If EncoderState.HorizontalScaleMode = 1 Then
                 axisTitle = StringTable.DecodeString(57685)
             End If
             fontId = _pdfDocument.AddFont(StringTable.DecodeString(3078), False, False, False, False, PDFCreatorPilotLib.fontCharset.fcDefault)
             _pdfDocument.UseFont(fontId, 10)
-            posX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageScale
-            textTop = _tickMarkD + EncoderState.Short47 * _previewZoom
-            posY = _tickMarkD + EncoderState.Short47 * _printAreaHeight
+            posX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _pageScale
+            textTop = _tickMarkD + EncoderState.PdfResolutionDpi * _previewZoom
+            posY = _tickMarkD + EncoderState.PdfResolutionDpi * _printAreaHeight
             ' The axis title is centred between x = 0 and the page width less resolution ×
             ' _pageScale, in a band below the bottom ruler.
             _pdfDocument.ShowUnicodeTextAligned(0, textTop, posX, posY, PDFCreatorPilotLib.TextAlign.taCenter, PDFCreatorPilotLib.VerticalAlign.vaCenter, axisTitle)
@@ -1126,34 +1126,34 @@ Partial Public Class dlgPDF
             _pdfDocument.UseFont(fontId, 10)
             textWidth = CShort(_pdfDocument.GetUnicodeTextWidth(printText))
             textHeight = CShort(_pdfDocument.GetUnicodeTextHeight(printText))
-            textTop = _tickMarkD + EncoderState.Short47 * _previewZoom * 2
+            textTop = _tickMarkD + EncoderState.PdfResolutionDpi * _previewZoom * 2
             ' TextBox4 text is printed bold at the left margin, one band lower.
             _pdfDocument.ShowUnicodeTextAt(_marginLeftPx, textTop, printText)
             fontId = _pdfDocument.AddFont(StringTable.DecodeString(3078), False, False, False, False, PDFCreatorPilotLib.fontCharset.fcDefault)
             _pdfDocument.UseFont(fontId, 10)
-            ' Unit suffix for the captions, chosen by Short12; other values leave it empty.
-            If EncoderState.Short12 = 0 Then
+            ' Unit suffix for the captions, chosen by LengthUnitCode; other values leave it empty.
+            If EncoderState.LengthUnitCode = 0 Then
                 unitSuffix = StringTable.DecodeString(17071) & StatusMessages.UnitText0 & StringTable.DecodeString(17291)
             End If
-            If EncoderState.Short12 = 1 Then
+            If EncoderState.LengthUnitCode = 1 Then
                 unitSuffix = StringTable.DecodeString(17071) & StatusMessages.UnitText1 & StringTable.DecodeString(17291)
             End If
-            If EncoderState.Short12 = 2 Then
+            If EncoderState.LengthUnitCode = 2 Then
                 unitSuffix = StringTable.DecodeString(17071) & StatusMessages.UnitText2 & StringTable.DecodeString(17291)
             End If
-            If EncoderState.Short12 = 3 Then
+            If EncoderState.LengthUnitCode = 3 Then
                 unitSuffix = StringTable.DecodeString(17071) & StatusMessages.UnitText3 & StringTable.DecodeString(17291)
             End If
-            ' Short13 (left) and Short14 (right) pick the side captions. 0 and 2 use _pathTemp or
+            ' LeftRulerMode (left) and RightRulerMode (right) pick the side captions. 0 and 2 use _pathTemp or
             ' _pathBackup plus the unit suffix; 1 uses the folder or file depending on Flag11 and
             ' Flag17. Other values print nothing.
-            If EncoderState.Short13 = 0 Then
+            If EncoderState.LeftRulerMode = 0 Then
                 leftCaption = _pathTemp & StringTable.DecodeString(3773) & unitSuffix
             End If
-            If EncoderState.Short13 = 2 Then
+            If EncoderState.LeftRulerMode = 2 Then
                 leftCaption = _pathBackup & StringTable.DecodeString(3773) & unitSuffix
             End If
-            If EncoderState.Short13 = 1 Then
+            If EncoderState.LeftRulerMode = 1 Then
                 If EncoderState.Flag11 Then
                     If Not EncoderState.Flag17 Then
                         leftCaption = _pathFolder
@@ -1164,10 +1164,10 @@ Partial Public Class dlgPDF
                     leftCaption = _pathFile
                 End If
             End If
-            If EncoderState.Short14 = 0 Then
+            If EncoderState.RightRulerMode = 0 Then
                 rightCaption = _pathTemp & StringTable.DecodeString(3773) & unitSuffix
             End If
-            If EncoderState.Short14 = 1 Then
+            If EncoderState.RightRulerMode = 1 Then
                 If EncoderState.Flag11 Then
                     If Not EncoderState.Flag17 Then
                         rightCaption = _pathFolder
@@ -1178,27 +1178,27 @@ Partial Public Class dlgPDF
                     rightCaption = _pathFile
                 End If
             End If
-            If EncoderState.Short14 = 2 Then
+            If EncoderState.RightRulerMode = 2 Then
                 rightCaption = _pathBackup & StringTable.DecodeString(3773) & unitSuffix
             End If
             ' Page number, near the bottom right.
             printText = CStr(_currentPage)
-            posX = _pdfDocument.PageWidth - EncoderState.Short47 * _previewZoom
-            posY = _pdfDocument.PageHeight - EncoderState.Short47 * _pageLeft
+            posX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _previewZoom
+            posY = _pdfDocument.PageHeight - EncoderState.PdfResolutionDpi * _pageLeft
             _pdfDocument.ShowUnicodeTextAt(posX, posY, printText)
             _pdfDocument.UseFont(fontId, 10)
             captionY = _marginTopPx + _tickMarkB / 2
-            captionX = EncoderState.Short47 * _pageBottom
+            captionX = EncoderState.PdfResolutionDpi * _pageBottom
             Label7.Text = leftCaption
             ' Label7 is only used to measure the caption. Its pixel width is taken as points and
             ' scaled to page units, so 144 px at 300 dpi is 600.
-            labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
+            labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.PdfResolutionDpi)
             _pdfDocument.TextAngle = 90
             _pdfDocument.ShowUnicodeTextAt(captionX, captionY + labelOffset / 2, leftCaption)
             rightCaptionY = captionY
-            rightCaptionX = _pdfDocument.PageWidth - EncoderState.Short47 * _pageLeft
+            rightCaptionX = _pdfDocument.PageWidth - EncoderState.PdfResolutionDpi * _pageLeft
             Label7.Text = rightCaption
-            labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.Short47)
+            labelOffset = CLng(1 / (72 / Label7.Width) * EncoderState.PdfResolutionDpi)
             ' The right caption runs downward at −90° and is raised by half its length so it
             ' centres on the plot's middle, as the left caption, at +90°, is lowered by half its own.
             rightCaptionY = rightCaptionY - labelOffset / 2
@@ -1208,8 +1208,8 @@ Partial Public Class dlgPDF
             spare = StringTable.DecodeString(62709)
 
             ' Marker lines
-            If EncoderState.Short11 = 0 Then
-                ' Upper marker lines are drawn only when Short11 = 0, and the three PlotSettings
+            If EncoderState.ScanViewMode = 0 Then
+                ' Upper marker lines are drawn only when ScanViewMode = 0, and the three PlotSettings
                 ' values give the RGB colour. TopMargin 0 draws them down the full height, 1 half,
                 ' 2 a quarter, 3 an eighth. Any other value keeps the posY left by the previous
                 ' step. RightMargin picks the dash.
@@ -1250,12 +1250,12 @@ Partial Public Class dlgPDF
                     For i = 0 To CInt(markLimit - 1)
                         If UpperMarks(i) = 1 Then
                             cellValue = i + StartLine
-                            posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             If RowTotal < LineCount Then
-                                scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                                posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                                posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             End If
-                            If posX >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
+                            If posX >= _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight Then
                                 _pdfDocument.MoveTo(posX, _marginTopPx)
                                 _pdfDocument.DrawLineTo(posX, posY)
                             End If
@@ -1300,12 +1300,12 @@ Partial Public Class dlgPDF
                     For i = 0 To CInt(markLimit - 1)
                         If LowerMarks(i) = 1 Then
                             cellValue = i + StartLine
-                            posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                            posX = (cellValue - StartLine) * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             If RowTotal < LineCount Then
-                                scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                                posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                                posX = (cellValue - StartLine) * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                             End If
-                            If posX >= _marginLeftPx - EncoderState.Short47 * _contentHeight Then
+                            If posX >= _marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight Then
                                 _pdfDocument.MoveTo(posX, _marginTopPx)
                                 _pdfDocument.DrawLineTo(posX, posY)
                             End If
@@ -1335,11 +1335,11 @@ Partial Public Class dlgPDF
                             If Not (RuntimeOptions.Matrix(layer, CInt(sampleIndex)) = 0) Then
                                 cellValue = TimingSettings.TimingTicks + i
                                 If cellValue <= EncoderState.TotalTraceCount Then
-                                    posX = i * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                    posX = i * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                     If posX > _marginLeftPx And posX < _marginLeftPx + _tickMarkA Then
-                                        coord = (RuntimeOptions.Matrix(layer, CInt(sampleIndex)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.Short47 * _contentOffsetX) / (LastColumn - FirstColumn)
-                                        posY = 1 / (72 / coord) * EncoderState.Short47 + _marginTopPx
-                                        _pdfDocument.DrawCircle(posX, posY, Math.Ceiling(EncoderState.Short47 * _contentHeight))
+                                        coord = (RuntimeOptions.Matrix(layer, CInt(sampleIndex)) * ((_tickMarkD - _marginTopPx) / _rulerValue) - EncoderState.PdfResolutionDpi * _contentOffsetX) / (LastColumn - FirstColumn)
+                                        posY = 1 / (72 / coord) * EncoderState.PdfResolutionDpi + _marginTopPx
+                                        _pdfDocument.DrawCircle(posX, posY, Math.Ceiling(EncoderState.PdfResolutionDpi * _contentHeight))
                                         _pdfDocument.Fill()
                                         _pdfDocument.Stroke()
                                     End If
@@ -1355,7 +1355,7 @@ Partial Public Class dlgPDF
             If AppSettings3.IsReady Then
                 ' Position marks get their own clip to the plot, restored at the end of this
                 ' block.
-                clipWidth = _tickMarkA - EncoderState.Short47 * _contentHeight
+                clipWidth = _tickMarkA - EncoderState.PdfResolutionDpi * _contentHeight
                 clipHeight = _tickMarkB
                 clipLeft = _marginLeftPx
                 clipTop = _marginTopPx
@@ -1363,7 +1363,7 @@ Partial Public Class dlgPDF
                 _pdfDocument.DrawRectangle(clipLeft, clipTop, clipWidth, clipHeight, 0)
                 _pdfDocument.Clip()
                 fontId = _pdfDocument.AddFont(StringTable.DecodeString(3078), False, False, False, False, PDFCreatorPilotLib.fontCharset.fcDefault)
-                Dim pointSize As Single = 8 / EncoderState.Short47 * 72
+                Dim pointSize As Single = 8 / EncoderState.PdfResolutionDpi * 72
                 _pdfDocument.UseFont(fontId, 8)
                 ' Marks are drawn only while recording or logging, in the _spacingE/F/G colour, at
                 ' each trace whose Timestamps entry is 1.
@@ -1397,10 +1397,10 @@ Partial Public Class dlgPDF
                             hasLabel = False
                             If AppSettings3.Timestamps(CInt(cellValue)) = 1 Then
                                 _pdfDocument.TextAngle = 90
-                                posX = i * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                posX = i * _tickMarkA / LineCount + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 If RowTotal < LineCount Then
-                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.Short47)
-                                    posX = i * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.Short47 * _contentHeight)
+                                    scaledWidth = CLng(1 / (72 / videoWidth) * EncoderState.PdfResolutionDpi)
+                                    posX = i * (scaledWidth / _rulerValue) / RowTotal + (_marginLeftPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                 End If
                                 ' Range 0 hangs the mark from the top edge; Range 1 raises it from
                                 ' the bottom. Its length is Label10's pixel width × 1.05 to 1.35
@@ -1411,10 +1411,10 @@ Partial Public Class dlgPDF
                                     posY = Math.Floor(_tickMarkB / AppSettings3.Tolerance + _marginTopPx)
                                     _pdfDocument.MoveTo(posX, _marginTopPx)
                                     If AppSettings3.ChannelMode = 1 Then
-                                        posY = Label10.Width * 1.05 * EncoderState.Short47 / 72 + _marginTopPx - EncoderState.Short47 * _contentHeight
+                                        posY = Label10.Width * 1.05 * EncoderState.PdfResolutionDpi / 72 + _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight
                                     End If
                                     If AppSettings3.ChannelMode = 0 Then
-                                        posY = Label10.Width * 1.32 * EncoderState.Short47 / 72 + _marginTopPx - EncoderState.Short47 * _contentHeight
+                                        posY = Label10.Width * 1.32 * EncoderState.PdfResolutionDpi / 72 + _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight
                                     End If
                                     _pdfDocument.DrawLineTo(posX, posY)
                                     _pdfDocument.Stroke()
@@ -1423,10 +1423,10 @@ Partial Public Class dlgPDF
                                     _pdfDocument.SetColorStroke(_spacingE, _spacingF, _spacingG, 0)
                                     _pdfDocument.SetLineWidth(1)
                                     If AppSettings3.ChannelMode = 1 Then
-                                        posY = (_marginTopPx + _tickMarkB) - Label10.Width * 1.2 * EncoderState.Short47 / 72
+                                        posY = (_marginTopPx + _tickMarkB) - Label10.Width * 1.2 * EncoderState.PdfResolutionDpi / 72
                                     End If
                                     If AppSettings3.ChannelMode = 0 Then
-                                        posY = (_marginTopPx + _tickMarkB) - Label10.Width * 1.35 * EncoderState.Short47 / 72
+                                        posY = (_marginTopPx + _tickMarkB) - Label10.Width * 1.35 * EncoderState.PdfResolutionDpi / 72
                                     End If
                                     _pdfDocument.MoveTo(posX, _marginTopPx + _tickMarkB)
                                     _pdfDocument.DrawLineTo(posX, posY)
@@ -1479,10 +1479,10 @@ Partial Public Class dlgPDF
                                     If _statusText <> StringTable.DecodeString(12172) Then
                                         If AppSettings3.Range = 0 Then
                                             If AppSettings3.ChannelMode = 0 Then
-                                                labelOffset = CLng(Label10.Width * 1.35 * EncoderState.Short47 / 72 + _marginTopPx - EncoderState.Short47 * _contentHeight)
+                                                labelOffset = CLng(Label10.Width * 1.35 * EncoderState.PdfResolutionDpi / 72 + _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                             End If
                                             If AppSettings3.ChannelMode = 1 Then
-                                                labelOffset = CLng(Label10.Width * 1.15 * EncoderState.Short47 / 72 + _marginTopPx - EncoderState.Short47 * _contentHeight)
+                                                labelOffset = CLng(Label10.Width * 1.15 * EncoderState.PdfResolutionDpi / 72 + _marginTopPx - EncoderState.PdfResolutionDpi * _contentHeight)
                                             End If
                                             ' The two text lines stand side by side, rotated 90°.
                                             ' _helpText starts 0.8 Label10 heights left of the
@@ -1495,7 +1495,7 @@ Partial Public Class dlgPDF
                                         End If
                                         If AppSettings3.Range = 1 Then
                                             Label10.Width = CInt(_helpText)
-                                            posY = _tickMarkD - 5 * EncoderState.Short47 / 72
+                                            posY = _tickMarkD - 5 * EncoderState.PdfResolutionDpi / 72
                                             posX = posX - Label10.Height * 0.75 * _rulerValue
                                             _pdfDocument.ShowTextAt(posX, posY, _helpText)
                                             posX = posX + Label10.Height * 0.95 * _rulerValue

@@ -6,8 +6,8 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Dialog showing one palette preview for each of eight layers. Selection state lives in shared
-''' EncoderState fields: Short30 is the selected layer (1 to 8), PaletteLayer1Name to PaletteLayer8Name are the layers'
-''' file names, Short22 to Short29 are their per-layer numbers, and ActivePaletteFilePath is the full path of the
+''' EncoderState fields: SelectedPaletteSlot is the selected layer (1 to 8), PaletteLayer1Name to PaletteLayer8Name are the layers'
+''' file names, Palette1Transform to Palette8Transform are their per-layer numbers, and ActivePaletteFilePath is the full path of the
 ''' selected file.
 ''' </summary>
 Public Class dlgPalette
@@ -96,20 +96,20 @@ Public Class dlgPalette
         ' For example, Palette1Box at (19, 22), 142 × 20, gives a frame at (17, 20), 146 × 24.
         PictureBox1.Height = Palette1Box.Height + 4
         PictureBox1.Width = Palette1Box.Width + 4
-        ' Short30 is set from whichever layer's file name equals SelectedPaletteName, and if several match, the
-        ' last one wins. If none matches, Short30 keeps its old value and the frame stays where
+        ' SelectedPaletteSlot is set from whichever layer's file name equals SelectedPaletteName, and if several match, the
+        ' last one wins. If none matches, SelectedPaletteSlot keeps its old value and the frame stays where
         ' the designer placed it, near the eighth box.
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name Then EncoderState.Short30 = 1 : PictureBox1.Top = Palette1Box.Top - 2 : PictureBox1.Left = Palette1Box.Left - 2
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name Then EncoderState.Short30 = 2 : PictureBox1.Top = Palette2Box.Top - 2 : PictureBox1.Left = Palette2Box.Left - 2
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name Then EncoderState.Short30 = 3 : PictureBox1.Top = Palette3Box.Top - 2 : PictureBox1.Left = Palette3Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short24)
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name Then EncoderState.Short30 = 4 : PictureBox1.Top = Palette4Box.Top - 2 : PictureBox1.Left = Palette4Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short25)
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name Then EncoderState.Short30 = 5 : PictureBox1.Top = Palette5Box.Top - 2 : PictureBox1.Left = Palette5Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short26)
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name Then EncoderState.Short30 = 6 : PictureBox1.Top = Palette6Box.Top - 2 : PictureBox1.Left = Palette6Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short27)
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name Then EncoderState.Short30 = 7 : PictureBox1.Top = Palette7Box.Top - 2 : PictureBox1.Left = Palette7Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short28)
-        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name Then EncoderState.Short30 = 8 : PictureBox1.Top = Palette8Box.Top - 2 : PictureBox1.Left = Palette8Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Short29)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name Then EncoderState.SelectedPaletteSlot = 1 : PictureBox1.Top = Palette1Box.Top - 2 : PictureBox1.Left = Palette1Box.Left - 2
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name Then EncoderState.SelectedPaletteSlot = 2 : PictureBox1.Top = Palette2Box.Top - 2 : PictureBox1.Left = Palette2Box.Left - 2
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name Then EncoderState.SelectedPaletteSlot = 3 : PictureBox1.Top = Palette3Box.Top - 2 : PictureBox1.Left = Palette3Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette3Transform)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name Then EncoderState.SelectedPaletteSlot = 4 : PictureBox1.Top = Palette4Box.Top - 2 : PictureBox1.Left = Palette4Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette4Transform)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name Then EncoderState.SelectedPaletteSlot = 5 : PictureBox1.Top = Palette5Box.Top - 2 : PictureBox1.Left = Palette5Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette5Transform)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name Then EncoderState.SelectedPaletteSlot = 6 : PictureBox1.Top = Palette6Box.Top - 2 : PictureBox1.Left = Palette6Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette6Transform)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name Then EncoderState.SelectedPaletteSlot = 7 : PictureBox1.Top = Palette7Box.Top - 2 : PictureBox1.Left = Palette7Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette7Transform)
+        If EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name Then EncoderState.SelectedPaletteSlot = 8 : PictureBox1.Top = Palette8Box.Top - 2 : PictureBox1.Left = Palette8Box.Left - 2 : StatusLabel.Text = strT & " " & CStr(EncoderState.Palette8Transform)
         ' Layers 1 and 2 set no status text above, so for them, or when nothing matched, the label
-        ' falls back to Short31.
-        If StatusLabel.Text = "" Then StatusLabel.Text = strT & " " & CStr(EncoderState.Short31)
+        ' falls back to PaletteTransform.
+        If StatusLabel.Text = "" Then StatusLabel.Text = strT & " " & CStr(EncoderState.PaletteTransform)
 
         ' This must stay after the eight DrawBMP_Paletter calls, which each overwrite ActivePaletteFilePath. It
         ' puts ActivePaletteFilePath back to the currently selected palette.
@@ -122,15 +122,15 @@ Public Class dlgPalette
         ' Any failure in the redraw calls is ignored and the rest still run, so the cursor is
         ' always reset at the end.
         On Error Resume Next
-        StatusLabel.Text = strT & " " & CStr(EncoderState.Short31)
+        StatusLabel.Text = strT & " " & CStr(EncoderState.PaletteTransform)
         ' Only MainForm and RealMulti owners are redrawn. For any other ActiveScanForm, only the status
         ' label changes.
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim f1 As MainForm = EncoderState.ActiveScanForm
-            ' A nonzero Short31 means the layer's palette file is regenerated through
+            ' A nonzero PaletteTransform means the layer's palette file is regenerated through
             ' DecodeLayerFiles. With zero, the existing file in ActivePaletteFilePath is only redrawn.
-            If EncoderState.Short31 <> 0 Then
-                f1.lblTrN.Text = CStr(EncoderState.Short31)
+            If EncoderState.PaletteTransform <> 0 Then
+                f1.lblTrN.Text = CStr(EncoderState.PaletteTransform)
                 f1.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 Call DecodeLayerFiles() 'Новая Прорисовка палитры
                 f1.RedrawPalBMP()
@@ -148,8 +148,8 @@ Public Class dlgPalette
             End If
         End If
         If TypeOf EncoderState.ActiveScanForm Is RealMulti Then
-            If EncoderState.Short31 <> 0 Then
-                My.Forms.RealMultiView.lblTrN.Text = CStr(EncoderState.Short31)
+            If EncoderState.PaletteTransform <> 0 Then
+                My.Forms.RealMultiView.lblTrN.Text = CStr(EncoderState.PaletteTransform)
                 My.Forms.RealMultiView.lblPalette.Text = EncoderState.ActivePaletteFilePath
                 Call DecodeLayerFiles() 'Новая Прорисовка палитры
             Else
@@ -164,25 +164,25 @@ Public Class dlgPalette
     End Sub
 
     ''' <summary>
-    ''' Short31 is refreshed from the selected layer's number before anything is written. Nothing is
+    ''' PaletteTransform is refreshed from the selected layer's number before anything is written. Nothing is
     ''' regenerated or redrawn when that number is zero.
     ''' </summary>
     Private Sub DecodeLayerFiles()
 
-        If EncoderState.Short30 = 1 Then EncoderState.Short31 = EncoderState.Short22
-        If EncoderState.Short30 = 2 Then EncoderState.Short31 = EncoderState.Short23
-        If EncoderState.Short30 = 3 Then EncoderState.Short31 = EncoderState.Short24
-        If EncoderState.Short30 = 4 Then EncoderState.Short31 = EncoderState.Short25
-        If EncoderState.Short30 = 5 Then EncoderState.Short31 = EncoderState.Short26
-        If EncoderState.Short30 = 6 Then EncoderState.Short31 = EncoderState.Short27
-        If EncoderState.Short30 = 7 Then EncoderState.Short31 = EncoderState.Short28
-        If EncoderState.Short30 = 8 Then EncoderState.Short31 = EncoderState.Short29
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.PaletteTransform = EncoderState.Palette1Transform
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.PaletteTransform = EncoderState.Palette2Transform
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.PaletteTransform = EncoderState.Palette3Transform
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.PaletteTransform = EncoderState.Palette4Transform
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.PaletteTransform = EncoderState.Palette5Transform
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.PaletteTransform = EncoderState.Palette6Transform
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.PaletteTransform = EncoderState.Palette7Transform
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.PaletteTransform = EncoderState.Palette8Transform
 
         ''''ЗАПИСЬ ПАЛЕТ В ПЕРЕМЕННЫЕ
         Call PaletteCodec.WriteHeaderFile()
         Call PaletteCodec.SelectFilePath()
         Call PaletteCodec.ReadPaletteData()
-        If EncoderState.Short31 <> 0 Then
+        If EncoderState.PaletteTransform <> 0 Then
             PaletteCodec.LoadedFilePath = EncoderState.ActivePaletteFilePath
             Call PaletteCodec.BuildRowTables()
 
@@ -280,18 +280,18 @@ Public Class dlgPalette
     End Sub
 
     ''' <summary>
-    ''' Short31 is set before ApplyChanges, which branches on it. With zero the file is taken from
+    ''' PaletteTransform is set before ApplyChanges, which branches on it. With zero the file is taken from
     ''' the palette folder by name; otherwise the path is built from InstallFolder, the decoded string and
     ''' that number. The other seven click handlers follow the same pattern.
     ''' </summary>
     Private Sub Palette1Box_Click(sender As Object, e As EventArgs) Handles Palette1Box.Click
-        EncoderState.Short30 = 1
+        EncoderState.SelectedPaletteSlot = 1
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer1Name
-        EncoderState.Short31 = EncoderState.Short22
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette1Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer1Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer1Name
         End If
         PictureBox1.Top = Palette1Box.Top - 2
         PictureBox1.Left = Palette1Box.Left - 2
@@ -299,13 +299,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette2Box_Click(sender As Object, e As EventArgs) Handles Palette2Box.Click
-        EncoderState.Short30 = 2
+        EncoderState.SelectedPaletteSlot = 2
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer2Name
-        EncoderState.Short31 = EncoderState.Short23
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette2Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer2Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer2Name
         End If
         PictureBox1.Top = Palette2Box.Top - 2
         PictureBox1.Left = Palette2Box.Left - 2
@@ -313,13 +313,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette3Box_Click(sender As Object, e As EventArgs) Handles Palette3Box.Click
-        EncoderState.Short30 = 3
+        EncoderState.SelectedPaletteSlot = 3
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer3Name
-        EncoderState.Short31 = EncoderState.Short24
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette3Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer3Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer3Name
         End If
         PictureBox1.Top = Palette3Box.Top - 2
         PictureBox1.Left = Palette3Box.Left - 2
@@ -327,13 +327,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette4Box_Click(sender As Object, e As EventArgs) Handles Palette4Box.Click
-        EncoderState.Short30 = 4
+        EncoderState.SelectedPaletteSlot = 4
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer4Name
-        EncoderState.Short31 = EncoderState.Short25
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette4Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer4Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer4Name
         End If
         PictureBox1.Top = Palette4Box.Top - 2
         PictureBox1.Left = Palette4Box.Left - 2
@@ -341,13 +341,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette5Box_Click(sender As Object, e As EventArgs) Handles Palette5Box.Click
-        EncoderState.Short30 = 5
+        EncoderState.SelectedPaletteSlot = 5
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer5Name
-        EncoderState.Short31 = EncoderState.Short26
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette5Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer5Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer5Name
         End If
         PictureBox1.Top = Palette5Box.Top - 2
         PictureBox1.Left = Palette5Box.Left - 2
@@ -355,13 +355,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette6Box_Click(sender As Object, e As EventArgs) Handles Palette6Box.Click
-        EncoderState.Short30 = 6
+        EncoderState.SelectedPaletteSlot = 6
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer6Name
-        EncoderState.Short31 = EncoderState.Short27
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette6Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer6Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer6Name
         End If
         PictureBox1.Top = Palette6Box.Top - 2
         PictureBox1.Left = Palette6Box.Left - 2
@@ -369,13 +369,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette7Box_Click(sender As Object, e As EventArgs) Handles Palette7Box.Click
-        EncoderState.Short30 = 7
+        EncoderState.SelectedPaletteSlot = 7
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer7Name
-        EncoderState.Short31 = EncoderState.Short28
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette7Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer7Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer7Name
         End If
         PictureBox1.Top = Palette7Box.Top - 2
         PictureBox1.Left = Palette7Box.Left - 2
@@ -383,13 +383,13 @@ Public Class dlgPalette
     End Sub
 
     Private Sub Palette8Box_Click(sender As Object, e As EventArgs) Handles Palette8Box.Click
-        EncoderState.Short30 = 8
+        EncoderState.SelectedPaletteSlot = 8
         EncoderState.SelectedPaletteName = EncoderState.PaletteLayer8Name
-        EncoderState.Short31 = EncoderState.Short29
-        If EncoderState.Short31 = 0 Then
+        EncoderState.PaletteTransform = EncoderState.Palette8Transform
+        If EncoderState.PaletteTransform = 0 Then
             EncoderState.ActivePaletteFilePath = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
         Else
-            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.Short31) & EncoderState.PaletteLayer8Name
+            EncoderState.ActivePaletteFilePath = EncoderState.InstallFolder & StringTable.DecodeString(12877) & CStr(EncoderState.PaletteTransform) & EncoderState.PaletteLayer8Name
         End If
         PictureBox1.Top = Palette8Box.Top - 2
         PictureBox1.Left = Palette8Box.Left - 2
@@ -681,16 +681,16 @@ Public Class dlgPalette
         EncoderState.ActivePaletteFilePath = strN
         EncoderState.SelectedPaletteName = My.Computer.FileSystem.GetName(strN)
 
-        ' Only the selected layer's name slot takes the new file. Its per-layer number (Short22 to
-        ' Short29) is not changed here.
-        If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory
-        If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory
-        If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory
-        If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory
-        If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory
-        If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory
-        If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory
-        If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory
+        ' Only the selected layer's name slot takes the new file. Its per-layer number (Palette1Transform to
+        ' Palette8Transform) is not changed here.
+        If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory
+        If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory
 
         ' GorBMPNew reads EncoderState.Text36, which is the file as picked, not the copy in the
         ' palette folder.
@@ -702,13 +702,13 @@ Public Class dlgPalette
         Dim strF, strN, dlgDirectory As String
         Dim ibrush() As Byte = New Byte(10) {}
 
-        ' The loop uses Short30 as its counter because GorBMPNew dispatches on it. PalNum keeps
+        ' The loop uses SelectedPaletteSlot as its counter because GorBMPNew dispatches on it. PalNum keeps
         ' the layer that was selected before the loop and is used below to build the name.
-        PalNum = EncoderState.Short30
+        PalNum = EncoderState.SelectedPaletteSlot
 
         For PallNu As Short = 1 To 8 Step 1
 
-            EncoderState.Short30 = PallNu
+            EncoderState.SelectedPaletteSlot = PallNu
             namber = EncoderState.InstallFolder & StringTable.DecodeString(77070) & CStr(PallNu) & ".RIFF"
             EncoderState.Text36 = namber
 
@@ -734,14 +734,14 @@ Public Class dlgPalette
 
             ' Restoring also zeroes each layer's number, so a later click on that box takes its
             ' file from the palette folder by name rather than building the numbered path.
-            If EncoderState.Short30 = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory : EncoderState.Short22 = 0
-            If EncoderState.Short30 = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory : EncoderState.Short23 = 0
-            If EncoderState.Short30 = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory : EncoderState.Short24 = 0
-            If EncoderState.Short30 = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory : EncoderState.Short25 = 0
-            If EncoderState.Short30 = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory : EncoderState.Short26 = 0
-            If EncoderState.Short30 = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory : EncoderState.Short27 = 0
-            If EncoderState.Short30 = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory : EncoderState.Short28 = 0
-            If EncoderState.Short30 = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory : EncoderState.Short29 = 0
+            If EncoderState.SelectedPaletteSlot = 1 Then EncoderState.PaletteLayer1Name = dlgDirectory : EncoderState.Palette1Transform = 0
+            If EncoderState.SelectedPaletteSlot = 2 Then EncoderState.PaletteLayer2Name = dlgDirectory : EncoderState.Palette2Transform = 0
+            If EncoderState.SelectedPaletteSlot = 3 Then EncoderState.PaletteLayer3Name = dlgDirectory : EncoderState.Palette3Transform = 0
+            If EncoderState.SelectedPaletteSlot = 4 Then EncoderState.PaletteLayer4Name = dlgDirectory : EncoderState.Palette4Transform = 0
+            If EncoderState.SelectedPaletteSlot = 5 Then EncoderState.PaletteLayer5Name = dlgDirectory : EncoderState.Palette5Transform = 0
+            If EncoderState.SelectedPaletteSlot = 6 Then EncoderState.PaletteLayer6Name = dlgDirectory : EncoderState.Palette6Transform = 0
+            If EncoderState.SelectedPaletteSlot = 7 Then EncoderState.PaletteLayer7Name = dlgDirectory : EncoderState.Palette7Transform = 0
+            If EncoderState.SelectedPaletteSlot = 8 Then EncoderState.PaletteLayer8Name = dlgDirectory : EncoderState.Palette8Transform = 0
 
             Call GorBMPNew()
 
@@ -1307,16 +1307,16 @@ Public Class dlgPalette
 
         Paletter.Palette = palette
 
-        ' Short30 selects the single layer whose box and file are replaced, and a value outside 1
+        ' SelectedPaletteSlot selects the single layer whose box and file are replaced, and a value outside 1
         ' to 8 changes nothing.
-        If EncoderState.Short30 = 1 Then Palette1Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
-        If EncoderState.Short30 = 2 Then Palette2Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
-        If EncoderState.Short30 = 3 Then Palette3Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
-        If EncoderState.Short30 = 4 Then Palette4Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
-        If EncoderState.Short30 = 5 Then Palette5Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
-        If EncoderState.Short30 = 6 Then Palette6Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
-        If EncoderState.Short30 = 7 Then Palette7Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
-        If EncoderState.Short30 = 8 Then Palette8Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
+        If EncoderState.SelectedPaletteSlot = 1 Then Palette1Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer1Name
+        If EncoderState.SelectedPaletteSlot = 2 Then Palette2Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer2Name
+        If EncoderState.SelectedPaletteSlot = 3 Then Palette3Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer3Name
+        If EncoderState.SelectedPaletteSlot = 4 Then Palette4Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer4Name
+        If EncoderState.SelectedPaletteSlot = 5 Then Palette5Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer5Name
+        If EncoderState.SelectedPaletteSlot = 6 Then Palette6Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer6Name
+        If EncoderState.SelectedPaletteSlot = 7 Then Palette7Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer7Name
+        If EncoderState.SelectedPaletteSlot = 8 Then Palette8Box.Image = Paletter : pathC = PaletteAssets.TempFileName & EncoderState.PaletteLayer8Name
         ' The layer's file takes the palette itself, in the layout its readers take (24-byte header,
         ' then red, green, blue and a spare byte per entry), which a saved preview image would not
         ' keep. A palette drawn from that very file stays as it is.

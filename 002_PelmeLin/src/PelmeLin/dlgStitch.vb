@@ -21,7 +21,7 @@ Public Class dlgStitch
 
     ''' <summary>
     ''' The open file's name, path and metrics must be copied here. Button2_Click clears WorkFilePath and
-    ''' OpenedFilePath, and loading the second file rewrites SampleCount, TimeRangeNs, Short05 and TotalTraceCount.
+    ''' OpenedFilePath, and loading the second file rewrites SampleCount, TimeRangeNs, SampleBitDepth and TotalTraceCount.
     ''' </summary>
     Private Sub dlgStitch_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         rtForm()
@@ -52,7 +52,7 @@ Public Class dlgStitch
 
         samplesOriginal = CShort(EncoderState.SampleCount)
         dzOriginal = EncoderState.TimeRangeNs
-        ntracesOriginal = EncoderState.Short05
+        ntracesOriginal = EncoderState.SampleBitDepth
         tracesOriginal = EncoderState.TotalTraceCount
 
     End Sub
@@ -337,7 +337,7 @@ Public Class dlgStitch
                 ' dz is rounded by a round-trip through text. Format and CSng both use the current
                 ' culture, so they agree on the decimal separator.
                 dzTemp = CSng(Format(EncoderState.TimeRangeNs, StringTable.DecodeString(20620)))
-                ntracesTemp = EncoderState.Short05
+                ntracesTemp = EncoderState.SampleBitDepth
                 tracesTemp = EncoderState.TotalTraceCount
 
                 ' ReadOnlyCopyPath is non-empty only when a read-only copy was made, so the copy is deleted

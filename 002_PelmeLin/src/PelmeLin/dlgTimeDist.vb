@@ -58,7 +58,7 @@ Public Class dlgTimeDist
                 ctrl.Text = StatusMessages.Value2
             End If
         Next
-        If Short12 = 0 Or Short12 = 1 Then
+        If LengthUnitCode = 0 Or LengthUnitCode = 1 Then
             StatusMessages.StatusText = "Distance or time for scan"
         Else
             StatusMessages.StatusText = "Distanza o tempo per scan"
@@ -320,7 +320,7 @@ Public Class dlgTimeDist
 
     Private Sub OpenRawData()
         ' 16 selects the branch in SaveNfilter that clamps samples to ±32767 without scaling.
-        Short05 = 16
+        SampleBitDepth = 16
         SF.Filter = "Filtered DZT files(*.dztf)|*.dztf"
         ' On cancel nothing is saved or reopened, and the caller still closes the dialog.
         If SF.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -487,7 +487,7 @@ Public Class dlgTimeDist
             End If
             FileGet(NLin2, ArrPr, NLoc)
             'da dft a short
-            If Short05 = 32 Then
+            If SampleBitDepth = 32 Then
                 Dim x As Single
 
                 ' Scales so that AmplitudeMax maps to 32767. Every branch clamps to ±32767, so -32768
@@ -501,7 +501,7 @@ Public Class dlgTimeDist
                     ArrDataI(n) = NumR
                 Next
             End If
-            If Short05 = 16 Then
+            If SampleBitDepth = 16 Then
 
                 For n = 0 To (App.Globals.SampleCount - 1)
 
@@ -511,7 +511,7 @@ Public Class dlgTimeDist
                     ArrDataI(n) = NumR
                 Next
             End If
-            If Short05 = 8 Then
+            If SampleBitDepth = 8 Then
                 For n = 0 To (App.Globals.SampleCount - 1)
 
                     ' 8-bit range: 127 maps to 32767.
