@@ -297,7 +297,7 @@ Partial Public Class CustomReport
 #End Region
 #Region "Nomechanie layerov"
 
-    Private Sub lstColor_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstColor.Click
+    Private Sub lstColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstColor.Click
         ' Any error, such as an index outside Names, ends the handler silently.
         On Error GoTo er
         Dim ii As Short
@@ -307,7 +307,7 @@ Partial Public Class CustomReport
 er:
     End Sub
 
-    Private Sub Placeholder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstColor.SelectedIndexChanged
+    Private Sub lstColor_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstColor.SelectedIndexChanged
     End Sub
 
     Private Sub Placeholder2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -599,7 +599,7 @@ Public Class ImportGPS
     End Sub
 
 
-    Private Sub changeAllTitel3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ImportGPS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Button1.Enabled = True
         optFirstM.Enabled = True

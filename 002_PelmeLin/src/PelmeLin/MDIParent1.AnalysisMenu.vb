@@ -119,7 +119,7 @@ Partial Public Class MDIParent1
         App.Globals.Flag31 = False
     End Sub
 
-    Private Sub OpenSettingsDialog2(sender As System.Object, e As System.EventArgs) Handles tsCoordinats.Click
+    Private Sub ShowGpsPositionDialog(sender As System.Object, e As System.EventArgs) Handles tsCoordinats.Click
         App.Globals.ActiveScanForm = Me.ActiveMdiChild
         If TypeOf App.Globals.ActiveScanForm Is MainForm Then
             Dim child As MainForm = CType(App.Globals.ActiveScanForm, MainForm)

@@ -35,7 +35,7 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OpenSettingsDialog(sender As Object, e As System.EventArgs) Handles btnReporter.Click
+    Private Sub ShowCustomReport(sender As Object, e As System.EventArgs) Handles btnReporter.Click
         EncoderState.ActiveScanForm = ActiveMdiChild
 
         Dim drs As System.Windows.Forms.DialogResult

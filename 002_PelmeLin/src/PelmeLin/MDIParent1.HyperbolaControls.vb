@@ -169,7 +169,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnEmptyEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
+    Private Sub AmplitudeTrackBar_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
         Handles AmplitudeTrackBar.LostFocus
 
     End Sub

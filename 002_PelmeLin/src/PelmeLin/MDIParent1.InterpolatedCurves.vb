@@ -280,7 +280,7 @@ Namespace PelmeLin
         ''' <summary>
         ''' Clearing the flag lets the next text change drive the slider again.
         ''' </summary>
-        Private Sub OnTrackMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtSpeed.MouseDown
+        Private Sub OnSpeedMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtSpeed.MouseDown
             _isFftEnabled = False
         End Sub
 

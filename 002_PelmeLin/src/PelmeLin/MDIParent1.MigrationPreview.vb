@@ -32,7 +32,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnActiveChildChangedVelocity(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VelocityAnalysisToolStripMenuItem1.Click
+    Private Sub OnVelocityAnalysisMenuClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VelocityAnalysisToolStripMenuItem1.Click
 
         EncoderState.ActiveScanForm = Me.ActiveMdiChild
 

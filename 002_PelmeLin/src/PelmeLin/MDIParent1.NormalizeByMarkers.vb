@@ -315,7 +315,7 @@ err_:
     End Sub
 
     Private Sub OnFirstMenuClick(sender As Object, e As EventArgs) Handles SkipToolStripMenuItem.Click
-        ShowSettingsDialog2()
+        ShowSkipDialog()
     End Sub
 
     Private Sub OnSecondMenuClick(sender As Object, e As EventArgs)
@@ -323,14 +323,14 @@ err_:
     End Sub
 
     Private Sub OnThirdMenuClick(sender As Object, e As EventArgs) Handles JoinToolStripMenuItem.Click
-        ShowSettingsDialog(sender, e)
+        ShowBas1907Dialog(sender, e)
     End Sub
 
     Private Sub OnFourthMenuClick(sender As Object, e As EventArgs) Handles CutToolStripMenuItem.Click, btnCut.Click
         ActivateCutMode()
     End Sub
 
-    Private Sub OnCropButtonClick(sender As Object, e As EventArgs) Handles CropToolStripMenuItem.Click
+    Private Sub OnCropMenuClick(sender As Object, e As EventArgs) Handles CropToolStripMenuItem.Click
         ActiveScanForm = ActiveMdiChild
         ' Cut and crop are exclusive, so cut is unchecked before crop is checked.
         If btnCut.Checked Then btnCut.Checked = False

@@ -245,7 +245,7 @@ EndIt:
         If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
-    Private Sub OnMouseUpdateRename(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ProjectToolStripMenuItem.MouseDown
+    Private Sub UpdateRenameOnMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ProjectToolStripMenuItem.MouseDown
         ' ShowGrid is set to True at the end of ShowTreeView, so renaming stays disabled until the
         ' tree view has been loaded.
         If ShowGrid Then
@@ -255,7 +255,7 @@ EndIt:
         End If
     End Sub
 
-    Private Sub OnSettingsDialogClick()
+    Private Sub ShowEnvelopeDialog()
         ActiveScanForm = Me.ActiveMdiChild
         If TypeOf ActiveScanForm Is MainForm Then
             Dim Frm As MainForm = DirectCast(ActiveScanForm, MainForm)
@@ -265,8 +265,8 @@ EndIt:
         End If
     End Sub
 
-    Private Sub OnSettingsMenuClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsEnvelope.Click, EnvelopeToolStripMenuItem.Click
-        OnSettingsDialogClick()
+    Private Sub OnEnvelopeClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsEnvelope.Click, EnvelopeToolStripMenuItem.Click
+        ShowEnvelopeDialog()
     End Sub
     ''' <summary>
     ''' Runs DoEnvelope twice: _envelopePass is False during the first call and True during the

@@ -475,7 +475,7 @@ Partial Public Class MDIParent1
     End Sub
 
 
-    Private Sub ShowSettingsDialog2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayersSettings_b.Click
+    Private Sub ShowLayerSettings(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayersSettings_b.Click
 
         EncoderState.ActiveScanForm = ActiveMdiChild
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then

@@ -388,14 +388,14 @@ Partial Class MDIParent1
 
 
     Private Sub OnSettingsMenuClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tbSkip.Click
-        ShowSettingsDialog2()
+        ShowSkipDialog()
     End Sub
 
     ''' <summary>
     ''' This does nothing unless the active child is a MainForm. Global settings and WorkFilePath are
     ''' refreshed from that child before the modal dialog opens.
     ''' </summary>
-    Private Sub ShowSettingsDialog2()
+    Private Sub ShowSkipDialog()
         EncoderState.ActiveScanForm = Me.ActiveMdiChild
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim child As MainForm = EncoderState.ActiveScanForm
@@ -421,7 +421,7 @@ Partial Class MDIParent1
     End Sub
 
 
-    Private Sub OnCropButtonClick2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCrop.Click
+    Private Sub OnCropButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCrop.Click
         EncoderState.ActiveScanForm = Me.ActiveMdiChild
         ' Cut and crop modes exclude each other, so the cut button is cleared before cropping
         ' starts.

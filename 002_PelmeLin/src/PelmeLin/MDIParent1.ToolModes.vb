@@ -411,7 +411,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAS1907.Click
+    Private Sub ShowBas1907Dialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAS1907.Click
         Dim result As DialogResult = My.Forms.BAS1907_dlg.ShowDialog()
 
     End Sub

@@ -8,7 +8,7 @@ Partial Public Class MDIParent1
     ''' Handles the 30% item. The 40 to 90% handlers below repeat this body, with only the menu item
     ''' and the value changed.
     ''' </summary>
-    Private Sub OnZoom30Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency30MenuItem.Click
+    Private Sub SetTransparency30(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency30MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         ' This check runs after DisactLayers and DoneHyperbola, so those still happen when the
@@ -65,7 +65,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom40Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency40MenuItem.Click
+    Private Sub SetTransparency40(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency40MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
@@ -113,7 +113,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom50Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency50MenuItem.Click
+    Private Sub SetTransparency50(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency50MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
@@ -160,7 +160,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom60Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency60MenuItem.Click
+    Private Sub SetTransparency60(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency60MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
@@ -207,7 +207,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom70Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency70MenuItem.Click
+    Private Sub SetTransparency70(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency70MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
@@ -254,7 +254,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom80Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency80MenuItem.Click
+    Private Sub SetTransparency80(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency80MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then
@@ -300,7 +300,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnZoom90Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency90MenuItem.Click
+    Private Sub SetTransparency90(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Transparency90MenuItem.Click
         If Dirty Then DisactLayers()
         If HyperbolaState.HyperbolaActive Then DoneHyperbola()
         If DrawState.DrawMode = 7 And Globals.TabStop = -1 Then

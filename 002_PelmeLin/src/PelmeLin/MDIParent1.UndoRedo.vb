@@ -235,7 +235,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub OnFftMenuClick2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFFT.Click
+    Private Sub OnFftButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFFT.Click
         EncoderState.ActiveScanForm = ActiveMdiChild
         If TypeOf EncoderState.ActiveScanForm Is MainForm Then
             Dim Ac As MainForm = EncoderState.ActiveScanForm

@@ -176,7 +176,7 @@ error_Renamed:
     Private Sub RedrawOnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles utAngle.MouseDown
         DonTDraw()
     End Sub
-    Private Sub FocusTextOnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles utAngle.MouseUp
+    Private Sub FocusTextOnMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles utAngle.MouseUp
         Dim res As Boolean
 
         res = txtM.Focus()
@@ -185,7 +185,7 @@ error_Renamed:
     ''' Every track-bar change, including one set from code, switches to mode 1 and recomputes the
     ''' line's points.
     ''' </summary>
-    Private Sub RefreshOnClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles utAngle.ValueChanged
+    Private Sub RefreshOnValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles utAngle.ValueChanged
         HyperbolaState.CurrentMode = 1
         UpdateLinePoints()
     End Sub

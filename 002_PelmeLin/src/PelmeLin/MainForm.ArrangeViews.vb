@@ -176,7 +176,7 @@ Namespace PelmeLin
             CreatePen_UserMarkers()
         End Sub
 
-        Private Sub HandleFormLoadNoOp(ByVal sender As Object, ByVal e As System.EventArgs) _
+        Private Sub MainForm_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
             Handles Me.LostFocus
         End Sub
 
@@ -204,11 +204,11 @@ Namespace PelmeLin
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
         End Sub
 
-        Private Sub HandlePictureMouseDownNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
+        Private Sub MainForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
             Handles Me.MouseUp
         End Sub
 
-        Private Sub HandlePictureMouseUpNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
+        Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
             Handles Me.MouseWheel
         End Sub
 

@@ -139,7 +139,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnShowGainTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles picAscan.MouseHover
+    Private Sub OnAscanMouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles picAscan.MouseHover
         If lblShowGain.Text <> App.StringTable.DecodeString(9950) Then
             Me.Cursor = Cursors.Arrow
         End If

@@ -433,7 +433,7 @@ Partial Public Class MainForm
         Me.Cursor = Cursors.Arrow
     End Sub
 
-    Private Sub SetArrowCursorOnLeave(ByVal sender As Object, ByVal e As EventArgs) Handles HorizontalScroll.MouseHover
+    Private Sub SetArrowCursorOnHover(ByVal sender As Object, ByVal e As EventArgs) Handles HorizontalScroll.MouseHover
         Me.Cursor = Cursors.Arrow
     End Sub
 

@@ -215,7 +215,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HandleBscanMouseLeave(sender As Object, e As MouseEventArgs) Handles picBscan_Zoom.MouseUp
+    Private Sub HandleBscanMouseUp(sender As Object, e As MouseEventArgs) Handles picBscan_Zoom.MouseUp
         EncoderState.Flag30 = False
 
         EncoderState.Flag31 = False ' True - display the click button

@@ -39,7 +39,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnFormActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub OnFormClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
 
         ' ################################################################
         AktivateMe()

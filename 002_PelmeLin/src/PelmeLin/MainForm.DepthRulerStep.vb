@@ -269,7 +269,7 @@ L0:
 
     End Sub
 
-    Private Sub ShowValueEditorOnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ruler_Left.MouseDown
+    Private Sub ShowValueEditorOnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ruler_Left.MouseDown
         Dim res As DialogResult
         If SignalBuffers.IsLooped Then
             If lblSurf.Text = StringTable.DecodeString(9950) Then

@@ -388,7 +388,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub HandleLayersMouseDownGuarded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picLayers.MouseMove
+    Private Sub HandleLayersMouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picLayers.MouseMove
         Dim Y2 As Single
         If e.Y < 0 Then Exit Sub
 

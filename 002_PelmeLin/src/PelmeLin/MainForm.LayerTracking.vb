@@ -338,7 +338,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Leaving the waterfall picture clears _isRecording.
     ''' </summary>
-    Private Sub ResetStopFlagOnTick(ByVal sender As Object, ByVal e As EventArgs) Handles picWattefall.MouseLeave
+    Private Sub StopRecordingOnMouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles picWattefall.MouseLeave
         _isRecording = False
         Application.DoEvents()
 

@@ -146,7 +146,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HandleWaterfallMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picWattefall.MouseDoubleClick
+    Private Sub HandleWaterfallDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picWattefall.MouseDoubleClick
         If DrawState.IsDrawingMode Then
             ' Button 4 stores the text being entered, and button 7 clears the selection only when
             ' there are no unsaved edits.

@@ -490,7 +490,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' This runs on GotFocus, so it fires whenever the form receives focus.
     ''' </summary>
-    Private Sub MainForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub MainForm_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         AktivateMe()
     End Sub
 

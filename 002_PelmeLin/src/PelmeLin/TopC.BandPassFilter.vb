@@ -10,7 +10,7 @@ Partial Public Class TopC
     ''' Viewer state is restored only when the active MDI child is a MainForm; the dialog always
     ''' closes with Cancel.
     ''' </summary>
-    Private Sub OnMdiChildActivated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+    Private Sub OnCancelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         EncoderState.ActiveScanForm = My.Forms.MDIParent1.ActiveMdiChild
         If (TypeOf EncoderState.ActiveScanForm Is MainForm) Then
             Dim m_mainForm As MainForm = DirectCast(EncoderState.ActiveScanForm, MainForm)

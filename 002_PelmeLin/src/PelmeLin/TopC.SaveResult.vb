@@ -385,7 +385,7 @@ Partial Public Class TopC
 
     End Sub
 
-    Private Sub OpenSettingsDialog(sender As Object, e As EventArgs) Handles PictureBox1.Click
+    Private Sub ShowTopFormatDialog(sender As Object, e As EventArgs) Handles PictureBox1.Click
         Dim R As DialogResult = My.Forms.TopFormat.ShowDialog()
 
     End Sub

@@ -62,67 +62,67 @@ Partial Public Class dlgCreatePalette
     ''' <summary>
     ''' Each of PaletteSwatch1 to PaletteSwatch16 shows a hand cursor while the pointer is over it.
     ''' </summary>
-    Private Sub OnMouseEnterHandCursor01(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch1.MouseMove
+    Private Sub OnSwatch1MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch1.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor02(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch2.MouseMove
+    Private Sub OnSwatch2MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch2.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor03(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch3.MouseMove
+    Private Sub OnSwatch3MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch3.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor04(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch5.MouseMove
+    Private Sub OnSwatch5MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch5.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor05(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch4.MouseMove
+    Private Sub OnSwatch4MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch4.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor06(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch6.MouseMove
+    Private Sub OnSwatch6MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch6.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor07(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch7.MouseMove
+    Private Sub OnSwatch7MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch7.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor08(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch8.MouseMove
+    Private Sub OnSwatch8MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch8.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor09(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch9.MouseMove
+    Private Sub OnSwatch9MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch9.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor10(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch10.MouseMove
+    Private Sub OnSwatch10MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch10.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor11(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch11.MouseMove
+    Private Sub OnSwatch11MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch11.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor12(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch12.MouseMove
+    Private Sub OnSwatch12MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch12.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor13(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch13.MouseMove
+    Private Sub OnSwatch13MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch13.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor14(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch14.MouseMove
+    Private Sub OnSwatch14MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch14.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor15(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch15.MouseMove
+    Private Sub OnSwatch15MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch15.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Private Sub OnMouseEnterHandCursor16(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch16.MouseMove
+    Private Sub OnSwatch16MouseMove(ByVal Sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PaletteSwatch16.MouseMove
         Me.Cursor = Cursors.Hand
     End Sub
 

@@ -101,7 +101,7 @@ Public Class dlgFFT
     ''' <summary>
     ''' Keeps the column of a click for the crosshair on the next paint.
     ''' </summary>
-    Private Sub picFFT_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picFFT.MouseClick
+    Private Sub picFFT_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picFFT.MouseClick
         MouseX = e.X
     End Sub
 

@@ -393,7 +393,7 @@ L0:
     ''' <summary>
     ''' This handles MouseLeave, so the flag clears when the pointer leaves the picture.
     ''' </summary>
-    Private Sub OnAscanMouseUp(sender As System.Object, e As System.EventArgs) Handles picAscan.MouseLeave
+    Private Sub OnAscanMouseLeave(sender As System.Object, e As System.EventArgs) Handles picAscan.MouseLeave
 
         _isLoading = False
 

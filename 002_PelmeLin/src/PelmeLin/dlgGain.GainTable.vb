@@ -153,7 +153,7 @@ System.EventArgs) Handles Button2.Click
 
 #End Region
 
-    Private Sub OnIdleTick(ByVal sender As System.Object, ByVal e As _
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As _
 System.EventArgs) Handles Button5.Click
         ' This flag is only ever set here. DoEvents lets queued window messages run before the
         ' handler returns.

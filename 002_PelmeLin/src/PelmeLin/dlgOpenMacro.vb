@@ -5,7 +5,7 @@ Imports App
 Namespace PelmeLin
 ''' <summary>
 ''' Lists the .Mac macros in RunFlags.MacroPath. ReadMacroLine previews a macro's steps in ListBox3
-''' through Actions with DoAll True. OK runs the same parser with DoAll False, so each step calls
+''' through ParseMacroLine with DoAll True. OK runs the same parser with DoAll False, so each step calls
 ''' its module instead.
 ''' </summary>
 Public Class dlgOpenMacro
@@ -16,7 +16,7 @@ Public Class dlgOpenMacro
     Dim NrCommands As Integer = 10
     Dim fileline As String
     ''' <summary>
-    ''' Count of lines processed. The value 0 marks the header line for Actions. Shared between
+    ''' Count of lines processed. The value 0 marks the header line for ParseMacroLine. Shared between
     ''' preview and run.
     ''' </summary>
     Dim EoF As Short = 0
@@ -88,7 +88,7 @@ Public Class dlgOpenMacro
         ReadMacroLine()
     End Sub
     ''' <summary>
-    ''' Preview pass. Every line of fac goes through Actions with DoAll True, so steps only add text
+    ''' Preview pass. Every line of fac goes through ParseMacroLine with DoAll True, so steps only add text
     ''' to ListBox3, and each raw line is put in ListBox2. EoF is not reset here. It must be 0 on
     ''' entry so the first line is taken as the header and MacroLen equals the line count.
     ''' </summary>
@@ -108,7 +108,7 @@ Public Class dlgOpenMacro
         str = ""
         Do While objReader.Peek() <> -1
             str = objReader.ReadLine()
-            Actions()
+            ParseMacroLine()
             Dim yi As Integer
             yi = ListBox2.Items.Add(str)
             EoF = EoF + 1
@@ -142,10 +142,10 @@ Public Class dlgOpenMacro
     ''' <summary>
     ''' Shared parser for preview and run. The line in str has the form quote, command name, ")",
     ''' parameters, ");". Example: for "fill)5);" with the quote at index 0, the name runs from
-    ''' index 1 up to the ")" at 5. SC then moves to 5, and Actions5 reads "5" between index 6 and
+    ''' index 1 up to the ")" at 5. SC then moves to 5, and RunStackStep reads "5" between index 6 and
     ''' the ");" at 7. DoAll decides whether a step adds a preview line or calls its module.
     ''' </summary>
-    Private Sub Actions()
+    Private Sub ParseMacroLine()
 
         Dim co As Short
         Dim acom As Char
@@ -213,34 +213,34 @@ Public Class dlgOpenMacro
                     Exit Sub
                 End If
                 If LCase(sp) = "whiletrue" Then
-                    ' Moving SC to the ")" makes each ActionsN helper read its parameters from
+                    ' Moving SC to the ")" makes each Run...Step helper read its parameters from
                     ' just after the command name.
                     SC = SoC
-                    Actions2()
+                    RunBackgroundStep()
                 End If
                 If LCase(sp) = "jumpif" Then
                     SC = SoC
-                    Actions4()
+                    RunFilterStep()
                 End If
                 If LCase(sp) = "jump" Then
                     SC = SoC
-                    Actions6()
+                    RunGainStep()
                 End If
                 If LCase(sp) = "preparebarcode" Then
                     SC = SoC
-                    Actions11()
+                    RunDewowStep()
                 End If
                 If LCase(sp) = "fill" Then
                     SC = SoC
-                    Actions5()
+                    RunStackStep()
                 End If
                 If LCase(sp) = "wait" Then
                     SC = SoC
-                    Actions10()
+                    RunLocalPeaksStep()
                 End If
                 If LCase(sp) = "acquire" Then
                     SC = SoC
-                    Actions3()
+                    RunMigrationStep()
                 End If
                 If LCase(sp) = "waitall" Then
                     StatusMessages.StatusText = StringTable.DecodeString(17617)
@@ -256,11 +256,11 @@ Public Class dlgOpenMacro
                 End If
                 If LCase(sp) = "pipette" Then
                     SC = SoC
-                    Actions7()
+                    RunSurfaceStep()
                 End If
                 If LCase(sp) = StringTable.DecodeString(17643) Then
                     SC = SoC
-                    Actions12()
+                    RunResamplingStep()
                 End If
                 If LCase(sp) = StringTable.DecodeString(17654) Then
                     StatusMessages.StatusText = StringTable.DecodeString(17661)
@@ -277,7 +277,7 @@ Public Class dlgOpenMacro
         End If
 
     End Sub
-    Private Sub Actions2()
+    Private Sub RunBackgroundStep()
         Dim sp As String = vbNullString
         ' If the line has no ");", SoC is -1, sp stays empty and the conversions below throw.
         SoC = str.IndexOf(");")
@@ -314,7 +314,7 @@ Public Class dlgOpenMacro
         End If
     End Sub
 
-    Private Sub Actions4()
+    Private Sub RunFilterStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim co As Char
@@ -386,7 +386,7 @@ Public Class dlgOpenMacro
         End If
     End Sub
 
-    Private Sub Actions6()
+    Private Sub RunGainStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
@@ -492,7 +492,7 @@ Public Class dlgOpenMacro
 
     End Sub
 
-    Private Sub Actions11()
+    Private Sub RunDewowStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
@@ -533,7 +533,7 @@ Public Class dlgOpenMacro
 
     End Sub
 
-    Private Sub Actions5()
+    Private Sub RunStackStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
@@ -561,7 +561,7 @@ Public Class dlgOpenMacro
         End If
     End Sub
 
-    Private Sub Actions10()
+    Private Sub RunLocalPeaksStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
@@ -621,7 +621,7 @@ Public Class dlgOpenMacro
         End If
     End Sub
 
-    Private Sub Actions3()
+    Private Sub RunMigrationStep()
 
         Dim i As Short
         Dim sp As String = vbNullString
@@ -686,7 +686,7 @@ Public Class dlgOpenMacro
 
     End Sub
 
-    Private Sub Actions7()
+    Private Sub RunSurfaceStep()
         ' Without a MainForm in ActiveScanForm the step returns before parsing, so it adds no preview line
         ' either.
         If Not (TypeOf EncoderState.ActiveScanForm Is MainForm) Then Exit Sub
@@ -829,7 +829,7 @@ Public Class dlgOpenMacro
                     If str.IndexOf(Chr(34)) = 0 Then
                         DoAll = False
                         DoAb = False
-                        Actions()
+                        ParseMacroLine()
                         ' Lets queued UI events, such as a Cancel click, run between steps.
                         System.Windows.Forms.Application.DoEvents()
                     End If
@@ -954,7 +954,7 @@ EditVisu:
 
     End Sub
 
-    Private Sub Actions12()
+    Private Sub RunResamplingStep()
         Dim sp As String = vbNullString
         SoC = str.IndexOf(");")
         Dim c As Char
