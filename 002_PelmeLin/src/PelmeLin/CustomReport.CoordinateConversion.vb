@@ -149,7 +149,7 @@ Pointer_Dans_le_vide7:
 
     End Sub
 
-    Private Sub OnGroupBoxTwoClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles chMax.CheckedChanged
+    Private Sub chMax_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chMax.CheckedChanged
 
     End Sub
 

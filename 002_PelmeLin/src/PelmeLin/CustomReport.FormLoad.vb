@@ -343,7 +343,7 @@ Partial Public Class CustomReport
         sr.Close()
 
         ' LoadGridConfig has no handler of its own; an out-of-range SelectedDataIndex raises an
-        ' error that OnFormLoad's Resume Next absorbs, continuing after the LoadGridConfig call.
+        ' error that txtPath_TextChanged's Resume Next absorbs, continuing after the LoadGridConfig call.
         cmbData.Text = cmbData.Items(App.AppSettings3.SelectedDataIndex)
 
     End Sub

@@ -189,7 +189,7 @@ Partial Public Class CustomReport
         My.Forms.MDIParent1.Focus()
 
     End Sub
-    Private Sub ReservedHandlerA(ByVal sender As Object, ByVal e As EventArgs) Handles TwtCheck.CheckedChanged
+    Private Sub TwtCheck_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TwtCheck.CheckedChanged
 
     End Sub
     Private Sub OnDataSelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbData.SelectedIndexChanged
@@ -239,19 +239,19 @@ err_:
         Label4.Text = lstGridIndex.Items.Item(lstGridName.SelectedIndex)
         App.AppSettings3.SampleCount = Val(Label4.Text)
     End Sub
-    Private Sub ReservedHandlerC(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox4.TextChanged
+    Private Sub TextBox4_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TextBox4.TextChanged
 
     End Sub
-    Private Sub ReservedHandlerB(ByVal sender As Object, ByVal e As EventArgs) Handles NgrCheck.CheckedChanged
+    Private Sub NgrCheck_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NgrCheck.CheckedChanged
 
     End Sub
-    Private Sub ReservedHandlerD(ByVal sender As Object, ByVal e As EventArgs) Handles Option2Radio.CheckedChanged
+    Private Sub Option2Radio_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Option2Radio.CheckedChanged
 
     End Sub
-    Private Sub ReservedHandlerE(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButton2.CheckedChanged
+    Private Sub RadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButton2.CheckedChanged
 
     End Sub
-    Private Sub ReservedHandlerF(ByVal sender As Object, ByVal e As EventArgs) Handles rbGall.CheckedChanged
+    Private Sub rbGall_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rbGall.CheckedChanged
 
     End Sub
     Private Sub ReservedHandlerG(ByVal sender As Object, ByVal e As EventArgs)

@@ -54,11 +54,11 @@ Partial Public Class GPSPos
         Me.Close()
     End Sub
 
-    Private Sub OnPlaceholder1(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ProgressBar.Click
+    Private Sub ProgressBar_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ProgressBar.Click
 
     End Sub
 
-    Private Sub OnPlaceholder2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckBox3.CheckedChanged
+    Private Sub CheckBox3_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckBox3.CheckedChanged
 
     End Sub
 
@@ -260,7 +260,7 @@ Partial Public Class GPSPos
         End If
     End Sub
 
-    Private Sub OnPlaceholder3(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optGPS.CheckedChanged
+    Private Sub optGPS_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optGPS.CheckedChanged
 
     End Sub
 
@@ -333,11 +333,11 @@ L1:
     Private Sub OnPlaceholder5(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
     End Sub
-    Private Sub OnPlaceholder6(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optSW.CheckedChanged
+    Private Sub optSW_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optSW.CheckedChanged
 
     End Sub
 
-    Private Sub OnPlaceholder7(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles UseGpsCheckBox.CheckedChanged
+    Private Sub UseGpsCheckBox_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles UseGpsCheckBox.CheckedChanged
 
     End Sub
 
@@ -382,7 +382,7 @@ L1:
 L1:
     End Sub
 
-    Private Sub OnPlaceholder8(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles IncludeGridCheckBox.CheckedChanged
+    Private Sub IncludeGridCheckBox_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles IncludeGridCheckBox.CheckedChanged
 
     End Sub
 
@@ -402,7 +402,7 @@ L1:
 
     End Sub
 
-    Private Sub OnPlaceholder10(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GroupBox2.Enter
+    Private Sub GroupBox2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GroupBox2.Enter
 
     End Sub
 End Class

@@ -135,7 +135,7 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OnUnusedClick(sender As System.Object, e As System.EventArgs) Handles FileMenu.Click
+    Private Sub FileMenu_Click(sender As System.Object, e As System.EventArgs) Handles FileMenu.Click
 
     End Sub
 End Class

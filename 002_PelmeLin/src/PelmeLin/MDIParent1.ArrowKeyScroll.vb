@@ -88,7 +88,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub HandleNoOpClick(sender As Object, e As System.EventArgs) Handles cmbLayersN.Click
+    Private Sub cmbLayersN_Click(sender As Object, e As System.EventArgs) Handles cmbLayersN.Click
 
     End Sub
 
@@ -118,7 +118,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub HandleNoOpTick(sender As Object, e As System.EventArgs) Handles cmbLayersN.TextChanged
+    Private Sub cmbLayersN_TextChanged(sender As Object, e As System.EventArgs) Handles cmbLayersN.TextChanged
 
     End Sub
 

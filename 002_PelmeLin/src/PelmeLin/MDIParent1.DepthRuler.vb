@@ -142,7 +142,7 @@ errhand:
         End If
     End Sub
 
-    Private Sub OnShownPlaceholder(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsLineType.ButtonClick
+    Private Sub tsLineType_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsLineType.ButtonClick
 
     End Sub
 
@@ -186,7 +186,7 @@ errhand:
 
     End Sub
 
-    Private Sub OnTimerPlaceholder(ByVal sender As Object, ByVal e As System.EventArgs) Handles picIcon.Click
+    Private Sub picIcon_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picIcon.Click
 
 
     End Sub
@@ -391,7 +391,7 @@ errorhandler:
     Private Sub OnSelectPlaceholder(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub OnExitPlaceholder(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLayerMode.Click
+    Private Sub cmbLayerMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLayerMode.Click
     End Sub
 End Class
 End Namespace

@@ -243,7 +243,7 @@ Partial Public Class MDIParent1
     ''' <summary>
     ''' Only the dropdown items choose an outline type; the button part does nothing.
     ''' </summary>
-    Private Sub HandleNoOp(sender As Object, e As EventArgs) Handles tsObjectsOutlineType.ButtonClick
+    Private Sub tsObjectsOutlineType_ButtonClick(sender As Object, e As EventArgs) Handles tsObjectsOutlineType.ButtonClick
     End Sub
 
     Private Sub OnLineOutlineClick(sender As Object, e As EventArgs) Handles LineToolStripMenuItem.Click

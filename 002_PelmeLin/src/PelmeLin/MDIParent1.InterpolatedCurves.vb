@@ -273,7 +273,7 @@ Namespace PelmeLin
             txtM.Focus()
         End Sub
 
-        Private Sub OnSettingsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpeed.LostFocus
+        Private Sub txtSpeed_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpeed.LostFocus
 
         End Sub
 

@@ -437,7 +437,7 @@ ExitLined:
         ShowChildSettingsDialog()
     End Sub
 
-    Private Sub OnPopupClosed(sender As Object, e As System.Windows.Forms.PopupEventArgs) Handles ToolTip1.Popup
+    Private Sub ToolTip1_Popup(sender As Object, e As System.Windows.Forms.PopupEventArgs) Handles ToolTip1.Popup
 
     End Sub
 End Class

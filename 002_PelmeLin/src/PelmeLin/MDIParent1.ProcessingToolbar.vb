@@ -62,7 +62,7 @@ Partial Public Class MDIParent1
         End Try
     End Sub
 
-    Private Sub OnEmptyEventOne(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR.ValueChanged
+    Private Sub txtR_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR.ValueChanged
 
     End Sub
 
@@ -136,7 +136,7 @@ Partial Public Class MDIParent1
         StopMacroRecording()
     End Sub
 
-    Private Sub OnEmptyEventTwo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRec.Click
+    Private Sub lblRec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRec.Click
 
     End Sub
     Private Sub OnOpenChildReportClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -154,7 +154,7 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OnToolStripItemClicked3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles MenuStrip.ItemClicked
+    Private Sub MenuStrip_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles MenuStrip.ItemClicked
 
     End Sub
     Private Sub OnContextMenuOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmData.Opening

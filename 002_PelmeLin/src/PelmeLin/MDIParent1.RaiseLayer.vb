@@ -492,7 +492,7 @@ Partial Public Class MDIParent1
 
     End Sub
 
-    Private Sub HandleMenuNoOp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPhaseD.Click
+    Private Sub cmbPhaseD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPhaseD.Click
 
     End Sub
 

@@ -234,7 +234,7 @@ Partial Public Class MDIParent1
         End If
     End Sub
 
-    Private Sub OnSpareEventC(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtM.TextChanged
+    Private Sub txtM_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtM.TextChanged
 
 
     End Sub

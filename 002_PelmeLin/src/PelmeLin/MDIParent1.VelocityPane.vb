@@ -273,10 +273,10 @@ ApplyFailed:
         End If
     End Sub
     '########################################################################################################
-    Private Sub NoOpHandlerTwo(ByVal sender As Object, ByVal e As EventArgs) Handles UltraLabel3.Click
+    Private Sub UltraLabel3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UltraLabel3.Click
     End Sub
     '########################################################################################################
-    Private Sub NoOpHandlerOne(ByVal sender As Object, ByVal e As EventArgs) Handles UltraLabel32.Click
+    Private Sub UltraLabel32_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UltraLabel32.Click
     End Sub
     '########################################################################################################
 

@@ -230,15 +230,15 @@ Namespace PelmeLin
             End If
         End Sub
 
-        Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.Click
+        Private Sub lblMaxAltitValue_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.Click
 
         End Sub
 
-        Private Sub HandleStartup(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.TabIndexChanged
+        Private Sub lblMaxAltitValue_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.TabIndexChanged
 
         End Sub
 
-        Private Sub HandleShown(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.TextChanged
+        Private Sub lblMaxAltitValue_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMaxAltitValue.TextChanged
 
         End Sub
 
@@ -250,7 +250,7 @@ Namespace PelmeLin
 
         End Sub
 
-        Private Sub HandleKeyPressed(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtStringD.KeyPress
+        Private Sub txtStringD_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtStringD.KeyPress
 
         End Sub
 
@@ -350,7 +350,7 @@ Namespace PelmeLin
 
         End Sub
 
-        Private Sub HandleTick2(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtText.TextChanged
+        Private Sub txtText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtText.TextChanged
 
         End Sub
 

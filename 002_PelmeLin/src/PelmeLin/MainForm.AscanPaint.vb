@@ -421,7 +421,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnUnusedEvent(ByVal sender As Object, ByVal e As EventArgs) Handles HorizontalScroll.EnabledChanged
+    Private Sub HorizontalScroll_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles HorizontalScroll.EnabledChanged
 
     End Sub
 

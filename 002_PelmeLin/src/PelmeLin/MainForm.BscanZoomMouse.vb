@@ -43,10 +43,10 @@ Partial Public Class MainForm
 #Region "Picture Box"
 
 #Region "Press to select area on the waterface picture"
-    Private Sub HandleLoad2(sender As Object, e As EventArgs) Handles picPalette.Click
+    Private Sub picPalette_Click(sender As Object, e As EventArgs) Handles picPalette.Click
     End Sub
 
-    Private Sub HandleShown2(sender As Object, e As EventArgs) Handles picBscan_Zoom.HandleDestroyed
+    Private Sub picBscan_Zoom_HandleDestroyed(sender As Object, e As EventArgs) Handles picBscan_Zoom.HandleDestroyed
     End Sub
 
     ''' <summary>
@@ -117,7 +117,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub HandlePanelClick(sender As Object, e As EventArgs) Handles picBscan_Zoom.MouseEnter
+    Private Sub picBscan_Zoom_MouseEnter(sender As Object, e As EventArgs) Handles picBscan_Zoom.MouseEnter
 
     End Sub
 
@@ -265,7 +265,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub HandleTick(sender As Object, e As EventArgs) Handles HS_Wigg.LostFocus
+    Private Sub HS_Wigg_LostFocus(sender As Object, e As EventArgs) Handles HS_Wigg.LostFocus
 
     End Sub
 
@@ -306,11 +306,11 @@ Partial Public Class MainForm
 
 
     End Sub
-    Private Sub HandleDisposed(sender As Object, e As EventArgs) Handles Pal_Ruller.Click
+    Private Sub Pal_Ruller_Click(sender As Object, e As EventArgs) Handles Pal_Ruller.Click
 
     End Sub
 
-    Private Sub HandleActivated(sender As Object, e As EventArgs) Handles Ruler_Right.Click
+    Private Sub Ruler_Right_Click(sender As Object, e As EventArgs) Handles Ruler_Right.Click
 
     End Sub
 

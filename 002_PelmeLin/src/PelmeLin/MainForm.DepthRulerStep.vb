@@ -265,7 +265,7 @@ Partial Public Class MainForm
 L0:
     End Sub
 
-    Private Sub HandleMouseNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ruler_Left.MouseDoubleClick
+    Private Sub Ruler_Left_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Ruler_Left.MouseDoubleClick
 
     End Sub
 
@@ -305,7 +305,7 @@ L0:
         End If
     End Sub
 
-    Private Sub HandleEmptyEvent4(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ruler_Left.PaddingChanged
+    Private Sub Ruler_Left_PaddingChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ruler_Left.PaddingChanged
     End Sub
 
     Private Sub ActivateDrawingMode(ByVal sender As Object, ByVal e As System.EventArgs) Handles SplitContainer1.Click
@@ -320,7 +320,7 @@ L0:
         End If
     End Sub
 
-    Private Sub HandleNoOpEvent2(ByVal sender As Object, ByVal e As System.EventArgs) Handles SplitContainer1.DoubleClick
+    Private Sub SplitContainer1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SplitContainer1.DoubleClick
     End Sub
 
     Private Sub HandleArrowKeyScroll(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SplitContainer1.KeyDown
@@ -389,7 +389,7 @@ L0:
         UppdateWiggle()
     End Sub
 
-    Private Sub HandleKeyPressNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SplitContainer1.KeyPress
+    Private Sub SplitContainer1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SplitContainer1.KeyPress
 
     End Sub
 

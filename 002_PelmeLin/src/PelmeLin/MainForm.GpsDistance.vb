@@ -316,7 +316,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub HandleEmptyEvent2(ByVal sender As Object, ByVal e As System.EventArgs) Handles G_Ruler.MouseLeave
+    Private Sub G_Ruler_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles G_Ruler.MouseLeave
 
     End Sub
 

@@ -52,23 +52,23 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub HandleEmptyEvent3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayerLabel.Click
+    Private Sub LayerLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LayerLabel.Click
 
     End Sub
 
-    Private Sub HandleIdleTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picAscan.Click
+    Private Sub picAscan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picAscan.Click
 
     End Sub
 
-    Private Sub HandleVoidClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picWattefall.ParentChanged
+    Private Sub picWattefall_ParentChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picWattefall.ParentChanged
 
     End Sub
 
-    Private Sub HandleBlankLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ruler_Left.Click
+    Private Sub Ruler_Left_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ruler_Left.Click
 
     End Sub
 
-    Private Sub HandleNoOpChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rlayers.Click
+    Private Sub Rlayers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rlayers.Click
 
     End Sub
 
@@ -355,7 +355,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnIdleRefresh(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picLayers.Click
+    Private Sub picLayers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picLayers.Click
 
     End Sub
 

@@ -138,7 +138,7 @@ Partial Public Class MainForm
         Return hImg
     End Function
 
-    Private Sub IgnoreLoadEvent(ByVal sender As Object, ByVal e As EventArgs) Handles picWattefall.Click
+    Private Sub picWattefall_Click(ByVal sender As Object, ByVal e As EventArgs) Handles picWattefall.Click
     End Sub
 
     Public Sub GetLayer()

@@ -145,10 +145,10 @@ MyFunctionError:
     End Sub
 
 
-    Private Sub OnBlankLoad(sender As Object, e As EventArgs) Handles lblLayerFile.Click
+    Private Sub lblLayerFile_Click(sender As Object, e As EventArgs) Handles lblLayerFile.Click
     End Sub
 
-    Private Sub OnBlankTick(sender As Object, e As EventArgs) Handles picLayerG.Click
+    Private Sub picLayerG_Click(sender As Object, e As EventArgs) Handles picLayerG.Click
     End Sub
 
     Private Sub DrawRuler(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picLayerG.Paint
@@ -389,7 +389,7 @@ MyFunctionError:
         picWattefall.Refresh()
     End Sub
 
-    Private Sub OnBlankEnter(sender As Object, e As EventArgs) Handles picWattefall.MouseEnter
+    Private Sub picWattefall_MouseEnter(sender As Object, e As EventArgs) Handles picWattefall.MouseEnter
     End Sub
 
     Private Overloads Sub ResetCursor(sender As Object, e As EventArgs) Handles picWattefall.MouseHover

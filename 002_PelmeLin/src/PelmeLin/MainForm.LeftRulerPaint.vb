@@ -283,7 +283,7 @@ Partial Public Class MainForm
         e.Dispose()
     End Sub
 
-    Private Sub HandleEmptyEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles G_Ruler.Click
+    Private Sub G_Ruler_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles G_Ruler.Click
 
     End Sub
 End Class

@@ -278,17 +278,17 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub NoOpHandlerOne(sender As Object, e As EventArgs) Handles lblSma.Click
+    Private Sub lblSma_Click(sender As Object, e As EventArgs) Handles lblSma.Click
 
 
     End Sub
 
-    Private Sub NoOpHandlerTwo(sender As Object, e As EventArgs) Handles lblSma.TextChanged
+    Private Sub lblSma_TextChanged(sender As Object, e As EventArgs) Handles lblSma.TextChanged
 
 
     End Sub
 
-    Private Sub NoOpHandlerThree(sender As Object, e As EventArgs) Handles lblTempF.TextChanged
+    Private Sub lblTempF_TextChanged(sender As Object, e As EventArgs) Handles lblTempF.TextChanged
 
 
     End Sub

@@ -20,7 +20,7 @@ Partial Public Class MainForm
     End Sub
 
     'Ruler
-    Private Sub HandleLoad(sender As Object, e As EventArgs) Handles PictureBox1.Click
+    Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
 
     End Sub
 
@@ -95,7 +95,7 @@ ShitStingLine:
         Me.tmrString.Enabled = False
     End Sub
 
-    Private Sub HandleStringChanged(sender As Object, e As EventArgs) Handles lblNewString.Click
+    Private Sub lblNewString_Click(sender As Object, e As EventArgs) Handles lblNewString.Click
 
     End Sub
 
@@ -288,7 +288,7 @@ ShitStingLine:
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
-    Private Sub HandleUnusedClick(sender As Object, e As EventArgs) Handles picWattefall.StyleChanged
+    Private Sub picWattefall_StyleChanged(sender As Object, e As EventArgs) Handles picWattefall.StyleChanged
 
     End Sub
 

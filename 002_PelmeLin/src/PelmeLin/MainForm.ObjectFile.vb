@@ -40,7 +40,7 @@ Partial Public Class MainForm
         picAscan.Refresh()
     End Sub
 
-    Private Sub HandleNoOpEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles picPalVert.Click
+    Private Sub picPalVert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picPalVert.Click
 
     End Sub
 

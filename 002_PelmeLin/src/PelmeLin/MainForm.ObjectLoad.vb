@@ -131,7 +131,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnUnusedEvent2(ByVal sender As System.Object, ByVal e_ As System.EventArgs) Handles picWattefall.MouseCaptureChanged
+    Private Sub picWattefall_MouseCaptureChanged(ByVal sender As System.Object, ByVal e_ As System.EventArgs) Handles picWattefall.MouseCaptureChanged
 
     End Sub
 
@@ -146,7 +146,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnIdleTick(ByVal sender As System.Object, ByVal e_ As System.EventArgs) Handles picWattefall.DragLeave
+    Private Sub picWattefall_DragLeave(ByVal sender As System.Object, ByVal e_ As System.EventArgs) Handles picWattefall.DragLeave
 
     End Sub
 

@@ -449,10 +449,10 @@ L0:
 
 	End Sub
 	
-	Private Sub HandleEventNoOp(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWattefall.Disposed
+	Private Sub picWattefall_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWattefall.Disposed
 	End Sub
 	
-	Private Sub HandleEventNoOpAlt(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWattefall.DockChanged
+	Private Sub picWattefall_DockChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles picWattefall.DockChanged
 		
 	End Sub
 	
@@ -460,7 +460,7 @@ L0:
 		
 	End Sub
 	
-	Private Sub HandleDragNoOp(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picWattefall.DragDrop
+	Private Sub picWattefall_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picWattefall.DragDrop
 	End Sub
 	
 	Public Sub Apply_SetVelocityLine()

@@ -86,7 +86,7 @@ Partial Public Class Resampling
         End If
     End Sub
 
-    Private Sub OnFormEventNoOp1(sender As Object, e As EventArgs) Handles rbT.CheckedChanged
+    Private Sub rbT_CheckedChanged(sender As Object, e As EventArgs) Handles rbT.CheckedChanged
 
     End Sub
 
@@ -108,11 +108,11 @@ Partial Public Class Resampling
 
     End Sub
 
-    Private Sub OnFormEventNoOp2(sender As Object, e As EventArgs) Handles rbDec.CheckedChanged
+    Private Sub rbDec_CheckedChanged(sender As Object, e As EventArgs) Handles rbDec.CheckedChanged
 
     End Sub
 
-    Private Sub OnFormEventNoOp3(sender As Object, e As EventArgs) Handles GroupBox1.Enter
+    Private Sub GroupBox1_Enter(sender As Object, e As EventArgs) Handles GroupBox1.Enter
 
     End Sub
 

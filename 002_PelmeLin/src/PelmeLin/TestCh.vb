@@ -41,7 +41,7 @@ Public Class TestCh
 
     End Sub
 
-    Private Sub Data_Stroitelstvo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub TestCh_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
     End Sub
 

@@ -185,7 +185,7 @@ Partial Public Class TopC
         End If
     End Sub
 
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles SmallModeRadio.CheckedChanged
+    Private Sub SmallModeRadio_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SmallModeRadio.CheckedChanged
 
     End Sub
 

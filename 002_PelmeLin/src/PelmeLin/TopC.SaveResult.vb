@@ -373,13 +373,13 @@ Partial Public Class TopC
     End Sub
 
 
-    Private Sub HandleLoad(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
 
 
     End Sub
 
 
-    Private Sub HandleResize(sender As Object, e As EventArgs) Handles IntervalCombo.SelectedIndexChanged
+    Private Sub IntervalCombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles IntervalCombo.SelectedIndexChanged
 
 
 

@@ -252,7 +252,7 @@ Partial Public Class UserGoogle
         e.Graphics.DrawImage(ImageList1.Images(e.Index), e.Bounds.Left, e.Bounds.Top)
     End Sub
 
-    Private Sub HandleNoOp1(sender As Object, e As System.EventArgs) Handles cb1.DropDown
+    Private Sub cb1_DropDown(sender As Object, e As System.EventArgs) Handles cb1.DropDown
 
     End Sub
 
@@ -301,7 +301,7 @@ Partial Public Class UserGoogle
         End If
 
     End Sub
-    Private Sub HandleNoOp3(sender As Object, e As EventArgs) Handles lblTrace.Click
+    Private Sub lblTrace_Click(sender As Object, e As EventArgs) Handles lblTrace.Click
     End Sub
     ''' <summary>
     ''' Runs on every change of lblTrace and writes only to the channel whose field last had focus.

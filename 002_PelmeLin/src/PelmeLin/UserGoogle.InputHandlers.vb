@@ -4,7 +4,7 @@ Namespace PelmeLin
 Partial Public Class UserGoogle
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleUnusedEvent1(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtD1.TextChanged
+    Private Sub txtD1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtD1.TextChanged
     End Sub
 
     Private Sub SelectOptionTwo(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtD2.GotFocus
@@ -188,7 +188,7 @@ Partial Public Class UserGoogle
         End If
     End Sub
 
-    Private Sub HandleUnusedEvent4(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbWidth.SelectedIndexChanged
+    Private Sub cbWidth_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbWidth.SelectedIndexChanged
 
     End Sub
 End Class

@@ -206,15 +206,15 @@ Partial Public Class ViewSettings
         Next cntrl
 
     End Sub
-    Private Sub OnUnusedHandlerOne(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ShowMarkerRangeCheck.CheckedChanged
+    Private Sub ShowMarkerRangeCheck_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ShowMarkerRangeCheck.CheckedChanged
 
     End Sub
-    Private Sub OnUnusedHandlerTwo(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MarkerComboBox.SelectedIndexChanged
+    Private Sub MarkerComboBox_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MarkerComboBox.SelectedIndexChanged
     End Sub
-    Private Sub OnUnusedHandlerThree(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles pbMarker_color.Click
+    Private Sub pbMarker_color_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles pbMarker_color.Click
 
     End Sub
-    Private Sub OnUnusedHandlerFour(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ConnectNearestCheck.CheckedChanged
+    Private Sub ConnectNearestCheck_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ConnectNearestCheck.CheckedChanged
 
     End Sub
 

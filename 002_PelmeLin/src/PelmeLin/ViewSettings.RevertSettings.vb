@@ -244,15 +244,15 @@ Partial Public Class ViewSettings
     End Sub
 
 
-    Private Sub OnCancelClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUndoRedo.TextChanged
+    Private Sub txtUndoRedo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUndoRedo.TextChanged
 
     End Sub
 
-    Private Sub OnResetClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbXLin.CheckedChanged
+    Private Sub rbXLin_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbXLin.CheckedChanged
 
     End Sub
 
-    Private Sub OnHelpClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbAver.CheckedChanged
+    Private Sub rbAver_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbAver.CheckedChanged
 
     End Sub
 End Class

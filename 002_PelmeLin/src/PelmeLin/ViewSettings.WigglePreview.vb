@@ -181,7 +181,7 @@ WW:
         End If
     End Sub
 
-    Private Sub OnModeSelectedEmpty(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _previewBox.Click
+    Private Sub _previewBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _previewBox.Click
 
     End Sub
 
@@ -273,7 +273,7 @@ eeww:
 
     End Sub
 
-    Private Sub OnWBarEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView1.CheckedChanged
+    Private Sub btnView1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView1.CheckedChanged
 
 
     End Sub
@@ -291,7 +291,7 @@ eeww:
         End If
     End Sub
 
-    Private Sub OnWLineEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbChop.SelectedIndexChanged
+    Private Sub cmbChop_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbChop.SelectedIndexChanged
 
     End Sub
 
@@ -377,11 +377,11 @@ eeww:
         End If
     End Sub
 
-    Private Sub OnBackgroundEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.CheckedChanged
+    Private Sub RadioScaleA_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.CheckedChanged
 
     End Sub
 
-    Private Sub OnMarkerEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.DragLeave
+    Private Sub RadioScaleA_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioScaleA.DragLeave
 
     End Sub
 
@@ -423,23 +423,23 @@ eeww:
     End Sub
 
 
-    Private Sub OnFormShownEmpty(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView2.CheckedChanged
+    Private Sub btnView2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView2.CheckedChanged
 
     End Sub
 
-    Private Sub OnPageEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView4.CheckedChanged
+    Private Sub btnView4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView4.CheckedChanged
 
     End Sub
 
-    Private Sub OnPageSecondEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView3.CheckedChanged
+    Private Sub btnView3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView3.CheckedChanged
 
     End Sub
 
-    Private Sub OnPageThirdEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbPeakH.CheckedChanged
+    Private Sub rbPeakH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbPeakH.CheckedChanged
 
     End Sub
 
-    Private Sub OnPageFourthEmptyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowGridCheck.CheckedChanged
+    Private Sub ShowGridCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowGridCheck.CheckedChanged
 
     End Sub
 

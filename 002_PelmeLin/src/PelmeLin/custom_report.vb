@@ -10,7 +10,7 @@ Partial Public Class CustomReport
     End Sub
 
 
-    Private Sub OnPlaceholderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles XYCheck.CheckedChanged
+    Private Sub XYCheck_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles XYCheck.CheckedChanged
 
 
     End Sub
@@ -149,11 +149,11 @@ Partial Public Class CustomReport
 
 
 
-    Private Sub OnStepRadioChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
+    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
 
     End Sub
 
-    Private Sub OnTrackRadioChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmmCheckBox.CheckedChanged
+    Private Sub CmmCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmmCheckBox.CheckedChanged
 
     End Sub
 
@@ -167,7 +167,7 @@ Partial Public Class CustomReport
         End If
     End Sub
 
-    Private Sub OnAllRadioChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
 
     End Sub
 

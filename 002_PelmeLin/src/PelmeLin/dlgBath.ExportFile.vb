@@ -222,7 +222,7 @@ aa:
     End Sub
 
 
-    Private Sub OnPlaceholderEventOne(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFiles.SelectedIndexChanged
+    Private Sub lstFiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFiles.SelectedIndexChanged
 
     End Sub
 
@@ -258,12 +258,12 @@ aa:
     End Sub
 
 
-    Private Sub OnPlaceholderEventThree(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFileN.Click
+    Private Sub lblFileN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblFileN.Click
 
     End Sub
 
 
-    Private Sub OnPlaceholderEventFour(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstMacro2.SelectedIndexChanged
+    Private Sub lstMacro2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstMacro2.SelectedIndexChanged
 
     End Sub
 

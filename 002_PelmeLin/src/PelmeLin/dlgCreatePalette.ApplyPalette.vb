@@ -51,7 +51,7 @@ Partial Public Class dlgCreatePalette
 
     End Sub
 
-    Private Sub OnUnusedEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles picPalette.Click
+    Private Sub picPalette_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picPalette.Click
     End Sub
 
 End Class

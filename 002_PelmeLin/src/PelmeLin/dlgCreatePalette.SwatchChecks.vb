@@ -367,12 +367,12 @@ Partial Public Class dlgCreatePalette
     End Sub
 
 
-    Private Sub OnLoadNoOp1(ByVal sender As Object, ByVal e As System.EventArgs) Handles picTransform.Click
+    Private Sub picTransform_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picTransform.Click
 
 
     End Sub
 
-    Private Sub OnLoadNoOp2(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub dlgCreatePalette_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
     End Sub
 

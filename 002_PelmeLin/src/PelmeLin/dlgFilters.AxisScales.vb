@@ -205,7 +205,7 @@ err_:
 
     End Sub
 
-    Private Sub HandleNoOpPaint(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FftPictureBox.Click
+    Private Sub FftPictureBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FftPictureBox.Click
 
     End Sub
 
@@ -559,7 +559,7 @@ err_:
 
     End Sub
 
-    Private Sub HandleNoOpClick(sender As Object, e As EventArgs) Handles picVRuller.Click
+    Private Sub picVRuller_Click(sender As Object, e As EventArgs) Handles picVRuller.Click
 
     End Sub
 

@@ -228,7 +228,7 @@ Partial Public Class dlgFilters
         Application.DoEvents()
     End Sub
 
-    Private Sub HandleNoAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _lowPassRadio.CheckedChanged
+    Private Sub _lowPassRadio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _lowPassRadio.CheckedChanged
 
     End Sub
     Private Sub OnPrintClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click

@@ -232,7 +232,7 @@ Partial Public Class dlgFilters
         Next i
     End Sub
 
-    Private Sub HandleFormLoad(sender As Object, e As EventArgs) Handles rb1.CheckedChanged
+    Private Sub rb1_CheckedChanged(sender As Object, e As EventArgs) Handles rb1.CheckedChanged
     End Sub
 
     Private Sub HandleMouseDown(sender As Object, e As MouseEventArgs) Handles FftPictureBox.MouseDown
@@ -267,11 +267,11 @@ Partial Public Class dlgFilters
 
     End Sub
 
-    Private Sub HandleSettingsChanged(sender As Object, e As EventArgs) Handles picGRuller.Click
+    Private Sub picGRuller_Click(sender As Object, e As EventArgs) Handles picGRuller.Click
 
     End Sub
 
-    Private Sub HandleFormClosing(sender As Object, e As EventArgs) Handles PrBar.Click
+    Private Sub PrBar_Click(sender As Object, e As EventArgs) Handles PrBar.Click
 
     End Sub
 End Class

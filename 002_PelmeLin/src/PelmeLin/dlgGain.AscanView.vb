@@ -268,7 +268,7 @@ fin:
         grfx = Nothing
     End Sub
 
-    Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles picGRuller.Click
+    Private Sub picGRuller_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picGRuller.Click
     End Sub
 
     Private Sub GRullerPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picGRuller.Paint
@@ -354,7 +354,7 @@ L0:
         If titleFormat IsNot Nothing Then titleFormat.Dispose()
     End Sub
 
-    Private Sub OnPlaceholderEvent2(ByVal sender As Object, ByVal e As System.EventArgs) Handles picLRuler.Click
+    Private Sub picLRuler_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picLRuler.Click
     End Sub
 End Class
 End Namespace

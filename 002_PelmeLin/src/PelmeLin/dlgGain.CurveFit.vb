@@ -404,7 +404,7 @@ ErrExit:
 
     End Sub
 
-    Private Sub HandleNoopEventOne(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbGainPoints.SelectedIndexChanged
+    Private Sub cmbGainPoints_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbGainPoints.SelectedIndexChanged
 
 
     End Sub
@@ -433,7 +433,7 @@ err_ex:
 
     End Sub
 
-    Private Sub HandleNoopEventThree(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRRuler.Click
+    Private Sub picRRuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRRuler.Click
 
     End Sub
 

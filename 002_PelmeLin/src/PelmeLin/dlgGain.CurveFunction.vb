@@ -109,7 +109,7 @@ Partial Public Class dlgGain
         _altPointScreenY(1) = _baselineY - _horizontalScale * _dataScale
     End Sub
 
-    Private Sub OnDialogLoad(sender As System.Object, e As System.EventArgs) Handles cmbGainPoints.Click
+    Private Sub cmbGainPoints_Click(sender As System.Object, e As System.EventArgs) Handles cmbGainPoints.Click
     End Sub
 
     Private Sub OnGainPointsChanged2(sender As System.Object, e As System.EventArgs) Handles cmbGainPoints.TextChanged
@@ -364,10 +364,10 @@ Partial Public Class dlgGain
 L0:
     End Sub
 
-    Private Sub OnFunctionChanged(sender As System.Object, e As System.EventArgs) Handles picAscan.Click
+    Private Sub picAscan_Click(sender As System.Object, e As System.EventArgs) Handles picAscan.Click
     End Sub
 
-    Private Sub OnDialogClosing(sender As Object, e As System.EventArgs) Handles picAscan.MouseCaptureChanged
+    Private Sub picAscan_MouseCaptureChanged(sender As Object, e As System.EventArgs) Handles picAscan.MouseCaptureChanged
     End Sub
 
 

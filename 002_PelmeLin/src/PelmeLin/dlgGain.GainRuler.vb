@@ -141,7 +141,7 @@ L0:
     Private Sub NoOpHandler2(ByVal sender As Object, ByVal e As EventArgs)
     End Sub
 
-    Private Sub NoOpHandler3(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox1.Click
+    Private Sub ComboBox1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox1.Click
     End Sub
 
     Private Sub ResetScanSettings(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox1.SelectedIndexChanged

@@ -218,7 +218,7 @@ L0:
     End Sub
 
 
-    Private Sub OnPlaceholderEventA(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFunction.SelectedIndexChanged
+    Private Sub cmbFunction_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFunction.SelectedIndexChanged
     End Sub
 
     Private Sub OnPlaceholderEventB(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -227,7 +227,7 @@ L0:
     Private Sub OnPlaceholderEventC(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub OnPlaceholderEventD(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
     End Sub
 
 

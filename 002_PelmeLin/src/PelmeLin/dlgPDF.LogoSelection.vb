@@ -52,7 +52,7 @@ Partial Public Class dlgPDF
         End If
     End Sub
 
-    Private  Sub OnFormLoad(sender As System.Object, e As System.EventArgs) Handles txtPath.TextChanged
+    Private  Sub txtPath_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtPath.TextChanged
 
     End Sub
 
