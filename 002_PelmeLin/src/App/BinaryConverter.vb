@@ -108,7 +108,7 @@ Module BinaryConverter
         ReDim traceBuffer(ColumnCount)
         RoundSampleCount()
         FileGet(infile, ls, 33)
-        EncoderState.TimeRangeNs = CSng(ls)
+        EncoderState.TimeRangeNs = ls
         FileGet(infile, ls, 21)
         bytesPerSample = ls
         If bytesPerSample = 1 Then

@@ -60,15 +60,15 @@ Module PaletteCodec
 
         ' All writes in this module go to OutputFileNumber, so the target file must be open under
         ' that number.
-        For position = CShort(BaseOffset) To 1045 Step 4
+        For position = BaseOffset To 1045 Step 4
             Dim value As Byte = PrimaryTarget
             FilePut(OutputFileNumber, value, CLng(position))
         Next
-        For position = CShort(BaseOffset) + 1 To 1049 Step 4
+        For position = BaseOffset + 1 To 1049 Step 4
             Dim value As Byte = SecondaryTarget
             FilePut(OutputFileNumber, value, CLng(position))
         Next
-        For position = CShort(BaseOffset) + 2 To 1049 Step 4
+        For position = BaseOffset + 2 To 1049 Step 4
             Dim value As Byte = TertiaryTarget
             FilePut(OutputFileNumber, value, CLng(position))
         Next
@@ -94,7 +94,7 @@ Module PaletteCodec
             ' CByte rounds to nearest, with ties going to even.
             stepSize = diff / StepCount
             level = PrimaryLevel
-            For position = CShort(BaseOffset) To 1045 Step 4
+            For position = BaseOffset To 1045 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 ' The ramp keeps going past the target, so without this clamp CByte would throw
@@ -108,7 +108,7 @@ Module PaletteCodec
             diff = CByte(PrimaryTarget - PrimaryLevel)
             stepSize = diff / StepCount
             level = PrimaryLevel
-            For position = CShort(BaseOffset) To 1045 Step 4
+            For position = BaseOffset To 1045 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 ' Same clamp toward 255. With StepCount 0, every entry after the first becomes
@@ -118,7 +118,7 @@ Module PaletteCodec
         End If
 
         If PrimaryLevel = PrimaryTarget Then
-            For position = CShort(BaseOffset) To 1045 Step 4
+            For position = BaseOffset To 1045 Step 4
                 value = PrimaryLevel
                 FilePut(OutputFileNumber, value, CLng(position))
             Next
@@ -130,7 +130,7 @@ Module PaletteCodec
             level = SecondaryLevel
             ' 1046 is the second byte of the entry at 1045, which is 25 + 4 * 255, the 256th
             ' entry.
-            For position = CShort(BaseOffset) + 1 To 1046 Step 4
+            For position = BaseOffset + 1 To 1046 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 If level - stepSize < 0 Then
@@ -145,7 +145,7 @@ Module PaletteCodec
             diff = CByte(SecondaryTarget - SecondaryLevel)
             stepSize = diff / StepCount
             level = SecondaryLevel
-            For position = CShort(BaseOffset) + 1 To 1046 Step 4
+            For position = BaseOffset + 1 To 1046 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 If level + stepSize > 255 Then
@@ -157,7 +157,7 @@ Module PaletteCodec
         End If
 
         If SecondaryLevel = SecondaryTarget Then
-            For position = CShort(BaseOffset) + 1 To 1046 Step 4
+            For position = BaseOffset + 1 To 1046 Step 4
                 value = SecondaryLevel
                 FilePut(OutputFileNumber, value, CLng(position))
             Next
@@ -167,7 +167,7 @@ Module PaletteCodec
             diff = CByte(TertiaryLevel - TertiaryTarget)
             stepSize = diff / StepCount
             level = TertiaryLevel
-            For position = CShort(BaseOffset) + 2 To 1047 Step 4
+            For position = BaseOffset + 2 To 1047 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 If level - stepSize < 0 Then
@@ -182,7 +182,7 @@ Module PaletteCodec
             diff = CByte(TertiaryTarget - TertiaryLevel)
             stepSize = diff / StepCount
             level = TertiaryLevel
-            For position = CShort(BaseOffset) + 2 To 1047 Step 4
+            For position = BaseOffset + 2 To 1047 Step 4
                 value = CByte(level)
                 FilePut(OutputFileNumber, value, CLng(position))
                 If level + stepSize > 255 Then
@@ -194,7 +194,7 @@ Module PaletteCodec
         End If
 
         If TertiaryLevel = TertiaryTarget Then
-            For position = CShort(BaseOffset) + 2 To 1047 Step 4
+            For position = BaseOffset + 2 To 1047 Step 4
                 value = TertiaryLevel
                 FilePut(OutputFileNumber, value, CLng(position))
             Next

@@ -216,7 +216,7 @@ Pointer_Dans_le_vide7:
         ' fields.
         Tangent = Val(yBessel) / Val(xBessel)
         Arctan()
-        besselLongitude = CDbl(ArcDegrees)
+        besselLongitude = ArcDegrees
         horizontalDistance = (xBessel ^ 2 + yBessel ^ 2) ^ 0.5
         ' This first pass gives the parametric latitude. The next Arctan corrects it to geodetic
         ' latitude on Bessel.
@@ -225,7 +225,7 @@ Pointer_Dans_le_vide7:
         parametricLatitude = ArcDegrees
         Tangent = (zBessel + semiMajorAxis * besselEccentricitySquared / (1 - besselEccentricitySquared) ^ 0.5 * Sin(parametricLatitude * PI / 180) ^ 3) / (horizontalDistance - semiMajorAxis * besselEccentricitySquared * Cos(parametricLatitude * PI / 180) ^ 3)
         Arctan()
-        besselLatitude = CDbl(ArcDegrees)
+        besselLatitude = ArcDegrees
         ' The series correction is in radians, and *180/PI returns it to degrees before it is
         ' subtracted.
         Dim conformalLatitude As Double = besselLatitude - Sin(besselLatitude * PI / 180) * Cos(besselLatitude * PI / 180) * (besselEccentricitySquared + latCoefficient2 * Sin(besselLatitude * PI / 180) ^ 2 + latCoefficient4 * Sin(besselLatitude * PI / 180) ^ 4 + latCoefficient6 * Sin(besselLatitude * PI / 180) ^ 6) * 180 / PI

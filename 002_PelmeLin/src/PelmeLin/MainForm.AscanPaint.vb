@@ -322,7 +322,7 @@ Partial Public Class MainForm
 
             picPalVert.Top = picAscan.Top
             picPalVert.Left = picAscan.Left + picAscan.Width + 5
-            picPalVert.Width = CInt(24)
+            picPalVert.Width = 24
             picPalVert.Height = picAscan.Height
 
             ' The vertical palette is shown only in colour-coded mode.

@@ -283,7 +283,7 @@ Public Class Migration
             fGain = 1
         End If
         If Val(txtApert.Text) <= 0 Then
-            txtApert.Text = CInt(10)
+            txtApert.Text = "10"
         End If
         ' GetApertArr has already built the index tables from the Level set before it, so this
         ' value has to match that one.
@@ -619,7 +619,7 @@ lblCancelled:
         ddMin = RunFlags.MigrationExpect
         HyperbolaState.Scale = (HyperbolaState.Wavelength * 1.0E-09 / ddMin) ^ 2
         PExpect = HyperbolaState.Wavelength / (2 * CDbl(HyperbolaState.Scale) ^ 0.5)
-        txtStart.Text = CInt(0)
+        txtStart.Text = "0"
         txtEnd.Text = EncoderState.SampleCount
         MinAm = CInt(Val(txtStart.Text))
         MaxAm = CInt(Val(txtEnd.Text) - 1)
@@ -627,7 +627,7 @@ lblCancelled:
         txtEnd.Text = EncoderState.SampleCount
         txtGain.Text = CInt(RunFlags.MigrationGain)
         txtApert.Text = CInt(RunFlags.MigrationAperture)
-        If txtGain.Text = "" Then txtGain.Text = CInt(1)
+        If txtGain.Text = "" Then txtGain.Text = "1"
         Gain = 10 ^ (Val(txtGain.Text) / 20)
         GetApertArr()
         MigrateData()
@@ -656,13 +656,13 @@ lblCancelled:
 
 
         If rbTime.Checked Then
-            txtStart.Text = CInt(0)
+            txtStart.Text = "0"
             txtEnd.Text = Format(EncoderState.TimeRangeNs, "0")
 
         End If
-        txtGain.Text = CInt(4)
+        txtGain.Text = "4"
 
-        txtApert.Text = CInt(10)
+        txtApert.Text = "10"
 
         RunFlags.CancelRequested = False
         ' Level holds the whole aperture at this point. OK_Button_Click halves it before the
@@ -674,7 +674,7 @@ lblCancelled:
 
     Private Sub rbTime_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbTime.CheckedChanged
         If rbTime.Checked Then
-            txtStart.Text = CInt(0)
+            txtStart.Text = "0"
             txtEnd.Text = Format(EncoderState.TimeRangeNs, "0")
         End If
     End Sub

@@ -82,7 +82,7 @@ Public Class dlgTimeDist
             Exit Sub
         End If
 
-        dzt = CStr(txtDist.Text)
+        dzt = txtDist.Text
         If NOT IsNumeric(dzt) Then
             MsgBox(StatusMessages.Value2)
             txtDist.Text = ""
@@ -103,7 +103,7 @@ Public Class dlgTimeDist
             MsgBox(StatusMessages.Value2)
             Exit Sub
         Else
-            dzt = CStr(txtUM.Text)
+            dzt = txtUM.Text
             If NOT IsNumeric(dzt) Then
                 MsgBox(StatusMessages.Value2)
                 txtUM.Text = ""
@@ -178,7 +178,7 @@ Public Class dlgTimeDist
                 MsgBox(StatusMessages.Value2)
                 Exit Sub
             Else
-                dzt = CStr(txtDist.Text)
+                dzt = txtDist.Text
                 If UsesDecimalComma = False Then
                     If dzt.Contains(",") Then
                         dzt = dzt.Replace(",", ".")
@@ -190,7 +190,7 @@ Public Class dlgTimeDist
                     End If
                 End If
                 txtDist.Text = CStr(CType(dzt, Single))
-                dzt = CStr(txtUM.Text)
+                dzt = txtUM.Text
                 If UsesDecimalComma = False Then
                     If dzt.Contains(",") Then
                         dzt = dzt.Replace(",", ".")
