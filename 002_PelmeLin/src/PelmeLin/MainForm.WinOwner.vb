@@ -16,19 +16,19 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     Private Structure NativeMessage
-        Public Sequence As Integer
-        Public Offset As Integer
-        Public Length As Integer
-        Public Checksum As Integer
-        Public Status As Integer
+        Public Hwnd As Integer
+        Public Message As Integer
+        Public WParam As Integer
+        Public LParam As Integer
+        Public Time As Integer
         ''' <summary>
-        ''' Point is a structure held by value, so copying a NativeMessage copies its sample point
+        ''' Pt is a structure held by value, so copying a NativeMessage copies its point
         ''' too.
         ''' </summary>
-        Public Point As SamplePoint
+        Public Pt As NativePoint
     End Structure
 
-    Private Structure SamplePoint
+    Private Structure NativePoint
         Public X As Integer
         Public Y As Integer
     End Structure

@@ -16,15 +16,15 @@ Namespace PelmeLin
 Partial Public Class dlgPDF
     Inherits System.Windows.Forms.Form
 
-    Private Structure Frame
-        Dim Left As Integer
-        Dim Top As Integer
-        Dim Right As Integer
-        Dim Bottom As Integer
-        Dim Padding As Integer
-        Dim Origin As Offset
+    Private Structure NativeMessage
+        Dim Hwnd As Integer
+        Dim Message As Integer
+        Dim WParam As Integer
+        Dim LParam As Integer
+        Dim Time As Integer
+        Dim Pt As NativePoint
     End Structure
-    Private Structure Offset
+    Private Structure NativePoint
         Dim X As Integer
         Dim Y As Integer
     End Structure

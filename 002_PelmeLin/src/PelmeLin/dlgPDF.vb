@@ -191,19 +191,19 @@ Partial Public Class dlgPDF
     Dim _savedValueOne As String
     Dim _savedValueTwo As String
 
-    Dim _message As Frame
+    Dim _message As NativeMessage
     Dim _cancelRequested As Boolean
     ''' <summary>
     ''' This is the ANSI entry point. It returns at once, nonzero only when a message was waiting,
     ''' and removeFlags decides whether that message is taken off the queue.
     ''' </summary>
-    Private Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef msg As Frame, ByVal hWnd As Integer, ByVal filterMin As Integer, ByVal filterMax As Integer, ByVal removeFlags As Integer) As Integer
-    Private Declare Function DispatchMessageA Lib "user32" (ByRef msg As Frame) As Integer
+    Private Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef msg As NativeMessage, ByVal hWnd As Integer, ByVal filterMin As Integer, ByVal filterMax As Integer, ByVal removeFlags As Integer) As Integer
+    Private Declare Function DispatchMessageA Lib "user32" (ByRef msg As NativeMessage) As Integer
     ''' <summary>
     ''' Unlike PeekMessage, this blocks until a message arrives and always removes it from the
     ''' queue.
     ''' </summary>
-    Private Declare Function GetMessageA Lib "user32" (ByRef msg As Frame, ByVal hWnd As Integer, ByVal filterMin As Integer, ByVal filterMax As Integer) As Integer
+    Private Declare Function GetMessageA Lib "user32" (ByRef msg As NativeMessage, ByVal hWnd As Integer, ByVal filterMin As Integer, ByVal filterMax As Integer) As Integer
     ''' <summary>
     ''' The high word of the result lists the kinds of messages now queued. Nothing is removed from
     ''' the queue.
