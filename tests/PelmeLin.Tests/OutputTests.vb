@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The issue-16 outputs, each from its menu or button: the print of the active scan, the layer
+''' The outputs, each from its menu or button: the print of the active scan, the layer
 ''' report and the coordinate export.
 ''' </summary>
 Public Class OutputTests

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The processing jobs of issue 14 on small working files (Globals.WorkFilePath: per trace SampleCount
+''' The processing jobs on small working files (Globals.WorkFilePath: per trace SampleCount
 ''' Singles plus 4 trailer Singles): stacking, a batch run with a saved macro, and resampling.
 ''' </summary>
 Public Class ProcessingTests

@@ -1,11 +1,11 @@
 Imports System.IO
 
 ''' <summary>
-''' The issue-9 dialogs: each test builds a small working file (per trace SampleCount Singles plus 4,
+''' The dialogs: each test builds a small working file (per trace SampleCount Singles plus 4,
 ''' as the loaders write App.Globals.WorkFilePath) or the lists a form fills, and drives the form through
 ''' its own handlers and entry points.
 ''' </summary>
-Public Class Dialogs9Tests
+Public Class DialogTests
     Inherits FolderTest
 
     Public Sub New()

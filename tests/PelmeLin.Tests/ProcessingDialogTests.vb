@@ -2,12 +2,12 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' The processing dialogs of issue 10 on a small working file (Globals.WorkFilePath: per trace SampleCount
+''' The processing dialogs on a small working file (Globals.WorkFilePath: per trace SampleCount
 ''' Singles plus 4 trailer Singles). Macro entries run as dlgOpenMacro calls them
 ''' (IsInteractive set, the result handed on in WorkFilePath); a batch run (IsCancelled) hands it on the
 ''' same way.
 ''' </summary>
-Public Class Dialogs10Tests
+Public Class ProcessingDialogTests
     Inherits FolderTest
 
     Public Sub New()
