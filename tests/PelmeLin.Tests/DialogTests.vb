@@ -263,7 +263,7 @@ Public Class DialogTests
     Public Sub BatchWritesOneGsfFilePerWorkingFile()
         App.Globals.AmplitudeMax = 32767
         App.Globals.SampleBitDepth = 16
-        App.Globals.Int10 = 0
+        App.Globals.MarkerCount = 0
         AppSettings3.IsReady = False
         Dim boxes As New MessageBoxCloser()
         Using batch As New dlgBath()

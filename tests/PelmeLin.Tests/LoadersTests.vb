@@ -74,7 +74,7 @@ Public Class LoadersTests
 
         Assert.True(App.Globals.LoadSucceeded)
         Assert.Equal(8L, CLng(App.Globals.SampleCount))
-        Assert.Equal(1, CInt(App.Globals.Int10))
+        Assert.Equal(1, CInt(App.Globals.MarkerCount))
         ' Profiles 0 and 1 are written; the tag of profile 0 marks its own record.
         Dim traces = ReadWorkingFile()
         Assert.Equal(2 * 12, traces.Length)
@@ -203,7 +203,7 @@ Public Class LoadersTests
 
         Assert.True(App.Globals.LoadSucceeded)
         Assert.Equal(5, CInt(App.Globals.TotalTraceCount))
-        Assert.Equal(2, CInt(App.Globals.Int10))
+        Assert.Equal(2, CInt(App.Globals.MarkerCount))
         Dim traces = ReadWorkingFile()
         Assert.Equal(3 * 12, traces.Length)
         ' Marked traces 0 and 2 start with minus the largest sample.

@@ -9,7 +9,7 @@ Public Class MainFormTests
 
     Public Sub New()
         App.Globals.ReversePolarity = 0
-        App.Globals.Int10 = 0
+        App.Globals.MarkerCount = 0
         App.TextSettings.ShowGrid = False
     End Sub
 

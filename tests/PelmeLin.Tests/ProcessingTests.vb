@@ -56,7 +56,7 @@ Public Class ProcessingTests
         Dim output = Path.Combine(_folder, "out")
         Directory.CreateDirectory(output)
         App.Globals.SampleBitDepth = 16
-        App.Globals.Int10 = 0
+        App.Globals.MarkerCount = 0
         App.AppState.IsBusy = False
         App.AppSettings3.IsReady = False
         Dim files = {WorkingFile(32, MakeTraces(3, 32, Function(t, s) 100 + s)), WorkingFile(32, MakeTraces(3, 32, Function(t, s) 200 + s))}

@@ -144,7 +144,7 @@ Public Class TraceFileTests
     Public Sub SavedFileReopensWithItsTracesAndMarker()
         App.Globals.AmplitudeMax = 1000
         App.Globals.SampleBitDepth = 16
-        App.Globals.Int10 = 1
+        App.Globals.MarkerCount = 1
         Dim working = WorkingFile(16, Enumerable.Range(0, 4).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) If(k = 1 And s = 0, 1000.0F, CSng(100 * k + s))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.gsf")
         SaveFromScan(working, "16", "1", Sub(main) main.ResaveGSF(saved))
@@ -171,7 +171,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub SavedAsDztPadsEachTraceInPlaceWithItsMarker()
         App.Globals.AmplitudeMax = 1000
-        App.Globals.Int10 = 1
+        App.Globals.MarkerCount = 1
         App.SignalBuffers.SegmentIndex = 0
         App.SignalBuffers.Label = ""
         App.Globals.OpenedFilePath = Path.Combine(_folder, "line.gsf")
@@ -204,7 +204,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub SavedAt16BitsKeepsTheTracesAfterASampleBelowTheRange()
         App.Globals.SampleBitDepth = 16
-        App.Globals.Int10 = 0
+        App.Globals.MarkerCount = 0
         App.SignalBuffers.Label = ""
         App.Globals.OpenedFilePath = Path.Combine(_folder, "line.gsf")
         Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 8).Select(Function(s) If(k = 0 And s = 2, -40000.0F, CSng(100 * k + s))).ToArray()).ToArray())
@@ -265,7 +265,7 @@ Public Class TraceFileTests
     <Fact>
     Public Sub TimeDistSaveWritesEachMarkerAtItsTrace()
         App.Globals.SampleBitDepth = 16
-        App.Globals.Int10 = 2
+        App.Globals.MarkerCount = 2
         App.SignalBuffers.SegmentStarts = {1, 0, 0, 2, 0, 0, 0}
         Dim working = WorkingFile(16, Enumerable.Range(0, 6).Select(Function(k) New Single() {0, k}).ToArray())
         Dim saved = Path.Combine(_folder, "line.dztf")

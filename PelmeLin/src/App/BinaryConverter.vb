@@ -198,7 +198,7 @@ Module BinaryConverter
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.TotalTraceCount)
         StatusMessages.StatusText = "Detected"
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & " / " & CStr(EncoderState.MarkerCount)
 
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
@@ -341,12 +341,12 @@ ErrHand:
             End If
         Next n
 
-        EncoderState.Int10 = PlotSettings.LastDrawTicks
+        EncoderState.MarkerCount = PlotSettings.LastDrawTicks
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(infile)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10 + 1
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.MarkerCount + 1
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -356,8 +356,8 @@ ErrHand:
         ' The marker value is 128 for 1-byte samples and 32768 otherwise.
         ls = EncoderState.AmplitudeMax
         Dim c24 As Long
-        If EncoderState.Int10 <> 0 Then
-            For n = 0 To (EncoderState.Int10 - 1)
+        If EncoderState.MarkerCount <> 0 Then
+            For n = 0 To (EncoderState.MarkerCount - 1)
                 Application.DoEvents()
                 My.Forms.MDIParent1.PrBar.Value = n + 1
                 ' This is the 1-based output position of record number BlockFlags(n). With SampleCount

@@ -110,7 +110,7 @@ Partial Module BinaryDataLoader
         SampleFileConverter.TraceValues(4) = Biases2(0)
         SampleFileConverter.TraceValues(5) = Decays(0)
         EncoderState.Int09 = Categories(0)
-        EncoderState.Int10 = 0
+        EncoderState.MarkerCount = 0
         EncoderState.Factor14 = BaseLevels(0)
     End Sub
 

@@ -44,7 +44,7 @@ Partial Module BinaryDataLoader
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         Call StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.MarkerCount)
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         j = FreeFile()
         FileOpen(j, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
@@ -359,8 +359,8 @@ next_itr:
             SampleFileConverter.TraceValues(4) = Biases2(iFRQ)
             SampleFileConverter.TraceValues(5) = Decays(iFRQ)
             EncoderState.Int09 = Categories(iFRQ)
-            ' Int10 is the total count of markers of both kinds.
-            EncoderState.Int10 = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
+            ' MarkerCount is the total count of markers of both kinds.
+            EncoderState.MarkerCount = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
             EncoderState.Factor14 = BaseLevels(iFRQ)
 
             EncoderState.AmplitudeMax = 32767

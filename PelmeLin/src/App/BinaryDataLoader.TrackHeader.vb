@@ -233,11 +233,11 @@ Partial Module BinaryDataLoader
                 PlotSettings.StartTicks = PlotSettings.StartTicks + 1
             End If
         Next
-        EncoderState.Int10 = CInt(PlotSettings.StartTicks + PlotSettings.LastDrawTicks)
+        EncoderState.MarkerCount = CInt(PlotSettings.StartTicks + PlotSettings.LastDrawTicks)
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(fileNum)
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.MarkerCount
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
     End Sub

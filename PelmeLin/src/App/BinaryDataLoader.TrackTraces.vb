@@ -23,7 +23,7 @@ Partial Module BinaryDataLoader
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(RecordCount)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.MarkerCount)
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         Dim inputFile As Integer = FreeFile()
@@ -322,8 +322,8 @@ ReadSamples:
                 SampleFileConverter.TraceValues(4) = Biases2(channelIndex)
                 SampleFileConverter.TraceValues(5) = Decays(channelIndex)
                 EncoderState.Int09 = Categories(channelIndex)
-                ' Int10 becomes the total number of start and end markers.
-                EncoderState.Int10 = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
+                ' MarkerCount becomes the total number of start and end markers.
+                EncoderState.MarkerCount = PlotSettings.StartTicks + PlotSettings.LastDrawTicks
                 EncoderState.Factor14 = BaseLevels(channelIndex)
                 EncoderState.AmplitudeMax = 32767
                 FileOpen(markerFile, EncoderState.WorkFilePath, OpenMode.Binary)

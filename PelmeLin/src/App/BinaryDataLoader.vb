@@ -323,7 +323,7 @@ Partial Module BinaryDataLoader
                 FileSystem.FileGet(fileNumber, Stride, 69)
                 EncoderState.Int09 = Stride
                 FileSystem.FileGet(fileNumber, RecordCount2, 71)
-                EncoderState.Int10 = RecordCount2
+                EncoderState.MarkerCount = RecordCount2
                 FileSystem.FileGet(fileNumber, singleValue, 352)
                 EncoderState.Factor10 = singleValue
                 'check TF setting on binary file
@@ -380,7 +380,7 @@ Partial Module BinaryDataLoader
                 ' use this file number.
                 FileSystem.FileClose(fileNumber) 'finally, close the file after reading data
                 ' Only files with a positive record count at byte 71 are scanned.
-                If EncoderState.Int10 > 0 Then
+                If EncoderState.MarkerCount > 0 Then
                     ScanRecords()
                 End If 'if rev 1.3 format
                 ExportTrackFile()

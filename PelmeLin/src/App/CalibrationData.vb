@@ -355,7 +355,7 @@ L0:
 
 			line = ""
 			lineIndex = 0
-			EncoderState.Int10 = 0
+			EncoderState.MarkerCount = 0
 			PlotSettings.LastDrawTicks = 0
 			PlotSettings.StartTicks = 0
 			Dim eventCounter As Integer = -1 ' счетчик событий
@@ -425,7 +425,7 @@ L0:
 
 		StatusMessages.StatusText = StringTable.DecodeString(22062)
 		StatusMessages.Show2()
-		My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+		My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.MarkerCount)
 
 		My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
@@ -492,7 +492,7 @@ L0:
 		If EncoderState.StopRequested = False Then
 			'При нажатии кнопки Stop сжатие прерывается, но тогда применяется ranee файл
 			EncoderState.LoadSucceeded = True
-			EncoderState.Int10 = CInt(PlotSettings.StartTicks)
+			EncoderState.MarkerCount = CInt(PlotSettings.StartTicks)
 
 			fileNumber = FreeFile()
 

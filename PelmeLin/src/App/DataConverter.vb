@@ -116,7 +116,7 @@ Module DataConverter
         FileGet(fileNumber, BinaryDataLoader.Stride, 69)
         EncoderState.Int09 = BinaryDataLoader.Stride
         FileGet(fileNumber, BinaryDataLoader.RecordCount2, 71)
-        EncoderState.Int10 = BinaryDataLoader.RecordCount2
+        EncoderState.MarkerCount = BinaryDataLoader.RecordCount2
 
         Dim scaleValue As Single
         FileGet(fileNumber, scaleValue, 352)
@@ -164,7 +164,7 @@ Module DataConverter
 
         FileClose(fileNumber)
 
-        If EncoderState.Int10 > 0 Then
+        If EncoderState.MarkerCount > 0 Then
             ScanMarkers()
         End If
         ConvertTraces()
@@ -219,13 +219,13 @@ Module DataConverter
 
         Next i
 
-        EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
+        EncoderState.MarkerCount = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
 
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(chan3)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
-        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.Int10
+        My.Forms.MDIParent1.PrBar.Maximum = EncoderState.MarkerCount
         My.Forms.MDIParent1.PrBar.Value = 1
         My.Forms.MDIParent1.PrBar.Visible = True
 
@@ -266,7 +266,7 @@ Module DataConverter
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.TotalTraceCount, String)
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.Int10, String)
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CType(EncoderState.MarkerCount, String)
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         _sourceFileNumber = FreeFile()

@@ -456,7 +456,7 @@ Module Globals
     Public Int04 As Int32
     Public SourceFormatCode As Int32
     Public TotalTraceCount As Int32
-    Public Int10 As Int32
+    Public MarkerCount As Int32
     Public Int29 As Int32
     Public Long04 As Int64
     Public LoadedFileLength As Int64

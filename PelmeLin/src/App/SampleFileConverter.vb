@@ -185,7 +185,7 @@ Partial Module SampleFileConverter
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.MarkerCount
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         ' AmplitudeMax sets the marker height and matches the largest magnitude of the centred samples
@@ -417,7 +417,7 @@ Partial Module SampleFileConverter
 
             Next
         End If
-        EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
+        EncoderState.MarkerCount = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
         ' The first float of every trace is cleared before the markers are
         ' written, so only flagged traces carry a nonzero first value. With 512 samples, trace 7
@@ -684,7 +684,7 @@ L0:
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
         StatusMessages.StatusText = StringTable.DecodeString(22062)
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.Int10
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.MarkerCount
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         If EncoderState.SampleBitDepth = 16 Then
@@ -869,7 +869,7 @@ L0:
 
             Next
         End If
-        EncoderState.Int10 = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
+        EncoderState.MarkerCount = PlotSettings.LastDrawTicks + PlotSettings.StartTicks
         Dim filePosition As Long
         For sampleIndex = 0 To EncoderState.TotalTraceCount - 1
             filePosition = ((sampleIndex * ((EncoderState.SampleCount + 4) * 4)) + 1)

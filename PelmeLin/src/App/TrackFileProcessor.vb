@@ -375,7 +375,7 @@ Module TrackFileProcessor
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.TotalTraceCount
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.MarkerCount
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
 
         Dim dataFileNumber As Integer = FreeFile()
@@ -461,10 +461,10 @@ Module TrackFileProcessor
         My.Forms.MDIParent1.PrBar.Visible = False
         FileClose(dataFileNumber)
         outputStream.Close()
-        ' LoadSucceeded = True marks a finished conversion, and Int10 takes the number of markers read.
+        ' LoadSucceeded = True marks a finished conversion, and MarkerCount takes the number of markers read.
         If EncoderState.StopRequested = False Then
             EncoderState.LoadSucceeded = True
-            EncoderState.Int10 = PlotSettings.StartTicks
+            EncoderState.MarkerCount = PlotSettings.StartTicks
             Dim outputFileNumber As Integer = FreeFile()
             FileOpen(outputFileNumber, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0
@@ -504,7 +504,7 @@ Module TrackFileProcessor
         My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.TotalTraceCount
         StatusMessages.StatusText = ("Max.Amplitude")
         StatusMessages.Show2()
-        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.Int10
+        My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & (": ") & EncoderState.MarkerCount
 
         My.Forms.MDIParent1.FileNa.Text = My.Computer.FileSystem.GetName(EncoderState.OpenedFilePath)
         Dim dataFileNumber As Integer = FreeFile()
@@ -582,7 +582,7 @@ Module TrackFileProcessor
         outputStream.Close()
         If EncoderState.StopRequested = False Then
             EncoderState.LoadSucceeded = True
-            EncoderState.Int10 = PlotSettings.StartTicks
+            EncoderState.MarkerCount = PlotSettings.StartTicks
             Dim outputFileNumber As Integer = FreeFile()
             FileOpen(outputFileNumber, EncoderState.WorkFilePath, OpenMode.Binary, OpenAccess.Default)
             Dim markerValue As Single = 0.0

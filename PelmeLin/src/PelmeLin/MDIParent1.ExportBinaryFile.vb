@@ -186,7 +186,7 @@ Partial Public Class MDIParent1
                 FileGet(Fl, _floatsC, posTrace, False, False)
                 ' A trace is marked only when its first float exactly equals AmplitudeMax (flag 1) or
                 ' its negative (flag 2).
-                If App.Globals.Int10 > 0 Then
+                If App.Globals.MarkerCount > 0 Then
                     If _floatsC(0) = App.Globals.AmplitudeMax Then
                         App.SignalBuffers.SegmentStarts(ir - 1) = 1
                     End If

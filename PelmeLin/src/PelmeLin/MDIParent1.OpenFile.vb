@@ -10,7 +10,7 @@ Partial Public Class MDIParent1
         BinaryDataLoader.FileVersion2 = 0
         PlotSettings.StartTicks = 0
         PlotSettings.LastDrawTicks = 0
-        EncoderState.Int10 = 0
+        EncoderState.MarkerCount = 0
         AppState.IsReady = False
         AppSettings3.Gain = 0
         ' Gain 0 and Bias 10000 are the starting pair. They are set again for each file at 96-97.

@@ -127,7 +127,7 @@ Partial Class MDIParent1
 
 
             ' The gain fields are written only when TraceCount > 0. Entries of gains past
-            ' DisplayMode stay 0. They are not packed because bytes 69..79 hold Stride, Int10 and
+            ' DisplayMode stay 0. They are not packed because bytes 69..79 hold Stride, MarkerCount and
             ' the system fields.
             If SampleFileConverter.TraceCount > 0 Then
                 FilePut(fileGPR, SampleFileConverter.TraceCount, 58)
@@ -147,8 +147,8 @@ Partial Class MDIParent1
 
             FilePut(fileGPR, BinaryDataLoader.Stride, 69)
 
-            EncoderState.Int10 = CInt(Main.lblMarkerAm.Text)
-            FilePut(fileGPR, EncoderState.Int10, 71)
+            EncoderState.MarkerCount = CInt(Main.lblMarkerAm.Text)
+            FilePut(fileGPR, EncoderState.MarkerCount, 71)
 
             If EncoderState.ByteCode01 = 255 Then
                 BinaryDataLoader.WaveformName = Main.lblSystemU.Text
@@ -229,7 +229,7 @@ Partial Class MDIParent1
             ' A record is a marker when its first value equals +AmplitudeMax (flag 1) or -AmplitudeMax
             ' (flag 2). Markers are detected only when the marker count from lblMarkerAm is
             ' positive.
-            If EncoderState.Int10 > 0 Then
+            If EncoderState.MarkerCount > 0 Then
                 If data(0) = EncoderState.AmplitudeMax Then
                     SignalBuffers.SegmentStarts(z - 1) = 1
                 End If
@@ -284,7 +284,7 @@ Partial Class MDIParent1
 
         ' Marker tags go into the 40-byte gap in front of each trace slot: MarkerCodeA for flag 1,
         ' MarkerCodeB (-16500) for flag 2.
-        If EncoderState.Int10 <> 0 Then
+        If EncoderState.MarkerCount <> 0 Then
             For z = 0 To EncoderState.TotalTraceCount - 1
                 i = z
                 If SignalBuffers.SegmentStarts(i) = 1 Then

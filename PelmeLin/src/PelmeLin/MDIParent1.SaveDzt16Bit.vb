@@ -219,7 +219,7 @@ Partial Public Class MDIParent1
                 ActiveForm.SaveGPSMarc_DZT()
             End If
             If ActiveForm.lblDrawGPS_Markers.Text = StringTable.DecodeString(12172) Then
-                If EncoderState.Int10 > 0 Then
+                If EncoderState.MarkerCount > 0 Then
                     Dim jn As Long = EncoderState.TotalTraceCount - 1
                     ' The first Single of each record is compared with AmplitudeMax. Equal gives 1,
                     ' its negation gives 2, and anything else leaves 0.

@@ -189,8 +189,8 @@ Namespace PelmeLin
 
                 If M1.lblDrawGPS_Markers.Text = "wNOTsave" Then
 
-                    ' Traces are tagged only when Int10 is positive; otherwise all stay untagged.
-                    If EncoderState.Int10 > 0 Then
+                    ' Traces are tagged only when MarkerCount is positive; otherwise all stay untagged.
+                    If EncoderState.MarkerCount > 0 Then
                         Dim TrNu As Long
                         For TrNu = 0 To EncoderState.TotalTraceCount - 1
                             SignalBuffers.SegmentStarts(TrNu) = 0

@@ -140,8 +140,8 @@ Partial Public Class MDIParent1
 
                 FilePut(fd1, BinaryDataLoader.Stride, 69)
 
-                EncoderState.Int10 = .lblMarkerAm.Text
-                FilePut(fd1, EncoderState.Int10, 71)
+                EncoderState.MarkerCount = .lblMarkerAm.Text
+                FilePut(fd1, EncoderState.MarkerCount, 71)
 
                 ' Code 255 means the system is written as the lblSystemU text instead of the
                 ' numeric code.
@@ -233,7 +233,7 @@ Partial Public Class MDIParent1
 
             FileGet(fd11w, c, j)
 
-            If EncoderState.Int10 > 0 Then
+            If EncoderState.MarkerCount > 0 Then
                 ' A first sample equal to +AmplitudeMax flags the trace as 1, and -AmplitudeMax flags it
                 ' as 2.
                 If c(0) = EncoderState.AmplitudeMax Then
@@ -297,7 +297,7 @@ Partial Public Class MDIParent1
         BinaryDataLoader.MarkerCodeB = -16500
         w = 1500
         ' Nothing compares as zero, so markers are placed only when the marker amount is nonzero.
-        If EncoderState.Int10 <> Nothing Then
+        If EncoderState.MarkerCount <> Nothing Then
             For g = 0 To EncoderState.TotalTraceCount - 1
                 l = g
                 If SignalBuffers.SegmentStarts(l) = 1 Then

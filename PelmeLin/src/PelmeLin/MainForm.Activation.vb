@@ -11,7 +11,7 @@ Partial Public Class MainForm
         On Error Resume Next
         ' These values are copied even when Flag20 is false.
         _sampleCount3 = lblAmScans.Text
-        EncoderState.Int10 = lblMarkerAm.Text
+        EncoderState.MarkerCount = lblMarkerAm.Text
         DataConverter._spareValueFive = lblUserMarkers.Text
         _lastOpenedPath = lblOpenFile.Text
         _displayMode = Val(lblWigg.Text)
@@ -347,7 +347,7 @@ Partial Public Class MainForm
             My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(_sampleCount3)
             StatusMessages.StatusText = StringTable.DecodeString(22062)
             StatusMessages.Show2()
-            My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.Int10)
+            My.Forms.MDIParent1.MaxAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & CStr(EncoderState.MarkerCount)
 
             StatusMessages.StatusText = StringTable.DecodeString(18729)
             StatusMessages.Show2()

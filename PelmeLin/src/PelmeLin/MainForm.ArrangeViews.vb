@@ -159,7 +159,7 @@ Namespace PelmeLin
             _endIndex2 = PlotSettings.LineStyle
             _dotStyle = PlotSettings.Precision
 
-            EncoderState.Int10 = CInt(lblMarkerAm.Text)
+            EncoderState.MarkerCount = CInt(lblMarkerAm.Text)
             _markerRed = CInt(RightRedLabel.Text)
             _markerGreen = CInt(RightGreenLabel.Text)
             _markerBlue = CInt(SecondRedLabel.Text)

@@ -90,7 +90,7 @@ Partial Public Class MainForm
         FileClose(st_1)
         st_1 = 0
         skipp1 = 0
-        If EncoderState.Int10 > 0 Then
+        If EncoderState.MarkerCount > 0 Then
             ReDim _markerIndices(_sampleCount3)
             ReDim _negativePeaks(_sampleCount3)
         End If
@@ -117,7 +117,7 @@ Partial Public Class MainForm
 
                 ' A trace is flagged when its first word equals +AmplitudeMax (marker) or -AmplitudeMax
                 ' (negative peak).
-                If EncoderState.Int10 > 0 Then
+                If EncoderState.MarkerCount > 0 Then
                     I2 = yy * (_sampleCount + 4)
                     If _channelValues(I2) = EncoderState.AmplitudeMax Then _markerIndices(yy) = 1
                     If _channelValues(I2) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(yy) = 1
@@ -247,7 +247,7 @@ L0:
 
         ' The marker scan stops two traces before the end.
         For yy = 0 To _sampleCount3 - 3
-            If EncoderState.Int10 > 0 Then
+            If EncoderState.MarkerCount > 0 Then
                 I2 = yy * (_sampleCount + 4)
                 If _channelValues(I2) = EncoderState.AmplitudeMax Then _markerIndices(yy) = 1
                 If _channelValues(I2) = EncoderState.AmplitudeMax * -1 Then _negativePeaks(yy) = 1
@@ -301,7 +301,7 @@ L0:
         FileClose(st_1)
         Dim isE As Integer = -1
 
-        If EncoderState.Int10 > 0 Then
+        If EncoderState.MarkerCount > 0 Then
             ReDim _markerIndices(_sampleCount3)
             ReDim _negativePeaks(_sampleCount3)
 
@@ -358,7 +358,7 @@ L0:
         FileGet(st_1, EncoderState.Factors03, _fileReadOffset, , False)
         FileClose(st_1)
         Dim isE As Integer = -1
-        If EncoderState.Int10 > 0 Then
+        If EncoderState.MarkerCount > 0 Then
             ReDim _markerIndices(_sampleCount3)
             ReDim _negativePeaks(_sampleCount3)
 

@@ -133,7 +133,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Marks every record whose first value equals EncoderState.AmplitudeMax as a segment start in
-    ''' SignalBuffers.SegmentStarts. Nothing is read when EncoderState.Int10 is zero or less.
+    ''' SignalBuffers.SegmentStarts. Nothing is read when EncoderState.MarkerCount is zero or less.
     ''' </summary>
     Public Sub GetMarkers()
 
@@ -146,7 +146,7 @@ Partial Public Class MainForm
         Dim r_Eingabe As Single
         Dim l_pos As Long
 
-        If EncoderState.Int10 <= 0 Then
+        If EncoderState.MarkerCount <= 0 Then
             Exit Sub
         End If
 

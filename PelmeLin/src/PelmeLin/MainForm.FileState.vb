@@ -212,7 +212,7 @@ Partial Public Class MainForm
                 lstGain.Items.Add(SampleFileConverter.TraceValues(e))
             Next
         End If
-        lblMarkerAm.Text = CStr(EncoderState.Int10)
+        lblMarkerAm.Text = CStr(EncoderState.MarkerCount)
         lblUserMarkers.Text = CStr(DataConverter._spareValueFive)
         lbldistans.Text = CStr(EncoderState.Factor10)
         MBiLabel.Text = CStr(EncoderState.Short07)

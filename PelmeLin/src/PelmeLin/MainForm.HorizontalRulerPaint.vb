@@ -223,7 +223,7 @@ ISP:
         ' With On Error Resume Next, a failed read leaves nFF unchanged and the loop continues.
         On Error Resume Next
 
-        If App.Globals.Int10 > 0 Then
+        If App.Globals.MarkerCount > 0 Then
 
             FNo = FreeFile()
 

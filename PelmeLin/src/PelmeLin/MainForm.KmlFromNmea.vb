@@ -60,7 +60,7 @@ Partial Public Class MainForm
         On Error Resume Next
         For pos2 = 0 To _sampleCount3 - 3
 
-            If EncoderState.Int10 > 0 Then
+            If EncoderState.MarkerCount > 0 Then
                 idx = pos2 * (_sampleCount + 4)
                 If _channelValues(idx) = EncoderState.AmplitudeMax Then
                     If FirstMarker = 0 Then 'Modified 3.18.04
@@ -77,7 +77,7 @@ Partial Public Class MainForm
         ' trace.
         For pos2 = _sampleCount3 - 3 To 0 Step -1
 
-            If EncoderState.Int10 > 0 Then
+            If EncoderState.MarkerCount > 0 Then
                 idx = pos2 * (_sampleCount + 4)
                 If _channelValues(idx) = EncoderState.AmplitudeMax Then
                     If LastMarker = 0 Then

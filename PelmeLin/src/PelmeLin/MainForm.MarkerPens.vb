@@ -261,7 +261,7 @@ ShitStingLine:
     Public Sub GetMarkersSettings()
 
         ' CInt throws on empty or non-numeric label text.
-        EncoderState.Int10 = CInt(lblMarkerAm.Text)
+        EncoderState.MarkerCount = CInt(lblMarkerAm.Text)
 
         PlotSettings.PlotWidth = _markerRed
         PlotSettings.PlotHeight = _markerGreen

@@ -1242,7 +1242,7 @@ L14:
                 Dim PenMarker As New Pen(gBrush, 3)
 
                 ' A non-numeric label throws here and the value is left unchanged.
-                EncoderState.Int10 = CInt(lblMarkerAm.Text)
+                EncoderState.MarkerCount = CInt(lblMarkerAm.Text)
                 If _gainIndex > 0 Or _historyIndex > 0 Then
                     _historyIndex = CInt(lblRecMarker.Text)
                     _historyLimit = CInt(lblRecMarkerUser.Text)

@@ -128,7 +128,7 @@ Namespace PelmeLin
                 End If
 
                 FilePut(headerFile, App.BinaryDataLoader.Stride, 5 * 1 + 4 + 1 * 60)
-                FilePut(headerFile, App.Globals.Int10, 5 * 1 + 4 + 1 * 62)
+                FilePut(headerFile, App.Globals.MarkerCount, 5 * 1 + 4 + 1 * 62)
 
                 If App.Globals.ByteCode01 = &HFFS Then
                     App.BinaryDataLoader.WaveformName = 30
@@ -189,7 +189,7 @@ Namespace PelmeLin
                     ' are then left unwritten.
                     If l + (_sampleCount + 4) * 4 - 1 > LOF(sourceFile) Then Exit For
                     FileGet(sourceFile, Fbf, l, False)
-                    If App.Globals.Int10 > 0 Then
+                    If App.Globals.MarkerCount > 0 Then
                         ' The first sample equal to plus or minus AmplitudeMax flags a segment start
                         ' of type 1 or type 2.
                         If Fbf(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(times) = 1
@@ -236,7 +236,7 @@ Namespace PelmeLin
                 Next times
                 tmp = -32767
                 val1 = 1500
-                If App.Globals.Int10 Then
+                If App.Globals.MarkerCount Then
                     For times = 0 To App.Globals.TotalTraceCount - 1
                         If App.SignalBuffers.SegmentStarts(times) = 1 Then
                             ' The marker goes 40 bytes before the computed trace start, in the

@@ -596,10 +596,10 @@ Public Class SaveBatch
         rec1rec = App.Globals.SampleCount - 1
         Me.Cursor = Cursors.WaitCursor
         ' SegmentStarts has TotalTraceCount + 1 entries. Each is 0 for no marker, 1 when the trace's first
-        ' sample equals AmplitudeMax, and 2 when it equals -AmplitudeMax. Unless Int10 > 0, every entry
+        ' sample equals AmplitudeMax, and 2 when it equals -AmplitudeMax. Unless MarkerCount > 0, every entry
         ' stays 0.
         ReDim App.SignalBuffers.SegmentStarts(App.Globals.TotalTraceCount)
-        If App.Globals.Int10 > 0 Then
+        If App.Globals.MarkerCount > 0 Then
             For cnt = 0 To App.Globals.TotalTraceCount - 1
                 rec1rec = cnt * (App.Globals.SampleCount + 4)
                 App.SignalBuffers.SegmentStarts(cnt) = 0
@@ -991,7 +991,7 @@ Public Class SaveBatch
             FilePut(op1, App.BinaryDataLoader.DriftRate, 64)
         End If
         FilePut(op1, App.BinaryDataLoader.Stride, 69)
-        FilePut(op1, App.Globals.Int10, 71)
+        FilePut(op1, App.Globals.MarkerCount, 71)
         FilePut(op1, App.Globals.ByteCode01, 76)
         FilePut(op1, App.Globals.ByteCode02, 78)
         ' strout is always 250 spaces, so bytes 100 through 349 are always filled with spaces.
@@ -1026,7 +1026,7 @@ Public Class SaveBatch
                 Exit For
             End If
             FileGet(f1, indexrec, rec3rec)
-            If App.Globals.Int10 > 0 Then
+            If App.Globals.MarkerCount > 0 Then
                 If indexrec(0) = App.Globals.AmplitudeMax Then
                     App.SignalBuffers.SegmentStarts(cnt) = 1
                 End If
@@ -1081,7 +1081,7 @@ Public Class SaveBatch
         Next
         ExValue = -32767
         ExPos = 1500
-        If App.Globals.Int10 <> 0 Then
+        If App.Globals.MarkerCount <> 0 Then
             For cnt = 0 To App.Globals.TotalTraceCount - 1
                 ExIndex = cnt
                 If App.SignalBuffers.SegmentStarts(ExIndex) = 1 Then

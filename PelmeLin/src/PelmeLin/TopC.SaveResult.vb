@@ -126,7 +126,7 @@ Partial Public Class TopC
 
         FilePut(FF1, App.BinaryDataLoader.Stride, 69)
 
-        FilePut(FF1, App.Globals.Int10, 71)
+        FilePut(FF1, App.Globals.MarkerCount, 71)
 
         If App.Globals.ByteCode01 = 255 Then
             App.BinaryDataLoader.WaveformName = 30
@@ -191,7 +191,7 @@ Partial Public Class TopC
 
             FileGet(FF3, y, j)
 
-            If App.Globals.Int10 > 0 Then
+            If App.Globals.MarkerCount > 0 Then
 
                 ' A trace whose first sample equals +AmplitudeMax is flagged 1, and one equal to
                 ' -AmplitudeMax is flagged 2. All others stay 0.
@@ -270,9 +270,9 @@ Partial Public Class TopC
         Dim p As Int16 = -32767
         TrHeadStart = 1500
 
-        ' Int10 is tested as nonzero here, but flags are only set when Int10 > 0, so a negative
+        ' MarkerCount is tested as nonzero here, but flags are only set when MarkerCount > 0, so a negative
         ' value writes no markers.
-        If App.Globals.Int10 Then
+        If App.Globals.MarkerCount Then
 
             For k = 0 To App.Globals.TotalTraceCount - 1
                 TraceNo = k

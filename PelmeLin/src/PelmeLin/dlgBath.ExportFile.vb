@@ -69,7 +69,7 @@ Partial Public Class dlgBath
             FilePut(SFN, App.BinaryDataLoader.DriftRate, 63 + 1)
         End If
         FilePut(SFN, App.BinaryDataLoader.Stride, 68 + 1)
-        FilePut(SFN, App.Globals.Int10, 70 + 1)
+        FilePut(SFN, App.Globals.MarkerCount, 70 + 1)
         FilePut(SFN, App.Globals.ByteCode01, 75 + 1)
         FilePut(SFN, App.Globals.ByteCode02, 77 + 1)
 
@@ -107,7 +107,7 @@ Partial Public Class dlgBath
             ' file.
             If (FN + ((App.Globals.SampleCount + 4) * 4)) - 1 > LOF(ff) Then Exit For
             FileGet(ff, traces, FN)
-            If App.Globals.Int10 > 0 Then
+            If App.Globals.MarkerCount > 0 Then
                 ' A trace whose first value equals +AmplitudeMax is flagged 1, and one equal to
                 ' -AmplitudeMax is flagged 2; all other traces keep 0.
                 If traces(0) = App.Globals.AmplitudeMax Then App.SignalBuffers.SegmentStarts(i) = 1
@@ -152,7 +152,7 @@ Partial Public Class dlgBath
         Next i
 
         Dim MV As Short = -32767, mp As Integer = 1500, jt As Long
-        If App.Globals.Int10 Then ' add the moving markers
+        If App.Globals.MarkerCount Then ' add the moving markers
             For i = 0 To App.Globals.TotalTraceCount - 1
                 jt = i
                 If App.SignalBuffers.SegmentStarts(jt) = 1 Then

@@ -303,7 +303,7 @@ Public Class dlgTimeDist
                 PrBar.Value = 0
                 ' Total marker count. It goes to header byte 71, and a value of 0 skips marker
                 ' writing.
-                Int10 = retRec + retVal
+                MarkerCount = retRec + retVal
 
                 App.PlotSettings.MarkerSize = 1
                 App.PlotSettings.LeftMargin = 0
@@ -434,7 +434,7 @@ Public Class dlgTimeDist
             FilePut(Nlin, n1, 96)
         End If
         FilePut(Nlin, App.BinaryDataLoader.Stride, 69)
-        FilePut(Nlin, Int10, 71)
+        FilePut(Nlin, MarkerCount, 71)
         If ByteCode01 = 255 Then
             App.BinaryDataLoader.WaveformName = CStr(30)
             FilePut(Nlin, App.BinaryDataLoader.WaveformName, 76, 0)
@@ -536,7 +536,7 @@ Public Class dlgTimeDist
         cmdInt = -32767
         Dim NumT As Integer
         NumT = 1500
-        If Int10 <> 0 Then
+        If MarkerCount <> 0 Then
             For Rec = 0 To ValDzt - 1
                 ValRec = Rec
                 If App.SignalBuffers.SegmentStarts(ValRec) = 1 Then
