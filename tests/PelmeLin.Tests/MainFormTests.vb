@@ -141,6 +141,30 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub ShowStepGPS_MarksTheTracesSpacedByTheStepAlongTheTrack()
+        ' Ten traces 1 m apart northward along the meridian 10 E (1 degree is 111195.08 m on the
+        ' toolkit's sphere), with a step of 1.5 m: trace 1 is the first mark, then every trace
+        ' 2 m past the last mark.
+        App.Globals.TotalTraceCount = 10
+        App.AppSettings3.Offset1 = 1.5
+        App.AppSettings3.GridXValues = New Double(10) {}
+        App.AppSettings3.GridYValues = New Double(10) {}
+        App.AppSettings3.TimeValues = New Double(10) {}
+        App.SignalBuffers.SegmentStarts = New Long(10) {}
+        Dim marks As Short()
+        Using f As New PelmeLin.MainForm()
+            Dim setField = Sub(name As String, value As Object) GetType(PelmeLin.MainForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, value)
+            setField("_latitudes", Enumerable.Range(0, 11).Select(Function(i) 50.0 + i / 111195.08).ToArray())
+            setField("_longitudes", Enumerable.Repeat(10.0, 11).ToArray())
+            setField("_elevations", New Double(10) {})
+            f.ShowStepGPS()
+            marks = CType(GetType(PelmeLin.MainForm).GetField("_channelBuffer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Short())
+        End Using
+        Assert.Equal({1, 3, 5, 7, 9}, Enumerable.Range(0, 11).Where(Function(i) marks(i) = 1).ToArray())
+        Assert.Equal(50.0 + 9 / 111195.08, App.AppSettings3.GridXValues(9))
+    End Sub
+
+    <Fact>
     Public Sub GetImageBscan_SavesTheBscanInTheChosenFileAndFormat()
         ' The file the save dialog returned (ImageSavePath) and its format (ImageExportFormat 2 = PNG).
         Dim png = Path.Combine(_folder, "bscan.png")
@@ -291,4 +315,14 @@ Public Class MainFormTests
         End Using
     End Sub
 
+End Class
+
+''' <summary>
+''' The GPS toolkit's utilities under the ProgId that the program's CreateObject asks for (a hidden
+''' string, so its id's digits), as the toolkit's installer would register them; CreateObject under
+''' Mono finds a type by its ProgId among the assemblies beside the program.
+''' </summary>
+<Runtime.InteropServices.ProgId("15089")>
+Public Class GpsUtilitiesUnderTheProgramsProgId
+    Inherits GpsToolkit.GpsUtilities
 End Class

@@ -238,11 +238,13 @@ L0:
 		' _lastIndex ends at the last marked record.
 		For I = _startIndex To EncoderState.TotalTraceCount - 1
 			If _latitudes(I) <> 0 And _longitudes(I) <> 0 Then
+				sn = _latitudes(I)
+				se = _longitudes(I)
 				dDistance = gps5.CalculateDistance(Easting, Northing, sn, se)
 				If dDistance >= AppSettings3.Offset1 Then
 					dDistance = 0
 					Easting = _latitudes(I)
-					se = _longitudes(I)
+					Northing = _longitudes(I)
 					If _firstIndex = 0 Then
 						_firstIndex = I
 					End If
