@@ -34,6 +34,28 @@ Public Class DialogTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DataSetWithoutGridsLeavesTheGridNameBlank()
+        ' A data set whose entry in the grid list holds no grids: the grid lists stay empty.
+        AppSettings3.SelectedGridNameIndex = 0
+        Using report As New CustomReport()
+            report.cmbData.Items.Add("Area")
+            report.cmbDataIndex.Items.Add("4326")
+            report.cmbData.SelectedIndex = 0
+            Assert.Equal("4326", report.Label8.Text)
+            Assert.Empty(report.lstGridName.Items)
+            Assert.Equal("", report.lstGridName.Text)
+        End Using
+        Using coordinates As New GPSPos()
+            GetType(GPSPos).GetField("_gridFileText", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(coordinates, "")
+            coordinates.cmbData.Items.Add("Area")
+            coordinates.cmbDataIndex.Items.Add("4326")
+            coordinates.cmbData.SelectedIndex = 0
+            Assert.Equal("4326", coordinates.Label8.Text)
+            Assert.Empty(coordinates.lstGridName.Items)
+        End Using
+    End Sub
+
     Private Shared Sub SelectGrid(ids As ListBox, names As ComboBox, decimals As ComboBox)
         AppSettings3.SampleCount = 0
         ids.Items.AddRange(New Object() {"3031", "3021"})

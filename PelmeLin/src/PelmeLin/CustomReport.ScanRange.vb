@@ -209,8 +209,7 @@ Partial Public Class CustomReport
         ' only.
         ParseGridColumns()
         ' The stored grid-name index can outlast a data-set change, so it falls back to 0 when the
-        ' new list is shorter. With an empty list, Item(0) raises. The handler's own Item(0) then
-        ' raises again, and that error leaves this method uncaught.
+        ' new list is shorter. With an empty list, Item(0) raises and err_ leaves the name blank.
         If App.AppSettings3.SelectedGridNameIndex > lstGridName.Items.Count - 1 Then
             App.AppSettings3.SelectedGridNameIndex = 0
             lstGridName.Text = lstGridName.Items.Item(0)
@@ -227,7 +226,7 @@ Partial Public Class CustomReport
         End If
         Exit Sub
 err_:
-        lstGridName.Text = lstGridName.Items.Item(0)
+        If lstGridName.Items.Count > 0 Then lstGridName.Text = lstGridName.Items.Item(0)
 
     End Sub
     Private Sub OnDecimalsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbDec.SelectedIndexChanged

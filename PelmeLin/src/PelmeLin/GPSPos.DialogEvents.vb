@@ -326,7 +326,7 @@ Partial Public Class GPSPos
         Exit Sub
 L1:
 
-        lstGridName.Text = lstGridName.Items(0)
+        If lstGridName.Items.Count > 0 Then lstGridName.Text = lstGridName.Items(0)
         Exit Sub
     End Sub
 
