@@ -29,6 +29,8 @@ Partial Public Class GPSPos
                                 App.StatusMessages.LastMessage = App.StatusMessages.Value2
                                 If MsgBox(App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(15399) & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, App.StringTable.DecodeString(4922)) = MsgBoxResult.Ok Then
                                     Kill(SaveDialog.FileName)
+                                Else
+                                    Exit Sub
                                 End If
                             End If
                             ' The report methods take no arguments, so the path and ReportFormat are
@@ -58,6 +60,8 @@ Partial Public Class GPSPos
                                         App.StatusMessages.LastMessage = App.StatusMessages.Value2
                                         If MsgBox(App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(15399) & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, App.StringTable.DecodeString(4922)) = MsgBoxResult.Ok Then
                                             Kill(SaveDialog.FileName)
+                                        Else
+                                            Exit Sub
                                         End If
                                     End If
                                     _outputPath = SaveDialog.FileName
@@ -139,6 +143,8 @@ Partial Public Class GPSPos
                             App.StatusMessages.LastMessage = App.StatusMessages.Value2
                             If MsgBox(App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(15399) & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, App.StringTable.DecodeString(4922)) = MsgBoxResult.Ok Then
                                 Kill(SaveDialog.FileName)
+                            Else
+                                Exit Sub
                             End If
                         End If
                         _outputPath = SaveDialog.FileName
@@ -161,6 +167,8 @@ Partial Public Class GPSPos
                             App.StatusMessages.LastMessage = App.StatusMessages.Value2
                             If MsgBox(App.StatusMessages.PreviousMessage & App.StringTable.DecodeString(15399) & App.StatusMessages.LastMessage, MsgBoxStyle.OkCancel, App.StringTable.DecodeString(4922)) = MsgBoxResult.Ok Then
                                 Kill(SaveDialog.FileName)
+                            Else
+                                Exit Sub
                             End If
                         End If
                         _outputPath = SaveDialog.FileName

@@ -157,10 +157,12 @@ Partial Public Class MDIParent1
 
                 StatusMessages.LastMessage = StatusMessages.Value2
 
-                ' On Cancel the existing file is kept. Because it is opened in Append mode, the
-                ' new export is added after its old content.
+                ' On Cancel the existing file is kept and nothing is exported. The file is opened in
+                ' Append mode, so OK deletes it first.
                 If MsgBox(StatusMessages.PreviousMessage & StringTable.GetString2(15399) & StatusMessages.LastMessage, MsgBoxStyle.OkCancel, StringTable.GetString2(4922)) = MsgBoxResult.Ok Then
                     Kill(SaveDialog.FileName)
+                Else
+                    Exit Sub
                 End If
             End If
 
