@@ -255,6 +255,34 @@ Public Class DialogTests
         Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
+    <Fact>
+    Public Sub LayerVelocityWithADecimalCommaIsCappedAtTheLimit()
+        ' One picked layer; the unused slots are marked -100, as the layer tools leave them.
+        ReDim RuntimeOptions.Names(99)
+        ReDim RuntimeOptions.Levels(99)
+        ReDim RuntimeOptions.Matrix(99, 0)
+        For k = 1 To 99
+            RuntimeOptions.Matrix(k, 0) = -100
+        Next
+        RuntimeOptions.Height = 0
+        RuntimeOptions.Names(0) = "Layer 1"
+        RuntimeOptions.Levels(0) = 0.1F
+        App.Globals.UsesDecimalComma = False
+        ' A user whose culture reads "." as the decimal point types a comma.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Try
+            Using layer As New LayerSettings()
+                layer.Show()
+                layer.txtVel.Text = "0,35"
+                layer.OK_Button.PerformClick()
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(0.29F, RuntimeOptions.Levels(0), 4)
+    End Sub
+
     ''' <summary>
     ''' GPS import, OK with the track option, of three fixes south and west (as read_GPS_file_line
     ''' leaves them: degrees, south and west negative), one fix every 4 scans: the traces between

@@ -55,7 +55,7 @@ NextObj:
         Else
             ' Values above 0.29 are written back as 0.29, e.g. 0.35 becomes "0.29". Val reads only
             ' "." as the decimal point.
-            If Val(txtVel.Text) > 0.29 Then
+            If Val(txtVel.Text.Replace(",", ".")) > 0.29 Then
                 txtVel.Text = CStr(0.29)
             End If
 
