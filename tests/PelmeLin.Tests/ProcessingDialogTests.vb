@@ -272,6 +272,28 @@ Public Class ProcessingDialogTests
     End Sub
 
     <Fact>
+    Public Sub LocalPeaksKeepTheTracePositions()
+        ' Each trace is followed by its latitude, longitude and elevation, as the loaders write them.
+        WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) CSng(Math.Sin(i / 2.0) * 500)).Concat({48.5F + k, 11.25F + k, 300.0F + k}).ToArray()).ToArray())
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.TraceLength = 1
+        App.RunFlags.TraceNumber = 2
+        App.RunFlags.AmplMinLocalMinMax = 3
+        App.RunFlags.AmplMaxLocalMinMax = 16
+        App.RunFlags.iChopLocalMinMax = 0
+        Dim peaks As New PelmeLin.LocalPeaks()
+        Run(peaks, "frmProc_Load", Nothing, EventArgs.Empty)
+
+        peaks.LoadSettings()
+
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 16)
+        Assert.Equal(3, result.Length)
+        For k = 0 To 2
+            Assert.Equal({48.5F + k, 11.25F + k, 300.0F + k}, result(k).Skip(16).Take(3).ToArray())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ImageViewerShowsTheSavedPicture()
         Dim picture = Path.Combine(_folder, "bscan.png")
         Using image As New Bitmap(20, 10)

@@ -185,19 +185,19 @@ Public Class LocalPeaks
                     FSN.WriteByte(ByteArr(i))
                 Next
             Next
-            s = aNN(EncoderState.SampleCount)
+            s = aN(EncoderState.SampleCount)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
                 FSN.WriteByte(ByteArr(i))
             Next
             kIdx = EncoderState.SampleCount + 1
-            s = aNN(kIdx)
+            s = aN(kIdx)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
                 FSN.WriteByte(ByteArr(i))
             Next
             kIdx = EncoderState.SampleCount + 2
-            s = aNN(kIdx)
+            s = aN(kIdx)
             ByteArr = BitConverter.GetBytes(s)
             For i = 0 To 3
                 FSN.WriteByte(ByteArr(i))
