@@ -132,10 +132,11 @@ Public Class LoadersTests
         Assert.Equal("", App.Globals.WorkFilePath)
     End Sub
 
-    <Fact>
-    Public Sub DataLoader_LoadDataFile_FindsHeaderAndWritesRecords()
-        ' Text header: " H" 21 4 at byte 100, channel count 4 bytes later +13, eight 'E' then the
-        ' trace spacing text, the range "01.2500P-03", and records from two bytes before "R" 0 0 0.
+    ''' <summary>
+    ''' Text header: " H" 21 4 at byte 100, channel count 4 bytes later +13, eight 'E' then the
+    ''' trace spacing text, the range "01.2500P-03", and records from two bytes before "R" 0 0 0.
+    ''' </summary>
+    Private Function WriteRecordFile() As String
         Dim data(197 + 3 * 20 - 1) As Byte
         For i = 0 To 196
             data(i) = 32
@@ -156,7 +157,12 @@ Public Class LoadersTests
         Next
         Dim fileName = Path.Combine(_folder, "record.bin")
         File.WriteAllBytes(fileName, data)
-        PrepareOpen(fileName)
+        Return fileName
+    End Function
+
+    <Fact>
+    Public Sub DataLoader_LoadDataFile_FindsHeaderAndWritesRecords()
+        PrepareOpen(WriteRecordFile())
         App.Globals.UsesDecimalComma = True
         App.Globals.SourceFormatCode = 6
 
@@ -169,6 +175,40 @@ Public Class LoadersTests
         Dim traces = ReadWorkingFile()
         Assert.Equal({1.0F, 82.0F, 0.0F, 4.0F, 5.0F, 6.0F, 7.0F, 8.0F}, traces.Take(8).ToArray())
         Assert.Equal({21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F, 28.0F}, traces.Skip(24).Take(8).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DataLoader_LoadDataFile_CancelLeavesNothingLoaded()
+        PrepareOpen(WriteRecordFile())
+        App.Globals.UsesDecimalComma = True
+        App.Globals.SourceFormatCode = 6
+        App.Globals.StopRequested = True
+        Try
+            App.DataLoader.LoadDataFile()
+        Finally
+            App.Globals.StopRequested = False
+        End Try
+
+        Assert.False(App.Globals.LoadSucceeded)
+        Assert.Equal("", App.Globals.WorkFilePath)
+    End Sub
+
+    <Fact>
+    Public Sub BinaryDataLoader_ConvertFile_CancelLeavesNothingLoaded()
+        Dim fileName = Path.Combine(_folder, "antenna.dat")
+        File.WriteAllBytes(fileName, New Byte(2999) {})
+        PrepareOpen(fileName)
+        App.Globals.TotalTraceCount = 7
+        App.Globals.StopRequested = True
+        Try
+            App.BinaryDataLoader.ConvertFile()
+        Finally
+            App.Globals.StopRequested = False
+        End Try
+
+        Assert.False(App.Globals.LoadSucceeded)
+        Assert.Equal("", App.Globals.WorkFilePath)
+        Assert.Equal(7, App.Globals.TotalTraceCount)
     End Sub
 
     ''' <summary>An .LQG header whose numbers are range, offset, interval, -, -, samples, bits.</summary>

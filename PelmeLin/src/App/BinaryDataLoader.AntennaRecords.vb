@@ -42,7 +42,7 @@ Partial Module BinaryDataLoader
                 My.Forms.MDIParent1.PrBar.Visible = False
                 EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
-                Exit Do
+                Exit Sub
             End If
             'GPR .DZT
             FileGet(fileNumber, antennaByte, position)

@@ -153,7 +153,7 @@ Partial Module BinaryDataLoader
                     My.Forms.MDIParent1.PrBar.Visible = False
                     EncoderState.LoadSucceeded = False
                     My.Forms.MDIParent1.Cursor = Cursors.Default
-                    Exit For
+                    Exit Sub
                 End If
 
 

@@ -114,7 +114,7 @@ Partial Module BinaryDataLoader
                         My.Forms.MDIParent1.PrBar.Visible = False
                         EncoderState.LoadSucceeded = False
                         My.Forms.MDIParent1.Cursor = Cursors.Default
-                        Exit For
+                        Exit Sub
                     End If
                     ' A final scan that would run past the end of the file is not read.
                     If position + ChannelCount * 2 - 1 > LOF(inputFile) Then Exit For

@@ -215,6 +215,7 @@ Module DataLoader
                 Kill(EncoderState.WorkFilePath)
                 EncoderState.WorkFilePath = ""
                 My.Forms.MDIParent1.PrBar.Visible = False
+                EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
                 Exit For
             End If
