@@ -193,6 +193,13 @@ Public Class LoadersTests
         Assert.Equal("", App.Globals.WorkFilePath)
     End Sub
 
+    ''' <summary>Sets one of BinaryDataLoader's own per-channel arrays.</summary>
+    Private Shared Sub SetChannelArray(name As String, values As Array)
+        Dim field = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader").GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim target = CType(field.GetValue(Nothing), Array)
+        Array.Copy(values, target, values.Length)
+    End Sub
+
     <Fact>
     Public Sub BinaryDataLoader_ConvertFile_CancelLeavesNothingLoaded()
         Dim fileName = Path.Combine(_folder, "antenna.dat")
@@ -209,6 +216,43 @@ Public Class LoadersTests
         Assert.False(App.Globals.LoadSucceeded)
         Assert.Equal("", App.Globals.WorkFilePath)
         Assert.Equal(7, App.Globals.TotalTraceCount)
+    End Sub
+
+    ''' <summary>
+    ''' Two channels of 16 samples in one file of version 6 (40-byte record heads): the records from
+    ''' byte 1361 (1-based) are 26 Integers behind their head, alternating channel 0 and 1 (channel
+    ''' byte at the head's start, marker code as a Short 8 bytes on), sample j of record r is 100r + j.
+    ''' Record 3, channel 1's second trace, carries the marker code.
+    ''' </summary>
+    <Fact>
+    Public Sub BinaryDataLoader_ConvertDataFile_MarksTheTraceInItsChannelFile()
+        Dim data(1360 + 5 * 144 + 104 - 1) As Byte
+        For r = 0 To 5
+            Dim head = 1360 + 144 * r - 39
+            data(head - 1) = CByte(r Mod 2)
+            If r = 3 Then PutAt(data, head + 8, BitConverter.GetBytes(App.BinaryDataLoader.MarkerCodeA))
+            For j = 0 To 25
+                PutAt(data, 1360 + 144 * r + 1 + 4 * j, BitConverter.GetBytes(100 * r + j))
+            Next
+        Next
+        Dim fileName = Path.Combine(_folder, "channels.dat")
+        File.WriteAllBytes(fileName, data)
+        PrepareOpen(fileName)
+        App.BinaryDataLoader.CurrentThreshold = 6
+        App.BinaryDataLoader.ChannelCount = 26
+        App.BinaryDataLoader.RecordCount = 6
+        App.Globals.FileChannelCount = 2
+        SetChannelArray("PeakLevels", New Short() {16, 16})
+
+        App.BinaryDataLoader.ConvertDataFile()
+
+        ' The working file is channel 1's: records 1, 3 and 5, the marker on its second trace.
+        Assert.Equal(3, App.Globals.TotalTraceCount)
+        Assert.Equal(1, CInt(App.Globals.MarkerCount))
+        Dim traces = ReadWorkingFile()
+        Assert.Equal(3 * 20, traces.Length)
+        Assert.Equal({100.0F, 32767.0F, 500.0F}, {traces(0), traces(20), traces(40)})
+        Assert.Equal(301.0F, traces(21))
     End Sub
 
     ''' <summary>An .LQG header whose numbers are range, offset, interval, -, -, samples, bits.</summary>

@@ -179,15 +179,15 @@ Partial Module BinaryDataLoader
 
                 b_fl_rec = b_fl_rec + 1
 
-                ' BlockFlags and ItemIds store the record index i, not the count of kept traces.
+                ' BlockFlags and ItemIds store the index of the kept trace in this channel's file.
                 If sampl_interval_m = MarkerCodeA Then
                     ReDim Preserve BlockFlags(PlotSettings.LastDrawTicks)
-                    BlockFlags(PlotSettings.LastDrawTicks) = i
+                    BlockFlags(PlotSettings.LastDrawTicks) = b_fl_rec - 1
                     PlotSettings.LastDrawTicks = PlotSettings.LastDrawTicks + 1
                 End If
                 If sampl_interval_m = MarkerCodeB Then
                     ReDim Preserve ItemIds(PlotSettings.StartTicks)
-                    ItemIds(PlotSettings.StartTicks) = i
+                    ItemIds(PlotSettings.StartTicks) = b_fl_rec - 1
                     PlotSettings.StartTicks = PlotSettings.StartTicks + 1
                 End If
 
