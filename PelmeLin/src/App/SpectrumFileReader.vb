@@ -961,6 +961,7 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
                 DecodeIbmSample()
+                If ibmValue > maxValue Then maxValue = ibmValue
 
             Next
 
@@ -972,6 +973,8 @@ Module SpectrumFileReader
         Else
             scaleFactor = 1
         End If
+        ' The second pass finds the largest scaled sample afresh.
+        maxValue = -32000
 
         My.Forms.MDIParent1.PrBar.Value = 0
 
