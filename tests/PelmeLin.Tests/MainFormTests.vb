@@ -50,6 +50,31 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AWiggleViewStartingPastSampleZeroDrawsEachSampleInItsOwnColumn()
+        ' Two flat traces of 8 samples, the view's samples 2 to 5 (lblStart 2, lblEnd 6), one trace
+        ' of amplitude 2 on screen: the trace lies on its centre row 3 (rows of 4 columns, from
+        ' 1), so its four samples fill entries 8 to 11 of Bytes02.
+        Dim file = WorkingFile(8, {New Single() {0}, New Single() {0}})
+        App.Globals.WiggleAmplitude = 2
+        App.Globals.WiggleTraceSpacing = 5
+        App.Globals.WiggleFillMode = 0
+        App.Globals.WiggleFillThreshold = 0
+        Using f As New PelmeLin.MainForm()
+            Dim fields = {"_gridMargin", "_sampleCount", "_sampleCount3", "_amplitudeScale"}
+            Dim values As Object() = {CShort(1), 8L, 2L, 1000.0F}
+            For i = 0 To 3
+                GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+            Next
+            f.lblTempF.Text = file
+            f.lblStart.Text = "2"
+            f.lblEnd.Text = "6"
+            f.UppdateWiggle()
+        End Using
+        Dim drawn = Enumerable.Range(0, App.Globals.Bytes02.Length).Where(Function(i) App.Globals.Bytes02(i) = 128).ToArray()
+        Assert.Equal({8, 9, 10, 11}, drawn)
+    End Sub
+
+    <Fact>
     Public Sub AStoredTextObjectIsDrawnOnTheView()
         ' A window of 4 traces by 4 samples on a 200 x 100 view: trace 1 lies at x 0 and sample 1
         ' at y 25.

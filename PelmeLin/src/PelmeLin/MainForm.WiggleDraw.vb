@@ -339,7 +339,7 @@ L0:
 							If uiioi > addr_point + WiggleAmplitude Then uiioi = addr_point + WiggleAmplitude
 							If uiioi < addr_point - WiggleAmplitude Then uiioi = addr_point - WiggleAmplitude
 							
-							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j
+							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j - MinIndex
 							Bytes02(k_pixel) = 128
 						Next k
 					End If
@@ -354,7 +354,7 @@ L0:
 							If uiioi > addr_point + WiggleAmplitude Then uiioi = addr_point + WiggleAmplitude
 							If uiioi < addr_point - WiggleAmplitude Then uiioi = addr_point - WiggleAmplitude
 							
-							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j
+							k_pixel = (uiioi - 1) * (MaxIndex - MinIndex) + j - MinIndex
 							Bytes02(k_pixel) = 128
 						Next k
 					End If
@@ -370,19 +370,19 @@ L0:
 				' continuous.
 				If sample_cor > numLine Then
 					For k = numLine To sample_cor - 1
-						k_pixel = (k - 1) * (MaxIndex - MinIndex) + j
+						k_pixel = (k - 1) * (MaxIndex - MinIndex) + j - MinIndex
 						Bytes02(k_pixel) = 128
 					Next k
 				End If
 				
 				If sample_cor < numLine Then
 					For k = sample_cor To numLine
-						k_pixel = (k - 1) * (MaxIndex - MinIndex) + j
+						k_pixel = (k - 1) * (MaxIndex - MinIndex) + j - MinIndex
 						Bytes02(k_pixel) = 128
 					Next k
 				End If
 				
-				k_pixel = (sample_cor - 1) * (MaxIndex - MinIndex) + j
+				k_pixel = (sample_cor - 1) * (MaxIndex - MinIndex) + j - MinIndex
 				Bytes02(k_pixel) = 128
 				
 				numLine = sample_cor
