@@ -87,6 +87,45 @@ Public Class ViewToolsTests
     End Sub
 
     <Fact>
+    Public Sub HoveringAwayFromAPolylineDoesNotSelectIt()
+        ' A black polyline (type 2) of 6 points, id 3, stored as the view stores it: the point
+        ' count plus one in field 6 and the points as trace, sample pairs from field 11, on a view of
+        ' 200 traces by 100 samples, 200 x 100 pixels (one trace and one sample per pixel).
+        Dim row = {"2", "0", "0", "0", "0", "2", "7", StringTable.DecodeString(12172), StringTable.DecodeString(12172), StringTable.DecodeString(12172), "3",
+                   "100", "50", "110", "55", "120", "60", "130", "65", "140", "70", "150", "75", StringTable.DecodeString(22142)}
+        App.Globals.ColumnCount = 23
+        App.Globals.Grid = New String(0, 23) {}
+        For i = 0 To 23
+            App.Globals.Grid(0, i) = row(i)
+        Next
+        App.Globals.ReadStatus = 1
+        App.DrawState.DrawMode = 7
+        App.DrawState.IsDrawingMode = True
+        App.DrawState.MouseIsDown = True
+        Dim hits As New List(Of Integer)
+        Try
+            Using f As New PelmeLin.MainForm()
+                f.picWattefall.Size = New Size(200, 100)
+                Dim fields = {"PixelScale", "_windowSize", "_sampleCount3", "MinIndex", "MaxIndex"}
+                Dim values As Object() = {CShort(200), 200L, 200L, 0, 100}
+                For i = 0 To 4
+                    GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+                Next
+                ' The pointer on the first point (trace 100, sample 50), then near the top left
+                ' corner, far from every point.
+                For Each p In {New Point(101, 50), New Point(10, 10)}
+                    Run(f, "OnWaterfallMouse", f.picWattefall, New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+                    hits.Add(App.Globals.FontSize)
+                Next
+            End Using
+        Finally
+            App.DrawState.IsDrawingMode = False
+            App.DrawState.MouseIsDown = False
+        End Try
+        Assert.Equal({3, -1}, hits)
+    End Sub
+
+    <Fact>
     Public Sub MigrationFromTheProcessingMenuGivesAMigratedScanThatIsNotAllZero()
         ' 30 traces of 64 samples over 50 ns, a flat reflector at sample 30 (the first samples,
         ' which the migration copies as they are, stay 0).

@@ -363,6 +363,7 @@ multiline:
                                 DrawState.EndAmplitude = CSng(Fix(e.Y * (MaxIndex - MinIndex) / picWattefall.Height))
                                 Me.Cursor = Cursors.Default
                                 i = 11
+                                pointStart = 11
                                 For i = pointStart To pointCount - 1
                                     ' The tolerance of 20 is in trace and channel units, not
                                     ' pixels, so its size on screen changes with zoom.
