@@ -75,6 +75,32 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AStoredTextFontThatIsTheFirstInTheFontListIsKept()
+        ' A text row whose font name (column 19) is the first entry of the main window's font
+        ' list, index 0; the default font name is the second entry.
+        Dim fonts = {"DejaVu Sans", StringTable.DecodeString(3078)}
+        Dim combo = My.Forms.MDIParent1.cboFont
+        combo.Items.Clear()
+        combo.Items.AddRange(fonts)
+        App.Globals.Grid = New String(0, 19) {}
+        App.Globals.Grid(0, 4) = "0"
+        App.Globals.Grid(0, 5) = "0"
+        App.Globals.Grid(0, 6) = "12"
+        App.Globals.Grid(0, 19) = fonts(0)
+        App.DrawState.Step_Selected_Index = 0
+        App.DrawState.ToolsCategory_Selected_Index = 1
+        Try
+            Using f As New PelmeLin.MainForm()
+                Run(f, "ApplyFontFromList")
+            End Using
+        Finally
+            combo.Items.Clear()
+        End Try
+        Assert.Equal(fonts(0), App.Globals.Grid(0, 19))
+        Assert.Equal("0", App.Globals.Grid(0, 4))
+    End Sub
+
+    <Fact>
     Public Sub AStoredTextObjectIsDrawnOnTheView()
         ' A window of 4 traces by 4 samples on a 200 x 100 view: trace 1 lies at x 0 and sample 1
         ' at y 25.

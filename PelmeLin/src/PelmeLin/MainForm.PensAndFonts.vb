@@ -226,7 +226,7 @@ Partial Public Class MainForm
                 End If
             Next
 
-            If Step_TextFontSelected = Nothing Then
+            If loc1 = count1 Then
                 FName = StringTable.DecodeString(3078)
                 Step_TextFontSelected = DrawState.ToolsCategory_Selected_Index
                 Globals.Grid(DrawState.Step_Selected_Index, 19) = FName
