@@ -101,6 +101,22 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AStoredColourWithNoTransparencyIsOpaque()
+        ' The selected row's colour (columns 1 to 3) with transparency 0 per cent.
+        App.Globals.Grid = New String(0, 4) {}
+        Dim row = {"4", "10", "200", "30", "0"}
+        For i = 0 To 4
+            App.Globals.Grid(0, i) = row(i)
+        Next
+        App.DrawState.SelectedRow = 0
+        App.DrawState.varTranspProz = 0
+        Using f As New PelmeLin.MainForm()
+            Run(f, "ApplyStoredColor")
+        End Using
+        Assert.Equal(Color.FromArgb(255, 10, 200, 30).ToArgb(), App.DrawState.Color_Ruler.ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub AStoredTextObjectIsDrawnOnTheView()
         ' A window of 4 traces by 4 samples on a 200 x 100 view: trace 1 lies at x 0 and sample 1
         ' at y 25.

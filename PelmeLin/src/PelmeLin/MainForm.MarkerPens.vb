@@ -13,7 +13,7 @@ Partial Public Class MainForm
         Dim int_alpha As Short
         ' Color.FromArgb throws if this lands outside 0 to 255, for example when varTranspProz is
         ' above 100.
-        int_alpha = CShort(100 - DrawState.varTranspProz)
+        int_alpha = CShort(255 - (DrawState.varTranspProz * 255) / 100)
         DrawState.Color_Ruler = Color.FromArgb(int_alpha, DrawState.ColorR, DrawState.ColorG, DrawState.ColorB)
 
         DrawState.StoredColorBrush = New SolidBrush(DrawState.Color_Ruler)
