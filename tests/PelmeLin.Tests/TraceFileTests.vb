@@ -315,6 +315,33 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
+    ''' The binary export of the time-distance format (SaveFileTR) of 3 traces of 16 samples: the
+    ''' channel block goes where the header's offset at 203 points (byte 961, as LoadFile reads it
+    ''' from position 962), so the time range and sample count lie there and the header's fields
+    ''' before it, such as the Single at byte 8, stay as written.
+    ''' </summary>
+    <Fact>
+    Public Sub BinaryExportWritesItsChannelBlockAtTheHeaderOffset()
+        App.Globals.TimeRangeNs = 50
+        App.Globals.MarkerCount = 0
+        ' The header's text at 14, as a loader leaves it.
+        App.Globals.Text87 = "21039"
+        Dim working = WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) CSng(100 * k + s)).ToArray()).ToArray())
+        Dim saved = Path.Combine(_folder, "line.tr")
+        SaveFromScan(working, "16", "0", Sub(main)
+                                             GetType(PelmeLin.MDIParent1).GetField("_textS", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                             Run(GetType(PelmeLin.MDIParent1), main, "ExportBinaryFile")
+                                         End Sub)
+
+        Dim data = File.ReadAllBytes(saved)
+        Assert.Equal(6.7F, BitConverter.ToSingle(data, 8))
+        Assert.Equal(961S, BitConverter.ToInt16(data, 203))
+        Assert.Equal(50.0F, BitConverter.ToSingle(data, 961 + 1))
+        Assert.Equal(16S, BitConverter.ToInt16(data, 961 + 5))
+        Assert.Equal(3, BitConverter.ToInt32(data, 961 + 87))
+    End Sub
+
+    ''' <summary>
     ''' Format 15991 written by SaveAsDat over a longer old file, 2 of the 3 traces typed: the file
     ''' holds just those 2 traces of SampleCount words (the last with one more), and the open scan keeps
     ''' its 3 traces.

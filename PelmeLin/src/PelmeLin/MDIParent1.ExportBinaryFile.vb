@@ -85,6 +85,7 @@ Partial Public Class MDIParent1
                     bnrH.Write(lengthr)
                     ' The offset stored at 203 is also where this block begins.
                     Dim pos% = lengthr
+                    posto = lengthr
                     sbFileH.Seek(pos, SeekOrigin.Begin)
                     Value8 = 1
                     bnrH.Write(Value8)
