@@ -43,6 +43,31 @@ Public Class LayerTests
     End Sub
 
     <Fact>
+    Public Sub ShiftToLayerKeepsEachTraceTrailerWhenTheSampleCountIsRoundedUp()
+        ' 3 traces of 6 samples, each followed by its latitude, longitude and elevation; no start
+        ' sample is set (-100) and no samples are cut, so the count is rounded up to 8. The run
+        ' hands the new file back in WorkFilePath, as in a macro.
+        Dim file = WorkingFile(6, Enumerable.Range(0, 3).Select(Function(k) New Single() {1, 2, 3, 4, 5, 6, 10 + k, 20 + k, 30 + k}).ToArray())
+        App.RuntimeOptions.Retries = 0
+        App.RuntimeOptions.Buffer = New Short() {-100, -100, -100, -100}
+        ResetRunFlags()
+        App.RunFlags.IsInteractive = True
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "6"
+            ShowActive(main, scan)
+            Run(main, "ExportWaveformFile", main, EventArgs.Empty)
+        End Using
+        ResetRunFlags()
+
+        Assert.Equal(8L, App.Globals.SampleCount)
+        Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
+        Assert.Equal(New Single() {10, 20, 30, 0}, traces(0).Skip(8).ToArray())
+        Assert.Equal(New Single() {11, 21, 31, 0}, traces(1).Skip(8).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub TimeCropKeepsTheSamplesAboveTheEnteredTime()
         ' 2 traces of 8 samples over 40 ns: a crop at 20 ns keeps samples 0 to 3 and the trailer.
         ' No resampling has run since the start (it sets SampleCount).

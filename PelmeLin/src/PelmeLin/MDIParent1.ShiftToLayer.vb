@@ -120,12 +120,14 @@ Partial Public Class MDIParent1
 
                 ' Each output record is Nt samples plus four trailing floats, the layout the trace
                 ' count below divides by.
-                temp4 = _floatsC(EncoderState.SampleCount)
+                ' The trailer is taken from where the source record holds it, behind its _counterB
+                ' samples.
+                temp4 = _floatsC(_counterB)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
                     _outputStream.WriteByte(_floatBytes(_byteIndex))
                 Next
-                j = EncoderState.SampleCount + 1
+                j = _counterB + 1
                 temp4 = _floatsC(j)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
@@ -133,7 +135,7 @@ Partial Public Class MDIParent1
                 Next
 
 
-                j = EncoderState.SampleCount + 2
+                j = _counterB + 2
                 temp4 = _floatsC(j)
                 _floatBytes = BitConverter.GetBytes(temp4)
                 For _byteIndex = 0 To 3
