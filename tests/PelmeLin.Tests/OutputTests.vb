@@ -112,6 +112,52 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub LayerReportDifferenceOfTheFirstLayerIsEachTraceOwnTime()
+        ' Layer 1, the first in the report order (Gain below 0), over traces 0 to 3 of 10 samples
+        ' in 100 ns, picked at samples 5, -, 6 and 7 (trace 1 has no pick, -100): only the
+        ' difference column, in the delimited form. Its format is hidden text 55469, which has no
+        ' digit place, so a cell shows that text with the sign of the value it formats.
+        App.Globals.TotalTraceCount = 3
+        App.Globals.SampleCount = 10
+        App.Globals.TimeRangeNs = 100
+        App.Globals.ScansPerMeter = 1
+        App.Globals.UsesDecimalComma = False
+        App.Globals.ReportFormat = 1
+        App.Globals.Short92 = 0 : App.Globals.ReportIncludeDistance = 0 : App.Globals.ReportIncludeAmplitude = 0 : App.Globals.ReportIncludeTravelTime = 0
+        App.Globals.ReportIncludeDepth = 0 : App.Globals.ReportIncludeThickness = 0 : App.Globals.ReportIncludeLatLon = 0 : App.Globals.ReportIncludeXY = 0
+        App.Globals.ReportIncludeMinMax = 0 : App.Globals.ReportIncludeTimeInterval = 1
+        App.AppSettings3.IsReady = False
+        ReDim RuntimeOptions.Matrix(99, 3)
+        ReDim RuntimeOptions.Grid(99, 3)
+        ReDim RuntimeOptions.Levels(99)
+        ReDim RuntimeOptions.Names(99)
+        RuntimeOptions.Names(1) = "L2"
+        RuntimeOptions.Levels(1) = 9
+        RuntimeOptions.Matrix(1, 0) = 5 : RuntimeOptions.Matrix(1, 1) = -100 : RuntimeOptions.Matrix(1, 2) = 6 : RuntimeOptions.Matrix(1, 3) = 7
+        ReDim RuntimeOptions.Volumes(3)
+        ReDim RuntimeOptions.Ramp(3)
+        ReDim RuntimeOptions.Curve(3)
+        RuntimeOptions.Gain = -1
+        RuntimeOptions.Decay = 1
+        TextSettings.TextMarginLeft = 0
+        TextSettings.TextMarginTop = 3
+        App.Globals.Short76 = 1
+        App.Globals.Short77 = 1
+        App.Globals.Shorts01 = New Short() {1}
+        RuntimeOptions.Header = Path.Combine(_folder, "layer.txt")
+        Using main As New PelmeLin.MDIParent1()
+            main.Createreport()
+        End Using
+        ' The report shows its progress on the program's own report window, made for it here: it goes with the test.
+        My.Forms.CustomReport.Dispose()
+
+        ' The title, level and column lines, then a row for each trace with a time (trace 1 has none).
+        Dim lines = File.ReadAllLines(RuntimeOptions.Header)
+        Assert.Equal("L2", lines(0))
+        Assert.Equal(Enumerable.Repeat("55469" & StringTable.DecodeString(6616), 3).ToArray(), lines.Skip(3).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ReportPositionsIncludeTheLastTraceOfTheFile()
         ' Three traces of 8 samples, each followed by its latitude, longitude and elevation; the
         ' last trace's record ends the file.

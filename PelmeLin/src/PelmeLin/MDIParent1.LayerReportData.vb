@@ -137,7 +137,7 @@ Partial Public Class MDIParent1
             If RuntimeOptions.Gain >= 0 Then
                 tmp = RuntimeOptions.Volumes(i) - RuntimeOptions.Curve(i)
             Else
-                tmp = RuntimeOptions.Volumes(EncoderState.Short77)
+                tmp = RuntimeOptions.Volumes(i)
             End If
 
             ' When AppSettings3 is not ready, the three time arrays stay 0 for this sample.

@@ -378,7 +378,7 @@ Partial Public Class MDIParent1
             If Not App.RuntimeOptions.Gain < 0 Then
                 do1 = App.RuntimeOptions.Volumes(i) - App.RuntimeOptions.Curve(i)
             Else
-                do1 = App.RuntimeOptions.Volumes(App.Globals.Short77)
+                do1 = App.RuntimeOptions.Volumes(i)
             End If
             V = Format(do1, App.StringTable.DecodeString(55469))
 
