@@ -63,8 +63,33 @@ Public Class LayerTests
 
         Assert.Equal(8L, App.Globals.SampleCount)
         Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
-        Assert.Equal(New Single() {10, 20, 30, 0}, traces(0).Skip(8).ToArray())
+        Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
         Assert.Equal(New Single() {11, 21, 31, 0}, traces(1).Skip(8).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub RaiseLayerPadsTheRoundedUpSamplesWithZeros()
+        ' 3 traces of 6 samples, each followed by its latitude, longitude and elevation, the
+        ' layer picked at sample 0 and no samples cut: the count is rounded up to 8, and the two
+        ' samples past the source's end are 0, not its trailer.
+        Dim file = WorkingFile(6, Enumerable.Range(0, 3).Select(Function(k) New Single() {1, 2, 3, 4, 5, 6, 10 + k, 20 + k, 30 + k}).ToArray())
+        App.RuntimeOptions.Retries = 0
+        App.RuntimeOptions.Offset = 1
+        App.RuntimeOptions.Closed = False
+        App.RuntimeOptions.Height = 0
+        ReDim App.RuntimeOptions.Matrix(99, 3)
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "6"
+            ShowActive(main, scan)
+            main.btnRaiseLayer.PerformClick()
+
+            Assert.NotEqual(file, scan.lblTempF.Text)
+            Dim traces = ReadTraces(scan.lblTempF.Text, 8)
+            Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
+            scan.Close()
+        End Using
     End Sub
 
     <Fact>

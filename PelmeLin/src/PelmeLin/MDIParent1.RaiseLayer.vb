@@ -165,7 +165,7 @@ Partial Public Class MDIParent1
                 sh3 = 0
                 ' Moves the picked sample to index 0. With StrAdd = 30, _floatsC(30) becomes
                 ' _floatsD(0). sh3 is a Short, so trace length must stay within its range.
-                For k = StrAdd To ss - 1
+                For k = StrAdd To _counterB - 1
                     _floatsD(sh3) = _floatsC(k)
                     sh3 += CShort(1)
                 Next

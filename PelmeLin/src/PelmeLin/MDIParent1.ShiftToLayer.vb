@@ -100,8 +100,8 @@ Partial Public Class MDIParent1
                 ' than the previous trace's data.
                 ReDim _floatsD(N_sampl4)
                 j = 0
-                ' Sample iPixel becomes sample 0, e.g. iPixel 20 moves source 20..502 into 0..482.
-                For t = iPixel To N_sampl4 - 1
+                ' Sample iPixel becomes sample 0, e.g. iPixel 20 moves source 20..499 into 0..479.
+                For t = iPixel To _counterB - 1
                     _floatsD(j) = _floatsC(t)
                     j = j + 1
                 Next
