@@ -98,6 +98,33 @@ Public Class ProcessingTests
         Assert.Equal(Enumerable.Range(0, 64).Select(Function(k) CSng(2 * k + 1)), first.Take(64))
     End Sub
 
+    ''' <summary>
+    ''' Resamples traces of 64 samples as a batch step does (method category, factor (subtype 0) or
+    ''' target length (1), value) and reads the result as traces of newSamples; the spectrum that
+    ''' Resampling takes first covers all traces, as a view of the whole file sets it.
+    ''' </summary>
+    Private Function Resample(traces As Single()(), category As Short, subtype As Short, value As Short, newSamples As Integer) As Single()()
+        WorkingFile(64, traces)
+        App.SignalBuffers.StartSample = 1
+        App.SignalBuffers.EndSample = traces.Length
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.Category = category
+        App.RunFlags.Subtype = subtype
+        App.RunFlags.Extra = value
+        Using f As New PelmeLin.Resampling()
+            f.ResR()
+        End Using
+        Return ReadTraces(App.Globals.WorkFilePath, newSamples)
+    End Function
+
+    <Fact>
+    Public Sub LinearResamplingRunsAfterAnObjectEditHasEnded()
+        ' Ending an edit of a drawn object leaves the selected object row at -1.
+        App.Globals.RecordCount = -1
+        Dim result = Resample(MakeTraces(6, 64, Function(t, s) CSng(Math.Sin(s / 3.0) * 1000)), 1, 0, 2, 128)
+        Assert.Equal(6, result.Length)
+    End Sub
+
     <Fact>
     Public Sub DcRemovalKeepsEveryTraceToTheLast()
         ' Trace t holds 1000 t + (t + 1) s at sample s: its mean over samples 1 to 63 is 1000 t + 32 (t + 1).

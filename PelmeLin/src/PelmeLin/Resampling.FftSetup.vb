@@ -26,7 +26,7 @@ Partial Public Class Resampling
 
         finished = False
 
-        PrBar.Maximum = App.Globals.RecordCount
+        PrBar.Maximum = origUB - origLB + 1
         PrBar.Minimum = 0
         PrBar.Value = 0
         i = 0
@@ -37,7 +37,7 @@ Partial Public Class Resampling
         Do While Not finished
             finished = True
             i = i + 1
-            ' Passes can outnumber RecordCount, and setting Value above Maximum would throw.
+            ' A sort takes at most one pass per item; setting Value above Maximum would throw.
             If i <= PrBar.Maximum Then
                 PrBar.Value = CInt(i)
             End If
@@ -211,7 +211,7 @@ Partial Public Class Resampling
             End If
         End If
         ' Reached on cancel or an empty name: the progress bar is reset and OK is enabled again.
-        PrBar.Maximum = App.Globals.RecordCount
+        PrBar.Maximum = App.Globals.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
         OK_Button.Enabled = True
