@@ -126,6 +126,16 @@ Public Class ProcessingTests
     End Sub
 
     <Fact>
+    Public Sub LinearResamplingToATargetLengthInterpolatesAsByTheFactor()
+        ' 64 samples to a target of 128 is the factor 2: each new slot lies between its two samples.
+        Dim traces = MakeTraces(6, 64, Function(t, s) CSng(Math.Sin(s / 3.0) * 1000 * (1 + t Mod 3)))
+        Dim byFactor = Resample(traces, 1, 0, 2, 128)
+        Dim byLength = Resample(traces, 1, 1, 128, 128)
+        Assert.Equal(6, byLength.Length)
+        Assert.Equal(byFactor.SelectMany(Function(r) r), byLength.SelectMany(Function(r) r))
+    End Sub
+
+    <Fact>
     Public Sub DcRemovalKeepsEveryTraceToTheLast()
         ' Trace t holds 1000 t + (t + 1) s at sample s: its mean over samples 1 to 63 is 1000 t + 32 (t + 1).
         WorkingFile(64, MakeTraces(20, 64, Function(t, s) 1000 * t + (t + 1) * s))

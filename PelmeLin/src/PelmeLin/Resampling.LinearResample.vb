@@ -208,7 +208,7 @@ Partial Public Class Resampling
                         For u1 = 0 To _stride - 1
                             NST1 = u1 * NST0
                             M2 = M2 + 1
-                            Tr2(M2) = NST1
+                            Tr2(M2) = CData(ui) + NST1
                         Next u1
                     Else : M2 = M2 + 1
                     End If
