@@ -135,6 +135,21 @@ Public Class ProcessingTests
         Assert.Equal(byFactor.SelectMany(Function(r) r), byLength.SelectMany(Function(r) r))
     End Sub
 
+    <Theory>
+    <InlineData(0S)>
+    <InlineData(1S)>
+    Public Sub ResamplingAFileOfOneTraceWritesThatTrace(category As Short)
+        ' Upsampling (0) and linear resampling (1) by 2 of a file of one trace, its sample 0 at 5
+        ' and its position values 10, 20, 30 behind the samples.
+        Dim trace = Enumerable.Range(0, 64).Select(Function(s) If(s = 0, 5.0F, CSng(Math.Sin(s / 3.0) * 1000))).Concat({10.0F, 20.0F, 30.0F}).ToArray()
+        Dim result = Resample({trace}, category, 0, 2, 128)
+        Assert.Single(result)
+        Assert.Equal(5.0F, result(0)(0))
+        Assert.Equal(New Single() {10, 20, 30, 0}, result(0).Skip(128))
+        ' The filtered samples come out at the gain measured on that trace, not zeroed.
+        Assert.Contains(result(0).Skip(1).Take(127), Function(v) Math.Abs(v) > 500)
+    End Sub
+
     <Fact>
     Public Sub DcRemovalKeepsEveryTraceToTheLast()
         ' Trace t holds 1000 t + (t + 1) s at sample s: its mean over samples 1 to 63 is 1000 t + 32 (t + 1).

@@ -168,8 +168,8 @@ Partial Public Class Resampling
             msv = msv + _indexMap(j)
         Next
         ' The average covers every entry but the last and divides by UBound. With only one
-        ' calibration trace, UBound is 0 and the division cannot be converted to Short.
-        IF2 = CShort(msv / UBound(_indexMap))
+        ' calibration trace, UBound is 0 and that trace's own gain is taken.
+        If UBound(_indexMap) > 0 Then IF2 = CShort(msv / UBound(_indexMap)) Else IF2 = _indexMap(0)
         PrBar.Maximum = App.Globals.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0

@@ -208,7 +208,8 @@ Namespace PelmeLin
             For j = 0 To UBound(_indexMap) - 1
                 gainSum = gainSum + _indexMap(j)
             Next
-            gain = CShort(gainSum / UBound(_indexMap))
+            ' With a single probed trace, its own gain is taken, as the median of one entry.
+            If UBound(_indexMap) > 0 Then gain = CShort(gainSum / UBound(_indexMap)) Else gain = _indexMap(0)
 
             PrBar.Maximum = App.Globals.TotalTraceCount
             PrBar.Minimum = 0
