@@ -216,4 +216,24 @@ Public Class OutputTests
         Assert.Equal("1,12.5,45.25,100.5,", File.ReadAllLines(csv)(2))
     End Sub
 
+    <Fact>
+    Public Sub BatchConversionToTheThirdFormatWritesEveryTrace()
+        ' 12 traces of 16 samples, trace t holding 100 t + s at sample s: each is written behind a
+        ' 240-byte header from byte 3601 on, as 16-bit samples.
+        WorkingFile(16, Enumerable.Range(0, 12).Select(Function(t) Enumerable.Range(0, 16).Select(Function(s) CSng(100 * t + s)).ToArray()).ToArray())
+        App.Globals.SampleBitDepth = 16
+        App.Globals.ScansPerMeter = 1
+        Dim output = Path.Combine(_folder, "line.sgy")
+        Using batch As New PelmeLin.SaveBatch()
+            GetType(PelmeLin.SaveBatch).GetField("NewFileDim", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(batch, output)
+            Run(batch, "ConvertGSSI3200")
+        End Using
+        Dim bytes = File.ReadAllBytes(output)
+        Assert.Equal(3600 + 12 * (240 + 32), bytes.Length)
+        ' The last trace: its number in its header, then its samples 1100 to 1115.
+        Dim last = 3600 + 11 * (240 + 32)
+        Assert.Equal(12, BitConverter.ToInt32(bytes, last))
+        Assert.Equal(Enumerable.Range(1100, 16).Select(Function(v) CShort(v)), Enumerable.Range(0, 16).Select(Function(s) BitConverter.ToInt16(bytes, last + 240 + 2 * s)))
+    End Sub
+
 End Class

@@ -1165,7 +1165,7 @@ skiptofileDT1:
         FileOpen(op1, NewFileDim, OpenMode.Binary, OpenAccess.Default, OpenShare.Default, -1)
         Dim f2 As Integer = FreeFile()
         FileOpen(f2, App.Globals.WorkFilePath, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
-        Dim N2 As Short = App.Globals.SampleCount + 4
+        Dim N2 As Short = App.Globals.SampleCount + 4 - 1
         ReDim indexrec(N2)
         Dim N3 As Short = sp - 1
         Dim ShortFend(N3) As Short
@@ -1186,7 +1186,7 @@ skiptofileDT1:
         Dim ThresholdInt As Long = App.Globals.TotalTraceCount / App.Globals.ScansPerMeter * 1000
         Dim ThresholdIntCnt As Integer = ThresholdInt / App.Globals.TotalTraceCount
         Dim bytesz As Integer = sp * 2
-        For cnt = 0 To App.Globals.TotalTraceCount - 10
+        For cnt = 0 To App.Globals.TotalTraceCount - 1
             ' Example with sp = 512: the stride is 1264 bytes, trace 0 has its header at 3601 and
             ' samples at 3841, and trace 1 has its header at 4865 and samples at 5105.
             rec3rec = 3841 + (bytesz + 240) * cnt - 240
