@@ -101,6 +101,20 @@ Public Class DialogTests
         Assert.Equal(6L * (128 + 4) * 4, New FileInfo(App.Globals.WorkFilePath).Length)
     End Sub
 
+    <Fact>
+    Public Sub TopographyFilterOfAOneTraceFileHandsOnItsNewWorkingFile()
+        ' A file of one trace stores a single gain ratio in the measuring pass.
+        Dim source = WriteTraces(1, 64)
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 32767
+        Using topography As New TopC()
+            GetType(TopC).GetField("_channelCount", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(topography, 1S)
+            Run(topography, "ExportSpectrumFile")
+        End Using
+        Assert.NotEqual(source, App.Globals.WorkFilePath)
+        Assert.Equal(App.SignalBuffers.FileTitle, App.Globals.WorkFilePath)
+    End Sub
+
     ''' <summary>GPSPos's coordinate table of the positions set, without the grid columns: its non-blank lines.</summary>
     Private Function CoordinateTableRows() As String()
         Dim table = Path.Combine(_folder, "track.txt")

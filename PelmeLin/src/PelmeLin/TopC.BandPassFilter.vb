@@ -196,7 +196,8 @@ Partial Public Class TopC
         For k = 0 To UBound(_bandScales) - 1
             sumgain = sumgain + _bandScales(k)
         Next
-        ib = sumgain / UBound(_bandScales)
+        ' A file of one trace stores a single ratio, which is then taken as it is.
+        If UBound(_bandScales) > 0 Then ib = sumgain / UBound(_bandScales) Else ib = _bandScales(0)
         PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
