@@ -200,6 +200,10 @@ Public Class DialogTests
         ' Distances in metres, one per trace.
         App.Globals.HorizontalScaleMode = 0 : App.Globals.LengthUnitCode = 0 : App.Globals.ScansPerMeter = 1 : GeneralSettings.WindowHeight = 1
         App.Globals.ActiveScanForm = New MainForm()
+        ' The scan has no GPS track (an earlier test may leave the GPS flags set; the report would then
+        ' read the track of the new scan, which has none, and write no PDF).
+        AppSettings3.IsReady = False
+        AppSettings3.IsRecording = False
         Dim boxes As New MessageBoxCloser()
         Using f As New dlgPDF()
             f.Show()
