@@ -421,4 +421,53 @@ Public Class TraceFileTests
         Assert.Equal(3, traces.Length)
         Assert.Equal({20.0F, 21.0F, 22.0F, 23.0F, 24.0F, 25.0F, 26.0F, 27.0F}, traces(2).Take(8).ToArray())
     End Sub
+
+    ''' <summary>
+    ''' A SEG-Y file of five traces of 64 floats each (3600-byte header; per trace a 240-byte head that
+    ''' holds the coordinate 10 at byte 72 and its scalar -10 at byte 70, then the samples), sample j of
+    ''' trace k being 100(k + 1) + j + 1, through each float converter as ReadHeader calls it once the
+    ''' header is read (its hex texts are hidden ids): IBM floats in machine order and byte-swapped,
+    ''' then IEEE floats byte-swapped. The last trace ends at the file's last byte.
+    ''' </summary>
+    <Fact>
+    Public Sub SegyFloatConvertersReadTheLastTrace()
+        Const n = 64
+        Dim reader = GetType(App.Globals).Assembly.GetType("App.SpectrumFileReader")
+        For Each converter In {"ConvertIbmFloat", "ConvertIbmFloatDirect", "ConvertIeeeFloat"}
+            Dim data(3600 + 5 * (240 + 4 * n) - 1) As Byte
+            For k = 0 To 4
+                Dim head = 3600 + k * (240 + 4 * n)
+                BitConverter.GetBytes(-10S).CopyTo(data, head + 70)
+                BitConverter.GetBytes(10).CopyTo(data, head + 72)
+                For j = 0 To n - 1
+                    Dim value As Double = 100 * (k + 1) + j + 1
+                    Dim sample = BitConverter.GetBytes(CSng(value))
+                    Array.Reverse(sample)
+                    If converter <> "ConvertIeeeFloat" Then
+                        ' IBM: exponent 64 + 3 (base 16) and a 24-bit fraction of value / 4096.
+                        Dim fraction = CInt(value / 4096 * 16777216)
+                        sample = {67, CByte(fraction >> 16), CByte((fraction >> 8) And 255), CByte(fraction And 255)}
+                        If converter = "ConvertIbmFloat" Then Array.Reverse(sample)
+                    End If
+                    sample.CopyTo(data, head + 240 + 4 * j)
+                Next
+            Next
+            Dim fileName = Path.Combine(_folder, converter & ".sgy")
+            File.WriteAllBytes(fileName, data)
+            App.Globals.InputFilePath = fileName
+            App.Globals.OpenedFilePath = fileName
+            App.Globals.LoadedFileLength = data.Length
+            App.Globals.WorkFilePath = Path.Combine(_folder, converter & ".tmp")
+            reader.GetField("samplesPerTrace", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, CLng(n))
+            App.SpectrumFileReader.SampleRate = n
+            App.SpectrumFileReader.ComputeRecordCount()
+            Run(reader, Nothing, converter)
+
+            Assert.True(App.Globals.LoadSucceeded, converter)
+            Assert.Equal(5, App.Globals.TotalTraceCount)
+            Dim traces = ReadTraces(App.Globals.WorkFilePath, n)
+            Assert.Equal({101.0F, 201.0F, 301.0F, 401.0F, 501.0F}, traces.Select(Function(t) t(0)).ToArray())
+            Assert.Equal(5.0F, App.Globals.ScansPerMeter)
+        Next
+    End Sub
 End Class

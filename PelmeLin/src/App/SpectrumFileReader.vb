@@ -944,7 +944,7 @@ Module SpectrumFileReader
 
             writeIndex = 0
 
-            If traceOffset + samplesPerTrace * 4 >= fileLength Then
+            If traceOffset + samplesPerTrace * 4 - 1 > fileLength Then
                 EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
@@ -1002,7 +1002,7 @@ Module SpectrumFileReader
 
             writeIndex = 0
 
-            If traceOffset + samplesPerTrace * 4 >= fileLength Then
+            If traceOffset + samplesPerTrace * 4 - 1 > fileLength Then
                 EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
@@ -1086,7 +1086,7 @@ Module SpectrumFileReader
         traceCount = traceCountValue
 
         If traceCount <> 0 Then
-            traceOffset = headerOffset + (traceByteCount + 240) * traceIndex - 240 + 70
+            traceOffset = headerOffset + (traceByteCount + 240) * (traceIndex - 1) - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
 
             If traceScale > 0 Then
@@ -1209,7 +1209,7 @@ Module SpectrumFileReader
 
             writeIndex = 0
 
-            If traceOffset + samplesPerTrace * 4 >= fileLength Then
+            If traceOffset + samplesPerTrace * 4 - 1 > fileLength Then
                 EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
@@ -1266,7 +1266,7 @@ Module SpectrumFileReader
         traceCount = traceCountValue
 
         If traceCount <> 0 Then
-            traceOffset = headerOffset + (traceByteCount + 240) * traceIndex - 240 + 70
+            traceOffset = headerOffset + (traceByteCount + 240) * (traceIndex - 1) - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
 
             If traceScale > 0 Then sampleValue = traceCount * traceScale
@@ -1377,7 +1377,7 @@ Module SpectrumFileReader
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex
             writeIndex = 0
 
-            If traceOffset + samplesPerTrace * 4 >= fileLength Then
+            If traceOffset + samplesPerTrace * 4 - 1 > fileLength Then
                 EncoderState.TotalTraceCount = traceIndex + 1
                 Exit For
             End If
@@ -1439,7 +1439,7 @@ Module SpectrumFileReader
         traceCount = traceCountValue
 
         If traceCount <> 0 Then
-            traceOffset = headerOffset + (traceByteCount + 240) * traceIndex - 240 + 70
+            traceOffset = headerOffset + (traceByteCount + 240) * (traceIndex - 1) - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
 
             If traceScale > 0 Then
