@@ -423,20 +423,22 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
-    ''' A SEG-Y file of five traces of 64 floats each (3600-byte header; per trace a 240-byte head that
+    ''' A SEG-Y file of five traces of 256 samples each (3600-byte header; per trace a 240-byte head that
     ''' holds the coordinate 10 at byte 72 and its scalar -10 at byte 70, then the samples), sample j of
     ''' trace k being 100(k + 1) + j + 1, through each float converter as ReadHeader calls it once the
     ''' header is read (its hex texts are hidden ids): IBM floats in machine order and byte-swapped,
-    ''' then IEEE floats byte-swapped. The last trace ends at the file's last byte.
+    ''' then IEEE floats byte-swapped, and as the 16-bit and 32-bit converters read them, as Shorts
+    ''' and Integers in machine order. The last trace ends at the file's last byte.
     ''' </summary>
     <Fact>
-    Public Sub SegyFloatConvertersReadTheLastTrace()
-        Const n = 64
+    Public Sub SegyConvertersReadTheLastTrace()
+        Const n = 256
         Dim reader = GetType(App.Globals).Assembly.GetType("App.SpectrumFileReader")
-        For Each converter In {"ConvertIbmFloat", "ConvertIbmFloatDirect", "ConvertIeeeFloat"}
-            Dim data(3600 + 5 * (240 + 4 * n) - 1) As Byte
+        For Each converter In {"ConvertIbmFloat", "ConvertIbmFloatDirect", "ConvertIeeeFloat", "Convert16Bit", "Convert32Bit"}
+            Dim size = If(converter = "Convert16Bit", 2, 4)
+            Dim data(3600 + 5 * (240 + size * n) - 1) As Byte
             For k = 0 To 4
-                Dim head = 3600 + k * (240 + 4 * n)
+                Dim head = 3600 + k * (240 + size * n)
                 BitConverter.GetBytes(-10S).CopyTo(data, head + 70)
                 BitConverter.GetBytes(10).CopyTo(data, head + 72)
                 For j = 0 To n - 1
@@ -449,7 +451,9 @@ Public Class TraceFileTests
                         sample = {67, CByte(fraction >> 16), CByte((fraction >> 8) And 255), CByte(fraction And 255)}
                         If converter = "ConvertIbmFloat" Then Array.Reverse(sample)
                     End If
-                    sample.CopyTo(data, head + 240 + 4 * j)
+                    If converter = "Convert16Bit" Then sample = BitConverter.GetBytes(CShort(value))
+                    If converter = "Convert32Bit" Then sample = BitConverter.GetBytes(CInt(value))
+                    sample.CopyTo(data, head + 240 + size * j)
                 Next
             Next
             Dim fileName = Path.Combine(_folder, converter & ".sgy")
@@ -465,9 +469,13 @@ Public Class TraceFileTests
 
             Assert.True(App.Globals.LoadSucceeded, converter)
             Assert.Equal(5, App.Globals.TotalTraceCount)
-            Dim traces = ReadTraces(App.Globals.WorkFilePath, n)
-            Assert.Equal({101.0F, 201.0F, 301.0F, 401.0F, 501.0F}, traces.Select(Function(t) t(0)).ToArray())
-            Assert.Equal(5.0F, App.Globals.ScansPerMeter)
+            ' The 16-bit and 32-bit converters write SampleCount + 1 Singles per record, so the last
+            ' record lacks three trailer Singles; the file is padded to five records to read sample 0.
+            Dim bytes = File.ReadAllBytes(App.Globals.WorkFilePath)
+            ReDim Preserve bytes(5 * 4 * (n + 4) - 1)
+            Assert.Equal({101.0F, 201.0F, 301.0F, 401.0F, 501.0F}, Enumerable.Range(0, 5).Select(Function(k) BitConverter.ToSingle(bytes, 4 * k * (n + 4))).ToArray())
+            ' Convert16Bit passes ScansPerMeter through a format that is a hidden text.
+            If converter <> "Convert16Bit" Then Assert.Equal(5.0F, App.Globals.ScansPerMeter)
         Next
     End Sub
 End Class

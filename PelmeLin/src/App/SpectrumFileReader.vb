@@ -572,7 +572,7 @@ Module SpectrumFileReader
         writePosition = 1
         traceBytes = samplesPerTrace * 2
 
-        ReDim shortSamples(samplesPerTrace)
+        ReDim shortSamples(samplesPerTrace - 1)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
@@ -625,10 +625,10 @@ Module SpectrumFileReader
             ' its samples plus the next 240-byte header. Example: 500 samples of 2 bytes give a
             ' stride of 1240, so trace 2 starts at 3841 + 2480 = 6321.
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex
-            ' Stops before reading a trace whose samples would reach the end of the file, and
-            ' leaves TotalTraceCount at traceIndex + 1.
-            If traceOffset + samplesPerTrace * 2 >= EncoderState.LoadedFileLength Then
-                EncoderState.TotalTraceCount = traceIndex + 1
+            ' Stops before reading a trace whose samples would run past the end of the file, and
+            ' leaves TotalTraceCount at traceIndex, the number of traces read.
+            If traceOffset + samplesPerTrace * 2 - 1 > EncoderState.LoadedFileLength Then
+                EncoderState.TotalTraceCount = traceIndex
                 Exit For
             End If
 
@@ -677,7 +677,8 @@ Module SpectrumFileReader
 
             ' traceIndex is the value the loop left: TotalTraceCount after a full run, or the index where it
             ' exited early. The 2-byte value at header offset 70 is read relative to that index.
-            traceOffset = headerOffset + (traceBytes + 240) * traceIndex - 240 + 70
+            ' Both are one past the last trace read, so the header read is that of trace traceIndex - 1.
+            traceOffset = headerOffset + (traceBytes + 240) * (traceIndex - 1) - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
 
             ' A positive traceScale multiplies and a negative one divides. A traceScale of 0
@@ -740,7 +741,7 @@ Module SpectrumFileReader
         writePosition = 1
         traceBytes = samplesPerTrace * 4
 
-        ReDim intSamples(samplesPerTrace)
+        ReDim intSamples(samplesPerTrace - 1)
 
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = EncoderState.TotalTraceCount + 1
@@ -787,8 +788,8 @@ Module SpectrumFileReader
 
 
             traceOffset = headerOffset + (traceBytes + 240) * traceIndex
-            If traceOffset + samplesPerTrace * 4 >= EncoderState.LoadedFileLength Then
-                EncoderState.TotalTraceCount = traceIndex + 1
+            If traceOffset + samplesPerTrace * 4 - 1 > EncoderState.LoadedFileLength Then
+                EncoderState.TotalTraceCount = traceIndex
                 Exit For
             End If
 
@@ -822,7 +823,7 @@ Module SpectrumFileReader
         traceCount = traceCountValue
 
         If traceCount <> 0 Then
-            traceOffset = headerOffset + (traceBytes + 240) * traceIndex - 240 + 70
+            traceOffset = headerOffset + (traceBytes + 240) * (traceIndex - 1) - 240 + 70
 
             FileGet(inputFile, traceScale, traceOffset)
 
