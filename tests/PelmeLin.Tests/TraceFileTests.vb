@@ -469,10 +469,9 @@ Public Class TraceFileTests
 
             Assert.True(App.Globals.LoadSucceeded, converter)
             Assert.Equal(5, App.Globals.TotalTraceCount)
-            ' The 16-bit and 32-bit converters write SampleCount + 1 Singles per record, so the last
-            ' record lacks three trailer Singles; the file is padded to five records to read sample 0.
+            ' Five whole records of SampleCount + 4 Singles.
             Dim bytes = File.ReadAllBytes(App.Globals.WorkFilePath)
-            ReDim Preserve bytes(5 * 4 * (n + 4) - 1)
+            Assert.Equal(5 * 4 * (n + 4), bytes.Length)
             Assert.Equal({101.0F, 201.0F, 301.0F, 401.0F, 501.0F}, Enumerable.Range(0, 5).Select(Function(k) BitConverter.ToSingle(bytes, 4 * k * (n + 4))).ToArray())
             ' Convert16Bit passes ScansPerMeter through a format that is a hidden text.
             If converter <> "Convert16Bit" Then Assert.Equal(5.0F, App.Globals.ScansPerMeter)

@@ -634,7 +634,7 @@ Module SpectrumFileReader
 
             FileGet(inputFile, shortSamples, traceOffset)
 
-            ReDim EncoderState.Factors01(EncoderState.SampleCount)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount + 3)
 
             For sampleIndex = 0 To EncoderState.SampleCount - 1
 
@@ -655,8 +655,7 @@ Module SpectrumFileReader
 
             FilePut(outputFile, EncoderState.Factors01, writePosition)
             ' Every output record is SampleCount + 4 Singles long, the same layout the float converters
-            ' write explicitly. FilePut writes SampleCount + 1 values, because ReDim gives upper bound
-            ' SampleCount, so the step comes from the layout and not from what was written. Example:
+            ' write explicitly. FilePut writes all SampleCount + 4 values, the trailer as 0. Example:
             ' SampleCount = 500 gives 2016 bytes per record, and record 3 starts at position 1 + 3 ×
             ' 2016 = 6049.
             writePosition = (EncoderState.SampleCount + 4) * 4 + writePosition
@@ -796,7 +795,7 @@ Module SpectrumFileReader
             ' Reads Integers in machine byte order. byteOrder is not consulted by any converter.
             FileGet(inputFile, intSamples, traceOffset)
 
-            ReDim EncoderState.Factors01(EncoderState.SampleCount)
+            ReDim EncoderState.Factors01(EncoderState.SampleCount + 3)
 
             For sampleIndex = 0 To EncoderState.SampleCount - 1
                 sampleValue = intSamples(sampleIndex)
