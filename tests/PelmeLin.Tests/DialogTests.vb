@@ -47,7 +47,7 @@ Public Class DialogTests
             Assert.Equal("", report.lstGridName.Text)
         End Using
         Using coordinates As New GPSPos()
-            GetType(GPSPos).GetField("_gridFileText", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(coordinates, "")
+            SetField(coordinates, "_gridFileText", "")
             coordinates.cmbData.Items.Add("Area")
             coordinates.cmbDataIndex.Items.Add("4326")
             coordinates.cmbData.SelectedIndex = 0
@@ -108,7 +108,7 @@ Public Class DialogTests
         App.Globals.TimeRangeNs = 100
         App.Globals.AmplitudeMax = 32767
         Using topography As New TopC()
-            GetType(TopC).GetField("_channelCount", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(topography, 1S)
+            SetField(topography, "_channelCount", 1S)
             Run(topography, "ExportSpectrumFile")
         End Using
         Assert.NotEqual(source, App.Globals.WorkFilePath)
@@ -120,7 +120,7 @@ Public Class DialogTests
         Dim table = Path.Combine(_folder, "track.txt")
         Using f As New GPSPos()
             f.IncludeGridCheckBox.Checked = False
-            GetType(GPSPos).GetField("_outputPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, table)
+            SetField(f, "_outputPath", table)
             f.CreateReport_txt()
         End Using
         Return File.ReadAllLines(table).Where(Function(l) l.Trim() <> "").ToArray()
@@ -311,11 +311,10 @@ Public Class DialogTests
         WorkingFile(4, Enumerable.Range(0, 9).Select(Function(t) New Single() {1, 2, 3, 4}).ToArray())
         App.Globals.Form02 = Nothing
         Using gps As New ImportGPS()
-            Dim setField = Sub(name As String, value As Object) GetType(ImportGPS).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(gps, value)
-            setField("tempGPSPos_Laenge", New Double() {-10.0, -10.4, -10.8})
-            setField("tempGPSPos_Breite", New Double() {-20.0, -20.8, -21.6})
-            setField("tempGPSPos_meter", New Double() {5.0, 5.0, 5.0})
-            setField("templ_gps", 2L)
+            SetField(gps, "tempGPSPos_Laenge", New Double() {-10.0, -10.4, -10.8})
+            SetField(gps, "tempGPSPos_Breite", New Double() {-20.0, -20.8, -21.6})
+            SetField(gps, "tempGPSPos_meter", New Double() {5.0, 5.0, 5.0})
+            SetField(gps, "templ_gps", 2L)
             gps.txtScSek.Text = "4"
             gps.txtGPSUp.Text = "1"
             Run(gps, "OK_Button_Click", Nothing, EventArgs.Empty)

@@ -63,7 +63,7 @@ Public Class MainFormTests
             Dim fields = {"_gridMargin", "_sampleCount", "_sampleCount3", "_amplitudeScale"}
             Dim values As Object() = {CShort(1), 8L, 2L, 1000.0F}
             For i = 0 To 3
-                GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+                SetField(f, fields(i), values(i))
             Next
             f.lblTempF.Text = file
             f.lblStart.Text = "2"
@@ -220,10 +220,9 @@ Public Class MainFormTests
         App.SignalBuffers.SegmentStarts = New Long(10) {}
         Dim marks As Short()
         Using f As New PelmeLin.MainForm()
-            Dim setField = Sub(name As String, value As Object) GetType(PelmeLin.MainForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, value)
-            setField("_latitudes", Enumerable.Range(0, 11).Select(Function(i) 50.0 + i / 111195.08).ToArray())
-            setField("_longitudes", Enumerable.Repeat(10.0, 11).ToArray())
-            setField("_elevations", New Double(10) {})
+            SetField(f, "_latitudes", Enumerable.Range(0, 11).Select(Function(i) 50.0 + i / 111195.08).ToArray())
+            SetField(f, "_longitudes", Enumerable.Repeat(10.0, 11).ToArray())
+            SetField(f, "_elevations", New Double(10) {})
             f.ShowStepGPS()
             marks = CType(GetType(PelmeLin.MainForm).GetField("_channelBuffer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Short())
         End Using
@@ -308,7 +307,7 @@ Public Class MainFormTests
                 Dim values = {New Double() {0, 0, 1, 2}, New Double() {0, 0, 4807.5, 4815}, New Double() {0, 0, 1130, 1145}, New Double() {0, 0, 10.5, 11.25}}
                 Dim fields = {"_sampleBufferA", "_sampleBufferB", "_sampleBufferC", "_filterCoefficients"}
                 For i = 0 To 3
-                    GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+                    SetField(f, fields(i), values(i))
                 Next
                 f.GoogleEarth()
             End Using
@@ -365,7 +364,7 @@ Public Class MainFormTests
             f.lblTempF.Text = file
             f.lblSampl.Text = "8"
             ' The view's sample window, 0 to 8, as the labels lblStart and lblEnd set it.
-            GetType(PelmeLin.MainForm).GetField("MaxIndex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 8)
+            SetField(f, "MaxIndex", 8)
             f.DoFastFFT()
         End Using
         Assert.Equal({0.0, 1.0, 0.5, 0.25}, App.SignalBuffers.DecibelValues.Take(4).Select(Function(v) Math.Round(CDbl(v), 4)).ToArray())

@@ -188,7 +188,7 @@ Public Class OutputTests
         Dim csv = Path.Combine(_folder, "track.csv")
         Using f As New GPSPos()
             f.IncludeGridCheckBox.Checked = True
-            GetType(GPSPos).GetField("_outputPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, csv)
+            SetField(f, "_outputPath", csv)
             f.CreateReport_csv()
         End Using
         Assert.Equal("1,1,3,5,110530,500000,", File.ReadAllLines(csv)(1))
@@ -207,7 +207,7 @@ Public Class OutputTests
             Using f As New GPSPos()
                 f.FormatComboBox.Items.AddRange(New Object() {"txt", "csv", "pos"})
                 f.FormatComboBox.SelectedIndex = 2
-                GetType(GPSPos).GetField("_outputPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, csv)
+                SetField(f, "_outputPath", csv)
                 f.CreateReport_csv()
             End Using
         Finally
@@ -225,7 +225,7 @@ Public Class OutputTests
         App.Globals.ScansPerMeter = 1
         Dim output = Path.Combine(_folder, "line.sgy")
         Using batch As New PelmeLin.SaveBatch()
-            GetType(PelmeLin.SaveBatch).GetField("NewFileDim", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(batch, output)
+            SetField(batch, "NewFileDim", output)
             Run(batch, "ConvertGSSI3200")
         End Using
         Dim bytes = File.ReadAllBytes(output)

@@ -116,6 +116,11 @@ Public MustInherit Class FolderTest
         form.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
     End Sub
 
+    ''' <summary>Sets an object's own (private) field.</summary>
+    Protected Shared Sub SetField(target As Object, field As String, value As Object)
+        target.GetType().GetField(field, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(target, value)
+    End Sub
+
     ''' <summary>
     ''' Writes the traces as the working file, as the loaders write it: per trace SampleCount Singles, then
     ''' latitude, longitude, elevation and a spare Single (what a trace leaves out is 0), and sets

@@ -185,7 +185,7 @@ Public Class TraceFileTests
                                             scan.SampleIntervalLabel.Text = "1"
                                             scan.lblRange.Text = "50"
                                             scan.lblDrawGPS_Markers.Text = "wNOTsave"
-                                            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                            SetField(main, "_outputFilePath", saved)
                                             Run(GetType(PelmeLin.MDIParent1), main, "WriteDztFile")
                                         End Sub)
 
@@ -216,7 +216,7 @@ Public Class TraceFileTests
                                             scan.SampleIntervalLabel.Text = "1"
                                             scan.lblRange.Text = "50"
                                             scan.lblDrawGPS_Markers.Text = ""
-                                            GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                            SetField(main, "_outputFilePath", saved)
                                             Run(GetType(PelmeLin.MDIParent1), main, "SaveScanToFile")
                                         End Sub)
 
@@ -271,8 +271,8 @@ Public Class TraceFileTests
         Dim saved = Path.Combine(_folder, "line.dztf")
         Dim boxes As New MessageBoxCloser()
         Using dialog As New PelmeLin.dlgTimeDist()
-            GetType(PelmeLin.dlgTimeDist).GetField("TmpFilter", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, working)
-            GetType(PelmeLin.dlgTimeDist).GetField("FlgTimeS", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, 1S)
+            SetField(dialog, "TmpFilter", working)
+            SetField(dialog, "FlgTimeS", 1S)
             dialog.txtDist.Text = "6"
             dialog.SF.FileName = saved
             Run(GetType(PelmeLin.dlgTimeDist), dialog, "SaveNfilter")
@@ -300,7 +300,7 @@ Public Class TraceFileTests
         Dim working = WorkingFile(64, Enumerable.Range(0, 20).Select(Function(k) Enumerable.Range(0, 64).Select(Function(s) If(s = 0 And sign(k) <> 0, 1000.0F * sign(k), CSng(100 * k + s + 1))).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.11744")
         SaveFromScan(working, "64", "3", Sub(main)
-                                             GetType(PelmeLin.MDIParent1).GetField("_outputFilePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                             SetField(main, "_outputFilePath", saved)
                                              Run(GetType(PelmeLin.MDIParent1), main, "SaveDataFile")
                                          End Sub)
         Reopen(saved, 59)
@@ -329,7 +329,7 @@ Public Class TraceFileTests
         Dim working = WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 16).Select(Function(s) CSng(100 * k + s)).ToArray()).ToArray())
         Dim saved = Path.Combine(_folder, "line.tr")
         SaveFromScan(working, "16", "0", Sub(main)
-                                             GetType(PelmeLin.MDIParent1).GetField("_textS", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, saved)
+                                             SetField(main, "_textS", saved)
                                              Run(GetType(PelmeLin.MDIParent1), main, "ExportBinaryFile")
                                          End Sub)
 

@@ -109,7 +109,7 @@ Public Class ViewToolsTests
                 Dim fields = {"PixelScale", "_windowSize", "_sampleCount3", "MinIndex", "MaxIndex"}
                 Dim values As Object() = {CShort(200), 200L, 200L, 0, 100}
                 For i = 0 To 4
-                    GetType(PelmeLin.MainForm).GetField(fields(i), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, values(i))
+                    SetField(f, fields(i), values(i))
                 Next
                 ' The pointer on the first point (trace 100, sample 50), then near the top left
                 ' corner, far from every point.
