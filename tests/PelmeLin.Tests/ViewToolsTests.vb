@@ -38,6 +38,42 @@ Public Class ViewToolsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DraggingAPolylineMovesItsPointsAndKeepsTheRowsEnd()
+        ' A polyline of 3 points (field 6) with id 5 (field 10) stores 2 pairs from field 11, then
+        ' the row's end mark. On a 100 x 100 view of 100 traces by 100 samples a pixel is a trace
+        ' and a sample, so a drag from (40, 40) to (50, 45) moves each pair by 10 and 5.
+        Dim row = {"2", "0", "0", "0", "0", "1", "3", "0", "0", "0", "5", "20", "30", "60", "70", StringTable.DecodeString(22142)}
+        App.Globals.ColumnCount = 15
+        App.Globals.FieldNames = CType(row.Clone(), String())
+        App.Globals.ColumnValues = CType(row.Clone(), String())
+        App.Globals.FontSize = 5
+        App.Globals.PageIndex = 2
+        App.Globals.Long15 = 100
+        App.Globals.IsOpeningFiles = False
+        App.RuntimeOptions.Dirty = False
+        App.DrawState.DrawMode = 7
+        App.DrawState.StartX = 40
+        App.DrawState.StartY = 40
+        App.DrawState.IsDrawingMode = True
+        App.DrawState.MouseIsDown = True
+        Try
+            Using f As New PelmeLin.MainForm()
+                f.picWattefall.Size = New Size(100, 100)
+                Dim fields = {"PixelScale", "_windowSize", "_sampleCount3", "MaxIndex"}
+                Dim values As Object() = {CShort(100), 100L, 100L, 100}
+                For i = 0 To 3
+                    SetField(f, fields(i), values(i))
+                Next
+                Run(f, "OnWaterfallMouse", f.picWattefall, New MouseEventArgs(MouseButtons.Left, 1, 50, 45, 0))
+            End Using
+        Finally
+            App.DrawState.IsDrawingMode = False
+            App.DrawState.MouseIsDown = False
+        End Try
+        Assert.Equal({"30", "35", "70", "75", StringTable.DecodeString(22142)}, App.Globals.FieldNames.Skip(11).ToArray())
+    End Sub
+
     ''' <summary>
     ''' Clicks OK on the migration dialog once it has been shown for a while (it is opened
     ''' modally); closes it if OK was refused and the dialog is still open with OK enabled.

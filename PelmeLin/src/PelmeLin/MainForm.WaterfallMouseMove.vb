@@ -236,7 +236,7 @@ Partial Public Class MainForm
                                 ' Polyline points are rebuilt from ColumnValues, the copy taken at
                                 ' hover time, so each move applies the whole delta from
                                 ' StartX/StartY to the original positions instead of adding it up.
-                                For last = 0 To CInt((CDbl(Globals.FieldNames(6)) - 1) * 2)
+                                For last = 0 To CInt(CDbl(Globals.FieldNames(6)) - 2)
                                     pointX = (CDbl(Globals.ColumnValues(i)) - StartOffset) * picWattefall.Width / _windowSize
                                     FromX = pointX + DrawState.DeltaX
                                     Globals.FieldNames(i) = CStr(Math.Round(FromX * EncoderState.Long15 / PixelScale) + DepOff)
