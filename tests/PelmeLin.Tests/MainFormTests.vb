@@ -231,6 +231,20 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub FindMin_stepDist_SumsTheGapsBetweenConsecutiveTraces()
+        ' Eight traces 0.6 m apart diagonally near 0 N 0 E (1 degree is 111195.08 m on the
+        ' toolkit's sphere): from trace 1 the gaps reach the step of 2 m at trace 5, 2.4 m,
+        ' shown as 3.
+        Dim d = 0.6 / Math.Sqrt(2) / 111195.08
+        WorkingFile(2, Enumerable.Range(0, 8).Select(Function(i) New Single() {0, 0, CSng(0.001 + i * d), CSng(0.001 + i * d), 0}).ToArray())
+        Using f As New PelmeLin.MainForm()
+            SetField(f, "_sampleCount", 2L)
+            f.FindMin_stepDist()
+            Assert.Equal("3", f.lblMinVal.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetImageBscan_SavesTheBscanInTheChosenFileAndFormat()
         ' The file the save dialog returned (ImageSavePath) and its format (ImageExportFormat 2 = PNG).
         Dim png = Path.Combine(_folder, "bscan.png")

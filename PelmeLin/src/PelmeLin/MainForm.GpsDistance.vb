@@ -252,6 +252,8 @@ Partial Public Class MainForm
                     Dist = GPSUtilities.CalculateDistance(Lat2, Lon2, Lat1, Lon1)
 
                     CalcDist += Dist
+                    Lat1 = Lat2
+                    Lon1 = Lon2
 
                     ' Distance adds up across traces until it reaches StepDist, but a single jump
                     ' of 10000 or more never closes a step. For example, steps of 0.8, 0.9 and 0.7
