@@ -101,6 +101,32 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AStoredInvertedTextFontIndexPastTheFontListTakesTheDefaultFont()
+        ' A text row whose font index (column 4) is 2, one past the last of the two fonts in the
+        ' main window's list: the default entry, index 1, is taken.
+        Dim fonts = {"DejaVu Sans", "DejaVu Serif"}
+        Dim combo = My.Forms.MDIParent1.cboFont
+        combo.Items.Clear()
+        combo.Items.AddRange(fonts)
+        App.Globals.Grid = New String(0, 6) {}
+        Dim row = {"4", "10", "200", "30", "2", "0", "12"}
+        For i = 0 To 6
+            App.Globals.Grid(0, i) = row(i)
+        Next
+        App.DrawState.Step_Selected_Index = 0
+        App.DrawState.ToolsCategory_Selected_Index = 1
+        Try
+            Using f As New PelmeLin.MainForm()
+                Run(f, "LoadInvertedColorAndFont")
+            End Using
+        Finally
+            combo.Items.Clear()
+        End Try
+        Assert.Equal(fonts(1), App.DrawState.Step_TextFontName.Name)
+        Assert.Equal("1", App.Globals.Grid(0, 4))
+    End Sub
+
+    <Fact>
     Public Sub AStoredColourWithNoTransparencyIsOpaque()
         ' The selected row's colour (columns 1 to 3) with transparency 0 per cent.
         App.Globals.Grid = New String(0, 4) {}

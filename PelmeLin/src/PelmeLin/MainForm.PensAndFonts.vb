@@ -260,7 +260,7 @@ Partial Public Class MainForm
         Dim FSize As Short
         Dim FName As String
         Dim Step_TextFontSelected As Short = Globals.Grid(DrawState.Step_Selected_Index, 4)
-        If Step_TextFontSelected > My.Forms.MDIParent1.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
+        If Step_TextFontSelected >= My.Forms.MDIParent1.cboFont.Items.Count Or Step_TextFontSelected < 0 Then
             Step_TextFontSelected = DrawState.ToolsCategory_Selected_Index
             Globals.Grid(DrawState.Step_Selected_Index, 4) = Step_TextFontSelected
         End If
