@@ -99,6 +99,31 @@ Public Class ProcessingTests
     End Sub
 
     ''' <summary>
+    ''' Local peaks with a peak count of 1 (mode 0 by amplitude, 1 maxima, 2 minima, the trace
+    ''' negated) on a lone peak of 300 at sample 4 and ten samples of 100 from sample 12.
+    ''' </summary>
+    <Theory>
+    <InlineData(0S, 1.0F)>
+    <InlineData(1S, 1.0F)>
+    <InlineData(2S, -1.0F)>
+    Public Sub LocalPeaksKeepTheStrongestPeak(mode As Short, sign As Single)
+        WorkingFile(32, MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s >= 12 And s < 22, 100, 0))))
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.TraceLength = 1
+        App.RunFlags.TraceNumber = 1
+        App.RunFlags.AmplMinLocalMinMax = 3
+        App.RunFlags.AmplMaxLocalMinMax = 32
+        App.RunFlags.iChopLocalMinMax = mode
+        Dim peaks As New PelmeLin.LocalPeaks()
+        Run(peaks, "frmProc_Load", Nothing, EventArgs.Empty)
+        peaks.cmbTr.Text = "10"
+
+        peaks.LoadSettings()
+
+        Assert.Equal(sign * 300.0F, ReadTraces(App.Globals.WorkFilePath, 32)(0)(4))
+    End Sub
+
+    ''' <summary>
     ''' Resamples traces of 64 samples as a batch step does (method category, factor (subtype 0) or
     ''' target length (1), value) and reads the result as traces of newSamples; the spectrum that
     ''' Resampling takes first covers all traces, as a view of the whole file sets it.

@@ -447,7 +447,7 @@ L0:
         Else
             N1 = 0
         End If
-        For k1 = N1 To NapLast - 1
+        For k1 = N1 To NapLast
             j = a2(k1)
             For index = j - iW To j + iW
                 If aN(index) <= 0 Then
@@ -586,7 +586,7 @@ L0:
         Else
             N1 = 0
         End If
-        For k1 = N1 To NapLast - 1
+        For k1 = N1 To NapLast
             j = a2(k1)
             ' A peak of exactly zero passes both tests, so both sign passes run for it.
             If aN(j) >= 0 Then
@@ -736,7 +736,7 @@ L0:
         Else
             N1 = 0
         End If
-        For k1 = N1 To NapLast - 1
+        For k1 = N1 To NapLast
             j = a2(k1)
             ' The window is 2 * iW + 1 samples wide; OK_Button_Click limits iW to SampleCount / 2.
             For index = j - iW To j + iW
