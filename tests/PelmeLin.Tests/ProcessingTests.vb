@@ -98,6 +98,29 @@ Public Class ProcessingTests
         Assert.Equal(Enumerable.Range(0, 64).Select(Function(k) CSng(2 * k + 1)), first.Take(64))
     End Sub
 
+    <Theory>
+    <InlineData(2S)>
+    <InlineData(3S)>
+    Public Sub DownSamplingAndDecimationToALengthTakeSamplesToTheTraceEnd(category As Short)
+        ' 500 samples to 250, which the job rounds up to 252: the last samples are taken one by one, the
+        ' last of them into the last slot.
+        WorkingFile(500, MakeTraces(2, 500, Function(t, s) s + 1))
+        App.SignalBuffers.StartSample = 1
+        App.SignalBuffers.EndSample = 2
+        App.Globals.ClampLimit = 32767
+        App.RunFlags.IsCancelled = True
+        App.RunFlags.Category = category
+        App.RunFlags.Subtype = 1
+        App.RunFlags.Extra = 250
+
+        Using f As New PelmeLin.Resampling()
+            f.ResR()
+        End Using
+
+        Dim first = ReadTraces(App.SignalBuffers.FileTitle, 252)(0)
+        Assert.NotEqual(0.0F, first(251))
+    End Sub
+
     ''' <summary>
     ''' Local peaks with a peak count of 1 (mode 0 by amplitude, 1 maxima, 2 minima, the trace
     ''' negated) on a lone peak of 300 at sample 4 and ten samples of 100 from sample 12.

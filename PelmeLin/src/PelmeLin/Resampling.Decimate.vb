@@ -136,16 +136,18 @@ Partial Public Class Resampling
                 outIndex = 1
                 remaining = CInt(App.Globals.SampleCount)
                 ' Ceiling keeps the number of picked values within _sampleCount. For example, 512
-                ' samples to 200 gives stride 3 and 170 values.
+                ' samples to 200 gives stride 3, and stride 1 for the last 40 samples, 198 values.
                 _stride = CShort(Math.Ceiling(App.Globals.SampleCount / _sampleCount))
-                For i = 0 To App.Globals.SampleCount - _stride Step _stride
+                i = 0
+                Do While i <= App.Globals.SampleCount - _stride
                     outTrace(outIndex) = filtered(i)
                     outIndex += 1
                     remaining = CInt(App.Globals.SampleCount - i)
-                    If remaining + outIndex <= _sampleCount - 1 Then
+                    If remaining + outIndex <= _sampleCount + 1 Then
                         _stride = 1
                     End If
-                Next
+                    i += _stride
+                Loop
             End If
             ' Output word 0 keeps the input's first word rather than a filtered sample.
             outTrace(0) = traceData(0)

@@ -153,12 +153,14 @@ Partial Public Class Resampling
         i = 0
         maxi = CInt(EncoderState.SampleCount)
         _stride = CShort(Ceiling(EncoderState.SampleCount / _sampleCount))
-        For j = 0 To EncoderState.SampleCount - _stride Step _stride
+        j = 0
+        Do While j <= EncoderState.SampleCount - _stride
           rec(i) = record(j)
           i = i + 1
           maxi = CInt(EncoderState.SampleCount - j)
-          If maxi + i < _sampleCount - 1 Then _stride = 1
-        Next
+          If maxi + i <= _sampleCount + 1 Then _stride = 1
+          j = j + _stride
+        Loop
       End If
 
       rec(0) = record(0)
