@@ -410,4 +410,17 @@ Public Class DialogTests
             Next
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CancelledMacroBackgroundStepKeepsTheWorkingFile()
+        Dim source = WriteTraces(5, 8)
+        RunFlags.Macro_Count = 2
+        RunFlags.txt_LeftTrace = 0
+        RunFlags.txt_RightTrace = 0
+        RunFlags.txt_PartialMode = 0
+        RunFlags.CancelRequested = True
+        Call New dlgBkGr().MBackG()
+        Assert.True(RunFlags.Aborted)
+        Assert.Equal(source, App.Globals.WorkFilePath)
+    End Sub
 End Class

@@ -154,7 +154,8 @@ Public Class dlgBkGr
                     FileClose(ix)
                     Kill(SignalBuffers.FileTitle)
                     RunFlags.Aborted = True
-                    Exit For
+                    Me.Close()
+                    Exit Sub
                 End If
             End If
             If (RunFlags.IsCancelled = True) Then
