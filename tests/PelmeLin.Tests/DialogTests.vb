@@ -423,4 +423,22 @@ Public Class DialogTests
         Assert.True(RunFlags.Aborted)
         Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
+
+    <Fact>
+    Public Sub AppliedPaletteIsStoredWhereNoneWasBefore()
+        Dim built = Path.Combine(_folder, "built.pal")
+        File.WriteAllBytes(built, Enumerable.Range(0, 1048).Select(Function(i) CByte(i Mod 256)).ToArray())
+        PaletteCodec.ReservedText = built
+        App.Globals.ActivePaletteFilePath = Path.Combine(_folder, "first.pal")
+        App.Globals.SelectedPaletteSlot = 0
+        App.Globals.PaletteTransform = 0
+        ReDim PaletteCodec.ActiveFlags(16)
+        PaletteCodec.ActiveFlags(0) = 1
+        PaletteCodec.ActiveFlags(15) = 1
+        Using f As New dlgCreatePalette()
+            f.cmbColorsAm.Text = "32"
+            Run(f, "ApplyPaletteClick", Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal(File.ReadAllBytes(built), File.ReadAllBytes(App.Globals.ActivePaletteFilePath))
+    End Sub
 End Class

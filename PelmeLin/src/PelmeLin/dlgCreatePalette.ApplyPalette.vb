@@ -18,7 +18,9 @@ Partial Public Class dlgCreatePalette
 
         ' File.Copy without overwrite fails on an existing target, so the old file is deleted
         ' first.
-        Kill(App.Globals.ActivePaletteFilePath)
+        If System.IO.File.Exists(App.Globals.ActivePaletteFilePath) Then
+            Kill(App.Globals.ActivePaletteFilePath)
+        End If
         System.IO.File.Copy(App.PaletteCodec.LoadedFilePath, App.Globals.ActivePaletteFilePath)
         RefreshParentForms()
 
