@@ -441,4 +441,22 @@ Public Class DialogTests
         End Using
         Assert.Equal(File.ReadAllBytes(built), File.ReadAllBytes(App.Globals.ActivePaletteFilePath))
     End Sub
+
+    <Fact>
+    Public Sub PdfWiggleReportOfThirtySamplesIsWritten()
+        WriteTraces(40, 30)
+        PdfSettings(72, 5)
+        App.Globals.ScanViewMode = 1
+        App.Globals.WiggleAmplitude = 5
+        App.Globals.WiggleTraceSpacing = 4
+        App.Globals.WiggleFillMode = 0
+        Dim boxes As New MessageBoxCloser()
+        Using f As New dlgPDF()
+            f.Show()
+            f.rbAll.Checked = True
+            f.OK_Button.PerformClick()
+        End Using
+        Assert.Equal("", String.Join("|", boxes.Texts))
+        Assert.StartsWith("%PDF", File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII))
+    End Sub
 End Class

@@ -48,6 +48,9 @@ Partial Public Class dlgPDF
         DrawBMP_Paletter()
         BuildPalette()
         If LastColumn <= FirstColumn Then LastColumn = CInt(App.Globals.SampleCount)
+        ' The page images take the span as their bitmap stride, which GDI+ accepts only as a multiple
+        ' of 4, so the span is cut to one: 30 samples become 28.
+        LastColumn = LastColumn - (LastColumn - FirstColumn) Mod 4
         DisplayWidth = LastColumn - FirstColumn
         txtFrom.Text = 0
         txtTo.Text = App.Globals.TotalTraceCount
