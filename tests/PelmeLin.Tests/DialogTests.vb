@@ -425,6 +425,30 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub CompressionByThreeKeepsTheTraceLayout()
+        ' 512 samples by 3: the new sample count is the count each record holds.
+        WriteTraces(10, 512)
+        App.Globals.TimeRangeNs = 100
+        App.Globals.AmplitudeMax = 32767
+        Using scan As New MainForm(), f As New dlgCompress()
+            ' The labels an open fills with numbers, which the view's refresh after the compression reads.
+            For Each label In {scan.lblScMet, scan.lblAmScans, scan.lblScansBscan, scan.lblNgr, scan.lblRange_start, scan.lblDconst, scan.GstLabel, scan.lblMaxAltitValue}
+                label.Text = "10"
+            Next
+            App.Globals.ActiveScanForm = scan
+            f.txtIndex.Text = "3"
+            SetField(f, "NewR", 3S)
+            Run(f, "CompressDataYES")
+        End Using
+        Dim samples = CInt(App.Globals.SampleCount)
+        Assert.Equal(0, samples Mod 4)
+        Assert.Equal(10L * (samples + 4) * 4, New FileInfo(App.Globals.WorkFilePath).Length)
+        Assert.Equal(10, CInt(App.Globals.TotalTraceCount))
+        ' Sample k of the new trace is sample 3k of the old one.
+        Assert.Equal(CSng(Math.Sin(30 / 3.0) * 1000), ReadTraces(App.Globals.WorkFilePath, samples)(0)(10), 1)
+    End Sub
+
+    <Fact>
     Public Sub AppliedPaletteIsStoredWhereNoneWasBefore()
         Dim built = Path.Combine(_folder, "built.pal")
         File.WriteAllBytes(built, Enumerable.Range(0, 1048).Select(Function(i) CByte(i Mod 256)).ToArray())

@@ -211,7 +211,7 @@ Public Class dlgCompress
         Ncont = 0
 
         LastInd = EncoderState.SampleCount - 1
-        NewSampl = Math.Floor(EncoderState.SampleCount / NewR)
+        NewSampl = NewColumns
 
         For AcT = 0 To EncoderState.TotalTraceCount - 1
 
@@ -254,7 +254,7 @@ Public Class dlgCompress
             Ncont = 0
 
 
-            ' This loop runs floor(SampleCount / NewR) times, so Ncont ends equal to NewSampl. That is
+            ' This loop runs floor(SampleCount / NewR) times; NewSampl, that count cut to a multiple of 4, is
             ' exactly the number of values written below. With 512 and 3 it runs 170 times.
             For kli = 0 To EncoderState.SampleCount - NewR Step NewR
                 MinV = 0
