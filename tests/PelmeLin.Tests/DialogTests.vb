@@ -412,6 +412,19 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub ReportCancelWithAnEmptyStepBoxKeepsTheSettings()
+        ' All traces: the step box is not used and may be left empty.
+        Using report As New CustomReport()
+            report.rbGall.Checked = True
+            report.TextBox2.Text = ""
+            report.TextBox1.Text = "2"
+            Run(report, "OkButton_Click", Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal(0.0F, App.Globals.Factor27)
+        Assert.Equal(2.0F, App.Globals.Factor28)
+    End Sub
+
+    <Fact>
     Public Sub CancelledMacroBackgroundStepKeepsTheWorkingFile()
         Dim source = WriteTraces(5, 8)
         RunFlags.Macro_Count = 2

@@ -365,13 +365,13 @@ er:
         Else
             EncoderState.Short79 = 1
         End If
-        ' CSng throws on text that is not a number.
-        EncoderState.Factor27 = CSng(TextBox2.Text)
+        EncoderState.Factor27 = Val(TextBox2.Text)
         If FirstOptionRadio.Checked Then
             EncoderState.Short80 = 0
         Else
             EncoderState.Short80 = 1
         End If
+        ' CSng throws on text that is not a number.
         EncoderState.Factor28 = CSng(TextBox1.Text)
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Close()
