@@ -457,6 +457,8 @@ Public Class DialogTests
         Assert.Equal(0, samples Mod 4)
         Assert.Equal(10L * (samples + 4) * 4, New FileInfo(App.Globals.WorkFilePath).Length)
         Assert.Equal(10, CInt(App.Globals.TotalTraceCount))
+        ' Every third sample kept: the new samples span the old time range.
+        Assert.Equal(100.0 * samples * 3 / 512, App.Globals.TimeRangeNs, 2)
         ' Sample k of the new trace is sample 3k of the old one.
         Assert.Equal(CSng(Math.Sin(30 / 3.0) * 1000), ReadTraces(App.Globals.WorkFilePath, samples)(0)(10), 1)
     End Sub

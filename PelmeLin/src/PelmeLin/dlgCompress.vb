@@ -391,9 +391,9 @@ Public Class dlgCompress
 
                 NewSampl = EndInd
 
-                ' TimeRangeNs is scaled by the ratio of new to old samples, so it must run before
-                ' SampleCount is overwritten below. With 100, 172 and 512 it gives 33.59.
-                EncoderState.TimeRangeNs = NewSampl * EncoderState.TimeRangeNs / EncoderState.SampleCount
+                ' TimeRangeNs is scaled by the share of the old samples that the new ones span, so it must run before
+                ' SampleCount is overwritten below. With 100, 168, 3 and 512 it gives 98.44.
+                EncoderState.TimeRangeNs = NewSampl * NewR * EncoderState.TimeRangeNs / EncoderState.SampleCount
                 .lblRange.Text = Format(EncoderState.TimeRangeNs, "#,###.##")
                 EncoderState.Text59 = TempFile
                 RuntimeState.CurrentSampleName = StringTable.DecodeString(18709)
