@@ -143,7 +143,7 @@ Public Class dlgGorCrop
         PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Value = 1
         ' On any error the loop stops and the code from aaa still runs, closing both files and
-        ' adopting whatever traces were written.
+        ' showing the error; the scan is left as it was.
         On Error GoTo aaa
         Dim ln As Long
         Dim tmp As Single
@@ -192,6 +192,13 @@ Public Class dlgGorCrop
             Next
         Next
 aaa:
+        If Err.Number <> 0 Then
+            fstr.Close()
+            FileClose(ch)
+            MsgBox(Err.Description)
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
 
         Me.Cursor = Cursors.WaitCursor
         Dim dummy2(0) As Single
