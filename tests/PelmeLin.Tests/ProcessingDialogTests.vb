@@ -387,4 +387,28 @@ Public Class ProcessingDialogTests
             Assert.Equal(recorded(t).Take(16), replayed(t).Take(16))
         Next
     End Sub
+
+    ''' <summary>
+    ''' A track survey's conversion, 16-bit and 32-bit, whose working file cannot be written (its
+    ''' folder is missing), is reported as failed.
+    ''' </summary>
+    <Fact>
+    Public Sub TrackConversionThatCannotWriteFails()
+        For Each bits In {16, 32}
+            Dim header = Path.Combine(_folder, "survey" & bits & ".LQG")
+            File.WriteAllText(header, New String("A"c, 143) & "50;6;4;0;0;8;" & bits & ";" & vbCrLf)
+            File.WriteAllBytes(Path.Combine(_folder, "survey" & bits & "_GPRData"), New Byte(159) {})
+            App.Globals.OpenedFilePath = header
+            App.Globals.InputFilePath = header
+            App.Globals.WorkFilePath = Path.Combine(_folder, "missing", "work.tmp")
+            App.Globals.StopRequested = False
+            App.AppSettings3.IsReady = False
+            App.PlotSettings.StartTicks = 0
+            App.Globals.LoadSucceeded = True
+
+            App.TrackFileProcessor.Execute()
+
+            Assert.False(App.Globals.LoadSucceeded)
+        Next
+    End Sub
 End Class

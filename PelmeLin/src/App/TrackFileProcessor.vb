@@ -382,6 +382,13 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.WorkFilePath)
+        If Err.Number <> 0 Then
+            FileClose(dataFileNumber)
+            outputStream.Close()
+            EncoderState.LoadSucceeded = False
+            My.Forms.MDIParent1.PrBar.Visible = False
+            Exit Sub
+        End If
         readPosition = EncoderState.SampleCount - 1
         SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
         samplesPerTrace = EncoderState.SampleCount
@@ -511,6 +518,13 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.WorkFilePath)
+        If Err.Number <> 0 Then
+            FileClose(dataFileNumber)
+            outputStream.Close()
+            EncoderState.LoadSucceeded = False
+            My.Forms.MDIParent1.PrBar.Visible = False
+            Exit Sub
+        End If
         readPosition = EncoderState.SampleCount - 1
         SampleFileConverter.LastByteIndex = (EncoderState.SampleCount * 2) - 1
         samplesPerTrace = EncoderState.SampleCount
