@@ -411,4 +411,18 @@ Public Class ProcessingDialogTests
             Assert.False(App.Globals.LoadSucceeded)
         Next
     End Sub
+
+    <Fact>
+    Public Sub BatchSpectrumOfManyTracesIsThatOfEachTrace()
+        ' Sample 3 alone is 1: the transform from sample 1 on is a shifted impulse, 1/8 in every bin,
+        ' so each bin shows 0.25 on every trace, the 300th as the first.
+        WorkingFile(8, Enumerable.Repeat(New Single() {0, 0, 0, 1}, 300).ToArray())
+        App.SignalBuffers.StartSample = 1
+        App.SignalBuffers.EndSample = 300
+        App.SignalBuffers.PeakIndex = 0
+
+        Call New PelmeLin.dlgBath().DoFastFFT()
+
+        Assert.Equal({0.25, 0.25}, App.SignalBuffers.DecibelValues.Skip(2).Take(2).Select(Function(v) Math.Round(CDbl(v), 4)).ToArray())
+    End Sub
 End Class

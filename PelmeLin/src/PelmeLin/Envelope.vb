@@ -203,8 +203,8 @@ Public Class Envelope
                     ' InputSamples and OutputReal elements.
                     SignalBuffers.DecibelValues(iX - 1) = CSng(Math.Pow(Math.Pow(SignalBuffers.InputSamples(iX), 2) + Math.Pow(SignalBuffers.OutputReal(iX), 2), 0.5) * 2)
                 Next
-                IndexP = 0
                 EoFFTNative.EoFFTClose(IndexP)
+                IndexP = 0
                 If HDel = 1 Then
                     For iX = 2 To CLng(SignalBuffers.WindowType / 2 - 1)
                         Y(iX) = Y(iX) + SignalBuffers.DecibelValues(iX)

@@ -132,8 +132,8 @@ Partial Public Class dlgBath
         ' give 10.
         SignalBuffers.DecibelValues(i - 1) = ((((SignalBuffers.InputSamples(i)) ^ 2 + (SignalBuffers.OutputReal(i)) ^ 2) ^ 0.5) * 2)
       Next i
-      FFTResult = 0
       EoFFTNative.EoFFTClose(FFTResult)
+      FFTResult = 0
       If SignalBuffers.PeakIndex = 1 Then
         If k = 1 Then
           For j = 2 To (SignalBuffers.WindowType / 2) - 1
