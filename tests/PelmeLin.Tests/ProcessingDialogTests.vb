@@ -425,4 +425,20 @@ Public Class ProcessingDialogTests
 
         Assert.Equal({0.25, 0.25}, App.SignalBuffers.DecibelValues.Skip(2).Take(2).Select(Function(v) Math.Round(CDbl(v), 4)).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub FftFilterOfManyTracesFiltersTheLast()
+        ' 200 traces of DC 100 over 64 ns through the 20 to 100 MHz band: on the last as on the first,
+        ' only a ripple (under 20) is left after sample 0, which is not filtered.
+        WorkingFile(64, Enumerable.Repeat(Enumerable.Repeat(100.0F, 64).ToArray(), 200).ToArray())
+        App.Globals.TimeRangeNs = 64
+        App.RunFlags.Style = 2
+        App.RunFlags.Width2 = 20
+        App.RunFlags.Height2 = 100
+
+        Call New PelmeLin.dlgFilters().FMacro()
+
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 64)
+        Assert.InRange(result(198).Skip(1).Take(63).Max(Function(v) Math.Abs(v)), 0, 50)
+    End Sub
 End Class

@@ -116,6 +116,7 @@ Partial Public Class dlgFilters
             filtersize = EoFFTNative.Initialize(2, SignalBuffers.WindowType, 1, 0, 0, 1, 130, _lowCutoff, _highCutoff, _designStatus)
 
             Call EoFFTNative.EoFFT(filtersize, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+            Call EoFFTNative.EoFFTClose(filtersize)
 
             ' Assigning arrays shares them, so from here on OutputImaginary and Phases refer to
             ' InputSamples, and Magnitudes and PowerValues refer to OutputReal.
@@ -168,6 +169,8 @@ Partial Public Class dlgFilters
             temp = EoFFTNative.Initialize(2, SignalBuffers.WindowType, -1, 0, 0, 10, 130, 0, 0, _designFlag)
 
             Call EoFFTNative.EoFFT(temp, SignalBuffers.InputSamples(1), SignalBuffers.OutputReal(1))
+            Call EoFFTNative.EoFFTClose(temp)
+            temp = 0
 
             ' Filtered samples are clamped to the range minus AmplitudeMax to plus AmplitudeMax.
             For j = 1 To EncoderState.SampleCount - 1
