@@ -88,6 +88,9 @@ Public Class LayerTests
             Assert.NotEqual(file, scan.lblTempF.Text)
             Dim traces = ReadTraces(scan.lblTempF.Text, 8)
             Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
+            ' Every record is copied, the last included.
+            Assert.Equal(3, traces.Length)
+            Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 12, 22, 32, 0}, traces(2))
             scan.Close()
         End Using
     End Sub
