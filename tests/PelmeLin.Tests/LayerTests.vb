@@ -96,6 +96,33 @@ Public Class LayerTests
     End Sub
 
     <Fact>
+    Public Sub RaiseLayerOfAMissingWorkingFileLeavesTheProfileAsItWas()
+        ' The working file is gone: the rebuild stops, and the file, sample count, trace count
+        ' and layer picks stay.
+        Dim file = Path.Combine(_folder, "gone.tmp")
+        App.Globals.TotalTraceCount = 3
+        App.RuntimeOptions.Retries = 0
+        App.RuntimeOptions.Offset = 1
+        App.RuntimeOptions.Closed = False
+        App.RuntimeOptions.Height = 0
+        ReDim App.RuntimeOptions.Matrix(99, 3)
+        App.RuntimeOptions.Matrix(0, 1) = 2
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = file
+            scan.lblSampl.Text = "6"
+            ShowActive(main, scan)
+            main.btnRaiseLayer.PerformClick()
+
+            Assert.Equal(file, scan.lblTempF.Text)
+            Assert.Equal("6", scan.lblSampl.Text)
+            Assert.Equal(3, App.Globals.TotalTraceCount)
+            Assert.Equal(2.0, App.RuntimeOptions.Matrix(0, 1))
+            scan.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TimeCropKeepsTheSamplesAboveTheEnteredTime()
         ' 2 traces of 8 samples over 40 ns: a crop at 20 ns keeps samples 0 to 3 and the trailer.
         ' No resampling has run since the start (it sets SampleCount).

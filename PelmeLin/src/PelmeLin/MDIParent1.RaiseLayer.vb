@@ -10,6 +10,7 @@ Partial Public Class MDIParent1
 
         ' Any runtime error skips only the failing statement, and the rest of the handler still
         ' runs.
+        ' Only a failed open of the input file stops it (checked after the open).
         On Error Resume Next
 
         EncoderState.ActiveScanForm = ActiveMdiChild
@@ -80,7 +81,14 @@ Partial Public Class MDIParent1
 
             EncoderState.WorkFilePath = RF.lblTempF.Text
 
-            FileOpen(ij, EncoderState.WorkFilePath, OpenMode.Binary)
+            Err.Clear()
+            If IO.File.Exists(EncoderState.WorkFilePath) Then FileOpen(ij, EncoderState.WorkFilePath, OpenMode.Binary) Else Err.Raise(53)
+            ' A missing or unreadable input file stops the rebuild: the data, sample count, range
+            ' and layers stay as they were.
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Exit Sub
+            End If
 
 
             _outputStream = IO.File.OpenWrite(SignalBuffers.FileTitle)
