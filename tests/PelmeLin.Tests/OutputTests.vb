@@ -236,4 +236,25 @@ Public Class OutputTests
         Assert.Equal(Enumerable.Range(1100, 16).Select(Function(v) CShort(v)), Enumerable.Range(0, 16).Select(Function(s) BitConverter.ToInt16(bytes, last + 240 + 2 * s)))
     End Sub
 
+    <Fact>
+    Public Sub TopographyShiftStopsOnAMissingFileOrAShiftOutOfRange()
+        ' 3 traces of 8 samples, heights 11.5 to 12 with 2 m for the full window. A missing
+        ' working file, then a trace with no height (0, a shift of 48 samples, past the 12 the
+        ' export makes room for): each stops the export, and the file and sample count stay.
+        App.Globals.Factor15 = 2
+        App.Globals.TimeRangeNs = 100
+        For Each heights As Double() In New Double()() {New Double() {0, 12, 11.5, 12}, New Double() {0, 12, 0, 11.5}}
+            Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) New Single() {1, 2, 3, 4, 5, 6, 7, 8, 10, 20, 30}).ToArray())
+            If heights(2) <> 0 Then File.Delete(source)
+            Using topography As New TopC()
+                SetField(topography, "_currentLevel", 12.0)
+                SetField(topography, "_minAltitude", 11.5)
+                SetField(topography, "_levelValues", heights)
+                Run(topography, "ExportWaveform")
+            End Using
+            Assert.Equal(source, App.Globals.WorkFilePath)
+            Assert.Equal(8L, App.Globals.SampleCount)
+        Next
+    End Sub
+
 End Class

@@ -109,6 +109,7 @@ Partial Public Class TopC
 
     Private Sub ExportWaveform()
         ' From here on, a failing statement is skipped and execution goes on with the next one.
+        ' Only a failed open of the input file or a failed trace stops the export (checked below).
         On Error Resume Next
         _defaultFileName = My.Computer.FileSystem.GetTempFileName
         Dim LenFileFinale As Long
@@ -175,7 +176,13 @@ Partial Public Class TopC
         Label1.Text = StatusMessages.Value2
         'Apre il file in readmode su cui effettuare l'estrapolazione delle lunghezze
         Dim l As Integer = FreeFile()
-        FileOpen(l, EncoderState.WorkFilePath, OpenMode.Binary)
+        Err.Clear()
+        If File.Exists(EncoderState.WorkFilePath) Then FileOpen(l, EncoderState.WorkFilePath, OpenMode.Binary) Else Err.Raise(53)
+        If Err.Number <> 0 Then
+            _outputStream.Close()
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         EncoderState.TraceFileLength = LOF(l)
         ' calcolo il numero massimo possibile di ciclo esterno
         Dim intCicloEnterno As Integer = CInt(EncoderState.SampleCount - 5)
@@ -184,6 +191,7 @@ Partial Public Class TopC
         PrBar.Value = 0
         PrBar.Visible = True
         For j As Long = 1 To EncoderState.TotalTraceCount - 1
+            If Err.Number <> 0 Then Exit For
 
             System.Windows.Forms.Application.DoEvents()
             ' Clear the output buffer so that values from the previous trace do not remain in
@@ -256,6 +264,14 @@ Partial Public Class TopC
                 _byteIndex = _byteIndex + 1
             Loop
         Next j
+        ' A trace that fails, such as one whose shift is out of range, stops the export: the error
+        ' is shown and nothing is saved.
+        If Err.Number <> 0 Then
+            _outputStream.Close()
+            FileClose(l)
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         ' The time window is scaled to the new trace length, for example TimeRangeNs * 592 / 512.
         EncoderState.TimeRangeNs = _sampleCount * EncoderState.TimeRangeNs / Col
         _outputStream.Close()
