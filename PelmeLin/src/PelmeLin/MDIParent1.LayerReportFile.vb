@@ -354,6 +354,8 @@ Partial Public Class MDIParent1
             ' -1 marks "no value" for this trace. The later max search starts at 0 and the min
             ' search accepts only values above 0, so marked traces never reach the summary.
             VWD_1(i) = -1.0
+            ' A trace without a positive rate has no difference, not the previous trace's one.
+            dg = 0.0
             If Not App.RuntimeOptions.Gain < 0 Then
                 If App.RuntimeOptions.Rates(i) > 0.0 Then
                     ' With Gain not negative, the difference is rate minus Ramp. With Gain
