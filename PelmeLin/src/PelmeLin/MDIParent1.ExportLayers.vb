@@ -136,6 +136,9 @@ Partial Public Class MDIParent1
         Dim MyStange_123 As String
         MyStange_123 = My.Computer.FileSystem.GetName(EncoderState.SourcePath2)
 
+        ' Cancel leaves FileName as set here, so a cancelled dialog exports nothing, not to the
+        ' previous export's file.
+        SaveDialog.FileName = ""
         If TextSettings.ShowTree Then
             SaveDialog.InitialDirectory = TextSettings.DisplayAuthor & StringTable.GetString2(11907) & StatusMessages.ProjectFolderName & StringTable.GetString2(11907)
             SaveDialog.ShowDialog()
