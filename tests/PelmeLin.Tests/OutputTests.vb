@@ -238,22 +238,24 @@ Public Class OutputTests
 
     <Fact>
     Public Sub TopographyShiftStopsOnAMissingFileOrAShiftOutOfRange()
-        ' 3 traces of 8 samples, heights 11.5 to 12 with 2 m for the full window. A missing
-        ' working file, then a trace with no height (0, a shift of 48 samples, past the 12 the
-        ' export makes room for): each stops the export, and the file and sample count stay.
+        ' 3 traces of 8 samples, heights 11.5 to 12 with 2 m for the full window, in both shift
+        ' modes. A missing working file, then a trace with no height (0, a shift of 48 samples,
+        ' past the room the export makes): each stops the export, and the file and sample count stay.
         App.Globals.Factor15 = 2
         App.Globals.TimeRangeNs = 100
-        For Each heights As Double() In New Double()() {New Double() {0, 12, 11.5, 12}, New Double() {0, 12, 0, 11.5}}
-            Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) New Single() {1, 2, 3, 4, 5, 6, 7, 8, 10, 20, 30}).ToArray())
-            If heights(2) <> 0 Then File.Delete(source)
-            Using topography As New TopC()
-                SetField(topography, "_currentLevel", 12.0)
-                SetField(topography, "_minAltitude", 11.5)
-                SetField(topography, "_levelValues", heights)
-                Run(topography, "ExportWaveform")
-            End Using
-            Assert.Equal(source, App.Globals.WorkFilePath)
-            Assert.Equal(8L, App.Globals.SampleCount)
+        For Each export In {"ExportWaveform", "ExportWaveform2"}
+            For Each heights As Double() In New Double()() {New Double() {0, 12, 11.5, 12}, New Double() {0, 12, 0, 11.5}}
+                Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) New Single() {1, 2, 3, 4, 5, 6, 7, 8, 10, 20, 30}).ToArray())
+                If heights(2) <> 0 Then File.Delete(source)
+                Using topography As New TopC()
+                    SetField(topography, "_currentLevel", 12.0)
+                    SetField(topography, "_minAltitude", 11.5)
+                    SetField(topography, "_levelValues", heights)
+                    Run(topography, export)
+                End Using
+                Assert.Equal(source, App.Globals.WorkFilePath)
+                Assert.Equal(8L, App.Globals.SampleCount)
+            Next
         Next
     End Sub
 

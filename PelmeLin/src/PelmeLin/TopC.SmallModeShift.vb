@@ -12,8 +12,8 @@ Partial Public Class TopC
     ' ***********************************************************************************************
     Private Sub ExportWaveform2()
 
-        ' With Resume Next, a failing statement is skipped and the next one runs, so a failed
-        ' read, copy or write does not stop the loop or close the files.
+        ' With Resume Next, a failing statement is skipped and the next one runs; a failed open,
+        ' read or copy is checked for and stops the export.
         On Error Resume Next
 
         _defaultFileName = My.Computer.FileSystem.GetTempFileName()
@@ -127,7 +127,15 @@ Partial Public Class TopC
         ' *****************************************
 
         fileNumberInt = FreeFile()
-        FileOpen(fileNumberInt, EncoderState.WorkFilePath, OpenMode.Binary)
+        Err.Clear()
+        If File.Exists(EncoderState.WorkFilePath) Then FileOpen(fileNumberInt, EncoderState.WorkFilePath, OpenMode.Binary) Else Err.Raise(53)
+        ' A missing or unreadable input file stops the export: the error is shown and nothing is
+        ' saved.
+        If Err.Number <> 0 Then
+            _outputStream.Close()
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         EncoderState.TraceFileLength = LOF(fileNumberInt)   ' СКОЛЬКО ВСЕГО
 
         FN = CInt(EncoderState.SampleCount - 5)
@@ -140,6 +148,7 @@ Partial Public Class TopC
         ' *****************************************
 
         For ll = 1 To EncoderState.TotalTraceCount - 1
+            If Err.Number <> 0 Then Exit For
 
             Application.DoEvents() 'дает выполниться другим потокам в Windows 
 
@@ -237,6 +246,14 @@ Partial Public Class TopC
             Next
 
         Next
+        ' A trace that fails, such as one whose shift is out of range, stops the export: the error
+        ' is shown and nothing is saved.
+        If Err.Number <> 0 Then
+            _outputStream.Close()
+            FileClose(fileNumberInt)
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         _outputStream.Close()
         ' **********************
