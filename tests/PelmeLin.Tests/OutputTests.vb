@@ -259,4 +259,24 @@ Public Class OutputTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub TopographyShiftWritesEveryTrace()
+        ' 3 traces of 8 samples, all at the same height, so nothing is shifted: in both shift
+        ' modes the new working file holds the 3 traces, the last one included.
+        App.Globals.Factor15 = 2
+        App.Globals.TimeRangeNs = 100
+        For Each export In {"ExportWaveform", "ExportWaveform2"}
+            WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) New Single() {1, 2, 3, 4, 5, 6, 7, 8, 10 + t, 20 + t, 30 + t}).ToArray())
+            Using topography As New TopC()
+                SetField(topography, "_currentLevel", 12.0)
+                SetField(topography, "_minAltitude", 12.0)
+                SetField(topography, "_levelValues", New Double() {12, 12, 12, 12})
+                Run(topography, export)
+            End Using
+            Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
+            Assert.Equal(3, traces.Length)
+            Assert.Equal(New Single() {12, 22, 32, 0}, traces(2).Skip(8).ToArray())
+        Next
+    End Sub
+
 End Class

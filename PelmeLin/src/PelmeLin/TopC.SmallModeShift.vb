@@ -147,7 +147,7 @@ Partial Public Class TopC
 
         ' *****************************************
 
-        For ll = 1 To EncoderState.TotalTraceCount - 1
+        For ll = 1 To EncoderState.TotalTraceCount
             If Err.Number <> 0 Then Exit For
 
             Application.DoEvents() 'дает выполниться другим потокам в Windows 

@@ -190,7 +190,7 @@ Partial Public Class TopC
         PrBar.Minimum = 0
         PrBar.Value = 0
         PrBar.Visible = True
-        For j As Long = 1 To EncoderState.TotalTraceCount - 1
+        For j As Long = 1 To EncoderState.TotalTraceCount
             If Err.Number <> 0 Then Exit For
 
             System.Windows.Forms.Application.DoEvents()
