@@ -222,7 +222,8 @@ Public Class LoadersTests
     ''' Two channels of 16 samples in one file of version 6 (40-byte record heads): the records from
     ''' byte 1361 (1-based) are 26 Integers behind their head, alternating channel 0 and 1 (channel
     ''' byte at the head's start, marker code as a Short 8 bytes on), sample j of record r is 100r + j.
-    ''' Record 3, channel 1's second trace, carries the marker code.
+    ''' Record 0, channel 0's first trace, and record 3, channel 1's second, carry the marker code;
+    ''' channel 1's file holds only its own.
     ''' </summary>
     <Fact>
     Public Sub BinaryDataLoader_ConvertDataFile_MarksTheTraceInItsChannelFile()
@@ -230,7 +231,7 @@ Public Class LoadersTests
         For r = 0 To 5
             Dim head = 1360 + 144 * r - 39
             data(head - 1) = CByte(r Mod 2)
-            If r = 3 Then PutAt(data, head + 8, BitConverter.GetBytes(App.BinaryDataLoader.MarkerCodeA))
+            If r = 0 Or r = 3 Then PutAt(data, head + 8, BitConverter.GetBytes(App.BinaryDataLoader.MarkerCodeA))
             For j = 0 To 25
                 PutAt(data, 1360 + 144 * r + 1 + 4 * j, BitConverter.GetBytes(100 * r + j))
             Next

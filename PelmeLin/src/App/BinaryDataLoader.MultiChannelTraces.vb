@@ -92,7 +92,6 @@ Partial Module BinaryDataLoader
             ReDim AppSettings3.PowerValues(RecordCount)
             ReDim AppSettings3.ScratchValues(RecordCount)
         End If
-        PlotSettings.LastDrawTicks = 0 : PlotSettings.StartTicks = 0
         My.Forms.MDIParent1.PrBar.Minimum = 0
         My.Forms.MDIParent1.PrBar.Maximum = RecordCount / EncoderState.FileChannelCount
         My.Forms.MDIParent1.PrBar.Value = 1
@@ -132,6 +131,7 @@ Partial Module BinaryDataLoader
             PeakLevels(iFRQ) = EncoderState.SampleCount
             b_fl_rec = 0
             c_arx = 0
+            PlotSettings.LastDrawTicks = 0 : PlotSettings.StartTicks = 0
             ' The array gets SampleCount + 1 elements, and FileGet fills all of them in one read.
             ReDim RecordValues(EncoderState.SampleCount)
 
