@@ -256,6 +256,37 @@ Public Class LoadersTests
         Assert.Equal(301.0F, traces(21))
     End Sub
 
+    ''' <summary>
+    ''' A file of version 4 with positions: records of 8 Shorts from byte 101 (1-based) behind 40-byte
+    ''' heads, channel byte 0 at 12 bytes before the record and the two positions as Doubles at 11
+    ''' and 20 bytes before it, as the track loader reads that version.
+    ''' </summary>
+    <Fact>
+    Public Sub BinaryDataLoader_LoadFile_ReadsPositionsOfVersion4()
+        Dim data(100 + 2 * 56 - 1) As Byte
+        For r = 0 To 1
+            PutAt(data, 101 + 56 * r - 20, BitConverter.GetBytes(48.5 + r))
+            PutAt(data, 101 + 56 * r - 11, BitConverter.GetBytes(11.5 + r))
+        Next
+        Dim fileName = Path.Combine(_folder, "version4.dat")
+        File.WriteAllBytes(fileName, data)
+        PrepareOpen(fileName)
+        App.AppSettings3.IsReady = True
+        App.BinaryDataLoader.FileVersion2 = 4
+        App.BinaryDataLoader.ChannelCount = 8
+        App.BinaryDataLoader.RecordCount = 2
+        App.Globals.Long04 = 101
+        Try
+            GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader").GetMethod("LoadFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, {GetType(String)}, Nothing).Invoke(Nothing, {fileName})
+        Finally
+            App.AppSettings3.IsReady = False
+            App.BinaryDataLoader.FileVersion2 = 0
+        End Try
+
+        Assert.Equal({11.5, 12.5}, {App.BinaryDataLoader.Longitudes(1), App.BinaryDataLoader.Longitudes(2)})
+        Assert.Equal({48.5, 49.5}, {App.BinaryDataLoader.Latitudes(1), App.BinaryDataLoader.Latitudes(2)})
+    End Sub
+
     ''' <summary>An .LQG header whose numbers are range, offset, interval, -, -, samples, bits.</summary>
     Private Function WriteTrackFiles(fields As String, withData As Boolean) As String
         Dim header = New String("A"c, 143) & fields & vbCrLf

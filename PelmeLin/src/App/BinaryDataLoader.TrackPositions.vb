@@ -97,14 +97,17 @@ Partial Module BinaryDataLoader
                         ' 1.
                         pc = pc + 1
                         inc = pc - 1
+                        If FileVersion2 < 5 Then ii = CurPos - 11
                         If FileVersion2 < 6 And FileVersion2 >= 5 Then ii = CurPos - 6
                         If FileVersion2 >= 6 Then ii = CurPos - 10
                         FileSystem.FileGet(Fh, p_val, ii)
                         Longitudes(pc) = p_val
+                        If FileVersion2 < 5 Then jj = CurPos - 20
                         If FileVersion2 < 6 And FileVersion2 >= 5 Then jj = CurPos - 24
                         If FileVersion2 >= 6 Then jj = CurPos - 26
                         FileSystem.FileGet(Fh, p_val, jj)
                         Latitudes(pc) = p_val
+                        If FileVersion2 < 5 Then jj = CurPos - 22
                         If FileVersion2 < 6 And FileVersion2 >= 5 Then jj = CurPos - 11
                         If FileVersion2 >= 6 Then jj = CurPos - 16
                         FileSystem.FileGet(Fh, p_val, jj)
