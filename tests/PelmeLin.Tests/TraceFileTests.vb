@@ -427,14 +427,15 @@ Public Class TraceFileTests
     ''' holds the coordinate 10 at byte 72 and its scalar -10 at byte 70, then the samples), sample j of
     ''' trace k being 100(k + 1) + j + 1, through each float converter as ReadHeader calls it once the
     ''' header is read (its hex texts are hidden ids): IBM floats in machine order and byte-swapped,
-    ''' then IEEE floats byte-swapped, and as the 16-bit and 32-bit converters read them, as Shorts
+    ''' then IEEE floats byte-swapped and, through the dispatch for format code 5, in machine order,
+    ''' and as the 16-bit and 32-bit converters read them, as Shorts
     ''' and Integers in machine order. The last trace ends at the file's last byte.
     ''' </summary>
     <Fact>
     Public Sub SegyConvertersReadTheLastTrace()
         Const n = 256
         Dim reader = GetType(App.Globals).Assembly.GetType("App.SpectrumFileReader")
-        For Each converter In {"ConvertIbmFloat", "ConvertIbmFloatDirect", "ConvertIeeeFloat", "Convert16Bit", "Convert32Bit"}
+        For Each converter In {"ConvertIbmFloat", "ConvertIbmFloatDirect", "ConvertIeeeFloat", "ConvertByFormat", "Convert16Bit", "Convert32Bit"}
             Dim size = If(converter = "Convert16Bit", 2, 4)
             Dim data(3600 + 5 * (240 + size * n) - 1) As Byte
             For k = 0 To 4
@@ -451,6 +452,7 @@ Public Class TraceFileTests
                         sample = {67, CByte(fraction >> 16), CByte((fraction >> 8) And 255), CByte(fraction And 255)}
                         If converter = "ConvertIbmFloat" Then Array.Reverse(sample)
                     End If
+                    If converter = "ConvertByFormat" Then sample = BitConverter.GetBytes(CSng(value))
                     If converter = "Convert16Bit" Then sample = BitConverter.GetBytes(CShort(value))
                     If converter = "Convert32Bit" Then sample = BitConverter.GetBytes(CInt(value))
                     sample.CopyTo(data, head + 240 + size * j)
@@ -463,6 +465,7 @@ Public Class TraceFileTests
             App.Globals.LoadedFileLength = data.Length
             App.Globals.WorkFilePath = Path.Combine(_folder, converter & ".tmp")
             reader.GetField("samplesPerTrace", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, CLng(n))
+            reader.GetField("dataFormat", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, If(converter = "ConvertByFormat", 5, 1))
             App.SpectrumFileReader.SampleRate = n
             App.SpectrumFileReader.ComputeRecordCount()
             Run(reader, Nothing, converter)

@@ -961,6 +961,8 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
                 DecodeIbmSample()
+                If dataFormat = 5 Then DecodeIeeeSample()
+                If dataFormat = 5 Then ibmValue = ieeeValue
                 If ibmValue > maxValue Then maxValue = ibmValue
 
             Next
@@ -1021,6 +1023,8 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
                 DecodeIbmSample()
+                If dataFormat = 5 Then DecodeIeeeSample()
+                If dataFormat = 5 Then ibmValue = ieeeValue
 
                 EncoderState.Factors01(writeIndex) = ibmValue
 
