@@ -46,6 +46,23 @@ Public Class LoadersTests
         Assert.Equal(-1L, CLng(App.Globals.LoadedFileLength))
     End Sub
 
+    <Fact>
+    Public Sub DataConverter_ConvertTraces_ReplacesALongerWorkingFile()
+        ' Two records of 8 Shorts behind 40-byte heads from byte 1501; the working file holds 1000 bytes of an earlier run.
+        Dim fileName = Path.Combine(_folder, "saved.dat")
+        File.WriteAllBytes(fileName, New Byte(1500 + 2 * 56 - 1) {})
+        PrepareOpen(fileName)
+        File.WriteAllBytes(App.Globals.WorkFilePath, Enumerable.Repeat(CByte(7), 1000).ToArray())
+        App.Globals.SampleCount = 8
+        App.Globals.TotalTraceCount = 2
+        App.Globals.ReadStatus = 0
+        ReDim App.BinaryDataLoader.RawShortSamples(3)
+
+        GetType(App.DataConverter).GetMethod("ConvertTraces", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+
+        Assert.Equal(2 * 12, ReadWorkingFile().Length)
+    End Sub
+
     ''' <summary>Profiles of a 128-byte header (Singles: columns at 9, bytes per sample at 21,
     ''' range at 33, tag at 97) and int16 samples.</summary>
     Private Function WriteProfileFile(bytesPerSample As Single) As String

@@ -275,6 +275,7 @@ Module DataConverter
         Dim coun2 As Long
         coun2 = 0
         _outputStream = IO.File.OpenWrite(EncoderState.WorkFilePath)
+        _outputStream.SetLength(0)
 
         Dim i3 As Long, Jj As Long
         Dim AMP As Double
