@@ -429,7 +429,8 @@ Public Class TraceFileTests
     ''' header is read (its hex texts are hidden ids): IBM floats in machine order and byte-swapped,
     ''' then IEEE floats byte-swapped and, through the dispatch for format code 5, in machine order,
     ''' and as the 16-bit and 32-bit converters read them, as Shorts
-    ''' and Integers in machine order. The last trace ends at the file's last byte.
+    ''' and Integers in machine order. The last trace ends at the file's last byte, and the working
+    ''' file is a longer one of an earlier run.
     ''' </summary>
     <Fact>
     Public Sub SegyConvertersReadTheLastTrace()
@@ -464,6 +465,7 @@ Public Class TraceFileTests
             App.Globals.OpenedFilePath = fileName
             App.Globals.LoadedFileLength = data.Length
             App.Globals.WorkFilePath = Path.Combine(_folder, converter & ".tmp")
+            File.WriteAllBytes(App.Globals.WorkFilePath, New Byte(2 * data.Length) {})
             reader.GetField("samplesPerTrace", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, CLng(n))
             reader.GetField("dataFormat", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, If(converter = "ConvertByFormat", 5, 1))
             App.SpectrumFileReader.SampleRate = n
@@ -472,7 +474,7 @@ Public Class TraceFileTests
 
             Assert.True(App.Globals.LoadSucceeded, converter)
             Assert.Equal(5, App.Globals.TotalTraceCount)
-            ' Five whole records of SampleCount + 4 Singles.
+            ' Five whole records of SampleCount + 4 Singles and nothing after them.
             Dim bytes = File.ReadAllBytes(App.Globals.WorkFilePath)
             Assert.Equal(5 * 4 * (n + 4), bytes.Length)
             Assert.Equal({101.0F, 201.0F, 301.0F, 401.0F, 501.0F}, Enumerable.Range(0, 5).Select(Function(k) BitConverter.ToSingle(bytes, 4 * k * (n + 4))).ToArray())

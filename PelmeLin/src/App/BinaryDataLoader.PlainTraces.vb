@@ -41,6 +41,7 @@ Partial Module BinaryDataLoader
 
         file_num_temp = FreeFile()
         _dataStream = File.OpenWrite(EncoderState.WorkFilePath)
+        _dataStream.SetLength(0)
         ii = 1
         If AppSettings3.IsReady Then
             InvertFactor = -1

@@ -434,6 +434,7 @@ L0:
 
 		recordNumber = 1
 		outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
+		outputStream.SetLength(0)
 
 		For frameIndex = 0 To EncoderState.TotalTraceCount - 1
 			' DoEvents lets a Stop click set StopRequested. The flag is checked once per trace.

@@ -586,6 +586,7 @@ Module SpectrumFileReader
 
         Dim outputFile As Integer
         outputFile = FreeFile()
+        If System.IO.File.Exists(EncoderState.WorkFilePath) = True Then Kill(EncoderState.WorkFilePath)
         FileOpen(outputFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
         writePosition = 1
@@ -754,6 +755,7 @@ Module SpectrumFileReader
 
         Dim outputFile As Integer
         outputFile = FreeFile()
+        If System.IO.File.Exists(EncoderState.WorkFilePath) = True Then Kill(EncoderState.WorkFilePath)
         FileOpen(outputFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
         writePosition = 1
@@ -899,8 +901,9 @@ Module SpectrumFileReader
         fileLength = LOF(inputFile)
 
         ' File.OpenWrite opens an existing file without truncating it and starts writing at offset
-        ' 0, so bytes beyond the new data stay in place.
+        ' 0, so the length is then cut to 0 and no bytes of an earlier file stay beyond the new data.
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
 
 
         ' This is a first estimate of the trace count from the file length. Example: 227840 bytes
@@ -1165,6 +1168,7 @@ Module SpectrumFileReader
         fileLength = LOF(inputFile)
 
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
 
         EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
 
@@ -1329,6 +1333,7 @@ Module SpectrumFileReader
         fileLength = LOF(inputFile)
 
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
 
 
         EncoderState.TotalTraceCount = (fileLength - 3600 - 240) / (EncoderState.SampleCount * 4 + 240)
@@ -1526,6 +1531,7 @@ Module SpectrumFileReader
         inputFile = FreeFile()
         FileOpen(inputFile, EncoderState.InputFilePath, OpenMode.Binary, OpenAccess.Read)
         outputStream = System.IO.File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
         Dim writePosition As Long
         writePosition = 1
 
