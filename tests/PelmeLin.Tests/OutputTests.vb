@@ -76,6 +76,9 @@ Public Class OutputTests
         App.Globals.Short82 = 0 : App.Globals.ReportIncludeAmplitude = 0 : App.Globals.ReportIncludeThickness = 0 : App.Globals.ReportIncludeTimeInterval = 0
         App.Globals.ReportIncludeMinMax = 0 : App.Globals.ReportIncludeLatLon = 0 : App.Globals.ReportIncludeXY = 0 : App.Globals.ReportIncludeDistance = 0
         App.Globals.ReportIncludeTravelTime = 1 : App.Globals.ReportIncludeDepth = 1 : App.Globals.Short92 = 1
+        ' Every trace of the range (the dialog's first option), not every Nth: an earlier test can
+        ' leave the Nth-trace option stored, whose warning on a short range is cancelled.
+        App.Globals.Short80 = 0
         ReDim RuntimeOptions.Matrix(99, 20)
         ReDim RuntimeOptions.Grid(99, 20)
         ReDim RuntimeOptions.Levels(99)
