@@ -963,9 +963,12 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 1) = rawBytes(byteOffset + 2)
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
-                DecodeIbmSample()
-                If dataFormat = 5 Then DecodeIeeeSample()
-                If dataFormat = 5 Then ibmValue = ieeeValue
+                If dataFormat = 5 Then
+                    DecodeIeeeSample()
+                    ibmValue = ieeeValue
+                Else
+                    DecodeIbmSample()
+                End If
                 If ibmValue > maxValue Then maxValue = ibmValue
 
             Next
@@ -1025,9 +1028,12 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 1) = rawBytes(byteOffset + 2)
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
-                DecodeIbmSample()
-                If dataFormat = 5 Then DecodeIeeeSample()
-                If dataFormat = 5 Then ibmValue = ieeeValue
+                If dataFormat = 5 Then
+                    DecodeIeeeSample()
+                    ibmValue = ieeeValue
+                Else
+                    DecodeIbmSample()
+                End If
 
                 EncoderState.Factors01(writeIndex) = ibmValue
 
