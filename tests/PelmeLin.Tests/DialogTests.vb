@@ -204,14 +204,7 @@ Public Class DialogTests
         ' read the track of the new scan, which has none, and write no PDF).
         AppSettings3.IsReady = False
         AppSettings3.IsRecording = False
-        Dim boxes As New MessageBoxCloser()
-        Using f As New dlgPDF()
-            f.Show()
-            f.rbAll.Checked = True
-            f.OK_Button.PerformClick()
-        End Using
-        Assert.Empty(boxes.Texts)
-        Dim content = File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
+        Dim content = PdfReportOfAllTraces()
         ' The numbers shown on the line that holds the most of them, the ruler: each at its own x.
         Dim numbers = System.Text.RegularExpressions.Regex.Matches(content, "([-\d.]+) ([-\d.]+) Td\s*\(\d+\) Tj").Cast(Of System.Text.RegularExpressions.Match)()
         Dim ruler = numbers.GroupBy(Function(m) m.Groups(2).Value).OrderByDescending(Function(g) g.Count()).First()
@@ -489,13 +482,19 @@ Public Class DialogTests
         App.Globals.WiggleAmplitude = 5
         App.Globals.WiggleTraceSpacing = 4
         App.Globals.WiggleFillMode = 0
+        Assert.StartsWith("%PDF", PdfReportOfAllTraces())
+    End Sub
+
+    ''' <summary>Runs the report over all traces as its OK button does, asserts that no message box
+    ''' was shown, and gives back the text of the PDF written.</summary>
+    Private Function PdfReportOfAllTraces() As String
         Dim boxes As New MessageBoxCloser()
         Using f As New dlgPDF()
             f.Show()
             f.rbAll.Checked = True
             f.OK_Button.PerformClick()
         End Using
-        Assert.Equal("", String.Join("|", boxes.Texts))
-        Assert.StartsWith("%PDF", File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII))
-    End Sub
+        Assert.Empty(boxes.Texts)
+        Return File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
+    End Function
 End Class

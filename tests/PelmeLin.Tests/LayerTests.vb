@@ -73,26 +73,15 @@ Public Class LayerTests
         ' layer picked at sample 0 and no samples cut: the count is rounded up to 8, and the two
         ' samples past the source's end are 0, not its trailer.
         Dim file = WorkingFile(6, Enumerable.Range(0, 3).Select(Function(k) New Single() {1, 2, 3, 4, 5, 6, 10 + k, 20 + k, 30 + k}).ToArray())
-        App.RuntimeOptions.Retries = 0
-        App.RuntimeOptions.Offset = 1
-        App.RuntimeOptions.Closed = False
-        App.RuntimeOptions.Height = 0
         ReDim App.RuntimeOptions.Matrix(99, 3)
-        Using main As New PelmeLin.MDIParent1()
-            Dim scan = ChildScan(main)
-            scan.lblTempF.Text = file
-            scan.lblSampl.Text = "6"
-            ShowActive(main, scan)
-            main.btnRaiseLayer.PerformClick()
-
-            Assert.NotEqual(file, scan.lblTempF.Text)
-            Dim traces = ReadTraces(scan.lblTempF.Text, 8)
-            Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
-            ' Every record is copied, the last included.
-            Assert.Equal(3, traces.Length)
-            Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 12, 22, 32, 0}, traces(2))
-            scan.Close()
-        End Using
+        ClickRaiseLayer(file, Sub(scan)
+                                  Assert.NotEqual(file, scan.lblTempF.Text)
+                                  Dim traces = ReadTraces(scan.lblTempF.Text, 8)
+                                  Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
+                                  ' Every record is copied, the last included.
+                                  Assert.Equal(3, traces.Length)
+                                  Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 12, 22, 32, 0}, traces(2))
+                              End Sub)
     End Sub
 
     <Fact>
@@ -101,12 +90,25 @@ Public Class LayerTests
         ' and layer picks stay.
         Dim file = Path.Combine(_folder, "gone.tmp")
         App.Globals.TotalTraceCount = 3
+        ReDim App.RuntimeOptions.Matrix(99, 3)
+        App.RuntimeOptions.Matrix(0, 1) = 2
+        ClickRaiseLayer(file, Sub(scan)
+                                  Assert.Equal(file, scan.lblTempF.Text)
+                                  Assert.Equal("6", scan.lblSampl.Text)
+                                  Assert.Equal(3, App.Globals.TotalTraceCount)
+                                  Assert.Equal(2.0, App.RuntimeOptions.Matrix(0, 1))
+                              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks Raise Layer on a scan of 6 samples on the given working file, with one layer (its
+    ''' picks in RuntimeOptions.Matrix) and no samples cut, then checks the scan.
+    ''' </summary>
+    Private Sub ClickRaiseLayer(file As String, check As Action(Of PelmeLin.MainForm))
         App.RuntimeOptions.Retries = 0
         App.RuntimeOptions.Offset = 1
         App.RuntimeOptions.Closed = False
         App.RuntimeOptions.Height = 0
-        ReDim App.RuntimeOptions.Matrix(99, 3)
-        App.RuntimeOptions.Matrix(0, 1) = 2
         Using main As New PelmeLin.MDIParent1()
             Dim scan = ChildScan(main)
             scan.lblTempF.Text = file
@@ -114,10 +116,7 @@ Public Class LayerTests
             ShowActive(main, scan)
             main.btnRaiseLayer.PerformClick()
 
-            Assert.Equal(file, scan.lblTempF.Text)
-            Assert.Equal("6", scan.lblSampl.Text)
-            Assert.Equal(3, App.Globals.TotalTraceCount)
-            Assert.Equal(2.0, App.RuntimeOptions.Matrix(0, 1))
+            check(scan)
             scan.Close()
         End Using
     End Sub

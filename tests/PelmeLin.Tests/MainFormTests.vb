@@ -79,23 +79,12 @@ Public Class MainFormTests
         ' A text row whose font name (column 19) is the first entry of the main window's font
         ' list, index 0; the default font name is the second entry.
         Dim fonts = {"DejaVu Sans", StringTable.DecodeString(3078)}
-        Dim combo = My.Forms.MDIParent1.cboFont
-        combo.Items.Clear()
-        combo.Items.AddRange(fonts)
         App.Globals.Grid = New String(0, 19) {}
         App.Globals.Grid(0, 4) = "0"
         App.Globals.Grid(0, 5) = "0"
         App.Globals.Grid(0, 6) = "12"
         App.Globals.Grid(0, 19) = fonts(0)
-        App.DrawState.Step_Selected_Index = 0
-        App.DrawState.ToolsCategory_Selected_Index = 1
-        Try
-            Using f As New PelmeLin.MainForm()
-                Run(f, "ApplyFontFromList")
-            End Using
-        Finally
-            combo.Items.Clear()
-        End Try
+        RunWithFonts(fonts, "ApplyFontFromList")
         Assert.Equal(fonts(0), App.Globals.Grid(0, 19))
         Assert.Equal("0", App.Globals.Grid(0, 4))
     End Sub
@@ -105,25 +94,31 @@ Public Class MainFormTests
         ' A text row whose font index (column 4) is 2, one past the last of the two fonts in the
         ' main window's list: the default entry, index 1, is taken.
         Dim fonts = {"DejaVu Sans", "DejaVu Serif"}
-        Dim combo = My.Forms.MDIParent1.cboFont
-        combo.Items.Clear()
-        combo.Items.AddRange(fonts)
         App.Globals.Grid = New String(0, 6) {}
         Dim row = {"4", "10", "200", "30", "2", "0", "12"}
         For i = 0 To 6
             App.Globals.Grid(0, i) = row(i)
         Next
+        RunWithFonts(fonts, "LoadInvertedColorAndFont")
+        Assert.Equal(fonts(1), App.DrawState.Step_TextFontName.Name)
+        Assert.Equal("1", App.Globals.Grid(0, 4))
+    End Sub
+
+    ''' <summary>Runs a MainForm method on text row 0 of the grid with the given fonts in the main
+    ''' window's font list, whose default entry is the second (index 1).</summary>
+    Private Sub RunWithFonts(fonts As String(), method As String)
+        Dim combo = My.Forms.MDIParent1.cboFont
+        combo.Items.Clear()
+        combo.Items.AddRange(fonts)
         App.DrawState.Step_Selected_Index = 0
         App.DrawState.ToolsCategory_Selected_Index = 1
         Try
             Using f As New PelmeLin.MainForm()
-                Run(f, "LoadInvertedColorAndFont")
+                Run(f, method)
             End Using
         Finally
             combo.Items.Clear()
         End Try
-        Assert.Equal(fonts(1), App.DrawState.Step_TextFontName.Name)
-        Assert.Equal("1", App.Globals.Grid(0, 4))
     End Sub
 
     <Fact>
