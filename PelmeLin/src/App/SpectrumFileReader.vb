@@ -963,12 +963,7 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 1) = rawBytes(byteOffset + 2)
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
-                If dataFormat = 5 Then
-                    DecodeIeeeSample()
-                    ibmValue = ieeeValue
-                Else
-                    DecodeIbmSample()
-                End If
+                DecodeSample()
                 If ibmValue > maxValue Then maxValue = ibmValue
 
             Next
@@ -1028,12 +1023,7 @@ Module SpectrumFileReader
                 sampleBytes(byteOffset + 1) = rawBytes(byteOffset + 2)
                 sampleBytes(byteOffset + 2) = rawBytes(byteOffset + 1)
                 sampleBytes(byteOffset + 3) = rawBytes(byteOffset)
-                If dataFormat = 5 Then
-                    DecodeIeeeSample()
-                    ibmValue = ieeeValue
-                Else
-                    DecodeIbmSample()
-                End If
+                DecodeSample()
 
                 EncoderState.Factors01(writeIndex) = ibmValue
 
@@ -1788,6 +1778,19 @@ Module SpectrumFileReader
 
 
     End Sub
+    ''' <summary>
+    ''' Decodes the 4-byte sample at sampleBytes(byteOffset) into ibmValue: as an IEEE float for
+    ''' format code 5, else as an IBM float.
+    ''' </summary>
+    Private Sub DecodeSample()
+        If dataFormat = 5 Then
+            DecodeIeeeSample()
+            ibmValue = ieeeValue
+        Else
+            DecodeIbmSample()
+        End If
+    End Sub
+
     ''' <summary>
     ''' Decodes the 4-byte IBM hexadecimal float at sampleBytes(byteOffset) into ibmValue. Bit 7 of
     ''' the first byte is the sign, and its low 7 bits minus 64 give a power of 16. The next 24 bits
