@@ -122,15 +122,12 @@ Public Class ProcessingTests
     End Sub
 
     ''' <summary>
-    ''' Local peaks with a peak count of 1 (mode 0 by amplitude, 1 maxima, 2 minima, the trace
-    ''' negated) on a lone peak of 300 at sample 4 and ten samples of 100 from sample 12.
+    ''' Runs local peaks as a batch step does on traces of 32 samples, with a peak count of 1, a
+    ''' width of 1, 10 percent of the trace extreme as threshold and the window from sample 3 (mode 0
+    ''' by amplitude, 1 maxima, 2 minima), and reads the result.
     ''' </summary>
-    <Theory>
-    <InlineData(0S, 1.0F)>
-    <InlineData(1S, 1.0F)>
-    <InlineData(2S, -1.0F)>
-    Public Sub LocalPeaksKeepTheStrongestPeak(mode As Short, sign As Single)
-        WorkingFile(32, MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s >= 12 And s < 22, 100, 0))))
+    Private Function LocalPeaks(traces As Single()(), mode As Short) As Single()()
+        WorkingFile(32, traces)
         App.RunFlags.IsCancelled = True
         App.RunFlags.TraceLength = 1
         App.RunFlags.TraceNumber = 1
@@ -143,7 +140,39 @@ Public Class ProcessingTests
 
         peaks.LoadSettings()
 
-        Assert.Equal(sign * 300.0F, ReadTraces(App.Globals.WorkFilePath, 32)(0)(4))
+        Return ReadTraces(App.Globals.WorkFilePath, 32)
+    End Function
+
+    ''' <summary>
+    ''' A lone peak of 300 at sample 4 and ten samples of 100 from sample 12 (the minima mode takes
+    ''' the trace negated).
+    ''' </summary>
+    <Theory>
+    <InlineData(0S, 1.0F)>
+    <InlineData(1S, 1.0F)>
+    <InlineData(2S, -1.0F)>
+    Public Sub LocalPeaksKeepTheStrongestPeak(mode As Short, sign As Single)
+        Dim result = LocalPeaks(MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s >= 12 And s < 22, 100, 0))), mode)
+
+        Assert.Equal(sign * 300.0F, result(0)(4))
+    End Sub
+
+    ''' <summary>
+    ''' Trace 0 crosses zero once, after its peak of 300 at sample 5, and has a peak of 100 at sample
+    ''' 20 in the last segment; trace 1 (50 from sample 3, 300 at sample 10) never crosses zero.
+    ''' </summary>
+    <Theory>
+    <InlineData(0S, 1.0F)>
+    <InlineData(1S, 1.0F)>
+    <InlineData(2S, -1.0F)>
+    Public Sub LocalPeaksTakeTheLastSegmentsPeakAndThePeakOfATraceWithoutCrossings(mode As Short, sign As Single)
+        Dim result = LocalPeaks(MakeTraces(2, 32, Function(t, s) sign * If(t = 0, If(s = 5, 300, If(s = 20, 100, If(s >= 15, 20, 0))), If(s < 3, 0, If(s = 10, 300, 50)))), mode)
+
+        ' The last segment runs from the crossing at sample 6, so its own peak is a candidate.
+        Assert.Equal(sign * 100.0F, result(0)(20))
+        ' Without crossings the whole trace is one segment: only its peak and the samples beside it
+        ' are kept, and nothing of the trace before.
+        Assert.Equal(Enumerable.Range(4, 28).Select(Function(s) sign * If(s = 10, 300.0F, If(s = 9 Or s = 11, 50.0F, 0.0F))), result(1).Skip(4).Take(28))
     End Sub
 
     ''' <summary>

@@ -87,6 +87,8 @@ Public Class LocalPeaks
             ReDim AMPLs(0), Amp(0), a3(0), a1(0), a4(0)
             NN = -1
             Nap = 0
+            ' SampleChanged too, so that a trace without crossings takes no candidate of the one before.
+            SampleChanged = 0
             ' Lets clicks on Button1 set cancelF, and lets the host's cancel flag change, while
             ' the loop runs.
             Application.DoEvents()
@@ -399,11 +401,13 @@ L0:
 
         'last minimum
 
+        ' With no crossing the last segment is the whole trace from sample 3.
+        If NN < 0 Then NN = 0 : Amp(0) = 3
         Ns = 32000
 
         SampleChanged = 0
 
-        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
+        For k1 = Amp(NN) To EncoderState.SampleCount - 1 ' last crossing to end sample
             If aN(k1) <= Ns Then
                 Ns = CInt(aN(k1))
                 SampleChanged = k1
@@ -540,9 +544,11 @@ L0:
             End If
         Next
 
+        ' With no crossing the last segment is the whole trace from sample 3.
+        If NN < 0 Then NN = 0 : Amp(0) = 3
         Ns = -32000
         SampleChanged = 0
-        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
+        For k1 = Amp(NN) To EncoderState.SampleCount - 1 ' last crossing to end sample
             If Math.Abs(aN(k1)) > Ns Then
                 Ns = CInt(Math.Abs(aN(k1)))
                 SampleChanged = k1
@@ -686,9 +692,11 @@ L0:
 
         'last maximum
 
+        ' With no crossing the last segment is the whole trace from sample 3.
+        If NN < 0 Then NN = 0 : Amp(0) = 3
         Ns = -32000
         SampleChanged = 0
-        For k1 = index - 1 To EncoderState.SampleCount - 1 ' to end sample
+        For k1 = Amp(NN) To EncoderState.SampleCount - 1 ' last crossing to end sample
             If aN(k1) > Ns Then
                 Ns = CInt(aN(k1))
                 SampleChanged = k1
