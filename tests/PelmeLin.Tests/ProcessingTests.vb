@@ -122,14 +122,14 @@ Public Class ProcessingTests
     End Sub
 
     ''' <summary>
-    ''' Runs local peaks as a batch step does on traces of 32 samples, with a peak count of 1, a
-    ''' width of 1, 10 percent of the trace extreme as threshold and the window from sample 3 (mode 0
+    ''' Runs local peaks as a batch step does on traces of 32 samples, with a peak count of 1, the
+    ''' given width, 10 percent of the trace extreme as threshold and the window from sample 3 (mode 0
     ''' by amplitude, 1 maxima, 2 minima), and reads the result.
     ''' </summary>
-    Private Function LocalPeaks(traces As Single()(), mode As Short) As Single()()
+    Private Function LocalPeaks(traces As Single()(), mode As Short, width As Byte) As Single()()
         WorkingFile(32, traces)
         App.RunFlags.IsCancelled = True
-        App.RunFlags.TraceLength = 1
+        App.RunFlags.TraceLength = width
         App.RunFlags.TraceNumber = 1
         App.RunFlags.AmplMinLocalMinMax = 3
         App.RunFlags.AmplMaxLocalMinMax = 32
@@ -152,7 +152,7 @@ Public Class ProcessingTests
     <InlineData(1S, 1.0F)>
     <InlineData(2S, -1.0F)>
     Public Sub LocalPeaksKeepTheStrongestPeak(mode As Short, sign As Single)
-        Dim result = LocalPeaks(MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s >= 12 And s < 22, 100, 0))), mode)
+        Dim result = LocalPeaks(MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s >= 12 And s < 22, 100, 0))), mode, 1)
 
         Assert.Equal(sign * 300.0F, result(0)(4))
     End Sub
@@ -166,13 +166,28 @@ Public Class ProcessingTests
     <InlineData(1S, 1.0F)>
     <InlineData(2S, -1.0F)>
     Public Sub LocalPeaksTakeTheLastSegmentsPeakAndThePeakOfATraceWithoutCrossings(mode As Short, sign As Single)
-        Dim result = LocalPeaks(MakeTraces(2, 32, Function(t, s) sign * If(t = 0, If(s = 5, 300, If(s = 20, 100, If(s >= 15, 20, 0))), If(s < 3, 0, If(s = 10, 300, 50)))), mode)
+        Dim result = LocalPeaks(MakeTraces(2, 32, Function(t, s) sign * If(t = 0, If(s = 5, 300, If(s = 20, 100, If(s >= 15, 20, 0))), If(s < 3, 0, If(s = 10, 300, 50)))), mode, 1)
 
         ' The last segment runs from the crossing at sample 6, so its own peak is a candidate.
         Assert.Equal(sign * 100.0F, result(0)(20))
         ' Without crossings the whole trace is one segment: only its peak and the samples beside it
         ' are kept, and nothing of the trace before.
         Assert.Equal(Enumerable.Range(4, 28).Select(Function(s) sign * If(s = 10, 300.0F, If(s = 9 Or s = 11, 50.0F, 0.0F))), result(1).Skip(4).Take(28))
+    End Sub
+
+    ''' <summary>
+    ''' Peaks of 300 at sample 4 and 200 at sample 28 of 32, at the dialog's width of 10: the window
+    ''' of each reaches past an end of the trace.
+    ''' </summary>
+    <Theory>
+    <InlineData(0S, 1.0F)>
+    <InlineData(1S, 1.0F)>
+    <InlineData(2S, -1.0F)>
+    Public Sub LocalPeaksKeepPeaksNearTheTraceEnds(mode As Short, sign As Single)
+        Dim result = LocalPeaks(MakeTraces(1, 32, Function(t, s) sign * If(s = 4, 300, If(s = 28, 200, 0))), mode, 10)
+
+        Assert.Equal(sign * 300.0F, result(0)(4))
+        Assert.Equal(sign * 200.0F, result(0)(28))
     End Sub
 
     ''' <summary>

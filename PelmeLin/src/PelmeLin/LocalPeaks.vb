@@ -454,6 +454,7 @@ L0:
         For k1 = N1 To NapLast
             j = a2(k1)
             For index = j - iW To j + iW
+                If index < 0 Or index >= EncoderState.SampleCount Then Continue For
                 If aN(index) <= 0 Then
                     aNN(index) = aN(index)
                 End If
@@ -597,6 +598,7 @@ L0:
             ' A peak of exactly zero passes both tests, so both sign passes run for it.
             If aN(j) >= 0 Then
                 For index = j - iW To j + iW
+                    If index < 0 Or index >= EncoderState.SampleCount Then Continue For
                     If aN(index) >= 0 Then
                         aNN(index) = aN(index)
                     End If
@@ -604,6 +606,7 @@ L0:
             End If
             If aN(j) <= 0 Then
                 For index = j - iW To j + iW
+                    If index < 0 Or index >= EncoderState.SampleCount Then Continue For
                     If aN(index) <= 0 Then
                         aNN(index) = aN(index)
                     End If
@@ -748,6 +751,7 @@ L0:
             j = a2(k1)
             ' The window is 2 * iW + 1 samples wide; OK_Button_Click limits iW to SampleCount / 2.
             For index = j - iW To j + iW
+                If index < 0 Or index >= EncoderState.SampleCount Then Continue For
                 If aN(index) >= 0 Then
                     aNN(index) = aN(index)
                 End If
