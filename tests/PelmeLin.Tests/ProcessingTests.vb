@@ -121,6 +121,21 @@ Public Class ProcessingTests
         Assert.NotEqual(0.0F, first(251))
     End Sub
 
+    <Fact>
+    Public Sub DownSamplingToTheCommonLengthSpreadsTheTargetOverTheWholeTrace()
+        ' The multi-file resampling's last step, 512 samples to 256: every second sample is kept, to
+        ' the trace's end.
+        WorkingFile(512, MakeTraces(2, 512, Function(t, s) s + 1))
+        App.AppSettings.newNsamples = 256
+
+        Using f As New PelmeLin.Resampling()
+            Run(f, "ResampleToTargetLength")
+        End Using
+
+        Dim first = ReadTraces(App.SignalBuffers.FileTitle, 256)(0)
+        Assert.Equal(Enumerable.Range(0, 256).Select(Function(k) CSng(2 * k + 1)), first.Take(256))
+    End Sub
+
     ''' <summary>
     ''' Runs local peaks as a batch step does on traces of 32 samples, with a peak count of 1, the
     ''' given width, 10 percent of the trace extreme as threshold and the window from sample 3 (mode 0

@@ -296,10 +296,11 @@ Partial Public Class Resampling
       ReDim rec(0)
 
 
-      ' Keeps stride + 1 samples and then drops one, so a stride of 2 keeps 3 of every 4.
+      ' Keeps a sample while fewer are kept than the target's share of the samples read, so the
+      ' target count is spread evenly over the whole trace: 512 samples to 256 keep every second.
       For j = 0 To EncoderState.SampleCount - 1
         id = id + 1
-        If id <= _stride Then
+        If i * EncoderState.SampleCount < (j + 1) * _sampleCount Then
           ReDim Preserve rec(i)
           rec(i) = record(j)
           i = i + 1
