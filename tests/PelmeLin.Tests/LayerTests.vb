@@ -65,6 +65,9 @@ Public Class LayerTests
         Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
         Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 10, 20, 30, 0}, traces(0))
         Assert.Equal(New Single() {11, 21, 31, 0}, traces(1).Skip(8).ToArray())
+        ' Every record is shifted, the last included.
+        Assert.Equal(3, traces.Length)
+        Assert.Equal(New Single() {1, 2, 3, 4, 5, 6, 0, 0, 12, 22, 32, 0}, traces(2))
     End Sub
 
     <Fact>

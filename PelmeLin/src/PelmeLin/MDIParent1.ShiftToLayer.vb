@@ -72,7 +72,7 @@ Partial Public Class MDIParent1
             ProgressBar2.Minimum = 0
             ProgressBar2.Value = 0
 
-            For i = 1 To EncoderState.TotalTraceCount - 1
+            For i = 1 To EncoderState.TotalTraceCount
                 ProgressBar2.Value = i
                 Application.DoEvents()
                 ProgressBar2.Value = i
