@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' The main window's jobs that run without a screen: the recent-files list kept in the INI file,
-''' and the undo / redo step through the active scan's history.
+''' the undo / redo step through the active scan's history, and the processing it starts (migration).
 ''' </summary>
 Public Class MDIParent1Tests
     Inherits FolderTest
@@ -127,6 +127,36 @@ Public Class MDIParent1Tests
             Assert.Equal(New Single() {5, 6, 0, 0, 0, 0, 3, 4, 0, 0, 0, 0, 1, 2, 0, 0, 0, 0}, reversed)
             scan.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MigrationOfAMissingWorkingFileStopsWithItsError()
+        ' A macro's migration step on a working file that is gone: the error is shown, no file is
+        ' made in its place, and the working file stays.
+        Dim gone = Path.Combine(_folder, "gone.tmp")
+        App.Globals.SampleCount = 32
+        App.Globals.TotalTraceCount = 20
+        Dim boxes As New MessageBoxCloser()
+        RunMigrationStep(gone, 4)
+        Assert.Equal(gone, App.Globals.WorkFilePath)
+        Assert.False(File.Exists(gone))
+        Assert.NotEmpty(boxes.Texts)
+    End Sub
+
+    ''' <summary>Runs a macro's migration step (first value 0.1, no gain) of the given aperture on the working file.</summary>
+    Private Sub RunMigrationStep(file As String, aperture As Short)
+        ResetRunFlags()
+        App.Globals.WorkFilePath = file
+        App.Globals.TimeRangeNs = 100
+        App.Globals.ScansPerMeter = 1
+        App.Globals.AmplitudeMax = 32767
+        App.RunFlags.MigrationExpect = 0.1F
+        App.RunFlags.MigrationAperture = aperture
+        App.RunFlags.MigrationGain = 0
+        Using f As New PelmeLin.Migration()
+            f.ResetAndRun()
+        End Using
+        ResetRunFlags()
     End Sub
 
 End Class

@@ -243,6 +243,7 @@ Public Class Migration
     Private Sub MigrateData()
         ' From here on, any failing statement is skipped and execution carries on with the next
         ' one.
+        ' Only a failed open of the input file or a failed trace stops the run (checked below).
         On Error Resume Next
         ' Output goes to a new temp file. The input at WorkFilePath is left untouched until WorkFilePath is
         ' pointed at Fn.
@@ -251,7 +252,15 @@ Public Class Migration
         Dim iVal As Single
         Dim sTmpName As String = My.Computer.FileSystem.GetName(Fn)
         Dim iFile As Integer = FreeFile()
-        FileOpen(iFile, EncoderState.WorkFilePath, OpenMode.Binary)
+        Err.Clear()
+        If System.IO.File.Exists(EncoderState.WorkFilePath) Then FileOpen(iFile, EncoderState.WorkFilePath, OpenMode.Binary) Else Err.Raise(53)
+        ' A missing or unreadable input file stops the run: the error is shown and the scan is
+        ' left as it was.
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
         fsOut = System.IO.File.OpenWrite(Fn)
         lTrLen = EncoderState.SampleCount + 4
         ReDim baTrace(lTrLen)
@@ -293,6 +302,7 @@ Public Class Migration
         Dim blReset As Boolean = False
         Dim mainfrm As MainForm
         For n = 0 To EncoderState.TotalTraceCount - 1
+            If Err.Number <> 0 Then Exit For
             ' DoEvents lets Button1_Click set CancelRequested while the loop runs, and the flag is
             ' checked right after.
             System.Windows.Forms.Application.DoEvents()
@@ -434,6 +444,16 @@ Public Class Migration
                 Next
             End If
         Next
+        ' A trace that fails, such as a read past the end of the file or an index out of range,
+        ' stops the run: the error is shown, the new file is deleted and the scan is left as it was.
+        If Err.Number <> 0 Then
+            fsOut.Close()
+            FileClose(iFile)
+            Kill(Fn)
+            MsgBox(Err.Description)
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
         Me.Cursor = Cursors.WaitCursor
         FileClose(iFile)
         fsOut.Close()
