@@ -143,6 +143,20 @@ Public Class MDIParent1Tests
         Assert.NotEmpty(boxes.Texts)
     End Sub
 
+    <Fact>
+    Public Sub MigrationStepsOfOneApertureGiveTheSameScanWhateverRanBefore()
+        ' 20 traces of 32 samples. A macro's migration of 12 traces, then two of 4 on the same
+        ' file: both of 4 give the same scan, not the first one the tables of 12.
+        Dim source = WorkingFile(32, Enumerable.Range(0, 20).Select(Function(t) Enumerable.Range(0, 32).Select(Function(s) CSng(Math.Sin(s / 3.0) * 1000 * (1 + t Mod 3))).ToArray()).ToArray())
+        Dim results As New List(Of Byte())
+        For Each aperture In {12, 4, 4}
+            RunMigrationStep(source, aperture)
+            Assert.NotEqual(source, App.Globals.WorkFilePath)
+            results.Add(File.ReadAllBytes(App.Globals.WorkFilePath))
+        Next
+        Assert.Equal(results(1), results(2))
+    End Sub
+
     ''' <summary>Runs a macro's migration step (first value 0.1, no gain) of the given aperture on the working file.</summary>
     Private Sub RunMigrationStep(file As String, aperture As Short)
         ResetRunFlags()

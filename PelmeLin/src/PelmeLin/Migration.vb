@@ -649,6 +649,8 @@ lblCancelled:
         txtApert.Text = CInt(RunFlags.MigrationAperture)
         If txtGain.Text = "" Then txtGain.Text = "1"
         Gain = 10 ^ (Val(txtGain.Text) / 20)
+        ' The tables are built for this step's aperture, the Level MigrateData takes from it.
+        CoreValues.Level = Val(txtApert.Text) / 2
         GetApertArr()
         MigrateData()
     End Sub
