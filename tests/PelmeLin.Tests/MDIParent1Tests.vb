@@ -2,7 +2,8 @@ Imports System.IO
 
 ''' <summary>
 ''' The main window's jobs that run without a screen: the recent-files list kept in the INI file,
-''' the undo / redo step through the active scan's history, and the processing it starts (migration).
+''' the undo / redo step through the active scan's history, saving in the own format, and the processing
+''' it starts (migration).
 ''' </summary>
 Public Class MDIParent1Tests
     Inherits FolderTest
@@ -127,6 +128,41 @@ Public Class MDIParent1Tests
             Assert.Equal(New Single() {5, 6, 0, 0, 0, 0, 3, 4, 0, 0, 0, 0, 1, 2, 0, 0, 0, 0}, reversed)
             scan.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveInOwnFormatWritesEveryTraceOrStopsOnAMissingWorkingFile()
+        ' 3 traces of 8 samples (32-bit, full scale 32767, so each sample is written as it is): a
+        ' whole working file is saved, its last trace included; one that is gone stops the save
+        ' with its error, no file is left at the target, and none is made in the working file's place.
+        App.Globals.SampleBitDepth = 32
+        App.Globals.AmplitudeMax = 32767
+        App.Globals.Flag41 = False
+        App.AppSettings3.IsReady = False
+        For Each gone In {False, True}
+            Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) Enumerable.Range(1, 8).Select(Function(s) CSng(100 * t + s)).ToArray()).ToArray())
+            If gone Then File.Delete(working)
+            Dim target = Path.Combine(_folder, "saved.gsf")
+            Dim boxes As New MessageBoxCloser()
+            Using main As New PelmeLin.MDIParent1()
+                Dim scan = ChildScan(main)
+                scan.lblTempF.Text = working
+                scan.lblSampl.Text = "8"
+                ShowActive(main, scan)
+                SetField(main, "_outputFilePath", target)
+                main.CreateFileGSF()
+                scan.Close()
+            End Using
+            Assert.Single(boxes.Texts)
+            Assert.Equal(Not gone, File.Exists(target))
+            Assert.Equal(Not gone, File.Exists(working))
+            If Not gone Then
+                ' Trace slots of 8 + 20 Shorts from byte 1500 on (1-based): the last trace's samples.
+                Dim saved = File.ReadAllBytes(target)
+                Assert.Equal(Enumerable.Range(201, 8).Select(Function(v) CShort(v)), Enumerable.Range(0, 8).Select(Function(s) BitConverter.ToInt16(saved, 1499 + 2 * 56 + 2 * s)))
+                File.Delete(target)
+            End If
+        Next
     End Sub
 
     <Fact>

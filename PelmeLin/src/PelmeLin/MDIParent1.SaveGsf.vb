@@ -22,7 +22,7 @@ Partial Public Class MDIParent1
         ReDim t(0)
 
         ' Any failing statement is skipped and the next one runs, so a failed open or conversion
-        ' does not stop the export.
+        ' in the header does not stop the export; a missing working file or a failed trace does.
         On Error Resume Next
         d = Space(250)
 
@@ -46,7 +46,16 @@ Partial Public Class MDIParent1
                 BinaryDataLoader.ChannelMode = .lblSampl.Text
 
                 fd2 = FreeFile()
-                FileOpen(fd2, EncoderState.WorkFilePath, OpenMode.Binary)
+                Err.Clear()
+                If System.IO.File.Exists(EncoderState.WorkFilePath) Then FileOpen(fd2, EncoderState.WorkFilePath, OpenMode.Binary) Else Err.Raise(53)
+                ' A missing or unreadable working file stops the export: the error is shown and
+                ' no file is left at the target.
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    FileClose(fd1)
+                    Kill(_outputFilePath)
+                    Exit Sub
+                End If
 
                 ' One stored trace record is SampleCount samples plus 4 extra Singles, so (SampleCount+4)*4
                 ' bytes, e.g. 2064 bytes for 512 samples.
@@ -197,6 +206,7 @@ Partial Public Class MDIParent1
         Dim w As Integer
         Dim BitMS As Short
         Dim dVal As Double
+        Err.Clear()
         fd11w = FreeFile()
         FileOpen(fd11w, EncoderState.WorkFilePath, OpenMode.Binary)
 
@@ -219,6 +229,7 @@ Partial Public Class MDIParent1
         pbSave.Visible = True
 
         For i = 1 To EncoderState.TotalTraceCount
+            If Err.Number <> 0 Then Exit For
             Application.DoEvents()
 
             pbSave.Value = i - 1
@@ -361,6 +372,14 @@ Partial Public Class MDIParent1
 
         FileClose(fd11)
         FileClose(fd11w)
+        ' A trace that fails, such as a record cut short within its samples, stops the export: the
+        ' error is shown and the partly written file is deleted, not reported as saved.
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Kill(_outputFilePath)
+            Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         StatusMessages.StatusStr = StringTable.DecodeString(16395)
         StatusMessages.OutputToLog()
