@@ -229,6 +229,33 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AReportFormatConversionStoppedByTheStopButtonIsNotTakenAsLoaded()
+        ' Format 15991: three traces of 8 16-bit samples, with its header (the same name with
+        ' extension id 11816), whose hidden keys give no lines here: the test sets what it would give.
+        ' The main window's Stop button is clicked while the conversion runs (its click waits in the
+        ' message queue for the conversion's first DoEvents).
+        Dim folder = Path.Combine(_folder, "d")
+        Directory.CreateDirectory(folder)
+        Dim fileName = Path.Combine(folder, "line" & App.StringTable.DecodeString(15991))
+        File.WriteAllBytes(fileName, New Byte(3 * 8 * 2 - 1) {})
+        File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
+        App.Globals.InputFilePath = fileName
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
+        App.Globals.TotalTraceCount = 3
+        App.Globals.SampleCount = 8
+        App.Globals.TimeRangeNs = 50
+        App.Globals.StopRequested = False
+        App.Globals.LoadSucceeded = False
+        Using queue As New Control()
+            queue.CreateControl()
+            queue.BeginInvoke(New MethodInvoker(AddressOf My.Forms.MDIParent1.tbStop.PerformClick))
+            App.ReportDataLoader.LoadReportData()
+        End Using
+        App.Globals.StopRequested = False
+        Assert.False(App.Globals.LoadSucceeded)
+    End Sub
+
+    <Fact>
     Public Sub ShowStepGPS_MarksTheTracesSpacedByTheStepAlongTheTrack()
         ' Ten traces 1 m apart northward along the meridian 10 E (1 degree is 111195.08 m on the
         ' toolkit's sphere), with a step of 1.5 m: trace 1 is the first mark, then every trace

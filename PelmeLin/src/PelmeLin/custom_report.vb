@@ -424,6 +424,9 @@ Module ReportDataLoader
 
             Next
 
+            ' A stopped conversion ends here, as the stop left it: not loaded, and nothing more is set.
+            If EncoderState.StopRequested = True Then Exit Sub
+
             EncoderState.LoadSucceeded = True
             My.Forms.MDIParent1.PrBar.Visible = False
 
