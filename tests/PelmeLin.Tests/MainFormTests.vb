@@ -256,6 +256,32 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub NormGPSAndTheGpsPositionsGiveTheSwedishGridCoordinatesOfTheTrack()
+        ' Datum 4121 with grid 3021 (RT90 2.5 gon V), which the view converts itself: trace 1 of
+        ' three at 59.3 N 18.0 E lies at northing 6577515.1 and easting 1625036.4, to within a
+        ' metre, through both conversions (NormGPS, and the positions the GPS settings update).
+        Dim traces = Enumerable.Range(0, 3).Select(Function(i) New Single() {0, 0, If(i = 1, 59.3F, 0.0F), If(i = 1, 18.0F, 0.0F), 20.0F}).ToArray()
+        Dim file = WorkingFile(2, traces)
+        App.AppSettings3.DataIndexValue = 4121
+        App.AppSettings3.SampleCount = 3021
+        App.AppSettings3.Channel = 0
+        App.RuntimeState.SampleOffsets = New Long(3) {}
+        For Each conversion In {"NormGPS", "UppdateGPS_positions"}
+            App.AppSettings3.IsReady = True
+            App.AppSettings3.IsRecording = True
+            Using f As New PelmeLin.MainForm()
+                f.lblTempF.Text = file
+                f.lblUSEGPS.Text = "1"
+                SetField(f, "_sampleCount", 2L)
+                CallByName(f, conversion, CallType.Method)
+                f.LatLonPrint()
+            End Using
+            Assert.InRange(App.AppSettings3.ChannelC(1), 6577514.1F, 6577516.1F)
+            Assert.InRange(App.AppSettings3.ChannelD(1), 1625035.4F, 1625037.4F)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ShowStepGPS_MarksTheTracesSpacedByTheStepAlongTheTrack()
         ' Ten traces 1 m apart northward along the meridian 10 E (1 degree is 111195.08 m on the
         ' toolkit's sphere), with a step of 1.5 m: trace 1 is the first mark, then every trace

@@ -153,8 +153,11 @@ Partial Public Class MainForm
 
                 End If
 
-                _currentNorthing = _projection.Northing()
-                _currentEasting = _projection.Easting()
+                ' ConvertToUtm gives this pair's northing and easting itself; the projection gives the others'.
+                If Not (AppSettings3.DataIndexValue = 4121 And AppSettings3.SampleCount = 3021) Then
+                    _currentNorthing = _projection.Northing()
+                    _currentEasting = _projection.Easting()
+                End If
 
                 ' Channel selects the stored precision. 0 truncates toward zero (5712345.678
                 ' becomes 5712345). 1, 2 and 3 round to one, three and five decimals. Format and

@@ -143,8 +143,11 @@ Partial Public Class MainForm
 						_projection.Longitude = _longitudes(I)
 						_projection.TransformGrid(_gridParams, _gridParametersSecondary)
 					End If
-					_currentNorthing = _projection.Northing
-					_currentEasting = _projection.Easting
+					' ConvertToUtm gives this pair's northing and easting itself; the projection gives the others'.
+					If Not (AppSettings3.DataIndexValue = 4121 And AppSettings3.SampleCount = 3021) Then
+						_currentNorthing = _projection.Northing
+						_currentEasting = _projection.Easting
+					End If
 					' Channel picks the rounding. 0 truncates toward zero. 1 to 3 format the value
 					' and convert the text back to Double under Option Strict Off. Any other value
 					' leaves 0.
