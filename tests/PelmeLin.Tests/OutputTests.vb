@@ -67,8 +67,31 @@ Public Class OutputTests
 
     <Fact>
     Public Sub LayerReportListsTheChosenLayerOverTheTraceRange()
-        ' Three picked layers over 20 traces (unused layers are marked -100 at trace 0), as the
-        ' layer tools leave them; the report shows the trace number, time and depth columns.
+        Dim lines = File.ReadAllLines(LayerReport(True))
+        Assert.Equal("L1", lines(0))
+        ' A row per trace of the range 1 to 19, after the title, level and column lines.
+        Assert.Equal(Enumerable.Range(1, 19).Select(Function(i) CStr(i)).ToArray(), lines.Skip(3).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Trim().Split(" "c)(0)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub LayerReportOverARangeLeftFromALongerScanStopsWithItsError()
+        ' The range of a report on an earlier scan of 100 traces, not applied again for this one of
+        ' 20: the report reads the layers past their last trace, so it stops and shows the error,
+        ' and writes no rows of traces the scan does not have.
+        TextSettings.TextMarginLeft = 0
+        TextSettings.TextMarginTop = 100
+        Dim boxes As New MessageBoxCloser()
+        Assert.False(File.Exists(LayerReport(False)))
+        Assert.Single(boxes.Texts)
+    End Sub
+
+    ''' <summary>
+    ''' The layer report of three picked layers over 20 traces (unused layers are marked -100 at
+    ''' trace 0), as the layer tools leave them, showing the trace number, time and depth columns,
+    ''' made from the report dialog with its range applied for this scan first, or not. Gives the
+    ''' report's path.
+    ''' </summary>
+    Private Function LayerReport(applyRange As Boolean) As String
         WorkingFile(64, Enumerable.Range(0, 20).Select(Function(t) New Single(63) {}).ToArray())
         App.Globals.TimeRangeNs = 100
         App.Globals.ScansPerMeter = 1
@@ -101,18 +124,15 @@ Public Class OutputTests
         Directory.CreateDirectory(target)
         Using report As New PelmeLin.CustomReport()
             report.Show()
-            report.Button1.PerformClick()
+            If applyRange Then report.Button1.PerformClick()
             report.TargetDirectory.Text = target
             report.txtReportName.Text = "layers"
             report.GetType().GetMethod("GenerateReportClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(report, {report.btnCreateR1, EventArgs.Empty})
         End Using
         scan.Dispose()
         ' The file is the folder, separator and name joined with hidden strings (11907, 15173).
-        Dim lines = File.ReadAllLines(target & StringTable.DecodeString(11907) & "layers" & StringTable.DecodeString(15173))
-        Assert.Equal("L1", lines(0))
-        ' A row per trace of the range 1 to 19, after the title, level and column lines.
-        Assert.Equal(Enumerable.Range(1, 19).Select(Function(i) CStr(i)).ToArray(), lines.Skip(3).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Trim().Split(" "c)(0)).ToArray())
-    End Sub
+        Return target & StringTable.DecodeString(11907) & "layers" & StringTable.DecodeString(15173)
+    End Function
 
     <Fact>
     Public Sub LayerReportDifferenceOfTheFirstLayerIsEachTraceOwnTime()

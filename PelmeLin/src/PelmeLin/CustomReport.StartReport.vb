@@ -151,9 +151,9 @@ Partial Public Class CustomReport
         Dim k9 As Long
         Dim icol As Long
 
-        ' Any runtime error from here on is skipped, and execution carries on with the next
+        ' A runtime error from here on stops the report and is shown, instead of carrying on with the next
         ' statement.
-        On Error Resume Next
+        On Error GoTo ReportFailed
         ProgressBar.Value = 0
         ProgressBar.Maximum = 8
 
@@ -344,6 +344,10 @@ Partial Public Class CustomReport
         End If
 
         My.Forms.MDIParent1.txtM.Focus()
+        Exit Sub
+ReportFailed:
+        ProgressBar.Visible = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
 
