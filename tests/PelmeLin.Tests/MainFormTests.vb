@@ -282,6 +282,40 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub GpsApplyShowsAMarkerDistanceThatIsNoNumberAndTakes2ForAnEmptyOne()
+        ' Ten traces 10 m apart northward along 3 E, geodesic distances (the second mode). A marker
+        ' distance of "5 m" is no number: the Apply stops and shows the error, and no marker
+        ' distance reaches the view. An empty one falls back to 2.
+        Dim d = 10 / 111195.08
+        Dim file = WorkingFile(2, Enumerable.Range(0, 10).Select(Function(i) New Single() {0, 0, CSng(0.001 + i * d), 3.0F, 0}).ToArray())
+        App.Globals.Flag07 = True
+        App.AppSettings3.DataIndexValue = 4326
+        App.AppSettings3.SampleCount = 32631
+        For Each markers In {"5 m", ""}
+            Dim boxes As New MessageBoxCloser()
+            Using scan As New PelmeLin.MainForm()
+                Dim labels = {scan.lblTempF, scan.lblAmScans, scan.lblSampl, scan.lblScMet, scan.lblRange, scan.lblScansBscan, scan.lblNgr, scan.lblRange_start, scan.lblRange_end}
+                Dim texts = {file, "10", "2", "1", "100", "10", "1", "0", "100"}
+                For i = 0 To 8
+                    labels(i).Text = texts(i)
+                Next
+                App.Globals.ActiveScanForm = scan
+                Using gps As New GPSPos()
+                    gps.cmbDMode.Items.AddRange(New Object() {"27276", "27306"})
+                    gps.cmbDMode.Text = "27306"
+                    gps.lblMinV.Text = "1"
+                    gps.optGPS.Checked = True
+                    gps.txtMarkersD.Text = markers
+                    Run(gps, "RecalculateGpsDistances")
+                End Using
+                Assert.Equal(If(markers = "", "2", "0"), scan.lblGPSDist.Text)
+            End Using
+            Assert.Equal(If(markers = "", 0, 1), boxes.Texts.Count)
+        Next
+        App.Globals.ActiveScanForm = Nothing
+    End Sub
+
+    <Fact>
     Public Sub ShowStepGPS_MarksTheTracesSpacedByTheStepAlongTheTrack()
         ' Ten traces 1 m apart northward along the meridian 10 E (1 degree is 111195.08 m on the
         ' toolkit's sphere), with a step of 1.5 m: trace 1 is the first mark, then every trace

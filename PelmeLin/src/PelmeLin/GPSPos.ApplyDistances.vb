@@ -12,7 +12,7 @@ Partial Public Class GPSPos
         Dim D1 As Double, D2 As Double
         FN = FreeFile()
 
-        ' From here on, any runtime error is swallowed and execution continues with the next
+        ' Through the grid loads below, any runtime error is swallowed and execution continues with the next
         ' statement, so a failed conversion or call leaves earlier values in place.
         On Error Resume Next
         Dim Dist As Single = 0
@@ -23,6 +23,8 @@ Partial Public Class GPSPos
         GPSU.RegistrationCode = "YOUR-REGISTRATION-CODE"
         _gridParameters.LoadFromId(App.AppSettings3.DataIndexValue)
         _secondGridParameters.LoadFromId(App.AppSettings3.SampleCount)
+        ' Past them, an error stops the Apply and is shown, instead of pushing stale values on.
+        On Error GoTo ApplyFailed
         ' The sum must start from zero, otherwise each Apply would add onto the previous run's
         ' total.
         App.AppSettings3.ScaleFactor = 0
@@ -179,7 +181,7 @@ Partial Public Class GPSPos
                 WF.lblNgr.Text = CStr(App.AppSettings3.ChannelMode)
                 WF.lblDrawGPS_Markers.Text = SS(MY_Strings(142))
                 ' An empty or negative marker distance falls back to 2.
-                If txtMarkersD.Text = "" Or CDbl(txtMarkersD.Text) < 0 Then txtMarkersD.Text = CStr(2)
+                If txtMarkersD.Text = "" OrElse CDbl(txtMarkersD.Text) < 0 Then txtMarkersD.Text = CStr(2)
                 WF.lblGPSDist.Text = txtMarkersD.Text
                 ' Val only reads '.' as a decimal point, but CStr may write ','; replacing it lets
                 ' the second Val read the full value, e.g. 2.5 becomes "2,5", then "2.5", then
@@ -202,6 +204,11 @@ Partial Public Class GPSPos
             Apply.Enabled = True
             OK_Button.Enabled = True
         End If
+        Exit Sub
+ApplyFailed:
+        ProgressBar.Visible = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Apply.Enabled = True : OK_Button.Enabled = True
     End Sub
     ''' <summary>
     ''' The buttons are disabled first so Apply cannot run again mid-calculation;
