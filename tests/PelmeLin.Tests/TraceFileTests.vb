@@ -482,4 +482,39 @@ Public Class TraceFileTests
             If converter <> "Convert16Bit" Then Assert.Equal(5.0F, App.Globals.ScansPerMeter)
         Next
     End Sub
+
+    ''' <summary>
+    ''' A SEG-Y file of five traces of 256 samples through the 16-bit and 32-bit converters, cancelled
+    ''' as the Stop button does, in a session where no float converter has run yet: the conversion stops
+    ''' with nothing loaded.
+    ''' </summary>
+    <Fact>
+    Public Sub SegyConvertersStopWhenCancelled()
+        Const n = 256
+        Dim reader = GetType(App.Globals).Assembly.GetType("App.SpectrumFileReader")
+        For Each converter In {"Convert16Bit", "Convert32Bit"}
+            Dim size = If(converter = "Convert16Bit", 2, 4)
+            Dim fileName = Path.Combine(_folder, converter & ".sgy")
+            File.WriteAllBytes(fileName, New Byte(3600 + 5 * (240 + size * n) - 1) {})
+            App.Globals.InputFilePath = fileName
+            App.Globals.OpenedFilePath = fileName
+            App.Globals.LoadedFileLength = New FileInfo(fileName).Length
+            App.Globals.TotalTraceCount = 5
+            App.Globals.WorkFilePath = Path.Combine(_folder, converter & ".tmp")
+            App.Globals.LoadSucceeded = True
+            reader.GetField("samplesPerTrace", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, CLng(n))
+            reader.GetField("outputStream", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+            App.SpectrumFileReader.SampleRate = n
+            App.SpectrumFileReader.ComputeRecordCount()
+            App.Globals.StopRequested = True
+            Try
+                Run(reader, Nothing, converter)
+            Finally
+                App.Globals.StopRequested = False
+            End Try
+
+            Assert.False(App.Globals.LoadSucceeded, converter)
+            Assert.Equal("", App.Globals.WorkFilePath)
+        Next
+    End Sub
 End Class

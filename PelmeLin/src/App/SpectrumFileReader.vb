@@ -613,7 +613,9 @@ Module SpectrumFileReader
                 FileClose(inputFile)
                 FileClose(outputFile)
                 My.Forms.dlgImportFile.Close()
-                outputStream.Dispose()
+                If outputStream IsNot Nothing Then
+                    outputStream.Dispose()
+                End If
 
                 EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
@@ -778,7 +780,9 @@ Module SpectrumFileReader
                 FileClose(inputFile)
                 FileClose(outputFile)
                 My.Forms.dlgImportFile.Close()
-                outputStream.Dispose()
+                If outputStream IsNot Nothing Then
+                    outputStream.Dispose()
+                End If
 
                 EncoderState.LoadSucceeded = False
                 My.Forms.MDIParent1.Cursor = Cursors.Default
