@@ -484,34 +484,47 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
-    ''' A SEG-Y file of five traces of 256 samples through the 16-bit and 32-bit converters, cancelled
-    ''' as the Stop button does, in a session where no float converter has run yet: the conversion stops
-    ''' with nothing loaded.
+    ''' A SEG-Y file of 10000 traces of 8 samples (each 240-byte head holding the coordinate 10 at byte
+    ''' 72, in the file's byte order) through the 16-bit, 32-bit and float converters, cancelled as the
+    ''' Stop button does, during the loop's DoEvents once two traces are read, in a session where no
+    ''' float converter has run yet: the conversion stops with nothing loaded.
     ''' </summary>
     <Fact>
     Public Sub SegyConvertersStopWhenCancelled()
-        Const n = 256
+        Const n = 8, traces = 10000
         Dim reader = GetType(App.Globals).Assembly.GetType("App.SpectrumFileReader")
-        For Each converter In {"Convert16Bit", "Convert32Bit"}
-            Dim size = If(converter = "Convert16Bit", 2, 4)
+        For Each converter In {"Convert16Bit", "Convert32Bit", "ConvertIbmFloat", "ConvertIeeeFloat", "Convert16BitExtended"}
+            Dim size = If(converter.StartsWith("Convert16Bit"), 2, 4)
+            Dim coordinate = BitConverter.GetBytes(10)
+            If converter = "Convert16BitExtended" Then Array.Reverse(coordinate)
+            Dim data(3601 + traces * (240 + size * n) - 1) As Byte
+            For k = 0 To traces - 1
+                coordinate.CopyTo(data, 3600 + k * (240 + size * n) + 72)
+            Next
             Dim fileName = Path.Combine(_folder, converter & ".sgy")
-            File.WriteAllBytes(fileName, New Byte(3600 + 5 * (240 + size * n) - 1) {})
+            File.WriteAllBytes(fileName, data)
             App.Globals.InputFilePath = fileName
             App.Globals.OpenedFilePath = fileName
-            App.Globals.LoadedFileLength = New FileInfo(fileName).Length
-            App.Globals.TotalTraceCount = 5
+            App.Globals.LoadedFileLength = data.Length
+            App.Globals.TotalTraceCount = traces
             App.Globals.WorkFilePath = Path.Combine(_folder, converter & ".tmp")
             App.Globals.LoadSucceeded = True
             reader.GetField("samplesPerTrace", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, CLng(n))
+            reader.GetField("dataFormat", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, 1)
             reader.GetField("outputStream", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
             App.SpectrumFileReader.SampleRate = n
             App.SpectrumFileReader.ComputeRecordCount()
-            App.Globals.StopRequested = True
-            Try
-                Run(reader, Nothing, converter)
-            Finally
-                App.Globals.StopRequested = False
-            End Try
+            Dim bar = My.Forms.MDIParent1.PrBar
+            bar.Value = 0
+            Using stopButton As New Timer() With {.Interval = 1}
+                AddHandler stopButton.Tick, Sub() If bar.Value >= 2 Then App.Globals.StopRequested = True
+                stopButton.Start()
+                Try
+                    Run(reader, Nothing, converter)
+                Finally
+                    App.Globals.StopRequested = False
+                End Try
+            End Using
 
             Assert.False(App.Globals.LoadSucceeded, converter)
             Assert.Equal("", App.Globals.WorkFilePath)

@@ -674,6 +674,8 @@ Module SpectrumFileReader
         Next
 
         traceCount = traceCountValue
+        ' A cancel has closed the input file, so no scale is read from it.
+        If EncoderState.StopRequested = True Then traceCount = 0
 
         If traceCount <> 0 Then
 
@@ -826,6 +828,8 @@ Module SpectrumFileReader
         Next
 
         traceCount = traceCountValue
+        ' A cancel has closed the input file, so no scale is read from it.
+        If EncoderState.StopRequested = True Then traceCount = 0
 
         If traceCount <> 0 Then
             traceOffset = headerOffset + (traceBytes + 240) * (traceIndex - 1) - 240 + 70
@@ -1091,6 +1095,8 @@ Module SpectrumFileReader
         Next
 
         traceCount = traceCountValue
+        ' A cancel has closed the input file, so no scale is read from it.
+        If EncoderState.StopRequested = True Then traceCount = 0
 
         If traceCount <> 0 Then
             traceOffset = headerOffset + (traceByteCount + 240) * (traceIndex - 1) - 240 + 70
@@ -1446,6 +1452,8 @@ Module SpectrumFileReader
         Next
 
         traceCount = traceCountValue
+        ' A cancel has closed the input file, so no scale is read from it.
+        If EncoderState.StopRequested = True Then traceCount = 0
 
         If traceCount <> 0 Then
             traceOffset = headerOffset + (traceByteCount + 240) * (traceIndex - 1) - 240 + 70
@@ -1624,6 +1632,8 @@ Module SpectrumFileReader
 
         Next
         traceCount = traceCountValue
+        ' A cancel has closed the input file, so no scale is read from it.
+        If EncoderState.StopRequested = True Then traceCount = 0
         If traceCount <> 0 Then
             traceOffset = headerOffset + (traceByteCount + 240) * traceIndex - 240 + 70
             FileGet(inputFile, traceScale, traceOffset)
