@@ -367,6 +367,27 @@ Public Class LoadersTests
     End Sub
 
     ''' <summary>
+    ''' 16-bit and 32-bit surveys of 8 samples whose data files give TotalTraceCount 5, converted over a
+    ''' 1000-byte working file of an earlier run: the working file holds just the 3 converted traces.
+    ''' </summary>
+    <Fact>
+    Public Sub TrackFileProcessor_Execute_ReplacesALongerWorkingFile()
+        For Each bits In {16, 32}
+            Dim header = Path.Combine(_folder, "survey" & bits & ".LQG")
+            File.WriteAllText(header, New String("A"c, 143) & "50;6;4;0;0;8;" & bits & ";" & vbCrLf)
+            File.WriteAllBytes(Path.Combine(_folder, "survey" & bits & "_GPRData"), New Byte(If(bits = 16, 95, 239)) {})
+            PrepareOpen(header)
+            File.WriteAllBytes(App.Globals.WorkFilePath, Enumerable.Repeat(CByte(7), 1000).ToArray())
+
+            App.TrackFileProcessor.Execute()
+
+            Assert.True(App.Globals.LoadSucceeded)
+            Assert.Equal(5, CInt(App.Globals.TotalTraceCount))
+            Assert.Equal(3 * 12, ReadWorkingFile().Length)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A palette file of the codec's with every stop active. The 24-byte header comes from hidden
     ''' strings, so the test writes a blank one.
     ''' </summary>

@@ -382,6 +382,7 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
         If Err.Number <> 0 Then
             FileClose(dataFileNumber)
             outputStream.Close()
@@ -518,6 +519,7 @@ Module TrackFileProcessor
         FileOpen(dataFileNumber, gprDataFilePath, OpenMode.Binary, OpenAccess.Read)
         innerIndex = 1
         outputStream = File.OpenWrite(EncoderState.WorkFilePath)
+        outputStream.SetLength(0)
         If Err.Number <> 0 Then
             FileClose(dataFileNumber)
             outputStream.Close()
