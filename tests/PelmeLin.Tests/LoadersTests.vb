@@ -122,19 +122,27 @@ Public Class LoadersTests
     <Fact>
     Public Sub BinaryDataLoader_LoadFile_ReadsMarkerCounts()
         ' Header: the start time text of 19 at byte 28 (year from its second character) and the
-        ' two marker counts as Shorts at 68 and 70.
+        ' two marker counts as Shorts at 68 and 70; one channel (byte 25), whose 100-byte record
+        ' from byte 962 holds its sample count as a Short at 5, the 4-byte flags at 23 and its
+        ' type byte at 27.
         Dim data(2999) As Byte
+        PutAt(data, 25, {1})
         PutAt(data, 28, System.Text.Encoding.ASCII.GetBytes(" 2024-05-06 07:08:09"))
         PutAt(data, 68, BitConverter.GetBytes(2S))
         PutAt(data, 70, BitConverter.GetBytes(3S))
+        PutAt(data, 962 + 5, BitConverter.GetBytes(8S))
+        PutAt(data, 962 + 23, BitConverter.GetBytes(&H102))
+        PutAt(data, 962 + 27, {5})
         Dim fileName = Path.Combine(_folder, "markers.dat")
         File.WriteAllBytes(fileName, data)
         PrepareOpen(fileName)
 
-        GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader").GetMethod("LoadFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing, Nothing)
+        Dim loader = GetType(App.Globals).Assembly.GetType("App.BinaryDataLoader")
+        loader.GetMethod("LoadFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing, Nothing)
 
         Assert.Equal(2L, App.PlotSettings.StartTicks)
         Assert.Equal(3L, App.PlotSettings.LastDrawTicks)
+        Assert.Equal(CByte(5), CType(loader.GetField("ChannelTypes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Byte())(0))
     End Sub
 
     <Fact>

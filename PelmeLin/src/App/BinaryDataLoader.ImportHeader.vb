@@ -104,6 +104,7 @@ Partial Module BinaryDataLoader
             pos = j + 23
             FileGet(f, shortVal, pos)
             Flags2(x) = shortVal
+            pos = j + 27
             FileGet(f, z, pos)
             ChannelTypes(x) = z
             pos = j + 28

@@ -120,6 +120,7 @@ Partial Module BinaryDataLoader
             offset = position + 23
             FileGet(fileNumber, shortValue, offset)
             Flags2(i) = shortValue
+            offset = position + 27
             FileGet(fileNumber, byteValue, offset)
             ChannelTypes(i) = byteValue
 
