@@ -390,7 +390,8 @@ Public Class ProcessingDialogTests
 
     ''' <summary>
     ''' A track survey's conversion, 16-bit and 32-bit, whose working file cannot be written (its
-    ''' folder is missing), is reported as failed.
+    ''' folder is missing), is reported as failed, and so is a 16-bit one whose data file another
+    ''' program holds, whose error the opening window's On Error Resume Next passes over.
     ''' </summary>
     <Fact>
     Public Sub TrackConversionThatCannotWriteFails()
@@ -410,6 +411,18 @@ Public Class ProcessingDialogTests
 
             Assert.False(App.Globals.LoadSucceeded)
         Next
+
+        App.Globals.OpenedFilePath = Path.Combine(_folder, "survey16.LQG")
+        App.Globals.InputFilePath = App.Globals.OpenedFilePath
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
+        App.Globals.LoadSucceeded = True
+        Using held As New FileStream(Path.Combine(_folder, "survey16_GPRData"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Try
+                App.TrackFileProcessor.Execute()
+            Catch ex As IOException
+            End Try
+        End Using
+        Assert.False(App.Globals.LoadSucceeded)
     End Sub
 
     <Fact>

@@ -91,6 +91,9 @@ Module TrackFileProcessor
             End If
 
             parentPath = Nothing
+            ' Nothing counts as loaded until a conversion finishes, so a header or data file that
+            ' cannot be read leaves LoadSucceeded False.
+            EncoderState.LoadSucceeded = False
             ReadHeader()
             If headerValid = Not True Then
                 Dim answer = MsgBox("LQG file contained no suitable information! please make sure the LQG file specified was involved in this acquisition and if so, it must contain the metadata information CHANNPROP")
