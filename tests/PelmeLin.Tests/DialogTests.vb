@@ -497,4 +497,20 @@ Public Class DialogTests
         Assert.Empty(boxes.Texts)
         Return File.ReadAllText(App.Globals.PdfOutputFolder & StringTable.DecodeString(11907) & "line7" & StringTable.DecodeString(62453), System.Text.Encoding.ASCII)
     End Function
+
+    <Fact>
+    Public Sub MacroNameTypedWithSpacesIsSavedUnderTheTrimmedName()
+        App.RunFlags.MacroPath = _folder
+        My.Forms.MDIParent1.lstMacro.Items.Clear()
+        My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & "waitall);")
+        App.Globals.ActiveScanForm = New MainForm()
+        Dim boxes As New MessageBoxCloser()
+        Using save As New dlgSaveMacro()
+            Run(save, "SaveMacro_Load", Nothing, EventArgs.Empty)
+            save.TextBox1.Text = " survey "
+            Run(save, "OK_Button_Click", Nothing, EventArgs.Empty)
+        End Using
+        My.Forms.MDIParent1.lstMacro.Items.Clear()
+        Assert.Equal({"survey.Mac"}, Directory.GetFiles(_folder, "*.Mac").Select(Function(f) Path.GetFileName(f)).ToArray())
+    End Sub
 End Class

@@ -51,7 +51,7 @@ Public Class dlgSaveMacro
                     Exit Sub
                 End If
             End If
-            mstrFileName = RunFlags.MacroPath + "\" + TextBox1.Text + ".Mac"
+            mstrFileName = totpath2
 
             ' Disabled before writing so a second click cannot start another write. Only Load
             ' enables it again.
