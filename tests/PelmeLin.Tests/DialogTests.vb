@@ -513,4 +513,27 @@ Public Class DialogTests
         My.Forms.MDIParent1.lstMacro.Items.Clear()
         Assert.Equal({"survey.Mac"}, Directory.GetFiles(_folder, "*.Mac").Select(Function(f) Path.GetFileName(f)).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub ViewSettingsWithAnEmptyUndoBoxApplyTheLeastUndoDepth()
+        App.Globals.Text57 = Path.Combine(_folder, "wiggle.pal")
+        Dim depth = SignalBuffers.ChannelCount
+        Try
+            SignalBuffers.ChannelCount = 7
+            Using settings As New ViewSettings()
+                settings.txtW_Ampl.Text = "1"
+                settings.txtW_Separation.Text = "5"
+                settings.txtScansBscan.Text = "25"
+                settings.txtUndoRedo.Text = ""
+                ' The language stays as it is (an empty choice would match the language names, unset here).
+                settings.cmbLang.SelectedIndex = settings.cmbLang.Items.Add("-")
+                SetField(settings, "_fileName", StatusMessages.LanguageFile)
+                ' ApplySettings() without arguments (the Button10 handler shares its name).
+                GetType(ViewSettings).GetMethod("ApplySettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing).Invoke(settings, Nothing)
+            End Using
+            Assert.Equal(2S, SignalBuffers.ChannelCount)
+        Finally
+            SignalBuffers.ChannelCount = depth
+        End Try
+    End Sub
 End Class

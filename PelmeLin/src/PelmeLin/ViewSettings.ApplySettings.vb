@@ -54,6 +54,7 @@ Partial Public Class ViewSettings
                 EncoderState.Color06 = Color.FromArgb(EncoderState.WiggleLineRed, EncoderState.WiggleLineGreen, EncoderState.WiggleLineBlue)
 
                 SaveSettingsFile()
+                If Not IsNumeric(Me.txtUndoRedo.Text) Then Me.txtUndoRedo.Text = Val(Me.txtUndoRedo.Text)
                 SignalBuffers.ChannelCount = Fix(Me.txtUndoRedo.Text)
                 If SignalBuffers.ChannelCount <= 2 Then SignalBuffers.ChannelCount = 2
 
