@@ -195,4 +195,23 @@ Public Class ViewToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ATextIsNotStartedWithAnEmptyFontSize()
+        App.Globals.HeaderLabels = New String(17) {}
+        Dim main = My.Forms.MDIParent1
+        main.cboFont.Items.Clear()
+        main.cboFont.SelectedIndex = main.cboFont.Items.Add("DejaVu Sans")
+        Try
+            Using f As New PelmeLin.MainForm()
+                For Each size In {""}
+                    main.txtFSize.Text = size
+                    f.Updatetext()
+                    Assert.False(f.tmrString.Enabled)
+                Next
+            End Using
+        Finally
+            main.cboFont.Items.Clear()
+        End Try
+    End Sub
+
 End Class

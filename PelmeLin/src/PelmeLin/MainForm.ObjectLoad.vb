@@ -8,6 +8,7 @@ Partial Public Class MainForm
     Public Sub Updatetext()
 
         ' CShort throws if the size box is empty or not a number.
+        If Not IsNumeric(My.Forms.MDIParent1.txtFSize.Text) Then Exit Sub
         DrawState.CurrentFontSise = CShort(My.Forms.MDIParent1.txtFSize.Text)
         ' Slot 0 is always written as "4".
         Globals.HeaderLabels(0) = CStr(4)
