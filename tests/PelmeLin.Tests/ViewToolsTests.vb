@@ -196,14 +196,14 @@ Public Class ViewToolsTests
     End Sub
 
     <Fact>
-    Public Sub ATextIsNotStartedWithAnEmptyFontSize()
+    Public Sub ATextIsNotStartedWithAnEmptyOrZeroFontSize()
         App.Globals.HeaderLabels = New String(17) {}
         Dim main = My.Forms.MDIParent1
         main.cboFont.Items.Clear()
         main.cboFont.SelectedIndex = main.cboFont.Items.Add("DejaVu Sans")
         Try
             Using f As New PelmeLin.MainForm()
-                For Each size In {""}
+                For Each size In {"", "0"}
                     main.txtFSize.Text = size
                     f.Updatetext()
                     Assert.False(f.tmrString.Enabled)

@@ -8,7 +8,8 @@ Partial Public Class MainForm
     Public Sub Updatetext()
 
         ' CShort throws if the size box is empty or not a number.
-        If Not IsNumeric(My.Forms.MDIParent1.txtFSize.Text) Then Exit Sub
+        ' New Font below throws for a size of 0 or less. Either way no text is started.
+        If Not IsNumeric(My.Forms.MDIParent1.txtFSize.Text) OrElse CShort(My.Forms.MDIParent1.txtFSize.Text) <= 0 Then Exit Sub
         DrawState.CurrentFontSise = CShort(My.Forms.MDIParent1.txtFSize.Text)
         ' Slot 0 is always written as "4".
         Globals.HeaderLabels(0) = CStr(4)
