@@ -536,4 +536,18 @@ Public Class DialogTests
             SignalBuffers.ChannelCount = depth
         End Try
     End Sub
+
+    <Fact>
+    Public Sub GainOpenedOnAShorterFileStartsOnOneOfItsTraces()
+        ' The trace shown last (index 5) lay in a file of 40 traces; the file open now has 5, 0 to 4.
+        WriteTraces(5, 16)
+        App.Globals.TotalTraceCount = 40
+        App.Globals.Long22 = 5
+        App.Globals.ActiveScanForm = New MainForm()
+        Using gain As New dlgGain()
+            Run(gain, "LoadGainDialog", Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal(5, App.Globals.TotalTraceCount)
+        Assert.Equal(1L, App.Globals.Long22)
+    End Sub
 End Class

@@ -45,14 +45,6 @@ Partial Public Class dlgGain
             _upperLimit = EncoderState.Short72
             _lowerLimit = -EncoderState.Short72
             EncoderState.Flag48 = True
-            ' This uses the trace count from before it is recomputed from the file below. An
-            ' out-of-range trace resets to 1 rather than clamping to the last trace.
-            If EncoderState.Long22 > EncoderState.TotalTraceCount Then
-                EncoderState.Long22 = 1
-            End If
-            If EncoderState.Long22 <= 1 Then
-                EncoderState.Long22 = 1
-            End If
             Dim fn As Integer
             fn = FreeFile()
             FileOpen(fn, EncoderState.WorkFilePath, OpenMode.Binary)
@@ -61,6 +53,14 @@ Partial Public Class dlgGain
             ' Each trace holds SampleCount + 4 four-byte values. For example, 1,040,000 bytes with
             ' SampleCount = 256 gives 1,040,000 / 4 / 260 = 1000 traces.
             EncoderState.TotalTraceCount = EncoderState.TraceFileLength / 4 / (EncoderState.SampleCount + 4)
+            ' This uses the trace count just read from the file (traces 0 to TotalTraceCount - 1). An
+            ' out-of-range trace resets to 1 rather than clamping to the last trace.
+            If EncoderState.Long22 >= EncoderState.TotalTraceCount Then
+                EncoderState.Long22 = 1
+            End If
+            If EncoderState.Long22 <= 1 Then
+                EncoderState.Long22 = 1
+            End If
 
             lblTrace.Text = EncoderState.Long22 + 1
             ' This scales the upper limit to half the picture height. For example, a baseline of
