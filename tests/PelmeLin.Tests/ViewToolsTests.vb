@@ -214,4 +214,52 @@ Public Class ViewToolsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The remove dialog of a scan with a system marker on trace 2 and a user marker on trace 7,
+    ''' opened from the marker manager: the number typed (2, the user marker) or, with none typed, the
+    ''' marker the manager shows (the system marker) is removed, and the main window's total falls by one
+    ''' each time.
+    ''' </summary>
+    <Fact>
+    Public Sub RemovingAMarkerTakesItOffTheTotalOnce()
+        App.Globals.AmplitudeMax = 1000
+        Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
+        App.PlotSettings.LastDrawTicks = 1
+        App.PlotSettings.StartTicks = 1
+        Dim boxes As New MessageBoxCloser()
+        Dim totals As New List(Of String)
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = working
+            ShowActive(main, scan)
+            App.Globals.ActiveScanForm = scan
+            My.Forms.MarkersTools.ReadMarkers()
+            totals.Add(RemoveMarker("2", 7, 1))
+            Assert.Equal({2L}, App.PlotSettings.TickMarks)
+            totals.Add(RemoveMarker("", 2, 0))
+            Assert.All(ReadTraces(working, 8), Sub(t) Assert.Equal(0.0F, t(0)))
+            My.Forms.MarkersTools = Nothing
+            scan.Close()
+        End Using
+
+        Assert.Equal({"lng_Marker_manager 1", "lng_Marker_manager 0"}, totals)
+    End Sub
+
+    ''' <summary>
+    ''' Presses Yes in a new remove dialog with the number typed, the manager having looked up the
+    ''' marker on the trace given, of the type given (0 system, 1 user); gives back the main window's
+    ''' marker total.
+    ''' </summary>
+    Private Shared Function RemoveMarker(number As String, trace As Long, type As Short) As String
+        App.PlotSettings.ElapsedTicks = trace
+        SetField(My.Forms.MarkersTools, "type_in_danger", type)
+        Using remove As New PelmeLin.RemoveMarker()
+            remove.Label4.Text = CStr(App.PlotSettings.TickMarks.Length)
+            remove.txtSearch.Text = number
+            Run(remove, "RemoveMarker_Load", Nothing, EventArgs.Empty)
+            Run(remove, "OK_Button_Click", Nothing, EventArgs.Empty)
+        End Using
+        Return My.Forms.MDIParent1.MaxAmount.Text
+    End Function
+
 End Class

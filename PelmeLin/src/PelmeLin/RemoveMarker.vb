@@ -5,11 +5,14 @@ Public Class RemoveMarker
     Private _Anzeige As String
     Private vvvvvvv As String
 
-    Private xxxxx As Byte
+    Private xxxxx As Byte = 2
     Private min As Integer
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
+        ' The number is read before the type is tested. The type stays 2, so that DeleteMarkers,
+        ' which takes the marker off its own count, is the only one to count it.
+        Call FuncGoTo()
         If xxxxx = 0 Then
 
             PlotSettings.CursorTime = PlotSettings.CursorTime - 1
@@ -17,7 +20,6 @@ Public Class RemoveMarker
         If xxxxx = 1 Then
             PlotSettings.NoSelection = PlotSettings.NoSelection - 1
         End If
-        Call FuncGoTo()
 
         My.Forms.MarkersTools.DeleteMarkers()
 
