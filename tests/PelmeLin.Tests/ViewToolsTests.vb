@@ -218,7 +218,7 @@ Public Class ViewToolsTests
     ''' The remove dialog of a scan with a system marker on trace 2 and a user marker on trace 7,
     ''' opened from the marker manager: the number typed (2, the user marker) or, with none typed, the
     ''' marker the manager shows (the system marker) is removed, and the main window's total falls by one
-    ''' each time.
+    ''' each time; a number that is not one removes none.
     ''' </summary>
     <Fact>
     Public Sub RemovingAMarkerTakesItOffTheTotalOnce()
@@ -234,6 +234,9 @@ Public Class ViewToolsTests
             ShowActive(main, scan)
             App.Globals.ActiveScanForm = scan
             My.Forms.MarkersTools.ReadMarkers()
+            ' A number that is not one is refused, and nothing is removed.
+            RemoveMarker("x", 7, 1)
+            Assert.Equal({2L, 7L}, App.PlotSettings.TickMarks)
             totals.Add(RemoveMarker("2", 7, 1))
             Assert.Equal({2L}, App.PlotSettings.TickMarks)
             totals.Add(RemoveMarker("", 2, 0))

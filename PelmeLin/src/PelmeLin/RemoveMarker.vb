@@ -13,6 +13,8 @@ Public Class RemoveMarker
         ' The number is read before the type is tested. The type stays 2, so that DeleteMarkers,
         ' which takes the marker off its own count, is the only one to count it.
         Call FuncGoTo()
+        ' FuncGoTo has refused a number that is not one: nothing is removed and the dialog stays open.
+        If IsNumeric(txtSearch.Text) = False And txtSearch.Text <> "" Then Exit Sub
         If xxxxx = 0 Then
 
             PlotSettings.CursorTime = PlotSettings.CursorTime - 1
