@@ -245,6 +245,21 @@ Public Class ProcessingDialogTests
         Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
+    <Fact>
+    Public Sub CompressRefusesAFactorAboveAQuarterOfTheSamples()
+        ' 16 samples by 5 would keep 3, which the cut to a multiple of 4 makes 0.
+        Dim source = WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) 1)).ToArray())
+        Dim closer As New MessageBoxCloser()
+        Using compress As New PelmeLin.dlgCompress()
+            compress.txtIndex.Text = "5"
+            Run(compress, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Assert.True(compress.OK_Button.Enabled)
+        End Using
+        Assert.Equal(1, closer.Texts.Count)
+        Assert.Equal(16, App.Globals.SampleCount)
+        Assert.Equal(source, App.Globals.WorkFilePath)
+    End Sub
+
     ''' <summary>
     ''' Closing the skip or compress dialog while it runs stops the run as its Stop button does:
     ''' the scan, its trace count and its spacing stay, and the skip's output is removed.

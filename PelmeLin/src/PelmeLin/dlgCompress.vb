@@ -159,6 +159,18 @@ Public Class dlgCompress
         ' uu keeps SampleCount from entry, so the stop path can put it back.
         uu = EncoderState.SampleCount
 
+        ' A trace keeps SampleCount \ NewR samples, cut to a multiple of 4 below, so a factor above a
+        ' quarter of SampleCount would keep none: it is refused as one below 1 is, before any file opens.
+        If EncoderState.SampleCount \ NewR < 4 Then
+            StatusMessages.StatusText = "16344"
+            StatusMessages.Show2()
+            MsgBox(StatusMessages.Value2)
+            txtIndex.Text = ""
+            txtIndex.Focus()
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
+
         TempFile = My.Computer.FileSystem.GetTempFileName()
         Dim fi As String
         fi = My.Computer.FileSystem.GetName(TempFile)
