@@ -287,6 +287,20 @@ Public Class ProcessingDialogTests
     End Sub
 
     <Fact>
+    Public Sub EnvelopeCancelledInItsFirstPassKeepsTheWorkingFile()
+        Dim source = WorkingFile(16, Enumerable.Range(0, 20).Select(Function(k) MakeTrace(16, Function(i) CSng(Math.Sin(i) * 500))).ToArray())
+        App.SignalBuffers.StartSample = 0
+        App.SignalBuffers.EndSample = 0
+        Using envelope As New PelmeLin.Envelope()
+            Dim handle = envelope.Handle
+            envelope.BeginInvoke(New MethodInvoker(AddressOf envelope.OK_Button.PerformClick))
+            envelope.BeginInvoke(New MethodInvoker(AddressOf envelope.Cancel_Button.PerformClick))
+            envelope.ShowDialog()
+        End Using
+        Assert.Equal(source, App.Globals.WorkFilePath)
+    End Sub
+
+    <Fact>
     Public Sub LocalPeaksKeepTheTracePositions()
         ' Each trace is followed by its latitude, longitude and elevation, as the loaders write them.
         WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) CSng(Math.Sin(i / 2.0) * 500)).Concat({48.5F + k, 11.25F + k, 300.0F + k}).ToArray()).ToArray())

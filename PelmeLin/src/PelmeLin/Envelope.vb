@@ -26,9 +26,13 @@ Public Class Envelope
         ' file. The second reads that output, because DoEnvelope ends by pointing
         ' EncoderState.WorkFilePath at its temp file. A cancel during the first pass skips both the
         ' second pass and the window refresh.
+        Dim startFile As String = EncoderState.WorkFilePath
         DoEnvelope()
         AbortEnvelope = True
         If Not UserCancel Then DoEnvelope()
+        ' A cancel in either pass puts back the working file the passes started from, so no partly
+        ' written output takes the place of the data.
+        If UserCancel Then EncoderState.WorkFilePath = startFile
         If RunFlags.Macro_Params Then My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & StringTable.DecodeString(17654) & ");")
         If Not UserCancel Then
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
