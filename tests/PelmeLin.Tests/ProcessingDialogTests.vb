@@ -483,4 +483,39 @@ Public Class ProcessingDialogTests
         Dim result = ReadTraces(App.Globals.WorkFilePath, 64)
         Assert.InRange(result(198).Skip(1).Take(63).Max(Function(v) Math.Abs(v)), 0, 50)
     End Sub
+
+    ''' <summary>
+    ''' The filter dialog's own Apply on a working file whose last record is cut short: the scan is
+    ''' left with, and shows, the count of the records written.
+    ''' </summary>
+    <Fact>
+    Public Sub FilterOfAFileWithACutLastRecordCountsTheTracesWritten()
+        App.Globals.TimeRangeNs = 64
+        For Each choice In {"rb1"}
+            Dim source = WorkingFile(64, Enumerable.Repeat(Enumerable.Repeat(100.0F, 64).ToArray(), 4).ToArray())
+            Using stream As New FileStream(source, FileMode.Open)
+                stream.SetLength(stream.Length - 16)
+            End Using
+            Using scan As New PelmeLin.MainForm(), filters As New PelmeLin.dlgFilters()
+                App.Globals.ActiveScanForm = scan
+                ' The spectrum of 64 samples over 64 ns and the filter buffers, as the dialog's Load sets them.
+                App.SignalBuffers.Offset = 1 / (64 * 10 ^ -9)
+                App.SignalBuffers.WindowType = 64
+                App.SignalBuffers.OverlapCount = 32
+                App.SignalBuffers.MeanValue = 32 * App.SignalBuffers.Offset * 10 ^ -6
+                SetField(filters, "_inputSamples", New Double(64) {})
+                SetField(filters, "_doubleBuffer", New Double(64) {})
+                SetField(filters, "_filterCoefficient", 64 / (64 * 10 ^ -9))
+                filters.txtHP.Text = "20"
+                filters.txtLP.Text = "100"
+                CType(filters.Controls.Find(choice, True).Single(), RadioButton).Checked = True
+
+                Run(filters, "HandleApplyClick", Nothing, EventArgs.Empty)
+
+                Assert.Equal(3, ReadTraces(App.Globals.WorkFilePath, 64).Length)
+                Assert.Equal(3, App.Globals.TotalTraceCount)
+                Assert.Equal("3", scan.lblAmScans.Text)
+            End Using
+        Next
+    End Sub
 End Class

@@ -100,7 +100,7 @@ Partial Public Class dlgFilters
             ' Stops before a trace that would run past the end of the file, so a short tail is
             ' never read as a partial record.
             If offset + (EncoderState.SampleCount + 4) * 4 - 1 > LOF(infile) Then
-                EncoderState.WrittenTraceCount = index + 1
+                EncoderState.WrittenTraceCount = index
                 Exit For
             End If
 
