@@ -84,7 +84,7 @@ Partial Public Class dlgFilters
             ' A partial record at the end of the file ends the loop, and no record is written for
             ' it.
             If (offset_ + (EncoderState.SampleCount + 4) * 4) - 1 > LOF(FileStr) Then
-                EncoderState.WrittenTraceCount = ix + 1
+                EncoderState.WrittenTraceCount = ix
                 Exit For
             End If
             FileGet(FileStr, Temp, offset_)
