@@ -491,7 +491,7 @@ Public Class ProcessingDialogTests
     <Fact>
     Public Sub FilterOfAFileWithACutLastRecordCountsTheTracesWritten()
         App.Globals.TimeRangeNs = 64
-        For Each choice In {"rb1", "rb2"}
+        For Each choice In {"rb1", "rb2", "rb3"}
             Dim source = WorkingFile(64, Enumerable.Repeat(Enumerable.Repeat(100.0F, 64).ToArray(), 4).ToArray())
             Using stream As New FileStream(source, FileMode.Open)
                 stream.SetLength(stream.Length - 16)

@@ -97,7 +97,7 @@ Partial Public Class dlgFilters
             ' The loop ends at the first trace that would run past the end of the file, so a
             ' partial trailing record is never read.
             If L1 + (App.Globals.SampleCount + 4) * 4 - 1 > LOF(FileNum) Then
-                App.Globals.WrittenTraceCount = i + 1
+                App.Globals.WrittenTraceCount = i
                 Exit For
             End If
 
