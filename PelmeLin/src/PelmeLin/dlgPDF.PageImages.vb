@@ -245,10 +245,10 @@ Partial Public Class dlgPDF
         End If
         fileHandle_temp = FreeFile()
         FileOpen(fileHandle_temp, App.Globals.WorkFilePath, OpenMode.Binary)
-        ' If the buffer is larger than the file, it is cut down to the number of whole Singles the
-        ' file holds, minus one for the VB upper bound.
-        If _sampleBuffer.Length * 4 > LOF(fileHandle_temp) Then
-            arrSize = CLng(LOF(fileHandle_temp) / 4 - 1)
+        ' If the buffer is larger than the file from startByte on, it is cut down to the number of
+        ' whole Singles the file holds from there, minus one for the VB upper bound.
+        If _sampleBuffer.Length * 4 > LOF(fileHandle_temp) - startByte + 1 Then
+            arrSize = CLng((LOF(fileHandle_temp) - startByte + 1) / 4 - 1)
             _sampleBuffer = New Single(arrSize) {}
         End If
         FileGet(fileHandle_temp, _sampleBuffer, startByte)
