@@ -246,17 +246,24 @@ Public Class ProcessingDialogTests
     End Sub
 
     <Fact>
-    Public Sub CompressRefusesAFactorAboveAQuarterOfTheSamples()
-        ' 16 samples by 5 would keep 3, which the cut to a multiple of 4 makes 0.
+    Public Sub CompressRefusesAFactorThatKeepsNothing()
+        ' 3 traces of 16 samples by 5: by samples 3 would be kept, which the cut to a multiple of 4
+        ' makes 0; by averaging there is no whole group of 5 traces.
         Dim source = WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) 1)).ToArray())
+        App.Globals.OpenedFilePath = source
         Dim closer As New MessageBoxCloser()
-        Using compress As New PelmeLin.dlgCompress()
-            compress.txtIndex.Text = "5"
-            Run(compress, "OK_Button_Click", Nothing, EventArgs.Empty)
-            Assert.True(compress.OK_Button.Enabled)
-        End Using
-        Assert.Equal(1, closer.Texts.Count)
+        For Each method In {1, 0}
+            Using compress As New PelmeLin.dlgCompress()
+                Run(compress, "dlgCompress_Load", Nothing, EventArgs.Empty)
+                compress.cmbDR.SelectedIndex = method
+                compress.txtIndex.Text = "5"
+                Run(compress, "OK_Button_Click", Nothing, EventArgs.Empty)
+                Assert.True(compress.OK_Button.Enabled)
+            End Using
+        Next
+        Assert.Equal(2, closer.Texts.Count)
         Assert.Equal(16, App.Globals.SampleCount)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
         Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 

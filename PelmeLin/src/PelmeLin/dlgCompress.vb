@@ -557,6 +557,18 @@ ReadLoop:
             NewFreq_FACTOR = EncoderState.ScansPerMeter / NewR
         End If
 
+        ' A factor above the trace count leaves no whole group of NewR traces, and so no trace to
+        ' write: it is refused as one below 1 is, before any file opens.
+        If EncoderState.TotalTraceCount \ NewR < 1 Then
+            StatusMessages.StatusText = "16344"
+            StatusMessages.Show2()
+            MsgBox(StatusMessages.Value2)
+            txtIndex.Text = ""
+            txtIndex.Focus()
+            OK_Button.Enabled = True
+            Exit Sub
+        End If
+
         TempFile = My.Computer.FileSystem.GetTempFileName()
         Dim fi As String
         fi = My.Computer.FileSystem.GetName(TempFile)
