@@ -267,6 +267,21 @@ Public Class ProcessingDialogTests
         Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
+    <Fact>
+    Public Sub CompressByAveragingKeepsTheGroupThatEndsTheFile()
+        ' 6 traces by 2: three groups, the last ending where the file ends.
+        App.Globals.OpenedFilePath = WorkingFile(8, Enumerable.Range(0, 6).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        Using compress As New PelmeLin.dlgCompress()
+            Run(compress, "dlgCompress_Load", Nothing, EventArgs.Empty)
+            compress.cmbDR.SelectedIndex = 0
+            compress.txtIndex.Text = "2"
+            Run(compress, "OK_Button_Click", Nothing, EventArgs.Empty)
+            Dim output = CStr(GetType(PelmeLin.dlgCompress).GetField("TempFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(compress))
+            ' Output sample i is the group's mean of input sample i + 1.
+            Assert.Equal({1.5F, 3.5F, 5.5F}, ReadTraces(output, 8).Select(Function(t) t(2)).ToArray())
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Closing the skip or compress dialog while it runs stops the run as its Stop button does:
     ''' the scan, its trace count and its spacing stay, and the skip's output is removed.

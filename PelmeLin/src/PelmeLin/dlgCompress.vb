@@ -615,7 +615,9 @@ ReadLoop:
         Dim contTrue As Boolean = False
         Dim contFalse As Boolean = False
 
-        LenVal = (EncoderState.SampleCount + 4) * NewR
+        ' value_comp takes exactly NewR records (the upper bound one less), so the read of a group
+        ' that ends where the file ends stays inside the file.
+        LenVal = (EncoderState.SampleCount + 4) * NewR - 1
         ' From here on, any run-time error jumps to ToSkip. That closes both files and finishes as
         ' normal with the traces written so far.
         On Error GoTo ToSkip
