@@ -323,6 +323,22 @@ Public Class ProcessingDialogTests
     End Sub
 
     <Fact>
+    Public Sub EnvelopeOfFewerThanTwelveTracesKeepsTheWorkingFile()
+        ' The first envelope since the start (no output of an earlier one), of 5 traces: it only
+        ' shows its message.
+        App.PathSettings.LogFolder = Nothing
+        Dim source = WorkingFile(16, Enumerable.Range(0, 5).Select(Function(k) MakeTrace(16, Function(i) 1)).ToArray())
+        Dim closer As New MessageBoxCloser()
+        Using scan As New PelmeLin.MainForm(), envelope As New PelmeLin.Envelope()
+            App.Globals.ActiveScanForm = scan
+            envelope.HideAndProcess()
+        End Using
+        Assert.NotEmpty(closer.Texts)
+        Assert.Equal(source, App.Globals.WorkFilePath)
+        Assert.Equal(5, App.Globals.TotalTraceCount)
+    End Sub
+
+    <Fact>
     Public Sub LocalPeaksKeepTheTracePositions()
         ' Each trace is followed by its latitude, longitude and elevation, as the loaders write them.
         WorkingFile(16, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(16, Function(i) CSng(Math.Sin(i / 2.0) * 500)).Concat({48.5F + k, 11.25F + k, 300.0F + k}).ToArray()).ToArray())

@@ -34,6 +34,8 @@ Public Class Envelope
         ' written output takes the place of the data.
         If UserCancel Then EncoderState.WorkFilePath = startFile
         If RunFlags.Macro_Params Then My.Forms.MDIParent1.lstMacro.Items.Add(Chr(34) & StringTable.DecodeString(17654) & ");")
+        ' With fewer than 12 traces neither pass writes a file, so the scan keeps its own.
+        If EncoderState.TotalTraceCount < 12 Then Exit Sub
         If Not UserCancel Then
             If TypeOf EncoderState.ActiveScanForm Is MainForm Then
                 With CType(EncoderState.ActiveScanForm, MainForm)
