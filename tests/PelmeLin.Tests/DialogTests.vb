@@ -483,6 +483,8 @@ Public Class DialogTests
         App.Globals.WiggleTraceSpacing = 4
         App.Globals.WiggleFillMode = 0
         Assert.StartsWith("%PDF", PdfReportOfAllTraces())
+        ' The page's wiggle image holds the traces' lines (value 128).
+        Assert.Contains(CByte(128), App.Globals.Bytes02)
     End Sub
 
     ''' <summary>Runs the report over all traces as its OK button does, asserts that no message box

@@ -25,6 +25,8 @@ Partial Public Class dlgPDF
             If rbAll.Checked Then
                 _columnSpan = App.GeneralSettings.LastOpenTicks - App.GeneralSettings.LastSaveTicks
                 LineCount = CInt(_columnSpan)
+                ' A wiggle page draws LineCount traces, as the other ranges set it.
+                _bytesWritten = LineCount * _multiplier
                 ' For all pages, the page count is TotalTraceCount split into LineCount-sized pages and
                 ' rounded up; for example, 1000 with 300 gives 4. This count is the progress
                 ' maximum.
