@@ -45,7 +45,9 @@ Public Class dlgCompress
 
             Exit Sub
         Else
-            If Val(txtIndex.Text) < 1 Then
+            ' A factor must also leave something to write: by samples a trace keeps SampleCount \ factor
+            ' samples, cut to a multiple of 4, so at least 4; by averaging a whole group of factor traces.
+            If Val(txtIndex.Text) < 1 Or CLng(Val(txtIndex.Text)) > If(cmbDR.Text = StatusMessages.LastMessage, EncoderState.TotalTraceCount, EncoderState.SampleCount \ 4) Then
 
                 StatusMessages.StatusText = "16344"
                 StatusMessages.Show2()
@@ -158,18 +160,6 @@ Public Class dlgCompress
         Dim uu As Integer
         ' uu keeps SampleCount from entry, so the stop path can put it back.
         uu = EncoderState.SampleCount
-
-        ' A trace keeps SampleCount \ NewR samples, cut to a multiple of 4 below, so a factor above a
-        ' quarter of SampleCount would keep none: it is refused as one below 1 is, before any file opens.
-        If EncoderState.SampleCount \ NewR < 4 Then
-            StatusMessages.StatusText = "16344"
-            StatusMessages.Show2()
-            MsgBox(StatusMessages.Value2)
-            txtIndex.Text = ""
-            txtIndex.Focus()
-            OK_Button.Enabled = True
-            Exit Sub
-        End If
 
         TempFile = My.Computer.FileSystem.GetTempFileName()
         Dim fi As String
@@ -555,18 +545,6 @@ ReadLoop:
 
         If EncoderState.ScansPerMeter > 1 Then
             NewFreq_FACTOR = EncoderState.ScansPerMeter / NewR
-        End If
-
-        ' A factor above the trace count leaves no whole group of NewR traces, and so no trace to
-        ' write: it is refused as one below 1 is, before any file opens.
-        If EncoderState.TotalTraceCount \ NewR < 1 Then
-            StatusMessages.StatusText = "16344"
-            StatusMessages.Show2()
-            MsgBox(StatusMessages.Value2)
-            txtIndex.Text = ""
-            txtIndex.Focus()
-            OK_Button.Enabled = True
-            Exit Sub
         End If
 
         TempFile = My.Computer.FileSystem.GetTempFileName()
