@@ -100,10 +100,7 @@ Public Class ViewToolsTests
     ''' </summary>
     <Fact>
     Public Sub AMarkerAddedAfterTheManagerReadTheScanJoinsItsList()
-        App.Globals.AmplitudeMax = 1000
-        Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
-        App.PlotSettings.LastDrawTicks = 1
-        App.PlotSettings.StartTicks = 1
+        Dim working = MarkedWorkingFile()
         Using main As New PelmeLin.MDIParent1()
             Dim scan = ChildScan(main)
             scan.lblTempF.Text = working
@@ -222,10 +219,7 @@ Public Class ViewToolsTests
     ''' </summary>
     <Fact>
     Public Sub RemovingAMarkerTakesItOffTheTotalOnce()
-        App.Globals.AmplitudeMax = 1000
-        Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
-        App.PlotSettings.LastDrawTicks = 1
-        App.PlotSettings.StartTicks = 1
+        Dim working = MarkedWorkingFile()
         Dim boxes As New MessageBoxCloser()
         Dim totals As New List(Of String)
         Using main As New PelmeLin.MDIParent1()
@@ -263,6 +257,18 @@ Public Class ViewToolsTests
             Run(remove, "OK_Button_Click", Nothing, EventArgs.Empty)
         End Using
         Return My.Forms.MDIParent1.MaxAmount.Text
+    End Function
+
+    ''' <summary>
+    ''' A working file of 10 traces of 8 samples with a system marker on trace 2 and a user marker on
+    ''' trace 7, with the plot's draw and start ticks at 1.
+    ''' </summary>
+    Private Function MarkedWorkingFile() As String
+        App.Globals.AmplitudeMax = 1000
+        Dim working = WorkingFile(8, Enumerable.Range(0, 10).Select(Function(k) New Single() {If(k = 2, 1000.0F, If(k = 7, -1000.0F, 0.0F))}).ToArray())
+        App.PlotSettings.LastDrawTicks = 1
+        App.PlotSettings.StartTicks = 1
+        Return working
     End Function
 
 End Class
