@@ -66,6 +66,23 @@ Public Class ProcessingDialogTests
         Assert.Equal(7.0F, result(1)(3), 4)
     End Sub
 
+    ''' <summary>
+    ''' A cancel asked for while a macro runs the stack leaves the working file and its trace count as
+    ''' they were, not the removed partial output.
+    ''' </summary>
+    <Fact>
+    Public Sub StackCancelledInAMacroKeepsTheWorkingFile()
+        Dim source = WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        App.Globals.ActiveScanForm = New PelmeLin.MainForm()
+        App.RunFlags.MacroStackCount = 2
+        App.RunFlags.CancelRequested = True
+        Using stack As New PelmeLin.dlgStack()
+            stack.MStack()
+        End Using
+        Assert.Equal(4, App.Globals.TotalTraceCount)
+        Assert.Equal(source, App.Globals.WorkFilePath)
+    End Sub
+
     <Fact>
     Public Sub DewowTakesTheWindowMeanFromTheCentreSample()
         App.Globals.TimeRangeNs = 16

@@ -224,7 +224,9 @@ Public Class dlgStack
                     FileClose(FileIndex)
                     swBDFile.Close()
                     Kill(tempFileName)
-                    Exit For
+                    ' The removed output is not handed on: the working file and the scan count stay.
+                    Me.Close()
+                    Exit Sub
                 End If
             End If
             If Not RunFlags.IsInteractive Then
