@@ -67,20 +67,22 @@ Public Class ProcessingDialogTests
     End Sub
 
     ''' <summary>
-    ''' A cancel asked for while a macro runs the stack leaves the working file and its trace count as
-    ''' they were, not the removed partial output.
+    ''' A cancel asked for while a macro runs the stack or the DC removal leaves the working file and
+    ''' its trace count as they were, not the removed partial output.
     ''' </summary>
     <Fact>
-    Public Sub StackCancelledInAMacroKeepsTheWorkingFile()
+    Public Sub StackAndDcRemovalCancelledInAMacroKeepTheWorkingFile()
         Dim source = WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
         App.Globals.ActiveScanForm = New PelmeLin.MainForm()
         App.RunFlags.MacroStackCount = 2
         App.RunFlags.CancelRequested = True
-        Using stack As New PelmeLin.dlgStack()
-            stack.MStack()
+        Using stack As New PelmeLin.dlgStack(), dc As New PelmeLin.dlgSubDC()
+            For Each run As Action In {New Action(AddressOf stack.MStack), New Action(AddressOf dc.RunAsMacro)}
+                run()
+                Assert.Equal(4, App.Globals.TotalTraceCount)
+                Assert.Equal(source, App.Globals.WorkFilePath)
+            Next
         End Using
-        Assert.Equal(4, App.Globals.TotalTraceCount)
-        Assert.Equal(source, App.Globals.WorkFilePath)
     End Sub
 
     <Fact>

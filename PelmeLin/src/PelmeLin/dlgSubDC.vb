@@ -111,7 +111,9 @@ Public Class dlgSubDC
                     filereading.Close()
                     FileClose(FileNum)
                     Kill(SignalBuffers.FileTitle)
-                    Exit For
+                    ' The removed output is not handed on: the working file stays.
+                    Me.Close()
+                    Exit Sub
                 End If
             End If
             If Not RunFlags.IsInteractive And Not RunFlags.IsCancelled Then
