@@ -86,6 +86,25 @@ Public Class ProcessingDialogTests
     End Sub
 
     <Fact>
+    Public Sub StackRefusesAFactorAboveTheTraceCount()
+        ' 3 traces by 4 leave no whole group to write, asked for in the dialog or in a batch.
+        Dim source = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(k) MakeTrace(8, Function(i) 1)).ToArray())
+        App.Globals.Long16 = 500
+        Dim closer As New MessageBoxCloser()
+        Using stack As New PelmeLin.dlgStack()
+            stack.txtIndex.Text = "4"
+            Run(stack, "OK_Button_Click", Nothing, EventArgs.Empty)
+            App.RunFlags.IsCancelled = True
+            App.RunFlags.MacroStackCount = 4
+            stack.MStack()
+        End Using
+        Assert.Equal(1, closer.Texts.Count)
+        Assert.Equal(3, App.Globals.TotalTraceCount)
+        Assert.Equal(500, App.Globals.Long16)
+        Assert.Equal(source, App.Globals.WorkFilePath)
+    End Sub
+
+    <Fact>
     Public Sub DewowTakesTheWindowMeanFromTheCentreSample()
         App.Globals.TimeRangeNs = 16
         WorkingFile(16, {MakeTrace(16, Function(i) 7), MakeTrace(16, Function(i) 7)})

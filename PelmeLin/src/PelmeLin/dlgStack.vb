@@ -48,6 +48,14 @@ Public Class dlgStack
             txtIndex.Focus()
             Exit Sub
         End If
+        ' A count above the trace count leaves no whole group to write, so it is refused in the same
+        ' way, before the scan spacing grows or any file opens.
+        If Val(txtIndex.Text) > EncoderState.TotalTraceCount Then
+            MsgBox(StatusMessages.Value2)
+            txtIndex.Text = ""
+            txtIndex.Focus()
+            Exit Sub
+        End If
 
         vIndex = Val(txtIndex.Text)
 
@@ -98,6 +106,8 @@ Public Class dlgStack
         End If
         Me.Visible = False
         vIndex = RunFlags.MacroStackCount
+        ' A count above the trace count leaves no whole group to write: the scan stays as it is.
+        If vIndex > EncoderState.TotalTraceCount Then Exit Sub
         Call Stack()
     End Sub
 
