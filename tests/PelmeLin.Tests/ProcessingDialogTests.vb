@@ -75,14 +75,31 @@ Public Class ProcessingDialogTests
         Dim source = WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
         App.Globals.ActiveScanForm = New PelmeLin.MainForm()
         App.RunFlags.MacroStackCount = 2
+        App.Globals.Long16 = 500
         App.RunFlags.CancelRequested = True
         Using stack As New PelmeLin.dlgStack(), dc As New PelmeLin.dlgSubDC()
             For Each run As Action In {New Action(AddressOf stack.MStack), New Action(AddressOf dc.RunAsMacro)}
                 run()
                 Assert.Equal(4, App.Globals.TotalTraceCount)
+                Assert.Equal(500, App.Globals.Long16)
                 Assert.Equal(source, App.Globals.WorkFilePath)
             Next
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub StackInAMacroGrowsTheScanSpacingAsTheDialogDoes()
+        WorkingFile(8, Enumerable.Range(0, 4).Select(Function(k) MakeTrace(8, Function(i) CSng(k + 1))).ToArray())
+        Dim scan As New PelmeLin.MainForm()
+        App.Globals.ActiveScanForm = scan
+        App.RunFlags.MacroStackCount = 2
+        App.Globals.Long16 = 500
+        Using stack As New PelmeLin.dlgStack()
+            stack.MStack()
+        End Using
+        Assert.Equal(2, App.Globals.TotalTraceCount)
+        Assert.Equal(1000, App.Globals.Long16)
+        Assert.Equal("1000", scan.lblScansBscanGSkip.Text)
     End Sub
 
     <Fact>

@@ -108,6 +108,8 @@ Public Class dlgStack
         vIndex = RunFlags.MacroStackCount
         ' A count above the trace count leaves no whole group to write: the scan stays as it is.
         If vIndex > EncoderState.TotalTraceCount Then Exit Sub
+        ' The scan spacing grows by the count as it does from the dialog; a batch shows no scan.
+        If Not RunFlags.IsCancelled Then EncoderState.Long16 = EncoderState.Long16 * vIndex
         Call Stack()
     End Sub
 
@@ -234,7 +236,8 @@ Public Class dlgStack
                     FileClose(FileIndex)
                     swBDFile.Close()
                     Kill(tempFileName)
-                    ' The removed output is not handed on: the working file and the scan count stay.
+                    ' The removed output is not handed on: the working file, scan count and spacing stay.
+                    EncoderState.Long16 = EncoderState.Long16 \ vIndex
                     Me.Close()
                     Exit Sub
                 End If
