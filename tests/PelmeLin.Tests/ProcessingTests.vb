@@ -272,6 +272,21 @@ Public Class ProcessingTests
     End Sub
 
     <Fact>
+    Public Sub TopographyFilterWritesEveryTraceToTheLast()
+        ' 5 traces of 64 samples, trace t with the trailer 100 + t, 200 + t, 300 + t behind its samples.
+        WorkingFile(64, MakeTraces(5, 67, Function(t, s) If(s < 64, CSng(Math.Sin(s / 3.0) * 1000), 100 * (s - 63) + t)))
+        Using topography As New PelmeLin.TopC()
+            SetField(topography, "_channelCount", 1S)
+            Run(topography, "ExportSpectrumFile")
+        End Using
+
+        ' Each trace comes out in its place with its own trailer, the last one included.
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 64)
+        Assert.Equal(5, result.Length)
+        Assert.Equal(New Single() {104, 204, 304, 0}, result(4).Skip(64))
+    End Sub
+
+    <Fact>
     Public Sub HyperbolaSumOfApertureTwoAveragesEachTraceWithItsNeighbours()
         ' 5 traces of 8 samples, trace t holding 30 t and the trailer 100 + t, 200 + t, 300 + t; at
         ' 0.29 m/ns the hyperbola is flat over one trace, so each trace becomes its neighbours' mean.

@@ -201,8 +201,8 @@ Partial Public Class TopC
         PrBar.Maximum = EncoderState.TotalTraceCount
         PrBar.Minimum = 0
         PrBar.Value = 0
-        ' Offsets use i - 1, so this pass reads traces 0 to TotalTraceCount - 2.
-        For i = 1 To EncoderState.TotalTraceCount - 1
+        ' Offsets use i - 1, so this pass reads traces 0 to TotalTraceCount - 1.
+        For i = 1 To EncoderState.TotalTraceCount
             System.Windows.Forms.Application.DoEvents()
             maxs0 = 0
             maxs1 = 0
