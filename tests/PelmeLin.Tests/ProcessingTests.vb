@@ -287,6 +287,21 @@ Public Class ProcessingTests
     End Sub
 
     <Fact>
+    Public Sub TopographyFilterTakesNothingOfThePreviousTraceIntoATrace()
+        ' 2 traces of 64 samples spread over 3 slots each, as the dialog sets it for 64 samples: a
+        ' sine, then a trace of zeros.
+        WorkingFile(64, MakeTraces(2, 64, Function(t, s) If(t = 0, CSng(Math.Sin(s / 3.0) * 1000), 0)))
+        Using topography As New PelmeLin.TopC()
+            SetField(topography, "_channelCount", 3S)
+            Run(topography, "ExportSpectrumFile")
+        End Using
+
+        ' The filtered trace of zeros is zeros.
+        Dim result = ReadTraces(App.Globals.WorkFilePath, 192)
+        Assert.Equal(Enumerable.Repeat(0.0F, 192), result(1).Take(192))
+    End Sub
+
+    <Fact>
     Public Sub HyperbolaSumOfApertureTwoAveragesEachTraceWithItsNeighbours()
         ' 5 traces of 8 samples, trace t holding 30 t and the trailer 100 + t, 200 + t, 300 + t; at
         ' 0.29 m/ns the hyperbola is flat over one trace, so each trace becomes its neighbours' mean.

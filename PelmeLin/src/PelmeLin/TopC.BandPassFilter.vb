@@ -102,6 +102,9 @@ Partial Public Class TopC
 
             FileGet(m_chan, rfft, offset)
 
+            ' A fresh buffer for each trace, so the slots between the spread samples keep nothing of
+            ' the previous trace.
+            ReDim ftr(j)
             '----------------------------------------
             'scan for maximum amplitude
             '----------------------------------------
@@ -212,6 +215,7 @@ Partial Public Class TopC
 
             FileGet(m_chan, rfft, offset)
 
+            ReDim ftr(j)
             idx = 0
             For k = 0 To EncoderState.SampleCount - 3
                 ftr(idx) = rfft(k)
