@@ -377,6 +377,8 @@ Module ReportDataLoader
             My.Forms.MDIParent1.SampleAmount.Text = StatusMessages.Value2 & StringTable.DecodeString(3773) & EncoderState.TotalTraceCount
 
             BinFileStreamDist = File.OpenWrite(EncoderState.WorkFilePath)
+            ' OpenWrite does not truncate, so no bytes of a longer earlier working file may stay at its end.
+            BinFileStreamDist.SetLength(0)
 
             For ii = 0 To (EncoderState.TotalTraceCount - 1)
                 ' DoEvents lets UI events run during the loop, which is how StopRequested can become True
