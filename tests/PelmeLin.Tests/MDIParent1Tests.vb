@@ -166,6 +166,45 @@ Public Class MDIParent1Tests
     End Sub
 
     <Fact>
+    Public Sub SaveInDataFormatWritesEveryTraceOrStopsOnAMissingOrCutWorkingFile()
+        ' 3 traces of 8 samples (32-bit, full scale 32767, so each sample is written as it is): a
+        ' whole working file is saved, its last trace included; one that is gone, or one cut short
+        ' within its last trace's samples, stops the save with its error, and no file is left at
+        ' the target.
+        App.Globals.SampleBitDepth = 32
+        App.Globals.AmplitudeMax = 32767
+        App.Globals.MarkerCount = 0
+        App.Globals.ReadStatus = 0
+        App.AppSettings3.IsReady = False
+        For Each state In {"whole", "gone", "cut"}
+            Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) Enumerable.Range(1, 8).Select(Function(s) CSng(100 * t + s)).ToArray()).ToArray())
+            If state = "gone" Then File.Delete(working)
+            ' Two and a half records and 4 bytes: the last one ends after its seventh sample.
+            If state = "cut" Then File.WriteAllBytes(working, File.ReadAllBytes(working).Take(2 * 48 + 28).ToArray())
+            Dim target = Path.Combine(_folder, "saved.dat")
+            Dim boxes As New MessageBoxCloser()
+            Using main As New PelmeLin.MDIParent1()
+                Dim scan = ChildScan(main)
+                scan.lblTempF.Text = working
+                scan.lblSampl.Text = "8"
+                ShowActive(main, scan)
+                SetField(main, "_outputFilePath", target)
+                Run(main, "SaveDataFile")
+                scan.Close()
+            End Using
+            Assert.Single(boxes.Texts)
+            Assert.Equal(state = "whole", File.Exists(target))
+            Assert.Equal(state <> "gone", File.Exists(working))
+            If state = "whole" Then
+                ' Trace slots of 8 + 20 Shorts from byte 1500 on (1-based): the last trace's samples.
+                Dim saved = File.ReadAllBytes(target)
+                Assert.Equal(Enumerable.Range(201, 8).Select(Function(v) CShort(v)), Enumerable.Range(0, 8).Select(Function(s) BitConverter.ToInt16(saved, 1499 + 2 * 56 + 2 * s)))
+                File.Delete(target)
+            End If
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MigrationOfAMissingWorkingFileStopsWithItsError()
         ' A macro's migration step on a working file that is gone: the error is shown, no file is
         ' made in its place, and the working file stays.

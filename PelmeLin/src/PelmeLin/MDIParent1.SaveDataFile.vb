@@ -9,7 +9,7 @@ Partial Class MDIParent1
 
     Private Sub SaveDataFile()
         ' Errors do not stop the save: each failing statement is skipped and execution continues
-        ' with the next one.
+        ' with the next one; only a missing working file or a failed trace stops it.
         On Error Resume Next
         Dim jj As Long
         Dim z As Long
@@ -61,6 +61,16 @@ Partial Class MDIParent1
             BinaryDataLoader.ChannelMode = CShort(Main.lblSampl.Text)
 
             shFile = FreeFile()
+            Err.Clear()
+            If Not File.Exists(EncoderState.WorkFilePath) Then Err.Raise(53)
+            ' A missing working file stops the save: the error is shown and no file is left at the
+            ' target (Binary mode would make an empty working file and save a header only).
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                FileClose(fileGPR)
+                Kill(_outputFilePath)
+                Exit Sub
+            End If
             FileOpen(shFile, EncoderState.WorkFilePath, OpenMode.Binary)
 
             ' Each source record is SampleCount samples plus 4 extra Singles. For example, SampleCount = 512
@@ -185,6 +195,7 @@ Partial Class MDIParent1
 
         Cursor = Cursors.WaitCursor
 
+        Err.Clear()
         fileGPR = FreeFile()
         FileOpen(fileGPR, EncoderState.WorkFilePath, OpenMode.Binary)
         fis = LOF(fileGPR)
@@ -208,6 +219,7 @@ Partial Class MDIParent1
         pbSave.Visible = True
 
         For z = 1 To EncoderState.TotalTraceCount
+            If Err.Number <> 0 Then Exit For
 
             ' This lets the window repaint the progress bar and handle input while the save runs
             ' on the UI thread.
@@ -374,6 +386,17 @@ Partial Class MDIParent1
 
         pbSave.Visible = False
         lblPS.Visible = False
+
+        ' A trace that fails, such as a record cut short within its samples, stops the save: the
+        ' error is shown and the partly written file is deleted, not reported as saved.
+        If Err.Number <> 0 Then
+            FileClose(ii)
+            FileClose(fileGPR)
+            MsgBox(Err.Description)
+            Kill(_outputFilePath)
+            Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         StatusMessages.StatusText = "Packet_Complex"
         StatusMessages.Show2()
