@@ -129,7 +129,7 @@ Partial Public Class MDIParent1
         SaveDialog.Dispose()
         SaveDialog.Filter = StringTable.GetString2(56890)
         ' From here on, any runtime error is ignored and execution continues with the next
-        ' statement.
+        ' statement; from the chosen file on, an error stops the export once its rows are done.
         On Error Resume Next
         ProgressBar2.Visible = True
 
@@ -147,6 +147,7 @@ Partial Public Class MDIParent1
             SaveDialog.ShowDialog()
         End If
 
+        Err.Clear()
         If Not SaveDialog.FileName = "" Then
             If File.Exists(SaveDialog.FileName) Then
                 StatusMessages.StatusText = StringTable.GetString2(15369)
@@ -231,6 +232,7 @@ Partial Public Class MDIParent1
 
             ' Trace 0 is never written. Rows start at trace 1 and end at TotalTraceCount - 1.
             For I_Am = 1 To EncoderState.TotalTraceCount - 1
+                If Err.Number <> 0 Then Exit For
                 Application.DoEvents()
                 ProgressBar2.Value = I_Am
 
@@ -332,6 +334,15 @@ Partial Public Class MDIParent1
             FileClose(FreeFileH)
 
             ProgressBar2.Visible = False
+
+            ' A file that cannot be replaced or written, or a layer value that fails (such as a
+            ' trace past the layers' own), stops the export: the error is shown and the partly
+            ' written file is deleted, not reported as exported.
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical)
+                Kill(MyRitePath)
+                Exit Sub
+            End If
 
             StatusMessages.StatusText = StringTable.GetString2(57060)
 
