@@ -181,6 +181,30 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub PdfPageImageOfASpanNotAMultipleOfFourKeepsEachTraceInItsColumn()
+        ' Three traces of 30 samples, laid out 30 bytes to a trace, sample s at grey level 8 s: the
+        ' image's stride steps down to 28, and each trace's column shows its samples 0 to 27 in order.
+        Dim palette = New Bitmap(1, 1, Imaging.PixelFormat.Format8bppIndexed).Palette
+        For i = 0 To 255
+            palette.Entries(i) = Color.FromArgb(i, i, i)
+        Next
+        App.Globals.Palette01 = palette
+        Using pdf As New PelmeLin.dlgPDF()
+            SetField(pdf, "ImageBytes", Enumerable.Range(0, 3 * 30).Select(Function(i) CByte(8 * (i Mod 30))).ToArray())
+            SetField(pdf, "DisplayHeight", 30)
+            SetField(pdf, "DisplayWidth", 30)
+            SetField(pdf, "DisplayRows", 3)
+            SetField(pdf, "ScanCount", 3)
+            pdf.BeginDraw()
+            Dim image = CType(pdf.picImage.Image, Bitmap)
+            Assert.Equal(New Size(3, 28), image.Size)
+            For t = 0 To 2
+                Assert.Equal(Enumerable.Range(0, 28).Select(Function(s) 8 * s), Enumerable.Range(0, 28).Select(Function(s) CInt(image.GetPixel(t, s).R)))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReportPositionsIncludeTheLastTraceOfTheFile()
         ' Three traces of 8 samples, each followed by its latitude, longitude and elevation; the
         ' last trace's record ends the file.

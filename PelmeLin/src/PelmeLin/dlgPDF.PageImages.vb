@@ -124,11 +124,17 @@ Partial Public Class dlgPDF
         ' stride that is a multiple of four, so the height is stepped down until it divides by
         ' four, for example 258 becomes 256.
         If DisplayHeight / 4 <> Fix(DisplayHeight / 4) Then
+            Dim rowLength As Integer = DisplayHeight
             For i = 0 To 10
                 DisplayHeight = DisplayHeight - 1
                 If DisplayHeight / 4 = Fix(DisplayHeight / 4) Then
                     Exit For
                 End If
+            Next
+            ' The bytes were laid out rowLength to a row, so each row is copied to the shorter
+            ' stride, its last samples left out, instead of the rows shearing.
+            For row As Integer = 0 To ScanCount - 1
+                Marshal.Copy(ImageBytes, row * rowLength, IntPtr.Add(unmanagedData, row * DisplayHeight), DisplayHeight)
             Next
         End If
         'Create the output image based on the height and width of the input image.
