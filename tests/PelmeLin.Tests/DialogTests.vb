@@ -517,6 +517,18 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub InterpolatedTrackStartsOnTheTraceOfItsFirstFix()
+        ' No fix on traces 0 to 2; longitude 10, 14 and 18 (latitude 50, 54, 58) fixed on traces 3,
+        ' 7 and 11, repeated on the traces between. Three fixes are too few to average.
+        WorkingFile(4, Enumerable.Range(0, 12).Select(Function(t) If(t < 3, New Single() {}, New Single() {0, 0, 0, 0, 10 + 4 * ((t - 3) \ 4), 50 + 4 * ((t - 3) \ 4)})).ToArray())
+        Using google As New UserGoogle()
+            google.CheckBox3.Checked = True
+        End Using
+        Assert.Equal(New Double() {0, 0, 0, 10, 11, 12, 13, 14, 15, 16, 17, 18}, App.AppSettings2.Weights.Take(12).ToArray())
+        Assert.Equal(New Double() {0, 0, 0, 50, 51, 52, 53, 54, 55, 56, 57, 58}, App.AppSettings2.Prices.Take(12).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ViewSettingsWithAnEmptyUndoBoxApplyTheLeastUndoDepth()
         App.Globals.Text57 = Path.Combine(_folder, "wiggle.pal")
         Dim depth = SignalBuffers.ChannelCount

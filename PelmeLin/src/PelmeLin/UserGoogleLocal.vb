@@ -164,7 +164,7 @@ Partial Public Class UserGoogle
                 LAt(ii) = Valp
             Next ii
 
-            addr = 0
+            addr = Time(0)
 
             ProgressIndicator.Maximum = UBound(Time, 1)
             ProgressIndicator.Minimum = 0
@@ -182,7 +182,8 @@ Partial Public Class UserGoogle
                 StepLat = Delta / v
 
                 indx = 0
-                ' Output is written consecutively from trace 0, one entry per trace between fixes.
+                ' Output is written consecutively from the first fix's trace, one entry per trace between
+                ' fixes.
                 For jj = 0 To v - 1
                     App.AppSettings2.Weights(addr) = LON(i) + (StepLon * jj)
                     App.AppSettings2.Prices(addr) = LAt(i) + (StepLat * jj)
