@@ -528,17 +528,42 @@ Public Class DialogTests
         Assert.Equal(New Double() {0, 0, 0, 50, 51, 52, 53, 54, 55, 56, 57, 58}, App.AppSettings2.Prices.Take(12).ToArray())
     End Sub
 
+    ''' <summary>
+    ''' Applied on a scan in the wiggle view whose separation is the one the dialog opened with, so
+    ''' that it is recomputed from the scan count: an empty undo/redo box applies the least depth of 2,
+    ''' and an empty traces box keeps the scan count of the scans box.
+    ''' </summary>
     <Fact>
-    Public Sub ViewSettingsWithAnEmptyUndoBoxApplyTheLeastUndoDepth()
+    Public Sub ViewSettingsWithEmptyBoxesApplyTheLeastUndoDepthAndKeepTheScanCount()
         App.Globals.Text57 = Path.Combine(_folder, "wiggle.pal")
         Dim depth = SignalBuffers.ChannelCount
+        Dim view = App.Globals.ScanViewMode
+        ' A main window of its own, without the scans earlier tests left on the shared one.
+        My.Forms.MDIParent1 = Nothing
+        Dim main = My.Forms.MDIParent1
         Try
             SignalBuffers.ChannelCount = 7
+            App.Globals.ScanViewMode = 1
+            Dim scan = ChildScan(main)
+            ' The scan's labels as a loaded file of 40 traces of 16 samples (50 ns) sets them.
+            For Each label In {scan.lblScMet, scan.lblNgr, scan.lblStart, scan.lblRange_start}
+                label.Text = "0"
+            Next
+            scan.lblRange.Text = "50"
+            scan.lblRange_end.Text = "50"
+            scan.lblAmScans.Text = "40"
+            scan.lblSampl.Text = "16"
+            scan.lblEnd.Text = "16"
+            ShowActive(main, scan)
             Using settings As New ViewSettings()
                 settings.txtW_Ampl.Text = "1"
                 settings.txtW_Separation.Text = "5"
+                SetField(settings, "_gainStep", 5S)
                 settings.txtScansBscan.Text = "25"
                 settings.txtUndoRedo.Text = ""
+                settings.rbTraces.Checked = True
+                settings.TextBox1.Text = ""
+                settings.txtPr.Text = "50"
                 ' The language stays as it is (an empty choice would match the language names, unset here).
                 settings.cmbLang.SelectedIndex = settings.cmbLang.Items.Add("-")
                 SetField(settings, "_fileName", StatusMessages.LanguageFile)
@@ -546,8 +571,11 @@ Public Class DialogTests
                 GetType(ViewSettings).GetMethod("ApplySettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing).Invoke(settings, Nothing)
             End Using
             Assert.Equal(2S, SignalBuffers.ChannelCount)
+            Assert.Equal("25", scan.lblScansBscan.Text)
         Finally
             SignalBuffers.ChannelCount = depth
+            App.Globals.ScanViewMode = view
+            My.Forms.MDIParent1 = Nothing
         End Try
     End Sub
 

@@ -298,6 +298,8 @@ Partial Public Class ViewSettings
                         EncoderState.HorizontalScaleMode = 1
                         MainForm1.GstLabel.Text = EncoderState.HorizontalScaleMode
                     End If
+                    ' A box that gives no scans (empty or 0) keeps the value taken from txtScansBscan.
+                    If EncoderState.Long15 <= 0 Then EncoderState.Long15 = Fix(Me.txtScansBscan.Text)
                     ' In wiggle mode (ScanViewMode = 1), when the separation still equals _gainStep, it
                     ' is recomputed as the picture width divided by the scan count. For example,
                     ' 800 / 100 gives 8.
