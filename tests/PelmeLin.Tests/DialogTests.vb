@@ -580,6 +580,27 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub FilterScaleButtonsReadCutoffsTypedWithTheirUnitAsTheirNumbers()
+        ' The spectrum of 64 samples over 64 ns: 500 MHz across the plot.
+        App.SignalBuffers.Offset = 1 / (64 * 10 ^ -9)
+        App.SignalBuffers.OverlapCount = 32
+        App.SignalBuffers.MeanValue = 32 * App.SignalBuffers.Offset * 10 ^ -6
+        Using filters As New PelmeLin.dlgFilters()
+            Dim lowPassX = GetType(PelmeLin.dlgFilters).GetField("_lowPassX", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim width = filters.FftPictureBox.Width
+            For Each button In {"LogScaleChecked", "LinearScaleChecked"}
+                filters.txtHP.Text = "100 MHz"
+                filters.txtLP.Text = "400 MHz"
+                Run(filters, button, Nothing, EventArgs.Empty)
+                Assert.Equal("100", filters.txtHP.Text)
+                Assert.Equal("400", filters.txtLP.Text)
+            Next
+            ' Linear: 400 of 500 MHz is four fifths of the width.
+            Assert.Equal(CSng(400 * width / 500), CSng(lowPassX.GetValue(filters)), 3)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GainOpenedOnAShorterFileStartsOnOneOfItsTraces()
         ' The trace shown last (index 5) lay in a file of 40 traces; the file open now has 5, 0 to 4.
         WriteTraces(5, 16)

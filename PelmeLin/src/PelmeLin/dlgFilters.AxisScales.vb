@@ -228,6 +228,9 @@ err_:
         ' Empty boxes get defaults before the CSng conversions below.
         If txtHP.Text = "" Then txtHP.Text = 100
         If txtLP.Text = "" Then txtLP.Text = 1000
+        ' Other text is read as its leading number, as the boxes' own handlers read it.
+        If Not IsNumeric(txtHP.Text) Then txtHP.Text = Val(txtHP.Text)
+        If Not IsNumeric(txtLP.Text) Then txtLP.Text = Val(txtLP.Text)
 
         If SignalBuffers.IsInverted = True Then
 
