@@ -42,15 +42,9 @@ Public Class dlgStack
         End If
         ' Rejecting values below one keeps vIndex at least 1, which the division in Stack and
         ' the loop step rely on.
-        If Val(txtIndex.Text) < 1 Then
-            MsgBox(StatusMessages.Value2)
-            txtIndex.Text = ""
-            txtIndex.Focus()
-            Exit Sub
-        End If
-        ' A count above the trace count leaves no whole group to write, so it is refused in the same
-        ' way, before the scan spacing grows or any file opens.
-        If Val(txtIndex.Text) > EncoderState.TotalTraceCount Then
+        ' A count above the trace count leaves no whole group to write, so it is refused too,
+        ' before the scan spacing grows or any file opens.
+        If Val(txtIndex.Text) < 1 Or Val(txtIndex.Text) > EncoderState.TotalTraceCount Then
             MsgBox(StatusMessages.Value2)
             txtIndex.Text = ""
             txtIndex.Focus()
