@@ -292,20 +292,17 @@ Partial Public Class Resampling
       ' The target must be below SampleCount so the divisor stays positive. With SampleCount = 512 and a
       ' target of 256 the stride is 2.
       _stride = CShort(Ceiling(EncoderState.SampleCount / (EncoderState.SampleCount - _sampleCount)))
-      Dim id As Integer = -1
       ReDim rec(0)
 
 
       ' Keeps a sample while fewer are kept than the target's share of the samples read, so the
       ' target count is spread evenly over the whole trace: 512 samples to 256 keep every second.
       For j = 0 To EncoderState.SampleCount - 1
-        id = id + 1
         If i * EncoderState.SampleCount < (j + 1) * _sampleCount Then
           ReDim Preserve rec(i)
           rec(i) = record(j)
           i = i + 1
         End If
-        If id > _stride Then id = -1
       Next
       ' Trims the kept samples to the target count, or pads them with zeros if too few were kept.
       ReDim Preserve rec(_sampleCount)
