@@ -143,24 +143,11 @@ Public Class MDIParent1Tests
             Dim working = WorkingFile(8, Enumerable.Range(0, 3).Select(Function(t) Enumerable.Range(1, 8).Select(Function(s) CSng(100 * t + s)).ToArray()).ToArray())
             If gone Then File.Delete(working)
             Dim target = Path.Combine(_folder, "saved.gsf")
-            Dim boxes As New MessageBoxCloser()
-            Using main As New PelmeLin.MDIParent1()
-                Dim scan = ChildScan(main)
-                scan.lblTempF.Text = working
-                scan.lblSampl.Text = "8"
-                ShowActive(main, scan)
-                SetField(main, "_outputFilePath", target)
-                main.CreateFileGSF()
-                scan.Close()
-            End Using
-            Assert.Single(boxes.Texts)
+            Assert.Single(SaveScan(working, target, Sub(main) main.CreateFileGSF()))
             Assert.Equal(Not gone, File.Exists(target))
             Assert.Equal(Not gone, File.Exists(working))
             If Not gone Then
-                ' Trace slots of 8 + 20 Shorts from byte 1500 on (1-based): the last trace's samples.
-                Dim saved = File.ReadAllBytes(target)
-                Assert.Equal(Enumerable.Range(201, 8).Select(Function(v) CShort(v)), Enumerable.Range(0, 8).Select(Function(s) BitConverter.ToInt16(saved, 1499 + 2 * 56 + 2 * s)))
-                File.Delete(target)
+                AssertLastTraceSaved(target)
             End If
         Next
     End Sub
@@ -182,26 +169,41 @@ Public Class MDIParent1Tests
             ' Two and a half records and 4 bytes: the last one ends after its seventh sample.
             If state = "cut" Then File.WriteAllBytes(working, File.ReadAllBytes(working).Take(2 * 48 + 28).ToArray())
             Dim target = Path.Combine(_folder, "saved.dat")
-            Dim boxes As New MessageBoxCloser()
-            Using main As New PelmeLin.MDIParent1()
-                Dim scan = ChildScan(main)
-                scan.lblTempF.Text = working
-                scan.lblSampl.Text = "8"
-                ShowActive(main, scan)
-                SetField(main, "_outputFilePath", target)
-                Run(main, "SaveDataFile")
-                scan.Close()
-            End Using
-            Assert.Single(boxes.Texts)
+            Assert.Single(SaveScan(working, target, Sub(main) Run(main, "SaveDataFile")))
             Assert.Equal(state = "whole", File.Exists(target))
             Assert.Equal(state <> "gone", File.Exists(working))
             If state = "whole" Then
-                ' Trace slots of 8 + 20 Shorts from byte 1500 on (1-based): the last trace's samples.
-                Dim saved = File.ReadAllBytes(target)
-                Assert.Equal(Enumerable.Range(201, 8).Select(Function(v) CShort(v)), Enumerable.Range(0, 8).Select(Function(s) BitConverter.ToInt16(saved, 1499 + 2 * 56 + 2 * s)))
-                File.Delete(target)
+                AssertLastTraceSaved(target)
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Saves the working file of a scan of 8 samples to the target through the given save of the
+    ''' main window, and gives the messages shown.
+    ''' </summary>
+    Private Function SaveScan(working As String, target As String, save As Action(Of PelmeLin.MDIParent1)) As List(Of String)
+        Dim boxes As New MessageBoxCloser()
+        Using main As New PelmeLin.MDIParent1()
+            Dim scan = ChildScan(main)
+            scan.lblTempF.Text = working
+            scan.lblSampl.Text = "8"
+            ShowActive(main, scan)
+            SetField(main, "_outputFilePath", target)
+            save(main)
+            scan.Close()
+        End Using
+        Return boxes.Texts
+    End Function
+
+    ''' <summary>
+    ''' Checks that the saved file's last trace slot (8 + 20 Shorts from byte 1500 on, 1-based) holds
+    ''' the third trace's samples, 201 to 208, and deletes the file.
+    ''' </summary>
+    Private Sub AssertLastTraceSaved(target As String)
+        Dim saved = File.ReadAllBytes(target)
+        Assert.Equal(Enumerable.Range(201, 8).Select(Function(v) CShort(v)), Enumerable.Range(0, 8).Select(Function(s) BitConverter.ToInt16(saved, 1499 + 2 * 56 + 2 * s)))
+        File.Delete(target)
     End Sub
 
     <Fact>
