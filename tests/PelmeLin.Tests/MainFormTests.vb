@@ -230,20 +230,10 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub AReportFormatConversionStoppedByTheStopButtonIsNotTakenAsLoaded()
-        ' Format 15991: three traces of 8 16-bit samples, with its header (the same name with
-        ' extension id 11816), whose hidden keys give no lines here: the test sets what it would give.
+        ' Format 15991 (ReportFormatInput), three traces of zeros.
         ' The main window's Stop button is clicked while the conversion runs (its click waits in the
         ' message queue for the conversion's first DoEvents).
-        Dim folder = Path.Combine(_folder, "d")
-        Directory.CreateDirectory(folder)
-        Dim fileName = Path.Combine(folder, "line" & App.StringTable.DecodeString(15991))
-        File.WriteAllBytes(fileName, New Byte(3 * 8 * 2 - 1) {})
-        File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
-        App.Globals.InputFilePath = fileName
-        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
-        App.Globals.TotalTraceCount = 3
-        App.Globals.SampleCount = 8
-        App.Globals.TimeRangeNs = 50
+        ReportFormatInput(New Byte(3 * 8 * 2 - 1) {})
         App.Globals.StopRequested = False
         App.Globals.LoadSucceeded = False
         Using queue As New Control()

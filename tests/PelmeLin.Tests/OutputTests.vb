@@ -219,31 +219,6 @@ Public Class OutputTests
     End Sub
 
     <Fact>
-    Public Sub ReportFormatConversionOverALongerWorkingFileLeavesOnlyItsTraces()
-        ' Format 15991: three traces of 8 16-bit samples, with its header (the same name with
-        ' extension id 11816), whose hidden keys give no lines here: the test sets what it would
-        ' give. The working file still holds 10 traces of an earlier, longer conversion.
-        Dim folder = Path.Combine(_folder, "d")
-        Directory.CreateDirectory(folder)
-        Dim fileName = Path.Combine(folder, "line" & StringTable.DecodeString(15991))
-        File.WriteAllBytes(fileName, Enumerable.Range(0, 3 * 8).SelectMany(Function(v) BitConverter.GetBytes(CShort(v))).ToArray())
-        File.WriteAllText(folder & StringTable.DecodeString(11907) & "line" & StringTable.DecodeString(11816), "")
-        App.Globals.InputFilePath = fileName
-        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
-        File.WriteAllBytes(App.Globals.WorkFilePath, Enumerable.Repeat(CByte(255), 10 * (8 + 4) * 4).ToArray())
-        App.Globals.TotalTraceCount = 3
-        App.Globals.SampleCount = 8
-        App.Globals.TimeRangeNs = 50
-        App.Globals.StopRequested = False
-
-        App.ReportDataLoader.LoadReportData()
-
-        Dim traces = ReadTraces(App.Globals.WorkFilePath, 8)
-        Assert.Equal(3, traces.Length)
-        Assert.Equal({16.0F, 17.0F, 18.0F, 19.0F, 20.0F, 21.0F, 22.0F, 23.0F, 0.0F, 0.0F, 0.0F, 0.0F}, traces(2))
-    End Sub
-
-    <Fact>
     Public Sub CoordinateCsvCarriesTheGridCoordinatesOfEachPoint()
         ' Point 1 at 1 N 3 E (WGS 84, grid 4326) into UTM zone 31 N (grid 32631): on the central
         ' meridian, easting 500000 and northing the meridian arc 110574.39 m times 0.9996,

@@ -82,6 +82,24 @@ Public MustInherit Class FolderTest
         RemoveHandler form.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), form, method), EventHandler)
     End Sub
 
+    ''' <summary>
+    ''' Writes the bytes as a file of format 15991 in a folder of its own, beside its header (the same
+    ''' name with extension id 11816), whose hidden keys give no lines here, and sets what that header
+    ''' would give: 3 traces of 8 16-bit samples over 50 ns, converted into work.tmp.
+    ''' </summary>
+    Protected Sub ReportFormatInput(data As Byte())
+        Dim folder = Path.Combine(_folder, "d")
+        Directory.CreateDirectory(folder)
+        Dim fileName = Path.Combine(folder, "line" & App.StringTable.DecodeString(15991))
+        File.WriteAllBytes(fileName, data)
+        File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
+        App.Globals.InputFilePath = fileName
+        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
+        App.Globals.TotalTraceCount = 3
+        App.Globals.SampleCount = 8
+        App.Globals.TimeRangeNs = 50
+    End Sub
+
     ''' <summary>A scan window made the main window's child, both behind their Load.</summary>
     Protected Shared Function ChildScan(main As PelmeLin.MDIParent1) As PelmeLin.MainForm
         Dim scan As New PelmeLin.MainForm()

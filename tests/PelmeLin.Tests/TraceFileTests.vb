@@ -390,28 +390,14 @@ Public Class TraceFileTests
     End Sub
 
     ''' <summary>
-    ''' Format 15991: TotalTraceCount traces of SampleCount 16-bit samples. Its header (the same name with the
-    ''' extension id 11816) is parsed with hidden keys; it is left without lines here and the test
-    ''' sets what it would give.
+    ''' Format 15991 (ReportFormatInput): its traces are read in place, the last included, into a
+    ''' working file that still holds 10 traces of an earlier, longer conversion, of which nothing
+    ''' may stay.
     ''' </summary>
     <Fact>
     Public Sub ReportFormatReadsACorrectFile()
-        Dim folder = Path.Combine(_folder, "d")
-        Directory.CreateDirectory(folder)
-        Dim fileName = Path.Combine(folder, "line" & App.StringTable.DecodeString(15991))
-        Using w As New BinaryWriter(File.Create(fileName))
-            For k = 0 To 2
-                For j = 0 To 7
-                    w.Write(CShort(10 * k + j))
-                Next
-            Next
-        End Using
-        File.WriteAllText(folder & App.StringTable.DecodeString(11907) & "line" & App.StringTable.DecodeString(11816), "")
-        App.Globals.InputFilePath = fileName
-        App.Globals.WorkFilePath = Path.Combine(_folder, "work.tmp")
-        App.Globals.TotalTraceCount = 3
-        App.Globals.SampleCount = 8
-        App.Globals.TimeRangeNs = 50
+        ReportFormatInput(Enumerable.Range(0, 3 * 8).SelectMany(Function(v) BitConverter.GetBytes(CShort(10 * (v \ 8) + v Mod 8))).ToArray())
+        File.WriteAllBytes(App.Globals.WorkFilePath, Enumerable.Repeat(CByte(255), 10 * (8 + 4) * 4).ToArray())
         App.Globals.LoadSucceeded = False
 
         App.ReportDataLoader.LoadReportData()
